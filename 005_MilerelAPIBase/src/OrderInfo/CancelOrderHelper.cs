@@ -1,0 +1,26 @@
+using System.Data.SqlClient;
+using Milerel.API.Core;
+using Milerel.API.Core.RestApiLibrary.Helper;
+using Milerel.API.Generated.OrderInfo;
+using TIMSS.CommunicationLayer;
+using TIMSS.Shared;
+using TIMSS.SqlObjects;
+
+namespace Milerel.API.Base.OrderInfo
+{
+    public enum CancelMode
+    {
+        OTHER,      // Cancel the order lines
+        MBR_SUB,    // Cancel the membership or subscription
+        RETURN      // Cancel the Order for Return
+    }
+    public enum OrderCustomerTypeEnum
+    {
+        BillCustomer,
+        ShipCustomer,
+        Both
+    }
+
+
+
+}

@@ -1,0 +1,66 @@
+using System;
+using System.Data;
+using System.Runtime.Serialization;
+using Milerel.API.Core;
+using Milerel.API.Core.Validation;
+using Eloqua = Milerel.API.Community.OrderInfo.Eloqua;
+using EloquaEvents = Milerel.API.Community.OrderInfo.EloquaEvents;
+using EloquaPerson = Milerel.API.Community.OrderInfo.EloquaPerson;
+using EloquaTables = Milerel.API.Community.OrderInfo.EloquaTables;
+using Milerel.Logging; 
+
+
+namespace Milerel.API.Community.CommunityInfo 
+{
+	[Serializable]
+	public class DRATATIXCustomerHealthInfo :Milerel.API.Generated.CommunityInfo.DRATATIXCustomerHealthInfo
+	{
+		/// Summary of the deserialization constructor.
+		public DRATATIXCustomerHealthInfo(SerializationInfo info, StreamingContext context) : base(info, context) {}
+		
+		/// Summary of the default constructor.
+		public DRATATIXCustomerHealthInfo() : base()
+		{
+		}
+		
+		///<inheritdoc/>
+		public DRATATIXCustomerHealthInfo(BusinessObjectCollection Container) : base(Container)
+		{
+		}
+				
+		/// <inheritdoc/>
+		public DRATATIXCustomerHealthInfo(BusinessObjectCollection Container, DataRow Row) : base(Container, Row)
+		{
+		}
+				
+		/// <inheritdoc/>
+		public DRATATIXCustomerHealthInfo(Schema Schema) : base(Schema)
+		{
+		}
+
+        /// <summary>
+        /// The organisation always comes from the current business context, not from stored row
+        /// data.
+        /// </summary>
+        public override String DRATATIXOrgId
+        {
+            get
+            {
+                return this.BusinessContext.OrgId;
+            }
+        }
+
+        /// <summary>
+        /// The organisation unit likewise always follows the current business context.
+        /// </summary>
+        public override String DRATATIXOrgUnitId
+        {
+            get
+            {
+                return this.BusinessContext.OrgUnitId;
+            }
+        }
+
+        private static Logger _logger = LogManager.GetLogger("Milerel.API.Community");
+    }
+}

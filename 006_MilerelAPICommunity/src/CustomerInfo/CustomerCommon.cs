@@ -1,0 +1,195 @@
+using System;
+using System.Data;
+using Milerel.API.Core;
+using Milerel.API.Generated;
+using TIMSS.Enumerations;
+using TIMSS.Common;
+using TIMSS.Interfaces;
+using TIMSS.SqlObjects;
+using TIMSS.Server.BusinessMessages;
+using Milerel.DataAccess;
+using System.Linq;
+using TIMSS.Server.BusinessMessages.BranchCaching;
+using TIMSS.Server.BusinessMessages.MetaData;
+using Milerel.API.Core.Validation;
+using Milerel.API.Generated.AccountingInfo;
+using System.Text;
+using Milerel.API.Generated.SecurityInfo;
+using Milerel.API.Generated.CustomerInfo;
+using Milerel.API.Community.OrderInfo;
+using Milerel.Web.Common;
+using Milerel.API.Generated.GlobalDataCacheInfo;
+using Milerel.API.Generated.ProductInfo;
+using Milerel.API.Generated.OrderInfo;
+using Milerel.API.Generated.EventInfo;
+using Milerel.API.Generated.AmenityInfo;
+using Milerel.API.Generated.WebsiteInfo;
+using Milerel.API.Core.BusinessContract.InquiryContract;
+using Milerel.Logging;
+
+namespace Milerel.API.Community.CustomerInfo
+{
+    [Serializable]
+    public class CustomerCommon : Milerel.API.Base.CustomerInfo.CustomerCommon
+    {
+        private static Logger _logger = LogManager.GetLogger("Milerel.API.Community");
+
+        /// <summary>
+        /// Shared instance resolved through the helper singleton registry, so callers get any
+        /// registered override of this class.
+        /// </summary>
+        public static CustomerCommon HelperObject
+        {
+            get
+            {
+                return Global.GetHelperSingleton<CustomerCommon>(NamespaceEnum.CustomerInfo, "CustomerCommon");
+            }
+        }
+
+
+        /// <summary>
+        ///     This functions gets latest orders with new or paid etc. status of a customer on the basis of the following parameters:
+        ///     -MasterCustomerId
+        ///     -Sub CustomerId
+        /// </summary>
+        /// <param name="masterCustomerId">
+        ///     MasterCustomerId, on the basis of which latest order records are fetched.
+        /// </param>
+        /// <param name="subCustomerId">
+        ///     SubCustomerId, on the basis of which latest order records are fetched.
+        /// </param>
+        /// <returns>
+        ///     If found:Object containing latest order records,
+        ///     If not found: NULL
+        /// </returns>
+        /// <remarks>
+        ///     This method gets latest orders with new or paid etc. status of a customer, irrespective of order is placed online or offline.
+        /// </remarks>
+        public virtual ARReceiptOrderInfoViewList GetCusLatestReceipts(string userId, string organizationId, string organizationUnitId, string masterCustomerId, int subCustomerId)
+        {
+
+            ARReceiptOrderInfoViewList objARReceiptOrderInfo_View_List = (ARReceiptOrderInfoViewList)Global.GetCollection(new BusinessContext(userId, organizationId, organizationUnitId), NamespaceEnum.AccountingInfo, "ARReceiptOrderInfoViewList");
+
+            // Both bill-to ids are filters, so only receipts billed to this exact customer are
+            // returned, newest receipt number first.
+            objARReceiptOrderInfo_View_List.Filter.Add("BillMasterCustomerId", masterCustomerId);
+            objARReceiptOrderInfo_View_List.Filter.Add("BillSubCustomerId", subCustomerId.ToString());
+            objARReceiptOrderInfo_View_List.SortProperties.Add("ReceiptNumber", SortDirection.Descending);
+            objARReceiptOrderInfo_View_List.Fill();
+            return objARReceiptOrderInfo_View_List;
+
+        }
+
+        /// <summary>
+        /// This  method Calculates Age in Months and Years for Customer, If Customer is under 18
+        /// The string is like 9 yrs 6 months
+        /// </summary>
+        /// <remarks>
+        /// This  method Calculates Age in Months and Years for Customer
+        /// </remarks>
+        public static string CalculateAgeMonthsAndYears(DateTime BirthDate)
+        {
+
+            StringBuilder sbAge;
+            string strAge = string.Empty;
+            int customerAge = -1;
+            DateTime Today = Global.App.ServerDateTime;
+
+            // DateTime.MinValue is treated as "no birth date"; the age stays -1 and an empty
+            // string is returned.
+            if (BirthDate != DateTime.MinValue)
+            {
+                // Whole-year age: year difference, less one if this year's birthday has not yet
+                // come by the server date.
+                customerAge = Today.Year - BirthDate.Year;
+                if (Today.Month < BirthDate.Month || (Today.Month == BirthDate.Month && Today.Day < BirthDate.Day))
+                {
+                    customerAge--;
+                }
+            }
+
+            // A birth date later than the server date gives a negative age and falls through to an
+            // empty string.
+            if (customerAge >= 0 && customerAge < 18)
+            {
+                double customerAgeMonths;
+
+                // Whole months lived, less one when the day of the month has not been reached yet.
+                // Example: born 2010-09-20, today 2020-03-10 gives 10*12 + 3 - 9 = 114, minus 1 =
+                // 113, shown as "9 yrs 5 months".
+                customerAgeMonths = ((Today.Year - BirthDate.Year) * 12) + Today.Month - BirthDate.Month;
+                if (BirthDate.Day > Today.Day)
+                {
+                    customerAgeMonths--;
+                }
+
+                sbAge = new StringBuilder();
+                // Only ages under 18 are split into years and months; an exact number of years
+                // prints with a trailing space and no months part.
+                if ((int)(customerAgeMonths / 12.00) > 0)
+                {
+                    if ((int)(customerAgeMonths / 12.00) == 1)
+                    {
+                        sbAge.Append("1 yr ");
+                    }
+                    else
+                    {
+                        sbAge.Append(((int)(customerAgeMonths / 12.00)).ToString() + " yrs ");
+                    }
+                }
+
+                if ((int)(customerAgeMonths % 12.00) > 0)
+                {
+                    if ((int)(customerAgeMonths % 12.00) == 1)
+                    {
+                        sbAge.Append("1 month");
+                    }
+                    else
+                    {
+                        sbAge.Append(((int)(customerAgeMonths % 12.00)).ToString() + " months");
+                    }
+                }
+                strAge = sbAge.ToString();
+            }
+            else if (customerAge >= 18)
+            {
+                // From 18 on, only whole years are shown, as in "25 yrs".
+                strAge = customerAge.ToString() + " yrs";
+            }
+            return strAge;
+        }
+
+
+        public static string GetCustomerLastFirstName(string MasterCustomerId, Int32 SubCustomerId, string LoggedInUserId, string OrgId, string OrgUnitId)
+        {
+            // Return value
+            string strLastFirstName = string.Empty;
+
+            RequestSet requestSet = new RequestSet();
+            SimpleRequest simpleRequest = null;
+            StringBuilder strSQL = new StringBuilder();
+            BusinessContext _objBusinessContext = null;
+            DataSet _ds = null;
+
+            strSQL.Append("SELECT LAST_FIRST_NAME FROM CUSTOMER WITH (NOLOCK) WHERE MASTER_CUSTOMER_ID = '");
+            // Single quotes are doubled because the id is placed inside a quoted SQL literal.
+            strSQL.Append(MasterCustomerId == null ? null : MasterCustomerId.Replace("'", "''"));
+            strSQL.Append("' AND SUB_CUSTOMER_ID =");
+            strSQL.Append(SubCustomerId);
+
+            // Add command to request
+            simpleRequest = new SimpleRequest("Customer", strSQL.ToString(), null);
+            requestSet.Add(simpleRequest);
+
+            _objBusinessContext = new BusinessContext(LoggedInUserId, OrgId, OrgUnitId);
+            _ds = Global.GetDataSet(_objBusinessContext, requestSet);
+            // With no matching customer the result stays an empty string, never null.
+            if (_ds != null && _ds.Tables.Count > 0 && _ds.Tables[0].Rows.Count > 0)
+            {
+                strLastFirstName = Convert.ToString(_ds.Tables[0].Rows[0][0]);
+            }
+
+            return strLastFirstName;
+        }
+    }
+}

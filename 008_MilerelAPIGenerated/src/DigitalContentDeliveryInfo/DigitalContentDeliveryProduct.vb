@@ -1,0 +1,204 @@
+Imports System
+Imports System.Data
+Imports System.Runtime.Serialization
+Imports System.Reflection
+Imports System.ComponentModel
+
+Imports Milerel.API.Core
+
+Imports Milerel.Common.Core
+Imports Milerel.Logging
+
+Namespace DigitalContentDeliveryInfo
+    '''<summary>
+    '''	<para>DigitalContentDeliveryProduct is the representation of the digital_content_delivery_product</para>
+    ''' </summary>
+    <System.Serializable()> _
+    <System.ComponentModel.Description("Digital Content Delivery Products")> Public Class  DigitalContentDeliveryProduct
+
+        Inherits Milerel.API.Core.BusinessObject
+        
+        ''' <summary>
+        ''' One logger shared by every instance; the two transient-property hooks below write their
+        ''' debug lines through it.
+        ''' </summary>
+        Private Shared ReadOnly _logger As Logger = LogManager.GetCurrentClassLogger
+
+        #Region "Constructors"
+        Public Sub New
+            MyBase.New
+        End Sub
+
+
+        Public Sub New( _
+                ByVal Container As Milerel.API.Core.BusinessObjectCollection _
+                )
+            ' Attaches the object to a collection with no data row; Nothing is passed as the row.
+            MyBase.New (Container, Nothing)
+        End Sub
+
+
+        Public Sub New( _
+                ByVal Container As Milerel.API.Core.BusinessObjectCollection, _
+                ByVal Row As DataRow _
+                )
+            MyBase.New (Container, Row)
+        End Sub
+
+        Public Sub New(ByVal Schema As Milerel.API.Core.Schema)
+            MyBase.New(Schema)
+        End Sub
+
+
+        ''' <summary>
+        '''	Constructor to support de-serialization of object
+        ''' </summary>
+        ''' <param name="info"></param>
+        ''' <param name="context"></param>
+        Public Sub New( _
+                ByVal info As SerializationInfo, _
+                ByVal context As StreamingContext _
+                )
+            MyBase.New (info, context)
+        End Sub
+
+        #End Region
+
+
+        Public Overrides ReadOnly Property ContainerType As Type
+            Get
+                ' Must return the collection class that holds this object type.
+                Return GetType(DigitalContentDeliveryProducts)
+            End Get
+        End Property
+        ''' <summary>
+        ''' ' override this method to add transient properties when instance is serialized
+        ''' </summary>
+        ''' <remarks></remarks>
+        Protected Overrides Sub AddTransientPropertiesForSerialization()
+            _logger.Debug(BusinessContext, "Executing AddTransientPropertiesForSerialization()")
+            ' add a call to each transient property's Register method in this method, to automatically serialize them
+            MyBase.AddTransientPropertiesForSerialization()
+        End Sub
+
+
+        ''' <summary>
+        ''' ' override this method to provide additional logic for transient property after object has been de-serialized
+        ''' </summary>
+        ''' <remarks></remarks>
+        Protected Overrides Sub DeserializeTransientProperties()
+            _logger.Debug(BusinessContext, "Executing DeserializeTransientProperties()")
+            ' add a call to each transient property's Retrieve method in this method, to automatically de-serialize them
+            MyBase.DeserializeTransientProperties()
+        End Sub
+
+        #Region "Property Getters and Setters"
+
+        <Bindable(true)> _
+        Public Overridable Property ProductId As Int64
+			
+			Get
+    			' The string key must match the field name exactly; a misspelled key still
+    			' compiles, so a typo is only found at run time.
+    			Return Getter("ProductId")
+		    End Get
+		    Set (ByVal value As Int64)
+    			MyBase.Setter("ProductId", value)
+		    End Set
+        End Property
+
+        <Bindable(true)> _
+        Public Overridable Property ISBN As String
+			
+			Get
+    			Return Getter("ISBN")
+		    End Get
+		    Set (ByVal value As String)
+    			MyBase.Setter("ISBN", value)
+		    End Set
+        End Property
+
+        ''' <summary>
+        ''' No setter, so AddedBy, AddedOn, ChangedBy, ChangedOn and ConcurrencyId cannot be
+        ''' assigned through this class.
+        ''' </summary>
+        <Bindable(true)> _
+        Public Overridable ReadOnly Property AddedBy As String
+			
+			Get
+    			Return Getter("AddedBy")
+		    End Get
+        End Property
+
+        <Bindable(true)> _
+        Public Overridable ReadOnly Property AddedOn As Date
+			
+			Get
+    			Return Getter("AddedOn")
+		    End Get
+        End Property
+
+        <Bindable(true)> _
+        Public Overridable ReadOnly Property ChangedBy As String
+			
+			Get
+    			Return Getter("ChangedBy")
+		    End Get
+        End Property
+
+        <Bindable(true)> _
+        Public Overridable ReadOnly Property ChangedOn As Date
+			
+			Get
+    			Return Getter("ChangedOn")
+		    End Get
+        End Property
+
+        <Bindable(true)> _
+        Public Overridable ReadOnly Property ConcurrencyId As Int64
+			
+			Get
+    			Return Getter("ConcurrencyId")
+		    End Get
+        End Property
+
+        ''' <summary>
+        ''' Date is a value type, so this property cannot return Nothing for an unset date.
+        ''' </summary>
+        <Bindable(true)> _
+        Public Overridable Property PreorderAvailableDate As Date
+			
+			Get
+    			Return Getter("PreorderAvailableDate")
+		    End Get
+		    Set (ByVal value As Date)
+    			MyBase.Setter("PreorderAvailableDate", value)
+		    End Set
+        End Property
+
+
+        ''' <summary>
+        ''' This default method can be overridden by Overriding PropertyDescriptors() on the API Type
+        ''' </summary>
+        '''<remarks>Modifying this method has no effect and will be overwritten</remarks>
+        Public Shared Overloads Function PropertyDescriptors As System.ComponentModel.PropertyDescriptorCollection
+            ' Only properties marked Bindable(true) are returned; a new property without the
+            ' attribute is left out of the list.
+            Dim attributes() As Attribute = {New BindableAttribute(true)}
+            ' Sets the display order: names listed here come first, in this order, and any
+            ' bindable property not named follows in alphabetical order. Renaming a property
+            ' without updating this list moves it to that tail. The trailing Nothing matches no
+            ' property name.
+            Dim propertyList() As String = {"ProductId", "ISBN", "AddedBy", "AddedOn", "ChangedBy", "ChangedOn", "ConcurrencyId", "PreorderAvailableDate", Nothing}
+            ' Descriptors are read from the type App returns for this class, which need not be
+            ' this class itself.
+            Dim properties As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DigitalContentDeliveryProduct)), attributes)
+
+            Return properties.Sort(propertyList)
+        End Function
+
+        #End Region
+
+    End Class
+
+End Namespace

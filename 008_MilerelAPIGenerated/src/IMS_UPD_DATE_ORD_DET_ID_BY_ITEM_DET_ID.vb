@@ -1,0 +1,3 @@
+Imports Milerel.API.Helpers
+Imports Milerel.API.Core
+Imports TIMSS.Blueprint.Helpers

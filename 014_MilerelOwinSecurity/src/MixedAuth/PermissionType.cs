@@ -1,0 +1,16 @@
+namespace Milerel.Owin.Security.MixedAuth
+{
+    /// <summary>
+    /// This enumeration aims to defines basic common actions to use when managing permissions
+    /// </summary>
+    public enum PermissionType
+    {
+        /// <summary>
+        /// Values are explicit, so reordering members keeps each number unchanged.
+        /// </summary>
+        Insert=0,
+        Delete=1,
+        Update=2,
+        View=3        
+    }
+}

@@ -1,0 +1,8 @@
+using Milerel.Web.Controllers.Generated.Base;
+
+namespace Milerel.Web.Controllers.Generated
+{
+    public class OrderController : Base.OrderController
+    {
+    }
+}

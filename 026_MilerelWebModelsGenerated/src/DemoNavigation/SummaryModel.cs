@@ -1,0 +1,26 @@
+#region Namespaces
+using System;
+using Milerel.Web.Common.Attributes;
+using Milerel.Web.Common.Core;
+using Milerel.Web.Common.Models;
+using Milerel.Web.Common.Reflection;
+#endregion
+namespace Milerel.Web.Models.Generated.DemoNavigation
+{
+    /// <summary>
+    /// Serializable view model that carries one customer's identity pair. MasterCustomerId is a
+    /// string, while SubCustomerId is also a string here, not an int.
+    /// </summary>
+    [Serializable()]
+    public class SummaryModel: BaseViewModel
+	{		
+		#region Public Properties
+		/// <summary>
+		/// Identifies the customer together with SubCustomerId, so set both.
+		/// </summary>
+		public string MasterCustomerId { get; set; }
+		public string SubCustomerId { get; set; }
+
+		#endregion
+	}	
+}

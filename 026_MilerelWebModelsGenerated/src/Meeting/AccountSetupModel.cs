@@ -1,0 +1,18 @@
+using Milerel.Web.Models.Shared;
+using System;
+
+namespace Milerel.Web.Models.Generated.Meeting
+{
+    [System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Performance", "CA1819", Justification = "Serialization requires an array.")]
+
+    [Serializable]
+    public class AccountSetupModel : BaseSharedViewModel
+    {
+        /// <summary>
+        /// Adds no members; everything comes from BaseSharedViewModel.
+        /// </summary>
+        public AccountSetupModel()
+        {
+        }
+    }
+}

@@ -1,0 +1,15 @@
+using Milerel.Web.Common.Attributes;
+using Milerel.Web.Common.Models;
+using System;
+
+namespace Milerel.Web.Models.TestGenerated.DemoCRM360
+{
+    /// <summary>
+    /// No properties; a placeholder section on the profile.
+    /// </summary>
+    [Serializable]
+    public class ConstituentDemographicsViewModel : BaseViewModel
+    {
+     
+    }
+}

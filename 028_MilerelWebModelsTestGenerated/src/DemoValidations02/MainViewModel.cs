@@ -1,0 +1,12 @@
+using Milerel.Web.Common.Attributes;
+using Milerel.Web.Common.Models;
+using System;
+
+namespace Milerel.Web.Models.TestGenerated.DemoValidations02
+{
+    [Serializable]
+    public class MainViewModel : BaseViewModel
+    {
+        public HomeViewModel HomeView { get; set; }
+    }
+}
