@@ -1,0 +1,22 @@
+#!/bin/sh
+# Builds every project in Milerel.sln, then runs each test project under tests/ with mono
+# and ends with one line: "N passed, N failed".
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+dotnet build Milerel.sln -nologo -v q || exit 1
+passed=0; failed=0
+for dir in tests/*/; do
+  name=$(basename "$dir")
+  exe="$dir/bin/Debug/$name.exe"
+  [ -f "$exe" ] || continue
+  out=$(mono "$exe" 2>&1); rc=$?
+  echo "$out" | grep -E "^(failed|  total|  failed|  succeeded|Test run summary)" 
+  p=$(echo "$out" | sed -n 's/^ *succeeded: *//p' | tail -1)
+  f=$(echo "$out" | sed -n 's/^ *failed: *//p' | tail -1)
+  [ -n "$p" ] || p=0
+  [ -n "$f" ] || f=0
+  if [ $rc -ne 0 ] && [ "$f" -eq 0 ]; then f=1; echo "$out" | tail -20; fi
+  passed=$((passed + p)); failed=$((failed + f))
+done
+echo "$passed passed, $failed failed"
+[ "$failed" -eq 0 ]
