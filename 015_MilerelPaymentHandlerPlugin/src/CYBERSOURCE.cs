@@ -5,6 +5,7 @@ namespace Milerel.PaymentHandler.Plugin
     using System.Collections.Generic;
     using CyberSource.Clients;
     using CyberSource.Clients.SoapServiceReference;
+    using BillTo = CyberSource.Clients.SoapServiceReference.BillTo;
     using Milerel.Contract;
     #endregion
 
@@ -63,17 +64,17 @@ namespace Milerel.PaymentHandler.Plugin
             SetPaymentHandlerProperties(Input.Request.PaymentHandlerParameters);
             SetMerchantProperties(Input.Request.MerchantParameters);
             
-            if (Input.Request.PaymentType == PaymentTypeEnum.OnDemandSubscriptionProfile)
+            if (Input.Request.PaymentType == PaymentTypeEnum.CustomerProfile)
             {
                 OnDemandSubscriptionProfile(Input, Output);
                 return Output;
             }
             
-            if (Input.Request.PaymentType == PaymentTypeEnum.AuthorizationCapture)
+            if (Input.Request.PaymentType == PaymentTypeEnum.Authorization)
             {
                 AuthorizeCreditCard(Input, Output);
             }
-            else if (Input.Request.PaymentType == PaymentTypeEnum.Refund)
+            else if (Input.Request.PaymentType == PaymentTypeEnum.Credit)
             {
                 RefundCreditCard(Input, Output);
             }
@@ -498,7 +499,7 @@ namespace Milerel.PaymentHandler.Plugin
             // request id as the transaction reference.
             if (ErrNumber == 100)
             {
-                if (PaymentType == PaymentTypeEnum.AuthorizationCapture && reply.ccAuthReply != null)
+                if (PaymentType == PaymentTypeEnum.Authorization && reply.ccAuthReply != null)
                 {
                     response.AuthorizationCode = reply.ccAuthReply.authorizationCode;
                     response.AVSResponseCode = reply.ccAuthReply.avsCode;
@@ -513,7 +514,7 @@ namespace Milerel.PaymentHandler.Plugin
                     // the AVS and CVV checks.
                     decimal.TryParse(reply.ccAuthReply.amount, out AuthAmount);
                 }
-                else if (PaymentType == PaymentTypeEnum.Refund && reply.ccCreditReply != null)
+                else if (PaymentType == PaymentTypeEnum.Credit && reply.ccCreditReply != null)
                 {
                     DateTime.TryParse(reply.ccCreditReply.requestDateTime, out AuthDate);
                     response.AuthorizationTime = AuthDate;

@@ -50,8 +50,8 @@ namespace Milerel.PaymentHandler.Plugin
                     {
                         response.AddToErrorsList("ERROR_PAYMENT_TYPE", "Payment Type is null in payment input request");
                     }
-                    else if (Input.Request.PaymentType == PaymentTypeEnum.AuthorizationCapture ||
-                                               Input.Request.PaymentType == PaymentTypeEnum.OnDemandSubscriptionProfile)
+                    else if (Input.Request.PaymentType == PaymentTypeEnum.Authorization ||
+                                               Input.Request.PaymentType == PaymentTypeEnum.CustomerProfile)
                     {
                         // Auth and profile requests need a bill-to unless a stored token is given.
                         if ((Input.Transaction == null || string.IsNullOrEmpty(Input.Transaction.Token)) && Input.BillTo == null)
@@ -61,7 +61,7 @@ namespace Milerel.PaymentHandler.Plugin
                     }
                 }
 
-                if (Input.Request.PaymentType == PaymentTypeEnum.Refund)
+                if (Input.Request.PaymentType == PaymentTypeEnum.Credit)
                 {
                     // A refund with no transaction object skips this check; the
                     // missing-transaction error above still fails validation.
@@ -111,7 +111,7 @@ namespace Milerel.PaymentHandler.Plugin
         public static void GetMessage(string responseFile, string errCode, ref string ErrMsg, ref string ErrAction)
         {
             DataSet ds = new DataSet();
-            ds.ReadXml(AppDomain.CurrentDomain.BaseDirectory + responseFile);
+            ds.ReadXml(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, responseFile));
 
             ErrAction = string.Empty;
 

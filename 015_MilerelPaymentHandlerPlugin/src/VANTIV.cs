@@ -31,8 +31,8 @@ namespace Milerel.PaymentHandler.Plugin
             Milerel.Contract.PaymentInput Input = (Milerel.Contract.PaymentInput)context.Parameter;
             Milerel.Contract.PaymentHandlerResponse Output = new Milerel.Contract.PaymentHandlerResponse();
 
-            // Nothing is authorized here; only the connection and merchant settings are prepared,
-            // and invalid input returns the output that ValidateInput filled.
+            // Invalid input returns the output that ValidateInput filled; only authorizations are
+            // sent to the gateway.
             if (PaymentHandlerHelper.ValidateInput(Input, Output))
             {
                 // Initialize the Litle connection information here. Hereafter, this will result in a separate connection
@@ -44,6 +44,11 @@ namespace Milerel.PaymentHandler.Plugin
                 SetPaymentHandlerProperties(Input.Request.PaymentHandlerParameters);
 
                 SetMerchantProperties(Input.Request.MerchantParameters);
+
+                if (Input.Request.PaymentType == Milerel.Contract.PaymentTypeEnum.Authorization)
+                {
+                    AuthorizeCreditCard(Input, Output);
+                }
             }
             return Output;
         }
@@ -392,9 +397,13 @@ namespace Milerel.PaymentHandler.Plugin
             {
 
                 DateTime tempDateTime = DateTime.Now;
-                // The response is not read, so only exceptions reach the output; a declined or
-                // errored response coming back without an exception leaves Output unchanged.
                 authorizationResponse AuthResponse = GetConnection().Authorize(AuthRequest);
+                // Response code "000" is the only approval.
+                Output.Approved = AuthResponse.response == "000";
+                Output.ResponseCode = AuthResponse.response;
+                Output.ResponseMessage = AuthResponse.message;
+                Output.TransactionReference = AuthResponse.litleTxnId.ToString();
+                Output.AuthorizationCode = AuthResponse.authCode;
             }
             catch (Exception ex)
             {

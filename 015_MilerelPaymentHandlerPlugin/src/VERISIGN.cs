@@ -3,6 +3,8 @@ using System.Collections.Generic;
 using System.Linq;
 using Milerel.Contract;
 using PayPal.Payments.DataObjects;
+using BillTo = PayPal.Payments.DataObjects.BillTo;
+using CreditCard = PayPal.Payments.DataObjects.CreditCard;
 using PayPal.Payments.Transactions;
 using PayPal.Payments.Common.Utility;
 using PayPal.Payments.Common;
@@ -595,7 +597,7 @@ namespace Milerel.PaymentHandler.Plugin
             // The rejection lists are matched as plain substrings, so a code counts as rejected
             // whenever it appears anywhere in the configured text. A rejection happens only when
             // the ignore flag is exactly "N"; any other value, including empty, skips the check.
-            if (IgnoreZIP == "N" && !String.IsNullOrEmpty(TrxnResponse.AVSZip) && RejectedAVSCodes.Contains(TrxnResponse.AVSZip.ToString()))
+            if (IgnoreZIP == "N" && !String.IsNullOrEmpty(TrxnResponse.AVSZip) && RejectedZipErrorCodes.Contains(TrxnResponse.AVSZip.ToString()))
             {
                 ValidateErrRaised += "ZIP";
             }
