@@ -230,7 +230,7 @@ namespace Milerel.Logging
 		/// </summary>
 		/// <param name="message">Message to log</param>
 		/// <param name="args">List of object parameters to be applied to the message</param>
-		public void Debug(string message, object[] args)
+		public void Debug(string message, params object[] args)
 		{
 			// A null format provider lets NLog use its default culture when applying args.
 			_wrappedLogger.Log(CreateLogEventInfo(LogLevel.Debug, Name, null, message, args));
@@ -289,7 +289,7 @@ namespace Milerel.Logging
 		/// </summary>
 		/// <param name="message">Message to log</param>
 		/// <param name="args">List of object parameters to be applied to the message</param>
-		public void Error(string message, object[] args)
+		public void Error(string message, params object[] args)
 		{
 			_wrappedLogger.Log(CreateLogEventInfo(LogLevel.Error, Name, null, message, args));
 		}
@@ -326,7 +326,7 @@ namespace Milerel.Logging
 		/// </summary>
 		/// <param name="message">Message to log</param>
 		/// <param name="args">List of object parameters to be applied to the message</param>
-		public void Warn(string message, object[] args)
+		public void Warn(string message, params object[] args)
 		{
 			_wrappedLogger.Log(CreateLogEventInfo(LogLevel.Warn, Name, null, message, args));
 		}
@@ -339,6 +339,43 @@ namespace Milerel.Logging
 		public void Warn(Common.Core.IBusinessContext context, string message, object[] args)
 		{
 			_wrappedLogger.Log(CreateLogEventInfo(context, LogLevel.Warn, Name, null, message, args));
+		}
+		/// <summary>
+		/// Determines if trace level is enabled within the configuration.
+		/// </summary>
+		public bool IsTraceEnabled { get { return _wrappedLogger.IsTraceEnabled; } }
+		/// <summary>
+		/// Writes out a trace message to the log.
+		/// </summary>
+		public void Trace(string message, params object[] args)
+		{
+			_wrappedLogger.Log(CreateLogEventInfo(LogLevel.Trace, Name, null, message, args));
+		}
+		/// <summary>
+		/// Writes out an info message to the log.
+		/// </summary>
+		public void Info(string message, params object[] args)
+		{
+			_wrappedLogger.Log(CreateLogEventInfo(LogLevel.Info, Name, null, message, args));
+		}
+		/// <summary>
+		/// Writes out an error message with one argument to the log.
+		/// </summary>
+		public void Error<TArgument>(string message, TArgument argument)
+		{
+			if (argument is Exception exception)
+			{
+				Error(message, exception);
+				return;
+			}
+			_wrappedLogger.Log(CreateLogEventInfo(LogLevel.Error, Name, null, message, new object[] { argument }));
+		}
+		/// <summary>
+		/// Writes out an error message and its exception to the log.
+		/// </summary>
+		public void ErrorException(string message, Exception exception)
+		{
+			Error(message, exception);
 		}
 		#endregion
 	}

@@ -121,7 +121,7 @@ namespace Milerel.DataServices.Common.Helpers
 
         public static string GetMilerelConfigValue(string Section, string ItemName, string ItemAttribute)
         {
-            Type t = ReflectionHelper.GetAssembly("TIMSS.Shared").GetType("TIMSS.Configuration.Settings");
+            Type t = ReflectionHelper.GetAssembly("TIMSS").GetType("TIMSS.Configuration.Settings");
             System.Reflection.MethodInfo methodInfo = t.GetMethod("GetStringValue");
             object obj = methodInfo.Invoke(null, new[] { Section, ItemName, ItemAttribute });
             return obj.ToString();
@@ -129,7 +129,7 @@ namespace Milerel.DataServices.Common.Helpers
 
         public static XmlNode GetMilerelConfigSection(string sectionName)
         {
-            Type t = ReflectionHelper.GetAssembly("TIMSS.Shared").GetType("TIMSS.Configuration.Settings");
+            Type t = ReflectionHelper.GetAssembly("TIMSS").GetType("TIMSS.Configuration.Settings");
             System.Reflection.MethodInfo methodInfo = t.GetMethod("GetSection");
             object obj = methodInfo.Invoke(null, new[] { sectionName });
             return obj as XmlNode;

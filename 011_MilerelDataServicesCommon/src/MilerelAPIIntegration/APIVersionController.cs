@@ -4,7 +4,6 @@ using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Xml.Linq;
-using Milerel.DataServices.Common.Extensions;
 using System.Diagnostics;
 using Milerel.DataServices.Common.Helpers;
 

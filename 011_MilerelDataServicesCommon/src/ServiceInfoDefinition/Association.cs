@@ -54,5 +54,23 @@ namespace Milerel.DataServices.Common.ServiceInfoDefinition
         /// The dependent portion of the association.
         /// </summary>
         public virtual AssociatedEntity Dependent { get; set; }
+
+        /// <summary>
+        /// Name of the principal Entity (not in XML).
+        /// </summary>
+        [XmlIgnore]
+        public string FromEntity
+        {
+            get { return Principal == null ? null : Principal.Name; }
+        }
+
+        /// <summary>
+        /// Name of the dependent Entity (not in XML).
+        /// </summary>
+        [XmlIgnore]
+        public string ToEntity
+        {
+            get { return Dependent == null ? null : Dependent.Name; }
+        }
     }
 }

@@ -1,0 +1,233 @@
+// Stand-in for the TIMSS platform library: its common utilities and the application context.
+using System;
+using System.Configuration;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Security.Cryptography;
+using System.Text;
+
+namespace TIMSS.Common
+{
+    /// <summary>A module to Visual Basic callers: its members are in scope wherever TIMSS.Common is imported.</summary>
+    [Microsoft.VisualBasic.CompilerServices.StandardModule]
+    public static class Functions
+    {
+        public static string NewLine()
+        {
+            return Environment.NewLine;
+        }
+
+        /// <summary>True for a number in the invariant or current culture; null and blanks are not numbers.</summary>
+        public static bool IsNumeric(object value)
+        {
+            if (value == null || value is DBNull)
+                return false;
+            if (value is IConvertible && !(value is string) && !(value is char) && !(value is bool) && !(value is DateTime))
+                return true;
+            string text = value.ToString().Trim();
+            double number;
+            return text.Length > 0 &&
+                (double.TryParse(text, NumberStyles.Any, CultureInfo.InvariantCulture, out number) ||
+                 double.TryParse(text, NumberStyles.Any, CultureInfo.CurrentCulture, out number));
+        }
+
+        public static bool IsDate(object value)
+        {
+            if (value == null || value is DBNull)
+                return false;
+            if (value is DateTime)
+                return true;
+            DateTime date;
+            return DateTime.TryParse(value.ToString(), CultureInfo.CurrentCulture, DateTimeStyles.None, out date) ||
+                DateTime.TryParse(value.ToString(), CultureInfo.InvariantCulture, DateTimeStyles.None, out date);
+        }
+
+        /// <summary>A date as text that reads the same under any language setting, e.g. 2024-01-31 13:05:00.</summary>
+        public static string InvariantDateFormat(DateTime value)
+        {
+            return value.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture);
+        }
+
+        /// <summary>The card number with every character but the last four replaced by X.</summary>
+        public static string GetMaskedCreditCardNo(string cardNumber)
+        {
+            if (string.IsNullOrEmpty(cardNumber) || cardNumber.Length <= 4)
+                return cardNumber;
+            return new string('X', cardNumber.Length - 4) + cardNumber.Substring(cardNumber.Length - 4);
+        }
+
+        /// <summary>The last four characters of the card number.</summary>
+        public static string GetPartialCreditCardNo(string cardNumber)
+        {
+            if (string.IsNullOrEmpty(cardNumber) || cardNumber.Length <= 4)
+                return cardNumber;
+            return cardNumber.Substring(cardNumber.Length - 4);
+        }
+
+        /// <summary>Text as a quoted SQL/DataTable literal, inner quotes doubled.</summary>
+        public static string QuoteString(string value)
+        {
+            return "'" + (value ?? string.Empty).Replace("'", "''") + "'";
+        }
+    }
+
+    [Microsoft.VisualBasic.CompilerServices.StandardModule]
+    public static class Utilities
+    {
+        public static bool StringsEqual(string first, string second)
+        {
+            return StringsEqual(first, second, true);
+        }
+
+        public static bool StringsEqual(string first, string second, bool ignoreCase)
+        {
+            return string.Compare(first ?? string.Empty, second ?? string.Empty, ignoreCase, CultureInfo.InvariantCulture) == 0;
+        }
+
+        /// <summary>True when value equals one of the items, ignoring case.</summary>
+        public static bool StringInArr(string value, string[] items)
+        {
+            return items != null && items.Any(item => StringsEqual(value, item, true));
+        }
+
+        public static bool IsNumeric(object value)
+        {
+            return Functions.IsNumeric(value);
+        }
+
+        /// <summary>True when source converts to the type of target.</summary>
+        public static bool CanCast(object source, object target)
+        {
+            if (target == null || target is DBNull)
+                return true;
+            if (source == null || source is DBNull)
+                return false;
+            try
+            {
+                Convert.ChangeType(source, target.GetType(), CultureInfo.CurrentCulture);
+                return true;
+            }
+            catch (Exception)
+            {
+                return false;
+            }
+        }
+    }
+
+    /// <summary>
+    /// Symmetric encryption of stored secrets (AES, Base64 text). The key is derived from the
+    /// appSettings entry "TIMSS.EncryptionKey"; without it nothing is encrypted or decrypted.
+    /// </summary>
+    public static class Encryption
+    {
+        public static string Encrypt(string plainText)
+        {
+            return Encrypt(plainText, TIMSS.Enumerations.Cryptography.EncyryptionAlgorithms.RijndaelManaged);
+        }
+
+        public static string Encrypt(string plainText, TIMSS.Enumerations.Cryptography.EncyryptionAlgorithms algorithm)
+        {
+            if (string.IsNullOrEmpty(plainText))
+                return plainText;
+            using (Aes aes = CreateAes())
+            {
+                aes.GenerateIV();
+                using (ICryptoTransform encryptor = aes.CreateEncryptor())
+                {
+                    byte[] data = Encoding.UTF8.GetBytes(plainText);
+                    byte[] cipher = encryptor.TransformFinalBlock(data, 0, data.Length);
+                    return Convert.ToBase64String(aes.IV.Concat(cipher).ToArray());
+                }
+            }
+        }
+
+        /// <summary>Encrypts the value's text.</summary>
+        public static string Encrypt(object value)
+        {
+            return Encrypt(value == null ? null : value.ToString());
+        }
+
+        public static string Decrypt(string cipherText)
+        {
+            if (string.IsNullOrEmpty(cipherText))
+                return cipherText;
+            byte[] data = Convert.FromBase64String(cipherText);
+            using (Aes aes = CreateAes())
+            {
+                aes.IV = data.Take(16).ToArray();
+                using (ICryptoTransform decryptor = aes.CreateDecryptor())
+                {
+                    byte[] plain = decryptor.TransformFinalBlock(data, 16, data.Length - 16);
+                    return Encoding.UTF8.GetString(plain);
+                }
+            }
+        }
+
+        private static Aes CreateAes()
+        {
+            string secret = ConfigurationManager.AppSettings["TIMSS.EncryptionKey"];
+            if (string.IsNullOrEmpty(secret))
+                throw new ConfigurationErrorsException("The appSettings entry TIMSS.EncryptionKey is not configured.");
+            Aes aes = Aes.Create();
+            using (SHA256 sha = SHA256.Create())
+                aes.Key = sha.ComputeHash(Encoding.UTF8.GetBytes(secret));
+            return aes;
+        }
+    }
+
+    /// <summary>The signed-in user's settings for one application session.</summary>
+    [Serializable]
+    public class ApplicationContext
+    {
+        public ApplicationContext(string userId)
+        {
+            UserId = userId;
+        }
+
+        public string UserId { get; private set; }
+        public string Language { get; set; }
+    }
+
+    public interface IApplicationContextFetchingStrategy
+    {
+        ApplicationContext GetApplicationContext();
+    }
+
+    /// <summary>Hands out the current application context through the strategy set at start-up.</summary>
+    public static class ApplicationContextProvider
+    {
+        public static IApplicationContextFetchingStrategy ApplicationContextFetchingStrategy { get; set; }
+
+        public static ApplicationContext ApplicationContext
+        {
+            get { return ApplicationContextFetchingStrategy == null ? null : ApplicationContextFetchingStrategy.GetApplicationContext(); }
+        }
+    }
+}
+
+namespace TIMSS.Enumerations.Cryptography
+{
+    public enum EncyryptionAlgorithms
+    {
+        RijndaelManaged
+    }
+}
+
+namespace TIMSS.ExecutionEnvironment
+{
+    /// <summary>One step of setting up the execution environment at start-up.</summary>
+    public interface IEnvironmentSetupStrategy
+    {
+        void SetUp();
+    }
+}
+
+namespace TIMSS
+{
+    /// <summary>The installation's database catalogue.</summary>
+    [Serializable]
+    public class DataSet_Installation : System.Data.DataSet
+    {
+    }
+}

@@ -1,0 +1,28 @@
+using System;
+using Microsoft.VisualStudio.TestTools.UnitTesting;
+using Milerel.DataServices.Common.Exceptions;
+using Milerel.DataServices.Common.MilerelAPIIntegration;
+
+namespace Milerel.DataServices.Common.Tests
+{
+    [TestClass]
+    public class DataServicesCommonTests
+    {
+        [TestMethod]
+        public void BusinessExceptionCarriesTheFriendlyMessageAsXml()
+        {
+            var exception = new BusinessException("insert failed", "Please try again");
+
+            Assert.AreEqual("insert failed", exception.ShortMessage);
+            StringAssert.Contains(exception.Message, "<ValidationMessage Message=\"Please try again\" />");
+        }
+
+        [TestMethod]
+        public void IsCompatibleComparesTheLabelAsFloorOrCeiling()
+        {
+            Assert.IsTrue(APIVersionController.IsCompatible("7.4", new Version(7, 5)));
+            Assert.IsFalse(APIVersionController.IsCompatible("7.4", new Version(7, 5), true));
+            Assert.ThrowsException<ArgumentNullException>(() => APIVersionController.IsCompatible("", new Version(7, 5)));
+        }
+    }
+}
