@@ -62,6 +62,7 @@ namespace Milerel.Web.Common
                             {
                                 result = (EnvironmentConfig)xmlSerializer.Deserialize(reader);
                             }
+                            ((EnvironmentConfig)result).SortLayers();
                             // The entry is stored without an expiry or a file dependency. Edits to
                             // the XML are therefore picked up only after the entry is evicted or
                             // the application restarts.
@@ -71,6 +72,19 @@ namespace Milerel.Web.Common
                 }
                 return (EnvironmentConfig)result;
             }
+        }
+
+        /// <summary>
+        /// XmlSerializer hands each layer list to its setter while still empty and fills the
+        /// stored copy afterwards, so the lists are put through their setters again once read.
+        /// </summary>
+        private void SortLayers()
+        {
+            if (viewLayers != null) ViewLayers = viewLayers;
+            if (localizationLayers != null) LocalizationLayers = localizationLayers;
+            if (scriptLayers != null) ScriptLayers = scriptLayers;
+            if (contentLayers != null) ContentLayers = contentLayers;
+            if (chooserLayers != null) ChooserLayers = chooserLayers;
         }
 
         private List<SimpleLayerItem> viewLayers;

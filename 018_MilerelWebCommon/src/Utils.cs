@@ -20,15 +20,12 @@ namespace Milerel.Web.Common
     using System.Collections.Specialized;
     using Web.Common;
     using Web.Common.Infrastructure.ConfigSection;
-    using Web.Common.Extensions;
-    using Configuration;
-    using Security;
     #endregion NameSpace References
 
     /// <summary>
     /// The Client Web Utils class
     /// </summary>
-    public class Utils
+    public static class Utils
     {
         /// <summary>
         /// Generates the sequential GUID.
@@ -175,22 +172,22 @@ namespace Milerel.Web.Common
         /// </summary>
         /// <param name="first">Destination Dictionary</param>
         /// <param name="second">Source Dictionary</param>
-        /// <param name="overWriteValue">Over Write Value if exist when source key is exist in Dictionary instance</param>
-        public static void Merge<TKey, TValue>(IDictionary<TKey, TValue> first, IDictionary<TKey, TValue> second, bool overWriteValue = false)
+        /// <param name="allowOverwrite">Over Write Value if exist when source key is exist in Dictionary instance</param>
+        public static void Merge<TKey, TValue>(this IDictionary<TKey, TValue> first, IDictionary<TKey, TValue> second, bool allowOverwrite = false)
         {
             // Nothing happens when either dictionary is null. Entries are only added to first or
             // updated in it, never removed.
             if (second == null || first == null) return;
             foreach (var item in second.Keys)
             {
-                // When keys collide, first keeps its value unless overWriteValue is set.
+                // When keys collide, first keeps its value unless allowOverwrite is set.
                 if (!first.ContainsKey(item))
                 {
                     first.Add(item, second[item]);
                 }
                 else
                 {
-                    if (overWriteValue)
+                    if (allowOverwrite)
                     {
                         // Calls Equals on first's value, so a null stored in first throws
                         // NullReferenceException here when overwriting is on.
@@ -390,10 +387,9 @@ namespace Milerel.Web.Common
         public static string GetImageUrl(long imageId, string recordType)
         {
             string strImageUrl = string.Empty;
-            // The config value is joined directly to the file name, so it needs a trailing slash.
-            // The fallback "/Content/images" has none and would give
-            // "/Content/images123.profile.png".
-            var imagePath = GetAppConfigValue<string>("ProfileImagePath", "/Content/images");
+            // The config value is joined directly to the file name, so it needs a trailing slash,
+            // as the fallback has.
+            var imagePath = GetAppConfigValue<string>("ProfileImagePath", "/Content/images/");
             // Image id 0 means no uploaded image. The configured path is replaced with a relative
             // folder of default pictures.
             if (imageId == 0)

@@ -72,6 +72,7 @@ namespace Milerel.Web.Common.Infrastructure
             // The map is rebuilt from scratch; lookups made before Initialize finds it null and
             // throws a NullReferenceException.
             ControllerLayerMap = new Dictionary<string, LayerMapItem>();
+            AreaRegistrationMap = new Dictionary<string, Type>();
             #region execute initialize steps only if assembly list was retrieved properly via cache or from config
             // With no configured list the map stays empty and every later lookup reports the class
             // as not found.
@@ -103,6 +104,14 @@ namespace Milerel.Web.Common.Infrastructure
                             _logger.Debug(assemblyType.Namespace + "." + assemblyType.Name + Environment.NewLine);
                         }
                         _logger.Debug("end of types list");
+                    }
+
+                    // Area registrations are kept for RegisterAreas; as with controllers, the first
+                    // class of a name wins.
+                    foreach (Type areaType in assembly.GetTypes().Where(t => typeof(System.Web.Mvc.AreaRegistration).IsAssignableFrom(t) && !t.IsAbstract))
+                    {
+                        if (!AreaRegistrationMap.ContainsKey(areaType.Name))
+                            AreaRegistrationMap.Add(areaType.Name, areaType);
                     }
 
                     string rootNamespace = ControllerAssemblyList[key].RootNamespace;

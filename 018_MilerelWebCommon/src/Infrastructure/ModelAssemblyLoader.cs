@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Reflection;
 using System.Web.Hosting;
-using Microsoft.Practices.ObjectBuilder2;
 using Milerel.Web.Common.Infrastructure.ConfigSection;
 
 namespace Milerel.Web.Common.Infrastructure

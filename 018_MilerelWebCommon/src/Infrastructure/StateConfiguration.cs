@@ -2,11 +2,10 @@ using Milerel.Logging;
 using Milerel.Web.Common.State;
 using System;
 using System.Reflection;
-using Microsoft.Practices.Unity;
+using Unity;
+using Unity.Resolution;
 using Milerel.Web.Common.State.Impl.BOCPersistence;
-using Milerel.Web.Common.State.Impl.ContextCachePersistence;
 using Milerel.Web.Common.State.Impl.LocalMemoryPersistence;
-using Microsoft.Practices.Unity.Configuration;
 
 namespace Milerel.Web.Common.Infrastructure
 {

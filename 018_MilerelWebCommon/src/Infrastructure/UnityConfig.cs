@@ -1,6 +1,6 @@
 using System;
-using Microsoft.Practices.Unity;
-using Microsoft.Practices.Unity.Configuration;
+using Unity;
+using Unity.Configuration;
 
 namespace Milerel.Web.Common.Infrastructure {
 

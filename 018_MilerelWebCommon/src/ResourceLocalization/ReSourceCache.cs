@@ -51,8 +51,8 @@ namespace Milerel.Web.Common.ResourceLocalization
                     resourceKeyValues = (Dictionary<string, string>)HttpRuntime.Cache[path];
                 }
 
-                // Lookups lowercase the key, but the providers keep file keys as written, so an
-                // entry with any uppercase letter in its key is never found.
+                // Lookups lowercase the key; the providers' dictionaries ignore case, so file keys
+                // match whatever case they are written in.
                 if (resourceKeyValues != null && resourceKeyValues.ContainsKey(resourceKey.ToLower()))
                 {
                     message = resourceKeyValues[resourceKey.ToLower()];

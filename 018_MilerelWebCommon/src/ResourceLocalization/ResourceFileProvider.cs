@@ -51,7 +51,7 @@ namespace Milerel.Web.Common.ResourceLocalization
 
                 if (enumerator != null)
                 {
-                    keyvaluecoll = new Dictionary<string, string>();
+                    keyvaluecoll = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
 
                     string key = string.Empty;
                     string value = string.Empty;

@@ -25,7 +25,7 @@ namespace Milerel.Web.Common.ResourceLocalization
         /// <returns>Dictionary.</returns>
         public Dictionary<string, string> GetResources(string virtualPath)
         {
-            Dictionary<string, string> resourceKeys = new Dictionary<string, string>();
+            Dictionary<string, string> resourceKeys = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
             try
             {
                 // Each layer that has the file is read in order, and a later layer overwrites keys

@@ -108,18 +108,14 @@ namespace Milerel.Web.Common.State.Impl.HTTRuntimeCache
             // without a restart.
             string monitoredFilePath = System.Configuration.ConfigurationManager.AppSettings[MONITORED_FILE_PATH_FOR_CACHE_EXPIRATION];
             // The file must exist at insert time; if it is missing or unset, the entry is stored
-            // with no dependency and no expiration.
+            // with no dependency.
             if(!string.IsNullOrEmpty(monitoredFilePath) && File.Exists(monitoredFilePath))
             {
-                // The expiration arguments are honoured only on this branch.
                 HttpRuntime.Cache.Insert(cacheKey, value, new CacheDependency(monitoredFilePath), absoluteExpiration, slidingExpiration);
             }
             else
             {
-                // This fallback drops absoluteExpiration and slidingExpiration, so a timed Put
-                // made without the monitored file never expires.
-                HttpRuntime.Cache[cacheKey] = value;
-                // A null value throws NullReferenceException here, and only on this branch.
+                HttpRuntime.Cache.Insert(cacheKey, value, null, absoluteExpiration, slidingExpiration);
                 _logger.Debug(string.Format("Saved key - {0} and object type - {1} in HttpRuntime cache.", cacheKey, value.GetType()));
             }
         }
