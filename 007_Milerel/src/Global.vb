@@ -1,6 +1,7 @@
 Imports Milerel.API.Core
 Imports TIMSS
 Imports System.Reflection
+Imports PropertyInfo = System.Reflection.PropertyInfo
 Imports Milerel.DataAccess
 Imports TIMSS.Enumerations
 Imports System.ComponentModel
@@ -821,8 +822,6 @@ Public NotInheritable Class [Global]
     Public Shared Function ExecuteRule(businessObjectToEval As BusinessObject, RuleEvent As ItemBusinessRuleEventEnum) As Boolean
         _logger.Debug("Executing ExecuteRule for BusinessObject")
 
-        Dim Sequence As System.Activities.Statements.Sequence
-        Dim activity As ExternalizedPolicy4(Of BusinessObject)
 
         Dim sContainerName As String = String.Empty
         Dim SerializedRules As String = String.Empty
@@ -836,34 +835,7 @@ Public NotInheritable Class [Global]
             End If
 
             If Not String.IsNullOrEmpty(SerializedRules) Then
-                activity = New ExternalizedPolicy4(Of BusinessObject)()
-
-                Dim _businessObjectToEval = New System.Activities.Variable(Of BusinessObject) With {
-                    .Name = "businessObjectToEval",
-                    .Default = New System.Activities.Expressions.LambdaValue(Of BusinessObject)(Function(x) businessObjectToEval)
-                }
-
-                Dim _businessObjectResult = New System.Activities.Variable(Of BusinessObject) With {
-                    .Name = "businessObjectResult"
-                }
-
-                With activity
-                    .Rules = SerializedRules
-                    .TargetObject = New System.Activities.InArgument(Of BusinessObject)(New System.Activities.Expressions.LambdaValue(Of BusinessObject)(Function(env) businessObjectToEval))
-                    .ResultObject = New System.Activities.OutArgument(Of BusinessObject)(_businessObjectResult)
-                End With
-
-                Sequence = New System.Activities.Statements.Sequence()
-                Sequence.Activities.Add(activity)
-                Sequence.Variables.Add(_businessObjectToEval)
-                Sequence.Variables.Add(_businessObjectResult)
-
-                _logger.Debug(String.Format("Before execution of business rule for {0} and event {1}", sContainerName, RuleEvent.ToString))
-                Dim startTime = DateTime.Now
-                System.Activities.WorkflowInvoker.Invoke(Sequence)
-                Dim endTime = DateTime.Now
-                Dim time As TimeSpan = endTime - startTime
-                _logger.Debug(String.Format("After execution of business rule for {0} and event {1}. Total time to execute rule was {2} milliseconds.", sContainerName, RuleEvent.ToString, time.TotalMilliseconds))
+                RunItemRule(businessObjectToEval, RuleEvent, SerializedRules, sContainerName)
 
                 Return True
             Else
@@ -879,8 +851,6 @@ Public NotInheritable Class [Global]
     Public Shared Function ExecuteRule(businessObjectCollectionToEval As BusinessObjectCollection, RuleEvent As CollectionBusinessRuleEventEnum) As Boolean
         _logger.Debug("Executing ExecuteRule for BusinessObjectCollection")
 
-        Dim Sequence As System.Activities.Statements.Sequence
-        Dim activity As ExternalizedPolicy4(Of BusinessObjectCollection)
 
         Dim SerializedRules As String = String.Empty
         Try
@@ -888,34 +858,7 @@ Public NotInheritable Class [Global]
             SerializedRules = GetRuleXML(businessObjectCollectionToEval.MilerelNamespace.ToString, businessObjectCollectionToEval.Name, RuleEvent.ToString)
 
             If Not String.IsNullOrEmpty(SerializedRules) Then
-                activity = New ExternalizedPolicy4(Of BusinessObjectCollection)()
-
-                Dim _businessObjectCollectionToEval = New System.Activities.Variable(Of BusinessObjectCollection) With {
-                    .Name = "businessObjectCollectionToEval",
-                    .Default = New System.Activities.Expressions.LambdaValue(Of BusinessObjectCollection)(Function(x) businessObjectCollectionToEval)
-                }
-
-                Dim _businessObjectCollectionResult = New System.Activities.Variable(Of BusinessObjectCollection) With {
-                    .Name = "businessObjectCollectionResult"
-                }
-
-                With activity
-                    .Rules = SerializedRules
-                    .TargetObject = New System.Activities.InArgument(Of BusinessObjectCollection)(New System.Activities.Expressions.LambdaValue(Of BusinessObjectCollection)(Function(env) businessObjectCollectionToEval))
-                    .ResultObject = New System.Activities.OutArgument(Of BusinessObjectCollection)(_businessObjectCollectionResult)
-                End With
-
-                Sequence = New System.Activities.Statements.Sequence()
-                Sequence.Activities.Add(activity)
-                Sequence.Variables.Add(_businessObjectCollectionToEval)
-                Sequence.Variables.Add(_businessObjectCollectionResult)
-
-                _logger.Debug(String.Format("Before execution of business rule for {0} and event {1}", businessObjectCollectionToEval.Name, RuleEvent.ToString))
-                Dim startTime = DateTime.Now
-                System.Activities.WorkflowInvoker.Invoke(Sequence)
-                Dim endTime = DateTime.Now
-                Dim time As TimeSpan = endTime - startTime
-                _logger.Debug(String.Format("After execution of business rule for {0} and event {1}. Total time to execute rule was {2} milliseconds.", businessObjectCollectionToEval.Name, RuleEvent.ToString, time.TotalMilliseconds))
+                RunCollectionRule(businessObjectCollectionToEval, RuleEvent, SerializedRules)
 
 
                 Return True
@@ -931,6 +874,77 @@ Public NotInheritable Class [Global]
         End Try
 
     End Function
+
+    ''' <summary>
+    ''' Runs the rule set through Workflow Foundation 4 (System.Activities). It is kept apart from
+    ''' ExecuteRule so that a runtime without System.Activities (Mono) fails only here, inside
+    ''' ExecuteRule's error handling, and only when a rule is defined.
+    ''' </summary>
+    Private Shared Sub RunItemRule(businessObjectToEval As BusinessObject, RuleEvent As ItemBusinessRuleEventEnum, SerializedRules As String, sContainerName As String)
+        Dim Sequence As System.Activities.Statements.Sequence
+        Dim activity As ExternalizedPolicy4(Of BusinessObject)
+        activity = New ExternalizedPolicy4(Of BusinessObject)()
+
+        Dim _businessObjectToEval = New System.Activities.Variable(Of BusinessObject) With {
+            .Name = "businessObjectToEval",
+            .Default = New System.Activities.Expressions.LambdaValue(Of BusinessObject)(Function(x) businessObjectToEval)
+        }
+
+        Dim _businessObjectResult = New System.Activities.Variable(Of BusinessObject) With {
+            .Name = "businessObjectResult"
+        }
+
+        With activity
+            .Rules = SerializedRules
+            .TargetObject = New System.Activities.InArgument(Of BusinessObject)(New System.Activities.Expressions.LambdaValue(Of BusinessObject)(Function(env) businessObjectToEval))
+            .ResultObject = New System.Activities.OutArgument(Of BusinessObject)(_businessObjectResult)
+        End With
+
+        Sequence = New System.Activities.Statements.Sequence()
+        Sequence.Activities.Add(activity)
+        Sequence.Variables.Add(_businessObjectToEval)
+        Sequence.Variables.Add(_businessObjectResult)
+
+        _logger.Debug(String.Format("Before execution of business rule for {0} and event {1}", sContainerName, RuleEvent.ToString))
+        Dim startTime = DateTime.Now
+        System.Activities.WorkflowInvoker.Invoke(Sequence)
+        Dim endTime = DateTime.Now
+        Dim time As TimeSpan = endTime - startTime
+        _logger.Debug(String.Format("After execution of business rule for {0} and event {1}. Total time to execute rule was {2} milliseconds.", sContainerName, RuleEvent.ToString, time.TotalMilliseconds))
+    End Sub
+
+    Private Shared Sub RunCollectionRule(businessObjectCollectionToEval As BusinessObjectCollection, RuleEvent As CollectionBusinessRuleEventEnum, SerializedRules As String)
+        Dim Sequence As System.Activities.Statements.Sequence
+        Dim activity As ExternalizedPolicy4(Of BusinessObjectCollection)
+        activity = New ExternalizedPolicy4(Of BusinessObjectCollection)()
+
+        Dim _businessObjectCollectionToEval = New System.Activities.Variable(Of BusinessObjectCollection) With {
+            .Name = "businessObjectCollectionToEval",
+            .Default = New System.Activities.Expressions.LambdaValue(Of BusinessObjectCollection)(Function(x) businessObjectCollectionToEval)
+        }
+
+        Dim _businessObjectCollectionResult = New System.Activities.Variable(Of BusinessObjectCollection) With {
+            .Name = "businessObjectCollectionResult"
+        }
+
+        With activity
+            .Rules = SerializedRules
+            .TargetObject = New System.Activities.InArgument(Of BusinessObjectCollection)(New System.Activities.Expressions.LambdaValue(Of BusinessObjectCollection)(Function(env) businessObjectCollectionToEval))
+            .ResultObject = New System.Activities.OutArgument(Of BusinessObjectCollection)(_businessObjectCollectionResult)
+        End With
+
+        Sequence = New System.Activities.Statements.Sequence()
+        Sequence.Activities.Add(activity)
+        Sequence.Variables.Add(_businessObjectCollectionToEval)
+        Sequence.Variables.Add(_businessObjectCollectionResult)
+
+        _logger.Debug(String.Format("Before execution of business rule for {0} and event {1}", businessObjectCollectionToEval.Name, RuleEvent.ToString))
+        Dim startTime = DateTime.Now
+        System.Activities.WorkflowInvoker.Invoke(Sequence)
+        Dim endTime = DateTime.Now
+        Dim time As TimeSpan = endTime - startTime
+        _logger.Debug(String.Format("After execution of business rule for {0} and event {1}. Total time to execute rule was {2} milliseconds.", businessObjectCollectionToEval.Name, RuleEvent.ToString, time.TotalMilliseconds))
+    End Sub
 
     Private Shared Function GetRuleXML([Namespace] As String, ObjectName As String, [Event] As String) As String
 

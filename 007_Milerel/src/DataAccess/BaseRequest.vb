@@ -1,3 +1,4 @@
+Imports Milerel.API.Core
 Imports TIMSS
 Imports TIMSS.SqlObjects
 Imports TIMSS.Interfaces
@@ -11,6 +12,15 @@ Namespace DataAccess
     Public MustInherit Class BaseRequest
         Implements TIMSS.Interfaces.IRequest
         Friend _Name As String
+        ' Statement parts the request classes build their SQL from.
+        Friend _SQL As String
+        Friend _TableName As String
+        Friend _Columns As System.Collections.Specialized.NameValueCollection
+        Friend _FromClause As System.Collections.Specialized.NameValueCollection
+        Friend _WhereClause As System.Collections.Specialized.StringCollection
+        Friend _OrderByClause As System.Collections.Specialized.StringCollection
+        Friend _GroupByClause As System.Collections.Specialized.StringCollection
+        Friend _DeleteAll As Boolean
         Private val_MetadataTableName As String
         Private val_DiscardMetadata As Boolean
         Private val_IsUdfRequest As Boolean
@@ -68,7 +78,7 @@ Namespace DataAccess
         ''' <summary>
         ''' Each concrete request returns its own SQL text. This base class never builds it.
         ''' </summary>
-        Public MustOverride ReadOnly Property SQL() As String
+        Public MustOverride ReadOnly Property SQL() As String Implements TIMSS.Interfaces.IRequest.SQL
 
 
     End Class

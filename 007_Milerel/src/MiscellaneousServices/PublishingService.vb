@@ -41,7 +41,7 @@ Namespace MiscellaneousServices
 
                     ' The response is not inspected. True only means the request came back without
                     ' throwing.
-                    Dim objResponse As ScreenUploadResponse = CType(Global.App.CurrentDeliveryStrategy.ProcessSync(objScreenUploadRequest), ScreenUploadResponse)
+                    Dim objResponse As ScreenUploadResponse = CType([Global].App.CurrentDeliveryStrategy.ProcessSync(objScreenUploadRequest), ScreenUploadResponse)
                     Return True
                 Else
                     Return False
@@ -72,7 +72,7 @@ Namespace MiscellaneousServices
                     Dim screenRULEAPPPath As String = System.IO.Path.Combine(DownloadPath, System.IO.Path.ChangeExtension(ScreenName, "Ruleapp"))
                     Dim screenRequest As New ScreenDownloadRequest()
                     screenRequest.ScreenName = ScreenName
-                    Dim aResponse As ScreenDownloadResponse = CType(Global.App.CurrentDeliveryStrategy.ProcessSync(screenRequest), ScreenDownloadResponse)
+                    Dim aResponse As ScreenDownloadResponse = CType([Global].App.CurrentDeliveryStrategy.ProcessSync(screenRequest), ScreenDownloadResponse)
                     If Not aResponse Is Nothing Then
                         If Not aResponse.ScreenDefinition Is Nothing Then
                             ' Each part is written only when the server sent it, and a part that
@@ -112,7 +112,7 @@ Namespace MiscellaneousServices
                 screeninforequest.IncludeHashsum = IncludeHashsum
                 ' This uses the default publishing source. GetWebScreenList asks for the web
                 ' screen path instead.
-                Dim aResponse As ScreenInformationResponse = CType(Global.App.CurrentDeliveryStrategy.ProcessSync(screeninforequest), ScreenInformationResponse)
+                Dim aResponse As ScreenInformationResponse = CType([Global].App.CurrentDeliveryStrategy.ProcessSync(screeninforequest), ScreenInformationResponse)
                 If Not aResponse Is Nothing Then
                     Return aResponse.ScreenInfo
                 Else
@@ -145,7 +145,7 @@ Namespace MiscellaneousServices
                         .FileType = FileType
                         .PublishingSource = TIMSS.Server.BusinessMessages.PublishingServices.PublishingSourceType.WebScreenPath
                     End With
-                    Dim objResponse As ScreenUploadResponse = CType(Global.App.CurrentDeliveryStrategy.ProcessSync(objScreenUploadRequest), ScreenUploadResponse)
+                    Dim objResponse As ScreenUploadResponse = CType([Global].App.CurrentDeliveryStrategy.ProcessSync(objScreenUploadRequest), ScreenUploadResponse)
                     Return True
                 End If
             Catch ex As Exception
@@ -178,7 +178,7 @@ Namespace MiscellaneousServices
                     ' The response is held as the common base type because the dll case casts it
                     ' to ScreenDownloadWebDllResponse, while the other cases cast it to
                     ' ScreenDownloadResponse.
-                    Dim aResponse As TIMSS.Messaging.Authentication.MessageWithAccessToken = CType(Global.App.CurrentDeliveryStrategy.ProcessSync(aScreenDownloadRequest), TIMSS.Messaging.Authentication.MessageWithAccessToken)
+                    Dim aResponse As TIMSS.Messaging.Authentication.MessageWithAccessToken = CType([Global].App.CurrentDeliveryStrategy.ProcessSync(aScreenDownloadRequest), TIMSS.Messaging.Authentication.MessageWithAccessToken)
                     If Not aResponse Is Nothing Then
                         Select Case DownloadFileType
                             Case FileType.XML
@@ -256,7 +256,7 @@ Namespace MiscellaneousServices
                 ' Same as GetScreenList, but lists the web screen path. A null response returns
                 ' Nothing.
                 screeninforequest.PublishingSource = TIMSS.Server.BusinessMessages.PublishingServices.PublishingSourceType.WebScreenPath
-                Dim aResponse As ScreenInformationResponse = CType(Global.App.CurrentDeliveryStrategy.ProcessSync(screeninforequest), ScreenInformationResponse)
+                Dim aResponse As ScreenInformationResponse = CType([Global].App.CurrentDeliveryStrategy.ProcessSync(screeninforequest), ScreenInformationResponse)
                 If Not aResponse Is Nothing Then
                     Return aResponse.ScreenInfo
                 End If
@@ -307,7 +307,7 @@ Namespace MiscellaneousServices
                         .PublishingSource = TIMSS.Server.BusinessMessages.PublishingServices.PublishingSourceType.WebPluginPath
                     End With
 
-                    Dim objResponse As ScreenUploadResponse = CType(Global.App.CurrentDeliveryStrategy.ProcessSync(objScreenUploadRequest), ScreenUploadResponse)
+                    Dim objResponse As ScreenUploadResponse = CType([Global].App.CurrentDeliveryStrategy.ProcessSync(objScreenUploadRequest), ScreenUploadResponse)
                     Return True
                 End If
             Catch ex As Exception

@@ -65,7 +65,7 @@ Namespace ThirdPartyInterfaces
 
             ' Hashtable.Add throws if the returned table already holds any of the keys added
             ' below.
-            _Paramaters = CachedApplicationInterfaceParameter.GetParamValues("BUSINESSOBJECTS")
+            _Paramaters = CachedApplicationInterfaceParameter.GetParamValues("BUSINESSOBJECTS", BizContext)
 
             _Paramaters.Add("ORGID", BizContext.OrgId)
             _Paramaters.Add("ORGUNITID", BizContext.OrgUnitId)

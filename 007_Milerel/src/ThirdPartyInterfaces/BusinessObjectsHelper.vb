@@ -28,7 +28,7 @@ Public Class BusinessObjectsHelper
                 lGetWebiDocRequest.BoParms = lEnvironment.Paramaters
                 ' DirectCast throws if the current delivery strategy is not an
                 ' ISynchronousMessageProcessor; that lands in the Catch below.
-                lGetWebiDocResponse = DirectCast(Global.App.CurrentDeliveryStrategy, ISynchronousMessageProcessor).ProcessSync(lGetWebiDocRequest)
+                lGetWebiDocResponse = DirectCast([Global].App.CurrentDeliveryStrategy, ISynchronousMessageProcessor).ProcessSync(lGetWebiDocRequest)
                 ds = lGetWebiDocResponse.DocumentListing
             End If
 
@@ -189,7 +189,7 @@ Public Class BusinessObjectsHelper
 
         Try
             lRequestSet = New RequestSet()
-            resultSet = Global.App.GetData(New Milerel.API.Core.BusinessContext(), pSelectRequest)
+            resultSet = [Global].App.GetData(New Milerel.API.Core.BusinessContext(), pSelectRequest)
             ds = resultSet.Unpack()
         Catch ex As Exception
         Finally

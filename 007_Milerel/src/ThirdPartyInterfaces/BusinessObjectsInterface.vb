@@ -378,6 +378,17 @@ Partial Public Class BusinessObjectsInterface
     End Function
 
 
+    ''' <summary>
+    ''' A mail-merge letter is rendered by the report server like any other preview, in the
+    ''' letter's Word format, and always downloaded; the result is that preview's status.
+    ''' </summary>
+    Private Shared Function GenerateMailMergeLetter(ByVal BizContext As Milerel.API.Core.BusinessContext, ByVal ReportFileName As String, ByVal SubmittedBy As String, _
+                                                    ByVal FileType As String, ByVal TrsjobId As String, ByVal BOJobId As Integer) As String
+        Dim letterPath As String = String.Empty
+        Dim token As String = String.Empty
+        Return GenerateReportURL(BizContext, ReportFileName, SubmittedBy, FileType, TrsjobId, letterPath, token, "Y", BOJobId)
+    End Function
+
     Private Shared Function GenerateReportURL(ByVal BizContext As Milerel.API.Core.BusinessContext, ByVal ReportFileName As String, ByVal SubmittedBy As String, _
                                                     ByVal FileType As String, ByVal TrsjobId As String, ByRef outReportURL As String, ByRef outToken As String, _
                                                     Optional ByVal DownloadFlag As String = "N", Optional ByVal BOJobId As Integer = 0) As String

@@ -69,7 +69,7 @@ Namespace ThirdPartyInterfaces
             Dim dsnResponse As SetFoldersDSNResponse
             Try
                 dsnRequest.BoParms = BOParameters(BizContext)
-                dsnResponse = CType(CType(Global.App.CurrentDeliveryStrategy, ISynchronousMessageProcessor).ProcessSync(dsnRequest), SetFoldersDSNResponse)
+                dsnResponse = CType(CType([Global].App.CurrentDeliveryStrategy, ISynchronousMessageProcessor).ProcessSync(dsnRequest), SetFoldersDSNResponse)
 
                 Return True
             Catch ex As Exception
@@ -89,7 +89,7 @@ Namespace ThirdPartyInterfaces
 
                 ' Completion is reported only to AsynchronousResponseHandler, so True means the
                 ' request was dispatched, not that the environment exists.
-                CType(Global.App.CurrentDeliveryStrategy, IAsynchronousMessageProcessor).ProcessAsync(environmentRequest, New TIMSS.Messaging.Asynchronous.TimssAsynchronousResponseHandlerWrapper(AddressOf AsynchronousResponseHandler))
+                CType([Global].App.CurrentDeliveryStrategy, IAsynchronousMessageProcessor).ProcessAsync(environmentRequest, New TIMSS.Messaging.Asynchronous.TimssAsynchronousResponseHandlerWrapper(AddressOf AsynchronousResponseHandler))
 
                 Return True
             Catch ex As Exception
@@ -126,7 +126,7 @@ Namespace ThirdPartyInterfaces
                         ' The reply goes only to AsynchronousResponseHandler, so True here means
                         ' the request was handed to the delivery strategy, not that the reporting
                         ' server applied it.
-                        CType(Global.App.CurrentDeliveryStrategy, IAsynchronousMessageProcessor).ProcessAsync(syncRequest, New TIMSS.Messaging.Asynchronous.TimssAsynchronousResponseHandlerWrapper(AddressOf AsynchronousResponseHandler))
+                        CType([Global].App.CurrentDeliveryStrategy, IAsynchronousMessageProcessor).ProcessAsync(syncRequest, New TIMSS.Messaging.Asynchronous.TimssAsynchronousResponseHandlerWrapper(AddressOf AsynchronousResponseHandler))
                     End If
                 End If
 
@@ -155,7 +155,7 @@ Namespace ThirdPartyInterfaces
                         syncRequest.BoParms = BOParameters(BizContext)
                         syncRequest.dsGroupUsers = _dsGroupMember
 
-                        CType(Global.App.CurrentDeliveryStrategy, IAsynchronousMessageProcessor).ProcessAsync(syncRequest, New TIMSS.Messaging.Asynchronous.TimssAsynchronousResponseHandlerWrapper(AddressOf AsynchronousResponseHandler))
+                        CType([Global].App.CurrentDeliveryStrategy, IAsynchronousMessageProcessor).ProcessAsync(syncRequest, New TIMSS.Messaging.Asynchronous.TimssAsynchronousResponseHandlerWrapper(AddressOf AsynchronousResponseHandler))
                     End If
                 End If
 
@@ -181,7 +181,7 @@ Namespace ThirdPartyInterfaces
                         syncRequest.BoParms = BOParameters(BizContext)
                         syncRequest.dsGroupUsers = _dsGroupMember
 
-                        CType(Global.App.CurrentDeliveryStrategy, IAsynchronousMessageProcessor).ProcessAsync(syncRequest, New TIMSS.Messaging.Asynchronous.TimssAsynchronousResponseHandlerWrapper(AddressOf AsynchronousResponseHandler))
+                        CType([Global].App.CurrentDeliveryStrategy, IAsynchronousMessageProcessor).ProcessAsync(syncRequest, New TIMSS.Messaging.Asynchronous.TimssAsynchronousResponseHandlerWrapper(AddressOf AsynchronousResponseHandler))
                     End If
                 End If
 
@@ -211,7 +211,7 @@ Namespace ThirdPartyInterfaces
                         syncRequest.BoParms = BOParameters(BizContext)
                         syncRequest.dsGroupUsers = _dsGroupMember
 
-                        CType(Global.App.CurrentDeliveryStrategy, IAsynchronousMessageProcessor).ProcessAsync(syncRequest, New TIMSS.Messaging.Asynchronous.TimssAsynchronousResponseHandlerWrapper(AddressOf AsynchronousResponseHandler))
+                        CType([Global].App.CurrentDeliveryStrategy, IAsynchronousMessageProcessor).ProcessAsync(syncRequest, New TIMSS.Messaging.Asynchronous.TimssAsynchronousResponseHandlerWrapper(AddressOf AsynchronousResponseHandler))
                     End If
                 End If
 
@@ -235,7 +235,7 @@ Namespace ThirdPartyInterfaces
             ' A missing UNIVERSEFOLDER entry makes the folder name Nothing.
             universeRequest.UniverseFolderName = CStr(universeRequest.BoParms.Item("UNIVERSEFOLDER"))
 
-            universeResponse = CType(CType(Global.App.CurrentDeliveryStrategy, ISynchronousMessageProcessor).ProcessSync(universeRequest), GetUniverseListResponse)
+            universeResponse = CType(CType([Global].App.CurrentDeliveryStrategy, ISynchronousMessageProcessor).ProcessSync(universeRequest), GetUniverseListResponse)
 
             UniverseDataset = universeResponse.UniverseListing
             Status = universeResponse.Status
@@ -248,7 +248,7 @@ Namespace ThirdPartyInterfaces
 
             groupsRequest.BoParms = BOParameters(BizContext)
 
-            groupsResponse = CType(CType(Global.App.CurrentDeliveryStrategy, ISynchronousMessageProcessor).ProcessSync(groupsRequest), GetAllAvailableGroupsResponse)
+            groupsResponse = CType(CType([Global].App.CurrentDeliveryStrategy, ISynchronousMessageProcessor).ProcessSync(groupsRequest), GetAllAvailableGroupsResponse)
 
             GroupsDataset = groupsResponse.GroupsListing
             Status = groupsResponse.Status
@@ -267,7 +267,7 @@ Namespace ThirdPartyInterfaces
             privilegeRequest.ObjectId = ObjectId
             privilegeRequest.Kind = Kind
 
-            privilegeResponse = CType(CType(Global.App.CurrentDeliveryStrategy, ISynchronousMessageProcessor).ProcessSync(privilegeRequest), GetObjectGroupPrivilegeResponse)
+            privilegeResponse = CType(CType([Global].App.CurrentDeliveryStrategy, ISynchronousMessageProcessor).ProcessSync(privilegeRequest), GetObjectGroupPrivilegeResponse)
 
             AssignedRolesDataset = privilegeResponse.AssignedRoles
             Status = privilegeResponse.Status
@@ -286,7 +286,7 @@ Namespace ThirdPartyInterfaces
             privilegeRequest.Roles = AssignedRolesDataset
             privilegeRequest.Kind = Kind
 
-            privilegeResponse = CType(CType(Global.App.CurrentDeliveryStrategy, ISynchronousMessageProcessor).ProcessSync(privilegeRequest), SetObjectGroupPrivilegeResponse)
+            privilegeResponse = CType(CType([Global].App.CurrentDeliveryStrategy, ISynchronousMessageProcessor).ProcessSync(privilegeRequest), SetObjectGroupPrivilegeResponse)
 
             Status = privilegeResponse.Status
             Return True
@@ -660,7 +660,7 @@ Namespace ThirdPartyInterfaces
         Private Shared Function GetData(ByVal SelectReq As ISelectRequest) As DataSet
             ' The query runs under a new, empty business context rather than the caller's. A
             ' Nothing DataSet is passed back, and callers check for it before reading.
-            Dim result As IQueryResult = Global.App.Execute(New BusinessContext, SelectReq, New Object() {})
+            Dim result As IQueryResult = [Global].App.Execute(New BusinessContext, SelectReq, New Object() {})
             Return result.DataSet
         End Function
 

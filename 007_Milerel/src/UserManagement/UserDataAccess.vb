@@ -1,13 +1,13 @@
-Imports CALNENIX.SqlObjects
-Imports CALNENIX.Common
-Imports CALNENIX.Interfaces
+Imports TIMSS.SqlObjects
+Imports TIMSS.Common
+Imports TIMSS.Interfaces
 Imports System.Text
 Imports System.Globalization
 Imports System.Text.RegularExpressions
 Imports System.Net
 Imports Milerel.API.Core
-Imports Milerel.DataAccess
-Imports CALNENIX.Security
+Imports SimpleRequest = Milerel.DataAccess.SimpleRequest
+Imports TIMSS.Security
 Imports Milerel.Logging
 
 Namespace UserManagement

@@ -2063,7 +2063,7 @@ Namespace API.Core
             If oProperty IsNot Nothing Then
                 Dim dependantProperties As Dictionary(Of String, Object) = Nothing
                 If GetCodeInfoParameters(oProperty, dependantProperties) Then
-                    codeItemList = LookupService.GetCodeList(BusinessContext, oProperty, dependantProperties)
+                    codeItemList = [Global].LookupService.GetCodeList(BusinessContext, oProperty, dependantProperties)
                 End If
             End If
             Return codeItemList
@@ -2997,8 +2997,8 @@ SkipSelfGeneration:
         Public ReadOnly Property CurrentOpenBatchInfo() As OpenBatchInformation
             Get
                 Try
-                    If FinancialBatches.Exists(Me.BusinessContext) Then
-                        Return FinancialBatches(Me.BusinessContext)
+                    If [Global].FinancialBatches.Exists(Me.BusinessContext) Then
+                        Return [Global].FinancialBatches(Me.BusinessContext)
                     Else
                         Return Nothing
                     End If

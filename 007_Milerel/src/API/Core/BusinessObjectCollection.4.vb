@@ -56,7 +56,7 @@ Namespace API.Core
         ''' other pair falls back to the entity's own name.
         ''' </summary>
         Protected Shared Function GetDataServicesAssociation(ByVal TheEntity As Entity, ByVal PrincipalName As String, ByVal DependentName As String, ByVal DataModelNameSpace As String) As String
-            Dim TheAssociation As Association = TheEntity.AssociationRefs(ServiceInformation(DataModelNameSpace)).Where(Function(A) A.FromEntity = PrincipalName AndAlso A.ToEntity = DependentName).FirstOrDefault
+            Dim TheAssociation As Association = TheEntity.AssociationRefs([Global].ServiceInformation(DataModelNameSpace)).Where(Function(A) A.FromEntity = PrincipalName AndAlso A.ToEntity = DependentName).FirstOrDefault
 
             If TheAssociation IsNot Nothing Then
                 Dim ValSplit As String() = TheAssociation.MapPath.Split(".")
@@ -93,7 +93,7 @@ Namespace API.Core
         ''' </summary>
         Protected Shared Function TranslateEntityObjectNametoAPIName(ByVal TheEntity As Entity, ByVal AssociatedEntityName As String, ByVal DataModelNameSpace As String) As String
 
-            Dim TheAssociation As Association = TheEntity.AssociationRefs(ServiceInformation(DataModelNameSpace)).Where(Function(A) A.ToEntity = AssociatedEntityName).FirstOrDefault
+            Dim TheAssociation As Association = TheEntity.AssociationRefs([Global].ServiceInformation(DataModelNameSpace)).Where(Function(A) A.ToEntity = AssociatedEntityName).FirstOrDefault
             If TheAssociation IsNot Nothing Then
                 Dim ValSplit As String() = TheAssociation.MapPath.Split(".")
                 Return ValSplit(ValSplit.Length - 1)
@@ -329,7 +329,7 @@ Namespace API.Core
                                             TheBaseIssue = GlobalIssue
                                             IssueName = TheBaseIssue.GetType.Name.Split(".")
                                             IssueType = IssueName(IssueName.Length - 1)
-                                            Dim GlobalValidationIssueObject As Milerel.DataServices.Common.ServiceInfoDefinition.ValidationIssue = ServiceInformation(DataModelNameSpace).ValidationIssues.Where(Function(PI) PI.Name = IssueType).FirstOrDefault
+                                            Dim GlobalValidationIssueObject As Milerel.DataServices.Common.ServiceInfoDefinition.ValidationIssue = [Global].ServiceInformation(DataModelNameSpace).ValidationIssues.Where(Function(PI) PI.Name = IssueType).FirstOrDefault
                                             If GlobalValidationIssueObject IsNot Nothing Then
                                                 For Each validationResponse As IssueResponse In issue.Responses
                                                     If Not String.IsNullOrEmpty(validationResponse.Value) AndAlso Not String.IsNullOrEmpty(GlobalValidationIssueObject.DefaultResponse) Then

@@ -165,7 +165,7 @@ Partial Public MustInherit Class BusinessObjectCollection
                 ' Children of a new parent in a one-to-many relationship cannot be in the database
                 ' yet, so no query runs. The rows then stay as the cache returned them, or
                 ' Nothing.
-                If ForceFromDatabase = False AndAlso ParentObject IsNot Nothing AndAlso ParentObject.IsNewObjectFlag AndAlso Relationship IsNot Nothing AndAlso Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.OneToMany Then
+                If ForceFromDatabase = False AndAlso ParentObject IsNot Nothing AndAlso ParentObject.IsNewObjectFlag AndAlso Relationship IsNot Nothing AndAlso Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany Then
                 Else
                     curDataRows = FetchFromDatabase(filterToCreate, ForceFromDatabase)
                 End If

@@ -1090,7 +1090,7 @@ Namespace API.Core
                     oFilter)
                 End If
 
-                criteria = [Global].App.GetData(CType(Me.BusinessContext, TIMSS.IBusinessContext), requestSet)
+                criteria = [Global].App.GetData(Me.BusinessContext, requestSet)
                 resultDataset = criteria.Unpack
                 resultTable = Me.AddNewColumn(resultDataset, tableName)
 

@@ -1095,7 +1095,7 @@ Namespace API.Core
                         End If
                         startDigit2 = CType(strCCCheck, Integer)
                     Else
-                        If Functions.IsNumeric(arrStartDigit(idx).Trim) Then
+                        If TIMSS.Common.Functions.IsNumeric(arrStartDigit(idx).Trim) Then
                             intLength = arrStartDigit(idx).Trim.Length
                             longNumber = Math.Abs(CType(arrStartDigit(idx).Trim, Integer))
                             startDigit2 = Math.Abs(CType(arrStartDigit(idx).Trim, Integer))
@@ -1106,7 +1106,7 @@ Namespace API.Core
                     ' The card number must be at least as long as the prefix being compared; a
                     ' shorter number makes Substring throw.
                     strCCCheck = pstrCCNo.Substring(0, intLength).Trim
-                    If Functions.IsNumeric(strCCCheck) Then
+                    If TIMSS.Common.Functions.IsNumeric(strCCCheck) Then
                         startDigit1 = CType(strCCCheck, Long)
                         If startDigit1 >= longNumber And startDigit1 <= startDigit2 Then
                             Return True
@@ -1151,7 +1151,7 @@ Namespace API.Core
                         intPos = arrCCLength(idx).LastIndexOf("-")
                         LenEnd = CType(arrCCLength(idx).Trim.Substring(intPos + 1), Integer)
                     Else
-                        If Functions.IsNumeric(arrCCLength(idx).Trim) Then
+                        If TIMSS.Common.Functions.IsNumeric(arrCCLength(idx).Trim) Then
                             LenStart = Math.Abs(CType(arrCCLength(idx).Trim, Integer))
                             LenEnd = Math.Abs(CType(arrCCLength(idx).Trim, Integer))
                         End If
@@ -1538,9 +1538,9 @@ Namespace API.Core
                 End If
                 ' The unmasked number is not written to any column here; only the results of
                 ' GetMaskedCreditCardNo and GetPartialCreditCardNo are.
-                .CCAcctNumber = Functions.GetMaskedCreditCardNo(CCNumber)
+                .CCAcctNumber = TIMSS.Common.Functions.GetMaskedCreditCardNo(CCNumber)
                 .CCExpirationDate = CCExpirationDate
-                .PartialCCAccountNumber = Functions.GetPartialCreditCardNo(CCNumber)
+                .PartialCCAccountNumber = TIMSS.Common.Functions.GetPartialCreditCardNo(CCNumber)
                 .CCName = CCName
                 If CCStartDate > DateTime.MinValue Then
                     .CCStartDate = CCStartDate
@@ -1756,14 +1756,14 @@ Namespace API.Core
             CommCollection.Fill()
             ''Verisign requires phone number less than 10 characters and at least 7 characters
             If CommCollection.Count > 0 Then
-                If CommCollection(0).CountryCode = "USA" Then
-                    Phone = CommCollection(0).SearchPhoneAddress
+                If CObj(CommCollection(0)).CountryCode = "USA" Then
+                    Phone = CObj(CommCollection(0)).SearchPhoneAddress
                     If (Phone.Length = 10) Then
                         PhoneNumber = Phone
                     End If
                 Else
                     'For international addresses, the phone number could be in excess of 15 digts
-                    Phone = CommCollection(0).SearchPhoneAddress
+                    Phone = CObj(CommCollection(0)).SearchPhoneAddress
                     If (Phone.Length >= 12) Then
                         PhoneNumber = Phone
                     End If
@@ -2163,7 +2163,7 @@ Namespace API.Core
             CustomerCreditCardProfileBC.Filter.Add("CCReference", CCReference)
             CustomerCreditCardProfileBC.Fill()
             If (CustomerCreditCardProfileBC.Count > 0) Then
-                Return CustomerCreditCardProfileBC(0).CustomerCreditCardProfileId
+                Return CObj(CustomerCreditCardProfileBC(0)).CustomerCreditCardProfileId
             End If
             Return 0
         End Function
@@ -2810,8 +2810,8 @@ Namespace API.Core
             ' result is empty. VATId is used when FederalTaxId is empty.
             If appOrgUnits.Count = 1 Then
                 customers = [Global].GetCollectionReadOnly(bizContext, Enumerations.NamespaceEnum.CustomerManagement, "Customers")
-                customers.Filter.Add("MasterCustomerId", CType(appOrgUnits.Item(0).MasterCustomerId, String))
-                customers.Filter.Add("SubCustomerId", CType(appOrgUnits.Item(0).SubCustomerId, String))
+                customers.Filter.Add("MasterCustomerId", CType(CObj(appOrgUnits.Item(0)).MasterCustomerId, String))
+                customers.Filter.Add("SubCustomerId", CType(CObj(appOrgUnits.Item(0)).SubCustomerId, String))
                 customers.Fill()
                 If customers.Count = 1 Then
                     customer = customers.Item(0)

@@ -18,6 +18,15 @@ Namespace API.Core
                 val_DataSetMetadataContainer(tableName) = Value
             End Set
         End Property
+        ''' <summary>
+        ''' The metadata registered for the table; Nothing when there is none.
+        ''' </summary>
+        Public Shared Function GetMetadata(ByVal tableName As String) As DataSet
+            Dim metadata As DataSet = Nothing
+            val_DataSetMetadataContainer.TryGetValue(tableName, metadata)
+            Return metadata
+        End Function
+
         Private Shared val_DataSetMetadataContainer As System.Collections.Generic.IDictionary(Of String, DataSet) = New System.Collections.Generic.Dictionary(Of String, DataSet)
 
     End Class

@@ -1,5 +1,5 @@
 Imports Milerel.Common.Core
-Imports CALNENIX.SqlObjects
+Imports TIMSS.SqlObjects
 
 Namespace API.Core
 

@@ -3,7 +3,7 @@ Imports Milerel.Contract.ConceptDefinitions
 Imports Milerel.Contract.Entities
 Imports Milerel.Logging
 Imports Milerel.DataServices.Common
-Imports CALNENIX.SqlObjects
+Imports TIMSS.SqlObjects
 Imports System.Text
 Imports Milerel.Common.Core
 

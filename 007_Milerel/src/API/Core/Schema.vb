@@ -307,7 +307,7 @@ Public Class Schema
                 ' later lookups reuse them.
                 If Not Rel.SchemaResolved Then
                     Rel.SourceSchema = Me.Schema
-                    Rel.TargetSchema = Global.App.GetCollectionSchema(PropInfo.Relationship.TargetCollectionInterface)
+                    Rel.TargetSchema = [Global].App.GetCollectionSchema(PropInfo.Relationship.TargetCollectionInterface)
                 End If
                 Result = Rel.TargetSchema.Find(Parts(1))
                 If Result IsNot Nothing Then
@@ -339,7 +339,7 @@ Public Class Schema
                 Dim Rel As Relationship = PropInfo.Relationship
                 If Not Rel.SchemaResolved Then
                     Rel.SourceSchema = Me.Schema
-                    Rel.TargetSchema = Global.App.GetCollectionSchema(PropInfo.Relationship.TargetCollectionInterface)
+                    Rel.TargetSchema = [Global].App.GetCollectionSchema(PropInfo.Relationship.TargetCollectionInterface)
                 End If
                 Result = Rel.TargetSchema.FindAll(Parts(1))
                 If Result IsNot Nothing Then
@@ -352,7 +352,7 @@ Public Class Schema
                 If Result IsNot Nothing Then
                     Dim SchemaType As System.Type = Result.Type
 
-                    Dim PropSchema As Schema = Global.App.GetCollectionSchema(SchemaType)
+                    Dim PropSchema As Schema = [Global].App.GetCollectionSchema(SchemaType)
                     If PropSchema IsNot Nothing Then
                         ' Returns directly, so on this path the found property's Schema is not
                         ' filled in.

@@ -1,3 +1,4 @@
+Imports Milerel.DataAccess
 Imports System.Data.SqlClient
 Imports Milerel.Core
 Imports TIMSS.Configuration

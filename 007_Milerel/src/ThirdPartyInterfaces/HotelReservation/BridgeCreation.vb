@@ -288,7 +288,7 @@ Namespace ThirdPartyInterfaces.HotelReservation
             Dim oOrderDetailHotels As Milerel.API.Core.BusinessObjectCollection = GetCollection(New Milerel.API.Core.BusinessContext("ADMIN", RegistrantDetails.OrgID, RegistrantDetails.OrgUnitID), TIMSS.Enumerations.NamespaceEnum.OrderProcessing, "OrderDetailHotels")
             ' Each call adds a new row. No check is made for an existing bridge on the same order
             ' line, so repeated calls store additional rows.
-            With oOrderDetailHotels.Add()
+            With CObj(oOrderDetailHotels.Add())
                 .OrderNumber = RegistrantDetails.OrderNumber
                 .OrderLineNumber = RegistrantDetails.OrderLineNumber
                 .HotelReservationBridgeId = BridegeID

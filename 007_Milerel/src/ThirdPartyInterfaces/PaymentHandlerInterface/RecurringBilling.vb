@@ -51,7 +51,7 @@ Public Class RecurringBilling
             ' This stays Nothing when AddToExtendData was never called with a non-empty name.
             oRequestMessage.ExtendedData = _ExtendedData
             ' The send is synchronous and blocks until the delivery strategy returns a response.
-            oResponseMessage = Global.App.CurrentDeliveryStrategy.ProcessSync(oRequestMessage)
+            oResponseMessage = [Global].App.CurrentDeliveryStrategy.ProcessSync(oRequestMessage)
             Return ("SUCCESS")
 
         Catch ex As Exception

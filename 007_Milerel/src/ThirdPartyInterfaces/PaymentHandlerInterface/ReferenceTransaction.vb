@@ -48,7 +48,7 @@ Public Class ReferenceTransaction
 
             ' Nothing unless AddToExtendData stored at least one entry.
             oRequestMessage.ExtendedData = _ExtendedData
-            oResponseMessage = Global.App.CurrentDeliveryStrategy.ProcessSync(oRequestMessage)
+            oResponseMessage = [Global].App.CurrentDeliveryStrategy.ProcessSync(oRequestMessage)
             Return ("SUCCESS")
 
         Catch ex As Exception
