@@ -1,9 +1,10 @@
 #!/bin/sh
 # Builds every project in Milerel.sln, then runs each test project under tests/ with mono
-# and ends with one line: "N passed, N failed".
+# against the database that db/pg.sh starts and loads, and ends with one line: "N passed, N failed".
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build Milerel.sln -nologo -v q || exit 1
+sh db/pg.sh >/dev/null || exit 1
 passed=0; failed=0
 for dir in tests/*/; do
   name=$(basename "$dir")

@@ -121,3 +121,35 @@ namespace TIMSS.Messaging.RemotingContext
         }
     }
 }
+
+namespace TIMSS.Messaging.Delivery
+{
+    /// <summary>
+    /// The delivery strategy of this process: the message processor whose type the setting
+    /// Remoting.MessageProcessor names (assembly-qualified), made on first use.
+    /// </summary>
+    public static class GlobalMessageDeliveryStrategyContainer
+    {
+        private static readonly object _syncRoot = new object();
+        private static TIMSS.Messaging.IMessageProcessor _messageProcessor;
+
+        public static TIMSS.Messaging.IMessageProcessor MessageProcessor
+        {
+            get
+            {
+                lock (_syncRoot)
+                {
+                    if (_messageProcessor == null)
+                    {
+                        string typeName = Convert.ToString(TIMSS.Configuration.Settings.GetValue("Remoting", "MessageProcessor"));
+                        Type type = string.IsNullOrEmpty(typeName) ? null : Type.GetType(typeName, true);
+                        if (type == null)
+                            throw new TIMSS.ApplicationSettings.InvalidConfigurationException("The setting Remoting.MessageProcessor names no message processor type.");
+                        _messageProcessor = (TIMSS.Messaging.IMessageProcessor)Activator.CreateInstance(type);
+                    }
+                    return _messageProcessor;
+                }
+            }
+        }
+    }
+}

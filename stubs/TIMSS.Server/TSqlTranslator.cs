@@ -1,0 +1,66 @@
+// Stand-in for the TIMSS application server: the callers write their SQL for SQL Server (T-SQL).
+// The stand-in runs it on PostgreSQL, so this rewrites what PostgreSQL can't run; the database
+// supplies T-SQL's functions (isnull, getdate, dateadd ...) and its + on text.
+using System.Collections.Generic;
+using System.Globalization;
+using System.Text.RegularExpressions;
+
+namespace TIMSS.Server
+{
+    public static class TSqlTranslator
+    {
+        private const RegexOptions Options = RegexOptions.IgnoreCase | RegexOptions.CultureInvariant;
+        private const char Mark = '\u0001';
+
+        public static string Translate(string sql)
+        {
+            // String literals are set aside as \u0001n\u0001, so that the rewrites touch code only.
+            var literals = new List<string>();
+            string code = Regex.Replace(sql, "'(?:[^']|'')*'", m =>
+            {
+                literals.Add(m.Value);
+                return Mark + (literals.Count - 1).ToString(CultureInfo.InvariantCulture) + Mark;
+            });
+            MatchEvaluator literal = m => literals[int.Parse(m.Groups["n"].Value, CultureInfo.InvariantCulture)].Trim('\'');
+
+            // Begin declare @x ... exec proc args, @x OUTPUT select 'Alias'=@x End -> select proc(args) as "Alias"
+            code = Regex.Replace(code, @"\bbegin\s+declare\s+@(\w+)\s+[\w(), ]+?\s+exec\s+([\w.]+)\s+(.+?),\s*@\1\s+output\s+select\s+\u0001(?<n>\d+)\u0001\s*=\s*@\1\s+end\b",
+                m => "select " + m.Groups[2].Value + "(" + m.Groups[3].Value + ") as \"" + literal(m) + "\"", Options | RegexOptions.Singleline);
+            // exec proc @a = x, @b = y -> call proc(a => x, b => y)
+            code = Regex.Replace(code, @"^\s*exec(?:ute)?\s+([\w.]+)(.*)$",
+                m => "call " + m.Groups[1].Value + "(" + Regex.Replace(m.Groups[2].Value, @"@(\w+)\s*=", "$1 =>") + ")", Options | RegexOptions.Singleline);
+            code = Regex.Replace(code, @"\bas\s+\u0001(?<n>\d+)\u0001", m => "as \"" + literal(m) + "\"", Options);
+            code = Regex.Replace(code, @"(\bwith\s*)?\(\s*nolock\s*\)", "", Options);
+            code = Regex.Replace(code, @"\[([^\]\u0001]+)\]", m => Regex.IsMatch(m.Groups[1].Value, @"^\w+$") ? m.Groups[1].Value : "\"" + m.Groups[1].Value + "\"");
+            code = Regex.Replace(code, @"\b(dateadd|datediff|datepart)\s*\(\s*([a-z]+)\s*,", "$1('$2',", Options);
+            code = Regex.Replace(code, @"\blike\b", "ilike", Options);
+            code = Regex.Replace(code, @"\binsert\s+(?!into\b)", "insert into ", Options);
+            code = Regex.Replace(code, @"\bdelete\s+(?!from\b)", "delete from ", Options);
+            // Statements run together without a semicolon are split before each insert, update, delete.
+            code = Regex.Replace(code, @"(?<![;\s(])(\s+)(?=(?:insert|update|delete)\b)", ";$1", Options);
+            code = LimitForTop(code);
+            return Regex.Replace(code, @"\u0001(\d+)\u0001", m => literals[int.Parse(m.Groups[1].Value, CultureInfo.InvariantCulture)]);
+        }
+
+        /// <summary>select [distinct] top n ... -> select [distinct] ... limit n, the limit closing that select's own statement or subquery.</summary>
+        private static string LimitForTop(string code)
+        {
+            var top = new Regex(@"\bselect(\s+distinct)?\s+top\s*\(?\s*(\d+|@\w+)\s*\)?", Options);
+            for (Match m = top.Match(code); m.Success; m = top.Match(code))
+            {
+                int depth = 0, end = m.Index + m.Length;
+                for (; end < code.Length; end++)
+                {
+                    char c = code[end];
+                    if (c == '(')
+                        depth++;
+                    else if (c == ')' && depth-- == 0 || c == ';' && depth == 0)
+                        break;
+                }
+                code = code.Substring(0, end) + " limit " + m.Groups[2].Value + " " + code.Substring(end);
+                code = code.Substring(0, m.Index) + "select" + m.Groups[1].Value + " " + code.Substring(m.Index + m.Length);
+            }
+            return code;
+        }
+    }
+}
