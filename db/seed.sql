@@ -1,8 +1,8 @@
 -- Rows a first start needs: organisation MILEREL / unit MILEREL, staff user ADMIN (password
 -- "milerel", super user), the code lists the main screens show, and one individual constituent
 -- (000000000078-0, Robert Smith, with a home address and e-mail).
--- PSM_USER_PASSWORD.PASSWORD holds sha256(lower(user id) || password); the sign-in compares its
--- first 20 bytes with TIMSS.Security.PasswordHashsumCalculationHelper's result.
+-- PSM_USER_PASSWORD.PASSWORD holds sha1(lower(user id) || password), as
+-- TIMSS.Security.PasswordHashsumCalculationHelper computes it for the sign-in.
 SET search_path = dbo, public;
 
 INSERT INTO APP_SUBSYSTEM (SUBSYSTEM, SUBSYSTEM_NAME, ACTIVE_FLAG, PRODUCT_FLAG, FINANCIAL_FLAG, ADDOPER, ADDDATE) VALUES
@@ -68,7 +68,7 @@ INSERT INTO APP_SUBCODE (SUBSYSTEM, TYPE, CODE, SUBCODE, DESCR, DISPLAY_ORDER, A
 INSERT INTO PSM_USER (USER_ID, USER_NAME, DESCRIPTION, ACTIVE_FLAG, SUPER_USER_FLAG, LANGUAGE_CODE, EMAIL_ADDRESS, PASSWORD_CHANGE_REQ_FLAG, LAST_PASSWORD_CHANGE_DATE,
  NETWORK_ACCOUNT_FLAG, LOCKED_FLAG, CONTACT_TRACKING_STAFF_FLAG, AUTO_CREATE_BATCH_FLAG, ADDOPER, ADDDATE, CONCURRENCY_ID)
  VALUES ('ADMIN', 'Administrator', 'Staff administrator', 'Y', 'Y', 'ENG', 'admin@milerel.example', 'N', localtimestamp, 'N', 'N', 'Y', 'N', 'SYSTEM', localtimestamp, 0);
-INSERT INTO PSM_USER_PASSWORD (USER_ID, PASSWORD, ADDOPER, ADDDATE, CONCURRENCY_ID) VALUES ('ADMIN', sha256(convert_to('admin' || 'milerel', 'UTF8')), 'SYSTEM', localtimestamp, 0);
+INSERT INTO PSM_USER_PASSWORD (USER_ID, PASSWORD, ADDOPER, ADDDATE, CONCURRENCY_ID) VALUES ('ADMIN', '\xba43a29f398972578b1e9d59c652aef138da8d54'::bytea, 'SYSTEM', localtimestamp, 0);
 INSERT INTO PSM_ORGUNIT_MEMBER (USER_ID, ORG_ID, ORG_UNIT_ID, DEFAULT_FLAG, ADDOPER, ADDDATE, CONCURRENCY_ID) VALUES ('ADMIN', 'MILEREL', 'MILEREL', 'Y', 'SYSTEM', localtimestamp, 0);
 INSERT INTO PSM_PERSONA (PERSONA_CODE, ORG_ID, ORG_UNIT_ID, PERSONA_DESCR, ACTIVE_FLAG, ADDOPER, ADDDATE, CONCURRENCY_ID) VALUES ('STAFF', 'MILEREL', 'MILEREL', 'Staff', 'Y', 'SYSTEM', localtimestamp, 0);
 INSERT INTO PSM_PERSONA_MEMBER (PERSONA_CODE, USER_ID, ORG_ID, ORG_UNIT_ID, DEFAULT_FLAG, ADDOPER, ADDDATE, CONCURRENCY_ID) VALUES ('STAFF', 'ADMIN', 'MILEREL', 'MILEREL', 'Y', 'SYSTEM', localtimestamp, 0);
