@@ -9,7 +9,7 @@ namespace Milerel.Web.Models.Generated.CRM360
 	/// Model class for view AbstractsSubmissions
 	/// </summary>
 	[Serializable]
-	public class AbstractsSubmissionsViewModel : ModuleContext 
+	public class AbstractsSubmissionsViewModel : Contexts.ModuleContext 
 	{
 		/// <summary>
 		/// Has no members of its own. All its state comes from ModuleContext.

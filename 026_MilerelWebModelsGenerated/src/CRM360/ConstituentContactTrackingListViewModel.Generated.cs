@@ -12,7 +12,7 @@ namespace Milerel.Web.Models.Generated.CRM360
 	/// Model class for view ConstituentContactTrackingList
 	/// </summary>
 	[Serializable]
-	public class ConstituentContactTrackingListViewModel : ModuleContext 
+	public class ConstituentContactTrackingListViewModel : Contexts.ModuleContext 
 	{
 		/// <summary>
 		/// Filter text for the list.

@@ -13,7 +13,7 @@ namespace Milerel.Web.Models.Generated.CRM360
 	/// Model class for view ConstituentCreateOrEditContactTracking
 	/// </summary>
 	[Serializable]
-	public class ConstituentCreateOrEditContactTrackingViewModel : ModuleContext 
+	public class ConstituentCreateOrEditContactTrackingViewModel : Contexts.ModuleContext 
 	{
 		/// <summary>
 		/// Other contact tracking entries shown alongside the form. The constructor makes it empty,

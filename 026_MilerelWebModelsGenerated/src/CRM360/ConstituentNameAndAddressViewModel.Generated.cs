@@ -14,7 +14,7 @@ namespace Milerel.Web.Models.Generated.CRM360
 	/// Model class for view ConstituentNameAndAddress
 	/// </summary>
 	[Serializable]
-	public class ConstituentNameAndAddressViewModel : ModuleContext 
+	public class ConstituentNameAndAddressViewModel : Contexts.ModuleContext 
 	{
 		/// <summary>
 		/// Public backing field for ConstituentClasses. Both refer to the same list.

@@ -9,7 +9,7 @@ namespace Milerel.Web.Models.Generated.CRM360
 	/// <summary>
 	/// Model class for view ConstituentOptin
 	/// </summary>
-	public class ConstituentOptinViewModel : ModuleContext 
+	public class ConstituentOptinViewModel : Contexts.ModuleContext 
 	{
 		/// <summary>
 		/// Not Serializable, unlike most models that derive from ModuleContext here.

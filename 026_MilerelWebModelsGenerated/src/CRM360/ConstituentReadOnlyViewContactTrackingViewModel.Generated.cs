@@ -14,7 +14,7 @@ namespace Milerel.Web.Models.Generated.CRM360
 	/// Model class for view ConstituentReadOnlyViewContactTracking
 	/// </summary>
 	[Serializable]
-	public class ConstituentReadOnlyViewContactTrackingViewModel : ModuleContext 
+	public class ConstituentReadOnlyViewContactTrackingViewModel : Contexts.ModuleContext 
 	{
 		/// <summary>
 		/// The mapping attribute names the source member. The Desc property below has none and

@@ -11,7 +11,7 @@ namespace Milerel.Web.Models.Generated.CRM360
 	/// Model class for view ContactTrackingVM
 	/// </summary>
 	[Serializable]
-	public class ContactTrackingVM : ModuleContext 
+	public class ContactTrackingVM : Contexts.ModuleContext 
 	{
 		[ApiMap("CustomerActivityId")]
 		public System.Int64 ContactTrackingID {get; set;}

@@ -12,7 +12,7 @@ namespace Milerel.Web.Models.Generated.CRM360
 	/// Model class for view Detail
 	/// </summary>
 	[Serializable]
-	public class DetailViewModel : ModuleContext 
+	public class DetailViewModel : Contexts.ModuleContext 
 	{
 		/// <summary>
 		/// All panels and the activity list are left null, because there is no constructor.

@@ -12,7 +12,7 @@ namespace Milerel.Web.Models.Generated.CRM360
 	/// Model class for view IndividualContactInformation
 	/// </summary>
 	[Serializable]
-	public class IndividualContactInformationViewModel : ModuleContext 
+	public class IndividualContactInformationViewModel : Contexts.ModuleContext 
 	{
 		/// <summary>
 		/// Public backing fields that the constructor never sets. They stay null until assigned.

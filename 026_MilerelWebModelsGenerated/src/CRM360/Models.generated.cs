@@ -124,7 +124,7 @@ namespace Milerel.Web.Models.Generated.CRM360
     }
 
     [Serializable]
-    public partial class JoinInformationOverviewViewModel: ModuleContext
+    public partial class JoinInformationOverviewViewModel: Contexts.ModuleContext
     {
     }
 
@@ -250,12 +250,12 @@ namespace Milerel.Web.Models.Generated.CRM360
     }
 
     [Serializable]
-    public partial class CustomerDemographicsOverviewViewModel: ModuleContext
+    public partial class CustomerDemographicsOverviewViewModel: Contexts.ModuleContext
     {
     }
 
     [Serializable]
-    public partial class ProfileInfoViewModel: ModuleContext
+    public partial class ProfileInfoViewModel: Contexts.ModuleContext
     {
     }
 

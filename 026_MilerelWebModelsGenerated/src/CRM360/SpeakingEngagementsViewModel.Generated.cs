@@ -11,7 +11,7 @@ namespace Milerel.Web.Models.Generated.CRM360
 	/// Model class for view SpeakingEngagements
 	/// </summary>
 	[Serializable]
-	public class SpeakingEngagementsViewModel : ModuleContext 
+	public class SpeakingEngagementsViewModel : Contexts.ModuleContext 
 	{
 
 		/// <summary>

@@ -1,9 +1,7 @@
 #region Namespaces
 using System;
 using Milerel.Web.Common.Attributes;
-using Milerel.Web.Common.Core;
 using Milerel.Web.Common.Models;
-using Milerel.Web.Common.Reflection;
 #endregion
 namespace Milerel.Web.Models.Generated.Committee
 {

@@ -2,9 +2,7 @@
 using System;
 using System.Collections.Generic;
 using Milerel.Web.Common.Attributes;
-using Milerel.Web.Common.Core;
 using Milerel.Web.Common.Models;
-using Milerel.Web.Common.Reflection;
 using Milerel.Web.Models.Core;
 using Milerel.Web.Models.Shared.Search;
 #endregion

@@ -4,7 +4,6 @@ using Milerel.Web.Common.Models;
 using Milerel.Web.Models.Shared;
 using Milerel.Web.Common.Attributes;
 using Milerel.Web.Models.Generated.Dashboards;
-using Milerel.Web.Common.Core;
 #endregion
 namespace Milerel.Web.Models.Generated.Dashboards
 {

@@ -10,7 +10,7 @@ namespace Milerel.Web.Models.Generated.Meeting
     [System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Performance", "CA1819", Justification = "Serialization requires an array.")]
 
     [Serializable]
-    public class ProductImageModel : ModuleContext
+    public class ProductImageModel : Contexts.ModuleContext
     {
         /// <summary>
         /// Each image slot (default, Alt1 and Alt2) has its own path, thumbnail, alt text, content

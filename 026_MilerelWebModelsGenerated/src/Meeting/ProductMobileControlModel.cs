@@ -10,7 +10,7 @@ namespace Milerel.Web.Models.Generated.Meeting
     [System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Performance", "CA1819", Justification = "Serialization requires an array.")]
 
     [Serializable]
-    public class ProductMobileControlModel : ModuleContext
+    public class ProductMobileControlModel : Contexts.ModuleContext
     {
         /// <summary>
         /// Attachments starts empty so views can enumerate it.

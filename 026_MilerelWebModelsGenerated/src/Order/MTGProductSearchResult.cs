@@ -1,6 +1,5 @@
 using System;
 
-using APIModels = Milerel.Web.Models.Generated.Order.API;
 using ViewModels = Milerel.Web.Models.Generated.Order;
 
 namespace Milerel.Web.Models.Generated.Order

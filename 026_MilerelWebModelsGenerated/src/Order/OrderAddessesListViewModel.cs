@@ -1,4 +1,3 @@
-using Milerel.Web.Logging;
 using Milerel.Web.Models.Shared.CustomerAddress;
 
 namespace Milerel.Web.Models.Generated.Order

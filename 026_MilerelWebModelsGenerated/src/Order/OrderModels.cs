@@ -3,9 +3,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using Milerel.Web.Common.Attributes;
-using Milerel.Web.Common.Core;
 using Milerel.Web.Common.Models;
-using Milerel.Web.Common.Reflection;
 using Milerel.Web.Models.Core;
 using Milerel.Web.Models.Shared;
 #endregion

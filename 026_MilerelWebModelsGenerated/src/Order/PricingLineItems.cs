@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel.DataAnnotations;
 using Milerel.Web.Common.Attributes;
-using Milerel.Web.Common.Utilities;
 using Milerel.Web.Common.Models;
 using Milerel.Web.Models.Core;
 using Milerel.Web.Models.Shared;

@@ -2,7 +2,6 @@ using System;
 using System.ComponentModel.DataAnnotations;
 using System.Linq;
 using Milerel.Web.Common.Attributes;
-using Milerel.Web.Common.Utilities;
 using Milerel.Web.Common.Models;
 
 namespace Milerel.Web.Models.Generated.Order

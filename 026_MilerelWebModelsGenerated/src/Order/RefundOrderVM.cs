@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel.DataAnnotations;
 using Milerel.Web.Common.Attributes;
-using Milerel.Web.Common.Utilities;
 using Milerel.Web.Models.Shared;
 
 namespace Milerel.Web.Models.Generated.Order

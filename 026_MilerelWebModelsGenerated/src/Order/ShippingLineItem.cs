@@ -1,7 +1,6 @@
 using System;
 using System.ComponentModel.DataAnnotations;
 using Milerel.Web.Common.Attributes;
-using Milerel.Web.Common.Utilities;
 using Milerel.Web.Common.Models;
 
 namespace Milerel.Web.Models.Generated.Order

@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using Milerel.Web.Common.Attributes;
-using Milerel.Web.Common.Helpers;
 using Milerel.Web.Models.Core;
 
 namespace Milerel.Web.Models.Shared.CustomerEft

@@ -4,8 +4,6 @@ using Milerel.Web.Common.Attributes;
 using System.Web;
 using Milerel.Web.Models.Core;
 using Milerel.Web.Common.Models;
-using Milerel.Web.Common.Helpers;
-using Milerel.Web.Common.Extensions;
 namespace Milerel.Web.Models.Shared.Financials
 {
     /// <summary>

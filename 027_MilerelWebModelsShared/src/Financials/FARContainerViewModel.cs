@@ -1,6 +1,4 @@
 using Milerel.Web.Models.Core;
-using Milerel.Web.Models.Shared.Common;
-using Milerel.Web.Models.Shared.Customer;
 using Milerel.Web.Models.Shared.Search;
 using System;
 

@@ -1,6 +1,5 @@
 using Milerel.Web.Models.Shared;
 using System;
-using Milerel.Web.Common.Helpers;
 
 namespace Milerel.Web.Models.Shared.Financials
 {

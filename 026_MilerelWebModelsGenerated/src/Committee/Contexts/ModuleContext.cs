@@ -1,8 +1,6 @@
 #region Namespaces
 using System;
-using Milerel.Web.Common.Core;
 using Milerel.Web.Common.Attributes;
-using Milerel.Web.Common.Reflection;
 using Milerel.Web.Models.Shared;
 #endregion
 namespace Milerel.Web.Models.Generated.Committee.Contexts

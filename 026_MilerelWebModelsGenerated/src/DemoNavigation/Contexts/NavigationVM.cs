@@ -1,10 +1,6 @@
 #region Namespaces
 using System;
-using Milerel.Web.Common.Core;
 using Milerel.Web.Common.Attributes;
-using Milerel.Web.Common.Core;
-using Milerel.Web.Common.Reflection;
-using Milerel.Web.Context.FieldFilterModels;
 using Milerel.Web.Models.Core;
 #endregion
 namespace Milerel.Web.Models.Generated.DemoNavigation.Contexts
