@@ -20,5 +20,6 @@ namespace Milerel.Contract
         public string BaseCountryCode { get; set; }
         public string ServiceName { get; set; }
         public string UserNeedInfo { get; set; }
+        public string dbName { get; set; }
     }
 }

@@ -23,8 +23,9 @@ Public Class MilerelTests
     Public Sub PluginExecutorRunsThePluginConfiguredForTheName()
         Dim executor As New Milerel.PluginManager.PluginExecutor()
 
-        Assert.AreEqual(True, executor.Execute(New ProcessContext With {.PluginName = "SamplePlugin", .ActivityName = "Check", .Parameter = "yes"}))
+        Assert.AreEqual(True, executor.Execute(New ProcessContext With {.PluginName = "SamplePlugin", .ActivityName = "SampleClass", .Parameter = "yes"}))
         Assert.ThrowsException(Of ConfigurationErrorsException)(Function() executor.Execute(New ProcessContext With {.PluginName = "NoSuchPlugin"}))
+        Assert.ThrowsException(Of ConfigurationErrorsException)(Function() executor.Execute(New ProcessContext With {.PluginName = "SamplePlugin", .ActivityName = "Other"}))
     End Sub
 
     <TestMethod>

@@ -10,7 +10,7 @@ Public Class CachedApplicationInterfaceParameter
     ''' Returns an empty string when the cache type cannot be found or no row matches. Any failure
     ''' is logged and rethrown wrapped in a new Exception.
     ''' </summary>
-    Public Shared Function GetParamValue(InterfaceName As String, ParameterName As String, Context As BusinessContext) As String
+    Public Shared Function GetParamValue(InterfaceName As String, ParameterName As String, Optional Context As BusinessContext = Nothing) As String
         Dim srtUC As String = String.Empty
         ' A missing context is replaced with a fixed ADMIN/STARTUP context, so the lookup and the
         ' logging always have one.
