@@ -3,6 +3,7 @@ using System.Collections;
 using System.Data;
 using Milerel.Contract;
 using Milerel.API.Core;
+using BusinessContext = Milerel.API.Core.BusinessContext;
 using TIMSS.Enumerations;
 using TIMSS.Messaging;
 using TIMSS.Server.CDQP.Messages.UniversalAddress;

@@ -629,8 +629,17 @@ Public NotInheritable Class [Global]
     ''' </summary>
     ''' <param name="TypeName">The name of the BusinessObjectCollection type to instantiate. For example, "Data.RegistrationObjects.RegistrationCollection".</param>
     ''' <returns>A BusinessObjectCollection.</returns>
+    ''' <summary>
+    ''' The namespace a NamespaceEnum value stands for: the first member declared with that value, as
+    ''' the other names callers use share it (Enum.GetName may return any of them).
+    ''' </summary>
+    Public Shared Function NamespaceName(ByVal [Namespace] As NamespaceEnum) As String
+        Dim member = GetType(NamespaceEnum).GetFields(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static).OrderBy(Function(f) f.MetadataToken).FirstOrDefault(Function(f) [Namespace].Equals(f.GetValue(Nothing)))
+        Return If(member Is Nothing, Nothing, member.Name)
+    End Function
+
     Public Shared Function GetCollection(businessContext As BusinessContext, ByVal [Namespace] As NamespaceEnum, ByVal TypeName As String) As BusinessObjectCollection
-        Return [Global].GetCollection(businessContext, System.Enum.GetName(GetType(NamespaceEnum), [Namespace]) & "." & TypeName)
+        Return [Global].GetCollection(businessContext, NamespaceName([Namespace]) & "." & TypeName)
     End Function
 
 
@@ -708,7 +717,7 @@ Public NotInheritable Class [Global]
     Public Shared Function GetHelperSingleton(Of T)(ByVal [Namespace] As NamespaceEnum, ByVal ClassName As String) As T
 
         Dim sFullMame As String
-        sFullMame = System.Enum.GetName(GetType(NamespaceEnum), [Namespace]) & "." & ClassName
+        sFullMame = NamespaceName([Namespace]) & "." & ClassName
         Dim sKey As String = $"Global.GetHelper.{sFullMame}"
         Dim oObject As T = Nothing
         If Not [Global].CacheManager.Provider.Exists(Of T)(sKey) Then
@@ -739,7 +748,7 @@ Public NotInheritable Class [Global]
     ''' </summary>
     Public Shared Function GetHelperObject(Of T)(ByVal [Namespace] As NamespaceEnum, ByVal ClassName As String) As T
         Dim sFullMame As String
-        sFullMame = System.Enum.GetName(GetType(NamespaceEnum), [Namespace]) & "." & ClassName
+        sFullMame = NamespaceName([Namespace]) & "." & ClassName
         Dim oObject As T = Nothing
 
         Try
@@ -766,7 +775,7 @@ Public NotInheritable Class [Global]
     End Function
 
     Public Shared Function GetCollectionReadOnly(businessContext As BusinessContext, ByVal [Namespace] As NamespaceEnum, ByVal TypeName As String) As BusinessObjectCollection
-        Dim oCollection As BusinessObjectCollection = [Global].GetCollection(businessContext, System.Enum.GetName(GetType(NamespaceEnum), [Namespace]) & "." & TypeName)
+        Dim oCollection As BusinessObjectCollection = [Global].GetCollection(businessContext, NamespaceName([Namespace]) & "." & TypeName)
         If Not oCollection Is Nothing Then
             _logger.Debug(businessContext, String.Format("Setting collection readonly in GetCollectionReadOnly for TypeName: {0}", TypeName))
             oCollection.SetCollectionReadOnly()
@@ -830,7 +839,7 @@ Public NotInheritable Class [Global]
 
                 sContainerName = businessObjectToEval.Container.ItemType.ToString
                 sContainerName = sContainerName.Substring(sContainerName.LastIndexOf(".") + 1)
-                SerializedRules = GetRuleXML(businessObjectToEval.Container.MilerelNamespace.ToString, sContainerName, RuleEvent.ToString)
+                SerializedRules = GetRuleXML(NamespaceName(businessObjectToEval.Container.MilerelNamespace), sContainerName, RuleEvent.ToString)
 
             End If
 
@@ -855,7 +864,7 @@ Public NotInheritable Class [Global]
         Dim SerializedRules As String = String.Empty
         Try
 
-            SerializedRules = GetRuleXML(businessObjectCollectionToEval.MilerelNamespace.ToString, businessObjectCollectionToEval.Name, RuleEvent.ToString)
+            SerializedRules = GetRuleXML(NamespaceName(businessObjectCollectionToEval.MilerelNamespace), businessObjectCollectionToEval.Name, RuleEvent.ToString)
 
             If Not String.IsNullOrEmpty(SerializedRules) Then
                 RunCollectionRule(businessObjectCollectionToEval, RuleEvent, SerializedRules)

@@ -230,4 +230,9 @@ namespace TIMSS
     public class DataSet_Installation : System.Data.DataSet
     {
     }
+
+    /// <summary>The client of the single sign-on service that holds the customers' web logins.</summary>
+    public class SSOLoginManager
+    {
+    }
 }

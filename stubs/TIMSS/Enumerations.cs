@@ -21,16 +21,91 @@ namespace TIMSS.Enumerations
         Codes = Code,
         CodeValue = Code,
         Relationship = List,
-        Link = List
+        Link = List,
+
+        // Further names the generated schemas give the three kinds, each read off the PropertyInfo
+        // class it is set on: value properties,
+        Attribute = Value, AttributeProperty = Value, BusinessProperty = Value, ClientProperty = Value,
+        Column = Value, ColumnBased = Value, ColumnProperty = Value, Common = Value, Data = Value,
+        Database = Value, DatabaseAndNonDatabase = Value, DatabaseColumn = Value, DatabaseField = Value,
+        DatabaseProp = Value, DatabaseProperty = Value, DatabaseValue = Value, DataBound = Value,
+        DataColumn = Value, DataElement = Value, DataField = Value, DataMember = Value,
+        DataObjectProperty = Value, DataProperty = Value, DbField = Value, Declared = Value, details = Value,
+        Expandable = Value, Field = Value, Friendly = Value, GeneralProperty = Value, GetSet = Value,
+        Header = Value, LOCAL = Value, Native = Value, None = Value, Normal = Value, NormalProperty = Value,
+        NormalValue = Value, NotSet = Value, Original = Value, Persisted = Value, Persistent = Value,
+        PersistentProperty = Value, Plain = Value, Preserve = Value, Primitive = Value,
+        PrimitiveDataType = Value, Profile = Value, Property = Value, PropertyType = Value,
+        PropertyValue = Value, ReadWrite = Value, Regular = Value, RegularProperty = Value, Reserved = Value,
+        ScalarProperty = Value, ServerAssigned = Value, SimpleValue = Value, Single = Value,
+        StandardProperty = Value, StandardType = Value, StandardValue = Value, Stored = Value,
+        StoredValue = Value, System = Value, Table = Value, Text = Value, Undefined = Value, Unique = Value,
+        Unknown = Value, UserDefinedForBO = Value, Val = Value, ValueProperty = Value,
+        ValuePropertyInfo = Value, ValueType = Value,
+        // code properties,
+        AppCodeProperty = Code, BusinessType = Code, Calculated = Code, CheckList = Code, ChildName = Code,
+        ClassificationCode = Code, CODE_VALUE = Code, CodeAttribute = Code, CodeConstant = Code,
+        CodeControl = Code, CodeData = Code, CodeDescription = Code, CodeEntry = Code, CodeField = Code,
+        CodeId = Code, CodeLookup = Code, CodeLookupCodeValue = Code, CodeMaster = Code, CodeOnly = Code,
+        CodeRef = Code, CodeReference = Code, CodeSingle = Code, CodeTable = Code, CodeTableValue = Code,
+        CodeTextOnly = Code, CodeType = Code, CodeValueText = Code, CodeValueType = Code, DataCode = Code,
+        DataCollection = Code, DataLookup = Code, DataValueList = Code, DataValueWithCodes = Code,
+        DbLookup = Code, Define = Code, Fabricated = Code, ForeignKey = Code, Key = Code, KeyProperty = Code,
+        Lookup = Code, LookupCode = Code, LookupField = Code, LookupProperty = Code, LookupType = Code,
+        LookupValue = Code, NonDatabase = Code, NonDatabaseProperty = Code, ObjectProperty = Code,
+        PrimaryKey = Code, ReadOnly = Code, Reference = Code, ReferenceType = Code, RegularField = Code,
+        Rowset = Code, Set = Code, SimpleLookupValue = Code, SingleCodeWithLookup = Code,
+        SingleReference = Code, UserData = Code, ValueLookup = Code, ValueType_Code_Or_Sysname = Code,
+        View = Code,
+        // and lists of child objects.
+        AlternateSet = List, Associated = List, AssociatedList = List, BusinessObject = List,
+        BusinessObjectCollection = List, ChildCollectionProperty = List, ChildList = List,
+        ChildListDefinition = List, ChildObject = List, ChildProperty = List, Collection = List,
+        CollectionInterface = List, CollectionList = List, CollectionProperty = List, ComplexProperty = List,
+        DataBusinessObjectCollection = List, DataObject = List, DataObjectList = List, DependentList = List,
+        DependentObjects = List, DirectRelationship = List, ExpandableObject = List, InnerListField = List,
+        LinkedCollection = List, ListHead = List, ListObject = List, ListProperty = List,
+        ListPropertyBag = List, ListType = List, ListValue = List, Member = List, NavigationProperty = List,
+        Object = List, ObjectCollection = List, ObjectList = List, ObjectReference = List, ObjectType = List,
+        OneToMany = List, ReferenceValue = List, ToManyRelationship = List
     }
 
     public enum DateRuleEnum
     {
     }
 
+    /// <summary>
+    /// Who may reach a property. Each generated schema gives all its properties one name of its own
+    /// for Public, and Private or Protected to the few it hides.
+    /// </summary>
     public enum AccessModifiers
     {
-        ReadWrite
+        Public = 0,
+        Private = 1,
+        Protected = 2,
+        ReadWrite = Public,
+        INTERNAL_ONLY = Public, Milerel = Public,
+        _Private = Public, _Public = Public, AccessPublic = Public, All = Public, AllowRead = Public,
+        ApiReadWrite = Public, Assembly = Public, BusinessObject = Public, CodeOnly = Public,
+        Constant = Public, Default = Public, Default_ = Public, Developer = Public,
+        EditableFromWithinAssembly = Public, Execute = Public, Exposed = Public, Friend = Public,
+        Full = Public, FullAccess = Public, Global = Public, Hidden = Public, HiddenByDefault = Public,
+        Implicit = Public, Inherited = Public, Instance = Public, Internal = Public, InternalOnly = Public,
+        IsPublic = Public, IsReadOnly = Public, Managed = Public, NoAccess = Public, NoChange = Public,
+        None = Public, Normal = Public, ObjectLevelReadWrite = Public, Perm = Public, Persistent = Public,
+        pmadPublic = Public, Population = Public, Privat = Public, Private_ = Public, PrivateSet = Public,
+        Protected_Friend = Public, ProtectedInternal = Public, Pubic = Public, Public_ = Public,
+        Public_R = Public, Public_Renamed = Public, PublicAccess = Public, Publicc = Public,
+        PublicGetSet = Public, PublicModifier = Public, PublicProperty = Public, PublicRead = Public,
+        PublicReadOnly = Public, PublicReadPrivateWrite = Public, PublicReadWrite = Public,
+        PublicScope = Public, PublicVariable = Public, Published = Public, R = Public, RD = Public,
+        Read = Public, Read_Only = Public, Read_Write = Public, Readable = Public, ReadAndSet = Public,
+        ReadCreate = Public, ReadOnly = Public, ReadOnly_ = Public, ReadOnlyAccess = Public,
+        ReadOnlyAppObj = Public, ReadProtected = Public, ReadWriteEditable = Public, Regular = Public,
+        Review = Public, ScriptDefault = Public, Serializable = Public, Shared = Public,
+        SimpleValue = Public, Standard = Public, Unrestricted = Public, utPublic = Public, Value = Public,
+        Visible = Public, WebGet = Public, World = Public, WorldRead = Public, Write = Public,
+        WriteOnce = Public
     }
 
     public enum SortDirection
@@ -51,17 +126,92 @@ namespace TIMSS.Enumerations
         SaveOnly
     }
 
-    /// <summary>The API namespaces; a member's name is the namespace part of a business-object type name.</summary>
+    /// <summary>
+    /// The API namespaces; a member's name is the namespace part of a business-object type name.
+    /// The other names callers use stand for one of them and carry its value; the name of a value is
+    /// the first member declared with it (see Milerel.Global.NamespaceName).
+    /// </summary>
     public enum NamespaceEnum
     {
-        AccountsReceivable,
-        BusinessOrg,
-        Common,
-        Customer,
-        CustomerManagement,
-        EventManagement,
-        OrderProcessing,
-        Receivables
+        AbstractInfo,
+        AccountingInfo,
+        AdvertisingInfo,
+        ApplicationInfo,
+        CertificationInfo,
+        CommitteeInfo,
+        CommunityInfo,
+        CreditCardInfo,
+        CustomerInfo,
+        DatabaseInfo,
+        DigitalContentDeliveryInfo,
+        ExhibitionInfo,
+        FundRaisingInfo,
+        GeneralLedgerInfo,
+        GlobalDataCacheInfo,
+        InventoriedProductInfo,
+        MarketingInfo,
+        MeetingInfo,
+        MembershipInfo,
+        OrderInfo,
+        PersonaSecurityInfo,
+        ProductInfo,
+        ReportingInfo,
+        SpeakerInfo,
+        SubscriptionInfo,
+        TranscriptInfo,
+        WebInfo,
+
+        // The other names the callers give these namespaces.
+        Namespace_AdvertisingInfo = AdvertisingInfo,
+        ABS = AbstractInfo, SiteGenerated = AbstractInfo,
+        AccountsReceivable = AccountingInfo, ContractNamespace = AccountingInfo,
+        Advertising = AdvertisingInfo,
+        API = ApplicationInfo, APIBusinessObjects = ApplicationInfo, App = ApplicationInfo,
+        APP_ORG = ApplicationInfo, APPINFO = ApplicationInfo, Application = ApplicationInfo,
+        BusinessOrg = ApplicationInfo, Common = ApplicationInfo, Company = ApplicationInfo,
+        Configuration = ApplicationInfo, Contacts = ApplicationInfo, Core = ApplicationInfo,
+        Financial = ApplicationInfo, FrameWork = ApplicationInfo, FullObject = ApplicationInfo,
+        Default = ApplicationInfo, General = ApplicationInfo, Install = ApplicationInfo, MilerelDataObjects = ApplicationInfo,
+        Public = ApplicationInfo, Publisher = ApplicationInfo, Settings = ApplicationInfo,
+        Subsystem = ApplicationInfo, TIMSS = ApplicationInfo, DataCloud = ApplicationInfo,
+        Certification = CertificationInfo, CRT = CertificationInfo, Setup = CertificationInfo,
+        BusinessLogic = CommitteeInfo,
+        CMT = CommunityInfo, Communities = CommunityInfo, Community = CommunityInfo,
+        Community_Info = CommunityInfo, CommunityManagement = CommunityInfo, DRATATIX = CommunityInfo,
+        Receivables = CreditCardInfo,
+        ClientAPI = CustomerInfo, CUS = CustomerInfo, Customer = CustomerInfo, Customer_Base = CustomerInfo,
+        CUSTOMER_INFO = CustomerInfo, Customer_Information_Management = CustomerInfo,
+        CustomerInfoObjects = CustomerInfo, CustomerMaintenance = CustomerInfo,
+        CustomerManagement = CustomerInfo, CustomerNameSpace = CustomerInfo, Customers = CustomerInfo,
+        Generated = CustomerInfo, MilerelEnterprise = CustomerInfo, Subsystems_CUS = CustomerInfo,
+        DigitalContentDelivery = DigitalContentDeliveryInfo,
+        Business = ExhibitionInfo, Exhibit = ExhibitionInfo, Exhibition = ExhibitionInfo,
+        ExhibitionManagement = ExhibitionInfo, XBT = ExhibitionInfo,
+        APISys = FundRaisingInfo, BusinessObject_FundRaising = FundRaisingInfo, FND = FundRaisingInfo,
+        FUND_RAISE_SERVICE = FundRaisingInfo, Fund_Raising = FundRaisingInfo, FundRaising = FundRaisingInfo,
+        GEN = FundRaisingInfo, GeneratedAPI = FundRaisingInfo,
+        ApiCommon = GeneralLedgerInfo, FGL = GeneralLedgerInfo, FIN = GeneralLedgerInfo,
+        FinancialLedger = GeneralLedgerInfo, FinancialsGL = GeneralLedgerInfo,
+        GeneralLedger = GeneralLedgerInfo,
+        InventoryProduct = InventoriedProductInfo,
+        Marketing = MarketingInfo, MKT = MarketingInfo,
+        EventManagement = MeetingInfo, Meeting = MeetingInfo, MeetingRooms = MeetingInfo,
+        Meetings = MeetingInfo, MilerelCustom = MeetingInfo, MTG = MeetingInfo,
+        Membership = MembershipInfo,
+        BusinessObject = OrderInfo, Current = OrderInfo, CustOrders = OrderInfo, Master = OrderInfo,
+        Milerel = OrderInfo, ORD = OrderInfo, Order = OrderInfo, OrderProcessing = OrderInfo,
+        Orders = OrderInfo,
+        ABO = PersonaSecurityInfo, Connect = PersonaSecurityInfo, Custom = PersonaSecurityInfo,
+        MilerelCore = PersonaSecurityInfo, Persona = PersonaSecurityInfo,
+        PersonaSecurity = PersonaSecurityInfo, PS = PersonaSecurityInfo, PSM = PersonaSecurityInfo,
+        TRS = PersonaSecurityInfo,
+        BLL_ORD = ProductInfo, PlatformCoreMaintenance = ProductInfo, Product = ProductInfo,
+        PRODUCT_INFO = ProductInfo, ProductDefinition = ProductInfo, Products = ProductInfo,
+        Reporting = ReportingInfo, TRS_NAMESPACE = ReportingInfo,
+        Speaker = SpeakerInfo,
+        Access = SubscriptionInfo, iMIS = SubscriptionInfo, SUB = SubscriptionInfo,
+        Subinfo = SubscriptionInfo, Subscription = SubscriptionInfo, Subscriptions = SubscriptionInfo,
+        Transcript = TranscriptInfo, TranscriptsInfo = TranscriptInfo
     }
 
     /// <summary>How a value is carried into a property: Copy and its synonyms always write, the constrained rules write conditionally.</summary>
@@ -77,7 +227,31 @@ namespace TIMSS.Enumerations
         NotNullConstrained = 4,
         Overwrite = 8,
         DoNotCopy = 16,
-        ObjectToObject = 32
+        ObjectToObject = 32,
+
+        // The names the generated relationships give these rules. Each schema has one of its own for
+        // the rule its key pairs copy by; None and the never-propagate names copy nothing, and the
+        // second flag of a sum or Or (OnGet + OnLookup) keeps a bit of its own.
+        None = DoNotCopy, DoNotPropogate = DoNotCopy, ValuePropogateNever = DoNotCopy,
+        OnLookup = ObjectToObject, Flow = ObjectToObject, Expand = ObjectToObject, Immediate = ObjectToObject,
+        All = Copy, Always = Copy, BetweenMasterAndRelatedItems = Copy, Bidirectional = Copy, Both = Copy,
+        BothWays = Copy, Cascade = Copy, CopyFirstTimeOnly = Copy,
+        CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit = Copy,
+        CopyFromParentDataValue = Copy, CopyToChildDataValue = Copy,
+        CopyToParentAndUpdateParentOnChildUpdateOrDiscoveryOrStorage = Copy,
+        CopyUpdateOnlyIfParentDirty = Copy, Create = Copy, Create_GetByKey_Update = Copy,
+        DefaultValue = Copy, Disabled = Copy, E2B = Copy, Expansion = Copy, FillBeforeChildren = Copy,
+        FilterMode = Copy, ForceToValue = Copy, Forward = Copy, FromChildToParent = Copy,
+        FromCollectionToChild = Copy, FromParentToChild = Copy, FromPrimary = Copy,
+        FromSourceToTarget = Copy, Insert = Copy, InsertOnly = Copy, IsCollectionKey = Copy, Key = Copy,
+        KeysOnly = Copy, LoadOnly = Copy, MasterOnly = Copy, Matched = Copy, MustMatch = Copy,
+        Mutable = Copy, NewOnly = Copy, On_Add = Copy, OnAdd = Copy, OnAddNew = Copy, OnGet = Copy,
+        OnlyWhenSaving = Copy, OnUpdate = Copy, ParentOnly = Copy, ParentToChild = Copy, PrimaryKey = Copy,
+        PropogateOnSave = Copy, PropogateToChild = Copy, Read = Copy, ReferenceOnly = Copy, SameName = Copy,
+        Search = Copy, SetOnFill = Copy, Sibling = Copy, SkipEmptyValues = Copy, SourceOnly = Copy,
+        StorageAndCommit = Copy, SynchChild = Copy, TargetCollection = Copy, ToChild = Copy,
+        ToExisting = Copy, Up = Copy, Updatable = Copy, UpdateCollectionAndTarget = Copy, UpdateKey = Copy,
+        UpdateSource = Copy, ValueFromParent = Copy, ValueIsKey = Copy, Write = Copy
     }
 
     public enum StringPaddingDirectionEnum
@@ -101,7 +275,21 @@ namespace TIMSS.Enumerations
         Proper = ProperCase,
         UponCreationLower = LowerCaseIfChanged,
         UponCreationUpper = UpperCaseIfChanged,
-        UponCreationProper = ProperCaseIfChanged
+        UponCreationProper = ProperCaseIfChanged,
+
+        // Further names the generated schemas use, read by their meaning.
+        As_Is = NoChange, CapitalizeAsTyped = NoChange, Default = NoChange, DefaultCase = NoChange,
+        DoNotChange = NoChange, InheritedFromColumn = NoChange, LeadingDigitsLeaveAlphaAsIs = NoChange,
+        Leave = NoChange, Mixed = NoChange, MixedCase = NoChange, NO_CHANGE = NoChange,
+        NoCapitalization = NoChange, NoCapitals = NoChange, None = NoChange, NoRule = NoChange,
+        Preserve = NoChange, Specified = NoChange, StoreAsTyped = NoChange, Unchanged = NoChange,
+        Unspecified = NoChange,
+        All = UpperCase, All_Upper_Case = UpperCase, AllCaps = UpperCase, AllUpper = UpperCase,
+        CapitalizeAll = UpperCase, ConvertToUppercase = UpperCase, eUpperCase = UpperCase,
+        ToUpper = UpperCase, ToUpperCase = UpperCase, UCaseNoBlank = UpperCase, Upcase = UpperCase,
+        Upper_Case = UpperCase, UpperOnly = UpperCase, utUPPERCASE = UpperCase,
+        CapitalizeFirstLetterOfEachWord = ProperCase, InitCap = ProperCase, Title = ProperCase,
+        Titlecase = ProperCase
     }
 
     public enum QueryOperatorEnum
@@ -122,7 +310,8 @@ namespace TIMSS.Enumerations
         IsNull,
         IsNotNull,
 
-        IsEqualTo = Equal
+        IsEqualTo = Equal,
+        EqualTo = Equal
     }
 
     public enum RelationshipTypeEnum
@@ -131,7 +320,27 @@ namespace TIMSS.Enumerations
         OneToMany,
         ManyToMany,
         Cascading,
-        Prerequisite
+        Prerequisite,
+
+        // The names the generated schemas give the relationships, each standing for OneToOne where
+        // most of its relationships allow one target (MaxOccurs 1), else for OneToMany.
+        Aggregation = OneToOne, Association = OneToOne, BusinessObject = OneToOne, ChildFetch = OneToOne,
+        ChildReference = OneToOne, DataReference = OneToOne, Directional = OneToOne,
+        DirectRelationship = OneToOne, Embedded = OneToOne, ExpandOnNavigate = OneToOne, Foreign = OneToOne,
+        ForeignAggregation = OneToOne, ForeignReference = OneToOne, Join = OneToOne, LinkList = OneToOne,
+        Lookup = OneToOne, ManyToOne = OneToOne, Master = OneToOne, MasterDetail = OneToOne,
+        One_To_One = OneToOne, OneAndOnly = OneToOne, OneToOneInverse = OneToOne, OneTOOneOrMore = OneToOne,
+        OneToZeroOrOne = OneToOne, Owned = OneToOne, OwnedObjectValue = OneToOne, Parent = OneToOne,
+        ParentChild = OneToOne, ParentCollection = OneToOne, Peer = OneToOne, Reference = OneToOne,
+        Reference_Single_Target = OneToOne, ReferenceLookup = OneToOne, Weak = OneToOne,
+        ZeroOrOneToExactlyOne = OneToOne,
+        Any = OneToMany, Auto = OneToMany, Autofill = OneToMany, Child = OneToMany,
+        ChildCollection = OneToMany, Composite = OneToMany, CompositeReference = OneToMany,
+        Composition = OneToMany, CompositionManyToOne = OneToMany, Default = OneToMany, Detail = OneToMany,
+        Extension = OneToMany, External = OneToMany, ForeignPeer = OneToMany, One_To_Many = OneToMany,
+        OneOrMoreToZeroOrMore = OneToMany, OneWay = OneToMany, Optional = OneToMany,
+        OwnedByReference = OneToMany, OwnedChild = OneToMany, OwningPersistent = OneToMany,
+        ParentOf = OneToMany, RelationshipWithCode = OneToMany, RelationshipWithForeignKey = OneToMany
     }
 
     public enum AMPM_TIME
@@ -208,5 +417,37 @@ namespace TIMSS.Enumerations.CreditCardInfo
         AccountVerification,
         NewCustomerProfile,
         UpdateCustomerProfile
+    }
+}
+
+namespace TIMSS.Enumerations.OrderInfo
+{
+    /// <summary>Which currency an order's amounts are shown in: the base currency or the organization's.</summary>
+    public enum CurrencyToDisplay
+    {
+        Base,
+        OrgCurrency
+    }
+}
+
+namespace TIMSS.Enumerations.ProductInfo
+{
+    public static class ProductInfoEnumerations
+    {
+        /// <summary>The time between two issues of a subscription.</summary>
+        public enum IssueInterval
+        {
+            NotSet,
+            Daily,
+            Weekly,
+            BiWeekly,
+            SemiMonthly,
+            Monthly,
+            BiMonthly,
+            Quarterly,
+            SemiAnnual,
+            Annual,
+            AnnualPlus
+        }
     }
 }

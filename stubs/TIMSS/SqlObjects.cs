@@ -217,6 +217,7 @@ namespace TIMSS.SqlObjects
         public string ColumnName { get; set; }
         public string ParameterName { get; set; }
         public object Value { get; set; }
+        public object ParameterValue { get { return Value; } }
         public ParameterDirection Direction { get; set; }
         public QueryOperatorType Operator { get; set; }
     }
@@ -242,6 +243,19 @@ namespace TIMSS.SqlObjects
         public ParameterItem this[int index]
         {
             get { return (ParameterItem)InnerList[index]; }
+        }
+
+        /// <summary>The item for a column or parameter name in any case; null when there is none.</summary>
+        public ParameterItem this[string name]
+        {
+            get
+            {
+                foreach (ParameterItem item in InnerList)
+                    if (string.Equals(item.ColumnName, name, StringComparison.OrdinalIgnoreCase) ||
+                        string.Equals(item.ParameterName, name, StringComparison.OrdinalIgnoreCase))
+                        return item;
+                return null;
+            }
         }
     }
 

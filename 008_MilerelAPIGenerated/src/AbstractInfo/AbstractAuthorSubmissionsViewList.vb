@@ -56,9 +56,9 @@ Public Class AbstractAuthorSubmissionsViewList
         _List = GetType(AbstractAuthorSubmissionsViewList)
 		' _List and _Item hold the declared types. _ListType and _ItemType hold the API types
 		' registered for them, which may be different classes.
-		_ListType = Global.App.GetAPITypeForInterface(_List)
+		_ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(AbstractAuthorSubmissionsView)
-		_ItemType = Global.App.GetAPITypeForInterface(_Item)
+		_ItemType = [Global].App.GetAPITypeForInterface(_Item)
         
         _logger.Debug("Exiting InitializeClass()")
     End Sub
@@ -758,7 +758,7 @@ Public Class AbstractAuthorSubmissionsViewList
     		Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
             ' Resolves the concrete API type registered for the item interface, so descriptors
             ' reflect that type rather than the interface.
-            Dim entityType As Type = Global.App.GetAPITypeForInterface(GetType(AbstractAuthorSubmissionsView))
+            Dim entityType As Type = [Global].App.GetAPITypeForInterface(GetType(AbstractAuthorSubmissionsView))
             Dim methInfo As MethodInfo = entityType.GetMethod("PropertyDescriptors", BindingFlags.Static Or BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)
 
             If methInfo Is Nothing Then

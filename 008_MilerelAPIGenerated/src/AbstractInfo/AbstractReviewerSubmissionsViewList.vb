@@ -150,7 +150,7 @@ Namespace AbstractInfo
 
 #Region " AddNew builder code "
 
-		Public Overridable Function Add(ByVal Item As AbstractReviewerSubmissionsView) As Integer
+		Public Overridable Shadows Function Add(ByVal Item As AbstractReviewerSubmissionsView) As Integer
 			_logger.Debug(Me.BusinessContext,"Execuint Add(ByVal Item As AbstractInfo.AbstractReviewerSubmissionsView)")
 			MyBase.Add(Item)
 			' The returned index is Count - 1, the last position. For example, adding to a list of

@@ -1001,7 +1001,7 @@ Namespace AccountingInfo
 		''' </summary>
 		Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
 
-		    Dim oAPIType As System.Type = Global.Milerel.API.Core.App.GetAPITypeForInterface(GetType(ARBatchDetail))
+		    Dim oAPIType As System.Type = [Global].App.GetAPITypeForInterface(GetType(ARBatchDetail))
 		    Dim oPropertyDesc As System.Reflection.MethodInfo = oAPIType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.FlattenHierarchy)
 
 		    If oPropertyDesc Is Nothing Then

@@ -3,6 +3,7 @@ Option Strict On
 Option Infer Off
 Imports System.ComponentModel
 Imports System.Reflection
+Imports PropertyInfo = Milerel.API.Core.PropertyInfo
 Imports Milerel.API.Core
 Imports Milerel.API.Core.LookupEnums
 Imports Milerel.Logging
@@ -197,7 +198,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.None
 
 		End With
-		With DirectCast(piBatch, StringPropertyInfo)
+		With DirectCast(piBatch, StringValuePropertyInfo)
 			.MinLength = 0
 			.MaxLength = 10
 			' Batch values are held in upper case. OrganizationId, OrganizationUnitId and
@@ -233,7 +234,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.None
 
 		End With
-		With DirectCast(piReceiptNumber, LongPropertyInfo)
+		With DirectCast(piReceiptNumber, LongValuePropertyInfo)
 			.MinValue = 0
 			' Up to 12 digits, which fits in a Long.
 			.MaxValue = 999999999999
@@ -291,7 +292,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.None
 
 		End With
-		With DirectCast(piBaseAmount, DecimalPropertyInfo)
+		With DirectCast(piBaseAmount, DecimalValuePropertyInfo)
 			' Allows 13 integer digits and 2 decimal places, either sign. ActualAmount uses the
 			' same range.
 			.MinValue = -9999999999999.99D
@@ -323,7 +324,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.None
 
 		End With
-		With DirectCast(piMasterCustomerId, StringPropertyInfo)
+		With DirectCast(piMasterCustomerId, StringValuePropertyInfo)
 			.MinLength = 0
 			' The maximum length comes from the cached CUS / CUSTOMER_ID_LENGTH application
 			' parameter each time the schema is built. CInt throws if ParameterValue is not
@@ -357,7 +358,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.None
 
 		End With
-		With DirectCast(piSubCustomerId, IntegerPropertyInfo)
+		With DirectCast(piSubCustomerId, IntegerValuePropertyInfo)
 			.MinValue = 0
 			' SubCustomerId is limited to 0 through 999.
 			.MaxValue = 999
@@ -389,7 +390,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.None
 
 		End With
-		With DirectCast(piPayorName, StringPropertyInfo)
+		With DirectCast(piPayorName, StringValuePropertyInfo)
 			.MinLength = 0
 			.MaxLength = 80
 		End With
@@ -419,7 +420,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.None
 
 		End With
-		With DirectCast(piCurrencyCode, StringPropertyInfo)
+		With DirectCast(piCurrencyCode, StringValuePropertyInfo)
 			.MinLength = 0
 			.MaxLength = 6
 		End With
@@ -450,7 +451,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.None
 
 		End With
-		With DirectCast(piExchangeRate, DecimalPropertyInfo)
+		With DirectCast(piExchangeRate, DecimalValuePropertyInfo)
 			' The rate range is symmetric, -1,000,000,000 to 1,000,000,000.
 			.MinValue = -1000000000.0D
 			.MaxValue = 1000000000.0D
@@ -481,7 +482,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.None
 
 		End With
-		With DirectCast(piActualAmount, DecimalPropertyInfo)
+		With DirectCast(piActualAmount, DecimalValuePropertyInfo)
 			.MinValue = -9999999999999.99D
 			.MaxValue = 9999999999999.99D
 		End With
@@ -511,7 +512,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.None
 
 		End With
-		With DirectCast(piCheckReference, StringPropertyInfo)
+		With DirectCast(piCheckReference, StringValuePropertyInfo)
 			.MinLength = 0
 			.MaxLength = 20
 		End With
@@ -541,7 +542,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.None
 
 		End With
-		With DirectCast(piCCReference, StringPropertyInfo)
+		With DirectCast(piCCReference, StringValuePropertyInfo)
 			.MinLength = 0
 			.MaxLength = 50
 		End With
@@ -571,7 +572,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.None
 
 		End With
-		With DirectCast(piOrganizationId, StringPropertyInfo)
+		With DirectCast(piOrganizationId, StringValuePropertyInfo)
 			.MinLength = 0
 			.MaxLength = 8
 			.Capitalization = CapitalizationRuleEnum.Uppercase
@@ -602,7 +603,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.None
 
 		End With
-		With DirectCast(piOrganizationUnitId, StringPropertyInfo)
+		With DirectCast(piOrganizationUnitId, StringValuePropertyInfo)
 			.MinLength = 0
 			.MaxLength = 8
 			.Capitalization = CapitalizationRuleEnum.Uppercase

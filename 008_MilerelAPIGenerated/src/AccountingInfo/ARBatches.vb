@@ -61,12 +61,12 @@ Namespace AccountingInfo
             'set the list interface
             _List = GetType(ARBatches)
             'set the api type name
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
 
             'set the class object for iterator
             _Item = GetType(ARBatch)
             'set the api type name for iterator
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
 
@@ -976,7 +976,7 @@ Namespace AccountingInfo
 
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
             'return default property descriptors
-            Dim APITypeForARBatch As Type = Global.App.GetAPITypeForInterface(GetType(ARBatch))
+            Dim APITypeForARBatch As Type = [Global].App.GetAPITypeForInterface(GetType(ARBatch))
             ' GetMethod by name alone throws AmbiguousMatchException if the API type has more than
             ' one public static method named PropertyDescriptors. FlattenHierarchy lets a public
             ' static method declared on a base class be found.

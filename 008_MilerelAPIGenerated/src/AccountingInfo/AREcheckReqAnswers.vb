@@ -102,7 +102,7 @@ Public Class AREcheckReqAnswers
         Filter.Add("EcheckReqAnswerId", CStr(EcheckReqAnswerId))
         Fill()
     End Sub
-    Public Overridable Overloads Function Add(ByVal Item As AREcheckReqAnswer) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As AREcheckReqAnswer) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As AccountingInfo.AREcheckReqAnswer)")
         MyBase.Add(Item)
         ' Reports the last position after the add. With three entries before the call this returns

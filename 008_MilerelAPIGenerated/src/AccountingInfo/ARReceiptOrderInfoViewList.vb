@@ -81,14 +81,13 @@ Public Class ARReceiptOrderInfoViewList
 			Name = "ARReceiptOrderInfoViewList"
 		End If
 		MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.AccountingInfo
-		' _List and _Item are contract interfaces; the lookups below map each one to its concrete
-		' API type.
-		_List = GetType(Milerel.Contract.AccountingInfo.ARReceiptOrderInfoViewList)
+		' The lookups below map _List and _Item to their concrete API types.
+		_List = GetType(ARReceiptOrderInfoViewList)
 		' Set the ListType as per some coding rules in the framework
-		_ListType = Global.App.GetAPITypeForInterface(_List)
-		_Item = GetType(Milerel.Contract.AccountingInfo.ARReceiptOrderInfoView)
+		_ListType = [Global].App.GetAPITypeForInterface(_List)
+		_Item = GetType(ARReceiptOrderInfoView)
 		' Set the ItemType as per some coding rules in the framework
-		_ItemType = Global.App.GetAPITypeForInterface(_Item)
+		_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
         _logger.Debug("Exiting InitializeClass()")
 	End Sub
@@ -215,7 +214,7 @@ Public Class ARReceiptOrderInfoViewList
     ''' <remarks>
     ''' Category: Accounting Info
     ''' </remarks>
-	Public Overridable Sub Fill(ByVal ReceiptNumber As Long, ByVal OrderNumber As String, ByVal OrderLineNumber As Decimal)
+	Public Overridable Overloads Sub Fill(ByVal ReceiptNumber As Long, ByVal OrderNumber As String, ByVal OrderLineNumber As Decimal)
 		' The three arguments line up with KeyPosition 1, 2 and 3 in the schema (RECEIPT_NO,
 		' ORDER_NO, ORDER_LINE_NO), and all three are always added, so this overload cannot fill
 		' by receipt alone.
@@ -240,7 +239,7 @@ Public Class ARReceiptOrderInfoViewList
     ''' <remarks>
     ''' Category: Accounting Info
     ''' </remarks>
-    Public Overridable Function Add(ByVal Item As ARReceiptOrderInfoView) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As ARReceiptOrderInfoView) As Integer
 		_logger.Debug(BusinessContext, "Execuint Add(ByVal Item As AccountingInfo.ARReceiptOrderInfoView)")
 
 		' Appends straight to the underlying list, unlike the parameterless Add, which returns a
@@ -1277,7 +1276,7 @@ Public Class ARReceiptOrderInfoViewList
     Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
 		' Resolves the concrete item type behind the interface, using the same mapping as
 		' _ItemType.
-		Dim objType As System.Type = Global.App.GetAPITypeForInterface(GetType(ARReceiptOrderInfoView))
+		Dim objType As System.Type = [Global].App.GetAPITypeForInterface(GetType(ARReceiptOrderInfoView))
 		' FlattenHierarchy lets a public Shared PropertyDescriptors inherited by the concrete item
 		' type be found, as well as one declared on it.
 		Dim objMethod As System.Reflection.MethodInfo = objType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)

@@ -580,7 +580,7 @@ Namespace AccountingInfo
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
             ' This resolves the runtime type for the item interface ARReceiptType, not for this
             ' list type.
-            Dim List_Type = Global.App.GetAPITypeForInterface(GetType(ARReceiptType))
+            Dim List_Type = [Global].App.GetAPITypeForInterface(GetType(ARReceiptType))
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
             ' be found.
             Dim mi_list = List_Type.GetMethod("PropertyDescriptors", _
@@ -695,7 +695,7 @@ Namespace AccountingInfo
         ''' <summary>
         ''' <para> Fills the collection with items directly from the application database </para>
         ''' </summary>
-        Public Overridable Sub Fill( _
+        Public Overridable Overloads Sub Fill( _
                                     ByVal OrganizationId As String, _
                                     ByVal OrganizationUnitId As String, _
                                     ByVal ReceiptTypeCode As String _

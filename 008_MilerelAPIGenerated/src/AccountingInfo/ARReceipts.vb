@@ -169,7 +169,7 @@ Public Class ARReceipts
 	''' </summary>
 	''' <param name="ReceiptNumber">Key field</param>
 	''' <remarks></remarks>
-	Public Overridable Sub Fill(ByVal ReceiptNumber As Long)
+	Public Overridable Overloads Sub Fill(ByVal ReceiptNumber As Long)
 		_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal ReceiptNumber As Long)")
 		' The filter is reset first, so criteria left from an earlier Fill or Expand cannot narrow
 		' this lookup.

@@ -81,7 +81,7 @@ Namespace AccountingInfo
 			' The list and item types are recorded here. The API types resolved from them are used
 			' wherever the concrete implementation is needed.
 			Me._List = GetType(ARTransactionDetails)
-			Me._ListType = Milerel.API.Global.App.GetAPITypeForInterface(Me._List)
+			Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
 			Me._Item = GetType(ARTransactionDetail)
 			Me._ItemType = App.GetAPITypeForInterface(Me._Item)
 			_logger.Debug("Exiting InitializeClass()")

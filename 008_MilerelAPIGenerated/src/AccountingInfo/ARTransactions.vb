@@ -99,7 +99,7 @@ Namespace AccountingInfo
 			Return MyBase.Expand(newFilter, append)
 		End Function
 
-		Public Overridable Shadows Sub Fill(ByVal ARTransactionNumber As Long)
+		Public Overridable Overloads Sub Fill(ByVal ARTransactionNumber As Long)
 			_logger.Debug(BusinessContext, "Executing Fill(ByVal ARTransactionNumber As Long)")
 			' Reset runs first so criteria from an earlier Fill or search cannot narrow this one.
 			' Without it, the transaction-number condition would be combined with whatever filter

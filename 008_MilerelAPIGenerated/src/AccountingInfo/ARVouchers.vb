@@ -49,10 +49,10 @@ Namespace AccountingInfo
 		_List = GetType(ARVouchers)
 		' The interface types are set first because the concrete list and item types are resolved
 		' from them at run time.
-		_ListType = Global.Milerel.API.Global.App.GetAPITypeForInterface(_List)
+		_ListType = [Global].App.GetAPITypeForInterface(_List)
 		_Item = GetType(ARVoucher)
 		' _ItemType is the resolved concrete type; _Item stays the interface type ARVoucher.
-		_ItemType = Global.Milerel.API.Global.App.GetAPITypeForInterface(_Item)
+		_ItemType = [Global].App.GetAPITypeForInterface(_Item)
     _logger.Debug("Exiting InitializeClass()")
 	End Sub
 
@@ -812,7 +812,7 @@ Namespace AccountingInfo
 
   Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
     Dim oType As Type
-    oType = Global.Milerel.API.Global.App.GetAPITypeForInterface(GetType(ARVoucher))
+    oType = [Global].App.GetAPITypeForInterface(GetType(ARVoucher))
     ' FlattenHierarchy lets a static PropertyDescriptors inherited by the concrete type be found
     ' as well.
     Dim oMethodInfo As System.Reflection.MethodInfo = oType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)

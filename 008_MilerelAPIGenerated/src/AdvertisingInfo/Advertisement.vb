@@ -576,7 +576,7 @@ Namespace AdvertisingInfo
 			Dim attrArray As System.Attribute() = {New System.ComponentModel.BindableAttribute(True)}
 			' Descriptors come from the type that App.GetAPITypeForInterface returns for
 			' Advertisement, which need not be Advertisement itself.
-			props = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.AdvertisingInfo.Advertisement)), attrArray)
+			props = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.AdvertisingInfo.Advertisement)), attrArray)
 			' Display order is set only here, not by declaration order. AdvertisementTypeCode is
 			' declared near the end yet shows fifth. A new bindable property must be added to this
 			' list under its exact name to get a fixed place.

@@ -165,7 +165,7 @@ Namespace AdvertisingInfo
 			Dim attrArray As System.Attribute() = {New System.ComponentModel.BindableAttribute(True)}
 			' Takes descriptors from the type returned for AdvertisementContact by
 			' App.GetAPITypeForInterface, filtered to Bindable(True).
-			props = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.AdvertisingInfo.AdvertisementContact)), attrArray)
+			props = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.AdvertisingInfo.AdvertisementContact)), attrArray)
 			' ContactTypeCode is declared last but shown third. Display order comes from this list
 			' only, and an unlisted bindable property follows the listed ones.
 			Dim sortOrder As String() = {"AdvertisingAdvertisementContactId", "AdvertisementId", "ContactTypeCode", "ContactName", "ContactPhone", "ContactFax", "ContactEmailAddress", "ContactComments", "AddedBy", "AddedOn", "ChangedBy", "ChangedOn", "ConcurrencyId", Nothing}

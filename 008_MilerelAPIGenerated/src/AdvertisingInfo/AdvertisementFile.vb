@@ -146,7 +146,7 @@ Namespace AdvertisingInfo
 		Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
 			Dim props As System.ComponentModel.PropertyDescriptorCollection
 			Dim attrArray As System.Attribute() = {New System.ComponentModel.BindableAttribute(True)}
-			props = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.AdvertisingInfo.AdvertisementFile)), attrArray)
+			props = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.AdvertisingInfo.AdvertisementFile)), attrArray)
 			' FileTypeCode is declared last but shown fourth. Only this list sets the display
 			' order, and unlisted bindable properties come after the listed ones.
 			Dim sortOrder As String() = {"AdvertisementFileId", "AdvertisementId", "ReceivedDate", "FileTypeCode", "FileName", "FileDescription", "AddedBy", "AddedOn", "ChangedBy", "ChangedOn", "ConcurrencyId", Nothing}

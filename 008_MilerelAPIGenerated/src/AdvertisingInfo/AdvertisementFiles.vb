@@ -92,7 +92,7 @@ Public Class AdvertisementFiles
 		' it can match records not yet in this list.
 		Dim objects As AdvertisementFiles = Expand() 'Must be implemented to respect filters and retrieve required objects
 		' Returns Nothing when no item matches.
-		Return objects.Select(Of AdvertisementFile)(Function(obj As BusinessObject) DirectCast(obj, AdvertisementFile)).Where(Match).FirstOrDefault
+		Return objects.Select(Of AdvertisementFile)(Function(obj As BusinessObject) DirectCast(obj, AdvertisementFile)).Where(Function(o) Match(o)).FirstOrDefault
 		
   End Function
   
@@ -107,7 +107,7 @@ Public Class AdvertisementFiles
 
 		Dim objects As AdvertisementFiles = Expand() 'Must be implemented to respect filters and retrieve required objects
 		' Returns an empty list, never Nothing, when no item matches.
-		Return objects.Select(Of AdvertisementFile)(Function(obj As BusinessObject) DirectCast(obj, AdvertisementFile)).Where(Match).ToList
+		Return objects.Select(Of AdvertisementFile)(Function(obj As BusinessObject) DirectCast(obj, AdvertisementFile)).Where(Function(o) Match(o)).ToList
 		
   End Function
   

@@ -61,9 +61,9 @@ Namespace AdvertisingInfo
             _List = GetType(AdvertisementTextList)
             ' The list and item types are registered by interface and mapped to their concrete API
             ' types through Global.App.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(AdvertisingInfo.AdvertisementText)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -310,7 +310,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = AccessModifiers.ReadOnly
                 ' The date is read once, when the schema is built, and its time part is dropped. A
                 ' schema built at 14:30 therefore gives 00:00 of that day as the default.
-                .DefaultValue = Global.App.ServerDateTime.Date
+                .DefaultValue = [Global].App.ServerDateTime.Date
             End With 
             schema.Add(_p5)
             dim _p6 as StringValuePropertyInfo
@@ -377,7 +377,7 @@ Namespace AdvertisingInfo
         ''' Returns the property descriptors of the concrete AdvertisementText type.
         ''' </summary>
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-            Dim type As Type = Global.App.GetAPITypeForInterface(GetType(AdvertisementText))
+            Dim type As Type = [Global].App.GetAPITypeForInterface(GetType(AdvertisementText))
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
             ' be found as well.
             Dim method = type.GetMethod("PropertyDescriptors", bindingAttr:=BindingFlags.Static Or BindingFlags.Public Or BindingFlags.FlattenHierarchy)

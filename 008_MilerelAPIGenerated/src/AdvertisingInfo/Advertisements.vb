@@ -46,7 +46,7 @@ Public Class Advertisements
         If Me.Name.Length = 0 Then Me.Name = "Advertisements"
 
 
-        Me.MilerelNamespace = Global.CALNENIX.Enumerations.NamespaceEnum.AdvertisingInfo
+        Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.AdvertisingInfo
         'this is how the framework finds out about what the collection of items is.
         _List = GetType(Advertisements)
         ' The resolved list type is kept apart from the declared type in _List, so the two must be
@@ -226,7 +226,7 @@ Public Class Advertisements
             .ColumnName = "ADVERTISEMENT_ID"
             .Type = GetType(Long)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Advertisement Id"
             .IsAutoNumbered = True
             .IsValueType = True
@@ -239,7 +239,7 @@ Public Class Advertisements
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             ' The range is eighteen nines either way, plus or minus 999,999,999,999,999,999. That
             ' fits inside Long, whose maximum is about 9.22 × 10^18.
             .MinValue = -999999999999999999
@@ -253,17 +253,17 @@ Public Class Advertisements
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Organization Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' Organization ids hold at most 8 characters and are kept in capitals.
             .MaxLength = 8
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -273,16 +273,16 @@ Public Class Advertisements
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -292,17 +292,17 @@ Public Class Advertisements
             .ColumnName = "CUSTOMER_AD_KEY_ID"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Customer Ad Key Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' varchar properties allow up to 8000 characters.
             .MaxLength = 8000
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -312,13 +312,13 @@ Public Class Advertisements
             .ColumnName = "ACTIVE_FLAG"
             .Type = GetType(Boolean)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Active Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             ' ActiveFlag defaults to True; every other YES_NO flag in this schema defaults to
             ' False.
             .DefaultValue = True
@@ -331,13 +331,13 @@ Public Class Advertisements
             .ColumnName = "HOUSE_AD_FLAG"
             .Type = GetType(Boolean)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "House Ad Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = False
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
@@ -348,13 +348,13 @@ Public Class Advertisements
             .ColumnName = "PSA_AD_FLAG"
             .Type = GetType(Boolean)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Psa Ad Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = False
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
@@ -365,7 +365,7 @@ Public Class Advertisements
             .ColumnName = "ADVERTISER_MAST_CUST_ID"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Advertiser Master Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -375,13 +375,13 @@ Public Class Advertisements
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' The maximum length is read from the CUS application parameter CUSTOMER_ID_LENGTH
             ' when the schema is built, and then held as a plain number. CInt throws if the
             ' parameter value is not numeric, which stops the whole schema from building.
             .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -391,7 +391,7 @@ Public Class Advertisements
             .ColumnName = "ADVERTISER_SUB_CUST_ID"
             .Type = GetType(Integer)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Advertiser Sub Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -399,7 +399,7 @@ Public Class Advertisements
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinValue = 0
             ' SUB_SEQUENCE values run from 0 to 999, so at most three digits.
             .MaxValue = 999
@@ -412,16 +412,16 @@ Public Class Advertisements
             .ColumnName = "AGENCY_MAST_CUST_ID"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Agency Master Customer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -431,13 +431,13 @@ Public Class Advertisements
             .ColumnName = "AGENCY_SUB_CUST_ID"
             .Type = GetType(Integer)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Agency Sub Customer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999
         End With
@@ -449,13 +449,13 @@ Public Class Advertisements
             .ColumnName = "RECEIVED_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Received Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -465,7 +465,7 @@ Public Class Advertisements
             .ColumnName = "FIRST_USED_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "First Used Date"
             .IsValueType = True
             ' First and last used dates are read-only on update.
@@ -473,7 +473,7 @@ Public Class Advertisements
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -483,14 +483,14 @@ Public Class Advertisements
             .ColumnName = "LAST_USED_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Last Used Date"
             .IsValueType = True
             .IsReadOnly.OnUpdate = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -500,13 +500,13 @@ Public Class Advertisements
             .ColumnName = "DO_NOT_DISPOSE_REQUEST_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Do Not Dispose Request Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -516,13 +516,13 @@ Public Class Advertisements
             .ColumnName = "MATERIAL_DISPOSAL_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Material Disposal Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -532,16 +532,16 @@ Public Class Advertisements
             .ColumnName = "AD_SEARCH_KEYWORD"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Ad Search Keyword"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -551,16 +551,16 @@ Public Class Advertisements
             .ColumnName = "AD_SUBJECT"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Ad Subject"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -570,16 +570,16 @@ Public Class Advertisements
             .ColumnName = "AD_CAPTION"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Ad Caption"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -589,16 +589,16 @@ Public Class Advertisements
             .ColumnName = "AD_TAG_LINE"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Ad Tag Line"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -608,13 +608,13 @@ Public Class Advertisements
             .ColumnName = "CAMERA_READY_FLAG"
             .Type = GetType(Boolean)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Camera Ready Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = False
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
@@ -625,17 +625,17 @@ Public Class Advertisements
             .ColumnName = "FILE_SIZE"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "File Size"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' MEDIUM_DESCRIPTION text properties allow up to 50 characters.
             .MaxLength = 50
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -645,16 +645,16 @@ Public Class Advertisements
             .ColumnName = "IMAGE_SIZE"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Image Size"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -664,16 +664,16 @@ Public Class Advertisements
             .ColumnName = "DIMENSIONS_DESCR"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Dimensions Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -683,16 +683,16 @@ Public Class Advertisements
             .ColumnName = "FONTS"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Fonts"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -702,16 +702,16 @@ Public Class Advertisements
             .ColumnName = "BLEED_INSTRUCTIONS"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Bleed Instructions"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -721,16 +721,16 @@ Public Class Advertisements
             .ColumnName = "ADV_URL"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Advertising Url"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "URL"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 150
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -740,13 +740,13 @@ Public Class Advertisements
             .ColumnName = "UNIT_QTY"
             .Type = GetType(Long)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Unit Quantity"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "QUANTITY"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinValue = 0
             ' Ten nines, 9,999,999,999, is above Integer.MaxValue of 2,147,483,647, which is why
             ' this quantity is a Long.
@@ -760,13 +760,13 @@ Public Class Advertisements
             .ColumnName = "REQUIRES_BLIND_BOX_FLAG"
             .Type = GetType(Boolean)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Requires Blind Box Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = False
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
@@ -777,13 +777,13 @@ Public Class Advertisements
             .ColumnName = "REQUIRES_VOICE_MAIL_FLAG"
             .Type = GetType(Boolean)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Requires Voice Mail Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = False
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
@@ -794,16 +794,16 @@ Public Class Advertisements
             .ColumnName = "WEB_RICH_MEDIA_DESCR"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Web Rich Media Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -813,16 +813,16 @@ Public Class Advertisements
             .ColumnName = "WEB_ANIMATION_CYCLES"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Web Animation Cycles"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -832,16 +832,16 @@ Public Class Advertisements
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -851,13 +851,13 @@ Public Class Advertisements
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             ' This default is computed once, when the schema is built, not when each record is
             ' added. .Date keeps only the day, so a build at 14:30 gives midnight of that day.
             .DefaultValue = App.ServerDateTime.Date
@@ -870,16 +870,16 @@ Public Class Advertisements
             .ColumnName = "MODOPER"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -889,13 +889,13 @@ Public Class Advertisements
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -905,13 +905,13 @@ Public Class Advertisements
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
             .MinValue = 0
             ' Twelve nines is the ceiling, and new records start at the default of 0.
@@ -925,16 +925,16 @@ Public Class Advertisements
             .ColumnName = "AD_CAMPAIGN"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Ad Campaign"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -944,16 +944,16 @@ Public Class Advertisements
             .ColumnName = "COLOR_KEY_COMMENTS"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Color Key Comments"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COMMENTS_SHORT"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 100
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -963,16 +963,16 @@ Public Class Advertisements
             .ColumnName = "DESCR"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
-            .Capitalization = Global.CALNENIX.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -982,13 +982,13 @@ Public Class Advertisements
             .ColumnName = "DIGITAL_FILE_RECEIVED_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Digital File Received Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -998,13 +998,13 @@ Public Class Advertisements
             .ColumnName = "ART_RECEIVED_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Art Received Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -1014,13 +1014,13 @@ Public Class Advertisements
             .ColumnName = "COPY_RECEIVED_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Copy Received Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -1030,13 +1030,13 @@ Public Class Advertisements
             .ColumnName = "CAMERA_READY_RECEIVED_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
             .Caption = "Camera Ready Received Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -1050,7 +1050,7 @@ Public Class Advertisements
             .ColumnName = "ADVERTISEMENT_TYPE_CODE"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.Code
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Advertisement Type Code"
             .IsValueType = True
             ' AdvertisementTypeCode is the only code property that is required and offered in
@@ -1059,7 +1059,7 @@ Public Class Advertisements
             .IsAvailableforAdvancedSearch = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "ADV", False))
             .Parameters.Add(New CodeParameter("Type", "ADVERTISEMENT_TYPE", False))
         End With
@@ -1073,12 +1073,12 @@ Public Class Advertisements
             .ColumnName = "AD_CATEGORY_CODE"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.Code
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Ad Category Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "ADV", False))
             .Parameters.Add(New CodeParameter("Type", "AD_CATEGORY", False))
         End With
@@ -1092,12 +1092,12 @@ Public Class Advertisements
             .ColumnName = "MATERIAL_TYPE_CODE"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.Code
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Material Type Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "ADV", False))
             .Parameters.Add(New CodeParameter("Type", "MATERIAL_TYPE", False))
         End With
@@ -1111,12 +1111,12 @@ Public Class Advertisements
             .ColumnName = "PC_MAC_CODE"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.Code
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Pc Mac Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "ADV", False))
             .Parameters.Add(New CodeParameter("Type", "PC_MAC", False))
         End With
@@ -1130,12 +1130,12 @@ Public Class Advertisements
             .ColumnName = "APPLICATION_TYPE_CODE"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.Code
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Application Type Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "ADV", False))
             .Parameters.Add(New CodeParameter("Type", "APPLICATION_TYPE", False))
         End With
@@ -1149,12 +1149,12 @@ Public Class Advertisements
             .ColumnName = "FILE_TYPE_CODE"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.Code
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "File Type Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "ADV", False))
             .Parameters.Add(New CodeParameter("Type", "FILE_TYPE", False))
         End With
@@ -1168,12 +1168,12 @@ Public Class Advertisements
             .ColumnName = "COLOR_KEY_CODE"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.Code
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Color Key Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "ADV", False))
             .Parameters.Add(New CodeParameter("Type", "COLOR_KEY", False))
         End With
@@ -1187,12 +1187,12 @@ Public Class Advertisements
             .ColumnName = "UNIT_CODE"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.Code
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Unit Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "ADV", False))
             .Parameters.Add(New CodeParameter("Type", "UNIT", False))
         End With
@@ -1206,12 +1206,12 @@ Public Class Advertisements
             .ColumnName = "MEDIA_SECTION_CODE"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.Code
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Media Section Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "ADV", False))
             .Parameters.Add(New CodeParameter("Type", "MEDIA_SECTION", False))
         End With
@@ -1225,12 +1225,12 @@ Public Class Advertisements
             .ColumnName = "PAGE_ORIENTATION_CODE"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.CALNENIX.Enumerations.PropertyTypeEnum.Code
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Page Orientation Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "ADV", False))
             .Parameters.Add(New CodeParameter("Type", "PAGE_ORIENTATION", False))
         End With

@@ -12,7 +12,7 @@ Namespace AdvertisingInfo
     ''' </summary>
     <Serializable()> _
     <Description("Advertisement Text")> _
-    Public Class Advertisement
+    Public Class AdvertisementText
         Inherits BusinessObject
 
         Private Shared ReadOnly _logger As Logger = LogManager.GetCurrentClassLogger()
@@ -163,7 +163,7 @@ Namespace AdvertisingInfo
             additionalFields(7) = "ChangedOn"
             additionalFields(8) = "ConcurrencyId"
 
-            pdc = App.TypeCache.GetProperties(App.GetAPITypeForInterface(GetType(Advertisement)), attributeFields)
+            pdc = App.TypeCache.GetProperties(App.GetAPITypeForInterface(GetType(AdvertisementText)), attributeFields)
             ' Sort returns a new collection. Named descriptors lead in array order, and any
             ' descriptor not named follows in the collection's default order. Here AdvertisementId
             ' lands at position 0 and ConcurrencyId at 8.

@@ -488,7 +488,7 @@ Public Class AdvertisingAdColorWebmediaList
     Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
         ' Descriptors come from the concrete type that GetAPITypeForInterface returns, not from
         ' the interface type itself.
-        Dim classType As Type = Global.App.GetAPITypeForInterface(GetType(AdvertisingAdColorWebmedia))
+        Dim classType As Type = [Global].App.GetAPITypeForInterface(GetType(AdvertisingAdColorWebmedia))
         ' FlattenHierarchy lets a public static PropertyDescriptors method inherited from a base
         ' class be found as well. Without it, only one declared on the type itself would count.
         Dim propertyDescriptorsMethod As MethodInfo = classType.GetMethod("PropertyDescriptors", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.FlattenHierarchy)

@@ -55,9 +55,9 @@ Public Class AdvertisingAdSizes
         Me._List = GetType(AdvertisingAdSizes)
         ' _List and _Item hold the declared types. The types actually used come from
         ' App.GetAPITypeForInterface.
-        Me._ListType = App.GetAPITypeForInterface(Me._List)
+        Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
         Me._Item = GetType(AdvertisingAdSize)
-        Me._ItemType = App.GetAPITypeForInterface(Me._Item)
+        Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -166,7 +166,7 @@ Public Class AdvertisingAdSizes
             .Name = "AdSizeCode"
             .ColumnName = "AD_SIZE_CODE"
             .Type = GetType(String)
-            .PropertyType = Value
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Ad Size Code"
             .IsValueType = True
             ' AdSizeCode is the first key column of the table.
@@ -174,7 +174,7 @@ Public Class AdvertisingAdSizes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = [ReadOnly]
+            .AccessModifier = AccessModifiers.[ReadOnly]
             .MinLength = 0
             .MaxLength = 8000 
             .Capitalization = Uppercase
@@ -189,13 +189,13 @@ Public Class AdvertisingAdSizes
             .Name = "Description"
             .ColumnName = "DESCR"
             .Type = GetType(String)
-            .PropertyType = Value
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = [ReadOnly]
+            .AccessModifier = AccessModifiers.[ReadOnly]
             .MinLength = 0
             .MaxLength = 50 
             .Capitalization = Uppercase
@@ -207,13 +207,13 @@ Public Class AdvertisingAdSizes
             .Name = "AdSizePercent"
             .ColumnName = "AD_SIZE_PCT"
             .Type = GetType(Decimal)
-            .PropertyType = Value
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Ad Size Percent"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PERCENTAGE_LONG"
-            .AccessModifier = [ReadOnly]
+            .AccessModifier = AccessModifiers.[ReadOnly]
             ' The allowed range is symmetric, from -999.999 to 999.999, with three decimal places.
             .MinValue = -999.999D
             .MaxValue = 999.999D
@@ -225,13 +225,13 @@ Public Class AdvertisingAdSizes
             .Name = "EnableForPrintProductFlag"
             .ColumnName = "ENABLE_FOR_PRINT_PRODUCT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = Value
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Enable For Print Product Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = [ReadOnly]
+            .AccessModifier = AccessModifiers.[ReadOnly]
             .DefaultValue = False
         End With
         newSchema.Add(newProperty5)
@@ -241,13 +241,13 @@ Public Class AdvertisingAdSizes
             .Name = "EnableForWebProductFlag"
             .ColumnName = "ENABLE_FOR_WEB_PRODUCT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = Value
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Enable For Web Product Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = [ReadOnly]
+            .AccessModifier = AccessModifiers.[ReadOnly]
             .DefaultValue = False
         End With
         newSchema.Add(newProperty6)
@@ -257,13 +257,13 @@ Public Class AdvertisingAdSizes
             .Name = "EnableForAllProductsFlag"
             .ColumnName = "ENABLE_FOR_ALL_PRODUCTS_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = Value
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Enable For All Products Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = [ReadOnly]
+            .AccessModifier = AccessModifiers.[ReadOnly]
             ' A new size applies to all products by default, while the print and web flags default
             ' to False.
             .DefaultValue = True
@@ -275,13 +275,13 @@ Public Class AdvertisingAdSizes
             .Name = "ActiveFlag"
             .ColumnName = "ACTIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = Value
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Active Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = [ReadOnly]
+            .AccessModifier = AccessModifiers.[ReadOnly]
             .DefaultValue = True
         End With
         newSchema.Add(newProperty8)
@@ -291,13 +291,13 @@ Public Class AdvertisingAdSizes
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = Value
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = [ReadOnly]
+            .AccessModifier = AccessModifiers.[ReadOnly]
             .MinLength = 0
             .MaxLength = 20 
             .Capitalization = Uppercase
@@ -309,16 +309,16 @@ Public Class AdvertisingAdSizes
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(Date)
-            .PropertyType = Value
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = [ReadOnly]
+            .AccessModifier = AccessModifiers.[ReadOnly]
             ' The default is evaluated once, when the schema is built. It keeps only the server
             ' date without the time of day, not the date at insert time.
-            .DefaultValue = App.ServerDateTime.Date
+            .DefaultValue = [Global].App.ServerDateTime.Date
         End With
         newSchema.Add(newProperty10)
 
@@ -327,13 +327,13 @@ Public Class AdvertisingAdSizes
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = Value
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = [ReadOnly]
+            .AccessModifier = AccessModifiers.[ReadOnly]
             .MinLength = 0
             .MaxLength = 20 
             .Capitalization = Uppercase
@@ -345,13 +345,13 @@ Public Class AdvertisingAdSizes
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(Date)
-            .PropertyType = Value
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = [ReadOnly]
+            .AccessModifier = AccessModifiers.[ReadOnly]
         End With
         newSchema.Add(newProperty12)
 
@@ -360,13 +360,13 @@ Public Class AdvertisingAdSizes
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = Value
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = [ReadOnly]
+            .AccessModifier = AccessModifiers.[ReadOnly]
             .DefaultValue = 0
             .MinValue = CLng(0)
             ' The maximum is twelve nines, which is beyond the Integer range, so it is held as
@@ -382,13 +382,13 @@ Public Class AdvertisingAdSizes
             .Name = "FrequencyCreditQuantity"
             .ColumnName = "FREQUENCY_CREDIT_QTY"
             .Type = GetType(Long)
-            .PropertyType = Value
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Frequency Credit Quantity"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "QUANTITY"
-            .AccessModifier = [ReadOnly]
+            .AccessModifier = AccessModifiers.[ReadOnly]
             .DefaultValue = 1
             .MinValue = CLng(0)
             ' The maximum of 9999999999 exceeds Integer.MaxValue (2147483647), so the Long
@@ -402,7 +402,7 @@ Public Class AdvertisingAdSizes
     End Sub
 
     Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-        Dim propertyInfoTye As Type = App.GetAPITypeForInterface(GetType(AdvertisingAdSize))
+        Dim propertyInfoTye As Type = [Global].App.GetAPITypeForInterface(GetType(AdvertisingAdSize))
         ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base type be
         ' found. If the name is overloaded, GetMethod throws AmbiguousMatchException.
         Dim mi As MethodInfo = propertyInfoTye.GetMethod("PropertyDescriptors", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.FlattenHierarchy)

@@ -52,10 +52,10 @@ Namespace AdvertisingInfo
 			_List = GetType(Global.Milerel.API.Generated.AdvertisingInfo.AdvertisingAgencyCustomers)
 			' The list and item types are resolved through App.GetAPITypeForInterface rather than
 			' used as written here, so the concrete types can differ from these declared ones.
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 
 			_Item = GetType(Global.Milerel.API.Generated.AdvertisingInfo.AdvertisingAgencyCustomer)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
 
@@ -293,7 +293,7 @@ Namespace AdvertisingInfo
                 ' The default is the server date with the time dropped, taken once when the schema
                 ' is built. A server time of 14:30 gives midnight of the same day. A schema kept
                 ' past midnight keeps the earlier day.
-                .DefaultValue = Global.App.ServerDateTime.Date
+                .DefaultValue = [Global].App.ServerDateTime.Date
                 
             End With
 
@@ -540,7 +540,7 @@ Namespace AdvertisingInfo
 		''' the resolved API type of AdvertisingAgencyCustomer, not on this collection.
 		''' </summary>
 		Public Shared Shadows Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-			Dim interfaceType = Global.App.GetAPITypeForInterface(GetType(AdvertisingAgencyCustomer))
+			Dim interfaceType = [Global].App.GetAPITypeForInterface(GetType(AdvertisingAgencyCustomer))
 			' FlattenHierarchy lets a public static PropertyDescriptors method declared on a base
 			' class be found as well.
 			Dim mi = interfaceType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)

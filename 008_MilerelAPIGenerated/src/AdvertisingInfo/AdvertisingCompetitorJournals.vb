@@ -115,7 +115,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
         Return CType(MyBase.Expand(newFilter, append), AdvertisingCompetitorJournals)
     End Function
 
-    Public Overridable Sub Fill(ByVal CompetitorJournalCode As String)
+    Public Overridable Overloads Sub Fill(ByVal CompetitorJournalCode As String)
 
         _logger.Debug(BusinessContext, "Executing Fill(ByVal CompetitorJournalCode As String)")
         ' The filter is reset before the code is added, so this fill is keyed on this code alone
@@ -127,7 +127,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
     End Sub
 
 
-    Public Overridable Function Add(ByVal Item As Milerel.API.Generated.AdvertisingInfo.AdvertisingCompetitorJournal) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As Milerel.API.Generated.AdvertisingInfo.AdvertisingCompetitorJournal) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As AdvertisingInfo.AdvertisingCompetitorJournal)")
         MyBase.Add(Item)
         ' The returned index is Count - 1 after the add. For example, adding to a list of 3 items

@@ -433,7 +433,7 @@ Namespace AdvertisingInfo
         Public Shared Shadows Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
             ' Added this code to every class to get at misc object properties, e.g. used in the UI to get at property caption, display format, ...
 
-            Dim s As Type = Global.App.GetAPITypeForInterface(GetType(AdvertisingContractMedia))
+            Dim s As Type = [Global].App.GetAPITypeForInterface(GetType(AdvertisingContractMedia))
             ' FlattenHierarchy also finds a public static PropertyDescriptors that the item type
             ' inherits. GetMethod by name alone throws AmbiguousMatchException when more than one
             ' public static overload of that name exists.

@@ -296,7 +296,7 @@ Namespace AdvertisingInfo
 
 			' Descriptors come from the type that GetAPITypeForInterface returns for this class,
 			' not from this class itself. They are then sorted by the names in order.
-			Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(AdvertisingContractSalesRep)), attrs).Sort(order)
+			Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(AdvertisingContractSalesRep)), attrs).Sort(order)
 
 		End Function
 

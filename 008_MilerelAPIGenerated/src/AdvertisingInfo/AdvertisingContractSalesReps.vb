@@ -98,7 +98,7 @@ Namespace AdvertisingInfo
             Return DirectCast(MyBase.Expand(newFilter, append), AdvertisingContractSalesReps)
         End Function
 
-        Public Overridable Sub Fill(ByVal AdvertisingContractSalesRepId As Long)
+        Public Overridable Overloads Sub Fill(ByVal AdvertisingContractSalesRepId As Long)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal AdvertisingContractSalesRepId As Long)")
             ' Resetting first keeps earlier filter conditions from narrowing the lookup to this
             ' one id. The filter still holds this id after the call returns.
@@ -107,7 +107,7 @@ Namespace AdvertisingInfo
             Me.Fill()
         End Sub
 
-        Public Overridable Function Add(ByVal Item As AdvertisingContractSalesRep) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As AdvertisingContractSalesRep) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As AdvertisingInfo.AdvertisingContractSalesRep)")
             MyBase.Add(Item)
             ' Returns the last position after the add. For example, a list that held 3 items

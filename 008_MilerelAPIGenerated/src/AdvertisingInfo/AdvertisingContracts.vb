@@ -72,9 +72,9 @@ Global.System.ComponentModel.ListBindable(True)> _
             ' The list and item types are resolved from the interface types through the
             ' application rather than being hard-coded, so whatever implementation the application
             ' maps to them is what the collection creates and casts.
-            Me._ListType = Milerel.API.Core.Global.App.GetAPITypeForInterface(_List)
+            Me._ListType = [Global].App.GetAPITypeForInterface(_List)
             Me._Item = GetType(AdvertisingContract)
-            Me._ItemType = Milerel.API.Core.Global.App.GetAPITypeForInterface(_Item)
+            Me._ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
 
@@ -564,7 +564,7 @@ Global.System.ComponentModel.ListBindable(True)> _
 				' is created. A schema that outlives midnight keeps handing out the build day's
 				' date. The .Date call drops the time part, so a server time of 14:35 gives that
 				' day at 00:00.
-				.DefaultValue = Milerel.API.Core.Global.App.ServerDateTime.Date
+				.DefaultValue = [Global].App.ServerDateTime.Date
 		    End With
 			objSchema.Add(objContractStatusDate)
 
@@ -672,7 +672,7 @@ Global.System.ComponentModel.ListBindable(True)> _
 				.AccessModifier = AccessModifiers.Public
 				' This default is also fixed at schema build time, like the contract status date,
 				' so it can lag the real add date. ChangedOn below has no default at all.
-				.DefaultValue = Milerel.API.Core.Global.App.ServerDateTime.Date
+				.DefaultValue = [Global].App.ServerDateTime.Date
 		    End With
 			objSchema.Add(objAddedOn)
 
@@ -1227,7 +1227,7 @@ Global.System.ComponentModel.ListBindable(True)> _
         ''' <returns></returns>
         ''' <remarks>Developers should not modify this method.</remarks>
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-            Dim objType As System.Type = Milerel.API.Core.Global.App.GetAPITypeForInterface(GetType(AdvertisingContract))
+            Dim objType As System.Type = [Global].App.GetAPITypeForInterface(GetType(AdvertisingContract))
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
             ' of the resolved type be found too. GetMethod by name alone throws
             ' AmbiguousMatchException if more than one public static overload has that name.

@@ -398,7 +398,7 @@ Namespace AdvertisingInfo
 
 			' Properties are read from the type that GetAPITypeForInterface returns for this
 			' class, then sorted by the names in order.
-			Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(AdvertisingCustomer)), attrs).Sort(order)
+			Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(AdvertisingCustomer)), attrs).Sort(order)
 
 		End Function
 

@@ -265,7 +265,7 @@ Namespace AdvertisingInfo
 
 			' Descriptors come from the type that GetAPITypeForInterface returns for this class
 			' and are sorted by the names in order.
-			Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(AdvertisingCustomerCompetitorAd)), attrs).Sort(order)
+			Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(AdvertisingCustomerCompetitorAd)), attrs).Sort(order)
 
 		End Function
 

@@ -1,6 +1,6 @@
 Imports Milerel.API.Core
 Imports Milerel.Logging
-Imports CALNENIX
+Imports TIMSS
 
 Namespace AdvertisingInfo
 ''' <summary>

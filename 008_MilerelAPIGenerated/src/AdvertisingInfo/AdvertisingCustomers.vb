@@ -128,7 +128,7 @@ Public Class AdvertisingCustomers
 	''' Fill is Overridable, so a subclass may change how the two key filters are applied before
 	''' loading.
 	''' </summary>
-	Public Overridable Sub Fill(ByVal MasterCustomerId As String, ByVal SubCustomerId As Integer)
+	Public Overridable Overloads Sub Fill(ByVal MasterCustomerId As String, ByVal SubCustomerId As Integer)
 		_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal MasterCustomerId As String,ByVal SubCustomerId As Integer)")
 		' The filter is reset first so conditions from an earlier Fill or Expand cannot narrow
 		' this load. Only the two key columns are set, and in schema key order.

@@ -73,9 +73,9 @@ Namespace AdvertisingInfo
             _List = GetType(AdvertisingInfo.AdvertisingMediaContacts)
             ' Each declared type is stored together with the API type resolved for it, so both
             ' list and item have a declared and a resolved form.
-            _ListType = Global.App.GetAPITypeForInterface(_list)
+            _ListType = [Global].App.GetAPITypeForInterface(_list)
             _Item = GetType(AdvertisingInfo.AdvertisingMediaContact)
-            _ItemType = Global.App.GetAPITypeForInterface(_item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
        
@@ -103,7 +103,7 @@ Namespace AdvertisingInfo
             ' than only the items already held. Each item is cast with DirectCast, which throws if
             ' an item is not an AdvertisingMediaContact. Returns Nothing when the list is empty or
             ' nothing matches.
-            Return Me.Expand().Select(Of AdvertisingInfo.AdvertisingMediaContact)(Function(obj) DirectCast(obj, AdvertisingInfo.AdvertisingMediaContact)).Where(Match).FirstOrDefault()
+            Return Me.Expand().Select(Of AdvertisingInfo.AdvertisingMediaContact)(Function(obj) DirectCast(obj, AdvertisingInfo.AdvertisingMediaContact)).Where(Function(o) Match(o)).FirstOrDefault()
         End Function
 
         ''' <summary>
@@ -114,7 +114,7 @@ Namespace AdvertisingInfo
             If Match Is Nothing Then Throw New ArgumentNullException("Match")
             ' Same expansion and cast as Find. Returns an empty list rather than Nothing when
             ' nothing matches.
-            Return Me.Expand().Select(Of AdvertisingInfo.AdvertisingMediaContact)(Function(obj) DirectCast(obj, AdvertisingInfo.AdvertisingMediaContact)).Where(Match).ToList()
+            Return Me.Expand().Select(Of AdvertisingInfo.AdvertisingMediaContact)(Function(obj) DirectCast(obj, AdvertisingInfo.AdvertisingMediaContact)).Where(Function(o) Match(o)).ToList()
         End Function
 #End Region
 
@@ -423,7 +423,7 @@ Namespace AdvertisingInfo
             .Unicode = False,
             .TypeRef = "datetime",
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
-            .DefaultValue = Global.App.ServerDateTime.Date
+            .DefaultValue = [Global].App.ServerDateTime.Date
             }
             objSchema.Add(AddedOn)
 
@@ -513,7 +513,7 @@ Namespace AdvertisingInfo
 		 ''' reflection over that type.
 		 ''' </summary>
 		 Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-			Dim oAdvertisingMediaContact As Type = Global.App.GetAPITypeForInterface(GetType(AdvertisingInfo.AdvertisingMediaContact))
+			Dim oAdvertisingMediaContact As Type = [Global].App.GetAPITypeForInterface(GetType(AdvertisingInfo.AdvertisingMediaContact))
 			Dim info As System.Reflection.MethodInfo = oAdvertisingMediaContact.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)
 			If info Is Nothing Then
 			   Return TypeDescriptor.GetProperties(oAdvertisingMediaContact)

@@ -123,7 +123,7 @@ Namespace AdvertisingInfo
 #End Region
 
 #Region "Fill()"
-        Public Overridable Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal MediaCode As String)
+        Public Overridable Overloads Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal MediaCode As String)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal MediaCode As String)")
 
             ' Reset clears earlier criteria first. Without it, a filter left from an earlier load
@@ -142,7 +142,7 @@ Namespace AdvertisingInfo
         ''' <summary>
         ''' Adds an existing item and returns its position.
         ''' </summary>
-        Public Overridable Function Add(ByVal Item As AdvertisingInfo.AdvertisingMedia) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As AdvertisingInfo.AdvertisingMedia) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As AdvertisingInfo.AdvertisingMedia)")
 
             MyBase.Add(Item)
@@ -960,7 +960,7 @@ Namespace AdvertisingInfo
             With spi
                 .Name = "LinkedProductInfo" ' Do NOT localize text.
                 .Type = GetType(ProductInfo.Product)
-                .PropertyType = PropertyTypeEnum.Reference
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Linked Product Info" ' Do NOT localize text.
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -981,7 +981,7 @@ Namespace AdvertisingInfo
             With spi
                 .Name = "ProductInfo" ' Do NOT localize text.
                 .Type = GetType(ProductInfo.Products)
-                .PropertyType = PropertyTypeEnum.Reference
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Product Info" ' Do NOT localize text.
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private

@@ -71,7 +71,7 @@ Namespace AdvertisingInfo
 		Fill()
 	End Sub
 	'------------------------------------------------------------------------------------------------------------------------------------------
-	Public Overridable Function Add(ByVal Item As AdvertisingPremiumPosition) As Integer
+	Public Overridable Shadows Function Add(ByVal Item As AdvertisingPremiumPosition) As Integer
 		_logger.Debug(BusinessContext, "Execuint Add(ByVal Item As AdvertisingInfo.AdvertisingPremiumPosition)")
 		MyBase.Add(Item)
 		' The returned index is the last position, which is the new item's index only while the
@@ -119,9 +119,9 @@ Namespace AdvertisingInfo
 		' implementation type is used in place of the declared class wherever _ListType or
 		' _ItemType drive object creation.
 		_List = GetType(AdvertisingPremiumPositions)
-		_ListType = Global.App.GetAPITypeForInterface(_List)
+		_ListType = [Global].App.GetAPITypeForInterface(_List)
 		_Item = GetType(AdvertisingPremiumPosition)
-		_ItemType = Global.App.GetAPITypeForInterface(_Item)
+		_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 		_logger.Debug("Exiting InitializeClass()")
 	End Sub
 	'------------------------------------------------------------------------------------------------------------------------------------------
@@ -327,7 +327,7 @@ Namespace AdvertisingInfo
 			' The default is evaluated once, when the schema is built, and uses only the date part
 			' of the server time. A row added later in the same session gets that stored date, not
 			' the current time.
-			.DefaultValue = Global.App.ServerDateTime.Date
+			.DefaultValue = [Global].App.ServerDateTime.Date
 
 		End With
 		objSchema.Add(objAddedOn)
@@ -403,7 +403,7 @@ Namespace AdvertisingInfo
 	Public Shared Function PropertyDescriptors() As ComponentModel.PropertyDescriptorCollection
 		' The descriptors come from the registered implementation of the item type, not from the
 		' declared class.
-		Dim _type As Type = Global.App.GetAPITypeForInterface(GetType(AdvertisingPremiumPosition))
+		Dim _type As Type = [Global].App.GetAPITypeForInterface(GetType(AdvertisingPremiumPosition))
 		' FlattenHierarchy also matches a public static PropertyDescriptors method that the
 		' implementation type inherits.
 		Dim _method = _type.GetMethod("PropertyDescriptors", BindingFlags.Public Or BindingFlags.Static Or BindingFlags.FlattenHierarchy)

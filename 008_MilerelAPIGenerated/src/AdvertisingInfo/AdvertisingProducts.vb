@@ -50,11 +50,11 @@ Namespace AdvertisingInfo
             'The List property is the interface type
             MyBase._List = GetType(AdvertisingProducts)
             'The ListType property is the actual type, which is either a type in the core namespace, or a _List_WithOverride type in the generated namespace
-            MyBase._ListType = Global.App.GetAPITypeForInterface(MyBase._List)
+            MyBase._ListType = [Global].App.GetAPITypeForInterface(MyBase._List)
             'The Item property is the interface type for the item
             MyBase._Item = GetType(AdvertisingProduct)
             'The _ItemType property is the actual type for the item, which is either a type in the core namespace or an _WithOverride type in the generated namespace
-            MyBase._ItemType = Global.App.GetAPITypeForInterface(MyBase._Item)
+            MyBase._ItemType = [Global].App.GetAPITypeForInterface(MyBase._Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -107,7 +107,7 @@ Namespace AdvertisingInfo
             Return MyBase.Expand(newFilter, append)
         End Function
 
-        Public Overridable Sub Fill(ByVal ProductId As Long)
+        Public Overridable Overloads Sub Fill(ByVal ProductId As Long)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal ProductId As Long)")
             ' The shared filter is reset before the ProductId condition is added, so the load uses
             ' only this one condition. Anything set on the filter beforehand is cleared.
@@ -116,7 +116,7 @@ Namespace AdvertisingInfo
             Me.Fill()
         End Sub
 
-        Public Overridable Function Add(ByVal Item As AdvertisingProduct) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As AdvertisingProduct) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As AdvertisingInfo.AdvertisingProduct)")
             MyBase.Add(Item)
             ' The returned index is Count - 1 after the add, which is the last position. It
@@ -341,7 +341,7 @@ Namespace AdvertisingInfo
                 ' of the server time. Rows added later get that date at midnight, not the time
                 ' they were added. For example, a schema built at 23:50 still gives the earlier
                 ' date to a row added at 00:10.
-                .DefaultValue = Global.App.ServerDateTime.Date
+                .DefaultValue = [Global].App.ServerDateTime.Date
             End With
             objSchema.Add(objPropertyInfoAddedOn)
             objPropertyInfoChangedBy = New Milerel.API.Core.StringValuePropertyInfo
@@ -613,7 +613,7 @@ Namespace AdvertisingInfo
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
             ' The lookup runs on the type that actually backs AdvertisingProduct, not on the
             ' interface type, so that type's own descriptor method is used.
-            Dim t As Type = Global.App.GetAPITypeForInterface(GetType(AdvertisingProduct))
+            Dim t As Type = [Global].App.GetAPITypeForInterface(GetType(AdvertisingProduct))
             ' FlattenHierarchy also matches a public static PropertyDescriptors inherited from a
             ' base type. Invoke passes no arguments, so the method found must take no parameters.
             ' If the name has more than one overload, GetMethod throws instead of picking one.

@@ -217,7 +217,7 @@ Namespace AdvertisingInfo
             ' This attribute acts as a filter. A new property needs Bindable(True) and an entry in
             ' propertyNames to appear in its intended place.
             propertyAttributes(0) = New BindableAttribute(True)
-            PropertyDescriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(AdvertisingScheduleDetailYear)), propertyAttributes).Sort(propertyNames)
+            PropertyDescriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(AdvertisingScheduleDetailYear)), propertyAttributes).Sort(propertyNames)
         End Function
     End Class
 End Namespace

@@ -38,9 +38,9 @@ Namespace AdvertisingInfo
 			Me._List = GetType(AdvertisingSchedules)
 			' The list and item types are resolved through App.GetAPITypeForInterface, so the
 			' concrete types may differ from AdvertisingSchedules and AdvertisingSchedule.
-			Me._ListType = Global.App.GetAPITypeForInterface(Me._List)
+			Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
 			Me._Item = GetType(AdvertisingSchedule)
-			Me._ItemType = Global.App.GetAPITypeForInterface(Me._Item)
+			Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
 
@@ -68,7 +68,7 @@ Namespace AdvertisingInfo
 			' The search runs over the collection returned by Expand, not over Me directly. Find
 			' gives Nothing when nothing matches.
 			Dim collToSearch As AdvertisingSchedules = Me.Expand
-			Return collToSearch.Select(Of AdvertisingSchedule)(Function(obj As BusinessObject) CType(obj, AdvertisingSchedule)).Where(Of AdvertisingSchedule)(Function(obj) Match(obj)).FirstOrDefault
+			Return collToSearch.Select(Of AdvertisingSchedule)(Function(obj As BusinessObject) CType(obj, AdvertisingSchedule)).Where(Function(obj) Match(obj)).FirstOrDefault
 		End Function
 
 		Public Function FindAll(ByVal Match As Predicate(Of AdvertisingSchedule)) As List(Of AdvertisingSchedule)
@@ -80,7 +80,7 @@ Namespace AdvertisingInfo
 			' As in Find, the search covers the Expand result. No match gives an empty list, not
 			' Nothing.
 			Dim collToSearch As AdvertisingSchedules = Me.Expand
-			Return collToSearch.Select(Of AdvertisingSchedule)(Function(obj As BusinessObject) CType(obj, AdvertisingSchedule)).Where(Of AdvertisingSchedule)(Function(obj) Match(obj)).ToList
+			Return collToSearch.Select(Of AdvertisingSchedule)(Function(obj As BusinessObject) CType(obj, AdvertisingSchedule)).Where(Function(obj) Match(obj)).ToList
 		End Function
 
 
@@ -271,7 +271,7 @@ Namespace AdvertisingInfo
 				' This default is read once, when the schema is built, and keeps only the date
 				' part. For example, a server time of 14:30 on a given day becomes midnight of
 				' that day.
-				.DefaultValue = Global.App.ServerDateTime.Date
+				.DefaultValue = [Global].App.ServerDateTime.Date
 			End With
 			objSchema.Add(propertyInfo6)
 			Dim propertyInfo7 As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -347,7 +347,7 @@ Namespace AdvertisingInfo
 		End Sub
 
 		Public Shared Shadows Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-			Dim tyAdvertisingSchedule As Type = Global.App.GetAPITypeForInterface(GetType(AdvertisingSchedule))
+			Dim tyAdvertisingSchedule As Type = [Global].App.GetAPITypeForInterface(GetType(AdvertisingSchedule))
 			' FlattenHierarchy also finds a public static PropertyDescriptors inherited by the
 			' concrete item type.
 			Dim mtd As System.Reflection.MethodInfo = tyAdvertisingSchedule.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)

@@ -222,7 +222,7 @@ Namespace ApplicationInfo
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
             ' Only properties marked Bindable(True) are collected. A new property without that
             ' attribute never appears in the result.
-            Dim props As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ApplicationBroadcastCommunication)), New Attribute() {New BindableAttribute(True)})
+            Dim props As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ApplicationBroadcastCommunication)), New Attribute() {New BindableAttribute(True)})
             ' Sort puts these names first, in this order, and places any other bindable property
             ' after them in the default order. Each name must match the property name exactly.
             Dim propertyList As String() = {"AddedBy", "AddedOn", "ApplicationBroadcastCommunicationId", "ChangedBy", "ChangedOn", "Comment", "ConcurrencyId", "OrganizationId", "OrganizationUnitId", "SourceApplication", "TotalRecords"}

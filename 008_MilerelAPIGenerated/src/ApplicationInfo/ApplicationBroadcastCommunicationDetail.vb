@@ -318,7 +318,7 @@ Namespace ApplicationInfo
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
             ' Properties are read from the type that Global.App.GetAPITypeForInterface returns for
             ' this class, and only the Bindable(True) ones are kept.
-            Dim props As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ApplicationBroadcastCommunicationDetail)), New Attribute() {New BindableAttribute(True)})
+            Dim props As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ApplicationBroadcastCommunicationDetail)), New Attribute() {New BindableAttribute(True)})
             ' This list is alphabetical, while the declarations put CommunicationType,
             ' DeliveryStatusCode and ErrorCode last. The returned order follows this list, not the
             ' declarations.

@@ -168,7 +168,7 @@ Namespace ApplicationInfo
             Return MyBase.Expand(newFilter, append)
         End Function
 
-        Public Overridable Sub Fill(ApplicationBroadcastCommunicationId As Int64, ApplicationBroadcastCommunicationDetailSeq As Int64)
+        Public Overridable Overloads Sub Fill(ApplicationBroadcastCommunicationId As Int64, ApplicationBroadcastCommunicationDetailSeq As Int64)
 
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal ApplicationBroadcastCommunicationId As Long,ByVal ApplicationBroadcastCommunicationDetailSeq As Long)")
 

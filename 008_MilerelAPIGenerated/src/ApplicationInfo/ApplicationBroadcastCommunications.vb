@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 Imports Milerel.API.Core
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 Imports Milerel.Logging
 
 Namespace ApplicationInfo

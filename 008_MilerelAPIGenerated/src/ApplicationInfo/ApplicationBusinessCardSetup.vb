@@ -414,7 +414,7 @@ Namespace ApplicationInfo
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
             ' Only properties marked Bindable(True) on the type returned by
             ' Global.App.GetAPITypeForInterface are collected.
-            Dim props As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ApplicationBusinessCardSetup)), New Attribute() {New BindableAttribute(True)})
+            Dim props As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ApplicationBusinessCardSetup)), New Attribute() {New BindableAttribute(True)})
             ' This list is alphabetical, which keeps each label's five settings together. Sort
             ' puts these names first and any unlisted bindable property after them in the default
             ' order.

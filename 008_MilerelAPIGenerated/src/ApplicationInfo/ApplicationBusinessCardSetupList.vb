@@ -124,7 +124,7 @@ Namespace ApplicationInfo
 
 #Region "Generic collection add/remove"
 
-        Public Overridable Function Add(ByVal Item As ApplicationBusinessCardSetup) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As ApplicationBusinessCardSetup) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As ApplicationInfo.ApplicationBusinessCardSetup)")
             MyBase.Add(Item)
             ' The returned index is Count - 1 read after the add, so it is the new item's position

@@ -176,7 +176,7 @@ Namespace ApplicationInfo
         End Property
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
             ' Only Bindable(True) properties of the type returned for this class are collected.
-            Dim props As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ApplicationCaptionTranslation)), New Attribute() {New BindableAttribute(True)})
+            Dim props As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ApplicationCaptionTranslation)), New Attribute() {New BindableAttribute(True)})
             ' Language comes before TranslatedCaption in this list even though it is declared
             ' after it. The result therefore runs EnglishCaption, Language, TranslatedCaption: the
             ' list, not the declarations, sets the order.

@@ -53,9 +53,9 @@ Public Class ApplicationCaptionTranslations
         ' _List and _Item hold the declared types, and _ListType and _ItemType hold whatever App
         ' maps them to.
         _List = GetType(ApplicationCaptionTranslations)
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(ApplicationCaptionTranslation)
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -304,7 +304,7 @@ Public Class ApplicationCaptionTranslations
 
     Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
         ' Resolves the concrete type registered for the ApplicationCaptionTranslation interface.
-        Dim type As System.Type = Global.App.GetAPITypeForInterface(GetType(ApplicationCaptionTranslation))
+        Dim type As System.Type = [Global].App.GetAPITypeForInterface(GetType(ApplicationCaptionTranslation))
         ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base of the
         ' resolved type count as an override. If that name is overloaded, GetMethod throws
         ' AmbiguousMatchException.

@@ -56,11 +56,11 @@ Public Class ApplicationCodes
         _List = GetType(ApplicationCodes)
         ' The API type is resolved from the interface type through Global.App. The same lookup is
         ' done for the item type below.
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(ApplicationCode)
         ' _Item and _ItemType tell the base which item type Add creates and which type the list
         ' holds.
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -939,7 +939,7 @@ Public Class ApplicationCodes
     ''' Return the PropertyDescriptors collection
     ''' </summary>
     Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-        Dim objApiType As Type = Global.App.GetAPITypeForInterface(GetType(ApplicationCode))  'we want the static property here. ignore What is in ApplicationCodes
+        Dim objApiType As Type = [Global].App.GetAPITypeForInterface(GetType(ApplicationCode))  'we want the static property here. ignore What is in ApplicationCodes
         'make a shared method call
         Dim objMethodInfo As System.Reflection.MethodInfo = objApiType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)
         ' When the API type has no such method, the descriptors come from TypeDescriptor instead.

@@ -63,10 +63,10 @@ Namespace ApplicationInfo
             ' whatever is registered for these declarations. InitializeSchema reads
             ' _List.FullName, so this must run before it.
             _List = GetType(ApplicationCountries)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
 
             _Item = GetType(ApplicationCountry)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -651,7 +651,7 @@ Namespace ApplicationInfo
         ''' Returns the property descriptors of the item type of the collection
         ''' </summary>
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-            Dim oItemType As Type = Global.App.GetAPITypeForInterface(GetType(ApplicationCountry))
+            Dim oItemType As Type = [Global].App.GetAPITypeForInterface(GetType(ApplicationCountry))
             ' This looks for a public Shared PropertyDescriptors method on the resolved item type,
             ' including inherited ones through FlattenHierarchy. If none is found, the descriptors
             ' come from TypeDescriptor instead.

@@ -138,7 +138,7 @@ Namespace ApplicationInfo
         ' Fill
         '
         ' ******************************************************************************
-        Public Overridable Sub Fill(ByVal CurrencyCode As String)
+        Public Overridable Overloads Sub Fill(ByVal CurrencyCode As String)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal CurrencyCode As String)")
             ' The filter is reset first so criteria left from an earlier load do not narrow this
             ' one. Only CurrencyCode is then applied before Fill runs.
@@ -152,7 +152,7 @@ Namespace ApplicationInfo
         ' Add
         '
         ' ******************************************************************************
-        Public Overridable Function Add(ByVal Item As ApplicationInfo.ApplicationCurrency) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As ApplicationInfo.ApplicationCurrency) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As ApplicationInfo.ApplicationCurrency)")
             MyBase.Add(Item)
             ' The returned position is Count - 1, taken after the base Add, so it is the index of

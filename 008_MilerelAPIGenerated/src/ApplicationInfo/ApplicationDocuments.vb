@@ -114,7 +114,7 @@ Namespace ApplicationInfo
         ''' <summary>
         ''' Fills by the primary search group
         ''' </summary>
-        Public Overridable Shadows Sub Fill(ByVal DocumentFileName As String)
+        Public Overridable Overloads Sub Fill(ByVal DocumentFileName As String)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal DocumentFileName As String)")
             ' Clears earlier conditions first, so a previous filter cannot narrow this file-name
             ' load.
@@ -125,7 +125,7 @@ Namespace ApplicationInfo
             Fill()
         End Sub
 
-        Public Overridable Function Add(ByVal Item As ApplicationDocument) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As ApplicationDocument) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As ApplicationInfo.ApplicationDocument)")
             ' Passed to the base class as a BusinessObject; a Nothing item is not checked here.
             MyBase.Add(CType(Item, BusinessObject))

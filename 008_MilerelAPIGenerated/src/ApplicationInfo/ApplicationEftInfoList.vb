@@ -135,7 +135,7 @@ Public Class ApplicationEftInfoList
     ''' KeyPosition in InitializeSchema. Renaming one of those fields means changing the string here
     ''' as well.
     ''' </summary>
-    Public Overridable Shadows Sub Fill(ByVal MaxRejectPaymentCollectionAttempts As Integer, ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal CompanyNumber As String, ByVal ProfileCode As String)
+    Public Overridable Overloads Sub Fill(ByVal MaxRejectPaymentCollectionAttempts As Integer, ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal CompanyNumber As String, ByVal ProfileCode As String)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal MaxRejectPaymentCollectionAttempts As Integer,ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal CompanyNumber As String,ByVal ProfileCode As String)")
 
         ' The filter must be cleared first. Otherwise conditions left over from an earlier Fill or

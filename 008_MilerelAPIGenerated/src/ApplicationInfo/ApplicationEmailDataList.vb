@@ -100,7 +100,7 @@ Namespace ApplicationInfo
 				Return DirectCast(obj, ApplicationEmailData)
 			End Function).Where(Function(obj As ApplicationEmailData)
 				Return Match.Invoke(obj)
-			End Function).FirstOrDefault(Of ApplicationEmailData)()
+			End Function).FirstOrDefault()
 
 		End Function
 
@@ -120,7 +120,7 @@ Namespace ApplicationInfo
 				Return DirectCast(obj, ApplicationEmailData)
 			End Function).Where(Function(obj As ApplicationEmailData)
 				Return Match.Invoke(obj)
-			End Function).ToList(Of ApplicationEmailData)()
+			End Function).ToList()
 
 		End Function
 

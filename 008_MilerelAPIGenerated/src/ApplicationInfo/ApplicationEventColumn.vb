@@ -170,7 +170,7 @@ Namespace ApplicationInfo
             props(7) = "TestData"
             attributes(0) = new BindableAttribute(true)
             
-            Dim coll As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ApplicationEventColumn)), attributes)
+            Dim coll As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ApplicationEventColumn)), attributes)
             
             Return coll.Sort(props)
         End Function

@@ -365,7 +365,7 @@ Namespace ApplicationInfo
             props(24) = "Subsystem"
             attributes(0) = new BindableAttribute(true)
             
-            Dim coll As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ApplicationEventControl)), attributes)
+            Dim coll As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ApplicationEventControl)), attributes)
             
             Return coll.Sort(props)
         End Function

@@ -324,7 +324,7 @@ Namespace ApplicationInfo
             props(21) = "Subsystem"
             attributes(0) = new BindableAttribute(true)
             
-            Dim coll As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ApplicationEventControlBase)), attributes)
+            Dim coll As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ApplicationEventControlBase)), attributes)
             
             Return coll.Sort(props)
         End Function

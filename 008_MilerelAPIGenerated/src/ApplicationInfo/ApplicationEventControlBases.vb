@@ -106,7 +106,7 @@ Public Class ApplicationEventControlBases
         Return DirectCast(MyBase.Expand(newFilter, append), ApplicationEventControlBases)
     End Function
 
-    Public Overridable Sub Fill(ByVal Subsystem As String, ByVal EventCode As String)
+    Public Overridable Overloads Sub Fill(ByVal Subsystem As String, ByVal EventCode As String)
         _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal Subsystem As String,ByVal EventCode As String)")
         ' Reset must come first, or criteria from an earlier Fill or Expand would be combined with
         ' these two.
@@ -119,7 +119,7 @@ Public Class ApplicationEventControlBases
         Fill()
     End Sub
 
-    Public Overridable Function Add(ByVal Item As ApplicationEventControlBase) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As ApplicationEventControlBase) As Integer
         _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As ApplicationInfo.ApplicationEventControlBase)")
         MyBase.Add(Item)
         ' Count is read after the add. With two items before the call, this returns 2.
@@ -500,7 +500,7 @@ Public Class ApplicationEventControlBases
                     .Name = "CallTopicCode"
                     .ColumnName = "CALL_TOPIC_CODE"
                     .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataBound
+        .PropertyType = PropertyTypeEnum.Code
         .Caption = "Call Topic"
         .IsValueType = True
         .Unicode = False
@@ -516,7 +516,7 @@ Public Class ApplicationEventControlBases
                     .Name = "EventCode"
                     .ColumnName = "EVENT_CODE"
                     .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataBound
+        .PropertyType = PropertyTypeEnum.Code
         .Caption = "Event"
         .IsValueType = True
         .IsRequired = True

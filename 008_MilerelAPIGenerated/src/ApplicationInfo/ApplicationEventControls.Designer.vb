@@ -15,7 +15,7 @@ Namespace ApplicationInfo
         ''' Notes:
         '''<item>Call this method from a C# project to return bindable actions and properties for this object.</item>
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-            Dim objType As Type = Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.ApplicationInfo.ApplicationEventControl))
+            Dim objType As Type = [Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.ApplicationInfo.ApplicationEventControl))
             Dim objMethod As System.Reflection.MethodInfo = objType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.FlattenHierarchy)
             If objMethod Is Nothing Then
                 Return TypeDescriptor.GetProperties(objType)

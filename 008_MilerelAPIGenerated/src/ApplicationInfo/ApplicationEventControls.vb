@@ -189,7 +189,7 @@ Namespace ApplicationInfo
         ''' </summary>
         ''' <param name="Item">The item.</param>
         ''' <returns>System.Int32.</returns>
-        Overridable Function Add(ByVal Item As ApplicationEventControl) As Integer
+        Overridable Shadows Function Add(ByVal Item As ApplicationEventControl) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As ApplicationInfo.ApplicationEventControl)")
             MyBase.Add(Item)
             ' The index is computed after the add as Count - 1, the position of the last element.

@@ -169,7 +169,7 @@ Namespace ApplicationInfo
             props(7) = "Subsystem"
             attributes(0) = new BindableAttribute(true)
             
-            Dim coll As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ApplicationEventCustomer)), attributes)
+            Dim coll As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ApplicationEventCustomer)), attributes)
             
             Return coll.Sort(props)
         End Function

@@ -50,9 +50,9 @@ Namespace ApplicationInfo
             Me._List = GetType(ApplicationExchangeRates)
             ' _ListType and _ItemType hold whatever App maps the declared collection and item
             ' types to. PropertyDescriptors resolves the item type the same way.
-            Me._ListType = Global.App.GetAPITypeForInterface(Me._List)
+            Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
             Me._Item = GetType(ApplicationExchangeRate)
-            Me._ItemType = Global.App.GetAPITypeForInterface(Me._Item)
+            Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
 
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -439,7 +439,7 @@ Namespace ApplicationInfo
         ''' PropertyDescriptors, including an inherited one, when it has one.
         ''' </summary>
         Public Shared Function PropertyDescriptors() As ComponentModel.PropertyDescriptorCollection
-            Dim apiType As Type = Global.App.GetAPITypeForInterface(GetType(ApplicationExchangeRate))
+            Dim apiType As Type = [Global].App.GetAPITypeForInterface(GetType(ApplicationExchangeRate))
 
             Dim propertyDescriptorsMethod = apiType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)
 

@@ -108,7 +108,7 @@ Public Class ApplicationGeoInfoList
         Return CType(MyBase.Expand(newFilter, append), ApplicationGeoInfoList)
     End Function
 
-    Public Overridable Sub Fill(ByVal Zipcode As String, ByVal City As String)
+    Public Overridable Overloads Sub Fill(ByVal Zipcode As String, ByVal City As String)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal Zipcode As String,ByVal City As String)")
         ' Reset clears earlier criteria so they cannot narrow this fill. Zipcode and City are key
         ' positions 1 and 2 in the schema, so both together select by the full key.
@@ -123,7 +123,7 @@ Public Class ApplicationGeoInfoList
     ''' This returns Count - 1 read after the add. If the list holds 3 items after adding, the
     ''' result is 2.
     ''' </summary>
-    Public Overridable Function Add(ByVal Item As ApplicationGeoInfo) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As ApplicationGeoInfo) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As ApplicationInfo.ApplicationGeoInfo)")
         MyBase.Add(Item)
         Add = MyBase.Count - 1

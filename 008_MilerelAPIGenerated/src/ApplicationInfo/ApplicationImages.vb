@@ -111,7 +111,7 @@ Namespace ApplicationInfo
         End Function
 
 
-        Public Overridable Sub Fill(ByVal ImageId As Long)
+        Public Overridable Overloads Sub Fill(ByVal ImageId As Long)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal ImageId As Long)")
             ' Reset clears earlier criteria so ImageId is the only filter when Fill runs.
             Me.Filter.Reset()
@@ -120,7 +120,7 @@ Namespace ApplicationInfo
             Fill()
         End Sub
 
-        Public Overridable Function Add(ByVal Item As ApplicationInfo.ApplicationImage) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As ApplicationInfo.ApplicationImage) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As ApplicationInfo.ApplicationImage)")
             MyBase.Add(Item)
             ' Reports the last position after the add, e.g. an add to three items returns 3.

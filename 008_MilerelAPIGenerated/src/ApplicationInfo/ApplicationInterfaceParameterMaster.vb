@@ -167,7 +167,7 @@ Namespace ApplicationInfo
             ' Descriptors come from the type that GetAPITypeForInterface returns for this class,
             ' not from this class directly. The Bindable(True) filter matches the attribute on
             ' each property.
-            Properties = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ApplicationInterfaceParameterMaster)), BindableAttributes)
+            Properties = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ApplicationInterfaceParameterMaster)), BindableAttributes)
             ' Sort returns a new collection with the listed names first, in this order, and any
             ' others after them in default order. A bindable Priority left off the list would land
             ' after OrganizationUnitId.

@@ -118,7 +118,7 @@ Namespace ApplicationInfo
 #End Region
 
 #Region " Fill Collection "
-          Public Overridable Shadows Sub Fill(ByVal OrganizationId As string, ByVal OrganizationUnitId As string, ByVal InterfaceName As string, ByVal InterfaceExt As string )
+          Public Overridable Overloads Sub Fill(ByVal OrganizationId As string, ByVal OrganizationUnitId As string, ByVal InterfaceName As string, ByVal InterfaceExt As string )
              _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal InterfaceName As String,ByVal InterfaceExt As String)")
 
              ' The filter is reset before the four key values are added, so the Fill below runs on
@@ -136,7 +136,7 @@ Filter.Add("InterfaceExt", InterfaceExt)
 #End Region
 
 #Region " Add "
-         Public Overridable Function Add(ByVal Item As ApplicationInterfaceParameterMaster) As Integer
+         Public Overridable Shadows Function Add(ByVal Item As ApplicationInterfaceParameterMaster) As Integer
              _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As ApplicationInfo.ApplicationInterfaceParameterMaster)")
 
              MyBase.Add(Item)

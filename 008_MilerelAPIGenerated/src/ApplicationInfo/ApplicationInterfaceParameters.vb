@@ -37,9 +37,9 @@ Public Class ApplicationInterfaceParameters
       If Name.Length = 0 Then Name = "ApplicationInterfaceParameters"
       MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ApplicationInfo
       _List = GetType(ApplicationInterfaceParameters)
-      _ListType = Global.App.GetAPITypeForInterface(_List)
+      _ListType = [Global].App.GetAPITypeForInterface(_List)
       _Item = GetType(ApplicationInterfaceParameter)
-      _ItemType = Global.App.GetAPITypeForInterface(_Item)
+      _ItemType = [Global].App.GetAPITypeForInterface(_Item)
       _logger.Debug("Exiting InitializeClass()")
    End Sub
 
@@ -90,7 +90,7 @@ Public Class ApplicationInterfaceParameters
    ''' The four values match key positions 1 to 4 in the schema, so a fill with all four selects by
    ''' the full key.
    ''' </summary>
-   Public Overridable Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal InterfaceName As String, ByVal ParameterName As String)
+   Public Overridable Overloads Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal InterfaceName As String, ByVal ParameterName As String)
       _logger.Debug(BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal InterfaceName As String,ByVal ParameterName As String)")
       ' Clears earlier criteria so a second Fill does not combine with the filter of the first.
       Filter.Reset()
@@ -173,7 +173,7 @@ Public Class ApplicationInterfaceParameters
          ' Defaults to the server's date with the time removed. For example, a server time of
          ' 14:30 gives midnight of that day. The value is taken when the schema is built, not when
          ' a row is added.
-         .DefaultValue = Global.App.ServerDateTime.Date
+         .DefaultValue = [Global].App.ServerDateTime.Date
       End With
       s.Add(pi_AddedOn)
 
@@ -356,7 +356,7 @@ Public Class ApplicationInterfaceParameters
    End Sub
 
    Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-      Dim tApiType As System.Type = Global.App.GetAPITypeForInterface(GetType(ApplicationInterfaceParameter))
+      Dim tApiType As System.Type = [Global].App.GetAPITypeForInterface(GetType(ApplicationInterfaceParameter))
       ' FlattenHierarchy lets a public static PropertyDescriptors inherited from a base of the API
       ' type be found too.
       Dim tMethodInfo As System.Reflection.MethodInfo = tApiType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.FlattenHierarchy Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static)

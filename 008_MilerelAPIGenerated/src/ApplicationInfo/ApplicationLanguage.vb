@@ -155,7 +155,7 @@ Namespace ApplicationInfo
             BindingSort(7) = "LanguageName"
             BindableAttributes(0) = New BindableAttribute(True)
 
-            Properties = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ApplicationLanguage)), BindableAttributes)
+            Properties = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ApplicationLanguage)), BindableAttributes)
             ' Sort returns a new collection with these names first, in this order, and any other
             ' bindable property after LanguageName in default order.
             Return Properties.Sort(BindingSort)

@@ -164,7 +164,7 @@ Namespace ApplicationInfo
             BindingSort(8) = "ViewName"
             BindableAttributes(0) = New BindableAttribute(True)
 
-            Properties = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ApplicationLetterColumn)), BindableAttributes)
+            Properties = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ApplicationLetterColumn)), BindableAttributes)
             ' Sort returns a new collection with these names first, in this order, and the rest
             ' after ViewName in default order.
             Return Properties.Sort(BindingSort)

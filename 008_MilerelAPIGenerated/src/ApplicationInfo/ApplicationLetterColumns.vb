@@ -4,7 +4,7 @@ Imports Milerel.API.Core
 Imports Milerel.Logging
 Imports System.Reflection
 Imports Milerel.Common.Core
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 Namespace ApplicationInfo
 	<Serializable(), Description("ApplicationLetterColumns"), Bindable(True), ListBindable(True)> _

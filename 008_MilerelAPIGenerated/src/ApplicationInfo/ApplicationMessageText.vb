@@ -166,7 +166,7 @@ Namespace ApplicationInfo
             BindingSort(8) = "Subsystem"
             BindableAttributes(0) = New BindableAttribute(True)
 
-            Properties = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ApplicationMessageText)), BindableAttributes)
+            Properties = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ApplicationMessageText)), BindableAttributes)
             ' Sort returns a new collection with these names first, in this order, and any other
             ' bindable property after Subsystem in default order.
             Return Properties.Sort(BindingSort)

@@ -108,7 +108,7 @@ Namespace ApplicationInfo
         ''' Loads the single entry with this full key. Subsystem, MessageId and Language are key
         ''' positions 1, 2 and 3 in InitializeSchema.
         ''' </summary>
-        Public Overridable Sub Fill(ByVal Subsystem As String, ByVal MessageId As Long, ByVal Language As String)
+        Public Overridable Overloads Sub Fill(ByVal Subsystem As String, ByVal MessageId As Long, ByVal Language As String)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal Subsystem As String,ByVal MessageId As Long,ByVal Language As String)")
             ' Clears earlier criteria so that values from a previous Fill or search do not narrow
             ' this load.
@@ -124,7 +124,7 @@ Namespace ApplicationInfo
         ''' <summary>
         ''' Returns Count - 1 after adding. For example, adding to a list of 3 items returns 3.
         ''' </summary>
-        Public Overridable Function Add(ByVal Item As ApplicationInfo.ApplicationMessageText) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As ApplicationInfo.ApplicationMessageText) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As ApplicationInfo.ApplicationMessageText)")
             MyBase.Add(Item)
             Return Me.Count - 1
@@ -327,7 +327,7 @@ Namespace ApplicationInfo
         ''' Gives binding code the item's property descriptors without an instance.
         ''' </summary>
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-            Dim entityType As Type = Global.App.GetAPITypeForInterface(GetType(ApplicationMessageText))
+            Dim entityType As Type = [Global].App.GetAPITypeForInterface(GetType(ApplicationMessageText))
             ' FlattenHierarchy also finds a public static PropertyDescriptors method that the
             ' entity type inherits.
             Dim propertyDescriptorMethod As Reflection.MethodInfo = entityType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)

@@ -179,7 +179,7 @@ Namespace ApplicationInfo
             BindingSort(9) = "ViewName"
             BindableAttributes(0) = New BindableAttribute(True)
 
-            Properties = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ApplicationMetadataView)), BindableAttributes)
+            Properties = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ApplicationMetadataView)), BindableAttributes)
             ' Sort returns a new collection with these names first, in this order, and any other
             ' bindable property after ViewName in default order.
             Return Properties.Sort(BindingSort)

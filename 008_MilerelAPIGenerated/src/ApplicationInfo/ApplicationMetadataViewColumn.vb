@@ -239,7 +239,7 @@ Namespace ApplicationInfo
 
             ' Descriptors come from the type that GetAPITypeForInterface returns for this class,
             ' filtered by Bindable(True) to match the attribute on each property.
-            Properties = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ApplicationMetadataViewColumn)), BindableAttributes)
+            Properties = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ApplicationMetadataViewColumn)), BindableAttributes)
             ' Sort returns a new collection with these fifteen names first, in this order, and any
             ' other bindable property after ViewName in default order.
             Return Properties.Sort(BindingSort)

@@ -59,9 +59,9 @@ Public Class ApplicationMetadatasView
         ' The list and item types are set before the API types are resolved from them, because
         ' GetAPITypeForInterface is called with _List and _Item.
         Me._List = GetType(ApplicationMetadatasView)
-        Me._ListType = Global.App.GetAPITypeForInterface(Me._List)
+        Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
         Me._Item = GetType(ApplicationMetadataView)
-        Me._ItemType = Global.App.GetAPITypeForInterface(Me._Item)
+        Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
     #End Region
@@ -409,7 +409,7 @@ Public Class ApplicationMetadatasView
         _logger.Debug("Exiting InitializeSchema")
     End Sub
     Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-        Dim apiType As System.Type = Global.App.GetAPITypeForInterface(GetType(ApplicationMetadataView))
+        Dim apiType As System.Type = [Global].App.GetAPITypeForInterface(GetType(ApplicationMetadataView))
         ' FlattenHierarchy also finds a public shared PropertyDescriptors declared on a base class
         ' of the API type.
         Dim methodInfo As System.Reflection.MethodInfo = apiType.GetMethod("PropertyDescriptors", (System.Reflection.BindingFlags.Public Or (System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.FlattenHierarchy)))

@@ -68,9 +68,9 @@ Protected Overrides Sub InitializeClass()
     ' The concrete list and item types are recorded first, because the API types are resolved from
     ' them on the next lines.
     _List = GetType(ApplicationNextNumbers)
-    _ListType = Global.App.GetAPITypeForInterface(_List)
+    _ListType = [Global].App.GetAPITypeForInterface(_List)
     _Item = GetType(ApplicationNextNumber)
-    _ItemType = Global.App.GetAPITypeForInterface(_Item)
+    _ItemType = [Global].App.GetAPITypeForInterface(_Item)
     _logger.Debug("Exiting InitializeClass()")
 End Sub
 
@@ -350,10 +350,10 @@ End Sub
 Public Overloads Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
     ' Looks for a public static PropertyDescriptors method on the resolved item type.
     ' FlattenHierarchy also finds one declared on a base class.
-    Dim propertyDescriptorsMethodInfo As System.Reflection.MethodInfo = Global.App.GetAPITypeForInterface(GetType(ApplicationNextNumber)).GetMethod("PropertyDescriptors", (System.Reflection.BindingFlags.Static Or (System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)))
+    Dim propertyDescriptorsMethodInfo As System.Reflection.MethodInfo = [Global].App.GetAPITypeForInterface(GetType(ApplicationNextNumber)).GetMethod("PropertyDescriptors", (System.Reflection.BindingFlags.Static Or (System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)))
 	If propertyDescriptorsMethodInfo Is Nothing Then
 	    ' When the item type declares no such method, its properties are read by reflection.
-	    Return System.ComponentModel.TypeDescriptor.GetProperties(Global.App.GetAPITypeForInterface(GetType(ApplicationNextNumber)))
+	    Return System.ComponentModel.TypeDescriptor.GetProperties([Global].App.GetAPITypeForInterface(GetType(ApplicationNextNumber)))
 	Else
 	    ' Invoked with Nothing as both target and arguments, because the method is static and
 	    ' takes no parameters.

@@ -296,7 +296,7 @@ Namespace ApplicationInfo
             Dim attributes As System.Attribute() = New System.Attribute() {New System.ComponentModel.BindableAttribute(True)}
             ' The Bindable(True) filter is passed in, so a new property needs that attribute as
             ' well as a place in the list above.
-            pdc = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ApplicationOrganization)), attributes)
+            pdc = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ApplicationOrganization)), attributes)
             ' Sort returns a new sorted collection and leaves pdc in its own order.
             Return pdc.Sort(sortedColumnNames)
         End Function

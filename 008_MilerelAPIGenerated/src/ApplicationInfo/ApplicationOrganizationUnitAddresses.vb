@@ -863,7 +863,7 @@ Namespace ApplicationInfo
         ''' Loads the addresses of one organization unit. Any earlier filter criteria are discarded
         ''' first.
         ''' </summary>
-        Public Overridable Sub Fill(ByVal OrganizationId As String, _
+        Public Overridable Overloads Sub Fill(ByVal OrganizationId As String, _
                            ByVal OrganizationUnitId As String)
 
             _logger.Debug(BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String)")

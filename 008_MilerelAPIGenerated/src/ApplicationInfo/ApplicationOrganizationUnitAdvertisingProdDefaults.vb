@@ -53,12 +53,12 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 		' InitializeSchema builds the default schema name from _List.FullName, so _List must be
 		' set here before the schema is built.
 		_List = GetType(ApplicationOrganizationUnitAdvertisingProdDefaults)
-		_ListType = Global.App.GetAPITypeForInterface(_List)
+		_ListType = [Global].App.GetAPITypeForInterface(_List)
 		
 		_Item = GetType(ApplicationOrganizationUnitAdvertisingProdDefault)
 		' The item and list types are resolved through the App type mapping, so the runtime types
 		' may be implementations of these declared types.
-		_ItemType = Global.App.GetAPITypeForInterface(_Item)
+		_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 		
 		_logger.Debug("Exiting InitializeClass()")
     End Sub
@@ -560,7 +560,7 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 
 		' Descriptors come from the implementation type mapped to the item interface, not from the
 		' interface, so data binding sees the concrete item's members.
-		_typApplicationOrganizationUnitAdvertisingProdDefault = Global.App.GetAPITypeForInterface(GetType(ApplicationOrganizationUnitAdvertisingProdDefault))
+		_typApplicationOrganizationUnitAdvertisingProdDefault = [Global].App.GetAPITypeForInterface(GetType(ApplicationOrganizationUnitAdvertisingProdDefault))
 		_typCBOApplicationOrganizationUnitAdvertisingProdDefault = _typApplicationOrganizationUnitAdvertisingProdDefault
 
 		' FlattenHierarchy lets a public static PropertyDescriptors inherited from a base type be

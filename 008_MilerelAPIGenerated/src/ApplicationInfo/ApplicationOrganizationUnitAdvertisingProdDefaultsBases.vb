@@ -64,9 +64,9 @@ Namespace ApplicationInfo
             _List = GetType(ApplicationOrganizationUnitAdvertisingProdDefaultsBases)
             ' The collection and item types are resolved here to the concrete API types used at
             ' run time.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(ApplicationOrganizationUnitAdvertisingProdDefaultsBase)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -138,7 +138,7 @@ Namespace ApplicationInfo
             Return CType(MyBase.Expand(newFilter, append), ApplicationOrganizationUnitAdvertisingProdDefaultsBases)
         End Function
 
-        Public Overridable Shadows Sub Fill(ByVal ProductTypeCode As String)
+        Public Overridable Overloads Sub Fill(ByVal ProductTypeCode As String)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal ProductTypeCode As String)")
             ' Reset comes before Add, so only the product type drives this load. Criteria left
             ' from an earlier call would otherwise narrow it.
@@ -437,7 +437,7 @@ Namespace ApplicationInfo
         ''' is used if found, inherited ones included through FlattenHierarchy.
         ''' </summary>
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-            Dim bt As Type = Global.App.GetAPITypeForInterface(GetType(ApplicationOrganizationUnitAdvertisingProdDefaultsBase))
+            Dim bt As Type = [Global].App.GetAPITypeForInterface(GetType(ApplicationOrganizationUnitAdvertisingProdDefaultsBase))
             Dim method As System.Reflection.MethodInfo = bt.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)
             If method Is Nothing Then
                 ' Without such a method, the descriptors come from TypeDescriptor reflection over

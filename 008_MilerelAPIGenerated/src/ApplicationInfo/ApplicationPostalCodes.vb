@@ -49,9 +49,9 @@ Namespace ApplicationInfo
     _List = GetType(ApplicationPostalCodes)
     ' The concrete list and item types come from the interface types, so the collection and its
     ' schema work with the registered API implementations.
-    _ListType = Global.App.GetAPITypeForInterface(_List)
+    _ListType = [Global].App.GetAPITypeForInterface(_List)
     _Item = GetType(ApplicationPostalCode)
-    _ItemType = Global.App.GetAPITypeForInterface(_Item)
+    _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
 		_logger.Debug("Exiting InitializeClass()")
 	  
@@ -379,7 +379,7 @@ Namespace ApplicationInfo
 
 
 	Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-		Dim type As Type = Global.App.GetAPITypeForInterface(GetType(ApplicationPostalCode))
+		Dim type As Type = [Global].App.GetAPITypeForInterface(GetType(ApplicationPostalCode))
 		' FlattenHierarchy also finds a public static PropertyDescriptors declared on a base class
 		' of the implementation type.
 		Dim method As System.Reflection.MethodInfo = type.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.FlattenHierarchy)

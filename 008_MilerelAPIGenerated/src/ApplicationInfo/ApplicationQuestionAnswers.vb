@@ -1,5 +1,5 @@
 Imports System.Linq
-Imports CALNENIX
+Imports TIMSS
 
 Namespace ApplicationInfo
 

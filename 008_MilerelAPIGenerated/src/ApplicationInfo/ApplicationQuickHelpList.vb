@@ -74,9 +74,9 @@ Namespace ApplicationInfo
 			_List = GetType(ApplicationQuickHelpList)
 			' The interface types above are mapped to their concrete API types.
 			' PropertyDescriptors does the same mapping for the item type.
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(ApplicationQuickHelp)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub ' InitializeClass
 
@@ -115,7 +115,7 @@ Namespace ApplicationInfo
 
 			' Match is called on each item in list order and stops at the first True. When nothing
 			' matches, FirstOrDefault returns Nothing.
-			Return objectsExpanded.Select(Of ApplicationQuickHelp)(Function(obj As BusinessObject) DirectCast(obj, ApplicationQuickHelp)).Where(Of ApplicationQuickHelp)(Function(Item As ApplicationQuickHelp) Match(Item)).FirstOrDefault()
+			Return objectsExpanded.Select(Of ApplicationQuickHelp)(Function(obj As BusinessObject) DirectCast(obj, ApplicationQuickHelp)).Where(Function(Item As ApplicationQuickHelp) Match(Item)).FirstOrDefault()
 		End Function ' Find 
 
 		''' <summary>
@@ -135,7 +135,7 @@ Namespace ApplicationInfo
 			Dim objectsExpanded As ApplicationQuickHelpList = Expand()
 			' ToList always returns a list. When nothing matches, the result is an empty list
 			' rather than Nothing, so callers should check Count instead of testing for Nothing.
-			Return objectsExpanded.Select(Of ApplicationQuickHelp)(Function(obj As BusinessObject) DirectCast(obj, ApplicationQuickHelp)).Where(Of ApplicationQuickHelp)(Function(Item As ApplicationQuickHelp) Match(Item)).ToList()
+			Return objectsExpanded.Select(Of ApplicationQuickHelp)(Function(obj As BusinessObject) DirectCast(obj, ApplicationQuickHelp)).Where(Function(Item As ApplicationQuickHelp) Match(Item)).ToList()
 		End Function ' FindAll
 
 		''' <summary>
@@ -451,7 +451,7 @@ Namespace ApplicationInfo
 		Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
 			' Descriptors come from the concrete API type for the item interface, not from the
 			' interface itself.
-			Dim objectType As Type = Global.App.GetAPITypeForInterface(GetType(ApplicationQuickHelp))
+			Dim objectType As Type = [Global].App.GetAPITypeForInterface(GetType(ApplicationQuickHelp))
 			' FlattenHierarchy lets a public static PropertyDescriptors method declared on a base
 			' class of the item type be found as well.
 			Dim meth As System.Reflection.MethodInfo = objectType.GetMethod("PropertyDescriptors", (System.Reflection.BindingFlags.Static Or (System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)))

@@ -1,6 +1,6 @@
 Imports System.ComponentModel
-Imports CALNENIX
-Imports CALNENIX.Enumerations
+Imports TIMSS
+Imports TIMSS.Enumerations
 Imports Milerel.API.Core
 Imports System.Runtime.Serialization
 Imports Milerel.Common.Core

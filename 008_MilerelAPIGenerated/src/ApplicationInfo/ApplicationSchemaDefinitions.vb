@@ -40,9 +40,9 @@ Public Class ApplicationSchemaDefinitions
         ' _List and _Item must be set before their API types are resolved from them on the next
         ' lines.
         _List = GetType(ApplicationSchemaDefinitions)
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(Milerel.API.Generated.ApplicationInfo.ApplicationSchemaDefinition)
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -102,7 +102,7 @@ Public Class ApplicationSchemaDefinitions
     End Sub
 
 
-    Public Overridable Function Add(ByVal Item As Milerel.API.Generated.ApplicationInfo.ApplicationSchemaDefinition) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As Milerel.API.Generated.ApplicationInfo.ApplicationSchemaDefinition) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As ApplicationInfo.ApplicationSchemaDefinition)")
         MyBase.Add(Item)
         ' The result is Count after adding, minus one. For example, adding to a collection of
@@ -347,7 +347,7 @@ Public Class ApplicationSchemaDefinitions
         Const METHOD_NAME As String = "PropertyDescriptors"
         ' The descriptors describe the concrete API type mapped to the item interface, not the
         ' interface itself.
-        Dim moduleType As Type = Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.ApplicationInfo.ApplicationSchemaDefinition))
+        Dim moduleType As Type = [Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.ApplicationInfo.ApplicationSchemaDefinition))
         ' FlattenHierarchy lets this find a public static PropertyDescriptors declared on a base
         ' of the resolved type. If more than one public static overload by that name exists,
         ' GetMethod throws AmbiguousMatchException instead of returning Nothing.

@@ -1,4 +1,3 @@
-Option Strict On
 Option Explicit On
 
 Imports Milerel.API.Core
@@ -70,10 +69,10 @@ Namespace ApplicationInfo
             ' _List and _Item are the declared types, while _ListType and _ItemType are the types
             ' the application maps to them, which can differ from the declared ones.
             _List = GetType(ApplicationSearchDirectories)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
 
             _Item = GetType(ApplicationSearchDirectory)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -532,7 +531,7 @@ Namespace ApplicationInfo
         Public Overloads Shared Function PropertyDescriptors() As ComponentModel.PropertyDescriptorCollection
             ' Looks at the mapped item type, not ApplicationSearchDirectory itself, so descriptors
             ' follow the type the application actually uses.
-            Dim _type As Type = Global.App.GetAPITypeForInterface(GetType(ApplicationSearchDirectory))
+            Dim _type As Type = [Global].App.GetAPITypeForInterface(GetType(ApplicationSearchDirectory))
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base of the
             ' mapped type be found as well.
             Dim method As System.Reflection.MethodInfo = _type.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)

@@ -109,11 +109,11 @@ Namespace ApplicationInfo
 			Return CType(MyBase.Expand, ApplicationSubcodes)
 		End Function
 
-		Public Overloads Function Expand(ByVal newFilter As Filter) As ApplicationSubcodes
+		Public Shadows Function Expand(ByVal newFilter As Filter) As ApplicationSubcodes
 			_logger.Debug(Me.BusinessContext, "Executing Expand(newFilter As Filter)")
 			Return CType(MyBase.Expand(newFilter), ApplicationSubcodes)
 		End Function
-		Public Overloads Function Expand(ByVal newFilter As Filter, ByVal append As Boolean) As ApplicationSubcodes
+		Public Shadows Function Expand(ByVal newFilter As Filter, ByVal append As Boolean) As ApplicationSubcodes
 			_logger.Debug(Me.BusinessContext, "Executing Expand(newFilter As Filter, ByVal append As Boolean)")
 			Return CType(MyBase.Expand(newFilter, append), ApplicationSubcodes)
 		End Function

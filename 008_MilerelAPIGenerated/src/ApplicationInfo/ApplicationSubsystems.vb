@@ -66,9 +66,9 @@ Public Class ApplicationSubsystems
         ' _List and _Item hold the declared types. The matching _ListType and _ItemType come from
         ' App.GetAPITypeForInterface, which supplies the concrete API types.
         MyBase._List = GetType(ApplicationSubsystems)
-        MyBase._ListType = Global.App.GetAPITypeForInterface(MyBase._List)
+        MyBase._ListType = [Global].App.GetAPITypeForInterface(MyBase._List)
         MyBase._Item = GetType(ApplicationSubsystem)
-        MyBase._ItemType = Global.App.GetAPITypeForInterface(MyBase._Item)
+        MyBase._ItemType = [Global].App.GetAPITypeForInterface(MyBase._Item)
 
         _logger.Debug("Exiting InitializeClass()")
     End Sub
@@ -468,7 +468,7 @@ Public Class ApplicationSubsystems
     Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
         ' Resolves the concrete API type for the interface, so descriptors describe the type
         ' actually created at runtime.
-        Dim _type As Type = Global.App.GetAPITypeForInterface(GetType(ApplicationSubsystem))
+        Dim _type As Type = [Global].App.GetAPITypeForInterface(GetType(ApplicationSubsystem))
         ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class be
         ' found. GetMethod throws AmbiguousMatchException if more than one overload matches.
         Dim _mi As MethodInfo = _type.GetMethod("PropertyDescriptors", _

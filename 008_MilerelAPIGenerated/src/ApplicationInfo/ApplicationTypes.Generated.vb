@@ -63,9 +63,9 @@ Namespace ApplicationInfo
             _List = GetType(ApplicationInfo.ApplicationTypes)
             ' _List and _Item hold the interface types. _ListType and _ItemType are the concrete
             ' types App maps them to, and PropertyDescriptors resolves the item type the same way.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(ApplicationInfo.ApplicationType)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
 
@@ -1038,7 +1038,7 @@ Namespace ApplicationInfo
         ''' </summary>
         Public Overloads Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
 
-            Dim itemType As Type = Global.App.GetAPITypeForInterface(GetType(ApplicationInfo.ApplicationType))
+            Dim itemType As Type = [Global].App.GetAPITypeForInterface(GetType(ApplicationInfo.ApplicationType))
             ' FlattenHierarchy allows a public static PropertyDescriptors inherited from a base of
             ' the item type to be found. If more than one public static overload with this name
             ' exists, GetMethod throws AmbiguousMatchException.

@@ -156,7 +156,7 @@ Public Class CertificationCustomerActivities
     ''' </summary>
     ''' <param name="Item">An instance of a CertificationInfo.CertificationCustomerActivity object to add to the collection</param>
     ''' <returns>The index where the instance was added to the collection</returns>
-    Public Overridable Function Add(ByVal Item As CertificationCustomerActivity) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As CertificationCustomerActivity) As Integer
         _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CertificationInfo.CertificationCustomerActivity)")
         MyBase.Add(Item)
         ' This assumes MyBase.Add appends at the end. With 3 items before the call, the new item

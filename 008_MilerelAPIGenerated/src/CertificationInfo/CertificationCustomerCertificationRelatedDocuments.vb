@@ -127,7 +127,7 @@ Namespace CertificationInfo
 		''' order. The Date and Integer keys are passed through CStr, so their text follows the
 		''' current culture's format.
 		''' </summary>
-		Public Overridable Sub Fill(ByVal CertificationCustomerRelatedDocumentId As Date, ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal CertificationCode As String, ByVal MasterCustomerId As String, ByVal SubcustomerId As Integer, ByVal ApplicationDate As Date)
+		Public Overridable Overloads Sub Fill(ByVal CertificationCustomerRelatedDocumentId As Date, ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal CertificationCode As String, ByVal MasterCustomerId As String, ByVal SubcustomerId As Integer, ByVal ApplicationDate As Date)
 			_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal CertificationCustomerRelatedDocumentId As Date,ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal CertificationCode As String,ByVal MasterCustomerId As String,ByVal SubcustomerId As Integer,ByVal ApplicationDate As Date)")
 
 			Filter.Reset()

@@ -1,6 +1,5 @@
 Imports Milerel.API
 Imports Milerel.API.Core
-Imports Milerel.Contract
 Imports Milerel.Logging
 Imports TIMSS.Enumerations
 
@@ -64,9 +63,9 @@ Namespace CertificationInfo
 			' InitializeSchema falls back to _List.FullName for the schema name, so _List needs a
 			' value before the schema is built. The runtime list and item types are resolved from
 			' these types through Global.App.GetAPITypeForInterface.
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(CertificationCustomerCertification)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
 

@@ -4,7 +4,6 @@ Imports TIMSS.Shared.Core
 Imports Milerel.API.Core.SearchAttributes
 Imports System.ComponentModel
 Imports Milerel.Common.Core
-Imports Milerel.Contract
 
 Imports TIMSS.Enumerations
 Imports Milerel.Logging

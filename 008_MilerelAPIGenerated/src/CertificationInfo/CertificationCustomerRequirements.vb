@@ -109,7 +109,7 @@ Namespace CertificationInfo
 		''' schema's KeyPosition order 1 to 7, except that MasterCustomerId (position 5) comes after
 		''' RequirementId (position 4), as it does there.
 		''' </summary>
-		Public Overridable Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal CertificationCode As String, ByVal RequirementId As String, ByVal MasterCustomerId As String, ByVal SubcustomerId As Integer, ByVal ApplicationDate As Date)
+		Public Overridable Overloads Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal CertificationCode As String, ByVal RequirementId As String, ByVal MasterCustomerId As String, ByVal SubcustomerId As Integer, ByVal ApplicationDate As Date)
 			_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal CertificationCode As String,ByVal RequirementId As String,ByVal MasterCustomerId As String,ByVal SubcustomerId As Integer,ByVal ApplicationDate As Date)")
 			' Clears any conditions left from an earlier load, so this fill is not narrowed by a
 			' previous filter.
@@ -130,7 +130,7 @@ Namespace CertificationInfo
 		''' The returned index is Count - 1, which is the new item's position only while the base
 		''' Add appends at the end.
 		''' </summary>
-		Public Overridable Function Add(ByVal Item As CertificationCustomerRequirement) As Integer
+		Public Overridable Shadows Function Add(ByVal Item As CertificationCustomerRequirement) As Integer
 			_logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CertificationInfo.CertificationCustomerRequirement)")
 			MyBase.Add(Item)
 			Return Count - 1

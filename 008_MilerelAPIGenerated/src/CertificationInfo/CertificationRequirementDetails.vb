@@ -219,7 +219,7 @@ Namespace CertificationInfo
 		''' <summary>
         ''' Fills collection based on primary identity values.
         ''' </summary>
-        Public Overridable Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal CertificationCode As String, ByVal RequirementId As String, ByVal OptionNumber As Decimal)
+        Public Overridable Overloads Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal CertificationCode As String, ByVal RequirementId As String, ByVal OptionNumber As Decimal)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal CertificationCode As String,ByVal RequirementId As String,ByVal OptionNumber As Decimal)")
 
             ' Reset clears earlier conditions. Without it, a previous Fill or a filter set by the

@@ -53,9 +53,9 @@ Namespace CertificationInfo
 		_List = GetType(CertificationRequirements)
 		' The concrete API types are resolved from the interface types rather than being fixed
 		' here.
-		_ListType = Global.App.GetAPITypeForInterface(_List)
+		_ListType = [Global].App.GetAPITypeForInterface(_List)
 		_Item = GetType(CertificationRequirement)
-		_ItemType = Global.App.GetAPITypeForInterface(_Item)
+		_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 		_logger.Debug("Exiting InitializeClass()")
 	End Sub
 	
@@ -342,7 +342,7 @@ Namespace CertificationInfo
 			' This default is computed when InitializeSchema runs and keeps only the date part of
 			' the server time, so it is midnight of that day. It does not update for every new
 			' row.
-			.DefaultValue = Global.App.ServerDateTime.Date
+			.DefaultValue = [Global].App.ServerDateTime.Date
 		End With
 		s.PropertyInfos.Add(AddedOnPropertyInfo)
 		
@@ -488,7 +488,7 @@ Namespace CertificationInfo
 	Shared Public Function PropertyDescriptors() As PropertyDescriptorCollection
 		Dim mi As System.Reflection.MethodInfo
 		Dim apiType As Type
-		apiType = Global.App.GetAPITypeForInterface(GetType(CertificationRequirement))
+		apiType = [Global].App.GetAPITypeForInterface(GetType(CertificationRequirement))
 		' FlattenHierarchy lets an inherited static PropertyDescriptors method be found as well.
 		mi = apiType.GetMethod("PropertyDescriptors", (Reflection.BindingFlags.Public Or (Reflection.BindingFlags.Static Or Reflection.BindingFlags.FlattenHierarchy)))
 		If (mi Is Nothing) Then

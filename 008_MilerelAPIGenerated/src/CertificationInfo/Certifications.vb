@@ -51,10 +51,10 @@ Public Class Certifications
         _List = GetType(Certifications)
         ' The concrete list type is resolved from the declared type through App rather than
         ' assumed to be the same type.
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(Certification)
         ' The concrete item type is resolved the same way as the list type.
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -112,7 +112,7 @@ Public Class Certifications
     End Function
 
     'Fill Method
-    Public Overridable Sub Fill(ByVal OrganizationId As String, OrganizationUnitId As String, CertificationCode As String)
+    Public Overridable Overloads Sub Fill(ByVal OrganizationId As String, OrganizationUnitId As String, CertificationCode As String)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal CertificationCode As String)")
         ' The filter is cleared first so criteria from an earlier Fill or caller do not stack with
         ' these three keys.
@@ -128,7 +128,7 @@ Public Class Certifications
 
 
     'Add Method
-    Public Overridable Function Add(ByVal Item As Certification) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As Certification) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As CertificationInfo.Certification)")
         ' The item is handed to the base collection as is.
         MyBase.Add(Item)

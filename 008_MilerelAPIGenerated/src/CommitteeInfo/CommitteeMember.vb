@@ -498,8 +498,8 @@ Public Class CommitteeMember
         ' Descriptors come from the type GetAPITypeForInterface returns for CommitteeMember, not
         ' from GetType(CommitteeMember) itself.
         Dim result As PropertyDescriptorCollection =
-            Global.App.TypeCache.GetProperties(
-                Global.App.GetAPITypeForInterface(GetType(CommitteeMember)), attributes)
+            [Global].App.TypeCache.GetProperties(
+                [Global].App.GetAPITypeForInterface(GetType(CommitteeMember)), attributes)
         ' For example, the 23 listed names come first. The 12 other bindable properties declared
         ' here follow alphabetically: the seven label and contact strings, plus CommitteeCustomer,
         ' MemberAddress, MemberCustomer, RepresentedCustomer and StructureMasters. Sort returns a

@@ -451,7 +451,7 @@ Public Class CommitteeMemberListHouseholdMemberView
         ' Descriptors come from the type GetAPITypeForInterface returns for this view, not from
         ' GetType itself. For example, the 31 listed names come first, then CommitteeInfo,
         ' MemberCustomerInfo and RepresentingCustomerInfo alphabetically.
-        Dim result As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CommitteeMemberListHouseholdMemberView)), attributes)
+        Dim result As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CommitteeMemberListHouseholdMemberView)), attributes)
         ' Sort returns a new collection and leaves result as it was.
         Return result.Sort(fields)
     End Function

@@ -10,7 +10,7 @@ Imports Milerel.API.Core
 Imports Milerel.Logging
 Imports Milerel.Common.Core
 Imports Milerel.API
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 Namespace CommitteeInfo
 	''' <summary>

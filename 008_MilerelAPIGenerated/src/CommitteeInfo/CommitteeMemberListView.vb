@@ -342,7 +342,7 @@ Namespace CommitteeInfo
 			' Bindable(true) is passed as the attribute filter, so the descriptors come from
 			' properties that carry it. The type looked up is whatever GetAPITypeForInterface
 			' returns for this class, not GetType(CommitteeMemberListView) itself.
-			properties = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CommitteeMemberListView)), propertyAttributes)
+			properties = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CommitteeMemberListView)), propertyAttributes)
 			' Sort puts the listed names first, in array order, and the rest after them in the
 			' collection's default order. For example, BeginDate comes first and VotingStatusCode
 			' twenty-ninth. CommitteeInfo, MemberCustomerInfo and RepresentingCustomerInfo are

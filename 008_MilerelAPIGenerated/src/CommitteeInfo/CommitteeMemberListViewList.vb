@@ -3,7 +3,7 @@ Imports System.Collections.Generic
 Imports System.ComponentModel
 Imports System.Reflection
 Imports System.Runtime.Serialization
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 Imports Milerel.API.Core
 Imports Milerel.Contract
 Imports Milerel.Logging
@@ -272,7 +272,7 @@ Namespace CommitteeInfo
                 .Name = "BeginDate"
                 .ColumnName = "BEGIN_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Begin Date"
                 .IsValueType = True
                 ' BeginDate is required; EndDate below is not marked required.
@@ -290,7 +290,7 @@ Namespace CommitteeInfo
                 .Name = "City"
                 .ColumnName = "CITY"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "City"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -308,7 +308,7 @@ Namespace CommitteeInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -328,7 +328,7 @@ Namespace CommitteeInfo
                 .Name = "CommitteeCustomerId"
                 .ColumnName = "Committee_Customer_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Committee ID"
                 .IsValueType = True
                 ' The key columns take positions 1 to 5: CommitteeMemberId, CommitteeCustomerId,
@@ -354,7 +354,7 @@ Namespace CommitteeInfo
                 .Name = "CommitteeLastFirstName"
                 .ColumnName = "COM_LAST_FIRST_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -370,7 +370,7 @@ Namespace CommitteeInfo
                 .Name = "CommitteeMemberId"
                 .ColumnName = "COM_COMMITTEE_MEMBER_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Committee Member Id"
                 .IsValueType = True
                 .KeyPosition = 1
@@ -391,7 +391,7 @@ Namespace CommitteeInfo
                 .Name = "CommitteeName"
                 .ColumnName = "Committee_Name"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Committee"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -409,7 +409,7 @@ Namespace CommitteeInfo
                 .Name = "CommitteeSubId"
                 .ColumnName = "Committee_Sub_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .KeyPosition = 3
@@ -426,7 +426,7 @@ Namespace CommitteeInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "End Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -442,7 +442,7 @@ Namespace CommitteeInfo
                 .Name = "FormattedAddress"
                 .ColumnName = "FORMATTED_ADDRESS"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Formatted Address"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -460,7 +460,7 @@ Namespace CommitteeInfo
                 .Name = "LastFirstName"
                 .ColumnName = "LAST_FIRST_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -476,7 +476,7 @@ Namespace CommitteeInfo
                 .Name = "MemberMasterCustomerId"
                 .ColumnName = "Member_Master_Customer_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Member ID"
                 .IsValueType = True
                 .KeyPosition = 4
@@ -497,7 +497,7 @@ Namespace CommitteeInfo
                 .Name = "MemberName"
                 .ColumnName = "Member_Name"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Member"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -515,7 +515,7 @@ Namespace CommitteeInfo
                 .Name = "MemberSubCustomerId"
                 .ColumnName = "Member_Sub_Customer_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .KeyPosition = 5
@@ -532,7 +532,7 @@ Namespace CommitteeInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -548,7 +548,7 @@ Namespace CommitteeInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -564,7 +564,7 @@ Namespace CommitteeInfo
                 .Name = "ParticipationStatusDesc"
                 .ColumnName = "Participation_Status"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Status"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -580,7 +580,7 @@ Namespace CommitteeInfo
                 .Name = "PositionDesc"
                 .ColumnName = "Position_Desc"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Position"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -596,7 +596,7 @@ Namespace CommitteeInfo
                 .Name = "PostalCode"
                 .ColumnName = "POSTAL_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Postal Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -614,7 +614,7 @@ Namespace CommitteeInfo
                 .Name = "PrimaryEmailAddress"
                 .ColumnName = "PRIMARY_EMAIL_ADDRESS"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Primary Email"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -632,7 +632,7 @@ Namespace CommitteeInfo
                 .Name = "RepresentingMasterCustomer"
                 .ColumnName = "REPRESENTING_MAST_CUST"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Representing"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -651,7 +651,7 @@ Namespace CommitteeInfo
                 .Name = "RepresentingSubCustomer"
                 .ColumnName = "REPRESENTING_SUB_CUST"
                 .Type = GetType(System.Int32)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Representing Sub Customer"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -667,7 +667,7 @@ Namespace CommitteeInfo
                 .Name = "RepresentName"
                 .ColumnName = "Represent_Name"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Represent Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -683,7 +683,7 @@ Namespace CommitteeInfo
                 .Name = "State"
                 .ColumnName = "STATE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "State"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -701,7 +701,7 @@ Namespace CommitteeInfo
                 .Name = "VipCommitteePriority"
                 .ColumnName = "VIP_COMMITTEE_PRIORITY"
                 .Type = GetType(System.Int32)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
                 .Caption = "Committee Priority"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -724,7 +724,7 @@ Namespace CommitteeInfo
                 .Name = "ParticipationStatusCode"
                 .ColumnName = "PARTICIPATION_STATUS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.CodeProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
                 .Caption = "Status"
                 .IsValueType = True
                 .Unicode = False
@@ -741,7 +741,7 @@ Namespace CommitteeInfo
                 .Name = "PositionCode"
                 .ColumnName = "POSITION_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.CodeProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
                 .Caption = "Position"
                 .IsValueType = True
                 ' Position is one of two required properties, together with BeginDate.
@@ -766,7 +766,7 @@ Namespace CommitteeInfo
                 .Name = "PositionSubCode"
                 .ColumnName = "POSITION_SUBCODE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.CodeProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
                 .Caption = "Sub-Position"
                 .IsValueType = True
                 .Unicode = False
@@ -783,7 +783,7 @@ Namespace CommitteeInfo
                 .Name = "VotingStatusCode"
                 .ColumnName = "VOTING_STATUS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.CodeProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
                 .Caption = "Voting Status"
                 .IsValueType = True
                 .Unicode = False
@@ -808,7 +808,7 @@ Namespace CommitteeInfo
                 .Name = "CommitteeInfo"
                 ' The linked property is typed as a single Customer, matching MaxOccurs 1 below.
                 .Type = GetType(CustomerInfo.Customer)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.ComplexProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ComplexProperty
                 .Caption = "CommitteeInfo"
                 .IsValueType = False
                 .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
@@ -829,7 +829,7 @@ Namespace CommitteeInfo
             With pInfo30
                 .Name = "MemberCustomerInfo"
                 .Type = GetType(CustomerInfo.Customer)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.ComplexProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ComplexProperty
                 .Caption = "Member Customer Info"
                 .IsValueType = False
                 .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
@@ -849,7 +849,7 @@ Namespace CommitteeInfo
             With pInfo31
                 .Name = "RepresentingCustomerInfo"
                 .Type = GetType(CustomerInfo.Customer)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.ComplexProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ComplexProperty
                 .IsValueType = False
                 .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
                 .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
@@ -880,7 +880,7 @@ Namespace CommitteeInfo
             ' The item interface is mapped to its concrete API type. That type's own public shared
             ' PropertyDescriptors method, including one inherited from a base type, is used when
             ' present.
-            Dim _type As Type = Global.Milerel.API.Core.App.GetAPITypeForInterface(GetType(CommitteeMemberListView))
+            Dim _type As Type = [Global].App.GetAPITypeForInterface(GetType(CommitteeMemberListView))
             Dim _method As MethodInfo = _type.GetMethod("PropertyDescriptors", BindingFlags.FlattenHierarchy _
                                                         Or BindingFlags.Public Or BindingFlags.Static)
             ' When the concrete type has no such method, the descriptors come from TypeDescriptor

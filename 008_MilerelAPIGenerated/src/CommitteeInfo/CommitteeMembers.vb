@@ -4,8 +4,8 @@ Imports System.ComponentModel
 Imports System.ComponentModel.Design
 Imports Milerel.API.Core
 Imports Milerel.Logging
-Imports CALNENIX.Shared
-Imports CALNENIX.Enumerations
+Imports TIMSS.Shared
+Imports TIMSS.Enumerations
 Imports Milerel.Contract
 
 Namespace CommitteeInfo
@@ -52,13 +52,13 @@ Namespace CommitteeInfo
             _List = GetType(CommitteeMembers)
             ' The concrete list type is resolved from the interface type through Global.App rather
             ' than taken as CommitteeMembers itself.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
 
             ' Set the Type of the items returned by this list object
             _Item = GetType(CommitteeMember)
             ' The item type is resolved the same way, and PropertyDescriptors uses that same
             ' lookup on CommitteeMember.
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -117,19 +117,19 @@ Namespace CommitteeInfo
             Return DirectCast(MyBase.Expand, CommitteeInfo.CommitteeMembers)
         End Function
 
-        Public Overloads Function Expand(ByVal newFilter As Core.Filter) As CommitteeInfo.CommitteeMembers
+        Public Shadows Function Expand(ByVal newFilter As Core.Filter) As CommitteeInfo.CommitteeMembers
             _logger.Debug(BusinessContext, "Executing Expand(newFilter As Filter)")
             ' This is the same typed wrapper over the base Expand that takes a filter.
             Return DirectCast(MyBase.Expand(newFilter), CommitteeInfo.CommitteeMembers)
         End Function
 
-        Public Overloads Function Expand(ByVal newFilter As Core.Filter, ByVal append As Boolean) As CommitteeInfo.CommitteeMembers
+        Public Shadows Function Expand(ByVal newFilter As Core.Filter, ByVal append As Boolean) As CommitteeInfo.CommitteeMembers
             _logger.Debug(BusinessContext, "Executing Expand(newFilter As Filter, ByVal append As Boolean)")
             ' The append flag is passed through to the base Expand unchanged.
             Return DirectCast(MyBase.Expand(newFilter, append), CommitteeInfo.CommitteeMembers)
         End Function
 
-        Public Overridable Sub Fill(ByVal CommitteeMemberId As Long)
+        Public Overridable Overloads Sub Fill(ByVal CommitteeMemberId As Long)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal CommitteeMemberId As Long)")
             ' The filter is reset first so that conditions left from an earlier Fill do not narrow
             ' the lookup. Afterwards the filter holds only the key condition.
@@ -143,7 +143,7 @@ Namespace CommitteeInfo
         ''' <summary>
         ''' Used to add a strongly typed item to this collection
         ''' </summary>
-        Public Overridable Function Add(ByVal Item As CommitteeInfo.CommitteeMember) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As CommitteeInfo.CommitteeMember) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As CommitteeInfo.CommitteeMember)")
             MyBase.Add(Item)
             ' This returns Count - 1 as the index of the last position. For example, if the
@@ -874,7 +874,7 @@ Namespace CommitteeInfo
         ''' Returns a collection of property descriptors for Form development
         ''' </summary>
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-            Dim _type As Type = Global.App.GetAPITypeForInterface(GetType(CommitteeMember))
+            Dim _type As Type = [Global].App.GetAPITypeForInterface(GetType(CommitteeMember))
             ' FlattenHierarchy lets a public static PropertyDescriptors method inherited by the
             ' resolved type be found. GetMethod throws AmbiguousMatchException if more than one
             ' overload with that name is visible.

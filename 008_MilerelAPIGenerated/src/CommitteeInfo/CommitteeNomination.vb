@@ -407,7 +407,7 @@ Namespace CommitteeInfo
 			' Bindable(true) is the attribute filter. The type looked up is whatever
 			' GetAPITypeForInterface returns for this class, not GetType(CommitteeNomination)
 			' itself.
-			properties = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CommitteeNomination)), propertyAttributes)
+			properties = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CommitteeNomination)), propertyAttributes)
 			' Sort puts the listed names first, in array order, and the rest after them. AddedBy
 			' comes first and TermEndDate twenty-fifth. NominationCode, PositionCode and
 			' PositionSubCode are declared after TermEndDate but sort by name, between

@@ -425,7 +425,7 @@ Namespace CommitteeInfo
 		''' </summary>
 		Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
 			
-			Dim t As Type = Global.App.GetAPITypeForInterface(GetType(CommitteeSearchRepresentingCustomersView))
+			Dim t As Type = [Global].App.GetAPITypeForInterface(GetType(CommitteeSearchRepresentingCustomersView))
 			
 			' FlattenHierarchy lets this find a public static PropertyDescriptors method declared
 			' on a base class as well as on the type itself.

@@ -57,10 +57,10 @@ Namespace CommitteeInfo
             ' The list and item interface types are mapped to their concrete API implementations
             ' here; InitializeSchema and the typed casts below rely on these fields.
             _List = GetType(CommitteeStructureMasters)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
 
             _Item = GetType(CommitteeStructureMaster)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
 
@@ -131,7 +131,7 @@ Namespace CommitteeInfo
         End Sub
 
         '	  This is typically used on the client side to add a updateable result set
-        Public Overridable Function Add(Item As CommitteeStructureMaster) As Integer
+        Public Overridable Shadows Function Add(Item As CommitteeStructureMaster) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As CommitteeInfo.CommitteeStructureMaster)")
             MyBase.Add(Item)
             ' The returned index is Count - 1 after the add, which is the last position.
@@ -232,7 +232,7 @@ Namespace CommitteeInfo
                 ' The default is taken when the schema is built, not when a row is added, and
                 ' .Date drops the time part, so a server time of 14:30 becomes midnight of that
                 ' day.
-                .DefaultValue = Global.App.ServerDateTime.Date
+                .DefaultValue = [Global].App.ServerDateTime.Date
             End With
             pSchema.Add(pDateValuePropertyInfo1)
 
@@ -437,7 +437,7 @@ Namespace CommitteeInfo
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection 
             ' The descriptors describe the concrete API type resolved for the item interface, not
             ' the interface itself.
-            Dim apiType As Type = Global.App.GetAPITypeForInterface(GetType(CommitteeInfo.CommitteeStructureMaster))
+            Dim apiType As Type = [Global].App.GetAPITypeForInterface(GetType(CommitteeInfo.CommitteeStructureMaster))
             ' FlattenHierarchy also finds a public static PropertyDescriptors method inherited
             ' from a base class of the concrete type.
             Dim mi As System.Reflection.MethodInfo = apiType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or _

@@ -292,7 +292,7 @@ Namespace CommunityInfo
             f(20) = "ChangedOn"
             f(21) = "ConcurrencyId"
             o(0) = New BindableAttribute(True)
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CmtViewYCampStudent)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CmtViewYCampStudent)), o)
             Return c.Sort(f)
 
         End Function
@@ -431,7 +431,7 @@ Namespace CommunityInfo
             f(6) = "ChangedOn"
             f(7) = "ConcurrencyId"
             o(0) = New BindableAttribute(True)
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXAchRoutingNumbers)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXAchRoutingNumbers)), o)
             Return c.Sort(f)
 
         End Function
@@ -628,7 +628,7 @@ Namespace CommunityInfo
             f(8) = "ConcurrencyId"
             f(9) = "DRATATIXSequenceId"
             o(0) = New BindableAttribute(True)
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXAdditionalGuestPass)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXAdditionalGuestPass)), o)
             Return c.Sort(f)
 
         End Function
@@ -953,7 +953,7 @@ Namespace CommunityInfo
             f(23) = "ClOption3"
             f(24) = "ClOption4"
             o(0) = New BindableAttribute(True)
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXApplicationCode)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXApplicationCode)), o)
             Return c.Sort(f)
 
         End Function

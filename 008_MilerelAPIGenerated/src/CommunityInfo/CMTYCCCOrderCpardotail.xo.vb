@@ -69,9 +69,9 @@ Namespace CommunityInfo
             _List = GetType(DRATATIXCccOrderCpartDetails)
             ' _List and _Item keep the declared types, while _ListType and _ItemType hold whatever
             ' Global.App maps them to.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(DRATATIXCccOrderCpartDetail)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
 
             _logger.Debug("Exiting InitializeClass()")
@@ -456,7 +456,7 @@ Namespace CommunityInfo
                 ' The default is taken once, when this schema is built, from the server clock with
                 ' the time stripped. A row added after midnight to a collection built the day
                 ' before still defaults to the earlier date.
-                .DefaultValue = Global.App.ServerDateTime.Date
+                .DefaultValue = [Global].App.ServerDateTime.Date
             End With
             oSchema.Add(p11)
             p12 = New StringValuePropertyInfo
@@ -542,7 +542,7 @@ Namespace CommunityInfo
 
             ' The mapped API type is used rather than the interface, so the descriptors describe
             ' the type Global.App substitutes.
-            Dim objType As Type = Global.App.GetAPITypeForInterface(GetType(DRATATIXCccOrderCpartDetail))
+            Dim objType As Type = [Global].App.GetAPITypeForInterface(GetType(DRATATIXCccOrderCpartDetail))
             ' FlattenHierarchy lets a public Shared PropertyDescriptors declared on a base type be
             ' found too. GetMethod throws AmbiguousMatchException if more than one method of that
             ' name matches.

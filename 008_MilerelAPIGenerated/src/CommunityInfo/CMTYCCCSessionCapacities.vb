@@ -3,7 +3,7 @@ Imports System.Collections.Generic
 Imports System.Diagnostics
 Imports System.ComponentModel
 Imports System.Runtime.Serialization
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 Imports Milerel.API.Generated.CustomerInfo
 Imports Milerel.API.Generated.ProductInfo
 Imports Milerel.API.Core

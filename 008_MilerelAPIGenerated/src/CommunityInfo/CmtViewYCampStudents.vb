@@ -54,9 +54,9 @@ Public Class CmtViewYCampStudents
         _List = GetType(CmtViewYCampStudents)
         ' _List and _Item hold the interface types. The concrete types used to create the list and
         ' its items are resolved through App and stored separately.
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(CmtViewYCampStudent)
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
         _logger.Debug("Exiting InitializeClass()")
     End Sub
@@ -587,7 +587,7 @@ Public Class CmtViewYCampStudents
         Dim objMethod As System.Reflection.MethodInfo
         ' The static method is looked up on the concrete item type resolved through App, not on
         ' the interface type.
-        objType = Global.App.GetAPITypeForInterface(GetType(CmtViewYCampStudent))
+        objType = [Global].App.GetAPITypeForInterface(GetType(CmtViewYCampStudent))
         'Use reflection to call the method
         objMethod = objType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)
         ' When the concrete type has no public static PropertyDescriptors method, including

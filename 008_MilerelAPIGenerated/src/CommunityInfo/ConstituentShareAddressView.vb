@@ -159,7 +159,7 @@ Public Class ConstituentShareAddressView
         propAttributes(0) = New System.ComponentModel.BindableAttribute(True)
         ' Sort puts the names in props first, in that order, so bound grids show the fields in
         ' this fixed sequence; a renamed property must be renamed in props too.
-        Return TypeCache.GetProperties(GetAPITypeForInterface(GetType(ConstituentShareAddressView)), propAttributes).Sort(props)
+        Return [Global].App.TypeCache.GetProperties(GetAPITypeForInterface(GetType(ConstituentShareAddressView)), propAttributes).Sort(props)
     End Function
 
 End Class

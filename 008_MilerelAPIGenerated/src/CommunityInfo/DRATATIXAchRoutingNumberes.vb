@@ -50,9 +50,9 @@ Namespace CommunityInfo
 			' _List and _Item must be set before their implementation types are resolved from
 			' them.
 			Me._List = GetType(DRATATIXAchRoutingNumberes)
-			Me._ListType = Global.App.GetAPITypeForInterface(Me._List)
+			Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
 			Me._Item = GetType(DRATATIXAchRoutingNumbers)
-			Me._ItemType = Global.App.GetAPITypeForInterface(Me._Item)
+			Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
 
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
@@ -248,7 +248,7 @@ Namespace CommunityInfo
 				' The default is taken once, when the schema is built, and keeps only the date
 				' part: a server time of 14:35 gives midnight of that day, not the time of the
 				' insert.
-				.DefaultValue = Global.App.ServerDateTime.Date
+				.DefaultValue = [Global].App.ServerDateTime.Date
 			End With
 			Schema.Add(addedoninfo)
 
@@ -311,7 +311,7 @@ Namespace CommunityInfo
 		End Sub
 
 		Shared Function PropertyDescriptors() As ComponentModel.PropertyDescriptorCollection
-			Dim ImplType As Type = Global.App.GetAPITypeForInterface(GetType(DRATATIXAchRoutingNumbers))
+			Dim ImplType As Type = [Global].App.GetAPITypeForInterface(GetType(DRATATIXAchRoutingNumbers))
 
 			Dim info As Reflection.MethodInfo = ImplType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Public Or _
 			 Reflection.BindingFlags.Static Or Reflection.BindingFlags.FlattenHierarchy)

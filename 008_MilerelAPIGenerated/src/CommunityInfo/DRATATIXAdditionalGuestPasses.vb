@@ -53,9 +53,9 @@ Public Class DRATATIXAdditionalGuestPasses
         ' Both the interface types and the types resolved from them are recorded for the list and
         ' for its items.
         Me._List = GetType(DRATATIXAdditionalGuestPasses)
-        Me._ListType = Global.App.GetAPITypeForInterface(Me._List)
+        Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
         Me._Item = GetType(DRATATIXAdditionalGuestPass)
-        Me._ItemType = Global.App.GetAPITypeForInterface(Me._Item)
+        Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
 
         _logger.Debug("Exiting InitializeClass()")
     End Sub
@@ -135,7 +135,7 @@ Public Class DRATATIXAdditionalGuestPasses
 #End Region
 
 #Region " Fill Helper Methods "
-    Public Overridable Sub Fill(ByVal MasterCustomerId As String, ByVal SubCustomerId As Integer, ByVal DRATATIXSequenceId As Long)
+    Public Overridable Overloads Sub Fill(ByVal MasterCustomerId As String, ByVal SubCustomerId As Integer, ByVal DRATATIXSequenceId As Long)
         _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal MasterCustomerId As String,ByVal SubCustomerId As Integer,ByVal DRATATIXSequenceId As Long)")
 
         ' Clears earlier criteria so a previous Fill or search does not narrow this one.
@@ -154,7 +154,7 @@ Public Class DRATATIXAdditionalGuestPasses
 #End Region
 
 #Region " Add "
-    Public Overridable Function Add(ByVal Item As DRATATIXAdditionalGuestPass) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As DRATATIXAdditionalGuestPass) As Integer
         _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CommunityInfo.DRATATIXAdditionalGuestPass)")
 
         MyBase.Add(Item)
@@ -305,7 +305,7 @@ Public Class DRATATIXAdditionalGuestPasses
             .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
             ' Only the date part is kept, and it is taken when the schema is built, not when a
             ' record is added.
-            .DefaultValue = Global.App.ServerDateTime.Date
+            .DefaultValue = [Global].App.ServerDateTime.Date
         End With
         schema.Add(pi_DRATATIXAdditionalGuestPasses_AddedOn)
         Dim pi_DRATATIXAdditionalGuestPasses_ChangedBy As New StringValuePropertyInfo
@@ -479,7 +479,7 @@ Public Class DRATATIXAdditionalGuestPasses
 #Region " Object child Properties "
 
     Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-        Dim itemType As Type = Global.App.GetAPITypeForInterface(GetType(DRATATIXAdditionalGuestPass))
+        Dim itemType As Type = [Global].App.GetAPITypeForInterface(GetType(DRATATIXAdditionalGuestPass))
         ' FlattenHierarchy lets a public static PropertyDescriptors that is inherited by the item
         ' type be found as well.
         Dim MI As MethodInfo = itemType.GetMethod("PropertyDescriptors", _

@@ -351,7 +351,7 @@ Namespace CommunityInfo
             attrs(0) = New BindableAttribute(True)
             ' The Bindable(True) attribute in attrs is passed as the filter for the lookup. It
             ' matches the attribute on every property listed above.
-            Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXApplicationParameter)), attrs).Sort(props)
+            Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXApplicationParameter)), attrs).Sort(props)
         End Function
     End Class
 End Namespace

@@ -115,7 +115,7 @@ Namespace CommunityInfo
 			Fill
 		End Sub
 		
-		Public Overridable Overloads Function Add(ByVal Item As CommunityInfo.DRATATIXApplicationParameter) As Integer
+		Public Overridable Shadows Function Add(ByVal Item As CommunityInfo.DRATATIXApplicationParameter) As Integer
 			_logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CommunityInfo.DRATATIXApplicationParameter)")
 			' The item is added through the List(Of BusinessObject) view of this collection.
 			CType(Me, List(Of BusinessObject)).Add(CType(Item, BusinessObject))

@@ -124,7 +124,7 @@ Namespace CommunityInfo
         ''' All five key values are required and all are ANDed into one filter. A successful Fill
         ''' therefore yields at most one record, or none when any value does not match.
         ''' </summary>
-        Public Overridable Sub Fill(ByVal CmtOrderNumber As String, ByVal CmtOrderLineNumber As Decimal, ByVal CmtAttendanceId As Long, ByVal CmtDate As Date, ByVal CmtSessionType As String)
+        Public Overridable Overloads Sub Fill(ByVal CmtOrderNumber As String, ByVal CmtOrderLineNumber As Decimal, ByVal CmtAttendanceId As Long, ByVal CmtDate As Date, ByVal CmtSessionType As String)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal CmtOrderNumber As String,ByVal CmtOrderLineNumber As Decimal,ByVal CmtAttendanceId As Long,ByVal CmtDate As Date,ByVal CmtSessionType As String)")
             ' The filter is cleared first so that criteria from an earlier Fill or Expand do not
             ' narrow this lookup.
@@ -139,7 +139,7 @@ Namespace CommunityInfo
             Fill()
         End Sub
 
-        Public Overridable Function Add(ByVal Item As CommunityInfo.DRATATIXCccOrderAttendance) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As CommunityInfo.DRATATIXCccOrderAttendance) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As CommunityInfo.DRATATIXCccOrderAttendance)")
             MyBase.Add(DirectCast(Item, CommunityInfo.DRATATIXCccOrderAttendance))
             ' Returns Count - 1, which is the new item's index only if the base Add appends at the

@@ -678,7 +678,7 @@ Namespace CommunityInfo
             attrs(0) = New BindableAttribute(True)
             ' The Bindable(True) attribute in attrs is the filter for the lookup. It matches the
             ' attribute on each listed property.
-            Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXCccOrderAttendance)), attrs).Sort(props)
+            Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXCccOrderAttendance)), attrs).Sort(props)
         End Function
     End Class
 End Namespace

@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Runtime.Serialization
 Imports Milerel.API.Core
 Imports Milerel.Logging
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 
 Namespace CommunityInfo

@@ -185,7 +185,7 @@ Namespace CommunityInfo
     ''' <param name="DRATATIXContactDate">Primary key, dratatix contact date</param>
     ''' <param name="DRATATIXContactTypeCode">Primary key, dratatix contact type code</param>
     ''' <remarks>This method provides filter options for master customer id, sub customer id, dratatix contact date, dratatix contact type code.</remarks>
-    Public Overridable Sub Fill(MasterCustomerId As String, SubCustomerId As Integer, DRATATIXContactDate As Date, DRATATIXContactTypeCode As String)
+    Public Overridable Overloads Sub Fill(MasterCustomerId As String, SubCustomerId As Integer, DRATATIXContactDate As Date, DRATATIXContactTypeCode As String)
       _logger.Debug(BusinessContext, "Executing Fill(ByVal MasterCustomerId As String,ByVal SubCustomerId As Integer,ByVal DRATATIXContactDate As Date,ByVal DRATATIXContactTypeCode As String)")
       ' Reset clears any earlier conditions so they do not combine with the four key values below.
       Filter.Reset()
@@ -210,7 +210,7 @@ Namespace CommunityInfo
     ''' </summary>
     ''' <param name="Item"><see cref="DRATATIXCustomerContact" /></param>
     ''' <returns>Index of added entity on success. Otherwise, -1</returns>
-    Public Overridable Function Add(Item As DRATATIXCustomerContact) As Integer
+    Public Overridable Shadows Function Add(Item As DRATATIXCustomerContact) As Integer
       _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As CommunityInfo.DRATATIXCustomerContact)")
       MyBase.Add(Item)
       ' The index is taken as Count - 1, which is correct only if the base Add appends to the end.

@@ -686,7 +686,7 @@ Namespace CommunityInfo
             attributes(0) = New BindableAttribute(True)
             ' The descriptors come from the type that GetAPITypeForInterface returns for this
             ' class, not from GetType(DRATATIXCustomerDemographic) directly.
-            Dim propertyDescriptorCollection As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXCustomerDemographic)), attributes)
+            Dim propertyDescriptorCollection As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXCustomerDemographic)), attributes)
             ' Sort returns a new collection. The names in temp come first, in array order, and any
             ' descriptor not named follows in the collection's default order. DRATATIXDefaultBranch,
             ' DRATATIXIssuingBranch, DRATATIXOrgId and DRATATIXOrgUnitId are Bindable but not in temp, so they

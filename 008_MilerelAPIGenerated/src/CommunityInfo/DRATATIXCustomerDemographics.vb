@@ -1552,7 +1552,7 @@ Public Class DRATATIXCustomerDemographics
     Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
 
         ' Try to find a custom implementation to the class.
-        Dim classType As Type = Global.App.GetAPITypeForInterface(GetType(DRATATIXCustomerDemographic))
+        Dim classType As Type = [Global].App.GetAPITypeForInterface(GetType(DRATATIXCustomerDemographic))
         Dim mi As System.Reflection.MethodInfo = classType.GetMethod( _
                                                  "PropertyDescriptors", _
                                                  System.Reflection.BindingFlags.Static Or _

@@ -46,9 +46,9 @@ Namespace CommunityInfo
       ' _List and _Item must be assigned before their concrete API types are resolved from them on
       ' the following lines.
       _List = GetType(DRATATIXCustomerDetailViewList)
-      _ListType = Global.App.GetAPITypeForInterface(_List)
+      _ListType = [Global].App.GetAPITypeForInterface(_List)
       _Item = GetType(DRATATIXCustomerDetailView)
-      _ItemType = Global.App.GetAPITypeForInterface(_Item)
+      _ItemType = [Global].App.GetAPITypeForInterface(_Item)
       _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -623,7 +623,7 @@ Namespace CommunityInfo
       Dim collection As ComponentModel.PropertyDescriptorCollection = Nothing
       ' The item interface is resolved to its concrete API type first, so any descriptors found
       ' belong to that implementation.
-      Dim tp As Type = Global.App.GetAPITypeForInterface(GetType(DRATATIXCustomerDetailView))
+      Dim tp As Type = [Global].App.GetAPITypeForInterface(GetType(DRATATIXCustomerDetailView))
       ' FlattenHierarchy lets a public static PropertyDescriptors inherited from a base class be
       ' found as well. If more than one public static overload has that name, GetMethod throws
       ' AmbiguousMatchException.

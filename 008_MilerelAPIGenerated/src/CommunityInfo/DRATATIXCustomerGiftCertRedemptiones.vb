@@ -103,7 +103,7 @@ Public Class DRATATIXCustomerGiftCertRedemptiones
 	''' <summary>
 	''' Loads the entries that match all four key values.
 	''' </summary>
-	Public Overridable Shadows Sub Fill(ByVal DRATATIXGiftCertId As Long, ByVal DRATATIXMasterCustomerId As String, ByVal DRATATIXSubCustomerId As Integer, ByVal DRATATIXGiftRedemptionId As Integer)
+	Public Overridable Overloads Sub Fill(ByVal DRATATIXGiftCertId As Long, ByVal DRATATIXMasterCustomerId As String, ByVal DRATATIXSubCustomerId As Integer, ByVal DRATATIXGiftRedemptionId As Integer)
 		_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal DRATATIXGiftCertId As Long,ByVal DRATATIXMasterCustomerId As String,ByVal DRATATIXSubCustomerId As Integer,ByVal DRATATIXGiftRedemptionId As Integer)")
 		' Clear the filter first so that conditions from an earlier load are not combined with
 		' these four keys.
@@ -117,7 +117,7 @@ Public Class DRATATIXCustomerGiftCertRedemptiones
 		Fill()
 	End Sub
 	
-	Public Overridable Function Add(ByVal Item As DRATATIXCustomerGiftCertRedemptions) As Integer
+	Public Overridable Shadows Function Add(ByVal Item As DRATATIXCustomerGiftCertRedemptions) As Integer
 		_logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CommunityInfo.DRATATIXCustomerGiftCertRedemptions)")
 		MyBase.Add(Item)
 		' Returns the last index after the add. For example, if the list holds 4 items after the

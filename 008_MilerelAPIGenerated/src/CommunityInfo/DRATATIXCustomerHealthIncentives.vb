@@ -112,7 +112,7 @@ Namespace CommunityInfo
             Return MyBase.Expand(newFilter, append)
         End Function
 
-        Public Overridable Sub Fill(ByVal MasterCustomerId As String, ByVal SubCustomerId As Integer)
+        Public Overridable Overloads Sub Fill(ByVal MasterCustomerId As String, ByVal SubCustomerId As Integer)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal MasterCustomerId As String,ByVal SubCustomerId As Integer)")
             ' The filter is reset first so criteria from an earlier load do not combine with the
             ' new customer keys.

@@ -906,7 +906,7 @@ Public Class DRATATIXCustomerHealthInfo
         attributes(0) = New System.ComponentModel.BindableAttribute(True)
         ' Descriptors are requested for the type GetAPITypeForInterface returns for this class,
         ' and the names above are applied to that type's properties.
-        properties = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXCustomerHealthInfo)), attributes)
+        properties = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXCustomerHealthInfo)), attributes)
 
         ' Assigning to the function name sets the return value. Sort returns a new collection
         ' ordered by the names, as described above the method.

@@ -1,5 +1,4 @@
 Imports Milerel.API.Core
-Imports Milerel.Contract
 Imports System.Data
 Imports TIMSS
 Imports TIMSS.Shared

@@ -411,7 +411,7 @@ Namespace CommunityInfo
 		''' even if it is named in the list below.
 		''' </summary>
 		Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-			Dim pdc As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXCustomerSaleCamphistInfo)), New Attribute() {New BindableAttribute(True)})
+			Dim pdc As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXCustomerSaleCamphistInfo)), New Attribute() {New BindableAttribute(True)})
 			' Sort returns a new collection in the order of this list, and properties not named
 			' here come after the listed ones. Add or rename entries here together with the
 			' property. The array ends with Nothing.

@@ -924,11 +924,11 @@ Namespace CommunityInfo
 			' The method is looked up on the runtime type resolved for the item interface, not on
 			' the interface itself. FlattenHierarchy also finds a public shared
 			' PropertyDescriptors declared on a base class of that type.
-			Dim method As System.Reflection.MethodInfo = Global.App.GetAPITypeForInterface(GetType(DRATATIXCustomerSaleCamphistInfo)).GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)
+			Dim method As System.Reflection.MethodInfo = [Global].App.GetAPITypeForInterface(GetType(DRATATIXCustomerSaleCamphistInfo)).GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)
 			If method Is Nothing Then
 				' When no such method exists, the fallback is the ordinary TypeDescriptor property
 				' list of the same resolved type.
-				Return System.ComponentModel.TypeDescriptor.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXCustomerSaleCamphistInfo)))
+				Return System.ComponentModel.TypeDescriptor.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXCustomerSaleCamphistInfo)))
 			Else
 				' Invoke gets Nothing as the target because the method is shared, and Nothing as
 				' the arguments because it takes none.

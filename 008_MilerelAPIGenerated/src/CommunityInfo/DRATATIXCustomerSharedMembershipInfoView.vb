@@ -190,7 +190,7 @@ Namespace CommunityInfo
 		''' types, this one has no audit or ConcurrencyId fields to list.
 		''' </summary>
 		Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-			Dim pdc As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXCustomerSharedMembershipInfoView)), New Attribute() {New BindableAttribute(True)})
+			Dim pdc As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXCustomerSharedMembershipInfoView)), New Attribute() {New BindableAttribute(True)})
 			Return pdc.Sort(New String(){"OrderNumber","OrderLineNumber","MasterCustomerId","SubCustomerId","AssociateStatusDate","DRATATIXCycleEndDate","LastFirstName","RecordType","AssociateClassDescription","AssociateStatusDescription",Nothing})
 		End Function
 #End Region

@@ -198,7 +198,7 @@ Namespace CommunityInfo
 		''' follow the listed ones.
 		''' </summary>
 		Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-			Dim pdc As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXCustomerSkill)), New Attribute() {New BindableAttribute(True)})
+			Dim pdc As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXCustomerSkill)), New Attribute() {New BindableAttribute(True)})
 			Return pdc.Sort(New String(){"DRATATIXCustomerSkillId","MasterCustomerId","SubCustomerId","DRATATIXSkillCode","DRATATIXSkillLevelCode","DRATATIXRecordedDate","DRATATIXProductId","AddedOn","AddedBy","ChangedBy","ChangedOn","ConcurrencyId",Nothing})
 		End Function
 #End Region

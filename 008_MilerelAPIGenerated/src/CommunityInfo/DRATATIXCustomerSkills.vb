@@ -4,7 +4,7 @@ Imports System.Runtime.Serialization
 
 Imports Milerel.API.Core
 Imports Milerel.Common.Core
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 Namespace CommunityInfo
     ''' <summary>

@@ -233,7 +233,7 @@ Namespace CommunityInfo
 
             ' Descriptors come from the type that GetAPITypeForInterface maps this class to, not
             ' from GetType directly.
-            Dim availableProperties As System.ComponentModel.PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXFacilityVisit)), New System.Attribute() {New System.ComponentModel.BindableAttribute(True)})
+            Dim availableProperties As System.ComponentModel.PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXFacilityVisit)), New System.Attribute() {New System.ComponentModel.BindableAttribute(True)})
 
 
             'perform the sort, specifying which properties to sort, and in what order.

@@ -46,9 +46,9 @@ Namespace CommunityInfo
             _List = GetType(DRATATIXFacilityVisits)
             ' The list and item types are mapped through Global.App, so the runtime types can
             ' differ from the declared DRATATIXFacilityVisits and DRATATIXFacilityVisit.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(DRATATIXFacilityVisit)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -278,7 +278,7 @@ Namespace CommunityInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The default is the server date when the schema is built, with the time dropped.
                 ' A server time of 14:30 gives midnight of the same day.
-                .DefaultValue = Global.App.ServerDateTime.Date
+                .DefaultValue = [Global].App.ServerDateTime.Date
             End With
             newSchema.Add(propAddedOn)
             Dim propChangedBy As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -425,7 +425,7 @@ Namespace CommunityInfo
         End Sub
 
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-            Dim propertyDescriptorType As Type = Global.App.GetAPITypeForInterface(GetType(DRATATIXFacilityVisit))
+            Dim propertyDescriptorType As Type = [Global].App.GetAPITypeForInterface(GetType(DRATATIXFacilityVisit))
             ' FlattenHierarchy also finds a public static PropertyDescriptors declared on a base
             ' class of the mapped item type.
             Dim descriptorMethod As System.Reflection.MethodInfo = propertyDescriptorType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.FlattenHierarchy)

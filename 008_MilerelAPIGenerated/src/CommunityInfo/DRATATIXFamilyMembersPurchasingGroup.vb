@@ -212,7 +212,7 @@ Namespace CommunityInfo
               "RelatedMasterCustomerId", "RelatedSubCustomerId", "RelatedName", "ReciprocalCode", "Age", "PurchasingGroup", "ActiveFlag", "Active", "EffectiveBeginDate", Nothing}
 
             ' Looks up the mapped API type and asks for the Bindable(True) properties.
-            Dim availableProperties As System.ComponentModel.PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXFamilyMembersPurchasingGroup)), New System.Attribute() {New System.ComponentModel.BindableAttribute(True)})
+            Dim availableProperties As System.ComponentModel.PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXFamilyMembersPurchasingGroup)), New System.Attribute() {New System.ComponentModel.BindableAttribute(True)})
 
             'perform the sort, specifying which properties to sort, and in what order.
             Return availableProperties.Sort(propertyList)

@@ -5,7 +5,7 @@ Imports System.Runtime.Serialization
 Imports System.Linq
 
 
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 Imports Milerel.Logging
 Imports Milerel.Common.Core
 Imports Milerel.API.Core
@@ -120,7 +120,7 @@ Namespace CommunityInfo
 		End Function
 
 
-		Public Overridable Sub Fill(ByVal EffectiveBeginDate As Date, ByVal MasterCustomerId As String, ByVal PurchasingGroup As String, ByVal RelatedMasterCustomerId As String, ByVal RelatedSubCustomerId As Integer, ByVal SubCustomerId As Integer)
+		Public Overridable Overloads Sub Fill(ByVal EffectiveBeginDate As Date, ByVal MasterCustomerId As String, ByVal PurchasingGroup As String, ByVal RelatedMasterCustomerId As String, ByVal RelatedSubCustomerId As Integer, ByVal SubCustomerId As Integer)
 			_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal EffectiveBeginDate As Date,ByVal MasterCustomerId As String,ByVal PurchasingGroup As String,ByVal RelatedMasterCustomerId As String,ByVal RelatedSubCustomerId As Integer,ByVal SubCustomerId As Integer)")
 
 			' Reset first so criteria from an earlier Fill do not narrow this one.

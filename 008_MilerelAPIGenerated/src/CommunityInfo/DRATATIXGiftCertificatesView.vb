@@ -224,7 +224,7 @@ Namespace CommunityInfo
               "DRATATIXSaleOrderNumber", "DRATATIXSaleOrderLineNumber", "DRATATIXGiftCertIssueDate", "DRATATIXGiftCertExpiryDate", "DRATATIXGiftCertAmount", "DRATATIXPrintedFlag", "DRATATIXActiveFlag", "DRATATIXRedeemMasterCustomerId", "DRATATIXRedeemSubCustomerId", "DRATATIXGiftRemainingValue", Nothing}
 
             ' Sort returns a new collection and leaves availableProperties in its original order.
-            Dim availableProperties As System.ComponentModel.PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXGiftCertificatesView)), New System.Attribute() {New System.ComponentModel.BindableAttribute(True)})
+            Dim availableProperties As System.ComponentModel.PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXGiftCertificatesView)), New System.Attribute() {New System.ComponentModel.BindableAttribute(True)})
 
             'perform the sort, specifying which properties to sort, and in what order.
             Return availableProperties.Sort(propertyList)

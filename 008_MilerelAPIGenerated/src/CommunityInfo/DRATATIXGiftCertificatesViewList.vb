@@ -122,7 +122,7 @@ Public Class DRATATIXGiftCertificatesViewList
         Me.Filter.Add("DRATATIXSubCustomerId", CStr(DRATATIXSubCustomerId))
         Me.Fill()
     End Sub
-    Public Overridable Function Add(ByVal Item As DRATATIXGiftCertificatesView) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As DRATATIXGiftCertificatesView) As Integer
         _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CommunityInfo.DRATATIXGiftCertificatesView)")
         MyBase.Add(Item)
         ' Returns the last position after the add. If Count is 4 after adding, the result is 3.

@@ -180,7 +180,7 @@ Namespace CommunityInfo
             Dim propertyList() As String = {"MasterCustomerId", "SubCustomerId", "DRATATIXSequenceId", _
               "DRATATIXGuestName", "DRATATIXDateUsed", "DRATATIXGuestPassedUsed", "AddedBy", "AddedOn", "ChangedBy", "ChangedOn", "ConcurrencyId", Nothing}
 
-            Dim availableProperties As System.ComponentModel.PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXGuestInfo)), New System.Attribute() {New System.ComponentModel.BindableAttribute(True)})
+            Dim availableProperties As System.ComponentModel.PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXGuestInfo)), New System.Attribute() {New System.ComponentModel.BindableAttribute(True)})
 
             'perform the sort, specifying which properties to sort, and in what order.
             Return availableProperties.Sort(propertyList)

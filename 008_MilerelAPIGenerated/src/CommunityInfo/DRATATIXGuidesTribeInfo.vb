@@ -152,7 +152,7 @@ Namespace CommunityInfo
 
             ' Descriptors come from the type GetAPITypeForInterface maps this class to, filtered
             ' by Bindable(True).
-            Dim availableProperties As System.ComponentModel.PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXGuidesTribeInfo)), New System.Attribute() {New System.ComponentModel.BindableAttribute(True)})
+            Dim availableProperties As System.ComponentModel.PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXGuidesTribeInfo)), New System.Attribute() {New System.ComponentModel.BindableAttribute(True)})
 
             'perform the sort, specifying which properties to sort, and in what order.
             Return availableProperties.Sort(propertyList)

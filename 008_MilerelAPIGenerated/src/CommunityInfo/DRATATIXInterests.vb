@@ -121,7 +121,7 @@ Public Class DRATATIXInterests
 
 #Region "Fill methods - Always Include"
 
-    Public Overridable Sub Fill(DRATATIXMasterCustomerId As String, DRATATIXSubCustomerId As Integer, DRATATIXInterestId As Long)
+    Public Overridable Overloads Sub Fill(DRATATIXMasterCustomerId As String, DRATATIXSubCustomerId As Integer, DRATATIXInterestId As Long)
         _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal DRATATIXMasterCustomerId As String,ByVal DRATATIXSubCustomerId As Integer,ByVal DRATATIXInterestId As Long)")
         ' Reset clears any earlier conditions first, so a previous filter cannot narrow this key
         ' lookup.

@@ -2,7 +2,7 @@ Imports System.ComponentModel
 Imports System.Runtime.Serialization
 Imports Milerel.API.Core
 Imports Milerel.Logging
-Imports CALNENIX.Shared.Extensions
+Imports TIMSS.Shared.Extensions
 
 Namespace CommunityInfo
 

@@ -2099,7 +2099,7 @@ Namespace CommunityInfo
             ' The descriptors come from the type that GetAPITypeForInterface returns for
             ' DRATATIXPreferences, not from GetType(DRATATIXPreferences) directly. The single attribute in
             ' atts is passed alongside that type.
-            pdc = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DRATATIXPreferences)), atts)
+            pdc = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DRATATIXPreferences)), atts)
             ' PropertyDescriptorCollection.Sort(String()) puts the named properties first, in
             ' array order, then the rest in default order. It returns a new collection and leaves
             ' pdc as it was. A property left out of pdcNames still comes back, after the listed

@@ -86,7 +86,7 @@ Namespace CommunityInfo
 			Return MyBase.Expand(newFilter, append)
 		End Function
 
-		Overridable Sub Fill(ByVal ProductClassQuestionId As Long)
+		Overridable Overloads Sub Fill(ByVal ProductClassQuestionId As Long)
 			_logger.Debug(BusinessContext,"Executing Fill(ByVal ProductClassQuestionId As Long)")
 			' The filter is reset first so earlier criteria are not combined with the identifier;
 			' the id is sent as text, e.g. 42 becomes "42".

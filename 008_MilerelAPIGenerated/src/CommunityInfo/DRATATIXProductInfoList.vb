@@ -154,7 +154,7 @@ Namespace CommunityInfo
 #End Region
 
 #Region " Add "
-        Public Overridable Overloads Function Add(ByVal Item As DRATATIXProductInfo) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As DRATATIXProductInfo) As Integer
             Me._logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CommunityInfo.DRATATIXProductInfo)")
             ' The cast to BusinessObject makes this call bind to the base overload. Without it,
             ' overload resolution would pick this same DRATATIXProductInfo overload and the method

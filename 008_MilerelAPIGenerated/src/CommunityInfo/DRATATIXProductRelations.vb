@@ -61,9 +61,9 @@ Namespace CommunityInfo
             ' The declared list and item types are stored next to the types GetAPITypeForInterface
             ' returns for them. PropertyDescriptors uses the same lookup for the item type.
             _List = GetType(DRATATIXProductRelations)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(DRATATIXProductRelation)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -409,7 +409,7 @@ Namespace CommunityInfo
         ''' Returns a collection of PropertyDescriptors for the current class
         ''' </summary>
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-            Dim oType As Type = Global.App.GetAPITypeForInterface(GetType(DRATATIXProductRelation))
+            Dim oType As Type = [Global].App.GetAPITypeForInterface(GetType(DRATATIXProductRelation))
             ' FlattenHierarchy lets a public static PropertyDescriptors inherited from a base type
             ' be found. If several public static overloads of that name exist, GetMethod throws
             ' AmbiguousMatchException.

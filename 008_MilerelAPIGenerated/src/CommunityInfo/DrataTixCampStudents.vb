@@ -163,7 +163,7 @@ Namespace CommunityInfo
 		''' call Fill directly.  This approach expects the business object to be identified by a single
 		''' primary search.
 		''' </summary>
-		Public Overridable Sub Fill(ByVal ProductId As Int64, ByVal CmtSeqNumber As Int64)
+		Public Overridable Overloads Sub Fill(ByVal ProductId As Int64, ByVal CmtSeqNumber As Int64)
 			_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal ProductId As Long,ByVal CmtSeqNumber As Long)")
 			
 			' Reset must come first. Otherwise earlier filter entries would combine with the two

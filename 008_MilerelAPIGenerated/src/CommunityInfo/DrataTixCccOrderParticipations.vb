@@ -1,6 +1,6 @@
 Imports Milerel.API.Core
 Imports Milerel.Logging
-Imports Enumerations = CALNENIX.Enumerations
+Imports Enumerations = TIMSS.Enumerations
 
 Namespace CommunityInfo
 	<Serializable()> _
@@ -42,9 +42,9 @@ Namespace CommunityInfo
 			Me.MilerelNamespace = Enumerations.NamespaceEnum.CommunityInfo
 			' The collection and item types are set here and mapped to their API types.
 			_List = GetType(DRATATIXCccOrderParticipations)
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(DRATATIXCccOrderParticipation)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
 
@@ -110,7 +110,7 @@ Namespace CommunityInfo
 
 		#End Region
 
-		Public Overridable Sub Fill(ByVal OrderNumber As String, ByVal OrderLineNumber As Decimal, ByVal CmtParticipantId As Long)
+		Public Overridable Overloads Sub Fill(ByVal OrderNumber As String, ByVal OrderLineNumber As Decimal, ByVal CmtParticipantId As Long)
 			_logger.Debug(BusinessContext, "Executing Fill(ByVal OrderNumber As String,ByVal OrderLineNumber As Decimal,ByVal CmtParticipantId As Long)")
 			' Clears earlier criteria so they are not combined with this order, line and
 			' participant.
@@ -127,7 +127,7 @@ Namespace CommunityInfo
 		''' Returns Count - 1, the position of the last entry; with 3 entries before the call it
 		''' returns 3.
 		''' </summary>
-		Public Overridable Function Add(ByVal Item As DRATATIXCccOrderParticipation) As Integer
+		Public Overridable Shadows Function Add(ByVal Item As DRATATIXCccOrderParticipation) As Integer
 			_logger.Debug(BusinessContext, "Execuint Add(ByVal Item As CommunityInfo.DRATATIXCccOrderParticipation)")
 			MyBase.Add(Item)
 			Return Me.Count - 1
@@ -286,7 +286,7 @@ Namespace CommunityInfo
 				.AccessModifier = Enumerations.AccessModifiers.Published
 				' The default is fixed when the schema is built, not when each row is added, and
 				' the time of day is dropped: 14:30 on the server becomes midnight of that date.
-				.DefaultValue = (Global.App.ServerDateTime).Date
+				.DefaultValue = ([Global].App.ServerDateTime).Date
 			End With
 			objSchema.Add(_AddedOnPropertyInfo)
 
@@ -452,7 +452,7 @@ Namespace CommunityInfo
 		End Sub
 
 		Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-			Dim t As Type = Global.App.GetAPITypeForInterface(GetType(DRATATIXCccOrderParticipation))
+			Dim t As Type = [Global].App.GetAPITypeForInterface(GetType(DRATATIXCccOrderParticipation))
 			' FlattenHierarchy lets a static PropertyDescriptors declared on a base type be found
 			' as well.
 			Dim method = t.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.FlattenHierarchy Or Reflection.BindingFlags.Public)

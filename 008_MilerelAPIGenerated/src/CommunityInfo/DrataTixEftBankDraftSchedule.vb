@@ -176,7 +176,7 @@ Namespace CommunityInfo
 		''' after the audit fields, as it is declared.
 		''' </summary>
 		Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-			Dim pdc As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DrataTixEftBankDraftSchedule)), New Attribute() {New BindableAttribute(True)})
+			Dim pdc As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DrataTixEftBankDraftSchedule)), New Attribute() {New BindableAttribute(True)})
 			Return pdc.Sort(New String(){"OrganizationId","OrganizationUnitId","CmtDraftDate","CmtCutOffDate","AddedBy","AddedOn","ChangedBy","ChangedOn","ConcurrencyId","CmtUseWithPmtCalcFlag",Nothing})
 		End Function
 #End Region

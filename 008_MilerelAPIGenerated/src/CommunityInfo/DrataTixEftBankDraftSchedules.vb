@@ -94,7 +94,7 @@ Public Class DrataTixEftBankDraftSchedules
         ' FirstOrDefault returns Nothing when no item matches. DirectCast throws if any element is
         ' not a DrataTixEftBankDraftSchedule.
         Return objArray.Select(Of DrataTixEftBankDraftSchedule)(Function(obj) DirectCast(obj, DrataTixEftBankDraftSchedule)). _
-                        Where(Of DrataTixEftBankDraftSchedule)(Function(obj) Match(obj)). _
+                        Where(Function(obj) Match(obj)). _
                         FirstOrDefault()
 
     End Function
@@ -108,7 +108,7 @@ Public Class DrataTixEftBankDraftSchedules
 
         ' An empty list, never Nothing, comes back when nothing matches.
         Return objArray.Select(Of DrataTixEftBankDraftSchedule)(Function(obj) DirectCast(obj, DrataTixEftBankDraftSchedule)). _
-                        Where(Of DrataTixEftBankDraftSchedule)(Function(obj) Match(obj)). _
+                        Where(Function(obj) Match(obj)). _
                         ToList()
 
     End Function

@@ -1043,7 +1043,7 @@ Public Class CreditCardReqAnswer
     attrs(0) = New System.ComponentModel.BindableAttribute(True)
     ' Descriptors are read from the type that App maps this class to, not from
     ' GetType(CreditCardReqAnswer) directly. TypeCache supplies the lookup.
-    descriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CreditCardReqAnswer)), attrs)
+    descriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CreditCardReqAnswer)), attrs)
     ' PropertyDescriptorCollection.Sort with a name array puts the listed names first, in array
     ' order. Any remaining descriptors follow in default order. It returns a new collection, and
     ' that new collection is what the caller gets.

@@ -79,9 +79,9 @@ Namespace CreditCardInfo
 			_List = GetType(CreditCardReqAnswers)
 			' The API types are resolved through the same Global.App lookup that
 			' PropertyDescriptors uses for the item type.
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(CreditCardReqAnswer)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
 
@@ -191,7 +191,7 @@ Namespace CreditCardInfo
 		''' <param name="Item">CreditCardReqAnswer object to add to the Collection.</param>
 		''' <returns>The index of newly added item.</returns>
 		''' <remarks></remarks>
-		Public Overridable Function Add(ByVal Item As CreditCardReqAnswer) As Integer
+		Public Overridable Shadows Function Add(ByVal Item As CreditCardReqAnswer) As Integer
 			_logger.Debug(BusinessContext, "Execuint Add(ByVal Item As CreditCardInfo.CreditCardReqAnswer)")
 			MyBase.Add(Item)
 			' The index is Count minus one after the add, so adding to a collection of three items
@@ -1608,7 +1608,7 @@ Namespace CreditCardInfo
 			' The item's concrete API type is looked up so that any descriptors it defines are
 			' used. FlattenHierarchy also finds a public shared PropertyDescriptors inherited from
 			' a base class.
-			Dim objType As Type = Global.App.GetAPITypeForInterface(GetType(CreditCardReqAnswer))
+			Dim objType As Type = [Global].App.GetAPITypeForInterface(GetType(CreditCardReqAnswer))
 			' GetMethod by name alone throws AmbiguousMatchException when the type has more than
 			' one public shared method with this name.
 			Dim objMethod As System.Reflection.MethodInfo = objType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.FlattenHierarchy)

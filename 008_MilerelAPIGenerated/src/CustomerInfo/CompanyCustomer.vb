@@ -135,7 +135,7 @@ Namespace CustomerInfo
             Attributes(0) = New BindableAttribute(True)
             ' The descriptors come from the type that GetAPITypeForInterface returns for
             ' CompanyCustomer, not from GetType(CompanyCustomer) itself.
-            Dim propertyCollection As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CompanyCustomer)), Attributes)
+            Dim propertyCollection As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CompanyCustomer)), Attributes)
             ' Sort puts the listed names first, in array order, and then any remaining descriptors
             ' in the collection's default order, usually alphabetical. Names with no matching
             ' descriptor are ignored. For example, a bindable property "Alpha" that is missing

@@ -146,7 +146,7 @@ Namespace CustomerInfo
 	'''to the same master record.</param>
 	'''<param name="SubCustomerId">Identifier of a sub record. The sub record contains those fields which will are replicated for CompanyCustomers according to the system setup.  The sub record contains the entity fields.</param>
 	'''  <export>CompanyCustomer</export>  
-    Public Overridable Shadows Sub Fill(ByVal MasterCustomerId As String, ByVal SubCustomerId As Integer)
+    Public Overridable Overloads Sub Fill(ByVal MasterCustomerId As String, ByVal SubCustomerId As Integer)
 		 
 		 _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal MasterCustomerId As String,ByVal SubCustomerId As Integer)")
 		 ' The filter is reset first so that conditions from an earlier Fill or Expand are not

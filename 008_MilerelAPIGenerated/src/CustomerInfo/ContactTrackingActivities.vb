@@ -1,5 +1,4 @@
 Option Explicit On
-Option Strict On
 Option Infer Off
 
 Imports System

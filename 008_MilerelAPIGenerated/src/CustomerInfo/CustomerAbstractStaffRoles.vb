@@ -3,8 +3,8 @@ Imports System.ComponentModel
 Imports Milerel.API.Core
 Imports Milerel.DataAccess
 Imports Milerel.DataAccess.Utility
-Imports CALNENIX.Data.Utility
-Imports CALNENIX.Enumerations
+Imports TIMSS.Data.Utility
+Imports TIMSS.Enumerations
 Imports Milerel.Logging
 Imports Milerel.Common.Core
 Imports Milerel.API.Business

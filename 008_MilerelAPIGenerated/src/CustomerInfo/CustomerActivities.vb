@@ -7,7 +7,7 @@ Imports System.Collections.Generic
 Imports Milerel.API.Core
 Imports Milerel.Common.Core
 Imports Milerel.Logging
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 Namespace CustomerInfo
     ''' <summary>
@@ -56,9 +56,9 @@ Namespace CustomerInfo
             ' App resolves for them. InitializeSchema falls back to _List.FullName, so _List must
             ' be set before a schema is built without a name.
             Me._List = GetType(CustomerInfo.CustomerActivities)
-            Me._ListType = Global.App.GetAPITypeForInterface(Me._List)
+            Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
             Me._Item = GetType(CustomerInfo.CustomerActivity)
-            Me._ItemType = Global.App.GetAPITypeForInterface(Me._Item)
+            Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -142,7 +142,7 @@ Namespace CustomerInfo
             MyBase.Add(Item)
             Return MyBase.Count - 1
         End Function
-        Public Overloads Overridable Function Add() As CustomerActivity
+        Public Shadows Overridable Function Add() As CustomerActivity
             _logger.Debug(Me.BusinessContext, "Executing Add()")
             ' The new item from the base Add is returned as a CustomerActivity.
             Return MyBase.Add()
@@ -1541,7 +1541,7 @@ Namespace CustomerInfo
         End Sub
 
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-            Dim objType As Type = Global.App.GetAPITypeForInterface(GetType(CustomerInfo.CustomerActivity))
+            Dim objType As Type = [Global].App.GetAPITypeForInterface(GetType(CustomerInfo.CustomerActivity))
             ' The method is looked up on the type App resolves for CustomerActivity, not on this
             ' list. FlattenHierarchy also finds a public Shared PropertyDescriptors declared on
             ' one of that type's base classes. Only one public Shared overload of that name may

@@ -7,7 +7,7 @@ Imports System.Collections.Generic
 Imports System.Linq
 Imports Milerel.API.Core
 Imports Milerel.Logging
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 Imports System.Data
 
 Namespace CustomerInfo

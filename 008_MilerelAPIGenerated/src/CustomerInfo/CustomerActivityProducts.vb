@@ -47,10 +47,10 @@ Namespace CustomerInfo
 			' The declared list and item types are mapped through the application to the concrete
 			' API types used at run time.
 			Me._List = GetType(CustomerActivityProducts)
-			Me._ListType = Global.App.GetAPITypeForInterface(_List)
+			Me._ListType = [Global].App.GetAPITypeForInterface(_List)
 
 			Me._Item = GetType(CustomerActivityProduct)
-			Me._ItemType = Global.App.GetAPITypeForInterface(_Item)
+			Me._ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
@@ -108,7 +108,7 @@ Namespace CustomerInfo
 			Return MyBase.Expand(newFilter, append)
 		End Function
 
-        Public Overridable Sub Fill(ByVal CustomerActivityId As Long, ByVal ProductId As Long)
+        Public Overridable Overloads Sub Fill(ByVal CustomerActivityId As Long, ByVal ProductId As Long)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal CustomerActivityId As Long,ByVal ProductId As Long)")
             ' The filter is reset first so criteria from an earlier Fill do not combine with the
             ' new ones.
@@ -249,7 +249,7 @@ Namespace CustomerInfo
    				.TypeRef = "datetime"
 				.AccessModifier = AccessModifiers.ReadOnly
    				' The default is read from the server clock when this schema is built.
-   				.DefaultValue = Global.App.ServerDateTime
+   				.DefaultValue = [Global].App.ServerDateTime
 				
 			End With
 			schema.Add(_AddedOn)
@@ -334,7 +334,7 @@ Namespace CustomerInfo
 		''' none.
 		''' </summary>
 		Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-			Dim attributeType As Type = Global.App.GetAPITypeForInterface(GetType(CustomerActivityProduct))
+			Dim attributeType As Type = [Global].App.GetAPITypeForInterface(GetType(CustomerActivityProduct))
 			Dim mi As Reflection.MethodInfo = attributeType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.FlattenHierarchy)
 			If mi Is Nothing Then
 				Return TypeDescriptor.GetProperties(attributeType)

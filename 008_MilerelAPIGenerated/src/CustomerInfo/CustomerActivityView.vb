@@ -1078,7 +1078,7 @@ Public Class CustomerActivityView
         ' PropertyDescriptorCollection.Sort puts the listed names first, in array order, and then
         ' sorts the rest by their default order. So the display-only properties and the
         ' related-object properties, none of which are in the list, end up after ConcurrencyId.
-        return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerActivityView)), attributes).Sort(propertyNames)
+        return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerActivityView)), attributes).Sort(propertyNames)
     End Function
     
 End Class

@@ -62,11 +62,11 @@ Namespace CustomerInfo
             _List = GetType(CustomerActivityViewList)
             ' This is the concrete type registered for the list. PropertyDescriptors uses the same
             ' Global.App mapping for items, so the two stay consistent only while the mapping is.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(CustomerActivityView)
             ' The item type is resolved through the same interface-to-type mapping as the list, so
             ' a replacement registered in Global.App is picked up here.
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -76,7 +76,7 @@ Namespace CustomerInfo
             ' Descriptors come from the concrete API type registered for CustomerActivityView, not
             ' from the declared type. Binding therefore sees whatever type Global.App maps it to,
             ' the same mapping InitializeClass stores in _ItemType.
-            Dim t As Type = Global.App.GetAPITypeForInterface(GetType(CustomerActivityView))
+            Dim t As Type = [Global].App.GetAPITypeForInterface(GetType(CustomerActivityView))
             ' Static combined with FlattenHierarchy also finds a public shared PropertyDescriptors
             ' declared on a base class of the concrete type. If several public shared overloads
             ' share this name, GetMethod throws an AmbiguousMatchException instead of choosing

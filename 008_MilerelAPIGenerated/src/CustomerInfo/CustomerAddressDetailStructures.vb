@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 Imports Milerel.API.Core
 Imports Milerel.Logging
-Imports CALNENIX
+Imports TIMSS
 
 Namespace CustomerInfo
 
@@ -50,9 +50,9 @@ Namespace CustomerInfo
 			' _List and _Item hold the declared types. _ListType and _ItemType are resolved from
 			' them through Global.App, so the concrete types can differ from the declared ones.
 			_List = GetType(CustomerAddressDetailStructures)
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(CustomerAddressDetailStructure)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
 
@@ -150,7 +150,7 @@ Namespace CustomerInfo
 			Return DirectCast(MyBase.Expand(newFilter, append), CustomerAddressDetailStructures)
 		End Function
 
-		Public Overridable Sub Fill(ByVal RecordType As String, ByVal FieldName As String)
+		Public Overridable Overloads Sub Fill(ByVal RecordType As String, ByVal FieldName As String)
 			_logger.Debug(BusinessContext, "Executing Fill(ByVal RecordType As String,ByVal FieldName As String)")
 			' The filter is reset first so earlier criteria do not combine with these two.
 			' RecordType and FieldName are key positions 1 and 2, so this fills by the full
@@ -531,7 +531,7 @@ Namespace CustomerInfo
 		''' Gets the list of <see cref="PropertyDescriptor"/> objects with their BrowsableAttribute set to True
 		''' </summary>
 		Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-			Dim AppType As Type = Global.App.GetAPITypeForInterface(GetType(CustomerAddressDetailStructure))
+			Dim AppType As Type = [Global].App.GetAPITypeForInterface(GetType(CustomerAddressDetailStructure))
 			' FlattenHierarchy lets an inherited public Shared PropertyDescriptors method be found
 			' as well. It is invoked with no target and no arguments because it is Shared. Without
 			' such a method, the type's own properties are returned through TypeDescriptor.

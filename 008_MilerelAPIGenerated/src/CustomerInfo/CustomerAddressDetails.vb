@@ -1,5 +1,5 @@
 Imports Milerel.API.Core
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 Namespace CustomerInfo
 

@@ -62,9 +62,9 @@ Namespace CustomerInfo
             ' _ListType and _ItemType hold the concrete types that App maps to these two types.
             ' Whatever App.GetAPITypeForInterface returns decides which classes stand behind the
             ' list and its items.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(CustomerAddressHistory)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
         ''' <summary>
@@ -1144,7 +1144,7 @@ Namespace CustomerInfo
         Overloads Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
 
             'Get Type
-            Dim type As Type = Global.App.GetAPITypeForInterface(GetType(CustomerAddressHistory))
+            Dim type As Type = [Global].App.GetAPITypeForInterface(GetType(CustomerAddressHistory))
 
             'Get descriptors for custom properties
             Dim method As MethodInfo = type.GetMethod("PropertyDescriptors", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.FlattenHierarchy)

@@ -65,10 +65,10 @@ Namespace CustomerInfo
             ' _List and _Item hold the declared types. The concrete API types are resolved from
             ' them through Global.App.
             _List = GetType(CustomerAddressStructures)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
 
             _Item = GetType(CustomerAddressStructure)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -512,7 +512,7 @@ Namespace CustomerInfo
                 .AccessModifier = AccessModifiers.READONLY
                 ' ServerDateTime is read once, when this schema is built, not each time a row is
                 ' added.
-                .DefaultValue = Global.App.ServerDateTime
+                .DefaultValue = [Global].App.ServerDateTime
             End With
             objTimssSchema.Add(objAddedOnProperty)
 
@@ -592,7 +592,7 @@ Namespace CustomerInfo
             Dim method As MethodInfo
             Dim retResult As System.ComponentModel.PropertyDescriptorCollection
 
-            apiType = Global.App.GetAPITypeForInterface(GetType(CustomerAddressStructure))
+            apiType = [Global].App.GetAPITypeForInterface(GetType(CustomerAddressStructure))
 
             ' FlattenHierarchy lets a public static PropertyDescriptors inherited by the API type
             ' be found as well.

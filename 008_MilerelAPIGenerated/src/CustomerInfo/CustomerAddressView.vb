@@ -577,7 +577,7 @@ Namespace CustomerInfo
             attrs(0) = New BindableAttribute(True)
             ' The descriptors are read from the type that GetAPITypeForInterface returns for this
             ' class, not from GetType alone.
-            descriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerAddressView)), attrs)
+            descriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerAddressView)), attrs)
             ' PropertyDescriptorCollection.Sort(String()) returns a new collection. The named
             ' properties come first in array order, then the rest in default order. The
             ' descriptors collection itself is left unsorted.

@@ -201,7 +201,7 @@ Namespace CustomerInfo
             propertyNames(9) = "ChangedOn"
             propertyNames(10) = "ConcurrencyId"
             attrs(0) = New BindableAttribute(True)
-            descriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerAlert)), attrs)
+            descriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerAlert)), attrs)
             ' Returns a new sorted collection with the listed names first in array order. The
             ' descriptors collection itself is not changed.
             Return descriptors.Sort(propertyNames)

@@ -105,7 +105,7 @@ Public Class CustomerAlerts
 		Return DirectCast(MyBase.Expand(newFilter, append), CustomerAlerts)
     End Function
             
-	Public Overridable Sub [Fill](ByVal MasterCustomerId As String, ByVal SubCustomerId As Integer, ByVal OrganizationId As String, ByVal OrganizationUnitId As String)
+	Public Overridable Overloads Sub [Fill](ByVal MasterCustomerId As String, ByVal SubCustomerId As Integer, ByVal OrganizationId As String, ByVal OrganizationUnitId As String)
 		_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal MasterCustomerId As String,ByVal SubCustomerId As Integer,ByVal OrganizationId As String,ByVal OrganizationUnitId As String)")
 		' Reset runs first so that only the four conditions below are on the filter when the
 		' parameterless Fill runs.
@@ -332,7 +332,7 @@ Public Class CustomerAlerts
 				   .Unicode = False, _
 				   .TypeRef = "datetime", _
 				   .AccessModifier = AccessModifiers.[Public], _
-				   .DefaultValue = Global.App.ServerDateTime _
+				   .DefaultValue = [Global].App.ServerDateTime _
 				   }
 		schema.Add(pi)
 		pi = Nothing
@@ -402,7 +402,7 @@ Public Class CustomerAlerts
     ''' that is inherited through FlattenHierarchy.
     ''' </summary>
     Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-        Dim apiType As Type = Global.App.GetAPITypeForInterface(GetType(CustomerAlert))
+        Dim apiType As Type = [Global].App.GetAPITypeForInterface(GetType(CustomerAlert))
         Dim descriptorsMethod As System.Reflection.MethodInfo = apiType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)
         If descriptorsMethod Is Nothing Then
             ' When the API type has no such method, the descriptors come from the type's own

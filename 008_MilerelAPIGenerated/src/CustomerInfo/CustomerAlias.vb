@@ -197,7 +197,7 @@ Namespace CustomerInfo
             propertyNames(8) = "ChangedOn"
             propertyNames(9) = "ConcurrencyId"
             attrs(0) = New BindableAttribute(True)
-            descriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerAlias)), attrs)
+            descriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerAlias)), attrs)
             ' Returns a new collection with the listed names first in array order and the unlisted
             ' Customer after them.
             Return descriptors.Sort(propertyNames)

@@ -36,9 +36,9 @@ Public Class CustomerAliases
     Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo
     _List = GetType(CustomerAliases)
     ' The interface type is mapped to its concrete API type. _ItemType is set the same way below.
-    _ListType = Global.App.GetAPITypeForInterface(_List)
+    _ListType = [Global].App.GetAPITypeForInterface(_List)
     _Item = GetType(CustomerAlias)
-    _ItemType = Global.App.GetAPITypeForInterface(_Item)
+    _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 	_logger.Debug("Exiting InitializeClass()")
   End Sub
     
@@ -366,7 +366,7 @@ Public Class CustomerAliases
 	''' </summary>
 	Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
 		Dim tmpType As Type = _
-			Global.App.GetAPITypeForInterface(GetType(CustomerAlias))
+			[Global].App.GetAPITypeForInterface(GetType(CustomerAlias))
 		Dim tmpMethod As Reflection.MethodInfo = tmpType.GetMethod("PropertyDescriptors", _
 				System.Reflection.BindingFlags.Static Or _
 				System.Reflection.BindingFlags.Public Or _

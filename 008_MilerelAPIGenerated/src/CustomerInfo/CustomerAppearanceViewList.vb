@@ -4,7 +4,7 @@ Imports System.ComponentModel
 Imports System.Reflection
 Imports Milerel.API.Core
 Imports System.Runtime.Serialization
-Imports Enums = CALNENIX.Enumerations
+Imports Enums = TIMSS.Enumerations
 
 
 #End Region

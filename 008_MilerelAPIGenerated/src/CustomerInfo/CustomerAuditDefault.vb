@@ -398,7 +398,7 @@ Public Class CustomerAuditDefault
         ' property drops it from the list.
         attributes(0) = New BindableAttribute(True)
         ' Properties are read through the type cache from the type the app maps to this class.
-        descriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerAuditDefault)), attributes)
+        descriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerAuditDefault)), attributes)
         ' Sort uses the names above. A renamed property needs its string changed here too.
         Return descriptors.Sort(propertyOrder)
     End Function

@@ -523,7 +523,7 @@ Namespace CustomerInfo
             Schema.Add(concurrencyIdInfo)
 
             ' Each code column is checked against AppCodeLookup with Subsystem SUB and a Type
-            ' named after the column. These columns are Persisted, while the other columns use
+            ' named after the column. These columns are Code properties, while the other columns use
             ' PropertyType None, and no length limits are set for them.
             Dim qualificationMethodCodeInfo As New CodePropertyInfo()
             With qualificationMethodCodeInfo
@@ -532,7 +532,7 @@ Namespace CustomerInfo
                 .Name = "QualificationMethodCode"
                 .ColumnName = "QUALIFICATION_METHOD_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Qualification Method"
                 .IsValueType = True
                 .Unicode = False
@@ -550,7 +550,7 @@ Namespace CustomerInfo
                 .Name = "QualificationSourceCode"
                 .ColumnName = "QUALIFICATION_SOURCE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Qualification Source"
                 .IsValueType = True
                 .Unicode = False
@@ -568,7 +568,7 @@ Namespace CustomerInfo
                 .Name = "IndustryCode"
                 .ColumnName = "INDUSTRY_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Industry"
                 .IsValueType = True
                 .Unicode = False
@@ -586,7 +586,7 @@ Namespace CustomerInfo
                 .Name = "CompanySizeCode"
                 .ColumnName = "COMPANY_SIZE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Company Size"
                 .IsValueType = True
                 .Unicode = False
@@ -604,7 +604,7 @@ Namespace CustomerInfo
                 .Name = "JobTitleCode"
                 .ColumnName = "JOB_TITLE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Job Title"
                 .IsValueType = True
                 .Unicode = False
@@ -622,7 +622,7 @@ Namespace CustomerInfo
                 .Name = "JobFunctionCode"
                 .ColumnName = "JOB_FUNCTION_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Job Function"
                 .IsValueType = True
                 .Unicode = False
@@ -640,7 +640,7 @@ Namespace CustomerInfo
                 .Name = "SicCode"
                 .ColumnName = "SIC_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Sic"
                 .IsValueType = True
                 .Unicode = False

@@ -223,7 +223,7 @@ Public Class CustomerBalanceInfo
         ' property drops it from the list.
         attributes(0) = New BindableAttribute(True)
         ' Properties are read through the type cache from the type the app maps to this class.
-        descriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerBalanceInfo)), attributes)
+        descriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerBalanceInfo)), attributes)
         ' Sort uses the names above. A renamed property needs its string changed here too.
         Return descriptors.Sort(propertyOrder)
     End Function

@@ -51,9 +51,9 @@ Namespace CustomerInfo
 			' The interface types are recorded first, and the API types are then resolved from
 			' them.
 			_List = GetType(CustomerBalanceInfoList)
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(CustomerBalanceInfo)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub 
 		
@@ -121,7 +121,7 @@ Namespace CustomerInfo
 
 		#Region "Business Object Search"
 
-		Public Overridable Sub Fill(ByVal MasterCustomerId As String, ByVal SubCustomerId As Integer, ByVal OrganizationId As String, ByVal OrganizationUnitId As String)
+		Public Overridable Overloads Sub Fill(ByVal MasterCustomerId As String, ByVal SubCustomerId As Integer, ByVal OrganizationId As String, ByVal OrganizationUnitId As String)
 			_logger.Debug(BusinessContext, "Executing Fill(ByVal MasterCustomerId As String,ByVal SubCustomerId As Integer,ByVal OrganizationId As String,ByVal OrganizationUnitId As String)")
 			' The filter is reset before the four key criteria are added, and the parameterless
 			' Fill then runs with them.
@@ -141,7 +141,7 @@ Namespace CustomerInfo
 
 	#Region "Add"
 
-		Public Overridable Function Add (ByVal Item As CustomerInfo.CustomerBalanceInfo) as Integer
+		Public Overridable Shadows Function Add (ByVal Item As CustomerInfo.CustomerBalanceInfo) as Integer
 			_logger.Debug(BusinessContext, "Execuint Add(ByVal Item As CustomerInfo.CustomerBalanceInfo)")
 			'Must be defined in order for the documentation system to parse correctly the child collections for this business object
 			MyBase.Add(CType(Item, Milerel.API.Core.BusinessObject))
@@ -364,7 +364,7 @@ Namespace CustomerInfo
 					.AccessModifier = CALNENIX.Enumerations.AccessModifiers.PublicReadOnly
 					' ServerDateTime is read once, when the schema is built. The default is
 					' therefore that moment, not the time a row is added.
-					.DefaultValue = Global.App.ServerDateTime
+					.DefaultValue = [Global].App.ServerDateTime
 				End With 
 				schema.Add(prpAddedOn)
 	
@@ -415,7 +415,7 @@ Namespace CustomerInfo
 		Public Shared Shadows Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
 		    ' The descriptors come from the API type resolved for the item interface, not from
 		    ' this list.
-		    Dim método As System.Type = global.App.GetAPITypeForInterface(GetType(CustomerInfo.CustomerBalanceInfo))
+		    Dim método As System.Type = [Global].App.GetAPITypeForInterface(GetType(CustomerInfo.CustomerBalanceInfo))
 		    ' FlattenHierarchy lets an inherited public static PropertyDescriptors method be found
 		    ' as well. Overloads of that name would make GetMethod ambiguous.
 		    Dim palDescrProps As System.Reflection.MethodInfo = 

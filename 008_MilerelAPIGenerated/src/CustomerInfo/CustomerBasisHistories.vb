@@ -205,7 +205,7 @@ Inherits BusinessObjectCollection
     ''' <param name="SubCustomerId">Subcustomer for which we want to fetch the history.</param>
     ''' <param name="BasisCategoryCode">Basis Category (Transfer, Purchase etc.)</param>
     ''' <param name="StartDate">Entry date of basis history.</param>
-    Public Overridable Sub Fill(ByVal MasterCustomerId As String, ByVal SubCustomerId As Integer, ByVal BasisCategoryCode As String, ByVal StartDate As Date, ByVal OrganizationId As String)
+    Public Overridable Overloads Sub Fill(ByVal MasterCustomerId As String, ByVal SubCustomerId As Integer, ByVal BasisCategoryCode As String, ByVal StartDate As Date, ByVal OrganizationId As String)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal MasterCustomerId As String,ByVal SubCustomerId As Integer,ByVal BasisCategoryCode As String,ByVal StartDate As Date,ByVal OrganizationId As String)")
 
         ' Clears any earlier conditions so that repeated Fill calls do not pile up filters; every

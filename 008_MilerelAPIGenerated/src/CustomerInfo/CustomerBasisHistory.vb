@@ -254,7 +254,7 @@ Public Class CustomerBasisHistory
         ' property drops it from the list.
         attributes(0) = New BindableAttribute(True)
         ' Properties are read through the type cache from the type the app maps to this class.
-        descriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerBasisHistory)), attributes)
+        descriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerBasisHistory)), attributes)
         ' Sort uses the names above. A renamed property needs its string changed here too.
         Return descriptors.Sort(propertyOrder)
     End Function

@@ -194,7 +194,7 @@ Namespace CustomerInfo
             o(0) = New BindableAttribute(True)
             ' Properties are read from the type the application maps this class to. A type
             ' registered in its place supplies the list.
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerBiography)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerBiography)), o)
             Return c.Sort(f)
         End Function
 

@@ -6,7 +6,7 @@ Imports System.ComponentModel
 Imports Milerel.API.Core
 Imports System.Reflection
 Imports Milerel.Common.Core
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 Namespace CustomerInfo
 #Region "Class - CustomerCRM360ScoreMultipliers"

@@ -260,7 +260,7 @@ Namespace CustomerInfo
             o(0) = New BindableAttribute(True)
             ' Properties come from the type the application maps this class to, filtered to those
             ' marked Bindable(True).
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerComment)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerComment)), o)
             Return c.Sort(f)
         End Function
 

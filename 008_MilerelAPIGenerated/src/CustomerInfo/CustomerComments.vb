@@ -48,16 +48,16 @@ Namespace CustomerInfo
 			_logger.Debug("Entering InitializeClass()")
 			'set the class info
 			If Me.Name.Length = 0 Then Me.Name = "CustomerComments"
-			Me.MilerelNamespace = Global.CALNENIX.Enumerations.NamespaceEnum.CustomerInfo
+			Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.CustomerInfo
 			_List = GetType(CustomerComments)
 			' _List set here also supplies the default schema name in InitializeSchema.
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 
 			'set the underlying item class and type
 			_Item = GetType(CustomerComment)
 			' Items are registered by their interface type and mapped to the API type, the same
 			' way as the list.
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
 
@@ -236,7 +236,7 @@ Namespace CustomerInfo
 				.Name = "CustomerCommentId"
 				.ColumnName = "CUS_COMMENT_ID"
 				.Type = GetType(Long)
-				.PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
 				.Caption = "Customer Comment Id"
 				.IsAutoNumbered = True
 				.IsValueType = True
@@ -249,7 +249,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Milerel
+				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
 				.MinValue = 0
 				' The L suffix makes this twelve-digit literal a Long, since it is beyond Integer
 				' range.
@@ -262,14 +262,14 @@ Namespace CustomerInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
 				.Caption = "Organization Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Milerel
+				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
 				.MinLength = 0
 				.MaxLength = 8
 			End With
@@ -280,14 +280,14 @@ Namespace CustomerInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Milerel
+				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
 				.MinLength = 0
 				.MaxLength = 8
 			End With
@@ -298,14 +298,14 @@ Namespace CustomerInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
 				.Caption = "Master Customer Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Milerel
+				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
 				.MinLength = 0
 				' MaxLength comes from the CUS/CUSTOMER_ID_LENGTH application parameter, read when
 				' the schema is built. CInt throws if that parameter value is not numeric. A new
@@ -319,14 +319,14 @@ Namespace CustomerInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
 				.Caption = "Sub Customer Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Milerel
+				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
 				.MinValue = 0
 				' Sub customer ids range from 0 to 999.
 				.MaxValue = 999
@@ -338,7 +338,7 @@ Namespace CustomerInfo
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
 				.Type = GetType(String)
-				.PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
 				.Caption = "Comment"
 
 				.IsValueType = True
@@ -346,7 +346,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COMMENTS_EXTRA_LONG"
-				.AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Milerel
+				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
 				.MinLength = 0
 				' Comment text is capped at a MaxLength of 4000 with no minimum beyond 0.
 				.MaxLength = 4000
@@ -358,14 +358,14 @@ Namespace CustomerInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
 				.Caption = "Added by"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Milerel
+				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
 				.MaxLength = 20
 			End With
 			schema.PropertyInfos.Add(propAddedBy)
@@ -375,17 +375,17 @@ Namespace CustomerInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
 				.Caption = "Date"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Milerel
+				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
 				' The server time is read once, when this schema is built, so the default holds
 				' that instant rather than the time each comment is created.
-				.DefaultValue = Global.App.ServerDateTime
+				.DefaultValue = [Global].App.ServerDateTime
 			End With
 			schema.PropertyInfos.Add(propAddedOn)
 
@@ -396,13 +396,13 @@ Namespace CustomerInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Milerel
+				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
 				.MinLength = 0
 				.MaxLength = 20
 			End With
@@ -413,13 +413,13 @@ Namespace CustomerInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Milerel
+				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
 			End With
 			schema.PropertyInfos.Add(propChangedOn)
 
@@ -428,14 +428,14 @@ Namespace CustomerInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Milerel
+				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
 				.DefaultValue = 0
 				' The concurrency value may be negative. Its range runs from -999999999999 to
 				' 999999999999, and it starts at 0.
@@ -451,13 +451,13 @@ Namespace CustomerInfo
 				.Name = "CommentTypeCode"
 				.ColumnName = "COMMENT_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.Code
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Comment Type"
 				.IsValueType = True
 				.IsRequired = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Milerel
+				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
 				' The comment type lookup is limited to codes with subsystem CUS and type
 				' COMMENT_TYPE. Both parameters are needed to narrow the list.
 				.Parameters.Add(New CodeParameter("SUBSYSTEM", "CUS", False))
@@ -472,10 +472,10 @@ Namespace CustomerInfo
 			With propAddedByUserList
 				.Name = "AddedByUserList"
 				.Type = GetType(ICodeItemList)
-				.PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
 				.Caption = "AddedByList"
 				.IsValueType = True
-				.AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Milerel
+				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
 			End With
 			schema.PropertyInfos.Add(propAddedByUserList)
 
@@ -483,10 +483,10 @@ Namespace CustomerInfo
 			With propUserName
 				.Name = "UserName"
 				.Type = GetType(String)
-				.PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
 				.Caption = "User"
 				.IsValueType = True
-				.AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Milerel
+				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
 			End With
 			schema.PropertyInfos.Add(propUserName)
 
@@ -494,10 +494,10 @@ Namespace CustomerInfo
 			With propUserNameWithId
 				.Name = "UserNameWithId"
 				.Type = GetType(String)
-				.PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
 				.Caption = "User"
 				.IsValueType = True
-				.AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Milerel
+				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
 			End With
 			schema.PropertyInfos.Add(propUserNameWithId)
 
@@ -510,7 +510,7 @@ Namespace CustomerInfo
 		Public Shared Shadows Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
 			' The item is known here only by its interface. The concrete API type that implements
 			' it is resolved at run time.
-			Dim underlyingItemType As Type = Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.CustomerInfo.CustomerComment))
+			Dim underlyingItemType As Type = [Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.CustomerInfo.CustomerComment))
 			' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
 			' of the item type be found as well.
 			Dim mi As Reflection.MethodInfo = underlyingItemType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)

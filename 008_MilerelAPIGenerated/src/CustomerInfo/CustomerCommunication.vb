@@ -543,7 +543,7 @@ Namespace CustomerInfo
             o(0) = New BindableAttribute(True)
             ' Properties come from the type the application maps this class to. A type registered
             ' in its place supplies them.
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerCommunication)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerCommunication)), o)
             Return c.Sort(f)
         End Function
 

@@ -328,7 +328,7 @@ Namespace CustomerInfo
             ' Properties are requested with a Bindable(True) filter, and every property in this
             ' class carries that attribute.
             attributes(0) = New System.ComponentModel.BindableAttribute(True)
-            descriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerCommunicationEmergencyContact)), attributes)
+            descriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerCommunicationEmergencyContact)), attributes)
             ' Sort places the named properties first, in the given order, and the rest after them
             ' in default order, which is usually alphabetical. So DRATATIXChildPickup and then
             ' CustomerInfo follow ConcurrencyId.

@@ -460,7 +460,7 @@ Namespace CustomerInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 				' App.ServerDateTime is read once, here, when the schema is built. The default
 				' holds that single moment and is not a fresh time per row.
-				.DefaultValue = Global.App.ServerDateTime
+				.DefaultValue = [Global].App.ServerDateTime
 				
 			End With
 			Schema.Add(DateValuePropertyInfoAddedOn)
@@ -654,7 +654,7 @@ Namespace CustomerInfo
 		Public Shared Shadows Function PropertyDescriptors() As Global.System.ComponentModel.PropertyDescriptorCollection
 			' The descriptors come from the concrete item type that App maps the interface to, not
 			' from the interface itself.
-			Dim _type As Global.System.Type = Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.CustomerInfo.CustomerCommunicationEmergencyContact))
+			Dim _type As Global.System.Type = [Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.CustomerInfo.CustomerCommunicationEmergencyContact))
 
 			' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
 			' of the item type be found too.

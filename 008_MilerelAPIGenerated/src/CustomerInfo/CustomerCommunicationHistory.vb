@@ -443,7 +443,7 @@ Namespace CustomerInfo
             ' Properties are requested with a Bindable(True) filter, and every property in this
             ' class carries that attribute.
             attributes(0) = New System.ComponentModel.BindableAttribute(True)
-            descriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerCommunicationHistory)), attributes)
+            descriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerCommunicationHistory)), attributes)
             ' Every property declared in this class is named in the list, so none of them falls
             ' back to the default order that Sort gives unnamed properties.
             Return descriptors.Sort(propertyNames)

@@ -101,7 +101,7 @@ Namespace CustomerInfo
 			Return CType(MyBase.Expand(newFilter,append),CustomerCommunications)
 		End Function
 
-		Public Overridable Sub Fill(MasterCustomerId As String,SubCustomerId As Integer,CommTypeCode As String,CommLocationCode As String)
+		Public Overridable Overloads Sub Fill(MasterCustomerId As String,SubCustomerId As Integer,CommTypeCode As String,CommLocationCode As String)
 			_logger.Debug(BusinessContext,"Executing Fill(ByVal MasterCustomerId As String,ByVal SubCustomerId As Integer,ByVal CommTypeCode As String,ByVal CommLocationCode As String)")
 			' The filter is reset before the four key conditions go in. Adding them first would
 			' let the reset discard them.

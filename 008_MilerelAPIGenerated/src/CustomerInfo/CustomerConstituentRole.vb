@@ -289,7 +289,7 @@ Namespace CustomerInfo
             propertyNames(15) = "ChangedOn"
             propertyNames(16) = "ConcurrencyId"
             attributes(0) = New System.ComponentModel.BindableAttribute(True)
-            descriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerConstituentRole)), attributes)
+            descriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerConstituentRole)), attributes)
             Return descriptors.Sort(propertyNames)
         End Function
     End Class

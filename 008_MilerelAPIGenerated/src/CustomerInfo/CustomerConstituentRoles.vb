@@ -5,7 +5,6 @@ Option Infer On
 Imports System.ComponentModel
 Imports System.Reflection
 
-Imports Milerel.Contract
 Imports Milerel.Logging
 
 Imports TIMSS.Enumerations

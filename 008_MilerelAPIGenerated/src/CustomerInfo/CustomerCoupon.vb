@@ -349,7 +349,7 @@ Namespace CustomerInfo
 			orderedPropList(20) = "ConcurrencyId"
 
 			tmpAttributes(0) = New System.ComponentModel.BindableAttribute(True)
-			PropertyDescriptors = TypeCache.GetProperties(GetAPITypeForInterface(GetType(CustomerCoupon)), tmpAttributes).Sort(orderedPropList)
+			PropertyDescriptors = [Global].App.TypeCache.GetProperties(GetAPITypeForInterface(GetType(CustomerCoupon)), tmpAttributes).Sort(orderedPropList)
 		End Function
 
     End Class

@@ -122,7 +122,7 @@ Namespace CustomerInfo
         ''' <summary>
         ''' This loads only the coupon whose key equals CouponId, replacing any previous filter.
         ''' </summary>
-        Public Overridable Sub Fill(CouponId As Long)
+        Public Overridable Overloads Sub Fill(CouponId As Long)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal CouponId As Long)")
             ' Reset must come before Add, or earlier filter conditions would combine with the
             ' coupon id and narrow the load.
@@ -133,7 +133,7 @@ Namespace CustomerInfo
             Fill()
         End Sub
 
-        Public Overridable Function Add(Item As CustomerCoupon) As Integer
+        Public Overridable Shadows Function Add(Item As CustomerCoupon) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As CustomerInfo.CustomerCoupon)")
             MyBase.Add(Item)
             ' The returned index is Count - 1 after the add, the last position. With 3 items

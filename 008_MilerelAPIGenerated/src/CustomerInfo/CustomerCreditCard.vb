@@ -483,7 +483,7 @@ Namespace CustomerInfo
 			orderedPropList(11) = "CustomerCreditCardId"
 
 			tmpAttributes(0) = New System.ComponentModel.BindableAttribute(True)
-			PropertyDescriptors = TypeCache.GetProperties(GetAPITypeForInterface(GetType(CustomerCreditCard)), tmpAttributes).Sort(orderedPropList)
+			PropertyDescriptors = [Global].App.TypeCache.GetProperties(GetAPITypeForInterface(GetType(CustomerCreditCard)), tmpAttributes).Sort(orderedPropList)
 		End Function
 
         ''' <summary>

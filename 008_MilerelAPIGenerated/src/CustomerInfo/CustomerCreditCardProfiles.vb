@@ -52,9 +52,9 @@ Public Class CustomerCreditCardProfiles
 		' InitializeSchema falls back to _List.FullName for the schema name, so _List must be set
 		' before that fallback runs.
 		_List = GetType(CustomerCreditCardProfiles)
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(CustomerCreditCardProfile)
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -123,7 +123,7 @@ Public Class CustomerCreditCardProfiles
     ''' <summary>
     ''' Loads the profile with the given key. The id is sent as text, so 42 becomes "42".
     ''' </summary>
-    Public Overridable Sub Fill(CustomerCreditCardProfileId As Long)
+    Public Overridable Overloads Sub Fill(CustomerCreditCardProfileId As Long)
        _logger.Debug(BusinessContext, "Executing Fill(ByVal CustomerCreditCardProfileId As Long)")
     ' Clears earlier criteria first. Without the reset, older filter values would still narrow the
     ' result and could hide the requested record.
@@ -519,7 +519,7 @@ Public Class CustomerCreditCardProfiles
 	.AccessModifier = AccessModifiers.ReadOnly
  ' ServerDateTime is read once, when this schema is built. Every record that uses this default
  ' gets that moment, not its own insert time.
- .DefaultValue = Global.App.ServerDateTime
+ .DefaultValue = [Global].App.ServerDateTime
 End With
 			oSchema.Add(oAddedOnPropertyInfo)
             Dim oChangedByPropertyInfo = New Milerel.API.Core.StringValuePropertyInfo()
@@ -745,7 +745,7 @@ Schemas.Add(oSchema)
 	''' Calling through the base type does not reach this method.
 	''' </summary>
 	Public Shared Shadows Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-        Dim t As Type = Global.App.GetAPITypeForInterface(GetType(CustomerCreditCardProfile))
+        Dim t As Type = [Global].App.GetAPITypeForInterface(GetType(CustomerCreditCardProfile))
 
 		' Looks for a public static PropertyDescriptors on the concrete API type, including
 		' inherited members. If that type has more than one overload, GetMethod throws

@@ -117,7 +117,7 @@ Namespace CustomerInfo
 			Fill()
 		End Sub
 
-		Public Overridable Function Add(ByVal Item As CustomerInfo.CustomerDemographic) As Integer
+		Public Overridable Shadows Function Add(ByVal Item As CustomerInfo.CustomerDemographic) As Integer
 			_logger.Debug(MyBase.BusinessContext, "Execuint Add(ByVal Item As CustomerInfo.CustomerDemographic)")
 			MyBase.Add(Item)
 			' Count - 1 is the new item's index only if the base Add appends at the end; for an

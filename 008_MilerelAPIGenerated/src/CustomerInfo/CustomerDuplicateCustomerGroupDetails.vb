@@ -8,9 +8,8 @@ Imports Microsoft.VisualBasic
 Imports Milerel.Logging
 Imports Milerel.Common.Core
 Imports Milerel.API.Core
-Imports Milerel.Contract
-Imports CALNENIX.Shared
-Imports CALNENIX.Enumerations
+Imports TIMSS.Shared
+Imports TIMSS.Enumerations
 
 Namespace CustomerInfo
 
@@ -122,7 +121,7 @@ Namespace CustomerInfo
 #End Region
 
 #Region "Fill Methods"
-        Public Overridable Shadows Sub Fill(ByVal DuplicateCustomerGroupId As Decimal, ByVal MasterCustomerId As String, ByVal SubcustomerId As Integer)
+        Public Overridable Overloads Sub Fill(ByVal DuplicateCustomerGroupId As Decimal, ByVal MasterCustomerId As String, ByVal SubcustomerId As Integer)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal DuplicateCustomerGroupId As Decimal,ByVal MasterCustomerId As String,ByVal SubcustomerId As Integer)")
 
             ' The filter is reset first so that only the three key values below are the criteria

@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports PropertyInfo = Milerel.API.Core.PropertyInfo
 Imports Milerel.API
 Imports Milerel.API.Core
 Imports Milerel.API.Core.LookupEnums
@@ -53,9 +54,9 @@ Namespace CustomerInfo
 			' The concrete list and item types are resolved through App.GetAPITypeForInterface
 			' rather than taken from the declared types, so a registered replacement type is used
 			' when one exists.
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(Global.Milerel.API.Generated.CustomerInfo.CustomerDuplicateCustomerGroup)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
@@ -139,7 +140,7 @@ Namespace CustomerInfo
 
 		#Region "Collection specific methods"
 
-		Public Overridable Sub Fill(ByVal DuplicateCustomerGroupId As Global.System.Int64)
+		Public Overridable Overloads Sub Fill(ByVal DuplicateCustomerGroupId As Global.System.Int64)
 			_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal DuplicateCustomerGroupId As Long)")
 
 			' Reset first so criteria left from an earlier Fill or search cannot narrow this load.
@@ -150,7 +151,7 @@ Namespace CustomerInfo
 			Me.Fill()
 		End Sub
 		
-        Public Overridable Function Add(ByVal Item As CustomerInfo.CustomerDuplicateCustomerGroup) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As CustomerInfo.CustomerDuplicateCustomerGroup) As Integer
 			_logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CustomerInfo.CustomerDuplicateCustomerGroup)")
 
 			MyBase.Add(Item)
@@ -483,7 +484,7 @@ Namespace CustomerInfo
 		#Region "Property Descriptor" 
 		
 		Public Shared Function PropertyDescriptors() As ComponentModel.PropertyDescriptorCollection
-			Dim baseTypeForInterface As Type = Global.App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.CustomerInfo.CustomerDuplicateCustomerGroup))
+			Dim baseTypeForInterface As Type = [Global].App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.CustomerInfo.CustomerDuplicateCustomerGroup))
 			' FlattenHierarchy also finds a public shared PropertyDescriptors declared on a base
 			' class of the resolved item type.
 			Dim method = baseTypeForInterface.GetMethod("PropertyDescriptors", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.FlattenHierarchy)

@@ -1,4 +1,3 @@
-Option Strict On
 Option Explicit On
 Imports Microsoft.VisualBasic
 Imports System.Runtime.Serialization
@@ -42,9 +41,9 @@ Public Class CustomerDuplicateMatchFunctionDetails
         ' InitializeSchema falls back to _List.FullName for the schema name, so it depends on
         ' _List being set here.
         _List = GetType(CustomerDuplicateMatchFunctionDetails)
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(CustomerDuplicateMatchFunctionDetail)
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
         _logger.Debug("Exiting InitializeClass()")
     End Sub
@@ -113,7 +112,7 @@ Public Class CustomerDuplicateMatchFunctionDetails
         ' the filter set above.
         fill()
     End Sub
-    Public Overridable Function Add(ByVal Item As CustomerDuplicateMatchFunctionDetail) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As CustomerDuplicateMatchFunctionDetail) As Integer
         _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CustomerInfo.CustomerDuplicateMatchFunctionDetail)")
 
         ' The given item is appended as it is through List(Of BusinessObject).Add. The
@@ -353,7 +352,7 @@ Public Class CustomerDuplicateMatchFunctionDetails
     ''' that type and not the interface.
     ''' </summary>
     Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-        Dim t As Type = Global.App.GetAPITypeForInterface(GetType(CustomerDuplicateMatchFunctionDetail))
+        Dim t As Type = [Global].App.GetAPITypeForInterface(GetType(CustomerDuplicateMatchFunctionDetail))
         ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class of
         ' that type be found too.
         Dim mi As System.Reflection.MethodInfo = t.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)

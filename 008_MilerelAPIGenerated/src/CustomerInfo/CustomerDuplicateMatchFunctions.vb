@@ -63,12 +63,12 @@ Namespace CustomerInfo
             ' _List.FullName whenever no schema name is passed. Otherwise it fails with a
             ' NullReferenceException.
             _List = GetType(CustomerInfo.CustomerDuplicateMatchFunctions)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
 
             ' The item type recorded here must match the cast used by Item, Find and FindAll, or
             ' those casts fail at run time.
             _Item = GetType(CustomerInfo.CustomerDuplicateMatchFunction)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -105,7 +105,7 @@ Namespace CustomerInfo
             ' Each element is cast to CustomerDuplicateMatchFunction, so any element of another
             ' type raises InvalidCastException. FirstOrDefault stops at the first match and gives
             ' Nothing when none matches.
-            Return CType((From obj As BusinessObject In List Let item As CustomerInfo.CustomerDuplicateMatchFunction = CType(obj, CustomerInfo.CustomerDuplicateMatchFunction) Where Match(item)).FirstOrDefault(), CustomerInfo.CustomerDuplicateMatchFunction)
+            Return CType((From obj As BusinessObject In List Let item As CustomerInfo.CustomerDuplicateMatchFunction = CType(obj, CustomerInfo.CustomerDuplicateMatchFunction) Where Match(item) Select item).FirstOrDefault(), CustomerInfo.CustomerDuplicateMatchFunction)
         End Function
 
         Public Shadows Function FindAll(Match As Predicate(Of CustomerInfo.CustomerDuplicateMatchFunction)) As List(Of CustomerInfo.CustomerDuplicateMatchFunction)
@@ -115,7 +115,7 @@ Namespace CustomerInfo
             End If
             Dim List As CustomerInfo.CustomerDuplicateMatchFunctions = Me.Expand()
             ' When nothing matches, the result is an empty list rather than Nothing.
-            Return CType((From obj As BusinessObject In List Let item As CustomerInfo.CustomerDuplicateMatchFunction = CType(obj, CustomerInfo.CustomerDuplicateMatchFunction) Where Match(item)).ToList(), List(Of CustomerInfo.CustomerDuplicateMatchFunction))
+            Return CType((From obj As BusinessObject In List Let item As CustomerInfo.CustomerDuplicateMatchFunction = CType(obj, CustomerInfo.CustomerDuplicateMatchFunction) Where Match(item) Select item).ToList(), List(Of CustomerInfo.CustomerDuplicateMatchFunction))
         End Function
 
         ''' <summary>
@@ -452,7 +452,7 @@ Namespace CustomerInfo
         ''' </summary>
         ''' <returns>PropertyDescriptorCollection enumeration.</returns>
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-            Dim itemType As Type = Global.App.GetAPITypeForInterface(GetType(CustomerInfo.CustomerDuplicateMatchFunction))
+            Dim itemType As Type = [Global].App.GetAPITypeForInterface(GetType(CustomerInfo.CustomerDuplicateMatchFunction))
             ' FlattenHierarchy also finds a public static PropertyDescriptors declared on a base
             ' class of the item type. If more than one public static overload exists, GetMethod
             ' raises AmbiguousMatchException.

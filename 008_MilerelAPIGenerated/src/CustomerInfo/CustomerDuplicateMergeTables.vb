@@ -114,7 +114,7 @@ Namespace CustomerInfo
 
 #End Region
 
-		Public Overridable Sub Fill(ByVal TableName As String)
+		Public Overridable Overloads Sub Fill(ByVal TableName As String)
 			_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal TableName As String)")
 			' The filter is cleared first so that criteria left from an earlier load cannot narrow
 			' this one. Only entries for the given table are then loaded.

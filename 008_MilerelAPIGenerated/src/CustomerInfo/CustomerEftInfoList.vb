@@ -1,7 +1,6 @@
 Imports Milerel.API.Core
 Imports Milerel.API.Generated.CustomerInfo
 Imports Milerel.API.Generated.GlobalDataCacheInfo
-Imports Milerel.Contract
 Imports System.Runtime.Serialization
 Imports Milerel.Common.Core
 Imports TIMSS.Enumerations
@@ -55,9 +54,9 @@ Namespace CustomerInfo
 			_List = GetType(CustomerEftInfoList)
 			' The list and item types are interfaces, and the matching concrete API types are
 			' resolved through Global.App.
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(CustomerEftInfo)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
@@ -353,7 +352,7 @@ Namespace CustomerInfo
 			
 			' The default is the server date with the time cut off, read when this schema is
 			' built. AddedOn below keeps the time of day.
-			.DefaultValue = Global.App.ServerDateTime.Date
+			.DefaultValue = [Global].App.ServerDateTime.Date
 			End With
 			oSch.Add(oProperty8)
 
@@ -463,7 +462,7 @@ Namespace CustomerInfo
 				.TypeRef = "datetime"
 				.AccessModifier = AccessModifiers.Public
 			
-			.DefaultValue = Global.App.ServerDateTime
+			.DefaultValue = [Global].App.ServerDateTime
 			End With
 			oSch.Add(oProperty14)
 
@@ -626,7 +625,7 @@ Namespace CustomerInfo
 		End Sub
 
 		Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-			Dim oType As Type = Global.App.GetAPITypeForInterface(GetType(CustomerEftInfo))
+			Dim oType As Type = [Global].App.GetAPITypeForInterface(GetType(CustomerEftInfo))
 			Dim oMember As Reflection.MethodInfo
 			' GetMethod looks for a public static PropertyDescriptors on the concrete item type,
 			' inherited ones included, and throws AmbiguousMatchException if more than one

@@ -162,7 +162,7 @@ End Property
     ''' <summary>
     ''' Loads the facilities whose key matches the given master and sub customer.
     ''' </summary>
-    Public Overridable Sub Fill(ByVal FacilityMasterCustomer As String,ByVal FacilitySubCustomer As Integer)
+    Public Overridable Overloads Sub Fill(ByVal FacilityMasterCustomer As String,ByVal FacilitySubCustomer As Integer)
         _logger.Debug(BusinessContext,"Executing Fill(ByVal FacilityMasterCustomer As String,ByVal FacilitySubCustomer As Integer)")
 
         ' The filter is reset first so that conditions left from an earlier fill do not narrow
@@ -177,7 +177,7 @@ End Property
 #End Region
 
 #Region "Add method"
-    Public Overridable Function Add(ByVal Item As CustomerInfo.CustomerFacility) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As CustomerInfo.CustomerFacility) As Integer
         _logger.Debug(BusinessContext,"Execuint Add(ByVal Item As CustomerInfo.CustomerFacility)")
 
         MyBase.Add (CType(Item, Milerel.API.Core.BusinessObject))

@@ -1069,7 +1069,7 @@ Namespace CustomerInfo
             With CustomerFundRaisingMatchingGiftPlanCustomerInfoProperty
                 .Name = "CustomerFundRaisingMatchingGiftPlanCustomerInfo"
                 .Type = GetType(Customer)
-                .PropertyType = PropertyTypeEnum.Reference
+                .PropertyType = PropertyTypeEnum.List
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .Relationship.TargetCollectionInterface = GetType(Customers)
@@ -1093,7 +1093,7 @@ Namespace CustomerInfo
             With InTributeToCustomerInfoProperty
                 .Name = "InTributeToCustomerInfo"
                 .Type = GetType(Customer)
-                .PropertyType = PropertyTypeEnum.Reference
+                .PropertyType = PropertyTypeEnum.List
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .Relationship.TargetCollectionInterface = GetType(Customers)

@@ -295,7 +295,7 @@ Public Class CustomerHouseholdMember
         Dim attributes() As Attribute = {New BindableAttribute(True)}
         ' Descriptors are read for the type GetAPITypeForInterface returns for this class, not for
         ' GetType(CustomerHouseholdMember) itself. Only properties marked Bindable(True) are kept.
-        Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerHouseholdMember)), attributes).Sort(propertyNames)
+        Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerHouseholdMember)), attributes).Sort(propertyNames)
     End Function
 
 #End Region

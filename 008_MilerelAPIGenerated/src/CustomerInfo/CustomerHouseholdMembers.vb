@@ -95,7 +95,7 @@ Public Class CustomerHouseholdMembers
 		Return MyBase.Expand(newFilter, append)
 	End Function
 
-	Overridable Sub Fill(ByVal CustomerHouseholdMemberId As Long)
+	Overridable Overloads Sub Fill(ByVal CustomerHouseholdMemberId As Long)
 		_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal CustomerHouseholdMemberId As Long)")
 		' The old filter is cleared so that earlier criteria cannot narrow the result. Only the
 		' row with this id is loaded.
@@ -243,7 +243,7 @@ Public Class CustomerHouseholdMembers
 			  .Unicode = False,
 			  .TypeRef = "datetime",
 			  .AccessModifier = Enumerations.AccessModifiers.[ReadOnly],
-			  .DefaultValue = Global.App.ServerDateTime.Date
+			  .DefaultValue = [Global].App.ServerDateTime.Date
 			  }
 		objSchema.Add(objBeginDate)
 
@@ -309,7 +309,7 @@ Public Class CustomerHouseholdMembers
 			  .Unicode = False,
 			  .TypeRef = "datetime",
 			  .AccessModifier = Enumerations.AccessModifiers.[ReadOnly],
-			  .DefaultValue = Global.App.ServerDateTime
+			  .DefaultValue = [Global].App.ServerDateTime
 			  }
 		objSchema.Add(objAddedOn)
 
@@ -501,7 +501,7 @@ Public Class CustomerHouseholdMembers
 
 	Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
 		' The concrete type behind the member interface is looked up at run time.
-		Dim types As Type = Global.App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.CustomerInfo.CustomerHouseholdMember))
+		Dim types As Type = [Global].App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.CustomerInfo.CustomerHouseholdMember))
 		' FlattenHierarchy also finds a public static PropertyDescriptors method declared on a
 		' base type.
 		Dim propertiesMethod As MethodInfo = types.GetMethod("PropertyDescriptors", ((BindingFlags.Public _

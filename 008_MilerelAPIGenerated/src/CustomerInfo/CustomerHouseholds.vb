@@ -8,7 +8,6 @@ Imports Milerel.API.Core
 Imports Milerel.API.Core.LookupEnums
 
 Imports TIMSS.Enumerations
-Imports Milerel.Contract
 Imports Milerel.Contract.CommonEnumsAndStructs
 
 Imports Milerel.Logging
@@ -161,7 +160,7 @@ Namespace CustomerInfo
 
 		End Sub
 
-		Public Overridable Overloads Function Add(ByVal Item As CustomerInfo.CustomerHousehold) As Integer
+		Public Overridable Shadows Function Add(ByVal Item As CustomerInfo.CustomerHousehold) As Integer
 
          _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As CustomerInfo.CustomerHousehold)")
 

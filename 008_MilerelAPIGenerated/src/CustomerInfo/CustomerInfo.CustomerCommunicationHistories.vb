@@ -78,10 +78,10 @@ Namespace CustomerInfo
             ' ones.
             _List = GetType(CustomerCommunicationHistories)
             'make sure we use the Engine type and not what the entity framework provides ...
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(CustomerCommunicationHistory)
             'make sure we use the Engine type and not what the entity framework provides ...
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub 
 
@@ -744,9 +744,9 @@ Namespace CustomerInfo
                 CommTypeCodeProperty.Name = "CommTypeCode"
                 CommTypeCodeProperty.ColumnName = "COMM_TYPE_CODE"
                 CommTypeCodeProperty.Type=GetType(String)
-                ' The three code columns are declared as Data properties, while every other column
+                ' The three code columns are declared as Code properties, while every other column
                 ' in this schema uses Unique. Keep this split if columns are added or moved.
-                CommTypeCodeProperty.PropertyType = PropertyTypeEnum.Data
+                CommTypeCodeProperty.PropertyType = PropertyTypeEnum.Code
                 CommTypeCodeProperty.Caption = "Communication Type"
                 CommTypeCodeProperty.IsValueType = True
                 ' The communication type is the only code column marked required. It is also
@@ -772,7 +772,7 @@ Namespace CustomerInfo
                 CommLocationCodeProperty.Name = "CommLocationCode"
                 CommLocationCodeProperty.ColumnName = "COMM_LOCATION_CODE"
                 CommLocationCodeProperty.Type=GetType(String)
-                CommLocationCodeProperty.PropertyType = PropertyTypeEnum.Data
+                CommLocationCodeProperty.PropertyType = PropertyTypeEnum.Code
                 CommLocationCodeProperty.Caption = "Location"
                 CommLocationCodeProperty.IsValueType = True
                 ' The location code is searchable in advanced search but not required.
@@ -795,7 +795,7 @@ Namespace CustomerInfo
                 OldLocationCodeProperty.Name = "OldLocationCode"
                 OldLocationCodeProperty.ColumnName = "OLD_LOCATION_CODE"
                 OldLocationCodeProperty.Type=GetType(String)
-                OldLocationCodeProperty.PropertyType = PropertyTypeEnum.Data
+                OldLocationCodeProperty.PropertyType = PropertyTypeEnum.Code
                 OldLocationCodeProperty.Caption = "Old Location"
                 OldLocationCodeProperty.IsValueType = True
                 ' Unlike the other two code columns, this one is not flagged for advanced search.
@@ -821,7 +821,7 @@ Namespace CustomerInfo
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
             ' The descriptors come from the type registered for the item interface, so they match
             ' what InitializeClass uses as _ItemType.
-            Dim myType As Type = Global.App.GetAPITypeForInterface(GetType(CustomerCommunicationHistory))
+            Dim myType As Type = [Global].App.GetAPITypeForInterface(GetType(CustomerCommunicationHistory))
             ' FlattenHierarchy lets a public Shared PropertyDescriptors declared on a base of the
             ' resolved item type be found too. The resolved type is the engine type, not
             ' necessarily CustomerCommunicationHistory itself.

@@ -370,7 +370,7 @@ Public Class CustomerJobAssignmentView
         Dim attributes() As Attribute = {New BindableAttribute(True)}
         ' Same lookup as on the household member: the type comes from GetAPITypeForInterface, and
         ' only properties marked Bindable(True) are kept.
-        Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerJobAssignmentView)), attributes).Sort(propertyNames)
+        Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerJobAssignmentView)), attributes).Sort(propertyNames)
     End Function
 
 #End Region

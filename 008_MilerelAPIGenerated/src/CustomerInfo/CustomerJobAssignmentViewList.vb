@@ -67,10 +67,10 @@ Namespace CustomerInfo
             _List = GetType(CustomerJobAssignmentViewList)
             ' The concrete API type is resolved from the registered mapping, which may differ from
             ' this class.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(CustomerJobAssignmentView)
             ' Resolved the same way as the list type, giving the concrete item type.
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -194,7 +194,7 @@ Namespace CustomerInfo
         ''' </summary>
         ''' <param name="Item">The CustomerJobAssignmentView to add.</param>
         ''' <returns>The index of where the CustomerJobAssignmentView was added.</returns>
-        Public Overridable Function Add(ByVal Item As CustomerJobAssignmentView) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As CustomerJobAssignmentView) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CustomerInfo.CustomerJobAssignmentView)")
             MyBase.Add(Item)
             ' The returned index is simply the last position. It points at the added item only
@@ -666,7 +666,7 @@ Namespace CustomerInfo
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
             ' The property descriptors come from the concrete API type registered for the
             ' interface, not from the interface itself.
-            Dim type As Type = Global.App.GetAPITypeForInterface(GetType(CustomerJobAssignmentView))
+            Dim type As Type = [Global].App.GetAPITypeForInterface(GetType(CustomerJobAssignmentView))
             ' FlattenHierarchy also finds a public shared PropertyDescriptors declared on a base
             ' class. If more than one overload matches, GetMethod raises AmbiguousMatchException.
             Dim method As System.Reflection.MethodInfo = type.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.FlattenHierarchy)

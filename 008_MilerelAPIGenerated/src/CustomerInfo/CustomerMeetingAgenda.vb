@@ -464,7 +464,7 @@ Namespace CustomerInfo
 			sortedProperties(26) = "ConcurrencyId"
 			' Only properties that carry Bindable(True) are requested, so a new property without
 			' that attribute does not appear here at all.
-			Dim propertyCollection As PropertyDescriptorCollection = TypeCache.GetProperties(GetAPITypeForInterface(GetType(CustomerMeetingAgenda)), {New BindableAttribute(True)})
+			Dim propertyCollection As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties(GetAPITypeForInterface(GetType(CustomerMeetingAgenda)), {New BindableAttribute(True)})
 			Return propertyCollection.Sort(sortedProperties)
 		End Function
 

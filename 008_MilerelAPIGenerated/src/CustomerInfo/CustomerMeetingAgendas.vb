@@ -66,9 +66,9 @@ Namespace CustomerInfo
             ' The concrete list and item types are resolved from the declared types through
             ' App.GetAPITypeForInterface, so _ListType and _ItemType can differ from _List and
             ' _Item.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(CustomerMeetingAgenda)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -167,7 +167,7 @@ Namespace CustomerInfo
         ''' <param name="OrganizationUnitId"></param>
         ''' <param name="MasterCustomerId"></param>
         ''' <param name="SubCustomerId"></param>
-        Public Overridable Sub Fill(AppointmentId As Decimal,OrganizationId As String,OrganizationUnitId As String,MasterCustomerId As String,SubCustomerId As Decimal)
+        Public Overridable Overloads Sub Fill(AppointmentId As Decimal,OrganizationId As String,OrganizationUnitId As String,MasterCustomerId As String,SubCustomerId As Decimal)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal AppointmentId As Decimal,ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal MasterCustomerId As String,ByVal SubCustomerId As Decimal)")
             ' Reset runs first so that only the five key values below make up the filter for this
             ' load.
@@ -871,7 +871,7 @@ Namespace CustomerInfo
         Public Shared Overloads Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
             'Enables property browsing support in the designer
             '(e.g. Windows and Web Forms) 
-            Dim myType = Global.App.GetAPITypeForInterface(GetType(CustomerMeetingAgenda))
+            Dim myType = [Global].App.GetAPITypeForInterface(GetType(CustomerMeetingAgenda))
             ' Looks up a public static PropertyDescriptors on the concrete item type, including
             ' one inherited from a base class through FlattenHierarchy. The lookup is by name
             ' only, so GetMethod raises AmbiguousMatchException if the type exposes more than one

@@ -476,7 +476,7 @@ Namespace CustomerInfo
 			sortedProperties(27) = "ConcurrencyId"
 			' Only properties marked Bindable(True) are requested, so a new property needs that
 			' attribute to appear at all.
-			Dim propertyCollection As PropertyDescriptorCollection = TypeCache.GetProperties(GetAPITypeForInterface(GetType(CustomerOptIn)), {New BindableAttribute(True)})
+			Dim propertyCollection As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties(GetAPITypeForInterface(GetType(CustomerOptIn)), {New BindableAttribute(True)})
 			Return propertyCollection.Sort(sortedProperties)
 		End Function
 

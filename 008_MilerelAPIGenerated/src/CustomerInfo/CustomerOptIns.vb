@@ -202,7 +202,7 @@ Namespace CustomerInfo
         ''' Fill the collection based on Primary Key
         ''' </summary>
         ''' <remarks></remarks>
-        Public Overridable Sub Fill(ByVal CustomerOptInId As Long)
+        Public Overridable Overloads Sub Fill(ByVal CustomerOptInId As Long)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal CustomerOptInId As Long)")
             ' Reset clears earlier criteria so the key is the only condition. Without it the id
             ' would be combined with any filter already set and could return nothing.
@@ -219,7 +219,7 @@ Namespace CustomerInfo
         ''' <param name="Item"><<Item>> object</param>
         ''' <returns>Index of the object in the collection</returns>
         ''' <remarks></remarks>
-        Public Overridable Function Add(ByVal Item As CustomerOptIn) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As CustomerOptIn) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CustomerInfo.CustomerOptIn)")
             ' The item is passed as a BusinessObject so that the base collection's Add overload
             ' handles it.
@@ -922,7 +922,7 @@ Namespace CustomerInfo
         ''' <returns>A collection of PropertyDescriptors for the component</returns>
         ''' <remarks></remarks>
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-            Dim type As Type = Global.App.GetAPITypeForInterface(GetType(CustomerOptIn))
+            Dim type As Type = [Global].App.GetAPITypeForInterface(GetType(CustomerOptIn))
             ' FlattenHierarchy lets this find a public static PropertyDescriptors declared on a
             ' base of the API type, not just on the type itself.
             Dim method As System.Reflection.MethodInfo = type.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.FlattenHierarchy)

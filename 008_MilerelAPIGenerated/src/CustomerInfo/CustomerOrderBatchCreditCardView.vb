@@ -334,7 +334,7 @@ Namespace CustomerInfo
       Dim attrs As Attribute() = {New BindableAttribute(True)}
       ' The type is resolved through Global.App, so the descriptors come from the type it maps
       ' this class to.
-      Dim props As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerOrderBatchCreditCardView)), attrs)
+      Dim props As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerOrderBatchCreditCardView)), attrs)
       ' Named properties come first in array order, then the rest alphabetically. Of the 27
       ' bindable properties declared here, the 26 named ones come first, and AllowEditProperties,
       ' which the array leaves out, comes last.

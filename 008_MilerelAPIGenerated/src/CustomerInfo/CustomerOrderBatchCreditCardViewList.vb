@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports System.Runtime.Serialization
 Imports Milerel.API.Core
 Imports Milerel.Logging
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 
 Namespace CustomerInfo
@@ -52,7 +52,7 @@ Namespace CustomerInfo
 				Me.Name = "CustomerOrderBatchCreditCardViewList"
 			End If
 
-			Me.MilerelNamespace = Global.CALNENIX.Enumerations.NamespaceEnum.Customer_Base
+			Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.Customer_Base
 			' _List and _Item are the declared types, and _ListType and _ItemType are resolved at
 			' runtime through App.GetAPITypeForInterface. The casts in this class need the
 			' resolved types to be assignable to the declared ones. InitializeSchema reads _List,

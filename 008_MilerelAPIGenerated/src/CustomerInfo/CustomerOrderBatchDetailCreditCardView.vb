@@ -311,7 +311,7 @@ Namespace CustomerInfo
       Dim attrs As Attribute() = {New BindableAttribute(True)}
       ' The type is resolved through Global.App and not taken directly, so the descriptors come
       ' from whatever type it maps this class to.
-      Dim props As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerOrderBatchDetailCreditCardView)), attrs)
+      Dim props As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerOrderBatchDetailCreditCardView)), attrs)
       ' Sort puts the named properties first in array order and the rest after them in
       ' alphabetical order. For example, the 22 names come first, then AllowEditProperties and
       ' ReceiptTypeDescription, which the array leaves out.

@@ -157,7 +157,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
 		Return Me.Count - 1
 	End Function
 
-	Public Overridable Overloads Function Add() As API.Generated.CustomerInfo.CustomerOrderBatchDetailCreditCardView
+	Public Overridable Shadows Function Add() As API.Generated.CustomerInfo.CustomerOrderBatchDetailCreditCardView
 		_logger.Debug(Me.BusinessContext, "Executing Add()")
 		' The base Add creates the entry. The cast throws if that entry is not a
 		' CustomerOrderBatchDetailCreditCardView.

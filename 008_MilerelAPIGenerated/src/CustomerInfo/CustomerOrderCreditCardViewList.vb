@@ -42,9 +42,9 @@ Namespace CustomerInfo
             ' types that App resolves for them. InitializeSchema falls back to _List.FullName, so
             ' _List must be set before the schema is built.
             _List = GetType(CustomerOrderCreditCardViewList)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(CustomerOrderCreditCardView)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 #End Region
@@ -102,7 +102,7 @@ Namespace CustomerInfo
         ''' <summary>
         ''' Loads the rows that match all five key columns, given in KeyPosition order 1 to 5.
         ''' </summary>
-        Public Overridable Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal MasterCustomerId As String, ByVal SubCustomerId As Integer, ByVal CustomerCreditCardProfileId As Long)
+        Public Overridable Overloads Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal MasterCustomerId As String, ByVal SubCustomerId As Integer, ByVal CustomerCreditCardProfileId As Long)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal MasterCustomerId As String,ByVal SubCustomerId As Integer,ByVal CustomerCreditCardProfileId As Long)")
             ' The filter is reset first so that criteria from an earlier Fill or Expand do not
             ' pile up with the five key values below.
@@ -278,7 +278,7 @@ Namespace CustomerInfo
                 .AccessModifier = AccessModifiers.ReadOnly
                 ' ServerDateTime is read once, when the schema is built. The default is therefore
                 ' the time the schema was created, not the time a row is created.
-                .DefaultValue = Global.App.ServerDateTime
+                .DefaultValue = [Global].App.ServerDateTime
             End With
             objSchema.Add(objProfileDateProperty)
 
@@ -633,7 +633,7 @@ Namespace CustomerInfo
         ''' CustomerOrderCreditCardView.
         ''' </summary>
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-            Dim _classType As Type = Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.CustomerInfo.CustomerOrderCreditCardView))
+            Dim _classType As Type = [Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.CustomerInfo.CustomerOrderCreditCardView))
             ' FlattenHierarchy together with Static and Public also finds a public static
             ' PropertyDescriptors method declared on a base class. GetMethod by name alone throws
             ' AmbiguousMatchException if that name is overloaded.

@@ -137,7 +137,7 @@ Namespace CustomerInfo
             Expand = MyBase.Expand(newFilter, append)
 
         End Function
-        Public Overridable Sub Fill(ByVal CountryCode As String, ByVal FieldName As String)
+        Public Overridable Overloads Sub Fill(ByVal CountryCode As String, ByVal FieldName As String)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal CountryCode As String,ByVal FieldName As String)")
 
             ' The filter is reset first so that only the two key values below take part in this
@@ -152,7 +152,7 @@ Namespace CustomerInfo
             Me.Fill()
 
         End Sub
-        Public Overridable Function Add(ByVal Item As CustomerPhoneStructure) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As CustomerPhoneStructure) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CustomerInfo.CustomerPhoneStructure)")
 
             MyBase.Add(Item)

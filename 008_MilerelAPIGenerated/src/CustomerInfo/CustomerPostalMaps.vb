@@ -116,7 +116,7 @@ Public Class  CustomerPostalMaps
 #End Region  'Explicitly Expand Child Collections and Lookup Data
 
 #Region "Fill Overloads"
-	Public Overridable Sub Fill(MasterCustomerId as String, SubCustomerId as Integer, CountryCode as String, PostalCode as String, PrimarySearchGroup as String)
+	Public Overridable Overloads Sub Fill(MasterCustomerId as String, SubCustomerId as Integer, CountryCode as String, PostalCode as String, PrimarySearchGroup as String)
 		_logger.Debug(BusinessContext, "Executing Fill(ByVal MasterCustomerId As String,ByVal SubCustomerId As Integer,ByVal CountryCode As String,ByVal PostalCode As String,ByVal PrimarySearchGroup As String)")
 		' Clears earlier criteria so they do not combine with the values below.
 		Filter.Reset()
@@ -132,7 +132,7 @@ Public Class  CustomerPostalMaps
 #End Region  'Fill Overloads
 
 #Region "Add Methods"
-	Public Overridable function Add(Item as CustomerPostalMap) As Integer
+	Public Overridable Shadows function Add(Item as CustomerPostalMap) As Integer
 		_logger.Debug(BusinessContext, "Execuint Add(ByVal Item As CustomerInfo.CustomerPostalMap)")
 		MyBase.Add(item)
 		' Returns Count - 1 after the add, the last position. If the collection holds 3 items
@@ -446,7 +446,7 @@ Public Class  CustomerPostalMaps
 #End Region
 
 	Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-		Dim type = Global.Milerel.API.Core.app.GetAPITypeForInterface(GetType(CustomerPostalMap))
+		Dim type = [Global].App.GetAPITypeForInterface(GetType(CustomerPostalMap))
 		' FlattenHierarchy lets a public static PropertyDescriptors declared on a base of the
 		' implementation type be found as well.
 		Dim method = type.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.FlattenHierarchy)

@@ -135,7 +135,7 @@ Public Class CustomerPotentialOneclickDuplicates
         End If
         ' Expand runs first, so a search loads every object the collection owns before testing
         ' any. The first match in list order is returned, or Nothing when none matches.
-        Return Me.Expand().Select(Of CustomerPotentialOneclickDuplicate)(Function(obj As BusinessObject) DirectCast(obj, CustomerPotentialOneclickDuplicate)).Where(Match).FirstOrDefault
+        Return Me.Expand().Select(Of CustomerPotentialOneclickDuplicate)(Function(obj As BusinessObject) DirectCast(obj, CustomerPotentialOneclickDuplicate)).Where(Function(o) Match(o)).FirstOrDefault
     End Function
 
     ''' <summary>
@@ -149,7 +149,7 @@ Public Class CustomerPotentialOneclickDuplicates
         End If
         ' The result is a new list; when nothing matches it is empty, never Nothing, and changing
         ' it does not change this collection.
-        Return Me.Expand().Select(Of CustomerPotentialOneclickDuplicate)(Function(obj As BusinessObject) DirectCast(obj, CustomerPotentialOneclickDuplicate)).Where(Match).ToList
+        Return Me.Expand().Select(Of CustomerPotentialOneclickDuplicate)(Function(obj As BusinessObject) DirectCast(obj, CustomerPotentialOneclickDuplicate)).Where(Function(o) Match(o)).ToList
     End Function
 #End Region
 

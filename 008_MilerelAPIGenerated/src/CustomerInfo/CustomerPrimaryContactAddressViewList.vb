@@ -132,7 +132,7 @@ Namespace CustomerInfo
             Fill()
         End Sub
 
-        Public Overridable Function Add(ByVal Item As CustomerPrimaryContactAddressView) As Integer
+        Public Overridable Overloads Function Add(ByVal Item As CustomerPrimaryContactAddressView) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As CustomerInfo.CustomerPrimaryContactAddressView)")
             MyBase.Add(CType(Item, BusinessObject))
             ' Count - 1 is the new item's position only when the base Add appends at the end.

@@ -50,9 +50,9 @@ Namespace CustomerInfo
             Me._List = GetType(CustomerRelatedDocuments)
             ' List and item types are resolved from the declared types through App, so the
             ' concrete types used at run time can differ from the ones named here.
-            Me._ListType = Global.App.GetAPITypeForInterface(Me._List)
+            Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
             Me._Item = GetType(CustomerRelatedDocument)
-            Me._ItemType = Global.App.GetAPITypeForInterface(Me._Item)
+            Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -63,7 +63,7 @@ Namespace CustomerInfo
                 ' below zero or at or past Count returns Nothing instead of throwing, so callers
                 ' must check for Nothing.
                 If ((nIndex >= 0) And (nIndex < Me.Count)) Then
-                    Return CustomerRelatedDocument(MyBase.Item(nIndex))
+                    Return CType(MyBase.Item(nIndex), CustomerRelatedDocument)
                 Else
                     Return Nothing
                 End If
@@ -130,7 +130,7 @@ Namespace CustomerInfo
         End Sub
 
 
-        Public Overridable Overloads Function Add(ByVal Item As CustomerInfo.CustomerRelatedDocument) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As CustomerInfo.CustomerRelatedDocument) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CustomerInfo.CustomerRelatedDocument)")
             MyBase.Add(DirectCast(Item, BusinessObject))
             ' Assumes the base Add appends at the end, making Count - 1 the new item's index.
@@ -488,7 +488,7 @@ Namespace CustomerInfo
 
 
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-            Dim itemType As System.Type = Global.App.GetAPITypeForInterface(GetType(CustomerRelatedDocument))
+            Dim itemType As System.Type = [Global].App.GetAPITypeForInterface(GetType(CustomerRelatedDocument))
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base of the
             ' resolved item type be found too.
             Dim method As System.Reflection.MethodInfo = itemType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.FlattenHierarchy Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static)

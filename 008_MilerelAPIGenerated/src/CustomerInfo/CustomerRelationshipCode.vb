@@ -5,8 +5,8 @@ Imports Milerel.API.Core
 Imports Milerel.Common.Core
 Imports Milerel.Logging
 
-Imports CALNENIX.Interfaces
-Imports CALNENIX.Shared
+Imports TIMSS.Interfaces
+Imports TIMSS.Shared
 
 Imports Milerel.Contract
 

@@ -89,13 +89,13 @@ Namespace CustomerInfo
             ' InvalidCastException if the base returns a collection of another type.
             Return CType(MyBase.Expand(), CustomerRelationshipCodes)
         End Function
-        Public Overloads Function Expand(ByVal newFilter As Filter) As CustomerRelationshipCodes
+        Public Shadows Function Expand(ByVal newFilter As Filter) As CustomerRelationshipCodes
             _logger.Debug(Me.BusinessContext, "Executing Expand(newFilter As Filter)")
 
             Return CType(MyBase.Expand(newFilter), CustomerRelationshipCodes)
         End Function
 
-        Public Overloads Function Expand(ByVal newFilter As Filter, ByVal append As Boolean) As CustomerRelationshipCodes
+        Public Shadows Function Expand(ByVal newFilter As Filter, ByVal append As Boolean) As CustomerRelationshipCodes
             _logger.Debug(Me.BusinessContext, "Executing Expand(newFilter As Filter, ByVal append As Boolean)")
 
             Return CType(MyBase.Expand(newFilter, append), CustomerRelationshipCodes)

@@ -6,7 +6,7 @@ Imports Milerel.Core
 Imports Milerel.API
 Imports Milerel.API.Core
 
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 Imports Milerel.Logging
 
 
@@ -136,7 +136,7 @@ Namespace CustomerInfo
             Return Me.Count - 1
         End Function
 
-        Public Overridable Overloads Function Add() As CustomerRelationshipType
+        Public Overridable Shadows Function Add() As CustomerRelationshipType
             _logger.Debug(BusinessContext, "Executing Add()")
             Return MyBase.Add()
         End Function
@@ -185,7 +185,7 @@ Namespace CustomerInfo
                .IsNumberGeneratedUpfront = True, _
                .Unicode = False, _
                .TypeRef = "SORT_ORDER", _
-               .AccessModifier = PropertyAccessModifier.Public _
+               .AccessModifier = AccessModifiers.Public _
             }
 
             ' DisplayOrder is key position 2 and becomes read-only on update, so it can only be
@@ -211,7 +211,7 @@ Namespace CustomerInfo
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "CODE_TYPE", _
-               .AccessModifier = PropertyAccessModifier.Public _
+               .AccessModifier = AccessModifiers.Public _
             }
             With ioRelationshipType
                 ' This code is the parent side of the Codes link below. A longer value must still
@@ -233,7 +233,7 @@ Namespace CustomerInfo
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "YES_NO", _
-               .AccessModifier = PropertyAccessModifier.Public _
+               .AccessModifier = AccessModifiers.Public _
             }
 
 
@@ -251,7 +251,7 @@ Namespace CustomerInfo
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "YES_NO", _
-               .AccessModifier = PropertyAccessModifier.Public _
+               .AccessModifier = AccessModifiers.Public _
             }
 
 
@@ -269,7 +269,7 @@ Namespace CustomerInfo
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "YES_NO", _
-               .AccessModifier = PropertyAccessModifier.Public _
+               .AccessModifier = AccessModifiers.Public _
             }
 
 
@@ -287,7 +287,7 @@ Namespace CustomerInfo
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "YES_NO", _
-               .AccessModifier = PropertyAccessModifier.Public _
+               .AccessModifier = AccessModifiers.Public _
             }
 
 
@@ -305,7 +305,7 @@ Namespace CustomerInfo
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "YES_NO", _
-               .AccessModifier = PropertyAccessModifier.Public _
+               .AccessModifier = AccessModifiers.Public _
             }
 
 
@@ -324,7 +324,7 @@ Namespace CustomerInfo
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "MEDIUM_DESCRIPTION", _
-               .AccessModifier = PropertyAccessModifier.Public _
+               .AccessModifier = AccessModifiers.Public _
             }
             With ioDescription
                 ' A length of 0 passes the length check, but the property is still marked
@@ -348,7 +348,7 @@ Namespace CustomerInfo
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "varchar", _
-               .AccessModifier = PropertyAccessModifier.Public _
+               .AccessModifier = AccessModifiers.Public _
             }
             With ioForRecordType
                 .MinLength = 0
@@ -371,7 +371,7 @@ Namespace CustomerInfo
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "USER_ID", _
-               .AccessModifier = PropertyAccessModifier.Public _
+               .AccessModifier = AccessModifiers.Public _
             }
             With ioAddedBy
                 .MinLength = 0
@@ -393,7 +393,7 @@ Namespace CustomerInfo
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "datetime", _
-               .AccessModifier = PropertyAccessModifier.Public _
+               .AccessModifier = AccessModifiers.Public _
             }
 
 
@@ -414,7 +414,7 @@ Namespace CustomerInfo
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "USER_ID", _
-               .AccessModifier = PropertyAccessModifier.Public _
+               .AccessModifier = AccessModifiers.Public _
             }
             With ioChangedBy
                 .MinLength = 0
@@ -435,7 +435,7 @@ Namespace CustomerInfo
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "datetime", _
-               .AccessModifier = PropertyAccessModifier.Public _
+               .AccessModifier = AccessModifiers.Public _
             }
 
 
@@ -453,7 +453,7 @@ Namespace CustomerInfo
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "CONCURRENCY_ID", _
-               .AccessModifier = PropertyAccessModifier.Public _
+               .AccessModifier = AccessModifiers.Public _
             }
 
             With ioConcurrencyId
@@ -472,7 +472,7 @@ Namespace CustomerInfo
                .Type = GetType(CustomerRelationshipCodes), _
                .PropertyType = PropertyTypeEnum.List, _
                .IsValueType = False, _
-               .AccessModifier = PropertyAccessModifier.Public _
+               .AccessModifier = AccessModifiers.Public _
             }
             ioCodes.Relationship.TargetCollectionInterface = GetType(CustomerRelationshipCodes)
             ' MinOccurs 0 lets a relationship type have no codes at all.

@@ -487,7 +487,6 @@ Namespace CustomerInfo
 #Region "Collection Class"
 
     <CollectionDataContract()> _
-    <Serializable()> _
     Partial Public Class CustomerSalesAssignments
         Inherits BusinessObjectCollection
 

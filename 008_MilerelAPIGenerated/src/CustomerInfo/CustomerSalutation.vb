@@ -228,7 +228,6 @@ Namespace CustomerInfo
 #Region "Collection Class"
 
     <CollectionDataContract()> _
-    <Serializable()> _
     Partial Public Class CustomerSalutations
         Inherits BusinessObjectCollection
 

@@ -74,7 +74,7 @@ Partial Public Class CustomerScoreInfo
 
         attributes(0) = New System.ComponentModel.BindableAttribute(True)
 
-        descriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.CustomerInfo.CustomerScoreInfo)), attributes)
+        descriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.CustomerInfo.CustomerScoreInfo)), attributes)
         ' Sort puts the listed names first, in this order, and any others after them in the
         ' collection's default order. It returns a new collection.
         Return descriptors.Sort(sortOrder)

@@ -1,5 +1,5 @@
 Imports Milerel.API.Core
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 Imports System.ComponentModel
 Imports System.Runtime.Serialization
 
@@ -88,13 +88,13 @@ Public Class CustomerScoreInfoList
 		_List = GetType(CustomerScoreInfoList)
 		' _List must be assigned before this call because it is the argument. InitializeSchema
 		' also reads _List, so this method has to have run before the schema is built.
-		_ListType = Global.App.GetAPITypeForInterface(_List)
+		_ListType = [Global].App.GetAPITypeForInterface(_List)
 		
         'Assign the Generic Type reference that represents the items in this collection            
 		_Item = GetType(CustomerScoreInfo)
 		' The item type gets the same mapping as the list type. PropertyDescriptors resolves
 		' CustomerScoreInfo through the same call.
-		_ItemType = Global.App.GetAPITypeForInterface(_Item)
+		_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
         _logger.Debug("Exiting InitializeClass()")
 
@@ -1348,7 +1348,7 @@ Public Class CustomerScoreInfoList
             .AccessModifier = AccessModifiers.Private
 
             'Default this value to the server date and time held by the App object.
-            .DefaultValue = Global.App.ServerDateTime
+            .DefaultValue = [Global].App.ServerDateTime
 
 
         End With

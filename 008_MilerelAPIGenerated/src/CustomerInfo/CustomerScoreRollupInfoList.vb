@@ -63,11 +63,11 @@ Namespace CustomerInfo
             ' _List keeps the declared class, while _ListType holds the type the application
             ' resolves for it. Both are stored, so each user can pick the declared type or the
             ' resolved one.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             ' Item, Find, FindAll and Add() all cast to this item type, so it must stay in step
             ' with _Item.
             _Item = GetType(CustomerInfo.CustomerScoreRollupInfo)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
 
             _logger.Debug("Exiting InitializeClass()")
@@ -1127,7 +1127,7 @@ Namespace CustomerInfo
                 ' The server time is read once, when this schema is built, and stored as a fixed
                 ' DateTime value. Every use of this default sees that same moment, not the time a
                 ' record is created. Only rebuilding the schema captures a new time.
-                .DefaultValue = Global.App.ServerDateTime
+                .DefaultValue = [Global].App.ServerDateTime
             End With
             oSchema.Add(objAddedOn)
             ' ChangedOn is the only table-mapped entry without IsRequired, and it has no default.
@@ -1718,7 +1718,7 @@ Namespace CustomerInfo
             ' The concrete type comes from the application's mapping for the item interface. The
             ' descriptors therefore belong to whatever type is registered for
             ' CustomerScoreRollupInfo, and no instance is created.
-            Dim oType As Type = Global.App.GetAPITypeForInterface(GetType(CustomerScoreRollupInfo))
+            Dim oType As Type = [Global].App.GetAPITypeForInterface(GetType(CustomerScoreRollupInfo))
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
             ' be found. GetMethod throws AmbiguousMatchException if more than one public static
             ' method of that name is visible.

@@ -51,9 +51,9 @@ Public Class CustomerSegmentControls
         _List = GetType(CustomerSegmentControls)
         ' The declared list and item types are kept next to the types App.GetAPITypeForInterface
         ' resolves for them.
-        _ListType = Milerel.Common.Core.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(CustomerSegmentControl)
-        _ItemType = Milerel.Common.Core.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -574,7 +574,7 @@ Public Class CustomerSegmentControls
             .Unicode=False, _
             .TypeRef="datetime", _
             .AccessModifier=AccessModifiers.Public, _
-            .DefaultValue=Milerel.Common.Core.App.ServerDateTime _
+            .DefaultValue=[Global].App.ServerDateTime _
         }
         
         Schema.Add(BEGIN_DATE)
@@ -657,7 +657,7 @@ Public Class CustomerSegmentControls
     Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
         ' Descriptors are taken from the type resolved for CustomerSegmentControl, not from the
         ' declared type itself.
-        Dim _api_type As System.Type = Milerel.Common.Core.App.GetAPITypeForInterface(GetType(CustomerSegmentControl))
+        Dim _api_type As System.Type = [Global].App.GetAPITypeForInterface(GetType(CustomerSegmentControl))
         ' FlattenHierarchy lets an inherited public static PropertyDescriptors count. GetMethod
         ' throws AmbiguousMatchException if several public static overloads share that name.
         Dim propStaticMethod As System.Reflection.MethodInfo = _api_type.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)

@@ -238,7 +238,7 @@ Namespace CustomerInfo
          ' Only properties marked Bindable(True) pass this filter, so a new property without the
          ' attribute will not show up here.
          o(0) = New BindableAttribute(True)
-         c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerSocialScore)), o)
+         c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerSocialScore)), o)
          ' Sort puts the listed names first, in array order, and then any remaining properties
          ' alphabetically.
          Return c.Sort(f)

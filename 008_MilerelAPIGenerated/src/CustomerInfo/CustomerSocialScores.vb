@@ -155,7 +155,7 @@ Public Class CustomerSocialScores
 
 #Region " Add and Remove "
 
-  Public Overridable Overloads Function Add(ByVal Item As CustomerInfo.CustomerSocialScore) As Integer
+  Public Overridable Shadows Function Add(ByVal Item As CustomerInfo.CustomerSocialScore) As Integer
     _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CustomerInfo.CustomerSocialScore)")
     MyBase.Add(Item)
     ' Returns the position of the last item, which is where the item is assumed to land after the

@@ -204,7 +204,7 @@ Namespace CustomerInfo
          f(11) = "ConcurrencyId"
          ' Filter attribute: a property lacking Bindable(True) is left out of the result.
          o(0) = New BindableAttribute(True)
-         c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerSpecialNeed)), o)
+         c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerSpecialNeed)), o)
          Return c.Sort(f)
       End Function
 

@@ -43,9 +43,9 @@ Namespace CustomerInfo
             ' _List and _Item hold the declared types. The concrete API types come from
             ' Global.App.GetAPITypeForInterface, so both pairs must be set together.
             Me._List = GetType(CustomerSpecialNeeds)
-            Me._ListType = Global.App.GetAPITypeForInterface(Me._List)
+            Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
             Me._Item = GetType(CustomerSpecialNeed)
-            Me._ItemType = Global.App.GetAPITypeForInterface(Me._Item)
+            Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 #Region "Methods"
@@ -92,7 +92,7 @@ Namespace CustomerInfo
             _logger.Debug(Me.BusinessContext, "Executing Expand(newFilter As Filter, ByVal append As Boolean)")
             Return DirectCast(MyBase.Expand(newFilter, append), CustomerSpecialNeeds)
         End Function
-        Public Overridable Sub Fill(MasterCustomerId As String, SubCustomerId As Integer, Subsystem As String,
+        Public Overridable Overloads Sub Fill(MasterCustomerId As String, SubCustomerId As Integer, Subsystem As String,
                                     NeedCode As String, NeedTypeCode As String)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal MasterCustomerId As String,ByVal SubCustomerId As Integer,ByVal Subsystem As String,ByVal NeedCode As String,ByVal NeedTypeCode As String)")
             ' Reset first so conditions from an earlier Fill do not combine with the new key.
@@ -105,7 +105,7 @@ Namespace CustomerInfo
             Me.Filter.Add("NeedTypeCode", NeedTypeCode)
             Me.Fill()
         End Sub
-        Public Overridable Function Add(Item As CustomerSpecialNeed) As Integer
+        Public Overridable Shadows Function Add(Item As CustomerSpecialNeed) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CustomerInfo.CustomerSpecialNeed)")
             MyBase.Add(Item)
             ' The result is Count - 1 taken after the add. With two entries already present, it
@@ -362,7 +362,7 @@ Namespace CustomerInfo
 #End Region
 #Region "Public methods"
     Public Shared Shadows Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-        Dim objtype As Type = Global.App.GetAPITypeForInterface(GetType(CustomerSpecialNeed))
+        Dim objtype As Type = [Global].App.GetAPITypeForInterface(GetType(CustomerSpecialNeed))
         ' FlattenHierarchy also finds a public static PropertyDescriptors declared on a base type.
         ' The method is invoked with no arguments, so it must take no parameters.
         Dim method As System.Reflection.MethodInfo = objtype.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.FlattenHierarchy)

@@ -192,7 +192,7 @@ Namespace CustomerInfo
          f(10) = "ConcurrencyId"
          ' Restricts the result to properties carrying Bindable(True).
          o(0) = New BindableAttribute(True)
-         c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerSpecialty)), o)
+         c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerSpecialty)), o)
          ' Listed names keep array order; unlisted ones are appended alphabetically.
          Return c.Sort(f)
       End Function

@@ -246,7 +246,7 @@ Namespace CustomerInfo
          f(14) = "ActiveFlag"
          ' Only properties with Bindable(True) are returned.
          o(0) = New BindableAttribute(True)
-         c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerTaxExemptInfo)), o)
+         c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerTaxExemptInfo)), o)
          ' Unlisted bindable properties follow the listed ones in alphabetical order.
          Return c.Sort(f)
       End Function

@@ -420,8 +420,8 @@ Public Class CustomerVolunteerEvaluations
 			.Name = "OverallEvaluationScoreCode"
 			.ColumnName = "OVERALL_EVALUATION_SCORE_CODE"
 			.Type = GetType(String)
-			 ' Unlike the other columns, this one is a plain Property, not a PersistentProperty.
-			 .PropertyType = PropertyTypeEnum.Property
+			 ' Unlike the other columns, this one is a Code property, not a PersistentProperty.
+			 .PropertyType = PropertyTypeEnum.Code
 			.Caption = "Evaluation Score"
 			.IsValueType = True
 			.Unicode = False

@@ -3,7 +3,7 @@ Imports System.Runtime.Serialization
 Imports Milerel.API.Core
 Imports Milerel.API.Core.LookupEnums
 Imports Milerel.Logging
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 #End Region
 
 #Region "Namespace declaration"
@@ -167,7 +167,7 @@ Namespace CustomerInfo
         ''' specified Id properties.
         ''' </summary>
         ''' <param name="VolCustomerJobAssignmentId">A  value that is used as a filter criteria.</param>
-        Public Overridable Sub Fill(VolCustomerJobAssignmentId As Int64)
+        Public Overridable Overloads Sub Fill(VolCustomerJobAssignmentId As Int64)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal VolCustomerJobAssignmentId As Long)")
             ' Reset must come before Add. Otherwise criteria left from an earlier fill or search
             ' would also narrow the result, and the key lookup could return nothing.
@@ -185,7 +185,7 @@ Namespace CustomerInfo
         ''' and adds it to the end of the list.
         ''' </summary>
         ''' <returns>The index of the newly added/appended item.</returns>
-        Public Overridable Function Add(Item As CustomerVolunteerJobAssignment) As Integer
+        Public Overridable Shadows Function Add(Item As CustomerVolunteerJobAssignment) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As CustomerInfo.CustomerVolunteerJobAssignment)")
             MyBase.Add(Item)
             ' Assumes MyBase.Add appends at the end, so the new index is Count - 1. For example,

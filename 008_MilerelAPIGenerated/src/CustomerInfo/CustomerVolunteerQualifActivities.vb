@@ -56,9 +56,9 @@ Public Class CustomerVolunteerQualifActivities
     _List = GetType(CustomerVolunteerQualifActivities)
     ' The list and item types are stored together with the API types they resolve to through
     ' Global.App.
-    _ListType = Global.App.GetAPITypeForInterface(_List)    
+    _ListType = [Global].App.GetAPITypeForInterface(_List)    
     _Item = GetType(CustomerVolunteerQualifActivity)
-    _ItemType = Global.App.GetAPITypeForInterface(_Item)    
+    _ItemType = [Global].App.GetAPITypeForInterface(_Item)    
     _logger.Debug("Exiting InitializeClass()")
   End Sub
 
@@ -369,7 +369,7 @@ Public Class CustomerVolunteerQualifActivities
       .AccessModifier = AccessModifiers.Internal
       ' Global.App.ServerDateTime is read once here, when the schema is built, and the result is
       ' stored as the default.
-      .DefaultValue = Global.App.ServerDateTime
+      .DefaultValue = [Global].App.ServerDateTime
     End With
     s.Add(propAddedOn) 
 
@@ -623,7 +623,7 @@ Public Class CustomerVolunteerQualifActivities
   Public Overloads Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
     ' Descriptors are taken from the concrete API type that maps to the item interface, not from
     ' the interface itself.
-    Dim oType As Type = Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.CustomerInfo.CustomerVolunteerQualifActivity))
+    Dim oType As Type = [Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.CustomerInfo.CustomerVolunteerQualifActivity))
     ' FlattenHierarchy lets a public static PropertyDescriptors inherited from a base type be
     ' found as well as one declared on the type itself.
     Dim method As System.Reflection.MethodInfo = oType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)

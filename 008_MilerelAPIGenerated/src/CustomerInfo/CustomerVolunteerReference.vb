@@ -369,7 +369,7 @@ Public Class CustomerVolunteerReference
         ' Only properties marked Bindable(True) are gathered. A new property without that
         ' attribute is left out even if it is listed in sortKeys.
         gatherProperties(0) = New BindableAttribute(True)
-        Dim allProperties As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerVolunteerReference)), gatherProperties)
+        Dim allProperties As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerVolunteerReference)), gatherProperties)
         ' Sort returns a new collection. The listed names come first in key order, and the
         ' remaining properties follow in alphabetical order.
         Return allProperties.Sort(sortKeys)

@@ -98,7 +98,7 @@ Public Class CustomerVolunteerServiceHistories
     ''' <summary>
     ''' Loads the record with the given id into this collection.
     ''' </summary>
-    Public Overridable Sub Fill(ByVal CustomerVolunteerServiceHistoryId As Long)
+    Public Overridable Overloads Sub Fill(ByVal CustomerVolunteerServiceHistoryId As Long)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal CustomerVolunteerServiceHistoryId As Long)")
         ' Clears earlier filter conditions so that only the id condition below decides what Fill
         ' loads.
@@ -108,7 +108,7 @@ Public Class CustomerVolunteerServiceHistories
         Fill()
     End Sub
 
-    Public Overridable Function Add(ByVal Item As CustomerInfo.CustomerVolunteerServiceHistory) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As CustomerInfo.CustomerVolunteerServiceHistory) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As CustomerInfo.CustomerVolunteerServiceHistory)")
         MyBase.Add(Item)
         ' The returned index assumes the base Add appends at the end: with three items already

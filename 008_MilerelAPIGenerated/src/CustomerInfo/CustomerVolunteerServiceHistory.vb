@@ -327,7 +327,7 @@ Public Class CustomerVolunteerServiceHistory
         ' Only properties marked Bindable(True) are gathered. A new property without that
         ' attribute is left out even if listed in sortKeys.
         gatherProperties(0) = New BindableAttribute(True)
-        Dim allProperties As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(CustomerVolunteerServiceHistory)), gatherProperties)
+        Dim allProperties As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(CustomerVolunteerServiceHistory)), gatherProperties)
         ' Sort returns a new collection. The listed names come first in key order, and the rest
         ' follow alphabetically.
         Return allProperties.Sort(sortKeys)

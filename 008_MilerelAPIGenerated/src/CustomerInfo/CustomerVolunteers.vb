@@ -59,9 +59,9 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
         ' app resolves for them through GetAPITypeForInterface.
         _List = GetType(CustomerVolunteers)
 
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(CustomerVolunteer)
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
         _logger.Debug("Exiting InitializeClass()")
     End Sub
@@ -1418,7 +1418,7 @@ _logger.Debug("Exiting InitializeSchema")
   ''' this name makes it throw AmbiguousMatchException.
   ''' </summary>
   Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-                Dim sysType As Type = Global.App.GetAPITypeForInterface(GetType(CustomerVolunteer))
+                Dim sysType As Type = [Global].App.GetAPITypeForInterface(GetType(CustomerVolunteer))
                 Dim mi = sysType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)
 		
                 If Not mi Is Nothing Then

@@ -1,5 +1,5 @@
 Imports Milerel.API.Core
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 Imports System.ComponentModel
 Imports System.Reflection
 Imports Milerel.Logging

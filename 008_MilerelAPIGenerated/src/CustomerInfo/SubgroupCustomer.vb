@@ -422,7 +422,7 @@ Public Class SubgroupCustomer
 			attrs(0) = New BindableAttribute(True)
 			' The descriptors are looked up on the API type that App.GetAPITypeForInterface
 			' returns for SubgroupCustomer, not on the GetType value directly.
-			prop = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(SubgroupCustomer)), attrs)
+			prop = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(SubgroupCustomer)), attrs)
 			' PropertyDescriptorCollection.Sort puts the named properties first, in array order,
 			' and then the rest alphabetically. Names with no matching property are skipped. For
 			' example, if only "LastName" and "FirstName" are bindable, they come out as

@@ -303,7 +303,7 @@ Namespace CustomerInfo
 			' This attribute filters the descriptor list, so a new property needs Bindable(True)
 			' as well as a name here to appear.
 			attrs(0) = New BindableAttribute(True)
-			c = TypeCache.GetProperties(GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.CustomerInfo.SystemActivity)), CType(attrs, Attribute()))
+			c = [Global].App.TypeCache.GetProperties(GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.CustomerInfo.SystemActivity)), CType(attrs, Attribute()))
 			Return c.Sort(strPropertyOrder)
 		End Function
 

@@ -192,7 +192,7 @@ Namespace DigitalContentDeliveryInfo
             Dim propertyList() As String = {"ProductId", "ISBN", "AddedBy", "AddedOn", "ChangedBy", "ChangedOn", "ConcurrencyId", "PreorderAvailableDate", Nothing}
             ' Descriptors are read from the type App returns for this class, which need not be
             ' this class itself.
-            Dim properties As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DigitalContentDeliveryProduct)), attributes)
+            Dim properties As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DigitalContentDeliveryProduct)), attributes)
 
             Return properties.Sort(propertyList)
         End Function

@@ -2,8 +2,8 @@ Imports System.ComponentModel
 Imports System.Runtime.Serialization
 Imports Milerel.Logging
 Imports Milerel.API.Core
-Imports CALNENIX.Enumerations
-Imports CALNENIX.Data
+Imports TIMSS.Enumerations
+Imports TIMSS.Data
 Namespace DigitalContentDeliveryInfo
     <System.Serializable()> _
     <System.ComponentModel.Description("DigitalContentDeliveryProducts")> _
@@ -260,7 +260,7 @@ Namespace DigitalContentDeliveryInfo
                 .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ValuePropertyInfo
                 ' The default is the server date with the time cut to midnight, taken when this
                 ' schema is built, so a schema kept across midnight keeps the earlier date.
-                .DefaultValue = CType(Global.App.ServerDateTime.Date, DateTime)
+                .DefaultValue = CType([Global].App.ServerDateTime.Date, DateTime)
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False

@@ -363,7 +363,7 @@ Namespace DigitalContentDeliveryInfo
             Dim propertyList() As String = {"SendLogId", "MasterCustomerId", "SubcustomerId", "ProductId", "FileId", "FileToSend", "DocumentTitle", "FileSize", "BytesSent", "Status", "StatusDate", "RemoteIp", "StartTime", "EndTime", "OrderNumber", "OrderLineNumber", "ConfirmationNumber", "AddedBy", "AddedOn", "ChangedBy", "ChangedOn", "ConcurrencyId", Nothing}
             ' Descriptors are read from the type App returns for this class, which need not be
             ' this class itself.
-            Dim properties As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DigitalContentDeliverySendLog)), attributes)
+            Dim properties As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DigitalContentDeliverySendLog)), attributes)
 
             Return properties.Sort(propertyList)
         End Function

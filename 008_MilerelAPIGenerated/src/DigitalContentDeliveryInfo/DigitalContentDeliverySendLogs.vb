@@ -3,8 +3,8 @@ Imports Milerel.API.Core
 Imports Milerel.API.Generated.GlobalDataCacheInfo
 Imports Milerel.Logging
 Imports System.ComponentModel
-Imports CALNENIX
-Imports CALNENIX.Enumerations
+Imports TIMSS
+Imports TIMSS.Enumerations
 
 Imports System
 
@@ -191,7 +191,7 @@ Namespace DigitalContentDeliveryInfo
         ''' Search method to populate the collection object.
         ''' </summary>
         ''' <param name="SendLogId">SendLog Id of the <see cref="DigitalContentDeliverySendLog" /></param>
-         Public   Overridable Sub Fill(SendLogId As Decimal)
+         Public   Overridable Overloads Sub Fill(SendLogId As Decimal)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal SendLogId As Decimal)")
             ' The filter is reset first so criteria left from an earlier search cannot narrow this
             ' one. The search then runs on SendLogId alone.
@@ -208,7 +208,7 @@ Namespace DigitalContentDeliveryInfo
 		''' Add new <see cref="DigitalContentDeliverySendLog" /> to the collection
         ''' </summary>
 		''' <param name="Item"> Business object Item that has to be added to this collection</param> 
-		Public Overridable Function Add(Item As DigitalContentDeliverySendLog) As Integer
+		Public Overridable Shadows Function Add(Item As DigitalContentDeliverySendLog) As Integer
 			_logger.Debug(BusinessContext, "Execuint Add(ByVal Item As DigitalContentDeliveryInfo.DigitalContentDeliverySendLog)")
 			MyBase.Add(CType(Item, BusinessObject))
 			' The returned index is Count-1, the last position. This equals the new item's index

@@ -423,7 +423,7 @@ Namespace DigitalContentDeliveryInfo
             Dim propertyList() As String = {"FileId", "ProductId", "FileName", "DocumentTitle", "Description", "ValidFrom", "ValidTo", "LimitedDownloadsFlag", "DownloadsAllowed", "DisplayCopyrightFlag", "CopyrightText", "AllowedTimeToDownload", "TimeToDownloadUnitCode", "AddedBy", "AddedOn", "ChangedBy", "ChangedOn", "ConcurrencyId", "DisplayCopyrightAccessFlag", "AccessDownloadFlag", "AccessViewFlag", "AllowPrintFlag", "DisplayWatermarkFlag", "ContentSourceCode", "ContentSize", "ContentTypeCode", "WatermarkText", Nothing}
             ' Descriptors are read from the type App returns for this class, which need not be
             ' this class itself.
-            Dim properties As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(DigitalContentDeliverySetup)), attributes)
+            Dim properties As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(DigitalContentDeliverySetup)), attributes)
 
             Return properties.Sort(propertyList)
         End Function

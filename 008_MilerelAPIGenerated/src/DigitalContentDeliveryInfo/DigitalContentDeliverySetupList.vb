@@ -137,7 +137,7 @@ Namespace DigitalContentDeliveryInfo
         ''' <summary>
         ''' Loads only the entries whose FileId equals the given value.
         ''' </summary>
-        Public Overridable Sub Fill(ByVal FileId As Long)
+        Public Overridable Overloads Sub Fill(ByVal FileId As Long)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal FileId As Long)")
             ' Clearing first keeps criteria from an earlier Fill or Expand out of this load, so
             ' the FileId condition is not combined with conditions left over from before.

@@ -4,7 +4,7 @@ Imports System.Data
 Imports System.Linq
 Imports System.Runtime.Serialization
 Imports Microsoft.VisualBasic
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 Imports Milerel.API.Core
 Imports Milerel.Logging
 

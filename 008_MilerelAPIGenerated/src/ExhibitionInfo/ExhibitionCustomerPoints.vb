@@ -80,7 +80,7 @@ Namespace ExhibitionInfo
 			' The predicate runs over the list returned by Expand(), not over this instance
 			' directly. The first match wins, and Nothing is returned when nothing matches.
 			Dim list As ExhibitionCustomerPoints = Me.Expand()
-			Return list.Select(Of ExhibitionCustomerPoint)(Function(obj) DirectCast(obj, ExhibitionCustomerPoint)).Where(Of ExhibitionCustomerPoint)(Function(obj) Match(obj)).FirstOrDefault
+			Return list.Select(Of ExhibitionCustomerPoint)(Function(obj) DirectCast(obj, ExhibitionCustomerPoint)).Where(Function(obj) Match(obj)).FirstOrDefault
 		End Function
 		
 		Public Overloads Function FindAll(ByVal Match As Predicate(Of ExhibitionCustomerPoint)) As List(Of ExhibitionCustomerPoint)
@@ -91,7 +91,7 @@ Namespace ExhibitionInfo
 			' Same source as Find. When nothing matches, the result is an empty list rather than
 			' Nothing.
 			Dim list As ExhibitionCustomerPoints = Me.Expand()
-			Return list.Select(Of ExhibitionCustomerPoint)(Function(obj) DirectCast(obj, ExhibitionCustomerPoint)).Where(Of ExhibitionCustomerPoint)(Function(obj) Match(obj)).ToList
+			Return list.Select(Of ExhibitionCustomerPoint)(Function(obj) DirectCast(obj, ExhibitionCustomerPoint)).Where(Function(obj) Match(obj)).ToList
 		End Function
 		
 		Public Overloads Function Expand() As ExhibitionCustomerPoints

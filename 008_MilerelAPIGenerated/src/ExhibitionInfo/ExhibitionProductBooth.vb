@@ -417,7 +417,7 @@ Namespace ExhibitionInfo
 			attributes(0) = New BindableAttribute(True)
 			' Descriptors are read from the type the application maps this class to, not from this
 			' class directly, so the properties of the mapped type decide what comes back.
-			propInfoList = TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ExhibitionProductBooth)), attributes)
+			propInfoList = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ExhibitionProductBooth)), attributes)
 			' Sort returns a new ordered collection and leaves propInfoList unchanged.
 			Return propInfoList.Sort(columnList)
 		End Function

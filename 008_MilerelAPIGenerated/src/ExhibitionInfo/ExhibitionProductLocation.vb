@@ -238,7 +238,7 @@ Namespace ExhibitionInfo
 			attributes(0) = New BindableAttribute(True)
 			' Descriptors come from the type the application maps this class to, not from this
 			' class directly.
-			propInfoList = TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ExhibitionProductLocation)), attributes)
+			propInfoList = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ExhibitionProductLocation)), attributes)
 			Return propInfoList.Sort(columnList)
 		End Function
 

@@ -120,7 +120,7 @@ Public Class ExhibitionProductLocations
 	''' <summary>
 	''' Populates the ExhibitionProductLocations collection using the specified filter.
 	''' </summary> 	
-	Overridable Sub Fill(ByVal ProductId As Long,ByVal Location As String)
+	Overridable Overloads Sub Fill(ByVal ProductId As Long,ByVal Location As String)
 		_logger.Debug(BusinessContext, "Executing Fill(ByVal ProductId As Long,ByVal Location As String)")
 		
 		' The filter is reset first so that criteria from an earlier fill are not combined with

@@ -73,9 +73,9 @@ Namespace ExhibitionInfo
             ' _List and _Item are each assigned before the lookup that reads them, so these four
             ' lines must stay in this order.
             Me._List = GetType(Milerel.API.Generated.ExhibitionInfo.ExhibitionProducts)
-            Me._ListType = Milerel.API.Generated.Global.App.GetAPITypeForInterface(Me._List)
+            Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
             Me._Item = GetType(Milerel.API.Generated.ExhibitionInfo.ExhibitionProduct)
-            Me._ItemType = Milerel.API.Generated.Global.App.GetAPITypeForInterface(Me._Item)
+            Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -827,7 +827,7 @@ Namespace ExhibitionInfo
         Public Overloads Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
             ' Descriptors describe the concrete type registered for the ExhibitionProduct
             ' interface, not the interface itself.
-            Dim oType As Type = Milerel.API.Generated.Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.ExhibitionInfo.ExhibitionProduct))
+            Dim oType As Type = [Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.ExhibitionInfo.ExhibitionProduct))
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base of the
             ' item type be found. GetMethod throws AmbiguousMatchException if that type exposes
             ' more than one overload with this name. Invoke passes no arguments, so the method

@@ -318,7 +318,7 @@ Namespace ExhibitionInfo
 			attributes(0) = New BindableAttribute(True)
 			' Descriptors come from the type the application maps this class to, and Sort returns
 			' a new collection.
-			propInfoList = TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ExhibitionSpaceCredit)), attributes)
+			propInfoList = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ExhibitionSpaceCredit)), attributes)
 			Return propInfoList.Sort(columnList)
 		End Function
 

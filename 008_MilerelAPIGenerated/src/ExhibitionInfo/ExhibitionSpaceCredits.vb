@@ -3,7 +3,7 @@ Imports System.Runtime.Serialization
 Imports System.Linq.Expressions
 Imports System.Reflection
 Imports System.ComponentModel
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 Imports Milerel.Logging
 
 Namespace ExhibitionInfo

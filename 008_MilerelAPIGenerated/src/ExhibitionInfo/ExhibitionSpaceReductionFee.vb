@@ -3,10 +3,10 @@ Imports System.Runtime.Serialization
 
 Imports Milerel.Logging
 Imports Milerel.API.Core
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
-Imports CALNENIX.Common
-Imports CALNENIX.Data
+Imports TIMSS.Common
+Imports TIMSS.Data
 
 Namespace ExhibitionInfo
 ''' <exclude/>

@@ -15,7 +15,7 @@ Namespace ExhibitionInfo
 	 Description("ExhibitionSpaceReductionFees"), _
 	 Bindable(True), _
 	 ListBindable(True)> _
-	Public Class ExhibitionSpaceReductionFees
+	Partial Public Class ExhibitionSpaceReductionFees
 		Inherits BusinessObjectCollection 
 	
 		''' <summary>
@@ -45,11 +45,11 @@ Namespace ExhibitionInfo
 			' InitializeSchema falls back to _List.FullName for the schema name, so _List must
 			' hold this type.
 			_List = getType(ExhibitionSpaceReductionFees)
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = getType(ExhibitionSpaceReductionFee)
 			' The framework builds rows as _ItemType, the concrete type mapped to the item
 			' interface.
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 			
 		End Sub
@@ -76,7 +76,7 @@ Namespace ExhibitionInfo
 			Dim _list As ExhibitionSpaceReductionFees = Expand()
 			Return _list.Select(Of ExhibitionSpaceReductionFee) ( _
 						   Function(obj As BusinessObject) CType(obj, ExhibitionSpaceReductionFee)). _
-						   Where(New Func(Of ExhibitionSpaceReductionFee, Boolean)(AddressOf Match)).FirstOrDefault()
+						   Where(New Func(Of ExhibitionSpaceReductionFee, Boolean)(AddressOf Match.Invoke)).FirstOrDefault()
 		End Function
 		''' <summary>
 		''' Always returns a new list, which is empty when nothing matches.
@@ -89,7 +89,7 @@ Namespace ExhibitionInfo
 			Dim _list As ExhibitionSpaceReductionFees = Expand()
 			Return _list.Select(Of ExhibitionSpaceReductionFee) ( _
 						   Function(obj As BusinessObject) CType(obj, ExhibitionSpaceReductionFee)). _
-						   Where(New Func(Of ExhibitionSpaceReductionFee, Boolean)(AddressOf Match)).ToList()
+						   Where(New Func(Of ExhibitionSpaceReductionFee, Boolean)(AddressOf Match.Invoke)).ToList()
 		End Function
 		''' <summary>
 		''' These overloads only re-type the base result so callers get this collection without a
@@ -329,7 +329,7 @@ Namespace ExhibitionInfo
 		''' back to plain TypeDescriptor reflection on that type.
 		''' </summary>
 		Public Overloads Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-			Dim t As System.Type = Global.App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.ExhibitionInfo.ExhibitionSpaceReductionFee))
+			Dim t As System.Type = [Global].App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.ExhibitionInfo.ExhibitionSpaceReductionFee))
 			Dim mi As Reflection.MethodInfo = t.GetMethod("PropertyDescriptors", Reflection.BindingFlags.FlattenHierarchy Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public)
 			if mi Is Nothing Then
 				Return System.ComponentModel.TypeDescriptor.GetProperties(t)

@@ -416,7 +416,7 @@ Public Class FundRaisingAppeal
         attribs(0) = New BindableAttribute(True)
         ' Descriptors are read through TypeCache from the type GetAPITypeForInterface returns for
         ' this class, not from GetType directly.
-        Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(FundRaisingAppeal)), attribs).Sort(keep)
+        Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(FundRaisingAppeal)), attribs).Sort(keep)
     End Function
 #End Region
 

@@ -1,6 +1,5 @@
 #Region "Option/Imports should be set here. If the code gen needs to modify (add the Imports below), it should remove the comment"
 Option Explicit On
-Option Strict On
 
 #End Region
 

@@ -281,7 +281,7 @@ Public Class FundRaisingAppealActivity
         keep(16) = "OrganizationId"
         keep(17) = "OrganizationUnitId"
         attribs(0) = New BindableAttribute(True)
-        Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(FundRaisingAppealActivity)), attribs).Sort(keep)
+        Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(FundRaisingAppealActivity)), attribs).Sort(keep)
     End Function
 #End Region
 

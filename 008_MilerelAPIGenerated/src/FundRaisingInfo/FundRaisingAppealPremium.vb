@@ -250,7 +250,7 @@ Public Class FundRaisingAppealPremium
         keep(13) = "RateCode"
         keep(14) = "RateStructure"
         attribs(0) = New BindableAttribute(True)
-        Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(FundRaisingAppealPremium)), attribs).Sort(keep)
+        Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(FundRaisingAppealPremium)), attribs).Sort(keep)
     End Function
 #End Region
 

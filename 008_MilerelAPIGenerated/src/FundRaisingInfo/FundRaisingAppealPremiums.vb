@@ -44,9 +44,9 @@ Public Class FundRaisingAppealPremiums
         _List = GetType(FundRaisingAppealPremiums)
         ' The concrete list and item types are resolved from their interfaces at runtime and are
         ' not fixed here.
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(FundRaisingAppealPremium)
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
 #End Region
@@ -456,7 +456,7 @@ Public Class FundRaisingAppealPremiums
     ''' </summary>
     Public Shared Shadows Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
 
-        Dim itemType As Type = Global.App.GetAPITypeForInterface(GetType(FundRaisingInfo.FundRaisingAppealPremium))
+        Dim itemType As Type = [Global].App.GetAPITypeForInterface(GetType(FundRaisingInfo.FundRaisingAppealPremium))
         ' Looks for a public static PropertyDescriptors method on the concrete item type,
         ' including inherited ones. Because it searches by name alone, more than one such overload
         ' would throw AmbiguousMatchException.

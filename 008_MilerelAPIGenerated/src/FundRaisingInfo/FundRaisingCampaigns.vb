@@ -47,9 +47,9 @@ Namespace FundRaisingInfo
             ' _List and _Item hold the declared types. The types actually used come from
             ' GetAPITypeForInterface.
             _List = GetType(Milerel.API.Generated.FundRaisingInfo.FundRaisingCampaigns)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(FundRaisingCampaign)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -93,7 +93,7 @@ Namespace FundRaisingInfo
             ' element is cast to FundRaisingCampaign, so an element of another type throws
             ' InvalidCastException. Evaluation stops at the first match, and Nothing is returned
             ' when no element matches.
-            Return group.Select(Of Milerel.API.Generated.FundRaisingInfo.FundRaisingCampaign)(Function(obj) CType(obj, Milerel.API.Generated.FundRaisingInfo.FundRaisingCampaign)).Where(Of Milerel.API.Generated.FundRaisingInfo.FundRaisingCampaign)(Function(obj) Match(obj)).FirstOrDefault(Of Milerel.API.Generated.FundRaisingInfo.FundRaisingCampaign)()
+            Return group.Select(Of Milerel.API.Generated.FundRaisingInfo.FundRaisingCampaign)(Function(obj) CType(obj, Milerel.API.Generated.FundRaisingInfo.FundRaisingCampaign)).Where(Function(obj) Match(obj)).FirstOrDefault()
         End Function
 
         Public Function FindAll(ByVal Match As System.Predicate(Of Milerel.API.Generated.FundRaisingInfo.FundRaisingCampaign)) As List(Of Milerel.API.Generated.FundRaisingInfo.FundRaisingCampaign)
@@ -104,7 +104,7 @@ Namespace FundRaisingInfo
             Dim group = Expand()
             ' This returns a new List. It is empty, never Nothing, when no element matches. Adding
             ' to or removing from the returned list does not change this collection.
-            Return group.Select(Of Milerel.API.Generated.FundRaisingInfo.FundRaisingCampaign)(Function(obj) CType(obj, Milerel.API.Generated.FundRaisingInfo.FundRaisingCampaign)).Where(Of Milerel.API.Generated.FundRaisingInfo.FundRaisingCampaign)(Function(obj) Match(obj)).ToList(Of Milerel.API.Generated.FundRaisingInfo.FundRaisingCampaign)()
+            Return group.Select(Of Milerel.API.Generated.FundRaisingInfo.FundRaisingCampaign)(Function(obj) CType(obj, Milerel.API.Generated.FundRaisingInfo.FundRaisingCampaign)).Where(Function(obj) Match(obj)).ToList()
         End Function
 
 #End Region
@@ -631,7 +631,7 @@ Namespace FundRaisingInfo
                 .Name = "CampaignClassCode"
                 .ColumnName = "CAMPAIGN_CLASS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Custom
+                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Campaign Class"
                 .IsValueType = True
                 .IsRequired = True
@@ -651,7 +651,7 @@ Namespace FundRaisingInfo
                 .Name = "DefaultAckLetterSignorCode"
                 .ColumnName = "DEFAULT_ACK_LETTER_SIGNOR_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Custom
+                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Default Signor"
                 .IsValueType = True
                 .Unicode = False
@@ -669,7 +669,7 @@ Namespace FundRaisingInfo
                 .Name = "DefaultSalutationCode"
                 .ColumnName = "DEFAULT_SALUTATION_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Custom
+                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Default Salutation"
                 .IsValueType = True
                 .Unicode = False
@@ -687,7 +687,7 @@ Namespace FundRaisingInfo
                 .Name = "RecognitionStructure"
                 .ColumnName = "RECOGNITION_STRUCTURE"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Custom
+                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Recognition Structure"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -710,7 +710,7 @@ Namespace FundRaisingInfo
                 .Name = "TributePrimaryContactAddressTypeCode"
                 .ColumnName = "TRIBUTE_PRIMARY_CONT_ADDRESS_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Custom
+                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Tribute Primary Contact Address Type"
                 .IsValueType = True
                 .Unicode = False
@@ -728,7 +728,7 @@ Namespace FundRaisingInfo
                 .Name = "TributeTypeCode"
                 .ColumnName = "TRIBUTE_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Custom
+                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Tribute Type"
                 .IsValueType = True
                 .Unicode = False
@@ -754,7 +754,7 @@ Namespace FundRaisingInfo
         Public Shared Shadows Function PropertyDescriptors() As PropertyDescriptorCollection
             ' The concrete type for FundRaisingCampaign is resolved through the application's
             ' interface mapping, so it may not be FundRaisingCampaign itself.
-            Dim myType As Type = Global.App.GetAPITypeForInterface(GetType(FundRaisingCampaign))
+            Dim myType As Type = [Global].App.GetAPITypeForInterface(GetType(FundRaisingCampaign))
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
             ' of the mapped type be found as well. GetMethod throws AmbiguousMatchException if
             ' several overloads share the name. Invoke passes no arguments, so the method found

@@ -570,7 +570,7 @@ Public Class FundRaisingCredit
 
         ' Descriptors come from the type App resolves for FundRaisingCredit, filtered by the
         ' Bindable attribute.
-        _props = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(FundRaisingCredit)), arTypeBindable)
+        _props = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(FundRaisingCredit)), arTypeBindable)
         ' Sort returns a new collection. Names in ar come first in array order, and any remaining
         ' descriptors follow in default order.
         Return _props.Sort(ar)

@@ -3,7 +3,7 @@ Imports System.Runtime.Serialization
 Imports Milerel.API.Core
 Imports Milerel.Logging
 Imports Milerel.Common.Core
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 Namespace FundRaisingInfo
 	''' <summary>
@@ -810,7 +810,7 @@ Namespace FundRaisingInfo
 		''' </summary>
 		Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
 			Dim pdc As PropertyDescriptorCollection
-			Dim Type As Type = Global.App.GetAPITypeForInterface(GetType(FundRaisingCredit))
+			Dim Type As Type = [Global].App.GetAPITypeForInterface(GetType(FundRaisingCredit))
 			' FlattenHierarchy also finds a public static PropertyDescriptors method that the API
 			' type inherits.
 			Dim InvokeMethodInfo As System.Reflection.MethodInfo = Type.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.FlattenHierarchy)

@@ -462,7 +462,7 @@ Public Class FundRaisingCustomer
 
         ' Descriptors come from the type App resolves for FundRaisingCustomer, filtered by the
         ' Bindable attribute.
-        _props = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(FundRaisingCustomer)), arTypeBindable)
+        _props = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(FundRaisingCustomer)), arTypeBindable)
         ' Sort returns a new collection. Names in ar come first in array order, and any remaining
         ' descriptors follow in default order.
         Return _props.Sort(ar)

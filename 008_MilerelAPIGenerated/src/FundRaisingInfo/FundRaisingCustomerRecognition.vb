@@ -334,7 +334,7 @@ Public Class FundRaisingCustomerRecognition
             _attrs(0) = New BindableAttribute(True)
             ' Sort(String()) puts the named properties first, in the listed order. Any bindable
             ' property not named follows them in default order.
-            Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(FundRaisingCustomerRecognition)), _attrs).Sort(_cols)
+            Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(FundRaisingCustomerRecognition)), _attrs).Sort(_cols)
         End Function
 
 #End Region

@@ -122,7 +122,7 @@ Namespace FundRaisingInfo
 		''' <summary>
 		''' Replaces the current filter with a single condition on the key and then loads.
 		''' </summary>
-		Public Overridable Sub Fill(ByVal CustomerRecognitionId As Long)
+		Public Overridable Overloads Sub Fill(ByVal CustomerRecognitionId As Long)
 		  _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal CustomerRecognitionId As Long)")
 
 			' Reset clears any earlier conditions, so only this id limits the load. The id is
@@ -133,7 +133,7 @@ Namespace FundRaisingInfo
 		End Sub
 		
 	    
-		Public Overridable Function Add(ByVal Item As FundRaisingInfo.FundRaisingCustomerRecognition) As Integer
+		Public Overridable Shadows Function Add(ByVal Item As FundRaisingInfo.FundRaisingCustomerRecognition) As Integer
       		_logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As FundRaisingInfo.FundRaisingCustomerRecognition)")
 
 			MyBase.Add(CType(Item, BusinessObject))

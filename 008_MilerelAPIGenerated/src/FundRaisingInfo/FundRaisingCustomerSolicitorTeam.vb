@@ -388,7 +388,7 @@ Public Class FundRaisingCustomerSolicitorTeam
             _attrs(0) = New BindableAttribute(True)
             ' Sort(String()) puts the named properties first, in the listed order. Any bindable
             ' property not named follows them in default order.
-            Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(FundRaisingCustomerSolicitorTeam)), _attrs).Sort(_cols)
+            Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(FundRaisingCustomerSolicitorTeam)), _attrs).Sort(_cols)
         End Function
 
 #End Region

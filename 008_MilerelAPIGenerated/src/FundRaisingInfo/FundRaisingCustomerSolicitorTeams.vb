@@ -2,7 +2,6 @@ Imports System.Runtime.Serialization
 Imports Milerel.API.Core
 Imports TIMSS.Enumerations
 Imports Milerel.Common.Core
-Imports Milerel.Contract
 Imports Milerel.Logging
 
 Namespace FundRaisingInfo
@@ -104,7 +103,7 @@ Namespace FundRaisingInfo
       Return CType(MyBase.Expand(newFilter, append), FundRaisingCustomerSolicitorTeams)
     End Function
     
-    Public Overridable Sub Fill(ByVal FundRaisingCustomerSolicitorTeamId As Long)
+    Public Overridable Overloads Sub Fill(ByVal FundRaisingCustomerSolicitorTeamId As Long)
       _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal FundRaisingCustomerSolicitorTeamId As Long)")
       ' Earlier criteria are cleared first so they cannot narrow the load to the wrong rows.
       Me.Filter.Reset()
@@ -113,7 +112,7 @@ Namespace FundRaisingInfo
       Me.Fill
     End Sub
     
-    Public Overridable Function Add(ByVal Item As FundRaisingInfo.FundRaisingCustomerSolicitorTeam) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As FundRaisingInfo.FundRaisingCustomerSolicitorTeam) As Integer
       _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As FundRaisingInfo.FundRaisingCustomerSolicitorTeam)")
       MyBase.Add(Item)
       ' The returned index assumes the base Add appends at the end. With two items already

@@ -315,7 +315,7 @@ Public Class FundRaisingExpense
             _attrs(0) = New BindableAttribute(True)
             ' Sort(String()) puts the named properties first, in the listed order. Any others
             ' follow in default order.
-            Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(FundRaisingExpense)), _attrs).Sort(_cols)
+            Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(FundRaisingExpense)), _attrs).Sort(_cols)
         End Function
 
 #End Region

@@ -1,7 +1,7 @@
 Imports System.Runtime.Serialization
 Imports Milerel.API.Core
 Imports Milerel.Logging
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 Namespace FundRaisingInfo
 <Serializable()>

@@ -128,7 +128,7 @@ Namespace FundRaisingInfo
 
 
 	' Define Fill Methods
-	Public Overridable Sub Fill(OrganizationId as String, OrganizationUnitId as String, Fund as String)
+	Public Overridable Overloads Sub Fill(OrganizationId as String, OrganizationUnitId as String, Fund as String)
         _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal Fund As String)")
         ' Reset clears earlier criteria, so a second Fill does not narrow the result with the
         ' values from the first call.
@@ -147,7 +147,7 @@ Namespace FundRaisingInfo
         ''' <summary>
         ''' Override the Add method for List so that it returns the index created
         ''' </summary>
-        Public Overridable Function Add(Item As FundRaisingFundProductAccountDefault) As Integer
+        Public Overridable Shadows Function Add(Item As FundRaisingFundProductAccountDefault) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As FundRaisingInfo.FundRaisingFundProductAccountDefault)")
             MyBase.Add(Item)
             ' Count - 1 is the new item's index only if MyBase.Add puts it at the end. For

@@ -171,7 +171,7 @@ Public Class FundRaisingMovesPlanTemplates
 	''' Populate this collection given the specified parameters.
 	''' </summary>
 	''' <param name="FundRaisingMovesPlanTemplateId">Parameter is of type numeric and is Required.</param> 
-	Public Overridable Sub Fill( ByVal FundRaisingMovesPlanTemplateId As Decimal)
+	Public Overridable Overloads Sub Fill( ByVal FundRaisingMovesPlanTemplateId As Decimal)
 		_logger.Debug(BusinessContext,"Executing Fill(ByVal FundRaisingMovesPlanTemplateId As Decimal)")
 		' Clearing first keeps earlier criteria from narrowing the id lookup to a smaller or empty
 		' set.

@@ -47,13 +47,13 @@ Namespace FundRaisingInfo
             If (Me.Name.Length = 0) Then
                 Me.Name = "FundRaisingMovesPlanTypeStages"
             End If
-            MyBase.MilerelNamespace = Global.CALNENIX.Enumerations.NamespaceEnum.Milerel
+            MyBase.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.Milerel
             Me._List =  GetType(FundRaisingMovesPlanTypeStages)
             ' The list and item types are resolved through the application's type mapping, so the
             ' concrete types used at run time can differ from the declared ones.
-            Me._ListType = Global.App.GetAPITypeForInterface(Me._List)
+            Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
             Me._Item =  GetType(FundRaisingMovesPlanTypeStage)
-            Me._ItemType = Global.App.GetAPITypeForInterface(Me._Item)
+            Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
         
@@ -164,11 +164,11 @@ Namespace FundRaisingInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type =  GetType(System.Boolean)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
-                .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .Unicode = false
                 .TypeRef = "YES_NO"
                 ' New records start active unless set otherwise.
@@ -180,12 +180,12 @@ Namespace FundRaisingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type =  GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
-                .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .Unicode = false
                 .TypeRef = "USER_ID"
                 .MinLength = 0
@@ -197,12 +197,12 @@ Namespace FundRaisingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type =  GetType(System.DateTime)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Date Added"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
-                .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .Unicode = false
                 .TypeRef = "datetime"
                 ' This default is taken once, when the schema is built, not when each record is
@@ -216,11 +216,11 @@ Namespace FundRaisingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type =  GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
-                .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .Unicode = false
                 .TypeRef = "USER_ID"
                 .MinLength = 0
@@ -232,11 +232,11 @@ Namespace FundRaisingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type =  GetType(System.DateTime)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Date Modified"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
-                .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .Unicode = false
                 .TypeRef = "datetime"
             End With
@@ -246,12 +246,12 @@ Namespace FundRaisingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type =  GetType(System.Int64)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
-                .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .Unicode = false
                 .TypeRef = "CONCURRENCY_ID"
                 ' Twelve nines bound both signs, so this stays far inside Int64 limits.
@@ -264,7 +264,7 @@ Namespace FundRaisingInfo
                 .Name = "FundRaisingMovesPlanTypeStageId"
                 .ColumnName = "FND_MOVES_PLAN_TYPE_STAGE_ID"
                 .Type =  GetType(System.Decimal)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Plan Type Stage Id"
                 ' The key is auto-numbered and generated before insert. It can be set on a new
                 ' record but not changed afterwards.
@@ -275,7 +275,7 @@ Namespace FundRaisingInfo
                 ' This is the only key column, so a Fill by this id yields at most one record.
                 .KeyPosition = 1
                 .IsNumberGeneratedUpfront = true
-                .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .Unicode = false
                 .TypeRef = "numeric"
                 .MinValue = -999999999999D
@@ -287,13 +287,13 @@ Namespace FundRaisingInfo
                 .Name = "MovesPlanType"
                 .ColumnName = "MOVES_PLAN_TYPE"
                 .Type =  GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Plan Type"
                 .IsValueType = true
                 .IsRequired = true
                 .IsReadOnly.OnUpdate = true
                 .IsNumberGeneratedUpfront = false
-                .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .Unicode = false
                 .TypeRef = "PRODUCT_CODE"
                 .MinLength = 0
@@ -305,13 +305,13 @@ Namespace FundRaisingInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type =  GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = true
                 .IsRequired = true
                 .IsReadOnly.OnUpdate = true
                 .IsNumberGeneratedUpfront = false
-                .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .Unicode = false
                 .TypeRef = "ORG"
                 .MinLength = 0
@@ -324,13 +324,13 @@ Namespace FundRaisingInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type =  GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = true
                 .IsRequired = true
                 .IsReadOnly.OnUpdate = true
                 .IsNumberGeneratedUpfront = false
-                .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .Unicode = false
                 .TypeRef = "ORG"
                 .MinLength = 0
@@ -342,12 +342,12 @@ Namespace FundRaisingInfo
                 .Name = "PipelinePercent"
                 .ColumnName = "PIPELINE_PCT"
                 .Type =  GetType(System.Decimal)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Pipeline"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
-                .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .Unicode = false
                 .TypeRef = "numeric"
                 ' Values from 0 through 999 are accepted here, so the schema does not cap this at
@@ -361,12 +361,12 @@ Namespace FundRaisingInfo
                 .Name = "SortOrder"
                 .ColumnName = "SORT_ORDER"
                 .Type =  GetType(System.Int32)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sort Order"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
-                .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .Unicode = false
                 .TypeRef = "SORT_ORDER"
                 ' Negative sort orders are allowed, down to -999.
@@ -381,14 +381,14 @@ Namespace FundRaisingInfo
                 .Name = "MovesStageCode"
                 .ColumnName = "MOVES_STAGE_CODE"
                 .Type =  GetType(System.String)
-                .PropertyType = Global.CALNENIX.Enumerations.PropertyTypeEnum.Code
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Stage"
                 .IsValueType = true
                 .IsRequired = true
                 ' Plan type, organization, unit and stage are fixed once a record exists. Moving a
                 ' stage to another plan or code means adding a new record.
                 .IsReadOnly.OnUpdate = true
-                .AccessModifier = Global.CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
                 ' Valid stage codes come from the application code table, limited to subsystem FND
@@ -403,7 +403,7 @@ Namespace FundRaisingInfo
         End Sub
         
         Public Overloads Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-            Dim entityType As Type = Global.App.GetAPITypeForInterface( GetType(FundRaisingMovesPlanTypeStage))
+            Dim entityType As Type = [Global].App.GetAPITypeForInterface( GetType(FundRaisingMovesPlanTypeStage))
             ' FlattenHierarchy lets a public static PropertyDescriptors inherited from a base
             ' entity type be found too. GetMethod by name alone throws AmbiguousMatchException if
             ' more than one overload is visible.

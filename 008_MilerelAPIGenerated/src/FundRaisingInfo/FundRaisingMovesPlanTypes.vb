@@ -43,9 +43,9 @@ Namespace FundRaisingInfo
             _List = GetType(FundRaisingMovesPlanTypes)
             ' The concrete list and item types are resolved from the application at run time, not
             ' taken directly from these declared types.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(FundRaisingMovesPlanType)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -110,7 +110,7 @@ Namespace FundRaisingInfo
         End Sub
 
 
-        Public Overridable Function Add(ByVal Item As FundRaisingInfo.FundRaisingMovesPlanType) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As FundRaisingInfo.FundRaisingMovesPlanType) As Integer
             _logger.Debug(BusinessContext,  "Execuint Add(ByVal Item As FundRaisingInfo.FundRaisingMovesPlanType)")
             MyBase.Add(Item)
             ' Returns Count - 1 after adding. This is the new item's index only when the base Add
@@ -367,7 +367,7 @@ Namespace FundRaisingInfo
 
 
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-            Dim objType As Type = Global.App.GetAPITypeForInterface(GetType(FundRaisingMovesPlanType))
+            Dim objType As Type = [Global].App.GetAPITypeForInterface(GetType(FundRaisingMovesPlanType))
             ' Looks for a public static PropertyDescriptors method on the resolved item type,
             ' including one inherited through FlattenHierarchy.
             Dim mi As System.Reflection.MethodInfo = objType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.FlattenHierarchy Or System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public)

@@ -702,7 +702,7 @@ Namespace FundRaisingInfo
 
 			' Descriptors come from the type that Global.App.GetAPITypeForInterface maps this
 			' class to, so the list holds the properties that type exposes.
-			baseDescriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(FundRaisingPlannedGiving)), attributes)
+			baseDescriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(FundRaisingPlannedGiving)), attributes)
 
 			' Sort returns a new collection in the given order and leaves baseDescriptors as it
 			' was.

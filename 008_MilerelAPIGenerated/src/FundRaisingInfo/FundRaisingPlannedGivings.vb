@@ -77,9 +77,9 @@ Namespace FundRaisingInfo
             ' The list and item runtime types both come from Global.App.GetAPITypeForInterface,
             ' not directly from GetType. Keep _List/_ListType and _Item/_ItemType changed as
             ' pairs.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(FundRaisingPlannedGiving)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -1268,7 +1268,7 @@ Namespace FundRaisingInfo
         ''' Global.App.GetAPITypeForInterface, not for this collection.
         ''' </summary>
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-            Dim t As Type = Global.App.GetAPITypeForInterface(GetType(FundRaisingPlannedGiving))
+            Dim t As Type = [Global].App.GetAPITypeForInterface(GetType(FundRaisingPlannedGiving))
             ' FlattenHierarchy makes GetMethod also find a public static PropertyDescriptors
             ' declared on a base class of the resolved type.
             Dim method As system.Reflection.MethodInfo = t.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)

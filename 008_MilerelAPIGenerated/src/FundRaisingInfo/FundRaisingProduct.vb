@@ -254,7 +254,7 @@ Namespace FundRaisingInfo
 
             ' Only properties with BindableAttribute(true) on the type mapped by
             ' Global.App.GetAPITypeForInterface are returned.
-            baseDescriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(FundRaisingProduct)), attributes)
+            baseDescriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(FundRaisingProduct)), attributes)
 
             Return baseDescriptors.Sort(sortProperties)
         End Function

@@ -65,9 +65,9 @@ Namespace FundRaisingInfo
             ' The list and item types are stored as interfaces and then resolved to their concrete
             ' API types. The casts in Expand and Add depend on these four fields.
             MyBase._List = GetType(FundRaisingInfo.FundRaisingProposals)
-            MyBase._ListType = Global.App.GetAPITypeForInterface(MyBase._List)
+            MyBase._ListType = [Global].App.GetAPITypeForInterface(MyBase._List)
             MyBase._Item = GetType(FundRaisingInfo.FundRaisingProposal)
-            MyBase._ItemType = Global.App.GetAPITypeForInterface(MyBase._Item)
+            MyBase._ItemType = [Global].App.GetAPITypeForInterface(MyBase._Item)
             _logger.Debug("Exiting InitializeClass()")
 		End Sub
 		#End Region
@@ -147,7 +147,7 @@ Namespace FundRaisingInfo
 		''' <summary>
 		''' Fill table with data.
 		''' </summary>
-		Public Overridable Sub Fill(ByVal ProposalId As String, ByVal OrganizationId As String, ByVal OrganizationUnitId As String)
+		Public Overridable Overloads Sub Fill(ByVal ProposalId As String, ByVal OrganizationId As String, ByVal OrganizationUnitId As String)
             _logger.Debug(MyBase.BusinessContext, "Executing Fill(ByVal ProposalId As String,ByVal OrganizationId As String,ByVal OrganizationUnitId As String)")
             ' The filter is reset first so that criteria from an earlier load cannot narrow this
             ' one. The three keys are then added and the fill runs, in that order.
@@ -167,7 +167,7 @@ Namespace FundRaisingInfo
 		''' Adds a BusinessObject to the end of the collection.
 		''' </summary>
 		''' <param name="Item">The BusinessObject to be added to the end of the collection.</param>
-        Public Overridable Function Add(ByVal Item As FundRaisingInfo.FundRaisingProposal) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As FundRaisingInfo.FundRaisingProposal) As Integer
             _logger.Debug(MyBase.BusinessContext, "Execuint Add(ByVal Item As FundRaisingInfo.FundRaisingProposal)")
 
 		    ' The item is appended straight to the underlying list, bypassing the base Add(). For
@@ -714,7 +714,7 @@ Namespace FundRaisingInfo
 
             ' Descriptors come from the concrete item type, not the interface, so they reflect
             ' whatever type the application maps the interface to.
-            objType = Global.App.GetAPITypeForInterface(GetType(FundRaisingInfo.FundRaisingProposal))
+            objType = [Global].App.GetAPITypeForInterface(GetType(FundRaisingInfo.FundRaisingProposal))
 
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
             ' be found. GetMethod by name alone throws if more than one overload exists.

@@ -131,7 +131,7 @@ Public Class FundRaisingProspectMovesPlanComments
 
 #Region "Fill Collection based on Parameters"
 
-    Public Overridable Sub Fill(ByVal FundRaisingProspectMovesPlanId As Long, ByVal CommentSeq As Long)
+    Public Overridable Overloads Sub Fill(ByVal FundRaisingProspectMovesPlanId As Long, ByVal CommentSeq As Long)
         _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal FundRaisingProspectMovesPlanId As Long,ByVal CommentSeq As Long)")
         ' The filter is reset first so that criteria from an earlier Fill or Expand are not
         ' combined with the two key values added next.
@@ -147,7 +147,7 @@ Public Class FundRaisingProspectMovesPlanComments
 
 #Region "Add to the Collection"
 
-    Public Overridable Function Add(ByVal Item As FundRaisingProspectMovesPlanComment) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As FundRaisingProspectMovesPlanComment) As Integer
         _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As FundRaisingInfo.FundRaisingProspectMovesPlanComment)")
         MyBase.Add(Item)
         ' Returns Count - 1 after the add. For example, once a fifth item is added this returns 4.

@@ -131,7 +131,7 @@ Public Class FundRaisingProspectMovesPlanStages
 	''' <summary>
 	''' Fills the collection.
 	''' </summary>
-	Public Overridable Sub Fill(ByVal FundRaisingProspectMovesPlanStageId As Decimal)
+	Public Overridable Overloads Sub Fill(ByVal FundRaisingProspectMovesPlanStageId As Decimal)
 		_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal FundRaisingProspectMovesPlanStageId As Decimal)")
 
 		' Earlier filter criteria are cleared so the stage id is the only condition Fill applies.

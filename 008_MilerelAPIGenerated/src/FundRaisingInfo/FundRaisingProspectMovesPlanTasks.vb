@@ -1,4 +1,3 @@
-Option Strict On
 Imports System
 Imports System.Collections.Generic
 Imports System.Linq
@@ -128,7 +127,7 @@ Namespace FundRaisingInfo
       '-------------------------------------------------------------------------------
       'Fill methods
       '-------------------------------------------------------------------------------
-    Public Overridable Sub Fill(ByVal FundRaisingProspectMovesPlanId As Long, ByVal TaskName As String)
+    Public Overridable Overloads Sub Fill(ByVal FundRaisingProspectMovesPlanId As Long, ByVal TaskName As String)
         _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal FundRaisingProspectMovesPlanId As Long,ByVal TaskName As String)")
         ' Clearing first keeps criteria from an earlier fill or search from narrowing this one.
         Me.Filter.Reset()
@@ -145,7 +144,7 @@ Namespace FundRaisingInfo
       'Add/Remove methods
       '-------------------------------------------------------------------------------
       '''<summary>Adds a new instance to this collection</summary>
-    Public Overridable Function Add(ByVal Item As FundRaisingProspectMovesPlanTask) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As FundRaisingProspectMovesPlanTask) As Integer
         _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As FundRaisingInfo.FundRaisingProspectMovesPlanTask)")
         ' The cast makes the call bind to the overload taking a BusinessObject instead of this
         ' typed one.

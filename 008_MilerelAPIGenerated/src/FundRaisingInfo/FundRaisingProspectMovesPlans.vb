@@ -810,7 +810,7 @@ Public Class FundRaisingProspectMovesPlans
 	''' the interface itself.
 	''' </summary>
 	Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection	
-		Dim type As Type = Global.App.GetAPITypeForInterface(GetType(FundRaisingProspectMovesPlan))	
+		Dim type As Type = [Global].App.GetAPITypeForInterface(GetType(FundRaisingProspectMovesPlan))	
 		' FlattenHierarchy lets a public static PropertyDescriptors method declared on a base
 		' class be found. More than one public static overload with that name makes GetMethod
 		' throw AmbiguousMatchException.

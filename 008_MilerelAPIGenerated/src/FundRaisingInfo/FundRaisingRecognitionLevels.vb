@@ -4,7 +4,7 @@ Imports System.Runtime.Serialization
 
 Imports Milerel.API.Core
 Imports Milerel.Logging
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 Namespace FundRaisingInfo
     ''' <summary>
@@ -48,9 +48,9 @@ Namespace FundRaisingInfo
             ' _List and _Item hold the declared types. The matching API types are looked up from
             ' them, so these assignments must come before the lookups.
             _List = GetType(FundRaisingRecognitionLevels)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(FundRaisingRecognitionLevel)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -451,7 +451,7 @@ Namespace FundRaisingInfo
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
             ' Resolves the API type for the item interface so that descriptors describe the
             ' concrete item class.
-            Dim _type As Type = Global.App.GetAPITypeForInterface(GetType(FundRaisingRecognitionLevel))
+            Dim _type As Type = [Global].App.GetAPITypeForInterface(GetType(FundRaisingRecognitionLevel))
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
             ' of the item type be found as well.
             Dim _method As Reflection.MethodInfo = _type.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)

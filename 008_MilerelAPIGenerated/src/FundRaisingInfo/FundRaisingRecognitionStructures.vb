@@ -132,7 +132,7 @@ Public Class FundRaisingRecognitionStructures
         Return DirectCast(MyBase.Expand(newFilter, append), FundRaisingRecognitionStructures)
     End Function
 
-    Public Overridable Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal RecognitionStructure As String)
+    Public Overridable Overloads Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal RecognitionStructure As String)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal RecognitionStructure As String)")
 
         ' The filter is reset first so criteria from an earlier Fill or Expand are not combined

@@ -4,7 +4,7 @@ Imports System.Runtime.Serialization
 Imports System.Reflection
 
 Imports Milerel.API.Core
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 Imports System.ComponentModel
 Imports Milerel.Logging
 

@@ -170,7 +170,7 @@ Public Class FundRaisingSolicitors
 
 #End Region
 
-    Public Overridable Sub Fill(OrganizationId As String, OrganizationUnitId As String, SolicitorMasterCustomer As String, SolicitorSubCustomer As Integer, BeginDate As Date)
+    Public Overridable Overloads Sub Fill(OrganizationId As String, OrganizationUnitId As String, SolicitorMasterCustomer As String, SolicitorSubCustomer As Integer, BeginDate As Date)
         _logger.Debug(BusinessContext,"Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal SolicitorMasterCustomer As String,ByVal SolicitorSubCustomer As Integer,ByVal BeginDate As Date)")
 
         ' Clearing the filter first stops criteria from an earlier Fill or search from being

@@ -215,7 +215,7 @@ Namespace FundRaisingInfo
             ' A property without Bindable(True) is filtered out here, even if it is named in f.
             o(0) = New BindableAttribute(True)
             ' Descriptors come from the type returned for this class, not directly from GetType.
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(FundRaisingTeam)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(FundRaisingTeam)), o)
             ' Sort returns a new collection, so c itself is not reordered.
             Return c.Sort(f)
         End Function

@@ -4,7 +4,7 @@ Imports System
 Imports Milerel.API.Core
 Imports System.ComponentModel
 Imports Milerel.Logging
-Imports CALNENIX
+Imports TIMSS
 
 Namespace GeneralLedgerInfo
 

@@ -61,10 +61,10 @@ Namespace GeneralLedgerInfo
             ' The list and item types actually used are whatever App.GetAPITypeForInterface
             ' resolves for the declared types. That can be a derived type rather than the declared
             ' type itself.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
 
             _Item = GetType(GLARPplAccountView)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -523,7 +523,7 @@ Namespace GeneralLedgerInfo
         ''' </summary>
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
             'determine the type...if it is a derived entity, then it is an "entity extended by customers"
-            Dim customEntityType As Type = Global.App.GetAPITypeForInterface(GetType(GLARPplAccountView))
+            Dim customEntityType As Type = [Global].App.GetAPITypeForInterface(GetType(GLARPplAccountView))
             'then it is attempted that the business developer might have overridden the current method with the same name in that derived entity
             Dim overrideMethod As System.Reflection.MethodInfo = customEntityType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static _
                                                                                                                  Or System.Reflection.BindingFlags.Public _

@@ -1,6 +1,6 @@
 Imports Milerel.Logging
 Imports Milerel.API.Core
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 Imports System.ComponentModel
 Imports System.Reflection
 Imports Milerel.API

@@ -208,7 +208,7 @@ _logger.Debug(BusinessContext, "Executing Expand(newFilter As Filter, ByVal appe
   ''' </summary>
   ''' <param name="OrganizationId">The OrganizationId</param>
   ''' <param name="SegmentNumber">The SegmentNumber</param>
-  Public Overridable Sub Fill(ByVal OrganizationId As String, ByVal SegmentNumber As Long)
+  Public Overridable Overloads Sub Fill(ByVal OrganizationId As String, ByVal SegmentNumber As Long)
 _logger.Debug(BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal SegmentNumber As Long)")
     ' The filter is cleared first so that criteria from an earlier Fill or Expand are not combined
     ' with these two.

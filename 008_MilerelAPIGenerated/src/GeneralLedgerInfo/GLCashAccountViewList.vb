@@ -320,7 +320,7 @@ Public Class GLCashAccountViewList
 
     ' Declare PropertyDescriptors static method
     Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-        Dim objectType As Type = Global.App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.GeneralLedgerInfo.GLCashAccountView))
+        Dim objectType As Type = [Global].App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.GeneralLedgerInfo.GLCashAccountView))
         ' FlattenHierarchy lets a public static PropertyDescriptors method inherited from a base
         ' class of the concrete item type be found.
         Dim methodInfo As Reflection.MethodInfo = objectType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)

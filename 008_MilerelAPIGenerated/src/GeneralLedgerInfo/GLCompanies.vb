@@ -114,7 +114,7 @@ Public Class GLCompanies
         Return DirectCast(MyBase.Expand(newFilter, append), GLCompanies)
     End Function
 
-    Public Overridable Sub Fill(ByVal OrganizationId As String, ByVal CompanyNumber As String)
+    Public Overridable Overloads Sub Fill(ByVal OrganizationId As String, ByVal CompanyNumber As String)
         _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal CompanyNumber As String)")
         ' Clear earlier criteria first; otherwise they would combine with the two key values
         ' below.
@@ -126,7 +126,7 @@ Public Class GLCompanies
         Me.Fill()
     End Sub
 
-    Public Overridable Function Add(ByVal Item As GLCompany) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As GLCompany) As Integer
         _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As GeneralLedgerInfo.GLCompany)")
         MyBase.Add(Item)
         ' The value is Count - 1 after the add; with 3 items beforehand, the result is 3.

@@ -68,9 +68,9 @@ Namespace GeneralLedgerInfo
             ' _ListType and _ItemType are resolved from _List and _Item, so these assignments must
             ' stay in this order.
             _List = GetType(GLIntercompanyAccounts)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(GLIntercompanyAccount)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -436,7 +436,7 @@ Namespace GeneralLedgerInfo
         ''' </summary>
         ''' <returns></returns>
         Public Overloads Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-            Dim objectType As Type = Global.App.GetAPITypeForInterface(GetType(GLIntercompanyAccount))
+            Dim objectType As Type = [Global].App.GetAPITypeForInterface(GetType(GLIntercompanyAccount))
             Dim realType As Type = objectType
     
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base of the

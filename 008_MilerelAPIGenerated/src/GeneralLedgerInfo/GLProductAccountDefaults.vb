@@ -1,5 +1,5 @@
 Imports Milerel.API.Core
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 Imports Milerel.Logging
 Namespace GeneralLedgerInfo
 #Region "Accounting_GL_Info Business Object"

@@ -84,12 +84,12 @@ Namespace GeneralLedgerInfo
 			Return MyBase.Expand()
 		End Function
 
-		Public Overloads Function Expand(ByVal newFilter As Core.Filter) As GLRevenueAccountPairs
+		Public Shadows Function Expand(ByVal newFilter As Core.Filter) As GLRevenueAccountPairs
       _logger.Debug(Me.BusinessContext, "Executing Expand(newFilter As Filter)")
 			Return MyBase.Expand(newFilter)
 		End Function
 
-		Public Overloads Function Expand(ByVal newFilter As Core.Filter, ByVal append As Boolean) As GLRevenueAccountPairs
+		Public Shadows Function Expand(ByVal newFilter As Core.Filter, ByVal append As Boolean) As GLRevenueAccountPairs
       _logger.Debug(Me.BusinessContext, "Executing Expand(newFilter As Filter, ByVal append As Boolean)")
 			Return MyBase.Expand(newFilter, append)
 		End Function

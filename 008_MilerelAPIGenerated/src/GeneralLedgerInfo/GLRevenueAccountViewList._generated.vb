@@ -25,7 +25,7 @@ Namespace GeneralLedgerInfo
     '/// <param name="Subsystem">Subsystem</param>
     '/// <param name="RevenueAccount">Revenue Account</param>
     '/// <param name="DeferredAccount">Deferred Account</param>
-    Public Overridable Sub Fill(ByVal OrganizationId As String _
+    Public Overridable Overloads Sub Fill(ByVal OrganizationId As String _
           , ByVal OrganizationUnitId As String _
           , ByVal Subsystem As String _
           , ByVal RevenueAccount As String _
@@ -50,7 +50,7 @@ Namespace GeneralLedgerInfo
     ''' </summary>
 		''' <param name="Item">GeneralLedgerInfo.GLRevenueAccountView to be added to the list.</param>
 		''' <returns>The index of the newly added object in the collection</returns>
-		Public Overridable Function Add(ByVal Item As GLRevenueAccountView) As Integer
+		Public Overridable Shadows Function Add(ByVal Item As GLRevenueAccountView) As Integer
       _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As GeneralLedgerInfo.GLRevenueAccountView)")
       MyBase.Add(Item)
       ' The index is derived here rather than returned by the base. After adding to a list of 3
@@ -306,7 +306,7 @@ Namespace GeneralLedgerInfo
     ''' </summary>
     ''' <returns>PropertyDescriptorCollection containing all of the properties for the object.</returns>
     Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-      Dim _classType As Type = Global.App.GetAPITypeForInterface(GetType(GLRevenueAccountView))
+      Dim _classType As Type = [Global].App.GetAPITypeForInterface(GetType(GLRevenueAccountView))
       Dim _method As Reflection.MethodInfo = _
         _classType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.FlattenHierarchy Or Reflection.BindingFlags.Public)
       If (_method Is Nothing) Then

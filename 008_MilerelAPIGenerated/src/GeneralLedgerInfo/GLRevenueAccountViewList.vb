@@ -78,10 +78,10 @@ Namespace GeneralLedgerInfo
       _List = GetType(GLRevenueAccountViewList)
       ' InitializeSchema reads _List for the default schema name. If _List is still Nothing there,
       ' that line throws NullReferenceException.
-      _ListType = Global.App.GetAPITypeForInterface(_List)
+      _ListType = [Global].App.GetAPITypeForInterface(_List)
       'set the item type for the collection
       _Item = GetType(GLRevenueAccountView)
-      _ItemType = Global.App.GetAPITypeForInterface(_Item)
+      _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
       _logger.Debug("Exiting InitializeClass()")
 		End Sub

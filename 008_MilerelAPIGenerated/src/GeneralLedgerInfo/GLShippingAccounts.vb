@@ -45,9 +45,9 @@ Public Class GLShippingAccounts
         Me._List = GetType(GLShippingAccounts)
         ' The list and item types used at run time are the ones App maps from these declared
         ' types, not necessarily the declared types themselves.
-        Me._ListType = Global.App.GetAPITypeForInterface(Me._List)
+        Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
         Me._Item = GetType(GLShippingAccount)
-        Me._ItemType = Global.App.GetAPITypeForInterface(Me._Item)
+        Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -114,7 +114,7 @@ Public Class GLShippingAccounts
         Return CType(MyBase.Expand(newFilter, append), GLShippingAccounts)
     End Function
 
-    Public Overridable Sub Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal CompanyNumber As String,ByVal Subsystem As String,ByVal ShipViaCode As String,ByVal EffectiveBeginDate As Date)
+    Public Overridable Overloads Sub Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal CompanyNumber As String,ByVal Subsystem As String,ByVal ShipViaCode As String,ByVal EffectiveBeginDate As Date)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal CompanyNumber As String,ByVal Subsystem As String,ByVal ShipViaCode As String,ByVal EffectiveBeginDate As Date)")
         ' Reset clears the criteria of any earlier Fill, so each call loads by exactly these six
         ' values and nothing carried over.
@@ -129,7 +129,7 @@ Public Class GLShippingAccounts
         Me.Fill() 
     End Sub
 
-    Public Overridable Function Add(ByVal Item As GLShippingAccount) As Integer
+    Public Overridable Overloads Function Add(ByVal Item As GLShippingAccount) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As GeneralLedgerInfo.GLShippingAccount)")
         MyBase.Add(CType(Item, BusinessObject))
         ' This returns the last position, for example 0 after adding to an empty collection. It
@@ -475,7 +475,7 @@ Public Class GLShippingAccounts
     Public Overloads Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
         ' Descriptors come from the type App resolves for GLShippingAccount, which may differ from
         ' the declared item type.
-        Dim type As Type = Global.App.GetAPITypeForInterface(GetType(GLShippingAccount))
+        Dim type As Type = [Global].App.GetAPITypeForInterface(GetType(GLShippingAccount))
         Dim method As Reflection.MethodInfo = type.GetMethod("PropertyDescriptors",
                                     System.Reflection.BindingFlags.Static Or
                                         Reflection.BindingFlags.Public Or

@@ -246,7 +246,7 @@ Public Class GLRevenueAccountPair
         ' Sort(props) orders the descriptors by the names in props, so this list, not the order
         ' the properties are declared in, sets the order binding sees; properties not named in
         ' props come after the named ones.
-        Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(GLRevenueAccountPair)), atts).Sort(props)
+        Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(GLRevenueAccountPair)), atts).Sort(props)
     End Function
 End Class
 
@@ -403,7 +403,7 @@ Public Class GLRevenueAccountView
 
         ' Sort(props) sets the order binding sees; a new view property needs Bindable(True) and a
         ' name here.
-        Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(GLRevenueAccountView)), atts).Sort(props)
+        Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(GLRevenueAccountView)), atts).Sort(props)
     End Function
 End Class
 
@@ -628,7 +628,7 @@ Public Class GLShippingAccount
 
         ' Sort(props) sets the order binding sees; a new shipping property needs Bindable(True)
         ' and a name here.
-        Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(GLShippingAccount)), atts).Sort(props)
+        Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(GLShippingAccount)), atts).Sort(props)
     End Function
 End Class
 
@@ -840,7 +840,7 @@ Public Class GLSystemAccount
 
         ' Sort(props) sets the order binding sees; a new system account property needs
         ' Bindable(True) and a name here.
-        Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(GLSystemAccount)), atts).Sort(props)
+        Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(GLSystemAccount)), atts).Sort(props)
     End Function
 End Class
 End Namespace

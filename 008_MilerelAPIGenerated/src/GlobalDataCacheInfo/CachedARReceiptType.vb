@@ -6,7 +6,6 @@ Imports Milerel.API.Generated.AssociationAP
 Imports Milerel.API.Generated.CompanyInfo
 Imports Milerel.API.Generated.HouseholdInfo
 Imports Milerel.API.Generated.SalesAP
-Imports Milerel.Contract
 Imports Milerel.Contract.ContractSearchHelper
 Imports MilerelGlobalData
 Imports System.Linq

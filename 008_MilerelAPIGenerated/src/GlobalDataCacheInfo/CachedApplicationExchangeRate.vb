@@ -1,7 +1,6 @@
 Imports Milerel.Logging
 Imports Milerel.API.Core
 Imports Milerel.API.Generated.ApplicationInfo
-Imports Milerel.Contract
 Imports TIMSS
 
 Namespace GlobalDataCacheInfo

@@ -58,7 +58,7 @@ Namespace GlobalDataCacheInfo
 
 			cacheList = UpdateList(cacheList, oCollection)
 
-			Global.CacheManager.Provider.AddItem(Of List(Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey, cacheList)
+			[Global].CacheManager.Provider.AddItem(Of List(Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey, cacheList)
 			_logger.Debug(context, "Exiting CachedApplicationOrganizationUnitSalesCommission.FillData")
 		End Sub
 
@@ -102,24 +102,24 @@ Namespace GlobalDataCacheInfo
 			' Checked outside the lock so that reads after the first fill never wait. Checked
 			' again inside so that threads queued behind the first filler do not load the set a
 			' second time.
-			If Global.CacheManager.Provider.Exists(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey) = False Then
+			If [Global].CacheManager.Provider.Exists(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey) = False Then
 				SyncLock DataFillLock
-					If Global.CacheManager.Provider.Exists(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey) = False Then
+					If [Global].CacheManager.Provider.Exists(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey) = False Then
 						FillData(context)
 					End If
 				End SyncLock
 			End If
 
-			Return Global.CacheManager.Provider.GetItem(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey)
+			Return [Global].CacheManager.Provider.GetItem(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey)
 		End Function
 
 		Public Shared Function GetCachedData (context As BusinessContext, organizationid As String, organizationunitid As String, subsystem As String) As CachedApplicationOrganizationUnitSalesCommission
 			Dim cacheItem As CachedApplicationOrganizationUnitSalesCommission
 			_logger.Debug(context, "Executing CachedApplicationOrganizationUnitSalesCommission.GetCachedData")
 
-			If Global.CacheManager.Provider.Exists(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey) = False Then
+			If [Global].CacheManager.Provider.Exists(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey) = False Then
 				SyncLock DataFillLock
-					If Global.CacheManager.Provider.Exists(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey) = False Then
+					If [Global].CacheManager.Provider.Exists(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey) = False Then
 						FillData(context)
 					End If
 				End SyncLock
@@ -128,7 +128,7 @@ Namespace GlobalDataCacheInfo
 			' All three keys match ignoring case under invariant rules, so "org1" finds "ORG1".
 			' Returns Nothing when no row matches. A Nothing argument matches only entries whose
 			' field is also Nothing.
-			cacheItem = Global.CacheManager.Provider.GetItem(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey).FirstOrDefault (Function (f) String.Equals(f.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase))
+			cacheItem = [Global].CacheManager.Provider.GetItem(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey).FirstOrDefault (Function (f) String.Equals(f.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase))
 
 			Return cacheItem
 		End Function
@@ -138,7 +138,7 @@ Namespace GlobalDataCacheInfo
 		''' </summary>
 		Public Shared Sub ClearCachedData (context As BusinessContext)
 			_logger.Debug(context, "Executing CachedApplicationOrganizationUnitSalesCommission.ClearCachedData")
-			Global.CacheManager.Provider.RemoveItem(GetCacheKey)
+			[Global].CacheManager.Provider.RemoveItem(GetCacheKey)
 		End Sub
 
 		''' <summary>
@@ -148,7 +148,7 @@ Namespace GlobalDataCacheInfo
 			Dim cacheList As List (Of CachedApplicationOrganizationUnitSalesCommission)
 			_logger.Debug(context, "Entering CachedApplicationOrganizationUnitSalesCommission.RefreshCachedData")
 
-			cacheList = Global.CacheManager.Provider.GetItem(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey)
+			cacheList = [Global].CacheManager.Provider.GetItem(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey)
 
 			' Nothing is loaded when the set is not cached yet, because the next full fill will
 			' include the row anyway.
@@ -170,7 +170,7 @@ Namespace GlobalDataCacheInfo
 				cacheList = UpdateList(cacheList, oCollection)
 
 				' Stores the list back under the same key.
-				Global.CacheManager.Provider.AddItem(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey, cacheList)
+				[Global].CacheManager.Provider.AddItem(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey, cacheList)
 			End If
 
 			_logger.Debug(context, "Exiting CachedApplicationOrganizationUnitSalesCommission.RefreshCachedData")

@@ -38,7 +38,7 @@ Namespace GlobalDataCacheInfo
 
 			cacheList = UpdateList(cacheList, oCollection)
 
-			Global.CacheManager.Provider.AddItem(Of List(Of CachedApplicationParameter))(GetCacheKey, cacheList)
+			[Global].CacheManager.Provider.AddItem(Of List(Of CachedApplicationParameter))(GetCacheKey, cacheList)
 			_logger.Debug(context, "Exiting CachedApplicationParameter.FillData")
 		End Sub
 
@@ -69,31 +69,31 @@ Namespace GlobalDataCacheInfo
 
 			' No lock is taken once the set is filled, and only one thread loads it when several
 			' find it missing.
-			If Global.CacheManager.Provider.Exists(Of List (Of CachedApplicationParameter))(GetCacheKey) = False Then
+			If [Global].CacheManager.Provider.Exists(Of List (Of CachedApplicationParameter))(GetCacheKey) = False Then
 				SyncLock DataFillLock
-					If Global.CacheManager.Provider.Exists(Of List (Of CachedApplicationParameter))(GetCacheKey) = False Then
+					If [Global].CacheManager.Provider.Exists(Of List (Of CachedApplicationParameter))(GetCacheKey) = False Then
 						FillData(context)
 					End If
 				End SyncLock
 			End If
 
-			Return Global.CacheManager.Provider.GetItem(Of List (Of CachedApplicationParameter))(GetCacheKey)
+			Return [Global].CacheManager.Provider.GetItem(Of List (Of CachedApplicationParameter))(GetCacheKey)
 		End Function
 
 		Public Shared Function GetCachedData (context As BusinessContext, subsystem As String, parametername As String) As CachedApplicationParameter
 			Dim cacheItem As CachedApplicationParameter
 			_logger.Debug(context, "Executing CachedApplicationParameter.GetCachedData")
 
-			If Global.CacheManager.Provider.Exists(Of List (Of CachedApplicationParameter))(GetCacheKey) = False Then
+			If [Global].CacheManager.Provider.Exists(Of List (Of CachedApplicationParameter))(GetCacheKey) = False Then
 				SyncLock DataFillLock
-					If Global.CacheManager.Provider.Exists(Of List (Of CachedApplicationParameter))(GetCacheKey) = False Then
+					If [Global].CacheManager.Provider.Exists(Of List (Of CachedApplicationParameter))(GetCacheKey) = False Then
 						FillData(context)
 					End If
 				End SyncLock
 			End If
 
 			' Both keys compare ignoring case. Returns Nothing when no parameter matches.
-			cacheItem = Global.CacheManager.Provider.GetItem(Of List (Of CachedApplicationParameter))(GetCacheKey).FirstOrDefault (Function (f) String.Equals(f.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.ParameterName, parametername, StringComparison.InvariantCultureIgnoreCase))
+			cacheItem = [Global].CacheManager.Provider.GetItem(Of List (Of CachedApplicationParameter))(GetCacheKey).FirstOrDefault (Function (f) String.Equals(f.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.ParameterName, parametername, StringComparison.InvariantCultureIgnoreCase))
 
 			Return cacheItem
 		End Function
@@ -134,7 +134,7 @@ Namespace GlobalDataCacheInfo
 
 		Public Shared Sub ClearCachedData (context As BusinessContext)
 			_logger.Debug(context, "Executing CachedApplicationParameter.ClearCachedData")
-			Global.CacheManager.Provider.RemoveItem(GetCacheKey)
+			[Global].CacheManager.Provider.RemoveItem(GetCacheKey)
 		End Sub
 
 		''' <summary>
@@ -146,7 +146,7 @@ Namespace GlobalDataCacheInfo
 			Dim cacheList As List (Of CachedApplicationParameter)
 			_logger.Debug(context, "Entering CachedApplicationParameter.RefreshCachedData")
 
-			cacheList = Global.CacheManager.Provider.GetItem(Of List (Of CachedApplicationParameter))(GetCacheKey)
+			cacheList = [Global].CacheManager.Provider.GetItem(Of List (Of CachedApplicationParameter))(GetCacheKey)
 
 			If cacheList IsNot Nothing Then
 				Dim oCollection As Milerel.API.Generated.ApplicationInfo.ApplicationParameters
@@ -161,7 +161,7 @@ Namespace GlobalDataCacheInfo
 				cacheList.RemoveAll(Function (f) String.Equals(f.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.ParameterName, parametername, StringComparison.InvariantCultureIgnoreCase))
 				cacheList = UpdateList(cacheList, oCollection)
 
-				Global.CacheManager.Provider.AddItem(Of List (Of CachedApplicationParameter))(GetCacheKey, cacheList)
+				[Global].CacheManager.Provider.AddItem(Of List (Of CachedApplicationParameter))(GetCacheKey, cacheList)
 			End If
 
 			_logger.Debug(context, "Exiting CachedApplicationParameter.RefreshCachedData")

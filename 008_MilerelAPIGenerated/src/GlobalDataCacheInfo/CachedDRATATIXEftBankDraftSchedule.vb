@@ -1,5 +1,4 @@
 Imports Milerel.API.Core
-Imports timss = TIMSS.Shared
 Imports TIMSSE = TIMSS.Enumerations
 Imports Milerel.API.Generated.CommunityInfo
 Imports Milerel.Logging

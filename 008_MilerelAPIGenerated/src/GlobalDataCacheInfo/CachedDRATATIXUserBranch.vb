@@ -1,6 +1,5 @@
 Imports System.Runtime.Caching
 Imports Milerel.API.Core
-Imports Milerel.Contract
 Imports System.Linq
 Imports Milerel.Common.Core
 Imports TIMSS

@@ -60,7 +60,7 @@ Public Class CachedGLCashAccount
 		
 		' The list is stored even when the fill found no rows, so an empty result is cached like
 		' any other.
-		Global.CacheManager.Provider.AddItem(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode), oCacheList)
+		[Global].CacheManager.Provider.AddItem(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode), oCacheList)
 		_logger.Debug(context, "Exiting CachedGLCashAccount.FillData")
 	End Sub 'FillData
 
@@ -103,19 +103,19 @@ Public Class CachedGLCashAccount
 
     Public Shared Function GetCachedData(context As Milerel.API.Core.BusinessContext, organizationid As String, organizationunitid As String, receipttypecode As String) As List(Of CachedGLCashAccount)
         _logger.Debug(context, "Executing CachedGLCashAccount.GetCachedData")
-        If Not Global.CacheManager.Provider.Exists(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode)) Then
+        If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode)) Then
             ' The list is not in the cache - lock and load
             SyncLock DataFillLock
                 ' double check - once we've acquired the lock, maybe someone
                 ' was hwere before us...
-                If Not Global.CacheManager.Provider.Exists(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode)) Then
+                If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode)) Then
                     FillData(context, organizationid, organizationunitid, receipttypecode)
                 End If
             End SyncLock
         End If
 
 		'get the cached list from the provider, don't use the local variable here!
-        Return Global.CacheManager.Provider.GetItem(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode))
+        Return [Global].CacheManager.Provider.GetItem(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode))
 	End Function 'GetCachedData
 
     ''' <summary>
@@ -124,12 +124,12 @@ Public Class CachedGLCashAccount
     Public Shared Function GetCachedData(context As Milerel.API.Core.BusinessContext, organizationid As String, organizationunitid As String, receipttypecode As String, debitaccount As String) As CachedGLCashAccount
         _logger.Debug(context, "Executing CachedGLCashAccount.GetCachedData")
 		
-        If Not Global.CacheManager.Provider.Exists(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode)) Then
+        If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode)) Then
 			' The list is not in the cache - lock and load 
             SyncLock DataFillLock
 				' double check - once we've acquired the lock, maybe someone 
 				' was hwere before us...
-                If Not Global.CacheManager.Provider.Exists(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode)) Then
+                If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode)) Then
                     FillData(context, organizationid, organizationunitid, receipttypecode)
                 End If
             End SyncLock
@@ -138,7 +138,7 @@ Public Class CachedGLCashAccount
 		Dim oCachedObject As CachedGLCashAccount
         ' Matching ignores case. Nothing is returned when no entry has this debit account. The
         ' organization, unit and receipt type checks repeat what the cache key already selects.
-        oCachedObject = (From t In Global.CacheManager.Provider.GetItem(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode))
+        oCachedObject = (From t In [Global].CacheManager.Provider.GetItem(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode))
                          Where _
                             String.Equals(t.DebitAccount, debitaccount, StringComparison.InvariantCultureIgnoreCase) AndAlso _
                             String.Equals(t.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso _
@@ -152,7 +152,7 @@ Public Class CachedGLCashAccount
         _logger.Debug(context, "Executing CachedGLCashAccount.ClearCachedData")
         ' Drops the whole list for the combination, every debit account included. The next
         ' GetCachedData call reloads it.
-        Global.CacheManager.Provider.RemoveItem(GetCacheKey(organizationid, organizationunitid, receipttypecode))
+        [Global].CacheManager.Provider.RemoveItem(GetCacheKey(organizationid, organizationunitid, receipttypecode))
     End Sub 'ClearCachedData
 
     ''' <summary>
@@ -165,7 +165,7 @@ Public Class CachedGLCashAccount
         Dim oCache As List(Of CachedGLCashAccount)
         Dim oCollection As OrgCollection
 
-        oCache = Global.CacheManager.Provider.GetItem(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode))
+        oCache = [Global].CacheManager.Provider.GetItem(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode))
 
         'only update if actually is in the cache
         If oCache IsNot Nothing Then
@@ -190,7 +190,7 @@ Public Class CachedGLCashAccount
             oCache = UpdateList(oCache, oCollection)
 
             ' The list was changed in place. AddItem then stores it again under the same key.
-            Global.CacheManager.Provider.AddItem(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode), oCache)
+            [Global].CacheManager.Provider.AddItem(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode), oCache)
         End If
         _logger.Debug(context, "Exiting CachedGLCashAccount.RefreshCachedData")
     End Sub 'RefreshCachedData

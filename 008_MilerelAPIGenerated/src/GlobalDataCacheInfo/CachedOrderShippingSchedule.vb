@@ -66,7 +66,7 @@ Namespace GlobalDataCacheInfo
 			_logger.Debug(context, "Executing CachedOrderShippingSchedule.FillData")
 			Dim oCollection As Milerel.API.Generated.OrderInfo.OrderShippingSchedules
 			Dim newList As New List(Of CachedOrderShippingSchedule)
-			oCollection = Global.GetCollectionReadOnly(context, Enumerations.NamespaceEnum.OrderInfo, "OrderShippingSchedules")
+			oCollection = [Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.OrderInfo, "OrderShippingSchedules")
 			oCollection.Filter.Add("ShipViaCode", shipviacode)
 			oCollection.Filter.Add("CountryCode", countrycode)
 			oCollection.Filter.Add("OrganizationId", organizationid)
@@ -76,7 +76,7 @@ Namespace GlobalDataCacheInfo
 			' An empty result still stores an empty list, so a group with no rows is cached and
 			' later reads do not query again.
 			newList = UpdateList(newList, oCollection)
-			Global.CacheManager.Provider.AddItem(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid), newList)
+			[Global].CacheManager.Provider.AddItem(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid), newList)
 			_logger.Debug(context, "Exiting CachedOrderShippingSchedule.FillData")
 		End Sub
 
@@ -111,14 +111,14 @@ Namespace GlobalDataCacheInfo
 			' Double-checked so only one thread runs the database query for a missing group. The
 			' second check inside the lock stops a waiting thread from filling again after another
 			' thread has already stored the list.
-			If Not Global.CacheManager.Provider.Exists(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid)) Then
+			If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid)) Then
 				SyncLock DataFillLock
-					If Not Global.CacheManager.Provider.Exists(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid)) Then
+					If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid)) Then
 						FillData(context, shipviacode, countrycode, organizationid, organizationunitid)
 					End If
 				End SyncLock
 			End If
-			Return Global.CacheManager.Provider.GetItem(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid))
+			Return [Global].CacheManager.Provider.GetItem(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid))
 		End Function
 
 		''' <summary>
@@ -129,16 +129,16 @@ Namespace GlobalDataCacheInfo
 			_logger.Debug(context, "Executing CachedOrderShippingSchedule.GetCachedData")
 			Dim oCacheItem As CachedOrderShippingSchedule
 
-			If Not Global.CacheManager.Provider.Exists(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid)) Then
+			If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid)) Then
 				SyncLock DataFillLock
-					If Not Global.CacheManager.Provider.Exists(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid)) Then
+					If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid)) Then
 						FillData(context, shipviacode, countrycode, organizationid, organizationunitid)
 					End If
 				End SyncLock
 			End If
 			' Returns the first entry matching all six values, or Nothing when none matches.
 			' String matches ignore case.
-			oCacheItem = Global.CacheManager.Provider.GetItem(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid)).FirstOrDefault(Function(x) (String.Equals(x.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.EffectiveBeginDate, effectivebegindate, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.LowLimit, lowlimit, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.ShipViaCode, shipviacode, StringComparison.InvariantCultureIgnoreCase)))
+			oCacheItem = [Global].CacheManager.Provider.GetItem(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid)).FirstOrDefault(Function(x) (String.Equals(x.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.EffectiveBeginDate, effectivebegindate, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.LowLimit, lowlimit, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.ShipViaCode, shipviacode, StringComparison.InvariantCultureIgnoreCase)))
 			Return oCacheItem
 		End Function
 
@@ -147,7 +147,7 @@ Namespace GlobalDataCacheInfo
 		''' </summary>
 		Public Shared Sub ClearCachedData(ByVal context As Milerel.API.Core.BusinessContext, ByVal shipviacode As String, ByVal countrycode As String, ByVal organizationid As String, ByVal organizationunitid As String)
 			_logger.Debug(context, "Executing CachedOrderShippingSchedule.ClearCachedData")
-			Global.CacheManager.Provider.RemoveItem(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid))
+			[Global].CacheManager.Provider.RemoveItem(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid))
 		End Sub
 
 		Public Shared Sub RefreshCachedData(ByVal context As Milerel.API.Core.BusinessContext, ByVal shipviacode As String, ByVal countrycode As String, ByVal organizationid As String, ByVal organizationunitid As String, ByVal effectivebegindate As Date, ByVal lowlimit As Decimal)
@@ -156,9 +156,9 @@ Namespace GlobalDataCacheInfo
 			Dim oCollection As Milerel.API.Generated.OrderInfo.OrderShippingSchedules
 			' Refresh only touches a group that is already cached. Otherwise nothing is loaded,
 			' and the next read fills the whole group.
-			newList = Global.CacheManager.Provider.GetItem(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid))
+			newList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid))
 			If newList IsNot Nothing Then
-				oCollection = Global.GetCollectionReadOnly(context, Enumerations.NamespaceEnum.OrderInfo, "OrderShippingSchedules")
+				oCollection = [Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.OrderInfo, "OrderShippingSchedules")
 				oCollection.Filter.Add("CountryCode", countrycode)
 				oCollection.Filter.Add("EffectiveBeginDate", CStr(effectivebegindate))
 				oCollection.Filter.Add("LowLimit", CStr(lowlimit))
@@ -174,7 +174,7 @@ Namespace GlobalDataCacheInfo
 				newList = UpdateList(newList, oCollection)
 				' The edited list is stored again under the same key so the cache holds the
 				' updated contents.
-				Global.CacheManager.Provider.AddItem(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid), newList)
+				[Global].CacheManager.Provider.AddItem(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid), newList)
 			End If
 			_logger.Debug(context, "Exiting CachedOrderShippingSchedule.RefreshCachedData")
 		End Sub

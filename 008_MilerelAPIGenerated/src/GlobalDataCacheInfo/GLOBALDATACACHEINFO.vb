@@ -1,6 +1,5 @@
 Imports Milerel.API.Core
 Imports Milerel.API.Generated.ApplicationInfo
-Imports Milerel.Contract
 Imports Milerel.Logging
 
 

@@ -41,9 +41,9 @@ Namespace InventoriedProductInfo
             _List = GetType(INV610MappingDetails)
             ' The interface types are mapped through App to the concrete API types. List and item
             ' therefore resolve to whatever types App registers for them.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(INV610MappingDetail)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -376,7 +376,7 @@ Namespace InventoriedProductInfo
         ''' Utility function for UI page
         ''' </summary>
         Public Shared Overloads Function PropertyDescriptors() As PropertyDescriptorCollection
-            Dim newType As Type = Global.App.GetAPITypeForInterface(GetType(INV610MappingDetail))
+            Dim newType As Type = [Global].App.GetAPITypeForInterface(GetType(INV610MappingDetail))
             Dim pdc As PropertyDescriptorCollection
 
             ' The search covers public static methods, inherited ones included. When the concrete

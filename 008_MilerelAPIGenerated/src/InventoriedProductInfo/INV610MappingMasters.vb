@@ -46,9 +46,9 @@ Namespace InventoriedProductInfo
             ' Both the list type and the item type are mapped through App.GetAPITypeForInterface,
             ' so the concrete types may differ from the declared ones.
             _List = GetType(INV610MappingMasters)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(INV610MappingMaster)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -105,7 +105,7 @@ Namespace InventoriedProductInfo
             Return MyBase.Expand(newFilter, append)
         End Function
 
-        Public Overridable Shadows Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal WarehouseId As String)
+        Public Overridable Overloads Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal WarehouseId As String)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal WarehouseId As String)")
             ' Reset comes first so criteria from an earlier fill are not combined with the three
             ' key values added below.
@@ -445,7 +445,7 @@ Namespace InventoriedProductInfo
         ''' declared on a base class of that type be found too.
         ''' </summary>
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-            Dim aClassType As Type = Global.App.GetAPITypeForInterface(GetType(INV610MappingMaster))
+            Dim aClassType As Type = [Global].App.GetAPITypeForInterface(GetType(INV610MappingMaster))
             Dim aMM As System.Reflection.MethodInfo = aClassType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)
             ' With no such method, the descriptors come from TypeDescriptor for the concrete type.
             ' Otherwise the static method is invoked with no target and no arguments.

@@ -57,9 +57,9 @@ Namespace InventoriedProductInfo
             ' _List and _Item hold the declared types, and _ListType and _ItemType hold the types
             ' the application maps them to. InitializeSchema reads _List to name the schema.
             _List = GetType(INV610ShipviaMappings)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(INV610ShipviaMapping)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
         
@@ -383,7 +383,7 @@ Namespace InventoriedProductInfo
         ''' INV610ShipviaMapping to, without needing an instance of the collection.
         ''' </summary>
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-            Dim itemType As System.Type = Global.App.GetAPITypeForInterface(GetType(INV610ShipviaMapping))
+            Dim itemType As System.Type = [Global].App.GetAPITypeForInterface(GetType(INV610ShipviaMapping))
             ' FlattenHierarchy also finds a public static PropertyDescriptors method inherited
             ' from a base class of the mapped item type.
             Dim methodInfo As System.Reflection.MethodInfo = itemType.GetMethod("PropertyDescriptors", (System.Reflection.BindingFlags.Static  _

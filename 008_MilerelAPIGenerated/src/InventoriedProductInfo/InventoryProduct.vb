@@ -386,7 +386,7 @@ Namespace InventoriedProductInfo
             _keep(23) = "WebDisplayOutOfStockFlag"
             ' Only properties that carry Bindable(True) are requested.
             _attrs(0) = New System.ComponentModel.BindableAttribute(True)
-            _props = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(InventoryProduct)), _attrs)
+            _props = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(InventoryProduct)), _attrs)
             ' Sort returns a new collection. The listed names come first, in list order, and any
             ' remaining properties follow them.
             Return _props.Sort(_keep)

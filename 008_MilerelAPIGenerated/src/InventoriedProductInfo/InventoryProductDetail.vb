@@ -385,7 +385,7 @@ Namespace InventoriedProductInfo
             _attrs(0) = New System.ComponentModel.BindableAttribute(True)
             ' Only Bindable(True) properties are requested, and the field-backed properties carry
             ' that attribute too.
-            _props = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(InventoryProductDetail)), _attrs)
+            _props = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(InventoryProductDetail)), _attrs)
             ' The listed names come first, in list order, and the unlisted bindable properties
             ' follow them.
             Return _props.Sort(_keep)

@@ -62,10 +62,10 @@ Namespace InventoriedProductInfo
             ' _List and _Item hold the interface types; the classes actually created are resolved
             ' at runtime through Global.App.GetAPITypeForInterface.
             Me._List = GetType(InventoryProductDetails)
-            Me._ListType = Global.App.GetAPITypeForInterface(Me._List)
+            Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
 
             Me._Item = GetType(InventoryProductDetail)
-            Me._ItemType = Global.App.GetAPITypeForInterface(Me._Item)
+            Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
 
             _logger.Debug("Exiting InitializeClass()")
 
@@ -697,7 +697,7 @@ Namespace InventoriedProductInfo
             ' The concrete class is looked up through the same mapping as InitializeClass, so the
             ' descriptors describe whichever type that mapping returns, not this interface
             ' directly.
-            Dim classType As System.Type = Global.App.GetAPITypeForInterface(GetType(InventoryProductDetail))
+            Dim classType As System.Type = [Global].App.GetAPITypeForInterface(GetType(InventoryProductDetail))
 
             ' FlattenHierarchy lets an inherited public Shared PropertyDescriptors on the concrete
             ' class be found as well; if several overloads share that name, GetMethod throws

@@ -138,7 +138,7 @@ Namespace InventoriedProductInfo
 			Me.Fill()
 		End Sub
 
-		Public Overridable Function Add(ByVal Item As InventoryProduct) As Integer
+		Public Overridable Shadows Function Add(ByVal Item As InventoryProduct) As Integer
 			_logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As InventoriedProductInfo.InventoryProduct)")
 
 			MyBase.Add(CType(Item, BusinessObject))

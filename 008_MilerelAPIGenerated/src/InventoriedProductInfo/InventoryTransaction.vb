@@ -401,7 +401,7 @@ Namespace InventoriedProductInfo
 			' attribute is left out of the descriptors. The type is resolved for this interface,
 			' so descriptors come from that type, not necessarily from InventoryTransaction
 			' itself.
-			col = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(InventoryTransaction)), attributes)
+			col = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(InventoryTransaction)), attributes)
 			
             ' The names follow alphabetical order, not declaration order; AdjustmentCode,
             ' ShipViaCode and TransactionTypeCode are declared last but sorted in among the

@@ -5,7 +5,7 @@ Imports System.Collections.Generic
 Imports Milerel.API.Core
 Imports Milerel.Logging
 
-Imports CALNENIX.Shared
+Imports TIMSS.Shared
 
 Namespace MarketingInfo
 

@@ -152,7 +152,7 @@ Namespace MarketingInfo
         ''' This method is Overridable. An override that skips Filter.Reset would let old filter
         ''' conditions mix with the three key values.
         ''' </summary>
-        Public Overridable Sub Fill(OrganizationId As String, OrganizationUnitId As String, ListCode As String)
+        Public Overridable Overloads Sub Fill(OrganizationId As String, OrganizationUnitId As String, ListCode As String)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal ListCode As String)")
             ' Reset runs first so that conditions left from an earlier call or set by a caller do
             ' not combine with the three added below. Without it, a second Fill could narrow on
@@ -172,7 +172,7 @@ Namespace MarketingInfo
         ''' The item is handed to the base Add as given; this method does no null or duplicate
         ''' check.
         ''' </summary>
-        Public Overridable Function Add(Item As MarketingListMaster) As Integer
+        Public Overridable Overloads Function Add(Item As MarketingListMaster) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As MarketingInfo.MarketingListMaster)")
             MyBase.Add(Item)
             ' Count - 1 is the new item's index only when the base Add appends at the end. With

@@ -100,7 +100,7 @@ Namespace MarketingInfo
       ' DirectCast throws InvalidCastException if an item reached in the expanded list is not a
       ' MarketingMailMaster. FirstOrDefault stops at the first match and returns Nothing when no
       ' item matches.
-      Return CurrentCollection.Select(Of MarketingMailMaster)(Function(obj As BusinessObject) DirectCast(obj, MarketingMailMaster)).Where(Of MarketingMailMaster)(Function(obj As MarketingMailMaster) Match(obj)).FirstOrDefault()
+      Return CurrentCollection.Select(Of MarketingMailMaster)(Function(obj As BusinessObject) DirectCast(obj, MarketingMailMaster)).Where(Function(obj As MarketingMailMaster) Match(obj)).FirstOrDefault()
     End Function
 
     Public Function FindAll(ByVal Match As Predicate(Of MarketingMailMaster)) As List(Of MarketingMailMaster)
@@ -112,7 +112,7 @@ Namespace MarketingInfo
       Dim CurrentCollection As MarketingMailMasters = Expand()
       ' ToList builds a new list, so changing it does not add to or remove from this collection.
       ' When nothing matches, the result is an empty list, never Nothing.
-      Return CurrentCollection.Select(Of MarketingMailMaster)(Function(obj As BusinessObject) DirectCast(obj, MarketingMailMaster)).Where(Of MarketingMailMaster)(Function(obj As MarketingMailMaster) Match(obj)).ToList()
+      Return CurrentCollection.Select(Of MarketingMailMaster)(Function(obj As BusinessObject) DirectCast(obj, MarketingMailMaster)).Where(Function(obj As MarketingMailMaster) Match(obj)).ToList()
     End Function
 
     ' Expand all instances of MarketingMailMasters

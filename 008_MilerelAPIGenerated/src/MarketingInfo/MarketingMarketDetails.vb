@@ -67,10 +67,10 @@ Public Class MarketingMarketDetails
         _List = GetType(MarketingMarketDetails)
         ' _List must be assigned before this line because it is the value being mapped. The same
         ' applies to _Item and _ItemType below.
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         'the item will be of this type
         _Item = GetType(MarketingMarketDetail)
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -365,7 +365,7 @@ Public Class MarketingMarketDetails
 			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.NoAccess
             ' Only the date part of the server time is kept, so 14:30 becomes 00:00 of the same
             ' day. The value is read once when the schema is built, not per record.
-            .DefaultValue = Global.App.ServerDateTime.Date
+            .DefaultValue = [Global].App.ServerDateTime.Date
         End With
         sch.Add(propAddedOn)
         Dim propChangedBy As New StringValuePropertyInfo
@@ -462,7 +462,7 @@ Public Class MarketingMarketDetails
         interfaceType = GetType(MarketingMarketDetail)
 
         'use the interface type to get the target type
-        targetType = Global.App.GetAPITypeForInterface(interfaceType)
+        targetType = [Global].App.GetAPITypeForInterface(interfaceType)
 
         'look up the public static method on the target type
         method = targetType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)

@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 Imports Milerel.API.Core
 Imports Milerel.Logging
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 
 Namespace MarketingInfo
@@ -66,7 +66,7 @@ Public Class MarketingMarketMasters
       ' The search runs over the collection returned by Expand(), not over this instance's items
       ' directly. It returns Nothing when no item matches.
       Dim source As MarketingMarketMasters = Expand()
-      Return (From obj As Milerel.API.Core.BusinessObject In source Select DirectCast(obj, MarketingMarketMaster)).Where(Match).FirstOrDefault()
+      Return (From obj As Milerel.API.Core.BusinessObject In source Select DirectCast(obj, MarketingMarketMaster)).Where(Function(o) Match(o)).FirstOrDefault()
     End Function
 
     Public Function FindAll(ByVal Match As Predicate(Of MarketingMarketMaster)) As List(Of MarketingMarketMaster)
@@ -74,7 +74,7 @@ Public Class MarketingMarketMasters
       If Match Is Nothing Then Throw New ArgumentNullException("Match")
       Dim source As MarketingMarketMasters = Expand()
       ' Returns an empty list when nothing matches, never Nothing.
-      Return (From obj As Milerel.API.Core.BusinessObject In source Select DirectCast(obj, MarketingMarketMaster)).Where(Match).ToList()
+      Return (From obj As Milerel.API.Core.BusinessObject In source Select DirectCast(obj, MarketingMarketMaster)).Where(Function(o) Match(o)).ToList()
     End Function
 
     ''' <summary>
@@ -96,7 +96,7 @@ Public Class MarketingMarketMasters
       Return DirectCast(MyBase.Expand(newFilter, append), MarketingMarketMasters)
     End Function
 
-    Public Overridable Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal MarketCode As String)
+    Public Overridable Overloads Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal MarketCode As String)
 
       _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal MarketCode As String)")
 
@@ -112,7 +112,7 @@ Public Class MarketingMarketMasters
       Me.Fill()
     End Sub
 
-    Public Overridable Function Add(ByVal Item As MarketingInfo.MarketingMarketMaster) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As MarketingInfo.MarketingMarketMaster) As Integer
       _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As MarketingInfo.MarketingMarketMaster)")
       MyBase.Add(Item)
       ' Count - 1 is the new item's index only if MyBase.Add appends at the end. For example,
@@ -628,7 +628,7 @@ Public Class MarketingMarketMasters
     Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
       ' The descriptors come from the implementing type resolved for the interface, not from
       ' MarketingMarketMaster itself.
-      Dim type As Type = Global.App.GetAPITypeForInterface(GetType(MarketingMarketMaster))
+      Dim type As Type = [Global].App.GetAPITypeForInterface(GetType(MarketingMarketMaster))
       ' FlattenHierarchy lets a public static PropertyDescriptors inherited from a base class be
       ' found. GetMethod throws AmbiguousMatchException if more than one public static overload
       ' has this name.

@@ -137,7 +137,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
 #End Region
 
 #Region "Fill"
-    Public Overridable Sub Fill(ByVal MeetingBadgeConfigDetailId As Long)
+    Public Overridable Overloads Sub Fill(ByVal MeetingBadgeConfigDetailId As Long)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal MeetingBadgeConfigDetailId As Long)")
         ' Reset comes first so that conditions left over from an earlier fill are not combined
         ' with the id.
@@ -150,7 +150,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
 #End Region
 
 #Region "Add"
-    Public Overridable Function Add(ByVal Item as MeetingBadgeConfigDetail) As Integer
+    Public Overridable Shadows Function Add(ByVal Item as MeetingBadgeConfigDetail) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As MeetingInfo.MeetingBadgeConfigDetail)")
         MyBase.Add(Item)
         ' The returned index assumes MyBase.Add appends at the end. For example, with 3 items

@@ -156,7 +156,7 @@ Public Class MeetingBadgeConfigMasters
         Return DirectCast(MyBase.Expand(newFilter, append), MeetingBadgeConfigMasters)
     End Function
 
-    Public Overridable Sub Fill(ByVal MeetingBadgeConfigMasterId As Long)
+    Public Overridable Overloads Sub Fill(ByVal MeetingBadgeConfigMasterId As Long)
         _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal MeetingBadgeConfigMasterId As Long)")
         Me.Filter.Reset()
         ' The order matters: Reset comes before the key is added, so this criterion is the one the
@@ -170,7 +170,7 @@ Public Class MeetingBadgeConfigMasters
     ''' </summary>
     ''' <param name="Item">The <see cref="MeetingBadgeConfigMaster"/> to be added.</param>
     ''' <returns></returns>
-    Public Overridable Function Add(ByVal Item As MeetingBadgeConfigMaster) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As MeetingBadgeConfigMaster) As Integer
         _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As MeetingInfo.MeetingBadgeConfigMaster)")
         MyBase.Add(Item)
         ' The returned index assumes the base call appends. Adding to a list of three items

@@ -43,9 +43,9 @@ Public Class MeetingParentProductTracks
         _List = GetType(MeetingParentProductTracks)
         ' List and item types are resolved through the application, so a registered implementation
         ' type can stand in for these interface types.
-        _ListType = Milerel.API.Core.Globals.Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(MeetingInfo.MeetingParentProductTrack)
-        _ItemType = Milerel.API.Core.Globals.Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -99,7 +99,7 @@ Public Class MeetingParentProductTracks
         Return CType(MyBase.Expand(newFilter, append), MeetingParentProductTracks)
     End Function
 
-    Public Overridable Shadows Sub Fill(ByVal ProductId As Int64, ByVal SessionTrackCode As String)
+    Public Overridable Overloads Sub Fill(ByVal ProductId As Int64, ByVal SessionTrackCode As String)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal ProductId As Long,ByVal SessionTrackCode As String)")
         ' Reset clears any earlier criteria, so only the product and track code below limit the
         ' load.
@@ -308,7 +308,7 @@ Public Class MeetingParentProductTracks
     Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
         Dim methodInfo As System.Reflection.MethodInfo
 
-        Dim objType As System.Type = Milerel.API.Core.Globals.Global.App.GetAPITypeForInterface(GetType(MeetingParentProductTrack))
+        Dim objType As System.Type = [Global].App.GetAPITypeForInterface(GetType(MeetingParentProductTrack))
 
         ' FlattenHierarchy also finds a public static PropertyDescriptors method declared on a
         ' base type.

@@ -119,7 +119,7 @@ Namespace MeetingInfo
 		Fill()
 	End Sub
 
-	Public Overridable Function Add(ByVal Item As MeetingProductLocation) As Integer
+	Public Overridable Shadows Function Add(ByVal Item As MeetingProductLocation) As Integer
 		_logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As MeetingInfo.MeetingProductLocation)")
 		MyBase.Add(Item)
 		' Returns the last index after the add. For example, adding to an empty collection returns

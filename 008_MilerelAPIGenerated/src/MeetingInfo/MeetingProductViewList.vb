@@ -131,7 +131,7 @@ Public Class MeetingProductViewList
     ''' while the base appends at the end and adds exactly one entry. For example, adding to a list
     ''' of 3 returns 3.
     ''' </summary>
-    Public Overridable Function Add(Item As MeetingProductView) As Integer
+    Public Overridable Shadows Function Add(Item As MeetingProductView) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As MeetingInfo.MeetingProductView)")
         MyBase.Add(Item)
         Return MyBase.Count - 1

@@ -787,7 +787,7 @@ Namespace MeetingInfo
             ' this class carries it, including the read-only audit fields and the child
             ' collections. A new property without the attribute would not be returned at all.
             o(0) = New System.ComponentModel.BindableAttribute(True)
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(MeetingProduct)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(MeetingProduct)), o)
             ' Sort returns a new collection and leaves c unchanged. Properties named in f come
             ' first, in array order. The unlisted ones follow in alphabetical order: the child
             ' collections, Product and PrimaryLocation.
@@ -968,7 +968,7 @@ Namespace MeetingInfo
             f(8) = "ProductId"
             f(9) = "SubCustomerId"
             o(0) = New System.ComponentModel.BindableAttribute(True)
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(MeetingProductLocation)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(MeetingProductLocation)), o)
             ' RoomScheduleDetails and RoomScheduleMasters are not named in f, so they follow the
             ' listed properties in alphabetical order.
             Return c.Sort(f)

@@ -3,7 +3,6 @@ Option Explicit On
 
 Imports Microsoft.VisualBasic
 Imports Milerel.API.Core
-Imports Milerel.Contract
 Imports Milerel.Common.Core
 
 Namespace MeetingInfo
@@ -68,9 +67,9 @@ Namespace MeetingInfo
 			End If
 			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Meeting  
 			_List = GetType(MeetingRegistrantsViewList)
-			_ListType =  Global.App.GetAPITypeForInterface(_List)
+			_ListType =  [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(MeetingRegistrantsView)
-			_ItemType =  Global.App.GetAPITypeForInterface(_Item)
+			_ItemType =  [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
 		
@@ -968,7 +967,7 @@ Namespace MeetingInfo
 		''' descriptors.
 		''' </summary>
 		Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-			Dim objectAPIType As Type = Global.App.GetAPITypeForInterface(GetType(MeetingRegistrantsView)) 
+			Dim objectAPIType As Type = [Global].App.GetAPITypeForInterface(GetType(MeetingRegistrantsView)) 
 			' GetMethod with only a name throws AmbiguousMatchException if the API type has more
 			' than one public shared overload called PropertyDescriptors.
 			Dim mi As System.Reflection.MethodInfo = objectAPIType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.FlattenHierarchy)

@@ -116,7 +116,7 @@ Public Class MeetingRequirementActuals
 		Fill
 	End Sub
 	
-    Public Overridable Overloads Function Add(ByVal Item As MeetingRequirementActual) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As MeetingRequirementActual) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As MeetingInfo.MeetingRequirementActual)")
         MyBase.Add(Item)
         ' The returned index is Count - 1 taken after the add. For example, with 3 items before

@@ -76,11 +76,11 @@ Namespace MeetingInfo
       _List = GetType(MeetingRequirementInventories)
       ' InitializeSchema falls back to _List.FullName when no name is passed, so _List has to be
       ' set before the schema is built.
-      _ListType = Global.App.GetAPITypeForInterface(_List)
+      _ListType = [Global].App.GetAPITypeForInterface(_List)
 
       ' Set the type of item that this list is made of.
       _Item = GetType(MeetingRequirementInventory)
-      _ItemType = Global.App.GetAPITypeForInterface(_Item)
+      _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
 
       _logger.Debug("Exiting InitializeClass()")

@@ -114,7 +114,7 @@ Namespace MeetingInfo
             Me.Fill()
         End Sub
 
-        Public Overridable Function Add(ByVal Item As MeetingInfo.MeetingRoomCapacity) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As MeetingInfo.MeetingRoomCapacity) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As MeetingInfo.MeetingRoomCapacity)")
             MyBase.Add(CType(Item, BusinessObject))
             ' Count - 1 is the new item's index only when the base Add places the item at the end

@@ -54,10 +54,10 @@ Namespace MeetingInfo
 			' The declared types are mapped to the registered API implementation types, which may
 			' be subclasses of these declared types.
 			_List = GetType(MeetingRoomCosts)
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			
 			_Item = GetType(MeetingRoomCost)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			
 			_logger.Debug("Exiting InitializeClass()")
 			
@@ -141,7 +141,7 @@ Namespace MeetingInfo
 		''' <summary>
 		''' Sets the filter from the specified key values and fills the collection.
 		''' </summary>
-		Public Overridable Sub Fill(ByVal FacilityMasterCustomer As String, ByVal FacilitySubCustomer As Integer, ByVal FacilityRoomId As String, ByVal ConfigurationCode As String, ByVal EffectiveBeginDate As Date)
+		Public Overridable Overloads Sub Fill(ByVal FacilityMasterCustomer As String, ByVal FacilitySubCustomer As Integer, ByVal FacilityRoomId As String, ByVal ConfigurationCode As String, ByVal EffectiveBeginDate As Date)
 			_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal FacilityMasterCustomer As String,ByVal FacilitySubCustomer As Integer,ByVal FacilityRoomId As String,ByVal ConfigurationCode As String,ByVal EffectiveBeginDate As Date)")
 			' Resetting first keeps criteria from an earlier Fill or filter out of this query. The
 			' five values added below are the key fields in KeyPosition order 1 to 5.
@@ -466,7 +466,7 @@ Namespace MeetingInfo
 		''' descriptor implementation it will be invoked.
 		''' </summary>
 		Public Shared Shadows Function PropertyDescriptors() As PropertyDescriptorCollection
-			Dim _implType As Type = Global.App.GetAPITypeForInterface(GetType(MeetingRoomCost))
+			Dim _implType As Type = [Global].App.GetAPITypeForInterface(GetType(MeetingRoomCost))
 			' FlattenHierarchy also finds a public static PropertyDescriptors declared on a base
 			' of the implementation type. The method is invoked with no arguments, so it must take
 			' none.

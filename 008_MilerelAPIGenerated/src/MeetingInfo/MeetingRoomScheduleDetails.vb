@@ -170,7 +170,7 @@ Public Class MeetingRoomScheduleDetails
     ''' Causes the collection to be filled by getting the Milerel.API.Generated.MeetingRoomScheduleDetail object(s) from an external data store and populating it.
     ''' </summary>
     ''' <param name="MeetingRoomScheduleDetailId">Id of object you want to retrieve</param>
-    Public Overridable Sub Fill(ByVal MeetingRoomScheduleDetailId As Long)
+    Public Overridable Overloads Sub Fill(ByVal MeetingRoomScheduleDetailId As Long)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal MeetingRoomScheduleDetailId As Long)")
         ' Reset clears any earlier criteria first, so the fill returns only the row with this ID
         ' rather than narrowing a previous filter. The Long is passed as text, e.g. 1042 becomes
@@ -184,7 +184,7 @@ Public Class MeetingRoomScheduleDetails
     ''' </summary>
     ''' <param name="Item">The Milerel.API.Generated.MeetingRoomScheduleDetail object to add to the collection.</param>
     ''' <returns>The index location of the newly added object.</returns>
-    Public Overridable Function Add(ByVal Item As MeetingRoomScheduleDetail) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As MeetingRoomScheduleDetail) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As MeetingInfo.MeetingRoomScheduleDetail)")
         MyBase.Add(Item)
         ' The returned index is Count - 1, which is the new item's position only while MyBase.Add

@@ -87,10 +87,10 @@ Namespace MeetingInfo
                 ._List = GetType(MeetingRoomScheduleMasters)
                 ' Maps the collection and item interfaces to the types registered for them. The
                 ' cast in the Item property relies on the item type matching these.
-                ._ListType = Global.App.GetAPITypeForInterface(._List)
+                ._ListType = [Global].App.GetAPITypeForInterface(._List)
 
                 ._Item = GetType(MeetingRoomScheduleMaster)
-                ._ItemType = Global.App.GetAPITypeForInterface(._Item)
+                ._ItemType = [Global].App.GetAPITypeForInterface(._Item)
 
             End With
 
@@ -200,7 +200,7 @@ Namespace MeetingInfo
         ''' <summary>Fills collection for given keys (overloaded)</summary>
         ''' <param name="MeetingRoomScheduleMasterId">Filter parameter for property</param>
         ''' -----------------------------------------------------------------------------
-        Public Overridable Sub Fill(ByVal MeetingRoomScheduleMasterId As Long)
+        Public Overridable Overloads Sub Fill(ByVal MeetingRoomScheduleMasterId As Long)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal MeetingRoomScheduleMasterId As Long)")
 
             ' Reset clears any conditions left from earlier fills. Without it, they would be
@@ -884,7 +884,7 @@ Namespace MeetingInfo
                 .Name = "ConfigurationCode"
                 .ColumnName = "CONFIGURATION_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Configuration"
                 .IsValueType = True
                 .Unicode = False
@@ -907,7 +907,7 @@ Namespace MeetingInfo
                 .Name = "FacilityRoomID"
                 .ColumnName = "FACILITY_ROOM_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Room Type"
                 .IsValueType = True
                 .IsRequired = True
@@ -931,7 +931,7 @@ Namespace MeetingInfo
                 .Name = "ReservationStatusCode"
                 .ColumnName = "ROOM_RESERVATION_STATUS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Reservation Status Code"
                 .IsValueType = True
                 .Unicode = False
@@ -1101,7 +1101,7 @@ Namespace MeetingInfo
 
             ' Descriptors are taken from the type registered for the MeetingRoomScheduleMaster
             ' interface, not from the interface itself.
-            Dim pType As System.Type = Global.App.GetAPITypeForInterface(GetType(MeetingRoomScheduleMaster))
+            Dim pType As System.Type = [Global].App.GetAPITypeForInterface(GetType(MeetingRoomScheduleMaster))
             ' GetMethod is looked up by name only, with FlattenHierarchy so an inherited public
             ' shared PropertyDescriptors also counts. If the type had more than one public shared
             ' overload by that name, GetMethod would throw AmbiguousMatchException.

@@ -64,9 +64,9 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
         _List = GetType(MeetingRoomScheduleSearchViewList)
         ' The concrete list and item types are resolved at run time. _ListType and _ItemType can
         ' therefore differ from the declared _List and _Item.
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(MeetingRoomScheduleSearchView)
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
         _logger.Debug("Exiting InitializeClass()")
     End Sub
@@ -478,7 +478,7 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
     Public shared Function PropertyDescriptors() As PropertyDescriptorCollection
         ' The item interface is mapped to its run-time implementation type first, because static
         ' members are looked up on that type and not on the interface.
-        Dim classType As Type = Global.App.GetAPITypeForInterface(GetType(MeetingRoomScheduleSearchView))
+        Dim classType As Type = [Global].App.GetAPITypeForInterface(GetType(MeetingRoomScheduleSearchView))
         ' FlattenHierarchy lets a static PropertyDescriptors declared on a base of the resolved
         ' item type be found too. The method is called with no target and no arguments.
         Dim methodInfo As MethodInfo = classType.GetMethod("PropertyDescriptors", BindingFlags.FlattenHierarchy Or BindingFlags.Static Or BindingFlags.Public)

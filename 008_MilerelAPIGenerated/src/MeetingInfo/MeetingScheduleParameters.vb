@@ -58,9 +58,9 @@ Namespace MeetingInfo
             ' _List and _Item hold the interface-level types, and the next line in each pair
             ' resolves the concrete type from them. Each assignment must stay ahead of its lookup.
             _List = GetType(MeetingScheduleParameters)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(MeetingScheduleParameter)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -132,7 +132,7 @@ Namespace MeetingInfo
 
 #Region "Fill"
 
-        Public Overridable Sub Fill(ByVal MeetingScheduleParameterId As Long)
+        Public Overridable Overloads Sub Fill(ByVal MeetingScheduleParameterId As Long)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal MeetingScheduleParameterId As Long)")
             ' The reset comes first so that criteria left from an earlier Fill or Expand do not
             ' combine with the id and narrow the lookup.
@@ -147,7 +147,7 @@ Namespace MeetingInfo
 
 #Region "Add"
 
-        Public Overridable Function Add(ByVal Item As MeetingScheduleParameter) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As MeetingScheduleParameter) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As MeetingInfo.MeetingScheduleParameter)")
             MyBase.Add(Item)
             ' The returned index is Count - 1 read after the base add, which is the last position.
@@ -682,7 +682,7 @@ Namespace MeetingInfo
         ''' base class of that type be found as well.
         ''' </summary>
         Public Shared Shadows Function PropertyDescriptors() As PropertyDescriptorCollection
-            Dim oType As Type = Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.MeetingInfo.MeetingScheduleParameter))
+            Dim oType As Type = [Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.MeetingInfo.MeetingScheduleParameter))
             Dim oPDProc As System.Reflection.MethodInfo = oType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)
 
             ' When the resolved type has no such static method, the standard TypeDescriptor

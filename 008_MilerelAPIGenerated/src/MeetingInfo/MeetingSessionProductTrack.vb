@@ -161,7 +161,7 @@ Namespace MeetingInfo
 
             ' The CachedTypeDescriptor, allows the developer to modify which properties will be exposed to the 
             '   using code via Intellisense.
-            properties = TypeCache.GetProperties(GetAPITypeForInterface(GetType(MeetingSessionProductTrack)), attrs)
+            properties = [Global].App.TypeCache.GetProperties(GetAPITypeForInterface(GetType(MeetingSessionProductTrack)), attrs)
 
             ' Call the Sort method of the PropertyDescriptorCollection class to sort the properties
             '   alphabetically and return the sorted collection.

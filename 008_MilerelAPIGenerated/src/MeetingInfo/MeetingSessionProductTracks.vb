@@ -68,9 +68,9 @@ Namespace MeetingInfo
             _List = GetType(MeetingSessionProductTracks)
             ' The type actually used is looked up from the application at run time and may differ
             ' from the declared class; _List keeps the declared one.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(MeetingSessionProductTrack)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -373,7 +373,7 @@ Namespace MeetingInfo
             Dim miCustom As System.Reflection.MethodInfo
             ' Descriptors are built for the resolved type, not for MeetingSessionProductTrack
             ' directly.
-            Dim t As Type = Global.App.GetAPITypeForInterface(GetType(MeetingSessionProductTrack))
+            Dim t As Type = [Global].App.GetAPITypeForInterface(GetType(MeetingSessionProductTrack))
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
             ' of t be found as well.
             miCustom = t.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)

@@ -115,7 +115,7 @@ Namespace MembershipInfo
         ''' narrow the load. The filter keys are schema property names, not column names, so
         ''' renaming ProductId or CountDate below breaks this method.
         ''' </summary>
-        Public Overridable Sub Fill(ProductId As Long, CountDate As Date)
+        Public Overridable Overloads Sub Fill(ProductId As Long, CountDate As Date)
             _logger.Debug(MyBase.BusinessContext,"Executing Fill(ByVal ProductId As Long,ByVal CountDate As Date)")
             Me.Filter.Reset()
             Me.Filter.Add("ProductId", ProductId)
@@ -127,7 +127,7 @@ Namespace MembershipInfo
         ''' The returned index assumes the base appends at the end. With 3 items already present,
         ''' the new one is reported at index 3.
         ''' </summary>
-        Public Overridable Function Add(Item As MembershipCount) As Integer
+        Public Overridable Shadows Function Add(Item As MembershipCount) As Integer
             _logger.Debug(MyBase.BusinessContext,"Execuint Add(ByVal Item As MembershipInfo.MembershipCount)")
             MyBase.Add(Item)
             return MyBase.Count-1

@@ -130,7 +130,7 @@ Namespace MembershipInfo
       Dim exList As MembershipDirSetupDetailSectionDetails = Me.Expand()
       ' Every element is cast with CType, so an element of another type throws
       ' InvalidCastException instead of being skipped. Returns Nothing when nothing matches.
-      Return exList.Select(Of MembershipDirSetupDetailSectionDetail)(Function(ByVal obj As BusinessObject) CType(obj, MembershipDirSetupDetailSectionDetail)).Where(Match).FirstOrDefault()
+      Return exList.Select(Of MembershipDirSetupDetailSectionDetail)(Function(ByVal obj As BusinessObject) CType(obj, MembershipDirSetupDetailSectionDetail)).Where(Function(o) Match(o)).FirstOrDefault()
 	  End Function
 
     '*****************************************************************************************************
@@ -164,7 +164,7 @@ Namespace MembershipInfo
       Dim exList As MembershipDirSetupDetailSectionDetails = Me.Expand()
       ' ToList builds a new list, so changing its membership does not change this collection. No
       ' match gives an empty list, never Nothing.
-      Return exList.Select(Of MembershipDirSetupDetailSectionDetail)(Function(ByVal obj As BusinessObject) CType(obj, MembershipDirSetupDetailSectionDetail)).Where(Match).ToList()
+      Return exList.Select(Of MembershipDirSetupDetailSectionDetail)(Function(ByVal obj As BusinessObject) CType(obj, MembershipDirSetupDetailSectionDetail)).Where(Function(o) Match(o)).ToList()
 	  End Function
 
     Public Shadows Function Expand() As MembershipDirSetupDetailSectionDetails

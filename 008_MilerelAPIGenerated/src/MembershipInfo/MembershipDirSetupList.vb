@@ -131,7 +131,7 @@ Namespace MembershipInfo
             Me.Fill()
         End Sub
 
-        Public Overridable Function Add(ByVal Item As MembershipDirSetup) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As MembershipDirSetup) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As MembershipInfo.MembershipDirSetup)")
             DirectCast(Me, List(Of BusinessObject)).Add(Item)
             ' List.Add appends at the end, so Count - 1 is the new item's index. Adding to a list

@@ -44,9 +44,9 @@ Namespace MembershipInfo
             _List = GetType(MembershipDirSetupResults)
             ' The API types are looked up from the declared list and item types, so _List and
             ' _Item must be assigned before these lookups.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(MembershipDirSetupResult)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -404,7 +404,7 @@ Namespace MembershipInfo
         End Sub
 
         Public Shared Shadows Function PropertyDescriptors() As PropertyDescriptorCollection
-            Dim t As Type = Global.App.GetAPITypeForInterface(GetType(MembershipDirSetupResult))
+            Dim t As Type = [Global].App.GetAPITypeForInterface(GetType(MembershipDirSetupResult))
             ' FlattenHierarchy lets a public static PropertyDescriptors inherited from a base
             ' class count as a match. GetMethod matches by name only, so several public static
             ' overloads with that name would raise AmbiguousMatchException.

@@ -352,7 +352,7 @@ Namespace MembershipInfo
         Public Overloads Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
             ' Only properties marked Bindable(True) match this filter. Removing the attribute from
             ' a property drops it from the returned collection.
-            Dim ret_val As System.ComponentModel.PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(MembershipDuesScheduleDetail)), New Attribute() {New System.ComponentModel.BindableAttribute(true)})
+            Dim ret_val As System.ComponentModel.PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(MembershipDuesScheduleDetail)), New Attribute() {New System.ComponentModel.BindableAttribute(true)})
             ' New String(17) has upper bound 17, so it holds 18 slots. The 17 names fill slots 0
             ' to 16, and slot 17 stays Nothing.
             Dim sort_order As String() = New String(17){}

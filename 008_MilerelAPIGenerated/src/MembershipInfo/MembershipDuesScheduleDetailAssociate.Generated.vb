@@ -318,7 +318,7 @@ Namespace MembershipInfo
         ''' </summary>
         Public Overloads Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
             ' The Bindable(True) filter limits the result to properties carrying that attribute.
-            Dim ret_val As System.ComponentModel.PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(MembershipDuesScheduleDetailAssociate)), New Attribute() {New System.ComponentModel.BindableAttribute(true)})
+            Dim ret_val As System.ComponentModel.PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(MembershipDuesScheduleDetailAssociate)), New Attribute() {New System.ComponentModel.BindableAttribute(true)})
             ' New String(15) has upper bound 15, so it holds 16 slots. The 15 names fill slots 0
             ' to 14, and slot 15 stays Nothing.
             Dim sort_order As String() = New String(15){}

@@ -1,5 +1,4 @@
 Option Explicit On
-Option Strict On
 Imports System
 Imports System.Collections.Generic
 Imports System.Diagnostics
@@ -66,9 +65,9 @@ Namespace MembershipInfo
 			' _List and _Item hold the interface types. The API types are resolved from them, so
 			' each assignment must come before the lookup that uses it.
 			_List = GetType(MembershipDuesSchedules)
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(MembershipDuesSchedule)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
 		    _logger.Debug("Exiting InitializeClass()")
 		End Sub
@@ -518,7 +517,7 @@ Namespace MembershipInfo
         ''' mapped to the MembershipDuesSchedule interface, not from the interface itself.
         ''' </summary>
         Public Shared Shadows Function PropertyDescriptors() As PropertyDescriptorCollection
-            Dim holdType As Type = Global.App.GetAPITypeForInterface(GetType(MembershipDuesSchedule))
+            Dim holdType As Type = [Global].App.GetAPITypeForInterface(GetType(MembershipDuesSchedule))
             ' FlattenHierarchy together with Static lets the lookup find a public shared
             ' PropertyDescriptors that is declared on a base class of the API type.
             Dim method As System.Reflection.MethodInfo = holdType.GetMethod(

@@ -393,7 +393,7 @@ Namespace MembershipInfo
         ''' </summary>
         Public Overloads Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
             ' Only properties marked Bindable(True) pass this filter, and that includes Details.
-            Dim ret_val As System.ComponentModel.PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(MembershipGroup)), New Attribute() {New System.ComponentModel.BindableAttribute(true)})
+            Dim ret_val As System.ComponentModel.PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(MembershipGroup)), New Attribute() {New System.ComponentModel.BindableAttribute(true)})
             ' New String(19) has upper bound 19, so it holds 20 slots. The 19 names fill slots 0
             ' to 18, and slot 19 stays Nothing.
             Dim sort_order As String() = New String(19){}

@@ -40,9 +40,9 @@ Namespace MembershipInfo
             _List = GetType(MembershipGroupDetails)
             ' The list and item types are resolved through App.GetAPITypeForInterface, so the
             ' concrete classes in use are whatever that registry returns for these types.
-            _ListType = Milerel.API.Core.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(MembershipGroupDetail)
-            _ItemType = Milerel.API.Core.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 

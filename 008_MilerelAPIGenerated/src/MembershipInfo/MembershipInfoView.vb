@@ -689,7 +689,7 @@ Namespace MembershipInfo
             ' The descriptors are read from the type that App.GetAPITypeForInterface returns for
             ' this class. That need not be MembershipInfoView itself. Since the properties are
             ' Overridable, a derived type may supply them.
-            props = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(MembershipInfoView)), attrs)
+            props = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(MembershipInfoView)), attrs)
             ' Sort returns a new collection rather than reordering props. Descriptors whose names
             ' are not in sortNames follow the listed ones in the collection's default order.
             Return props.Sort(sortNames)

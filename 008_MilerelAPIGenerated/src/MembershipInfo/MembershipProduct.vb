@@ -459,7 +459,7 @@ Namespace MembershipInfo
             attrs(0) = New BindableAttribute(True)
             ' The descriptors come from the type App.GetAPITypeForInterface returns for this
             ' class. That may be a derived type overriding these Overridable properties.
-            props = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(MembershipProduct)), attrs)
+            props = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(MembershipProduct)), attrs)
             ' Sort returns a new ordered collection and leaves props as it was. Unlisted
             ' descriptors follow in default order.
             Return props.Sort(sortNames)

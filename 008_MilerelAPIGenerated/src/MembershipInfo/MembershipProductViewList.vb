@@ -150,7 +150,7 @@ Namespace MembershipInfo
         ''' <summary>
         ''' Loads the rows for one product through its key column.
         ''' </summary>
-        Public Overridable Sub Fill(ProductId As String)
+        Public Overridable Overloads Sub Fill(ProductId As String)
             _logger.Debug( Me.BusinessContext, "Executing Fill(ByVal ProductId As String)")
 
             ' Reset comes first so criteria left from an earlier Fill or filter do not combine
@@ -162,7 +162,7 @@ Namespace MembershipInfo
             Me.Fill()
         End Sub
 
-        Public Overridable Function Add(Item As MembershipProductView) As Integer
+        Public Overridable Shadows Function Add(Item As MembershipProductView) As Integer
             _logger.Debug( Me.BusinessContext, "Execuint Add(ByVal Item As MembershipInfo.MembershipProductView)")
 
             MyBase.Add(Item)

@@ -43,9 +43,9 @@ Namespace MembershipInfo
   _List = GetType(MembershipRateSubscriptions)
   ' The list and item types are resolved through App from the interface types, so the concrete API
   ' types can differ from the ones declared here.
-  _ListType = Global.App.GetAPITypeForInterface(_List)
+  _ListType = [Global].App.GetAPITypeForInterface(_List)
   _Item = GetType(MembershipRateSubscription)
-  _ItemType = Global.App.GetAPITypeForInterface(_Item)
+  _ItemType = [Global].App.GetAPITypeForInterface(_Item)
       _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -305,7 +305,7 @@ Namespace MembershipInfo
       .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
   ' This default is computed once, when the schema is built, not once per new record. The time
   ' part is dropped, so a server time of 14:35 becomes 00:00 of the same day.
-  .DefaultValue = (Global.App.ServerDateTime).Date
+  .DefaultValue = ([Global].App.ServerDateTime).Date
 
     End With
     objSchema.Add(vpEffectiveBeginDate)
@@ -523,7 +523,7 @@ Namespace MembershipInfo
     End Sub
 
     Public Shared Function PropertyDescriptors() As ComponentModel.PropertyDescriptorCollection
-      Dim ItemType As Type = Global.App.GetAPITypeForInterface(GetType(MembershipRateSubscription))
+      Dim ItemType As Type = [Global].App.GetAPITypeForInterface(GetType(MembershipRateSubscription))
       ' FlattenHierarchy lets this find a public static PropertyDescriptors method that is
       ' declared on a base type of the item type. If several public static overloads share that
       ' name, GetMethod throws AmbiguousMatchException.

@@ -120,7 +120,7 @@ Public Class ProductMemberships
     ''' Fill by product: earlier filter conditions are reset and only ProductId is added before
     ''' Fill() runs.
     ''' </summary>
-    Public Overridable Shadows Sub Fill(ByVal ProductId As Long)
+    Public Overridable Overloads Sub Fill(ByVal ProductId As Long)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal ProductId As Long)")
         Filter.Reset()
         ' The id is passed as text. CStr of a Long gives plain digits, e.g. 12345 becomes "12345".

@@ -124,7 +124,7 @@ Public Class OrderAddressHistories : Inherits BusinessObjectCollection
         Return DirectCast(MyBase.Expand(newFilter, append), OrderAddressHistories)
     End Function
 
-    Public Overridable Sub Fill(ByVal OrderAddressHistoryId As Long)
+    Public Overridable Overloads Sub Fill(ByVal OrderAddressHistoryId As Long)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal OrderAddressHistoryId As Long)")
         ' Reset clears earlier conditions, so the load is narrowed by the id alone and not
         ' combined with a previous filter.

@@ -212,7 +212,7 @@ Public Class OrderAddressHistory
 		}
 		' Properties are read from the concrete API type that the application maps to this class,
 		' not from GetType alone.
-		Dim pdc As System.ComponentModel.PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.OrderInfo.OrderAddressHistory)),attrs)
+		Dim pdc As System.ComponentModel.PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.OrderInfo.OrderAddressHistory)),attrs)
 		Return pdc.Sort(propList)
 
     End Function

@@ -137,7 +137,7 @@ Namespace OrderInfo
 		''' Loads the details of one order line. OrderNumber and OrderLineNumber are key positions 1
 		''' and 2 in the schema, so together they select by the full composite key.
 		''' </summary>
-		Public Overridable Sub Fill(ByVal OrderNumber As String, ByVal OrderLineNumber As Decimal)
+		Public Overridable Overloads Sub Fill(ByVal OrderNumber As String, ByVal OrderLineNumber As Decimal)
 			_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal OrderNumber As String,ByVal OrderLineNumber As Decimal)")
 			' Reset clears earlier conditions first. Without it, filters left over from a previous
 			' Fill or search would combine with the two key values below and could narrow or empty

@@ -44,9 +44,9 @@ Public Class OrderBalanceEbizViewList
 		' InitializeSchema falls back to _List.FullName, so it relies on _List being set here
 		' first.
 		_List = GetType(OrderBalanceEbizViewList)
-		_ListType = Global.App.GetAPITypeForInterface(_List)
+		_ListType = [Global].App.GetAPITypeForInterface(_List)
 		_Item = GetType(OrderBalanceEbizView)
-		_ItemType = Global.App.GetAPITypeForInterface(_Item)
+		_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 		_logger.Debug("Exiting InitializeClass()")
 	End Sub
 
@@ -107,7 +107,7 @@ Public Class OrderBalanceEbizViewList
 	End Function
 #End Region
 
-	Public Overridable Sub Fill(ByVal BillMasterCustomerId As String, ByVal BillSubCustomerId As Integer, ByVal OrganizationId As String, ByVal OrganizationUnitId As String)
+	Public Overridable Overloads Sub Fill(ByVal BillMasterCustomerId As String, ByVal BillSubCustomerId As Integer, ByVal OrganizationId As String, ByVal OrganizationUnitId As String)
       _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal BillMasterCustomerId As String,ByVal BillSubCustomerId As Integer,ByVal OrganizationId As String,ByVal OrganizationUnitId As String)")
       ' Reset clears earlier criteria so they are not combined with the four below.
       Me.Filter.Reset()
@@ -119,7 +119,7 @@ Public Class OrderBalanceEbizViewList
       Me.Fill()
     End Sub
 
-  Public Overridable Function Add(ByVal Item As OrderBalanceEbizView) As Integer
+  Public Overridable Shadows Function Add(ByVal Item As OrderBalanceEbizView) As Integer
     _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderBalanceEbizView)")
 	MyBase.Add(DirectCast(Item, BusinessObject))
 	' The index returned is Count - 1 after the add: adding to a list of 3 returns 3.
@@ -279,7 +279,7 @@ Public Class OrderBalanceEbizViewList
 	''' included; otherwise plain TypeDescriptor properties are used.
 	''' </summary>
 	Public Shared Shadows Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-		Dim objectType As System.Type = Global.App.GetAPITypeForInterface(GetType(OrderBalanceEbizView))
+		Dim objectType As System.Type = [Global].App.GetAPITypeForInterface(GetType(OrderBalanceEbizView))
 		' GetMethod by name alone throws AmbiguousMatchException if the type has more than one
 		' overload with that name.
 		Dim entityMethod As System.Reflection.MethodInfo = _

@@ -112,7 +112,7 @@ Namespace OrderInfo
       Return CType(MyBase.Expand(newFilter, append), Milerel.API.Generated.OrderInfo.OrderBalanceViewList)
     End Function
 
-    Public Overridable Sub Fill(ByVal OrganizationId As System.String, ByVal OrganizationUnitId As System.String, ByVal OrderNumber As System.String, ByVal OrderLineNumber As System.Int32, ByVal ShipMasterCustomerId As System.String, ByVal ShipSubCustomerId As System.Int32)
+    Public Overridable Overloads Sub Fill(ByVal OrganizationId As System.String, ByVal OrganizationUnitId As System.String, ByVal OrderNumber As System.String, ByVal OrderLineNumber As System.Int32, ByVal ShipMasterCustomerId As System.String, ByVal ShipSubCustomerId As System.Int32)
       _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal OrderNumber As String,ByVal OrderLineNumber As Integer,ByVal ShipMasterCustomerId As String,ByVal ShipSubCustomerId As Integer)")
       ' Reset comes first so that criteria left from an earlier Fill or search do not stay in the
       ' filter and narrow this query as well.
@@ -132,7 +132,7 @@ Namespace OrderInfo
     ''' <summary>
     ''' Adds an existing row and returns its index instead of the row.
     ''' </summary>
-    Public Overridable Function Add(ByVal Item As Milerel.API.Generated.OrderInfo.OrderBalanceView) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As Milerel.API.Generated.OrderInfo.OrderBalanceView) As Integer
       _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderBalanceView)")
       MyBase.Add(Item)
       ' The returned index is Count - 1 after the add. Adding to a list that held 3 rows returns

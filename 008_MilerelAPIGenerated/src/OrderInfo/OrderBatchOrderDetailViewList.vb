@@ -1,7 +1,7 @@
 Imports System
 Imports System.Data
 Imports System.Runtime.Serialization
-Imports CALNENIX
+Imports TIMSS
 Imports Milerel.Logging
 Imports Milerel.API.Core
 
@@ -140,7 +140,7 @@ Namespace OrderInfo
 			''' Add a new OrderBatchOrderDetailViewList object to this list
 			''' </summary>
 			''' <remarks></remarks>
-			Public overridable Function Add(Item As OrderBatchOrderDetailView) As Integer
+			Public overridable Shadows Function Add(Item As OrderBatchOrderDetailView) As Integer
                 Const METHOD_NAME As String = "Add"
                 _logger.Debug(BusinessContext, "Execuint " & METHOD_NAME &"(ByVal Item As OrderInfo.OrderBatchOrderDetailView)")
 

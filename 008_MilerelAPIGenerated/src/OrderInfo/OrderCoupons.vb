@@ -70,9 +70,9 @@ Namespace OrderInfo
 				_List = GetType(Global.Milerel.API.Generated.OrderInfo.OrderCoupons)
 				' _List and _Item hold the declared types. _ListType and _ItemType hold whatever
 				' App.GetAPITypeForInterface maps them to, and those may differ.
-				_ListType = Global.App.GetAPITypeForInterface(_List)
+				_ListType = [Global].App.GetAPITypeForInterface(_List)
 				_Item = GetType(Global.Milerel.API.Generated.OrderInfo.OrderCoupon)
-				_ItemType = Global.App.GetAPITypeForInterface(_Item)
+				_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
 				_logger.Debug("Exiting InitializeClass()")
 			End Sub
@@ -262,7 +262,7 @@ Namespace OrderInfo
 					' The default is read once, when this schema is built, and .Date drops the
 					' time part. Rows created later still get that build-time date, not the date
 					' at which they are added.
-					.DefaultValue = Global.App.ServerDateTime.Date
+					.DefaultValue = [Global].App.ServerDateTime.Date
 				End With
 				s.Add(piAddedOn)
 
@@ -459,7 +459,7 @@ Namespace OrderInfo
 					.AccessModifier = AccessModifiers.Read
 					' Like AddedOn, this takes the server date without time, captured when the
 					' schema is built rather than when a coupon is created.
-					.DefaultValue = Global.App.ServerDateTime.Date
+					.DefaultValue = [Global].App.ServerDateTime.Date
 				End With
 				s.Add(piEffectiveBeginDate)
 
@@ -842,7 +842,7 @@ Namespace OrderInfo
 			Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
 				' The descriptors come from the API type mapped for OrderCoupon, not from
 				' OrderCoupon itself.
-				Dim t As Type = Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.OrderInfo.OrderCoupon))
+				Dim t As Type = [Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.OrderInfo.OrderCoupon))
 				' FlattenHierarchy lets a public static PropertyDescriptors declared on a base of
 				' that type be found too. More than one public static overload with that name
 				' makes GetMethod throw AmbiguousMatchException.

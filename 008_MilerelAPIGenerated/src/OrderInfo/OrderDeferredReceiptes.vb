@@ -42,9 +42,9 @@ Namespace OrderInfo
       Me._List = GetType(OrderDeferredReceiptes)
       ' The item and list interfaces are mapped to their registered implementation types, so typed
       ' casts elsewhere depend on these four fields being set here.
-      Me._ListType = Global.App.GetAPITypeForInterface(Me._List)
+      Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
       Me._Item = GetType(OrderDeferredReceipts)
-      Me._ItemType = Global.App.GetAPITypeForInterface(Me._Item)
+      Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
       _logger.Debug("Exiting InitializeClass()")
     End Sub
     
@@ -343,7 +343,7 @@ Namespace OrderInfo
     End Sub
     
     Public Shared Function PropertyDescriptors() As ComponentModel.PropertyDescriptorCollection
-      Dim implType As Type = Global.App.GetAPITypeForInterface(GetType(OrderDeferredReceipts))
+      Dim implType As Type = [Global].App.GetAPITypeForInterface(GetType(OrderDeferredReceipts))
       ' FlattenHierarchy also finds a public static PropertyDescriptors method inherited from a
       ' base class of the implementation type.
       Dim mi As System.Reflection.MethodInfo = implType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)

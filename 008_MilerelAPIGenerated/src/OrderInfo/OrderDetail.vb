@@ -3736,7 +3736,7 @@ Public Class OrderDetail
 			bindable = New System.ComponentModel.BindableAttribute(True)
 			attributes(0) = bindable
 
-			propDescCollection = TypeCache.GetProperties(GetAPITypeForInterface(GetType(OrderDetail)), attributes)
+			propDescCollection = [Global].App.TypeCache.GetProperties(GetAPITypeForInterface(GetType(OrderDetail)), attributes)
 			' Sort with a name array puts the listed names first, in array order, and every other
 			' descriptor after them in the collection's default alphabetical order. For example,
 			' AccountBeginDate comes first and DrataTixSplitBillSubCustomerId is the last listed name.

@@ -1,7 +1,6 @@
 Imports System.Reflection
 Imports System.Runtime.Serialization
 Imports Milerel.API.Core
-Imports Milerel.Contract
 
 
 Imports TIMSS.Enumerations
@@ -128,7 +127,7 @@ Public Class OrderDetailAsyncs
     ''' Loads the rows for one order master id and onsite line number. Because both key columns are
     ''' filtered, at most the rows under that full key are loaded.
     ''' </summary>
-    Public Overridable Sub Fill(ByVal OrderMasterAsyncId As Long, ByVal OnsiteOrderLineNumber As Decimal)
+    Public Overridable Overloads Sub Fill(ByVal OrderMasterAsyncId As Long, ByVal OnsiteOrderLineNumber As Decimal)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal OrderMasterAsyncId As Long,ByVal OnsiteOrderLineNumber As Decimal)")
         ' Reset has to come first; otherwise conditions left from an earlier Fill or Expand would
         ' also narrow this load. The filter still holds these two conditions after the call
@@ -143,7 +142,7 @@ Public Class OrderDetailAsyncs
     ''' Count - 1 is the index of the last element after the add, and it is the new item's index
     ''' only when the base Add appends at the end.
     ''' </summary>
-    Public Overridable Function Add(ByVal Item As OrderDetailAsync) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As OrderDetailAsync) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderDetailAsync)")
 
         MyBase.Add(Item)

@@ -178,7 +178,7 @@ Namespace OrderInfo
                                 }
 
             'Get the PropertyDescriptorCollection for this type (hits the cache)
-            pdc = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType([OrderDetailAwardNomination])), attributes)
+            pdc = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType([OrderDetailAwardNomination])), attributes)
 
             'Now use the sort extension to return them in the right order
             Return pdc.Sort(propertyOrder)

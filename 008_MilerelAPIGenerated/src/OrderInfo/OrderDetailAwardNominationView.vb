@@ -126,7 +126,7 @@ Namespace OrderInfo
                                 }
 
             'Get the PropertyDescriptorCollection for this type (hits the cache)
-            pdc = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType([OrderDetailAwardNominationView])), attributes)
+            pdc = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType([OrderDetailAwardNominationView])), attributes)
 
             'Now use the sort extension to return them in the right order
             Return pdc.Sort(propertyOrder)

@@ -115,7 +115,7 @@ Namespace OrderInfo
     End Function
 
     ' Configures the filter and fills the list
-    Public Overridable Sub Fill(ByVal OrderNumber As String, ByVal OrderLineNumber As Decimal) 
+    Public Overridable Overloads Sub Fill(ByVal OrderNumber As String, ByVal OrderLineNumber As Decimal) 
       _logger.Debug(BusinessContext, "Executing Fill(ByVal OrderNumber As String,ByVal OrderLineNumber As Decimal)")
       ' Clears earlier criteria first, so a second Fill with a different order does not combine
       ' with the previous filter.
@@ -128,7 +128,7 @@ Namespace OrderInfo
 
 
     ' Adds a new member to this collection
-    Public Overridable Function Add(ByVal Item As OrderDetailAwardNominationView) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As OrderDetailAwardNominationView) As Integer
       _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderDetailAwardNominationView)")
         MyBase.Add(CType(Item, API.Core.BusinessObject))
       ' Count - 1 after the add is the new item's index only if the base appends at the end.

@@ -1,9 +1,9 @@
 Imports System.Reflection
 Imports Milerel.API.Core
-Imports PropertyStatusEnum = CALNENIX.Enumerations.PropertyStatusEnum
-Imports AccessModifiers = CALNENIX.Enumerations.AccessModifiers
-Imports PropertyTypeEnum = CALNENIX.Enumerations.PropertyTypeEnum
-Imports NamespaceEnum = CALNENIX.Enumerations.NamespaceEnum
+Imports PropertyStatusEnum = TIMSS.Enumerations.PropertyStatusEnum
+Imports AccessModifiers = TIMSS.Enumerations.AccessModifiers
+Imports PropertyTypeEnum = TIMSS.Enumerations.PropertyTypeEnum
+Imports NamespaceEnum = TIMSS.Enumerations.NamespaceEnum
 Imports System.ComponentModel
 Imports Milerel.Logging
 Namespace OrderInfo
@@ -42,9 +42,9 @@ Namespace OrderInfo
             _List = GetType(OrderDetailAwardNominations)
             ' List and item types are resolved through App, so the types actually used can differ
             ' from the declared ones.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(OrderDetailAwardNomination)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
         Default Overloads ReadOnly Property Item(ByVal nIndex As Integer) As OrderDetailAwardNomination
@@ -291,7 +291,7 @@ Namespace OrderInfo
 		''' FlattenHierarchy, and otherwise falls back to that type's reflected properties.
 		''' </summary>
 		Public Overloads Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-			Dim ior As Type = Global.App.GetAPITypeForInterface(GetType(OrderDetailAwardNomination))
+			Dim ior As Type = [Global].App.GetAPITypeForInterface(GetType(OrderDetailAwardNomination))
 			Dim objMethod As MethodInfo = ior.GetMethod("PropertyDescriptors", BindingFlags.Public Or BindingFlags.Static Or BindingFlags.FlattenHierarchy)
 			If objMethod Is Nothing Then
 				Return TypeDescriptor.GetProperties(ior)

@@ -56,9 +56,9 @@ Public Class OrderDetailBadges
 		' _List and _Item hold the interface types. The concrete API types come from
 		' App.GetAPITypeForInterface and can be different classes.
 		_List = GetType(OrderDetailBadges)
-		_ListType = Global.App.GetAPITypeForInterface(_List)
+		_ListType = [Global].App.GetAPITypeForInterface(_List)
 		_Item = GetType(OrderDetailBadge)
-		_ItemType = Global.App.GetAPITypeForInterface(_Item)
+		_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 		_logger.Debug("Exiting InitializeClass()")
 	End Sub
 
@@ -89,7 +89,7 @@ Public Class OrderDetailBadges
 		' predicate sees each element after it is cast to OrderDetailBadge. When nothing matches,
 		' Nothing is returned.
 		Dim obj As OrderDetailBadges = Expand()
-		Return (From item In obj Select CType(item, OrderDetailBadge) Where Match(item)).FirstOrDefault()
+		Return (From item As OrderDetailBadge In obj Where Match(item)).FirstOrDefault()
 	End Function
 
 	Public Overloads Function FindAll(ByVal Match As Predicate(Of OrderDetailBadge)) As Global.System.Collections.Generic.List(Of OrderDetailBadge)
@@ -98,7 +98,7 @@ Public Class OrderDetailBadges
             ' This searches the same expanded collection as Find. It always returns a new List,
             ' which is empty rather than Nothing when no badge matches.
             Dim obj As OrderDetailBadges = Expand()
-            Return (From item In obj Select CType(item, OrderDetailBadge) Where Match(item)).ToList()
+            Return (From item As OrderDetailBadge In obj Where Match(item)).ToList()
 	End Function
 
 	''' <summary>
@@ -123,7 +123,7 @@ Public Class OrderDetailBadges
 		Return CType(MyBase.Expand(newFilter, append), OrderDetailBadges)
 	End Function
 
-	Public Overridable Sub Fill(ByVal OrderNumber As String, ByVal OrderLineNumber As Integer, ByVal BadgeSeq As Integer)
+	Public Overridable Overloads Sub Fill(ByVal OrderNumber As String, ByVal OrderLineNumber As Integer, ByVal BadgeSeq As Integer)
 		_logger.Debug(BusinessContext, "Executing Fill(ByVal OrderNumber As String,ByVal OrderLineNumber As Integer,ByVal BadgeSeq As Integer)")
 		' Reset clears any earlier criteria, so the load is limited to exactly these three values.
 		' Without it, old filter entries would be combined with the new ones.
@@ -718,7 +718,7 @@ Public Class OrderDetailBadges
 	''' used.
 	''' </summary>
 	Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-        Dim APIType As System.Type = Global.App.GetAPITypeForInterface(GetType(OrderDetailBadge))
+        Dim APIType As System.Type = [Global].App.GetAPITypeForInterface(GetType(OrderDetailBadge))
 		' GetMethod by name throws AmbiguousMatchException if more than one public static
 		' PropertyDescriptors overload is visible on the type.
 		Dim iMethodInfo As System.Reflection.MethodInfo = APIType.GetMethod("PropertyDescriptors",(System.Reflection.BindingFlags.FlattenHierarchy Or (System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public)))

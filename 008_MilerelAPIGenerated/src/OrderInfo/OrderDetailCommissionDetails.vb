@@ -123,7 +123,7 @@ Namespace OrderInfo
 		''' <summary>
 		''' Loads by id alone. Any earlier filter is discarded.
 		''' </summary>
-		Public Overridable Sub Fill( _
+		Public Overridable Overloads Sub Fill( _
 			 ByVal OrderDetailCommissionDetailId As Long)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal OrderDetailCommissionDetailId As Long)")
 			' Reset clears earlier conditions so they are not combined with the id. Without it, a
@@ -135,7 +135,7 @@ Namespace OrderInfo
 			Fill()
 		End Sub
 
-		Public Overridable Function Add( _
+		Public Overridable Shadows Function Add( _
 			ByVal Item As OrderInfo.OrderDetailCommissionDetail) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderDetailCommissionDetail)")
             MyBase.Add(Item)

@@ -52,9 +52,9 @@ Namespace OrderInfo
 			Me._List = GetType(Milerel.API.Generated.OrderInfo.OrderDetailCommissionPayments)
 			' The collection and item types are interfaces. The App maps each one to the API type
 			' used at run time, and both forms are kept.
-			Me._ListType = Global.App.GetAPITypeForInterface(Me._List)
+			Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
 			Me._Item = GetType(Milerel.API.Generated.OrderInfo.OrderDetailCommissionPayment)
-			Me._ItemType = Global.App.GetAPITypeForInterface(Me._Item)
+			Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
 
@@ -500,7 +500,7 @@ Namespace OrderInfo
 		''' collection decides which one is called.
 		''' </summary>
 		Public Shared Shadows Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-			Dim apiType As System.Type = Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.OrderInfo.OrderDetailCommissionPayment))
+			Dim apiType As System.Type = [Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.OrderInfo.OrderDetailCommissionPayment))
 			' FlattenHierarchy lets a public static PropertyDescriptors inherited by the API type
 			' be found, not only one declared on it.
 			Dim mi As System.Reflection.MethodInfo = apiType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.FlattenHierarchy Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public)

@@ -50,9 +50,9 @@ Namespace OrderInfo
 			' types mapped to them. Each pair has to stay consistent, because Expand and Add
 			' return results cast to these classes.
 			_List = GetType(OrderDetailCommissions)
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(OrderDetailCommission)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
 
@@ -124,7 +124,7 @@ Namespace OrderInfo
 			Fill()
 		End Sub
 
-		Public Overridable Overloads Function Add(ByVal Item As OrderDetailCommission) As Integer
+		Public Overridable Shadows Function Add(ByVal Item As OrderDetailCommission) As Integer
 			_logger.Debug(BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderDetailCommission)")
 			MyBase.Add(Item)
 			' Count - 1 is the new item's position only if the base Add appended it at the end.
@@ -656,7 +656,7 @@ Namespace OrderInfo
 		Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
 			' Descriptors are taken from the concrete API type mapped to the interface, not from
 			' the interface itself, so properties added in that type are included.
-			Dim itemType As Type = Global.App.GetAPITypeForInterface(GetType(OrderDetailCommission))
+			Dim itemType As Type = [Global].App.GetAPITypeForInterface(GetType(OrderDetailCommission))
 			' FlattenHierarchy also finds a public static PropertyDescriptors declared on a base
 			' of the item type. If that name is overloaded, GetMethod throws
 			' AmbiguousMatchException instead of returning Nothing.

@@ -47,9 +47,9 @@ Namespace OrderInfo
 			_List = GetType(OrderDetailCreditCardViewList)
 			' The list and item types are resolved to their API types, and these are what the base
 			' collection creates and casts to.
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(OrderDetailCreditCardView)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
 	
@@ -420,7 +420,7 @@ Namespace OrderInfo
 		End Sub
 	
 		Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-			Dim apiDataType As System.Type = Global.App.GetAPITypeForInterface(GetType(OrderDetailCreditCardView))
+			Dim apiDataType As System.Type = [Global].App.GetAPITypeForInterface(GetType(OrderDetailCreditCardView))
 			' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
 			' of the API type be found too.
 			Dim propertiesMethod As System.Reflection.MethodInfo = apiDataType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)

@@ -247,7 +247,7 @@ Namespace OrderInfo
             Dim attributes() As Attribute = {New BindableAttribute(True)}
             ' Only properties marked Bindable(True) are asked for, taken from the type
             ' GetAPITypeForInterface returns for this class.
-            Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderDetailECDInfo)), attributes).Sort(propertyDirectives)
+            Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderDetailECDInfo)), attributes).Sort(propertyDirectives)
         End Function
 #End Region
 

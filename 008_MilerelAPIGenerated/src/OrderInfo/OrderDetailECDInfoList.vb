@@ -1,5 +1,5 @@
 Imports Milerel.API.Core
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 Imports Milerel.Logging
 
 Namespace OrderInfo
@@ -112,7 +112,7 @@ Namespace OrderInfo
             Return CType(MyBase.Expand(newFilter, append), OrderDetailECDInfoList)
         End Function
 
-        Public Overridable Sub Fill(ByVal OrderNumber As String, ByVal OrderLineNumber As Decimal, ByVal FileId As Int64)
+        Public Overridable Overloads Sub Fill(ByVal OrderNumber As String, ByVal OrderLineNumber As Decimal, ByVal FileId As Int64)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal OrderNumber As String,ByVal OrderLineNumber As Decimal,ByVal FileId As Long)")
             ' Reset first so that conditions from an earlier Fill or caller do not combine with
             ' these three key values.
@@ -127,7 +127,7 @@ Namespace OrderInfo
             Fill()
         End Sub
 
-        Public Overridable Function Add(ByVal Item As OrderDetailECDInfo) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As OrderDetailECDInfo) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderDetailECDInfo)")
             MyBase.Add(Item)
             ' Count - 1 is read after the base Add. If the base appended one item to a list of 3,

@@ -272,7 +272,7 @@ Namespace OrderInfo
             Dim attributes() As Attribute = {New BindableAttribute(True)}
             ' Descriptors come from the type GetAPITypeForInterface returns for this class. They
             ' are filtered to Bindable(True) properties and then sorted by the list above.
-            Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderDetailEftInfo)), attributes).Sort(propertyDirectives)
+            Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderDetailEftInfo)), attributes).Sort(propertyDirectives)
         End Function
 #End Region
 

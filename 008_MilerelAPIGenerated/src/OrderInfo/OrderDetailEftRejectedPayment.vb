@@ -213,7 +213,7 @@ Namespace OrderInfo
             ' Same rule as the other records: alphabetical binding order, with Nothing kept last.
             Dim propertyDirectives() As String = {"AddedBy", "AddedOn", "ChangedBy", "ChangedOn", "ConcurrencyId", "CustomerEftInfoId", "DueAmount", "DueDate", "OrderDetailEftRejectedPymtId", "OrderLineNumber", "OrderNumber", "OrderPaymentScheduleNumber", "OrderPaymentScheduleSeq", "RejectedPymtCollectionAttempts", Nothing}
             Dim attributes() As Attribute = {New BindableAttribute(True)}
-            Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderDetailEftRejectedPayment)), attributes).Sort(propertyDirectives)
+            Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderDetailEftRejectedPayment)), attributes).Sort(propertyDirectives)
         End Function
 #End Region
 

@@ -166,7 +166,7 @@ Namespace OrderInfo
             Dim attributes() As Attribute = {New BindableAttribute(True)}
             ' Filtered to Bindable(True) properties and sorted by the list above, as in the other
             ' records.
-            Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderDetailEftRejectedPaymentDetail)), attributes).Sort(propertyDirectives)
+            Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderDetailEftRejectedPaymentDetail)), attributes).Sort(propertyDirectives)
         End Function
 #End Region
 

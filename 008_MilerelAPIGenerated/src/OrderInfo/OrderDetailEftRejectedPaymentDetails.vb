@@ -56,11 +56,11 @@ Public Class OrderDetailEftRejectedPaymentDetails
 
         ' The list and item types are mapped through the application to their concrete API types.
         _List = GetType(OrderDetailEftRejectedPaymentDetails)  ' Set the _List & _ListType object associated to this class
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
 
 
         _Item = GetType(OrderDetailEftRejectedPaymentDetail)  ' Set the _Item & _ItemType object associated to this class
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
 
         _logger.Debug("Exiting InitializeClass()")
@@ -126,7 +126,7 @@ Public Class OrderDetailEftRejectedPaymentDetails
 
 #Region "CRUD operations"
     ''' Populate collection with data
-    Public Overridable Sub Fill(ByVal OrderDetailEftRejectedPymtDetailId As Long)
+    Public Overridable Overloads Sub Fill(ByVal OrderDetailEftRejectedPymtDetailId As Long)
 
         _logger.Debug(BusinessContext, "Executing Fill(ByVal OrderDetailEftRejectedPymtDetailId As Long)")
 
@@ -139,7 +139,7 @@ Public Class OrderDetailEftRejectedPaymentDetails
         Fill()
     End Sub
 
-    Public Overridable Function Add(ByVal Item As OrderDetailEftRejectedPaymentDetail) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As OrderDetailEftRejectedPaymentDetail) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderDetailEftRejectedPaymentDetail)")
         MyBase.Add(Item)
         ' This is the new item's index only if the base Add appends at the end. With three items
@@ -374,7 +374,7 @@ Public Class OrderDetailEftRejectedPaymentDetails
 
         ' Resolve the concrete type registered for the item interface, so descriptors come from
         ' the type actually created.
-        Dim t As Type = Global.App.GetAPITypeForInterface(GetType(OrderDetailEftRejectedPaymentDetail))
+        Dim t As Type = [Global].App.GetAPITypeForInterface(GetType(OrderDetailEftRejectedPaymentDetail))
         ' FlattenHierarchy also finds a public static PropertyDescriptors declared on a base of
         ' the item type.
         Dim mi As System.Reflection.MethodInfo = t.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.FlattenHierarchy)

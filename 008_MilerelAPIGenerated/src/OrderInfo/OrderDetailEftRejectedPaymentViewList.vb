@@ -150,7 +150,7 @@ Namespace OrderInfo
             Fill()
         End Sub
 
-        Public Overridable Function Add(ByVal Item As OrderDetailEftRejectedPaymentView) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As OrderDetailEftRejectedPaymentView) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderDetailEftRejectedPaymentView)")
 
             MyBase.Add(Item)

@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 Imports Milerel.API.Core
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 Namespace OrderInfo
     '''<summary>
@@ -57,18 +57,18 @@ Namespace OrderInfo
             If Me.Name.Length = 0 Then Me.Name = "OrderDetailEftRejectedPayments"
             ' Stop TASK:20175 10/09/07
 
-            Me.MilerelNamespace = Global.CALNENIX.Enumerations.NamespaceEnum.OrderInfo
+            Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.OrderInfo
             ' _List and _Item hold the interface types. _ListType and _ItemType hold the concrete
             ' API types resolved from them, and both pairs must be set before items or schema are
             ' built.
             _List = GetType(OrderDetailEftRejectedPayments)
             ' Start TASK:18248 10/09/07 Get API Collection Type.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             ' Stop TASK:18248 10/09/07
 
             ' Start TASK:18248 10/09/07 Get API Item Type
             _Item = GetType(OrderDetailEftRejectedPayment)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             ' Stop TASK:18248 10/09/07
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -567,7 +567,7 @@ Namespace OrderInfo
 
             ' Resolves the concrete API type registered for the item interface. The descriptors
             ' describe that type, not the interface.
-            Dim its As System.Type = Global.App.GetAPITypeForInterface(GetType(OrderDetailEftRejectedPayment))
+            Dim its As System.Type = [Global].App.GetAPITypeForInterface(GetType(OrderDetailEftRejectedPayment))
 
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
             ' of the item type be found as well. If more than one public static overload with that

@@ -186,7 +186,7 @@ Public Class OrderDetailInfoViewList
     ''' <Summary>
     ''' Adds an item to the current OrderDetailInfoViewList.
     ''' </Summary>
-    Public Overridable Function Add(ByVal Item As OrderDetailInfoView) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As OrderDetailInfoView) As Integer
         _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderDetailInfoView)")
         MyBase.Add(Item)
         ' Returns the last position after the add. A list that held 3 items before the call

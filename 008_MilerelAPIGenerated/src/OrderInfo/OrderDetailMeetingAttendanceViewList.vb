@@ -50,9 +50,9 @@ Namespace OrderInfo
             ' _List and _Item must be assigned before their API types are resolved, because each
             ' is the argument to that lookup.
             Me._List = GetType(OrderDetailMeetingAttendanceViewList)
-            Me._ListType = Global.App.GetAPITypeForInterface(Me._List)
+            Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
             Me._Item = GetType(OrderDetailMeetingAttendanceView)
-            Me._ItemType = Global.App.GetAPITypeForInterface(Me._Item)
+            Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -862,7 +862,7 @@ Namespace OrderInfo
         ''' </summary>
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
             Dim iType As Type = GetType(OrderDetailMeetingAttendanceView)
-            Dim t As Type = Global.App.GetAPITypeForInterface(iType)
+            Dim t As Type = [Global].App.GetAPITypeForInterface(iType)
             ' FlattenHierarchy lets a public static PropertyDescriptors inherited from a base
             ' class be found as well.
             Dim propInfo As MethodInfo = t.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)

@@ -3,7 +3,7 @@ Imports Milerel.Core
 Imports Milerel.Contract
 Imports System.Reflection
 Imports Milerel.Common.Core
-Imports CALNENIX.Shared.Business
+Imports TIMSS.Shared.Business
 Imports Milerel.Logging
 
 Namespace OrderInfo

@@ -198,7 +198,7 @@ Public Class OrderDomesticShipCountries
 		''' <summary>
 		''' Fills the collection filtered by organization, organization unit and country.
 		''' </summary>
-		Public Overridable Shadows Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal CountryCode As String)
+		Public Overridable Overloads Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal CountryCode As String)
 			_logger.Debug(BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal CountryCode As String)")
 			' The filter is cleared first so keys from an earlier Fill or Expand don't narrow this
 			' load as well.

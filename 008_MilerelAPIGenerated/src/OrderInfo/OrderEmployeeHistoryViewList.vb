@@ -176,7 +176,7 @@ Public Class OrderEmployeeHistoryViewList
 
   End Sub
 
-  Public Overridable Function Add(ByVal Item As OrderEmployeeHistoryView) As Integer
+  Public Overridable Overloads Function Add(ByVal Item As OrderEmployeeHistoryView) As Integer
     _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderEmployeeHistoryView)")
 
     MyBase.Add(Item)
@@ -973,7 +973,7 @@ Public Class OrderEmployeeHistoryViewList
   Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
     ' Descriptors come from the API type resolved for the item interface, not from
     ' OrderEmployeeHistoryView itself.
-    Dim apiType As Type = Global.Milerel.API.Global.App.GetAPITypeForInterface(GetType(OrderEmployeeHistoryView))
+    Dim apiType As Type = [Global].App.GetAPITypeForInterface(GetType(OrderEmployeeHistoryView))
     ' FlattenHierarchy lets the lookup find a public static PropertyDescriptors declared on a base
     ' class of the API type, not only on the type itself.
     Dim objMethodInfo As MethodInfo = apiType.GetMethod("PropertyDescriptors", BindingFlags.Public Or BindingFlags.Static Or BindingFlags.FlattenHierarchy)

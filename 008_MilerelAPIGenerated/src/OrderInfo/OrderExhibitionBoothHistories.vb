@@ -64,9 +64,9 @@ Namespace OrderInfo
 			_List = GetType(OrderExhibitionBoothHistories)
 			' The list and item types are resolved through App.GetAPITypeForInterface rather than
 			' used as declared. PropertyDescriptors resolves the item type the same way.
-			_ListType = Global.Milerel.API.[Global].App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(OrderExhibitionBoothHistory)
-			_ItemType = Global.Milerel.API.[Global].App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
 
@@ -153,7 +153,7 @@ Namespace OrderInfo
 		''' Retrieve object from database and populate OrderExhibitionBoothHistories
 		''' </summary>
 		''' <remarks></remarks>
-		Public Overridable Sub Fill(ByVal OrderExhibitionBoothHistoryId As Long)
+		Public Overridable Overloads Sub Fill(ByVal OrderExhibitionBoothHistoryId As Long)
 			_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal OrderExhibitionBoothHistoryId As Long)")
 			' Reset filter
 			Filter.Reset()
@@ -635,7 +635,7 @@ Namespace OrderInfo
 		End Sub
 
 		Public Shared Function PropertyDescriptors() As ComponentModel.PropertyDescriptorCollection
-			Dim gType As Global.System.Type = Global.Milerel.API.[Global].App.GetAPITypeForInterface(GetType(OrderExhibitionBoothHistory))
+			Dim gType As Global.System.Type = [Global].App.GetAPITypeForInterface(GetType(OrderExhibitionBoothHistory))
 			' Type.GetMethod by name throws AmbiguousMatchException when several public static
 			' overloads of this name exist. FlattenHierarchy lets a static method inherited from a
 			' base of the item type match as well.

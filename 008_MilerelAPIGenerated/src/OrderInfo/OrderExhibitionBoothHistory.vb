@@ -326,7 +326,7 @@ Namespace OrderInfo
 			' Only properties marked Bindable(True) are returned. A new property without that
 			' attribute is left out of binding.
 			attributes(0) = New BindableAttribute(True)
-			col = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderExhibitionBoothHistory)), attributes)
+			col = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderExhibitionBoothHistory)), attributes)
 			' Sort(names) lists these properties first, in this order, and sorts any others
 			' alphabetically after them. A new property needs its name added here, and past index
 			' 23 the bound must be raised.

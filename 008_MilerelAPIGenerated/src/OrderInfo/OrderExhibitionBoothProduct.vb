@@ -194,7 +194,7 @@ Namespace OrderInfo
 			names(12) = "ProductCategorySubcode"
 			' The filter keeps only properties marked Bindable(True).
 			attributes(0) = New BindableAttribute(True)
-			col = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderExhibitionBoothProduct)), attributes)
+			col = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderExhibitionBoothProduct)), attributes)
 			' The listed names come first, in this order, and must match the property names
 			' exactly. Any unlisted bindable property follows alphabetically.
 			Return col.Sort(names)

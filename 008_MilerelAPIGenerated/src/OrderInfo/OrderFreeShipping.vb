@@ -256,7 +256,7 @@ Namespace OrderInfo
 			names(16) = "ValidToDate"
 			' The filter keeps only properties marked Bindable(True).
 			attributes(0) = New BindableAttribute(True)
-			col = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderFreeShipping)), attributes)
+			col = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderFreeShipping)), attributes)
 			' The listed names come first, in this order. A renamed property must be renamed here
 			' too, or it falls into the alphabetical remainder.
 			Return col.Sort(names)

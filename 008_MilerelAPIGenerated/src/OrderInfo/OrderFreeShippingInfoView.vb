@@ -201,7 +201,7 @@ Namespace OrderInfo
 			' Only properties marked Bindable(True) are returned. A new property without that
 			' attribute is left out of binding.
 			attributes(0) = New BindableAttribute(True)
-			col = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderFreeShippingInfoView)), attributes)
+			col = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderFreeShippingInfoView)), attributes)
 			' Sort(names) lists these properties first, in this order, and sorts any others
 			' alphabetically after them.
 			Return col.Sort(names)

@@ -553,7 +553,7 @@ Namespace OrderInfo
 
             ' The interface type is mapped to the concrete item type that App registers.
             ' Descriptors are read from that type rather than from the interface.
-            Dim t = Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.OrderInfo.OrderFreeShippingInfoView))
+            Dim t = [Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.OrderInfo.OrderFreeShippingInfoView))
             ' This looks for a public Shared PropertyDescriptors method, including one inherited
             ' from a base class. If the type has more than one public Shared overload with that
             ' name, GetMethod throws AmbiguousMatchException.

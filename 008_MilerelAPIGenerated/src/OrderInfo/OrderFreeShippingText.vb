@@ -297,7 +297,7 @@ Namespace OrderInfo
 			attributes(0) = New BindableAttribute(True)
 			' Only properties marked Bindable(True) pass this filter, so a new property without
 			' that attribute never appears here, even if it is added to filterProperties.
-			list = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderFreeShippingText)), attributes)
+			list = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderFreeShippingText)), attributes)
 			' Sort places the properties named in filterProperties first, in array order; any
 			' other properties follow in alphabetical order. It returns a new collection and
 			' leaves list unchanged.

@@ -2,7 +2,7 @@ Imports Milerel.API.Core
 Imports Milerel.Logging
 Imports System.Runtime.Serialization
 
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 Namespace OrderInfo
 
@@ -218,7 +218,7 @@ Namespace OrderInfo
         '''</Summary>
         ''' <param name="Item">The OrderFreeShippingText to be added to this OrderFreeShippingTextList </param>
         ''' <returns>The index of the newly added OrderFreeShippingText</returns>
-        Public Overridable Function Add(ByVal Item As OrderFreeShippingText) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As OrderFreeShippingText) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderFreeShippingText)")
 
             ' The upcast selects the base overload that takes a BusinessObject.

@@ -148,7 +148,7 @@ Namespace OrderInfo
         ''' load. Resetting after the two Adds would drop them. The line number is sent as text, for
         ''' example 3 becomes "3".
         ''' </summary>
-        Public Overridable Sub Fill(ByVal OrderNumber As String, ByVal OrderLineNumber As Integer)
+        Public Overridable Overloads Sub Fill(ByVal OrderNumber As String, ByVal OrderLineNumber As Integer)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal OrderNumber As String,ByVal OrderLineNumber As Integer)")
             Me.Filter.Reset()
             Me.Filter.Add("OrderNumber", OrderNumber)
@@ -161,7 +161,7 @@ Namespace OrderInfo
         ''' The return value is Count - 1 taken after the add. For example, 2 rows before the add
         ''' gives 2. That is the new row's index only when the base appends at the end.
         ''' </summary>
-        Public Overridable Function Add(ByVal Item As OrderInfo.OrderFundRaisingDetail) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As OrderInfo.OrderFundRaisingDetail) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderFundRaisingDetail)")
             MyBase.Add(Item)
             Return Me.Count - 1

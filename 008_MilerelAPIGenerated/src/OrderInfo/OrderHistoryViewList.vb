@@ -120,7 +120,7 @@ Public Class OrderHistoryViewList
     ''' Names (not the column names) defined in InitializeSchema. Renaming a property there without
     ''' changing it here breaks the lookup.
     ''' </summary>
-    Public Overridable Sub Fill(ByVal OrderNumber As String, ByVal RecordType As String, ByVal OrderLineNumber As Decimal, ByVal OpenBalance As Decimal)
+    Public Overridable Overloads Sub Fill(ByVal OrderNumber As String, ByVal RecordType As String, ByVal OrderLineNumber As Decimal, ByVal OpenBalance As Decimal)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal OrderNumber As String,ByVal RecordType As String,ByVal OrderLineNumber As Decimal,ByVal OpenBalance As Decimal)")
         ' Clears conditions left by an earlier Fill or caller, so each Fill uses exactly these
         ' four and nothing accumulates between calls.

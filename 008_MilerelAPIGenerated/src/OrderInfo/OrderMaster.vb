@@ -1682,7 +1682,7 @@ Public Class OrderMaster
 
 		' Shared, so there is no instance to ask. The type that is described comes from
 		' GetAPITypeForInterface for OrderMaster, not from GetType(OrderMaster) used directly.
-		pdc = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(API.Generated.OrderInfo.OrderMaster)), attrs)
+		pdc = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(API.Generated.OrderInfo.OrderMaster)), attrs)
 		Return pdc.Sort(props)
 	End Function
 	

@@ -6,7 +6,7 @@ Imports System.Xml.Serialization
 Imports System.Runtime.Serialization
 
 
-Imports CALNENIX.Shared
+Imports TIMSS.Shared
 Imports Milerel.Framework
 Imports Milerel.Contracts
 
@@ -51,9 +51,9 @@ Namespace OrderInfo
 			' _List and _Item are the declared types. The matching _ListType and _ItemType are
 			' resolved through the App mapping, so the runtime types can differ from these.
 			_List = GetType(OrderMasterAsyncBatchViewList)
-			_ListType = Milerel.API.Generated.Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(OrderMasterAsyncBatchView)
-			_ItemType = Milerel.API.Generated.Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")			
 		End Sub
 		
@@ -117,7 +117,7 @@ Namespace OrderInfo
 			Fill()			
         End Sub
 		
-		Public Overridable Overloads Function Add(ByVal Item As OrderMasterAsyncBatchView) as Integer			
+		Public Overridable Shadows Function Add(ByVal Item As OrderMasterAsyncBatchView) as Integer			
 			_logger.Debug(BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderMasterAsyncBatchView)")			
             Me.Add(CType(Item, Milerel.API.Core.BusinessObject))
 			' Count - 1 is reported as the new item's index, which holds only while the base Add
@@ -370,7 +370,7 @@ Namespace OrderInfo
         ''' OrderMasterAsyncBatchView, not from the interface.
         ''' </summary>
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-            Dim type As Type = Milerel.API.Generated.Global.App.GetAPITypeForInterface(GetType(OrderMasterAsyncBatchView))
+            Dim type As Type = [Global].App.GetAPITypeForInterface(GetType(OrderMasterAsyncBatchView))
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
             ' be found as well.
             Dim mi As Global.System.Reflection.MethodInfo = type.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.FlattenHierarchy)

@@ -46,9 +46,9 @@ Namespace OrderInfo
 			' The concrete list and item types are resolved through App.GetAPITypeForInterface, so
 			' they may be other than the declared types. Casts in this class rely on those
 			' resolved types still deriving from them.
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(OrderMasterAsyncDetailsView)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
 
@@ -809,7 +809,7 @@ Namespace OrderInfo
 		''' to plain TypeDescriptor reflection when there is none.
 		''' </summary>
 		Public Shared Shadows Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-			Dim _t As Type = Global.App.GetAPITypeForInterface(GetType(OrderMasterAsyncDetailsView))
+			Dim _t As Type = [Global].App.GetAPITypeForInterface(GetType(OrderMasterAsyncDetailsView))
 			' FlattenHierarchy lets a public static PropertyDescriptors inherited from a base
 			' class of the item type be found as well.
 			Dim mi As System.Reflection.MethodInfo = _t.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)

@@ -125,7 +125,7 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
         Return DirectCast(MyBase.Expand(newFilter, append), OrderMembershipInfoHouseholdMemberViewList)
     End Function
 
-    Public Overridable Sub Fill(ByVal OrderNumber As String, ByVal OrderLineNumber As Integer)
+    Public Overridable Overloads Sub Fill(ByVal OrderNumber As String, ByVal OrderLineNumber As Integer)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal OrderNumber As String,ByVal OrderLineNumber As Integer)")
         ' Reset clears any criteria left over from an earlier fill or expand. Without it, the new
         ' order and line would be added to the old ones and could narrow the result to nothing.
@@ -143,7 +143,7 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
     End Sub
             
     
-    Public Overridable Function Add(ByVal Item As OrderMembershipInfoHouseholdMemberView) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As OrderMembershipInfoHouseholdMemberView) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderMembershipInfoHouseholdMemberView)")
         MyBase.Add(CType(Item, BusinessObject))
         ' The returned index is the last position, Count - 1. For example, adding to a list of 2

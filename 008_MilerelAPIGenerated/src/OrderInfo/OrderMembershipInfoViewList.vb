@@ -1,8 +1,8 @@
 Imports Milerel.API
 Imports Milerel.API.Core
 Imports Milerel.Logging
-Imports CALNENIX
-Imports CALNENIX.Enumerations
+Imports TIMSS
+Imports TIMSS.Enumerations
 
 Namespace OrderInfo
 

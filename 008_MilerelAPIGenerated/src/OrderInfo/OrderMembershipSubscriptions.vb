@@ -1,6 +1,5 @@
 Imports Milerel.API.Core
 Imports Milerel.Core
-Imports Milerel.Contract
 Imports TIMSS.Enumerations
 Imports System.ComponentModel
 
@@ -156,7 +155,7 @@ Namespace OrderInfo
 		''' <summary>
 		''' Add
 		''' </summary>
-		Public Overridable Overloads Function Add(ByVal Item As OrderMembershipSubscription) As Integer
+		Public Overridable Shadows Function Add(ByVal Item As OrderMembershipSubscription) As Integer
 			_logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderMembershipSubscription)")
 			MyBase.Add(Item)
 			' The value returned is the last position after adding, for example 4 when the list

@@ -887,7 +887,7 @@ Namespace OrderInfo
             ' The descriptors are taken from the type that GetAPITypeForInterface returns for this
             ' class, not from GetType(OrderPocOrderDetailAsync) directly. The result reflects
             ' whatever type that call yields.
-            propertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderPocOrderDetailAsync)), _attributes)
+            propertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderPocOrderDetailAsync)), _attributes)
 
             ' Sort returns a new collection rather than reordering the one it is called on, so the
             ' collection obtained from TypeCache keeps its original order.

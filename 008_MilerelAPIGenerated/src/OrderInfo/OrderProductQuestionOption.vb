@@ -291,7 +291,7 @@ Namespace OrderInfo
 			propertyNames(11) = "SortOrder"
 			' The filter asks only for members marked Bindable(True).
 			bindableFilter(0) = new BindableAttribute(true)
-			propertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderProductQuestionOption)), bindableFilter)
+			propertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderProductQuestionOption)), bindableFilter)
 			Return propertyDescriptorCollection.Sort(propertyNames)
 		End Function
 	End Class 'OrderProductQuestionOption

@@ -235,7 +235,7 @@ Namespace OrderInfo
 			propertyNames(8) = "PurchasingGroup"
 			' The filter asks only for members marked Bindable(True).
 			bindableFilter(0) = new BindableAttribute(true)
-			propertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderPurchasingGroup)), bindableFilter)
+			propertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderPurchasingGroup)), bindableFilter)
 			Return propertyDescriptorCollection.Sort(propertyNames)
 		End Function
 	End Class 'OrderPurchasingGroup

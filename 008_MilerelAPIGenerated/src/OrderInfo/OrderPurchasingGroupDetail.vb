@@ -333,7 +333,7 @@ Namespace OrderInfo
 			propertyNames(13) = "SubCustomerId"
 			' The filter asks only for members marked Bindable(True).
 			bindableFilter(0) = new BindableAttribute(true)
-			propertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderPurchasingGroupDetail)), bindableFilter)
+			propertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderPurchasingGroupDetail)), bindableFilter)
 			' PurchasingGroupInfo is marked Bindable but is not listed. If the filtered set
 			' includes it, it comes after these fourteen names.
 			Return propertyDescriptorCollection.Sort(propertyNames)

@@ -46,9 +46,9 @@ Namespace OrderInfo
             ' InitializeSchema uses the declared list type for its default schema name. The
             ' resolved types are stored alongside the declared ones.
             _List = GetType(OrderPurchasingGroupDetails)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(OrderPurchasingGroupDetail)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -265,7 +265,7 @@ Namespace OrderInfo
                 .Unicode = False,
                 .TypeRef = "datetime",
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite,
-                .DefaultValue = Global.App.ServerDateTime.Date
+                .DefaultValue = [Global].App.ServerDateTime.Date
             }
             schema.Add(propertyec8473f0387d4ca9924c8c6aa0af2c98)
 
@@ -437,7 +437,7 @@ Namespace OrderInfo
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
             ' Descriptors come from the resolved item type, not the declared
             ' OrderPurchasingGroupDetail.
-            Dim classType As Type = Global.App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.OrderInfo.OrderPurchasingGroupDetail))
+            Dim classType As Type = [Global].App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.OrderInfo.OrderPurchasingGroupDetail))
             ' FlattenHierarchy lets a public shared PropertyDescriptors inherited from a base
             ' class be found too. If the name is overloaded, GetMethod throws
             ' AmbiguousMatchException.

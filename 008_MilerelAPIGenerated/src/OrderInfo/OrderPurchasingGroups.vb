@@ -49,9 +49,9 @@ Namespace OrderInfo
             ' _List and _Item hold the interface types. The concrete API types are resolved from
             ' them at run time.
             _List = GetType(OrderPurchasingGroups)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(OrderPurchasingGroup)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -351,7 +351,7 @@ Namespace OrderInfo
         ''' It resolves the concrete item type for the OrderPurchasingGroup interface.
         ''' </summary>
         Public Shared Shadows Function PropertyDescriptors() As PropertyDescriptorCollection
-            Dim TargetType As Type = Global.App.GetAPITypeForInterface(GetType(OrderPurchasingGroup))
+            Dim TargetType As Type = [Global].App.GetAPITypeForInterface(GetType(OrderPurchasingGroup))
             ' FlattenHierarchy also finds a public shared PropertyDescriptors inherited by the
             ' concrete type.
             Dim p As Reflection.MethodInfo = TargetType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)

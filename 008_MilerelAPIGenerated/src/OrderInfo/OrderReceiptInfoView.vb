@@ -492,7 +492,7 @@ Namespace OrderInfo
 
             ' The lookup gets only the Bindable(True) attribute. Every property above carries it,
             ' so a new property meant for this list needs it too.
-            Dim propertyDescriptorCollection As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderReceiptInfoView)), boAttrs)
+            Dim propertyDescriptorCollection As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderReceiptInfoView)), boAttrs)
             ' Sort returns a new collection with the names in array order first and all other
             ' descriptors after, in the default order (usually alphabetical). A property missing
             ' from names still appears, just after these.

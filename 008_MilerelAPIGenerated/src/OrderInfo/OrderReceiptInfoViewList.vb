@@ -1,7 +1,7 @@
 Imports Milerel.API.Core
 Imports Milerel.Contract
 Imports Milerel.Logging
-Imports CALNENIX
+Imports TIMSS
 
 Namespace OrderInfo
   ''' <summary>
@@ -149,7 +149,7 @@ Namespace OrderInfo
     ''' while the base Add places items at the end of the list. Adding the same item twice gives
     ''' whatever index Count - 1 is at that moment.
     ''' </summary>
-    Public Overridable Function Add(ByVal Item As OrderReceiptInfoView) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As OrderReceiptInfoView) As Integer
       _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderReceiptInfoView)")
       MyBase.Add(Item)
       Return MyBase.Count - 1

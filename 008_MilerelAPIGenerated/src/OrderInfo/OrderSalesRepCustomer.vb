@@ -215,7 +215,7 @@ Namespace OrderInfo
 
             ' Filters on Bindable(True). Only properties with that attribute belong in the sorted
             ' list.
-            Dim propertyDescriptorCollection As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderSalesRepCustomer)), boAttrs)
+            Dim propertyDescriptorCollection As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderSalesRepCustomer)), boAttrs)
             ' Names listed come first in this order, and any other descriptors follow in the
             ' default order.
             Return propertyDescriptorCollection.Sort(names)

@@ -13,7 +13,6 @@ Imports TIMSS.API.Core
 ' Namespaces.
 Imports API = Milerel.API
 Imports CORE = Milerel.API.Core
-Imports Milerel.Contract
 Imports Milerel.Common.Core
 
 Namespace OrderInfo
@@ -89,9 +88,9 @@ Namespace OrderInfo
                 ' API types that Global.App resolves for them, and the rest of the class works
                 ' with both.
                 _List = GetType(OrderSalesRepCustomers)
-                _ListType = Global.App.GetAPITypeForInterface(_List)
+                _ListType = [Global].App.GetAPITypeForInterface(_List)
                 _Item = GetType(OrderSalesRepCustomer)
-                _ItemType = Global.App.GetAPITypeForInterface(_Item)
+                _ItemType = [Global].App.GetAPITypeForInterface(_Item)
                 _logger.Debug("Exiting InitializeClass()")
             End Sub 'InitializeClass
 
@@ -572,7 +571,7 @@ Namespace OrderInfo
                     ' The default is the server date with the time removed, taken once when the
                     ' schema is built. Records added later in a long-running process keep that
                     ' date as their default, not the current day.
-                    .DefaultValue = Global.App.ServerDateTime.Date
+                    .DefaultValue = [Global].App.ServerDateTime.Date
                 End With
                 schema.Add(prpSalesRepStatusDate)
 
@@ -625,7 +624,7 @@ Namespace OrderInfo
             Public Shared Function PropertyDescriptors() As ComponentModel.PropertyDescriptorCollection
                 ' Descriptors are taken from the concrete item type resolved for the declared item
                 ' type, not from the declared type itself.
-                Dim item_type As Type = Global.App.GetAPITypeForInterface(GetType(OrderInfo.OrderSalesRepCustomer))
+                Dim item_type As Type = [Global].App.GetAPITypeForInterface(GetType(OrderInfo.OrderSalesRepCustomer))
                 ' FlattenHierarchy lets a public shared PropertyDescriptors method declared on a
                 ' base class of the item type be found too. GetMethod throws
                 ' AmbiguousMatchException if more than one public static overload has that name.

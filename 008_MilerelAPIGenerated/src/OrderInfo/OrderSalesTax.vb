@@ -331,7 +331,7 @@ Namespace OrderInfo
             boAttrs(0) = New System.ComponentModel.BindableAttribute(True)
 
             ' Filters on Bindable(True). A new property needs that attribute to appear here.
-            Dim propertyDescriptorCollection As PropertyDescriptorCollection = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderSalesTax)), boAttrs)
+            Dim propertyDescriptorCollection As PropertyDescriptorCollection = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderSalesTax)), boAttrs)
             ' Names listed come first in this order, and the rest follow in the default order.
             Return propertyDescriptorCollection.Sort(names)
         End Function

@@ -188,7 +188,7 @@ Namespace OrderInfo
             ' The filter keeps only properties marked Bindable(true), so a new property without
             ' that attribute is left out.
             o(0) = New BindableAttribute(true)
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderSalesTaxMaster)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderSalesTaxMaster)), o)
             ' Sort puts the properties named in f first, in that order, and the rest after them.
             ' It returns a new collection and leaves c unchanged.
             Return c.Sort(f)

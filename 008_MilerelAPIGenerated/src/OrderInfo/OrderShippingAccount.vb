@@ -195,7 +195,7 @@ Namespace OrderInfo
             f(11) = "ShipViaCode"
             o(0) = New BindableAttribute(true)
             ' Only properties carrying Bindable(true) come back.
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderShippingAccount)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderShippingAccount)), o)
             ' Sort returns a new collection with the names in f first, in the listed order,
             ' followed by any other bindable properties.
             Return c.Sort(f)

@@ -253,7 +253,7 @@ Namespace OrderInfo
             ' The filter keeps only properties marked Bindable(true); Details carries that
             ' attribute too.
             o(0) = New BindableAttribute(true)
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderShippingMaster)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderShippingMaster)), o)
             ' Details is bindable but not named in f, so Sort places it after the sixteen named
             ' fields.
             Return c.Sort(f)

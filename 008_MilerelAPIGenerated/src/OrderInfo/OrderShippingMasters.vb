@@ -1,6 +1,5 @@
 #If Not CODEGEN_SPECIAL_MODE Then
 
-Option Strict On
 Option Explicit On
 
 Imports System
@@ -149,7 +148,7 @@ Namespace OrderInfo
             Fill()
         End Sub
 
-        Public Overridable Function Add(ByVal Item As OrderInfo.OrderShippingMaster) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As OrderInfo.OrderShippingMaster) As Integer
 
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderShippingMaster)")
             MyBase.Add(Item)

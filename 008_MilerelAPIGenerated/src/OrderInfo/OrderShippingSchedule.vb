@@ -263,7 +263,7 @@ Namespace OrderInfo
             ' Only properties marked Bindable(true) are returned, so a new property without that
             ' attribute is left out.
             o(0) = New BindableAttribute(true)
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(OrderShippingSchedule)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(OrderShippingSchedule)), o)
             ' Sort returns a new collection ordered as in f, with any unnamed bindable properties
             ' after the named ones.
             Return c.Sort(f)

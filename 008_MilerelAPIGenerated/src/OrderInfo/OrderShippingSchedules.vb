@@ -64,13 +64,13 @@ Public Class OrderShippingSchedules
         _List = GetType(Milerel.API.Generated.OrderInfo.OrderShippingSchedules)
         ' _List is the declared collection type. _ListType is the concrete type that App resolves
         ' for it, and it can differ from _List.
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
 
         'Set the _Item and _ItemType properties.
         _Item = GetType(Milerel.API.Generated.OrderInfo.OrderShippingSchedule)
         ' The item type is resolved the same way as the list type. PropertyDescriptors resolves it
         ' again on its own.
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
         'Log a debug message to indicate that the 'OrderShippingSchedules.InitializeClass' function has completed.
         _logger.Debug("Exiting InitializeClass()")
@@ -184,7 +184,7 @@ Public Class OrderShippingSchedules
     ''' <param name="EffectiveBeginDate"></param>
     ''' <param name="LowLimit"></param>
     ''' <remarks></remarks>
-    Public Overridable Sub Fill(ByVal OrganizationId As String, _
+    Public Overridable Overloads Sub Fill(ByVal OrganizationId As String, _
         ByVal OrganizationUnitId As String, _
         ByVal ShipViaCode As String, _
         ByVal CountryCode As String, _
@@ -214,7 +214,7 @@ Public Class OrderShippingSchedules
     ''' <param name="Item"></param>
     ''' <returns>The index of the newly added item in the collection</returns>
     ''' <remarks></remarks>
-    Public Overridable Function Add(ByVal Item As OrderShippingSchedule) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As OrderShippingSchedule) As Integer
         'Log an information message including the parameters for this function
         _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderShippingSchedule)")
         'Execute the 'Add' function defined on the base object. This function will add the passed BusinessObject to the 
@@ -534,7 +534,7 @@ Public Class OrderShippingSchedules
 
             ' This default is evaluated once, when the schema is built, not for each new row. The
             ' .Date part drops the time, so 14:35 on the server becomes midnight of that day.
-            .DefaultValue = Global.App.ServerDateTime.Date
+            .DefaultValue = [Global].App.ServerDateTime.Date
 
         End With
 
@@ -759,7 +759,7 @@ Public Class OrderShippingSchedules
 
     ' Get Property Descriptors for this class.
     Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-        Dim myType As Type = Global.App.GetAPITypeForInterface(GetType(OrderShippingSchedule))
+        Dim myType As Type = [Global].App.GetAPITypeForInterface(GetType(OrderShippingSchedule))
         ' FlattenHierarchy also finds a public static PropertyDescriptors declared on a base type.
         ' If more than one overload matches, GetMethod throws AmbiguousMatchException.
         Dim oMethod As MethodInfo = myType.GetMethod("PropertyDescriptors", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.FlattenHierarchy)

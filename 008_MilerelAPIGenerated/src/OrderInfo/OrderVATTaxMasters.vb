@@ -35,9 +35,9 @@ Public Class OrderVATTaxMasters
 		_List = GetType(Milerel.API.Generated.OrderInfo.OrderVATTaxMasters)
 		' The concrete list and item types are resolved through the application, not taken from
 		' the GetType values directly.
-		_ListType = Global.App.GetAPITypeForInterface(_List)
+		_ListType = [Global].App.GetAPITypeForInterface(_List)
 		_Item = GetType(Milerel.API.Generated.OrderInfo.OrderVATTaxMaster)
-		_ItemType = Global.App.GetAPITypeForInterface(_Item)
+		_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 		
         _logger.Debug("Exiting InitializeClass()")
     End Sub
@@ -98,7 +98,7 @@ Public Class OrderVATTaxMasters
         Return DirectCast(MyBase.Expand(newFilter,append),OrderVATTaxMasters)
     End Function
 	
-	Public Overridable Sub Fill(ByVal OrderVATTaxMasterId As Long)
+	Public Overridable Overloads Sub Fill(ByVal OrderVATTaxMasterId As Long)
         _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal OrderVATTaxMasterId As Long)")
         ' Earlier filter entries are cleared first, so this fill is driven only by the id below.
         Filter.Reset()
@@ -355,7 +355,7 @@ Public Class OrderVATTaxMasters
     End Sub	
 	
 	Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection		
-        Dim ty As System.Type = Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.OrderInfo.OrderVATTaxMaster))
+        Dim ty As System.Type = [Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.OrderInfo.OrderVATTaxMaster))
 		' FlattenHierarchy also finds a public static PropertyDescriptors inherited by the
 		' concrete item type.
 		Dim declaredMi as System.Reflection.MethodInfo = ty.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)

@@ -48,9 +48,9 @@ Namespace OrderInfo
             _List = GetType(OrderVATTaxes)
             ' The concrete API types are resolved through the application's interface mapping, not
             ' taken from GetType directly.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(OrderVATTax)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -79,7 +79,7 @@ Namespace OrderInfo
             Dim localObjects = Expand()
             ' Returns Nothing when no item matches. The DirectCast throws if any expanded item is
             ' not an OrderVATTax.
-            Return localObjects.Select(Of OrderVATTax)(Function(obj) DirectCast(obj, OrderVATTax)).Where(Function(obj) Match(obj)).FirstOrDefault(Of OrderVATTax)()
+            Return localObjects.Select(Of OrderVATTax)(Function(obj) DirectCast(obj, OrderVATTax)).Where(Function(obj) Match(obj)).FirstOrDefault()
         End Function
 
         Public Function FindAll(ByVal Match As Predicate(Of OrderVATTax)) As List(Of OrderVATTax)
@@ -89,7 +89,7 @@ Namespace OrderInfo
             End If
             Dim localObjects = Expand()
             ' When nothing matches, this returns an empty list, never Nothing.
-            Return localObjects.Select(Of OrderVATTax)(Function(obj) DirectCast(obj, OrderVATTax)).Where(Function(obj) Match(obj)).ToList(Of OrderVATTax)()
+            Return localObjects.Select(Of OrderVATTax)(Function(obj) DirectCast(obj, OrderVATTax)).Where(Function(obj) Match(obj)).ToList()
         End Function
 
 
@@ -112,7 +112,7 @@ Namespace OrderInfo
             Return DirectCast(MyBase.Expand(newFilter, append), OrderVATTaxes)
         End Function
 
-        Public Overridable Sub Fill(ByVal OrderVATTaxId As Long)
+        Public Overridable Overloads Sub Fill(ByVal OrderVATTaxId As Long)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal OrderVATTaxId As Long)")
             ' Reset first so that criteria left from an earlier fill or expand do not narrow this
             ' lookup. The order must stay reset, add, then fill.
@@ -311,7 +311,7 @@ Namespace OrderInfo
                 .AccessModifier = Enumerations.AccessModifiers.Private
                 ' This is the server date at midnight, taken once when the schema is built. The
                 ' default is the date at schema build time, not the date each row is created.
-                .DefaultValue = Global.App.ServerDateTime.Date
+                .DefaultValue = [Global].App.ServerDateTime.Date
             End With
             newSchema.Add(datetimeEffectiveBeginDatePInfo)
 
@@ -465,7 +465,7 @@ Namespace OrderInfo
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
             Dim colDescriptors As System.ComponentModel.PropertyDescriptorCollection
             Dim t As Type = GetType(OrderVATTax)
-            Dim infoAPIType As Type = Global.App.GetAPITypeForInterface(t)
+            Dim infoAPIType As Type = [Global].App.GetAPITypeForInterface(t)
             ' FlattenHierarchy lets the lookup find a public static PropertyDescriptors that is
             ' inherited by the API type.
             Dim infoMethod As System.Reflection.MethodInfo = infoAPIType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.FlattenHierarchy)

@@ -151,7 +151,7 @@ Namespace PersonaSecurityInfo
         ''' <param name="OrganizationId">OrganizationId</param>
         ''' <param name="OrganizationUnitId">OrganizationUnitId</param>
         ''' <param name="AccesspointCode">AccesspointCode</param>
-        Public Overridable Sub Fill(ByVal GroupId as String, ByVal OrganizationId as String, ByVal OrganizationUnitId as String, ByVal AccesspointCode as String)
+        Public Overridable Overloads Sub Fill(ByVal GroupId as String, ByVal OrganizationId as String, ByVal OrganizationUnitId as String, ByVal AccesspointCode as String)
              _logger.Debug(ME.BusinessContext,"Executing Fill(ByVal GroupId As String,ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal AccesspointCode As String)")
             ' Reset comes first so filters from an earlier Fill or Expand do not combine with
             ' these four.
@@ -169,7 +169,7 @@ Namespace PersonaSecurityInfo
         ''' Adds a new item into the Collection (Used only to add and access item based on the particular index )
         ''' </summary>
         ''' <param name="Item">BusinessObject Type</param>
-        Public Overridable Function Add(ByVal Item As  PersonaSecurityAccesspointPermission) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As  PersonaSecurityAccesspointPermission) As Integer
              _logger.Debug(ME.BusinessContext,"Execuint Add(ByVal Item As PersonaSecurityInfo.PersonaSecurityAccesspointPermission)")
             MyBase.Add(Item)
             ' The returned index is Count - 1, for example 3 after adding to a list of 3 items. It

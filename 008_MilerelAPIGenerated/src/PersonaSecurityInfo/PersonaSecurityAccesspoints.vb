@@ -38,9 +38,9 @@ Public Class PersonaSecurityAccesspoints
         _List = GetType(PersonaSecurityAccesspoints)
         ' The API type is resolved from the registered interface type, so both list and item may
         ' map to a different concrete type.
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(PersonaSecurityAccesspoint)
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -97,7 +97,7 @@ Public Class PersonaSecurityAccesspoints
 #End Region
 
 #Region "Fill"
-    Public Overridable Sub Fill(ByVal AccesspointCode As String)
+    Public Overridable Overloads Sub Fill(ByVal AccesspointCode As String)
         _logger.Debug(MyBase.BusinessContext, "Executing Fill(ByVal AccesspointCode As String)")
         ' Resetting first means criteria from an earlier fill do not combine with this one. Only
         ' AccesspointCode filters the following Fill().
@@ -173,7 +173,7 @@ Public Class PersonaSecurityAccesspoints
         objSchema.Add(objAddedByVPI)
         ' The default is taken from the server date once, when this schema is built, not when a
         ' row is added. Because of .Date its time part is midnight.
-        Dim objAddedOnVPI As New DateValuePropertyInfo With {.Name = "AddedOn", .ColumnName = "ADDDATE", .Type = GetType(System.DateTime), .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value, .Caption = "Added On", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.[ReadOnly], .DefaultValue = Global.App.ServerDateTime.Date}
+        Dim objAddedOnVPI As New DateValuePropertyInfo With {.Name = "AddedOn", .ColumnName = "ADDDATE", .Type = GetType(System.DateTime), .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value, .Caption = "Added On", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.[ReadOnly], .DefaultValue = [Global].App.ServerDateTime.Date}
         objSchema.Add(objAddedOnVPI)
         Dim objChangedByVPI As New StringValuePropertyInfo With {.Name = "ChangedBy", .ColumnName = "MODOPER", .Type = GetType(System.String), .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value, .Caption = "Changed By", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.[ReadOnly], .MinLength = 0, .MaxLength = 20, .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Specified}
         objSchema.Add(objChangedByVPI)
@@ -194,7 +194,7 @@ Public Class PersonaSecurityAccesspoints
     Public Overloads Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
         ' The concrete item type is looked up from the interface, so its own descriptors are used
         ' when it has them.
-        Dim lType As Type = Global.App.GetAPITypeForInterface(GetType(PersonaSecurityAccesspoint))
+        Dim lType As Type = [Global].App.GetAPITypeForInterface(GetType(PersonaSecurityAccesspoint))
         ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class be
         ' found as well.
         Dim lMethod As System.Reflection.MethodInfo = lType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.FlattenHierarchy)

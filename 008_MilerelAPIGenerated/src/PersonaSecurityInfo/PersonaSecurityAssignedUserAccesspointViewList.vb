@@ -106,7 +106,7 @@ Public Class PersonaSecurityAssignedUserAccesspointViewList
     End Function
 
 
-    Public Overridable Sub Fill(ByVal UserId As String, ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal Accesspoint As String)
+    Public Overridable Overloads Sub Fill(ByVal UserId As String, ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal Accesspoint As String)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal UserId As String,ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal Accesspoint As String)")
         ' Reset clears earlier criteria first. Without it, filters from a previous Fill would
         ' still narrow this load.
@@ -119,7 +119,7 @@ Public Class PersonaSecurityAssignedUserAccesspointViewList
         Fill()
     End Sub
 
-    Public Overridable Function Add(ByVal Item As PersonaSecurityAssignedUserAccesspointView) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As PersonaSecurityAssignedUserAccesspointView) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As PersonaSecurityInfo.PersonaSecurityAssignedUserAccesspointView)")
         MyBase.Add(Item)
         ' This index is only right if MyBase.Add appends at the end, for example 3 when the list

@@ -52,11 +52,11 @@ Namespace PersonaSecurityInfo
             ' Class Type
             _List = GetType(PersonaSecurityAssignedUserApplicationViewList)
             ' Class Type
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             ' BO Interface Type
             _Item = GetType(PersonaSecurityAssignedUserApplicationView)
             ' BO Class Type
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
@@ -374,7 +374,7 @@ Namespace PersonaSecurityInfo
         ''' type.
         ''' </summary>
         Public Overloads Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-            Dim ItemType As Type = Global.App.GetAPITypeForInterface(GetType(PersonaSecurityAssignedUserApplicationView))
+            Dim ItemType As Type = [Global].App.GetAPITypeForInterface(GetType(PersonaSecurityAssignedUserApplicationView))
             ' FlattenHierarchy also matches a public static PropertyDescriptors declared on a base
             ' class of the item type.
             Dim method As MethodInfo = ItemType.GetMethod("PropertyDescriptors", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.FlattenHierarchy)

@@ -175,7 +175,7 @@ Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContex
         ''' </summary>
         ''' <remarks>If the filter was not initialized, the proc will reset and initialize the key properties based on the schamas defined and will set their value to Nothing.
         ''' The changes made to the initialized/reseted filters will be discarded.</remarks>
-        Public Overridable Sub Fill(ByVal UserId As String, Byval OrganizationId As String, Byval OrganizationUnitId As String, Byval GroupId As String) 
+        Public Overridable Overloads Sub Fill(ByVal UserId As String, Byval OrganizationId As String, Byval OrganizationUnitId As String, Byval GroupId As String) 
             _logger.Debug(BusinessContext, "Executing Fill(ByVal UserId As String,ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal GroupId As String)")
             ' Reset must come before the four Add calls, so no earlier filter entry is combined
             ' with these keys; moving it after them would clear the keys just added.
@@ -193,7 +193,7 @@ Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContex
         ''' </summary>
         ''' <param name="Item">The <see cref="PersonaSecurityGroupMemberView" /> to add.</param>
         ''' <returns>The index of the newly added item.</returns>
-        Public Overridable Function Add(ByVal Item As PersonaSecurityGroupMemberView) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As PersonaSecurityGroupMemberView) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As PersonaSecurityInfo.PersonaSecurityGroupMemberView)")
             MyBase.Add(Item)
             ' The index is taken from the count after the add, so it holds only while MyBase.Add

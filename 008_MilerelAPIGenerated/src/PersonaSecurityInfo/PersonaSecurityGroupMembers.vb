@@ -110,17 +110,17 @@ Namespace PersonaSecurityInfo
             Return MyBase.Expand()
         End Function
 
-        Public Overloads Function Expand(ByVal newFilter As Filter) As PersonaSecurityGroupMembers
+        Public Shadows Function Expand(ByVal newFilter As Filter) As PersonaSecurityGroupMembers
             _logger.Debug(BusinessContext, "Executing Expand(newFilter As Filter)")
             Return MyBase.Expand(newFilter)
         End Function
 
-        Public Overloads Function Expand(ByVal newFilter As Filter, append As Boolean) As PersonaSecurityGroupMembers
+        Public Shadows Function Expand(ByVal newFilter As Filter, append As Boolean) As PersonaSecurityGroupMembers
             _logger.Debug(BusinessContext, "Executing Expand(newFilter As Filter, ByVal append As Boolean)")
             Return MyBase.Expand(newFilter, append)
         End Function
 
-        Public Overridable Shadows Sub Fill(ByVal GroupId As String, ByVal UserId As String, ByVal OrganizationId As String, ByVal OrganizationUnitId As String)
+        Public Overridable Overloads Sub Fill(ByVal GroupId As String, ByVal UserId As String, ByVal OrganizationId As String, ByVal OrganizationUnitId As String)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal GroupId As String,ByVal UserId As String,ByVal OrganizationId As String,ByVal OrganizationUnitId As String)")
             ' Reset clears earlier conditions so they do not combine with these four keys. The
             ' keys are added in the same order as KeyPosition 1 to 4 in the schema.

@@ -1,8 +1,8 @@
 Imports Milerel.API.Core
 Imports Milerel.Logging
 Imports Milerel.Common.Core
-Imports CALNENIX.Enumerations
-Imports CALNENIX
+Imports TIMSS.Enumerations
+Imports TIMSS
 
 Namespace PersonaSecurityInfo
 
@@ -50,10 +50,10 @@ Namespace PersonaSecurityInfo
             _List = GetType(PersonaSecurityOrganizationMembers)
             ' The interface type is mapped to its registered concrete API type. The same mapping
             ' is used for the item type below.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
 
             _Item = GetType(PersonaSecurityOrganizationMember)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -190,7 +190,7 @@ Namespace PersonaSecurityInfo
                .Unicode = False,
                .TypeRef = "datetime",
                .AccessModifier = AccessModifiers.Unrestricted,
-               .DefaultValue = Global.App.ServerDateTime
+               .DefaultValue = [Global].App.ServerDateTime
            }
             schema.Add(dpi)
 
@@ -359,7 +359,7 @@ Namespace PersonaSecurityInfo
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
             ' Descriptors come from the concrete item type that App registers for the interface,
             ' not from the interface itself.
-            Dim _type As Global.System.Type = Global.App.GetAPITypeForInterface(GetType(PersonaSecurityOrganizationMember))
+            Dim _type As Global.System.Type = [Global].App.GetAPITypeForInterface(GetType(PersonaSecurityOrganizationMember))
 
             ' FlattenHierarchy lets a public static PropertyDescriptors inherited from a base of
             ' the concrete type be found as well.

@@ -95,7 +95,7 @@ Public Class PersonaSecurityPermissions
              Dim collCast As PersonaSecurityPermissions = CType(Me.Expand, PersonaSecurityPermissions) 
              ' Returns Nothing when no item matches. Only the first match in collection order is
              ' returned.
-             Dim firstItem As PersonaSecurityPermission = (From item In collCast Select CType(item, PersonaSecurityPermission) Where Match(item)).FirstOrDefault 
+             Dim firstItem As PersonaSecurityPermission = (From item As PersonaSecurityPermission In collCast Where Match(item)).FirstOrDefault 
              Return firstItem 
     End Function
     ''' <summary>
@@ -106,7 +106,7 @@ Public Class PersonaSecurityPermissions
              If Match Is Nothing Then  Throw new ArgumentNullException("Match") 
              Dim collCast As PersonaSecurityPermissions = CType(Me.Expand, PersonaSecurityPermissions) 
              ' Returns an empty list, never Nothing, when no item matches.
-             Dim listItems As List(Of PersonaSecurityPermission) = (From item In collCast Select CType(item, PersonaSecurityPermission) Where Match(item)).ToList 
+             Dim listItems As List(Of PersonaSecurityPermission) = (From item As PersonaSecurityPermission In collCast Where Match(item)).ToList 
              Return listItems 
     End Function
     ''' <summary>
@@ -147,7 +147,7 @@ Public Class PersonaSecurityPermissions
     ''' <summary>
     ''' Add a new item to the collection
     ''' </summary>
-    Public Overridable Function Add(ByVal Item As PersonaSecurityPermission) as Integer
+    Public Overridable Shadows Function Add(ByVal Item As PersonaSecurityPermission) as Integer
              _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As PersonaSecurityInfo.PersonaSecurityPermission)") 
              MyBase.Add(Item) 
              ' Count - 1 after the add is the new item's position only when the base Add appends

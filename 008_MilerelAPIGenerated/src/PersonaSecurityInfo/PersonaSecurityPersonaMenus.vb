@@ -5,8 +5,8 @@ Imports System.Reflection
 Imports System.ComponentModel
 Imports System.Runtime.Serialization
 Imports System.Data.SqlTypes
-Imports CALNENIX
-Imports CALNENIX.Enumerations
+Imports TIMSS
+Imports TIMSS.Enumerations
 
 Imports Milerel.Logging
 Imports Milerel.Common.Core

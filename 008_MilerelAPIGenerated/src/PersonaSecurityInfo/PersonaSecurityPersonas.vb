@@ -67,9 +67,9 @@ Namespace PersonaSecurityInfo
             _List = GetType(PersonaSecurityPersonas)
             ' The list and item types are stored as interface types, and the concrete API types
             ' are resolved from them at runtime through Global.App.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(PersonaSecurityPersona)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -160,7 +160,7 @@ Namespace PersonaSecurityInfo
         ''' <param name="PersonaCode"></param>
         ''' <param name="OrganizationId"></param>
         ''' <param name="OrganizationUnitId"></param>
-        Public Overridable Sub Fill(PersonaCode As String, OrganizationId As String, OrganizationUnitId As String)
+        Public Overridable Overloads Sub Fill(PersonaCode As String, OrganizationId As String, OrganizationUnitId As String)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal PersonaCode As String,ByVal OrganizationId As String,ByVal OrganizationUnitId As String)")
             ' The filter is reset first so that criteria from an earlier Fill or Expand are not
             ' combined with these three. The three names are the key columns at KeyPosition 1, 2
@@ -178,7 +178,7 @@ Namespace PersonaSecurityInfo
         ''' The return value is Count - 1 read after the add. This is the new item's index when the
         ''' base appends at the end. No duplicate check is made here.
         ''' </summary>
-        Public Overridable Function Add(Item As PersonaSecurityPersona) As Integer
+        Public Overridable Shadows Function Add(Item As PersonaSecurityPersona) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As PersonaSecurityInfo.PersonaSecurityPersona)")
             MyBase.Add(Item)
             Return Count - 1
@@ -304,7 +304,7 @@ Namespace PersonaSecurityInfo
                 .Unicode = False,
                 .TypeRef = "datetime",
                 .AccessModifier = AccessModifiers.Read_Write,
-                .DefaultValue = Global.App.ServerDateTime
+                .DefaultValue = [Global].App.ServerDateTime
             }
             objSchema.Add(AddedOn_def)
             Dim ChangedBy_def As New StringValuePropertyInfo() With {
@@ -525,7 +525,7 @@ Namespace PersonaSecurityInfo
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
             ' Descriptors come from the concrete API type for PersonaSecurityPersona, not from the
             ' interface.
-            Dim t = Global.App.GetAPITypeForInterface(GetType(PersonaSecurityPersona))
+            Dim t = [Global].App.GetAPITypeForInterface(GetType(PersonaSecurityPersona))
             ' FlattenHierarchy lets a public static PropertyDescriptors inherited from a base type
             ' be found as well.
             Dim propDescriptorsMethod = t.GetMethod("PropertyDescriptors", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.FlattenHierarchy)

@@ -416,7 +416,7 @@ Public Class PersonaSecurityUser
 		' Properties are requested with the Bindable(True) filter, which is the attribute every
 		' property in this class carries. They are read from the type GetAPITypeForInterface
 		' returns for this class, which need not be this class itself.
-		descriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(PersonaSecurityUser)), attrs)
+		descriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(PersonaSecurityUser)), attrs)
         ' PropertyDescriptorCollection.Sort returns a new collection with the names in Names
         ' first, in that order, and every other descriptor after them alphabetically. DRATATIXOrgId
         ' and DRATATIXOrgUnitId are not listed, so they come after all the listed properties.

@@ -210,7 +210,7 @@ Public Class PersonaSecurityUserFavorite
 		Dim attrs() As Attribute = {New System.ComponentModel.BindableAttribute(True)}
 		' Properties are requested with the Bindable(True) filter, from the type
 		' GetAPITypeForInterface maps this class to.
-		descriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(PersonaSecurityUserFavorite)), attrs)
+		descriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(PersonaSecurityUserFavorite)), attrs)
         ' Sort puts the nine listed names first, in that order, and every other descriptor after
         ' them alphabetically. ParentProduct, Product, ProductCode, ProductLongName and Subsystem
         ' are not listed, so they come last in that order.

@@ -104,7 +104,7 @@ Public Class PersonaSecurityUserLoginHistories
     Return MyBase.Expand(newFilter, append)
   End Function
   
-  Public Overridable Sub Fill(PersonaSecurityUserLoginHistoryId As Long)
+  Public Overridable Overloads Sub Fill(PersonaSecurityUserLoginHistoryId As Long)
     _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal PersonaSecurityUserLoginHistoryId As Long)")
     ' Reset clears earlier criteria first; otherwise they would still apply and could leave the
     ' fill empty.
@@ -115,7 +115,7 @@ Public Class PersonaSecurityUserLoginHistories
     Fill()
   End Sub 
   
-  Public Overridable Function Add(Item As PersonaSecurityUserLoginHistory) As Integer
+  Public Overridable Shadows Function Add(Item As PersonaSecurityUserLoginHistory) As Integer
     _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As PersonaSecurityInfo.PersonaSecurityUserLoginHistory)")
     MyBase.Add(Item)
     ' Returns the new item's index as the last position: after the third add, Count is 3 and the

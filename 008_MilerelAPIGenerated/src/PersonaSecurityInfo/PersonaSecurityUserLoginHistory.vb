@@ -184,7 +184,7 @@ Public Class PersonaSecurityUserLoginHistory
 		Dim attrs() As Attribute = {New System.ComponentModel.BindableAttribute(True)}
 		' Properties are requested with the Bindable(True) filter, from the type
 		' GetAPITypeForInterface maps this class to.
-		descriptors = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(PersonaSecurityUserLoginHistory)), attrs)
+		descriptors = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(PersonaSecurityUserLoginHistory)), attrs)
         ' Every property declared in this class is in Names, so the result follows the list
         ' exactly. Only properties the mapped type adds would be appended after them
         ' alphabetically.

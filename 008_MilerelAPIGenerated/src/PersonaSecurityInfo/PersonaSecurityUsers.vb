@@ -45,7 +45,7 @@ Public Class PersonaSecurityUsers
         ' constructor, is kept. Only an empty name gets the class name.
         If Me.Name.Length = 0 Then Me.Name = "PersonaSecurityUsers"
         
-        Me.MilerelNamespace = _p_Common_Enums_NamespaceEnum.Connect
+        Me.MilerelNamespace = NamespaceEnum.Connect
         
         ' _List and _Item hold the interface types. The matching concrete types are looked up
         ' through App right after each one, so both pairs must be set together.
@@ -118,7 +118,7 @@ Public Class PersonaSecurityUsers
     ''' <summary>
     ''' Overridable, so a derived collection can change how the user-id filter is built.
     ''' </summary>
-    Public Overridable Sub Fill(ByVal UserId As String)
+    Public Overridable Overloads Sub Fill(ByVal UserId As String)
         _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal UserId As String)")
         ' The filter is reset first, so UserId is the only condition this method sets before the
         ' base fill runs.
@@ -127,7 +127,7 @@ Public Class PersonaSecurityUsers
         MyBase.Fill()
     End Sub
 
-    Public Overridable Function Add(ByVal Item As PersonaSecurityUser) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As PersonaSecurityUser) As Integer
         _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As PersonaSecurityInfo.PersonaSecurityUser)")
         MyBase.Add(Item)
         ' The result is Count - 1, taken after the base add. For example, a collection that holds
@@ -182,7 +182,7 @@ Public Class PersonaSecurityUsers
             .ColumnName = "USER_ID"
             .Type = GetType(String)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "User Id"
             .IsValueType = True
             ' UserId is the only property in this schema given a KeyPosition, so it is the whole
@@ -191,10 +191,10 @@ Public Class PersonaSecurityUsers
             .IsNumberGeneratedUpfront = false
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = Milerel.Common.Enums.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
         End With
         objSchema.Add(objPropertyInfoUserId)
 
@@ -204,7 +204,7 @@ Public Class PersonaSecurityUsers
             .ColumnName = "USER_NAME"
             .Type = GetType(String)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "User Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
@@ -212,10 +212,10 @@ Public Class PersonaSecurityUsers
 
             ' FULL_NAME is also the TypeRef for FaxName, and both have a maximum of 80.
             .TypeRef = "FULL_NAME"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinLength = 0
             .MaxLength = 80
-            .Capitalization = Milerel.Common.Enums.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
         End With
         objSchema.Add(objPropertyInfoUserName)
 
@@ -225,17 +225,17 @@ Public Class PersonaSecurityUsers
             .ColumnName = "DESCRIPTION"
             .Type = GetType(String)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "LONG_DESCRIPTION"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinLength = 0
             .MaxLength = 255
-            .Capitalization = Milerel.Common.Enums.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
         End With
         objSchema.Add(objPropertyInfoDescription)
 
@@ -245,14 +245,14 @@ Public Class PersonaSecurityUsers
             .ColumnName = "ACTIVE_FLAG"
             .Type = GetType(Boolean)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Active Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             ' ActiveFlag defaults to True. PasswordChangeReqFlag, AllowEmailAlertFlag and
             ' ContactTrackingStaffFlag also default to True. The other YES_NO flags in this schema
             ' default to False.
@@ -266,14 +266,14 @@ Public Class PersonaSecurityUsers
             .ColumnName = "SEGMENT_CONTROL_FLAG"
             .Type = GetType(Boolean)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Segment Control Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .DefaultValue = False 
         End With
         objSchema.Add(objPropertyInfoSegmentControlFlag)
@@ -284,17 +284,17 @@ Public Class PersonaSecurityUsers
             .ColumnName = "LANGUAGE_CODE"
             .Type = GetType(String)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Language Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "LANGUAGE_CODE"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinLength = 0
             .MaxLength = 6
-            .Capitalization = Milerel.Common.Enums.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
         End With
         objSchema.Add(objPropertyInfoLanguageCode)
 
@@ -304,14 +304,14 @@ Public Class PersonaSecurityUsers
             .ColumnName = "SUPER_USER_FLAG"
             .Type = GetType(Boolean)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Super User Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .DefaultValue = False 
         End With
         objSchema.Add(objPropertyInfoSuperUserFlag)
@@ -322,7 +322,7 @@ Public Class PersonaSecurityUsers
             .ColumnName = "BROADCAST_USER_ID"
             .Type = GetType(String)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Broadcast User Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
@@ -332,10 +332,10 @@ Public Class PersonaSecurityUsers
             ' and the 20-character maximum with UserId. If the user id length changes, all of them
             ' need to change.
             .TypeRef = "USER_ID"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = Milerel.Common.Enums.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
         End With
         objSchema.Add(objPropertyInfoBroadcastUserId)
 
@@ -345,7 +345,7 @@ Public Class PersonaSecurityUsers
             .ColumnName = "BROADCAST_PASSWORD"
             .Type = GetType(String)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Broadcast Password"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
@@ -354,10 +354,10 @@ Public Class PersonaSecurityUsers
             .Unicode = True
 
             .TypeRef = "nvarchar"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Milerel.Common.Enums.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
         End With
         objSchema.Add(objPropertyInfoBroadcastPassword)
 
@@ -367,7 +367,7 @@ Public Class PersonaSecurityUsers
             .ColumnName = "EMAIL_ADDRESS"
             .Type = GetType(String)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Email Address"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
@@ -376,10 +376,10 @@ Public Class PersonaSecurityUsers
             ' The three e-mail fields share the EMAIL_ADDRESS TypeRef and a maximum of 100
             ' characters.
             .TypeRef = "EMAIL_ADDRESS"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinLength = 0
             .MaxLength = 100
-            .Capitalization = Milerel.Common.Enums.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
         End With
         objSchema.Add(objPropertyInfoEmailAddress)
 
@@ -389,17 +389,17 @@ Public Class PersonaSecurityUsers
             .ColumnName = "REPLY_TO_EMAIL_ADDRESS"
             .Type = GetType(String)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Reply To Email Address"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "EMAIL_ADDRESS"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinLength = 0
             .MaxLength = 100
-            .Capitalization = Milerel.Common.Enums.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
         End With
         objSchema.Add(objPropertyInfoReplyToEmailAddress)
 
@@ -409,17 +409,17 @@ Public Class PersonaSecurityUsers
             .ColumnName = "FAX_EMAIL_ADDRESS"
             .Type = GetType(String)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Fax Email Address"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "EMAIL_ADDRESS"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinLength = 0
             .MaxLength = 100
-            .Capitalization = Milerel.Common.Enums.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
         End With
         objSchema.Add(objPropertyInfoFaxEmailAddress)
 
@@ -429,17 +429,17 @@ Public Class PersonaSecurityUsers
             .ColumnName = "FAX_NAME"
             .Type = GetType(String)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Fax Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "FULL_NAME"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinLength = 0
             .MaxLength = 80
-            .Capitalization = Milerel.Common.Enums.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
         End With
         objSchema.Add(objPropertyInfoFaxName)
 
@@ -449,14 +449,14 @@ Public Class PersonaSecurityUsers
             .ColumnName = "PASSWORD_CHANGE_REQ_FLAG"
             .Type = GetType(Boolean)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Password Change Req Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .DefaultValue = True 
         End With
         objSchema.Add(objPropertyInfoPasswordChangeReqFlag)
@@ -468,14 +468,14 @@ Public Class PersonaSecurityUsers
             .ColumnName = "LAST_PASSWORD_CHANGE_DATE"
             .Type = GetType(Date)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Last Password Change Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "datetime"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
         End With
         objSchema.Add(objPropertyInfoLastPasswordChangeDate)
 
@@ -485,17 +485,17 @@ Public Class PersonaSecurityUsers
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "USER_ID"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = Milerel.Common.Enums.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
         End With
         objSchema.Add(objPropertyInfoAddedBy)
 
@@ -505,14 +505,14 @@ Public Class PersonaSecurityUsers
             .ColumnName = "ADDDATE"
             .Type = GetType(Date)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "datetime"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             ' App.ServerDateTime is read once, when this line runs during schema setup. It is
             ' stored as a value, so every later use of this default gets that same moment, not the
             ' time a row is added.
@@ -526,17 +526,17 @@ Public Class PersonaSecurityUsers
             .ColumnName = "MODOPER"
             .Type = GetType(String)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "USER_ID"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = Milerel.Common.Enums.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
         End With
         objSchema.Add(objPropertyInfoChangedBy)
 
@@ -546,14 +546,14 @@ Public Class PersonaSecurityUsers
             .ColumnName = "MODDATE"
             .Type = GetType(Date)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "datetime"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
         End With
         objSchema.Add(objPropertyInfoChangedOn)
 
@@ -563,14 +563,14 @@ Public Class PersonaSecurityUsers
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             ' The concurrency value starts at 0 for a new entry.
             .DefaultValue = 0 
             .MinValue = 0
@@ -586,14 +586,14 @@ Public Class PersonaSecurityUsers
             .ColumnName = "NETWORK_ACCOUNT_FLAG"
             .Type = GetType(Boolean)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Network Account Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .DefaultValue = False 
         End With
         objSchema.Add(objPropertyInfoNetworkAccountFlag)
@@ -604,14 +604,14 @@ Public Class PersonaSecurityUsers
             .ColumnName = "ACCOUNT_EXPIRATION_DATE"
             .Type = GetType(Date)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Account Expiration Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "datetime"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
         End With
         objSchema.Add(objPropertyInfoAccountExpirationDate)
 
@@ -621,14 +621,14 @@ Public Class PersonaSecurityUsers
             .ColumnName = "LOCKED_FLAG"
             .Type = GetType(Boolean)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Locked Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .DefaultValue = False 
         End With
         objSchema.Add(objPropertyInfoLockedFlag)
@@ -639,14 +639,14 @@ Public Class PersonaSecurityUsers
             .ColumnName = "LOCKEDOUT_TIME"
             .Type = GetType(Date)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Lockedout Time"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "datetime"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
         End With
         objSchema.Add(objPropertyInfoLockedoutTime)
 
@@ -656,21 +656,21 @@ Public Class PersonaSecurityUsers
             .ColumnName = "MASTER_CUSTOMER_ID"
             .Type = GetType(String)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Master Customer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinLength = 0
             ' The maximum length is read from the cached application parameter CUS /
             ' CUSTOMER_ID_LENGTH each time this schema is built, using a new BusinessContext.
             ' CType to Integer throws if the stored parameter value cannot be converted, and that
             ' stops the schema from being built.
             .MaxLength = CType(Global.Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
-            .Capitalization = Milerel.Common.Enums.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
         End With
         objSchema.Add(objPropertyInfoMasterCustomerId)
 
@@ -680,14 +680,14 @@ Public Class PersonaSecurityUsers
             .ColumnName = "SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Subcustomer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinValue = 0
             ' The range is 0 to 999 inclusive, so at most three digits.
             .MaxValue = 999
@@ -700,7 +700,7 @@ Public Class PersonaSecurityUsers
             .ColumnName = "PRIMARY_SEARCH_GROUP"
             .Type = GetType(String)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Primary Search Group"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
@@ -708,10 +708,10 @@ Public Class PersonaSecurityUsers
 
             ' The varchar fields here allow up to 8000 characters.
             .TypeRef = "varchar"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Milerel.Common.Enums.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
         End With
         objSchema.Add(objPropertyInfoPrimarySearchGroup)
 
@@ -721,17 +721,17 @@ Public Class PersonaSecurityUsers
             .ColumnName = "NETWORK_ID"
             .Type = GetType(String)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Network Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "varchar"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Milerel.Common.Enums.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
         End With
         objSchema.Add(objPropertyInfoNetworkId)
 
@@ -741,14 +741,14 @@ Public Class PersonaSecurityUsers
             .ColumnName = "ALLOW_EMAIL_ALERT_FLAG"
             .Type = GetType(Boolean)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Allow Email Alert Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .DefaultValue = True 
         End With
         objSchema.Add(objPropertyInfoAllowEmailAlertFlag)
@@ -759,17 +759,17 @@ Public Class PersonaSecurityUsers
             .ColumnName = "MANAGED_BY_USER_ID"
             .Type = GetType(String)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Managed By User Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "USER_ID"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = Milerel.Common.Enums.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
         End With
         objSchema.Add(objPropertyInfoManagedByUserId)
 
@@ -779,14 +779,14 @@ Public Class PersonaSecurityUsers
             .ColumnName = "CONTACT_TRACKING_STAFF_FLAG"
             .Type = GetType(Boolean)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Contact Tracking Staff Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .DefaultValue = True 
         End With
         objSchema.Add(objPropertyInfoContactTrackingStaffFlag)
@@ -797,14 +797,14 @@ Public Class PersonaSecurityUsers
             .ColumnName = "AUTO_CREATE_BATCH_FLAG"
             .Type = GetType(Boolean)
 
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Auto Create Batch Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             .DefaultValue = False 
         End With
         objSchema.Add(objPropertyInfoAutoCreateBatchFlag)
@@ -821,13 +821,13 @@ Public Class PersonaSecurityUsers
 
             ' This property uses CodeValue with a CodePropertyInfo, unlike the plain Value
             ' properties. Its values come from the BranchLookup code lookup.
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.CodeValue
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeValue
             .Caption = "User Defined Branch"
             .IsValueType = True
             .Unicode = False
                     
             .TypeRef = "CODE_CODE"
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             ' Each CodeParameter links a lookup parameter name to a property of this item. If the
             ' property name here and the Name given below differ, the two no longer match.
             .Parameters.Add(New Milerel.API.Core.CodeParameter("ORG_ID", "DRATATIXOrgId", True))
@@ -844,9 +844,9 @@ Public Class PersonaSecurityUsers
         With objPropertyInfoChildObjectDRATATIXOrgId
             .Name = "DRATATIXOrgId"
             .Type = GetType(String)
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
         End With
         objSchema.Add(objPropertyInfoChildObjectDRATATIXOrgId)
 
@@ -854,9 +854,9 @@ Public Class PersonaSecurityUsers
         With objPropertyInfoChildObjectDRATATIXOrgUnitId
             .Name = "DRATATIXOrgUnitId"
             .Type = GetType(String)
-            .PropertyType = Milerel.Common.Enums.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = Milerel.Common.Enums.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
         End With
         objSchema.Add(objPropertyInfoChildObjectDRATATIXOrgUnitId)
 

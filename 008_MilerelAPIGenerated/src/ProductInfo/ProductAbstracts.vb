@@ -64,7 +64,7 @@ Public Class ProductAbstracts
 		' Expand() runs before the predicate, so the search covers the collection as expanded from
 		' its current property values, not just the items already held. A null Match throws before
 		' any expansion.
-		Return (From obj In Expand() Select CType(obj, ProductAbstract)).Where(Match).FirstOrDefault
+		Return (From obj In Expand() Select CType(obj, ProductAbstract)).Where(Function(o) Match(o)).FirstOrDefault
 	End Function
 	#End Region
 	#Region "FindAll"
@@ -76,7 +76,7 @@ Public Class ProductAbstracts
 		If Match Is Nothing Then Throw New ArgumentNullException("Match")
 		' As with Find, the result is a new list built after expansion. Changing that list does
 		' not add or remove items in this collection.
-		Return (From obj In Expand() Select CType(obj, ProductAbstract)).Where(Match).ToList()
+		Return (From obj In Expand() Select CType(obj, ProductAbstract)).Where(Function(o) Match(o)).ToList()
 	End Function
 	#End Region
 	#Region "Expand"
@@ -111,7 +111,7 @@ Public Class ProductAbstracts
 	End Function
 	#End Region
 	#Region "Fill"
-	Public Overridable Sub Fill(AbstractId as Long)
+	Public Overridable Overloads Sub Fill(AbstractId as Long)
 		_logger.Debug(BusinessContext, "Executing Fill(ByVal AbstractId As Long)")
 		' Reset clears earlier filter criteria first, so AbstractId is the only condition. Without
 		' it, old criteria would further narrow the fill.
@@ -121,7 +121,7 @@ Public Class ProductAbstracts
 	End Sub
 	#End Region
 	#Region "Add"
-	Public Overridable Function Add(Item As ProductAbstract) As Integer
+	Public Overridable Shadows Function Add(Item As ProductAbstract) As Integer
 		_logger.Debug(BusinessContext, "Execuint Add(ByVal Item As ProductInfo.ProductAbstract)")
 		MyBase.Add(Item)
 		' Returns the index of the last element, which is the new item when the base call appends

@@ -43,9 +43,9 @@ if Name.Length = 0 then name = "ProductCancelFeeScheduleDetails"
 MilerelNamespace = NamespaceEnum.ProductDefinition
 _List = GetType(Global.Milerel.API.Generated.ProductInfo.ProductCancelFeeScheduleDetails)
 ' The interface types above are resolved to the registered API types here.
-_ListType = Global.App.GetAPITypeForInterface(_List)
+_ListType = [Global].App.GetAPITypeForInterface(_List)
 _Item = GetType(Global.Milerel.API.Generated.ProductInfo.ProductCancelFeeScheduleDetail)
-_ItemType = Global.App.GetAPITypeForInterface(_Item)
+_ItemType = [Global].App.GetAPITypeForInterface(_Item)
       _logger.Debug("Exiting InitializeClass()")
 end sub
 
@@ -119,7 +119,7 @@ end sub
   ''' <summary>
   ''' Fills the collection with all objects matching the filter argumnts
   ''' </summary>
-  Public Overridable Sub Fill(OrganizationId As String,OrganizationUnitId As String,ScheduleId As String,MinimumUnitsFromBasisDate As Decimal)
+  Public Overridable Overloads Sub Fill(OrganizationId As String,OrganizationUnitId As String,ScheduleId As String,MinimumUnitsFromBasisDate As Decimal)
       _logger.Debug(Me.BusinessContext,"Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal ScheduleId As String,ByVal MinimumUnitsFromBasisDate As Decimal)")
       ' Reset first so criteria from an earlier Fill or Expand are not combined with these four.
       Filter.Reset
@@ -137,7 +137,7 @@ end sub
   ''' Adds an Item to the collection and returns its ordinal position
   ''' </summary>
   ''' <param name="Item">The ProductCancelFeeScheduleDetail object to add</param>
-  Public Overridable Function Add(Item As ProductCancelFeeScheduleDetail) As Integer
+  Public Overridable Shadows Function Add(Item As ProductCancelFeeScheduleDetail) As Integer
     _logger.Debug(Me.BusinessContext,"Execuint Add(ByVal Item As ProductInfo.ProductCancelFeeScheduleDetail)")
     MyBase.Add(DirectCast(Item,BusinessObject))
     ' The index of the last row, so adding to a collection of 3 rows returns 3.
@@ -420,7 +420,7 @@ objSchema.Add(objScheduleId)
 
   Public Overloads Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
     ' The concrete item type resolved from the interface.
-    Dim type As Type = Global.App.GetAPITypeForInterface(GetType(ProductCancelFeeScheduleDetail))
+    Dim type As Type = [Global].App.GetAPITypeForInterface(GetType(ProductCancelFeeScheduleDetail))
     ' FlattenHierarchy also finds a public static PropertyDescriptors inherited from a base class.
     Dim m As System.Reflection.MethodInfo = type.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy )
     If m Is Nothing Then

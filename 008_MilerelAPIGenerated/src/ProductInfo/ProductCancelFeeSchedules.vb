@@ -120,7 +120,7 @@ Namespace ProductInfo
 		End Sub
 	
 		
-		Public Overridable Overloads Function Add(Item As ProductCancelFeeSchedule) as Integer
+		Public Overridable Shadows Function Add(Item As ProductCancelFeeSchedule) as Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As ProductInfo.ProductCancelFeeSchedule)")
 			MyBase.Add(Item)
 			' The returned index is Count - 1 after the add. For example, adding to a two-item

@@ -109,7 +109,7 @@ Namespace ProductInfo
             Return CType(MyBase.Expand(newFilter,append),ProductCategories)
         End Function
         
-        Public Overridable Shadows Sub Fill( ByVal ProductCategoryId As Long)
+        Public Overridable Overloads Sub Fill( ByVal ProductCategoryId As Long)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal ProductCategoryId As Long)")
             ' Clear any earlier conditions first, so the new ID condition is the only one applied
             ' by the Fill below. For example, ID 42 becomes the filter value "42".
@@ -118,7 +118,7 @@ Namespace ProductInfo
             Me.Fill
         End Sub
         
-        Public Overridable Function Add( ByVal Item As ProductCategory) As Integer
+        Public Overridable Overloads Function Add( ByVal Item As ProductCategory) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As ProductInfo.ProductCategory)")
             MyBase.Add(Item)
             ' The returned index is Count - 1 after the add. For example, a collection that now
@@ -325,7 +325,7 @@ Namespace ProductInfo
         Public Overloads Shared Function PropertyDescriptors() As PropertyDescriptorCollection
             ' Resolves the concrete API type for the item interface, then looks for a public
             ' static PropertyDescriptors method, including inherited ones.
-            Dim _apiType As Type = Global.App.GetAPITypeForInterface(GetType(ProductCategory))
+            Dim _apiType As Type = [Global].App.GetAPITypeForInterface(GetType(ProductCategory))
             Dim getMetadata As System.Reflection.MethodInfo = _apiType.GetMethod("PropertyDescriptors", (System.Reflection.BindingFlags.FlattenHierarchy _
                             Or (System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static)))
             If (getMetadata Is Nothing) Then

@@ -115,7 +115,7 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 
 #End Region
 
-	Public Overridable Shadows Sub Fill(ByVal ProductId As Long, ByVal ComponentProductId As Long) 
+	Public Overridable Overloads Sub Fill(ByVal ProductId As Long, ByVal ComponentProductId As Long) 
 		_logger.Debug(BusinessContext, "Executing Fill(ByVal ProductId As Long,ByVal ComponentProductId As Long)")
 		' The filter is reset first, so criteria from an earlier Fill or Expand cannot narrow this
 		' load. Both key parts are then set, so the load targets the single row with that
@@ -125,7 +125,7 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 		Filter.Add("ComponentProductId", ComponentProductId)
 		Me.Fill()
 	End Sub
-	Public Overridable Function Add(ByVal Item As ProductInfo.ProductComponent) As Integer  
+	Public Overridable Shadows Function Add(ByVal Item As ProductInfo.ProductComponent) As Integer  
 		_logger.Debug(BusinessContext, "Execuint Add(ByVal Item As ProductInfo.ProductComponent)")
 		MyBase.Add(Item)
 		' The returned value is Count - 1 after the add. It equals the new item's index only when

@@ -178,7 +178,7 @@ Namespace ProductInfo
 
 			' Properties are read from the type App returns for ProductCoupon, not from
 			' ProductCoupon itself.
-			Return Global.[App].TypeCache.GetProperties(Global.[App].GetAPITypeForInterface(GetType(ProductCoupon)), attributes).Sort(sortList)
+			Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ProductCoupon)), attributes).Sort(sortList)
 		End Function
 		
 	End Class

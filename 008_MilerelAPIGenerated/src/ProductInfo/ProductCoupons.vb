@@ -78,9 +78,9 @@ Namespace ProductInfo
             _List = GetType(ProductCoupons)
             ' The interface types are mapped to the concrete API types that the application
             ' registers for them.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(ProductCoupon)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -309,7 +309,7 @@ Namespace ProductInfo
                 ' The default is read from the server once, when the schema is built, and the time
                 ' is cut off. Every coupon added through this schema gets that day, even if it is
                 ' created after midnight.
-                .DefaultValue = Global.App.ServerDateTime.Date
+                .DefaultValue = [Global].App.ServerDateTime.Date
             End With
             newSchema.Add(dateProp)
 
@@ -512,7 +512,7 @@ Namespace ProductInfo
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
             ' Descriptors come from the concrete type registered for ProductCoupon, not from the
             ' interface.
-            Dim pi As Type = Global.App.GetAPITypeForInterface(GetType(ProductCoupon))
+            Dim pi As Type = [Global].App.GetAPITypeForInterface(GetType(ProductCoupon))
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
             ' of that type be found. Looking up by name alone throws AmbiguousMatchException if
             ' the method is overloaded.

@@ -148,7 +148,7 @@ Public Class ProductDirectories
 	''' </summary>
 	''' <param name="Item">ProductDirectory to be added to the collection</param>
 	''' <returns>Integer index of new item in the collection</returns>
-        Public Overridable Function Add(Item As ProductDirectory) As Integer
+        Public Overridable Shadows Function Add(Item As ProductDirectory) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As ProductInfo.ProductDirectory)")
             MyBase.Add(CType(Item, BusinessObject))
             ' The index is taken as the last position. With three items after the add, this

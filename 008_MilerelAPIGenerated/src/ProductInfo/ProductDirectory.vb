@@ -176,7 +176,7 @@ Namespace ProductInfo
 
 			' Properties are read from the type App returns for ProductDirectory, not from this
 			' class itself.
-			Return Global.[App].TypeCache.GetProperties(Global.[App].GetAPITypeForInterface(GetType(ProductDirectory)), attributes).Sort(sortList)
+			Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ProductDirectory)), attributes).Sort(sortList)
 		End Function
 		
 	End Class

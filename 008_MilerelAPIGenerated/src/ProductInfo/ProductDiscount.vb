@@ -513,7 +513,7 @@ Namespace ProductInfo
 
 			' Descriptors are read from the type App returns for ProductDiscount, not from
 			' ProductDiscount itself.
-			Return Global.[App].TypeCache.GetProperties(Global.[App].GetAPITypeForInterface(GetType(ProductDiscount)), attributes).Sort(sortList)
+			Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ProductDiscount)), attributes).Sort(sortList)
 		End Function
 		
 	End Class

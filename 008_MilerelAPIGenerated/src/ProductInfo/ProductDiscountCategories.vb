@@ -44,10 +44,10 @@ Public Class ProductDiscountCategories
         MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ProductInfo
 
         _List = GetType(ProductDiscountCategories)
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
 
         _Item = GetType(ProductDiscountCategory)
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
         _logger.Debug("Exiting InitializeClass()")
     End Sub
@@ -363,7 +363,7 @@ Public Class ProductDiscountCategories
     ''' the same way as _ItemType in InitializeClass.
     ''' </summary>
     Public Shared Function PropertyDescriptors() As ComponentModel.PropertyDescriptorCollection
-        Dim objectType As Type = Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.ProductInfo.ProductDiscountCategory))
+        Dim objectType As Type = [Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.ProductInfo.ProductDiscountCategory))
         ' FlattenHierarchy also finds a public Shared PropertyDescriptors declared on a base class
         ' of the resolved type.
         Dim method = objectType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)

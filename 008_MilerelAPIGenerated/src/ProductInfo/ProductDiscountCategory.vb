@@ -164,7 +164,7 @@ Namespace ProductInfo
 
 			' Descriptors come from the type App returns for this class, not from
 			' ProductDiscountCategory directly.
-			Return Global.[App].TypeCache.GetProperties(Global.[App].GetAPITypeForInterface(GetType(ProductDiscountCategory)), attributes).Sort(sortList)
+			Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ProductDiscountCategory)), attributes).Sort(sortList)
 		End Function
 		
 	End Class

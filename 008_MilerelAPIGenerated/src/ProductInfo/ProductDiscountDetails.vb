@@ -140,7 +140,7 @@ Namespace ProductInfo
         End Sub
 
 
-        Public Overridable Overloads Function Add(ByVal Item As ProductDiscountDetail) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As ProductDiscountDetail) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As ProductInfo.ProductDiscountDetail)")
             MyBase.Add(Item)
             ' This is Count - 1 after the add: with 3 rows before, it returns 3. That is the new

@@ -64,9 +64,9 @@ Namespace ProductInfo
             ' The interface types go into _List and _Item. The types resolved through
             ' App.GetAPITypeForInterface go into _ListType and _ItemType, the same lookup
             ' PropertyDescriptors uses for ProductDiscount.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(ProductDiscount)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -164,7 +164,7 @@ Namespace ProductInfo
         ''' collection of any data that it may be currently holding and refills it from
         ''' the database.
         ''' </summary>
-        Public Overridable Sub Fill(ByVal ProductDiscountId As String, ByVal OrganizationId As String, ByVal OrganizationUnitId As String)
+        Public Overridable Overloads Sub Fill(ByVal ProductDiscountId As String, ByVal OrganizationId As String, ByVal OrganizationUnitId As String)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal ProductDiscountId As String,ByVal OrganizationId As String,ByVal OrganizationUnitId As String)")
             ' Reset clears any earlier criteria, so only the three values added below select the
             ' rows.
@@ -186,7 +186,7 @@ Namespace ProductInfo
         ''' </summary>
         ''' <param name="Item">The ProductDiscount to add</param>
         ''' <returns>Ordinal position in the collection where the new ProductDiscount was appended.</returns>
-        Public Overridable Function Add(ByVal Item As ProductDiscount) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As ProductDiscount) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As ProductInfo.ProductDiscount)")
             ' This adds through the underlying List(Of BusinessObject) Add, not through the
             ' collection's own Add() overloads, so the item is appended exactly as given. The cast
@@ -1062,7 +1062,7 @@ Namespace ProductInfo
         Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
             ' This resolves the concrete type registered for the ProductDiscount interface, so the
             ' descriptors come from that type rather than from the interface.
-            Dim type As Type = Global.App.GetAPITypeForInterface(GetType(ProductDiscount))
+            Dim type As Type = [Global].App.GetAPITypeForInterface(GetType(ProductDiscount))
             ' With FlattenHierarchy combined with Static and Public, a public shared
             ' PropertyDescriptors declared on a base class is also found. GetMethod throws
             ' AmbiguousMatchException if more than one such method matches.

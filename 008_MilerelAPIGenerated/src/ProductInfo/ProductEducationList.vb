@@ -9,7 +9,6 @@ Imports Milerel.API.Core
 Imports Milerel.API.Generated.GlobalDataCacheInfo
 Imports Milerel.Logging
 Imports Milerel.Common.Core
-Imports Milerel.Contract
 Imports TIMSS.Enumerations
 Imports TIMSS.Shared
 

@@ -1,7 +1,7 @@
 Imports Milerel.API.Core
 Imports System.Linq
 Imports Milerel.Logging
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 Namespace ProductInfo
 
@@ -70,9 +70,9 @@ Public Class ProductFiles
         _List = GetType(ProductFiles)
         ' _List and _Item hold the declared types. The matching *Type fields hold whatever type
         ' App.GetAPITypeForInterface resolves for them at run time.
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(ProductFile)
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -137,7 +137,7 @@ Public Class ProductFiles
     '************************************************************************
     ' Fill Functions
     '************************************************************************
-    Public Overridable Sub Fill(ProductId As Long, FileTypeCode As String, FileSpec As String)
+    Public Overridable Overloads Sub Fill(ProductId As Long, FileTypeCode As String, FileSpec As String)
         _logger.Debug(BusinessContext, "Executing Fill(ByVal ProductId As Long,ByVal FileTypeCode As String,ByVal FileSpec As String)")
 
         ' Reset comes before the Adds so these three conditions do not join a filter left over
@@ -154,7 +154,7 @@ Public Class ProductFiles
     '************************************************************************
     ' Add Functions
     '************************************************************************
-    Public Overridable Overloads Function Add(ByVal Item As ProductFile) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As ProductFile) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As ProductInfo.ProductFile)")
         MyBase.Add(CType(Item, BusinessObject))
         ' The returned index is the last position, e.g. adding to a collection of 3 returns 3.
@@ -487,7 +487,7 @@ Public Class ProductFiles
 
     Public Overloads Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
         ' Descriptors describe the resolved item type, which may differ from ProductFile itself.
-        Dim type As Type = Global.App.GetAPITypeForInterface(GetType(ProductFile))
+        Dim type As Type = [Global].App.GetAPITypeForInterface(GetType(ProductFile))
         ' FlattenHierarchy with Static lets a public static PropertyDescriptors inherited from a
         ' base class be found too.
         Dim method As System.Reflection.MethodInfo = type.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)

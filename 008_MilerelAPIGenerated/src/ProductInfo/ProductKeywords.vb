@@ -125,7 +125,7 @@ Namespace ProductInfo
             Fill()
         End Sub
 
-        Public Overridable Function Add(ByVal Item As ProductInfo.ProductKeyword) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As ProductInfo.ProductKeyword) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As ProductInfo.ProductKeyword)")
             MyBase.Add(Item)
             ' The value is Count - 1 read after the add. For example, a collection with 3 items

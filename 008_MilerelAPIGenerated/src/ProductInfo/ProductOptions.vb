@@ -151,7 +151,7 @@ Namespace ProductInfo
 #End Region
 
 #Region "Fill"
-        Public Overridable Sub Fill(ByVal ProductOptionId As Decimal)
+        Public Overridable Overloads Sub Fill(ByVal ProductOptionId As Decimal)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal ProductOptionId As Decimal)")
             ' The filter is reset before the id condition is added, so no earlier filter
             ' conditions narrow this fill.
@@ -165,7 +165,7 @@ Namespace ProductInfo
 #End Region
 
 #Region "Add"
-        Public Overridable Function Add(ByVal Item As ProductOption) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As ProductOption) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As ProductInfo.ProductOption)")
             MyBase.Add(Item)
             ' The returned index is Count - 1, which is the new item's position only if the base

@@ -128,7 +128,7 @@ Namespace ProductInfo
         ''' <summary>
         ''' Fills the collection.
         ''' </summary>
-        Public Overridable Sub Fill(ByVal ProductId As Long, ByVal DueDate As Date)
+        Public Overridable Overloads Sub Fill(ByVal ProductId As Long, ByVal DueDate As Date)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal ProductId As Long,ByVal DueDate As Date)")
             ' Reset clears any earlier criteria first. Without it, filters from a previous Fill
             ' would combine with these two and narrow the result.
@@ -147,7 +147,7 @@ Namespace ProductInfo
         ''' </summary>
         ''' <param name="Item">The new item.</param>
         ''' <returns>Index of the newly added item.</returns>
-        Public Overridable Function Add(ByVal Item As ProductInfo.ProductPaymentSchedule) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As ProductInfo.ProductPaymentSchedule) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As ProductInfo.ProductPaymentSchedule)")
             ' The returned index assumes the base Add appends at the end. Count is read after the
             ' add, so one item already present gives 2 - 1 = 1.

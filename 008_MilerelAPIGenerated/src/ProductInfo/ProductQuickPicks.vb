@@ -37,9 +37,9 @@ Namespace ProductInfo
             _List = GetType(ProductQuickPicks)
             ' The interface type in _List is mapped to the API type used at run time. _ListType
             ' and _ItemType hold those mapped types.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(ProductQuickPick)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
     
@@ -116,7 +116,7 @@ Namespace ProductInfo
         ''' <summary>
         ''' Overridable, so a derived list can change how items are added.
         ''' </summary>
-        Public Overridable Function Add(ByVal Item As ProductQuickPick) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As ProductQuickPick) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As ProductInfo.ProductQuickPick)")
             MyBase.Add(CType(Item, BusinessObject)) 
             ' The returned index is the position of the last element after the add. For example,
@@ -376,7 +376,7 @@ Namespace ProductInfo
 
             objPropCode = New CodePropertyInfo()
             With objPropCode
-                .LookupType = TYPE_CONFIG
+                .LookupType = LookupConfigType.TYPE_CONFIG
                 .LookupName = "SecUserLookup"
                 .Name = "UserId"
                 .ColumnName = "USER_ID"
@@ -407,7 +407,7 @@ Namespace ProductInfo
         ''' Provides access to the PropertyDescriptors
         ''' </summary>
         Public Shared Shadows Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-            Dim itemType As Type = Global.App.GetAPITypeForInterface(GetType(ProductQuickPick))
+            Dim itemType As Type = [Global].App.GetAPITypeForInterface(GetType(ProductQuickPick))
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
             ' of the item type be found as well.
             Dim mi As Reflection.MethodInfo = itemType.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)

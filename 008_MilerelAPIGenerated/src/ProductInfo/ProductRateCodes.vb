@@ -46,11 +46,11 @@ Namespace ProductInfo
 			If Me.Name.Length = 0 Then Me.Name = "ProductRateCodes"
 			MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ProductInfo
 			_List = GetType(ProductRateCodes)
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(ProductRateCode)
 			' _Item and _ItemType tie this collection to ProductRateCode. Find and FindAll cast
 			' every element to that type.
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
 		End Sub
 
@@ -106,7 +106,7 @@ Namespace ProductInfo
 			Return MyBase.Expand(newFilter, append)
 		End Function
 		
-		Public Overridable Sub Fill(ByVal ProductId As Long ,ByVal RateStructure As String ,ByVal RateCode As String )
+		Public Overridable Overloads Sub Fill(ByVal ProductId As Long ,ByVal RateStructure As String ,ByVal RateCode As String )
 			_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal ProductId As Long,ByVal RateStructure As String,ByVal RateCode As String)")
 			' Reset drops any conditions left from an earlier fill or search. Without it, the
 			' three key conditions would be combined with old ones and could return the wrong rows
@@ -120,7 +120,7 @@ Namespace ProductInfo
 			Me.Fill()
 		End Sub
 	
-		Public Overridable Function Add(ByVal Item As ProductInfo.ProductRateCode) As Integer
+		Public Overridable Shadows Function Add(ByVal Item As ProductInfo.ProductRateCode) As Integer
 			_logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As ProductInfo.ProductRateCode)")
 			MyBase.Add(Item)
 			' The returned index is Count - 1 after the add; for example, 3 when the list held 3
@@ -1440,7 +1440,7 @@ Namespace ProductInfo
 		Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
 			' Descriptors are taken from the type the application maps to ProductRateCode, not
 			' from ProductRateCode itself.
-			Dim appType As Type = Global.App.GetAPITypeForInterface(GetType(ProductRateCode))
+			Dim appType As Type = [Global].App.GetAPITypeForInterface(GetType(ProductRateCode))
 			' Looks for a public static PropertyDescriptors on the concrete API type, including
 			' one inherited from a base class. If more than one overload matches, GetMethod throws
 			' AmbiguousMatchException.

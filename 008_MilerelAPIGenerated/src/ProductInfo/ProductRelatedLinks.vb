@@ -42,10 +42,10 @@ Namespace ProductInfo
       ' InitializeSchema falls back to _List.FullName for the schema name, so _List must be set
       ' here.
       _List = GetType(ProductRelatedLinks)
-      _ListType = Global.App.GetAPITypeForInterface(_List)
+      _ListType = [Global].App.GetAPITypeForInterface(_List)
 
       _Item = GetType(ProductRelatedLink)
-      _ItemType = Global.App.GetAPITypeForInterface(_Item)
+      _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
     End Sub
     #End Region
@@ -447,7 +447,7 @@ Namespace ProductInfo
     End Sub
 
     Public Shared Function PropertyDescriptors() As ComponentModel.PropertyDescriptorCollection
-      Dim publicItemType = Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.ProductInfo.ProductRelatedLink))
+      Dim publicItemType = [Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.ProductInfo.ProductRelatedLink))
       ' FlattenHierarchy lets an inherited public static PropertyDescriptors method be found.
       ' GetMethod throws AmbiguousMatchException if more than one public static overload has that
       ' name.

@@ -6,7 +6,6 @@
 #End Region
 
 Option Explicit On
-Option Strict On
 
 Imports System
 Imports System.Collections.Generic

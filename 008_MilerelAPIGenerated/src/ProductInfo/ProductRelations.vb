@@ -49,9 +49,9 @@ Public Class ProductRelations
         Me._List = GetType(ProductRelations)
         ' The concrete list and item types are resolved from their interfaces through App, so they
         ' may differ from the declared types.
-        Me._ListType = Global.App.GetAPITypeForInterface(Me._List)
+        Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
         Me._Item = GetType(ProductRelation)
-        Me._ItemType = Global.App.GetAPITypeForInterface(Me._Item)
+        Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -344,7 +344,7 @@ Public Class ProductRelations
             ' This default is read once, when the schema is built, so it holds the server date of
             ' that moment with the time cut to midnight, not the date on which each item is
             ' created.
-            .DefaultValue = Global.App.ServerDateTime.Date
+            .DefaultValue = [Global].App.ServerDateTime.Date
         End With			
         newSchema.Add(StartDate_On_Property)
 
@@ -400,7 +400,7 @@ Public Class ProductRelations
     ''' TypeDescriptor.
     ''' </summary>
     Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-        Dim fItemType As Type = Global.App.GetAPITypeForInterface(GetType(ProductRelation))
+        Dim fItemType As Type = [Global].App.GetAPITypeForInterface(GetType(ProductRelation))
         Dim propInfo As MethodInfo = fItemType.GetMethod("PropertyDescriptors", (BindingFlags.FlattenHierarchy Or (BindingFlags.Static Or BindingFlags.Public)))
         If propInfo Is Nothing Then
             Return TypeDescriptor.GetProperties(fItemType)

@@ -50,9 +50,9 @@ Namespace ProductInfo
 			_List = GetType(ProductRevenueDistributionMasters)
 			' The concrete list and item types are resolved from the interface types through
 			' Global.App, not taken directly from these GetType calls.
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(ProductRevenueDistributionMaster)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
 
@@ -201,7 +201,7 @@ Namespace ProductInfo
 				.AccessModifier = AccessModifiers.WriteOnce
 				' The default is only the date part of the server time, read once when the schema
 				' is built. For example, a server time of 14:35 gives midnight of that same day.
-				.DefaultValue = GlobaL.App.ServerDateTime.Date
+				.DefaultValue = [Global].App.ServerDateTime.Date
 
 			End With
 			oSchema.Add(p2)
@@ -403,7 +403,7 @@ Namespace ProductInfo
 			'consuming developer. This default implementation is only sufficient for interfaces that
 			'don't actually get instantiated (like IAddress).
 
-			Dim thisType As System.Type = Global.App.GetAPITypeForInterface(GetType ( ProductRevenueDistributionMaster)) 
+			Dim thisType As System.Type = [Global].App.GetAPITypeForInterface(GetType ( ProductRevenueDistributionMaster)) 
 
 			' FlattenHierarchy lets the lookup also find a public static PropertyDescriptors
 			' declared on a base class of the concrete item type.

@@ -115,7 +115,7 @@ Namespace ProductInfo
         ''' <summary>
         ''' Loads the single rating whose key equals the given id.
         ''' </summary>
-        Public Overridable Sub Fill(ByVal ProductStarRatingId As Long)
+        Public Overridable Overloads Sub Fill(ByVal ProductStarRatingId As Long)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal ProductStarRatingId As Long)")
             ' The reset drops any earlier criteria, so the fill matches only this id. The order
             ' matters: adding the id before the reset would discard it.
@@ -129,7 +129,7 @@ Namespace ProductInfo
         ''' <summary>
         ''' Returns Count - 1 read after the add. For a collection that held 3 items, that is 3.
         ''' </summary>
-        Public Overridable Function Add(ByVal Item As ProductStarRating) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As ProductStarRating) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As ProductInfo.ProductStarRating)")
             MyBase.Add(Item)
             Return Count - 1

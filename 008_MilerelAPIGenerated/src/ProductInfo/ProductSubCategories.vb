@@ -95,7 +95,7 @@ Namespace ProductInfo
 			Return DirectCast(MyBase.Expand(newFilter, append), ProductSubCategories)
 		End Function
 
-		Public Overridable Sub Fill(ByVal ProductCategoryId As Long, ByVal ProductSubCategory As String)
+		Public Overridable Overloads Sub Fill(ByVal ProductCategoryId As Long, ByVal ProductSubCategory As String)
 			_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal ProductCategoryId As Long,ByVal ProductSubCategory As String)")
 
 			' Reset first so that conditions from an earlier Fill are not combined with these two.

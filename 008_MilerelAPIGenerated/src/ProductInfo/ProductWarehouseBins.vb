@@ -110,9 +110,9 @@ Public Class ProductWarehouseBins
         _List = GetType(ProductWarehouseBins)
         ' _List must be set here before InitializeSchema runs, because the schema name falls back
         ' to _List.FullName.
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(ProductWarehouseBin)
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
         _logger.Debug("Exiting InitializeClass()")
     End Sub
@@ -281,7 +281,7 @@ Public Class ProductWarehouseBins
 	' Remarks:  
 	'
 	'**************************************************************************
-    Public Overridable Function Add(ByVal Item As ProductWarehouseBin) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As ProductWarehouseBin) As Integer
         _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As ProductInfo.ProductWarehouseBin)")
         MyBase.Add(Item)
         ' Assumes the base appends at the end. Adding to a collection of 3 items places the new
@@ -621,7 +621,7 @@ Public Class ProductWarehouseBins
     '**************************************************************************
     Public Overloads Shared Function PropertyDescriptors() As PropertyDescriptorCollection
         Dim typ As Type
-        typ = Global.App.GetAPITypeForInterface(GetType(ProductWarehouseBin))
+        typ = [Global].App.GetAPITypeForInterface(GetType(ProductWarehouseBin))
         ' FlattenHierarchy also finds a public static PropertyDescriptors declared on a base class
         ' of the concrete item type.
         Dim method As System.Reflection.MethodInfo = typ.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)

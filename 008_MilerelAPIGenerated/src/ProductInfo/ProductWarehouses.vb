@@ -64,9 +64,9 @@ Namespace ProductInfo
 			_List = GetType(Global.Milerel.API.Generated.ProductInfo.ProductWarehouses)
 			' The list and item types are mapped to their API implementation types, and the
 			' interface types are kept alongside them.
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(Global.Milerel.API.Generated.ProductInfo.ProductWarehouse)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
 
@@ -139,7 +139,7 @@ Namespace ProductInfo
 		''' <summary>
 		''' ProductWarehouses doesn't have any properties that are available for reverse filtering. Therefore this fill method is available.
 		''' </summary>
-		Public Overridable Sub Fill(OrganizationId As String, OrganizationUnitId As String, WarehouseId As String)
+		Public Overridable Overloads Sub Fill(OrganizationId As String, OrganizationUnitId As String, WarehouseId As String)
 			_logger.Debug(BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal WarehouseId As String)")
 			' The filter is reset first so criteria from an earlier fill do not combine with these
 			' three.

@@ -79,9 +79,9 @@ Namespace ProductInfo
             ' _List and _Item hold the interface types. The matching API types are resolved
             ' through Global.App and kept in _ListType and _ItemType.
             _List = GetType(ProductWebControls)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(ProductWebControl)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 
@@ -175,7 +175,7 @@ Namespace ProductInfo
         End Function
 
 
-        Public Overridable Sub Fill(ByVal ProductId As Long)
+        Public Overridable Overloads Sub Fill(ByVal ProductId As Long)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal ProductId As Long)")
             ' The filter is reset first so that criteria from earlier calls do not carry into this
             ' load and narrow it beyond the product.
@@ -187,7 +187,7 @@ Namespace ProductInfo
             Fill()
         End Sub
 
-        Public Overridable Function Add(ByVal Item As ProductWebControl) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As ProductWebControl) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As ProductInfo.ProductWebControl)")
             MyBase.Add(Item)
             ' The returned index is Count - 1 after the add, which is the item's position only if
@@ -1124,7 +1124,7 @@ Namespace ProductInfo
             ' The descriptors come from the API type resolved for the ProductWebControl interface,
             ' not from the interface itself, so data binding sees the members of that resolved
             ' type.
-            t = Global.App.GetAPITypeForInterface(GetType(ProductWebControl))
+            t = [Global].App.GetAPITypeForInterface(GetType(ProductWebControl))
             ' GetMethod looks up by name only, so it throws AmbiguousMatchException if the
             ' resolved type has more than one public static PropertyDescriptors overload.
             ' FlattenHierarchy lets it find a static method declared on a base class of that type.

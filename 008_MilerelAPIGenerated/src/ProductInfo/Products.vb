@@ -152,7 +152,7 @@ Public Class Products
 #End Region
 
 #Region "Add"
-    Public Overridable Overloads Function Add(ByVal Item As ProductInfo.Product) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As ProductInfo.Product) As Integer
         _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As ProductInfo.Product)")
 
         Call MyBase.Add(Item)

@@ -639,7 +639,7 @@ Public Class RateStructureDefault
         attributes(0) = new System.ComponentModel.BindableAttribute(True)
         ' Descriptors are read from the type that App maps for RateStructureDefault, which need
         ' not be this class itself.
-        properties = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(getType(RateStructureDefault)), attributes)
+        properties = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(getType(RateStructureDefault)), attributes)
         ' PropertyDescriptorCollection.Sort with a name array puts the listed names first, in
         ' array order, and then the remaining properties in the default order.
         Return properties.Sort(saProperties)

@@ -178,7 +178,7 @@ Public Class RateStructureDefaultRate
         saProperties(10) = "Subsystem"
         attributes(0) = new System.ComponentModel.BindableAttribute(True)
         ' Descriptors come from the type that App maps for RateStructureDefaultRate.
-        properties = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(getType(RateStructureDefaultRate)), attributes)
+        properties = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(getType(RateStructureDefaultRate)), attributes)
         Return properties.Sort(saProperties)
     End Function
 End Class

@@ -58,9 +58,9 @@ Namespace ProductInfo
             _List = GetType(RateStructureDefaultRates)
             ' Maps each interface type to the concrete API type resolved for it, for both the list
             ' and the item.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(RateStructureDefaultRate)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
             ' End of Initialize Class Code
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -407,7 +407,7 @@ Namespace ProductInfo
 
 #Region "Property Descriptors"
         public Shared Function PropertyDescriptors As PropertyDescriptorCollection
-            Dim t as Type = Global.App.GetAPITypeForInterface(GetType(RateStructureDefaultRate))
+            Dim t as Type = [Global].App.GetAPITypeForInterface(GetType(RateStructureDefaultRate))
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
             ' of the concrete type be found as well.
             Dim m as MethodInfo = t.GetMethod("PropertyDescriptors",BindingFlags.Public Or BindingFlags.FlattenHierarchy Or BindingFlags.Static )

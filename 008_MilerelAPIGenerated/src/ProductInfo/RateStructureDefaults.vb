@@ -179,7 +179,7 @@ Namespace ProductInfo
 		''' Fill By RateStructureDefaultId
 		''' </summary>
 		''' <param name="RateStructureDefaultId">Rate Structure Default ID</param>
-		Public Overridable Sub Fill(ByVal RateStructureDefaultId As Long)
+		Public Overridable Overloads Sub Fill(ByVal RateStructureDefaultId As Long)
 			_logger.Debug(Me.BusinessContext, "Executing Fill(ByVal RateStructureDefaultId As Long)")
 
  			' Reset clears earlier criteria first, so the ID is not combined with a filter left
@@ -197,7 +197,7 @@ Namespace ProductInfo
 		''' Add
 		''' </summary>
 		''' <param name="Item">Instance of RateStructureDefault</param>
-		Public Overridable Function Add(ByVal Item As RateStructureDefault) As Integer
+		Public Overridable Shadows Function Add(ByVal Item As RateStructureDefault) As Integer
             _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As ProductInfo.RateStructureDefault)")
 
             MyBase.Add(Item)
@@ -1179,7 +1179,7 @@ Namespace ProductInfo
         Public Shared Shadows Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
             ' Descriptors describe the type App.GetAPITypeForInterface returns for
             ' RateStructureDefault, not RateStructureDefault itself.
-            Dim T As System.Type = Global.App.GetAPITypeForInterface(GetType(RateStructureDefault))
+            Dim T As System.Type = [Global].App.GetAPITypeForInterface(GetType(RateStructureDefault))
             ' FlattenHierarchy lets this find a public static PropertyDescriptors declared on a
             ' base of the concrete type too. GetMethod throws AmbiguousMatchException if more than
             ' one public static overload of that name is visible. Invoke(Nothing, Nothing) passes

@@ -325,7 +325,7 @@ Namespace ReportingInfo
             ' stays out even if it is named in the array.
             attrs(0) = New BindableAttribute(True)
 
-            props = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ReportingApplication)), attrs)
+            props = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ReportingApplication)), attrs)
             Return props.Sort(propsNames)
         End Function
 

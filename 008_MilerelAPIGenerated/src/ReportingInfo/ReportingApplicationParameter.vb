@@ -359,7 +359,7 @@ Namespace ReportingInfo
             ' so all of them are named above and no unlisted ones get appended.
             attrs(0) = New BindableAttribute(True)
 
-            props = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ReportingApplicationParameter)), attrs)
+            props = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ReportingApplicationParameter)), attrs)
             Return props.Sort(propsNames)
         End Function
 

@@ -9,7 +9,7 @@ Imports System.Reflection
 Imports Milerel.API.Core
 Imports Milerel.API.Generated.PersonaSecurityInfo
 Imports Milerel.Logging
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 Namespace ReportingInfo
 	''' <summary>
@@ -60,9 +60,9 @@ Namespace ReportingInfo
 			If Me.Name.Length = 0 Then Me.Name = "ReportingApplications"
 			MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.ReportingInfo
 			_List = GetType(ReportingApplications)
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(ReportingApplication)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
 		
@@ -156,7 +156,7 @@ Namespace ReportingInfo
 			Fill()
 		End Sub
 
-		Public Overridable Function Add ( ByVal Item As ReportingInfo.ReportingApplication ) As Integer
+		Public Overridable Shadows Function Add ( ByVal Item As ReportingInfo.ReportingApplication ) As Integer
 			_logger.Debug(BusinessContext, "Execuint Add(ByVal Item As ReportingInfo.ReportingApplication)")
 
 			MyBase.Add(Item)
@@ -377,7 +377,7 @@ Namespace ReportingInfo
 		        ' This default is read once, when the schema is built. It holds only the server's
 		        ' date part, so it falls at midnight, e.g. a server time of 14:37 on a given day
 		        ' gives 00:00 of that day.
-		        .DefaultValue = Global.App.ServerDateTime.Date
+		        .DefaultValue = [Global].App.ServerDateTime.Date
 		    End With
 		    schema.Add(dp1)
 		    
@@ -732,7 +732,7 @@ Namespace ReportingInfo
 	''' Reflection throws AmbiguousMatchException if more than one method of that name matches.
 	''' </summary>
 	public shared function PropertyDescriptors() as PropertyDescriptorCollection
-		dim objectType as type = Global.App.GetAPITypeForInterface(GetType(ReportingApplication))
+		dim objectType as type = [Global].App.GetAPITypeForInterface(GetType(ReportingApplication))
 		dim method as MethodInfo = objectType.GetMethod("PropertyDescriptors", BindingFlags.Public Or BindingFlags.FlattenHierarchy Or BindingFlags.Static)
 		if method is nothing Then
 			return TypeDescriptor.GetProperties(objectType)

@@ -177,7 +177,7 @@ Namespace ReportingInfo
             ' Filters to Bindable(True) properties only.
             attrs(0) = New BindableAttribute(True)
 
-            props = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(ReportingRunDate)), attrs)
+            props = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(ReportingRunDate)), attrs)
             Return props.Sort(propsNames)
         End Function
 

@@ -265,7 +265,7 @@ Namespace ReportingInfo
 			   .AccessModifier = 1
                ' The default is read once, when the schema is built, so every new item gets that
                ' day's server date with the time dropped, not the date the item itself is created.
-               .DefaultValue=Global.App.ServerDateTime.Date
+               .DefaultValue=[Global].App.ServerDateTime.Date
             End With
             objSchema.PropertyInfoList.Add(pi_AddedOn)
 

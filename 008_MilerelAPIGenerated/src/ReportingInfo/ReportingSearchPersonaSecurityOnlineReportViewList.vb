@@ -165,7 +165,7 @@ Namespace ReportingInfo
 
         '#Region "Add"
 
-        Public Overridable Function Add(ByVal Item As ReportingSearchPersonaSecurityOnlineReportView) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As ReportingSearchPersonaSecurityOnlineReportView) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As ReportingInfo.ReportingSearchPersonaSecurityOnlineReportView)")
 
             DirectCast(Me, List(Of BusinessObject)).Add(DirectCast(Item, BusinessObject))

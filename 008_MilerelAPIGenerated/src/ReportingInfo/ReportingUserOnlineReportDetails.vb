@@ -76,7 +76,7 @@ Namespace ReportingInfo
             ' pins the call to this class's Expand.
             Dim objExpanded As ReportingUserOnlineReportDetails = MyClass.Expand()
             ' Returns Nothing when no item matches.
-            Return objExpanded.Select(Of ReportingUserOnlineReportDetail)(Function(obj) CType(obj, ReportingUserOnlineReportDetail)).Where(Match).FirstOrDefault
+            Return objExpanded.Select(Of ReportingUserOnlineReportDetail)(Function(obj) CType(obj, ReportingUserOnlineReportDetail)).Where(Function(o) Match(o)).FirstOrDefault
         End Function
 
         Public Function FindAll(ByVal Match As Predicate(Of ReportingUserOnlineReportDetail)) As List(Of ReportingUserOnlineReportDetail)
@@ -84,7 +84,7 @@ Namespace ReportingInfo
             If Match Is Nothing Then Throw New ArgumentNullException("Match")
             Dim objExpanded As ReportingUserOnlineReportDetails = MyClass.Expand()
             ' Returns an empty list, never Nothing, when no item matches.
-            Return objExpanded.Select(Of ReportingUserOnlineReportDetail)(Function(obj) CType(obj, ReportingUserOnlineReportDetail)).Where(Match).ToList
+            Return objExpanded.Select(Of ReportingUserOnlineReportDetail)(Function(obj) CType(obj, ReportingUserOnlineReportDetail)).Where(Function(o) Match(o)).ToList
         End Function
 
 #End Region
@@ -114,7 +114,7 @@ Namespace ReportingInfo
         ''' <summary>
         ''' Loads only the detail rows of one favourite report.
         ''' </summary>
-        Public Overridable Sub Fill(FavoritesReportId As Integer)
+        Public Overridable Overloads Sub Fill(FavoritesReportId As Integer)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal FavoritesReportId As Integer)")
             ' Clears earlier conditions first so that only the report id narrows the load. For
             ' example, 42 becomes the filter value "42".
@@ -127,7 +127,7 @@ Namespace ReportingInfo
 #Region "Add / Removal"
 
 
-        Public Overridable Function Add(ByVal Item As ReportingUserOnlineReportDetail) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As ReportingUserOnlineReportDetail) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As ReportingInfo.ReportingUserOnlineReportDetail)")
             MyBase.Add(Item)
             ' Returns Count - 1 after the base Add. For example, adding to a collection of three

@@ -5,7 +5,7 @@ Imports System.Collections.Generic
 Imports System.ComponentModel
 Imports Milerel.API.Core
 Imports Milerel.Logging
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 Namespace ReportingInfo
     ''' <summary>

@@ -47,10 +47,10 @@ Public Class ReportingUserOrganizationalOnlineReportViewList
         _List = GetType(ReportingUserOrganizationalOnlineReportViewList)
         ' The list and item types are resolved through App.GetAPITypeForInterface and stored
         ' separately from the declared types in _List and _Item.
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
 
         _Item = GetType(ReportingUserOrganizationalOnlineReportView)
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -292,7 +292,7 @@ Public Class ReportingUserOrganizationalOnlineReportViewList
     End Sub
 
     Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
-        Dim elementType As Type = Global.App.GetAPITypeForInterface(GetType(ReportingUserOrganizationalOnlineReportView))
+        Dim elementType As Type = [Global].App.GetAPITypeForInterface(GetType(ReportingUserOrganizationalOnlineReportView))
         ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class of
         ' the element type be found as well.
         Dim oMethod As MethodInfo = elementType.GetMethod("PropertyDescriptors", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.FlattenHierarchy)

@@ -1,4 +1,3 @@
-Option Strict On
 Option Explicit On
 Option Infer Off
 Imports System.ComponentModel
@@ -140,7 +139,7 @@ Public Class ReportingUserSetupList
     '''   is currently expanded and checked out for edit, the values in the collection will be upated
     '''   with values in the database.
     ''' </summary>
-    Public Overridable Sub Fill(ByVal Application As String,
+    Public Overridable Overloads Sub Fill(ByVal Application As String,
                                 ByVal OrganizationId As String,
                                 ByVal OrganizationUnitId As String,
                                 ByVal SetupCode As String)
@@ -162,7 +161,7 @@ Public Class ReportingUserSetupList
     ''' <summary>
     ''' This method adds a new supplied item to the list, returns the index of the new item.
     ''' </summary>
-    Public Overridable Function Add(ByVal Item As ReportingUserSetup) As Integer
+    Public Overridable Shadows Function Add(ByVal Item As ReportingUserSetup) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As ReportingInfo.ReportingUserSetup)") 
 
         ' The cast reaches List(Of BusinessObject).Add directly instead of the shadowed Add()
@@ -474,7 +473,7 @@ Public Class ReportingUserSetupList
             ' The default is taken once, when InitializeSchema runs, not when each record is
             ' added. The .Date call drops the time, so a schema built at 23:50 gives that day's
             ' date even to records added after midnight.
-            .DefaultValue = Global.App.ServerDateTime.Date
+            .DefaultValue = [Global].App.ServerDateTime.Date
         End With
         Call objSchema.Add(piAddedOn)
 
@@ -659,7 +658,7 @@ Public Class ReportingUserSetupList
     Public Shared Shadows Function PropertyDescriptors() As PropertyDescriptorCollection
         ' The item interface is mapped to its concrete API type first, so the descriptors describe
         ' the runtime class and not the interface.
-        Dim t As Type = Global.App.GetAPITypeForInterface(GetType(ReportingUserSetup))
+        Dim t As Type = [Global].App.GetAPITypeForInterface(GetType(ReportingUserSetup))
         ' FlattenHierarchy lets an inherited public static PropertyDescriptors on the concrete
         ' item type be found. If none exists, the descriptors come from TypeDescriptor over that
         ' type.

@@ -8,7 +8,6 @@ Imports System.Reflection
 Imports System.Linq
 
 Imports Milerel.Logging
-Imports Milerel.Contract
 Imports Milerel.Common.Core
 
 Imports Milerel.API.Core
@@ -66,9 +65,9 @@ Namespace SpeakerInfo
 			' concrete type is looked up from the interface type, so a different registered
 			' implementation is used in place of these classes.
 			_List = GetType(SpeakerAppearances)
-			_ListType = TIMSS.Shared.SystemFunctions.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(Milerel.API.Generated.SpeakerInfo.SpeakerAppearance)
-			_ItemType = TIMSS.Shared.SystemFunctions.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
 #End Region
@@ -145,7 +144,7 @@ Namespace SpeakerInfo
 		''' Returns the index as Count - 1 read after the add, which assumes the base appends the
 		''' item at the end.
 		''' </summary>
-		Public Overloads Overridable Function Add(ByVal Item As Milerel.API.Generated.SpeakerInfo.SpeakerAppearance) As System.Int32
+		Public Shadows Overridable Function Add(ByVal Item As Milerel.API.Generated.SpeakerInfo.SpeakerAppearance) As System.Int32
 			_logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As SpeakerInfo.SpeakerAppearance)")
 			' Add this item to the collection
 			MyBase.Add(CType(Item, Milerel.API.Core.BusinessObject))
@@ -389,7 +388,7 @@ Namespace SpeakerInfo
 				.Unicode = False,
 				.TypeRef = "datetime",
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
-				.DefaultValue = TIMSS.Shared.SystemFunctions.App.ServerDateTime.Date
+				.DefaultValue = [Global].App.ServerDateTime.Date
 				}
 			' The default is the server date with the time cut to midnight, evaluated once when
 			' this schema is built, not again for each new record.
@@ -464,7 +463,7 @@ Namespace SpeakerInfo
 		Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
 			' Resolves the concrete item type registered for the SpeakerAppearance interface, so
 			' the descriptors describe the real runtime properties rather than the interface.
-			Dim specificListType As Type = TIMSS.Shared.SystemFunctions.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.SpeakerInfo.SpeakerAppearance))
+			Dim specificListType As Type = [Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.SpeakerInfo.SpeakerAppearance))
 			' GetMethod by name alone throws AmbiguousMatchException if the concrete type has more
 			' than one public static PropertyDescriptors overload, and Invoke passes no arguments,
 			' so the method found must take none. FlattenHierarchy also picks up one declared on a

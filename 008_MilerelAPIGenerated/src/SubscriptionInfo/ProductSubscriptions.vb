@@ -1,4 +1,4 @@
-Imports CALNENIX
+Imports TIMSS
 Imports Milerel.Logging
 Imports Milerel.API.Core
 Imports System.Runtime.Serialization
@@ -105,7 +105,7 @@ Namespace SubscriptionInfo
             If Match Is Nothing Then Throw New ArgumentNullException("Match")
             ' Every element is cast before matching, so an element of another type raises
             ' InvalidCastException. If nothing matches, FirstOrDefault returns Nothing.
-            Return Expand().Select(Of ProductSubscription)(Function(obj As API.Core.BusinessObject) CType(obj, ProductSubscription)).Where(Match).FirstOrDefault()
+            Return Expand().Select(Of ProductSubscription)(Function(obj As API.Core.BusinessObject) CType(obj, ProductSubscription)).Where(Function(o) Match(o)).FirstOrDefault()
         End Function
 
         ''' <summary>
@@ -119,7 +119,7 @@ Namespace SubscriptionInfo
             ' A Nothing predicate fails here, before Expand runs.
             If Match Is Nothing Then Throw New ArgumentNullException("Match")
             ' ToList always returns a list. No match gives an empty list, never Nothing.
-            Return Expand().Select(Of ProductSubscription)(Function(obj As API.Core.BusinessObject) CType(obj, ProductSubscription)).Where(Match).ToList()
+            Return Expand().Select(Of ProductSubscription)(Function(obj As API.Core.BusinessObject) CType(obj, ProductSubscription)).Where(Function(o) Match(o)).ToList()
         End Function
 
         ''' <summary>
@@ -168,7 +168,7 @@ Namespace SubscriptionInfo
         End Function
 
 #Region "Additional business code"
-        Public Overridable Sub Fill(ByVal ProductId As Int64)
+        Public Overridable Overloads Sub Fill(ByVal ProductId As Int64)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal ProductId As Long)")
             ' The filter is reset before the ProductId criterion is added, so earlier criteria do
             ' not combine with this one.
@@ -325,7 +325,7 @@ Namespace SubscriptionInfo
                 ' The default is evaluated once, when this schema is built, not when each record
                 ' is created. .Date strips the time, so a server time of 14:30 on a given day
                 ' gives midnight of that day.
-                .DefaultValue = Global.App.ServerDateTime.Date
+                .DefaultValue = [Global].App.ServerDateTime.Date
             End With
             obj.Add(availableDateProperty)
 
@@ -1028,7 +1028,7 @@ Namespace SubscriptionInfo
                 .AccessModifier = Enumerations.AccessModifiers.Private
                 ' The same rule applies here: the default is the date part of the server time at
                 ' schema build.
-                .DefaultValue = Global.App.ServerDateTime.Date
+                .DefaultValue = [Global].App.ServerDateTime.Date
             End With
             obj.Add(productStatusDateProperty)
 
@@ -2452,7 +2452,7 @@ Namespace SubscriptionInfo
         Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
             ' The concrete class behind the ProductSubscription interface is resolved at run time,
             ' so descriptors come from whatever type App maps it to, not from the interface.
-            Dim t As Type = Global.App.GetAPITypeForInterface(GetType(ProductSubscription))
+            Dim t As Type = [Global].App.GetAPITypeForInterface(GetType(ProductSubscription))
             ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class
             ' of the concrete type be found too. GetMethod looks up by name alone, so two public
             ' static overloads with that name make it throw AmbiguousMatchException.

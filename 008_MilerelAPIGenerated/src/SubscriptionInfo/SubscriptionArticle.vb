@@ -209,7 +209,7 @@ Public Class SubscriptionArticle
         ' The single attribute matches the Bindable(True) carried by every property above.
         Attribs(0) = New BindableAttribute(True)
 
-        AllProperties = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(SubscriptionArticle)), Attribs)
+        AllProperties = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(SubscriptionArticle)), Attribs)
         ' Sort returns a new collection with the named properties first, in array order.
         ' AllProperties itself is not reordered.
         Return AllProperties.Sort(NamesOfBrowsableProperties)

@@ -182,7 +182,7 @@ Public Class SubscriptionArticleAuthor
         NamesOfBrowsableProperties(10) = "SubArticleId"
         Attribs(0) = New BindableAttribute(True)
 
-        AllProperties = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(SubscriptionArticleAuthor)), Attribs)
+        AllProperties = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(SubscriptionArticleAuthor)), Attribs)
         ' The named properties come first, in this order, in the returned collection.
         Return AllProperties.Sort(NamesOfBrowsableProperties)
 

@@ -133,7 +133,7 @@ Namespace SubscriptionInfo
         ''' <summary>
         ''' Loads the authors matching one SubArticleAuthorId through the parameterless Fill.
         ''' </summary>
-        Public Overridable Shadows Sub Fill(ByVal SubArticleAuthorId As Long)
+        Public Overridable Overloads Sub Fill(ByVal SubArticleAuthorId As Long)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal SubArticleAuthorId As Long)")
             Filter.Reset()
             ' The id goes into the filter as text, so 42 becomes "42".

@@ -333,7 +333,7 @@ Namespace SubscriptionInfo
         ''' End Sub
         ''' </code>
         ''' </example>
-        Public Overridable Function Add(ByVal Item As SubscriptionArticle) As Integer
+        Public Overridable Shadows Function Add(ByVal Item As SubscriptionArticle) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As SubscriptionInfo.SubscriptionArticle)")
             ' The returned position is Count - 1 after the add. It matches the new item's index
             ' only while the base Add appends at the end.

@@ -6,7 +6,7 @@ Imports System.Runtime.Serialization
 Imports System.Security.Permissions
 Imports Milerel.API.Core
 Imports Milerel.Logging
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 Imports Milerel.Common.Core
 
@@ -125,7 +125,7 @@ Namespace SubscriptionInfo
         End Function
 
         '---Overloaded:
-        Public Overloads Function Expand(ByVal newFilter As Filter) As SubscriptionAuditHistories
+        Public Shadows Function Expand(ByVal newFilter As Filter) As SubscriptionAuditHistories
 
             _logger.Debug(Me.BusinessContext, "Executing Expand(newFilter As Filter)")
 
@@ -133,7 +133,7 @@ Namespace SubscriptionInfo
         End Function
 
         '---Overloaded:
-        Public Overloads Function Expand(ByVal newFilter As Filter, ByVal append As Boolean) As SubscriptionAuditHistories
+        Public Shadows Function Expand(ByVal newFilter As Filter, ByVal append As Boolean) As SubscriptionAuditHistories
 
             _logger.Debug(Me.BusinessContext, "Executing Expand(newFilter As Filter, ByVal append As Boolean)")
 

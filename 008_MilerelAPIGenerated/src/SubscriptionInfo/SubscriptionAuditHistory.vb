@@ -220,7 +220,7 @@ Public Class SubscriptionAuditHistory
         NamesOfBrowsableProperties(13) = "StatementDate"
         Attribs(0) = New BindableAttribute(True)
 
-        AllProperties = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(SubscriptionAuditHistory)), Attribs)
+        AllProperties = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(SubscriptionAuditHistory)), Attribs)
         ' The returned collection lists these names first, in array order. The original is left
         ' unsorted.
         Return AllProperties.Sort(NamesOfBrowsableProperties)

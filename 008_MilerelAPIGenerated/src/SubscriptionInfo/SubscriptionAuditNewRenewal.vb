@@ -394,7 +394,7 @@ Public Class SubscriptionAuditNewRenewal
         ' The one attribute matches the Bindable(True) marker on every property in this class.
         Attribs(0) = New BindableAttribute(True)
 
-        AllProperties = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(SubscriptionAuditNewRenewal)), Attribs)
+        AllProperties = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(SubscriptionAuditNewRenewal)), Attribs)
         ' Sort returns a new collection with these names first, in array order. AllProperties is
         ' left as fetched.
         Return AllProperties.Sort(NamesOfBrowsableProperties)

@@ -63,10 +63,10 @@ Namespace SubscriptionInfo
 			' _List and _Item hold the declared types. The matching runtime types are looked up
 			' from them on the following lines.
 			_List = GetType(SubscriptionAuditNewRenewalDetails)
-			_ListType = Global.App.GetAPITypeForInterface(_list)
+			_ListType = [Global].App.GetAPITypeForInterface(_list)
 			_Item = GetType(SubscriptionAuditNewRenewalDetail)
 
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
 		End Sub
@@ -138,7 +138,7 @@ Namespace SubscriptionInfo
 		
 		
         ' <exclude/> 
-		Public Overridable Sub Fill(ByVal SubAuditNewRenewalDetailId As Long)
+		Public Overridable Overloads Sub Fill(ByVal SubAuditNewRenewalDetailId As Long)
             _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal SubAuditNewRenewalDetailId As Long)")
             
 			' The filter is cleared first so conditions left from an earlier search do not narrow
@@ -393,7 +393,7 @@ Namespace SubscriptionInfo
         Public Overloads Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
             ' The item is known here by its interface type. The runtime type comes from
             ' App.GetAPITypeForInterface.
-            Dim type = Global.App.GetAPITypeForInterface(GetType(SubscriptionAuditNewRenewalDetail))
+            Dim type = [Global].App.GetAPITypeForInterface(GetType(SubscriptionAuditNewRenewalDetail))
             ' Looks for a public static PropertyDescriptors on the concrete item type, including
             ' one inherited from a base type (FlattenHierarchy).
             Dim method = type.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)

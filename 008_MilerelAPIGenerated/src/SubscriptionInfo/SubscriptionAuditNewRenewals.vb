@@ -62,9 +62,9 @@ Public Class SubscriptionAuditNewRenewals
       _List = GetType(SubscriptionAuditNewRenewals)
       ' _ListType and _ItemType hold whatever Global.App returns for the types declared in _List
       ' and _Item.
-      _ListType = Milerel.API.Core.Global.App.GetAPITypeForInterface(_List)
+      _ListType = [Global].App.GetAPITypeForInterface(_List)
       _Item = GetType(SubscriptionInfo.SubscriptionAuditNewRenewal)
-      _ItemType = Milerel.API.Core.Global.App.GetAPITypeForInterface(_Item)
+      _ItemType = [Global].App.GetAPITypeForInterface(_Item)
       _logger.Debug("Exiting InitializeClass()")
    End Sub
 
@@ -743,7 +743,7 @@ Public Class SubscriptionAuditNewRenewals
    ''' </summary>
    Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
       ' If Item type has a custom PropertyDescriptors function then call it
-      Dim typItem As System.Type = Milerel.API.Core.Global.App.GetAPITypeForInterface(GetType(Milerel.API.Generated.SubscriptionInfo.SubscriptionAuditNewRenewal))
+      Dim typItem As System.Type = [Global].App.GetAPITypeForInterface(GetType(Milerel.API.Generated.SubscriptionInfo.SubscriptionAuditNewRenewal))
       ' FlattenHierarchy lets a public Shared PropertyDescriptors declared on a base of the item
       ' type be found as well. The lookup goes by name alone, so two overloads with that name
       ' raise AmbiguousMatchException, and a match that takes parameters fails at Invoke, which

@@ -112,7 +112,7 @@ Public Class SubscriptionAuditRegionDetails
     ''' The four arguments are the full key in key-position order (agency 1, region 2, country 3,
     ''' state 4), so a fill with all four set targets a single key.
     ''' </summary>
-    Public Overridable Shadows Sub Fill(ByVal AuditAgencyCode As String, ByVal AuditRegionCode As String, ByVal CountryCode As String, ByVal StateCode As String)
+    Public Overridable Overloads Sub Fill(ByVal AuditAgencyCode As String, ByVal AuditRegionCode As String, ByVal CountryCode As String, ByVal StateCode As String)
         _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal AuditAgencyCode As String,ByVal AuditRegionCode As String,ByVal CountryCode As String,ByVal StateCode As String)")
         ' Reset first, or criteria left over from an earlier fill would be combined with these
         ' four.
@@ -316,7 +316,7 @@ Public Class SubscriptionAuditRegionDetails
             .Name = "AuditAgencyCode"
             .ColumnName = "AUDIT_AGENCY_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Attribute
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Audit Agency"
             .IsValueType = true
             .IsRequired = true
@@ -337,7 +337,7 @@ Public Class SubscriptionAuditRegionDetails
             .Name = "CountryCode"
             .ColumnName = "Country_Code"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Attribute
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Country"
             .IsValueType = true
             .IsRequired = true
@@ -354,7 +354,7 @@ Public Class SubscriptionAuditRegionDetails
             .Name = "StateCode"
             .ColumnName = "State_Code"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Attribute
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "State"
             .IsValueType = true
             .IsRequired = true
@@ -374,7 +374,7 @@ Public Class SubscriptionAuditRegionDetails
     End Sub
 
     Public Shared Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-        Dim t As Type = Global.App.GetAPITypeForInterface(GetType(SubscriptionAuditRegionDetail))
+        Dim t As Type = [Global].App.GetAPITypeForInterface(GetType(SubscriptionAuditRegionDetail))
         ' FlattenHierarchy lets a public static PropertyDescriptors inherited by the resolved type
         ' be found as well.
         Dim m As Reflection.MethodInfo = t.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)

@@ -67,9 +67,9 @@ Namespace SubscriptionInfo
 			_List = GetType(SubscriptionAuditRegionMasters)
 			' The concrete list and item types come from GetAPITypeForInterface, so they may
 			' differ from the declared types.
-			_ListType = Global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(SubscriptionAuditRegionMaster)
-			_ItemType = Global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
             _logger.Debug("Exiting InitializeClass()")
 		End Sub
 
@@ -377,7 +377,7 @@ Namespace SubscriptionInfo
 		''' </summary>
 		''' <returns>PropertyDescriptorCollection</returns>
 		Public Shared Overloads Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-			Dim t as Type = Global.App.GetAPITypeForInterface(GetType(SubscriptionAuditRegionMaster))
+			Dim t as Type = [Global].App.GetAPITypeForInterface(GetType(SubscriptionAuditRegionMaster))
 			' FlattenHierarchy lets an inherited public static PropertyDescriptors on the concrete
 			' item type be found. If there is none, reflection over that type's properties is used
 			' instead.

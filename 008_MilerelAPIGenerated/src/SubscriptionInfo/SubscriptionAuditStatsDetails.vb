@@ -102,7 +102,7 @@ Namespace SubscriptionInfo
         Return CType(MyBase.Expand(newFilter, append), SubscriptionAuditStatsDetails)
     End Function
 
-    Public Overridable Shadows Sub Fill(SubAuditStatsDetailId As Long)
+    Public Overridable Overloads Sub Fill(SubAuditStatsDetailId As Long)
         _logger.Debug(Me.BusinessContext, "Executing Fill(ByVal SubAuditStatsDetailId As Long)")
         ' Resetting first drops any conditions set earlier, so the fill matches on the key alone.
         ' The name must equal the key property declared in InitializeSchema.
@@ -371,7 +371,7 @@ Namespace SubscriptionInfo
     Dim objMethod as System.Reflection.MethodInfo
 
 		'Connect to the associated BO Type to retrieve the BO's static ProperyDescriptors function 
-        objType = Global.Milerel.API.Generated.App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.SubscriptionInfo.SubscriptionAuditStatsDetail))
+        objType = [Global].App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.SubscriptionInfo.SubscriptionAuditStatsDetail))
 		' FlattenHierarchy together with Static also finds a public static PropertyDescriptors
 		' declared on a base type of the item.
 		objmethod = objType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy Or System.Reflection.BindingFlags.Static)

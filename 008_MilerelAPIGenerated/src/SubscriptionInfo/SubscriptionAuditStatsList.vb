@@ -111,7 +111,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
     ''' <summary>
     ''' Same cast rule as Expand(); the new filter is passed to the base unchanged.
     ''' </summary>
-    Public Overloads Function Expand(ByVal newFilter As Filter) As SubscriptionAuditStatsList
+    Public Shadows Function Expand(ByVal newFilter As Filter) As SubscriptionAuditStatsList
         _logger.Debug(BusinessContext, "Executing Expand(newFilter As Filter)")
         Return CType(MyBase.Expand(newFilter), SubscriptionAuditStatsList)
     End Function
@@ -120,7 +120,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
     ''' The append flag is passed through as given; this overload adds nothing beyond the typed
     ''' cast.
     ''' </summary>
-    Public Overloads Function Expand(ByVal newFilter As Filter, ByVal append As Boolean) As SubscriptionAuditStatsList
+    Public Shadows Function Expand(ByVal newFilter As Filter, ByVal append As Boolean) As SubscriptionAuditStatsList
         _logger.Debug(BusinessContext, "Executing Expand(newFilter As Filter, ByVal append As Boolean)")
         Return CType(MyBase.Expand(newFilter, append), SubscriptionAuditStatsList)
     End Function
@@ -131,7 +131,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
 	 ''' stay in the filter alongside the id. The field name must match the Name of the property
 	 ''' marked KeyPosition = 1 in the schema below.
 	 ''' </summary>
-	 Public Overridable Sub Fill(ByVal SubAuditStatsId As Long)
+	 Public Overridable Overloads Sub Fill(ByVal SubAuditStatsId As Long)
                 _logger.Debug(BusinessContext, "Executing Fill(ByVal SubAuditStatsId As Long)")
                 Filter.Reset()
                 Filter.Add("SubAuditStatsId", SubAuditStatsId)

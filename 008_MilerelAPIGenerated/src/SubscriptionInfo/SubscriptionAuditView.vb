@@ -414,7 +414,7 @@ Namespace SubscriptionInfo
             f(36) = "Sunjobtitle"
             f(37) = "Zip"
             o(0) = New System.ComponentModel.BindableAttribute(True)
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(SubscriptionAuditView)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(SubscriptionAuditView)), o)
             ' Sort puts the named descriptors first, in array order, and then the rest in the
             ' collection's default order, usually by name. It returns a new collection and leaves
             ' c unchanged. Names must match exactly. A name that matches nothing is passed over

@@ -6,7 +6,6 @@ Imports Milerel
 Imports Milerel.Logging
 Imports TIMSS.Enumerations
 Imports TIMSS.Shared
-Imports Milerel.Contract
 Imports Milerel.API.Generated.SubscriptionInfo
 
 Namespace SubscriptionInfo
@@ -63,9 +62,9 @@ Namespace SubscriptionInfo
             Me._List = GetType(SubscriptionAuditViewList)
             ' The implementation types are resolved through App from the declared list and item
             ' types, so these can differ from _List and _Item.
-            Me._ListType = Global.App.GetAPITypeForInterface(Me._List)
+            Me._ListType = [Global].App.GetAPITypeForInterface(Me._List)
             Me._Item = GetType(SubscriptionAuditView)
-            Me._ItemType = Global.App.GetAPITypeForInterface(Me._Item)
+            Me._ItemType = [Global].App.GetAPITypeForInterface(Me._Item)
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 	#End Region
@@ -883,7 +882,7 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
     ''' </summary>
     Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
         Dim MethodInfo As System.Reflection.MethodInfo
-        Dim Type As Type = Global.App.GetAPITypeForInterface(GetType(SubscriptionAuditView))
+        Dim Type As Type = [Global].App.GetAPITypeForInterface(GetType(SubscriptionAuditView))
 
         ' FlattenHierarchy lets a shared method declared on a base class be found. Only one
         ' overload may match by name, or GetMethod throws AmbiguousMatchException.

@@ -450,7 +450,7 @@ Namespace SubscriptionInfo
             f(29) = "SupplementSeq"
             f(30) = "Volume"
             o(0) = New System.ComponentModel.BindableAttribute(True)
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(SubscriptionIssue)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(SubscriptionIssue)), o)
             ' IssueEndDate and Product carry Bindable(True) but are not named. If the lookup
             ' returns them, they follow Volume in default order, so IssueEndDate comes before
             ' Product. Sort leaves c unchanged and returns a new collection.

@@ -140,7 +140,7 @@ Namespace SubscriptionInfo
             f(6) = "ProductId"
             f(7) = "SupplementSeq"
             o(0) = New System.ComponentModel.BindableAttribute(True)
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(SubscriptionIssueAdvertisingAdPagesView)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(SubscriptionIssueAdvertisingAdPagesView)), o)
             ' Named descriptors come first in array order, and any others follow in default order.
             ' A name that matches no property is skipped without error.
             Return c.Sort(f)

@@ -61,9 +61,9 @@ Public Class SubscriptionIssueAdvertisingAdPagesViewList
             _List = GetType(SubscriptionIssueAdvertisingAdPagesViewList)
             ' The concrete list and item types are resolved through App from the interface types
             ' set just above. _List and _Item must therefore be assigned before these lookups.
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(SubscriptionIssueAdvertisingAdPagesView)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
 
@@ -143,7 +143,7 @@ Public Class SubscriptionIssueAdvertisingAdPagesViewList
         ''' <param name="ProductId">Type: Long</param>
         ''' <param name="IssueSeq">Type: Long</param>
         ''' <param name="SupplementSeq">Type: Long</param>
-        Public Overridable Sub Fill( _
+        Public Overridable Overloads Sub Fill( _
                              ByVal OrganizationId As String, _
                              ByVal OrganizationUnitId As String, _
                              ByVal MediaCode As String, _
@@ -180,7 +180,7 @@ Public Class SubscriptionIssueAdvertisingAdPagesViewList
 
 
 #Region "Business Object Methods"
-        Public Overridable Function Add(ByVal Item As SubscriptionInfo.SubscriptionIssueAdvertisingAdPagesView) As Integer
+        Public Overridable Overloads Function Add(ByVal Item As SubscriptionInfo.SubscriptionIssueAdvertisingAdPagesView) As Integer
 
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As SubscriptionInfo.SubscriptionIssueAdvertisingAdPagesView)")
             MyBase.Add(Item)

@@ -71,9 +71,9 @@ Namespace SubscriptionInfo
 			' The list and item types are stored as the interface types, and each is resolved
 			' through App.GetAPITypeForInterface into the type used at run time.
 			_List = GetType(SubscriptionIssueFulfillments)
-			_ListType = global.App.GetAPITypeForInterface(_List)
+			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(SubscriptionIssueFulfillment)
-			_ItemType = global.App.GetAPITypeForInterface(_Item)
+			_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
 			_logger.Debug("Exiting InitializeClass()")
 		End Sub
@@ -792,7 +792,7 @@ Namespace SubscriptionInfo
         ''' PropertyDescriptors method on that type is used when one exists.
         ''' </summary>
         Public Shared Shadows Function PropertyDescriptors() As PropertyDescriptorCollection
-            Dim itemType As Type = global.App.GetAPITypeForInterface(GetType(SubscriptionIssueFulfillment))
+            Dim itemType As Type = [Global].App.GetAPITypeForInterface(GetType(SubscriptionIssueFulfillment))
             ' FlattenHierarchy lets a public static PropertyDescriptors inherited from a base of
             ' the item type be found as well. GetMethod by name alone throws
             ' AmbiguousMatchException if more than one public static overload has this name.

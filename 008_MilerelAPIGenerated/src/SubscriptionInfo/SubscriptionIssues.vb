@@ -1,6 +1,7 @@
 Imports Milerel.API.Core
 Imports Milerel.Logging
 Imports System.Reflection
+Imports PropertyInfo = Milerel.API.Core.PropertyInfo
 Imports TIMSS.Enumerations
 Imports TIMSS.Enumerations.IssueEnumerations
 Imports TIMSS.Enumerations.ProductInfo
@@ -180,7 +181,7 @@ Namespace SubscriptionInfo
         ''' <summary>
         ''' Use this method to fill the IssueCollection based on the productid, issueSeq, supplementSeq.
         ''' </summary>
-        Public Overridable Sub Fill(ByVal ProductId As Long, ByVal IssueSeq As Long, ByVal SupplementSeq As Long)
+        Public Overridable Overloads Sub Fill(ByVal ProductId As Long, ByVal IssueSeq As Long, ByVal SupplementSeq As Long)
 
             _logger.Debug(BusinessContext, "Executing Fill(ByVal ProductId As Long,ByVal IssueSeq As Long,ByVal SupplementSeq As Long)")
 

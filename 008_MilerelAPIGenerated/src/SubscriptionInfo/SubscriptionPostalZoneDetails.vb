@@ -71,9 +71,9 @@ Namespace SubscriptionInfo
 
             'list and item class
             _List = GetType(SubscriptionPostalZoneDetails)
-            _ListType = Global.App.GetAPITypeForInterface(_List)
+            _ListType = [Global].App.GetAPITypeForInterface(_List)
             _Item = GetType(SubscriptionPostalZoneDetail)
-            _ItemType = Global.App.GetAPITypeForInterface(_Item)
+            _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
             _logger.Debug("Exiting InitializeClass()")
         End Sub
@@ -548,7 +548,7 @@ Namespace SubscriptionInfo
         ''' Returns the static property descriptors on the object's Persona; Calls the base BO implementation to get the property descriptors in the event that we are a child person object.
         ''' </summary>
         Public Shared Shadows Function PropertyDescriptors() As System.ComponentModel.PropertyDescriptorCollection
-            Dim t As Type = Global.App.GetAPITypeForInterface(GetType(SubscriptionPostalZoneDetail))
+            Dim t As Type = [Global].App.GetAPITypeForInterface(GetType(SubscriptionPostalZoneDetail))
             ' The lookup takes public static methods, including inherited ones, so a
             ' PropertyDescriptors declared on a base of the API type is found too. Asking by name
             ' alone needs exactly one method with that name.

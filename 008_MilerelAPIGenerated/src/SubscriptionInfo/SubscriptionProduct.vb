@@ -2,7 +2,6 @@ Imports System.ComponentModel
 Imports System.Runtime.Serialization
 
 Imports Milerel.Logging
-Imports TIMSS = Milerel.API
 Imports Milerel.API.Generated.SubscriptionInfo
 Imports Milerel.API.Generated.ProductInfo
 
@@ -15,7 +14,7 @@ Namespace SubscriptionInfo
 <Serializable()> _
 <Description("Subscription Product")> _
 Public Class SubscriptionProduct
-    Inherits TIMSS.Core.BusinessObject
+    Inherits Milerel.API.Core.BusinessObject
 
     'BUSINESS CODE SUBSCRIPTIONPRODUCT
 #Disable Warning BC42006
@@ -47,7 +46,7 @@ Public Class SubscriptionProduct
     ''' </summary>
     ''' <param name="Container"></param>
     ''' <remarks></remarks>
-    Public Sub New(ByVal Container As TIMSS.Core.BusinessObjectCollection)
+    Public Sub New(ByVal Container As Milerel.API.Core.BusinessObjectCollection)
         ' Passes Nothing for the row argument. Use the two-argument overload to hand over an
         ' existing DataRow.
         MyBase.New(Container, Nothing)
@@ -59,7 +58,7 @@ Public Class SubscriptionProduct
     ''' <param name="Container"></param>
     ''' <param name="Row"></param>
     ''' <remarks></remarks>
-    Public Sub New(ByVal Container As TIMSS.Core.BusinessObjectCollection, ByVal Row As DataRow)
+    Public Sub New(ByVal Container As Milerel.API.Core.BusinessObjectCollection, ByVal Row As DataRow)
         ' The row is passed to the base as given. This class adds no checks of its own on
         ' Container or Row.
         MyBase.New(Container, Row)
@@ -73,7 +72,7 @@ Public Class SubscriptionProduct
     ''' <param name="Schema"></param>
     ''' <remarks> This constructor MUST exist in each object that is in BO layer. Casting of BO's takes places in BO layer where this constructor is used.
     ''' Implemented also in the Collection constructors </remarks>
-    Public Sub New(ByVal Schema As TIMSS.Core.Schema)
+    Public Sub New(ByVal Schema As Milerel.API.Core.Schema)
         ' Keep this overload. Its remarks say other code that casts between business objects calls
         ' it.
         MyBase.New(Schema)
@@ -724,7 +723,7 @@ Public Class SubscriptionProduct
         Dim myAttributes As Attribute() = New Attribute() {New BindableAttribute(True)}
         ' IsVolumeBased and Issues are marked Bindable but are not in the names array. Only the
         ' names listed above get the ordering given there.
-        Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(SubscriptionProduct)), myAttributes).Sort(names)
+        Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(SubscriptionProduct)), myAttributes).Sort(names)
     End Function
 
     Public Overridable Function GetIssueStartAndEndDateList(ByVal IsSingleIssueSale As Boolean) As SubscriptionIssues

@@ -60,9 +60,9 @@ Public Class SubscriptionProducts
 		_List = GetType(SubscriptionProducts)
 		' The concrete list and item types are resolved from the interfaces through App. _ListType
 		' and _ItemType can then differ from _List and _Item.
-		_ListType = Global.App.GetAPITypeForInterface(_List)
+		_ListType = [Global].App.GetAPITypeForInterface(_List)
 		_Item = GetType(SubscriptionProduct)
-		_ItemType = Global.App.GetAPITypeForInterface(_Item)
+		_ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
 		_logger.Debug("Exiting InitializeClass()")
 	End Sub
@@ -886,7 +886,7 @@ Public Class SubscriptionProducts
 			Dim pItemType as Type
 			' The descriptors come from the concrete item type resolved through App, not from the
 			' SubscriptionProduct interface itself.
-			pItemType = Global.App.GetAPITypeForInterface(GetType(SubscriptionProduct))
+			pItemType = [Global].App.GetAPITypeForInterface(GetType(SubscriptionProduct))
 			' The search covers public static members, and FlattenHierarchy includes statics
 			' inherited from base classes. A PropertyDescriptors method declared on a base of the
 			' item type is therefore found too.

@@ -2,7 +2,6 @@ Imports System.ComponentModel
 Imports System.Runtime.Serialization
 
 Imports Milerel.Logging
-Imports TIMSS = Milerel.API
 Imports Milerel.API.Generated.SubscriptionInfo
 
 
@@ -14,7 +13,7 @@ Namespace SubscriptionInfo
 <Serializable()> _
 <Description("Subscription Qual Detail")> _
 Public Class SubscriptionQualDetail
-    Inherits TIMSS.Core.BusinessObject
+    Inherits Milerel.API.Core.BusinessObject
 
     'BUSINESS CODE SUBSCRIPTIONQUALDETAIL
     Private Shared ReadOnly _logger As Logger = LogManager.GetCurrentClassLogger()
@@ -33,7 +32,7 @@ Public Class SubscriptionQualDetail
     ''' </summary>
     ''' <param name="Container"></param>
     ''' <remarks></remarks>
-    Public Sub New(ByVal Container As TIMSS.Core.BusinessObjectCollection)
+    Public Sub New(ByVal Container As Milerel.API.Core.BusinessObjectCollection)
         ' Passes Nothing for the row argument. The two-argument overload is the one that hands
         ' over an existing DataRow.
         MyBase.New(Container, Nothing)
@@ -45,7 +44,7 @@ Public Class SubscriptionQualDetail
     ''' <param name="Container"></param>
     ''' <param name="Row"></param>
     ''' <remarks></remarks>
-    Public Sub New(ByVal Container As TIMSS.Core.BusinessObjectCollection, ByVal Row As DataRow)
+    Public Sub New(ByVal Container As Milerel.API.Core.BusinessObjectCollection, ByVal Row As DataRow)
         MyBase.New(Container, Row)
         'BUSINESS CODE SUBSCRIPTIONQUALDETAIL CONSTRUCTOR ROW
     End Sub
@@ -57,7 +56,7 @@ Public Class SubscriptionQualDetail
     ''' <param name="Schema"></param>
     ''' <remarks> This constructor MUST exist in each object that is in BO layer. Casting of BO's takes places in BO layer where this constructor is used.
     ''' Implemented also in the Collection constructors </remarks>
-    Public Sub New(ByVal Schema As TIMSS.Core.Schema)
+    Public Sub New(ByVal Schema As Milerel.API.Core.Schema)
         MyBase.New(Schema)
     End Sub
 
@@ -335,7 +334,7 @@ Public Class SubscriptionQualDetail
         names(12) = "SubCustomerId"
         ' Only properties carrying Bindable(True) match this attribute filter.
         Dim myAttributes As Attribute() = New Attribute() {New BindableAttribute(True)}
-        Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(SubscriptionQualDetail)), myAttributes).Sort(names)
+        Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(SubscriptionQualDetail)), myAttributes).Sort(names)
     End Function
 
 

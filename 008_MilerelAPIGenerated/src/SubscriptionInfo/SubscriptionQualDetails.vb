@@ -121,7 +121,7 @@ Namespace SubscriptionInfo
 
 			Return CType(MyBase.Expand(newFilter, append), SubscriptionQualDetails)
 		End Function
-		Public Overridable Sub Fill(ByVal MasterCustomerId As String, _
+		Public Overridable Overloads Sub Fill(ByVal MasterCustomerId As String, _
 									  ByVal SubCustomerId As Integer, _
 									  ByVal ProductId As Long, _
 									  ByVal QualificationDate As Date, _
@@ -144,7 +144,7 @@ Namespace SubscriptionInfo
 			' Loads using only the filter built above.
 			Me.Fill()
 		End Sub
-		Public Overridable Function Add(ByVal Item As SubscriptionQualDetail) As Integer
+		Public Overridable Shadows Function Add(ByVal Item As SubscriptionQualDetail) As Integer
 			_logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As SubscriptionInfo.SubscriptionQualDetail)")
 
 			MyBase.Add(CType(Item, BusinessObject))

@@ -2,7 +2,6 @@ Imports System.ComponentModel
 Imports System.Runtime.Serialization
 
 Imports Milerel.Logging
-Imports TIMSS = Milerel.API
 Imports Milerel.API.Generated.SubscriptionInfo
 Imports Milerel.API.Generated.ProductInfo
 
@@ -15,7 +14,7 @@ Namespace SubscriptionInfo
 <Serializable()> _
 <Description("Subscription Qual Master")> _
 Public Class SubscriptionQualMaster
-    Inherits TIMSS.Core.BusinessObject
+    Inherits Milerel.API.Core.BusinessObject
 
     'BUSINESS CODE SUBSCRIPTIONQUALMASTER
     Private Shared ReadOnly _logger As Logger = LogManager.GetCurrentClassLogger()
@@ -34,7 +33,7 @@ Public Class SubscriptionQualMaster
     ''' </summary>
     ''' <param name="Container"></param>
     ''' <remarks></remarks>
-    Public Sub New(ByVal Container As TIMSS.Core.BusinessObjectCollection)
+    Public Sub New(ByVal Container As Milerel.API.Core.BusinessObjectCollection)
         ' Passes Nothing for the row argument. Use the two-argument overload to attach an existing
         ' DataRow.
         MyBase.New(Container, Nothing)
@@ -46,7 +45,7 @@ Public Class SubscriptionQualMaster
     ''' <param name="Container"></param>
     ''' <param name="Row"></param>
     ''' <remarks></remarks>
-    Public Sub New(ByVal Container As TIMSS.Core.BusinessObjectCollection, ByVal Row As DataRow)
+    Public Sub New(ByVal Container As Milerel.API.Core.BusinessObjectCollection, ByVal Row As DataRow)
         ' Container and Row go to the base unchecked. This class adds no validation.
         MyBase.New(Container, Row)
         'BUSINESS CODE SUBSCRIPTIONQUALMASTER CONSTRUCTOR ROW
@@ -59,7 +58,7 @@ Public Class SubscriptionQualMaster
     ''' <param name="Schema"></param>
     ''' <remarks> This constructor MUST exist in each object that is in BO layer. Casting of BO's takes places in BO layer where this constructor is used.
     ''' Implemented also in the Collection constructors </remarks>
-    Public Sub New(ByVal Schema As TIMSS.Core.Schema)
+    Public Sub New(ByVal Schema As Milerel.API.Core.Schema)
         ' Keep this overload. Its remarks say code elsewhere casts business objects through it.
         MyBase.New(Schema)
     End Sub
@@ -544,7 +543,7 @@ Public Class SubscriptionQualMaster
         names(23) = "SubCustomerId"
         ' Only properties carrying Bindable(True) match this attribute filter.
         Dim myAttributes As Attribute() = New Attribute() {New BindableAttribute(True)}
-        Return Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(SubscriptionQualMaster)), myAttributes).Sort(names)
+        Return [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(SubscriptionQualMaster)), myAttributes).Sort(names)
     End Function
 
     ''' <summary>

@@ -241,7 +241,7 @@ Namespace TranscriptInfo
             o(0) = New Global.System.ComponentModel.BindableAttribute(True)
             ' The Bindable(True) array is passed to GetProperties together with the type. Every
             ' property above carries that same attribute.
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(TranscriptCustomerControl)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(TranscriptCustomerControl)), o)
             ' Sort returns the descriptors in the order of f, not declaration order. A Bindable
             ' property left out of f comes after the named ones.
             Return c.Sort(f)

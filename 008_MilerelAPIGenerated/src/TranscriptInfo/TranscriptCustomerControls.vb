@@ -124,7 +124,7 @@ Namespace TranscriptInfo
 
 #Region "List Management Functions"
 
-        Public Overridable Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, _
+        Public Overridable Overloads Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, _
                                     ByVal MasterCustomerId As String, ByVal SubcustomerId As Integer)
             _logger.Debug(BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal MasterCustomerId As String,ByVal SubcustomerId As Integer)")
             ' The filter is reset first so that conditions from an earlier fill are not combined

@@ -677,7 +677,7 @@ Namespace TranscriptInfo
             ' them, Sort places them after these 48 names.
             f(47) = "TranscriptStatusCode"
             o(0) = New Global.System.ComponentModel.BindableAttribute(True)
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(TranscriptCustomerTranscript)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(TranscriptCustomerTranscript)), o)
             ' The descriptors come from the type returned by GetAPITypeForInterface for this
             ' class, which is passed with the Bindable(True) filter array.
             Return c.Sort(f)

@@ -212,7 +212,7 @@ Namespace TranscriptInfo
             f(10) = "ExamStatusCode"
             f(11) = "ExpirationDate"
             o(0) = New Global.System.ComponentModel.BindableAttribute(True)
-            c = Global.App.TypeCache.GetProperties(Global.App.GetAPITypeForInterface(GetType(TranscriptExam)), o)
+            c = [Global].App.TypeCache.GetProperties([Global].App.GetAPITypeForInterface(GetType(TranscriptExam)), o)
             ' Sort applies the order of f first. Any Bindable property left out of f comes after
             ' the named ones.
             Return c.Sort(f)

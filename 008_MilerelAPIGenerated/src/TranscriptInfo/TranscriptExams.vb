@@ -74,9 +74,9 @@ Public Class TranscriptExams
         _List = GetType(TranscriptExams)
         ' Item and list types are resolved to their API implementation types, which are what the
         ' base class creates and casts to.
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(TranscriptExam)
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
         _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -276,7 +276,7 @@ Public Class TranscriptExams
             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Visible
             ' ServerDateTime.Date drops the time part, so a server time of 14:30 gives midnight of
             ' that day. The value is fixed when this schema is built.
-            .DefaultValue = Global.App.ServerDateTime.Date
+            .DefaultValue = [Global].App.ServerDateTime.Date
         End With
         oSchema.Add(oAddedOn)
         Dim oChangedBy As New StringValuePropertyInfo()
@@ -384,7 +384,7 @@ Public Class TranscriptExams
     End Sub
 
     Public Shared Function PropertyDescriptors() As ComponentModel.PropertyDescriptorCollection
-        Dim t As Type = Global.App.GetAPITypeForInterface(GetType(TranscriptExam))
+        Dim t As Type = [Global].App.GetAPITypeForInterface(GetType(TranscriptExam))
         ' FlattenHierarchy lets a public static PropertyDescriptors declared on a base class be
         ' found as well. More than one public static overload with that name makes GetMethod throw
         ' AmbiguousMatchException.

@@ -50,9 +50,9 @@ Namespace TranscriptInfo
 
       ' _List and _Item hold the interface types; the concrete API types are resolved from them.
       _List = GetType(TranscriptProducts)
-      _ListType = Global.Milerel.API.Core.App.GetAPITypeForInterface(_List)
+      _ListType = [Global].App.GetAPITypeForInterface(_List)
       _Item = GetType(TranscriptProduct)
-      _ItemType = Global.Milerel.API.Core.App.GetAPITypeForInterface(_Item)
+      _ItemType = [Global].App.GetAPITypeForInterface(_Item)
       _logger.Debug("Exiting InitializeClass()")
     End Sub
 
@@ -263,7 +263,7 @@ Namespace TranscriptInfo
 
         ' The default is read once, when this schema is built, and keeps only the date part, so
         ' every later new entry gets that same midnight value rather than the time it was added.
-        .DefaultValue = Global.Milerel.API.Core.App.ServerDateTime.Date
+        .DefaultValue = [Global].App.ServerDateTime.Date
       End With
       schema.Add(propAddedOn)
 
@@ -357,7 +357,7 @@ Namespace TranscriptInfo
     ''' TypeDescriptor.GetProperties on that type.
     ''' </summary>
     Public Shared Shadows Function PropertyDescriptors() As ComponentModel.PropertyDescriptorCollection
-      Dim GeneratedClassType = Global.Milerel.API.Core.App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.TranscriptInfo.TranscriptProduct))
+      Dim GeneratedClassType = [Global].App.GetAPITypeForInterface(GetType(Global.Milerel.API.Generated.TranscriptInfo.TranscriptProduct))
       Dim mi As System.Reflection.MethodInfo = GeneratedClassType.GetMethod("PropertyDescriptors", System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.FlattenHierarchy)
       If mi Is Nothing Then
         Return ComponentModel.TypeDescriptor.GetProperties(GeneratedClassType)

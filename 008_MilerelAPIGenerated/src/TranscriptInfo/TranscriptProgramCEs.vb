@@ -78,9 +78,9 @@ Public Class TranscriptProgramCEs
         ' _List and _Item are the declared types. _ListType and _ItemType are the API types the
         ' application maps them to.
         _List = GetType(TranscriptProgramCEs)
-        _ListType = Global.App.GetAPITypeForInterface(_List)
+        _ListType = [Global].App.GetAPITypeForInterface(_List)
         _Item = GetType(TranscriptProgramCE)
-        _ItemType = Global.App.GetAPITypeForInterface(_Item)
+        _ItemType = [Global].App.GetAPITypeForInterface(_Item)
 
         _logger.Debug("Exiting InitializeClass()")
     End Sub
@@ -203,7 +203,7 @@ Public Class TranscriptProgramCEs
     ''' </summary>
     ''' <param name="Item"></param>
     ''' <remarks></remarks>
-    Public Overridable Function Add(Item As TranscriptProgramCE) As Integer
+    Public Overridable Shadows Function Add(Item As TranscriptProgramCE) As Integer
         _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As TranscriptInfo.TranscriptProgramCE)")
 
         MyBase.Add(Item)
@@ -361,7 +361,7 @@ Public Class TranscriptProgramCEs
             ' This default is computed once, when the schema is built, and is the server date with
             ' the time cut off. New items get the date of schema set-up, not their own creation
             ' date.
-            .DefaultValue = Global.App.ServerDateTime.Date
+            .DefaultValue = [Global].App.ServerDateTime.Date
         End With
         oListSchema.Add(oProgramPropAddedOn)
         Dim oProgramPropChangedBy As New StringValuePropertyInfo
@@ -484,7 +484,7 @@ Public Class TranscriptProgramCEs
     ''' </summary>
     Public Shared Function PropertyDescriptors() As PropertyDescriptorCollection
         ''' Get the API type of the underlying interface
-        Dim Type As Type = Global.App.GetAPITypeForInterface(GetType(TranscriptProgramCE))
+        Dim Type As Type = [Global].App.GetAPITypeForInterface(GetType(TranscriptProgramCE))
         ' FlattenHierarchy also finds a public static PropertyDescriptors declared on a base class
         ' of the API type.
         Dim pi = Type.GetMethod("PropertyDescriptors", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.FlattenHierarchy)

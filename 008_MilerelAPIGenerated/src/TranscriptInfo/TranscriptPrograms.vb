@@ -794,7 +794,7 @@ Namespace TranscriptInfo
 				.AccessModifier = Enumerations.AccessModifiers.Developer
 				' Evaluated once, when the schema is built, not when each record is created. .Date
 				' drops the time of day, so a server time of 14:30 gives 00:00 of the same day.
-				.DefaultValue = Global.Milerel.API.App.ServerDateTime.Date
+				.DefaultValue = [Global].App.ServerDateTime.Date
 			End With
 			newSchema.Add(newProperty_AddedOn)
 

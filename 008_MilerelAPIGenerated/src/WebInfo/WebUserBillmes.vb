@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 Imports Milerel.API.Core
 Imports Milerel.Logging
-Imports CALNENIX.Enumerations
+Imports TIMSS.Enumerations
 
 Namespace WebInfo
     ''' <summary>

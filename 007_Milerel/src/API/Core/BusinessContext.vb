@@ -71,6 +71,17 @@ Namespace API.Core
 
 #End Region
 
+        ''' <summary>
+        ''' The read-only collection of a namespace's type, filled in this context.
+        ''' </summary>
+        Public Function GetCollectionReadOnly(ByVal [Namespace] As TIMSS.Enumerations.NamespaceEnum, ByVal TypeName As String) As BusinessObjectCollection
+            Return [Global].GetCollectionReadOnly(Me, [Namespace], TypeName)
+        End Function
+
+        Public Function GetDataSet(ByVal RequestSet As IRequestSet) As DataSet
+            Return [Global].GetDataSet(Me, RequestSet)
+        End Function
+
         Public Overrides Function ToString() As String
             ' Order is org, unit, user, database, activity. The defaults give
             ' "STARTUP|STARTUP|ADMIN||".

@@ -13,6 +13,15 @@ Namespace API.Core
 
         Private Shared _logger As Logger = LogManager.GetCurrentClassLogger()
 
+        ''' <summary>
+        ''' The application's lookup service, which the lookups of a derived class build their lists with.
+        ''' </summary>
+        Protected Shared ReadOnly Property LookupService As LookupService
+            Get
+                Return [Global].LookupService
+            End Get
+        End Property
+
         Public Function GetLookUpConfig(businessContext As BusinessContext, configType As LookupEnums.LookupConfigType, codeInfo As CodePropertyInfo, dataSource As String, dependencyProperties As Dictionary(Of String, Object)) As ILookupConfig
 
             _logger.Debug(businessContext, "Entering GetLookUpConfig based on code property information")
@@ -49,7 +58,7 @@ Namespace API.Core
             Dim codeInfo As CodePropertyInfo = New CodePropertyInfo()
 
             codeInfo.LookupName = lookupName
-            codeInfo.LookupName = CStr(configType)
+            codeInfo.LookupType = configType
 
             If Not dependencyProperties Is Nothing Then
 

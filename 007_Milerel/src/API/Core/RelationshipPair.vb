@@ -58,6 +58,11 @@ Public Class RelationshipPair
 	'   IsJoinKey:
 	'
 	'   ValuePropogationRule:
+	' A pair built by name and join flag propagates ObjectToObject, as one built by name alone.
+	Public Sub New(ByVal SourcePropertyName As String, ByVal TargetPropertyName As String, ByVal IsJoinKey As Boolean)
+		Me.New(SourcePropertyName, TargetPropertyName, IsJoinKey, ValuePropogationFlags.ObjectToObject)
+	End Sub
+
 	Public Sub New(ByVal SourcePropertyName As String, ByVal TargetPropertyName As String, ByVal IsJoinKey As Boolean, ByVal ValuePropogationRule As ValuePropogationFlags)
 		Me._SourcePropertyName = SourcePropertyName
 		Me._TargetPropertyName = TargetPropertyName

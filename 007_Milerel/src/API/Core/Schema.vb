@@ -19,6 +19,28 @@ Public Class Schema
 
     Public Property DatabaseObjectType As DatabaseObjectTypeEnum
 
+    ''' <summary>
+    ''' The schema itself, as the list its properties are added to; the generated schemas reach it
+    ''' under these three names.
+    ''' </summary>
+    Public ReadOnly Property PropertyInfos() As PropertyInfoList
+        Get
+            Return Me
+        End Get
+    End Property
+
+    Public ReadOnly Property PropertyInfoList() As PropertyInfoList
+        Get
+            Return Me
+        End Get
+    End Property
+
+    Public ReadOnly Property Properties() As PropertyInfoList
+        Get
+            Return Me
+        End Get
+    End Property
+
     Public ReadOnly Property CustomProperties() As PropertyInfoList
         Get
             If _CustomProperties Is Nothing Then

@@ -1,7 +1,7 @@
 Imports System.Text
 Imports Milerel.API.Core
-Imports CALNENIX.Common
-Imports CALNENIX.Interfaces
+Imports TIMSS.Common
+Imports TIMSS.Interfaces
 Imports Milerel.Logging
 
 

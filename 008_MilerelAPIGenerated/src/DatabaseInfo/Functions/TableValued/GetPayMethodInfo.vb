@@ -4,7 +4,6 @@ Imports System.Data
 Imports System.Text
 Imports Milerel.API.Core
 Imports Milerel.DataAccess
-Imports Milerel.Contract
 Imports TIMSS.Common
 Imports System.Linq
 Imports Milerel.Common.Core

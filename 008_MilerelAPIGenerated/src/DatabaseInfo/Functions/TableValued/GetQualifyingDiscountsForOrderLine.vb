@@ -112,7 +112,7 @@ Public Class GetQualifyingDiscountsForOrderLine
         Dim rs As New DataAccess.RequestSet
         rs.Add(request)
         ' The set holds only one request, so its rows are read from Tables(0).
-        ds = Global.Milerel.API.GetDataSet(context, rs)
+        ds = [Global].GetDataSet(context, rs)
         ' A missing dataset, no table or no rows leaves the list empty. Nothing is never returned.
         If (ds IsNot Nothing) AndAlso (ds.Tables.Count > 0) AndAlso (ds.Tables(0).Rows.Count > 0) Then
             outList.AddRange(ds.Tables(0).Rows.Cast(Of DataRow).[Select](Function (dr) GetGetQualifyingDiscountsForOrderLineOutput(dr)))

@@ -50,7 +50,7 @@ Public Class GetRecentItemHistory
         Dim request As New DataAccess.SimpleRequest(CFunctionName, sb.ToString(), Nothing)
         Dim rs As New DataAccess.RequestSet
         rs.Add(request)
-        ds = Global.Milerel.API.GetDataSet(context, rs)
+        ds = [Global].GetDataSet(context, rs)
         ' No dataset, no table or no rows gives an empty list, not Nothing.
         If (ds IsNot Nothing) AndAlso (ds.Tables.Count > 0) AndAlso (ds.Tables(0).Rows.Count > 0) Then
             outList.AddRange(ds.Tables(0).Rows.Cast(Of DataRow).[Select](Function (dr) GetGetRecentItemHistoryOutput(dr)))

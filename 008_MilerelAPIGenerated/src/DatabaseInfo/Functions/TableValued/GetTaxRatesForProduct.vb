@@ -78,7 +78,7 @@ Public Class GetTaxRatesForProduct
         Dim request As New DataAccess.SimpleRequest(CFunctionName, sb.ToString(), Nothing)
         Dim rs As New DataAccess.RequestSet
         rs.Add(request)
-        ds = Global.Milerel.API.GetDataSet(context, rs)
+        ds = [Global].GetDataSet(context, rs)
         ' This gives an empty list, never Nothing, when there is no dataset, table or row. Rows
         ' are not sorted.
         If (ds IsNot Nothing) AndAlso (ds.Tables.Count > 0) AndAlso (ds.Tables(0).Rows.Count > 0) Then

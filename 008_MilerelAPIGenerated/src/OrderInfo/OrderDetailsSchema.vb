@@ -1,0 +1,60 @@
+Imports Milerel.API.Core
+
+Namespace OrderInfo
+
+    Partial Public Class OrderDetails
+
+        ''' <summary>
+        ''' The ORDER_DETAIL table, one row per order number and line number.
+        ''' </summary>
+        Protected Overrides Sub InitializeSchema(Optional ByVal strFullName As String = "", Optional ByVal strItemCaption As String = "")
+            Schemas.Add(SchemaColumns.NewSchema(If(String.IsNullOrEmpty(strFullName), _List.FullName, strFullName),
+                If(String.IsNullOrEmpty(strItemCaption), "Order Detail", strItemCaption), "ORDER_DETAIL", GetType(OrderDetail),
+                "AccountBeginDate,ActualAdjustment,ActualAgencyUnitDiscount,ActualCalculatedShipAmount," &
+                "ActualCancellationAmount,ActualCouponAmount,ActualExtendedAmount,ActualFreeShipAmount," &
+                "ActualSalesTaxAmount,ActualShipAmount,ActualShipSurchargeAmount,ActualShipTaxAmount," &
+                "ActualSpaceCreditAmount,ActualTaxAmount,ActualTotalAmount,ActualTradeForServiceAmount," &
+                "ActualUnitDiscount,ActualUnitPrice,ActualUnitPriceTaxable,ActualVatTaxAmount,AddedBy=ADDOPER," &
+                "AddedOn=ADDDATE,AdvertisingMediaCode,AdvertisingScheduleId=ADV_SCHEDULE_ID," &
+                "AgencyCommissionPercent=AGENCY_COMMISSION_PCT,AgencyDiscountPercent,AgencyReference," &
+                "AgencyUnitDiscount,AllowPaymentFlag,AlwaysRenewFlag,Appeal,ARAccount,AttendanceFlag,BackIssuesFlag," &
+                "BaseAdjustment,BaseCalculatedShipAmount,BaseCancellationAmount,BaseCouponAmount,BaseExtendedAmount," &
+                "BaseFreeShipAmount,BaseSalesTaxAmount,BaseShipAmount,BaseShipSurchargeAmount,BaseShipTaxAmount," &
+                "BaseSpaceCreditAmount,BaseTaxAmount,BaseTotalAmount,BaseTradeForServiceAmount,BaseUnitDiscount," &
+                "BaseUnitPrice,BaseUnitPriceTaxable,BaseVatTaxAmount,Batch,BinLocation,BlockSalesTaxFlag,Campaign," &
+                "ChangedBy=MODOPER,ChangedOn=MODDATE,DRATATIXExitComments,DRATATIXGrade,DRATATIXJetpayYFAR680XJobid," &
+                "DRATATIXLockerNumber,Comments,CommentsOnInvoiceFlag,ConcurrencyId,ConfirmationDate," &
+                "ConsolidatedAssociateClassAutoCreatedFlag,CouponCode,CourseCode,CurrencyCode,CycleBeginDate," &
+                "CycleEndDate,DeferredCCAuthExpDate,DeferredCCAuthorization," &
+                "DeferredReceiptNumber=DEFERRED_RECEIPT_NO,Description,DueDate,DuesScheduleBasisFrom,DuesScheduleId," &
+                "EmailNotificationForDigitalSubscriptionFlag=SUB_EMAIL_NOTIFICATION_DIGITAL_ISSUE_FLAG,EndIssue," &
+                "EndSupplement,ExamCode,ExamId,FreeShippingId,FulfillDate,Fund,GraceDate,InitialBeginDate," &
+                "InvoiceDate,InvoiceNumber=INVOICE_NO,InvoicePostedFlag,InvoicePrintDate,IssuesArchivedFlag,KeyCode," &
+                "LineCompleteFlag,LineLevel,LineStatusDate,ListCode,ManualAgencyCommissionFlag," &
+                "ManualAgencyDiscountFlag,ManualDiscountFlag,ManualDiscountOverrideFlag,ManualRateOverrideFlag," &
+                "ManualSalesCommissionFlag,ManualShipFlag,ManualWarehouseFlag,MarketCode," &
+                "MeetingRoomScheduleMasterId=MTG_ROOM_SCHEDULE_MASTER_ID,OrderDate,OrderLineNumber=ORDER_LINE_NO," &
+                "OrderNumber=ORDER_NO,OrderQuantity=ORDER_QTY,OrganizationId=ORG_ID,OrganizationUnitId=ORG_UNIT_ID," &
+                "OriginalOrderLineNumber=ORIGINAL_ORDER_LINE_NO,OriginalOrderNumber=ORIGINAL_ORDER_NO," &
+                "OriginalShipAddressId,PackageFlag,PackageProductId,ParentProduct,Password,PayPriority,PplAccount," &
+                "PriceBeginDate,PricingCurrencyCode,ProductCode,ProductDiscountId,ProductId,ProrateFlag," &
+                "QualifiedForFreeShipping=QUALIFIED_FOR_FREE_SHIPPING_FLAG,RelatedLineNumber=RELATED_LINE_NO," &
+                "RenewalCreatedFlag,RenewalDateNextOrder,RenewalDateThisOrder,RenewalNoticeCount,RenewToCCFlag," &
+                "RequestedQuantity,RequiresDiscountCalculation,ReturnedQuantity,RevenueDistributionBeginDate," &
+                "RMANumber,SalesCommissionPercent=SALES_COMMISSION_PCT,ShipAddressId,ShipDate,ShipMasterCustomerId," &
+                "ShippingProcessId,ShippingVatPercentage,ShipSalesTerritory,ShipSubCustomerId," &
+                "SolicitorMasterCustomer=SOLICITOR_MAST_CUST,SolicitorSubCustomer=SOLICITOR_SUB_CUST,StartIssue," &
+                "StartSupplement,Subsystem,TaxableFlag,TrackingNumber=TRACKING_NO,TranscriptCreatedFlag,TransferDate," &
+                "TransferFromOrder,TransferFromOrderLineNumber,TransferToOrder,TransferToOrderLineNumber,VATPct," &
+                "Xrate,XrateDate,DrataTixSplitBillMasterCustomerId,DrataTixSplitBillSubCustomerId,AppealActivityCode," &
+                "AutoPayMethodCode,DRATATIXDiscountReasonCode,FulfillStatusCode,GradeCode,InvoiceMethodCode," &
+                "LineStatusCode,LineStatusReasonCode,LineTypeCode,OriginalShipAddressTypeCode,PayFrequencyCode," &
+                "ProductTypeCode,RateCode,RateStructure,RecognitionStatusCode,RecurringCode,ShipAddressTypeCode," &
+                "ShippingVatCategoryCode,ShipViaCode,SolicitorTeam,TaxCategoryCode,TransferPrintDigitalCode," &
+                "VATCategoryCode,WarehouseId",
+                "OrderNumber", "OrderLineNumber"))
+        End Sub
+
+    End Class
+
+End Namespace

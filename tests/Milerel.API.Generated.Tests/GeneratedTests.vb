@@ -1,0 +1,78 @@
+Imports System.IO
+Imports System.Runtime.Serialization.Formatters.Binary
+Imports Milerel.API.Core
+Imports Milerel.API.Generated.InventoriedProductInfo
+Imports Milerel.DataAccess
+Imports TIMSS.Enumerations
+Imports TIMSS.Security.Network
+
+''' <summary>
+''' The generated business objects on the core of part 007. Their table layouts are read from the
+''' database that db/pg.sh starts, through the delivery strategy that the configuration names.
+''' </summary>
+<TestClass>
+Public Class GeneratedTests
+
+    Private Class SeatInformationProvider
+        Implements ISeatInformationProvider
+
+        Public Function GetSeatInformation() As SeatInformation Implements ISeatInformationProvider.GetSeatInformation
+            Return New SeatInformation With {.Login = "admin", .DatabaseName = "milerel"}
+        End Function
+    End Class
+
+    Private Shared ReadOnly Context As New BusinessContext("ADMIN", "MILEREL", "MILEREL")
+
+    <ClassInitialize>
+    Public Shared Sub StartUp(ByVal testContext As TestContext)
+        Milerel.Global.BaseRemotingContext = New MilerelClientRemotingContextFactory().ConstructClientRemotingContext(
+            TIMSS.Messaging.Delivery.GlobalMessageDeliveryStrategyContainer.MessageProcessor, New TIMSS.DataSet_Installation(),
+            New SeatInformationProvider(), ApplicationName.Milerel)
+    End Sub
+
+    Private Shared Function NewDetails() As InventoryProductDetails
+        Return New InventoryProductDetails(Context.UserId, Context.OrgId, Context.OrgUnitId)
+    End Function
+
+    <TestMethod>
+    Public Sub CollectionIsBuiltFromItsSchema()
+        Dim details As InventoryProductDetails = NewDetails()
+        Dim schema As Schema = details.Schema
+
+        Assert.AreEqual("INV_PRODUCT_DETAIL", schema.TableName)
+        CollectionAssert.AreEquivalent({"ProductId", "WarehouseId", "BinLocation"}, schema.PrimaryKey.Cast(Of PropertyInfo).Select(Function(p) p.Name).ToArray())
+        Assert.AreEqual("PRIORITY_SEQ", CType(schema("PrioritySeq"), ValuePropertyInfo).ColumnName)
+        Assert.AreEqual(GetType(ProductInfo.ProductWarehouses), CType(schema.Relationships("WarehouseInfo"), ListPropertyInfo).Relationship.TargetCollectionInterface)
+        Assert.IsInstanceOfType(details.Add(), GetType(InventoryProductDetail))
+    End Sub
+
+    <TestMethod>
+    Public Sub CustomersAreFoundUnderAnyNameOfTheirNamespace()
+        Dim customers As BusinessObjectCollection = Milerel.Global.GetCollection(Context, NamespaceEnum.CustomerManagement, "Customers")
+        customers.Filter.Add("MasterCustomerId", "000000000078")
+        customers.Fill()
+
+        Assert.AreEqual("Robert J Smith", CType(customers(0), CustomerInfo.Customer).LabelName)
+    End Sub
+
+    <TestMethod>
+    Public Sub ValueOutOfRangeRaisesItsIssue()
+        Dim details As InventoryProductDetails = NewDetails()
+        details.Add().PrioritySeq = 1000
+
+        Assert.AreEqual(1, details.ValidationIssues.Count)
+        Assert.IsInstanceOfType(details.ValidationIssues(0), GetType(Validation.InvalidPropertyValue))
+    End Sub
+
+    <TestMethod>
+    Public Sub TransientPropertyIsCarriedThroughSerialization()
+        Dim details As InventoryProductDetails = NewDetails()
+        details.Add().CanSkipUpdateCheck = True
+        Dim formatter As New BinaryFormatter()
+        Dim stream As New MemoryStream()
+        formatter.Serialize(stream, details)
+        stream.Position = 0
+
+        Assert.IsTrue(CType(formatter.Deserialize(stream), InventoryProductDetails)(0).CanSkipUpdateCheck)
+    End Sub
+End Class
