@@ -1,21 +1,16 @@
 using System;
 using System.Text;
 using System.IO;
-using TIMSS.DataLayer.CommandObjects;
-using TIMSS.DataLayer.CommandObjects.SqlServer;
 using System.Data;
 using Milerel.API.Generated;
 using TIMSS.Interfaces;
-using Milerel.API.TransactionWorker;
 using Milerel.API.Core;
-using Milerel.API.Generated.GlobalCache;
-using Milerel.Collections.System;
 using Milerel.API.Core.Validation;
 using System.Text.RegularExpressions;
 using Milerel.DataAccess;
 using System.Linq;
-using TIMSS.Interfaces.Generator.SQLGenerator.SQLServer;
 using System.Runtime.Serialization;
+using GlobalDataCacheInfo = Milerel.API.Generated.GlobalDataCacheInfo;
 
 namespace Milerel.API.Base
 {
@@ -44,7 +39,7 @@ namespace Milerel.API.Base
 
             // Reads the same key SerializeTransientProperty writes, "<collection name>-<property>"
             // unless KeyName is given, e.g. "Orders-Total".
-            valueArray = info.GetString(string.IsNullOrEmpty(KeyName) ? boc.Name + "-" + propName : KeyName).JsonDeserialize<object[]>();
+            valueArray = JsonHelper.JsonDeserialize<object[]>(info.GetString(string.IsNullOrEmpty(KeyName) ? boc.Name + "-" + propName : KeyName));
             if (valueArray != null && valueArray.Length > 0)
             {
                 // Values are applied by position, so the collection must already hold at least as
@@ -65,7 +60,7 @@ namespace Milerel.API.Base
             // Array order follows collection order, which DeSerializeTransientProperty depends on.
             object[] valueArray = boc.Select(item => item.GetPropertyValue(propName)).ToArray();
             info.AddValue(string.IsNullOrEmpty(KeyName) ? boc.Name + "-" + propName : KeyName,
-                          valueArray.JsonSerialize());
+                          JsonHelper.JsonSerialize(valueArray));
         }
 
         public static bool IsEmailAddressValid(string pstrEmailAddr)

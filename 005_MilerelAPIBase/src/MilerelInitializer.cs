@@ -1,30 +1,22 @@
 using System.IO;
 using TIMSS.Client.Implementation.Security.Authentication;
-using TIMSS.Common.Remoting;
 using TIMSS.Configuration;
-using TIMSS.Configuration.ApplicationSettingsProxy;
 using TIMSS.Enumerations;
 using TIMSS.Enumerations.Configuration;
 using TIMSS.ExecutionEnvironment;
-using TIMSS.ExecutionEnvironment.Security;
 using TIMSS.Messaging;
 using TIMSS.Messaging.Delivery;
 using TIMSS.Messaging.RemotingContext;
 using System;
-using Milerel.ReturnProcessing;
 using Milerel.DataAccess;
 using Milerel.API.Core;
 using Milerel.Logging;
-using TIMSS.DataLayer.Information;
-using Milerel.API.Generated.GlobalCache;
 using Milerel.API.Core.Validation;
-using Milerel.Provider;
-using Milerel.Collections.System;
 using Milerel.API.Base;
-using Milerel.DomainObject.Bases;
-using TIMSS.Server.ResourceStorage.Ping;
 using TIMSS.Server.ResourceStorage.InstallationDatabase;
+using TIMSS.Security.Network;
 using Milerel.UserManagement;
+using TIMSS.Server.ResourceStorage.Ping;
 
 namespace Milerel.API.Base
 {
@@ -130,7 +122,7 @@ namespace Milerel.API.Base
             AuthenticationService.Authenticate(seatInformationProvider.GetSeatInformation().Login, seatInformationProvider.GetPassword(), "");
 
             //test to be sure it connected
-            BusinessObjectCollection boc = Global.GetCollection(new BusinessContext(), NamespaceEnum.Milerel, "ApplicationParameters");
+            BusinessObjectCollection boc = Global.GetCollection(new BusinessContext(), NamespaceEnum.ApplicationInfo, "ApplicationParameters");
             boc.Fill(true);
             return (boc.Count > 0);
         }

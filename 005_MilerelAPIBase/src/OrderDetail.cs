@@ -6,25 +6,18 @@ using System.Text;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated;
-using Milerel.API.Core.OIM;
 using Milerel.API.Generated.ProductInfo;
 using Milerel.DataAccess;
-using Milerel.DataAccess.Core;
-using Milerel.DataAccess.Common;
 using Milerel.API.Generated.DigitalContentDeliveryInfo;
 using TIMSS.SqlObjects;
 using TIMSS.Interfaces;
 using TIMSS.Server;
 using TIMSS.Common;
-using TIMSS.OrmLite;
-using TIMSS.Data;
 using TIMSS.Exceptions;
 using Milerel.API.Generated.CertificationInfo;
-using Milerel.Globalization;
-using Milerel.DataAccess.ExceptionManagement;
 using Milerel.API.Generated.OrderInfo;
-using Milerel.API.Generated.CircPlusInfo;
 using Milerel.API.Generated.FundRaisingInfo;
+using SelectRequest = TIMSS.SqlObjects.SelectRequest;
 
 namespace Milerel.API.Base
 {

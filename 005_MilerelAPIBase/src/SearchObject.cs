@@ -4,12 +4,14 @@ using System.Collections.Generic;
 using System.Text;
 using System.IO;
 using TIMSS;
-using TIMSS.Data;
+using Enumerations = TIMSS.Enumerations;
 using Milerel.API.Core;
 using Milerel.UserManagement;
 using Milerel.Common.Core;
 using Milerel.Logging;
 using Milerel.API.Generated;
+using GlobalDataCacheInfo = Milerel.API.Generated.GlobalDataCacheInfo;
+using MilerelUser = Milerel.UserManagement.UserContext;
 
 namespace Milerel.API.Base
 {
@@ -233,17 +235,17 @@ namespace Milerel.API.Base
             StringBuilder joinWhereClause = new StringBuilder();
             if (this.Target.Schema.TableName.ToUpper() != "CUSTOMER" && this.Target.Schema.TableName.ToUpper() != "APP_INTERFACE_PARAMETER")
             {
-                if (this.Target.Schema.Columns.ContainsColumn("ORG_ID"))
+                if (this.Target.Schema.ContainsColumn("ORG_ID"))
                 {
                     joinWhereClause.Append(this.Target.Schema.TableName);
                     joinWhereClause.Append(".");
-                    joinWhereClause.Append(this.Target.Schema.Columns["ORG_ID"].ColumnName);
+                    joinWhereClause.Append(this.Target.Schema.get_Column("ORG_ID").ColumnName);
                     joinWhereClause.Append(" = ");
                     joinWhereClause.Append(" '");
                     joinWhereClause.Append(EscapeSqlLiteral(this.Target.BusinessContext.OrgId));
                     joinWhereClause.Append("' ");
                 }
-                if (this.Target.Schema.Columns.ContainsColumn("ORG_UNIT_ID"))
+                if (this.Target.Schema.ContainsColumn("ORG_UNIT_ID"))
                 {
                     if (joinWhereClause.Length > 0)
                     {
@@ -251,7 +253,7 @@ namespace Milerel.API.Base
                     }
                     joinWhereClause.Append(this.Target.Schema.TableName);
                     joinWhereClause.Append(".");
-                    joinWhereClause.Append(this.Target.Schema.Columns["ORG_UNIT_ID"].ColumnName);
+                    joinWhereClause.Append(this.Target.Schema.get_Column("ORG_UNIT_ID").ColumnName);
                     joinWhereClause.Append(" = ");
                     joinWhereClause.Append(" '");
                     joinWhereClause.Append(EscapeSqlLiteral(this.Target.BusinessContext.OrgUnitId));

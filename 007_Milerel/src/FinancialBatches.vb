@@ -59,4 +59,42 @@ Public Class OpenBatchInformation
     Public Property PosCity As String
     Public Property PosCounty As String
     Public Property PosWarehouseID As String
+    ''' <summary>The highest credit card request answer id when the batch was opened.</summary>
+    Public Property MaxCreditCardReqAnswerId As Long
+    ''' <summary>The batch's details: per receipt type and currency its account, rate and payment handler.</summary>
+    Public ReadOnly Property Details As New OpenBatchDetailInformationList
+End Class
+
+<Serializable()>
+Public Class OpenBatchDetailInformationList
+    Inherits List(Of OpenBatchDetailInformation)
+
+    ''' <summary>The detail for the receipt type and currency (ignoring case); Nothing when there is none.</summary>
+    Default Public Overloads ReadOnly Property Item(ByVal ReceiptType As String, ByVal CurrencyCode As String) As OpenBatchDetailInformation
+        Get
+            Return Find(Function(d) String.Equals(d.ReceiptType, ReceiptType, StringComparison.OrdinalIgnoreCase) AndAlso String.Equals(d.CurrencyCode, CurrencyCode, StringComparison.OrdinalIgnoreCase))
+        End Get
+    End Property
+End Class
+
+<Serializable()>
+Public Class OpenBatchDetailInformation
+    Public Sub New(ByVal ReceiptType As String, ByVal CurrencyCode As String, ByVal DebitAccount As String, ByVal XRate As Decimal, ByVal XRateDate As Date, ByVal PaymentHandler As String, ByVal MerchantId As String)
+        Me.ReceiptType = ReceiptType
+        Me.CurrencyCode = CurrencyCode
+        Me.DebitAccount = DebitAccount
+        Me.XRate = XRate
+        Me.XRateDate = XRateDate
+        Me.PaymentHandler = PaymentHandler
+        Me.MerchantId = MerchantId
+    End Sub
+
+    Public Property ReceiptType As String
+    Public Property CurrencyCode As String
+    Public Property DebitAccount As String
+    Public Property XRate As Decimal
+    Public Property XRateDate As Date
+    Public Property PaymentHandler As String
+    Public Property MerchantId As String
+    Public Property Vendor As String = String.Empty
 End Class

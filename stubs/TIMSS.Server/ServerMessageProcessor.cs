@@ -26,6 +26,8 @@ using TIMSS.Security.Network;
 using TIMSS.Server.BusinessMessages.DataAccess;
 using TIMSS.Server.BusinessMessages.EmailAndFax;
 using TIMSS.Server.ResourceStorage.Authentication;
+using TIMSS.Server.ResourceStorage.InstallationDatabase;
+using TIMSS.Server.ResourceStorage.Ping;
 using TIMSS.SqlObjects;
 
 namespace TIMSS.Server
@@ -52,6 +54,8 @@ namespace TIMSS.Server
             Handle<GetNextNumberRequest>(NextNumber);
             Handle<UserOptionsRequest>(UserOptions);
             Handle<SendEmailRequest>(SendEmail);
+            Handle<ClientInstallationInfoRequest>(InstallationInfo);
+            Handle<PingRequestResponse>(Ping);
             AddHandlers();
         }
 
@@ -288,6 +292,32 @@ namespace TIMSS.Server
                     UserId = user.Rows.Count == 0 ? seat.Login : user.Rows[0]["USER_ID"],
                     Language = user.Rows.Count == 0 ? null : user.Rows[0]["LANGUAGE_CODE"] as string
                 };
+            }
+        }
+
+        /// <summary>The installation the client names, with the database the server runs on (one row, table Installation).</summary>
+        private ClientInstallationInfoResponse InstallationInfo(ClientInstallationInfoRequest message)
+        {
+            var installation = new DataSet_Installation();
+            using (NpgsqlConnection connection = OpenConnection())
+            {
+                int rows;
+                DataTable table = Run(connection, null, "Installation", "SELECT CAST(@association AS text) AS \"AssociationName\", CAST(@environment AS text) AS \"EnvironmentName\", CAST(@appType AS text) AS \"AppTypeName\", CAST(@version AS text) AS \"VersionName\", current_database() AS \"DatabaseName\"",
+                    new Dictionary<string, object> { { "association", message.AssociationName }, { "environment", message.EnvironmentName }, { "appType", message.AppTypeName }, { "version", message.VersionName } }, out rows).Tables[0];
+                table.TableName = "Installation";
+                installation.Tables.Add(table.Copy());
+            }
+            return new ClientInstallationInfoResponse { InstallationInfo = installation };
+        }
+
+        /// <summary>Answers with the database server's time, which also shows the database is reachable.</summary>
+        private PingRequestResponse Ping(PingRequestResponse message)
+        {
+            using (NpgsqlConnection connection = OpenConnection())
+            {
+                int rows;
+                DataTable table = Run(connection, null, "Ping", "SELECT localtimestamp AS \"ServerTime\"", null, out rows).Tables[0];
+                return new PingRequestResponse { ServerTime = Convert.ToDateTime(table.Rows[0][0], CultureInfo.InvariantCulture) };
             }
         }
 

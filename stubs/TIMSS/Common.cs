@@ -49,6 +49,12 @@ namespace TIMSS.Common
             return value.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture);
         }
 
+        /// <summary>A date given by its parts as MM/dd/yyyy, e.g. ("2024", "1", "31") gives 01/31/2024.</summary>
+        public static string InvariantDateFormat(string year, string month, string day)
+        {
+            return month.Trim().PadLeft(2, '0') + "/" + day.Trim().PadLeft(2, '0') + "/" + year.Trim();
+        }
+
         /// <summary>The card number with every character but the last four replaced by X.</summary>
         public static string GetMaskedCreditCardNo(string cardNumber)
         {
@@ -63,6 +69,30 @@ namespace TIMSS.Common
             if (string.IsNullOrEmpty(cardNumber) || cardNumber.Length <= 4)
                 return cardNumber;
             return cardNumber.Substring(cardNumber.Length - 4);
+        }
+
+        /// <summary>The value as text; null and DBNull give an empty string.</summary>
+        public static string NVLString(object value)
+        {
+            return value == null || value is DBNull ? string.Empty : Convert.ToString(value, CultureInfo.CurrentCulture);
+        }
+
+        /// <summary>A number as text with a point for decimals whatever the language setting, e.g. 1234.5.</summary>
+        public static string InvariantDecimal(decimal value)
+        {
+            return value.ToString(CultureInfo.InvariantCulture);
+        }
+
+        /// <summary>True for DateTime.MinValue, the date that stands for none.</summary>
+        public static bool IsNullDate(DateTime value)
+        {
+            return value == DateTime.MinValue;
+        }
+
+        /// <summary>A numeric format for amounts of a currency, e.g. ("$", 2) gives $#,##0.00.</summary>
+        public static string CurrencyFormat(string symbol, int precision)
+        {
+            return (symbol ?? string.Empty).Replace("{", "").Replace("}", "") + "#,##0" + (precision > 0 ? "." + new string('0', precision) : string.Empty);
         }
 
         /// <summary>Text as a quoted SQL/DataTable literal, inner quotes doubled.</summary>
@@ -86,7 +116,7 @@ namespace TIMSS.Common
         }
 
         /// <summary>True when value equals one of the items, ignoring case.</summary>
-        public static bool StringInArr(string value, string[] items)
+        public static bool StringInArr(string value, params string[] items)
         {
             return items != null && items.Any(item => StringsEqual(value, item, true));
         }
@@ -112,6 +142,40 @@ namespace TIMSS.Common
             {
                 return false;
             }
+        }
+    }
+
+    /// <summary>The string utilities as extension methods of the text they compare or quote.</summary>
+    public static class StringExtensions
+    {
+        public static bool StringsEqual(this string first, string second)
+        {
+            return Utilities.StringsEqual(first, second, true);
+        }
+
+        public static bool StringsEqual(this string first, string second, bool ignoreCase)
+        {
+            return Utilities.StringsEqual(first, second, ignoreCase);
+        }
+
+        public static bool EqualsIgnoreCase(this string first, string second)
+        {
+            return Utilities.StringsEqual(first, second, true);
+        }
+
+        public static bool StringInArr(this string value, params string[] items)
+        {
+            return Utilities.StringInArr(value, items);
+        }
+
+        public static bool InArray(this string value, string[] items)
+        {
+            return Utilities.StringInArr(value, items);
+        }
+
+        public static string QuoteString(this string value)
+        {
+            return Functions.QuoteString(value);
         }
     }
 
@@ -176,9 +240,9 @@ namespace TIMSS.Common
         }
     }
 
-    /// <summary>The signed-in user's settings for one application session.</summary>
+    /// <summary>The signed-in user's settings for one application session; enumerated as name and value items.</summary>
     [Serializable]
-    public class ApplicationContext
+    public class ApplicationContext : System.Collections.IEnumerable
     {
         public ApplicationContext(string userId)
         {
@@ -187,6 +251,25 @@ namespace TIMSS.Common
 
         public string UserId { get; private set; }
         public string Language { get; set; }
+
+        public System.Collections.IEnumerator GetEnumerator()
+        {
+            yield return new ApplicationContextItem("UserId", UserId);
+            yield return new ApplicationContextItem("Language", Language);
+        }
+    }
+
+    [Serializable]
+    public class ApplicationContextItem
+    {
+        public ApplicationContextItem(string name, object value)
+        {
+            Name = name;
+            Value = value ?? string.Empty;
+        }
+
+        public string Name { get; private set; }
+        public object Value { get; private set; }
     }
 
     public interface IApplicationContextFetchingStrategy
@@ -231,8 +314,112 @@ namespace TIMSS
     {
     }
 
-    /// <summary>The client of the single sign-on service that holds the customers' web logins.</summary>
+    /// <summary>
+    /// The client of the single sign-on service that holds the customers' web logins. The stand-in
+    /// has no such service to call: it keeps the logins it creates in this process, by user name.
+    /// </summary>
     public class SSOLoginManager
     {
+        private static readonly System.Collections.Generic.Dictionary<string, string> _logins = new System.Collections.Generic.Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+        private static readonly System.Collections.Generic.Dictionary<string, string> _emails = new System.Collections.Generic.Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+
+        public SSOLoginManager(string userName, string password, string serviceUrl, string vendorIdentifier, bool enabled)
+        {
+            ServiceUrl = serviceUrl;
+            Enabled = enabled;
+        }
+
+        public string ServiceUrl { get; private set; }
+        public bool Enabled { get; private set; }
+
+        /// <summary>Whether the user name is taken by another customer; message says by whom.</summary>
+        public TIMSS.Enumerations.SSOUserNameExistsResponse DoesSSOUserNameExists(string userName, string vendorCustomerId, ref string message, ref string resolvedUserName)
+        {
+            lock (_logins)
+            {
+                string owner;
+                if (_logins.TryGetValue(userName ?? string.Empty, out owner) && owner != vendorCustomerId)
+                {
+                    message = "The user name " + userName + " is already in use.";
+                    return TIMSS.Enumerations.SSOUserNameExistsResponse.Exists;
+                }
+            }
+            resolvedUserName = userName;
+            return TIMSS.Enumerations.SSOUserNameExistsResponse.DoesNotExist;
+        }
+
+        /// <summary>Creates the login; false with a message when the name is taken or a value is missing.</summary>
+        public bool CreateSSOLoginInfo(string vendorCustomerId, string userName, string password, string emailAddress, ref string message, bool enabled, bool forcePasswordChange)
+        {
+            if (string.IsNullOrEmpty(userName) || string.IsNullOrEmpty(password))
+            {
+                message = "A user name and a password are required.";
+                return false;
+            }
+            lock (_logins)
+            {
+                string owner;
+                if (_logins.TryGetValue(userName, out owner) && owner != vendorCustomerId)
+                {
+                    message = "The user name " + userName + " is already in use.";
+                    return false;
+                }
+                _logins[userName] = vendorCustomerId;
+                _emails[userName] = emailAddress;
+            }
+            return true;
+        }
+
+        /// <summary>Moves the login that has the current e-mail address to the new one; false when no login has it.</summary>
+        public bool UpdateSSOUserEmail(string currentEmail, string newEmail)
+        {
+            lock (_logins)
+            {
+                foreach (string userName in _emails.Keys.ToList())
+                {
+                    if (string.Equals(_emails[userName], currentEmail, StringComparison.OrdinalIgnoreCase))
+                    {
+                        _emails[userName] = newEmail;
+                        return true;
+                    }
+                }
+            }
+            return false;
+        }
+    }
+
+    /// <summary>The client of the identity management service that holds the customers' roles; the stand-in knows of no roles.</summary>
+    public class IMSLoginManager
+    {
+        public IMSLoginManager(string userName, string password, string serviceUrl)
+        {
+        }
+
+        public TIMSS.IMSWebService.IMSCustomerRoleGetResult GetCustomerRoles(string masterCustomerId, int subCustomerId)
+        {
+            return new TIMSS.IMSWebService.IMSCustomerRoleGetResult { CustomerRoles = new TIMSS.IMSWebService.Role[0] };
+        }
+    }
+}
+
+namespace TIMSS.IMSWebService
+{
+    public class IMSCustomerRoleGetResult
+    {
+        public Role[] CustomerRoles { get; set; }
+    }
+
+    public class Role
+    {
+        public string Value { get; set; }
+    }
+}
+
+namespace TIMSS.Enumerations
+{
+    public enum SSOUserNameExistsResponse
+    {
+        Exists,
+        DoesNotExist
     }
 }

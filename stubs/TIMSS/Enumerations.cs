@@ -11,6 +11,8 @@ namespace TIMSS.Enumerations
         List = 2,
         /// <summary>A value property that has no database column of its own.</summary>
         VirtualProperty = 3,
+        /// <summary>A value entered for the object and held by the property itself.</summary>
+        Input = 4,
 
         NonCalculatedProperty = Value,
         Standard = Value,
@@ -111,7 +113,11 @@ namespace TIMSS.Enumerations
     public enum SortDirection
     {
         Ascending,
-        Descending
+        Descending,
+        /// <summary>No sort asked for.</summary>
+        Unassigned,
+
+        Desc = Descending
     }
 
     public enum ApplicationName
@@ -123,7 +129,10 @@ namespace TIMSS.Enumerations
     {
         Load,
         PrefetchEnabled,
-        SaveOnly
+        SaveOnly,
+
+        // The names callers give a fill from the database by the collection's filter.
+        CollectionFillMode_Populate = Load, Filter = Load, Merge = Load, NewFilterOnly = Load, SecondLevel = Load
     }
 
     /// <summary>
@@ -162,6 +171,13 @@ namespace TIMSS.Enumerations
         WebInfo,
 
         // The other names the callers give these namespaces.
+        Accounting = AccountingInfo, AccountingInformation = AccountingInfo, OrderInfo_TransferDs051h = AccountingInfo,
+        Base_OrderInfo = OrderInfo, Fulfillment = OrderInfo, ORDER_INFO = OrderInfo, OrderInfo_CancellationHelper = OrderInfo,
+        OrderInformation = OrderInfo, OrderManagement = OrderInfo, TIMSSAPIBase = OrderInfo,
+        CommitteeMemberInfo = CommitteeInfo, Data = CommitteeInfo, FUNDRAISING_INFO = FundRaisingInfo,
+        GeneralLedgerInformation = GeneralLedgerInfo, Implementation = ApplicationInfo, TableMilerel = ApplicationInfo,
+        InventoriedProductInformation = InventoriedProductInfo, MeetingProducts = MeetingInfo,
+        ProductInformation = ProductInfo, TableWeb = WebInfo,
         Namespace_AdvertisingInfo = AdvertisingInfo,
         ABS = AbstractInfo, SiteGenerated = AbstractInfo,
         AccountsReceivable = AccountingInfo, ContractNamespace = AccountingInfo,
@@ -251,7 +267,8 @@ namespace TIMSS.Enumerations
         Search = Copy, SetOnFill = Copy, Sibling = Copy, SkipEmptyValues = Copy, SourceOnly = Copy,
         StorageAndCommit = Copy, SynchChild = Copy, TargetCollection = Copy, ToChild = Copy,
         ToExisting = Copy, Up = Copy, Updatable = Copy, UpdateCollectionAndTarget = Copy, UpdateKey = Copy,
-        UpdateSource = Copy, ValueFromParent = Copy, ValueIsKey = Copy, Write = Copy
+        UpdateSource = Copy, ValueFromParent = Copy, ValueIsKey = Copy, Write = Copy,
+        BaseToTransactional = Copy, IgnoreChangeInfo = Copy, Internal = Copy, LoadingFromDatabase = Copy, LoadingObject = Copy
     }
 
     public enum StringPaddingDirectionEnum
@@ -309,9 +326,18 @@ namespace TIMSS.Enumerations
         NotBetween,
         IsNull,
         IsNotNull,
+        NotIn,
 
         IsEqualTo = Equal,
-        EqualTo = Equal
+        EqualTo = Equal,
+        NotEqualTo = NotEqual,
+        Greater = GreaterThan,
+        GreaterEqual = GreaterThanOrEqual,
+        Less = LessThan,
+        LessEqual = LessThanOrEqual,
+        LessThanOrEqualTo = LessThanOrEqual,
+        BeginsWith = BeginLike,
+        EndsWith = EndLike
     }
 
     public enum RelationshipTypeEnum
@@ -356,7 +382,23 @@ namespace TIMSS.Enumerations
         Added,
         Modified,
         Deleted,
-        LostOrphan
+        LostOrphan,
+
+        // The names callers give these states: a row as read (unchanged),
+        COMPLETE = NoChange, Clean = NoChange, Existing = NoChange, Loaded = NoChange, Original = NoChange,
+        Persisted = NoChange, Retrieved = NoChange, RetrievedEditable = NoChange, RetrievedReadOnly = NoChange,
+        Unchanged = NoChange,
+        // a new row,
+        Add = Added, BO_New = Added, Create = Added, CreateState = Added, Insert = Added, Inserted = Added,
+        NEW = Added, New = Added, NewObject = Added,
+        // a changed row,
+        Change = Modified, Changed = Modified, Dirty = Modified, EDITED = Modified, Edit = Modified,
+        Edited = Modified, Existing_Modified = Modified, MODIFIED = Modified, Modify = Modified,
+        Update = Modified, Updated = Modified,
+        // a row marked for deletion,
+        BO_Deleted = Deleted, DELETED = Deleted, Delete = Deleted, MarkedForDelete = Deleted, ToBeDeleted = Deleted,
+        // and a new row deleted again (detached).
+        NewAndDeleted = LostOrphan, New_Deleted = LostOrphan
     }
 
     /// <summary>The state a business object's row records in its _ObjectState column.</summary>
@@ -368,7 +410,9 @@ namespace TIMSS.Enumerations
 
     public enum SearchParameterRenderAsEnum
     {
-        Textbox
+        Textbox,
+        /// <summary>A date: an equal search covers the whole day.</summary>
+        Date
     }
 
     public enum DatabasePropertyLoadPriority
@@ -386,7 +430,9 @@ namespace TIMSS.Enumerations.Configuration
     {
         Application = 0,
         System = 1,
-        FromDB = 2
+        FromDB = 2,
+
+        Context = Application
     }
 }
 
@@ -416,7 +462,13 @@ namespace TIMSS.Enumerations.CreditCardInfo
         Inquire,
         AccountVerification,
         NewCustomerProfile,
-        UpdateCustomerProfile
+        UpdateCustomerProfile,
+
+        PreAuthorization = PreAuth, ManualAuthorization = ManulAuth, AuthCompletion = Sale,
+        AuthorizationReversal = VoidAuth, ReversalSale = VoidAuth, VOID = VoidCredit,
+        ChangeProfileId = UpdateCustomerProfile, UPDATE_PROFILE = UpdateCustomerProfile, CREATE_PROFILE = NewCustomerProfile,
+        /// <summary>The check of the card before it is charged.</summary>
+        BadData = AccountVerification
     }
 }
 
@@ -427,6 +479,64 @@ namespace TIMSS.Enumerations.OrderInfo
     {
         Base,
         OrgCurrency
+    }
+
+    /// <summary>What kind of line an order adds: a package, its component lines, a free-standing line.</summary>
+    public enum AddType
+    {
+        NewLine,
+        Packge,
+        ComponentLine,
+        NewComponentLine,
+        NewSubComponentLine,
+        ZipLinkLine
+    }
+
+    /// <summary>How a line's price is worked out again: at the order's or the invoice's rate, or at today's rate.</summary>
+    public enum PriceCalculationRule
+    {
+        Order,
+        Invoice,
+        RECALCULATE_ACTUAL_BY_CURRENT_RATE
+    }
+
+    /// <summary>Why the quantity of an order line may not change.</summary>
+    public enum InvalidQuantityChangeIssue
+    {
+        NotAllowedForCAC,
+        NotAllowedForFoundation,
+        ComponentLineAlreadyShipped,
+        ComponentPricedByProduct,
+        AlreadyInvoiced,
+        AlreadyPaid,
+        AlreadyCanceled,
+        AlreadyShipped,
+        AlreadyPreShipped,
+        AlreadyFilled,
+        AlreadyWaitlisted,
+        AlreadyReturned,
+        InPackingSlip,
+        NotEnoughProduct,
+        Processed
+    }
+
+    /// <summary>Why a coupon does not apply to an order line.</summary>
+    public enum InvalidCouponIssueType
+    {
+        CouponCodeInvalid,
+        AlreadyUtilized,
+        CouponExpired,
+        CouponDoesNotBelongToCustomer,
+        RuleParentProductViolation,
+        RuleProductViolation,
+        RuleSubsystemViolation,
+        IncorrectCouponRuleType,
+        IncorrectCouponType,
+        AccrualCouponQualifyingOrder,
+        MaxApplicableQuatity,
+        NotActive,
+        CouponNotValidForNonMember,
+        CouponDateRangeInvalid
     }
 }
 
@@ -449,5 +559,44 @@ namespace TIMSS.Enumerations.ProductInfo
             Annual,
             AnnualPlus
         }
+    }
+}
+
+namespace TIMSS.Enumerations.AccountingInfo
+{
+    /// <summary>The state of a receivables batch, read off its status code.</summary>
+    public enum BatchStatus
+    {
+        Available,
+        Open,
+        Editing,
+        Entered,
+        Marked_For_Posting,
+        Posted,
+        Closed,
+        LockBox,
+        Reconciled,
+        Transferred
+    }
+
+    /// <summary>The kind of a receivables batch, read off its type code.</summary>
+    public enum BatchType
+    {
+        NA,
+        Adjustment,
+        DeferredPosting,
+        DirectPosting,
+        ECommerce,
+        EFT,
+        LockBox,
+        RapidDeferred,
+        RapidDirect,
+        Refund,
+        BulkInvoiceCreation,
+        ManualInvoiceCreation,
+        RoyaltyProcessing,
+
+        ADJUSTMENT = Adjustment,
+        RefundProcessing = Refund
     }
 }

@@ -10,7 +10,9 @@ namespace TIMSS.Exceptions
         Major,
         Critical,
         SystemError,
-        SeverityFatal
+        SeverityFatal,
+
+        ERROR = Major
     }
 
     /// <summary>The platform's exception, carrying how severe the failure is.</summary>

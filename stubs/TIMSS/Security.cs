@@ -17,6 +17,20 @@ namespace TIMSS.Security.Network
         public long InstanceId { get; set; }
         public string DatabaseName { get; set; }
         public string Login { get; set; }
+        public string Password { get; set; }
+        public string AssociationName { get; set; }
+        public string EnvironmentName { get; set; }
+        public string AppTypeName { get; set; }
+        public string VersionName { get; set; }
+    }
+
+    public static class SeatInformationProviderExtensions
+    {
+        /// <summary>The password the seat signs in with.</summary>
+        public static string GetPassword(this ISeatInformationProvider provider)
+        {
+            return provider.GetSeatInformation().Password;
+        }
     }
 
     public interface ISeatInformationProvider
@@ -52,6 +66,35 @@ namespace TIMSS.Client.Implementation.Security.Authentication
     public static class GlobalSeatInformationProviderContainer
     {
         public static TIMSS.Security.Network.ISeatInformationProvider SeatInformationProvider { get; set; }
+    }
+
+    /// <summary>
+    /// The seat as the settings give it, without asking anyone: section SeatInformation, items
+    /// Login, Password, DatabaseName, AssociationName, EnvironmentName, AppTypeName, VersionName
+    /// (each item's Value). The one seat object is handed out on every call.
+    /// </summary>
+    public class ImmediateSeatInformationProvider : TIMSS.Security.Network.ISeatInformationProvider
+    {
+        private TIMSS.Security.Network.SeatInformation _seat;
+
+        public TIMSS.Security.Network.SeatInformation GetSeatInformation()
+        {
+            return _seat ?? (_seat = new TIMSS.Security.Network.SeatInformation
+            {
+                Login = Setting("Login"),
+                Password = Setting("Password"),
+                DatabaseName = Setting("DatabaseName"),
+                AssociationName = Setting("AssociationName"),
+                EnvironmentName = Setting("EnvironmentName"),
+                AppTypeName = Setting("AppTypeName"),
+                VersionName = Setting("VersionName")
+            });
+        }
+
+        private static string Setting(string item)
+        {
+            return Convert.ToString(TIMSS.Configuration.Settings.GetValue("SeatInformation", item));
+        }
     }
 
     public class ClientSideAuthenticationProxy : IMessageProcessor, INetworkAccessTokenStorage

@@ -18,7 +18,20 @@ namespace TIMSS.Server.BusinessMessages.FileUploadDownload
         CampaignCode,
         KMDocument,
         KMDocumentRevision,
-        ManufacturerMedia
+        ManufacturerMedia,
+        APP_CONFIG,
+        CommitteeMinutes,
+        CustomerActivityTracking,
+        CustomerDocuments,
+        CustomerImages,
+        CustomerRelatedDocument,
+        LinkedFile,
+        MasterCustomer,
+        PROFILE,
+        Product,
+        ProductWebImages,
+
+        PRODUCT = Product
     }
 
     [Serializable]
@@ -699,12 +712,6 @@ namespace TIMSS.Server.BusinessMessages.PublishingServices
         CSS,
         dll,
         RULEAPP
-    }
-
-    public enum ConfigurationLayerType
-    {
-        General,
-        Fixed
     }
 
     [Serializable]

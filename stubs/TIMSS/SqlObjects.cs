@@ -20,7 +20,27 @@ namespace TIMSS.SqlObjects
     {
         Equal,
         NotEquals,
-        LessThan
+        LessThan,
+        GreaterThan,
+        GreaterThanOrEqual,
+        /// <summary>"column IS value" with the value as written (NULL, NOT NULL), not bound.</summary>
+        Is,
+        /// <summary>Equal, joined by OR to the Or conditions next to it.</summary>
+        Or,
+
+        Equal_To = Equal, Equals = Equal, NotEqual = NotEquals, Not_Equal_To = NotEquals
+    }
+
+    /// <summary>How a condition joins the one before it.</summary>
+    public enum ConjunctionType
+    {
+        And,
+        Or
+    }
+
+    public enum JoinType
+    {
+        Inner
     }
 
     public enum SqlUnaryLogicalOperators
@@ -149,6 +169,8 @@ namespace TIMSS.SqlObjects
         bool Success { get; }
         DataSet DataSet { get; }
         string Message { get; }
+        /// <summary>The failure's message as a list; empty for a success.</summary>
+        IList<string> ValidationMessages { get; }
         int RowsAffected { get; }
     }
 
@@ -177,6 +199,11 @@ namespace TIMSS.SqlObjects
         public DataSet DataSet { get; private set; }
         public string Message { get; private set; }
         public int RowsAffected { get; private set; }
+
+        public IList<string> ValidationMessages
+        {
+            get { return string.IsNullOrEmpty(Message) ? new List<string>() : new List<string> { Message }; }
+        }
     }
 
     /// <summary>The results of a batch, in the order of its requests.</summary>
@@ -203,7 +230,7 @@ namespace TIMSS.SqlObjects
         {
         }
 
-        public ParameterItem(string tableName, string columnName, string parameterName, object value, ParameterDirection direction, QueryOperatorType queryOperator)
+        public ParameterItem(string tableName, string columnName, string parameterName, object value, ParameterDirection direction, QueryOperatorType queryOperator = QueryOperatorType.Equal)
         {
             TableName = tableName;
             ColumnName = columnName;
@@ -220,6 +247,11 @@ namespace TIMSS.SqlObjects
         public object ParameterValue { get { return Value; } }
         public ParameterDirection Direction { get; set; }
         public QueryOperatorType Operator { get; set; }
+        public ConjunctionType ConjunctionType { get; set; }
+        /// <summary>A "(" before this condition.</summary>
+        public bool ParentheseOpen { get; set; }
+        /// <summary>A ")" after this condition.</summary>
+        public bool ParentheseClose { get; set; }
     }
 
     [Serializable]
@@ -235,7 +267,7 @@ namespace TIMSS.SqlObjects
             return Add(new ParameterItem(tableName, columnName, parameterName, value));
         }
 
-        public int Add(string tableName, string columnName, string parameterName, object value, ParameterDirection direction, QueryOperatorType queryOperator)
+        public int Add(string tableName, string columnName, string parameterName, object value, ParameterDirection direction, QueryOperatorType queryOperator = QueryOperatorType.Equal)
         {
             return Add(new ParameterItem(tableName, columnName, parameterName, value, direction, queryOperator));
         }
@@ -270,6 +302,12 @@ namespace TIMSS.SqlObjects
             return InnerList.Add(columnName);
         }
 
+        /// <summary>The column under another name: "column AS alias".</summary>
+        public int Add(string columnName, string alias)
+        {
+            return InnerList.Add(columnName + " AS " + alias);
+        }
+
         public string this[int index]
         {
             get { return (string)InnerList[index]; }
@@ -279,20 +317,61 @@ namespace TIMSS.SqlObjects
     public interface ISelectTable
     {
         string TableName { get; }
+        /// <summary>The name the request's conditions give the table; its own name when none is given.</summary>
+        string Alias { get; }
         ResultColumns ResultColumns { get; }
+        AggregateExpressions AggregateExpressions { get; }
     }
 
     [Serializable]
     public class SelectTable : ISelectTable
     {
-        public SelectTable(string tableName)
+        public SelectTable(string tableName) : this(tableName, tableName)
+        {
+        }
+
+        public SelectTable(string tableName, string alias)
         {
             TableName = tableName;
+            Alias = string.IsNullOrEmpty(alias) ? tableName : alias;
             ResultColumns = new ResultColumns();
+            AggregateExpressions = new AggregateExpressions();
         }
 
         public string TableName { get; private set; }
+        public string Alias { get; private set; }
         public ResultColumns ResultColumns { get; private set; }
+        public AggregateExpressions AggregateExpressions { get; private set; }
+    }
+
+    /// <summary>SUM(table.column) AS alias.</summary>
+    [Serializable]
+    public class AggregateSumExpression
+    {
+        public AggregateSumExpression(string tableName, string columnName, string alias)
+        {
+            TableName = tableName;
+            ColumnName = columnName;
+            Alias = alias;
+        }
+
+        public string TableName { get; private set; }
+        public string ColumnName { get; private set; }
+        public string Alias { get; private set; }
+
+        public string ToSql()
+        {
+            return "SUM(" + TableName + "." + ColumnName + ") AS " + Alias;
+        }
+    }
+
+    [Serializable]
+    public class AggregateExpressions : CollectionBase
+    {
+        public int Add(AggregateSumExpression expression)
+        {
+            return InnerList.Add(expression);
+        }
     }
 
     [Serializable]
@@ -305,7 +384,12 @@ namespace TIMSS.SqlObjects
 
         public ISelectTable Add(string tableName)
         {
-            var table = new SelectTable(tableName);
+            return Add(tableName, tableName);
+        }
+
+        public ISelectTable Add(string tableName, string alias)
+        {
+            var table = new SelectTable(tableName, alias);
             InnerList.Add(table);
             return table;
         }
@@ -315,10 +399,14 @@ namespace TIMSS.SqlObjects
             get { return (ISelectTable)InnerList[index]; }
         }
 
-        /// <summary>The table of that name, ignoring case; null when there is none.</summary>
+        /// <summary>The table of that name or alias, ignoring case; null when there is none.</summary>
         public ISelectTable this[string tableName]
         {
-            get { return InnerList.Cast<ISelectTable>().FirstOrDefault(t => string.Equals(t.TableName, tableName, StringComparison.OrdinalIgnoreCase)); }
+            get
+            {
+                return InnerList.Cast<ISelectTable>().FirstOrDefault(t => string.Equals(t.Alias, tableName, StringComparison.OrdinalIgnoreCase))
+                    ?? InnerList.Cast<ISelectTable>().FirstOrDefault(t => string.Equals(t.TableName, tableName, StringComparison.OrdinalIgnoreCase));
+            }
         }
     }
 
@@ -354,6 +442,10 @@ namespace TIMSS.SqlObjects
     [Serializable]
     public class ColumnJoin
     {
+        public ColumnJoin(string leftColumn, string rightColumn) : this(leftColumn, rightColumn, QueryOperatorType.Equal)
+        {
+        }
+
         public ColumnJoin(string leftColumn, string rightColumn, QueryOperatorType queryOperator)
         {
             LeftColumn = leftColumn;
@@ -374,6 +466,16 @@ namespace TIMSS.SqlObjects
             return InnerList.Add(new ColumnJoin(leftColumn, rightColumn, queryOperator));
         }
 
+        public int Add(string leftColumn, string rightColumn)
+        {
+            return Add(new ColumnJoin(leftColumn, rightColumn));
+        }
+
+        public int Add(ColumnJoin columnJoin)
+        {
+            return InnerList.Add(columnJoin);
+        }
+
         public ColumnJoin this[int index]
         {
             get { return (ColumnJoin)InnerList[index]; }
@@ -392,6 +494,10 @@ namespace TIMSS.SqlObjects
     [Serializable]
     public class TableJoin : ITableJoin
     {
+        public TableJoin(string name, string leftTable, string rightTable, JoinType joinType) : this(name, leftTable, rightTable)
+        {
+        }
+
         public TableJoin(string name, string leftTable, string rightTable)
         {
             Name = name;
@@ -417,6 +523,11 @@ namespace TIMSS.SqlObjects
         public ITableJoin this[int index]
         {
             get { return (ITableJoin)InnerList[index]; }
+        }
+
+        public ITableJoin this[string name]
+        {
+            get { return InnerList.Cast<ITableJoin>().FirstOrDefault(j => string.Equals(j.Name, name, StringComparison.OrdinalIgnoreCase)); }
         }
     }
 
@@ -528,21 +639,29 @@ namespace TIMSS.SqlObjects
             get { return false; }
         }
 
-        public string SQL
+        /// <summary>What the statement selects; RowCountRequest and ExistsRequest select a count and a marker.</summary>
+        protected virtual string SelectList()
+        {
+            var columns = new List<string>();
+            foreach (ISelectTable table in Tables)
+            {
+                if (table.ResultColumns.SelectAllColumns)
+                    columns.Add(table.Alias + ".*");
+                foreach (string column in table.ResultColumns)
+                    columns.Add(table.Alias + "." + column);
+                foreach (AggregateSumExpression aggregate in table.AggregateExpressions)
+                    columns.Add(aggregate.ToSql());
+            }
+            return columns.Count == 0 ? "*" : string.Join(", ", columns);
+        }
+
+        public virtual string SQL
         {
             get
             {
                 var sql = new StringBuilder("SELECT ");
-                var columns = new List<string>();
-                foreach (ISelectTable table in Tables)
-                {
-                    if (table.ResultColumns.SelectAllColumns)
-                        columns.Add(table.TableName + ".*");
-                    foreach (string column in table.ResultColumns)
-                        columns.Add(table.TableName + "." + column);
-                }
-                sql.Append(columns.Count == 0 ? "*" : string.Join(", ", columns));
-                sql.Append(" FROM ").Append(string.Join(", ", Tables.Cast<ISelectTable>().Select(t => t.TableName)));
+                sql.Append(SelectList());
+                sql.Append(" FROM ").Append(string.Join(", ", Tables.Cast<ISelectTable>().Select(t => t.Alias == t.TableName ? t.TableName : t.TableName + " " + t.Alias)));
 
                 var conditions = new List<string>();
                 foreach (ITableJoin join in TableJoins)
@@ -550,8 +669,8 @@ namespace TIMSS.SqlObjects
                     foreach (ColumnJoin column in join.ColumnJoins)
                         conditions.Add(join.LeftTable + "." + column.LeftColumn + OperatorText(column.Operator) + join.RightTable + "." + column.RightColumn);
                 }
-                foreach (ParameterItem parameter in Parameters)
-                    conditions.Add(Condition(Qualify(parameter.TableName, parameter.ColumnName), parameter));
+                if (Parameters.Count > 0)
+                    conditions.Add("(" + Conditions(Parameters, p => Qualify(p.TableName, p.ColumnName)) + ")");
                 foreach (ISqlExpression expression in WhereExpressions)
                     conditions.Add(expression.ToSql());
                 if (conditions.Count > 0)
@@ -569,9 +688,34 @@ namespace TIMSS.SqlObjects
             return Tables[tableName] == null ? columnName : tableName + "." + columnName;
         }
 
+        /// <summary>
+        /// The conditions joined by AND, or by OR where an item's ConjunctionType says so, with the
+        /// items' parentheses; neighbouring Or-operator items form one (a = @x OR a = @y) group.
+        /// </summary>
+        internal static string Conditions(ParameterItems parameters, Func<ParameterItem, string> column)
+        {
+            var sql = new StringBuilder();
+            var items = parameters.Cast<ParameterItem>().ToList();
+            for (int i = 0; i < items.Count; i++)
+            {
+                ParameterItem item = items[i];
+                bool inOrGroup = item.Operator == QueryOperatorType.Or && i > 0 && items[i - 1].Operator == QueryOperatorType.Or;
+                if (i > 0)
+                    sql.Append(inOrGroup || item.ConjunctionType == ConjunctionType.Or ? " OR " : " AND ");
+                if (item.ParentheseOpen || item.Operator == QueryOperatorType.Or && !inOrGroup)
+                    sql.Append("(");
+                sql.Append(Condition(column(item), item));
+                if (item.ParentheseClose || item.Operator == QueryOperatorType.Or && (i + 1 == items.Count || items[i + 1].Operator != QueryOperatorType.Or))
+                    sql.Append(")");
+            }
+            return sql.ToString();
+        }
+
         /// <summary>"column operator @parameter", or IS [NOT] NULL for a null value.</summary>
         internal static string Condition(string column, ParameterItem parameter)
         {
+            if (parameter.Operator == QueryOperatorType.Is)
+                return column + " IS " + Convert.ToString(parameter.Value);
             if (parameter.Value == null || parameter.Value is DBNull)
                 return column + (parameter.Operator == QueryOperatorType.NotEquals ? " IS NOT NULL" : " IS NULL");
             return column + OperatorText(parameter.Operator) + "@" + parameter.ParameterName;
@@ -585,6 +729,10 @@ namespace TIMSS.SqlObjects
                     return " <> ";
                 case QueryOperatorType.LessThan:
                     return " < ";
+                case QueryOperatorType.GreaterThan:
+                    return " > ";
+                case QueryOperatorType.GreaterThanOrEqual:
+                    return " >= ";
                 default:
                     return " = ";
             }
@@ -684,7 +832,7 @@ namespace TIMSS.SqlObjects
             {
                 string sql = "UPDATE " + TableName + " SET " + string.Join(", ", UpdateParameters.Cast<ParameterItem>().Select(p => p.ColumnName + " = @" + p.ParameterName));
                 if (Parameters.Count > 0)
-                    sql += " WHERE " + string.Join(" AND ", Parameters.Cast<ParameterItem>().Select(p => SelectRequest.Condition(p.ColumnName, p)));
+                    sql += " WHERE " + SelectRequest.Conditions(Parameters, p => p.ColumnName);
                 return sql;
             }
         }
@@ -719,8 +867,126 @@ namespace TIMSS.SqlObjects
             {
                 string sql = "DELETE FROM " + TableName;
                 if (Parameters.Count > 0)
-                    sql += " WHERE " + string.Join(" AND ", Parameters.Cast<ParameterItem>().Select(p => SelectRequest.Condition(p.ColumnName, p)));
+                    sql += " WHERE " + SelectRequest.Conditions(Parameters, p => p.ColumnName);
                 return sql;
+            }
+        }
+    }
+}
+
+namespace TIMSS.SqlObjects
+{
+    /// <summary>One row, one column: how many rows the select's tables and conditions give.</summary>
+    [Serializable]
+    public class RowCountRequest : SelectRequest
+    {
+        public RowCountRequest(string name) : base(name)
+        {
+        }
+
+        protected override string SelectList()
+        {
+            return "COUNT(*) AS ROW_COUNT";
+        }
+    }
+
+    /// <summary>A row when the select's tables and conditions give any, none otherwise.</summary>
+    [Serializable]
+    public class ExistsRequest : SelectRequest
+    {
+        public ExistsRequest(string name) : base(name)
+        {
+        }
+
+        protected override string SelectList()
+        {
+            return "1 AS ROW_EXISTS";
+        }
+
+        public override string SQL
+        {
+            get { return base.SQL + " LIMIT 1"; }
+        }
+    }
+
+    [Serializable]
+    public class StoredProcedureParameterItem
+    {
+        public StoredProcedureParameterItem(string parameterName, object value) : this(parameterName, value, ParameterDirection.Input)
+        {
+        }
+
+        public StoredProcedureParameterItem(string parameterName, object value, ParameterDirection direction)
+        {
+            ParameterName = parameterName.TrimStart('@');
+            Value = value;
+            Direction = direction;
+        }
+
+        public string ParameterName { get; private set; }
+        public object Value { get; set; }
+        public ParameterDirection Direction { get; private set; }
+    }
+
+    public interface IStoredProcedureParameterItems : IEnumerable
+    {
+        int Count { get; }
+        int Add(StoredProcedureParameterItem item);
+        StoredProcedureParameterItem this[string parameterName] { get; }
+    }
+
+    [Serializable]
+    public class StoredProcedureParameterItems : CollectionBase, IStoredProcedureParameterItems
+    {
+        public int Add(StoredProcedureParameterItem item)
+        {
+            return InnerList.Add(item);
+        }
+
+        public StoredProcedureParameterItem this[string parameterName]
+        {
+            get { return InnerList.Cast<StoredProcedureParameterItem>().FirstOrDefault(p => string.Equals(p.ParameterName, parameterName.TrimStart('@'), StringComparison.OrdinalIgnoreCase)); }
+        }
+    }
+
+    public interface IStoredProcedureRequest : IBaseRequest
+    {
+        string ProcedureName { get; }
+        IStoredProcedureParameterItems InvocationParameters { get; }
+    }
+
+    /// <summary>
+    /// EXEC procedure @name = @name, ... with the parameters' values bound (output parameters go in
+    /// as their given value, or null).
+    /// </summary>
+    [Serializable]
+    public class StoredProcedureRequest : IStoredProcedureRequest, IParameterSource
+    {
+        public StoredProcedureRequest(string procedureName)
+        {
+            ProcedureName = procedureName.Trim();
+            InvocationParameters = new StoredProcedureParameterItems();
+        }
+
+        public string ProcedureName { get; private set; }
+        public IStoredProcedureParameterItems InvocationParameters { get; private set; }
+
+        IEnumerable<ParameterItem> IParameterSource.ParameterItems
+        {
+            get { return InvocationParameters.Cast<StoredProcedureParameterItem>().Select(p => new ParameterItem(null, p.ParameterName, p.ParameterName, p.Value ?? DBNull.Value)); }
+        }
+
+        bool IParameterSource.BindsNullValues
+        {
+            get { return true; }
+        }
+
+        public string SQL
+        {
+            get
+            {
+                var items = InvocationParameters.Cast<StoredProcedureParameterItem>().Select(p => "@" + p.ParameterName + " = @" + p.ParameterName);
+                return "EXEC " + ProcedureName + " " + string.Join(", ", items);
             }
         }
     }

@@ -8,15 +8,14 @@ using TIMSS.Enumerations;
 using TIMSS.Interfaces;
 using Milerel.UserManagement;
 using System.Runtime.Serialization;
-using TIMSS.Enumerations.AccountingInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.API.Core.Validation;
 using Milerel.DataAccess;
 using TIMSS.Common;
-using AccountingCommon;
-using Milerel.API.Core.Interfaces;
 using TIMSS.SqlObjects;
 using System.Text;
+using TIMSS.Enumerations.AccountingInfo;
+using static Milerel.API.Base.AccountingInfo.AccountingCommon;
 
 namespace Milerel.API.Base.AccountingInfo
 {
@@ -1231,8 +1230,8 @@ namespace Milerel.API.Base.AccountingInfo
         {
             // The in-memory field is unlocked only for this assignment and locked again
             // afterwards, so other code cannot set it directly.
-            base.Schema.get_Item("CurrentEditingOperator").IsReadOnly.OnInsert = false;
-            base.Schema.get_Item("CurrentEditingOperator").IsReadOnly.OnUpdate = false;
+            base.Schema["CurrentEditingOperator"].IsReadOnly.OnInsert = false;
+            base.Schema["CurrentEditingOperator"].IsReadOnly.OnUpdate = false;
             if (String.IsNullOrEmpty(editingOperator))
             {
                 CurrentEditingOperator = string.Empty;
@@ -1242,8 +1241,8 @@ namespace Milerel.API.Base.AccountingInfo
                 CurrentEditingOperator = editingOperator.ToUpper();
             }
 
-            base.Schema.get_Item("CurrentEditingOperator").IsReadOnly.OnInsert = true;
-            base.Schema.get_Item("CurrentEditingOperator").IsReadOnly.OnUpdate = true;
+            base.Schema["CurrentEditingOperator"].IsReadOnly.OnInsert = true;
+            base.Schema["CurrentEditingOperator"].IsReadOnly.OnUpdate = true;
         }
 
         /// <summary>

@@ -5,22 +5,16 @@ using System.Data;
 using System.Data.SqlClient;
 using System.Runtime.Serialization;
 using System.Linq;
-using CALNENIX.Logging;
-using CALNENIX.Global;
-using CALNENIX.Common;
-using CALNENIX.Datasources.SQL;
-using CALNENIX.Enumerations;
-using CALNENIX.Enumerations.APIEnum;
-using CALNENIX.Enumerations.AccountingInfo;
-using Common.Architecture;
+using TIMSS.Global;
+using TIMSS.Common;
+using TIMSS.Enumerations;
 using Milerel.API.Core;
-using Milerel.API.Core.DataSource;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated.AccountingInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
-using Milerel.API.Generated.Validation;
+using TIMSS.Enumerations.AccountingInfo;
+using static Milerel.API.Base.AccountingInfo.AccountingCommon;
 
-using Milerel.API.Base.AccountingCommon;
 
 namespace Milerel.API.Base.AccountingInfo
 {
@@ -187,13 +181,13 @@ namespace Milerel.API.Base.AccountingInfo
         /// </summary>
         public override void Validate()
         {
-            if (this.ObjectState == BusinessObjectState.Insert || this.IsPropertyValueChanged("ReceiptTypeCode"))
+            if (this.ObjectState == BusinessObjectState.Insert || this.get_IsPropertyValueChanged("ReceiptTypeCode"))
             {
                 // Only runs on insert or when the code changed, so an existing debit account is
                 // not replaced on every save.
                 this.ValidateReceiptTypeCode();
             }
-            if (this.ObjectState == BusinessObjectState.Insert || this.IsPropertyValueChanged("DebitAccount"))
+            if (this.ObjectState == BusinessObjectState.Insert || this.get_IsPropertyValueChanged("DebitAccount"))
             {
                 this.ValidateDebitAccount();
             }
@@ -451,13 +445,13 @@ namespace Milerel.API.Base.AccountingInfo
         {
             // CurrencyCode is normally read only, so the lock is lifted just for this write and
             // put back afterwards.
-            this.Schema.PropertyInfo["CurrencyCode"].IsReadOnly.OnUpdate = false;
-            this.Schema.PropertyInfo["CurrencyCode"].IsReadOnly.OnInsert = false;
+            this.Schema["CurrencyCode"].IsReadOnly.OnUpdate = false;
+            this.Schema["CurrencyCode"].IsReadOnly.OnInsert = false;
             this.CurrencyCode = pCurrencyCode;
             // The rate is refreshed before the lock returns so it always matches the new currency.
             this.SetExchangeRate();
-            Schema.PropertyInfo["CurrencyCode"].IsReadOnly.OnUpdate = true;
-            Schema.PropertyInfo["CurrencyCode"].IsReadOnly.OnInsert = true;
+            Schema["CurrencyCode"].IsReadOnly.OnUpdate = true;
+            Schema["CurrencyCode"].IsReadOnly.OnInsert = true;
         }
 
         #endregion

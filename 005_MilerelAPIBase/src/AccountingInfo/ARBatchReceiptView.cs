@@ -3,19 +3,14 @@ using System.ComponentModel;
 using System.Data;
 using System.Data.SqlClient;
 using System.Runtime.Serialization;
-using CALNENIX.Global;
-using CALNENIX.Common;
-using CALNENIX.Logging;
-using CALNENIX.Datasources.SQL;
-using CALNENIX.Enumerations;
-using CALNENIX.Enumerations.APIEnum;
+using TIMSS.Global;
+using TIMSS.Common;
+using TIMSS.Enumerations;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated;
-using Milerel.API.Generated.Validation;
 using Milerel.API.Generated.AccountingInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
-using Milerel.API.Base.AccountingCommon;
 
 namespace Milerel.API.Base.AccountingInfo
 {
@@ -55,7 +50,7 @@ namespace Milerel.API.Base.AccountingInfo
             {
                 // The symbol and precision come from the line's own currency, so the actual amount
                 // is shown in the currency the cash account set.
-                string currencyFormat = CALNENIX.Common.Functions.CurrencyFormat(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationCurrency.GetCachedData(BusinessContext, this.CurrencyCode).CurrencySymbol, Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationCurrency.GetCachedData(BusinessContext, this.CurrencyCode).CurrencyPrecision);
+                string currencyFormat = TIMSS.Common.Functions.CurrencyFormat(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationCurrency.GetCachedData(BusinessContext, this.CurrencyCode).CurrencySymbol, Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationCurrency.GetCachedData(BusinessContext, this.CurrencyCode).CurrencyPrecision);
                 // The format string is spliced into the composite format, so any brace in the
                 // currency format would break string.Format.
                 return string.Format("{0:" + currencyFormat + "}", this.ActualAmount);
@@ -69,7 +64,7 @@ namespace Milerel.API.Base.AccountingInfo
                 // The base amount is formatted in the organization's currency, not the line's; for
                 // a base-currency line both strings match.
                 string baseCurrencyCode = Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationOrganization.GetCachedData(BusinessContext, this.OrganizationId).CurrencyCode;
-                string currencyFormat = CALNENIX.Common.Functions.CurrencyFormat(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationCurrency.GetCachedData(BusinessContext, baseCurrencyCode).CurrencySymbol, Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationCurrency.GetCachedData(BusinessContext, baseCurrencyCode).CurrencyPrecision);
+                string currencyFormat = TIMSS.Common.Functions.CurrencyFormat(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationCurrency.GetCachedData(BusinessContext, baseCurrencyCode).CurrencySymbol, Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationCurrency.GetCachedData(BusinessContext, baseCurrencyCode).CurrencyPrecision);
                 return string.Format("{0:" + currencyFormat + "}", this.BaseAmount);
             }
 

@@ -935,7 +935,7 @@ namespace Milerel.API.Base.AccountingInfo
                     IQueryResult result = Global.App.Execute(businessContext, request);
                     if (result.Success && result.DataSet.Tables.Count > 0)
                     {
-                        _TransactionCount = result.DataSet.Tables[0].Rows.Count;
+                        _TransactionCount = Convert.ToInt64(result.DataSet.Tables[0].Rows[0][0]);
                     }
                 }
 
@@ -2004,15 +2004,15 @@ namespace Milerel.API.Base.AccountingInfo
                     // The read-only flags are switched off so the gateway's replacement card
                     // number can be written onto a new receipt. The saved values are then
                     // restored.
-                    this.Schema.get_Item("CCReference").IsReadOnly.OnInsert = false;
-                    bool ccRefReadOnly = this.Schema.get_Item("CCReference").IsReadOnly.OnInsert;
-                    bool partialCCAccountReadOnly = this.Schema.get_Item("PartialCCAccountNumber").IsReadOnly.OnInsert;
-                    this.Schema.get_Item("CCReference").IsReadOnly.OnInsert = false;
-                    this.Schema.get_Item("PartialCCAccountNumber").IsReadOnly.OnInsert = false;
+                    this.Schema["CCReference"].IsReadOnly.OnInsert = false;
+                    bool ccRefReadOnly = this.Schema["CCReference"].IsReadOnly.OnInsert;
+                    bool partialCCAccountReadOnly = this.Schema["PartialCCAccountNumber"].IsReadOnly.OnInsert;
+                    this.Schema["CCReference"].IsReadOnly.OnInsert = false;
+                    this.Schema["PartialCCAccountNumber"].IsReadOnly.OnInsert = false;
                     this.CCReference = ccReqAnsColl[0].CCAcctNumber;
                     this.PartialCCAccountNumber = TIMSS.Common.Functions.GetPartialCreditCardNo(this.CCReference);
-                    this.Schema.get_Item("CCReference").IsReadOnly.OnInsert = ccRefReadOnly;
-                    this.Schema.get_Item("PartialCCAccountNumber").IsReadOnly.OnInsert = partialCCAccountReadOnly;
+                    this.Schema["CCReference"].IsReadOnly.OnInsert = ccRefReadOnly;
+                    this.Schema["PartialCCAccountNumber"].IsReadOnly.OnInsert = partialCCAccountReadOnly;
                 }
             }
         }
@@ -2207,23 +2207,23 @@ namespace Milerel.API.Base.AccountingInfo
         /// </summary>
         public void SetCaptionBasedOnReceiptType()
         {
-            if (CreditCardFlag && this.Schema.Schema.get_Item("CCName").Caption != "Name on Card")
+            if (CreditCardFlag && this.Schema.Schema["CCName"].Caption != "Name on Card")
             {
-                this.Schema.Schema.get_Item("CCName").Caption = "Name on Card";
-                this.Schema.Schema.get_Item("CCAddress1").Caption = "Card Billing Address";
-                this.Schema.Schema.get_Item("CCCity").Caption = "Card Billing Address City";
-                this.Schema.Schema.get_Item("CCState").Caption = "Card Billing Address State";
-                this.Schema.Schema.get_Item("CCPostalCode").Caption = "Card Billing Address ZIP";
-                this.Schema.Schema.get_Item("CCCountryCode").Caption = "Card Country";
+                this.Schema.Schema["CCName"].Caption = "Name on Card";
+                this.Schema.Schema["CCAddress1"].Caption = "Card Billing Address";
+                this.Schema.Schema["CCCity"].Caption = "Card Billing Address City";
+                this.Schema.Schema["CCState"].Caption = "Card Billing Address State";
+                this.Schema.Schema["CCPostalCode"].Caption = "Card Billing Address ZIP";
+                this.Schema.Schema["CCCountryCode"].Caption = "Card Country";
             }
-            else if (IsEcheckReceipt && this.Schema.Schema.get_Item("CCName").Caption != "Name on Account")
+            else if (IsEcheckReceipt && this.Schema.Schema["CCName"].Caption != "Name on Account")
             {
-                this.Schema.Schema.get_Item("CCName").Caption = "Name on Account";
-                this.Schema.Schema.get_Item("CCAddress1").Caption = "Account Address";
-                this.Schema.Schema.get_Item("CCCity").Caption = "Account Address City";
-                this.Schema.Schema.get_Item("CCState").Caption = "Account Address State";
-                this.Schema.Schema.get_Item("CCPostalCode").Caption = "Account Address ZIP";
-                this.Schema.Schema.get_Item("CCCountryCode").Caption = "Account Country";
+                this.Schema.Schema["CCName"].Caption = "Name on Account";
+                this.Schema.Schema["CCAddress1"].Caption = "Account Address";
+                this.Schema.Schema["CCCity"].Caption = "Account Address City";
+                this.Schema.Schema["CCState"].Caption = "Account Address State";
+                this.Schema.Schema["CCPostalCode"].Caption = "Account Address ZIP";
+                this.Schema.Schema["CCCountryCode"].Caption = "Account Country";
             }
         }
 

@@ -8,14 +8,13 @@ using Milerel.DataAccess;
 using Milerel.Logging;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
-using CALNENIX;
-using CALNENIX.Common;
-using CALNENIX.Interfaces;
-using CALNENIX.SqlObjects;
-using CALNENIX.Enumerations;
-using CALNENIX.Enumerations.CreditCardInfo;
-using CALNENIX.Enumerations.DataCacheInfo;
-using CALNENIX.Client.Implementation;
+using TIMSS;
+using TIMSS.Common;
+using TIMSS.Interfaces;
+using TIMSS.SqlObjects;
+using TIMSS.Enumerations;
+using TIMSS.Enumerations.CreditCardInfo;
+using TIMSS.Client.Implementation;
 
 namespace Milerel.API.Base.AccountingInfo
 {
@@ -115,7 +114,7 @@ namespace Milerel.API.Base.AccountingInfo
             {
                 // A forced refund needs a card receipt and handler/merchant approval; the
                 // credit-card interface is created on first use.
-                return (this.ReceiptInfo != null && this.ReceiptInfo.CreditCardFlag == true && this.CreditCardInterface.IsForcedRefundAllowed(this.ReceiptInfo.PaymentHandler, this.ReceiptInfo.MerchantId));
+                return (this.ReceiptInfo != null && this.ReceiptInfo.CreditCardFlag == true && this.CreditCardInterface.get_IsForcedRefundAllowed(this.ReceiptInfo.PaymentHandler, this.ReceiptInfo.MerchantId));
             }
         }
 
@@ -144,7 +143,7 @@ namespace Milerel.API.Base.AccountingInfo
                     // only when its status has just changed to REVERSED.
                     if (this.IsNewObjectFlag == true)
                     {
-                        if (CALNENIX.Common.Utilities.StringsEqual(this.VoucherStatusCode, "ACTIVE") == true)
+                        if (TIMSS.Common.Utilities.StringsEqual(this.VoucherStatusCode, "ACTIVE") == true)
                         {
                             // The batch code depends on whether the first transaction's order
                             // number starts with "0".
@@ -172,9 +171,9 @@ namespace Milerel.API.Base.AccountingInfo
                     {
                         // Comparing against the original status stops a voucher that is already
                         // REVERSED from being voided again on later saves.
-                        if (CALNENIX.Common.Utilities.StringsEqual(this.VoucherStatusCode, "REVERSED") == true && CALNENIX.Common.Utilities.StringsEqual(this.GetOriginalPropertyValue("VoucherStatusCode").ToString(), "REVERSED") == false)
+                        if (TIMSS.Common.Utilities.StringsEqual(this.VoucherStatusCode, "REVERSED") == true && TIMSS.Common.Utilities.StringsEqual(this.get_GetOriginalPropertyValue("VoucherStatusCode").ToString(), "REVERSED") == false)
                         {
-                            oCreditCardNumber = this.CreditCardInterface.VoidCredit(CALNENIX.Enumerations.CreditCardInfo.RequestType.VOID, this, this.CreditCardInfo, this.ReceiptInfo.CurrencyCode, this.ReceiptInfo.ReceiptNumber, this.ReceiptInfo.OriginalReceiptNumber, this.ReceiptInfo.Batch, this.ReceiptInfo.PaymentHandler, this.ReceiptInfo.MerchantId, ref sCardType);
+                            oCreditCardNumber = this.CreditCardInterface.VoidCredit(TIMSS.Enumerations.CreditCardInfo.RequestType.VOID, this, this.CreditCardInfo, this.ReceiptInfo.CurrencyCode, this.ReceiptInfo.ReceiptNumber, this.ReceiptInfo.OriginalReceiptNumber, this.ReceiptInfo.Batch, this.ReceiptInfo.PaymentHandler, this.ReceiptInfo.MerchantId, ref sCardType);
                         }
                     }
 
@@ -218,7 +217,7 @@ namespace Milerel.API.Base.AccountingInfo
             if (this.CreditCardFlag == true && this.PayByCheck == false)
             {
                 // validate voucher before authorize credit card
-                if (CALNENIX.Common.Utilities.StringsEqual(this.VoucherStatusCode, "ACTIVE") == true)
+                if (TIMSS.Common.Utilities.StringsEqual(this.VoucherStatusCode, "ACTIVE") == true)
                 {
                     // Only missing-property issues on this voucher stop the credit; other
                     // validation issues do not block authorization.
@@ -240,7 +239,7 @@ namespace Milerel.API.Base.AccountingInfo
                     // credited to a card.
                     if (this.ReceiptInfo.CreditCardFlag == false)
                     {
-                        if (CALNENIX.Common.Utilities.StringsEqual(this.VoucherStatusCode, "ACTIVE") == true)
+                        if (TIMSS.Common.Utilities.StringsEqual(this.VoucherStatusCode, "ACTIVE") == true)
                         {
                             return false;
                         }
@@ -249,7 +248,7 @@ namespace Milerel.API.Base.AccountingInfo
 
                     // An open REFUND batch takes priority; otherwise the credit is posted to the
                     // receipt's own batch.
-                    if (this.CurrentOpenBatchInfo != null && CALNENIX.Common.Utilities.StringsEqual(this.CurrentOpenBatchInfo.BatchTypeCode, "REFUND") == true)
+                    if (this.CurrentOpenBatchInfo != null && TIMSS.Common.Utilities.StringsEqual(this.CurrentOpenBatchInfo.BatchTypeCode, "REFUND") == true)
                     {
                         sBatch = this.CurrentOpenBatchInfo.BatchId;
                     }

@@ -4,17 +4,10 @@ using System.Linq;
 using System.Text;
 using TIMSS.Enumerations;
 using Milerel.API.Core;
-using Milerel.API.Core.BusinessContext;
-using Milerel.API.Core.Ioc;
 using Milerel.API.Core.Validation;
-using Milerel.API.Generated.ARInfo;
 using Milerel.API.Base.OrderInfo;
-using Milerel.API.Core.CCProcessingInterface;
-using TIMSS.Shared.Configuration;
-using TIMSS.Shared;
-using Milerel.API.Host;
+using static Milerel.API.Core.CCProcessingInterface;
 using Milerel.API.Generated.ApplicationInfo;
-using Milerel.Common.Core.Tools;
 
 namespace Milerel.API.Base.AccountingInfo
 {

@@ -1,8 +1,6 @@
 using System;
 using System.Collections.Generic;
-using TIMSS.Server.CommunicationLayer.Transaction;
 using System.Linq;
-using TIMSS.Server.CommunicationLayer;
 
 using Logger = Milerel.Logging.Logger;
 using LogManager = Milerel.Logging.LogManager;
@@ -12,11 +10,8 @@ using Milerel.API.Core.Validation;
 using Milerel.API.Generated;
 using Milerel.API.Base.OrderInfo;
 using Milerel.API.Generated.AccountingInfo;
-using Milerel.API.Generated.CommonClasses;
 
-using Milerel.API.Generated.DatabaseInfo.CustomFunctions.ScalarValued;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
-using Milerel.API.Generated.DatabaseInfo.Procedures;
 
 namespace Milerel.API.Base.AccountingInfo
 {
@@ -218,7 +213,7 @@ namespace Milerel.API.Base.AccountingInfo
             transactions.Filter.Add("PaymentCurrencyCode", currencyCode);
             transactions.Fill();
 
-            List<ARReceipt> receiptInfos = transactions.Where(a => ((ARTransaction)a).ReceiptNumber != 0).Select(a => ((ARTransaction)a).ReceiptInfo).Distinct().ToList();
+            List<ARReceipt> receiptInfos = transactions.Where(a => ((ARTransaction)a).ReceiptNumber != 0).Select(a => (ARReceipt)((ARTransaction)a).ReceiptInfo).Distinct().ToList();
 
             return receiptInfos;
         }

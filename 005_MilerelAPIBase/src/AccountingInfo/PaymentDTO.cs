@@ -1,23 +1,14 @@
 using System;
 using System.Collections.Generic;
 using Milerel.API.Core;
-using Milerel.API.Core.BusinessMethods;
 using Milerel.API.Core.Validation;
-using Milerel.API.Generated.AssetInfo;
-using Milerel.API.Generated.BillingInfo;
-using Milerel.API.Generated.SetupInfo;
-using TIMSS.Server.CommunicationLayer;
 using TIMSS.Enumerations;
-using Milerel.API.Generated.CommonClasses;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Base.OrderInfo;
-using Milerel.API.Base.BillingInfo;
 
 using Milerel.API.Generated.AccountingInfo;
 using Milerel.API.Generated.MembershipInfo;
-using Milerel.API.Generated.ShippingInfo;
 
-using TIMSS.Server.CommunicationLayer.Transaction;
 using Milerel.Logging;
 
 namespace Milerel.API.Base.AccountingInfo

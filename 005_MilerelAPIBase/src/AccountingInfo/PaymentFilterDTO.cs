@@ -1,6 +1,5 @@
 using System;
 using Milerel.API.Core;
-using Milerel.API.Core.BusinessMethods;
 using Milerel.API.Core.Validation;
 
 namespace Milerel.API.Base.AccountingInfo

@@ -1,8 +1,5 @@
 using TIMSS.SqlObjects;
-using TIMSS.Shared;
 using Milerel.API.Core;
-using Milerel.API.Core.RestApiLibrary.Helper;
-using TIMSS.CommunicationLayer;
 
 namespace Milerel.API.Base.AccountingInfo
 {

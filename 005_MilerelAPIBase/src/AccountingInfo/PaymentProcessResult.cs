@@ -1,6 +1,5 @@
 using System;
 using Milerel.API.Core;
-using Milerel.API.Base.BillingInfo;
 using Milerel.API.Base.OrderInfo;
 using Milerel.API.Generated.AccountingInfo;
 using TIMSS.Enumerations;

@@ -4,13 +4,8 @@ using System.Collections.Generic;
 using Milerel.API.Core;
 using Milerel.API.Generated.AccountingInfo;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.API.Generated.MiscInfo;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ProductInfo;
-using Milerel.API.Generated.ReceiptsInfo;
-using Milerel.API.Generated.ShipmentInfo;
-using Milerel.API.Generated.SubscriptionsInfo;
-using Milerel.API.Generated.UsageInfo;
 
 using TIMSS.Common;
 using TIMSS.Enumerations;

@@ -13,7 +13,6 @@ namespace Milerel.API.Base.AdvertisingInfo
 	using Milerel.API.Core;
 	using Milerel.API.Generated.AdvertisingInfo;
 
-	using Milerel.Services.Responses.Web;
 
 	#region Business Object
 

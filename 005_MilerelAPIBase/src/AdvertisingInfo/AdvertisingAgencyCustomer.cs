@@ -3,7 +3,6 @@ using System.Collections;
 using System.Data;
 using System.Runtime.Serialization;
 using TIMSS.Common;
-using TIMSS.DataSetOperations;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
 using TIMSS.Interfaces;
@@ -326,9 +325,9 @@ namespace Milerel.API.Base.AdvertisingInfo
             selectRequest.AddCondition(" CONTRACT_STATUS_CODE = 'ACTIVE'");
             // Contracts with no expiration date count as still running; the date is formatted
             // invariantly and quoted so the comparison does not depend on the server culture.
-            selectRequest.AddCondition(" (EXPIRATION_DATE >= " + Functions.QuoteString(Functions.InvariantDateFormat(Milerel.API.Core.Global.App.ServerDateTime.Date)) +
+            selectRequest.AddCondition(" (EXPIRATION_DATE >= " + Functions.QuoteString(Functions.InvariantDateFormat(Milerel.Global.App.ServerDateTime.Date)) +
                                         " OR EXPIRATION_DATE IS NULL)");
-            dsContractQueryResult = Milerel.API.Core.Global.App.GetData(this.BusinessContext, selectRequest).Unpack();
+            dsContractQueryResult = Milerel.Global.App.GetData(this.BusinessContext, selectRequest).Unpack();
 
             // A null result or one with no tables is treated like no rows, meaning the customer is
             // not a bill-to customer.

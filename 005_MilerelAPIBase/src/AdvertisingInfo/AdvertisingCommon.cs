@@ -5,6 +5,7 @@ namespace Milerel.API.Base.AdvertisingInfo
 
     using TIMSS;
     using TIMSS.Common;
+    using Functions = TIMSS.Common.Functions;
     using TIMSS.Enumerations;
     using TIMSS.Interfaces;
     using TIMSS.SqlObjects;

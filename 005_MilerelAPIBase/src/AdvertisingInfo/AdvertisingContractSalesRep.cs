@@ -5,7 +5,6 @@ using System.Data;
 using TIMSS.Common;
 using Milerel.API.Core;
 using Milerel.API.Generated.AdvertisingInfo;
-using Milerel.API.Generated.CommissionInfo;
 using TIMSS.DataAccess;
 using Milerel.API.Core.Validation;
 using TIMSS.SqlObjects;

@@ -385,7 +385,7 @@ namespace Milerel.API.Base.AdvertisingInfo
             htValues.Add("LINE_STATUS_CODE", "A");
             htValues.Add("INVOICE_NO", "");
             htOperators.Add("INVOICE_NO", QueryOperatorType.NotEqual);
-            return Common.AdvertisingCommon.IsRecordExist(this.BusinessContext, "ORDER_DETAIL", htValues, htOperators);
+            return AdvertisingCommon.IsRecordExist(this.BusinessContext, "ORDER_DETAIL", htValues, htOperators);
         }
 
         /// <summary>
@@ -424,7 +424,7 @@ namespace Milerel.API.Base.AdvertisingInfo
             htBusinessTable2.Add("AGENCY_SUB_CUST_ID", SubCustomerId);
             htReqTable.Add("ADV_CONTRACT", htBusinessTable2);
 
-           bool isRecordExist = Common.AdvertisingCommon.IsRecordExistMultipleTables(this.BusinessContext, htReqTable);
+           bool isRecordExist = AdvertisingCommon.IsRecordExistMultipleTables(this.BusinessContext, htReqTable);
 
              return isRecordExist;
         }

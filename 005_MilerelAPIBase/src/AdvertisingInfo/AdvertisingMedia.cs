@@ -14,7 +14,6 @@ using System.Runtime.Serialization;
 using TIMSS.Enumerations;
 using TIMSS.Interfaces;
 using Milerel.DataAccess;
-using Milerel.API.Generated.DiscountInfo;
 
 #endregion
 

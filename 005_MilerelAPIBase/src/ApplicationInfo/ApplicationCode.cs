@@ -7,6 +7,7 @@ namespace Milerel.API.Base.ApplicationInfo
 
 	using TIMSS;
 	using TIMSS.Common;
+	using Functions = TIMSS.Common.Functions;
 	using TIMSS.Interfaces;
 	using TIMSS.Enumerations;
 	using TIMSS.Server.BusinessMessages.FileUploadDownload;
@@ -14,7 +15,6 @@ namespace Milerel.API.Base.ApplicationInfo
 	using Milerel.API.Core;
 	using Milerel.API.Generated.ApplicationInfo;
 
-	using Milerel.Services.Responses.Web;
 
 	#region Business Object
 

@@ -13,7 +13,6 @@ namespace Milerel.API.Base.ApplicationInfo
 	using Milerel.API.Core;
 	using Milerel.API.Generated.ApplicationInfo;
 
-	using Milerel.Services.Responses.Web;
 
 	#region Business Object
 

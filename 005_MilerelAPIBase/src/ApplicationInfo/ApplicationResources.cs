@@ -11,13 +11,11 @@ namespace Milerel.API.Base.ApplicationInfo
 	using TIMSS.Interfaces;
 	using TIMSS.Enumerations;
 	using TIMSS.SqlObjects;
-	using TIMSS.CommunicationLayer;
 	using TIMSS.Server;
 	using TIMSS.Server.BusinessMessages.FileUploadDownload;
 	
 	using Milerel.API.Core;
 
-	using OptionsProfilesRequests = Milerel.Services.Requests.OptionsProfiles;
 
 	#region Business Object
 	/// <summary>

@@ -13,6 +13,7 @@ using Milerel.Logging;
 using Milerel.API.Core;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.API.Generated.CustomerInfo;
+using Validation = Milerel.API.Core.Validation;
 
 namespace Milerel.API.Base.CommitteeInfo  
 {
@@ -142,28 +143,28 @@ namespace Milerel.API.Base.CommitteeInfo
 			// committee that later becomes inactive can still be saved.
 			ValidationIssues.Assert(ObjectState == BusinessObjectState.Added && !customer.IsCustomerActive, new Validation.IssueBase("INACTIVE_COMMITTEE_ISSUE", this, "CommitteeCustomer"));
 
-			if ((IsNewObjectFlag || IsPropertyValueChanged("CommitteeMasterCustomer")) || IsPropertyValueChanged("CommitteeSubCustomer"))
+			if ((IsNewObjectFlag || get_IsPropertyValueChanged("CommitteeMasterCustomer")) || get_IsPropertyValueChanged("CommitteeSubCustomer"))
 			{
 				CustomerValidatorAssert(this, "CommitteeMasterCustomer", "CommitteeSubCustomer", "Committee");
 			}
-			if ((IsNewObjectFlag || IsPropertyValueChanged("MemberMasterCustomer")) || IsPropertyValueChanged("MemberSubCustomer"))
+			if ((IsNewObjectFlag || get_IsPropertyValueChanged("MemberMasterCustomer")) || get_IsPropertyValueChanged("MemberSubCustomer"))
 			{
 				CustomerValidatorAssert(this, "MemberMasterCustomer", "MemberSubCustomer", "Member");
 			}
 
 			if (!IsNewObjectFlag)
 			{
-				if (base.GetOriginalPropertyValue("RepresentingMasterCustomer") != null)
+				if (base.get_GetOriginalPropertyValue("RepresentingMasterCustomer") != null)
 				{
-					sOldRepMasterCust = base.GetOriginalPropertyValue("RepresentingMasterCustomer").ToString();
+					sOldRepMasterCust = base.get_GetOriginalPropertyValue("RepresentingMasterCustomer").ToString();
 				}
 				else
 				{
 					sOldRepMasterCust = string.Empty;
 				}
-				if (base.GetOriginalPropertyValue("RepresentingSubCustomer") != null)
+				if (base.get_GetOriginalPropertyValue("RepresentingSubCustomer") != null)
 				{
-					iOldRepSubCust = Convert.ToInt32(base.GetOriginalPropertyValue("RepresentingSubCustomer"));
+					iOldRepSubCust = Convert.ToInt32(base.get_GetOriginalPropertyValue("RepresentingSubCustomer"));
 				}
 				else
 				{
@@ -231,7 +232,7 @@ namespace Milerel.API.Base.CommitteeInfo
 					oCommMemActN.Subsystem = "COM";
 					// The activity is dated by the server clock with the time part removed, not by
 					// the client clock.
-					oCommMemActN.ActivityDate = Milerel.API.Base.Global.App.ServerDateTime.Date;
+					oCommMemActN.ActivityDate = Milerel.Global.App.ServerDateTime.Date;
 					oCommMemActN.ActivityCode = "COMMITTEE";
 					oCommMemActN.ActivityText = "Committee Membership";
 					oCommMemActN.ResolvedFlag = true;
@@ -278,7 +279,7 @@ namespace Milerel.API.Base.CommitteeInfo
 			// The stored procedure runs only when a field that takes part in the duplicate match
 			// is new or has changed. Otherwise the record is reported as not a duplicate, with no
 			// database call.
-			if (IsNewObjectFlag || IsPropertyValueChanged("CommitteeMasterCustomer") || IsPropertyValueChanged("CommitteeSubCustomer") || IsPropertyValueChanged("MemberMasterCustomer") || IsPropertyValueChanged("MemberSubCustomer") || IsPropertyValueChanged("PositionCode") || IsPropertyValueChanged("BeginDate") || IsPropertyValueChanged("EndDate"))
+			if (IsNewObjectFlag || get_IsPropertyValueChanged("CommitteeMasterCustomer") || get_IsPropertyValueChanged("CommitteeSubCustomer") || get_IsPropertyValueChanged("MemberMasterCustomer") || get_IsPropertyValueChanged("MemberSubCustomer") || get_IsPropertyValueChanged("PositionCode") || get_IsPropertyValueChanged("BeginDate") || get_IsPropertyValueChanged("EndDate"))
 			{
 				//Create a Stored Procedure Request for calling "CommitteeMemberExist" Procedure 
 				Request = new StoredProcedureRequest("CommitteeMemberExist");
@@ -411,8 +412,8 @@ namespace Milerel.API.Base.CommitteeInfo
 					// when its position or voting status has changed.
 					if (Container[iIndex].ObjectState == BusinessObjectState.Added 
 					   || Container[iIndex].ObjectState == BusinessObjectState.Modified && 
-					     (Container[iIndex].IsPropertyValueChanged("PositionCode") ||
-                          Container[iIndex].IsPropertyValueChanged("VotingStatusCode")))
+					     (Container[iIndex].get_IsPropertyValueChanged("PositionCode") ||
+                          Container[iIndex].get_IsPropertyValueChanged("VotingStatusCode")))
 					{
 						iDupCount ++;
 					}

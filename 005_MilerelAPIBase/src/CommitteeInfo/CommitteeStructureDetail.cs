@@ -2,8 +2,6 @@ using System;
 using System.Runtime.Serialization;
 using System.Data;
 using Milerel.API.Core;
-using Milerel.API.Core.Engine;
-using Milerel.API.Core.Application;
 using Milerel.API.Generated.CommitteeInfo;
 using TIMSS.Enumerations;
 using Milerel.DataAccess;

@@ -2,7 +2,6 @@ using System;
 using System.Runtime.Serialization;
 using TIMSS.Enumerations;
 using Milerel.API.Core;
-using Milerel.API.Core.Engine;
 using Milerel.API.Generated.CommitteeInfo;
 using Milerel.Logging;
 

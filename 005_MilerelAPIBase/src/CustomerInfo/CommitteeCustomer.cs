@@ -6,10 +6,8 @@ using System.Text;
 using TIMSS.Common;
 using TIMSS.Enumerations;
 using TIMSS.Interfaces;
-using TIMSS.Shared;
 using TIMSS.SqlObjects;
 using Milerel.API.Core;
-using Milerel.API.Core.Collections;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated;
 using Milerel.API.Generated.CustomerInfo;
@@ -17,6 +15,8 @@ using Milerel.API.Generated.CommitteeInfo;
 
 using Milerel.DataAccess;
 using Milerel.Logging;
+using GlobalDataCacheInfo = Milerel.API.Generated.GlobalDataCacheInfo;
+using SelectRequest = TIMSS.SqlObjects.SelectRequest;
 
 namespace Milerel.API.Base.CustomerInfo
 {
@@ -167,7 +167,7 @@ namespace Milerel.API.Base.CustomerInfo
             }
             // we need to validate whether committee members fits in newly defined committiee structure
             ValidationIssues.Assert(bValid,
-                new IssueBase(IssueBase.GetIssueKey("CANNOT_CHANGE_COMMITTEE_ENFORCE_FLAG_ISSUE", this, "CommitteeEnforceFlag")));
+                new IssueBase("CANNOT_CHANGE_COMMITTEE_ENFORCE_FLAG_ISSUE", this, "CommitteeEnforceFlag"));
         }
 
         /// <summary>
@@ -360,12 +360,12 @@ namespace Milerel.API.Base.CustomerInfo
         /// <remarks></remarks>
         protected override void ComputeSearchName()
         {
-            int nColumnWidth = ((StringValuePropertyInfo)this.Schema.ValueProperties.get_Item("SearchName")).MaxLength;
+            int nColumnWidth = ((StringValuePropertyInfo)this.Schema.ValueProperties["SearchName"]).MaxLength;
 
             // SearchName is read-only in the schema; it is unlocked only for this assignment and
             // locked again afterwards, so any exception in between would leave it writable.
-            this.Schema.Schema.get_Item("SearchName").IsReadOnly.OnInsert = false;
-            this.Schema.Schema.get_Item("SearchName").IsReadOnly.OnUpdate = false;
+            this.Schema.Schema["SearchName"].IsReadOnly.OnInsert = false;
+            this.Schema.Schema["SearchName"].IsReadOnly.OnUpdate = false;
 
             // Example: a width of 30 and a 40-character LastName keep the first 30 characters.
             if (this.LastName.Length <= nColumnWidth)
@@ -377,8 +377,8 @@ namespace Milerel.API.Base.CustomerInfo
             {
                 this.SearchName = this.LastName.Substring(0, nColumnWidth);
             }
-            this.Schema.Schema.get_Item("SearchName").IsReadOnly.OnInsert = true;
-            this.Schema.Schema.get_Item("SearchName").IsReadOnly.OnUpdate = true;
+            this.Schema.Schema["SearchName"].IsReadOnly.OnInsert = true;
+            this.Schema.Schema["SearchName"].IsReadOnly.OnUpdate = true;
  
         }
 
@@ -394,7 +394,7 @@ namespace Milerel.API.Base.CustomerInfo
             string sGFirstName = string.Empty;
             string sGLastName = string.Empty;
 
-            int nLabelNameColumnWidth = ((StringValuePropertyInfo)this.Schema.ValueProperties.get_Item("LabelName")).MaxLength;
+            int nLabelNameColumnWidth = ((StringValuePropertyInfo)this.Schema.ValueProperties["LabelName"]).MaxLength;
 
             sGFirstName = this.FirstName;
             sGLastName = this.LastName;
@@ -518,7 +518,7 @@ namespace Milerel.API.Base.CustomerInfo
 			string sGFirstName = null;
 			string sGLastName = null;
 
-			mLastFirstNameColumnWidth = ((StringValuePropertyInfo)this.Schema.ValueProperties.get_Item("LastFirstName")).MaxLength;
+			mLastFirstNameColumnWidth = ((StringValuePropertyInfo)this.Schema.ValueProperties["LastFirstName"]).MaxLength;
 			sGLastName = this.LastName;
 			sGFirstName = this.FirstName;
 
@@ -685,7 +685,7 @@ namespace Milerel.API.Base.CustomerInfo
 		/// </summary>
 		/// <returns></returns>
 		/// <remarks></remarks>
-		public override CustomerAddressDetail CreateDefaultAddress()
+		public override Milerel.API.Generated.CustomerInfo.CustomerAddressDetail CreateDefaultAddress()
 		{			
 			return CustomerCommon.HelperObject.CreateDefaultAddress(this);
 		}
@@ -1005,7 +1005,7 @@ namespace Milerel.API.Base.CustomerInfo
         {
             CustomerAlias pNewAlias = null;
 
-            pNewAlias = this.Aliases.Add();
+            pNewAlias = (Milerel.API.Base.CustomerInfo.CustomerAlias)this.Aliases.Add();
             // The alias sequence starts at 0 for the default alias; ComputeNameFields copies
             // SearchName into the first alias of a new record.
             pNewAlias.CustomerAliasSeq = 0;

@@ -153,11 +153,11 @@ namespace Milerel.API.Base.CustomerInfo
             if (!deleteSuccess && oActivity != null)
             {
                 this.ValidationIssues.Assert(true,
-                    issue: new IssueBase(
-                        MessageCode: "CONTACT_TRACKING_RECORD_CANNOT_DELETED_ISSUE",
-                        Entity: oActivity,
-                        PropertyName: ContactTrackingActivity.Keys.CustomerActivityId.ToString(),
-                        Parameters: new string[] { oActivity.CustomerActivityId.ToString() }
+                    new IssueBase(
+                        "CONTACT_TRACKING_RECORD_CANNOT_DELETED_ISSUE",
+                        oActivity,
+                        ContactTrackingActivity.Keys.CustomerActivityId.ToString(),
+                        new string[] { oActivity.CustomerActivityId.ToString() }
                     )
                 );
             }

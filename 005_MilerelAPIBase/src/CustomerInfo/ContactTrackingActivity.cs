@@ -4,8 +4,6 @@ using System.Linq;
 using System.Text;
 using TIMSS.Common;
 using TIMSS.Interfaces;
-using TIMSS.Server.BusinessObjectInterfaces;
-using TIMSS.Server.DataAccess;
 using TIMSS.Enumerations;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
@@ -16,6 +14,7 @@ using System.Xml.Serialization;
 using System.Data;
 using Milerel.DataAccess;
 using Milerel.Logging;
+using Milerel.API.Base.BusinessObjects.Activity;
 
 
 namespace Milerel.API.Base.CustomerInfo
@@ -24,6 +23,9 @@ namespace Milerel.API.Base.CustomerInfo
     [System.ComponentModel.Description("Contact Tracking Activity")]
     public class ContactTrackingActivity : Milerel.API.Generated.CustomerInfo.ContactTrackingActivity
     {
+        /// <summary>The key properties of an activity, by name.</summary>
+        public enum Keys { CustomerActivityId }
+
         #region Private Declaration
 
         /// <summary>

@@ -1,5 +1,3 @@
-using ActivitiesCommon;
-using CustomerCommon;
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -9,16 +7,13 @@ using System.Security.Principal;
 using System.Text;
 using Milerel.UserManagement;
 using TIMSS.Common;
-using TIMSS.CommunicationLayer;
 using TIMSS.Enumerations;
 using TIMSS.Interfaces;
-using TIMSS.Shared;
 using Milerel.Contract;
 using Milerel.Logging;
 using Milerel.API.Core;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
-using Milerel.API.Generated.CommonInfo;
 using Milerel.DataAccess;
 using System.ComponentModel;
 

@@ -8,25 +8,23 @@ using Milerel.Contract;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated.ApplicationInfo;
-using Milerel.API.Generated.ApplicationParameters;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
-using Milerel.API.Generated.GlobalDataCacheInfo.GeneratedCodeProxies;
-using Milerel.API.Support;
-using CacheProxyBase = Milerel.API.Generated.GlobalDataCacheInfo.GeneratedCodeProxies.CacheProxyBase;
 using Milerel.DataAccess;
 using System.Collections.Generic;
-using NEnums = CALNENIX.Enumerations;
+using NEnums = TIMSS.Enumerations;
 using Logger = Milerel.Logging.Logger;
 using LogManager = Milerel.Logging.LogManager;
-using CALNENIX;
-using Settings = CALNENIX.Configuration.Settings;
-using IResultSet = CALNENIX.Interfaces.IResultSet;
+using TIMSS;
+using Settings = TIMSS.Configuration.Settings;
+using IResultSet = TIMSS.Interfaces.IResultSet;
 using CachedApplicationParameter = Milerel.CacheStore.Proxy.CachedApplicationParameter;
 using Milerel.ThirdPartyInterfaces;
 using APIParent = Milerel.API.Generated.CustomerInfo;
 using Milerel.Logging;
 using System.Text.RegularExpressions;
+using BusinessContext = Milerel.Contract.BusinessContext;
+using PropertyInfo = Milerel.API.Core.PropertyInfo;
 
 namespace Milerel.API.Base.CustomerInfo
 {
@@ -96,7 +94,7 @@ namespace Milerel.API.Base.CustomerInfo
 				return;
 
 			invalidPostalCode = !string.IsNullOrEmpty(this.PostalCode) && this.PostalCode.Trim().Length > 0 && !IsPostalCodeValid();
-			ValidationIssues.Assert(invalidPostalCode, new IssueBase("INVALID_PROPERTY_ISSUE", this, "PostalCode", new string[1] { ((PropertyInfoList)this.Schema).get_Item("PostalCode").Caption }));
+			ValidationIssues.Assert(invalidPostalCode, new IssueBase("INVALID_PROPERTY_ISSUE", this, "PostalCode", new string[1] { ((PropertyInfoList)this.Schema)["PostalCode"].Caption }));
 		}
 
 		/// <summary>
@@ -109,7 +107,7 @@ namespace Milerel.API.Base.CustomerInfo
 				return;
 
 			invalidCity = !string.IsNullOrEmpty(this.City) && this.City.Trim().Length > 0 && !this.IsCityValid();
-			ValidationIssues.Assert(invalidCity, new IssueBase("INVALID_PROPERTY_ISSUE", this, "City", new string[1] { ((PropertyInfoList)this.Schema).get_Item("City").Caption }));
+			ValidationIssues.Assert(invalidCity, new IssueBase("INVALID_PROPERTY_ISSUE", this, "City", new string[1] { ((PropertyInfoList)this.Schema)["City"].Caption }));
 		}
 
 		/// <summary>
@@ -223,18 +221,18 @@ namespace Milerel.API.Base.CustomerInfo
 
 			// The formatted text is rebuilt only for new records or when an address, county,
 			// country, state, postal code or city value differs from its original. The comparison
-			// goes through CALNENIX.Common.Utilities.StringsEqual.
+			// goes through TIMSS.Common.Utilities.StringsEqual.
 			if ((this.ParentObject != null || this.Details != null) &&
 						(this.IsNewObjectFlag ||
-						!CALNENIX.Common.Utilities.StringsEqual(Address1, Convert.ToString(get_GetOriginalPropertyValue("Address1"))) ||
-						!CALNENIX.Common.Utilities.StringsEqual(Address2, Convert.ToString(get_GetOriginalPropertyValue("Address2"))) ||
-						!CALNENIX.Common.Utilities.StringsEqual(Address3, Convert.ToString(get_GetOriginalPropertyValue("Address3"))) ||
-						!CALNENIX.Common.Utilities.StringsEqual(Address4, Convert.ToString(get_GetOriginalPropertyValue("Address4"))) ||
-						!CALNENIX.Common.Utilities.StringsEqual(County, Convert.ToString(get_GetOriginalPropertyValue("County"))) ||
-						!CALNENIX.Common.Utilities.StringsEqual(CountryCode, Convert.ToString(get_GetOriginalPropertyValue("CountryCode"))) ||
-						!CALNENIX.Common.Utilities.StringsEqual(State, Convert.ToString(get_GetOriginalPropertyValue("State"))) ||
-						!CALNENIX.Common.Utilities.StringsEqual(PostalCode, Convert.ToString(get_GetOriginalPropertyValue("PostalCode"))) ||
-						!CALNENIX.Common.Utilities.StringsEqual(City, Convert.ToString(get_GetOriginalPropertyValue("City"))))) 
+						!TIMSS.Common.Utilities.StringsEqual(Address1, Convert.ToString(get_GetOriginalPropertyValue("Address1"))) ||
+						!TIMSS.Common.Utilities.StringsEqual(Address2, Convert.ToString(get_GetOriginalPropertyValue("Address2"))) ||
+						!TIMSS.Common.Utilities.StringsEqual(Address3, Convert.ToString(get_GetOriginalPropertyValue("Address3"))) ||
+						!TIMSS.Common.Utilities.StringsEqual(Address4, Convert.ToString(get_GetOriginalPropertyValue("Address4"))) ||
+						!TIMSS.Common.Utilities.StringsEqual(County, Convert.ToString(get_GetOriginalPropertyValue("County"))) ||
+						!TIMSS.Common.Utilities.StringsEqual(CountryCode, Convert.ToString(get_GetOriginalPropertyValue("CountryCode"))) ||
+						!TIMSS.Common.Utilities.StringsEqual(State, Convert.ToString(get_GetOriginalPropertyValue("State"))) ||
+						!TIMSS.Common.Utilities.StringsEqual(PostalCode, Convert.ToString(get_GetOriginalPropertyValue("PostalCode"))) ||
+						!TIMSS.Common.Utilities.StringsEqual(City, Convert.ToString(get_GetOriginalPropertyValue("City"))))) 
 			{
 				this.BuildFormattedAddress();
 				this.BuildFormattedCityStatePostal();
@@ -252,7 +250,7 @@ namespace Milerel.API.Base.CustomerInfo
 
 			_logger.Debug("Start method: NewKey");
 
-			LongValuePropertyInfo keyProperty = this.Schema.ValueProperties.get_Item("CustomerAddressId") as LongValuePropertyInfo;
+			LongValuePropertyInfo keyProperty = this.Schema.ValueProperties["CustomerAddressId"] as LongValuePropertyInfo;
 			//shadow business logic base class that sets the id.
 			base.NewKey(Temporary);
 
@@ -308,7 +306,7 @@ namespace Milerel.API.Base.CustomerInfo
 				query.AppendLine("SELECT TOP 1 1 ");
 				query.AppendLine(" FROM ORDER_DETAIL ");
 				query.AppendLine(" WHERE SHIP_ADDRESS_ID = ");
-				query.AppendLine(CALNENIX.Common.Functions.QuoteString(this.CustomerAddressId.ToString()));
+				query.AppendLine(TIMSS.Common.Functions.QuoteString(this.CustomerAddressId.ToString()));
 				query.AppendLine(" AND (BASE_SHIP_AMOUNT > 0 OR BASE_TAX_AMOUNT > 0) ");
 				// An order line blocks the change while it still has shipping or tax on it and has
 				// not been closed out. For INV that means not fulfilled with status S or P and not
@@ -934,9 +932,9 @@ namespace Milerel.API.Base.CustomerInfo
 					}
 				}
 
-				((PropertyInfoList)this.Schema).get_Item("FormattedAddress").IsReadOnly.OnInsert = false;
+				((PropertyInfoList)this.Schema)["FormattedAddress"].IsReadOnly.OnInsert = false;
 				this.FormattedAddress = sFormattedAddress;
-				((PropertyInfoList)this.Schema).get_Item("FormattedAddress").IsReadOnly.OnInsert = true;
+				((PropertyInfoList)this.Schema)["FormattedAddress"].IsReadOnly.OnInsert = true;
 			}
 			catch (Exception ex)
 			{
@@ -1134,9 +1132,9 @@ namespace Milerel.API.Base.CustomerInfo
 		{
 			_logger.Debug("Start method: BuildFormattedCityStatePostal");
 
-			((PropertyInfoList)this.Schema).get_Item("FormattedCityStatePostal").IsReadOnly.OnInsert = false;
+			((PropertyInfoList)this.Schema)["FormattedCityStatePostal"].IsReadOnly.OnInsert = false;
 			this.FormattedCityStatePostal = GetFormattedCityStatePostal(new string[] { "CITY", "STATE", "POSTAL_CODE" });
-			((PropertyInfoList)this.Schema).get_Item("FormattedCityStatePostal").IsReadOnly.OnInsert = true;
+			((PropertyInfoList)this.Schema)["FormattedCityStatePostal"].IsReadOnly.OnInsert = true;
 
 			_logger.Debug("End method: BuildFormattedCityStatePostal");
 			return;
@@ -1192,7 +1190,7 @@ namespace Milerel.API.Base.CustomerInfo
 					// Only the requested fields take part. LineNumber tracking still advances on
 					// every row, so a line break follows the structure's line numbers even when
 					// rows in between are skipped.
-					if (CALNENIX.Common.Utilities.StringInArr(row.FieldName, Fields) && (bool)row.LabelFlag)
+					if (TIMSS.Common.Utilities.StringInArr(row.FieldName, Fields) && (bool)row.LabelFlag)
 					{
 						if (!string.IsNullOrEmpty(sLineNumber) && sLineNumber != row.LineNumber.ToString())
 						{
@@ -1503,7 +1501,7 @@ namespace Milerel.API.Base.CustomerInfo
 				return true;
 			}
 
-			filteredBillingPostalCodes = (ApplicationPostalCodes)GetCollection(NEnums.NamespaceEnum.Milerel, "ApplicationPostalCodes");
+			filteredBillingPostalCodes = (ApplicationPostalCodes)GetCollection(NEnums.NamespaceEnum.ApplicationInfo, "ApplicationPostalCodes");
 			filteredBillingPostalCodes.Filter.Add("City", City);
 
 			_logger.Debug("End method: IsCityValid");
@@ -1555,7 +1553,7 @@ namespace Milerel.API.Base.CustomerInfo
 				return true;
 			}
 
-			filteredBillingPostalCodes = (ApplicationPostalCodes)GetCollection(NEnums.NamespaceEnum.Milerel, "ApplicationPostalCodes");
+			filteredBillingPostalCodes = (ApplicationPostalCodes)GetCollection(NEnums.NamespaceEnum.ApplicationInfo, "ApplicationPostalCodes");
 			// Only a hyphen at index 5 is treated as a ZIP+4 separator, so "12345-6789" is looked
 			// up as "12345"; any other form is looked up exactly as entered.
 			filteredBillingPostalCodes.Filter.Add("PostalCode", (PostalCode.Contains("-") && PostalCode.IndexOf("-") == 5) ? PostalCode.Substring(0, 5) : PostalCode);

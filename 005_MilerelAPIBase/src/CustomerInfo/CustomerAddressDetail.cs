@@ -1334,13 +1334,13 @@ namespace Milerel.API.Base.CustomerInfo
 
                 // Setting ReadOnly false before setting value for FormattedDetail, then reverting it to true for
                 // FormattedDetail.IsReadOnly.OnInsert and .OnUpdate after the assignment.
-                ((PropertyInfoList)this.Schema).get_Item("FormattedDetail").IsReadOnly.OnInsert = false;
-                ((PropertyInfoList)this.Schema).get_Item("FormattedDetail").IsReadOnly.OnUpdate = false;
+                ((PropertyInfoList)this.Schema)["FormattedDetail"].IsReadOnly.OnInsert = false;
+                ((PropertyInfoList)this.Schema)["FormattedDetail"].IsReadOnly.OnUpdate = false;
                 // A trailing newline is always added, so AddressLabel can append the address
                 // directly after it.
                 this.FormattedDetail = formattedAddress + Environment.NewLine;
-                ((PropertyInfoList)this.Schema).get_Item("FormattedDetail").IsReadOnly.OnInsert = true;
-                ((PropertyInfoList)this.Schema).get_Item("FormattedDetail").IsReadOnly.OnUpdate = true;
+                ((PropertyInfoList)this.Schema)["FormattedDetail"].IsReadOnly.OnInsert = true;
+                ((PropertyInfoList)this.Schema)["FormattedDetail"].IsReadOnly.OnUpdate = true;
                 
             }
 
@@ -1384,7 +1384,7 @@ namespace Milerel.API.Base.CustomerInfo
                         this.set_Required(sKey, false);
                     }
 
-                    ((StringValuePropertyInfo)((PropertyInfoList)this.Schema).get_Item(sKey)).MaxLength = Convert.ToInt32(oldStateText[1]);
+                    ((StringValuePropertyInfo)((PropertyInfoList)this.Schema)[sKey]).MaxLength = Convert.ToInt32(oldStateText[1]);
                 }
             }
             this._oldStateForFields = null;

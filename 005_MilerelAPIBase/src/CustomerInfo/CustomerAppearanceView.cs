@@ -9,21 +9,12 @@ using System.Xml.Serialization;
 
 using TIMSS;
 using TIMSS.Common;
-using TIMSS.CommunicationLayer;
 using TIMSS.SqlObjects;
-using TIMSS.DataObjects;
 
 using Milerel.API;
 using Milerel.API.Core;
 
-using Milerel.API.Core.XMLInfo;
-using Milerel.API.Core.Search;
-using Milerel.API.Core.AppServices;
-using Milerel.API.Core.Extensions;
-using Milerel.API.Core.AttributeExtensions;
-using Milerel.API.Core.AttributeParsing;
 using Milerel.API.Core.Validation;
-using Milerel.API.Core.CacheData;
 
 using Milerel.API.Generated;
 using Milerel.API.Generated.GlobalDataCacheInfo;

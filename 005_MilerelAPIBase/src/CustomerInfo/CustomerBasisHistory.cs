@@ -5,12 +5,9 @@ using Milerel.API.Core;
 using TIMSS;
 using TIMSS.Common;
 using TIMSS.Server.BusinessMessages;
-using TIMSS.Server.BusinessObjectInterfaces;
-using TIMSS.Server.DataAccess;
 using TIMSS.Enumerations;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated.CustomerInfo;
-using TIMSS.Server.BusinessObjectInterfaces.CommandPattern;
 using Milerel.Logging;
 
 

@@ -5,11 +5,7 @@ using System.Text;
 
 using TIMSS.Interfaces;
 using TIMSS.Client.Implementation;
-using TIMSS.CommunicationLayer;
-using TIMSS.Shared;
 using TIMSS.Common;
-using TIMSS.Server.CommonServer;
-using TIMSS.Server.LocalizationResources;
 
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.API.Generated.CustomerInfo;
@@ -18,7 +14,6 @@ using Milerel.Logging;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
 using Milerel.DataAccess;
-using Milerel.Contract;
 using Milerel.API.Generated.CommitteeInfo;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
 using System.Data;
@@ -144,7 +139,7 @@ namespace Milerel.API.Base.CustomerInfo
                     // A null Option1 would throw here.
                     if (roleCode != null && roleCode.ActiveFlag && roleCode.AutoPopulateFlag && roleCode.Option1.IndexOf("I") > -1)
                     {
-                        constituentRole = customer.ConstituentRoles.Add();
+                        constituentRole = (Milerel.API.Base.CustomerInfo.CustomerConstituentRole)customer.ConstituentRoles.Add();
                         constituentRole.ConstituentRoleCode = roleCode.Code;
                     }
                 }
@@ -583,11 +578,11 @@ namespace Milerel.API.Base.CustomerInfo
         {
 	        // This reuses an existing salutation of the same type, ignoring case, so at most one
 	        // row exists per type.
-	        CustomerSalutation custSalutation = oCustomer.Salutations.Find(x => x.SalutationTypeCode.Equals(salutationType, StringComparison.InvariantCultureIgnoreCase));
+	        CustomerSalutation custSalutation = (Milerel.API.Base.CustomerInfo.CustomerSalutation)oCustomer.Salutations.Find(x => x.SalutationTypeCode.Equals(salutationType, StringComparison.InvariantCultureIgnoreCase));
 
 	        if (custSalutation == null)
             {
-		        custSalutation = oCustomer.Salutations.Add();
+		        custSalutation = (Milerel.API.Base.CustomerInfo.CustomerSalutation)oCustomer.Salutations.Add();
 	        }
 
 	        custSalutation.SalutationTypeCode = salutationType;
@@ -623,13 +618,13 @@ namespace Milerel.API.Base.CustomerInfo
 	        string originalSalutation = string.Empty;
 	        string newValue = null;
 
-	        object objTemp = oCustomer.GetOriginalPropertyValue("FirstName");
+	        object objTemp = oCustomer.get_GetOriginalPropertyValue("FirstName");
 	        if (objTemp != null) 
             { 
                 oldFirstName = objTemp.ToString();
             }
 
-            objTemp = oCustomer.GetOriginalPropertyValue("LastName");
+            objTemp = oCustomer.get_GetOriginalPropertyValue("LastName");
 	        if (objTemp != null) 
             { 
                 oldLastName = objTemp.ToString();
@@ -637,12 +632,12 @@ namespace Milerel.API.Base.CustomerInfo
 
             if (oCustomer.Salutations != null)
             {
-                custSalutation = oCustomer.Salutations.Find(x => x.SalutationTypeCode == salutationType);
+                custSalutation = (Milerel.API.Base.CustomerInfo.CustomerSalutation)oCustomer.Salutations.Find(x => x.SalutationTypeCode == salutationType);
             }
             
             if (custSalutation != null)
             {
-                objTemp = custSalutation.GetOriginalPropertyValue("Salutation");
+                objTemp = custSalutation.get_GetOriginalPropertyValue("Salutation");
                 if (objTemp != null) 
                 {
                     originalSalutation = objTemp.ToString();
@@ -1834,7 +1829,7 @@ namespace Milerel.API.Base.CustomerInfo
                     // save before the file is touched. If either save fails, the method returns
                     // false and the file is left in place.
                     oCustomer.SetNull("ImageId");
-                    applicationImages.Remove(applicationImages[0]);
+                    applicationImages.Remove((Milerel.API.Generated.ApplicationInfo.ApplicationImage)applicationImages[0]);
                     if (customers.Save() && applicationImages.Save())
                     {
                         string returnMsg = null;

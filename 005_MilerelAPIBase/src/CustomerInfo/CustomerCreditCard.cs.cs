@@ -1,14 +1,11 @@
 using System;
 using System.Text.RegularExpressions;
-using Milerel.Core;
 using TIMSS;
 using TIMSS.Common;
 using TIMSS.Enumerations;
 
 using TIMSS.SqlObjects;
-using TIMSS.SqlQuery;
 using TIMSS.Interfaces;
-using Milerel.ApplicationManager;
 using Milerel.DataAccess;
 using Milerel.API;
 
@@ -21,6 +18,12 @@ using Milerel.API.Generated.AccountingInfo;
 using Milerel.API.Base.AccountingInfo;
 using Milerel.API.Generated.GeneralLedgerInfo;
 using Milerel.API.Generated.CustomerInfo;
+using GlobalDataCacheInfo = Milerel.API.Generated.GlobalDataCacheInfo;
+using Enumerations = TIMSS.Enumerations;
+using SelectRequest = TIMSS.SqlObjects.SelectRequest;
+using ARBatchDetails = Milerel.API.Generated.AccountingInfo.ARBatchDetails;
+using ARBatchDetail = Milerel.API.Generated.AccountingInfo.ARBatchDetail;
+using Organization = Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationOrganization;
 
 namespace Milerel.API.Base.CustomerInfo
 {

@@ -14,30 +14,21 @@ using System.Security.Cryptography;
 
 using TIMSS;
 using TIMSS.Common;
-using TIMSS.CommunicationLayer;
 using TIMSS.SqlObjects;
-using TIMSS.DataObjects;
 
 using Milerel.Contract;
 using Milerel.API;
 using Milerel.API.Core;
 
-using Milerel.API.Core.XMLInfo;
-using Milerel.API.Core.Search;
-using Milerel.API.Core.AppServices;
-using Milerel.API.Core.Extensions;
-using Milerel.API.Core.AttributeExtensions;
-using Milerel.API.Core.AttributeParsing;
 using Milerel.API.Core.Validation;
-using Milerel.API.Core.CacheData;
 
 using Milerel.API.Generated;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 
 using Milerel.UserManagement;
 using Milerel.Logging;
+using User = Milerel.UserManagement.UserContext;
 
-using Milerel.API.Base.Common;
 
 #endregion
 
@@ -211,7 +202,7 @@ namespace Milerel.API.Base.CustomerInfo
             // The following condition implies that the user is in existing mode and
             // either the RoutingNumber did not change from the previously
             // loaded value or its set to none -- in either case there is no more validation needed
-			if (!IsNewObjectFlag && Utilities.StringsEqual(RoutingNumber, Convert.ToString(GetOriginalPropertyValue("RoutingNumber"))))
+			if (!IsNewObjectFlag && Utilities.StringsEqual(RoutingNumber, Convert.ToString(get_GetOriginalPropertyValue("RoutingNumber"))))
 			{
                 ValidationIssues.Assert(false, new IssueBase("INVALID_ROUTING_NUMBER_ISSUE", this));
                 return;
@@ -230,7 +221,7 @@ namespace Milerel.API.Base.CustomerInfo
 			{
 				// A database null original is read as MinValue so it compares equal to an unset
 				// EndDate.
-				DateTime origEnd = Convert.IsDBNull(GetOriginalPropertyValue("EndDate")) ? DateTime.MinValue : Convert.ToDateTime(GetOriginalPropertyValue("EndDate"));
+				DateTime origEnd = Convert.IsDBNull(get_GetOriginalPropertyValue("EndDate")) ? DateTime.MinValue : Convert.ToDateTime(get_GetOriginalPropertyValue("EndDate"));
 				// Nothing to do when EndDate is unchanged; both related issues are cleared.
 				if (EndDate.Equals(origEnd))
 				{
@@ -271,7 +262,7 @@ namespace Milerel.API.Base.CustomerInfo
 		{
 			if (!IsNewObjectFlag)
 			{
-				var origStatus = Convert.ToString(GetOriginalPropertyValue("PrenoteStatusCode"));
+				var origStatus = Convert.ToString(get_GetOriginalPropertyValue("PrenoteStatusCode"));
 				//the Recurring Order service used to update the PRENOTED status -- not after the service use the crud method
 				//this check is to insure we don't reset the status if its updated correctly in the database.
 				if (Utilities.StringsEqual(origStatus, "PRENOTED") && !Utilities.StringsEqual(origStatus, PrenoteStatusCode))
@@ -311,7 +302,7 @@ namespace Milerel.API.Base.CustomerInfo
 			string sOrigStatusCode = string.Empty;
 			if (!IsNewObjectFlag)
 			{
-				sOrigStatusCode = Convert.ToString(GetOriginalPropertyValue("BankAccountStatusCode"));
+				sOrigStatusCode = Convert.ToString(get_GetOriginalPropertyValue("BankAccountStatusCode"));
 			}
 			//if there was an original status or we're updating for an external service and there is a new status, 
 			//then see if its different and act on it if its valid

@@ -8,6 +8,7 @@ namespace Milerel.API.Base.CustomerInfo
         using System.Linq;
 
         using TIMSS.Common;
+        using Functions = TIMSS.Common.Functions;
         using TIMSS.Enumerations;
         using TIMSS.Interfaces;
 
@@ -275,51 +276,51 @@ namespace Milerel.API.Base.CustomerInfo
 
             // A change to any one of the three codes rewrites all three together, so the swapped
             // pair on the mirror stays consistent.
-            if (IsPropertyValueChanged("RelationshipType") || IsPropertyValueChanged("RelationshipCode") || IsPropertyValueChanged("ReciprocalCode"))
+            if (get_IsPropertyValueChanged("RelationshipType") || get_IsPropertyValueChanged("RelationshipCode") || get_IsPropertyValueChanged("ReciprocalCode"))
             {
                 updateRequest.AddColumn("RELATIONSHIP_TYPE", Functions.QuoteString(RelationshipType));
                 updateRequest.AddColumn("RELATIONSHIP_CODE", Functions.QuoteString(ReciprocalCode));
                 updateRequest.AddColumn("RECIPROCAL_CODE", Functions.QuoteString(RelationshipCode));
             }
 
-            if (IsPropertyValueChanged("PrimaryEmployerFlag"))
+            if (get_IsPropertyValueChanged("PrimaryEmployerFlag"))
             {
                 updateRequest.AddColumn("PRIMARY_EMPLOYER_FLAG", Functions.QuoteString(PrimaryEmployerFlag ? "Y" : "N"));
             }
 
-            if (IsPropertyValueChanged("PrimaryContactFlag"))
+            if (get_IsPropertyValueChanged("PrimaryContactFlag"))
             {
                 updateRequest.AddColumn("PRIMARY_CONTACT_FLAG", Functions.QuoteString(PrimaryContactFlag ? "Y" : "N"));
             }
 
-            if (IsPropertyValueChanged("FullTimeFlag"))
+            if (get_IsPropertyValueChanged("FullTimeFlag"))
             {
                 updateRequest.AddColumn("FULL_TIME_FLAG", Functions.QuoteString(FullTimeFlag ? "Y" : "N"));
             }
 
-            if (IsPropertyValueChanged("JobFunctionCode"))
+            if (get_IsPropertyValueChanged("JobFunctionCode"))
             {
                 updateRequest.AddColumn("JOB_FUNCTION_CODE", Functions.QuoteString(JobFunctionCode));
             }
 
-            if (IsPropertyValueChanged("SupervisorName"))
+            if (get_IsPropertyValueChanged("SupervisorName"))
             {
                 updateRequest.AddColumn("SUPERVISOR_NAME", Functions.QuoteString(SupervisorName));
             }
 
-            if (IsPropertyValueChanged("Comments"))
+            if (get_IsPropertyValueChanged("Comments"))
             {
                 updateRequest.AddColumn("COMMENTS", Functions.QuoteString(Comments));
             }
 
-            if (IsPropertyValueChanged("BeginDate"))
+            if (get_IsPropertyValueChanged("BeginDate"))
             {
                 updateRequest.AddColumn("BEGIN_DATE", Functions.QuoteString(Functions.InvariantDateFormat(BeginDate)));
             }
 
             // Unlike the insert, a cleared end date is written here as the formatted
             // DateTime.MinValue rather than being left out.
-            if (IsPropertyValueChanged("EndDate"))
+            if (get_IsPropertyValueChanged("EndDate"))
             {
                 updateRequest.AddColumn("END_DATE", Functions.QuoteString(Functions.InvariantDateFormat(EndDate)));
             }

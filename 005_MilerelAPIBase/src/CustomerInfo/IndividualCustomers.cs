@@ -4,10 +4,11 @@ using System.Runtime.Serialization;
 using Milerel.API.Core;
 using Milerel.API.Generated;
 using System.IO;
-using CALNENIX.Client;
-using CALNENIX.Server.BusinessMessages.FileUploadDownload;
+using TIMSS.Client;
+using TIMSS.Server.BusinessMessages.FileUploadDownload;
 using Milerel.ThirdPartyInterfaces;
 using Milerel.Logging;
+using Milerel.API.Generated.CustomerInfo;
 
 namespace Milerel.API.Base.CustomerInfo
 {

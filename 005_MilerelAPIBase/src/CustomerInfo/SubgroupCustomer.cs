@@ -52,7 +52,7 @@ namespace Milerel.API.Base.CustomerInfo
         // this function calculate if a customer is active or not
         public override bool IsCustomerActive
         {
-            get { return this.CustomerCommon.HelperObject.IsCustomerActive(this); }
+            get { return CustomerCommon.HelperObject.IsCustomerActive(this); }
         }
 
         //Any validation logic that needs to occur
@@ -96,7 +96,7 @@ namespace Milerel.API.Base.CustomerInfo
 
 
             //Set the Subgroup_Customer to the Segment_Member table as well
-            if (this.CustomerCommon.HelperObject.CanChangeSegmentMemberExist(this, this.SegmentRuleCode))
+            if (CustomerCommon.HelperObject.CanChangeSegmentMemberExist(this, this.SegmentRuleCode))
             {
                 //For an empty string will need to end the existing Segment_Member record and
                 //NULL out the segment fields which will occur during post-create/update processing. 
@@ -180,7 +180,7 @@ namespace Milerel.API.Base.CustomerInfo
             strFirstName = this.FirstName;
             strLastName = this.LastName;
 
-            strCompName = this.CustomerCommon.HelperObject.ConcatenateSearchNameComponents("", strFirstName, "", strLastName, "", "");
+            strCompName = CustomerCommon.HelperObject.ConcatenateSearchNameComponents("", strFirstName, "", strLastName, "", "");
 
             if (strCompName.Length > nFieldLength)
             {
@@ -224,7 +224,7 @@ namespace Milerel.API.Base.CustomerInfo
             tmpfirst = this.FirstName;
             tmplast = this.LastName;
 
-            strCompName = this.CustomerCommon.HelperObject.ConcatLabelNameORSalutationComponents("", tmpfirst, "", tmplast, "", "");
+            strCompName = CustomerCommon.HelperObject.ConcatLabelNameORSalutationComponents("", tmpfirst, "", tmplast, "", "");
 
             // Trim only guards the check. A first name made of spaces is not empty, so its initial
             // is a space. A null FirstName throws here.
@@ -246,10 +246,10 @@ namespace Milerel.API.Base.CustomerInfo
                     switch (ctrl)
                     {
                         case 1:
-                            strCompName = this.CustomerCommon.HelperObject.ConcatLabelNameORSalutationComponents("", tmpmiddle, "", tmplast, "", "");
+                            strCompName = CustomerCommon.HelperObject.ConcatLabelNameORSalutationComponents("", tmpmiddle, "", tmplast, "", "");
                             break;
                         case 2:
-                            strCompName = this.CustomerCommon.HelperObject.ConcatLabelNameORSalutationComponents("", "", "", tmplast, "", "");
+                            strCompName = CustomerCommon.HelperObject.ConcatLabelNameORSalutationComponents("", "", "", tmplast, "", "");
                             break;
                     }
 
@@ -370,19 +370,19 @@ namespace Milerel.API.Base.CustomerInfo
         {
             // Sends the call to the helper so the subgroup type is used, since the base relation
             // would not know about this class.
-            return this.CustomerCommon.HelperObject.CreateDefaultAddress(this);
+            return CustomerCommon.HelperObject.CreateDefaultAddress(this);
         }
 
         public override bool DeleteCustomerAddress(long CusAddressId, string AddressType)
         {
-            bool blnAddressDeleted = this.CustomerCommon.HelperObject.DeleteCustomerAddress(this, CusAddressId, AddressType, ref _AddressIdString, ref _AddressTypeString);
+            bool blnAddressDeleted = CustomerCommon.HelperObject.DeleteCustomerAddress(this, CusAddressId, AddressType, ref _AddressIdString, ref _AddressTypeString);
 
             //Set the dirty flag for the M/S to force saving the record...
             if (blnAddressDeleted)
             {
                 // Marks the customer dirty so the address deletion is saved even when no field of
                 // the customer itself changed.
-                this.CustomerCommon.HelperObject.MakeCustomerDirty(this);
+                CustomerCommon.HelperObject.MakeCustomerDirty(this);
             }
 
             return blnAddressDeleted;
@@ -395,7 +395,7 @@ namespace Milerel.API.Base.CustomerInfo
         {
             // Passes the starting master ID so the helper can tell a changed ID from the record's
             // own.
-            this.CustomerCommon.HelperObject.ValidateDuplicateCustomer(this, strOriginalMasterCustomerID);
+            CustomerCommon.HelperObject.ValidateDuplicateCustomer(this, strOriginalMasterCustomerID);
         }
 
         private DataSet ReturnDataTableQuery(SimpleRequest pSelectRequest)

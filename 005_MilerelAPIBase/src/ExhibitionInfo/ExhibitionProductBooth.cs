@@ -10,24 +10,12 @@ using Milerel.API.Core.Validation;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ExhibitionInfo;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.API.Generated.UserInfo;
-using Milerel.API.Generated.EventInfo;
-using Milerel.API.Generated.ClassInfo;
 using Milerel.API.Generated.MembershipInfo;
-using Milerel.API.Generated.SeminarInfo;
-using Milerel.API.Generated.FormInfo;
-using Milerel.API.Generated.StandardInfo;
 using Milerel.API.Base.CustomerInfo;
-using Milerel.API.Base.AttributeInfo;
-using Milerel.API.Base.ClassInfo;
-using Milerel.API.Base.CommonInfo;
-using Milerel.API.Base.MembershipInfo;
 using Milerel.API.Base.OrderInfo;
-using Milerel.API.Base.StandardInfo;
 using TIMSS.Enumerations;
-using Milerel.API.Base.UserInfo;
 using Milerel.Logging;
-using TIMSS.Constants;
+using CustomerRelationship = Milerel.API.Generated.CustomerInfo.CustomerRelationship;
 
 namespace Milerel.API.Base.ExhibitionInfo
 {
@@ -82,7 +70,7 @@ namespace Milerel.API.Base.ExhibitionInfo
             CalculateSquareUnits();
             ValidateSquareUnits();
 
-            if (IsPropertyValueChanged("BoothNumber"))
+            if (get_IsPropertyValueChanged("BoothNumber"))
             {
                 ValidateBoothNumber();
             }
@@ -124,7 +112,7 @@ namespace Milerel.API.Base.ExhibitionInfo
 
             // Only a changed area is rejected when zero or negative, so a record loaded with a
             // non-positive area is not flagged until its size is edited.
-            ValidationIssues.Assert(IsPropertyValueChanged("SquareUnits") == true && this.SquareUnits <= 0, new IssueBase("XBT_INVALID_BOOTH_SIZE", this, string.Empty));
+            ValidationIssues.Assert(get_IsPropertyValueChanged("SquareUnits") == true && this.SquareUnits <= 0, new IssueBase("XBT_INVALID_BOOTH_SIZE", this, string.Empty));
             
             _logger.Debug("End method: ValidateSquareUnits");
 
@@ -142,11 +130,11 @@ namespace Milerel.API.Base.ExhibitionInfo
                     // none); an available one is assigned and the old one released.
                     if (IsBoothValid() == false)
                     {
-                        this.BoothNumber = GetOriginalPropertyValue("BoothNumber") == null ? "" : GetOriginalPropertyValue("BoothNumber").ToString();
+                        this.BoothNumber = get_GetOriginalPropertyValue("BoothNumber") == null ? "" : get_GetOriginalPropertyValue("BoothNumber").ToString();
                     }
                     else
                     {
-                        this.SetBoothInfo(this.BoothNumber, GetOriginalPropertyValue("BoothNumber") == null ? "" : GetOriginalPropertyValue("BoothNumber").ToString());
+                        this.SetBoothInfo(this.BoothNumber, get_GetOriginalPropertyValue("BoothNumber") == null ? "" : get_GetOriginalPropertyValue("BoothNumber").ToString());
                     }
                 }
             }
@@ -213,9 +201,9 @@ namespace Milerel.API.Base.ExhibitionInfo
                         // this record's own original values.
                         if (ProductInfo.ExhibitionProduct.EnforceInventoryFlag == true)
                                 {
-                                    if (this.GetOriginalPropertyValue("BoothNumber") != null)
+                                    if (this.get_GetOriginalPropertyValue("BoothNumber") != null)
                                     {
-                                        xpb = ((ExhibitionProductBooths)Container).Find(x => x.BoothNumber == this.GetOriginalPropertyValue("BoothNumber").ToString());
+                                        xpb = ((ExhibitionProductBooths)Container).Find(x => x.BoothNumber == this.get_GetOriginalPropertyValue("BoothNumber").ToString());
                                     }
                                     if (xpb != null)
                                     {
@@ -234,16 +222,16 @@ namespace Milerel.API.Base.ExhibitionInfo
                                 {
                                     // A blank original booth type means there was no prior booth,
                                     // so the old columns are left unset.
-                                    if (Convert.ToString(this.GetOriginalPropertyValue("BoothTypeCode")).Length > 0)
+                                    if (Convert.ToString(this.get_GetOriginalPropertyValue("BoothTypeCode")).Length > 0)
                                     {
-                                        oHistoryRecord.BoothNumber = Convert.ToString(this.GetOriginalPropertyValue("BoothNumber"));
-                                        oHistoryRecord.BoothProductId = Convert.ToInt64(this.GetOriginalPropertyValue("BoothProductId"));
-                                        oHistoryRecord.BoothTypeCode = Convert.ToString(this.GetOriginalPropertyValue("BoothTypeCode"));
-                                        oHistoryRecord.Location = Convert.ToString(this.GetOriginalPropertyValue("Location"));
-                                        oHistoryRecord.Length = Convert.ToDecimal(this.GetOriginalPropertyValue("Length"));
-                                        oHistoryRecord.Width = Convert.ToDecimal(this.GetOriginalPropertyValue("Width"));
-                                        oHistoryRecord.SquareUnits = Convert.ToDecimal(this.GetOriginalPropertyValue("SquareUnits"));
-                                        oHistoryRecord.AdjustmentSquareUnits = Convert.ToDecimal(this.GetOriginalPropertyValue("AdjustmentSquareUnits"));
+                                        oHistoryRecord.BoothNumber = Convert.ToString(this.get_GetOriginalPropertyValue("BoothNumber"));
+                                        oHistoryRecord.BoothProductId = Convert.ToInt64(this.get_GetOriginalPropertyValue("BoothProductId"));
+                                        oHistoryRecord.BoothTypeCode = Convert.ToString(this.get_GetOriginalPropertyValue("BoothTypeCode"));
+                                        oHistoryRecord.Location = Convert.ToString(this.get_GetOriginalPropertyValue("Location"));
+                                        oHistoryRecord.Length = Convert.ToDecimal(this.get_GetOriginalPropertyValue("Length"));
+                                        oHistoryRecord.Width = Convert.ToDecimal(this.get_GetOriginalPropertyValue("Width"));
+                                        oHistoryRecord.SquareUnits = Convert.ToDecimal(this.get_GetOriginalPropertyValue("SquareUnits"));
+                                        oHistoryRecord.AdjustmentSquareUnits = Convert.ToDecimal(this.get_GetOriginalPropertyValue("AdjustmentSquareUnits"));
                                     }
                                 }
                                 // The new columns are filled for every change type other than
@@ -427,7 +415,7 @@ namespace Milerel.API.Base.ExhibitionInfo
         /// Returns one booth collection covering every related customer: their stored booths for
         /// this booth product, or a new unsaved placeholder row when they have none.
         /// </summary>
-        public virtual ExhibitionProductBooths GetXBTProductBooths(CustomerRelationships oCusRelationships)
+        public virtual ExhibitionProductBooths GetXBTProductBooths(Milerel.API.Generated.CustomerInfo.CustomerRelationships oCusRelationships)
         {
             _logger.Debug("Start method: GetXBTProductBooths");
             ExhibitionProductBooths xpb1 = null;
@@ -488,27 +476,27 @@ namespace Milerel.API.Base.ExhibitionInfo
 
             // With inventory enforced, a booth number change comes before size changes, so a swap
             // that also resizes is recorded as a switch.
-            if (IsPropertyValueChanged("BoothNumber") == true && ProductInfo.ExhibitionProduct.EnforceInventoryFlag == true)
+            if (get_IsPropertyValueChanged("BoothNumber") == true && ProductInfo.ExhibitionProduct.EnforceInventoryFlag == true)
                 return "Switch_Booth_Number";
 
-            if (IsPropertyValueChanged("Length") == true || IsPropertyValueChanged("Width") == true || IsPropertyValueChanged("AdjustmentSquareUnits") == true)
+            if (get_IsPropertyValueChanged("Length") == true || get_IsPropertyValueChanged("Width") == true || get_IsPropertyValueChanged("AdjustmentSquareUnits") == true)
             {
                 // Size changes are grouped by area against the original value; equal areas with
                 // other dimensions, such as 10x20 to 20x10, count as "Dimension_Change".
-                if (this.SquareUnits > Convert.ToDecimal(this.GetOriginalPropertyValue("SquareUnits")))
+                if (this.SquareUnits > Convert.ToDecimal(this.get_GetOriginalPropertyValue("SquareUnits")))
                     modificationType = "Size_Increase";
-                else if (this.SquareUnits < Convert.ToDecimal(this.GetOriginalPropertyValue("SquareUnits")))
+                else if (this.SquareUnits < Convert.ToDecimal(this.get_GetOriginalPropertyValue("SquareUnits")))
                     modificationType = "Size_Decrease";
                 else
                     modificationType = "Dimension_Change";
             }
-            else if (IsPropertyValueChanged("Location") == true)
+            else if (get_IsPropertyValueChanged("Location") == true)
                 modificationType = "Switch_Location";
-            else if (IsPropertyValueChanged("BoothNumber") == true)
+            else if (get_IsPropertyValueChanged("BoothNumber") == true)
                 modificationType = "Switch_Booth_Number";
-            else if (IsPropertyValueChanged("BoothTypeCode") == true)
+            else if (get_IsPropertyValueChanged("BoothTypeCode") == true)
                 modificationType = "Switch_Booth_Type";
-            else if (IsPropertyValueChanged("OrderInfo.ShipMasterCustomerId") == true || IsPropertyValueChanged("OrderInfo.ShipSubCustomerId") == true)
+            else if (get_IsPropertyValueChanged("OrderInfo.ShipMasterCustomerId") == true || get_IsPropertyValueChanged("OrderInfo.ShipSubCustomerId") == true)
                 modificationType = "Ship_Customer_Change";
             return modificationType;
         }

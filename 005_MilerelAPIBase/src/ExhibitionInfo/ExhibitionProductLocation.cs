@@ -8,12 +8,7 @@ using Milerel.API.Core;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ExhibitionInfo;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.API.Generated.UserInfo;
-using Milerel.API.Generated.EventInfo;
-using Milerel.API.Generated.ClassInfo;
 using Milerel.API.Generated.MembershipInfo;
-using Milerel.API.Generated.SeminarInfo;
-using Milerel.API.Generated.FormInfo;
 using Milerel.API.Core.Validation;
 using Milerel.API.Base.CustomerInfo;
 using Milerel.Logging;
@@ -89,7 +84,7 @@ namespace Milerel.API.Base.ExhibitionInfo
             base.Validate();
 
             // The parent product check only runs when the facility customer or location changed.
-            if (IsPropertyValueChanged("FacilityMasterCustomer") || IsPropertyValueChanged("FacilitySubCustomer") || IsPropertyValueChanged("Location"))
+            if (get_IsPropertyValueChanged("FacilityMasterCustomer") || get_IsPropertyValueChanged("FacilitySubCustomer") || get_IsPropertyValueChanged("Location"))
             {
                 ValidateXBTParentProduct();
             }

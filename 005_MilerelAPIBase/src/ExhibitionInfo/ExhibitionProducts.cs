@@ -1,7 +1,6 @@
 using System;
 
-using CALNENIX.CommunicationLayer;
-using CALNENIX.Enumerations;
+using TIMSS.Enumerations;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
 using Milerel.Logging;

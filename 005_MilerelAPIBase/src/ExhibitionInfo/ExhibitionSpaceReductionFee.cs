@@ -7,15 +7,8 @@ using Milerel.API.Core;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ExhibitionInfo;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.API.Generated.UserInfo;
-using Milerel.API.Generated.EventInfo;
-using Milerel.API.Generated.ClassInfo;
 using Milerel.API.Generated.MembershipInfo;
-using Milerel.API.Generated.SeminarInfo;
-using Milerel.API.Generated.FormInfo;
-using Milerel.API.Generated.StandardInfo;
 using Milerel.API.Base.OrderInfo;
-using Milerel.API.Base.StandardInfo;
 using Milerel.API.Core.Validation;
 using Milerel.Logging;
 
@@ -77,8 +70,8 @@ namespace Milerel.API.Base.ExhibitionInfo
             if (IsXBTParentProduct() == true)
             {
                 //validate XBTParentProduct must be an exhibition ... no penalty %
-                ValidationIssues.Assert(IsPropertyValueChanged("PenaltyPercentage") || IsPropertyValueChanged("EffectiveBeginDate"), new IssueBase("INVALID_PROPERTY_ISSUE", this, string.Empty, new string[] { (this.IsPropertyValueChanged("PenaltyPercentage") ? "Penalty Percentage" : "Effective Begin Date") + " may not be set if the parent product is an exhibition." }));
-                if (IsPropertyValueChanged("EffectiveBeginDate") == true)
+                ValidationIssues.Assert(get_IsPropertyValueChanged("PenaltyPercentage") || get_IsPropertyValueChanged("EffectiveBeginDate"), new IssueBase("INVALID_PROPERTY_ISSUE", this, string.Empty, new string[] { (this.get_IsPropertyValueChanged("PenaltyPercentage") ? "Penalty Percentage" : "Effective Begin Date") + " may not be set if the parent product is an exhibition." }));
+                if (get_IsPropertyValueChanged("EffectiveBeginDate") == true)
                 {
                     // A begin date after the end date is only flagged when an end date is set,
                     // since DateTime.MinValue means no end date.

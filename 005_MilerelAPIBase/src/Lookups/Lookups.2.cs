@@ -39,8 +39,8 @@ namespace Milerel.API.Base.Lookups
                     string objectType = dataSource.Substring(0, dataSource.LastIndexOf(".", StringComparison.Ordinal));// To get the Page Type
                     string lookupTypeName = dataSource.Substring(objectType.Length + 1);// To get the property name
                     Type t = Global.GetAPIType(objectType);
-                    BusinessObjectCollection pageCol = Global.GetCollection(businessContext, t, t.FullName); // Collection object needed to get property information
-                    CodePropertyInfo codePropInfo = (CodePropertyInfo)pageCol.Schema.CodeProperties[pageCol.Schema.CodeProperties.ItemIndex(lookupTypeName)];
+                    BusinessObjectCollection pageCol = Global.GetCollection(businessContext, t, t.FullName, null); // Collection object needed to get property information
+                    CodePropertyInfo codePropInfo = (CodePropertyInfo)pageCol.Schema.CodeProperties[pageCol.Schema.CodeProperties.get_ItemIndex(lookupTypeName)];
 
                     if (codePropInfo != null)
                     {

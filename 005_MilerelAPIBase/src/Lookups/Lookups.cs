@@ -2,13 +2,12 @@ using System;
 using System.Linq;
 using System.Collections.Generic;
 using Milerel.API.Core;
-using CALNENIX;
-using CALNENIX.Common;
-using CALNENIX.SqlObjects;
-using CALNENIX.Enumerations;
-using CALNENIX.Enumerations.CreditCardInfo;
-using CALNENIX.Enumerations.DataCacheInfo;
-using CALNENIX.Client.Implementation;
+using TIMSS;
+using TIMSS.Common;
+using TIMSS.SqlObjects;
+using TIMSS.Enumerations;
+using TIMSS.Enumerations.CreditCardInfo;
+using TIMSS.Client.Implementation;
 
 namespace Milerel.API.Base.Lookups
 {

@@ -1,6 +1,4 @@
 using Milerel.API.Core;
-using Milerel.API.Core.Data;
-using Milerel.API.Core.Support;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;

@@ -1,12 +1,8 @@
 namespace Milerel.API.Base.MeetingInfo
 {
 	using Milerel.API.Core;
-	using Milerel.API.Helpers;
 	using Milerel.API.Core.Validation;
-	using Milerel.API.Generated.EventCore;
-	using Milerel.API.Generated.FacilityInfo;
 	using Model = Milerel.API.Generated.MeetingInfo;
-	using Milerel.API.Generated.EventInfoAgreement;
 	using ProductInfo = Milerel.API.Generated.ProductInfo;
 	using TIMSS.Enumerations;
 	using System;
@@ -16,6 +12,9 @@ namespace Milerel.API.Base.MeetingInfo
 	[System.Serializable]
 	public class MeetingRoomScheduleMaster : Milerel.API.Generated.MeetingInfo.MeetingRoomScheduleMaster
 	{
+		/// <summary>The schedule of the facility's rooms a new booking is entered in.</summary>
+		public virtual Model.MeetingRoomScheduleMasters FacilityScheduleMasters { get; set; }
+
 		#region Constructors
 		public MeetingRoomScheduleMaster(SerializationInfo info, StreamingContext context) : base(info, context) { }
 

@@ -11,10 +11,7 @@ using Milerel.API.Generated.MeetingInfo;
 using Milerel.Logging;
 using TIMSS.Common;
 using TIMSS.Enumerations;
-using Server.Data.SqlClient;
-using Server.Data;
 using Milerel.API.Base.ProductInfo;
-using Milerel.API.Base.ProductInfo.Helpers;
 using TIMSS.Client.Implementation;
 
 namespace Milerel.API.Base.MeetingInfo {
@@ -771,16 +768,16 @@ namespace Milerel.API.Base.MeetingInfo {
                     if (IsUpdate) {
                         // An update reuses the row that still holds the old room for this product.
                         // When no such row is found, a new row is added.
-                        oRoomScheduleDetail = RoomScheduleDetails.Find(x => x.FacilityMasterCustomer == strFacilityMasterCustomer && 
+                        oRoomScheduleDetail = (Milerel.API.Base.MeetingInfo.MeetingRoomScheduleDetail)RoomScheduleDetails.Find(x => x.FacilityMasterCustomer == strFacilityMasterCustomer && 
                                                                         x.FacilitySubCustomer == intFacilitySubCustomer && 
                                                                         x.ProductId == this.ProductId && x.ParentProductID == this.ParentProductID && 
                                                                         x.FacilityRoomId == strOldRoomId);
                         if (oRoomScheduleDetail == null) {
-                            oRoomScheduleDetail = RoomScheduleDetails.Add();
+                            oRoomScheduleDetail = (Milerel.API.Base.MeetingInfo.MeetingRoomScheduleDetail)RoomScheduleDetails.Add();
                         }
                     }
                     else {
-                        oRoomScheduleDetail = RoomScheduleDetails.Add();
+                        oRoomScheduleDetail = (Milerel.API.Base.MeetingInfo.MeetingRoomScheduleDetail)RoomScheduleDetails.Add();
                     }
 
                     if (oRoomScheduleDetail != null) {
@@ -796,16 +793,16 @@ namespace Milerel.API.Base.MeetingInfo {
                 }
                 else {
                     if (IsUpdate) {
-                        oRoomScheduleMaster = RoomScheduleMasters.Find(x => x.FacilityMasterCustomer == strFacilityMasterCustomer
+                        oRoomScheduleMaster = (Milerel.API.Base.MeetingInfo.MeetingRoomScheduleMaster)RoomScheduleMasters.Find(x => x.FacilityMasterCustomer == strFacilityMasterCustomer
                                                                         && x.FacilitySubCustomer == intFacilitySubCustomer
                                                                         && x.ProductId == this.ProductId
                                                                         && x.FacilityRoomID == strOldRoomId);
                         if (oRoomScheduleMaster == null) {
-                            oRoomScheduleMaster = RoomScheduleMasters.Add();
+                            oRoomScheduleMaster = (Milerel.API.Base.MeetingInfo.MeetingRoomScheduleMaster)RoomScheduleMasters.Add();
                         }
                     }
                     else {
-                        oRoomScheduleMaster = RoomScheduleMasters.Add();
+                        oRoomScheduleMaster = (Milerel.API.Base.MeetingInfo.MeetingRoomScheduleMaster)RoomScheduleMasters.Add();
                     }
 
                     if (oRoomScheduleMaster != null) {

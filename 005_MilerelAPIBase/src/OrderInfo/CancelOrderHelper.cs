@@ -1,9 +1,6 @@
 using System.Data.SqlClient;
 using Milerel.API.Core;
-using Milerel.API.Core.RestApiLibrary.Helper;
 using Milerel.API.Generated.OrderInfo;
-using TIMSS.CommunicationLayer;
-using TIMSS.Shared;
 using TIMSS.SqlObjects;
 
 namespace Milerel.API.Base.OrderInfo

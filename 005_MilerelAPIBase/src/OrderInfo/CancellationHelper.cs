@@ -1,6 +1,7 @@
 namespace Milerel.API.Base.OrderInfo
 {
 	using System;
+	using TIMSS.Common;
 	using System.Linq;
 	using System.Collections;
 	using System.Collections.Generic;
@@ -12,14 +13,11 @@ namespace Milerel.API.Base.OrderInfo
 	using Milerel.API.Generated.ExhibitionInfo;
 	using Milerel.API.Generated.GeneralLedgerInfo;
 	using Milerel.API.Generated.InventoriedProductInfo;
-	using Milerel.API.Generated.MemberInfo;
 	using Milerel.API.Generated.MeetingInfo;
 	using Milerel.API.Generated.OrderInfo;
 	using Milerel.API.Generated.ProductInfo;
 	using Milerel.API.Generated.GlobalDataCacheInfo;
 	using Milerel.API.Core.Validation;
-	using Milerel.API.Base.ResourceHelperInfo;
-	using Milerel.API.Generated.OtherReceivablesInfo;
 	using TIMSS.SqlObjects;
 	using Enums = TIMSS.Enumerations;
 	using Currency = TIMSS.Common.Currency;

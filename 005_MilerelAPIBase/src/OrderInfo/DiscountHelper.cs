@@ -74,7 +74,7 @@ namespace Milerel.API.Base.OrderInfo
             {
                 for (i = 0; i <= DiscountOrderMaster.Details.Count - 1; i++)
                 {
-                    oDetail = DiscountOrderMaster.Details[i];
+                    oDetail = (Milerel.API.Base.OrderInfo.OrderDetail)DiscountOrderMaster.Details[i];
 
                     if (oDetail.IsLineValid && IsDiscountCalculationRequired(oDetail))
                     {
@@ -137,7 +137,7 @@ namespace Milerel.API.Base.OrderInfo
                     {
                         // Find returns null if no detail has this line number, and the next line
                         // would then throw NullReferenceException.
-                        oClonedDetail = DiscountOrderMaster.Details.Expand().Find(x => x.OrderLineNumber == OrderDiscounts[i].LineNumber);
+                        oClonedDetail = (Milerel.API.Base.OrderInfo.OrderDetail)DiscountOrderMaster.Details.Expand().Find(x => x.OrderLineNumber == OrderDiscounts[i].LineNumber);
                         OrderLineNumber = OrderDiscounts[i].LineNumber;
 
                         if (oClonedDetail.IsLineValid && IsDiscountCalculationRequired(oClonedDetail))
@@ -198,7 +198,7 @@ namespace Milerel.API.Base.OrderInfo
                 {
                     // oDetail is dereferenced in the condition below before the null check on the
                     // following line, so a missing line throws here.
-                    oDetail = DiscountOrderMaster.Details.Expand().Find(x => x.OrderLineNumber == OrderDiscounts[i].LineNumber);
+                    oDetail = (Milerel.API.Base.OrderInfo.OrderDetail)DiscountOrderMaster.Details.Expand().Find(x => x.OrderLineNumber == OrderDiscounts[i].LineNumber);
 
                     // Only the first surviving discount for each line is applied, so the order of
                     // OrderDiscounts decides which one wins. Line numbers are tracked as strings.
@@ -225,7 +225,7 @@ namespace Milerel.API.Base.OrderInfo
                 // cancelled or returned lines are skipped.
                 for (i = 0; i <= DiscountOrderMaster.Details.Count - 1; i++)
                 {
-                    oDetail = DiscountOrderMaster.Details[i];
+                    oDetail = (Milerel.API.Base.OrderInfo.OrderDetail)DiscountOrderMaster.Details[i];
                     if (!oDetail.IsReturnMode && oDetail.IsLineValid && !Utilities.StringInArr(oDetail.LineStatusCode, "R", "C"))
                     {
                         SetManualDiscount(oDetail);

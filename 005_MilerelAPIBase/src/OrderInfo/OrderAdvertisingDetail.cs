@@ -10,6 +10,11 @@ namespace Milerel.API.Base.OrderInfo
     [Serializable()]
     public class OrderAdvertisingDetail : Generated.OrderInfo.OrderAdvertisingDetail
     {
+        /// <summary>The subscription the ad was placed in, its ad number there and the issue it runs in.</summary>
+        public virtual string SubscriptionID { get; set; }
+        public virtual string AdNumber { get; set; }
+        public virtual Milerel.API.Generated.SubscriptionInfo.SubscriptionIssue CopyChangeOrderResult { get; set; }
+
         public OrderAdvertisingDetail(System.Runtime.Serialization.SerializationInfo info, System.Runtime.Serialization.StreamingContext context) : base(info, context) {}
         public OrderAdvertisingDetail() : base() {}
         public OrderAdvertisingDetail(BusinessObjectCollection Container) : base(Container) {}

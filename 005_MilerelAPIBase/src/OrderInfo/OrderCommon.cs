@@ -7,12 +7,13 @@ using Milerel.API.Generated.AccountingInfo;
 using Milerel.API.Generated.FundRaisingInfo;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
 using TIMSS.SqlObjects;
-using TIMSS.Enumerations.AccountingInfo;
 using TIMSS.Enumerations.OrderInfo;
 using Milerel.API.Base.AccountingInfo;
 using TIMSS.Common;
 using Milerel.DataAccess;
 using Milerel.Logging;
+using TIMSS.Enumerations.AccountingInfo;
+using ARTransaction = Milerel.API.Generated.AccountingInfo.ARTransaction;
 
 namespace Milerel.API.Base.OrderInfo
 {
@@ -943,7 +944,7 @@ namespace Milerel.API.Base.OrderInfo
                         // Reads the line's CycleEndDate as it was before any pending change, so
                         // the transfer-from side is weighed against the original cycle rather than
                         // the edited one.
-                        DateTime origCycleEndDate = Convert.ToDateTime(detailLine.GetOriginalPropertyValue("CycleEndDate"));
+                        DateTime origCycleEndDate = Convert.ToDateTime(detailLine.get_GetOriginalPropertyValue("CycleEndDate"));
                         if (orderToProrate == "TransferFrom" && origCycleEndDate != DateTime.MinValue)
                         {
                             // End date of a full span counted from the begin date. If this differs

@@ -2,7 +2,6 @@ using System;
 using System.ComponentModel;
 using System.Collections.Generic;
 
-using Milerel.Core;
 
 using Milerel.API;
 using Milerel.API.Core;
@@ -13,8 +12,9 @@ using Milerel.API.Generated.ProductInfo;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 
-using CALNENIX.Enumerations;
-using static CALNENIX.Common.Utilities;
+using TIMSS.Enumerations;
+using static TIMSS.Common.Utilities;
+using CodeDetail = Milerel.API.Core.ICodeItemEntry;
 
 namespace Milerel.API.Base.OrderInfo
 {

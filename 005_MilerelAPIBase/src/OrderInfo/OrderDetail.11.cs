@@ -5,7 +5,6 @@ using System.Data;
 
 using TIMSS;
 using TIMSS.Common;
-using TIMSS.Common.Extensions;
 using TIMSS.Enumerations;
 
 using TIMSS.SqlObjects;
@@ -16,20 +15,13 @@ using Milerel.API.Core.Validation;
 using Milerel.API.Generated;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.API.Generated.ProductInfo;
-using Milerel.API.Generated.EventInfo;
 using Milerel.API.Generated.OrderInfo;
-using Milerel.API.Generated.OrderInfo.Functions;
-using Milerel.API.Generated.RateInfo;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
 using Milerel.API.Generated.MembershipInfo;
 using Milerel.API.Generated.AccountingInfo;
 using Milerel.API.Base.ProductInfo;
 using Milerel.API.Base.AccountingInfo;
 using Milerel.API.Base.CustomerInfo;
-using Milerel.API.Base.SalesInfo;
-using Milerel.API.Base.MembershipInfo;
-using Milerel.API.Base.MarketingInfo;
-using Milerel.API.Base.EventInfo;
 
 namespace Milerel.API.Base.OrderInfo
 {
@@ -296,7 +288,7 @@ namespace Milerel.API.Base.OrderInfo
 				// The stale issue is cleared first so that an unchanged value returns true with no
 				// leftover message.
 				ValidationIssues.Remove(IssueBase.GetIssueKey("ORD_INVALID_STATUS_CHANGE_ISSUE", this, "LINE_STATUS_CODE"));
-				if (LineStatusCode == Convert.ToString(base.GetOriginalPropertyValue("LineStatusCode")))
+				if (LineStatusCode == Convert.ToString(base.get_GetOriginalPropertyValue("LineStatusCode")))
 					return true;
 
 				// The component change is tried first. The full line status rules run only when it
@@ -309,9 +301,9 @@ namespace Milerel.API.Base.OrderInfo
                 }
 
 				// An INV line leaving "H" for "A", or for "P" when inventory is committed on
-				// proforma, needs stock for inventoried products. A product that is not an
-				// InventoryProduct makes the cast null and the flag read throws.
-				if (isValid && TIMSS.Common.Utilities.StringsEqual(Subsystem, "INV") && TIMSS.Common.Utilities.StringsEqual(Convert.ToString(GetOriginalValue("LineStatusCode")), "H") && (Product as InventoryProduct).InventoriedFlag && (TIMSS.Common.Utilities.StringsEqual(LineStatusCode, "A") || TIMSS.Common.Utilities.StringsEqual(LineStatusCode, "P") && CommitInventoryOnPerformaFlag))
+				// proforma, needs stock for inventoried products (the product's inventory record
+				// says whether it is inventoried).
+				if (isValid && TIMSS.Common.Utilities.StringsEqual(Subsystem, "INV") && TIMSS.Common.Utilities.StringsEqual(Convert.ToString(GetOriginalValue("LineStatusCode")), "H") && Product.InventoryProduct.InventoriedFlag && (TIMSS.Common.Utilities.StringsEqual(LineStatusCode, "A") || TIMSS.Common.Utilities.StringsEqual(LineStatusCode, "P") && CommitInventoryOnPerformaFlag))
 					isValid = IsInventoryQuantityAvailable();
 
 				if (isValid && TIMSS.Common.Utilities.StringsEqual(Subsystem, "ADV"))

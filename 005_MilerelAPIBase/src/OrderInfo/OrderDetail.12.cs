@@ -11,10 +11,10 @@ namespace Milerel.API.Base.OrderInfo
     using Milerel.API.Core;
     using Milerel.DataAccess;
     using Milerel.API.Core.Validation;
-    using CALNENIX.Common;
+    using TIMSS.Common;
+    using Functions = TIMSS.Common.Functions;
     using Milerel.API.Generated.ProductInfo;
-    using Milerel.Core;
-    using CALNENIX.Enumerations;
+    using TIMSS.Enumerations;
 
     /// <summary>
     /// Handles the business logic for extended interface for the <see cref="OrderDetail"/> class.
@@ -77,7 +77,7 @@ namespace Milerel.API.Base.OrderInfo
             List<BusinessObject> SortedAccountList;
 
             oNewDetail.Product.Accounts.SortProperties.Clear();
-            SortedAccountList = oNewDetail.Product.Accounts.GetSortedList(new SortPropertyInfo[] { new SortPropertyInfo("EffectiveBeginDate", CALNENIX.Enumerations.SortDirection.Ascending) });
+            SortedAccountList = oNewDetail.Product.Accounts.GetSortedList(new SortPropertyInfo[] { new SortPropertyInfo("EffectiveBeginDate", TIMSS.Enumerations.SortDirection.Ascending) });
 
             // The accounts are walked in ascending begin date and every match overwrites the
             // previous, so when effective ranges overlap the one starting latest wins.

@@ -1,5 +1,3 @@
-using Milerel.API.Core.Common;
-using Milerel.API.Generated.CampaignInfo;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Core;
 using Milerel.API.Generated.ProductInfo;
@@ -12,9 +10,7 @@ using System.Text;
 using TIMSS.Common;
 using TIMSS.Enumerations;
 using TIMSS.Enumerations.OrderInfo;
-using TIMSS.Enumerations.System;
 using System.Linq;
-using Milerel.API.Core.Security;
 using Milerel.API.Generated.ApplicationInfo;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.DataAccess;

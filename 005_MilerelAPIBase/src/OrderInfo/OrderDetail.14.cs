@@ -1,15 +1,10 @@
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
-using Milerel.API.Generated.CategoryInfo;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ProductInfo;
-using Milerel.API.Generated.SpecialInstructionsInfo;
-using Milerel.API.Generated.VendorInfo;
-using Milerel.DataAccess.GlobalFunctions.V_4_5;
-using Milerel.DataAccess.TIMSSTableV_4_5;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -111,7 +106,7 @@ namespace Milerel.API.Base.OrderInfo
 
             // The used-coupon check only runs for an invoiced, already saved line whose quantity
             // has gone down or that has been cancelled (status "C").
-            if (InvoiceNumber.Length > 0 && (!(IsNewObjectFlag)) && (Convert.ToInt64(GetOriginalPropertyValue("OrderQuantity")) > OrderQuantity ||
+            if (InvoiceNumber.Length > 0 && (!(IsNewObjectFlag)) && (Convert.ToInt64(get_GetOriginalPropertyValue("OrderQuantity")) > OrderQuantity ||
                     Utilities.StringsEqual(this.LineStatusCode, "C")))
             {
                 // iReqQty is the number of coupon uses being given back. For example, a line that
@@ -120,11 +115,11 @@ namespace Milerel.API.Base.OrderInfo
 
                 if (Utilities.StringsEqual(this.LineStatusCode, "C"))
                 {
-                    iReqQty = Convert.ToInt64(GetOriginalPropertyValue("OrderQuantity"));
+                    iReqQty = Convert.ToInt64(get_GetOriginalPropertyValue("OrderQuantity"));
                 }
                 else
                 {
-                    iReqQty = Convert.ToInt64(GetOriginalPropertyValue("OrderQuantity")) - OrderQuantity;
+                    iReqQty = Convert.ToInt64(get_GetOriginalPropertyValue("OrderQuantity")) - OrderQuantity;
                 }
 
                 //coupon code has been used already
@@ -231,7 +226,7 @@ namespace Milerel.API.Base.OrderInfo
             {
                 // Clearing the manual flag restores the actual discount that was loaded and
                 // derives the base amount from it again, which drops any manual entry.
-                ActualAgencyUnitDiscount = Convert.ToDecimal(GetOriginalPropertyValue("ActualAgencyUnitDiscount"));
+                ActualAgencyUnitDiscount = Convert.ToDecimal(get_GetOriginalPropertyValue("ActualAgencyUnitDiscount"));
                 SetBaseAmount("AgencyUnitDiscount", ActualAgencyUnitDiscount);
             }
 

@@ -11,19 +11,7 @@ using TIMSS.DataAccess;
 using TIMSS.Enumerations;
 using TIMSS.Enumerations.OrderInfo;
 using TIMSS.Enumerations.ProductInfo;
-using TIMSS.Enumerations.AddressInfo;
-using TIMSS.Enumerations.CommitteeInfo;
-using TIMSS.Enumerations.QuestionInfo;
-using TIMSS.Enumerations.EventInfo;
-using TIMSS.Enumerations.RegistrationInfo;
-using TIMSS.Enumerations.LeadInfo;
-using TIMSS.Enumerations.ActyInfo;
 using TIMSS.Enumerations.AccountingInfo;
-using TIMSS.Enumerations.SetupInfo;
-using TIMSS.Enumerations.MembershipInfo;
-using TIMSS.Enumerations.PrivacyInfo;
-using TIMSS.Enumerations.InvoiceInfo;
-using TIMSS.Enumerations.ProposalInfo;
 
 
 namespace Milerel.API.Base.OrderInfo
@@ -72,7 +60,7 @@ namespace Milerel.API.Base.OrderInfo
                     // The prompt is needed only when fulfill status goes from "N" to "P" and a
                     // positive base shipping amount is already on the line.
                     returnValue = TIMSS.Common.Utilities.StringsEqual(this.FulfillStatusCode, "P") &&
-                                TIMSS.Common.Utilities.StringsEqual(Convert.ToString(this.GetOriginalPropertyValue("FulfillStatusCode")), "N") &&
+                                TIMSS.Common.Utilities.StringsEqual(Convert.ToString(this.get_GetOriginalPropertyValue("FulfillStatusCode")), "N") &&
                                 this.BaseShipAmount > 0;
 
                     this.ValidationIssues.Assert(returnValue, new Milerel.API.Core.Validation.IssueBase("ORD_RESET_SHIPPING_AMOUNTS_CONFIRMATION_ISSUE", this));

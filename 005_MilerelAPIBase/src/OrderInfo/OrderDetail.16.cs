@@ -3,16 +3,12 @@ using System.Collections.Generic;
 using System.Linq;
 using Milerel.API.Core;
 using Milerel.API.Generated;
-using Milerel.API.Core.DataContracts;
 using TIMSS.Common;
 using TIMSS.Client.Implementation;
 using Milerel.API.Generated.OrderInfo;
-using TIMSS.Client.Implementation.MemberInfo;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated.ProductInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
-using TIMSS.Client.Implementation.GlobalDataCacheInfo;
-using Milerel.API.Core.DataAccess;
 using System.Collections;
 
 namespace Milerel.API.Base.OrderInfo
@@ -177,7 +173,7 @@ namespace Milerel.API.Base.OrderInfo
                         }
 
                     }
-                    OrderPaymentSchedule objSchedule = base.PaymentSchedules.Add();
+                    OrderPaymentSchedule objSchedule = (Milerel.API.Base.OrderInfo.OrderPaymentSchedule)base.PaymentSchedules.Add();
                     objSchedule.OrderNumber = this.OrderNumber;
                     objSchedule.OrderLineNumber = this.OrderLineNumber;
                     objSchedule.OrderPaymentScheduleNumber = Global.NextNumber(BusinessContext, "ORDER_PAYMENT_SCHEDULE", "ORDER_PAYMENT_SCHEDULE_NO");
@@ -208,7 +204,7 @@ namespace Milerel.API.Base.OrderInfo
 
                 // At least one installment always exists here, because the loop runs at least once
                 // whenever SchedulePeriod is greater than 0.
-                OrderPaymentSchedule lastSchedule = base.PaymentSchedules[base.PaymentSchedules.Count - 1];
+                OrderPaymentSchedule lastSchedule = (Milerel.API.Base.OrderInfo.OrderPaymentSchedule)base.PaymentSchedules[base.PaymentSchedules.Count - 1];
                 lastSchedule.PercentageDue = lastSchedule.PercentageDue + Math.Round(dcRemainingPercent, 3);
                 // The last installment's amount is replaced with the regular amount plus the
                 // rounding remainder, so the installments add up exactly to the line total.
@@ -263,7 +259,7 @@ namespace Milerel.API.Base.OrderInfo
                     Tuple<decimal, DateTime> kvp = (Tuple<decimal, DateTime>)scheduleInfo.GetByIndex(0);
                     if (Subsystem.InArray(new string[] { FunctionalAreaCode.MBR, FunctionalAreaCode.SUB }))
                     {//overwrite the schedule count and start date if the cycle is being overwritten and membership or subscription functionality area
-                        if (IsPropertyValueChanged("CycleBeginDate") || IsPropertyValueChanged("CycleEndDate"))
+                        if (get_IsPropertyValueChanged("CycleBeginDate") || get_IsPropertyValueChanged("CycleEndDate"))
                         {
                             iScheduleCount = DeterminePeriodsForSchedule();
                             dtStartDate = ScheduleStartDate;
@@ -303,7 +299,7 @@ namespace Milerel.API.Base.OrderInfo
                     //when membership is added the pad is calculated at the line level and we need to create a schedule for the duespad
                     if (((Subsystem.EqualsIgnoreCase(FunctionalAreaCode.FND) && ProductType.PLEDGE.EqualsIgnoreCase(ProductTypeCode)) ||
                         (Subsystem.InArray(new string[] { FunctionalAreaCode.MBR, FunctionalAreaCode.SUB }) && RateCodeItem.PayFrequencyCode.EqualsIgnoreCase(PayFrequency.Monthy) &&
-                        this._IsDirty == true)) && Convert.ToDecimal(GetOriginalValue("BaseTotalAmount")) == decimal.Zero && BaseTotalAmount != decimal.Zero)
+                        this._IsLineDirty == true)) && Convert.ToDecimal(GetOriginalValue("BaseTotalAmount")) == decimal.Zero && BaseTotalAmount != decimal.Zero)
                     {
                         string sPayFreq = "";
                         int iPayPeriod = 0;
@@ -389,7 +385,7 @@ namespace Milerel.API.Base.OrderInfo
                 }
                 if (amountPaid > 0)
                 {
-                    OrderPaymentSchedule objSchedule = base.PaymentSchedules.Add();
+                    OrderPaymentSchedule objSchedule = (Milerel.API.Base.OrderInfo.OrderPaymentSchedule)base.PaymentSchedules.Add();
                     objSchedule.OrderPaymentScheduleNumber = Global.NextNumber(this.BusinessContext, "ORDER_PAYMENT_SCHEDULE", "ORDER_PAYMENT_SCHEDULE_NO");
                     objSchedule.OrderPaymentScheduleSequence = 0;
                     objSchedule.OrderNumber = this.OrderNumber;
@@ -421,7 +417,7 @@ namespace Milerel.API.Base.OrderInfo
                 Tuple<decimal, DateTime> kvp = (Tuple<decimal, DateTime>)oScheduleInfo.GetByIndex(i);
                 dcSchedulePercent = kvp.Item1;
                 dtScheduleDate = kvp.Item2;
-                objSchedule = base.PaymentSchedules.Add();
+                objSchedule = (Milerel.API.Base.OrderInfo.OrderPaymentSchedule)base.PaymentSchedules.Add();
                 objSchedule.OrderPaymentScheduleNumber = Global.NextNumber(this.BusinessContext, "ORDER_PAYMENT_SCHEDULE", "ORDER_PAYMENT_SCHEDULE_NO");
                 objSchedule.OrderPaymentScheduleSequence = 0;//new payment schedule
                 objSchedule.OrderNumber = this.OrderNumber;
@@ -438,7 +434,7 @@ namespace Milerel.API.Base.OrderInfo
             }
             if (PaymentSchedules.Count > 0)
             {
-                OrderPaymentSchedule lastSchedule = base.PaymentSchedules[base.PaymentSchedules.Count - 1];
+                OrderPaymentSchedule lastSchedule = (Milerel.API.Base.OrderInfo.OrderPaymentSchedule)base.PaymentSchedules[base.PaymentSchedules.Count - 1];
                 // The last installment absorbs the rounding difference, so the sum matches
                 // ActualTotalAmount exactly.
                 lastSchedule.ActualDueAmount = Currency.Round(lastSchedule.ActualDueAmount + (this.ActualTotalAmount - dcTotalNewSchedAmt), CurrencyCode);
@@ -480,7 +476,7 @@ namespace Milerel.API.Base.OrderInfo
                         }
                         else if (amountPaid > decimal.Zero && PaymentSchedules[i].ActualDueAmount > amountPaid)
                         {
-                            objSchedule = PaymentSchedules[i];
+                            objSchedule = (Milerel.API.Base.OrderInfo.OrderPaymentSchedule)PaymentSchedules[i];
                             schedPercent = Currency.Round(((objSchedule.ActualDueAmount - amountPaid) * 100) / ActualTotalAmount, CurrencyCode);
                             // This splits off the unpaid rest as a new PENDING row before the paid
                             // part of the original is shrunk.
@@ -589,7 +585,7 @@ namespace Milerel.API.Base.OrderInfo
             }
             // The new row holds the original amount minus PaidScheduleAmount, under the same
             // schedule number with a higher sequence number.
-            AddRoundingAmountToLastLine(base.PaymentSchedules.Add(), oPmtSchedule.OrderPaymentScheduleNumber, (int)oMaxScheduleSeq[oPmtSchedule.OrderPaymentScheduleNumber], oPmtSchedule.DueDate,
+            AddRoundingAmountToLastLine((Milerel.API.Base.OrderInfo.OrderPaymentSchedule)base.PaymentSchedules.Add(), oPmtSchedule.OrderPaymentScheduleNumber, (int)oMaxScheduleSeq[oPmtSchedule.OrderPaymentScheduleNumber], oPmtSchedule.DueDate,
                 Currency.Round(oPmtSchedule.ActualDueAmount - PaidScheduleAmount, CurrencyCode), SchedulePercent, oPmtSchedule.CurrencyCode, PaymentStatusCode);
 
         }

@@ -11,6 +11,7 @@ using Milerel.API.Core.Validation;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ProductInfo;
 using Milerel.DataAccess;
+using RowCountRequest = TIMSS.SqlObjects.RowCountRequest;
 
 namespace Milerel.API.Base.OrderInfo
 {

@@ -1,14 +1,15 @@
 using System;
 using System.Linq;
 using System.Text;
-using CALNENIX.Common;
-using static CALNENIX.Common.Utilities;
+using TIMSS.Common;
+using static TIMSS.Common.Utilities;
 using Milerel.API.Core;
 using Milerel.API.Generated;
 using Milerel.API.Generated.AccountingInfo;
 using Milerel.DataAccess;
 using Milerel.ThirdPartyInterfaces.HotelReservation;
 using Milerel.Logging;
+using Milerel.API.Generated.OrderInfo;
 
 namespace Milerel.API.Base.OrderInfo
 {
@@ -213,7 +214,7 @@ namespace Milerel.API.Base.OrderInfo
                 // Anything other than a SUB line always reports false. The backing field is
                 // rewritten on every read.
                 _IsDigitalSubscription = false;
-                if(CALNENIX.Common.Utilities.StringsEqual(this.Subsystem, "SUB"))
+                if(TIMSS.Common.Utilities.StringsEqual(this.Subsystem, "SUB"))
                 {
                     _IsDigitalSubscription = this.Product.SubscriptionProduct.DigitalEditionFlag;
                 }

@@ -4,16 +4,10 @@ using System.Linq;
 using TIMSS.Common;
 using Milerel.API.Core;
 using Milerel.API.Generated;
-using Milerel.API.Generated.AccountInfo;
 using Milerel.API.Generated.AccountingInfo;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ProductInfo;
-using Milerel.API.Generated.ProductVariableInfo;
-using Milerel.API.Generated.CouponInfo;
-using Milerel.API.Core.Configuration;
 using Milerel.API.Core.Validation;
-using Milerel.API.Generated.ChapterInfo;
-using Milerel.API.Generated.ChapterInfo.Validation;
 using Milerel.API.Base.AccountingInfo;
 using Milerel.API.Generated.InventoriedProductInfo;
 

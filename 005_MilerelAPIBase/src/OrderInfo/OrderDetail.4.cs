@@ -1,20 +1,10 @@
-using Milerel.API.Core.Security;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.API.Core.DataAccess;
 using Milerel.API.Core.Validation;
-using Milerel.API.Generated.ActionInfo;
-using Milerel.API.Generated.EntityInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.API.Generated.MembershipInfo;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ProductInfo;
-using Milerel.API.Generated.RuleInfo;
-using Milerel.API.Generated.StatuteInfo;
-using Milerel.API.Generated.TransactionInfo;
-using Milerel.API.Generated.VendorInfo;
-using Milerel.API.Base.OrderFinancialInfo;
 using Milerel.Logging;
-using Milerel.API.Base.Common;
 
 using System;
 using System.Collections.Generic;
@@ -23,7 +13,7 @@ using System.Globalization;
 using System.Linq;
 using System.Text;
 using Milerel.DataAccess;
-using CALNENIX.Enumerations;
+using TIMSS.Enumerations;
 
 namespace Milerel.API.Base.OrderInfo
 {
@@ -52,33 +42,33 @@ namespace Milerel.API.Base.OrderInfo
             }
 
             bool lShould = Subsystem == BusinessCommon.Subsystem.Inventory && this.ProductTypeCode != BusinessCommon.Product.Service && this.WarehouseId.Length == 0 && ! this.ValidationIssues.Contains(IssueBase.GetIssueKey(Constants.IssueKeys.ORD_PRODUCT_OUT_OF_STOCK_CANNOT_ORDER_ISSUE, this));
-            ValidationIssues.Assert(lShould, new IssueBase(Constants.IssueKeys.ORD_INVALID_WAREHOUSE_ID_ISSUE, this, Global.Strings.WarehouseIdLabel));
-            ValidationIssues.Remove(IssueBase.GetIssueKey(Constants.IssueKeys.ORD_PRESHIPPED_CODE_EXISTS_ISSUE, this, Global.Strings.WarehouseIdLabel));  // Removed so that the correct warehouse issue is not overwritten
+            ValidationIssues.Assert(lShould, new IssueBase(Constants.IssueKeys.ORD_INVALID_WAREHOUSE_ID_ISSUE, this, BusinessCommon.WarehouseIdLabel));
+            ValidationIssues.Remove(IssueBase.GetIssueKey(Constants.IssueKeys.ORD_PRESHIPPED_CODE_EXISTS_ISSUE, this, BusinessCommon.WarehouseIdLabel));  // Removed so that the correct warehouse issue is not overwritten
             
             // Don't execute on new object
             if (!IsNewObjectFlag)
             {
                 // Check for changes
-				bool lPerformCheck = IsPropertyValueChanged("WarehouseId") && Global.Utilities.StringsEqual(Subsystem,BusinessCommon.Subsystem.Inventory) && WarehouseId.Length > 0;
+				bool lPerformCheck = get_IsPropertyValueChanged("WarehouseId") && TIMSS.Common.Utilities.StringsEqual(Subsystem,BusinessCommon.Subsystem.Inventory) && WarehouseId.Length > 0;
                 if (lPerformCheck)
                 {
-                    if (Global.Utilities.StringInArr(FulfillStatusCode, new string[] { BusinessCommon.FulfillmentStatus.Pending }))
+                    if (TIMSS.Common.Utilities.StringInArr(FulfillStatusCode, new string[] { BusinessCommon.FulfillmentStatus.Pending }))
                     { 
-                        ValidationIssues.Assert(Subsystem == BusinessCommon.Subsystem.Inventory && WarehouseId != Convert.ToString(GetOriginalPropertyValue("WarehouseId")), new IssueBase(Constants.IssueKeys.ORD_PRESHIPPED_CODE_EXISTS_ISSUE, this, Global.Strings.WarehouseIdLabel));
+                        ValidationIssues.Assert(Subsystem == BusinessCommon.Subsystem.Inventory && WarehouseId != Convert.ToString(get_GetOriginalPropertyValue("WarehouseId")), new IssueBase(Constants.IssueKeys.ORD_PRESHIPPED_CODE_EXISTS_ISSUE, this, BusinessCommon.WarehouseIdLabel));
                     }
                     // Determine if the base will handle the issue, otherwise the changed issue will be set (does not remove previous issue)
-					if (Global.Utilities.StringInArr(FulfillStatusCode, new string[] { BusinessCommon.FulfillmentStatus.Shipped }))
+					if (TIMSS.Common.Utilities.StringInArr(FulfillStatusCode, new string[] { BusinessCommon.FulfillmentStatus.Shipped }))
                     {
                         // Check to see if the base will handle the issue
-						if (! ValidationIssues.HandleResponseRequiredIssue(IssueBase.GetIssueKey(Constants.IssueKeys.ORD_CHANGE_WAREHOUSE_ISSUE, this, Global.Strings.WarehouseIdLabel)))
+						if (! ValidationIssues.HandleResponseRequiredIssue(IssueBase.GetIssueKey(Constants.IssueKeys.ORD_CHANGE_WAREHOUSE_ISSUE, this, BusinessCommon.WarehouseIdLabel)))
                         {
                             // Base did not handle the issue. The issue will be recorded as an edit issue
-							ValidationIssues.Assert(true, new IssueBase(Constants.IssueKeys.ORD_CHANGE_WAREHOUSE_ISSUE, this, Global.Strings.WarehouseIdLabel));
+							ValidationIssues.Assert(true, new IssueBase(Constants.IssueKeys.ORD_CHANGE_WAREHOUSE_ISSUE, this, BusinessCommon.WarehouseIdLabel));
                         }
                     }
                     else
                     {
-						ValidationIssues.Assert(false, new IssueBase(Constants.IssueKeys.ORD_CHANGE_WAREHOUSE_ISSUE, this, Global.Strings.WarehouseIdLabel));
+						ValidationIssues.Assert(false, new IssueBase(Constants.IssueKeys.ORD_CHANGE_WAREHOUSE_ISSUE, this, BusinessCommon.WarehouseIdLabel));
                     }
                 }
             }
@@ -91,7 +81,7 @@ namespace Milerel.API.Base.OrderInfo
             WarehouseId = pWarehouseId;
             ValidateWarehouseId();
             SetBinLocationAndInventoryValues(string.Empty);
-            ManualWarehouseFlag = IsPropertyValueChanged("WarehouseId");
+            ManualWarehouseFlag = get_IsPropertyValueChanged("WarehouseId");
             return true;
         }
 
@@ -134,8 +124,8 @@ namespace Milerel.API.Base.OrderInfo
                 {
                     // Set the unit price
                     // We should not call the Rules (indirectly) when either Rate Structure or Rate Code hasn't changed. Bcoz, invoking Rules create Pricing Object.
-                    if (!IsNewObjectFlag && Global.Utilities.StringsEqual(Convert.ToString(GetOriginalPropertyValue("RateStructure")), RateStructure)
-                        && Global.Utilities.StringsEqual(Convert.ToString(GetOriginalPropertyValue("RateCode")), RateCode))
+                    if (!IsNewObjectFlag && TIMSS.Common.Utilities.StringsEqual(Convert.ToString(get_GetOriginalPropertyValue("RateStructure")), RateStructure)
+                        && TIMSS.Common.Utilities.StringsEqual(Convert.ToString(get_GetOriginalPropertyValue("RateCode")), RateCode))
                     {
                         // Do nothing
                     }
@@ -585,9 +575,9 @@ namespace Milerel.API.Base.OrderInfo
             }
 
             #region BetterRateStrucutre computation
-            if (!Global.Utilities.StringsEqual(LineTypeCode, BusinessCommon.LineType.Package) && !Global.Utilities.StringsEqual(LineTypeCode, BusinessCommon.LineType.Component)
-                && !Global.Utilities.StringsEqual(Product.ProductTypeCode, BusinessCommon.ProductType.CAC)
-                && (OrderLineNumber == RelatedLineNumber || Global.Utilities.StringsEqual(this.LineTypeCode, BusinessCommon.LineType.PackageComponent)))
+            if (!TIMSS.Common.Utilities.StringsEqual(LineTypeCode, BusinessCommon.LineType.Package) && !TIMSS.Common.Utilities.StringsEqual(LineTypeCode, BusinessCommon.LineType.Component)
+                && !TIMSS.Common.Utilities.StringsEqual(Product.ProductTypeCode, BusinessCommon.ProductType.CAC)
+                && (OrderLineNumber == RelatedLineNumber || TIMSS.Common.Utilities.StringsEqual(this.LineTypeCode, BusinessCommon.LineType.PackageComponent)))
             {
                 if (this.IsBetterRateStructureAvailable())
                 {
@@ -626,7 +616,7 @@ namespace Milerel.API.Base.OrderInfo
         public virtual bool IsMemberShipAlreadyPurchased()
         {
             // This check should not apply for CAC products (Artf960319)
-            if (!Global.Utilities.StringsEqual(Product.ProductTypeCode, BusinessCommon.ProductType.CAC)
+            if (!TIMSS.Common.Utilities.StringsEqual(Product.ProductTypeCode, BusinessCommon.ProductType.CAC)
                     && !string.IsNullOrEmpty(ShipMasterCustomerId) && !_IsMembershipAlreadyPurchased.HasValue)
             {
                 StringBuilder sbTmp = new StringBuilder();
@@ -636,7 +626,7 @@ namespace Milerel.API.Base.OrderInfo
 
                 sbTmp.Append("SELECT TOP 1 1 FROM ORD_MEMBERSHIP_INFO_VW");
                 sbTmp.Append(" WHERE SHIP_MASTER_CUSTOMER_ID = ");
-                sbTmp.Append(Global.Functions.QuoteString(this.ShipMasterCustomerId));
+                sbTmp.Append(TIMSS.Common.Functions.QuoteString(this.ShipMasterCustomerId));
                 sbTmp.Append(" AND SHIP_SUB_CUSTOMER_ID =");
                 sbTmp.Append(this.ShipSubCustomerId);
                 sbTmp.Append(" AND PRODUCT_ID = ");
@@ -644,7 +634,7 @@ namespace Milerel.API.Base.OrderInfo
                 sbTmp.Append(" AND LINE_STATUS_CODE = 'A' ");
                 sbTmp.Append(" AND FULFILL_STATUS_CODE IN('A', 'X', 'T', 'G') ");
                 sbTmp.Append(" AND (( '" + Functions.InvariantDateFormat(CycleBeginDate) + "' >= CYCLE_BEGIN_DATE AND '" + Functions.InvariantDateFormat(CycleBeginDate) + "' <= CYCLE_END_DATE) OR ( '" + Functions.InvariantDateFormat(CycleEndDate) + "' >= CYCLE_BEGIN_DATE AND '" + Functions.InvariantDateFormat(CycleEndDate) + "' <= CYCLE_END_DATE) )");
-                sbTmp.Append(" AND (ORDER_NO <> " + Global.Functions.QuoteString(OrderNumber) + " OR (ORDER_NO = " + Global.Functions.QuoteString(OrderNumber) + " AND ORDER_LINE_NO !=" + OrderLineNumber + "))");
+                sbTmp.Append(" AND (ORDER_NO <> " + TIMSS.Common.Functions.QuoteString(OrderNumber) + " OR (ORDER_NO = " + TIMSS.Common.Functions.QuoteString(OrderNumber) + " AND ORDER_LINE_NO !=" + OrderLineNumber + "))");
 
                 lSR = new SimpleRequest("MemberShipAlreadyPurchased", sbTmp.ToString());
                 lRS.Add(lSR);
@@ -688,7 +678,7 @@ namespace Milerel.API.Base.OrderInfo
             lCustomerBasisHistory = GetCustomerBasisHistory();
             if (lCustomerBasisHistory != null)
             {
-                if (Global.Utilities.StringsEqual(lCustomerBasisHistory.BasisTypeCode, BusinessCommon.PackageDueBasisStructureTypeCode.Value))
+                if (TIMSS.Common.Utilities.StringsEqual(lCustomerBasisHistory.BasisTypeCode, BusinessCommon.PackageDueBasisStructureTypeCode.Value))
                 {
                     lBasisValue = lCustomerBasisHistory.BasisValue;
                 }
@@ -748,7 +738,7 @@ namespace Milerel.API.Base.OrderInfo
                 {
 
                     //get associate limit from the schedule detail
-                    if (Global.Utilities.StringsEqual(oSchedule.ScheduleApproachCode,BusinessCommon.DueScheduleApproach.ScheduleDetail))
+                    if (TIMSS.Common.Utilities.StringsEqual(oSchedule.ScheduleApproachCode,BusinessCommon.DueScheduleApproach.ScheduleDetail))
                     {
                         oBasis = this.GetCustomerBasisHistory();
                         //The shipcustomer doesn't have a Basis history associated with them

@@ -1,134 +1,22 @@
 using System;
 using System.Collections.Generic;
 using TIMSS.Common;
-using TIMSS.Contract;
 using TIMSS.Enumerations;
 using TIMSS.Interfaces;
 using Milerel.API.Core;
-using Milerel.API.Core.OrderInfo;
 using Milerel.API.Core.Validation;
-using Milerel.API.Logging;
-using Milerel.API.Enumerations;
 using Milerel.API.Generated;
-using Milerel.API.Generated.CacheTypeInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.API.Generated.ExhibitionInfo;
 using Milerel.API.Generated.ProductInfo;
-using Milerel.API.Generated.RefundInfo;
-using Milerel.API.Generated.RoleInfo;
-using Milerel.API.Generated.RuleInfo;
 using Milerel.API.Generated.SubscriptionInfo;
 using Milerel.API.Generated.OrderInfo;
-using Milerel.API.Generated.PrerequisiteCheckInfo;
-using Milerel.API.Generated.TicketingInfo;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.API.Base.RuleInfo;
 using static TIMSS.Common.Utilities;
 namespace Milerel.API.Base.OrderInfo
 {
-    [Serializable()]
-    public class OrderDetail : Milerel.API.Generated.OrderInfo.OrderDetail
+    public partial class OrderDetail : Milerel.API.Generated.OrderInfo.OrderDetail
     {
-        private long AvailableQuantity = 0;
-        private decimal _SpaceReductionFee = 0;
-
-        public override Milerel.API.Generated.OrderInfo.OrderMaster OrderMaster
-        {
-            get
-            {
-                return base.OrderMaster;
-            }
-        }
-
-        public override Milerel.API.Generated.OrderInfo.OrderDetail ParentDetail
-        {
-            get
-            {
-                return base.ParentDetail;
-            }
-        }
-
-        public virtual bool IsIssueDefinitionValid
-        {
-            get // getter
-            {
-                bool bIsIssueDefinitionValid = true;
-                if (Product.SubscriptionProduct.Issues.Count == 0)
-                {
-                    ValidationIssues.Assert(true, new IssueBase("ORD_SUB_ISSUES_NOT_DEFINED_ISSUE", this, null, new string[] { Product.ShortName }));
-                    bIsIssueDefinitionValid = false;
-                }
-                return bIsIssueDefinitionValid;
-            }
-        }
-
-        public virtual ProductRateCode RateCodeItem
-        {
-            get
-            {
-                ProductRateCode oRateCodeItem = null;
-                int intRCCount;
-
-                ProductRateCodes oRateCodes = Product.RateCodes.Expand();
-                for (intRCCount = 0; intRCCount < oRateCodes.Count; intRCCount++)
-                {
-                    if (StringsEqual(oRateCodes[intRCCount].RateCode, RateCode))
-                    {
-                        oRateCodeItem = oRateCodes[intRCCount];
-                        break;
-                    }
-                }
-                return oRateCodeItem;
-            }
-        }
-
-        public virtual string BaseCurrency
-        {
-            get
-            {
-                return OrderMaster.BaseCurrency;
-            }
-        }
-
-        public override ProductPricing PriceItem
-        {
-            get
-            {
-                return base.PriceItem;
-            }
-        }
-
-        public override Product Product
-        {
-            get
-            {
-                return base.Product;
-            }
-        }
-
-        public override string DigitalSubscriptionEmailAddress
-        {
-            get
-            {
-                return base.DigitalSubscriptionEmailAddress;
-            }
-            set
-            {
-                IssueBase _oIssue;
-                base.DigitalSubscriptionEmailAddress = value;
-                // The base value is set before the check, so the NOEMAILFOUND marker is still
-                // stored while the issue is being raised.
-                if (value != "NOEMAILFOUND")
-                    base.DigitalSubscriptionEmailAddress = value;
-                else
-                {
-                    _oIssue = new IssueBase("ORD_CANNOT_SEND_EMAIL_NO_EMAILID_AVAILABLE", this, string.Empty, new string[] { Product.ShortName });
-                    ValidationIssues.Assert(true, _oIssue);
-                }
-
-            }
-        }
-
         /// <summary>
         /// Custom Services Level Functions
         /// </summary>
@@ -711,7 +599,7 @@ namespace Milerel.API.Base.OrderInfo
 
                 for (intPSCount = 0; intPSCount <= oProductPayments.Count - 1; intPSCount++)
                 {
-                    oOrderPayment = PaymentSchedules.Add();
+                    oOrderPayment = (Milerel.API.Base.OrderInfo.OrderPaymentSchedule)PaymentSchedules.Add();
                     // Each installment draws a new number from the shared sequence, so rebuilding
                     // the schedule consumes fresh numbers rather than reusing the removed ones.
                     oOrderPayment.OrderPaymentScheduleNumber = Global.NextNumber(BusinessContext, "ORDER_PAYMENT_SCHEDULE", "ORDER_PAYMENT_SCHEDULE_NO");
@@ -734,7 +622,7 @@ namespace Milerel.API.Base.OrderInfo
 
                 if (PaymentSchedules.Count > 0)
                 {
-                    oOrderPayment = PaymentSchedules[PaymentSchedules.Count - 1];
+                    oOrderPayment = (Milerel.API.Base.OrderInfo.OrderPaymentSchedule)PaymentSchedules[PaymentSchedules.Count - 1];
                     // The last installment absorbs the rounding remainder so the schedule sums
                     // exactly to ActualTotalAmount; e.g. 100.00 split 3 x 33.33% gives 33.33,
                     // 33.33, 33.33 (sum 99.99), and the last becomes 33.34.
@@ -871,7 +759,7 @@ namespace Milerel.API.Base.OrderInfo
                 // The cancelled amount is the drop in ActualTotalAmount since the values were
                 // loaded; an unchanged or increased total gives zero or less and no fee is
                 // calculated.
-                decTotalCancelAmount = (decimal)GetOriginalPropertyValue("ActualTotalAmount") - ActualTotalAmount;
+                decTotalCancelAmount = (decimal)get_GetOriginalPropertyValue("ActualTotalAmount") - ActualTotalAmount;
 
                 if (decTotalCancelAmount > 0)
                 {

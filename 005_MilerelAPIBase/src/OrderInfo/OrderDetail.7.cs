@@ -2,8 +2,8 @@ using System;
 using System.Collections;
 using System.Globalization;
 using System.Linq;
-using CALNENIX.Common;
-using CALNENIX.Enumerations;
+using TIMSS.Common;
+using TIMSS.Enumerations;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
 

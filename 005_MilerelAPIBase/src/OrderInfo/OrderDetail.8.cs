@@ -40,7 +40,7 @@ protected virtual void SetAvailableRateStructureForLine()
         
 public override void SetQualifiedRateStructuresForCustomer()
 {
-    if (CALNENIX.Common.Utilities.StringsEqual(this.ShipMasterCustomerId, this.OrderMaster.ShipMasterCustomerId) && 
+    if (TIMSS.Common.Utilities.StringsEqual(this.ShipMasterCustomerId, this.OrderMaster.ShipMasterCustomerId) && 
         this.ShipSubCustomerId == this.OrderMaster.ShipSubCustomerId && 
         ((OrderMaster)this.OrderMaster).QualifiedRateStructures != null && 
         ((OrderMaster)this.OrderMaster).QualifiedRateStructures.Contains(this.RateStructure) && 
@@ -72,7 +72,7 @@ public override void SetQualifiedRateStructuresForCustomer()
         
 public virtual bool IsBetterStructureAlreadyAssignedToLine(int LineNumber, string prevRateStructure) 
 {
-    if (!CALNENIX.Common.Utilities.StringsEqual(this.RateStructure, prevRateStructure))
+    if (!TIMSS.Common.Utilities.StringsEqual(this.RateStructure, prevRateStructure))
     {
         // This returns true when the previous structure has the lower sort order, so a lower sort
         // order ranks as the better structure.
@@ -92,13 +92,13 @@ protected virtual bool IsOverrideShortPayRestrictions(bool IsMasterChange)
     // For orders not placed on the web, a user must confirm the short-pay override through a
     // validation issue. Web orders take the else branch, and only invoice-pay lines there are
     // handled.
-    if (CALNENIX.Common.Utilities.StringsEqual(this.OrderMaster.OrderMethodCode, "WEB") == false && this.IsShortPayOverriden == false)
+    if (TIMSS.Common.Utilities.StringsEqual(this.OrderMaster.OrderMethodCode, "WEB") == false && this.IsShortPayOverriden == false)
     {
         if (!IsMasterChange)
         {
             strKey = Milerel.API.Core.Validation.IssueBase.GetIssueKey("ORD_OVERRIDE_SHORT_PAY_ISSUE", this);
             // Skip the override warning if the shortpay process is set to 'Adjust' 
-            if (this.RateCodeItem == null || (CALNENIX.Common.Utilities.StringsEqual(this.RateCodeItem.ShortPayProcCode, "ADJUST") == false))
+            if (this.RateCodeItem == null || (TIMSS.Common.Utilities.StringsEqual(this.RateCodeItem.ShortPayProcCode, "ADJUST") == false))
             {
                 if ((this.ValidationIssues.Contains(strKey) == false))
                 {
@@ -147,9 +147,9 @@ protected virtual bool IsOverrideShortPayRestrictions(bool IsMasterChange)
             returnValue = true;
         }
     }
-    else if (CALNENIX.Common.Utilities.StringsEqual(this.OrderMaster.OrderMethodCode, "WEB") && this.IsShortPayOverriden == false && this.OrderLineNumber != this.RelatedLineNumber && CALNENIX.Common.Utilities.StringsEqual(this.LineTypeCode, "IP"))
+    else if (TIMSS.Common.Utilities.StringsEqual(this.OrderMaster.OrderMethodCode, "WEB") && this.IsShortPayOverriden == false && this.OrderLineNumber != this.RelatedLineNumber && TIMSS.Common.Utilities.StringsEqual(this.LineTypeCode, "IP"))
     {
-        if (this.RateCodeItem == null || CALNENIX.Common.Utilities.StringsEqual(this.RateCodeItem.ShortPayProcCode, "ADJUST") == false)
+        if (this.RateCodeItem == null || TIMSS.Common.Utilities.StringsEqual(this.RateCodeItem.ShortPayProcCode, "ADJUST") == false)
         {
             // Here we are reset Line status to the original values
             this.LineStatusCode = Convert.ToString(this.GetOriginalValue("LineStatusCode"));
@@ -171,7 +171,7 @@ public override bool IsShortPayReject
         decimal totalAmount = this.GetTotalAmount();
 
         // For "ADJUST", the reject rules apply only when the order has no PO number.
-        if (this.RateCodeItem != null && ((CALNENIX.Common.Utilities.StringsEqual(this.RateCodeItem.ShortPayProcCode, "AR")) || (CALNENIX.Common.Utilities.StringsEqual(this.RateCodeItem.ShortPayProcCode, "REJECT")) || ((CALNENIX.Common.Utilities.StringsEqual(this.RateCodeItem.ShortPayProcCode, "ADJUST") && (this.OrderMaster.PONumber.Length == 0)))))
+        if (this.RateCodeItem != null && ((TIMSS.Common.Utilities.StringsEqual(this.RateCodeItem.ShortPayProcCode, "AR")) || (TIMSS.Common.Utilities.StringsEqual(this.RateCodeItem.ShortPayProcCode, "REJECT")) || ((TIMSS.Common.Utilities.StringsEqual(this.RateCodeItem.ShortPayProcCode, "ADJUST") && (this.OrderMaster.PONumber.Length == 0)))))
         {
             // A priced parent line, or any line with a zero total, is never rejected for short
             // pay. A line with payment schedules is never rejected either.
@@ -183,33 +183,33 @@ public override bool IsShortPayReject
                     returnValue = false;
                 }
                 else if ((this.PaidAmount < totalAmount) && 
-                         (CALNENIX.Common.Utilities.StringsEqual(this.LineStatusCode, "A")) && 
-                         (CALNENIX.Common.Utilities.StringsEqual(this.RateCodeItem.ShortPayProcCode, "ADJUST")) && 
+                         (TIMSS.Common.Utilities.StringsEqual(this.LineStatusCode, "A")) && 
+                         (TIMSS.Common.Utilities.StringsEqual(this.RateCodeItem.ShortPayProcCode, "ADJUST")) && 
                          (this.PaidAmount < this.PriceItem.MinPrice))
                 {
                     returnValue = true;
                 }
                 else if ((this.PaidAmount < totalAmount) && 
                          (this.PaidAmount < this.PriceItem.MinPrice) && 
-                         (CALNENIX.Common.Utilities.StringsEqual(this.LineStatusCode, "A")) && 
-                         (CALNENIX.Common.Utilities.StringsEqual(this.RateCodeItem.ShortPayProcCode, "AR")))
+                         (TIMSS.Common.Utilities.StringsEqual(this.LineStatusCode, "A")) && 
+                         (TIMSS.Common.Utilities.StringsEqual(this.RateCodeItem.ShortPayProcCode, "AR")))
                 {
                     // Every shortpay need some adjustment, we are considering min.amount as adjusted amount and we assume paid amount not less than min.amount
                     returnValue = true;
                 }
-                else if (CALNENIX.Common.Utilities.StringsEqual(this.RateCodeItem.ShortPayProcCode, "REJECT"))
+                else if (TIMSS.Common.Utilities.StringsEqual(this.RateCodeItem.ShortPayProcCode, "REJECT"))
                 {
                     // Ignore the reject on invoice created (InvoiceNumber length)
                     // Round this to conver 32.9999999 to 33.00
-                    if (CALNENIX.Common.Currency.Round(this.PaidAmount, CurrencyCode) < totalAmount && 
-                        (CALNENIX.Common.Utilities.StringsEqual(this.LineStatusCode, "A")) && 
+                    if (TIMSS.Common.Currency.Round(this.PaidAmount, CurrencyCode) < totalAmount && 
+                        (TIMSS.Common.Utilities.StringsEqual(this.LineStatusCode, "A")) && 
                         (this.InvoiceNumber.Length > 0))
                     {
                         returnValue = false;
                     }
                     // Round this to conver 32.9999999 to 33.00
-                    else if (CALNENIX.Common.Currency.Round(this.PaidAmount, CurrencyCode) >= totalAmount && 
-                             (CALNENIX.Common.Utilities.StringsEqual(this.LineStatusCode, "A")))
+                    else if (TIMSS.Common.Currency.Round(this.PaidAmount, CurrencyCode) >= totalAmount && 
+                             (TIMSS.Common.Utilities.StringsEqual(this.LineStatusCode, "A")))
                     {
                         returnValue = false;
                     }
@@ -254,10 +254,10 @@ public virtual bool IsParentLineQualifiedStructure()
 {
     // A line qualifies as a parent when it is a main line (its own related line) or a "PC" line.
     // Package, "IC" and "CAC" lines never qualify.
-    return !CALNENIX.Common.Utilities.StringsEqual(this.LineTypeCode, "PK") && 
-           !CALNENIX.Common.Utilities.StringsEqual(this.LineTypeCode, "IC") && 
-           !CALNENIX.Common.Utilities.StringsEqual(this.Product.ProductTypeCode, "CAC") && 
-           (this.OrderLineNumber == this.RelatedLineNumber || CALNENIX.Common.Utilities.StringsEqual(this.LineTypeCode, "PC"));
+    return !TIMSS.Common.Utilities.StringsEqual(this.LineTypeCode, "PK") && 
+           !TIMSS.Common.Utilities.StringsEqual(this.LineTypeCode, "IC") && 
+           !TIMSS.Common.Utilities.StringsEqual(this.Product.ProductTypeCode, "CAC") && 
+           (this.OrderLineNumber == this.RelatedLineNumber || TIMSS.Common.Utilities.StringsEqual(this.LineTypeCode, "PC"));
 }
 
         
@@ -324,16 +324,16 @@ public override bool IsQuantityChangeValid
         }
         ValidationIssues.Remove(Milerel.API.Core.Validation.IssueBase.GetIssueKey("ORD_INVALID_QUANTITY_CHANGE_ISSUE", this));
 
-        if (CALNENIX.Common.Utilities.StringsEqual(this.Subsystem, "MBR"))
+        if (TIMSS.Common.Utilities.StringsEqual(this.Subsystem, "MBR"))
         {
-            if (CALNENIX.Common.Utilities.StringsEqual(this.Product.ProductTypeCode, "CAC") || this.IsCACProductExist())
+            if (TIMSS.Common.Utilities.StringsEqual(this.Product.ProductTypeCode, "CAC") || this.IsCACProductExist())
             {
-                AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.NotAllowedForCAC);
+                AddInvalidQuantityChangeIssue(TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.NotAllowedForCAC);
                 return false;
             }
         }
 
-        if (CALNENIX.Common.Utilities.StringsEqual(this.Subsystem, "MTG") && CALNENIX.Common.Utilities.StringsEqual(this.ProductTypeCode, "S"))
+        if (TIMSS.Common.Utilities.StringsEqual(this.Subsystem, "MTG") && TIMSS.Common.Utilities.StringsEqual(this.ProductTypeCode, "S"))
         {
             var unsavedMeetingQuantity = this.GetUnsavedMeetingQuantityForOtherLines();
             var maxRegistration = ShipCustomerAlreadyUsedQuantityAcrossOrders();
@@ -341,7 +341,7 @@ public override bool IsQuantityChangeValid
 
             switch (this.ObjectState)
             {
-                case CALNENIX.Enumerations.BusinessObjectState.Modified:
+                case TIMSS.Enumerations.BusinessObjectState.Modified:
                     if (this.OrderQuantity > Convert.ToInt32(this.GetOriginalValue("OrderQuantity")))
                     {
                         // When the quantity of a saved meeting line is raised, only the increase
@@ -369,114 +369,114 @@ public override bool IsQuantityChangeValid
             }
         }
 
-        if (CALNENIX.Common.Utilities.StringsEqual(this.Subsystem, "FND") && this.OrderQuantity > 1)
+        if (TIMSS.Common.Utilities.StringsEqual(this.Subsystem, "FND") && this.OrderQuantity > 1)
         {
-            AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.NotAllowedForFoundation);
+            AddInvalidQuantityChangeIssue(TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.NotAllowedForFoundation);
             return false;
         }
 
-        if (CALNENIX.Common.Utilities.StringsEqual(this.Subsystem, "INV") && CALNENIX.Common.Utilities.StringsEqual(this.ProductTypeCode, "S"))
+        if (TIMSS.Common.Utilities.StringsEqual(this.Subsystem, "INV") && TIMSS.Common.Utilities.StringsEqual(this.ProductTypeCode, "S"))
         {
-            if (this.OrderMaster.Details.Expand().Cast<OrderDetail>().Any(o => (o.RelatedLineNumber == this.OrderLineNumber) && CALNENIX.Common.Utilities.StringInArr(o.FulfillStatusCode, new string[]{"P", "S"})))
+            if (this.OrderMaster.Details.Expand().Cast<OrderDetail>().Any(o => (o.RelatedLineNumber == this.OrderLineNumber) && TIMSS.Common.Utilities.StringInArr(o.FulfillStatusCode, new string[]{"P", "S"})))
             {
-                AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.ComponentLineAlreadyShipped);
+                AddInvalidQuantityChangeIssue(TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.ComponentLineAlreadyShipped);
                 return false;
             }
         }
 
         // For inventory product, if Component line's parent is a Set and pricing method is Product only, dont change quantity
-        if (this.OrderLineNumber != this.RelatedLineNumber && this.ParentDetail != null && this.ParentDetail.Subsystem == "INV" && CALNENIX.Common.Utilities.StringsEqual(this.ParentDetail.ProductTypeCode, "S") && this.ParentDetail.Product != null && CALNENIX.Common.Utilities.StringsEqual(this.ParentDetail.Product.PricingMethodCode, "PROD") && this.ParentDetail.OrderQuantity == Convert.ToInt32(this.GetOriginalValue("OrderQuantity", ParentDetail)))
+        if (this.OrderLineNumber != this.RelatedLineNumber && this.ParentDetail != null && this.ParentDetail.Subsystem == "INV" && TIMSS.Common.Utilities.StringsEqual(this.ParentDetail.ProductTypeCode, "S") && this.ParentDetail.Product != null && TIMSS.Common.Utilities.StringsEqual(this.ParentDetail.Product.PricingMethodCode, "PROD") && this.ParentDetail.OrderQuantity == Convert.ToInt32(this.GetOriginalValue("OrderQuantity", ParentDetail)))
         {
-            AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.ComponentPricedByProduct);
+            AddInvalidQuantityChangeIssue(TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.ComponentPricedByProduct);
             return false;
         }
 
         switch (this.ObjectState)
         {
-            case CALNENIX.Enumerations.BusinessObjectState.Modified:
+            case TIMSS.Enumerations.BusinessObjectState.Modified:
                 // Proforma lines ("P") skip the invoice, payment, cancel and fulfillment checks.
                 // Only their inventory increases and meeting quantities are checked again.
-                if (!CALNENIX.Common.Utilities.StringsEqual(this.LineStatusCode, "P"))
+                if (!TIMSS.Common.Utilities.StringsEqual(this.LineStatusCode, "P"))
                 {
                     //PT-5394 Increasing quantities of Inventory products in process subsystem subject to PROCESS limitation
-                    if (this.Subsystem != "INV" && this.Subsystem != "MTG" && (!CALNENIX.Common.Utilities.StringsEqual(this.Subsystem, "ADV")) && this.Subsystem != "MISC" )
+                    if (this.Subsystem != "INV" && this.Subsystem != "MTG" && (!TIMSS.Common.Utilities.StringsEqual(this.Subsystem, "ADV")) && this.Subsystem != "MISC" )
                     {
                         if (InvoiceNumber.Length > 0)
                         {
-                            AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyInvoiced);
+                            AddInvalidQuantityChangeIssue(TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyInvoiced);
                             return false;
                         }
                     }
                     // A paid line outside inventory may lower its quantity but not raise it.
-                    if (!CALNENIX.Common.Utilities.StringsEqual(this.Subsystem, "INV") && this.PaidAmount > 0 && (Convert.ToInt32(this.GetOriginalValue("OrderQuantity")) < this.OrderQuantity))
+                    if (!TIMSS.Common.Utilities.StringsEqual(this.Subsystem, "INV") && this.PaidAmount > 0 && (Convert.ToInt32(this.GetOriginalValue("OrderQuantity")) < this.OrderQuantity))
                     {
-                        AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyPaid);
+                        AddInvalidQuantityChangeIssue(TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyPaid);
                         return false;
                     }
-                    if (CALNENIX.Common.Utilities.StringsEqual(this.LineStatusCode, "C"))
+                    if (TIMSS.Common.Utilities.StringsEqual(this.LineStatusCode, "C"))
                     {
-                        AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyCanceled);
+                        AddInvalidQuantityChangeIssue(TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyCanceled);
                         return false;
                     }
-                    if (CALNENIX.Common.Utilities.StringsEqual(this.Subsystem, "INV") && CALNENIX.Common.Utilities.StringsEqual(this.FulfillStatusCode, "S"))
+                    if (TIMSS.Common.Utilities.StringsEqual(this.Subsystem, "INV") && TIMSS.Common.Utilities.StringsEqual(this.FulfillStatusCode, "S"))
                     {
-                        AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyShipped);
+                        AddInvalidQuantityChangeIssue(TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyShipped);
                         return false;
                     }
                     // Only an active inventory line whose fulfillment has started, meaning any
                     // status but "N", reaches this block. The reason is chosen from the
                     // fulfillment status, and the change is always refused.
-                    if (CALNENIX.Common.Utilities.StringsEqual(this.Subsystem, "INV") && CALNENIX.Common.Utilities.StringsEqual(this.LineStatusCode, "A") && !CALNENIX.Common.Utilities.StringsEqual(this.LineStatusCode, "PK") && !CALNENIX.Common.Utilities.StringsEqual(this.FulfillStatusCode, "N"))
+                    if (TIMSS.Common.Utilities.StringsEqual(this.Subsystem, "INV") && TIMSS.Common.Utilities.StringsEqual(this.LineStatusCode, "A") && !TIMSS.Common.Utilities.StringsEqual(this.LineStatusCode, "PK") && !TIMSS.Common.Utilities.StringsEqual(this.FulfillStatusCode, "N"))
                     {
-                        if (CALNENIX.Common.Utilities.StringsEqual(this.FulfillStatusCode, "L"))
+                        if (TIMSS.Common.Utilities.StringsEqual(this.FulfillStatusCode, "L"))
                         {
-                            AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.InPackingSlip);
+                            AddInvalidQuantityChangeIssue(TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.InPackingSlip);
                         }
-                        else if (CALNENIX.Common.Utilities.StringsEqual(this.FulfillStatusCode, "R"))
+                        else if (TIMSS.Common.Utilities.StringsEqual(this.FulfillStatusCode, "R"))
                         {
-                            AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyReturned);
+                            AddInvalidQuantityChangeIssue(TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyReturned);
                         }
-                        else if (CALNENIX.Common.Utilities.StringsEqual(this.FulfillStatusCode, "P"))
+                        else if (TIMSS.Common.Utilities.StringsEqual(this.FulfillStatusCode, "P"))
                         {
-                            AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyPreShipped);
+                            AddInvalidQuantityChangeIssue(TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyPreShipped);
                         }
-                        else if (CALNENIX.Common.Utilities.StringsEqual(this.FulfillStatusCode, "S"))
+                        else if (TIMSS.Common.Utilities.StringsEqual(this.FulfillStatusCode, "S"))
                         {
-                            AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyShipped);
+                            AddInvalidQuantityChangeIssue(TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyShipped);
                         }
                         else
                         {
-                            AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.Processed);
+                            AddInvalidQuantityChangeIssue(TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.Processed);
                         }
                         
                         return false;
                     }
-                    if (CALNENIX.Common.Utilities.StringsEqual(this.Subsystem, "MTG") && !CALNENIX.Common.Utilities.StringsEqual(this.ProductTypeCode, "BADGE") && (CALNENIX.Common.Utilities.StringsEqual(this.LineStatusCode, "A") || CALNENIX.Common.Utilities.StringsEqual(this.LineStatusCode, "W") || (CALNENIX.Common.Utilities.StringsEqual(this.LineStatusCode, "P") && this.CommitMeetingOnPerformaFlag)) && this.OrderQuantity > Convert.ToInt32(this.GetOriginalValue("OrderQuantity")))
+                    if (TIMSS.Common.Utilities.StringsEqual(this.Subsystem, "MTG") && !TIMSS.Common.Utilities.StringsEqual(this.ProductTypeCode, "BADGE") && (TIMSS.Common.Utilities.StringsEqual(this.LineStatusCode, "A") || TIMSS.Common.Utilities.StringsEqual(this.LineStatusCode, "W") || (TIMSS.Common.Utilities.StringsEqual(this.LineStatusCode, "P") && this.CommitMeetingOnPerformaFlag)) && this.OrderQuantity > Convert.ToInt32(this.GetOriginalValue("OrderQuantity")))
                     {
                         var meetingDetails = this.GetMeetingInfo(this.ProductId);
                         // The capacity override applies only when meetings commit on proforma, or
                         // when the line is active.
-                        if ((this.CommitMeetingOnPerformaFlag || (!this.CommitMeetingOnPerformaFlag && CALNENIX.Common.Utilities.StringInArr(this.LineStatusCode, new string[]{"A"}))) && this.CanOverrideMeetingCapacity(meetingDetails))
+                        if ((this.CommitMeetingOnPerformaFlag || (!this.CommitMeetingOnPerformaFlag && TIMSS.Common.Utilities.StringInArr(this.LineStatusCode, new string[]{"A"}))) && this.CanOverrideMeetingCapacity(meetingDetails))
                         {
                             IsMeetingCapacityOverriden = true;
                         }
                         // Lines that are not active still get the capacity and waitlist checks,
                         // even when an override was granted.
-                        if ((!IsMeetingCapacityOverriden && meetingDetails.AllowCapacityOverride == false) || !CALNENIX.Common.Utilities.StringsEqual(this.LineStatusCode, "A"))
+                        if ((!IsMeetingCapacityOverriden && meetingDetails.AllowCapacityOverride == false) || !TIMSS.Common.Utilities.StringsEqual(this.LineStatusCode, "A"))
                         {
                             if (this.IsCapacityFilled(meetingDetails))
                             {
-                                AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyFilled);
+                                AddInvalidQuantityChangeIssue(TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyFilled);
                                 return false;
                             }
                             else if (this.IsWaitlist(meetingDetails))
                             {
-                                AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyWaitlisted);
+                                AddInvalidQuantityChangeIssue(TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyWaitlisted);
                                 return false;
                             }
                         }
                     }
-                    if (CALNENIX.Common.Utilities.StringsEqual(this.Subsystem, "INV") && !CALNENIX.Common.Utilities.StringsEqual(this.ProductTypeCode, "S"))
+                    if (TIMSS.Common.Utilities.StringsEqual(this.Subsystem, "INV") && !TIMSS.Common.Utilities.StringsEqual(this.ProductTypeCode, "S"))
                     {
                         if (!this.SetInventoryValues())
                         {
@@ -487,7 +487,7 @@ public override bool IsQuantityChangeValid
                 else
                 {
                     //PT-5394 Increasing quantities of Inventory products in process subsystem subject to PROCESS limitation
-                    if (this.Subsystem == "INV" && !CALNENIX.Common.Utilities.StringsEqual(this.ProductTypeCode, "S"))
+                    if (this.Subsystem == "INV" && !TIMSS.Common.Utilities.StringsEqual(this.ProductTypeCode, "S"))
                     {
                         if (Convert.ToInt32(this.GetOriginalValue("OrderQuantity")) < this.OrderQuantity)
                         {
@@ -506,8 +506,8 @@ public override bool IsQuantityChangeValid
                     }
                 }
                 break;
-            case CALNENIX.Enumerations.BusinessObjectState.Added:
-                if (this.Subsystem == "INV" && !CALNENIX.Common.Utilities.StringsEqual(this.ProductTypeCode, "S"))
+            case TIMSS.Enumerations.BusinessObjectState.Added:
+                if (this.Subsystem == "INV" && !TIMSS.Common.Utilities.StringsEqual(this.ProductTypeCode, "S"))
                 {
                     if (!this.SetInventoryValues())
                     {
@@ -528,7 +528,7 @@ public override bool IsQuantityChangeValid
     }
 }
 
-protected virtual void AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue issueType)
+protected virtual void AddInvalidQuantityChangeIssue(TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue issueType)
 {
     string restrictedReason = "";
     // Every reason text is built from the product's short name and placed into the single
@@ -536,49 +536,49 @@ protected virtual void AddInvalidQuantityChangeIssue(CALNENIX.Enumerations.Order
     string pModuleDescription = Product.ShortName;
     switch (issueType)
     {
-        case CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.Processed:
+        case TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.Processed:
             restrictedReason = @"Increase of quantity for Active inventory order line restricted. Please enter a new orderline for the addtional quantity";
             break;
-        case CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyInvoiced:
+        case TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyInvoiced:
             restrictedReason = pModuleDescription + " is already Invoiced. Quantity cannot be changed";
             break;
-        case CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyShipped:
+        case TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyShipped:
             restrictedReason = pModuleDescription + " is already shipped.  Quantity cannot be changed";
             break;
-        case CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyCanceled:
+        case TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyCanceled:
             restrictedReason = pModuleDescription + " is Cancelled . Quantity cannot be changed";
             break;
-        case CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyFilled:
+        case TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyFilled:
             restrictedReason = "Capacity has already been filled for " + pModuleDescription + ". Additional quantity will not be available.";
             break;
-        case CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyWaitlisted:
+        case TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyWaitlisted:
             restrictedReason = "Additional quantity are only available on waitlist for " + pModuleDescription + ". Enter a new line for the customer if you wish to waitlist.";
             break;
-        case CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.InPackingSlip:
+        case TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.InPackingSlip:
             restrictedReason = "Packing Slip process for " + pModuleDescription + " has already begun. Quantity for this line cannot be changed.";
             break;
-        case CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyPaid:
+        case TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyPaid:
             restrictedReason = "Payment was already recieved for " + pModuleDescription + ". Quantity cannot be changed. Please remove additional item quantity.";
             break;
-        case CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyPreShipped:
+        case TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyPreShipped:
             restrictedReason = pModuleDescription + " is Pre-Shipped.  Quantity cannot be changed";
             break;
-        case CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyReturned:
+        case TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.AlreadyReturned:
             restrictedReason = pModuleDescription + " has been Returned. Quantity cannot be changed";
             break;
-        case CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.NotEnoughProduct:
+        case TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.NotEnoughProduct:
             restrictedReason = "Quantity requested for " + pModuleDescription + " is greater than the quantity available for sale. Quantity cannot be changed";
             break;
-        case CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.NotAllowedForCAC:
+        case TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.NotAllowedForCAC:
             restrictedReason = "Quantity cannot be changed when Associate members are linked to the order line you are trying to change.";
             break;
-        case CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.NotAllowedForFoundation:
+        case TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.NotAllowedForFoundation:
             restrictedReason = "Quantity cannot be greater than one.";
             break;
-        case CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.ComponentLineAlreadyShipped:
+        case TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.ComponentLineAlreadyShipped:
             restrictedReason = string.Format("One or more Components of {0} is already shipped. Quantity cannot be changed", pModuleDescription);
             break;
-        case CALNENIX.Enumerations.OrderInfo.InvalidQuantityChangeIssue.ComponentPricedByProduct:
+        case TIMSS.Enumerations.OrderInfo.InvalidQuantityChangeIssue.ComponentPricedByProduct:
             restrictedReason = "Pricing method of Component line is Product Only. Quantity cannot be changed";
             break;
     }
@@ -669,13 +669,13 @@ public override Milerel.API.Generated.ProductInfo.ProductPricing PriceItem
         if (this._PriceItem == null && this.RateStructure.Length > 0 && this.RateCode.Length > 0)
         {
             bool defaultPriceForweb = false;
-            if (CALNENIX.Common.Utilities.StringsEqual(this.OrderMaster.OrderMethodCode, "WEB")) defaultPriceForweb = true;
+            if (TIMSS.Common.Utilities.StringsEqual(this.OrderMaster.OrderMethodCode, "WEB")) defaultPriceForweb = true;
             _PriceItem = GetPrice(RateStructure, RateCode, CurrentOrderDate(), OrderMaster.CurrencyCode, defaultPriceForweb);
             if (this._PriceItem == null)
             {
                 // If the order currency has no price, the product's lock currency is tried by rate
                 // structure alone, without the rate code.
-                if (!CALNENIX.Common.Utilities.StringsEqual(this.Product.CurrencyLockCode, this.OrderMaster.CurrencyCode))
+                if (!TIMSS.Common.Utilities.StringsEqual(this.Product.CurrencyLockCode, this.OrderMaster.CurrencyCode))
                     _PriceItem = GetPrice(RateStructure, CurrentOrderDate(), this.Product.CurrencyLockCode, defaultPriceForweb);
             }
             

@@ -4,16 +4,13 @@ using System.Data;
 
 using TIMSS.Common;
 using TIMSS.Enumerations;
-using TIMSS.Enumerations.GlobalDataCacheInfo;
 using TIMSS.Enumerations.OrderInfo;
 using TIMSS.Enumerations.ProductInfo;
-using TIMSS.Enumerations.Validation;
 
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated;
 using Milerel.API.Generated.OrderInfo;
-using Milerel.API.Generated.PromotionInfo;
 using Milerel.API.Generated.ProductInfo;
 using Milerel.API.Generated.MembershipInfo;
 using Milerel.API.Generated.CustomerInfo;
@@ -733,7 +730,7 @@ namespace Milerel.API.Base.OrderInfo
                     return true;
                 }
                 //Allow cart recompute for standing order lines with foul fulfillment status
-                if (TIMSS.Common.Utilities.StringsEqual(Subsystem, "INV") && !TIMSS.Common.Utilities.StringInArr(Convert.ToString(GetOriginalPropertyValue("FulfillStatusCode")),
+                if (TIMSS.Common.Utilities.StringsEqual(Subsystem, "INV") && !TIMSS.Common.Utilities.StringInArr(Convert.ToString(get_GetOriginalPropertyValue("FulfillStatusCode")),
                                 new string[] { "S", "P" }))
                 {
                     return true;
@@ -753,9 +750,9 @@ namespace Milerel.API.Base.OrderInfo
                     // Invoiced non-inventory lines are recalculated only when the ship address is
                     // unchanged, or when both the address and the ship-to customer changed. A new
                     // address for the same customer blocks recalculation.
-                    if (Convert.ToInt64(GetOriginalPropertyValue("ShipAddressId")) == ShipAddressId ||
-                        ((Convert.ToInt64(GetOriginalPropertyValue("ShipAddressId")) != ShipAddressId) &&
-                            !TIMSS.Common.Utilities.StringsEqual(Convert.ToString(GetOriginalPropertyValue("ShipMasterCustomerId")), ShipMasterCustomerId)))
+                    if (Convert.ToInt64(get_GetOriginalPropertyValue("ShipAddressId")) == ShipAddressId ||
+                        ((Convert.ToInt64(get_GetOriginalPropertyValue("ShipAddressId")) != ShipAddressId) &&
+                            !TIMSS.Common.Utilities.StringsEqual(Convert.ToString(get_GetOriginalPropertyValue("ShipMasterCustomerId")), ShipMasterCustomerId)))
                     {
                         return true;
                     }

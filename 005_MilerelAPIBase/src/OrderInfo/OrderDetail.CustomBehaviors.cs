@@ -9,11 +9,7 @@ using System.Linq;
 
 using TIMSS.Common;
 using TIMSS.Enumerations;
-using TIMSS.Types;
 using TIMSS.Client.Implementation;
-using TIMSS.CommunicationLayer;
-using TIMSS.Processes;
-using TIMSS.ImportExport;
 using TIMSS.SqlObjects;
 
 using Milerel.API.Core;
@@ -23,12 +19,8 @@ using Milerel.API.Generated;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.MeetingInfo;
 using Milerel.API.Base;
-using Milerel.API.Base.InvoiceRelatedInfoInfo;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.API.Generated.ProductInfo;
-using Milerel.API.Generated.AddressInfo;
-using Milerel.API.Generated.ARInfo;
-using Milerel.API.Generated.ConstantContactInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 
 using Utilities = TIMSS.Common.Utilities;

@@ -7,23 +7,15 @@ using System.Runtime.Serialization;
 using Milerel.Contract;
 using TIMSS.Enumerations;
 using Milerel.API.Core;
-using Milerel.API.Core.Configuration;
 using Milerel.API.Core.Validation;
 using TIMSS.Common;
 using static TIMSS.Common.Utilities;
 using System.Linq;
-using Milerel.API.BusinessObjects.CommonInfo;
-using Milerel.API.BusinessObjects.AdminInfo;
 using Generated = Milerel.API.Generated;
-using Milerel.API.Generated.DatabaseInfo.StoredProcedures;
-using Milerel.API.Generated.AddressInfo;
-using Milerel.API.Generated.AddressValidationInfo;
 using Milerel.API.Generated.MembershipInfo;
 using Milerel.API.Generated.SubscriptionInfo;
-using Milerel.API.Generated.ConstituentInfo;
 using Milerel.API.Generated.FundRaisingInfo;
 using Milerel.API.Generated.ProductInfo;
-using Milerel.API.Generated.CartInfo;
 using Milerel.API.Generated.DigitalContentDeliveryInfo;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
 using Milerel.Logging;
@@ -302,7 +294,7 @@ namespace Milerel.API.Base.OrderInfo
         {
             // A new line, or one whose stored InvoiceNumber is null or empty, loses its invoice
             // number and date. Lines already invoiced in the database keep them.
-            if ((oOrderDetail.IsNewObjectFlag) || string.IsNullOrEmpty(Convert.ToString(oOrderDetail.GetOriginalPropertyValue("InvoiceNumber"))))
+            if ((oOrderDetail.IsNewObjectFlag) || string.IsNullOrEmpty(Convert.ToString(oOrderDetail.get_GetOriginalPropertyValue("InvoiceNumber"))))
             {
                 oOrderDetail.InvoiceNumber = string.Empty;
                 oOrderDetail.InvoiceDate = DateTime.MinValue;
@@ -498,7 +490,7 @@ namespace Milerel.API.Base.OrderInfo
 
                             if (StringsEqual(oDetail.LineTypeCode, "PC") || StringsEqual(oDetail.LineTypeCode, "IC"))
                             {
-                                Milerel.API.Generated.ProductInfo.ProductComponent oComponent = this.Product.Components.Find(delegate(Milerel.API.Generated.ProductInfo.ProductComponent o) { return o.ComponentProduct == oDetail.ProductCode; });
+                                Milerel.API.Generated.ProductInfo.ProductComponent oComponent = this.Product.Components.Find(delegate(Milerel.API.Generated.ProductInfo.ProductComponent o) { return o.ComponentProduct.ProductCode == oDetail.ProductCode; });
 
                                 if (oComponent != null)
                                 {
@@ -696,7 +688,7 @@ namespace Milerel.API.Base.OrderInfo
         {
             // The original, stored status is tested, so a line saved as C or R stays fully
             // read-only even if its status is edited in memory.
-            if (StringInArr(Convert.ToString(this.GetOriginalPropertyValue("LineStatusCode")), new string[2] { "C", "R" }))
+            if (StringInArr(Convert.ToString(this.get_GetOriginalPropertyValue("LineStatusCode")), new string[2] { "C", "R" }))
                 return true;
 
             else

@@ -7,28 +7,16 @@ using System.Collections.Generic;
 using System.Xml.Serialization;
 
 using Milerel.API.Core;
-using Milerel.API.Core.Metadata;
 using Milerel.API.Generated;
 using Milerel.API.Generated.ProductInfo;
 using Milerel.API.Generated.MembershipInfo;
-using Milerel.API.Generated.LanguageODSInfo;
 using Milerel.API.Generated.OrderInfo;
-using Milerel.API.Generated.EventInfo;
-using Milerel.API.Generated.ComponentInfo;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.API.Generated.UserAccountInfo;
-using Milerel.API.Generated.EntityManagementInfo;
 using Milerel.API.Generated.SubscriptionInfo;
-using Milerel.API.Generated.PublicationODSInfo;
 using Milerel.API.Generated.AccountingInfo;
-using Milerel.API.Generated.StandAdContractsInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
-using Milerel.API.Generated.FulfillmentGroupsInfo;
 using Milerel.API.Core.Validation;
-using Milerel.API.Base.CommonUtilities;
-using TIMSS.Client.Common;
 using TIMSS.SqlObjects;
-using TIMSS.EventService;
 using TIMSS.Common;
 #endregion
 
@@ -90,7 +78,7 @@ namespace Milerel.API.Base.OrderInfo
                 ValidationIssues.Remove(IssueBase.GetIssueKey("ORD_INVALID_PAY_FREQUENCY_ISSUE", this, null));
 
                 //Changing from Schedule to immediate - do not allow if schedules exist and are processed / received.
-		        if ( this.IsPropertyValueChanged("PayFrequencyCode") 
+		        if ( this.get_IsPropertyValueChanged("PayFrequencyCode") 
 			        && TIMSS.Common.Utilities.StringsEqual(this.PayFrequencyCode,"IMMEDIATE") 
 			        && this.PaymentSchedules.Expand().Count > 0 
 			        && this.IsPaymentScheduleProcessed() ) 
@@ -300,7 +288,7 @@ namespace Milerel.API.Base.OrderInfo
         /// </summary>
         public virtual void CreateSinglePaymentSchedule(decimal Amount, decimal Percentage)
         {
-            OrderPaymentSchedule oPaymentSchedule = this.PaymentSchedules.Add();
+            OrderPaymentSchedule oPaymentSchedule = (Milerel.API.Base.OrderInfo.OrderPaymentSchedule)this.PaymentSchedules.Add();
             oPaymentSchedule.OrderPaymentScheduleNumber = Global.NextNumber(BusinessContext, "ORDER_PAYMENT_SCHEDULE", "ORDER_PAYMENT_SCHEDULE_NO");
             // Sequence 0 and a due date of today make this a single payment due at once.
             oPaymentSchedule.OrderPaymentScheduleSequence = 0;
@@ -371,7 +359,7 @@ namespace Milerel.API.Base.OrderInfo
             {
                 // The last argument, false, includes advance write-offs; the next property passes
                 // true to leave them out.
-                return OrderCommon.HelperObject.ComputeWriteOffAmount( this.OrderMaster, this.OrderLineNumber, false );
+                return OrderCommon.HelperObject.ComputeWriteOffAmount( (Milerel.API.Base.OrderInfo.OrderMaster)this.OrderMaster, this.OrderLineNumber, false );
             }
         }
 
@@ -379,7 +367,7 @@ namespace Milerel.API.Base.OrderInfo
         {
             get
             {
-                return OrderCommon.HelperObject.ComputeWriteOffAmount( this.OrderMaster, this.OrderLineNumber, true );
+                return OrderCommon.HelperObject.ComputeWriteOffAmount( (Milerel.API.Base.OrderInfo.OrderMaster)this.OrderMaster, this.OrderLineNumber, true );
             }
         }
 
@@ -1008,14 +996,14 @@ namespace Milerel.API.Base.OrderInfo
         {
             bool originalReadOnlyFlag;
 
-            originalReadOnlyFlag = this.Schema.Item("FulfillDate").IsReadOnly.OnUpdate;
+            originalReadOnlyFlag = this.Schema["FulfillDate"].IsReadOnly.OnUpdate;
             // FulfillDate is normally read-only on update, so it is unlocked just for this
             // assignment and its earlier setting is then restored. If the assignment throws, the
             // field stays unlocked.
-            this.Schema.Item("FulfillDate").IsReadOnly.OnUpdate = false;
+            this.Schema["FulfillDate"].IsReadOnly.OnUpdate = false;
 
             this.FulfillDate = fulfillDate;
-            this.Schema.Item("FulfillDate").IsReadOnly.OnUpdate = originalReadOnlyFlag;
+            this.Schema["FulfillDate"].IsReadOnly.OnUpdate = originalReadOnlyFlag;
         }
 
         /// <summary>
@@ -1025,12 +1013,12 @@ namespace Milerel.API.Base.OrderInfo
         public override void SetLineStatusDate(DateTime statusDate)
         {
             bool originalReadOnlyFlag;
-            originalReadOnlyFlag = this.Schema.Item("LineStatusDate").IsReadOnly.OnUpdate;
+            originalReadOnlyFlag = this.Schema["LineStatusDate"].IsReadOnly.OnUpdate;
             // LineStatusDate is unlocked the same way as FulfillDate above, and its earlier
             // read-only setting is restored afterwards.
-            this.Schema.Item("LineStatusDate").IsReadOnly.OnUpdate = false;
+            this.Schema["LineStatusDate"].IsReadOnly.OnUpdate = false;
             this.LineStatusDate = statusDate;
-            this.Schema.Item("LineStatusDate").IsReadOnly.OnUpdate = originalReadOnlyFlag;
+            this.Schema["LineStatusDate"].IsReadOnly.OnUpdate = originalReadOnlyFlag;
         }
         #endregion
 

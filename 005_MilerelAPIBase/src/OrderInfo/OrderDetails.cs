@@ -9,11 +9,7 @@ using Milerel.API.Generated.GlobalDataCacheInfo;
 using TIMSS.Common;
 using Milerel.DataAccess;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
-using TIMSS.Server.BusinessMessages.LongRunningProcess;
-using TIMSS.Server.BusinessMessages.Order;
 using TIMSS.Client;
-using TIMSS.Server.BusinessObjects;
-using TIMSS.Server.BusinessMessages.FulfillmentInfo;
 
 
 namespace Milerel.API.Base.OrderInfo
@@ -67,7 +63,7 @@ namespace Milerel.API.Base.OrderInfo
             {
                 OrderDetail orderDetail = (OrderDetail)item;
                 //Check coupon availability
-                if ((orderDetail.IsNewObjectFlag || orderDetail.IsPropertyValueChanged("CouponCode")) && orderDetail.CouponCode.Length > 0 && Utilities.StringsEqual(orderDetail.Coupon.CouponTypeCode, "CUSTOMER_SPECIFIC"))//Coupon is a new coupon or previously saved coupon changeded
+                if ((orderDetail.IsNewObjectFlag || orderDetail.get_IsPropertyValueChanged("CouponCode")) && orderDetail.CouponCode.Length > 0 && Utilities.StringsEqual(orderDetail.Coupon.CouponTypeCode, "CUSTOMER_SPECIFIC"))//Coupon is a new coupon or previously saved coupon changeded
                 {
                     bool CouponFoundInDB = true;
                     // One query is made per customer and coupon combination; later lines with the

@@ -1,28 +1,21 @@
 namespace Milerel.API.Base.OrderInfo {
     using System;
+    using ValidationIssues = Milerel.API.Core.Validation.IssuesCollection;
     using System.Collections.Generic;
     using System.Data;
     using System.Xml.Serialization;
     using System.Linq;
-    using Milerel.Common.Core.Extension;
     using Milerel.API.Core;
     using Milerel.API.Generated;
     using TIMSS.Common;
+    using Functions = TIMSS.Common.Functions;
     using TIMSS.Enumerations;
-    using Ch = Milerel.API.Core.Events.Constants;
-    using LocalCollections = Milerel.API.Generated.OrderInfo.Collections;
-    using Milerel.Contract.CommerceTransaction;
-    using Milerel.Contract.Member;
     using Milerel.API.Core.Validation;
     using Milerel.API.Generated.AccountingInfo;
-    using Global;
     using System.Data.SqlClient;
     using Milerel.DataAccess;
     using System.Text;
     using Milerel.API.Generated.ProductInfo;
-    using Milerel.API.Generated.ProjectInfo;
-    using TIMSS.Common.Exceptions;
-    using TIMSS.Logging;
 
     /// <summary>
     /// An object representing the ORDER_MASTER record.

@@ -7,13 +7,10 @@ using TIMSS.Common;
 using TIMSS.Enumerations;
 using TIMSS.Interfaces;
 using TIMSS.SqlObjects;
-using Milerel.Contract.Glossary;
 using Milerel.DataAccess;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.API.Generated.GLInfo;
-using Milerel.API.Generated.SecurityAdministrationInfo;
 
 namespace Milerel.API.Base.OrderInfo
 {
@@ -153,7 +150,7 @@ namespace Milerel.API.Base.OrderInfo
 			// This procedure must succeed before the renewal procedure runs. Any failure is
 			// reported using its first validation message.
 			SRP = new StoredProcedureRequest("AddUserDefinedTypeToTempDB");
-			RQ = new QueryRequest(SRP, (string)null);
+			RQ = new QueryRequest(SRP, null);
 			qrTemp = Global.App.Execute(BusinessContext, RQ);
 			if (!qrTemp.Success)
 			{
@@ -580,7 +577,7 @@ namespace Milerel.API.Base.OrderInfo
 				sp.InvocationParameters.Add(new StoredProcedureParameterItem("ip_TransferRenewalOrderNumber", this.RenewalTransferOrderNo, ParameterDirection.Input));
 			}
 
-			return new QueryRequest(sp, (string)null);
+			return new QueryRequest(sp, null);
 		}
 
 		/// <summary>

@@ -1,10 +1,8 @@
 namespace Milerel.API.Base.OrderInfo
 {
     using System.Linq;
-    using Milerel.API.Base.OrderInfoEntityHelpers;
-    using Milerel.API.Base.ProductEntityHelpers;
+    using Milerel.API.Generated.SubscriptionInfo;
     using Milerel.API.Base.SubscriptionInfo;
-    using Milerel.API.Base.ZMSentOrdersMgmtCommon;
 
     /// <summary>
     /// Summary description for OrderMaster
@@ -19,20 +17,20 @@ namespace Milerel.API.Base.OrderInfo
         {
             SubscriptionIssue oIssue = null;
             // Lines without an advertising detail or with an empty issue sequence are skipped.
-            foreach (OrderDetail oOrderDetail in this.OrderDetails)
-                if (oOrderDetail.OrderAdvertisingDetail != null && !string.IsNullOrEmpty(oOrderDetail.OrderAdvertisingDetail.IssueSeq))
+            foreach (OrderDetail oOrderDetail in this.Details)
+                if (oOrderDetail.OrderAdvertisingDetail != null && oOrderDetail.OrderAdvertisingDetail.IssueSeq != 0)
                 {
                     // A line matches only when both the issue and supplement sequence agree; the
                     // first matching issue wins, and a line with no match is left unchanged.
                     oIssue = this.SubscriptionInfoResult.SubscriptionIssues.FirstOrDefault(x => x.IssueSeq == oOrderDetail.OrderAdvertisingDetail.IssueSeq && x.SupplementSeq == oOrderDetail.OrderAdvertisingDetail.SupplementSeq);
                     if (oIssue != null)
                     {
-                        oOrderDetail.OrderAdvertisingDetail.CopyChangeOrderResult = oIssue;
-                        oOrderDetail.OrderAdvertisingDetail.SubscriptionID = this.SubscriptionInfoResult.SubscriptionID;
+                        ((OrderAdvertisingDetail)oOrderDetail.OrderAdvertisingDetail).CopyChangeOrderResult = oIssue;
+                        ((OrderAdvertisingDetail)oOrderDetail.OrderAdvertisingDetail).SubscriptionID = this.SubscriptionInfoResult.SubscriptionID;
                         // The ad number is always taken from the first subscription detail, so
                         // every matched line gets the same value; First() throws if the collection
                         // is empty.
-                        oOrderDetail.OrderAdvertisingDetail.AdNumber = this.SubscriptionInfoResult.ContextSubscriptionDetails.First().AdSequence;
+                        ((OrderAdvertisingDetail)oOrderDetail.OrderAdvertisingDetail).AdNumber = this.SubscriptionInfoResult.ContextSubscriptionDetails.First().AdSequence;
                     }                    
                 }
         }

@@ -8,25 +8,11 @@ using System.Text;
 using Milerel.API.Generated;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
-using Milerel.API.Core.Cancel;
-using Milerel.API.Core.Expressions;
-using Milerel.API.Core.Cloning;
-using Milerel.API.Core.Payment;
-using Milerel.API.Core.AccountsReceivable;
-using Milerel.API.Core.Taxes;
-using Milerel.API.Core.Taxes.AvalaraTax;
 using Milerel.API.Generated.ApplicationInfo;
-using Milerel.API.Generated.BillingInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
-using Milerel.API.Generated.GlobalPublicInfo;
-using Milerel.API.Generated.GlobalPublicJoins;
-using Milerel.API.Generated.GlobalPublicLookups;
-using Milerel.API.Generated.GlobalPublicRuleSettings;
 using Milerel.API.Generated.MembershipInfo;
-using Milerel.API.Generated.OrderDataInfo;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ProductInfo;
-using Milerel.API.Generated.SalesOrderInfo;
 using TIMSS.Common;
 using TIMSS.Enumerations;
 using TIMSS.Enumerations.OrderInfo;
@@ -520,7 +506,7 @@ namespace Milerel.API.Base.OrderInfo
 
                     // Once cancelled the order status cannot change; the issue is raised for any
                     // modification from C.
-                    isValid = Convert.ToString(this.GetOriginalPropertyValue("OrderStatusCode")) != "C";
+                    isValid = Convert.ToString(this.get_GetOriginalPropertyValue("OrderStatusCode")) != "C";
                     if (!isValid)
                     {
                         this.ValidationIssues.Assert(true, new Milerel.API.Core.Validation.IssueBase("ORD_INVALID_STATUS_CHANGE_ISSUE", this, "ORDER_STATUS_CODE", "Order Status", status, newStatus, "Already cancelled line can change the status."));
@@ -533,7 +519,7 @@ namespace Milerel.API.Base.OrderInfo
                             this.ValidationIssues.Assert(true, new Milerel.API.Core.Validation.IssueBase("ORD_INVALID_STATUS_CHANGE_ISSUE", this, "ORDER_STATUS_CODE", "Order Status", status, newStatus, "Invoiced line exists for the order."));
                             isValid = false;
                         }
-                        else if (Convert.ToString(this.GetOriginalPropertyValue("OrderStatusCode")) == "A" && IsDetailLineBackOrder())
+                        else if (Convert.ToString(this.get_GetOriginalPropertyValue("OrderStatusCode")) == "A" && IsDetailLineBackOrder())
                         {
                             this.ValidationIssues.Assert(true, new Milerel.API.Core.Validation.IssueBase("ORD_INVALID_STATUS_CHANGE_ISSUE", this, "ORDER_STATUS_CODE", "Order Status", status, newStatus, ""));
                             isValid = false;
@@ -543,7 +529,7 @@ namespace Milerel.API.Base.OrderInfo
                     {
                         // Cancelling from A or P is rejected here without any issue being
                         // asserted.
-                        if (Convert.ToString(this.GetOriginalPropertyValue("OrderStatusCode")) == "A" || Convert.ToString(this.GetOriginalPropertyValue("OrderStatusCode")) == "P")
+                        if (Convert.ToString(this.get_GetOriginalPropertyValue("OrderStatusCode")) == "A" || Convert.ToString(this.get_GetOriginalPropertyValue("OrderStatusCode")) == "P")
                         {
                             isValid = false;
                         }
@@ -559,7 +545,7 @@ namespace Milerel.API.Base.OrderInfo
             }
 
             //Check if credit limit exceeded when the order is confirmed from a Shopping Cart Order
-            if (Utilities.StringsEqual(this.OrderStatusCode, "A") && Convert.ToString(this.GetOriginalPropertyValue("OrderStatusCode")) == "P")
+            if (Utilities.StringsEqual(this.OrderStatusCode, "A") && Convert.ToString(this.get_GetOriginalPropertyValue("OrderStatusCode")) == "P")
             {
                 isValid = IsCustomerCreditValid(this.BaseOrderBalance);
                 this.ValidationIssues.Assert(!isValid, new Milerel.API.Core.Validation.IssueBase("ORD_CREDIT_RESTRICTION_EXISTS_ISSUE", this, null));
@@ -959,7 +945,7 @@ namespace Milerel.API.Base.OrderInfo
             {
                 // Each related line number is expected to exist in Details; a missing one gives
                 // null and the next line throws.
-                oDetail = Details.Expand().Find(o => o.OrderLineNumber == Convert.ToInt32(RelatedLineNos[i]));
+                oDetail = (Milerel.API.Base.OrderInfo.OrderDetail)Details.Expand().Find(o => o.OrderLineNumber == Convert.ToInt32(RelatedLineNos[i]));
                 // The parent's rate code decides which component package id to remove; this relies
                 // on the parent being listed before its components, since toRemoveId is 0 until
                 // then.
@@ -1004,7 +990,7 @@ namespace Milerel.API.Base.OrderInfo
             ProductPricing price = null;
             bool isPriceDefined = true;
 
-            lineDetails = Details.Expand().Find(o => o.OrderLineNumber == LineNumber);
+            lineDetails = (Milerel.API.Base.OrderInfo.OrderDetail)Details.Expand().Find(o => o.OrderLineNumber == LineNumber);
 
             // Without a proposed rate code the default web or non-web price is used; with one,
             // that exact rate code is priced. No price means the change is unsupported.

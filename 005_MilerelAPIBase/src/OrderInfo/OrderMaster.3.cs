@@ -3,10 +3,8 @@ using Milerel.API.Core.Validation;
 using Milerel.API.Generated.AccountingInfo;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
-using Milerel.API.Generated.DatasetHandlers.BusinessContexts;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.API.Generated.OrderInfo;
-using Milerel.API.Generated.OrgMembershipInfo;
 using Milerel.API.Generated.ProductInfo;
 using System;
 using System.Collections.Generic;
@@ -15,7 +13,6 @@ using System.Data.Common;
 using System.Linq;
 using TIMSS.Common;
 using TIMSS.Enumerations;
-using TIMSS.SharedProduct;
 
 namespace Milerel.API.Base.OrderInfo
 {
@@ -411,7 +408,7 @@ namespace Milerel.API.Base.OrderInfo
             if (!IsNewObjectFlag)
             {
                 //check for any user response with -ORD_MASTER_BILL_CUSTOMER_CHANGE_ISSUE,            
-                if (!ValidationIssues.HandleResponseRequiredIssue(IssueBase.GetIssueKey("ORD_MASTER_BILL_CUSTOMER_CHANGE_ISSUE", this), "no"))
+                if (!ValidationIssues.HandleResponseRequiredIssue(IssueBase.GetIssueKey("ORD_MASTER_BILL_CUSTOMER_CHANGE_ISSUE", this), new[] { "no" }))
                 {
                     ValidationIssues.Assert(!Utilities.StringsEqual(Convert.ToString(get_GetOriginalPropertyValue("BillMasterCustomerId")), BillMasterCustomerId) ||
                         !(Convert.ToInt32(get_GetOriginalPropertyValue("BillSubCustomerId")) == BillSubCustomerId),

@@ -5,11 +5,8 @@ using System.Data;
 using System.Linq;
 using System.Text;
 using Milerel.API.Core;
-using Milerel.API.Core.Constants;
 using Milerel.API.Core.Validation;
 using TIMSS.Common;
-using Milerel.LogicLayers.Extensions;
-using Milerel.LogicLayers;
 using Milerel.Logging;
 using TIMSS.Enumerations;
 
@@ -366,10 +363,10 @@ namespace Milerel.API.Base.OrderInfo
                     // Both read-only flags are lifted before the write and restored after it.
                     // Leaving either one lifted would let later edits change the print date.
                     child.set_ReadOnly("InvoicePrintDate", false);
-                    child.Schema.Item("InvoicePrintDate").IsReadOnly.OnUpdate = false;
+                    child.Schema["InvoicePrintDate"].IsReadOnly.OnUpdate = false;
                     child.InvoicePrintDate = Global.App.ServerDateTime;
                     child.set_ReadOnly("InvoicePrintDate", true);
-                    child.Schema.Item("InvoicePrintDate").IsReadOnly.OnUpdate = true;
+                    child.Schema["InvoicePrintDate"].IsReadOnly.OnUpdate = true;
                 }
             }
 
@@ -873,7 +870,7 @@ namespace Milerel.API.Base.OrderInfo
                 return PreservedOrderData.GetValue(propertyName, 0);
             }
             else
-                return this.GetOriginalPropertyValue(propertyName);
+                return this.get_GetOriginalPropertyValue(propertyName);
         }
 
        
@@ -948,7 +945,7 @@ namespace Milerel.API.Base.OrderInfo
                             }
                             else
                             {
-                                detail.OrderQuantity = Convert.ToInt64(GetOriginalPropertyValue("OrderQuantity")) + AvailableQty;
+                                detail.OrderQuantity = Convert.ToInt64(get_GetOriginalPropertyValue("OrderQuantity")) + AvailableQty;
                             }
 
                         }
@@ -1002,7 +999,7 @@ namespace Milerel.API.Base.OrderInfo
 
                 // The bill address is checked only on new orders or when the address changed,
                 // against the customer's cached address list.
-                if (IsNewObjectFlag || IsPropertyValueChanged("BillAddressId"))
+                if (IsNewObjectFlag || get_IsPropertyValueChanged("BillAddressId"))
                 {
                     //Check against local caached collection
                     Generated.CustomerInfo.CustomerAddressDetail customerAddressDetail = BillToCustomer.AddressDetails.Expand().Find(o =>
@@ -1027,7 +1024,7 @@ namespace Milerel.API.Base.OrderInfo
             {
 
                 // The ship address is checked only on new orders or when the address changed.
-                if (IsNewObjectFlag || IsPropertyValueChanged("ShipAddressId"))
+                if (IsNewObjectFlag || get_IsPropertyValueChanged("ShipAddressId"))
                 {
                     //Check against local caached collection
                     Generated.CustomerInfo.CustomerAddressDetail customerAddressDetail = ShipToCustomer.AddressDetails.Expand().Find(o =>
@@ -1053,7 +1050,7 @@ namespace Milerel.API.Base.OrderInfo
             {
                 //If a new order is being placed or if existing order's ship address is modified
                 //Hence the iteration is done in the reverse order to take collection changes into consideration
-                if (Details[i].IsNewObjectFlag || Details[i].IsPropertyValueChanged("ShipAddressId"))
+                if (Details[i].IsNewObjectFlag || Details[i].get_IsPropertyValueChanged("ShipAddressId"))
                 {
                     if (Details[i].ShipAddressDetailInfo != null)
                     {

@@ -12,7 +12,6 @@ namespace Milerel.API.Base.OrderInfo
     using global::TIMSS.Enumerations;
     using global::TIMSS.Enumerations.OrderInfo;
     using global::Milerel.API.Core.Validation;
-    using postsAlias = global::TIMSS.AdminObjects.PostsAndFees;
     using System.Xml.Serialization;
     using global::TIMSS.SqlObjects;
     
@@ -20,21 +19,8 @@ namespace Milerel.API.Base.OrderInfo
     /// <summary>
     /// A Business object that represents the ORDER_MASTER table.
     /// </summary>
-    [Serializable()]
-	public class OrderMaster : Milerel.API.Generated.OrderInfo.OrderMaster
+	public partial class OrderMaster : Milerel.API.Generated.OrderInfo.OrderMaster
 	{
-		/// <summary>Gets the currency of the base amounts.</summary>
-		public override string BaseCurrency
-		{
-			get { return this.CurrencyCode; }
-		}
-
-		/// <summary>Gets the preserved original values of the order.</summary>
-        public virtual OrderPreserve PreservedOrderData
-        {
-            get { return RelatedObjects["PreservedOrderData"] as OrderPreserve; }
-        }
-
         /// <summary>
         /// This method is required to be called after altering line, the line data, 
         /// or after updating any other data that drives the calculation of the order.

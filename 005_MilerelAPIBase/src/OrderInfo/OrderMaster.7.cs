@@ -1,4 +1,3 @@
-using Milerel.API.Core.DataAccessLayer;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated.AdvertisingInfo;
@@ -7,8 +6,6 @@ using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.SubscriptionInfo;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.Core.Exceptions;
-using Milerel.Couriers;
 using Milerel.DataAccess;
 using System;
 using System.Collections.Generic;
@@ -17,7 +14,7 @@ using System.Linq;
 using System.Text;
 using TIMSS.Common;
 using TIMSS.SqlObjects;
-using TIMSS.Types;
+using RowCountRequest = TIMSS.SqlObjects.RowCountRequest;
 
 namespace Milerel.API.Base.OrderInfo
 {
@@ -167,7 +164,7 @@ namespace Milerel.API.Base.OrderInfo
                     // A contract that starts after the order date needs a Yes or No answer. Yes
                     // accepts it; No, or no answer yet, makes it invalid, and with no answer the
                     // issue is raised.
-                    if (ValidationIssues.HandleResponseRequiredIssue(strIssueKey, ref strResponseValue, new[] { StandardResponseEnum.Yes, StandardResponseEnum.No }, new[] { "yes", "no" }))
+                    if (ValidationIssues.HandleResponseRequiredIssue(strIssueKey, ref strResponseValue, new[] { "yes", "no" }, new[] { "yes", "no" }))
                     {
                         if ((strResponseValue).ToLower() == "yes")
                         {
@@ -602,7 +599,7 @@ namespace Milerel.API.Base.OrderInfo
                         Details[h].PaymentSchedules.IsFilled = false;
                         if (Details[h].PaymentSchedules.Expand().Count > 0)
                         {
-                            OrderPaymentSchedule orderPaymentSchedule = Details[h].PaymentSchedules.Expand().FindAll((OrderPaymentSchedule o) => o.PaymentStatusCode == "PENDING").OrderBy((OrderPaymentSchedule ops) => ops.DueDate).FirstOrDefault();
+                            OrderPaymentSchedule orderPaymentSchedule = (OrderPaymentSchedule)Details[h].PaymentSchedules.Expand().FindAll(o => o.PaymentStatusCode == "PENDING").OrderBy(ops => ops.DueDate).FirstOrDefault();
 
                             if (orderPaymentSchedule is not null)
                             {

@@ -10,6 +10,7 @@ using System.Collections.Generic;
 using TIMSS.Common;
 using TIMSS.Enumerations;
 using TIMSS.SqlObjects;
+using Milerel.API.Generated.ProductInfo;
 
 namespace Milerel.API.Base.OrderInfo
 {
@@ -344,7 +345,7 @@ namespace Milerel.API.Base.OrderInfo
                         // before this recalculation can be restored or compared.
                         if(!PreviousShipAmounts.Contains(oDetail.OrderLineNumber))
                         {
-                        PreviousShipAmounts.Add(oDetail.OrderLineNumber,oDetail.GetOriginalPropertyValue("ActualShipAmount"));
+                        PreviousShipAmounts.Add(oDetail.OrderLineNumber,oDetail.get_GetOriginalPropertyValue("ActualShipAmount"));
                         }
                     
                 }

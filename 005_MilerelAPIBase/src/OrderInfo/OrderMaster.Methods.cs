@@ -3,13 +3,10 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Linq;
 using Milerel.API.Core;
-using Milerel.API.Extensions;
 using Milerel.DataAccess;
 using Milerel.Logging;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.API.Generated.OrderInfo;
-using Milerel.API.Generated.CorporationInfo;
-using Milerel.API.Generated.FulfillmentInfo;
 using Milerel.API.Generated.AccountingInfo;
 using Milerel.API.Base;
 
@@ -73,7 +70,7 @@ namespace Milerel.API.Base.OrderInfo
                     // receipt are then created on the same ARReceipt instance.
                     if (arReceiptTable[receiptNo] == null)
                     {
-                        ARReceipts receipts = (ARReceipts)Global.GetCollection(BusinessContext, CALNENIX.Enumerations.NamespaceEnum.Accounting, "ARReceipts");
+                        ARReceipts receipts = (ARReceipts)Global.GetCollection(BusinessContext, TIMSS.Enumerations.NamespaceEnum.Accounting, "ARReceipts");
                         receipts.Fill(receiptNo);
                         arReceiptTable.Add(receiptNo, receipts[0]);
                     }
@@ -98,7 +95,7 @@ namespace Milerel.API.Base.OrderInfo
             SortedList deferredOrderLines = null;
             SortedList writeOffOrderLines = null;
 
-            OrderDetails payPrioritySortedLines = Details.Expand();
+            OrderDetails payPrioritySortedLines = (Milerel.API.Base.OrderInfo.OrderDetails)Details.Expand();
             Transactions.Expand();
 
             Hashtable TransferTable = new Hashtable();
@@ -298,7 +295,7 @@ namespace Milerel.API.Base.OrderInfo
                     continue;
 
                 decimal creditAmount = Convert.ToDecimal(OverPaidOrderLines[fromLineIndex]);
-                fromDetailLine = Details.Find(x => x.OrderLineNumber == fromLineIndex);
+                fromDetailLine = (Milerel.API.Base.OrderInfo.OrderDetail)Details.Find(x => x.OrderLineNumber == fromLineIndex);
 
                 overPaidLineOrgAmount = creditAmount;
                 receiptsToTransfer = GetReceiptsForAutoAdjust(fromDetailLine);
@@ -353,7 +350,7 @@ namespace Milerel.API.Base.OrderInfo
                                     continue;
 
                                 decimal underpaidAmount = Convert.ToDecimal(UnderPaidOrderLines[targetLineIndex]);
-                                targetDetailLine = Details.Find(x => x.OrderLineNumber == targetLineIndex);
+                                targetDetailLine = (Milerel.API.Base.OrderInfo.OrderDetail)Details.Find(x => x.OrderLineNumber == targetLineIndex);
 
                                 if (overPaidLinePaidAmount != 0)
                                 {
@@ -445,12 +442,12 @@ namespace Milerel.API.Base.OrderInfo
         public virtual Milerel.API.Generated.AccountingInfo.ARReceipts GetReceiptsForAutoAdjust(OrderDetail detailLine)
         {
 
-            Milerel.API.Generated.AccountingInfo.ARReceipts arReceipts = (Milerel.API.Generated.AccountingInfo.ARReceipts)Global.GetCollection(detailLine.BusinessContext, CALNENIX.Enumerations.NamespaceEnum.Accounting, "ARReceipts");
+            Milerel.API.Generated.AccountingInfo.ARReceipts arReceipts = (Milerel.API.Generated.AccountingInfo.ARReceipts)Global.GetCollection(detailLine.BusinessContext, TIMSS.Enumerations.NamespaceEnum.Accounting, "ARReceipts");
 
             foreach (Milerel.API.Generated.AccountingInfo.ARTransaction ARTxn in detailLine.OrderLineTransactions.Expand())
             {
                 if (detailLine.OrderLineNumber == ARTxn.OrderLineNumber &&
-                (CALNENIX.Common.Utilities.StringsEqual(ARTxn.TransactionTypeCode, "1") || CALNENIX.Common.Utilities.StringsEqual(ARTxn.TransactionTypeCode, "2") || CALNENIX.Common.Utilities.StringsEqual(ARTxn.TransactionTypeCode, "3")) &&
+                (TIMSS.Common.Utilities.StringsEqual(ARTxn.TransactionTypeCode, "1") || TIMSS.Common.Utilities.StringsEqual(ARTxn.TransactionTypeCode, "2") || TIMSS.Common.Utilities.StringsEqual(ARTxn.TransactionTypeCode, "3")) &&
                 ARTxn.PostedFlag && ARTxn.ReceiptNumber > 0)
                 {
                     if (arReceipts.Count > 0)
@@ -578,7 +575,7 @@ namespace Milerel.API.Base.OrderInfo
             OrderMaster transferFromOrder = (OrderMaster)PostSaveCollection[0];
             OrderDetail recycledDetailLine = (OrderDetail)transferFromOrder.Details.Expand().Find(x => x.OrderLineNumber == orderLineNo);
 
-            CancellationHelper helper = Global.GetHelperObject <CancellationHelper>(CALNENIX.Enumerations.NamespaceEnum.Fulfillment, "CancellationHelper");
+            CancellationHelper helper = Global.GetHelperObject <CancellationHelper>(TIMSS.Enumerations.NamespaceEnum.Fulfillment, "CancellationHelper");
             CancellationProcessResult cpr = helper.CreateCancellation(transferFromOrder, null, orderLineNo, recycledDetailLine.CycleBeginDate, false, false, false);
             CancellationDTO cDTO = cpr.CancellationValue;
             cDTO.DefaultWriteOffFlag = true;
@@ -621,7 +618,7 @@ namespace Milerel.API.Base.OrderInfo
         /// </summary>
         protected virtual OrderMaster PostSaveRenewOperations(string orderNo, int orderLineNo)
         {
-            OrderMasters tempOrderMasters = (OrderMasters)Global.GetCollection(BusinessContext, CALNENIX.Enumerations.NamespaceEnum.Fulfillment, "OrderMasters");
+            OrderMasters tempOrderMasters = (OrderMasters)Global.GetCollection(BusinessContext, TIMSS.Enumerations.NamespaceEnum.Fulfillment, "OrderMasters");
             tempOrderMasters.Fill(orderNo);
             OrderMaster tranferToOrder = null;
 
@@ -671,7 +668,7 @@ namespace Milerel.API.Base.OrderInfo
         {
             if (PostSaveCollection == null)
             {
-                OrderMasters posSaveTranferFromOrders = (OrderMasters)Global.GetCollection(BusinessContext, CALNENIX.Enumerations.NamespaceEnum.Fulfillment, "OrderMasters");
+                OrderMasters posSaveTranferFromOrders = (OrderMasters)Global.GetCollection(BusinessContext, TIMSS.Enumerations.NamespaceEnum.Fulfillment, "OrderMasters");
                 posSaveTranferFromOrders.Fill(orderNo);
 
                 if (posSaveTranferFromOrders.Expand().Count == 0)
@@ -775,12 +772,12 @@ namespace Milerel.API.Base.OrderInfo
         {
 
             Milerel.API.Generated.AccountingInfo.ARReceipts arReceipts = null;
-            arReceipts = (ARReceipts)this.GetCollection(CALNENIX.Enumerations.NamespaceEnum.Accounting, "ARReceipts");
+            arReceipts = (ARReceipts)this.GetCollection(TIMSS.Enumerations.NamespaceEnum.Accounting, "ARReceipts");
 
             foreach (ARTransaction ARTxn in oDetailLine.OrderLineTransactions)
             {
                 if (oDetailLine.OrderLineNumber == ARTxn.OrderLineNumber &&
-                (CALNENIX.Common.Utilities.StringsEqual(ARTxn.TransactionTypeCode, "1") || CALNENIX.Common.Utilities.StringsEqual(ARTxn.TransactionTypeCode, "2") || CALNENIX.Common.Utilities.StringsEqual(ARTxn.TransactionTypeCode, "3")) && ARTxn.ReceiptNumber > 0)
+                (TIMSS.Common.Utilities.StringsEqual(ARTxn.TransactionTypeCode, "1") || TIMSS.Common.Utilities.StringsEqual(ARTxn.TransactionTypeCode, "2") || TIMSS.Common.Utilities.StringsEqual(ARTxn.TransactionTypeCode, "3")) && ARTxn.ReceiptNumber > 0)
                 {
                     if (arReceipts.Count > 0)
                     {
@@ -862,37 +859,37 @@ namespace Milerel.API.Base.OrderInfo
             string parameterDelimiter = ",";
 
             sbSQLString.Append("usp_TransferReceipt ");
-            sbSQLString.Append(CALNENIX.Common.Functions.QuoteString(receiptNumber));
+            sbSQLString.Append(TIMSS.Common.Functions.QuoteString(receiptNumber));
 
             sbSQLString.Append(parameterDelimiter);
-            sbSQLString.Append(CALNENIX.Common.Functions.QuoteString("ORDER"));
+            sbSQLString.Append(TIMSS.Common.Functions.QuoteString("ORDER"));
             sbSQLString.Append(parameterDelimiter);
-            sbSQLString.Append(CALNENIX.Common.Functions.QuoteString(oFromDetailLine.OrderNumber));
+            sbSQLString.Append(TIMSS.Common.Functions.QuoteString(oFromDetailLine.OrderNumber));
             sbSQLString.Append(parameterDelimiter);
             sbSQLString.Append(oFromDetailLine.OrderLineNumber.ToString());
             sbSQLString.Append(parameterDelimiter);
-            sbSQLString.Append(CALNENIX.Common.Functions.QuoteString(oFromDetailLine.CurrencyCode));
+            sbSQLString.Append(TIMSS.Common.Functions.QuoteString(oFromDetailLine.CurrencyCode));
 
             sbSQLString.Append(parameterDelimiter);
-            sbSQLString.Append(CALNENIX.Common.Functions.QuoteString(oToDetailLine.OrderNumber));
+            sbSQLString.Append(TIMSS.Common.Functions.QuoteString(oToDetailLine.OrderNumber));
             sbSQLString.Append(parameterDelimiter);
             sbSQLString.Append(oToDetailLine.OrderLineNumber.ToString());
             sbSQLString.Append(parameterDelimiter);
-            sbSQLString.Append(CALNENIX.Common.Functions.QuoteString(oToDetailLine.CurrencyCode));
+            sbSQLString.Append(TIMSS.Common.Functions.QuoteString(oToDetailLine.CurrencyCode));
             sbSQLString.Append(parameterDelimiter);
-            sbSQLString.Append(CALNENIX.Common.Functions.InvariantDecimal(ActualAmountToTransfer));
+            sbSQLString.Append(TIMSS.Common.Functions.InvariantDecimal(ActualAmountToTransfer));
 
             sbSQLString.Append(parameterDelimiter);
-            sbSQLString.Append(CALNENIX.Common.Functions.QuoteString(oToDetailLine.ShipMasterCustomerId));
+            sbSQLString.Append(TIMSS.Common.Functions.QuoteString(oToDetailLine.ShipMasterCustomerId));
             sbSQLString.Append(parameterDelimiter);
             sbSQLString.Append(oToDetailLine.ShipSubCustomerId.ToString());
 
             //p_AddModOperatorAlias,p_SourceApplicationTypeCode
 
             sbSQLString.Append(parameterDelimiter);
-            sbSQLString.Append(CALNENIX.Common.Functions.QuoteString(this.AddModOperatorAlias.ToUpper()));
+            sbSQLString.Append(TIMSS.Common.Functions.QuoteString(this.AddModOperatorAlias.ToUpper()));
             sbSQLString.Append(parameterDelimiter);
-            sbSQLString.Append(CALNENIX.Common.Functions.QuoteString("ORDERTRANSFER"));
+            sbSQLString.Append(TIMSS.Common.Functions.QuoteString("ORDERTRANSFER"));
 
             //p_BatchId Call Financial Batch
             sbSQLString.Append(parameterDelimiter);
@@ -900,11 +897,11 @@ namespace Milerel.API.Base.OrderInfo
             // batch id.
             if (Global.FinancialBatches.Exists(this.BusinessContext))
             {
-                sbSQLString.Append(CALNENIX.Common.Functions.QuoteString(Global.FinancialBatches[this.BusinessContext].BatchId));
+                sbSQLString.Append(TIMSS.Common.Functions.QuoteString(Global.FinancialBatches[this.BusinessContext].BatchId));
             }
             else
             {
-                sbSQLString.Append(CALNENIX.Common.Functions.QuoteString(string.Empty));
+                sbSQLString.Append(TIMSS.Common.Functions.QuoteString(string.Empty));
             }
             //p_LockProfileFlag
             sbSQLString.Append(parameterDelimiter);

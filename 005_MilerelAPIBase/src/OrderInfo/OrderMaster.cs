@@ -7,16 +7,14 @@ using System.Linq;
 using System.Text;
 
 using Milerel.API.Core;
-using Milerel.API.Generated.CodeTableInfo;
-using Common = TIMSS.Common;
-using Functions = Milerel.API.Generated.DatabaseInfo.Functions;
 using Generated = Milerel.API.Generated;
-using Global = Milerel.API.Core.Globals;
+using Global = Milerel.Global;
 using SqlObject = TIMSS.SqlObjects;
 using Enumerations = TIMSS.Enumerations;
 
 namespace Milerel.API.Base.OrderInfo
 {
+	using Common = TIMSS.Common;
 	#region Class "OrderMaster"
 	/// <summary>End-user customizable business logic class that overrides the
 	/// generated code.</summary>
@@ -559,7 +557,7 @@ namespace Milerel.API.Base.OrderInfo
                 Values = oComponentList.GetByIndex(iRow).ToString().Split(',');
 
                 int.TryParse(Values[6], out nLevel); //assign out parameter
-                if (Common.Utilities.StringsEqual(oParentDetail.LineTypeCode, TIMSS.LineType.COMPONENT, true)
+                if (Common.Utilities.StringsEqual(oParentDetail.LineTypeCode, LineType.COMPONENT, true)
                     && oParentDetail.ParentDetail != null
                     && Common.Utilities.StringsEqual(oParentDetail.ParentDetail.Product.PackageSelectionTypeCode, "SELECT", true)
                     && Common.Utilities.StringsEqual(oParentDetail.ParentDetail.Product.ProductTypeCode, "P", true))

@@ -4,31 +4,17 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Data;
 using TIMSS.Common;
-using TIMSS.Data;
 using TIMSS.Enumerations;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
-using Milerel.API.Core.Messaging;
 using Milerel.API.Generated.ProductInfo;
-using Milerel.API.Generated.ComponentInfo;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.API.Generated.OrderRelatedRecordInfo;
-using Milerel.API.Generated.MemberInfo;
-using Milerel.API.Generated.MembershipInventoryInfo;
-using Milerel.API.Generated.InventoryTransactionInfo;
 using Milerel.API.Generated.AccountingInfo;
 using Milerel.API.Generated.SubscriptionInfo;
-using Milerel.API.Generated.CommerceMemberInfo;
 using Milerel.Logging;
 using System.IO.Compression;
-using Milerel.API.Generated.GlobalTaxCacheInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
-using Milerel.API.Generated.GlobalPriceCacheInfo;
-using Milerel.API.Generated.AuthenticationInfo;
-using Milerel.API.Generated.HandlerInventoryCacheInfo;
 using TIMSS.Client.Implementation;
-using Milerel.API.Generated.UserContentInfo;
-using PackageUserContent = Milerel.API.Generated.PackageUserContentInfo;
 
 
 namespace Milerel.API.Base.OrderInfo
@@ -713,17 +699,17 @@ namespace Milerel.API.Base.OrderInfo
                     // parent keeps its code if it is still valid.
                     if (oDetail.OrderLineNumber == oDetail.RelatedLineNumber)
                     {
-                        oDetail.SetRateCode(this.OrderRateStructure.HelperObject.GetDefaultRateCode(this.BusinessContext, oDetail.ProductId, this.RateStructure, this.OrderMethodCode == "WEB"));
+                        oDetail.SetRateCode(OrderRateStructure.HelperObject.GetDefaultRateCode(this.BusinessContext, oDetail.ProductId, this.RateStructure, this.OrderMethodCode == "WEB"));
                     }
                     else
                     {
                         if (Utilities.StringInArr(oDetail.ParentDetail.Subsystem, new string[] { "MBR", "SUB" }) && Utilities.StringInArr(oDetail.Subsystem, new string[] { "MBR", "SUB" }))
                         {
-                            oDetail.SetRateCode(oDetail.IsRateCodeValidForChangedRateStructure() ? oDetail.RateCode : this.OrderRateStructure.HelperObject.GetDefaultRateCode(this.BusinessContext, oDetail.ProductId, this.RateStructure, this.OrderMethodCode == "WEB"));
+                            oDetail.SetRateCode(oDetail.IsRateCodeValidForChangedRateStructure() ? oDetail.RateCode : OrderRateStructure.HelperObject.GetDefaultRateCode(this.BusinessContext, oDetail.ProductId, this.RateStructure, this.OrderMethodCode == "WEB"));
                         }
                         else
                         {
-                            oDetail.SetRateCode(this.OrderRateStructure.HelperObject.GetDefaultRateCode(this.BusinessContext, oDetail.ProductId, this.RateStructure, this.OrderMethodCode == "WEB"));
+                            oDetail.SetRateCode(OrderRateStructure.HelperObject.GetDefaultRateCode(this.BusinessContext, oDetail.ProductId, this.RateStructure, this.OrderMethodCode == "WEB"));
                         }
                     }
                 }

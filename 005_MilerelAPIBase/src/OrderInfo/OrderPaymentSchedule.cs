@@ -10,11 +10,8 @@ using System.Runtime.Serialization;
 
 
 using Milerel.API.Core;
-using Milerel.API.Core.Data;
-using Milerel.API.Core.Support;
 using Milerel.API.Core.Validation;
 
-using Milerel.API.Generated.BillingInfo;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ProductInfo;
 using TIMSS.API.Core;
@@ -23,7 +20,6 @@ using Milerel.API.Generated.CustomerInfo;
 using System.Data.SqlClient;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using TIMSS.Enumerations;
-using Milerel.API.WebSupport;
 
 
 using TIMSS.Common;
@@ -39,6 +35,9 @@ namespace Milerel.API.Base.OrderInfo
     [Serializable]
     public class OrderPaymentSchedule : Milerel.API.Generated.OrderInfo.OrderPaymentSchedule
    {
+      /// <summary>Whether the schedule belongs to a credit memo raised from an AR invoice.</summary>
+      public virtual bool IsCreditMemoFromARInvoice { get; set; }
+
       /// <summary>
       /// Caches the owning order line after the first lookup. It is never refreshed for the life of
       /// this object.
@@ -115,8 +114,8 @@ namespace Milerel.API.Base.OrderInfo
             // Removal is allowed when the order line's TransferToOrder was cleared in this
             // session, when a credit memo from an AR invoice is in change mode and not authorized,
             // or when the schedule is editable.
-            if (string.IsNullOrEmpty(((OrderDetail)this.OrderDetail).TransferToOrder) && !string.IsNullOrEmpty(Common.GetNullAsEmptyString(this.OrderDetail.GetOriginalPropertyValue("TransferToOrder")))
-               || (IsCreditMemoFromARInvoice && ((OrderDetail)this.OrderDetail).OrderMaster.IsChangeModeSet && ((OrderDetail)this.OrderDetail).CheckIsNotAuthorized())
+            if (string.IsNullOrEmpty(((OrderDetail)this.OrderDetail).TransferToOrder) && !string.IsNullOrEmpty(Common.GetNullAsEmptyString(this.OrderDetail.get_GetOriginalPropertyValue("TransferToOrder")))
+               || (IsCreditMemoFromARInvoice && ((OrderMaster)((OrderDetail)this.OrderDetail).OrderMaster).IsChangeModeSet && ((OrderDetail)this.OrderDetail).CheckIsNotAuthorized())
                 || CanEditSchedule)
             {
                 if (this.RootObject != null && this.RootObject is OrderMaster)

@@ -27,7 +27,7 @@ namespace Milerel.API.Base.OrderInfo
         {
             get
             {
-                return Milerel.API.Core.Global.GetHelperSingleton<OrderRateStructure>(((TIMSS.Enumerations.NamespaceEnum)TIMSS.Enumerations.NamespaceEnum.TIMSSAPIBase), "OrderRateStructure");
+                return Milerel.Global.GetHelperSingleton<OrderRateStructure>(((TIMSS.Enumerations.NamespaceEnum)TIMSS.Enumerations.NamespaceEnum.TIMSSAPIBase), "OrderRateStructure");
             }
         }
 
@@ -220,7 +220,7 @@ namespace Milerel.API.Base.OrderInfo
                 _Filter += " and DEFAULT_RATE_FLAG = 'Y'";
 
             // ProductId is numeric, so it goes into the filter without escaping.
-            return Milerel.API.Core.Global.GetColumnValue(BusinessContext, "PRODUCT_RATE_CODE", "RATE_STRUCTURE", _Filter);
+            return Milerel.Global.GetColumnValue(BusinessContext, "PRODUCT_RATE_CODE", "RATE_STRUCTURE", _Filter);
         }
 
         /// <summary>
@@ -265,7 +265,7 @@ namespace Milerel.API.Base.OrderInfo
             else 
                 _Filter += " and DEFAULT_RATE_FLAG = 'Y'";
 
-            return Milerel.API.Core.Global.GetColumnValue(BusinessContext, "PRODUCT_RATE_CODE", "RATE_CODE", _Filter);
+            return Milerel.Global.GetColumnValue(BusinessContext, "PRODUCT_RATE_CODE", "RATE_CODE", _Filter);
         }
 
         /// <summary>

@@ -1,5 +1,4 @@
 using Milerel.API.Core;
-using Milerel.API.Core.Reflection;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated;
 using Milerel.API.Generated.AccountingInfo;
@@ -7,9 +6,7 @@ using Milerel.API.Generated.ApplicationInfo;
 using Milerel.API.Generated.CreditCardInfo;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
-using Milerel.API.Generated.InventoryInfo;
 using Milerel.API.Generated.OrderInfo;
-using Milerel.API.Generated.SecurityInfo;
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -589,7 +586,7 @@ namespace Milerel.API.Base.OrderInfo
         /// <returns>flag about allowing for forced refund</returns>
         protected virtual bool GetAllowForcedRefund(ARReceipt oReceipt)
         {
-            return new global::Milerel.API.Core.CCProcessingInterface().IsForcedRefundAllowed(oReceipt.BatchDetailInfo.PaymentHandler, oReceipt.BatchDetailInfo.MerchantId);
+            return new global::Milerel.API.Core.CCProcessingInterface().get_IsForcedRefundAllowed(oReceipt.BatchDetailInfo.PaymentHandler, oReceipt.BatchDetailInfo.MerchantId);
         }
 
         /// <summary>

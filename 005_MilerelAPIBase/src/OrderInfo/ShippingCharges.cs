@@ -6,8 +6,7 @@ using System.Data;
 using System.Linq;
 using TIMSS.Common;
 using TIMSS.Configuration;
-using Global = TIMSS.Configuration.Global;
-using Milerel.DataAccess.Utility;
+using Global = Milerel.Global;
 
 using Milerel.API.Core;
 using Milerel.API.Generated.GlobalDataCacheInfo;
@@ -15,6 +14,7 @@ using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ProductInfo;
 using TIMSS.SqlObjects;
 using Milerel.API.Base.OrderInfo;
+using Milerel.DataAccess.Utility;
 namespace Milerel.API.Base.OrderInfo
 {
 	[Serializable]
@@ -1177,7 +1177,7 @@ namespace Milerel.API.Base.OrderInfo
 					TIMSS.SqlObjects.IQueryResult oResult = null;
 					var oSPRequest = new TIMSS.SqlObjects.StoredProcedureRequest("usp_GetInfoForShippingCalculation");
 					oSPRequest.InvocationParameters.Add(new TIMSS.SqlObjects.StoredProcedureParameterItem("PARAM_ORDER_NO", _OrderMaster.OrderNumber, ParameterDirection.Input));
-					TIMSS.SqlObjects.IQueryRequest oQueryRequest = new TIMSS.SqlObjects.QueryRequest(oSPRequest, (string)null);
+					TIMSS.SqlObjects.IQueryRequest oQueryRequest = new TIMSS.SqlObjects.QueryRequest(oSPRequest, null);
 					oResult = Global.App.Execute(BusinessContext, oQueryRequest);
 
 					if (oResult.Success

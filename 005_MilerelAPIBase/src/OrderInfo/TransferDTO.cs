@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using Milerel.API.Generated.OrderInfo;
-using Milerel.Contract.Base.GLInfo;
 
 namespace Milerel.API.Base.OrderInfo
 {

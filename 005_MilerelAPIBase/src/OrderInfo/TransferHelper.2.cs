@@ -4,7 +4,6 @@ using System.Linq;
 using Milerel.API.Core;
 using Milerel.API.Generated.AccountingInfo;
 using Milerel.API.Generated.OrderInfo;
-using Milerel.Core;
 using TIMSS.Common;
 using TIMSS.Enumerations;
 using Milerel.API.Generated.ProductInfo;

@@ -6,15 +6,8 @@ using System.Linq;
 
 using TIMSS.Common;
 
-using Milerel.Contract.ProductContext;
-using Milerel.Contract.OrderInfoContext;
-using Milerel.Contract.BROContext;
-using Milerel.Contract.CustomContext;
 using Milerel.API.Core;
-using Milerel.API.Core.Exceptions;
 using Milerel.API.Generated.OrderInfo;
-using Milerel.API.Utility;
-using Milerel.API.Extension;
 using Milerel.Logging;
 
 

@@ -4,28 +4,15 @@
 using System;
 using System.Collections;
 using System.Linq;
-using static Milerel.Core.CaseSensitiveEnum;
 using TIMSS.Common;
-using Milerel.ApplicationServices.TransactionLogger;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.API.Generated.SubscriptionInfo;
-using Milerel.API.Generated.PaymentInfo;
 using Milerel.API.Generated.ProductInfo;
 using Milerel.API.Generated.MembershipInfo;
 
-using Milerel.API.Base.PaymentClientAPI.Models.Request;
-using Milerel.API.Base.PaymentClientAPI.Models;
-using Milerel.API.Base.PaymentClientAPI;
 
-using TIMSS.Common.Global;
-using Milerel.ApplicationServices.ConfigurationController.Model;
-using Milerel.API.Generated.OrderTrackingInfo;
-using Milerel.API.Generated.PriceCalcInfo;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.API.Generated.DRATATIXInfo;
-using Milerel.API.Generated.ProductMiscInfo;
-using static Milerel.API.Generated.Enums;
 
 #endregion
 
@@ -231,7 +218,7 @@ namespace Milerel.API.Base.OrderInfo
                     // The last installment takes up whatever rounding left over. This keeps the
                     // sum of the installments equal to ActualTotalAmount. Its base amount is then
                     // recomputed from the adjusted value.
-                    OrderPaymentSchedule lastSchedule = oDetail.PaymentSchedules[oDetail.PaymentSchedules.Count - 1];
+                    OrderPaymentSchedule lastSchedule = (Milerel.API.Base.OrderInfo.OrderPaymentSchedule)oDetail.PaymentSchedules[oDetail.PaymentSchedules.Count - 1];
                     lastSchedule.ActualDueAmount = Currency.Round(lastSchedule.ActualDueAmount + (oDetail.ActualTotalAmount - newPercentageDue), oDetail.CurrencyCode);
                     lastSchedule.DueAmount = Currency.Round(lastSchedule.ActualDueAmount / oDetail.Xrate, oDetail.OrderMaster.BaseCurrency);
                 }

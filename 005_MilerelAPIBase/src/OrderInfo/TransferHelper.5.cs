@@ -11,11 +11,9 @@ using Milerel.DataAccess;
 using Milerel.Common.Core;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
-using Milerel.API.Core.Reflection;
 using Milerel.API.Base;
 using Milerel.API.Base.OrderInfo;
 using Milerel.API.Generated.OrderInfo;
-using Milerel.API.Generated.Subsystem.Sales;
 using Milerel.API.Generated.SubscriptionInfo;
 
 namespace Milerel.API.Base.OrderInfo
@@ -120,7 +118,7 @@ namespace Milerel.API.Base.OrderInfo
         private bool ValidateEFTReceipt(OrderDetail OriginalOrderDetail)
         {
             bool receiptFlag = false ;
-            Milerel.API.Generated.GlobalDataCacheInfo.OrganizationUnit orgUnit = Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationOrganizationUnit.GetCachedData(Context, Context.OrgId, Context.OrgUnitId);
+            Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationOrganizationUnit orgUnit = Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationOrganizationUnit.GetCachedData(Context, Context.OrgId, Context.OrgUnitId);
             int EFT681ResultWaitDays = orgUnit.EFT681ResultWaitDays;
             DateTime receiptDate = DateTime.MinValue;
             DateTime endDate = DateTime.MinValue;
@@ -230,7 +228,7 @@ namespace Milerel.API.Base.OrderInfo
                     !string.IsNullOrEmpty(TransferInput.NewShipCustomerId) && GetPostalCodeForNewCustomer() != TransferRequestedDetail.ShipAddress.PostalCode))
                 {
                     // Increment line numbers and copy detail
-                    NewOrderLineNumber = CreateNewOrderLine(orderMaster, (OrderDetails)TransferredExistingOrderMaster.Details.Expand());
+                    NewOrderLineNumber = CreateNewOrderLine((Milerel.API.Base.OrderInfo.OrderMaster)orderMaster, (OrderDetails)TransferredExistingOrderMaster.Details.Expand());
 
                     if (NewOrderLineNumber > 0)
                     {
@@ -303,7 +301,7 @@ namespace Milerel.API.Base.OrderInfo
                 // turned off because the moved line keeps its priced amounts.
                 if (TransferInput.NewProductId == 0)
                 {
-                    CopySubProducts(orderMaster, TransferredNewOrderDetail);
+                    CopySubProducts((Milerel.API.Base.OrderInfo.OrderMaster)orderMaster, TransferredNewOrderDetail);
                     SetOrderReferenceForSubLines();
                     TransferredNewOrderDetail.IsProrationRequired = false;
                 }

@@ -4,10 +4,8 @@ using System.Linq;
 using System.Text;
 using System.Globalization;
 
-using Milerel.ApplicationManager;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
-using Milerel.API.Core.Equality;
 using Milerel.DataAccess;
 
 namespace Milerel.API.Base.OrderInfo

@@ -540,7 +540,7 @@ namespace Milerel.API.Base.OrderInfo
         {
             if (transferToDetail != null && transferredDetail.PaymentSchedules.Expand().Count > 0)
             {
-                SortedList srtList = GetPreviousDueDatesAndPercentages(transferredDetail.PaymentSchedules);
+                SortedList srtList = GetPreviousDueDatesAndPercentages((Milerel.API.Base.OrderInfo.OrderPaymentSchedules)transferredDetail.PaymentSchedules);
                 // The schedule is not copied when the pay frequency is SCHEDULE.
                 if (srtList != null && !string.Equals(transferredDetail.PayFrequencyCode.ToUpper(), "SCHEDULE", StringComparison.InvariantCultureIgnoreCase))
                 {

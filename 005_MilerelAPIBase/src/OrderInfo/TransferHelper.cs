@@ -5,7 +5,6 @@ using System.Data;
 using System.Linq;
 using Milerel.DataAccess;
 using TIMSS.Common;
-using TIMSS.CommunicationLayer;
 using TIMSS.Enumerations;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;

@@ -9,21 +9,15 @@ using TIMSS.Common;
 
 using DataAccess = Milerel.DataAccess;
 
-using TIMSS.Client.Navigation;
 
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
 
 using Milerel.API.Base;
-using Milerel.API.Base.CertificationInfo;
-using Milerel.API.Base.CompoundObject;
-using Milerel.API.Base.InventoryInfo;
 
 using Milerel.API.Generated ;
 using Milerel.API.Generated.AccountingInfo;
 using Milerel.API.Generated.CertificationInfo;
-using Milerel.API.Generated.CompoundObject;
-using Milerel.API.Generated.InventoryInfo;
 using Milerel.API.Generated.MembershipInfo;
 using Milerel.API.Generated.OrderInfo;
 namespace Milerel.API.Base.OrderInfo{
@@ -85,7 +79,7 @@ namespace Milerel.API.Base.OrderInfo{
                     TargetOrderMaster.Details.FindAll(
                         x =>
                             x.RelatedLineNumber == TransferProcessDTO.NewParentOrderLine ||
-                            x.OrderLineNumber == TransferProcessDTO.NewParentOrderLine).ToList();
+                            x.OrderLineNumber == TransferProcessDTO.NewParentOrderLine).Cast<OrderDetail>().ToList();
 
                 TransferRequestedDetail =
                     (OrderDetail)TransferredMasterCollectionToSave[0].Details.Expand().Find(
@@ -100,7 +94,7 @@ namespace Milerel.API.Base.OrderInfo{
                 {
                     TransferRequestedDetails =
                         TransferredMasterCollectionToSave[0].Details.FindAll(
-                            x => x.RelatedLineNumber == TransferProcessDTO.SourceOrderLine).ToList();
+                            x => x.RelatedLineNumber == TransferProcessDTO.SourceOrderLine).Cast<OrderDetail>().ToList();
                 }
                 else
                 {
@@ -109,7 +103,7 @@ namespace Milerel.API.Base.OrderInfo{
                         x =>
                             (x.RelatedLineNumber == TransferRequestedDetail.RelatedLineNumber &&
                              !x.IsNewObjectFlag && x.RelatedLineNumber != x.OrderLineNumber) ||
-                            x.RelatedLineNumber == TransferProcessDTO.SourceOrderLine).ToList();
+                            x.RelatedLineNumber == TransferProcessDTO.SourceOrderLine).Cast<OrderDetail>().ToList();
                 }
 
                 IsNewShipCustomer = TransferRequestedDetail.ShipMasterCustomerId != TransferredNewOrderDetail.ShipMasterCustomerId;
@@ -899,7 +893,7 @@ namespace Milerel.API.Base.OrderInfo{
         {
             ARReceipts bReceipts = null;
 
-            bReceipts = (ARReceipts)Milerel.API.Generated.Global.GetCollection(Context, TIMSS.Enumerations.NamespaceEnum.OrderInfo_TransferDs051h, "ARReceipts");
+            bReceipts = (ARReceipts)Milerel.Global.GetCollection(Context, TIMSS.Enumerations.NamespaceEnum.OrderInfo_TransferDs051h, "ARReceipts");
             foreach (ARTransaction bARTxn in detailLine.OrderLineTransactions.Expand())
             {
                 // Only payment transactions tied to a receipt (receipt number above 0) are

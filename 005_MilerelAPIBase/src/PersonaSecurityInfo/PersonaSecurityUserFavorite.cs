@@ -5,12 +5,9 @@ using System.Linq;
 
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
-using Milerel.API.Core.Constants;
-using Milerel.API.Core.DataAccessLayer;
 
 using Milerel.API.Generated;
 using Milerel.API.Generated.PersonaSecurityInfo;
-using Milerel.API.Generated.ValidationRules;
 using TIMSS.Common;
 using TIMSS.Enumerations;
 using Milerel.API.Generated.ProductInfo;
@@ -81,7 +78,7 @@ namespace Milerel.API.Base.PersonaSecurityInfo
             // sort order.
             get
             {
-                if (IsPropertyValueChanged(PersonaSecurityUserFavoriteConstants.SortOrder))
+                if (get_IsPropertyValueChanged(PersonaSecurityUserFavoriteConstants.SortOrder))
                 {
                     Filter filter = new Filter(this.Schema);
                     filter.Add(PersonaSecurityUserFavoriteConstants.FavoriteTypeCode, this.FavoriteTypeCode);
@@ -151,9 +148,9 @@ namespace Milerel.API.Base.PersonaSecurityInfo
 
             }
             // On reorder, the sibling that held the new position takes this row's old position.
-            if (!IsNewObjectFlag && IsPropertyValueChanged(PersonaSecurityUserFavoriteConstants.SortOrder))
+            if (!IsNewObjectFlag && get_IsPropertyValueChanged(PersonaSecurityUserFavoriteConstants.SortOrder))
             {
-                Int32 originalSortOrder = Convert.ToInt32(this.GetOriginalPropertyValue(PersonaSecurityUserFavoriteConstants.SortOrder));
+                Int32 originalSortOrder = Convert.ToInt32(this.get_GetOriginalPropertyValue(PersonaSecurityUserFavoriteConstants.SortOrder));
                 // Matches same type and same sort order but a different product, so this row never
                 // matches itself.
                 PersonaSecurityUserFavorite other = Container.Find(a => ((PersonaSecurityUserFavorite)(a)).SortOrder == this.SortOrder &&
@@ -164,7 +161,7 @@ namespace Milerel.API.Base.PersonaSecurityInfo
                 if (other != null)
                 {
                     // Swap sort order
-                    if (!other.IsPropertyValueChanged(PersonaSecurityUserFavoriteConstants.SortOrder))
+                    if (!other.get_IsPropertyValueChanged(PersonaSecurityUserFavoriteConstants.SortOrder))
                     {
                         other.SortOrder = originalSortOrder;
                     }

@@ -4,11 +4,9 @@ using System.Collections.Generic;
 
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
-using Milerel.API.Core.Constants;
 
 using Milerel.API.Generated;
 using Milerel.API.Generated.PersonaSecurityInfo;
-using Milerel.API.Generated.ValidationRules;
 using TIMSS.Common;
 using TIMSS.Enumerations;
 using Milerel.API.Generated.ProductInfo;

@@ -349,7 +349,7 @@ namespace Milerel.API.Base.ProductInfo
                         // the method before each check.
                         this.ValidationIssues.Assert(true,
                                                      new IssueBase("PRODUCT_ORDER_EXISTS_CANNOT_DELETE_ISSUE",
-                                                                   this, messageParms: new[] {"account", "account"}));
+                                                                   this, null, new[] {"account", "account"}));
 
                         return true;
                     }

@@ -7,13 +7,11 @@ using System.Web;
 
 using TIMSS.API.Core;
 using TIMSS.Common;
-using TIMSS.Server.SystemConstants;
-using TIMSS.Services;
 
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated;
-using Milerel.API.Logging;
+using GlobalDataCacheInfo = Milerel.API.Generated.GlobalDataCacheInfo;
 
 namespace Milerel.API.Base.ProductInfo
 {
@@ -215,19 +213,19 @@ namespace Milerel.API.Base.ProductInfo
         {
             // The schedule flag is editable only for advertising and facility products; with no
             // product it stays editable.
-            ReadOnly["UseScheduleIDFlag"] = (ProductInfo != null 
+            set_ReadOnly("UseScheduleIDFlag", (ProductInfo != null 
                                             && !Utilities.StringInArr(ProductInfo.Subsystem, 
-                                                                                    new string[] { "ADV", "FAC" }));
-            ReadOnly["CancelAmount"] = UseScheduleIDFlag;
-            ReadOnly["CancelPct"] = UseScheduleIDFlag;
-            ReadOnly["ScheduleId"] = !UseScheduleIDFlag;
+                                                                                    new string[] { "ADV", "FAC" })));
+            set_ReadOnly("CancelAmount", UseScheduleIDFlag);
+            set_ReadOnly("CancelPct", UseScheduleIDFlag);
+            set_ReadOnly("ScheduleId", !UseScheduleIDFlag);
             // Later assignments overwrite earlier ones for the same field, so the final state is
             // what applies.
-            ReadOnly["ScheduleId"] = UseScheduleIDFlag;
-            ReadOnly["CancelAmount"] = UseScheduleIDFlag;
+            set_ReadOnly("ScheduleId", UseScheduleIDFlag);
+            set_ReadOnly("CancelAmount", UseScheduleIDFlag);
             // A product currency lock also makes the currency read-only, matching the default
             // chosen in SetDefaults.
-            ReadOnly["CurrencyCode"] = (ProductInfo != null && ProductInfo.CurrencyLockCode.Length > 0);
+            set_ReadOnly("CurrencyCode", (ProductInfo != null && ProductInfo.CurrencyLockCode.Length > 0));
         }
 
         public override string Subsystem

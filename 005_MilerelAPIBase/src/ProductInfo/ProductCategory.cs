@@ -7,7 +7,6 @@ using Milerel.API.Base.ProductInfo;
 using Milerel.API.Generated.ProductInfo;
 using TIMSS.Interfaces;
 using Milerel.API.Generated.WebInfo;
-using Milerel.API.OperationExecution;
 using Milerel.API.Generated.ApplicationInfo;
 using TIMSS.Common;
 

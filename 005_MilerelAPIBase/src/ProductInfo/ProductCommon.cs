@@ -52,7 +52,7 @@ namespace Milerel.API.Base.ProductInfo
                 {
                     if (defaultRateStructure.DefaultRateStuctureRateFlag)
                     {
-                        ProductRateCode oProductRate = productRateCodes.Add();
+                        ProductRateCode oProductRate = (Milerel.API.Base.ProductInfo.ProductRateCode)productRateCodes.Add();
                         oProductRate.ProductId = oProduct.ProductId;
                         oProductRate.RateStructure = defaultRateStructure.RateStructure;
                         oProductRate.RateCode = defaultRateStructure.DefaultRateCode;
@@ -225,7 +225,7 @@ namespace Milerel.API.Base.ProductInfo
 
             // The default rate code must belong to the org's default rate structure; a default
             // flag on a code from another structure does not count.
-            ProductRateCode oRateCode = oProduct.RateCodes.Expand().Find(r => r.DefaultRateFlag && string.Equals(oDefaultRateStructure.RateStructure, r.RateStructure, StringComparison.InvariantCulture)); ;
+            ProductRateCode oRateCode = (Milerel.API.Base.ProductInfo.ProductRateCode)oProduct.RateCodes.Expand().Find(r => r.DefaultRateFlag && string.Equals(oDefaultRateStructure.RateStructure, r.RateStructure, StringComparison.InvariantCulture)); ;
             if (oRateCode == null)
             {
                 compositeProduct.ValidationIssues.Assert(true, new IssueBase("PRODUCT_RATE_CODE_INVALID_ISSUE", compositeProduct, string.Empty, new string[] { "Default rate code is not defined" }));
@@ -235,7 +235,7 @@ namespace Milerel.API.Base.ProductInfo
             //If yes, product is a future priced product, so proceed.
             //If no, return issue.
 
-            ProductPricingList pricingList = oRateCode.PricingList.Expand();
+            ProductPricingList pricingList = (Milerel.API.Base.ProductInfo.ProductPricingList)oRateCode.PricingList.Expand();
 
             if (pricingList.Count == 0)
             {
@@ -503,7 +503,7 @@ namespace Milerel.API.Base.ProductInfo
                     oProductCategories.Fill();
                     if (oProductCategories.Count > 0)
                     {
-                        oCurrentProductCategory = oProductCategories[0];
+                        oCurrentProductCategory = (Milerel.API.Generated.ProductInfo.ProductCategory)oProductCategories[0];
                         // Only the first matching category row is used.
                         CachedApplicationCode categoryCode = applicationCode.Find(x => x.Code == oCurrentProductCategory.Category);
                         if (categoryCode != null && categoryCode.ResourceId > 0)

@@ -4,12 +4,9 @@ using System.Data;
 using TIMSS.API.Core;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
-using Milerel.API.Logging;
 using TIMSS.Common;
 using Milerel.API.Generated;
 using BO = Milerel.API.Generated;
-using TIMSS.Server.SystemConstants;
-using TIMSS.Services;
 
 namespace Milerel.API.Base.ProductInfo
 {
@@ -46,8 +43,8 @@ namespace Milerel.API.Base.ProductInfo
             
             // Passing grade is locked only while it is still empty and transcripts link on
             // purchase; once a code exists it stays editable so it can be cleared.
-            ReadOnly["PassingGradeCode"] = (PassingGradeCode.Length == 0) 
-									&& Utilities.StringsEqual(TranscriptLinkMethodCode, "PURCHASE");
+            set_ReadOnly("PassingGradeCode", (PassingGradeCode.Length == 0) 
+									&& Utilities.StringsEqual(TranscriptLinkMethodCode, "PURCHASE"));
         }
 
         public override void OnFillComplete()
@@ -55,11 +52,11 @@ namespace Milerel.API.Base.ProductInfo
             base.OnFillComplete();
             // A passing grade is mandatory exactly when transcripts link by passing grade; for any
             // other method it is optional.
-            Required["PassingGradeCode"] = Utilities.StringsEqual(TranscriptLinkMethodCode, "PASSING_GRADE");
+            set_Required("PassingGradeCode", Utilities.StringsEqual(TranscriptLinkMethodCode, "PASSING_GRADE"));
             // Without a program there is nothing to link a transcript to, so the link method is
             // locked; with a program it must be chosen.
-            ReadOnly["TranscriptLinkMethodCode"] = (ProgramId.Length == 0);
-            Required["TranscriptLinkMethodCode"] = (ProgramId.Length > 0);
+            set_ReadOnly("TranscriptLinkMethodCode", (ProgramId.Length == 0));
+            set_Required("TranscriptLinkMethodCode", (ProgramId.Length > 0));
         }
 
         public override void Validate()
@@ -77,7 +74,7 @@ namespace Milerel.API.Base.ProductInfo
             // matches the current link method before base validation runs.
             if (sbReason.ToString().Length == 0)
             {
-                Required["PassingGradeCode"] = Utilities.StringsEqual(TranscriptLinkMethodCode, "PASSING_GRADE");
+                set_Required("PassingGradeCode", Utilities.StringsEqual(TranscriptLinkMethodCode, "PASSING_GRADE"));
             }
 			
 			base.Validate();

@@ -5,13 +5,11 @@ using System.Data.SqlClient;
 using System.Linq;
 using System.Runtime.Serialization;
 using System.Text;
-using TIMSS.Client.BusinessObjects;
 using TIMSS.Enumerations;
 using TIMSS.Server.BusinessMessages.FileUploadDownload;
 using Milerel.API.Core;
 using Milerel.DataAccess;
 using Milerel.Logging;
-using TIMSS.Client.Implementations;
 using PropertyInfo = Milerel.API.Core.PropertyInfo;
 using Milerel.API.Core.Validation;
 using Milerel.ThirdPartyInterfaces;
@@ -437,7 +435,7 @@ namespace Milerel.API.Base.ProductInfo
             if (WebControlImageName.Length == 0)
             {
 
-                bool fileExist = FileOperation.ResourceFileExist(UploadResourceType.ProductWebImages, GeneratedImageName, out existingFilePath);
+                bool fileExist = FileOperation.ResourceFileExist(UploadResourceType.ProductWebImages, GeneratedImageName, ref existingFilePath);
                 if (fileExist)
                 {
                     UploadMessage = FileOperation.DeleteFile(UploadResourceType.ProductWebImages, GeneratedImageName);

@@ -7,9 +7,9 @@ namespace Milerel.API.Base.ProductInfo
     using System.Linq;
     using System.Text;
     using System.Runtime.Serialization;
-    using Valrimex.Common.Base;
     using TIMSS.Interfaces;
     using TIMSS.Common;
+    using Functions = TIMSS.Common.Functions;
     using Milerel.DataAccess;
     using System.IO;
 

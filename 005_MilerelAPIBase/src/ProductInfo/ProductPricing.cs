@@ -115,14 +115,14 @@ namespace Milerel.API.Base.ProductInfo
 					// A product with a currency lock overrides the organisation default set above,
 					// and the field is locked so it cannot be changed back.
 					CurrencyCode = ProductRate.ProductInfo.CurrencyLockCode;
-					SetReadOnly("CurrencyCode", true);
+					set_ReadOnly("CurrencyCode", true);
 				}
 				// Sets Product level read only fields
 				SetReadOnlyFields();
 				// Sets Percent Base required when Rate Is Percent Fee
-				SetRequired("PercentCalculationMethodCode", ProductRate.PercentFeeFlag);
+				set_Required("PercentCalculationMethodCode", ProductRate.PercentFeeFlag);
 				// Sets Base and Percent Required
-				SetRequired("PricePercent", ProductRate.PercentFeeFlag);
+				set_Required("PricePercent", ProductRate.PercentFeeFlag);
 				// Enables Rate Card Information for Advertising
 				SetReadOnlyFieldsForRateCardSchedule();
 				// For ADV products the flag is copied from the advertising product. The flag can
@@ -130,12 +130,12 @@ namespace Milerel.API.Base.ProductInfo
 				if (Utilities.StringsEqual(ProductRate.ProductInfo.Subsystem, "ADV") && this.ProductRate.ProductInfo.AdvertisingProduct != null)
 				{
 					this.UseAdvertisingRateCardPricingFlag = this.ProductRate.ProductInfo.AdvertisingProduct.UseAdvertisingRateCardPricingFlag;
-					this.SetReadOnly("UseAdvertisingRateCardPricingFlag", !this.ProductRate.ProductInfo.AdvertisingProduct.UseAdvertisingRateCardPricingFlag);
+					this.set_ReadOnly("UseAdvertisingRateCardPricingFlag", !this.ProductRate.ProductInfo.AdvertisingProduct.UseAdvertisingRateCardPricingFlag);
 				}
 				else if (ProductRate.ProductInfo != null)
 				{
 					UseAdvertisingRateCardPricingFlag = false;
-					this.SetReadOnly("UseAdvertisingRateCardPricingFlag", true);
+					this.set_ReadOnly("UseAdvertisingRateCardPricingFlag", true);
 				}
 			}
 		}
@@ -168,7 +168,7 @@ namespace Milerel.API.Base.ProductInfo
             SetReadOnlyFields();
 			SetReadOnlyFieldsForRateCardSchedule();
 			// A comparison price is required only while the sale price is displayed.
-			SetRequired("ComparisonPrice", DisplaySalePriceFlag);
+			set_Required("ComparisonPrice", DisplaySalePriceFlag);
 		}
 
 		/// <summary>
@@ -219,7 +219,7 @@ namespace Milerel.API.Base.ProductInfo
 			base.Validate();
 			// The issue is raised when the condition is true. A strike-through comparison price
 			// must be above Price when shown, for example 120 against 100.
-			ValidationIssues.Assert(DisplaySalePriceFlag && ComparisonPrice <= Price, new IssueBase("PRODUCT_INVALID_STRIKETHROUGH_PRICING_ISSUE", this, details: new string[] { RateStructure, RateCode }));	
+			ValidationIssues.Assert(DisplaySalePriceFlag && ComparisonPrice <= Price, new IssueBase("PRODUCT_INVALID_STRIKETHROUGH_PRICING_ISSUE", this, null, new string[] { RateStructure, RateCode }));	
 			// A write-off tolerance above Price is rejected. A tolerance equal to Price passes.
 			ValidationIssues.Assert(WriteoffTolerance > Price, new IssueBase("PRODUCT_INVALID_WRITEOFF_AMOUNT_ISSUE",this));	
 			ValidationIssues.Assert(FairMarketValue > Price, new IssueBase("PRODUCT_INVALID_FAIRMARKET_VALUE_ISSUE",this));	
@@ -258,7 +258,7 @@ namespace Milerel.API.Base.ProductInfo
 				// Price is 0 if PercentCalculationMethodCode =="ADV_PCT"
 				if (strCalculationMetodCode == "ADV_PCT")
 				{
-					SetReadOnly("Price", false);
+					set_ReadOnly("Price", false);
 					// Under ADV_PCT the price comes from a percentage. The field is unlocked only
 					// so it can be set to 0, and MakePriceOnlyReadOnly then locks it again.
 					Price = 0;
@@ -280,10 +280,10 @@ namespace Milerel.API.Base.ProductInfo
 			// The same ADV_PCT test locks or unlocks all four amounts together.
 			// FillEnableDisableControls then applies the short-pay rules on top, so it has the
 			// final word on those fields.
-			SetReadOnly("Price", Value == "ADV_PCT");
-			SetReadOnly("MaxPrice", Value == "ADV_PCT");
-			SetReadOnly("MinPrice", Value == "ADV_PCT");
-			SetReadOnly("WriteoffTolerance", Value == "ADV_PCT");
+			set_ReadOnly("Price", Value == "ADV_PCT");
+			set_ReadOnly("MaxPrice", Value == "ADV_PCT");
+			set_ReadOnly("MinPrice", Value == "ADV_PCT");
+			set_ReadOnly("WriteoffTolerance", Value == "ADV_PCT");
 			FillEnableDisableControls();
 		}
 
@@ -294,16 +294,16 @@ namespace Milerel.API.Base.ProductInfo
         /// </summary>
         private void SetReadOnlyFieldsForRateCardSchedule()
         {
-            SetReadOnly("UseAdvertisingRateCardPricingFlag", true);
+            set_ReadOnly("UseAdvertisingRateCardPricingFlag", true);
             // The flag is locked for every product, then unlocked only for ADV. For ADV products
             // this reads AdvertisingProduct without a null check.
             if (ProductRate.ProductInfo != null && Utilities.StringsEqual(ProductRate.ProductInfo.Subsystem, "ADV"))
             {
-                SetReadOnly("UseAdvertisingRateCardPricingFlag", !ProductRate.ProductInfo.AdvertisingProduct.UseAdvertisingRateCardPricingFlag);
-                SetReadOnly("AdvertisingRateCardBeginYearCode", true);
-                SetReadOnly("AdvertisingRateCardEndYearCode", true);
-                SetRequired("PercentCalculationMethodCode", ProductRate.PercentFeeFlag);
-                SetRequired("PricePercent", ProductRate.PercentFeeFlag);
+                set_ReadOnly("UseAdvertisingRateCardPricingFlag", !ProductRate.ProductInfo.AdvertisingProduct.UseAdvertisingRateCardPricingFlag);
+                set_ReadOnly("AdvertisingRateCardBeginYearCode", true);
+                set_ReadOnly("AdvertisingRateCardEndYearCode", true);
+                set_Required("PercentCalculationMethodCode", ProductRate.PercentFeeFlag);
+                set_Required("PricePercent", ProductRate.PercentFeeFlag);
             }
         }
         #endregion
@@ -313,9 +313,9 @@ namespace Milerel.API.Base.ProductInfo
         /// </summary>
         private void SetReadOnlyFields()
         {
-            SetReadOnly("CurrencyCode", (ProductRate.ProductInfo.CurrencyLockCode.Length > 0));
-            SetReadOnly("AdvertisingScheduleId", !UseAdvertisingScheduleFlag);
-            SetRequired("AdvertisingScheduleId", UseAdvertisingScheduleFlag);
+            set_ReadOnly("CurrencyCode", (ProductRate.ProductInfo.CurrencyLockCode.Length > 0));
+            set_ReadOnly("AdvertisingScheduleId", !UseAdvertisingScheduleFlag);
+            set_Required("AdvertisingScheduleId", UseAdvertisingScheduleFlag);
         }
         /// <summary>
 		/// To Enable or Disable Price,MinPrice,MaxPrice,WriteOff Tolerance Schedule Id Based on Short Pay Proc Code
@@ -342,76 +342,76 @@ namespace Milerel.API.Base.ProductInfo
                         // Changes the caption on the Schema, which may be shared with other
                         // pricing objects of the same type.
                         this.Schema.ValueProperties["MinPrice"].Caption = "Min Price to Activate";
-						SetRequired("MaxPrice", false);
-                        SetRequired("MinPrice", true);
-						SetRequired("WriteoffTolerance", true);
-                        SetReadOnly("MaxPrice", true);
-                        SetReadOnly("MinPrice", false);
-						SetReadOnly("WriteoffTolerance", false);
+						set_Required("MaxPrice", false);
+                        set_Required("MinPrice", true);
+						set_Required("WriteoffTolerance", true);
+                        set_ReadOnly("MaxPrice", true);
+                        set_ReadOnly("MinPrice", false);
+						set_ReadOnly("WriteoffTolerance", false);
 						break;
 					case "REJECT":
                         this.Schema.ValueProperties["MinPrice"].Caption = "Min Adjusted Price";
 						// In This Case only the Schedule Id is editable for schedule price
 						if (UseScheduleFlag)
 						{
-							SetRequired("Price", false);
-							SetRequired("MaxPrice", false);
-							SetRequired("MinPrice", false);
-							SetRequired("WriteoffTolerance", false);
-							SetRequired("ScheduleId", true);
+							set_Required("Price", false);
+							set_Required("MaxPrice", false);
+							set_Required("MinPrice", false);
+							set_Required("WriteoffTolerance", false);
+							set_Required("ScheduleId", true);
 
-							SetReadOnly("Price", true);
-							SetReadOnly("MaxPrice", true);
-							SetReadOnly("MinPrice", true);
-							SetReadOnly("WriteoffTolerance", true);
-							SetReadOnly("ScheduleId", false);
+							set_ReadOnly("Price", true);
+							set_ReadOnly("MaxPrice", true);
+							set_ReadOnly("MinPrice", true);
+							set_ReadOnly("WriteoffTolerance", true);
+							set_ReadOnly("ScheduleId", false);
 						}
                         // In This Case We have Price to Edit and Max Price and min Price is same as price
 						else
 						{
-							SetReadOnly("MinPrice", true);
-							SetReadOnly("MaxPrice", true);
-							SetReadOnly("WriteoffTolerance", false);
-							SetReadOnly("ScheduleId", true);
+							set_ReadOnly("MinPrice", true);
+							set_ReadOnly("MaxPrice", true);
+							set_ReadOnly("WriteoffTolerance", false);
+							set_ReadOnly("ScheduleId", true);
 
-							SetRequired("MaxPrice", false);
-							SetRequired("MinPrice", false);
-							SetRequired("WriteoffTolerance", true);
-							SetRequired("ScheduleId", false);
+							set_Required("MaxPrice", false);
+							set_Required("MinPrice", false);
+							set_Required("WriteoffTolerance", true);
+							set_Required("ScheduleId", false);
 						}
 						break;
 					case "ADJUST":
                         this.Schema.ValueProperties["MinPrice"].Caption = "Min Adjusted Price";
 						if (UseScheduleFlag)
 						{
-							SetRequired("Price", false);
-							SetReadOnly("Price", true);
-							SetReadOnly("MaxPrice", true);
-							SetReadOnly("MinPrice", true);
-							SetReadOnly("WriteoffTolerance", true);
-							SetReadOnly("ScheduleId", false);
+							set_Required("Price", false);
+							set_ReadOnly("Price", true);
+							set_ReadOnly("MaxPrice", true);
+							set_ReadOnly("MinPrice", true);
+							set_ReadOnly("WriteoffTolerance", true);
+							set_ReadOnly("ScheduleId", false);
 
-							SetRequired("MaxPrice", false);
-							SetRequired("MinPrice", false);
-							SetRequired("WriteoffTolerance", false);
-							SetRequired("ScheduleId", true);
+							set_Required("MaxPrice", false);
+							set_Required("MinPrice", false);
+							set_Required("WriteoffTolerance", false);
+							set_Required("ScheduleId", true);
 						}
 						else
 						{
-							SetReadOnly("MaxPrice", false);
-							SetReadOnly("MinPrice", false);
-							SetReadOnly("WriteoffTolerance", true);
-							SetReadOnly("ScheduleId", true);
+							set_ReadOnly("MaxPrice", false);
+							set_ReadOnly("MinPrice", false);
+							set_ReadOnly("WriteoffTolerance", true);
+							set_ReadOnly("ScheduleId", true);
 
-							SetRequired("MaxPrice", true);
-							SetRequired("MinPrice", true);
-							SetRequired("WriteoffTolerance", false);
-							SetRequired("ScheduleId", false);
+							set_Required("MaxPrice", true);
+							set_Required("MinPrice", true);
+							set_Required("WriteoffTolerance", false);
+							set_Required("ScheduleId", false);
 						}
 						break;
 				}
 				// Fair market value can be edited only for donation products.
-				SetReadOnly("FairMarketValue", oProduct == null || !oProduct.IsDonationFlag);
+				set_ReadOnly("FairMarketValue", oProduct == null || !oProduct.IsDonationFlag);
 			}
 		}
         
@@ -468,31 +468,31 @@ namespace Milerel.API.Base.ProductInfo
 		{
 			if (this.ProductRate != null)
 			{
-				SetReadOnly("MaxPrice", false);
+				set_ReadOnly("MaxPrice", false);
 				// Max price always follows Price. For REJECT, min price does too, so the accepted
 				// range is the single price.
 				this.MaxPrice = this.Price;
 				if (Utilities.StringsEqual(ProductRate.ShortPayProcCode, "REJECT"))
 				{
-					SetReadOnly("MinPrice", false);
+					set_ReadOnly("MinPrice", false);
 					this.MinPrice = this.Price;
 				}
 				if (this.ProductRate.ProductInfo == null || !this.ProductRate.ProductInfo.IsDonationFlag)
 				{
 					// The field is unlocked only long enough to copy Price into it, then locked
 					// again.
-					SetReadOnly("FairMarketValue", false);
+					set_ReadOnly("FairMarketValue", false);
 					this.FairMarketValue = this.Price;
-					SetReadOnly("FairMarketValue", true);
+					set_ReadOnly("FairMarketValue", true);
 				}
 
 				// The required and read-only flags are set after the values are copied. This way
 				// the copies are not blocked by flags left over from an earlier run.
-				SetRequired("MinPrice", Utilities.StringsEqual(ProductRate.ShortPayProcCode, "ADJUST"));
-				SetRequired("MaxPrice", Utilities.StringsEqual(ProductRate.ShortPayProcCode, "ADJUST"));
-				SetReadOnly("MinPrice", Utilities.StringsEqual(ProductRate.ShortPayProcCode, "REJECT"));
-				SetReadOnly("MaxPrice", !Utilities.StringsEqual(ProductRate.ShortPayProcCode, "ADJUST"));
-				SetReadOnly("WriteoffTolerance", Utilities.StringsEqual(ProductRate.ShortPayProcCode, "ADJUST"));
+				set_Required("MinPrice", Utilities.StringsEqual(ProductRate.ShortPayProcCode, "ADJUST"));
+				set_Required("MaxPrice", Utilities.StringsEqual(ProductRate.ShortPayProcCode, "ADJUST"));
+				set_ReadOnly("MinPrice", Utilities.StringsEqual(ProductRate.ShortPayProcCode, "REJECT"));
+				set_ReadOnly("MaxPrice", !Utilities.StringsEqual(ProductRate.ShortPayProcCode, "ADJUST"));
+				set_ReadOnly("WriteoffTolerance", Utilities.StringsEqual(ProductRate.ShortPayProcCode, "ADJUST"));
 
 			}
 		}
@@ -510,7 +510,7 @@ namespace Milerel.API.Base.ProductInfo
 			if (GetOrdersCountForPrice(false) > 0)
 			{
 				// Order has Exist Can't be deleted
-				ValidationIssues.Assert(true, new IssueBase("PRODUCT_ORDER_EXISTS_CANNOT_DELETE_ISSUE",this,details: new string[] { "pricing" , "pricing" }));
+				ValidationIssues.Assert(true, new IssueBase("PRODUCT_ORDER_EXISTS_CANNOT_DELETE_ISSUE",this,null, new string[] { "pricing" , "pricing" }));
 				bCheckResult = true;
 			}
 			return bCheckResult;
@@ -530,31 +530,31 @@ namespace Milerel.API.Base.ProductInfo
 			// PriceBeginDate Should not be Empty
 			if (PriceBeginDate == DateTime.MinValue)
 			{
-				ValidationIssues.Assert(true, new IssueBase("PRODUCT_INVALID_DATES_ISSUE", this, details: new string[] { "Price begin date is invalid."}));
+				ValidationIssues.Assert(true, new IssueBase("PRODUCT_INVALID_DATES_ISSUE", this, null, new string[] { "Price begin date is invalid."}));
 				return false;
 			}
 			// when Existing/New Object Payment Begin Date is less than Product Available Date
 			if ((ObjectState == BusinessObjectState.Existing || ObjectState == BusinessObjectState.New) && PriceBeginDate < ProductRate.ProductInfo.AvailableDate)
 			{
-				ValidationIssues.Assert(true, new IssueBase("PRODUCT_INVALID_DATES_ISSUE", this, details: new string[] { "Price begin date cannot be less than product available date" }));
+				ValidationIssues.Assert(true, new IssueBase("PRODUCT_INVALID_DATES_ISSUE", this, null, new string[] { "Price begin date cannot be less than product available date" }));
 				return false;
 			}
 			// Price End Date Should not be Less than Price Begin Date
 			else if (PriceEndDate != DateTime.MinValue && PriceEndDate < PriceBeginDate)
 			{
-				ValidationIssues.Assert(true, new IssueBase("PRODUCT_INVALID_DATES_ISSUE", this, details: new string[] { "Price end date cannot be less than price begin date" }));
+				ValidationIssues.Assert(true, new IssueBase("PRODUCT_INVALID_DATES_ISSUE", this, null, new string[] { "Price end date cannot be less than price begin date" }));
 				return false;
 			}
 			// when Display end date is selected Price valid through should not be null
 			else if (DisplayEndDateFlag && PriceEndDate == DateTime.MinValue)
 			{
-				ValidationIssues.Assert(true, new IssueBase("PRODUCT_INVALID_DATES_ISSUE", this, details: new string[] { "Price valid through date cannot be null when Display end date is selected." }));
+				ValidationIssues.Assert(true, new IssueBase("PRODUCT_INVALID_DATES_ISSUE", this, null, new string[] { "Price valid through date cannot be null when Display end date is selected." }));
 				return false;
 			}
 			// Check for Invalid Dates where Priceendate is not Empty
 			else if (PriceEndDate != DateTime.MinValue && PriceBeginDate > PriceEndDate)
 			{
-				ValidationIssues.Assert(true, new IssueBase("PRODUCT_INVALID_DATES_ISSUE", this, details: new string[] { "Price begin date greater than price end date" }));
+				ValidationIssues.Assert(true, new IssueBase("PRODUCT_INVALID_DATES_ISSUE", this, null, new string[] { "Price begin date greater than price end date" }));
 				return false;
 			}
 
@@ -571,11 +571,11 @@ namespace Milerel.API.Base.ProductInfo
 			{
 				// The original value is read before the order count, so it is ready for the
 				// rollback below.
-				DateTime OriginalEndDate = Convert.ToDateTime(GetOriginalPropertyValue("PriceEndDate"));
+				DateTime OriginalEndDate = Convert.ToDateTime(get_GetOriginalPropertyValue("PriceEndDate"));
 				if (GetOrdersCountForPrice(true) > 0)
 				{
 					// Orders Exist, the End Date can't be edited
-					ValidationIssues.Assert(true, new IssueBase("PRODUCT_INVALID_DATES_ISSUE", this, details: new string[] { "Price exists for the end date , cannot be edited. Please add a new Rate." }));
+					ValidationIssues.Assert(true, new IssueBase("PRODUCT_INVALID_DATES_ISSUE", this, null, new string[] { "Price exists for the end date , cannot be edited. Please add a new Rate." }));
 					// Puts back the stored end date after the issue is raised. Any edit to the end
 					// date is undone while such orders exist.
 					PriceEndDate = OriginalEndDate;

@@ -8,28 +8,17 @@ using System.Text;
 using System.Collections.Generic;
 using TIMSS.Common;   
 using TIMSS.Enumerations;   
-using TIMSS.TypeConversion;   
 using Milerel.Contract;
 using Milerel.API.Core;   
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated; 
-using Milerel.API.Generated.Collections;
-using Milerel.API.Generated.Actions.PRODUCT;
 using Milerel.API.Generated.ApplicationInfo;
-using Milerel.API.Generated.DDLInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
-using Milerel.API.Generated.DataViewInfo;
-using Milerel.API.Generated.DDLInfo.Enumerations;
-using Milerel.API.Generated.Enumerations;
-using Milerel.API.Generated.Implementations;
-using Milerel.API.Generated.Info;
 using Milerel.API.Generated.ProductInfo;
-using Milerel.API.Generated.ProductInfo.Validations;
 using Milerel.DataAccess;
 using TIMSS.Interfaces;
-using TIMSS.Request;
 using TIMSS.SqlObjects;
-using Milerel.API.Extensions;
+using RowCountRequest = TIMSS.SqlObjects.RowCountRequest;
 
 namespace Milerel.API.Base.ProductInfo
 {   
@@ -256,7 +245,7 @@ namespace Milerel.API.Base.ProductInfo
 
             // True for a new row, or when RateCode or RateStructure changed. In those cases the
             // sort order and default flags are recomputed.
-            if (!(ObjectState != BusinessObjectState.New && !IsPropertyValueChanged("RateCode")) || IsPropertyValueChanged("RateStructure"))
+            if (!(ObjectState != BusinessObjectState.New && !get_IsPropertyValueChanged("RateCode")) || get_IsPropertyValueChanged("RateStructure"))
             {
                 SortOrder = GetSortOrder(RateStructure);
                 SetDefaultRateFlag();
@@ -264,11 +253,11 @@ namespace Milerel.API.Base.ProductInfo
 
             // Setting a row as default clears DefaultRateFlag on the other rows of the same
             // structure. The web flag below is cleared separately.
-            if (IsPropertyValueChanged("DefaultRateFlag") && DefaultRateFlag == true)
+            if (get_IsPropertyValueChanged("DefaultRateFlag") && DefaultRateFlag == true)
             {
                 ChangeDefaultRateFlag(true);
             }
-            if (IsPropertyValueChanged("DefaultRateWebFlag") && DefaultRateWebFlag)
+            if (get_IsPropertyValueChanged("DefaultRateWebFlag") && DefaultRateWebFlag)
             {
                 ChangeDefaultRateFlag(false);
             }
@@ -314,7 +303,7 @@ namespace Milerel.API.Base.ProductInfo
                 IncludeInAuditFlag = false;
             }
             // A changed short-pay rule re-derives min and max price on the matching pricing rows.
-            if (IsPropertyValueChanged("ShortPayProcCode"))
+            if (get_IsPropertyValueChanged("ShortPayProcCode"))
             {
                 SetReadOnlyPricingControls();
             }
@@ -778,11 +767,11 @@ namespace Milerel.API.Base.ProductInfo
                 foreach (ProductPricing objProductPricing in PricingList)
                 {
                     // Percentage Calculation Method
-                    SetReadOnly("PercentCalculationMethodCode", false);
+                    set_ReadOnly("PercentCalculationMethodCode", false);
                     // Minimum Percent
-                    SetReadOnly("PricePercent", false);
+                    set_ReadOnly("PricePercent", false);
                     // Advertising Schedule
-                    SetReadOnly("AdvertisingScheduleId", false);
+                    set_ReadOnly("AdvertisingScheduleId", false);
 
                     // The percent values on every pricing row are cleared each time this runs,
                     // whatever the flag is. They are then locked unless PercentFeeFlag is set.
@@ -790,9 +779,9 @@ namespace Milerel.API.Base.ProductInfo
                     objProductPricing.PricePercent = 0.00m;
                     objProductPricing.AdvertisingScheduleId = "";
 
-                    SetReadOnly("PercentCalculationMethodCode", !PercentFeeFlag);
-                    SetReadOnly("PricePercent", !PercentFeeFlag);
-                    SetReadOnly("AdvertisingScheduleId", !PercentFeeFlag);
+                    set_ReadOnly("PercentCalculationMethodCode", !PercentFeeFlag);
+                    set_ReadOnly("PricePercent", !PercentFeeFlag);
+                    set_ReadOnly("AdvertisingScheduleId", !PercentFeeFlag);
 
                 }
             }
@@ -806,16 +795,16 @@ namespace Milerel.API.Base.ProductInfo
             {
                 SetDefaultShortPayProcCodeForFundProduct();
             }
-            if (IsPropertyValueChanged("ProductTypeCode"))
+            if (get_IsPropertyValueChanged("ProductTypeCode"))
             {
                 // Agency discount is zeroed when the fund type is not CASH, PLEDGE or
                 // MATCHING_GIFT. The field is unlocked, written and locked again, because
                 // SetFieldsReadonly keeps it read-only for those types.
                 if (AgencyDiscountPct != 0 && !TIMSS.Common.Utilities.StringInArr(ProductInfo.ProductTypeCode, new string[] { "CASH", "PLEDGE", "MATCHING_GIFT" }))
                 { 
-                    SetReadOnly("AgencyDiscountPct", false);
+                    set_ReadOnly("AgencyDiscountPct", false);
                     AgencyDiscountPct = 0;
-                    SetReadOnly("AgencyDiscountPct", true);
+                    set_ReadOnly("AgencyDiscountPct", true);
                 }
 
                 // A fund rate without pricing rows gets the default short-pay rule again.
@@ -839,7 +828,7 @@ namespace Milerel.API.Base.ProductInfo
                     TIMSS.Common.Utilities.StringsEqual(this.Subsystem, "MTG") &&
                     string.Equals(ProductInfo.ProductTypeCode, "BADGE", StringComparison.InvariantCultureIgnoreCase))
             {
-                SetReadOnly("MaxBadges", false);
+                set_ReadOnly("MaxBadges", false);
                 this.MaxBadges = 1;
             }
         }
@@ -879,8 +868,8 @@ namespace Milerel.API.Base.ProductInfo
                     // Only pricing rows for this rate's code and structure are adjusted.
                     if (TIMSS.Common.Utilities.StringsEqual(objProdPricingDO.RateCode, RateCode) && TIMSS.Common.Utilities.StringsEqual(objProdPricingDO.RateStructure, RateStructure))
                     {
-                        SetReadOnly("MinPrice", false);
-                        SetReadOnly("MaxPrice", false);
+                        set_ReadOnly("MinPrice", false);
+                        set_ReadOnly("MaxPrice", false);
                         // REJECT takes only the full price, so min, max and fair market value all
                         // equal the price and min and max are locked. At price 100 they are
                         // 100/100/100.
@@ -889,27 +878,27 @@ namespace Milerel.API.Base.ProductInfo
                             objProdPricingDO.MinPrice = objProdPricingDO.Price;
                             objProdPricingDO.MaxPrice = objProdPricingDO.Price;
                             objProdPricingDO.FairMarketValue = objProdPricingDO.Price;
-                            SetReadOnly("MinPrice", true);
-                            SetReadOnly("MaxPrice", true);
-                            SetReadOnly("WriteoffTolerance", false);
+                            set_ReadOnly("MinPrice", true);
+                            set_ReadOnly("MaxPrice", true);
+                            set_ReadOnly("WriteoffTolerance", false);
                         }
                         else if (TIMSS.Common.Utilities.StringsEqual(ShortPayProcCode, "AR"))
                         {
                             objProdPricingDO.MinPrice = 0;
                             objProdPricingDO.MaxPrice = objProdPricingDO.Price;
                             objProdPricingDO.FairMarketValue = objProdPricingDO.Price;
-                            SetReadOnly("MinPrice", false);
-                            SetReadOnly("MaxPrice", true);
-                            SetReadOnly("WriteoffTolerance", false);
+                            set_ReadOnly("MinPrice", false);
+                            set_ReadOnly("MaxPrice", true);
+                            set_ReadOnly("WriteoffTolerance", false);
                         }
                         else if (TIMSS.Common.Utilities.StringsEqual(ShortPayProcCode, "ADJUST"))
                         {
                             objProdPricingDO.MinPrice = 0;
                             objProdPricingDO.MaxPrice = objProdPricingDO.Price;
                             objProdPricingDO.FairMarketValue = objProdPricingDO.Price;
-                            SetReadOnly("MinPrice", false);
-                            SetReadOnly("MaxPrice", false);
-                            SetReadOnly("WriteoffTolerance", true);
+                            set_ReadOnly("MinPrice", false);
+                            set_ReadOnly("MaxPrice", false);
+                            set_ReadOnly("WriteoffTolerance", true);
                         }
                     }
 
@@ -925,22 +914,22 @@ namespace Milerel.API.Base.ProductInfo
 
             // set NumerOfUnits read only for all TRN Subsystem products
             // we need to exclude subscription products....
-            SetReadOnly("NumberOfUnits", TIMSS.Common.Utilities.StringsEqual(product.Subsystem, "TRN") &&
+            set_ReadOnly("NumberOfUnits", TIMSS.Common.Utilities.StringsEqual(product.Subsystem, "TRN") &&
                 !TIMSS.Common.Utilities.StringsEqual(product.ProductTypeCode, "SUBSCRIPTION"));
 
             // Set AdvertisingFulfillsFrequencyFlag  / CreditsAdvertisingEarnedPageFlag fields readonly..
-            SetReadOnly("AdvertisingFulfillsFrequencyFlag", !TIMSS.Common.Utilities.StringsEqual(product.Subsystem, "ADV"));
-            SetReadOnly("CreditsAdvertisingEarnedPageFlag", !TIMSS.Common.Utilities.StringsEqual(product.Subsystem, "ADV"));
-            SetReadOnly("UseAdvertisingScheduleFlag", !TIMSS.Common.Utilities.StringsEqual(product.Subsystem, "ADV"));
+            set_ReadOnly("AdvertisingFulfillsFrequencyFlag", !TIMSS.Common.Utilities.StringsEqual(product.Subsystem, "ADV"));
+            set_ReadOnly("CreditsAdvertisingEarnedPageFlag", !TIMSS.Common.Utilities.StringsEqual(product.Subsystem, "ADV"));
+            set_ReadOnly("UseAdvertisingScheduleFlag", !TIMSS.Common.Utilities.StringsEqual(product.Subsystem, "ADV"));
 
             // MaxBadges is locked only for MTG exam and badge product types. ValidateMtgProduct
             // sets it to 1 for badges.
-            SetReadOnly("MaxBadges", (TIMSS.Common.Utilities.StringsEqual(this.Subsystem, "MTG") &&
+            set_ReadOnly("MaxBadges", (TIMSS.Common.Utilities.StringsEqual(this.Subsystem, "MTG") &&
                    ((string.Equals(product.ProductTypeCode, "EXAMPROD", StringComparison.InvariantCultureIgnoreCase) ||
                    string.Equals(product.ProductTypeCode, "BADGE", StringComparison.InvariantCultureIgnoreCase)))));
-            SetReadOnly("WaiveShippingFlag", product != null && product.ZeroPriceFlag);
+            set_ReadOnly("WaiveShippingFlag", product != null && product.ZeroPriceFlag);
 
-            SetReadOnly("AgencyDiscountPct", (TIMSS.Common.Utilities.StringsEqual(product.Subsystem, "FND") && !TIMSS.Common.Utilities.StringInArr(ProductInfo.ProductTypeCode, new string[] { "CASH", "PLEDGE", "MATCHING_GIFT" })));
+            set_ReadOnly("AgencyDiscountPct", (TIMSS.Common.Utilities.StringsEqual(product.Subsystem, "FND") && !TIMSS.Common.Utilities.StringInArr(ProductInfo.ProductTypeCode, new string[] { "CASH", "PLEDGE", "MATCHING_GIFT" })));
         }
 
         private bool GetDefaultFulfillFrequency()

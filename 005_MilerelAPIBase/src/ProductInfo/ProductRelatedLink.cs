@@ -6,11 +6,9 @@ namespace Milerel.API.Base.ProductInfo
     using System.Data;
     using System.Data.SqlClient;
     using System.Runtime.Serialization;
-    using Valrimex.Common.Base;
     using Milerel.API.Core;
     using Milerel.API.Generated.ProductInfo;
     using TIMSS.Interfaces;
-    using TIMSS.Server.BusinessMessages.Messaging;
     using TIMSS.Server.BusinessMessages.FileUploadDownload;
     using TIMSS.Common;
     using System.ComponentModel.DataAnnotations;
@@ -52,7 +50,7 @@ namespace Milerel.API.Base.ProductInfo
             base.Validate();
             // A new link, or one moved to another product, has no valid slot there yet, so it
             // takes the next free position instead of swapping.
-            if ((IsNewObjectFlag) || ProductId != Convert.ToInt64(GetOriginalPropertyValue("ProductId")))
+            if ((IsNewObjectFlag) || ProductId != Convert.ToInt64(get_GetOriginalPropertyValue("ProductId")))
             {
                 SetNextSortOrder();
             }
@@ -100,7 +98,7 @@ namespace Milerel.API.Base.ProductInfo
         /// </summary>
         private void SwitchSortOrder()
         {
-            int oldsortIndex = Convert.ToInt32(this.GetOriginalPropertyValue("SortOrder"));
+            int oldsortIndex = Convert.ToInt32(this.get_GetOriginalPropertyValue("SortOrder"));
 
             if (Container != null && oldsortIndex != SortOrder)
             {

@@ -3,7 +3,6 @@ using System.Data;
 using Milerel.API;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
-using Milerel.API.Generated.CodedLookupInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using TIMSS.Common;
 

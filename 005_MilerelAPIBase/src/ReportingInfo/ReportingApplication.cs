@@ -5,8 +5,6 @@ using TIMSS.Enumerations;
 
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
-using Milerel.API.Core.Constants;
-using Milerel.API.Generated.ValidationRules;
 using Milerel.API.Generated;
 using Milerel.API.Generated.ReportingInfo;
 using TIMSS.Common;

@@ -3,11 +3,9 @@ using System.Text;
 
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
-using Milerel.API.Core.Constants;
 
 using Milerel.API.Generated;
 using Milerel.API.Generated.ReportingInfo;
-using Milerel.API.Generated.ValidationRules;
 using TIMSS.Common;
 using TIMSS.Enumerations;
 

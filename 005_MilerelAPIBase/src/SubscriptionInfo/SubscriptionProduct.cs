@@ -4,14 +4,11 @@ using System.Data;
 
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
-using Milerel.API.Core.Constants;
-using Milerel.API.Generated.ValidationRules;
 using Milerel.API.Generated.SubscriptionInfo;
 using Milerel.API.Generated;
 
 using TIMSS.Common;
 using TIMSS.Enumerations;
-using TIMSS.Collections;
 using TIMSS.Interfaces;
 using Milerel.DataAccess;
 using Milerel.API.Generated.GlobalDataCacheInfo;

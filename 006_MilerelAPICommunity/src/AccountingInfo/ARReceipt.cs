@@ -4,7 +4,6 @@ using System.Data;
 using System.Runtime.Serialization;
 using System.Linq;
 using MilerelGenerated = Milerel.API.Generated;
-using MilerelGeneratedRequests = Milerel.API.Generated.Requests;
 using System.Xml;
 using System.Text;
 using System.IO;
@@ -79,7 +78,7 @@ namespace Milerel.API.Community.AccountingInfo
 			// This runs only for a receipt that has not been saved before, so the procedure is
 			// queued once, at first save. It runs if the receipt type matches the org unit's
 			// gift-certificate receipt code, or if any transaction's subsystem is "MISC".
-			if (IsNewObjectFlag && (Utilities.StringsEqual(this.ReceiptTypeCode, (GetGiftCertificateReceiptValue(oContext.OrgId, oContext.OrgUnitId)) || this.Transactions.Where(oTxn => ((MilerelGenerated.AccountingInfo.ARTransaction)oTxn).Subsystem == "MISC").Any())))
+			if (IsNewObjectFlag && (Utilities.StringsEqual(this.ReceiptTypeCode, (GetGiftCertificateReceiptValue(oContext.OrgId, oContext.OrgUnitId))) || this.Transactions.Where(oTxn => ((MilerelGenerated.AccountingInfo.ARTransaction)oTxn).Subsystem == "MISC").Any()))
 			{
 				r.Add(CreateCusGiftCertRecord());
 			}

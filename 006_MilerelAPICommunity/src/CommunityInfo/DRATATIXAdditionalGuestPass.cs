@@ -1,7 +1,6 @@
 using System;
 using System.Runtime.Serialization;
 using TIMSS.Common;
-using TIMSS.Extensions;
 using TIMSS.Interfaces;
 using Milerel.API.Core;
 using Milerel.Logging;

@@ -4,8 +4,6 @@ using System.Runtime.Serialization;
 using TIMSS;
 using TIMSS.Common;
 using TIMSS.Exceptions;
-using TIMSS.Exceptions.ErrorCodes;
-using TIMSS.Extensions;
 using TIMSS.SqlObjects;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;

@@ -5,10 +5,6 @@ using System.Runtime.Serialization;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated.GlobalDataCacheInfo;
-using Eloqua = Milerel.API.Community.OrderInfo.Eloqua;
-using EloquaEvents = Milerel.API.Community.OrderInfo.EloquaEvents;
-using EloquaPerson = Milerel.API.Community.OrderInfo.EloquaPerson;
-using EloquaTables = Milerel.API.Community.OrderInfo.EloquaTables;
 using Milerel.Logging; 
 
 
@@ -54,7 +50,7 @@ namespace Milerel.API.Community.CommunityInfo
             {
                 DateTime origBeginDate;
                 //check if begin date is changed and if so update previous record's end date
-                DateTime.TryParse(Convert.ToString(GetOriginalPropertyValue("DRATATIXEffectiveBeginDate")), out origBeginDate);
+                DateTime.TryParse(Convert.ToString(get_GetOriginalPropertyValue("DRATATIXEffectiveBeginDate")), out origBeginDate);
                 // An unparseable or empty original begin date leaves origBeginDate at
                 // DateTime.MinValue, so only a record that had no begin date before and has one
                 // now closes its predecessor.

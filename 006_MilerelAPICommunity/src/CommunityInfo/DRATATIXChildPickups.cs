@@ -3,8 +3,6 @@ using System.Linq;
 using System.Runtime.Serialization;
 using TIMSS.Common;
 using TIMSS.Exceptions;
-using TIMSS.Exceptions.ErrorCodes;
-using TIMSS.Extensions;
 using Milerel.API.Community.CustomerInfo;
 using Milerel.API.Core;
 

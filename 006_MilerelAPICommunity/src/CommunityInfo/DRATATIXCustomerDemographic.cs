@@ -4,10 +4,6 @@ using System.Runtime.Serialization;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated.GlobalDataCacheInfo;
-using Eloqua = Milerel.API.Community.OrderInfo.Eloqua;
-using EloquaEvents = Milerel.API.Community.OrderInfo.EloquaEvents;
-using EloquaPerson = Milerel.API.Community.OrderInfo.EloquaPerson;
-using EloquaTables = Milerel.API.Community.OrderInfo.EloquaTables;
 using Milerel.Logging; 
 
 
@@ -77,7 +73,7 @@ namespace Milerel.API.Community.CommunityInfo
             // the original ignoring case. A null original compared with an empty word also counts
             // as changed.
             if ((IsNewObjectFlag && !string.IsNullOrEmpty(DRATATIXChildPickupCodeWord)) ||
-                        !string.Equals(DRATATIXChildPickupCodeWord, GetOriginalPropertyValue(nameof(DRATATIXChildPickupCodeWord))?.ToString(), StringComparison.InvariantCultureIgnoreCase))
+                        !string.Equals(DRATATIXChildPickupCodeWord, get_GetOriginalPropertyValue(nameof(DRATATIXChildPickupCodeWord))?.ToString(), StringComparison.InvariantCultureIgnoreCase))
             {
                 // indicates new code word
                 DRATATIXChildPickupCodeLastUpdated = Global.App.ServerDateTime.Date;

@@ -3,10 +3,6 @@ using System.Data;
 using System.Runtime.Serialization;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
-using Eloqua = Milerel.API.Community.OrderInfo.Eloqua;
-using EloquaEvents = Milerel.API.Community.OrderInfo.EloquaEvents;
-using EloquaPerson = Milerel.API.Community.OrderInfo.EloquaPerson;
-using EloquaTables = Milerel.API.Community.OrderInfo.EloquaTables;
 using Milerel.Logging; 
 
 

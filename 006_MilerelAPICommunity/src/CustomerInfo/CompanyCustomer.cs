@@ -12,13 +12,11 @@ using TIMSS.SqlObjects;
 using TIMSS.Server.BusinessMessages;
 using Milerel.ThirdPartyInterfaces;
 using Milerel.DataAccess;
-using TIMSS.Server.BusinessMessages.BranchCaching;
-using TIMSS.Server.BusinessMessages.MetaData;
 
 namespace Milerel.API.Community.CustomerInfo
 {
     [Serializable()]
-    public class CompanyCustomer : Milerel.API.Base.CustomerInfo.CompanyCustomer
+    public class CompanyCustomer : Milerel.API.Generated.CustomerInfo.CompanyCustomer
     {
         public CompanyCustomer(SerializationInfo info, StreamingContext context) : base(info, context)
         {

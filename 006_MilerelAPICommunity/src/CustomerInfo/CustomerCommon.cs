@@ -9,22 +9,15 @@ using TIMSS.SqlObjects;
 using TIMSS.Server.BusinessMessages;
 using Milerel.DataAccess;
 using System.Linq;
-using TIMSS.Server.BusinessMessages.BranchCaching;
-using TIMSS.Server.BusinessMessages.MetaData;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated.AccountingInfo;
 using System.Text;
-using Milerel.API.Generated.SecurityInfo;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.API.Community.OrderInfo;
 using Milerel.Web.Common;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.API.Generated.ProductInfo;
 using Milerel.API.Generated.OrderInfo;
-using Milerel.API.Generated.EventInfo;
-using Milerel.API.Generated.AmenityInfo;
-using Milerel.API.Generated.WebsiteInfo;
-using Milerel.API.Core.BusinessContract.InquiryContract;
 using Milerel.Logging;
 
 namespace Milerel.API.Community.CustomerInfo

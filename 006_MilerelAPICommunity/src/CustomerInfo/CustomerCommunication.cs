@@ -11,14 +11,9 @@ using TIMSS.Interfaces;
 using TIMSS.SqlObjects;
 using TIMSS.Server.BusinessMessages;
 using Milerel.DataAccess;
-using TIMSS.Server.BusinessMessages.BranchCaching;
-using TIMSS.Server.BusinessMessages.MetaData;
 using Milerel.API.Generated.AccountingInfo;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.API.Base.Utilities;
 using Milerel.API.Generated.GlobalDataCacheInfo;
-using Milerel.API.Generated.WebsiteInfo;
-using Milerel.API.Core.Globalization;
 
 
 namespace Milerel.API.Community.CustomerInfo

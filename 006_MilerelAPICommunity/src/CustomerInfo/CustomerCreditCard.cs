@@ -7,13 +7,12 @@ using Milerel.API.Core;
 using Milerel.API.Core.Validation;
 using Milerel.API.Base.AccountingInfo;
 using Milerel.API.Base.CustomerInfo;
-using Milerel.API.Base.GlobalDataCacheInfo;
-using Milerel.API.Core.ICCProcessingInterface;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.DataAccess;
-using CALNENIX.Common;
-using CALNENIX.Interfaces;
+using TIMSS.Common;
+using TIMSS.Interfaces;
+using static Milerel.API.Core.ICCProcessingInterface;
 
 namespace Milerel.API.Community.CustomerInfo
 {

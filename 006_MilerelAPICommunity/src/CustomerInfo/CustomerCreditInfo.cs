@@ -1,14 +1,12 @@
 using System;
 using System.Data;
 
-using CALNENIX.Interfaces;
+using TIMSS.Interfaces;
 using Milerel.API.Base.CustomerInfo;
 using Milerel.API.Core;
 using Milerel.API.Generated.CustomerInfo;
-using CALNENIX.Common;
+using TIMSS.Common;
 using Milerel.API.Generated.GlobalDataCacheInfo;
-using Milerel.API.Base.BillingInfo;
-using Milerel.API.Core.ClientExtensibility;
 using Milerel.DataAccess;
 
 namespace Milerel.API.Community.CustomerInfo

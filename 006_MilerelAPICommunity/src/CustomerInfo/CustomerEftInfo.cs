@@ -2,8 +2,6 @@ using System;
 using System.Data;
 
 using Milerel.API.Core;
-using Milerel.API.Base.FinanceInfo;
-using Milerel.API.Base.CustomerInfo.CEM;
 
 namespace Milerel.API.Community.CustomerInfo
 {

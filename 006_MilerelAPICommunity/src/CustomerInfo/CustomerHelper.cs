@@ -12,8 +12,6 @@ using TIMSS.Interfaces;
 using TIMSS.SqlObjects;
 using TIMSS.Server.BusinessMessages;
 using Milerel.DataAccess;
-using TIMSS.Server.BusinessMessages.BranchCaching;
-using TIMSS.Server.BusinessMessages.MetaData;
 using System.Text;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.API.Community.OrderInfo;

@@ -1,7 +1,7 @@
 using System;
 using System.Data;
 
-using MilerelMFramework = CALNENIX.Interfaces;
+using MilerelMFramework = TIMSS.Interfaces;
 using Milerel.API.Core;
 using Milerel.API.Base.CustomerInfo;
 using Milerel.API.Generated.CustomerInfo;

@@ -38,7 +38,7 @@ namespace Milerel.API.Community.CustomerInfo
             this.set_Required("State", this.CountryCode == "USA");
 
             //Added validation for the Begin and end dates for Tax Exemptions.
-            ValidationIssues.Assert((this.EndDate != DateTime.MinValue && this.BeginDate > this.EndDate), new IssueBase("EMERGENCY_CONTACTS_VALIDATION_ISSUE", this, additionalInfo: new string[] { "Begin Date can not be greater than the End Date." }));
+            ValidationIssues.Assert((this.EndDate != DateTime.MinValue && this.BeginDate > this.EndDate), new IssueBase("EMERGENCY_CONTACTS_VALIDATION_ISSUE", this, null, new string[] { "Begin Date can not be greater than the End Date." }));
 
             _logger.Debug("End method: Validate");
 

@@ -2,11 +2,12 @@ using System;
 using System.Linq;
 using System.Runtime.Serialization;
 using Milerel.Logging;
+using Milerel.API.Base.CustomerInfo;
 
 namespace Milerel.API.Community.CustomerInfo
 {
     [Serializable]
-    public class IndividualCustomer : Milerel.API.Base.CustomerInfo.IndividualCustomer
+    public class IndividualCustomer : Milerel.API.Generated.CustomerInfo.IndividualCustomer
     {
         #region Constructors
         public IndividualCustomer(SerializationInfo info, StreamingContext context) : base(info, context) { }
@@ -179,7 +180,7 @@ namespace Milerel.API.Community.CustomerInfo
 
             // A null original value is normalised to empty so that a first-time card entry
             // compares as a change.
-            sExistingCardNumber = string.IsNullOrEmpty( Convert.ToString( this.GetOriginalPropertyValue("DRATATIXFacilityCardNumber")) ) ? string.Empty : Convert.ToString( this.GetOriginalPropertyValue("DRATATIXFacilityCardNumber"));
+            sExistingCardNumber = string.IsNullOrEmpty( Convert.ToString( this.get_GetOriginalPropertyValue("DRATATIXFacilityCardNumber")) ) ? string.Empty : Convert.ToString( this.get_GetOriginalPropertyValue("DRATATIXFacilityCardNumber"));
             // The duplicate check and the alias sync only run when the card number has changed,
             // ignoring case.
             if (!string.Equals(this.DRATATIXFacilityCardNumber, sExistingCardNumber  ,StringComparison.InvariantCultureIgnoreCase))
@@ -200,7 +201,7 @@ namespace Milerel.API.Community.CustomerInfo
 
                        if( objCustomerAlias == null  )
                        {
-                         objCustomerAlias = this.Aliases.Add() ;
+                         objCustomerAlias = (Milerel.API.Base.CustomerInfo.CustomerAlias)this.Aliases.Add() ;
                          objCustomerAlias.AliasCode = "CARD";                     
                        }
                         objCustomerAlias.SearchName = this.DRATATIXFacilityCardNumber;

@@ -11,8 +11,6 @@ using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ProductInfo;
 using Milerel.API.Generated.AccountingInfo;
 using Milerel.API.Base.AccountingInfo;
-using DBFunctionName = Milerel.API.Generated.DatabaseInfo.Functions.Scalar;
-using TIMSS.Shared;
 
 using System.Linq;
 using TIMSS;

@@ -29,7 +29,7 @@ namespace Milerel.API.Community.OrderInfo
         /// <param name="ManualOverride"></param>
         /// <param name="IsFlatAmount"></param>
         /// <param name="FlatAmount"></param>
-        public override void SetDetailValues(API.Generated.OrderInfo.OrderDetail oDetail, string DiscountId,
+        public override void SetDetailValues(API.Base.OrderInfo.OrderDetail oDetail, string DiscountId,
                                                decimal DiscountPct, bool ManualOverride, bool IsFlatAmount = false, decimal FlatAmount = 0)
         {
             decimal _FinancialAssistance = 0;

@@ -9,7 +9,6 @@ using System.Globalization;
 using System.Text;
 using Milerel.API.Base;
 using Milerel.API.Base.OrderInfo;
-using Milerel.API.CheckoutEngine;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated.CommunityInfo;
@@ -17,24 +16,24 @@ using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ProductInfo;
 using Milerel.DataAccess;
-using Milerel.Logging.Services;
 using TIMSS.Common;
 using TIMSS.Enumerations;
 using TIMSS.Interfaces;
-using TIMSS.Shared;
 using System.Xml.Linq;
-using TIMSS.Locators;
 using Milerel.API.Generated.ApplicationInfo;
-using TIMSS.EnumerationWrappers;
 using System.Xml.XPath;
-using Milerel.API.Generated.Integration;
-using Milerel.Helpers;
+using OrderPaymentSchedule = Milerel.API.Generated.OrderInfo.OrderPaymentSchedule;
+using GlobalDataCacheInfo = Milerel.API.Generated.GlobalDataCacheInfo;
 
 namespace Milerel.API.Community.OrderInfo
 {
     [Serializable]
     public class OrderDetail : Base.OrderInfo.OrderDetail
     {
+        /// <summary>The names of the properties whose original values the ship-to rules compare.</summary>
+        public static readonly string SHIPMASTERCUSTOMERIDProperty = "ShipMasterCustomerId", SHIPSUBCUSTOMERIDProperty = "ShipSubCustomerId",
+            RATECODEProperty = "RateCode", CYCLEENDDATEProperty = "CycleEndDate";
+
         #region Declaration
         private bool _EndDateManuallyChanged = false;
         private bool _SkipDraftDateValidation = false;
@@ -82,7 +81,7 @@ namespace Milerel.API.Community.OrderInfo
         {
             // Exit comments are read-only once the line's saved status is "C" or "R".
             if (Utilities.StringsEqual(PropertyName, "DRATATIXExitComments"))
-                return Utilities.StringInArr(Convert.ToString(GetOriginalPropertyValue("LineStatusCode")), new string[] { "C", "R" });
+                return Utilities.StringInArr(Convert.ToString(get_GetOriginalPropertyValue("LineStatusCode")), new string[] { "C", "R" });
             else
                 return base.IsPropertyReadOnly(PropertyName);
         }
@@ -589,7 +588,7 @@ namespace Milerel.API.Community.OrderInfo
             // beforehand.
             if (UpdateAttendanceOnCancellation && CancellationEffectiveDate != DateTime.MinValue
                  && Utilities.StringsEqual(LineStatusCode, Enums.OrderLineStatus_Code.C.ToCode()) 
-                 && GetOriginalPropertyValue("LineStatusCode").ToString() != Enums.OrderLineStatus_Code.C.ToCode())
+                 && get_GetOriginalPropertyValue("LineStatusCode").ToString() != Enums.OrderLineStatus_Code.C.ToCode())
             {
                 UpdateRevRecogFlagForAttendance(rSet);
             }
@@ -747,17 +746,17 @@ namespace Milerel.API.Community.OrderInfo
             // it runs only when the ship-to customer changed while the original cycle end date and
             // rate code are unchanged. All four original values must be non-null for that branch
             // to apply.
-            if (!(GetOriginalPropertyValue(OrderDetail.SHIPMASTERCUSTOMERIDProperty) != null
-            && GetOriginalPropertyValue(OrderDetail.SHIPSUBCUSTOMERIDProperty) != null &&
-            GetOriginalPropertyValue(OrderDetail.RATECODEProperty) != null
-            && GetOriginalPropertyValue(OrderDetail.CYCLEENDDATEProperty) != null
+            if (!(get_GetOriginalPropertyValue(OrderDetail.SHIPMASTERCUSTOMERIDProperty) != null
+            && get_GetOriginalPropertyValue(OrderDetail.SHIPSUBCUSTOMERIDProperty) != null &&
+            get_GetOriginalPropertyValue(OrderDetail.RATECODEProperty) != null
+            && get_GetOriginalPropertyValue(OrderDetail.CYCLEENDDATEProperty) != null
 
-            && (Convert.ToString(GetOriginalPropertyValue(OrderDetail.SHIPMASTERCUSTOMERIDProperty)) != ShipMasterCustomerId ||
-            (Convert.ToInt32(GetOriginalPropertyValue(OrderDetail.SHIPSUBCUSTOMERIDProperty)) != ShipSubCustomerId && Convert.ToInt32(GetOriginalPropertyValue(OrderDetail.SHIPSUBCUSTOMERIDProperty)) != ShipSubCustomerId))
+            && (Convert.ToString(get_GetOriginalPropertyValue(OrderDetail.SHIPMASTERCUSTOMERIDProperty)) != ShipMasterCustomerId ||
+            (Convert.ToInt32(get_GetOriginalPropertyValue(OrderDetail.SHIPSUBCUSTOMERIDProperty)) != ShipSubCustomerId && Convert.ToInt32(get_GetOriginalPropertyValue(OrderDetail.SHIPSUBCUSTOMERIDProperty)) != ShipSubCustomerId))
 
-            && (Convert.ToDateTime(GetOriginalPropertyValue(OrderDetail.CYCLEENDDATEProperty)) == CycleEndDate
+            && (Convert.ToDateTime(get_GetOriginalPropertyValue(OrderDetail.CYCLEENDDATEProperty)) == CycleEndDate
 
-            && (Utilities.StringsEqual(Convert.ToString(GetOriginalPropertyValue(OrderDetail.RATECODEProperty)), RateCode, true))))
+            && (Utilities.StringsEqual(Convert.ToString(get_GetOriginalPropertyValue(OrderDetail.RATECODEProperty)), RateCode, true))))
 
              || !Utilities.StringsEqual(this.Subsystem, "MBR", true))
             {

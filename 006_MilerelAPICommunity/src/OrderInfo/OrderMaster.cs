@@ -9,7 +9,6 @@ using Milerel.API.Base.OrderInfo;
 using Milerel.API.Generated.CommunityInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.Logging;
-using Milerel.CSLibrary.General;
 
 
 namespace Milerel.API.Community.OrderInfo

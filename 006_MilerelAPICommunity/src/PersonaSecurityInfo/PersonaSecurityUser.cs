@@ -7,7 +7,6 @@ using TIMSS.SqlObjects;
 
 using Milerel.Logging;
 using System.Data;
-using Milerel.API.Core.Email;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.API.Generated.PersonaSecurityInfo;
 using GENPersonaSecurityInfo = Milerel.API.Generated.PersonaSecurityInfo;

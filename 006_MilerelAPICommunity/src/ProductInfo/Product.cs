@@ -5,22 +5,16 @@ using System.Runtime.Serialization;
 using Milerel.API.Core;
 using TIMSS.Enumerations;
 using TIMSS.SqlObjects;
-using TIMSS.Shared.Transactions;
 
 using Milerel.Logging;
 using System.Data;
-using Milerel.API.Core.Email;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Products = Milerel.API.Base.ProductInfo;
 using Milerel.API.Generated.AccountingInfo;
-using Milerel.API.Generated.CommerceInfo;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.API.Generated.PaymentDepositInfo;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ProductInfo;
-using Milerel.API.Generated.CreditInfo;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
-using Milerel.API.Generated.DatabaseInfo.Functions.Scalar;
 using TIMSS.Common;
 
 

@@ -2,20 +2,10 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using TIMSS.Enumerations;
-using TIMSS.DataLayer.Information;
 using Milerel.UserManagement;
 using Milerel.API.Core;
-using Milerel.API.Client.Core;
-using Milerel.API.Client.UI;
 using Milerel.Logging;
-using Milerel.API.Security;
-using Milerel.Core;
-using Milerel.Collections.Authorizations;
-using Milerel.API.Generated.GlobalCache;
 using Milerel.API.Core.Validation;
-using Milerel.Collections.Suspends;
-using Milerel.API.Base;
-using Milerel.Collections.System;
 
 namespace Milerel.SearchHelper
 {

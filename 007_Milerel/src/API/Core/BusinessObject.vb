@@ -2511,7 +2511,7 @@ SkipSelfGeneration:
 
         <Browsable(False)> _
         <Bindable(True)> _
-        Default Public Property [ReadOnly](ByVal PropertyName As String) As Boolean
+        Public Property [ReadOnly](ByVal PropertyName As String) As Boolean
             Get
                 Return Not CanWrite(PropertyName)
             End Get

@@ -423,7 +423,7 @@ Namespace API.Core
             End Get
         End Property
 
-        Public Function GetSortedList(ByVal SortPropertyInfo As SortPropertyInfo()) As List(Of BusinessObject)
+        Public Function GetSortedList(ByVal ParamArray SortPropertyInfo As SortPropertyInfo()) As List(Of BusinessObject)
             ''Do the sorting of the collection, this method will make sure that the sort expressions
             ' are parsed and executed correctly. This method will not change the datasource'
 

@@ -163,6 +163,10 @@ Public Class LookupEnums
         ApiProperty = 0
         Query = 1
         LookupName = 2
+        ' The names the API's callers give these: an object's property, or a named lookup.
+        API = ApiProperty
+        TableColumn = ApiProperty
+        Filtered = LookupName
     End Enum
 
 End Class

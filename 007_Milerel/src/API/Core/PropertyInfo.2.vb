@@ -13,6 +13,21 @@ Public MustInherit Class ValuePropertyInfo
     Inherits PropertyInfo
     Public Const C_MAX_PROPERTY_SEQUENCE_NUMBER As Integer = 1024
 
+    ''' <summary>
+    ''' The value an Input property holds itself, as text (PropertyTypeEnum.Input: a value entered
+    ''' for the object, with no column of its own).
+    ''' </summary>
+    Public ReadOnly Property Value() As String
+        Get
+            Return _InputValue
+        End Get
+    End Property
+    Private _InputValue As String
+
+    Public Sub SetValue(ByVal InputValue As Object, Optional ByVal CopyRule As TIMSS.Enumerations.ValuePropogationFlags = TIMSS.Enumerations.ValuePropogationFlags.Copy)
+        _InputValue = If(InputValue Is Nothing, Nothing, InputValue.ToString())
+    End Sub
+
     Public Property Unicode() As Boolean
         Get
             Return _Unicode

@@ -156,8 +156,9 @@ Namespace API.Core
             Dim asm As System.Reflection.Assembly
             Dim strFullName As String
             Dim oType As Type = Nothing
-            ' Libraries are searched in configured order and the first assembly holding the type
-            ' wins; the name match ignores case.
+            ' Every library is searched (the name match ignores case) and the most derived class
+            ' holding the name wins, so a Base or Community class that extends the generated
+            ' one is handed out in its place whatever the configured order.
             If (Not _Classes.Contains(strTypeName)) Then
                 SyncLock _CsLock
                     ' thread double check
@@ -167,9 +168,9 @@ Namespace API.Core
                             strFullName = _Libraries(i).FullTypeName(strTypeName)
                             asm = _Libraries(i).Assembly
                             If (Not asm Is Nothing) Then
-                                oType = asm.GetType(strFullName, False, True)
-                                If (Not oType Is Nothing) Then
-                                    Exit For
+                                Dim oFound As Type = asm.GetType(strFullName, False, True)
+                                If oFound IsNot Nothing AndAlso (oType Is Nothing OrElse oFound.IsSubclassOf(oType)) Then
+                                    oType = oFound
                                 End If
                             End If
                         Next

@@ -36,9 +36,14 @@ Namespace API.Core.Validation
 
 #Region " Constructor "
         Public Sub New(ByVal uniqueIssueKey As String, _
+                ByVal businessObject As BusinessObject)
+            Me.New(uniqueIssueKey, businessObject, Nothing)
+        End Sub
+
+        Public Sub New(ByVal uniqueIssueKey As String, _
                 ByVal businessObject As BusinessObject, _
                 ByVal PropertyName As String, _
-                ByVal parameters As String())
+                ByVal ParamArray parameters As String())
             _uniqueIssueKey = uniqueIssueKey
             _propertyName = PropertyName
             If (businessObject IsNot Nothing) Then
@@ -93,7 +98,7 @@ Namespace API.Core.Validation
                 ' below read child nodes from issueNode without a Nothing check.
                 xpath = String.Format("/ValidationIssues/ValidationIssue[UniqueId='{0}']", uniqueKey)
                 Dim issueNode As XmlNode = _validationIssuesMetaData.SelectSingleNode(xpath)
-                If parameters Is Nothing Then
+                If parameters Is Nothing OrElse parameters.Length = 0 Then
                     _message = GetXmlNodeText(issueNode, "Message")
                     _friendlyMessage = GetXmlNodeText(issueNode, "FriendlyMessage")
                 Else
@@ -254,8 +259,8 @@ Namespace API.Core.Validation
         ''' <summary>
         ''' Gets the issues unique key
         ''' </summary>
-        Public Shared Function GetIssueKey(ByVal uniqueIssueKey As String, ByVal businessObject As BusinessObject, _
-               ByVal PropertyName As String) As String
+        Public Shared Function GetIssueKey(ByVal uniqueIssueKey As String, Optional ByVal businessObject As BusinessObject = Nothing, _
+               Optional ByVal PropertyName As String = Nothing) As String
             Dim parentGuid As String
             If businessObject IsNot Nothing Then
                 parentGuid = businessObject.Guid

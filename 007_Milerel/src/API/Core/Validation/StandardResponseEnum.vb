@@ -11,5 +11,12 @@ Public Enum StandardResponseEnum
     Ignore = 5
     [Continue] = 6
     [Retry] = 7
+    PartOk = 8
+    Backorder = 9
+    NoAction = 10
+    NoOverride = 11
+    OverrideIssue = 12
+    ContinueSave = 13
+    YesNo = 14
 End Enum
 End Namespace

@@ -19,6 +19,16 @@ Public Class DRATATIXSearchProductInfo
 	''' parameter list exactly. Adding, removing or reordering one shifts every later value into the
 	''' wrong slot. This may not raise an error when the types still convert.
 	''' </summary>
+	''' <summary>The search by product alone: no branch, description, schedule or participant criteria.</summary>
+	Public Shared Function GetData(context As BusinessContext, ByVal IpOrganizationId As String, ByVal IpOrganizationUnitId As String,
+            ByVal IpProductId As Int64, ByVal IpParentProduct As String, ByVal IpProductCode As String, ByVal IpSubsystem As String,
+            ByVal IpProductName As String, ByVal IpProductClass As String, ByVal IpProductTypeCode As String, ByVal IpOrderDate As DateTime,
+            ByVal IpIsPackageProduct As String, ByVal IpIsSubProduct As String, ByVal IpPageSize As Int32, ByVal IpPageNumber As Int32) As List(Of DRATATIXSearchProductInfoOutput)
+        Return GetData(context, IpOrganizationId, IpOrganizationUnitId, IpProductId, IpParentProduct, IpProductCode, IpSubsystem, IpProductName,
+            IpProductClass, IpProductTypeCode, IpOrderDate, IpIsPackageProduct, IpIsSubProduct, IpPageSize, IpPageNumber,
+            Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, 0, 0, Date.MinValue, Date.MinValue, Nothing, Nothing)
+    End Function
+
 	Public Shared Function GetData(
             context As BusinessContext, 
             ByVal IpOrganizationId As String, 

@@ -1,0 +1,52 @@
+using Microsoft.VisualStudio.TestTools.UnitTesting;
+using Milerel.API.Core;
+using TIMSS.Client.Implementation.Security.Authentication;
+using TIMSS.Enumerations;
+
+namespace Milerel.API.Base.Tests
+{
+    /// <summary>
+    /// The business rules of part 005 on the generated objects, started as the web application
+    /// starts them, against the database that db/pg.sh starts.
+    /// </summary>
+    [TestClass]
+    public class BaseTests
+    {
+        private static BusinessContext Context;
+
+        [ClassInitialize]
+        public static void StartUp(TestContext testContext)
+        {
+            Assert.IsTrue(MilerelInitializer.Initialize(System.AppDomain.CurrentDomain.BaseDirectory, new ImmediateSeatInformationProvider()));
+            Context = new BusinessContext("ADMIN", "MILEREL", "MILEREL");
+        }
+
+        [TestMethod]
+        public void InitializerJoinsTheBaseLayerAndItsLookupService()
+        {
+            Assert.IsInstanceOfType(Global.LookupService, typeof(Lookups.LookupService));
+            Assert.IsInstanceOfType(Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderDetails").Add(), typeof(OrderInfo.OrderDetail));
+        }
+
+        [TestMethod]
+        public void LabelNameSkipsEmptyPartsAndSetsOffCredentials()
+        {
+            Assert.AreEqual("Dr. Jane Doe, PhD", CustomerInfo.CustomerCommon.HelperObject.ConcatLabelNameORSalutationComponents("Dr.", "Jane", "", "Doe", "", "PhD"));
+        }
+
+        [TestMethod]
+        public void SearchObjectFindsTheSeededConstituent()
+        {
+            Milerel.API.Core.SearchObject search = Global.GetSearchObject(Context);
+            search.Target = Global.GetCollectionReadOnly(Context, "CustomerInfo.Customers");
+            search.Parameters.Add("LastName", QueryOperatorEnum.BeginsWith, "Smi", true, true);
+            search.Parameters.Add("MasterCustomerId", QueryOperatorEnum.Equal, "", false, true);
+            search.Parameters.Add("SubCustomerId", QueryOperatorEnum.Equal, "", false, true);
+            search.Search();
+
+            Assert.IsInstanceOfType(search, typeof(SearchObject));
+            StringAssert.Contains(search.BuildQuery(false), "LIKE 'Smi%'");
+            Assert.AreEqual("000000000078-0", search.Results[0]["MasterCustomerId"] + "-" + search.Results[0]["SubCustomerId"]);
+        }
+    }
+}
