@@ -1,14 +1,14 @@
 #!/bin/sh
-# Starts the site on this machine: builds the solution, starts PostgreSQL with the schema and
-# the first rows (db/pg.sh), then fastcgi-mono-server4 on site/ behind nginx on 127.0.0.1,
-# and prints the address. Ports: MILEREL_PORT (site, default 8080), MILEREL_FCGI_PORT (9000).
+# Starts the site on this machine: builds the site (and the parts it runs), starts PostgreSQL
+# with the schema and the first rows (db/pg.sh), then fastcgi-mono-server4 on site/ behind nginx
+# on 127.0.0.1, and prints the address. Ports: MILEREL_PORT (site, default 8080), MILEREL_FCGI_PORT (9000).
 cd "$(dirname "$0")"
 root=$(pwd)
 port=${MILEREL_PORT:-8080}
 fcgi=${MILEREL_FCGI_PORT:-9000}
 run="$root/.run"
 export MONO_IOMAP=all
-dotnet build Milerel.sln -nologo -v q || exit 1
+dotnet build site/Milerel.Web.Site.csproj -nologo -v q || exit 1
 sh db/pg.sh || exit 1
 mkdir -p "$run"
 [ -f "$run/nginx.pid" ] && nginx -p "$run/" -c "$run/nginx.conf" -s stop 2>/dev/null

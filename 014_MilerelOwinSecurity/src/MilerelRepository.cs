@@ -1,21 +1,12 @@
 using System;
-using CALNENIX.Selector;
-using CALNENIX.Extensions;
-using CALNENIX.Interfaces;
+using TIMSS.Interfaces;
 using System.Data;
 using System.Collections.Generic;
 using System.Linq;
 using Milerel.Web.Common;
-using CALNENIX.Collections;
-using CALNENIX.Enumerations;
-using CALNENIX.DataAccess;
-using CALNENIX.DataCollections;
-using CALNENIX.Caching;
-using CALNENIX.Session;
-using CALNENIX.Security;
-using CALNENIX.Core;
-using CALNENIX.Utilities;
-using Milerel.Core;
+using TIMSS.Enumerations;
+using TIMSS.DataAccess;
+using TIMSS.Security;
 using Milerel.Logging;
 using Milerel.API.Base;
 using Milerel.DataAccess;
@@ -26,7 +17,6 @@ using Milerel.API.Generated.PersonaSecurityInfo;
 using Milerel.Web.Models.Core;
 using Milerel.API.Core;
 using System.Threading.Tasks;
-using Milerel.Web.Common.Application;
 
 namespace Milerel.Owin.Security
 {

@@ -14,7 +14,6 @@ using Milerel.Web.Models.Core;
 using Milerel.Owin.Security;
 using Milerel.CacheStore.Proxy;
 using Milerel.UserManagement;
-using TIMSS.Shared;
 using Milerel.API.Community.OrderInfo;
 using Milerel.Web.Common;
 using Milerel.Web.Common.Models;
@@ -234,13 +233,13 @@ namespace Milerel.Web.Controllers.Core
                 {
                     case UserAuthenticationExceptionType.PasswordExpired:
                         return RedirectToChangePassword(model, "passwordexpired");
-                    case UserAuthenticationExceptionType.ChangePassword:
+                    case UserAuthenticationExceptionType.PasswordChangeRequired:
                         return RedirectToChangePassword(model, "passwordchangerequired");
                     case UserAuthenticationExceptionType.AccountExpired:
                         model.ValidationMessage = ex.Message;
                         model.ValidationMessageKey = "accountexpired";
                         return View(model);
-                    case UserAuthenticationExceptionType.AccountInActive:
+                    case UserAuthenticationExceptionType.AccountInactive:
                         model.ValidationMessage = ex.Message;
                         model.ValidationMessageKey = "accountinactive";
                         return View(model);
@@ -280,7 +279,7 @@ namespace Milerel.Web.Controllers.Core
         {
             //If a user only has one branch they will be automatically associated
             var autoBatchCreate = false;
-            var branchCount = CommunityOrderCommon.IsUserAccessToMultipleBranch(Milerel.Web.Common.Utils.LoggedInUserId, Milerel.Web.Common.Utils.CurrentOrgId, Milerel.Web.Common.Utils.CurrentOrgUnitId, out autoBatchCreate);
+            var branchCount = CommunityOrderCommon.IsUserAccessToMultipleBranch(Milerel.Web.Common.Utils.LoggedInUserId, Milerel.Web.Common.Utils.CurrentOrgId, Milerel.Web.Common.Utils.CurrentOrgUnitId, ref autoBatchCreate);
             if (branchCount > 1 || (autoBatchCreate && branchCount == 1))
             {
                 var milerelRepo = new MilerelRepository();

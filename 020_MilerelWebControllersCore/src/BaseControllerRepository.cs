@@ -1,6 +1,6 @@
 using Milerel.API.Base.Lookups;
 using Milerel.API.Core;
-using Milerel.API.Core.Lookups;
+using Milerel.Web.Common.Models;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.Web.Common.State;

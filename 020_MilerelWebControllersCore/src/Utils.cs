@@ -5,6 +5,7 @@ using Milerel.UserManagement;
 using Milerel.Web.Common;
 using Milerel.Web.Common.Models;
 using Milerel.Web.Common.State;
+using TIMSS.Common;
 using System;
 using System.IO;
 

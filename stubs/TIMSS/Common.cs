@@ -318,7 +318,7 @@ namespace TIMSS
     /// The client of the single sign-on service that holds the customers' web logins. The stand-in
     /// has no such service to call: it keeps the logins it creates in this process, by user name.
     /// </summary>
-    public class SSOLoginManager
+    public partial class SSOLoginManager
     {
         private static readonly System.Collections.Generic.Dictionary<string, string> _logins = new System.Collections.Generic.Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
         private static readonly System.Collections.Generic.Dictionary<string, string> _emails = new System.Collections.Generic.Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
@@ -366,6 +366,7 @@ namespace TIMSS
                 }
                 _logins[userName] = vendorCustomerId;
                 _emails[userName] = emailAddress;
+                _passwords[userName] = password;
             }
             return true;
         }
@@ -420,6 +421,8 @@ namespace TIMSS.Enumerations
     public enum SSOUserNameExistsResponse
     {
         Exists,
-        DoesNotExist
+        DoesNotExist,
+        AlreadyExists = Exists,
+        NotExists = DoesNotExist
     }
 }

@@ -132,7 +132,8 @@ namespace TIMSS.Enumerations
         SaveOnly,
 
         // The names callers give a fill from the database by the collection's filter.
-        CollectionFillMode_Populate = Load, Filter = Load, Merge = Load, NewFilterOnly = Load, SecondLevel = Load
+        CollectionFillMode_Populate = Load, Filter = Load, Merge = Load, NewFilterOnly = Load, SecondLevel = Load,
+        DbFill = Load
     }
 
     /// <summary>
@@ -220,7 +221,7 @@ namespace TIMSS.Enumerations
         ABO = PersonaSecurityInfo, Connect = PersonaSecurityInfo, Custom = PersonaSecurityInfo,
         MilerelCore = PersonaSecurityInfo, Persona = PersonaSecurityInfo,
         PersonaSecurity = PersonaSecurityInfo, PS = PersonaSecurityInfo, PSM = PersonaSecurityInfo,
-        TRS = PersonaSecurityInfo,
+        TRS = PersonaSecurityInfo, BOLibrary = PersonaSecurityInfo,
         BLL_ORD = ProductInfo, PlatformCoreMaintenance = ProductInfo, Product = ProductInfo,
         PRODUCT_INFO = ProductInfo, ProductDefinition = ProductInfo, Products = ProductInfo,
         Reporting = ReportingInfo, TRS_NAMESPACE = ReportingInfo,
@@ -268,7 +269,8 @@ namespace TIMSS.Enumerations
         StorageAndCommit = Copy, SynchChild = Copy, TargetCollection = Copy, ToChild = Copy,
         ToExisting = Copy, Up = Copy, Updatable = Copy, UpdateCollectionAndTarget = Copy, UpdateKey = Copy,
         UpdateSource = Copy, ValueFromParent = Copy, ValueIsKey = Copy, Write = Copy,
-        BaseToTransactional = Copy, IgnoreChangeInfo = Copy, Internal = Copy, LoadingFromDatabase = Copy, LoadingObject = Copy
+        BaseToTransactional = Copy, IgnoreChangeInfo = Copy, Internal = Copy, LoadingFromDatabase = Copy, LoadingObject = Copy,
+        ServerCall = Copy
     }
 
     public enum StringPaddingDirectionEnum

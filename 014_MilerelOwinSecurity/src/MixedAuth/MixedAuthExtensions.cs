@@ -10,8 +10,6 @@ using Milerel.Web.Common;
 using Milerel.API.Generated.PersonaSecurityInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.API.Core;
-using CALNENIX.Session;
-using Milerel.Web.Common.Application;
 
 namespace Milerel.Owin.Security.MixedAuth
 {

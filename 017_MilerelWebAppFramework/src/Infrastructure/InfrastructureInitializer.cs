@@ -1,4 +1,3 @@
-using Microsoft.Practices.ObjectBuilder2;
 using Milerel.Logging;
 using Milerel.Web.Common;
 using System;

@@ -1,4 +1,4 @@
-using Microsoft.Practices.Unity.Mvc;
+using Unity.AspNet.Mvc;
 using System.Linq;
 using System.Web.Mvc;
 using Milerel.Logging;

@@ -7,7 +7,6 @@ using System.Reflection;
 using Milerel.API.Base.Lookups;
 using Milerel.API.Core;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.API.Generated.Session;
 using Milerel.Exceptions;
 using Milerel.Logging;
 using Milerel.Web.Common;
@@ -16,9 +15,9 @@ using Milerel.Web.Common.Models;
 using TIMSS;
 using TIMSS.Enumerations;
 using TIMSS.SqlObjects;
-using BusinessObjectInfoList = Milerel.API.Core.BusinessObjectInfoList;
-using Global = Milerel.API.Generated.Global;
+using Global = Milerel.Global;
 using StringComparer = System.StringComparer;
+using SSOWebService = TIMSS.SSOWebService;
 
 namespace Milerel.Web.UI.Action
 {
@@ -499,7 +498,7 @@ namespace Milerel.Web.UI.Action
             _logger.Debug(context, "Executing CommonHelper.CreateSSOLoginInfo");
             GetSSOLoginManager(context);
             // The communication location is the default code of the CommLocationCode lookup.
-            string CommLocation = LookupManager.GetCodeList(context, LookupEnums.LookupType.Code, "CustomerInfo.CustomerCommunications.CommLocationCode").DefaultCode;
+            string CommLocation = LookupManager.GetCodeList(context, LookupEnums.LookupType.API, "CustomerInfo.CustomerCommunications.CommLocationCode").DefaultCode;
             var objComm = (CustomerCommunications)Global.GetCollection(context, NamespaceEnum.CustomerInfo, "CustomerCommunications");
             CustomerCommunication cust = objComm.Add();
             cust.MasterCustomerId = MasterCustomerId;
@@ -719,9 +718,9 @@ namespace Milerel.Web.UI.Action
             // Keys are case-insensitive, so client code can look them up as "maxlength" or
             // "MaxLength".
             var ht = new Hashtable(StringComparer.OrdinalIgnoreCase) { 
-                { "IsRequired", boProp.IsRequired || businessObject.IsPropertyRequired(boProp.Name) },
+                { "IsRequired", boProp.IsRequired || businessObject.get_IsPropertyRequired(boProp.Name) },
                 { "Caption", boProp.Caption} };
-            ht.Add("ReadOnly", businessObject.ReadOnly(boProp.Name));
+            ht.Add("ReadOnly", businessObject.get_ReadOnly(boProp.Name));
             if (boProp.IsReadOnly != null)
             {
                 ht.Add("ReadOnlyOnInsert", boProp.IsReadOnly.OnInsert);

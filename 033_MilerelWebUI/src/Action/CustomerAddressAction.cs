@@ -85,7 +85,7 @@ namespace Milerel.Web.UI.Action
             CustomerAddressDetails oAddressDetails = (CustomerAddressDetails)Global.GetCollection(_businessContext, NamespaceEnum.CustomerInfo, "CustomerAddressDetails");
             oAddressDetails.Filter.Add("MasterCustomerID", masterCustomerId);
             oAddressDetails.Filter.Add("SubCustomerID", subCustomerId.ToString());
-            oAddressDetails.Filter.Add("AddressId", addressId.ToString());
+            oAddressDetails.Filter.Add("CustomerAddressId", addressId.ToString());
             oAddressDetails.Filter.Add("AddressTypeCode", addressTypeCode);
             oAddressDetails.Fill();
             return oAddressDetails;

@@ -1,5 +1,5 @@
 using Milerel.API.Core;
-using Milerel.API.Generated;
+using GlobalDataCacheInfo = Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.Logging;
 using System.Collections.Generic;
 using System.Linq;

@@ -167,6 +167,10 @@ Public Class LookupEnums
         API = ApiProperty
         TableColumn = ApiProperty
         Filtered = LookupName
+        [Property] = ApiProperty
+        SqlQuery = Query
+        Code = LookupName
+        Custom = LookupName
     End Enum
 
 End Class

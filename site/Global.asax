@@ -1,0 +1,1 @@
+<%@ Application Codebehind="Global.asax.cs" Inherits="Milerel.Web.Site.MvcApplication" Language="C#" %>
