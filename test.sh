@@ -1,16 +1,15 @@
 #!/bin/sh
-# Builds every project in Milerel.sln, then runs each test project under tests/ with mono
+# Builds every project in Milerel.sln, then runs each test project (tests/ and 034) with mono,
+# each from its own output folder,
 # against the database that db/pg.sh starts and loads, and ends with one line: "N passed, N failed".
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build Milerel.sln -nologo -v q || exit 1
 sh db/pg.sh >/dev/null || exit 1
 passed=0; failed=0
-for dir in tests/*/; do
-  name=$(basename "$dir")
-  exe="$dir/bin/Debug/$name.exe"
+for exe in tests/*/bin/Debug/*.Tests.exe 034_MilerelWebUIActionTest/src/bin/Debug/Milerel.Web.UI.Action.Test.exe; do
   [ -f "$exe" ] || continue
-  out=$(mono "$exe" 2>&1); rc=$?
+  out=$(cd "$(dirname "$exe")" && mono "./$(basename "$exe")" 2>&1); rc=$?
   echo "$out" | grep -E "^(failed|  total|  failed|  succeeded|Test run summary)" 
   p=$(echo "$out" | sed -n 's/^ *succeeded: *//p' | tail -1)
   f=$(echo "$out" | sed -n 's/^ *failed: *//p' | tail -1)
