@@ -117,7 +117,8 @@ namespace TIMSS.Enumerations
         /// <summary>No sort asked for.</summary>
         Unassigned,
 
-        Desc = Descending
+        Desc = Descending,
+        ASC = Ascending, None = Unassigned
     }
 
     public enum ApplicationName
@@ -127,9 +128,9 @@ namespace TIMSS.Enumerations
 
     public enum CollectionFillModeEnum
     {
+        SaveOnly,
         Load,
         PrefetchEnabled,
-        SaveOnly,
 
         // The names callers give a fill from the database by the collection's filter.
         CollectionFillMode_Populate = Load, Filter = Load, Merge = Load, NewFilterOnly = Load, SecondLevel = Load,
@@ -200,7 +201,7 @@ namespace TIMSS.Enumerations
         CUSTOMER_INFO = CustomerInfo, Customer_Information_Management = CustomerInfo,
         CustomerInfoObjects = CustomerInfo, CustomerMaintenance = CustomerInfo,
         CustomerManagement = CustomerInfo, CustomerNameSpace = CustomerInfo, Customers = CustomerInfo,
-        Generated = CustomerInfo, MilerelEnterprise = CustomerInfo, Subsystems_CUS = CustomerInfo,
+        Generated = CustomerInfo, MilerelEnterprise = CustomerInfo, Subsystems_CUS = CustomerInfo, IndividualCustomers = CustomerInfo,
         DigitalContentDelivery = DigitalContentDeliveryInfo,
         Business = ExhibitionInfo, Exhibit = ExhibitionInfo, Exhibition = ExhibitionInfo,
         ExhibitionManagement = ExhibitionInfo, XBT = ExhibitionInfo,
@@ -228,7 +229,7 @@ namespace TIMSS.Enumerations
         Speaker = SpeakerInfo,
         Access = SubscriptionInfo, iMIS = SubscriptionInfo, SUB = SubscriptionInfo,
         Subinfo = SubscriptionInfo, Subscription = SubscriptionInfo, Subscriptions = SubscriptionInfo,
-        Transcript = TranscriptInfo, TranscriptsInfo = TranscriptInfo
+        Transcript = TranscriptInfo, TranscriptsInfo = TranscriptInfo, SP02 = ApplicationInfo
     }
 
     /// <summary>How a value is carried into a property: Copy and its synonyms always write, the constrained rules write conditionally.</summary>
@@ -270,7 +271,7 @@ namespace TIMSS.Enumerations
         ToExisting = Copy, Up = Copy, Updatable = Copy, UpdateCollectionAndTarget = Copy, UpdateKey = Copy,
         UpdateSource = Copy, ValueFromParent = Copy, ValueIsKey = Copy, Write = Copy,
         BaseToTransactional = Copy, IgnoreChangeInfo = Copy, Internal = Copy, LoadingFromDatabase = Copy, LoadingObject = Copy,
-        ServerCall = Copy
+        ServerCall = Copy, SkipValidation = Copy
     }
 
     public enum StringPaddingDirectionEnum
@@ -339,7 +340,13 @@ namespace TIMSS.Enumerations
         LessEqual = LessThanOrEqual,
         LessThanOrEqualTo = LessThanOrEqual,
         BeginsWith = BeginLike,
-        EndsWith = EndLike
+        EndsWith = EndLike,
+        Exact = Equal, StringEQ = Equal, StringLike = Like, Wildcarded = Like, StartsWith = BeginLike, LeftWildcard = EndLike,
+        GreaterThanEqual = GreaterThanOrEqual, BiggerOrEqual = GreaterThanOrEqual, LargerNull = GreaterThan,
+        LessThanEqual = LessThanOrEqual, LessThanOrEquals = LessThanOrEqual, SmallerOrEqual = LessThanOrEqual,
+        // The XML choosers' operator names (Milerel.Web.Common.XMLBasedGenericLookUps.OperatorEnum), converted by name.
+        EqualsOperator = Equal, NotEqualOperator = NotEqual, StartsWithOperator = BeginLike, EndsWithOperator = EndLike,
+        ContainsOperator = Like, GreaterThanOperator = GreaterThan, LesserThanOperator = LessThan
     }
 
     public enum RelationshipTypeEnum
@@ -355,20 +362,24 @@ namespace TIMSS.Enumerations
         Aggregation = OneToOne, Association = OneToOne, BusinessObject = OneToOne, ChildFetch = OneToOne,
         ChildReference = OneToOne, DataReference = OneToOne, Directional = OneToOne,
         DirectRelationship = OneToOne, Embedded = OneToOne, ExpandOnNavigate = OneToOne, Foreign = OneToOne,
-        ForeignAggregation = OneToOne, ForeignReference = OneToOne, Join = OneToOne, LinkList = OneToOne,
+        ForeignReference = OneToOne, Join = OneToOne, LinkList = OneToOne,
         Lookup = OneToOne, ManyToOne = OneToOne, Master = OneToOne, MasterDetail = OneToOne,
         One_To_One = OneToOne, OneAndOnly = OneToOne, OneToOneInverse = OneToOne, OneTOOneOrMore = OneToOne,
         OneToZeroOrOne = OneToOne, Owned = OneToOne, OwnedObjectValue = OneToOne, Parent = OneToOne,
-        ParentChild = OneToOne, ParentCollection = OneToOne, Peer = OneToOne, Reference = OneToOne,
+        ParentChild = OneToOne, Peer = OneToOne, Reference = OneToOne,
         Reference_Single_Target = OneToOne, ReferenceLookup = OneToOne, Weak = OneToOne,
         ZeroOrOneToExactlyOne = OneToOne,
         Any = OneToMany, Auto = OneToMany, Autofill = OneToMany, Child = OneToMany,
         ChildCollection = OneToMany, Composite = OneToMany, CompositeReference = OneToMany,
         Composition = OneToMany, CompositionManyToOne = OneToMany, Default = OneToMany, Detail = OneToMany,
-        Extension = OneToMany, External = OneToMany, ForeignPeer = OneToMany, One_To_Many = OneToMany,
+        Extension = OneToMany, External = OneToMany, One_To_Many = OneToMany,
         OneOrMoreToZeroOrMore = OneToMany, OneWay = OneToMany, Optional = OneToMany,
         OwnedByReference = OneToMany, OwnedChild = OneToMany, OwningPersistent = OneToMany,
-        ParentOf = OneToMany, RelationshipWithCode = OneToMany, RelationshipWithForeignKey = OneToMany
+        ParentOf = OneToMany, RelationshipWithCode = OneToMany, RelationshipWithForeignKey = OneToMany,
+        // OrderMasters' owned lines and the customers they point at.
+        ForeignPeer = Cascading, ForeignAggregation = Prerequisite,
+        // The activities' lookups of the records they point at (customer, parent activity, letter, staff).
+        ParentCollection = Prerequisite
     }
 
     public enum AMPM_TIME
@@ -380,11 +391,11 @@ namespace TIMSS.Enumerations
     public enum BusinessObjectState
     {
         None,
-        NoChange,
-        Added,
-        Modified,
-        Deleted,
-        LostOrphan,
+        LostOrphan = 1,
+        NoChange = 2,
+        Added = 4,
+        Deleted = 8,
+        Modified = 16,
 
         // The names callers give these states: a row as read (unchanged),
         COMPLETE = NoChange, Clean = NoChange, Existing = NoChange, Loaded = NoChange, Original = NoChange,
@@ -487,11 +498,11 @@ namespace TIMSS.Enumerations.OrderInfo
     public enum AddType
     {
         NewLine,
-        Packge,
-        ComponentLine,
         NewComponentLine,
         NewSubComponentLine,
-        ZipLinkLine
+        ZipLinkLine,
+        Packge = NewLine,
+        ComponentLine = NewSubComponentLine
     }
 
     /// <summary>How a line's price is worked out again: at the order's or the invoice's rate, or at today's rate.</summary>

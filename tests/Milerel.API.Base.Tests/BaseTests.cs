@@ -2,6 +2,7 @@ using Microsoft.VisualStudio.TestTools.UnitTesting;
 using Milerel.API.Core;
 using TIMSS.Client.Implementation.Security.Authentication;
 using TIMSS.Enumerations;
+using Generated = Milerel.API.Generated;
 
 namespace Milerel.API.Base.Tests
 {
@@ -47,6 +48,30 @@ namespace Milerel.API.Base.Tests
             Assert.IsInstanceOfType(search, typeof(SearchObject));
             StringAssert.Contains(search.BuildQuery(false), "LIKE 'Smi%'");
             Assert.AreEqual("000000000078-0", search.Results[0]["MasterCustomerId"] + "-" + search.Results[0]["SubCustomerId"]);
+        }
+
+        [TestMethod]
+        public void OrderForTheConstituentPricesAnAddedProduct()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            Generated.OrderInfo.OrderMaster order = orders.CreateNewOrder("000000000078", 0, "", 0, "ORD001");
+
+            Assert.AreEqual(1, order.AddProduct(1, 2));
+            Assert.IsTrue(order.ValidateOrderAndCalculatePrice());
+            Assert.AreEqual("000000000078", order.Details[0].ShipCustomer.MasterCustomerId);
+            Assert.AreEqual(25m, order.Details[0].ActualUnitPrice);
+            Assert.AreEqual(50m, order.ActualTotalOrderAmount);
+        }
+
+        [TestMethod]
+        public void ConstituentsPrimaryAddressIsOneOfItsAddresses()
+        {
+            var customers = (Generated.CustomerInfo.Customers)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers");
+            customers.Filter.Add("MasterCustomerId", "000000000078");
+            customers.Fill();
+
+            Generated.CustomerInfo.Customer customer = customers[0];
+            Assert.AreEqual("Springfield", customer.Addresses.Find(a => a.CustomerAddressId == customer.PrimaryAddress.CustomerAddressId).City);
         }
     }
 }

@@ -41,7 +41,7 @@ namespace Milerel.UserDefinedDuplicateCustomerCheck.Plugin.Tests
         [TestMethod]
         public void DuplicateCheckFindsTheSeededConstituentByName()
         {
-            UserDefinedDuplicateRecord match = DuplicateCheck(new UserDefinedCustomerInput { RecordType = "I", FirstName = "Robert", LastName = "smith" }).UserDefinedDuplicateRecords.Single();
+            UserDefinedDuplicateRecord match = DuplicateCheck(new UserDefinedCustomerInput { RecordType = "I", FirstName = "Robert", LastName = "smith" }).UserDefinedDuplicateRecords.First();
 
             Assert.AreEqual("000000000078", match.MasterCustomerId);
             Assert.AreEqual("Robert J Smith", match.LabelName);

@@ -8,7 +8,7 @@ Namespace CustomerInfo
         ''' The CUSTOMER table, one row per master and sub customer id.
         ''' </summary>
         Protected Overrides Sub InitializeSchema(Optional ByVal strFullName As String = "", Optional ByVal strItemCaption As String = "")
-            Schemas.Add(SchemaColumns.NewSchema(If(String.IsNullOrEmpty(strFullName), _List.FullName, strFullName),
+            Dim s As Schema = SchemaColumns.NewSchema(If(String.IsNullOrEmpty(strFullName), _List.FullName, strFullName),
                 If(String.IsNullOrEmpty(strItemCaption), "Customer", strItemCaption), "CUSTOMER", GetType(Customer),
                 "DRATATIXCardIssuedate,DRATATIXFacilityCardNumber,DrataTixPrevFacilityCardno," &
                 "DRATATIXTotalGuestPassCount,Nickname,MasterCustomerId,SubCustomerId,OrganizationId=ORG_ID," &
@@ -24,15 +24,45 @@ Namespace CustomerInfo
                 "ConcurrencyId,ImageId,PreferredCommMethodCode,BillPrimaryEmployerFlag,LastFirstName," &
                 "TranscriptStateCode,OriginalCustomerAddressId,WebSegmentCreationFlag,SegmentQualifier1," &
                 "SegmentQualifier2,IncludeInDirectoryFlag,SegmentDescription=SEGMENT_DESCR,CanCreateSegmentsFlag," &
-                "PrimaryContactMasterCustomerId,PrimaryContactSubCustomerId,VolunteerFlag,AdvertiserFlag," &
+                "PrimaryContactMasterCustomerId=PRIMARY_CONTACT_MAST_CUST_ID,PrimaryContactSubCustomerId=PRIMARY_CONTACT_SUB_CUST_ID," &
+                "VolunteerFlag,AdvertiserFlag," &
                 "BpaTitleOnlyFlag,ProspectId,PotentialDuplicateReviewFlag,DuplicateReason,DuplicateMatchProbability," &
                 "OriginalOrganizationId,OriginalOrganizationUnitId,AllowSystemNotificationFlag,AllowAdvocacyFlag," &
                 "PrimarySearchGroup,PrimarySearchGroupOverrideFlag,IncludeInWebMobileDirectoryFlag,GuestCheckoutFlag," &
-                "DRATATIXBranch,DRATATIXIssuingBranch,CustomerClassCode,CustomerStatusCode," &
+                "DRATATIXBranch:USR/USR_BRANCH,DRATATIXIssuingBranch,CustomerClassCode:CUS/CUSTOMER_CLASS,CustomerStatusCode:CUS/CUSTOMER_STATUS," &
                 "PrimaryMobilePhoneLocationCode,PrimaryPhoneLocationCode,PrimaryEmailLocationCode," &
                 "PrimaryFaxLocationCode,DefaultLanguageCode,TranscriptCountryCode,OriginalCustomerAddressTypeCode," &
                 "SegmentRuleCode,OriginalSourceCode,CurrencyCode",
-                "MasterCustomerId", "SubCustomerId"))
+                "MasterCustomerId", "SubCustomerId")
+            SchemaColumns.AddLists(s, GetType(Customer),
+                "PrimaryAddress=CustomerInfo.CustomerAddressDetails:MasterCustomerId,SubCustomerId,0>PrioritySeq",
+                "AddressDetails=CustomerInfo.CustomerAddressDetails",
+                "Addresses=CustomerInfo.CustomerAddresses",
+                "Communications=CustomerInfo.CustomerCommunications",
+                "IndividualCustomerInfo=CustomerInfo.IndividualCustomers",
+                "CreditInfoList=CustomerInfo.CustomerCreditInfoList",
+                "Relationships=CustomerInfo.CustomerRelationships",
+                "Aliases=CustomerInfo.CustomerAliases",
+                "Salutations=CustomerInfo.CustomerSalutations",
+                "ConstituentRoles=CustomerInfo.CustomerConstituentRoles",
+                "BasisHistories=CustomerInfo.CustomerBasisHistories",
+                "TaxExemptInfoList=CustomerInfo.CustomerTaxExemptInfoList",
+                "CustomerCreditCardProfiles=CustomerInfo.CustomerCreditCardProfiles",
+                "CreditCards=CustomerInfo.CustomerCreditCards",
+                "CustomerScore=CustomerInfo.CustomerScoreInfoList",
+                "CustomerScoreRollup=CustomerInfo.CustomerScoreRollupInfoList",
+                "SystemActivities=CustomerInfo.SystemActivities",
+                "SegmentMembers=CustomerInfo.CustomerSegmentMembers",
+                "AdvertisingCustomer=AdvertisingInfo.AdvertisingCustomers",
+                "AdvertisingAgencyCustomer=AdvertisingInfo.AdvertisingAgencyCustomers",
+                "FundRaisingCustomer=FundRaisingInfo.FundRaisingCustomers",
+                "ARVouchers=AccountingInfo.ARVouchers",
+                "Certifications=CertificationInfo.CertificationCustomerCertifications:MasterCustomerId,SubCustomerId>SubcustomerId",
+                "Coupons=CustomerInfo.CustomerCoupons:MasterCustomerId,SubCustomerId>SubcustomerId",
+                "CommitteeMembers=CommitteeInfo.CommitteeMembers:MasterCustomerId>CommitteeMasterCustomer,SubCustomerId>CommitteeSubCustomer",
+                "CommitteeStructureMasters=CommitteeInfo.CommitteeStructureMasters:MasterCustomerId>CommitteeMasterCustomer,SubCustomerId>CommitteeSubCustomer",
+                "PrimaryContactCustomer=CustomerInfo.Customers:PrimaryContactMasterCustomerId>MasterCustomerId,PrimaryContactSubCustomerId>SubCustomerId")
+            Schemas.Add(s)
         End Sub
 
     End Class

@@ -8,7 +8,7 @@ Namespace OrderInfo
         ''' The ORDER_DETAIL table, one row per order number and line number.
         ''' </summary>
         Protected Overrides Sub InitializeSchema(Optional ByVal strFullName As String = "", Optional ByVal strItemCaption As String = "")
-            Schemas.Add(SchemaColumns.NewSchema(If(String.IsNullOrEmpty(strFullName), _List.FullName, strFullName),
+            Dim s As Schema = SchemaColumns.NewSchema(If(String.IsNullOrEmpty(strFullName), _List.FullName, strFullName),
                 If(String.IsNullOrEmpty(strItemCaption), "Order Detail", strItemCaption), "ORDER_DETAIL", GetType(OrderDetail),
                 "AccountBeginDate,ActualAdjustment,ActualAgencyUnitDiscount,ActualCalculatedShipAmount," &
                 "ActualCancellationAmount,ActualCouponAmount,ActualExtendedAmount,ActualFreeShipAmount," &
@@ -47,12 +47,49 @@ Namespace OrderInfo
                 "StartSupplement,Subsystem,TaxableFlag,TrackingNumber=TRACKING_NO,TranscriptCreatedFlag,TransferDate," &
                 "TransferFromOrder,TransferFromOrderLineNumber,TransferToOrder,TransferToOrderLineNumber,VATPct," &
                 "Xrate,XrateDate,DrataTixSplitBillMasterCustomerId,DrataTixSplitBillSubCustomerId,AppealActivityCode," &
-                "AutoPayMethodCode,DRATATIXDiscountReasonCode,FulfillStatusCode,GradeCode,InvoiceMethodCode," &
-                "LineStatusCode,LineStatusReasonCode,LineTypeCode,OriginalShipAddressTypeCode,PayFrequencyCode," &
-                "ProductTypeCode,RateCode,RateStructure,RecognitionStatusCode,RecurringCode,ShipAddressTypeCode," &
-                "ShippingVatCategoryCode,ShipViaCode,SolicitorTeam,TaxCategoryCode,TransferPrintDigitalCode," &
-                "VATCategoryCode,WarehouseId",
-                "OrderNumber", "OrderLineNumber"))
+                "AutoPayMethodCode,DRATATIXDiscountReasonCode,FulfillStatusCode:ORD/FULFILL_STATUS,GradeCode,InvoiceMethodCode," &
+                "LineStatusCode:ORD/LINE_STATUS,LineStatusReasonCode,LineTypeCode,OriginalShipAddressTypeCode,PayFrequencyCode," &
+                "ProductTypeCode,RateCode,RateStructure,RecognitionStatusCode,RecurringCode,ShipAddressTypeCode:CUS/ADDRESS_TYPE," &
+                "ShippingVatCategoryCode,ShipViaCode:ORD/SHIP_VIA,SolicitorTeam,TaxCategoryCode:ORD/TAX_CATEGORY,TransferPrintDigitalCode," &
+                "VATCategoryCode:ORD/VAT_CATEGORY,WarehouseId",
+                "OrderNumber", "OrderLineNumber")
+            SchemaColumns.AddLists(s, GetType(OrderDetail),
+                "Product=ProductInfo.Products:ProductId",
+                "RateCodeItem=ProductInfo.ProductRateCodes:ProductId,RateStructure,RateCode",
+                "ProductDiscount=ProductInfo.ProductDiscounts:ProductDiscountId",
+                "ShipCustomer=CustomerInfo.Customers:ShipMasterCustomerId>MasterCustomerId,ShipSubCustomerId>SubCustomerId",
+                "DRATATIXCoPayorCustomer=CustomerInfo.Customers:DrataTixSplitBillMasterCustomerId>MasterCustomerId,DrataTixSplitBillSubCustomerId>SubCustomerId",
+                "ShipAddress=CustomerInfo.CustomerAddresses:ShipAddressId>CustomerAddressId",
+                "ShipAddressDetailInfo=CustomerInfo.CustomerAddressDetails:ShipMasterCustomerId>MasterCustomerId,ShipSubCustomerId>SubCustomerId,ShipAddressId>CustomerAddressId,ShipAddressTypeCode>AddressTypeCode",
+                "TranscriptCustomerControls=TranscriptInfo.TranscriptCustomerControls:ShipMasterCustomerId>MasterCustomerId,ShipSubCustomerId>SubcustomerId",
+                "Coupon=OrderInfo.OrderCoupons:CouponCode",
+                "CampaignInfo=FundRaisingInfo.FundRaisingCampaigns:Campaign",
+                "KeyCodeInfo=MarketingInfo.MarketingMailMasters:KeyCode",
+                "MarketCodeInfo=MarketingInfo.MarketingMarketMasters:MarketCode",
+                "AdvertisingMedia=AdvertisingInfo.AdvertisingMediaList:AdvertisingMediaCode>MediaCode",
+                "ProductBooth=ExhibitionInfo.ExhibitionProductBooths",
+                "PaymentSchedules=OrderInfo.OrderPaymentSchedules",
+                "CreditCardInfo=OrderInfo.OrderDetailCCInfoList",
+                "EftInfo=OrderInfo.OrderDetailEftInfoList",
+                "OrderAdvertisingDetail=OrderInfo.OrderAdvertisingDetails",
+                "OrderFundRaisingDetail=OrderInfo.OrderFundRaisingDetails",
+                "MembershipAssociates=OrderInfo.OrderMembershipAssociates",
+                "MembershipSubscriptions=OrderInfo.OrderMembershipSubscriptions",
+                "Badges=OrderInfo.OrderDetailBadges",
+                "SalesReps=OrderInfo.OrderDetailSalesReps",
+                "DCDInfoList=OrderInfo.OrderDetailECDInfoList",
+                "ExhibitionBoothHistories=OrderInfo.OrderExhibitionBoothHistories",
+                "OrderDetailHotels=OrderInfo.OrderDetailHotels",
+                "OrderLineTransactions=AccountingInfo.ARTransactions",
+                "OrderQuestions=ApplicationInfo.ApplicationQuestionAnswers",
+                "SubscriptionIssueFulfillments=SubscriptionInfo.SubscriptionIssueFulfillments",
+                "DCDFileDownLoadInfoList=DigitalContentDeliveryInfo.DigitalContentDeliverySendLogs",
+                "DRATATIXPreferences=CommunityInfo.DRATATIXPreferencees",
+                "DRATATIXOrderExtraQuestionAnswer=CommunityInfo.DRATATIXOrderExtraQuestionAnswers",
+                "CMTYCCCOrderParticipations=CommunityInfo.DRATATIXCccOrderParticipations",
+                "DRATATIXSplitBilling=CommunityInfo.DRATATIXCccOrdsplitBillings:OrderNumber>DRATATIXOrderNumber,OrderLineNumber>DRATATIXOrderLineNumber",
+                "DRATATIXOrderAttendance=CommunityInfo.DRATATIXCccOrderAttendances:OrderNumber>CmtOrderNumber,OrderLineNumber>CmtOrderLineNumber")
+            Schemas.Add(s)
         End Sub
 
     End Class

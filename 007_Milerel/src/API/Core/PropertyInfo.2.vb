@@ -300,7 +300,7 @@ Public Class StringValuePropertyInfo
             Valid = False
         End If
 
-        ' Empty values also go to the Else branch, where Assert receives Valid as computed above.
+        ' Empty values also go to the Else branch, where a valid empty value clears the issue.
         If Not EmptyOrNull AndAlso Valid Then
 
             ' Truncation comes before recasing and padding, so padding never starts above
@@ -324,7 +324,7 @@ Public Class StringValuePropertyInfo
             Row(_ColumnName) = Value
         Else
             'There was an invalid property value... report this in the object's validation issues collection
-            Obj.ValidationIssues.Assert(Valid, New Validation.InvalidPropertyValue(Obj, Me, _ColumnName))
+            Obj.ValidationIssues.Assert(Not Valid, New Validation.InvalidPropertyValue(Obj, Me, _ColumnName))
         End If
 
     End Sub
