@@ -11694,3 +11694,9 @@ CREATE TABLE MRM_STAFF_ASSIGNMENT (
  CALL_TOPIC_SUBCODE varchar(24),
  STAFF_USER_ID varchar(20) NOT NULL,
  CALLS_ASSIGNED integer NOT NULL DEFAULT 0);
+-- The inserts leave ADDDATE out (BusinessObject.GetInsertCommand): the database stamps it.
+DO $$ DECLARE t text; BEGIN
+ FOR t IN SELECT table_name FROM information_schema.columns WHERE table_schema = 'dbo' AND column_name = 'adddate' LOOP
+  EXECUTE format('ALTER TABLE dbo.%I ALTER COLUMN ADDDATE SET DEFAULT localtimestamp', t);
+ END LOOP;
+END $$;

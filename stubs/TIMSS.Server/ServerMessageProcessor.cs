@@ -1,10 +1,12 @@
 // Stand-in for the TIMSS application server: its message processor, run in the client's process.
 // It does the server's work for each request message: runs the requests' SQL on PostgreSQL
 // (through Npgsql, T-SQL rewritten by TSqlTranslator), hands out next numbers, reads the user's
-// options and writes e-mail to a pickup folder. Settings (TIMSS configuration section):
+// options, writes e-mail to a pickup folder and keeps uploaded files (ResourceStorage.cs).
+// Settings (TIMSS configuration section):
 //   ApplicationServer.ConnectionString     the Npgsql connection string of the Milerel database
 //   ApplicationServer.MailPickupDirectory  the folder e-mail is written to as .eml files
 //                                          (a relative path is taken from the application folder)
+//   ApplicationServer.ResourceDirectory    the folder uploaded files are kept in (likewise)
 // The setting Remoting.MessageProcessor names this type as the process's delivery strategy. A
 // message it has no handler for goes to ProcessOtherMessage; other parts of the stand-in (such as
 // the address and duplicate-matching messages, CDQP/) add handlers with Handle<T> in AddHandlers.
@@ -25,6 +27,7 @@ using TIMSS.Messaging.Asynchronous;
 using TIMSS.Security.Network;
 using TIMSS.Server.BusinessMessages.DataAccess;
 using TIMSS.Server.BusinessMessages.EmailAndFax;
+using TIMSS.Server.BusinessMessages.FileUploadDownload;
 using TIMSS.Server.ResourceStorage.Authentication;
 using TIMSS.Server.ResourceStorage.InstallationDatabase;
 using TIMSS.Server.ResourceStorage.Ping;
@@ -56,6 +59,10 @@ namespace TIMSS.Server
             Handle<SendEmailRequest>(SendEmail);
             Handle<ClientInstallationInfoRequest>(InstallationInfo);
             Handle<PingRequestResponse>(Ping);
+            Handle<UploadResourceRequest>(UploadResource);
+            Handle<ChunkedDownloadResourceRequest>(DownloadResourceChunk);
+            Handle<DeleteResourceRequest>(DeleteResource);
+            Handle<ResourceExistRequest>(ResourceExists);
             AddHandlers();
         }
 
@@ -199,7 +206,7 @@ namespace TIMSS.Server
             using (NpgsqlConnection connection = OpenConnection())
             using (NpgsqlTransaction transaction = connection.BeginTransaction())
             {
-                foreach (IRequest request in message.Request)
+                foreach (IRequest request in Requests(message.Request))
                 {
                     if (string.IsNullOrEmpty(request.SQL))
                         continue;
@@ -226,6 +233,25 @@ namespace TIMSS.Server
                 transaction.Commit();
             }
             return new OldSaveDataResponse { Result = new ResultSet(ToDataSet(table)) };
+        }
+
+        /// <summary>
+        /// The set's requests in order. The callers add a child's whole set as one item (through
+        /// IList.Add), and sometimes a null: the child's requests are taken in its place, a null
+        /// skipped.
+        /// </summary>
+        private static IEnumerable<IRequest> Requests(IRequestSet set)
+        {
+            foreach (object item in set)
+            {
+                if (item is IRequestSet)
+                {
+                    foreach (IRequest request in Requests((IRequestSet)item))
+                        yield return request;
+                }
+                else if (item != null)
+                    yield return (IRequest)item;
+            }
         }
 
         private static DataSet ToDataSet(DataTable table)

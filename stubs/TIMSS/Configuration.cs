@@ -1,8 +1,13 @@
 // Stand-in for the TIMSS platform library: its configuration settings. The settings are the XML
 // of the configuration section "TIMSS" (read with TIMSS.Configuration.SettingsSectionHandler):
-// one element per section, holding <Item Name="..." Value="..." .../> entries.
+// one element per section, holding <Item Name="..." Value="..." .../> entries. The XML files
+// (*.xml) of the folders added to Manager as XML sources are read as well: each file's root
+// element holds sections of the same form, and an item found there is taken before the TIMSS
+// section's.
 using System;
+using System.Collections.Generic;
 using System.Configuration;
+using System.IO;
 using System.Linq;
 using System.Xml;
 using TIMSS.Enumerations.Configuration;
@@ -29,19 +34,37 @@ namespace TIMSS.Configuration
             set { _root = value; }
         }
 
-        /// <summary>The section element of that name; null when there is none.</summary>
+        private static readonly Dictionary<string, XmlElement[]> _sourceSections = new Dictionary<string, XmlElement[]>();
+
+        /// <summary>The section element of that name (the TIMSS section's, else a source file's); null when there is none.</summary>
         public static XmlNode GetSection(string sectionName)
         {
-            return Root == null ? null : Root.ChildNodes.OfType<XmlElement>().FirstOrDefault(e => e.Name == sectionName);
+            return (Root == null ? null : Root.ChildNodes.OfType<XmlElement>().FirstOrDefault(e => e.Name == sectionName)) ?? SourceSections(sectionName).FirstOrDefault();
+        }
+
+        /// <summary>The sections of that name in the XML files of the configuration folders, read once per folder.</summary>
+        private static IEnumerable<XmlElement> SourceSections(string sectionName)
+        {
+            foreach (string path in Manager.Instance.XmlSourcePaths)
+            {
+                // The callers write the folders with Windows separators.
+                string folder = Path.GetFullPath(path.Replace('\\', Path.DirectorySeparatorChar));
+                XmlElement[] sections;
+                lock (_sourceSections)
+                    if (!_sourceSections.TryGetValue(folder, out sections))
+                        _sourceSections[folder] = sections = !Directory.Exists(folder) ? new XmlElement[0] : Directory.GetFiles(folder, "*.xml").OrderBy(f => f, StringComparer.Ordinal)
+                            .SelectMany(f => { var document = new XmlDocument(); document.Load(f); return document.DocumentElement.ChildNodes.OfType<XmlElement>(); }).ToArray();
+                foreach (XmlElement section in sections.Where(e => e.Name == sectionName))
+                    yield return section;
+            }
         }
 
         /// <summary>The attribute of the section's item named itemName; empty when any is missing.</summary>
         public static string GetStringValue(string sectionName, string itemName, string attributeName)
         {
-            var section = GetSection(sectionName) as XmlElement;
-            if (section == null)
-                return string.Empty;
-            XmlElement item = section.ChildNodes.OfType<XmlElement>().FirstOrDefault(e => e.GetAttribute("Name") == itemName);
+            var rootSection = Root == null ? null : Root.ChildNodes.OfType<XmlElement>().FirstOrDefault(e => e.Name == sectionName);
+            XmlElement item = SourceSections(sectionName).Concat(new[] { rootSection }).Where(e => e != null)
+                .Select(e => e.ChildNodes.OfType<XmlElement>().FirstOrDefault(i => i.GetAttribute("Name") == itemName)).FirstOrDefault(i => i != null);
             return item == null ? string.Empty : item.GetAttribute(attributeName);
         }
 

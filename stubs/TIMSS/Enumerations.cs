@@ -370,7 +370,7 @@ namespace TIMSS.Enumerations
         Reference_Single_Target = OneToOne, ReferenceLookup = OneToOne, Weak = OneToOne,
         ZeroOrOneToExactlyOne = OneToOne,
         Any = OneToMany, Auto = OneToMany, Autofill = OneToMany, Child = OneToMany,
-        ChildCollection = OneToMany, Composite = OneToMany, CompositeReference = OneToMany,
+        Composite = OneToMany, CompositeReference = OneToMany,
         Composition = OneToMany, CompositionManyToOne = OneToMany, Default = OneToMany, Detail = OneToMany,
         Extension = OneToMany, External = OneToMany, One_To_Many = OneToMany,
         OneOrMoreToZeroOrMore = OneToMany, OneWay = OneToMany, Optional = OneToMany,
@@ -378,7 +378,9 @@ namespace TIMSS.Enumerations
         ParentOf = OneToMany, RelationshipWithCode = OneToMany, RelationshipWithForeignKey = OneToMany,
         // OrderMasters' owned lines and the customers they point at.
         ForeignPeer = Cascading, ForeignAggregation = Prerequisite,
-        // The activities' lookups of the records they point at (customer, parent activity, letter, staff).
+        // The activities' own documents and products, and their lookups of the records they point at
+        // (customer, parent activity, letter, staff).
+        ChildCollection = Cascading,
         ParentCollection = Prerequisite
     }
 

@@ -12,9 +12,11 @@ namespace TIMSS.Interfaces
         new string Name { get; set; }
     }
 
-    /// <summary>An ordered list of IRequest.</summary>
+    /// <summary>An ordered list of IRequest; adding a set adds its requests.</summary>
     public interface IRequestSet : IList
     {
+        int Add(IRequest item);
+        int Add(IRequestSet list);
     }
 
     /// <summary>What the data access peer hands back for a request set.</summary>

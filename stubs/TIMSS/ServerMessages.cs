@@ -31,7 +31,7 @@ namespace TIMSS.Server.BusinessMessages.FileUploadDownload
         Product,
         ProductWebImages,
 
-        PRODUCT = Product
+        PRODUCT = Product, CustomerActivityDocument = CustomerDocuments
     }
 
     [Serializable]

@@ -32,6 +32,7 @@ namespace TIMSS.Configuration
     {
         private static readonly Manager _instance = new Manager();
         private readonly Dictionary<string, string> _sources = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+        private readonly Dictionary<string, ConfigurationSourceType> _sourceTypes = new Dictionary<string, ConfigurationSourceType>(StringComparer.OrdinalIgnoreCase);
 
         public static Manager Instance
         {
@@ -42,12 +43,21 @@ namespace TIMSS.Configuration
         public void AddSource(string name, string path, ConfigurationSourceType sourceType, ConfigurationLayerType layerType)
         {
             lock (_sources)
+            {
                 _sources[name] = path;
+                _sourceTypes[name] = sourceType;
+            }
         }
 
         public IList<string> SourcePaths
         {
             get { lock (_sources) return _sources.Values.ToList(); }
+        }
+
+        /// <summary>The folders added as XML sources, whose *.xml files Settings reads.</summary>
+        public IList<string> XmlSourcePaths
+        {
+            get { lock (_sources) return _sources.Where(s => _sourceTypes[s.Key] == ConfigurationSourceType.XML).Select(s => s.Value).ToList(); }
         }
     }
 

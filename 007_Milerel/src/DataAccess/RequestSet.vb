@@ -43,7 +43,7 @@ Public Class RequestSet
         Return KeyIndex(Name) >= 0
     End Function
 
-    Public Function Add(ByVal Item As TIMSS.Interfaces.IRequest) As Integer
+    Public Function Add(ByVal Item As TIMSS.Interfaces.IRequest) As Integer Implements TIMSS.Interfaces.IRequestSet.Add
         Return Me.InnerList.Add([Item])
     End Function
 
@@ -51,7 +51,7 @@ Public Class RequestSet
     ''' Returns the appended set's count minus one, not a position in this list; an empty set gives
     ''' -1.
     ''' </summary>
-    Public Function Add(ByVal List As TIMSS.Interfaces.IRequestSet) As Integer
+    Public Function Add(ByVal List As TIMSS.Interfaces.IRequestSet) As Integer Implements TIMSS.Interfaces.IRequestSet.Add
         InnerList.AddRange(CType(List, ICollection))
         Return CType(List, ICollection).Count - 1
     End Function

@@ -154,8 +154,8 @@ Namespace API.Core
                 Dim bc As BusinessObjectCollection = value.ParentObject.Container
                 'add the businessobjectcollection to the pendingcommands if there are any child objects listed for cascading deletes
                 If (bc._PendingCommands Is Nothing) Then bc._PendingCommands = New DataAccess.RequestSet
-                ' This collection's whole pending command set is added as one entry to the parent
-                ' container's set, so the parent's save carries the child deletes.
+                ' This collection's pending commands are added to the parent container's set, so
+                ' the parent's save carries the child deletes.
                 bc._PendingCommands.Add(_PendingCommands)
             End If
         End Sub

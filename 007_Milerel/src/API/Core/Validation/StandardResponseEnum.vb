@@ -18,5 +18,6 @@ Public Enum StandardResponseEnum
     OverrideIssue = 12
     ContinueSave = 13
     YesNo = 14
+    Replace = Yes
 End Enum
 End Namespace
