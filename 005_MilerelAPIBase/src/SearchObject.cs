@@ -761,6 +761,7 @@ namespace Milerel.API.Base
 					}
 					break;
 				case Enumerations.QueryOperatorEnum.Like:
+				case Enumerations.QueryOperatorEnum.Contains:
 					if (colProperty.Unicode)
 					{
 						clause.Append(string.Format(" LIKE N'%{0}%'", EscapeSqlLiteral(strValue)));

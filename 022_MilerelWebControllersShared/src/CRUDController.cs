@@ -1,7 +1,6 @@
 using System.Web;
 using System.Web.Mvc;
 using Milerel.Web.Controllers.Core;
-using Milerel.Shared.Models;
 
 namespace Milerel.Web.Controllers.Shared
 {

@@ -415,7 +415,7 @@ namespace Milerel.Web.Models.Core
         }
 
         //This is intended to return the expected view model path for a parent, provided the structure is correct
-        public static string GetParentVMPath(string currentVMPath, int level = 0)
+        public static string GetParentVMPath(this string currentVMPath, int level = 0)
         {
             var sb = new StringBuilder();
             if (!string.IsNullOrEmpty(currentVMPath))

@@ -11,6 +11,7 @@ using Milerel.Web.Common;
 using Milerel.API.Community;
 using Milerel.Web.Models.Core;
 using Milerel.Web.Models.Shared.Search;
+using Utils = Milerel.Web.Common.Utils;
 
 namespace Milerel.Web.Repositories.Shared
 {

@@ -14,6 +14,7 @@ using System.Linq;
 using TIMSS.Enumerations;
 using TIMSS.Interfaces;
 using Milerel.Web.Repositories.Shared.Interfaces;
+using Utils = Milerel.Web.Common.Utils;
 #endregion
 
 namespace Milerel.Web.Repositories.Shared

@@ -5,7 +5,6 @@ namespace Milerel.Web.Repositories.Shared
 	using System;
 	using System.Collections.Generic;
 	using System.Linq;
-	using Milerel.Web.Common.Models.Breadcrumb;
 	using Milerel.Web.Repositories.Shared.Interfaces;
 	using Milerel.Web.Models.Core;
 	using Milerel.Web.Models.Shared;

@@ -20,6 +20,7 @@ namespace Milerel.Web.Repositories.Shared
 
     using ARBatch = Milerel.API.Generated.AccountingInfo.ARBatch;
     using ARBatches = Milerel.API.Base.AccountingInfo.ARBatches;
+    using Utils = Milerel.Web.Common.Utils;
 
     #endregion
 
@@ -64,7 +65,7 @@ namespace Milerel.Web.Repositories.Shared
                 apiObj = this.State.Session.Get<PaymentHelper>(sessionKey + "_paymentHelperObj");
 
                 if (apiObj == null)
-                    apiObj = Global.GetHelperObject<PaymentHelper>(TIMSS.Enumerations.NamespaceEnum.API, "PaymentHelper");
+                    apiObj = Global.GetHelperObject<PaymentHelper>(TIMSS.Enumerations.NamespaceEnum.AccountingInfo, "PaymentHelper");
             }
 
             // When a batch is cached, its batch id is passed to the API so payment details are
@@ -251,7 +252,7 @@ namespace Milerel.Web.Repositories.Shared
             apiObj = this.State.Session.Get<ARBatches>(sessionKey + "_APIBatch");
             if (apiObj == null)
             {
-                apiObj = (ARBatches)Global.GetCollection(new BusinessContext(context.UserID, context.ORGID, context.ORGUNITID), NamespaceEnum.API, "ARBatches");
+                apiObj = (ARBatches)Global.GetCollection(new BusinessContext(context.UserID, context.ORGID, context.ORGUNITID), NamespaceEnum.AccountingInfo, "ARBatches");
             }
 
             //// No need to change batch. directly save to current one.
@@ -316,7 +317,7 @@ namespace Milerel.Web.Repositories.Shared
                 apiObj = this.State.Session.Get<PaymentHelper>(sessionKey + "_paymentHelperObj");
 
                 if (apiObj == null)
-                    apiObj = Global.GetHelperObject<PaymentHelper>(TIMSS.Enumerations.NamespaceEnum.API, "PaymentHelper");
+                    apiObj = Global.GetHelperObject<PaymentHelper>(TIMSS.Enumerations.NamespaceEnum.AccountingInfo, "PaymentHelper");
             }
 
             if (retVal != null)
@@ -541,7 +542,7 @@ namespace Milerel.Web.Repositories.Shared
                 Batch = this.State.Session.Get<ARBatches>(sessionKey + "_APIBatch");
                 resultObj = this.State.Session.Get<API.Base.AccountingInfo.PaymentProcessResult>(apiObjSessionKey + "_ResultObj");
                 if (apiObj == null)
-                    apiObj = Global.GetHelperObject<PaymentHelper>(TIMSS.Enumerations.NamespaceEnum.API, "PaymentHelper");
+                    apiObj = Global.GetHelperObject<PaymentHelper>(TIMSS.Enumerations.NamespaceEnum.AccountingInfo, "PaymentHelper");
             }
 
             if (Batch != null && Batch.Count > 0)
@@ -631,7 +632,7 @@ namespace Milerel.Web.Repositories.Shared
 
             if (batch != null)
             {
-                resultObj.Payment.Batch = batch;
+                resultObj.Payment.Batch = (API.Base.AccountingInfo.ARBatch)batch;
                 retVal.Batch = batch.Batch;
                 retVal.BatchStatusCode = batch.BatchStatusCode;
                 retVal.BatchTypeCode = batch.BatchTypeCode;
@@ -1027,7 +1028,7 @@ namespace Milerel.Web.Repositories.Shared
                 retVal.PageSize = Utils.GetAppConfigValue<int>("PageSize", 25);
 
                 if (apiObj == null)
-                    apiObj = Global.GetHelperObject<CreditTransferHelper>(TIMSS.Enumerations.NamespaceEnum.API, "CreditTransferHelper");
+                    apiObj = Global.GetHelperObject<CreditTransferHelper>(TIMSS.Enumerations.NamespaceEnum.AccountingInfo, "CreditTransferHelper");
 
                 resultObj = apiObj.GetBillCustomerCreditBalances(
                     new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID),
@@ -1077,7 +1078,7 @@ namespace Milerel.Web.Repositories.Shared
                 apiObj = this.State.Session.Get<API.Base.AccountingInfo.ReceiptReviewHelper>(sessionKey + "_receiptHelperObj");
 
                 if (apiObj == null)
-                    apiObj = Global.GetHelperObject<API.Base.AccountingInfo.ReceiptReviewHelper>(TIMSS.Enumerations.NamespaceEnum.API, "ReceiptReviewHelper");
+                    apiObj = Global.GetHelperObject<API.Base.AccountingInfo.ReceiptReviewHelper>(TIMSS.Enumerations.NamespaceEnum.AccountingInfo, "ReceiptReviewHelper");
             }
 
             if (retVal == null)

@@ -5,14 +5,15 @@ using System.Linq;
 using Milerel.API.Base;
 using Milerel.API.Core;
 using Milerel.API.Generated;
+using GlobalDataCacheInfo = Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.Logging;
 using Milerel.Web.Common;
-using Milerel.Web.Common.Extensions;
 using Milerel.Web.Controllers.Core;
 using Milerel.Web.Models.Shared.Search.FacilityAccess;
 using Milerel.Web.Repositories.Shared;
 using Milerel.Web.Repositories.Shared.Interfaces;
-using CALNENIX.SqlObjects;
+using TIMSS.SqlObjects;
+using Utils = Milerel.Web.Common.Utils;
 
 namespace Milerel.Web.Repositories.Shared
 {

@@ -2,6 +2,7 @@ using Milerel.API.Core;
 using Milerel.Web.Common;
 using Milerel.Web.Controllers.Core;
 using Milerel.Web.Models.Core;
+using Milerel.Web.Models.Shared;
 using Milerel.Web.Models.Shared.FileUpload;
 using Milerel.Web.Repositories.Shared.Interfaces;
 using Milerel.Web.UI.Action;

@@ -5,7 +5,6 @@ using System.Web;
 using TIMSS.Common;
 using Milerel.API.Core;
 using Milerel.API.Generated;
-using Milerel.API.Community.Meeting;
 using Milerel.CacheStore.Proxy;
 using Milerel.Logging;
 using Milerel.Web.Common;
@@ -25,6 +24,7 @@ using CachedApplicationCurrency = Milerel.API.Generated.GlobalDataCacheInfo.Cach
 using ProductRateCodes = Milerel.API.Generated.ProductInfo.ProductRateCodes;
 using ProductPricingList = Milerel.API.Generated.ProductInfo.ProductPricingList;
 using ProductPricing = Milerel.API.Generated.ProductInfo.ProductPricing;
+using Utils = Milerel.Web.Common.Utils;
 
 namespace Milerel.Web.Repositories.Shared
 {

@@ -10,8 +10,9 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Web;
-using CALNENIX.Common;
-using CALNENIX.Enumerations;
+using TIMSS.Common;
+using TIMSS.Enumerations;
+using Utils = Milerel.Web.Common.Utils;
 
 namespace Milerel.Web.Repositories.Shared
 {

@@ -8,7 +8,9 @@ using Milerel.Web.Common;
 using Milerel.API.Base;
 using TIMSS.Enumerations;
 using Milerel.API.Generated;
+using GlobalDataCacheInfo = Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.API.Generated.ReportingInfo;
+using SearchObject = Milerel.API.Core.SearchObject;
 using Milerel.API.Community;
 using Milerel.Logging;
 using Milerel.Web.Models.Core;
@@ -16,6 +18,7 @@ using Milerel.CacheStore.Proxy;
 using CodingExtensions = Milerel.Web.Common.CodingExtensions;
 using Milerel.Web.Models.Shared.Search.Reporting;
 using Milerel.Web.Repositories.Shared.Interfaces;
+using Utils = Milerel.Web.Common.Utils;
 
 namespace Milerel.Web.Repositories.Shared
 {

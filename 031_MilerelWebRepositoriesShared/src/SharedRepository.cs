@@ -16,8 +16,8 @@ using Milerel.Web.Controllers.Core;
 using Milerel.Web.Repositories.Shared.Interfaces;
 using Milerel.API.Core;
 using Milerel.API.Core.Validation;
-using Milerel.API.Core.CCProcessingInterface;
-using Milerel.API.Core.ICCProcessingInterface;
+using static Milerel.API.Core.CCProcessingInterface;
+using static Milerel.API.Core.ICCProcessingInterface;
 using Milerel.Web.Models.Shared.ValidationIssues;
 using Milerel.Web.Models.Shared.CustomerCreditCard;
 using Milerel.API.Generated.AccountingInfo;
@@ -34,6 +34,7 @@ using DuplicateCustomerInfo = Milerel.ValidationIssueAdditionalInfo.DuplicateCus
 using Utility = Milerel.Web.Models.Core.Utility;
 
 using WebCommon = Milerel.Web.Common; //Disambiguation
+using Utils = Milerel.Web.Common.Utils;
 
 namespace Milerel.Web.Repositories.Shared
 {
@@ -351,6 +352,60 @@ namespace Milerel.Web.Repositories.Shared
             addressDetailVM.State = customerAddressDetail.Address.State;
             addressDetailVM.AddressTypeCode = customerAddressDetail.AddressTypeCode;
         }
+        public virtual CustomerAddressPlaceHolderInfoVM CreateCustomerAddressPlaceHolder(string vmPath, bool persistState, AddNewCustomerAddressPlaceHolderRequestContext contextData)
+        {
+            // A fresh place holder every time; it is kept under the guid that the refresh, link
+            // and update calls read it back from.
+            CustomerAddressPlaceHolderInfoVM model = GetAddAddressPlaceHolderVM(vmPath, false, contextData);
+            model.MasterCustomerId = contextData.MasterCustomerId;
+            model.SubCustomerId = contextData.SubCustomerId;
+            model.ConstituentName = contextData.ConstituentName;
+            model.CustomerType = contextData.CustomerType;
+            model.ShowSaveCancelButton = contextData.ShowSaveCancelButton;
+            model.ShowAddressStatusRow = contextData.ShowAddressStatusRow;
+
+            if (persistState) State.Session.Set(SessionKey + model.ViewModelGuid, model);
+
+            return model;
+        }
+
+        public virtual CustomerAddressPlaceHolderInfoVM GetEditAddressPlaceHolderVM(string vmPath, bool persistState, CustomerAddressPlaceHolderInfoVM contextData)
+        {
+            CustomerAddressPlaceHolderInfoVM model = new CustomerAddressPlaceHolderInfoVM();
+            Utility.CopyValues<ModuleContext>(contextData, model, false);
+            model.ViewModelGuid = contextData.ViewModelGuid;
+            model.ShowSaveCancelButton = contextData.ShowSaveCancelButton;
+            model.ShowAddressStatusRow = contextData.ShowAddressStatusRow;
+
+            AddressInfoVM address = contextData.AddressDetailInfoVM.AddressDetail;
+            CustomerAddressDetail apiObj = GetCustomerAddressDetailFromAPI(model.UserID, model.ORGID, model.ORGUNITID, address.CusAddressID.ToString());
+            string countryCode = apiObj != null ? apiObj.Address.CountryCode : address.CountryCode;
+
+            model.ParentConstituentInfoVM.VmPath = (vmPath + ".ParentConstituentInfoView").Replace("-", ".");
+            model.ValidateAddressInfoVM.VmPath = (vmPath + ".ValidateAddressInfoView").Replace("-", ".");
+            model.AddressDetailInfoVM = GetAddressDetail(vmPath + ".AddressDetailView", false, model.MasterCustomerId, model.SubCustomerId, model.UserID, model.ORGID,
+                                                         model.ORGUNITID, countryCode, address.CusAddressID.ToString(), model.CustomerType, model.ParentConstituentInfoVM);
+            model.AddressDetailInfoVM.CurrentAddressId = address.CusAddressID;
+            model.AddressDetailInfoVM.CurrentAddressTypeCode = apiObj != null ? apiObj.AddressTypeCode : address.AddressTypeCode;
+
+            if (apiObj != null)
+            {
+                CommonHelper.UpdateViewModel(apiObj, model.ValidateAddressInfoVM, true);
+                model.ValidateAddressInfoVM.BillTo = apiObj.BillToFlag;
+                model.ValidateAddressInfoVM.ShipTo = apiObj.ShipToFlag;
+                model.ValidateAddressInfoVM.IncludeWebMobileDirectory = apiObj.WebMobileDirectory;
+                model.ValidateAddressInfoVM.IncludeInPrintDirectory = apiObj.DirectoryFlag;
+                model.ValidateAddressInfoVM.IsConfidential = apiObj.ConfidentialFlag;
+            }
+
+            model.IsEditMode = true;
+            model.VmPath = vmPath;
+
+            if (persistState) State.Session.Set(SessionKey + model.ViewModelGuid, model);
+
+            return model;
+        }
+
         public virtual CustomerAddressPlaceHolderInfoVM GetAddAddressPlaceHolderVM(string vmPath, bool persistState, AddNewCustomerAddressPlaceHolderRequestContext contextData)
         {
             string queryKey = SessionKey + "." + vmPath;
@@ -1081,6 +1136,62 @@ namespace Milerel.Web.Repositories.Shared
             return retVal;
         }
 
+        public virtual CustomerAddressPlaceHolderInfoVM UpdateAddress(string vmPath, bool persistState, CustomerAddressPlaceHolderInfoVM contextData)
+        {
+            string queryKey = SessionKey + ((BaseViewModel)contextData).ViewModelGuid;
+
+            CustomerAddressPlaceHolderInfoVM retVal = null;
+
+            if (persistState) retVal = State.Session.Get<CustomerAddressPlaceHolderInfoVM>(queryKey);
+
+            if (retVal != null)
+                Utility.CopyValues(contextData, retVal, false);
+            else
+                retVal = contextData;
+
+            AddressDetailInfoVM addressDetailInfoVM = retVal.AddressDetailInfoVM;
+            long cusAddressId = addressDetailInfoVM.CurrentAddressId != 0 ? addressDetailInfoVM.CurrentAddressId : addressDetailInfoVM.AddressDetail.CusAddressID;
+            string addressTypeCode = string.IsNullOrEmpty(addressDetailInfoVM.CurrentAddressTypeCode) ? addressDetailInfoVM.AddressDetail.AddressTypeCode : addressDetailInfoVM.CurrentAddressTypeCode;
+
+            API.Base.CustomerInfo.CustomerAddressDetails customerAddressCollection = (API.Base.CustomerInfo.CustomerAddressDetails)Global.GetCollection(new BusinessContext(retVal.UserID, retVal.ORGID,
+                                           retVal.ORGUNITID), NamespaceEnum.CustomerInfo, CustomerAddressDetails.ClassName);
+            customerAddressCollection.Filter.Add(CustomerAddressDetail.Properties.MasterCustomerId, retVal.MasterCustomerId);
+            customerAddressCollection.Filter.Add(CustomerAddressDetail.Properties.SubCustomerId, retVal.SubCustomerId.ToString());
+            customerAddressCollection.Filter.Add(CustomerAddressDetail.Properties.CustomerAddressId, cusAddressId.ToString());
+            customerAddressCollection.Fill();
+
+            CustomerAddressDetail apiObj = customerAddressCollection.Find(c => c.AddressTypeCode.Equals(addressTypeCode));
+
+            if (apiObj != null)
+            {
+                AddressInfoVM address = addressDetailInfoVM.AddressDetail;
+                apiObj.Address.Address1 = address.AddressLine1;
+                apiObj.Address.Address2 = address.AddressLine2;
+                apiObj.Address.Address3 = address.AddressLine3;
+                apiObj.Address.Address4 = address.AddressLine4;
+                apiObj.Address.City = address.City;
+                apiObj.Address.State = address.State;
+                apiObj.Address.PostalCode = address.PostalCode;
+                apiObj.Address.County = address.County;
+                apiObj.Address.CountryCode = address.CountryCode;
+                if (!string.IsNullOrEmpty(address.AddressTypeCode)) apiObj.AddressTypeCode = address.AddressTypeCode;
+                ValidateAddressInfoVM options = retVal.ValidateAddressInfoVM;
+                apiObj.BillToFlag = options.BillTo.GetValueOrDefault(apiObj.BillToFlag);
+                apiObj.ShipToFlag = options.ShipTo.GetValueOrDefault(apiObj.ShipToFlag);
+                apiObj.DirectoryFlag = options.IncludeInPrintDirectory.GetValueOrDefault(apiObj.DirectoryFlag);
+                apiObj.ConfidentialFlag = options.IsConfidential.GetValueOrDefault(apiObj.ConfidentialFlag);
+                apiObj.WebMobileDirectory = options.IncludeWebMobileDirectory.GetValueOrDefault(apiObj.WebMobileDirectory);
+
+                SaveBusinessObjectCollection(retVal, customerAddressCollection, new List<string>());
+            }
+
+            retVal.VmPath = vmPath;
+
+            if (persistState) State.Session.Set(queryKey, retVal);
+
+            return retVal;
+        }
+
         public virtual ConstituentAddressInfoViewModel GetConstituentAddressInfoViewModel(string vmPath, bool persistState, ConstituentAddressInfoViewModel contextData)
         {
             string queryKey = SessionKey + ((BaseViewModel)contextData).ViewModelGuid;
@@ -1353,6 +1464,32 @@ namespace Milerel.Web.Repositories.Shared
                     {
                         retVal = this.GetConstituentAddressInfoViewModel(vmPath, true, contextData);
                     }
+                }
+            }
+            return retVal;
+        }
+
+        public ConstituentAddressInfoViewModel DeleteAddress(string vmPath, bool persistState, ConstituentAddressInfoViewModel contextData)
+        {
+            ConstituentAddressInfoViewModel retVal = null;
+            Customers customers = (Customers)Global.GetCollection(new BusinessContext(((BaseViewModel)contextData).UserID, ((BaseViewModel)contextData).ORGID,
+                                           ((BaseViewModel)contextData).ORGUNITID), NamespaceEnum.CustomerInfo, Customers.ClassName);
+            customers.Filter.Add(Customer.Properties.MasterCustomerId, contextData.MasterCustomerId);
+            customers.Filter.Add(Customer.Properties.SubCustomerId, contextData.SubCustomerId.ToString());
+            customers.Fill();
+
+            if (customers.Count > 0)
+            {
+                Customer apiObj = customers[0];
+                bool deleted = apiObj.DeleteCustomerAddress(contextData.SelectedCusAddressID, contextData.SelectedAddressType) && customers.Save();
+
+                contextData.SelectedCusAddressID = 0;
+                retVal = this.GetConstituentAddressInfoViewModel(vmPath, persistState, contextData);
+
+                if (!deleted)
+                {
+                    retVal.Issues.AddRange(Enumerable.Range(0, apiObj.ValidationIssues.Count).Select(i => apiObj.ValidationIssues[i])
+                        .Where(issue => !issue.Responded).Select(issue => ConvertValidationIssue(issue)));
                 }
             }
             return retVal;

@@ -267,7 +267,7 @@ namespace Milerel.Web.Repositories.Shared
         {
             try
             {
-                CommonHelper.SSOResetPasswordByUserName(loginViewModel.EmailAddress, loginViewModel.UserID, new BusinessContext(loginViewModel.UserID, loginViewModel.ORGID, loginViewModel.ORGUNITID));
+                CommonHelper.SSOResetPasswordByUserName(loginViewModel.EmailAddress, loginViewModel.WebUserName, new BusinessContext(loginViewModel.UserID, loginViewModel.ORGID, loginViewModel.ORGUNITID));
             }
             catch (Exception ex)
             {

@@ -30,10 +30,16 @@ namespace TIMSS.Server
             code = Regex.Replace(code, @"^\s*exec(?:ute)?\s+([\w.]+)(.*)$",
                 m => "call " + m.Groups[1].Value + "(" + Regex.Replace(m.Groups[2].Value, @"@(\w+)\s*=", "$1 =>") + ")", Options | RegexOptions.Singleline);
             code = Regex.Replace(code, @"\bas\s+\u0001(?<n>\d+)\u0001", m => "as \"" + literal(m) + "\"", Options);
+            // An order by may name such an alias in another case (T-SQL's names ignore case): it is written as the alias.
+            var aliases = new Dictionary<string, string>(System.StringComparer.OrdinalIgnoreCase);
+            foreach (Match a in Regex.Matches(code, "\\bas\\s+\"(\\w+)\"", Options)) aliases[a.Groups[1].Value] = a.Groups[1].Value;
+            code = Regex.Replace(code, @"\border\s+by\s+[^;)]*", o => Regex.Replace(o.Value, @"(?<![.""\w])\w+(?![.""\w(])", n => aliases.ContainsKey(n.Value) ? "\"" + aliases[n.Value] + "\"" : n.Value), Options);
             code = Regex.Replace(code, @"(\bwith\s*)?\(\s*nolock\s*\)", "", Options);
             code = Regex.Replace(code, @"\[([^\]\u0001]+)\]", m => Regex.IsMatch(m.Groups[1].Value, @"^\w+$") ? m.Groups[1].Value : "\"" + m.Groups[1].Value + "\"");
             code = Regex.Replace(code, @"\b(dateadd|datediff|datepart)\s*\(\s*([a-z]+)\s*,", "$1('$2',", Options);
             code = Regex.Replace(code, @"\blike\b", "ilike", Options);
+            // T-SQL matches numbers and dates with like as text.
+            code = Regex.Replace(code, @"(?<![\w.])(?!not\b)([a-z_][\w.]*)(\s+ilike\b)", "$1::text$2", Options);
             code = Regex.Replace(code, @"\binsert\s+(?!into\b)", "insert into ", Options);
             code = Regex.Replace(code, @"\bdelete\s+(?!from\b)", "delete from ", Options);
             // Statements run together without a semicolon are split before each insert, update, delete.

@@ -32,7 +32,7 @@ namespace TIMSS
         private static SSOWebService.SSOCustomerGetResult Result(string userName)
         {
             return userName == null ? new SSOWebService.SSOCustomerGetResult()
-                : new SSOWebService.SSOCustomerGetResult { UserExists = true, UserName = userName, DisableAccountFlag = _disabled.Contains(userName) };
+                : new SSOWebService.SSOCustomerGetResult { UserExists = true, UserName = userName, Email = _emails.ContainsKey(userName) ? _emails[userName] : null, DisableAccountFlag = _disabled.Contains(userName) };
         }
 
         public bool UpdateSSOUserPassword(string email, string newPassword)
@@ -209,6 +209,7 @@ namespace TIMSS.SSOWebService
     {
         public bool UserExists { get; set; }
         public string UserName { get; set; }
+        public string Email { get; set; }
         public bool DisableAccountFlag { get; set; }
     }
 

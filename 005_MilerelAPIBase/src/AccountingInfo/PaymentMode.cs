@@ -6,6 +6,8 @@ namespace Milerel.API.Base.AccountingInfo
     public enum PaymentMode
     {
         OrderPayment=0,
-        BalancePayment
+        BalancePayment,
+        // The names the payment screens give these: a receipt for one order, a new receipt for the balance.
+        CreateReceipt = OrderPayment, CreateNewReceipt = BalancePayment
     }
 }

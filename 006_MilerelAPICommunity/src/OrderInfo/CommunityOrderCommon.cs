@@ -31,7 +31,7 @@ namespace Milerel.API.Community.OrderInfo
         {
             get
             {
-                return Global.GetHelperSingleton<CommunityOrderCommon>(NamespaceEnum.Community, "CommunityOrderCommon");
+                return Global.GetHelperSingleton<CommunityOrderCommon>(NamespaceEnum.OrderInfo, "CommunityOrderCommon");
             }
         }
 

@@ -11,6 +11,8 @@ namespace Milerel.Owin.Security.MixedAuth
         Insert=0,
         Delete=1,
         Update=2,
-        View=3        
+        View=3,
+        // The names the shared controllers and repositories give these.
+        Add = Insert, Create = Insert, Read = View, READ = View, WRITE = Update
     }
 }

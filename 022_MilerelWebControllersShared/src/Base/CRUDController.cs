@@ -10,6 +10,7 @@ using Milerel.Web.Models.Shared.ValidationIssues;
 using Milerel.Web.Repositories.Shared.Interfaces;
 using Milerel.Owin.Security.MixedAuth.FilterAttributes;
 using Milerel.Owin.Security.MixedAuth;
+using Utility = Milerel.Web.Models.Core.Utility;
 
 namespace Milerel.Web.Controllers.Shared.Base
 {
@@ -158,7 +159,7 @@ namespace Milerel.Web.Controllers.Shared.Base
 					vmPath = Utility.GetParentVMPath( vmPath, 0) + "." + crudViewModel.TypeName + "ListView";
 
 					CRUDListViewModel crudListViewModel = repository.GetAll( vmPath, true, crudListCriteria, null );
-					return PartialView( string.Format( "../Shared/{0}/{0}List", crudViewModel.FormId ), crudViewModel );
+					return PartialView( string.Format( "../Shared/{0}/{0}List", crudViewModel.FormId ), crudListViewModel );
 				}
 
 			}

@@ -1,12 +1,10 @@
 using System;
 using Microsoft.AspNet.Identity;
 using Milerel.Web.Controllers.Core;
-using Milerel.Web.Repositories.Core.Base;
 using Milerel.Web.Repositories.Shared.Interfaces;
 using Milerel.Web.Common;
 using Milerel.Web.Common.Models;
 using System.Web.Mvc;
-using Milerel.Web.Models.Shared.Profile;
 
 namespace Milerel.Web.Controllers.Shared.Base
 {

@@ -1,10 +1,8 @@
 using System.Web.Mvc;
 using Microsoft.AspNet.Identity;
 using Milerel.Web.Controllers.Core;
-using Milerel.Web.Repositories.Core.Base;
 using Milerel.Web.Repositories.Shared.Interfaces;
 using Milerel.Web.Common;
-using Milerel.Web.Models.Shared.Profile;
 using Milerel.Web.Common.Models;
 
 namespace Milerel.Web.Controllers.Shared.Base

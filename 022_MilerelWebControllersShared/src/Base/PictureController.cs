@@ -3,10 +3,8 @@ namespace Milerel.Web.Controllers.Shared.Base
     using System.Linq;
     using Microsoft.AspNet.Identity;
     using Milerel.Web.Controllers.Core;
-    using Milerel.Web.Repositories.Core.Base;
     using Milerel.Web.Repositories.Shared.Interfaces;
     using Milerel.Web.Common;
-    using Milerel.Web.Models.Shared.Profile;
     using System.Web.Mvc;
     using Milerel.Web.Common.Models;
     using Milerel.Web.Models.Shared.Picture;

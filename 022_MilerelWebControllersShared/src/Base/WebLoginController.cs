@@ -22,7 +22,7 @@ namespace Milerel.Web.Controllers.Shared.Base
         /// <summary>
         /// GetWebCredentials controller
         /// </summary>
-        [AuthorizedSharedAction("WebLoginCredentials")]
+        [AuthorizedSharedAction("WebLoginCredentials", PermissionType.Read)]
         [Route("GetWebCredentials/{vmPath}")]
         public virtual ActionResult GetWebCredentials(string vmPath, WebLoginContext context)
         {

@@ -13,5 +13,6 @@ namespace Milerel.Web.Models.Shared.FileUpload
         /// </summary>
         Failure,
         Success,
+        Fail = Failure, Error = Failure
     }
 }

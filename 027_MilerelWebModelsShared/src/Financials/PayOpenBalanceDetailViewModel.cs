@@ -45,5 +45,11 @@ namespace Milerel.Web.Models.Shared.Financials
         /// but not committed and 1 means added.
         /// </summary>
         public int AddedState { get; set; }
+
+        /// <summary>AddedState values: Existing marks a line read from the order tables.</summary>
+        public static class ItemAddedState
+        {
+            public const int Existing = 1;
+        }
     }
 }

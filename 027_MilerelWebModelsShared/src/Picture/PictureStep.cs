@@ -11,6 +11,8 @@ namespace Milerel.Web.Models.Shared.Picture
         SelectPicture,
         CaptureCamera,
         CropImage,
-        PreviewImage
+        PreviewImage,
+        // The names the picture repository gives the first two steps.
+        Upload = SelectPicture, CropText = CropImage
     }
 }

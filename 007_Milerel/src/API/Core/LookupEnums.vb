@@ -171,6 +171,9 @@ Public Class LookupEnums
         SqlQuery = Query
         Code = LookupName
         Custom = LookupName
+        CodeList = ApiProperty
+        LookupTable = ApiProperty
+        ProductFamily = LookupName
     End Enum
 
 End Class
