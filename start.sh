@@ -8,6 +8,10 @@ port=${MILEREL_PORT:-8080}
 fcgi=${MILEREL_FCGI_PORT:-9000}
 run="$root/.run"
 export MONO_IOMAP=all
+if ! command -v fastcgi-mono-server4 >/dev/null || ! command -v nginx >/dev/null || [ ! -x /usr/lib/postgresql/15/bin/initdb ]; then
+  apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-complete \
+    mono-fastcgi-server4 nginx-light postgresql >/dev/null || exit 1
+fi
 dotnet build site/Milerel.Web.Site.csproj -nologo -v q || exit 1
 sh db/pg.sh || exit 1
 mkdir -p "$run"
