@@ -1,4 +1,3 @@
-using Milerel.Web.Common.Interfaces;
 using Milerel.Web.Models.TestGenerated.DemoCRM360;
 using Milerel.Web.Models.TestGenerated.DemoCRM360.Contexts;
 using Milerel.Web.Repositories.TestGenerated.Interfaces;

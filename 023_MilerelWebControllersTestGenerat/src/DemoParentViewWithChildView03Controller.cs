@@ -25,7 +25,7 @@ namespace Milerel.Web.Controllers.TestGenerated.Base
                 ParentInfo = new models.ParentInfoVm() { Message = "something from parent vm" }
             };
            
-            
+            PersistedViewModel = mvm;
                                                          
             return View(mvm);
         }

@@ -1,14 +1,9 @@
 using System;
 using System.Web.Mvc;
 using System.Threading;
-using Milerel.Web.Models.Shared.Context;
-using Milerel.Web.Models.Shared.Subscription;
-using Milerel.Web.Models.Shared.Validations;
-using Milerel.Web.Models.Shared.BusinessContracts;
 using Milerel.Web.Models.Shared.ValidationIssues;
 using Milerel.Web.Repositories.TestGenerated.Interfaces;
 using Milerel.Web.Models.TestGenerated.DemoValidations01;
-using Milerel.Web.Models.Shared.HttpContexts;
 
 namespace Milerel.Web.Controllers.TestGenerated.Base
 {

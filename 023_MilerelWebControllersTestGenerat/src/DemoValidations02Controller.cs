@@ -1,19 +1,11 @@
 using System;
 using System.Linq;
 using System.Web.Mvc;
-using Milerel.Web.Models.Shared.Context;
-using Milerel.Web.Models.Shared.Subscription;
-using Milerel.Web.Models.Shared.Validations;
-using Milerel.Web.Models.Shared.BusinessContracts;
 using Milerel.Web.Models.Shared.ValidationIssues;
-using Milerel.Web.Models.Shared.Utilities.QuestionResponseUtilities;
 using Milerel.Web.Repositories.TestGenerated.Interfaces;
 using Milerel.Web.Models.TestGenerated.DemoValidations02;
-using Milerel.Web.Models.Shared.HttpContexts;
 using Milerel.Web.Common;
 using Milerel.Web.Repositories.Shared;
-using Milerel.Web.Models.Shared.MasterData;
-using Milerel.Web.Models.Shared.Urls;
 
 namespace Milerel.Web.Controllers.TestGenerated.Base
 {

@@ -118,7 +118,7 @@ namespace TIMSS.Enumerations
         Unassigned,
 
         Desc = Descending,
-        ASC = Ascending, None = Unassigned
+        ASC = Ascending, None = Unassigned, NoSort = Unassigned
     }
 
     public enum ApplicationName
@@ -202,6 +202,7 @@ namespace TIMSS.Enumerations
         CustomerInfoObjects = CustomerInfo, CustomerMaintenance = CustomerInfo,
         CustomerManagement = CustomerInfo, CustomerNameSpace = CustomerInfo, Customers = CustomerInfo,
         Generated = CustomerInfo, MilerelEnterprise = CustomerInfo, Subsystems_CUS = CustomerInfo, IndividualCustomers = CustomerInfo,
+        Base = CustomerInfo, Staff = CustomerInfo,
         DigitalContentDelivery = DigitalContentDeliveryInfo,
         Business = ExhibitionInfo, Exhibit = ExhibitionInfo, Exhibition = ExhibitionInfo,
         ExhibitionManagement = ExhibitionInfo, XBT = ExhibitionInfo,
@@ -229,7 +230,9 @@ namespace TIMSS.Enumerations
         Speaker = SpeakerInfo,
         Access = SubscriptionInfo, iMIS = SubscriptionInfo, SUB = SubscriptionInfo,
         Subinfo = SubscriptionInfo, Subscription = SubscriptionInfo, Subscriptions = SubscriptionInfo,
-        Transcript = TranscriptInfo, TranscriptsInfo = TranscriptInfo, SP02 = ApplicationInfo
+        Transcript = TranscriptInfo, TranscriptsInfo = TranscriptInfo, SP02 = ApplicationInfo,
+        ActionField = AccountingInfo, ContactTracking = CustomerInfo, TMCustomerInfo = CustomerInfo,
+        RefundInfo = OrderInfo, OrderMaster = OrderInfo
     }
 
     /// <summary>How a value is carried into a property: Copy and its synonyms always write, the constrained rules write conditionally.</summary>
@@ -346,7 +349,9 @@ namespace TIMSS.Enumerations
         LessThanEqual = LessThanOrEqual, LessThanOrEquals = LessThanOrEqual, SmallerOrEqual = LessThanOrEqual,
         // The XML choosers' operator names (Milerel.Web.Common.XMLBasedGenericLookUps.OperatorEnum), converted by name.
         EqualsOperator = Equal, NotEqualOperator = NotEqual, StartsWithOperator = BeginLike, EndsWithOperator = EndLike,
-        ContainsOperator = Like, GreaterThanOperator = GreaterThan, LesserThanOperator = LessThan
+        ContainsOperator = Like, GreaterThanOperator = GreaterThan, LesserThanOperator = LessThan,
+        GreaterThanOrEqualTo = GreaterThanOrEqual, IsLessThanEquals = LessThanOrEqual, NoEqual = NotEqual, NotEquals = NotEqual,
+        Equals = Equal
     }
 
     public enum RelationshipTypeEnum
@@ -427,7 +432,8 @@ namespace TIMSS.Enumerations
     {
         Textbox,
         /// <summary>A date: an equal search covers the whole day.</summary>
-        Date
+        Date,
+        AsDateTime = Date
     }
 
     public enum DatabasePropertyLoadPriority

@@ -7,27 +7,17 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
 	using Milerel.Web.Models.Core;
 	using Milerel.Web.Models.Shared.ValidationIssues;
 
-	using Milerel.Core.Annotations;
 
 	using Milerel.API;
 	using Milerel.API.Base.CustomerInfo;
-	using Milerel.API.Constants;
-	using Milerel.API.CoreConstants;
 	using Milerel.API.Core;
-	using Milerel.API.Client;
-	using Milerel.API.Basic.AddressInfo;
-	using Milerel.API.Utility;
-	using Milerel.Core.CSIProcess;
-	using Milerel.Core.Financial;
 
 	using TIMSS.Enumerations;
 
-	using Enums = Milerel.DataAccess.Enumerations;
 
 	using Milerel.Web.Models.TestGenerated.DemoCRM360Summary;
 	using Milerel.Web.Models.TestGenerated.DemoCRM360Summary.Contexts;
 	using Milerel.Web.Repositories.TestGenerated.Interfaces;
-	using Milerel.Web.Repositories.Mock.Repositories;
 
 
 	public class DemoCRM360SummaryRepository : BaseControllerRepository, IDemoCRM360SummaryRepository

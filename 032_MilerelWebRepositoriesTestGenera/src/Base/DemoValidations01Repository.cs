@@ -8,25 +8,16 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
 	using Milerel.Web.Models.Core;
 	using Milerel.Web.Models.Shared.ValidationIssues;
 
-	using Milerel.Core.Annotations;
 
 	using Milerel.API;
-	using Milerel.API.Constants;
-	using Milerel.API.CoreConstants;
 	using Milerel.API.Core;
 	using Milerel.API.Generated.CustomerInfo;
-	using Milerel.API.Client;
-	using Milerel.API.Basic.AddressInfo;
-	using Milerel.API.Utility;
-	using Milerel.Core.CSIProcess;
 
 	using TIMSS.Enumerations;
 
-	using Enums = Milerel.DataAccess.Enumerations;
 
 	using Milerel.Web.Models.TestGenerated.DemoValidations01;
 	using Milerel.Web.Repositories.TestGenerated.Interfaces;
-	using Milerel.Web.Repositories.Mock.Repositories;
 
 
 	public class DemoValidations01Repository : BaseControllerRepository, IDemoValidations01Repository
@@ -122,7 +113,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
 		/// <returns>Returns Customer object</returns>
 		public Customer getCustomer(string MasterCustomerId, string SubCustomerId)
 		{
-			Milerel.API.Base.CustomerInfo.IndividualCustomers customerCollection = (Milerel.API.Base.CustomerInfo.IndividualCustomers)Milerel.API.Client.Global.GetCollection(new BusinessContext(), NamespaceEnum.Base, "IndividualCustomers");
+			Milerel.API.Base.CustomerInfo.IndividualCustomers customerCollection = (Milerel.API.Base.CustomerInfo.IndividualCustomers)Milerel.Global.GetCollection(new BusinessContext(), NamespaceEnum.Base, "IndividualCustomers");
 
 			if (customerCollection != null)
 			//if statement to check if the above call actually returned an item. 

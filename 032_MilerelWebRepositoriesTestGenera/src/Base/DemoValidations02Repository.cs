@@ -8,26 +8,17 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
 	using Milerel.Web.Models.Core;
 	using Milerel.Web.Models.Shared.ValidationIssues;
 
-	using Milerel.Core.Annotations;
 
 	using Milerel.API;
-	using Milerel.API.Constants;
-	using Milerel.API.CoreConstants;
 	using Milerel.API.Core;
 	using Milerel.API.Generated.CustomerInfo;
-	using Milerel.API.Client;
-	using Milerel.API.Basic.AddressInfo;
-	using Milerel.API.Utility;
-	using Milerel.Core.CSIProcess;
 	using Milerel.Logging;
 
 	using TIMSS.Enumerations;
 
-	using Enums = Milerel.DataAccess.Enumerations;
 
 	using Milerel.Web.Models.TestGenerated.DemoValidations02;
 	using Milerel.Web.Repositories.TestGenerated.Interfaces;
-	using Milerel.Web.Repositories.Mock.Repositories;
 
 
 	public class DemoValidations02Repository : BaseControllerRepository, IDemoValidations02Repository
@@ -153,7 +144,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
 			{
 				#region Retrieve From API
 				viewModel = new EditContactTrackingViewModel();
-				contactTrackingAPICollObj = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Milerel.API.Client.Global.GetCollection(new BusinessContext("admin","demoorg","demoorg"), NamespaceEnum.Base, "ContactTrackingActivities");
+				contactTrackingAPICollObj = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(new BusinessContext("admin","demoorg","demoorg"), NamespaceEnum.Base, "ContactTrackingActivities");
 
 				if (contactTrackingAPICollObj != null) 
 				{
@@ -360,7 +351,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
 
 		public ContactTrackingActivities getContactTrackingList(string MasterCustomerId, string SubCustomerId)
 		{
-				Milerel.API.Base.CustomerInfo.ContactTrackingActivities ContactTrackingCollection = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Milerel.API.Client.Global.GetCollection(new BusinessContext("admin","demoorg","demoorg"), NamespaceEnum.Base, "ContactTrackingActivities");
+				Milerel.API.Base.CustomerInfo.ContactTrackingActivities ContactTrackingCollection = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(new BusinessContext("admin","demoorg","demoorg"), NamespaceEnum.Base, "ContactTrackingActivities");
 				if (ContactTrackingCollection != null) 
 				{
 					ContactTrackingCollection.Filter.Add("MasterCustomerId", MasterCustomerId);
