@@ -166,3 +166,61 @@ INSERT INTO COM_COMMITTEE_MEMBER (COM_COMMITTEE_MEMBER_ID, COMMITTEE_MAST_CUST, 
 INSERT INTO CUS_PHONE_STRUCTURE (COUNTRY_CODE, FIELD_NAME, PREFIX, SUFFIX, MIN_LENGTH, MAX_LENGTH, FORMAT, AVAILABLE_FLAG, ADDOPER, ADDDATE, CONCURRENCY_ID)
 SELECT c, f, p, s, n, n, fmt, a, 'SYSTEM', localtimestamp, 0 FROM (VALUES ('USA'), ('[ALL]')) countries(c) CROSS JOIN (VALUES
  ('PHONE_AREA_CODE', '(', ') ', 3, '###', 'Y'), ('PHONE_NUMBER', '', '', 7, '###-####', 'Y'), ('PHONE_EXTENSION', ' x', '', 5, '#####', 'Y')) fields(f, p, s, n, fmt, a);
+
+-- The users' recent items the home pages list (CRM360 constituents, orders): one row per user,
+-- unit, screen and item, the time it was last opened.
+CREATE TABLE APP_RECENT_ITEM_HISTORY (USER_ID varchar(60) NOT NULL, ORG_ID varchar(24) NOT NULL, ORG_UNIT_ID varchar(24) NOT NULL,
+ SCREEN_NAME varchar(60) NOT NULL, UNIQUE_KEY varchar(100) NOT NULL, DESCRIPTION varchar(255), LAST_ACCESS_TIMESTAMP timestamp NOT NULL,
+ PRIMARY KEY (USER_ID, ORG_ID, ORG_UNIT_ID, SCREEN_NAME, UNIQUE_KEY));
+CREATE FUNCTION udf_GetRecentItemHistory(p_user varchar, p_org varchar, p_unit varchar, p_screen varchar)
+ RETURNS SETOF APP_RECENT_ITEM_HISTORY LANGUAGE sql STABLE AS $$
+SELECT * FROM APP_RECENT_ITEM_HISTORY WHERE USER_ID = p_user AND ORG_ID = p_org AND ORG_UNIT_ID = p_unit AND SCREEN_NAME = p_screen
+ORDER BY LAST_ACCESS_TIMESTAMP DESC $$;
+CREATE PROCEDURE usp_InsertUpdateRecentItemHistory(ip_user_id varchar, ip_org_id varchar, ip_org_unit_id varchar, ip_screen_name varchar,
+ ip_desc varchar, ip_unique_key varchar) LANGUAGE sql AS $$
+INSERT INTO APP_RECENT_ITEM_HISTORY VALUES (ip_user_id, ip_org_id, ip_org_unit_id, ip_screen_name, ip_unique_key, ip_desc, localtimestamp)
+ON CONFLICT (USER_ID, ORG_ID, ORG_UNIT_ID, SCREEN_NAME, UNIQUE_KEY) DO UPDATE SET DESCRIPTION = excluded.DESCRIPTION, LAST_ACCESS_TIMESTAMP = localtimestamp $$;
+-- A new address is good until marked otherwise.
+UPDATE APP_TYPE SET PRIMARY_CODE = 'GOOD' WHERE SUBSYSTEM = 'CUS' AND TYPE = 'ADDRESS_STATUS';
+-- The address label of a constituent being created is built once he is saved (BuildFormattedDetail
+-- finds no saved customer before): the column takes none meanwhile.
+ALTER TABLE CUS_ADDRESS_DETAIL ALTER COLUMN FORMATTED_DETAIL DROP NOT NULL;
+-- Branch MAIN of the unit, ADMIN's: contact tracking assigns its staff by branch.
+INSERT INTO USR_Y_APP_CODE (ORG_ID, ORG_UNIT_ID, SUBSYSTEM, TYPE, CODE, DESCR, DISPLAY_ORDER, ACTIVE_FLAG, AVAILABLE_TO_WEB_FLAG, ADDOPER, ADDDATE)
+ VALUES ('MILEREL', 'MILEREL', 'USR', 'USR_BRANCH', 'MAIN', 'Main office', 1, 'Y', 'Y', 'SYSTEM', localtimestamp);
+UPDATE PSM_USER SET USR_BRANCH = 'MAIN' WHERE USER_ID = 'ADMIN';
+-- A constituent's ways of paying automatically: his credit cards (CC) and active bank accounts (DD).
+CREATE FUNCTION udf_getPayMethodInfo(p_mcid varchar, p_scid integer, p_org varchar, p_unit varchar)
+ RETURNS TABLE (AUTOPAYMETHODCODE varchar, CCDDINFORMATION varchar, PAYMENTTYPEID bigint, RECIPTTYPECODE varchar, ROUTINGNUMBER varchar,
+  BANKNAME varchar, BANKACCOUNTNUMBER varchar, BEGIN_DATE timestamp, END_DATE timestamp, USR_Y_AO_RECEIPT boolean) LANGUAGE sql STABLE AS $$
+SELECT 'CC'::varchar, p.CC_NAME || ' ' || p.PARTIAL_CC_ACCT_NO, c.CUS_CREDIT_CARD_PROFILE_ID, c.RECEIPT_TYPE_CODE, NULL::varchar, NULL::varchar, NULL::varchar,
+ p.CC_START_DATE, p.CC_EXPIRATION_DATE, false
+FROM CUS_CREDIT_CARD c JOIN CUS_CREDIT_CARD_PROFILE p ON p.CUS_CREDIT_CARD_PROFILE_ID = c.CUS_CREDIT_CARD_PROFILE_ID
+WHERE c.MASTER_CUSTOMER_ID = p_mcid AND c.SUB_CUSTOMER_ID = p_scid AND c.ORG_ID = p_org AND c.ORG_UNIT_ID = p_unit
+UNION ALL
+SELECT 'DD', e.ACCOUNT_DESCR, e.CUS_EFT_INFO_ID, NULL, e.ROUTING_NUMBER, e.BANK_NAME, e.BANK_ACCOUNT_NUMBER, e.BEGIN_DATE, e.END_DATE, false
+FROM CUS_EFT_INFO e WHERE e.MASTER_CUSTOMER_ID = p_mcid AND e.SUB_CUSTOMER_ID = p_scid AND e.ACTIVE_FLAG = 'Y' $$;
+-- An annual conference (product 2) that starts two days after the database is loaded, so the
+-- meetings' week of upcoming events lists it.
+INSERT INTO PRODUCT (PRODUCT_ID, ORG_ID, ORG_UNIT_ID, SUBSYSTEM, PRODUCT_CODE, PARENT_PRODUCT, SHORT_NAME, LONG_NAME, PRODUCT_TYPE_CODE, PRODUCT_CLASS_CODE,
+ PRODUCT_STATUS_CODE, PRODUCT_STATUS_DATE, AVAILABLE_DATE, AVAILABLE_TO_ORDERS_FLAG, ZEROPRICE_FLAG, MEMBERS_ONLY_FLAG, RETURNABLE_FLAG, RENEWABLE_FLAG,
+ MASTER_PRODUCT_FLAG, ONE_PRICE_ONLY_FLAG, VALID_FLAG, QUANTITY_PER_UNIT, UNIT_OF_MEASURE_CODE, PRICING_METHOD_CODE, ADDOPER, ADDDATE, CONCURRENCY_ID)
+ VALUES (2, 'MILEREL', 'MILEREL', 'MTG', 'CONF', 'CONF', 'Conference', 'Annual Conference', 'MEETING', 'CONF', 'A', '2020-01-01', '2020-01-01', 'Y', 'N', 'N', 'Y', 'N',
+ 'Y', 'N', 'Y', 1, 'EACH', 'STANDARD', 'SYSTEM', localtimestamp, 0);
+INSERT INTO MTG_PRODUCT (PRODUCT_ID, ADDOPER, ADDDATE, CAPACITY, START_DATE, END_DATE, LAST_REFUND_DATE, LAST_REGISTRATION_DATE, MAX_REGISTRANT_REGISTRATIONS,
+ MAX_TICKETS, MIN_REQUIRED_REGISTRATIONS, REGISTRATIONS, WAIT_LIST_CAPACITY, WAIT_LIST_REGISTRATIONS, TIME_ZONE_CODE, MULTI_DAY_FLAG, CONCURRENCY_ID)
+ VALUES (2, 'SYSTEM', localtimestamp, 200, date_trunc('day', localtimestamp) + interval '2 days 9 hours', date_trunc('day', localtimestamp) + interval '2 days 17 hours',
+ date_trunc('day', localtimestamp) + interval '1 day', date_trunc('day', localtimestamp) + interval '1 day', 1, 1, 0, 0, 0, 0, 'CST', 'N', 0);
+-- One online report ADMIN may run, so the reports' list has a row.
+INSERT INTO TRS_SEARCH_PSM_ONLINE_REPORT_VW (REPORT_ID, DESCRIPTION, ACTIVE_FLAG, HELP_TEXT, USER_ID, REPORT_CATEGORY_CODE)
+ VALUES ('CUS_LIST', 'Constituent list', 'Y', 'The constituents of the unit with their primary address.', 'ADMIN', 'CUS');
+-- The batch types the payments code knows by name: an adjustment batch takes no receipt details.
+INSERT INTO APP_CODE (SUBSYSTEM, TYPE, CODE, DESCR, DISPLAY_ORDER, ACTIVE_FLAG, AVAILABLE_TO_WEB_FLAG, ADDOPER, ADDDATE) VALUES
+ ('FAR', 'BATCH_TYPE', 'ADJUSTMENT', 'Adjustment', 2, 'Y', 'Y', 'SYSTEM', localtimestamp),
+ ('FAR', 'BATCH_TYPE', 'DEFERRED_POSTING', 'Deferred posting', 3, 'Y', 'Y', 'SYSTEM', localtimestamp);
+-- The next serial of the unit's batches of a day (batch ids are the date, yyyymmdd, and the serial):
+-- one more than the highest such batch. The call hands back the date and then the serial.
+CREATE PROCEDURE GetBatchNextID(pstrOrgId varchar, pstrOrgUnitId varchar, INOUT pdtBatchDate timestamp, pstrUser varchar, INOUT NewId varchar)
+ LANGUAGE sql AS $$
+SELECT pdtBatchDate, (coalesce(max(substring(BATCH FROM 9)::integer), 0) + 1)::varchar FROM FAR_BATCH
+WHERE ORG_ID = pstrOrgId AND ORG_UNIT_ID = pstrOrgUnitId AND BATCH ~ ('^' || to_char(pdtBatchDate, 'YYYYMMDD') || '[0-9]+$') $$;

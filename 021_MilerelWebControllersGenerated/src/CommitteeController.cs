@@ -6,7 +6,6 @@ using Milerel.Web.Controllers.Generated.Base;
 using Milerel.Web.Models.Generated.Committee;
 using Milerel.Web.Models.Generated.CRM360;
 using Milerel.Web.Models.Shared;
-using Milerel.Web.Models.Shared.Base;
 using Milerel.Web.Models.Shared.ValidationIssues;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.Repositories.Shared;

@@ -11,6 +11,8 @@ namespace Milerel.Web.Models.Shared
         Failure,
         Success,
         Warning,
-        Redirect
+        Redirect,
+        DetailsRefreshAndClose,
+        error = Failure, success = Success, CustomerRedirectToPortal = Redirect
     }
 }

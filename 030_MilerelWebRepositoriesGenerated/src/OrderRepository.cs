@@ -1,11 +1,7 @@
 using Milerel.API;
 using Milerel.Web.Controllers.Core;
-using Milerel.Web.Controllers.Generated;
 using Milerel.Web.Models.Core;
 using Milerel.Web.Models.Generated.Order;
-using Milerel.Web.Models.Generated.OrderGroup;
-using Milerel.Web.Models.Generated.OrderGroupItem;
-using Milerel.Web.Repositories.Core.Interfaces;
 using Milerel.Web.Repositories.Generated;
 using Milerel.Web.Models.Shared;
 using Microsoft.VisualBasic.CompilerServices;

@@ -1161,6 +1161,19 @@ namespace Milerel.Web.Repositories.Shared
             customerAddressCollection.Fill();
 
             CustomerAddressDetail apiObj = customerAddressCollection.Find(c => c.AddressTypeCode.Equals(addressTypeCode));
+            BusinessObjectCollection saved = customerAddressCollection;
+            // An address not saved yet (no id) is added to the constituent (an individual, or a
+            // company: CustomerType C) as his next address.
+            if (apiObj == null && cusAddressId == 0)
+            {
+                var customers = (Customers)Global.GetCollection(new BusinessContext(retVal.UserID, retVal.ORGID, retVal.ORGUNITID), NamespaceEnum.CustomerInfo, retVal.CustomerType == "C" ? "CompanyCustomers" : "IndividualCustomers");
+                customers.Filter.Add(Customer.Properties.MasterCustomerId, retVal.MasterCustomerId);
+                customers.Filter.Add(Customer.Properties.SubCustomerId, retVal.SubCustomerId.ToString());
+                customers.Fill();
+                apiObj = customers[0].CreateDefaultAddress();
+                apiObj.LabelName = customers[0].LabelName;
+                saved = customers;
+            }
 
             if (apiObj != null)
             {
@@ -1182,7 +1195,7 @@ namespace Milerel.Web.Repositories.Shared
                 apiObj.ConfidentialFlag = options.IsConfidential.GetValueOrDefault(apiObj.ConfidentialFlag);
                 apiObj.WebMobileDirectory = options.IncludeWebMobileDirectory.GetValueOrDefault(apiObj.WebMobileDirectory);
 
-                SaveBusinessObjectCollection(retVal, customerAddressCollection, new List<string>());
+                SaveBusinessObjectCollection(retVal, saved, new List<string>());
             }
 
             retVal.VmPath = vmPath;

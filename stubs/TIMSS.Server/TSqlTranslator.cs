@@ -35,6 +35,8 @@ namespace TIMSS.Server
             foreach (Match a in Regex.Matches(code, "\\bas\\s+\"(\\w+)\"", Options)) aliases[a.Groups[1].Value] = a.Groups[1].Value;
             code = Regex.Replace(code, @"\border\s+by\s+[^;)]*", o => Regex.Replace(o.Value, @"(?<![.""\w])\w+(?![.""\w(])", n => aliases.ContainsKey(n.Value) ? "\"" + aliases[n.Value] + "\"" : n.Value), Options);
             code = Regex.Replace(code, @"(\bwith\s*)?\(\s*nolock\s*\)", "", Options);
+            // A bracketed name closes a word in T-SQL ([TYPE]where): a space keeps the next word apart.
+            code = Regex.Replace(code, @"\[([^\]\u0001]+)\](?=\w)", "[$1] ");
             code = Regex.Replace(code, @"\[([^\]\u0001]+)\]", m => Regex.IsMatch(m.Groups[1].Value, @"^\w+$") ? m.Groups[1].Value : "\"" + m.Groups[1].Value + "\"");
             code = Regex.Replace(code, @"\b(dateadd|datediff|datepart)\s*\(\s*([a-z]+)\s*,", "$1('$2',", Options);
             code = Regex.Replace(code, @"\blike\b", "ilike", Options);

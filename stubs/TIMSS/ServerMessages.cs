@@ -31,7 +31,7 @@ namespace TIMSS.Server.BusinessMessages.FileUploadDownload
         Product,
         ProductWebImages,
 
-        PRODUCT = Product, CustomerActivityDocument = CustomerDocuments
+        PRODUCT = Product, CustomerActivityDocument = CustomerDocuments, Attachment = CustomerActivityDocument
     }
 
     [Serializable]

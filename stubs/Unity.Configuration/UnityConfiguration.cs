@@ -19,6 +19,18 @@ namespace Unity.Configuration
         {
             Xml = XElement.Load(reader);
         }
+
+        /// <summary>
+        /// The section of a sub-path (a &lt;location&gt;) that does not write its own starts as the
+        /// parent's: its XML is the parent section's.
+        /// </summary>
+        protected override void Reset(ConfigurationElement parentElement)
+        {
+            base.Reset(parentElement);
+            var parent = parentElement as UnityConfigurationSection;
+            if (Xml == null && parent != null)
+                Xml = parent.Xml;
+        }
     }
 
     public static class UnityContainerExtensions

@@ -9,7 +9,8 @@ namespace Milerel.API.Base.OrderInfo
     {
         OTHER,      // Cancel the order lines
         MBR_SUB,    // Cancel the membership or subscription
-        RETURN      // Cancel the Order for Return
+        RETURN,     // Cancel the Order for Return
+        INV = RETURN
     }
     public enum OrderCustomerTypeEnum
     {

@@ -40,5 +40,14 @@ namespace Milerel.API.Community.CustomerInfo
             if (this.DRATATIXCusDemographics == null) this.Children["DRATATIXCusDemographics"].Add();
         }
 
+        /// <summary>
+        /// The customer's default address record, built by the customer helper as for the base
+        /// layer's customers (the generated layer does not build it).
+        /// </summary>
+        public override Milerel.API.Generated.CustomerInfo.CustomerAddressDetail CreateDefaultAddress()
+        {
+            return CustomerCommon.HelperObject.CreateDefaultAddress(this);
+        }
+
     }
 }

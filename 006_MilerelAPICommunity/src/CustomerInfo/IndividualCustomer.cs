@@ -29,6 +29,15 @@ namespace Milerel.API.Community.CustomerInfo
         {}
         #endregion
 
+        /// <summary>
+        /// The customer's default address record, built by the customer helper as for the base
+        /// layer's customers (the generated layer does not build it).
+        /// </summary>
+        public override Milerel.API.Generated.CustomerInfo.CustomerAddressDetail CreateDefaultAddress()
+        {
+            return CustomerCommon.HelperObject.CreateDefaultAddress(this);
+        }
+
         public override int DRATATIXTotalAvailableGuestPass
         {
             get

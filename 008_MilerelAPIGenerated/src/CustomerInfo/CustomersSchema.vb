@@ -34,6 +34,14 @@ Namespace CustomerInfo
                 "PrimaryFaxLocationCode,DefaultLanguageCode,TranscriptCountryCode,OriginalCustomerAddressTypeCode," &
                 "SegmentRuleCode,OriginalSourceCode,CurrencyCode",
                 "MasterCustomerId", "SubCustomerId")
+            ' A new customer's master id is the next CUSTOMER.MASTER_CUSTOMER_ID, zero-padded to the
+            ' column's width, 12 (as application parameter CUS/CUSTOMER_ID_LENGTH says).
+            With DirectCast(s("MasterCustomerId"), StringValuePropertyInfo)
+                .IsAutoNumbered = True
+                .MaxLength = 12
+                .PaddingDirection = TIMSS.Enumerations.StringPaddingDirectionEnum.Left
+                .PaddingCharacter = "0"c
+            End With
             SchemaColumns.AddLists(s, GetType(Customer),
                 "PrimaryAddress=CustomerInfo.CustomerAddressDetails:MasterCustomerId,SubCustomerId,0>PrioritySeq",
                 "AddressDetails=CustomerInfo.CustomerAddressDetails",

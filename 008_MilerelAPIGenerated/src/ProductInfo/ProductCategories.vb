@@ -57,7 +57,7 @@ Namespace ProductInfo
             _logger.Debug("Exiting InitializeClass()")
         End Sub
         
-        Public Overloads ReadOnly Property Item(ByVal nIndex As Integer) As ProductCategory
+        Default Public Overloads ReadOnly Property Item(ByVal nIndex As Integer) As ProductCategory
             Get
                 ' An index outside 0 to Count - 1 returns Nothing instead of throwing, so callers
                 ' must check the result.

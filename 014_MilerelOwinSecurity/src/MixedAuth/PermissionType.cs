@@ -12,7 +12,9 @@ namespace Milerel.Owin.Security.MixedAuth
         Delete=1,
         Update=2,
         View=3,
-        // The names the shared controllers and repositories give these.
-        Add = Insert, Create = Insert, Read = View, READ = View, WRITE = Update
+        // The other permissions the controllers ask for. Each is a member of its own: its name is
+        // the permission code CanAccessApplication looks up for the user.
+        Add=4, Create=5, Read=6, READ=7, WRITE=8,
+        ADD=9, DELETE=10, EDIT=11, Edit=12, Execute=13, Modify=14, Select=15, VIEW=16, Write=17
     }
 }

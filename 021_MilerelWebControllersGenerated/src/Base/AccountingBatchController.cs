@@ -4,7 +4,6 @@ using System.Web.Mvc;
 using Milerel.Owin.Security.MixedAuth;
 using Milerel.Owin.Security.MixedAuth.FilterAttributes;
 using Milerel.Web.Common;
-using Milerel.Web.Common.Filters.Logging;
 using Milerel.Web.Controllers.Core;
 using Milerel.Web.Models.Generated.AccountingBatch;
 using Milerel.Web.Models.Generated.AccountingBatch.Contexts;
@@ -13,8 +12,9 @@ using Milerel.Web.Models.Shared.ValidationIssues;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.Repositories.Shared;
 using Milerel.Web.Repositories.Shared.Interfaces;
-using Milerel.Web.Repositories.Shared.PCI.CC;
 using Milerel.Web.Models.Shared.CRUD;
+using ModuleContext = Milerel.Web.Models.Generated.AccountingBatch.Contexts.ModuleContext;
+using Utils = Milerel.Web.Common.Utils;
 
 namespace Milerel.Web.Controllers.Generated.Base
 {

@@ -13,35 +13,12 @@ using Milerel.Web.Models.Shared;
 using Milerel.Web.Models.Generated.CRM360;
 using Milerel.Web.Models.Generated.CRM360.Contexts;
 using Milerel.Web.Models.Shared.ValidationIssues;
-using Milerel.Web.Models.Generated.CRM360.Navigation;
-using Milerel.Web.Models.Generated.CRM360.AccessControlInfo;
-using Milerel.Web.Models.Generated.CRM360.InvolvementHistory;
-using Milerel.Web.Models.Generated.CRM360.UrlParameters;
-using Milerel.Web.Models.Generated.CRM360.Demographics;
-using Milerel.Web.Models.Generated.CRM360.AudioVisualInformation;
-using Milerel.Web.Models.Generated.CRM360.RelationShipGraph;
-using Milerel.Web.Models.Generated.CRM360.RelationShipGraph.Contexts;
-using Milerel.Web.Models.Generated.CRM360.SeatUsageInformation;
-using Milerel.Web.Models.Generated.CRM360.Communications;
-using Milerel.Web.Models.Generated.CRM360.Solicitation;
 using Milerel.Web.Repositories.Shared;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.Repositories.Generated.InputParamType;
 using Milerel.Web.Controllers.Generated.Base;
-using Milerel.Web.Models.Generated.CRM360.CustomerAlerts;
-using Milerel.Web.Models.Generated.CRM360.ConstituentOrgRelationship;
-using Milerel.Web.Models.Generated.CRM360.ConstituentIndRelationship;
-using Milerel.Web.Models.Generated.CRM360.MergeConstituent;
-using Milerel.Web.Models.Generated.CRM360.ConstituentBusinessRules;
-using Milerel.Web.Models.Generated.CRM360.ConstituentOptin;
-using Milerel.Web.Models.Generated.CRM360.ConstituentInformation;
-using Milerel.Web.Models.Generated.CRM360.Configurations;
-using Milerel.Web.Models.Generated.CRM360.SearchBox;
-using Milerel.Web.Models.Generated.CRM360.ConstituentMessage;
-using Milerel.Web.Models.Generated.CRM360.ConstituentProductInfo;
-using Milerel.Web.Models.Generated.CRM360.CommunicationPieceTracking;
-using Milerel.Web.Models.Generated.CRM360.CommitteeInformation;
-using Milerel.Web.Models.Generated.CRM360.MembershipInformation;
+using ModuleContext = Milerel.Web.Models.Generated.CRM360.Contexts.ModuleContext;
+using Utility = Milerel.Web.Models.Core.Utility;
 namespace Milerel.Web.Controllers.Generated.Base
 {
     [RoutePrefix("CRM360")]
@@ -266,10 +243,10 @@ namespace Milerel.Web.Controllers.Generated.Base
                 viewModel.ConstituentSalutationViewModels = repository.GetConstituentSalutationViewModels(string.IsNullOrEmpty(vmPath) ? "ConstituentSalutationView" : vmPath.Replace("-", "."), false, contextData);
 
                 vmPath = string.IsNullOrEmpty(vmPath) ? "GetPrefixesView" : vmPath.Replace("-", ".");
-                viewModel.Prefixes = repository.GetPrefixes(vmPath, false, contextData, ref message);
+                viewModel.Prefixes = repository.GetPrefixes(vmPath, false, contextData, out message);
 
                 vmPath = string.IsNullOrEmpty(vmPath) ? "GetSuffixesView" : vmPath.Replace("-", ".");
-                viewModel.Suffixes = repository.GetSuffixes(vmPath, false, contextData, ref exceptionDetail);
+                viewModel.Suffixes = repository.GetSuffixes(vmPath, false, contextData, out exceptionDetail);
 
                 viewModel.VmPath = string.IsNullOrEmpty(vmPath) ? "EditIndividualNameInfoView" : vmPath.Replace("-", ".");
 

@@ -11,7 +11,6 @@ using System;
 using System.Linq;
 using System.Web;
 
-using Milerel.Core;
 using Milerel.Web.Common;
 using Milerel.Web.Models.Shared.ValidationIssues;
 using Milerel.Web.Controllers.Shared;
@@ -19,7 +18,6 @@ using Milerel.Web.Models.Generated.Committee;
 using Milerel.Web.Common.Models;
 
 using Milerel.Web.Repositories.Generated.Interfaces;
-using Milerel.Web.Repositories.Generated.Mock;
 using Milerel.Web.Models.Generated.Committee.Contexts;
 
 namespace Milerel.Web.Controllers.Generated.Base

@@ -9,14 +9,12 @@ using FiltersAttributes = Milerel.Owin.Security.MixedAuth.FilterAttributes;
 using System;
 using System.Web;
 
-using Milerel.Core;
 using Milerel.Web.Common;
 using Milerel.Web.Models.Shared.ValidationIssues;
 using Milerel.Web.Controllers.Shared;
 using Milerel.Web.Models.Generated.Committee;
 
 using Milerel.Web.Repositories.Generated.Interfaces;
-using Milerel.Web.Repositories.Generated.Mock;
 using Milerel.Web.Models.Generated.Committee.Contexts;
 using Milerel.Web.Models.Generated.Dashboards;
 

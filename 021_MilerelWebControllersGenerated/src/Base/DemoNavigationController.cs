@@ -2,9 +2,7 @@
 
 namespace Milerel.Web.Controllers.Generated.Base
 {
-	using Milerel.Web.Common.Helpers;
 	using Milerel.Web.Controllers.Core;
-	using Milerel.Web.Models.Core.Extensions;
 	using Milerel.Web.Models.Shared;
 	using Milerel.Web.Repositories.Generated.Interfaces;
 	using System;

@@ -2,15 +2,14 @@
 
 namespace Milerel.Web.Controllers.Generated.Base
 {
-	using Milerel.Web.Common.Helpers;
 	using Milerel.Web.Controllers.Core;
-	using Milerel.Web.Models.Core.Extensions;
 	using Milerel.Web.Models.Generated.CRM360;
 	using Milerel.Web.Models.Generated.CRM360.Contexts;
 	using Milerel.Web.Models.Shared;
 	using Milerel.Web.Repositories.Generated.Interfaces;
 	using System;
 	using System.Web.Mvc;
+	using ModuleContext = Milerel.Web.Models.Generated.CRM360.Contexts.ModuleContext;
 
     /// <summary>
     /// Authorize covers every action here, so none of them run for an anonymous request.

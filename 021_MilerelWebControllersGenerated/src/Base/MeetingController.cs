@@ -2,7 +2,6 @@ using System;
 using System.Linq;
 using System.Web.Mvc;
 using Milerel.Web.Common;
-using Milerel.Web.Controllers.Core.Controllers;
 using Milerel.Owin.Security.MixedAuth;
 using Milerel.Owin.Security.MixedAuth.FilterAttributes;
 using Milerel.Web.Models.Generated;
@@ -12,6 +11,7 @@ using Milerel.Web.Models.Shared;
 using Milerel.Web.Repositories.Shared;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.Models.Shared.ValidationIssues;
+using ModuleContext = Milerel.Web.Models.Generated.Meeting.Contexts.ModuleContext;
 
 namespace Milerel.Web.Controllers.Generated.Base
 {

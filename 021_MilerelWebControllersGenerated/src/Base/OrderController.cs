@@ -13,6 +13,8 @@ namespace Milerel.Web.Controllers.Generated.Base
     using System.Web.Mvc;
     using System.Web.Routing;
     using System.Linq;
+    using ModuleContext = Milerel.Web.Models.Generated.Order.Contexts.ModuleContext;
+    using Utility = Milerel.Web.Models.Core.Utility;
 
     [RoutePrefix("Order")]
     [Route("{action=index}")]

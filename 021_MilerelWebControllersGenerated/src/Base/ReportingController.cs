@@ -11,6 +11,7 @@ namespace Milerel.Web.Controllers.Generated.Base
     using System.Linq;
     using System.Web;
     using System.Web.Mvc;
+    using ModuleContext = Milerel.Web.Models.Generated.Reporting.Contexts.ModuleContext;
 
     /// <summary>
     /// Default Controller for Reporting

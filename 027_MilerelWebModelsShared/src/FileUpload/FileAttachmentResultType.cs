@@ -13,6 +13,6 @@ namespace Milerel.Web.Models.Shared.FileUpload
         /// </summary>
         Failure,
         Success,
-        Fail = Failure, Error = Failure
+        Fail = Failure, Error = Failure, SUCCESS = Success
     }
 }

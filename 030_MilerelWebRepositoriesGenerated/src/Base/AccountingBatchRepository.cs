@@ -5,20 +5,13 @@ namespace Milerel.Web.Repositories.Generated.Base
 	using System.Linq;
 	using Milerel.API.Core;
 	using Milerel.API.Core.Validation;
-	using TIMSS.Shared;
 	using TIMSS.Enumerations;
 	using Milerel.Web.Common;
 	using Milerel.Web.Common.Models;
-	using Milerel.Web.Common.Models.Extensions;
 	using Milerel.Web.UI.Action;
-	using Milerel.Web.UI.Action.Extensions;
-	using Milerel.Web.UI.VM;
-	using Milerel.Web.UI.VM.ActionFields;
 	using Milerel.Web.Models.Generated.AccountingBatch;
-	using Milerel.Web.Models.Generated.AccountingBatch.SingleModels;
 	using Milerel.Web.Repositories;
 	using Milerel.Web.Repositories.Generated;
-	using Milerel.Web.Repositories.Generated.Base.Extensions;
 	using Milerel.Web.Repositories.Shared;
 	using Milerel.Web.Repositories.Shared.Interfaces;
 	using Milerel.Logging;
@@ -199,7 +192,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 
 
 			
-			var boarchs = (API.Generated.AccountingInfo.ARBatches)Milerel.API.Core.Global.GetCollection(new BusinessContext(Web.Common.Utils.LoggedInUserId, Web.Common.Utils.CurrentOrgId, Web.Common.Utils.CurrentOrgUnitId), NamespaceEnum.ActionField, "ARBatches");
+			var boarchs = (API.Generated.AccountingInfo.ARBatches)Milerel.Global.GetCollection(new BusinessContext(Web.Common.Utils.LoggedInUserId, Web.Common.Utils.CurrentOrgId, Web.Common.Utils.CurrentOrgUnitId), NamespaceEnum.ActionField, "ARBatches");
 			boarchs.Filter.Add("Batch", contextData.Batch); 
 			boarchs.Fill();
 			
@@ -606,7 +599,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 
 		public List<string> BatchActions(string Batch)
 		{
-			var boarchs = (API.Generated.AccountingInfo.ARBatches)Milerel.API.Core.Global.GetCollection(new BusinessContext(Web.Common.Utils.LoggedInUserId, Web.Common.Utils.CurrentOrgId, Web.Common.Utils.CurrentOrgUnitId), NamespaceEnum.ActionField, "ARBatches");
+			var boarchs = (API.Generated.AccountingInfo.ARBatches)Milerel.Global.GetCollection(new BusinessContext(Web.Common.Utils.LoggedInUserId, Web.Common.Utils.CurrentOrgId, Web.Common.Utils.CurrentOrgUnitId), NamespaceEnum.ActionField, "ARBatches");
 			boarchs.Filter.Add("Batch", Batch);
 			boarchs.Fill();
 

@@ -6,7 +6,6 @@ using Milerel.API.Community;
 using Milerel.API.Base;
 using Milerel.API.Base.Lookups;
 using TIMSS.Enumerations;
-using TIMSS.Shared;
 using Milerel.API.Core;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.Web.Controllers.Core;
@@ -14,10 +13,6 @@ using Milerel.Logging;
 using Milerel.Web.Common;
 using Milerel.Web.Models.Generated.CRM360;
 using Milerel.Web.Models.Generated.CRM360.Contexts;
-using Milerel.Web.Models.Generated.CRM360.ContactTrackingInfo;
-using Milerel.Web.Models.Generated.CRM360.OptionsInfo;
-using Milerel.Web.Models.Generated.CustomerSearch;
-using Milerel.Web.Models.Generated.CustomerSearch.Contexts;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.Repositories.Shared;
 using Milerel.Web.Repositories.Shared.Interfaces;
@@ -185,7 +180,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             {
                 // Only active codes of the CUS subsystem with type CREDENTIALS are returned; the
                 // join to APP_TYPE gives the primary code for that type.
-                ICodeItemList Table = LookupManager.GetCodeList(new BusinessContext(UserID, ORGID, ORGUNITID), LookupEnums.LookupType.Custom, @"select CODE, AC.DESCR,APPTYPE.PRIMARY_CODE from app_code AC INNER JOIN APP_TYPE APPTYPE ON AC.SUBSYSTEM = APPTYPE.SUBSYSTEM AND AC.[TYPE] = APPTYPE.[TYPE]where AC.subsystem = 'CUS' and AC.[type]= 'CREDENTIALS' AND AC.ACTIVE_FLAG ='Y' ");
+                ICodeItemList Table = LookupManager.GetCodeList(new BusinessContext(UserID, ORGID, ORGUNITID), LookupEnums.LookupType.SqlQuery, @"select CODE, AC.DESCR,APPTYPE.PRIMARY_CODE from app_code AC INNER JOIN APP_TYPE APPTYPE ON AC.SUBSYSTEM = APPTYPE.SUBSYSTEM AND AC.[TYPE] = APPTYPE.[TYPE]where AC.subsystem = 'CUS' and AC.[type]= 'CREDENTIALS' AND AC.ACTIVE_FLAG ='Y' ");
                 if (Table != null)
                 {
                     List<ICodeItemEntry> items = Table.CodeList;

@@ -2,43 +2,29 @@ using System;
 using System.Data;
 using System.Linq;
 using System.Collections.Generic;
-using TIMSS.Shared.Exceptions;
-using TIMSS.Shared.Utilities;
 using TIMSS.Enumerations;
 using TIMSS.SSOWebService;
 using Milerel.Web.Common;
 using Milerel.Web.Common.Models;
-using Milerel.Web.Common.Helpers.Collections;
-using Milerel.Web.Common.Extensions;
-using Milerel.Web.Common.Helpers;
 using Milerel.Web.Controllers.Core;
 using Milerel.API.Base.CustomerInfo;
 using Milerel.API.Generated;
 using Milerel.API.Generated.DatabaseInfo.Functions.ScalarValued;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
-using Milerel.API.Generated.DatabaseInfo.Procedures;
 using Milerel.API.Generated.GlobalDataCacheInfo;
-using Milerel.API.Generated.ClientAccessProxyInfo;
 using Milerel.API.Core;
-using Milerel.API.Generated.RuleInfo;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.API.Base.CustomerInfo.CustomerCommon;
-using Milerel.API.Base.Properties;
-using Milerel.API.Base.Exceptions;
-using Milerel.API.Base.ActivityInfo.ActivityCommon;
-using Milerel.API.Base.Resources;
 using Milerel.Logging;
 using Milerel.BusinessHelper;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.Models.Generated.CRM360;
 using Milerel.Web.Models.Generated.CRM360.Contexts;
 using Milerel.Web.Models.Core;
-using Milerel.Web.Models.Generated.ViewModelOverrides.CRM360;
 
 using Milerel.API.Community;
 using System.Web;
 using Milerel.Web.UI.Action;
-using Milerel.Web.Models.Shared.CustomerInfo;
+using Utils = Milerel.Web.Common.Utils;
 
 namespace Milerel.Web.Repositories.Generated.Base
 {

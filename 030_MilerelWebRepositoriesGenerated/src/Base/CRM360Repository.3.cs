@@ -9,9 +9,7 @@ using Milerel.API.Base.CustomerInfo;
 using Milerel.API.Core;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
-using Milerel.API.Generated.Events;
 using Milerel.CacheStore.Proxy;
-using Milerel.Utilities;
 using Milerel.Web.Common;
 using Milerel.Web.Controllers.Core;
 using Milerel.Web.Models.Core;
@@ -20,10 +18,10 @@ using Milerel.Web.Models.Generated.CRM360.Contexts;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.UI.Action;
 using TIMSS.Enumerations;
-using TIMSS.Shared.Cache;
-using Namespace = Milerel.ApplicationManager.Namespace;
-using CustomerInfoErrorCode = Milerel.API.Generated.Errors.CustomerInfo;
-using Global = Milerel.CacheStore.Proxy.Global;
+using CustomerAlias = Milerel.API.Base.CustomerInfo.CustomerAlias;
+using CustomerAliases = Milerel.API.Base.CustomerInfo.CustomerAliases;
+using CustomerCommunications = Milerel.API.Base.CustomerInfo.CustomerCommunications;
+using CustomerSalutation = Milerel.API.Base.CustomerInfo.CustomerSalutation;
 
 #endregion
 
@@ -267,8 +265,8 @@ namespace Milerel.Web.Repositories.Generated.Base
                     vm.ProformaBalance = overviewData[0].ProformaBalance;
                     vm.YTDTransactionsAmount = overviewData[0].TransactionsFytd;
                     vm.LifeTimeTransactionsAmount = overviewData[0].TransactionsLifetime;
-                    vm.YTDScore = overviewData[0].TotalScoreFytd;
-                    vm.LifeTimeScore = overviewData[0].TotalScoreLifetime;
+                    vm.YTDScore = (decimal)overviewData[0].TotalScoreFytd;
+                    vm.LifeTimeScore = (decimal)overviewData[0].TotalScoreLifetime;
                     vm.MasterCustomerId = contextData.MasterCustomerId;
                 }
 

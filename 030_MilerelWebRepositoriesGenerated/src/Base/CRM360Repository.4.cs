@@ -17,6 +17,7 @@ using Milerel.Web.Models.Generated.CRM360.Contexts;
 using Milerel.Web.Repositories.Generated.InputParamType;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using TIMSS.Enumerations;
+using Utils = Milerel.Web.Common.Utils;
 
 namespace Milerel.Web.Repositories.Generated.Base
 {
@@ -152,7 +153,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             }
             if (list == null)
             {
-                var codeList = LookupManager.GetCodeList(new BusinessContext(UserID, ORGID, ORGUNITID), LookupEnums.LookupType.Custom, "CustomerInfo.IndividualCustomers.NamePrefix");
+                var codeList = LookupManager.GetCodeList(new BusinessContext(UserID, ORGID, ORGUNITID), LookupEnums.LookupType.Simple, "CustomerInfo.IndividualCustomers.NamePrefix");
                 if (codeList != null)
                 {
                     var retObjs = codeList.CodeList;
@@ -195,7 +196,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             }
             if (list == null)
             {
-                var codeList = LookupManager.GetCodeList(new BusinessContext(UserID, ORGID, ORGUNITID), LookupEnums.LookupType.Custom, "CustomerInfo.IndividualCustomers.NameSuffix");
+                var codeList = LookupManager.GetCodeList(new BusinessContext(UserID, ORGID, ORGUNITID), LookupEnums.LookupType.Simple, "CustomerInfo.IndividualCustomers.NameSuffix");
                 if (codeList != null)
                 {
                     var retObjs = codeList.CodeList;

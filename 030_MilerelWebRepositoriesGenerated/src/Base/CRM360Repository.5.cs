@@ -9,14 +9,13 @@ using Milerel.Web.Models.Generated.CRM360.Contexts;
 using Milerel.Web.UI.Action;
 using Milerel.Logging;
 using Milerel.Web.Repositories.Shared;
-using Milerel.API.Base.CRMCampaigns;
 using Milerel.API.Base.CustomerInfo;
-using Milerel.API.Base.Admin;
-using Milerel.API.Generated.CRMCampaigns;
 using Milerel.Web.Common;
 using Milerel.Web.Controllers.Core;
 using Milerel.Web.Models.Generated.CRM360;
 using Milerel.Web.Repositories.Generated.Interfaces;
+using ModuleContext = Milerel.Web.Models.Generated.CRM360.Contexts.ModuleContext;
+using Utils = Milerel.Web.Common.Utils;
 
 namespace Milerel.Web.Repositories.Generated.Base
 {

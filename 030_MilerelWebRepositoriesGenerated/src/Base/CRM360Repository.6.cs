@@ -4,29 +4,26 @@ using System.Linq;
 using System.Web;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
 using Milerel.Web.Common;
-using Milerel.Web.Common.Extensions;
 using Milerel.Web.Common.Models;
 using Milerel.Web.Controllers.Core;
 using Milerel.Web.Models.Core;
 using Milerel.Web.Models.Generated.CRM360;
 using Milerel.Web.Models.Generated.CRM360.Contexts;
-using Milerel.Web.Models.Generated.EB2B;
-using Milerel.Web.Models.Generated.MySubscription;
 using Milerel.Web.Models.Shared.FileUpload;
 using Milerel.Web.Models.Shared.ValidationIssues;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.Repositories.Shared.Interfaces;
 using Milerel.Web.UI.Action;
 using Milerel.API.Base.CustomerInfo;
-using Milerel.API.Base.SubscriptionBsns;
 using Milerel.API.Core;
-using Milerel.API.Core.LookupEnums;
 using Milerel.API.Community;
 using Milerel.CacheStore.Proxy;
-using Milerel.CacheStore.Proxy.CodeLists.CodeItems.Interfaces;
 using Milerel.Logging;
 using TIMSS.Enumerations;
 using Milerel.API.Generated.CustomerInfo;
+using ContactTrackingActivities = Milerel.API.Base.CustomerInfo.ContactTrackingActivities;
+using ContactTrackingActivity = Milerel.API.Generated.CustomerInfo.ContactTrackingActivity;
+using static Milerel.API.Core.LookupEnums;
 
 
 
@@ -220,7 +217,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                          contactTrackingList.MaxItemsCount += LOAD_MORE_NB;
 
                     Dictionary<string, object> filter = new Dictionary<string, object>() { { "ORG_ID", contactTrackingList.ORGID }, { "ORG_UNIT_ID", contactTrackingList.ORGUNITID } };
-                    var list = Milerel.API.Base.Lookups.LookupManager.GetCodeList(new BusinessContext(UserID, ORGID, ORGUNITID), LookupType.SQLQuery, "DRATATIXSecUserLookup", filter);
+                    var list = Milerel.API.Base.Lookups.LookupManager.GetCodeList(new BusinessContext(UserID, ORGID, ORGUNITID), LookupType.LookupName, "DRATATIXSecUserLookup", filter);
                     if (list != null)
                     {
                         if (list.CodeList.Count > 0)

@@ -9,7 +9,6 @@ using Milerel.Web.UI.Action;
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using TIMSS.GlobalCache;
 using Milerel.CacheStore.Proxy;
 using Milerel.API.Generated.CustomerInfo;
 using TIMSS.Enumerations;

@@ -6,22 +6,17 @@ using Milerel.API.Generated.CustomerInfo;
 using Milerel.Web.Models.Core;
 using Milerel.Web.Models.Generated.CRM360;
 using Milerel.Web.Models.Generated.CRM360.Contexts;
-using Milerel.Web.Models.Generated.CRM360.CustomExtensions;
-using Milerel.Web.Models.Generated.CRM360.Validators;
 using Milerel.Web.Models.Shared;
 using Milerel.Web.Models.Shared.ValidationIssues;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.Repositories.Shared.Interfaces;
 using Milerel.Web.UI.Action;
 using TIMSS.API.Core;
-using TIMSS.Common.Enumerations;
-using TIMSS.Entities.SharedEntity;
 using TIMSS.Enumerations;
-using TIMSS.Services.zSharedServices;
-using TIMSS.Services.Core;
 using Milerel.Web.Controllers.Core;
-using TIMSS.Infrastructure.ThreeTier.Configuration;
 using Milerel.Logging;
+using ModuleContext = Milerel.Web.Models.Generated.CRM360.Contexts.ModuleContext;
+using Utility = Milerel.Web.Models.Core.Utility;
 
 namespace Milerel.Web.Repositories.Generated.Base
 {
@@ -48,7 +43,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 		    if (viewModel == null)
 		    {
                 // Create a API object reference.
-				apiObj = (CustomerCommunications)Global.GetCollection(new BusinessContext(this.UserID,this.ORGID,this.ORGUNITID),NamespaceEnum.CustomerInfo, "CustomerCommunications", null);
+				apiObj = (CustomerCommunications)Global.GetCollection(new BusinessContext(this.UserID,this.ORGID,this.ORGUNITID),NamespaceEnum.CustomerInfo, "CustomerCommunications");
 
 				// create a PHONE object
 				apiObj.Add();
@@ -66,7 +61,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 				// Copy any values in contextData that match properties in the viewModel to the viewModel.
 				Utility.CopyValues(contextData, viewModel);
                 // Set country code default for phone
-                viewModel.DefaultCountry = GetDefaultCountry(vmPath, persistState: false, contextData: contextData);
+                viewModel.DefaultCountry = GetDefaultCountry(vmPath, persistState: false, context: contextData);
 
 				// Use the API PhoneStructure object (available via the SecurityProfile object which was instantiated with the API object) to determine the mask for the default country.
 				var phoneStucture = new PhoneStructureContext() { CountryCode = (string.IsNullOrEmpty(viewModel.DefaultCountry)) ? "USA" : viewModel.DefaultCountry };
@@ -77,24 +72,24 @@ namespace Milerel.Web.Repositories.Generated.Base
                 // Populate the CommunicationDetail sub view models
 
                 //Get All 5 communication related LookUpViewModel objects by calling GetCommunicationLocations and setting them in the respective Locations objects. 
-                viewModel.PhoneCommunicationDetail.CommunicationLocations = GetCommunicationLocations(vmPath, persistState: true, contextData: contextData, commTypeCode: "PHONE");
+                viewModel.PhoneCommunicationDetail.CommunicationLocations = GetCommunicationLocations(vmPath, persistState: true, contextData: contextData, commType: "PHONE");
                 //Set the Location property to the value of LookUpViewModel.Code from the LookUpViewModel.ExtraInfo in the Locations object (PHONE) list where LookUpViewModel.ExtraInfo == true.
                 viewModel.PhoneCommunicationDetail.Location = viewModel.PhoneCommunicationDetail.CommunicationLocations.FirstOrDefault(o => (bool?)o.ExtraInfo == true)?.Code;
                 // Each communication type gets its own location list, and its preselected location
                 // is the first entry whose ExtraInfo is true. If no entry is flagged, Location
                 // stays null.
-                viewModel.MobileCommunicationDetail.CommunicationLocations = GetCommunicationLocations(vmPath, persistState: true, contextData: contextData, commTypeCode: "MOBILE");
+                viewModel.MobileCommunicationDetail.CommunicationLocations = GetCommunicationLocations(vmPath, persistState: true, contextData: contextData, commType: "MOBILE");
                 viewModel.MobileCommunicationDetail.Location = viewModel.MobileCommunicationDetail.CommunicationLocations.FirstOrDefault(o => (bool?)o.ExtraInfo == true)?.Code;
-                viewModel.FaxCommunicationDetail.CommunicationLocations = GetCommunicationLocations(vmPath, persistState: true, contextData: contextData, commTypeCode: "FAX");
+                viewModel.FaxCommunicationDetail.CommunicationLocations = GetCommunicationLocations(vmPath, persistState: true, contextData: contextData, commType: "FAX");
                 viewModel.FaxCommunicationDetail.Location = viewModel.FaxCommunicationDetail.CommunicationLocations.FirstOrDefault(o => (bool?)o.ExtraInfo == true)?.Code;
-                viewModel.EmailCommunicationDetail.CommunicationLocations = GetCommunicationLocations(vmPath, persistState: true, contextData: contextData, commTypeCode: "EMAIL");
+                viewModel.EmailCommunicationDetail.CommunicationLocations = GetCommunicationLocations(vmPath, persistState: true, contextData: contextData, commType: "EMAIL");
                 viewModel.EmailCommunicationDetail.Location = viewModel.EmailCommunicationDetail.CommunicationLocations.FirstOrDefault(o => (bool?)o.ExtraInfo == true)?.Code;
-                viewModel.WebCommunicationDetail.CommunicationLocations = GetCommunicationLocations(vmPath, persistState: true, contextData: contextData, commTypeCode: "WEB");
+                viewModel.WebCommunicationDetail.CommunicationLocations = GetCommunicationLocations(vmPath, persistState: true, contextData: contextData, commType: "WEB");
                 viewModel.WebCommunicationDetail.Location = viewModel.WebCommunicationDetail.CommunicationLocations.FirstOrDefault(o => (bool?)o.ExtraInfo == true)?.Code;
 
 
-                viewModel.Countries = GetActiveCountries(vmPath, persistState:false, contextData:contextData);
-                viewModel.DefaultLocation = GetDefaultWorkLocation(vmPath, persistState:false, contextData:contextData);
+                viewModel.Countries = GetActiveCountries(vmPath, persistState:false, context:contextData);
+                viewModel.DefaultLocation = GetDefaultWorkLocation(vmPath, persistState:false, context:contextData);
 
 				////API Properties to Set the values
 
@@ -187,22 +182,22 @@ namespace Milerel.Web.Repositories.Generated.Base
 
                 //Populate LookUpViewModels in Communication Details
                 viewModel.PhoneCommunicationDetail.CommunicationLocations =
-                    GetCommunicationLocations(vmPath, persistState: true, contextData: contextData, commTypeCode: "PHONE");
+                    GetCommunicationLocations(vmPath, persistState: true, contextData: contextData, commType: "PHONE");
                 viewModel.MobileCommunicationDetail.CommunicationLocations = GetCommunicationLocations(vmPath,
-                    persistState: true, contextData: contextData, commTypeCode: "MOBILE");
+                    persistState: true, contextData: contextData, commType: "MOBILE");
                 viewModel.FaxCommunicationDetail.CommunicationLocations =
-                    GetCommunicationLocations(vmPath, persistState: true, contextData: contextData, commTypeCode: "FAX");
+                    GetCommunicationLocations(vmPath, persistState: true, contextData: contextData, commType: "FAX");
                 viewModel.EmailCommunicationDetail.CommunicationLocations = GetCommunicationLocations(vmPath,
-                    persistState: true, contextData: contextData, commTypeCode: "EMAIL");
+                    persistState: true, contextData: contextData, commType: "EMAIL");
                 viewModel.WebCommunicationDetail.CommunicationLocations = GetCommunicationLocations(vmPath,
-                    persistState: true, contextData: contextData, commTypeCode: "WEB");
+                    persistState: true, contextData: contextData, commType: "WEB");
 
 
                 viewModel.Countries = GetActiveCountries(vmPath, persistState: false,
-                    contextData: contextData);
+                    context: contextData);
                 viewModel.DefaultLocation = GetDefaultWorkLocation(vmPath, persistState: false,
-                    contextData: contextData);
-                viewModel.DefaultCountry = GetDefaultCountry(vmPath, persistState: false, contextData: contextData);
+                    context: contextData);
+                viewModel.DefaultCountry = GetDefaultCountry(vmPath, persistState: false, context: contextData);
 
             }
 

@@ -1,36 +1,19 @@
 namespace Milerel.Web.Repositories.Generated.Base
 {
     using Milerel.Web.Common;
-    using Milerel.Web.Common.Authorization;
-    using Milerel.Web.Common.Base;
     using Milerel.Web.Common.Models;
     using Milerel.Web.Controllers.Core;
-    using Milerel.Web.Controllers.Generated.CRM360;
-    using Milerel.Web.Core.AttributeExtensions;
-    using Milerel.Web.Core.Storage;
     using Milerel.Web.Models;
     using Milerel.Web.Models.Core;
     using Milerel.Web.Models.Generated.CRM360;
-    using Milerel.Web.Models.Generated.CRM360.CodeRequest;
     using Milerel.Web.Models.Generated.CRM360.Contexts;
-    using Milerel.Web.Models.Generated.CRM360.CustomerAffiliationDetails;
-    using Milerel.Web.Models.Generated.CRM360.CustomerAutoPayment;
-    using Milerel.Web.Models.Generated.CRM360.CustomerCommunications;
-    using Milerel.Web.Models.Generated.CRM360.CustomerPayment;
-    using Milerel.Web.Models.Generated.CRM360.CustomerPayments;
-    using Milerel.Web.Models.Generated.CRM360.Enums;
-    using Milerel.Web.Models.Generated.CRM360.Structs;
     using Milerel.Web.Repositories.Generated.Interfaces;
     using Milerel.Web.Repositories.Shared;
     using Milerel.Web.Repositories.Shared.Interfaces;
-    using Milerel.Web.Repositories.Shared.Repositories;
-    using Milerel.Web.Repositories.Shared.Translators.Address;
-    using Milerel.Web.Repositories.Shared.Translators.Structures;
     using System;
     using System.Collections.Generic;
     using System.Linq;
     using System.Web.Security;
-    using TIMSS.Customer.Base;
     using System.Web;
     using System.Xml.Serialization;
     using System.Xml.XPath;

@@ -16,6 +16,7 @@ using Milerel.Web.UI.Action;
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using Utils = Milerel.Web.Common.Utils;
 
 namespace Milerel.Web.Repositories.Generated.Base
 {

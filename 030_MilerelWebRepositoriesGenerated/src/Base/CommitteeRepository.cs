@@ -14,24 +14,23 @@ using System.Text;
 using System.Text.RegularExpressions;
 using TIMSS.Enumerations;
 using TIMSS.Common;
-using TIMSS.Types;
 using Milerel.BusinessHelper;
 using Milerel.API.Core;
-using Milerel.API.ApplicationManager;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.API.Base;
 using Milerel.API.Base.CommitteeInfo;
 using Milerel.API.Generated.CommitteeInfo;
-using Milerel.API.Generated.PackageInfo;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Community;
-using Milerel.API.Generated.EventsInfo;
 using Milerel.API.Generated.MembershipInfo;
 using Milerel.API.Generated;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
 using Milerel.Web.Repositories.Shared;
 using Milerel.Web.UI.Action;
 using Milerel.Web.Models.Shared;
+using ModuleContext = Milerel.Web.Models.Generated.Committee.Contexts.ModuleContext;
+using Milerel.Web.Common.Models;
+using Milerel.Web.Models.Shared.Search;
 namespace Milerel.Web.Repositories.Generated.Base
 {
     public class CommitteeRepository : BaseControllerRepository, ICommitteeRepository

@@ -13,6 +13,7 @@ using Milerel.Web.Controllers.Core;
 using Milerel.Web.Models.Core;
 using Milerel.Web.Models.Generated.Order;
 using Milerel.Web.Repositories.Generated.Interfaces;
+using Utils = Milerel.Web.Common.Utils;
 
 #endregion
 
@@ -38,7 +39,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                 {
                     // The order line is matched by line number. Product, status codes and level
                     // all come from this order line.
-                    Milerel.API.Generated.OrderInfo.OrderDetail childLine = orderMaster.Details.Find(x => x.LineNumber == cancelDetailDTOList[count].OrderLineNumber);
+                    Milerel.API.Generated.OrderInfo.OrderDetail childLine = orderMaster.Details.Find(x => x.OrderLineNumber == cancelDetailDTOList[count].OrderLineNumber);
 
                     CancellationLineDetail cancellationLineDetail = new CancellationLineDetail
                     {
@@ -90,7 +91,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                         BinLocation = cancelDetailDTOList[count].RequestedBin,
                         VmPath = parentVmPath + ".CancellationLineDetailView",
                         InvalidCancellationReason = cancelDetailDTOList[count].InvalidCancellationReason,
-                        DRATATIXExitInterviewComments = cancelDetailDTOList[count].ExitInterviewComments
+                        DRATATIXExitInterviewComments = ((Milerel.API.Community.OrderInfo.CancellationDetailDTO)cancelDetailDTOList[count]).ExitInterviewComments
                     };
                     // Each level below the top adds four non-breaking spaces in the HTML. For
                     // example, LineLevel 3 gives eight before the name, and LineLevel 1 or 0 gives
@@ -257,9 +258,9 @@ namespace Milerel.Web.Repositories.Generated.Base
             }
 
             if (!string.IsNullOrEmpty(contextData.DRATATIXExitInterviewComments) &&
-                !contextData.DRATATIXExitInterviewComments.Equals(cancelDetailDTO.ExitInterviewComments))
+                !contextData.DRATATIXExitInterviewComments.Equals(((Milerel.API.Community.OrderInfo.CancellationDetailDTO)cancelDetailDTO).ExitInterviewComments))
             {
-                cancelDetailDTO.ExitInterviewComments = contextData.DRATATIXExitInterviewComments;
+                ((Milerel.API.Community.OrderInfo.CancellationDetailDTO)cancelDetailDTO).ExitInterviewComments = contextData.DRATATIXExitInterviewComments;
                 storeObj.DRATATIXExitInterviewComments = contextData.DRATATIXExitInterviewComments;
             }
 

@@ -1,6 +1,5 @@
 using Milerel.Web.Controllers.Core;
 using Milerel.Web.Models.Core;
-using Milerel.Web.Models.Generated.Base;
 using Milerel.Web.Models.Generated.Order;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.Common.Models;
@@ -9,19 +8,15 @@ using System.Linq;
 using System.Web.Mvc;
 using System.Data;
 using System.Collections.Generic;
-using Milerel.Web.Common.Models.Custom;
-using Milerel.Framework;
-using Milerel.Web.Repositories.Shared.Implementations;
 using Milerel.Web.Repositories.Shared.Interfaces;
 using Milerel.Web.Models.Shared;
 using Milerel.API.Base;
 using Milerel.API.Base.OrderInfo;
-using Milerel.Web.Models.Generated.MilerelCollection;
-using Milerel.Web.Models.Generated.Rules;
 using Milerel.Web.Models.Shared.ValidationIssues;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Logging;
 using Milerel.API.Community;
+using Utility = Milerel.Web.Models.Core.Utility;
 
 namespace Milerel.Web.Repositories.Generated.Base
 {

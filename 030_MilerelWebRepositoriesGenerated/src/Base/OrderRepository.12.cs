@@ -4,8 +4,6 @@ using Milerel.API.Base.OrderInfo;
 using Milerel.API.Core;
 using Milerel.API.Generated;
 using Milerel.API.Generated.OrderInfo;
-using Milerel.Web.Common.Constants;
-using Milerel.Web.Common.ControllerLogic;
 using Milerel.Web.Common.Exceptions;
 using Milerel.Web.Common.Models;
 using Milerel.Web.Models.Core;
@@ -15,15 +13,11 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Text;
 using TIMSS.Common;
-using TIMSS.Enumerations.MiscTableEnums;
-using TIMSS.Shared;
 using System.Web;
 using Milerel.Logging;
 using System.Web.Security;
-using Milerel.Web.Models.Core.ActionInfo;
-using Milerel.Web.Common.Exceptions.VariationalExceptions;
 using Milerel.Web.Repositories.Shared;
-using TIMSS.Services.Core;
+using GlobalDataCacheInfo = Milerel.API.Generated.GlobalDataCacheInfo;
 namespace Milerel.Web.Repositories.Generated.Base
 {
 public partial class OrderRepository : BaseControllerRepository, IOrderRepository

@@ -2,10 +2,8 @@ using System;
 using System.Web.Mvc;
 using System.Collections.Generic;
 using System.Linq;
-using Milerel.Core;
 using Milerel.API;
 using Milerel.Logging;
-using Milerel.TIMSS.Shared.Utility;
 using Milerel.Web.Common;
 using Milerel.Web.Common.Models;
 using Milerel.Web.Controllers.Core;
@@ -14,20 +12,18 @@ using Milerel.Web.Models.Shared;
 using Milerel.Web.Models.Generated.Order;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.UI.Action;
-using Milerel.Web.UI.Action.Utilities;
 using Milerel.Web.Repositories.Shared.Interfaces;
-using Milerel.API.Generated.Core.Controller;
 using ViewModel = Milerel.Web.Models.Generated.Order;
 using Milerel.API.Community;
 using Milerel.API.Base;
 using Milerel.API.Base.OrderInfo;
+using Utils = Milerel.Web.Common.Utils;
 
 namespace Milerel.Web.Repositories.Generated.Base
 {
 	public partial class OrderRepository: BaseControllerRepository, IOrderRepository
 	{
 		#region RefundOrder
-        private ISharedRepository sharedRepository;
 
         private void FillReceiptsOrderLines(RefundOrderVM storeObj, RefundDTO refundDTO, string invoiceCurrency)
         {

@@ -4,24 +4,20 @@ using System.Linq;
 using Milerel.API.Core;
 using TIMSS.Enumerations;
 using Milerel.API.Base.OrderInfo;
-using Milerel.API.Generated.CompanyInfo;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ProductInfo;
-using Milerel.API.Generated.PaymentInfo;
-using Milerel.API.Generated.ConstituentInfo;
 
-using Milerel.Web.Models.Shared.ProductSelection;
 using Milerel.Web.Models.Generated.Order;
-using Milerel.Web.Models.Generated.Common;
 using Milerel.Web.Controllers.Core;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.Repositories.Shared.Interfaces;
 using Milerel.Web.Common;
-using Milerel.Web.Common.Models.ProductOption;
 using Milerel.Web.Models.Core;
 using Milerel.API.Community;
 using Milerel.Web.Models.Shared.ValidationIssues;
 using TIMSS.Configuration;
+using OrderMaster = Milerel.API.Base.OrderInfo.OrderMaster;
+using OrderMasters = Milerel.API.Base.OrderInfo.OrderMasters;
 
 
 namespace Milerel.Web.Repositories.Generated.Base
@@ -29,7 +25,6 @@ namespace Milerel.Web.Repositories.Generated.Base
     public partial class OrderRepository : BaseControllerRepository, IOrderRepository
     {
         #region Private Properties
-        private ISharedRepository sharedRepository;
         #endregion
 
         #region CUSTOM - RefundHelper Methods

@@ -17,6 +17,7 @@ using Milerel.API.Base;
 using Milerel.API.Generated;
 using Milerel.Web.Models.Generated;
 using Milerel.Web.Models.Shared;
+using Utility = Milerel.Web.Models.Core.Utility;
 
 
 namespace Milerel.Web.Repositories.Generated.Base

@@ -17,8 +17,6 @@ namespace Milerel.Web.Repositories.Generated.Base
     using Milerel.API.Core;
     using Milerel.API.Base.OrderInfo;
     using Milerel.API.Generated.OrderInfo;
-    using Milerel.API.Generated.MemberInfo;
-    using Milerel.API.Base.CommunityInfo;
     using Milerel.API.Generated.CommunityInfo;
     using OrderMaster = Milerel.API.Base.OrderInfo.OrderMaster;
     using OrderMasters = Milerel.API.Base.OrderInfo.OrderMasters;
@@ -26,25 +24,12 @@ namespace Milerel.Web.Repositories.Generated.Base
     using OrderPaymentSchedule = Milerel.API.Generated.OrderInfo.OrderPaymentSchedule;
 
     // Other Usings
-    using Milerel.Web.Models.Generated.AdBuilder;
-    using Milerel.Web.Models.Generated.Exhibitors;
-    using Milerel.Web.Models.Generated.Event;
-    using Milerel.Web.Models.Generated.DonationBuilder;
-    using Milerel.Web.Models.Generated.App;
-    using Milerel.Web.Models.Generated.AppCode;
-    using Milerel.Web.Models.Generated.DMGr;
-    using Milerel.Web.Models.Generated.ContactMgr;
-    using Milerel.Web.Models.Generated.JobList;
-    using Milerel.Web.Models.Generated.MemberContent;
-    using Milerel.Web.Repositories.Shared.Base;
-    using Web.Models.Shared.Custom;
     using Generated;
     using Repositories.Shared;
     using Repositories.Shared.Interfaces;
-    using Web.Models.Core.Custom;
     using Web.Repositories.Shared.Interfaces;
     using Milerel.Web.Common.Models;
-    using Milerel.Web.Common.Api;
+    using Utility = Milerel.Web.Models.Core.Utility;
 
     public partial class OrderRepository : BaseControllerRepository, IOrderRepository
     {
@@ -272,7 +257,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             {
                 // With no session copy, the row is looked up in the parent list, which is found
                 // through CallerViewModelGuid.
-                linePayementScheduleModel = GetOrderLinePayementSchedule("OrderLinePayementScheduleView", persistState: true, viewModel: new OrderLinePayementScheduleVM() { ViewModelGuid = contextData.CallerViewModelGuid });
+                linePayementScheduleModel = GetOrderLinePayementSchedule("OrderLinePayementScheduleView", persistState: true, contextData: new OrderLinePayementScheduleVM() { ViewModelGuid = contextData.CallerViewModelGuid });
                 if (linePayementScheduleModel != null)
                 {
                     if (linePayementScheduleModel.PaymentScheduleDetailList.Any(line => line.GUID.Equals(contextData.GUID)))
@@ -401,7 +386,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             {
                 // When the GUID is already in the list this is an edit. Otherwise a new schedule
                 // row is created.
-                linePayementScheduleModel = GetOrderLinePayementSchedule("OrderLinePayementScheduleView", persistState: true, viewModel: new OrderLinePayementScheduleVM() { ViewModelGuid = contextData.CallerViewModelGuid });
+                linePayementScheduleModel = GetOrderLinePayementSchedule("OrderLinePayementScheduleView", persistState: true, contextData: new OrderLinePayementScheduleVM() { ViewModelGuid = contextData.CallerViewModelGuid });
                 if (linePayementScheduleModel != null)
                 {
                     if (linePayementScheduleModel.PaymentScheduleDetailList.Any(line => line.GUID.Equals(contextData.GUID)))

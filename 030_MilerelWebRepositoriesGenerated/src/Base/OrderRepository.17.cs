@@ -2,30 +2,24 @@ using System;
 using System.Linq;
 using System.Collections;
 using System.Collections.Generic;
-using TIMSS.Applications;
 using TIMSS.Enumerations;
 using Milerel.API;
 using Milerel.API.Core;
 using Milerel.Logging;
-using Milerel.ApplicationManager.AppWrapper;
 using Milerel.Web.Common.Models;
-using Milerel.Web.Controllers.Generated.Interfaces;
 using Milerel.Web.Controllers.Core;
 using Milerel.Web.Models.Generated.Order;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.API.Base.OrderInfo;
 using System.Web;
 using Milerel.Web.Repositories.Generated.Base;
-using Milerel.Webapp.Common.Common;
 using Milerel.Web.Common;
 using Milerel.Web.Models.Core;
-using Milerel.Web.Models.Core.ActionRules;
-using Milerel.Web.Repositories.Shared.Base;
 using Milerel.Web.Repositories.Shared.Interfaces;
 using Milerel.Web.Models.Generated;
 using Milerel.Web.Models.Shared;
 using Milerel.Web.UI.Action;
-using Milerel.Localization;
+using Utility = Milerel.Web.Models.Core.Utility;
 
 namespace Milerel.Web.Repositories.Generated.Base
 {

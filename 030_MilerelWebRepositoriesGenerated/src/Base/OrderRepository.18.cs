@@ -10,7 +10,6 @@ namespace Milerel.Web.Repositories.Generated.Base
 {
     public partial class OrderRepository : Milerel.Web.Controllers.Core.BaseControllerRepository, Milerel.Web.Repositories.Generated.Interfaces.IOrderRepository
     {
-        private Milerel.Web.Repositories.Shared.Interfaces.ISharedRepository sharedRepository = null;
 
 
         /// <summary>

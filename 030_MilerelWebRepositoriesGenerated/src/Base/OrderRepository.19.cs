@@ -7,32 +7,24 @@ namespace Milerel.Web.Repositories.Generated.Base
 	using Milerel.API.Generated;
   using Milerel.API.Core;
 	using Milerel.API.Core.Validation;    
-	using Milerel.Web.Common.Base;
    
 	using Milerel.Web.Models;
 	using Milerel.Web.Common.Models;
 
 	using Milerel.Web.Models.Generated;
-	using Milerel.Web.Models.Generated.Base; 
-  using Milerel.Web.Models.Generated.Validation;
       
 	using Milerel.Web.Models.Generated.Order;
-	using Milerel.Web.Models.Generated.Cart;
 	using Milerel.Web.Common.Exceptions;
 
 	using Milerel.Web.Models.Core;
 	using Milerel.Web.Repositories.Shared;
 	using Milerel.Web.Models.Shared;
 	using Milerel.Web.Models.Shared.ValidationIssues;
-	using CALNENIX.Overrides;
 	using Milerel.Web.Models.Shared.CustomerEft;
-	using Milerel.Web.Models.Shared.Base.Order;
-	using CALNENIX.Shared.ValidationIssue;
-	using CALNENIX.Shared;
 	using Milerel.Web.Repositories.Shared.Interfaces;
   using Milerel.Web.Common;
 	using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
-	using CALNENIX.Common;
+	using TIMSS.Common;
     
 	/// <summary>
 	/// Provides all Order operations.

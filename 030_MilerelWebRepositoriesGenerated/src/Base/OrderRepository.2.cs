@@ -18,6 +18,8 @@ namespace Milerel.Web.Repositories.Generated.Base
     using CD = Milerel.API.Community.OrderInfo.CommunityOrderCommon;
     using Milerel.API.Community.OrderInfo;
     using Milerel.API.Generated.GlobalDataCacheInfo;
+    using Utils = Milerel.Web.Common.Utils;
+    using PropertyInfo = System.Reflection.PropertyInfo;
     public partial class OrderRepository : BaseControllerRepository, IOrderRepository
     {
         /// <summary>

@@ -3,65 +3,38 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Web;
 using System.Web.UI.WebControls;
-using Milerel.API.Base.Core;
-using Milerel.API.Base.ECommerceInfo;
 using Milerel.API.Base.Lookups;
 using Milerel.API.Base.OrderInfo;
 using Milerel.API.Base.ProductInfo;
-using Milerel.API.Base.ShippingInfo;
 using Milerel.API.Community;
-using Milerel.API.Community.Order;
 using Milerel.API.Core;
-using Milerel.API.Core.Collection;
-using Milerel.API.Core.Lookups;
-using Milerel.API.Core.LookupEnums;
-using Milerel.API.Core.ValidateControl;
-using Milerel.API.DatabaseInfo.Core.TableValued;
-using Milerel.API.Generated.Core;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.API.Generated.DatabaseInfo.Cursors;
-using Milerel.API.Generated.DatabaseInfo.Functions.Scalar;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
-using Milerel.API.Generated.DatabaseInfo.StoredProcedures.Others;
-using Milerel.API.Generated.Finance;
-using Milerel.API.Generated.Lookups;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ProductInfo;
-using Milerel.API.Generated.ProductInfo.ProductCatalog;
-using Milerel.API.Generated.ShippingInfo;
-using Milerel.API.Generated.Util;
 using Milerel.Logging;
-using Milerel.Logging.Services;
 using Milerel.Web.Common;
-using Milerel.Web.Common.Base.Core;
-using Milerel.Web.Common.GlobalEnums.Common;
-using Milerel.Web.Common.GlobalEnums.Core;
-using Milerel.Web.Common.GlobalEnums.CustomerInfo;
-using Milerel.Web.Common.GlobalEnums.OrderInfo;
 using Milerel.Web.Common.Models;
 using Milerel.Web.Controllers.Core;
 using Milerel.Web.Models.Core;
 using Milerel.Web.Models.Generated.Order;
-using Milerel.Web.Models.Generated.SSOPage;
 using Milerel.Web.Models.Shared;
 using Milerel.Web.Models.Shared.CustomerAddress;
-using Milerel.Web.Models.Shared.CustomerInfo;
-using Milerel.Web.Models.Shared.OrderInfo;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.Repositories.Shared.Interfaces;
 using TIMSS.Common;
-using TIMSS.Common.CommonEnums;
 using TIMSS.Enumerations;
-using TIMSS.Shared;
 using Utility = Milerel.Web.Models.Core.Utility;
+using OrderDetail = Milerel.API.Generated.OrderInfo.OrderDetail;
+using Utils = Milerel.Web.Common.Utils;
+using static Milerel.API.Core.LookupEnums;
+using OrderMaster = Milerel.API.Generated.OrderInfo.OrderMaster;
 
 namespace Milerel.Web.Repositories.Generated.Base
 {
-    public class OrderRepository : BaseControllerRepository, IOrderRepository
+    public partial class OrderRepository : BaseControllerRepository, IOrderRepository
     {
         #region Private Member(s)
-        private IChooserRepository chooserRepostiory;
-        private ISharedRepository sharedRepository;
         #endregion
 
         #region Populate Dropdown(s)

@@ -10,7 +10,6 @@ using Milerel.Web.Models.Core;
 using Milerel.Web.Models.Generated.Order;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.Repositories.Shared.Interfaces;
-using TIMSS.Shared;
 using TIMSS.SqlObjects;
 using Milerel.Web.UI.Action;
 using Milerel.Web.Models.Shared;

@@ -11,15 +11,15 @@ using Milerel.Web.Common;
 using Milerel.Web.Common.Models;
 using Milerel.Web.Controllers.Core;
 using TIMSS.Enumerations;
-using Global = TIMSS.Environment.Global;
 using Milerel.Web.Models.Generated.Order;
 using TIMSS.SqlObjects;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.Web.Models;
 using Milerel.Web.UI.Action;
-using Milerel.Web.Models.Core.Linq;
 using Milerel.API.Community.OrderInfo;
 using Milerel.Web.Repositories.Shared;
+using Utils = Milerel.Web.Common.Utils;
+using OrderMaster = Milerel.API.Base.OrderInfo.OrderMaster;
 
 namespace Milerel.Web.Repositories.Generated.Base
 {
@@ -124,7 +124,7 @@ namespace Milerel.Web.Repositories.Generated.Base
     private List<OrderSummaryBaseLineItem> GetOrderedLineItems(List<OrderSummaryBaseLineItem> orderSummaryLineItems, List<OrderSummaryBaseLineItem> orderedLines, int lineLevel, int relatedLineNumber)
     {
       // Same tree walk as for order entry lines, keyed on OrderLineNumber and
-      // RelatedOrderLineNumber; the same duplicate and level rules apply.
+      // RelatedLineNumber; the same duplicate and level rules apply.
       if (relatedLineNumber == 0)
       {
         foreach (var firstLevelItem in orderSummaryLineItems.Where(l => l.LineLevel == 0).OrderBy(m => m.OrderLineNumber))
@@ -132,10 +132,10 @@ namespace Milerel.Web.Repositories.Generated.Base
           GetOrderedLineItems(orderSummaryLineItems, orderedLines, firstLevelItem.LineLevel, firstLevelItem.OrderLineNumber);
         }
       }
-      foreach (var lineLevelItem in orderSummaryLineItems.Where(l => (l.LineLevel == lineLevel) && (l.RelatedOrderLineNumber == relatedLineNumber)).OrderBy(m => m.OrderLineNumber))
+      foreach (var lineLevelItem in orderSummaryLineItems.Where(l => (l.LineLevel == lineLevel) && (l.RelatedLineNumber == relatedLineNumber)).OrderBy(m => m.OrderLineNumber))
       {
         orderedLines.Add(orderSummaryLineItems.FirstOrDefault(l => l.LineLevel == lineLevelItem.LineLevel && l.OrderLineNumber == lineLevelItem.OrderLineNumber));
-        if (orderSummaryLineItems.Any(l => l.RelatedOrderLineNumber == lineLevelItem.OrderLineNumber))
+        if (orderSummaryLineItems.Any(l => l.RelatedLineNumber == lineLevelItem.OrderLineNumber))
         {
           GetOrderedLineItems(orderSummaryLineItems, orderedLines, lineLevelItem.LineLevel + 1, lineLevelItem.OrderLineNumber);
         }

@@ -13,10 +13,9 @@ using Milerel.Web.Models.Shared.ValidationIssues;
 using Milerel.Web.UI.Action;
 using Milerel.Web.Common;
 using Milerel.Web.Models.Shared;
-using Global = Milerel.Web.Common.IdMaintenance.Core.Global;
 using Milerel.API.Core;
 using BusinessContext = Milerel.API.Core.BusinessContext;
-using Milerel.Web.Models.Generated.Badge;
+using Utils = Milerel.Web.Common.Utils;
 
 namespace Milerel.Web.Repositories.Generated.Base
 {
@@ -46,7 +45,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             #endregion
             #region fill in Badgeinfo vm
             BadgeInfo badgeInfo = null;
-            foreach (API.Base.OrderInfo.OrderDetailBadge orderItemBadge in orderDetail.Badges.Expand())
+            foreach (API.Generated.OrderInfo.OrderDetailBadge orderItemBadge in orderDetail.Badges.Expand())
             {
                 badgeInfo = new BadgeInfo();
                 CommonHelper.UpdateViewModel(orderItemBadge, badgeInfo); //do not try to assign model class to API obj; Refer to issue - The order fails to load when e-ticket field type is set as memo
@@ -118,11 +117,11 @@ namespace Milerel.Web.Repositories.Generated.Base
             storeObj.RateCodes = lookUpTypeViewModelColl.Collection;
             storeObj.RateCode = lookUpTypeViewModelColl.DefaultCode;
 
-            var orderDetail = badgeOrderMaster.Details.Expand().Where(line => line.OrderLineNumber == storeObj.OrderLineNumber).FirstOrDefault() as API.Generated.OrderInfo.OrderDetail;
+            var orderDetail = badgeOrderMaster.Details.Expand().Cast<API.Generated.OrderInfo.OrderDetail>().Where(line => line.OrderLineNumber == storeObj.OrderLineNumber).FirstOrDefault() as API.Generated.OrderInfo.OrderDetail;
             API.Generated.OrderInfo.OrderDetailBadge orderBadge = null;
 
             if (isUpdate)
-                orderBadge = orderDetail.Badges.Expand().Where(b => b.BadgeSeq == storeObj.BadgeSeq).FirstOrDefault() as API.Base.OrderInfo.OrderDetailBadge;
+                orderBadge = orderDetail.Badges.Expand().Cast<API.Generated.OrderInfo.OrderDetailBadge>().Where(b => b.BadgeSeq == storeObj.BadgeSeq).FirstOrDefault() as API.Generated.OrderInfo.OrderDetailBadge;
             else
                 orderBadge = orderDetail.Badges.Expand().Add();
 
@@ -199,8 +198,8 @@ namespace Milerel.Web.Repositories.Generated.Base
                     else
                         orderItems = orderMaster.Details;
 
-                    var orderDetail = orderMaster.Details.Expand().Where(line => line.OrderLineNumber == storeObj.OrderLineNumber).FirstOrDefault() as API.Generated.OrderInfo.OrderDetail;
-                    var orderBageObj = orderDetail.Badges.Where(b => b.BadgeSeq == storeObj.BadgeSeq).FirstOrDefault() as API.Base.OrderInfo.OrderDetailBadge;
+                    var orderDetail = orderMaster.Details.Expand().Cast<API.Generated.OrderInfo.OrderDetail>().Where(line => line.OrderLineNumber == storeObj.OrderLineNumber).FirstOrDefault() as API.Generated.OrderInfo.OrderDetail;
+                    var orderBageObj = orderDetail.Badges.Cast<API.Generated.OrderInfo.OrderDetailBadge>().Where(b => b.BadgeSeq == storeObj.BadgeSeq).FirstOrDefault() as API.Generated.OrderInfo.OrderDetailBadge;
 
                     CommonHelper.UpdateBusinessObject(storeObj, orderBageObj);
                     
@@ -235,8 +234,8 @@ namespace Milerel.Web.Repositories.Generated.Base
             var badgeOrderMasters = State.Session.Get<API.Generated.OrderInfo.OrderMasters>(StoreObjSessionKey+"_APIObj");
            
             var badgeOrderMaster = (badgeOrderMasters[0] as API.Base.OrderInfo.OrderMaster);
-            var orderDetail = badgeOrderMaster.Details.Expand().Where(line => line.OrderLineNumber == contextData.OrderLineNumber).FirstOrDefault() as API.Generated.OrderInfo.OrderDetail;
-            var orderBadge = orderDetail.Badges.Expand().Where(b => b.BadgeSeq == contextData.BadgeSeq).FirstOrDefault() as API.Base.OrderInfo.OrderDetailBadge;
+            var orderDetail = badgeOrderMaster.Details.Expand().Cast<API.Generated.OrderInfo.OrderDetail>().Where(line => line.OrderLineNumber == contextData.OrderLineNumber).FirstOrDefault() as API.Generated.OrderInfo.OrderDetail;
+            var orderBadge = orderDetail.Badges.Expand().Cast<API.Generated.OrderInfo.OrderDetailBadge>().Where(b => b.BadgeSeq == contextData.BadgeSeq).FirstOrDefault() as API.Generated.OrderInfo.OrderDetailBadge;
 
             orderDetail.Badges.Expand().Remove(orderBadge);
             badgeOrderMasters.Save();
@@ -272,11 +271,11 @@ namespace Milerel.Web.Repositories.Generated.Base
                 storeObj.BadgeDescriptionResults.Clear();
                 storeObj.BadgeSearchResults.Clear();
                 //Get the order item of the requested line
-                API.Generated.OrderInfo.OrderDetail orderLine = badgeOrderMaster.Details.Expand().Where(line => line.OrderLineNumber == contextData.OrderLineNumber).FirstOrDefault() as API.Generated.OrderInfo.OrderDetail;
+                API.Generated.OrderInfo.OrderDetail orderLine = badgeOrderMaster.Details.Expand().Cast<API.Generated.OrderInfo.OrderDetail>().Where(line => line.OrderLineNumber == contextData.OrderLineNumber).FirstOrDefault() as API.Generated.OrderInfo.OrderDetail;
                 storeObj.ProductName = orderLine.Product.LongName;
                 AddingBadgeInfo(orderLine, storeObj);
 
-                var prodGroupOrderDetails = badgeOrderMaster.Details.Expand().Where(line => line.Subsystem == "MTG");
+                var prodGroupOrderDetails = badgeOrderMaster.Details.Expand().Cast<API.Generated.OrderInfo.OrderDetail>().Where(line => line.Subsystem == "MTG");
                 foreach (API.Generated.OrderInfo.OrderDetail orderDetail in prodGroupOrderDetails)
                 {
                     //Sub meeting item might have added before the parent product is added

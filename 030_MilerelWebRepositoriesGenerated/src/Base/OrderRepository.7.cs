@@ -8,7 +8,6 @@ namespace Milerel.Web.Repositories.Generated.Base {
 	using Milerel.API.Core;
 	using Milerel.Web.Controllers.Core;
 	using Milerel.Web.Common;
-	using Milerel.Web.Common.Mappers;
 	using Milerel.Web.Common.Models;
 	using Milerel.Web.Models.Generated.Order;
 	using Milerel.Web.Models.Core;
@@ -18,6 +17,7 @@ namespace Milerel.Web.Repositories.Generated.Base {
 	using Milerel.Web.Repositories.Generated.Interfaces;
 	using Milerel.API.Base.OrderInfo;
 	using Milerel.API.Generated.GlobalDataCacheInfo;
+	using Utils = Milerel.Web.Common.Utils;
 
 	
 	/// <summary>

@@ -8,6 +8,7 @@ namespace Milerel.Web.Repositories.Generated.Base
     using System.Collections.Generic;
     using System.Linq;
     using Web.Repositories.Generated.Interfaces;
+    using Utils = Milerel.Web.Common.Utils;
 
     /// <summary>
     /// Repository for getting order info

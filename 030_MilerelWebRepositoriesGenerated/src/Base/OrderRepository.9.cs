@@ -1,5 +1,3 @@
-using Milerel.API.Base.Baskets;
-using Milerel.API.Base.Delegate;
 using Milerel.API.Base.OrderInfo;
 using Milerel.API.Community.OrderInfo;
 using Milerel.API.Core;
@@ -7,43 +5,9 @@ using Milerel.Web.Common;
 using Milerel.Web.Common.Models;
 using Milerel.Web.Controllers.Core;
 using Milerel.Web.Models.Core;
-using Milerel.Web.Models.Core.Services;
-using Milerel.Web.Models.Core.Services.AddItem;
-using Milerel.Web.Models.Core.Services.OrderInfo;
-using Milerel.Web.Models.Core.Services.OrderInfo.Installments;
-using Milerel.Web.Models.Core.Services.ProductApplications.Memberships;
-using Milerel.Web.Models.Core.Services.ProductApplications.TermsAndCondition;
-using Milerel.Web.Models.Core.Services.ProductCatalog;
-using Milerel.Web.Models.Core.Utils;
 using Milerel.Web.Models.Generated;
-using Milerel.Web.Models.Generated.AboutMe;
-using Milerel.Web.Models.Generated.AboutMe.MyActivity;
-using Milerel.Web.Models.Generated.Address;
-using Milerel.Web.Models.Generated.AddressList;
-using Milerel.Web.Models.Generated.Basket;
-using Milerel.Web.Models.Generated.CreditCard;
-using Milerel.Web.Models.Generated.CustomerGraph;
-using Milerel.Web.Models.Generated.DeleteCustomer;
-using Milerel.Web.Models.Generated.Enrollment;
-using Milerel.Web.Models.Generated.EventCart;
-using Milerel.Web.Models.Generated.EventContactList;
-using Milerel.Web.Models.Generated.EventDetail;
-using Milerel.Web.Models.Generated.EventDetailCarts;
-using Milerel.Web.Models.Generated.EventRegistrationAttendee;
 using Milerel.Web.Models.Generated.Order;
-using Milerel.Web.Models.Generated.OrderDetail;
-using Milerel.Web.Models.Generated.OrderSummary;
-using Milerel.Web.Models.Generated.Payment;
-using Milerel.Web.Models.Generated.Profile;
-using Milerel.Web.Models.Generated.ProxyDelegate.ViewRequestList;
-using Milerel.Web.Models.Generated.Resend;
-using Milerel.Web.Models.Generated.Resume;
-using Milerel.Web.Models.Generated.SessionCart;
-using Milerel.Web.Models.Generated.Share;
-using Milerel.Web.Models.Generated.SimpleCheckout;
-using Milerel.Web.Models.Generated.Transfers;
 using Milerel.Web.Models.Shared;
-using Milerel.Web.Models.Shared.Payment;
 using Milerel.Web.Models.Shared.ValidationIssues;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.Repositories.Shared;
@@ -56,15 +20,17 @@ using System.Linq;
 using System.Runtime.InteropServices.ComTypes;
 using System.Web.UI;
 using TIMSS.Enumerations;
-using TIMSS.Shared;
 using BL = Milerel.API.Generated.OrderInfo;
+using OrderMaster = Milerel.API.Base.OrderInfo.OrderMaster;
+using CancellationHelper = Milerel.API.Base.OrderInfo.CancellationHelper;
+using Utils = Milerel.Web.Common.Utils;
+using Utility = Milerel.Web.Models.Core.Utility;
 
 namespace Milerel.Web.Repositories.Generated.Base
 {
     public partial class OrderRepository : BaseControllerRepository, IOrderRepository
     {
         #region Private Variables
-        private ISharedRepository sharedRepository;
         #endregion
         #region Repository Methods
 

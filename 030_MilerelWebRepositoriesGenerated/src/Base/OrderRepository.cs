@@ -5,21 +5,16 @@ namespace Milerel.Web.Repositories.Generated.Base
 	using System.Linq;
 	using System.Web;
 	using System.Data;
-	using Milerel.Core;
 	using Milerel.Logging;
 	using Milerel.API.Base;
 	using Milerel.API.Base.OrderInfo;
 	using Milerel.API.Core;
-	using Milerel.API.Generated.Common.GeneralInfo;
 	using Milerel.Web.Common;
-	using Milerel.Web.Common.Interfaces;
 	using Milerel.Web.Controllers.Core;
 	using Milerel.Web.Models.Core;
 	using Milerel.Web.Models.Shared;
-	using Milerel.Web.Models.Shared.Info;
 	using Milerel.Web.Models.Shared.ValidationIssues;
 	using Milerel.Web.Models.Shared.Search;
-	using Milerel.Web.Controllers.Core.PostActions;
 	using Milerel.Web.Common.Models;
 	using Milerel.Web.Models.Generated.Order;
 	using Milerel.Web.Models.Generated.Order.Contexts;
@@ -28,11 +23,12 @@ namespace Milerel.Web.Repositories.Generated.Base
 	using Milerel.Web.Repositories.Shared;
 	using Milerel.Web.Controllers;
 	using Milerel.API.Generated.OrderInfo;
-	using Milerel.Web.Repositories.Shared.TIMSS;
-	using M=Messages.Milerel.Web.Models.Generated.Order.HomeViewModelMessages;
-	using TIMSS.Shared;
 	using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
 	using Milerel.BusinessHelper;
+	using ModuleContext = Milerel.Web.Models.Generated.Order.Contexts.ModuleContext;
+	using Utils = Milerel.Web.Common.Utils;
+	using OrderMaster = Milerel.API.Base.OrderInfo.OrderMaster;
+	using OrderMasters = Milerel.API.Base.OrderInfo.OrderMasters;
 
 	/// <summary>
 	/// The Base Repository for OrderRepository
@@ -255,7 +251,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 
 				// Only a detail whose stored quantity differs from the posted one is picked, so
 				// unchanged lines are skipped before any of the checks below.
-				var selectedOrderDetail = orderMaster.Details
+				var selectedOrderDetail = orderMaster.Details.Cast<Milerel.API.Generated.OrderInfo.OrderDetail>()
 					.Select((orderDetail, i) => new { orderDetail, i })
 					.Where(a => a.orderDetail.OrderLineNumber == lineItem.LineNumber && a.orderDetail.OrderQuantity != lineItem.Qty)
 					.Select(a => a.orderDetail).FirstOrDefault();

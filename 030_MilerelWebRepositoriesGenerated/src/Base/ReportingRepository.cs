@@ -11,14 +11,14 @@ using Milerel.API.Core;
 using Milerel.Web.Common.Models;
 using System.Collections;
 using Milerel.Web.Models.Shared.ValidationIssues;
-using Milerel.Web.Common.Models.ValidationIssues;
 using Milerel.Web.Repositories.Shared;
 using Milerel.Web.Repositories.Shared.Interfaces;
-using Milerel.API.Community.CommunityCommon;
 using Milerel.API.Base.Lookups;
 using System.Collections.Specialized;
 using System.Web;
 using Milerel.CacheStore.Proxy;
+using Utils = Milerel.Web.Common.Utils;
+using ReportingUserPersonaSecurityOnlineReportView = Milerel.API.Base.ReportingInfo.ReportingUserPersonaSecurityOnlineReportView;
 
 
 namespace Milerel.Web.Repositories.Generated.Base

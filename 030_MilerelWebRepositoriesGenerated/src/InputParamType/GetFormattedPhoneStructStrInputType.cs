@@ -1,7 +1,6 @@
 using Milerel.Web.Controllers.Core;
 using Microsoft.VisualBasic;
 using Milerel.Web.UI.Action;
-using Milerel.Web.UI.Action.DemoNavigation;
 using Milerel.Web.Common;
 using Milerel.Web.Repositories.Generated;
 

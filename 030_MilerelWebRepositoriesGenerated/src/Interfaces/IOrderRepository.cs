@@ -72,7 +72,7 @@ namespace Milerel.Web.Repositories.Generated.Interfaces
         /// Takes two OrderEntryModel instances: the one being edited and a stored one kept beside
         /// it.
         /// </summary>
-        AddProductToOrder SaveOrderEntryAndLoadAddProductToOrder(string vmPath, bool persistState, OrderEntryModel contextData, OrderEntryModel storeOrderEntryModelObj);
+        AddProductToOrder SaveOrderEntryAndLoadAddProductToOrder(string vmPath, bool persistState, OrderEntryModel contextData, OrderEntryModel storeOrderEntryModelObj = null);
 
         /// <summary>
         /// Returns bool, so a failed delete is reported rather than thrown.

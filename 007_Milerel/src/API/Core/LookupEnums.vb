@@ -174,6 +174,9 @@ Public Class LookupEnums
         CodeList = ApiProperty
         LookupTable = ApiProperty
         ProductFamily = LookupName
+        Simple = ApiProperty
+        Detail = LookupName
+        Multiple = LookupName
     End Enum
 
 End Class
