@@ -38,8 +38,8 @@ http {
   }
 }
 CONF
-mkdir -p "$run/tmp"
-nohup fastcgi-mono-server4 /applications=/:"$root/site" /socket=tcp:127.0.0.1:$fcgi > "$run/fastcgi.log" 2>&1 &
+mkdir -p "$run/tmp" site/App_Data
+(cd site && exec nohup fastcgi-mono-server4 /applications=/:"$root/site" /socket=tcp:127.0.0.1:$fcgi > "$run/fastcgi.log" 2>&1) &
 echo $! > "$run/fastcgi.pid"
 nginx -p "$run/" -c "$run/nginx.conf" || exit 1
 echo "Milerel is at http://127.0.0.1:$port/ (sign in as ADMIN / milerel)"

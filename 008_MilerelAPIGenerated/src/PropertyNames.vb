@@ -6,6 +6,9 @@ Namespace CustomerInfo
             Public Const MasterCustomerId As String = "MasterCustomerId"
             Public Const SubCustomerId As String = "SubCustomerId"
         End Class
+        Public Class PropertyNames
+            Public Const MasterCustomerId As String = "MasterCustomerId"
+        End Class
     End Class
     Partial Public Class Customers
         Public Const ClassName As String = "Customers"
@@ -56,6 +59,25 @@ Namespace CustomerInfo
     End Class
     Partial Public Class CustomerEftInfoList
         Public Const ClassName As String = "CustomerEftInfoList"
+    End Class
+End Namespace
+
+Namespace CommunityInfo
+    Partial Public Class DRATATIXCccOrderAttendance
+        Public Class PropertyNames
+            Public Const CmtOrderNumber As String = "CmtOrderNumber"
+            Public Const CmtOrderLineNumber As String = "CmtOrderLineNumber"
+            Public Const CmtAttendanceId As String = "CmtAttendanceId"
+            Public Const CmtRateCode As String = "CmtRateCode"
+            Public Const CmtRateStructure As String = "CmtRateStructure"
+            Public Const CmtSessionType As String = "CmtSessionType"
+        End Class
+    End Class
+    Partial Public Class DRATATIXCustomerSharedMembershipInfoView
+        Public Class PropertyNames
+            Public Const OrderNumber As String = "OrderNumber"
+            Public Const OrderLineNumber As String = "OrderLineNumber"
+        End Class
     End Class
 End Namespace
 

@@ -18,10 +18,11 @@ using Milerel.Web.Models.Shared.FileUpload;
 using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.Repositories.Shared;
 using Milerel.Web.Repositories.Shared.Interfaces;
-using Milerel.Web.Repositories.Shared.Validations;
 using Milerel.Web.UI.Action;
-using CommonHelper = Milerel.Web.Models.Generated.CRM360.CommonHelper;
 using SqlObjects = TIMSS.SqlObjects;
+using ModuleContext = Milerel.Web.Models.Generated.CRM360.Contexts.ModuleContext;
+using Utility = Milerel.Web.Models.Core.Utility;
+using Utils = Milerel.Web.Common.Utils;
 
 namespace Milerel.Web.Repositories.Community
 {
@@ -982,7 +983,7 @@ namespace Milerel.Web.Repositories.Community
                 returnViewModel.HasMoreRecords = apiCollection.Count() > contextData.MaxItemsCount;
                 for (int i = 0; i < apiCollection.Count && i < contextData.MaxItemsCount; i++)
                 {
-                    var item = apiCollection[i];
+                    var item = (API.Generated.OrderInfo.OrderPurchasingGroup)apiCollection[i];
                     returnViewModel.PurchasingGroups.Add(new AddToPurchasingGroupVM
                     {
                         PurchasingGroup = item.PurchasingGroup,

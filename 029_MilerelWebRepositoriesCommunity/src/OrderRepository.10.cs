@@ -11,12 +11,14 @@ using System.Text;
 using System.Collections.Generic;
 using Milerel.Web.Models.Community.Order;
 using Milerel.Web.Repositories.Community.Interfaces;
+using IOrderRepository = Milerel.Web.Repositories.Community.Interfaces.IOrderRepository;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.Web.Models.Shared.ValidationIssues;
 using Milerel.Web.Models.Core;
 using Milerel.Web.Common;
 using TIMSS.SqlObjects;
 using Milerel.API.Core;
+using Utility = Milerel.Web.Models.Core.Utility;
 
 namespace Milerel.Web.Repositories.Community
 {

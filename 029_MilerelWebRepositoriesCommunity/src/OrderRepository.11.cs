@@ -22,8 +22,9 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Data;
 using System.Linq;
-using Milerel.Web.Models.Generated.CommunityInfo;
 using TIMSS.SqlObjects;
+using OrderDetail = Milerel.API.Generated.OrderInfo.OrderDetail;
+using OrderMaster = Milerel.API.Generated.OrderInfo.OrderMaster;
 
 
 namespace Milerel.Web.Repositories.Community

@@ -1,15 +1,10 @@
 using Milerel.Web.Common;
 using Milerel.Web.Common.Models;
 
-using Milerel.Web.Models.Admin;
-using Milerel.Web.Models.Community.Cart;
-using Milerel.Web.Models.Community.Common;
 using Milerel.Web.Models.Community.Order;
 using Milerel.Web.Models.Core;
-using Milerel.Web.Models.Shared.Admin;
 using Milerel.Web.Repositories.Community.Interfaces;
 using Milerel.Web.Repositories.Shared;
-using Milerel.Web.Repositories.Shared.Admin.Interfaces;
 using Milerel.Web.UI.Action;
 using System;
 using System.Collections.Generic;

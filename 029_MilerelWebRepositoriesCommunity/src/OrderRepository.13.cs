@@ -4,31 +4,22 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Data;
 using Milerel.DataAccess;
-using TIMSS.Shared;
 using Milerel.Web.Common;
-using Milerel.Web.Models.Core.Exceptions;
 using Milerel.API.Core.Validation;
-using Milerel.API.Core.Extensions;
 using Milerel.Logging;
 using System.Web.Configuration;
 using Milerel.Web.UI.Action;
 using Milerel.API.Core;
 using Milerel.Web.Models.Core;
 using Milerel.API.Base;
-using Milerel.API.Actions;
 using Milerel.Web.Controllers.Core;
-using Milerel.Web.Models.Core.Extensions;
-using Milerel.Web.UI.Action.OrderEntry;
 using Milerel.API.Generated.OrderInfo;
-using Milerel.API.Generated.SharedInfo;
 using Milerel.API.Generated.MembershipInfo;
-using Milerel.API.CreditCardTokenInfo;
 
 namespace Milerel.Web.Repositories.Community
 {
-    public class OrderRepository : Milerel.Web.Repositories.Generated.OrderRepository, Repositories.Community.Interfaces.IOrderRepository
+    public partial class OrderRepository : Milerel.Web.Repositories.Generated.OrderRepository, Repositories.Community.Interfaces.IOrderRepository
     {
-        private Repositories.Shared.Interfaces.ISharedRepository sharedRepository;
         #region // NOTE : Request 53761 - Issues found with mobile order entry that needed addressed for EU
         /// <summary>
         /// Method to Update Order Prep Model

@@ -5,15 +5,12 @@ using System.Linq;
 using System.Text;
 using System.Web;
 using Milerel.API.Community.OrderInfo;
-using Milerel.API.Community.OrderInfo.Output;
 using Milerel.API.Core;
-using Milerel.API.Core.Interfaces;
 using Milerel.API.Core.Validation;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.DataAccess;
 using Milerel.Web.Common.Models;
-using Milerel.Web.Common.Utilities;
 using Milerel.Web.Controllers.Core;
 using Milerel.Web.Models.Community.Order;
 using Milerel.Web.Models.Core;
@@ -24,13 +21,10 @@ using Milerel.Web.Repositories.Community.Interfaces;
 using Milerel.Web.Repositories.Shared;
 using Milerel.Web.Repositories.Shared.Interfaces;
 using Milerel.Web.Repositories.Generated;
-using Milerel.Web.Models.Generated.Address;
-using Milerel.Web.Models.Shared.CustomerInformation;
 using TIMSS.Common;
 using TIMSS.Interfaces;
 using TIMSS.SqlObjects;
 using Milerel.API.Generated.DatabaseInfo;
-using Milerel.API.Generated.DatabaseInfo.Core;
 
 using Milerel.API.Generated;
 using System.Net.Mail;
@@ -38,22 +32,13 @@ using System.Net.Mail;
 using TIMSS.API.Core;
 using System.Security;
 using System.Security.Cryptography;
-using TIMSS.Services;
-using Milerel.API.Generated.Enums;
-using Milerel.Web.UI.Action.Member;
-using Milerel.Web.UI.Action.Shared.CustomerCreditCard;
-using Milerel.Web.Models.Generated.SpecialText;
-using Milerel.Web.Models.Generated.BulkMove;
-using Milerel.Web.Models.Generated.Dues;
-using Milerel.Web.Models.Community.Event;
-using Milerel.Web.Models.Generated.Subscription;
 
-using Milerel.Web.Models.Generated.GiftCard;
-using ChargeType = Milerel.API.Generated.Enums.ChargeType;
-using CreditCard = Milerel.Web.Models.Generated.CustomerCreditCard.CreditCard;
 using Logging = Milerel.Logging;
 using Milerel.Web.Repositories.Community;
-using Milerel.Web.Models.Shared.Wine.CommunityConnect;
+using OrderDetail = Milerel.API.Generated.OrderInfo.OrderDetail;
+using OrderMaster = Milerel.API.Generated.OrderInfo.OrderMaster;
+using OrderMembershipAssociate = Milerel.API.Generated.OrderInfo.OrderMembershipAssociate;
+using Utils = Milerel.Web.Common.Utils;
 namespace Milerel.Web.Repositories.Community
 {   
 	public partial class OrderRepository : Milerel.Web.Repositories.Generated.OrderRepository, IOrderRepository
@@ -405,10 +390,9 @@ namespace Milerel.Web.Repositories.Community
                             ((PayMethodExtraInfo)x.ExtraInfo).Bankaccountnumber == viewModel.PaymentMethodExtraInfo.Bankaccountnumber &&
                             ((PayMethodExtraInfo)x.ExtraInfo).Bankname == viewModel.PaymentMethodExtraInfo.Bankname &&
                             ((PayMethodExtraInfo)x.ExtraInfo).Routingnumber == viewModel.PaymentMethodExtraInfo.Routingnumber).FirstOrDefault();
-                    // For direct debit, a stored method whose account number, bank name and
-                    // routing number all match turns the selection into "NONE". This is the
-                    // opposite of the card branch below.
-                    if (payMethod != null)
+                    // For direct debit, the selection becomes "NONE" when no stored method has the
+                    // same account number, bank name and routing number.
+                    if (payMethod == null)
                         viewModel.PaymentMethod = "NONE";
                 }
                 else if (string.Equals(viewModel.PaymentMethod.Substring(0, 2), "CC"))

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Text;
 using System.Linq;
-using Milerel.Core;
 using Milerel.API.Generated.CommunityInfo;
 using Milerel.API.Generated.CustomerInfo;
 using Milerel.API.Generated.OrderInfo;

@@ -17,7 +17,6 @@ using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.ApplicationInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.API.Core;
-using Milerel.Web.Models.Shared.Order;
 namespace Milerel.Web.Repositories.Community
 {
     public partial class OrderRepository : Milerel.Web.Repositories.Generated.OrderRepository, IOrderRepository
@@ -425,7 +424,7 @@ namespace Milerel.Web.Repositories.Community
         private string GetAnswerSubCodeDesc(string Subsystem, Question viewModel, string SelectedCodes, string AnswerTypeCode, char Separator)
         {
             BusinessContext oContext = new BusinessContext(viewModel.UserID, viewModel.ORGID, viewModel.ORGUNITID);
-            List<CachedApplicationSubCode> CachedSubCodes = CachedApplicationSubCode.GetCachedData(oContext, AnswerTypeCode, Subsystem, "QUESTION_ANSWER");
+            List<CachedApplicationSubCode> CachedSubCodes = Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationSubCode.GetCachedData(oContext, AnswerTypeCode, Subsystem, "QUESTION_ANSWER");
             CachedApplicationSubCode CachedApplicationSubCode;
             string[] Codes = SelectedCodes.Split(Separator);
             string Description = string.Empty;

@@ -7,7 +7,6 @@ using Milerel.Web.Repositories.Generated.Interfaces;
 using Milerel.Web.Repositories.Shared;
 using Milerel.Web.Repositories.Shared.Interfaces;
 using Milerel.Web.Common;
-using Milerel.Web.Common.Util;
 using Milerel.Web.Models.Core;
 using Milerel.Web.Models.Shared;
 using System;
@@ -17,9 +16,9 @@ using TIMSS.Common;
 using TIMSS.Enumerations;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
 using System.Web;
-using TIMSS.Common.Extensions;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.GlobalDataCacheInfo;
+using Utility = Milerel.Web.Models.Core.Utility;
 
 namespace Milerel.Web.Repositories.Community
 {
@@ -163,7 +162,7 @@ namespace Milerel.Web.Repositories.Community
                 || AssociatesContextData.CallerType == "MakeMemberAndAddLinkedCustomers"
                 || AssociatesContextData.CallerType == "MakeMemberAndAddNonLinkedCustomers")
             {
-                foreach (var line in orderMaster.Details.Expand())
+                foreach (API.Generated.OrderInfo.OrderDetail line in orderMaster.Details.Expand())
                 {
                     bool bDuesLine = (!TIMSS.Common.Utilities.StringsEqual(line.ProductTypeCode, "P") && TIMSS.Common.Utilities.StringsEqual(line.Product.ProductClassCode, "DUES"));
                     if (bDuesLine)
@@ -389,7 +388,7 @@ namespace Milerel.Web.Repositories.Community
             // PF11903 - Order Header Validation  : Check The VI on Dues Lines
             if (!KeepDraftValidation)
             {
-                foreach (var line in collection[0].Details.Expand())
+                foreach (API.Generated.OrderInfo.OrderDetail line in collection[0].Details.Expand())
                 {
                     bool bDuesLine = (!TIMSS.Common.Utilities.StringsEqual(line.ProductTypeCode, "P") && TIMSS.Common.Utilities.StringsEqual(line.Product.ProductClassCode, "DUES"));
                     if (bDuesLine)

@@ -6,15 +6,12 @@ using System.Collections.Generic;
 using Milerel.Web.Common;
 using Milerel.Web.UI.Action;
 using Milerel.Web.Models.Core;
-using TIMSS.CommonTypes;
 using Milerel.Web.Common.Models;
 using TIMSS.Common;
 using TIMSS.Enumerations;
 using Milerel.Web.Models.Shared;
 using Milerel.API.Core;
 using Milerel.API.Generated;
-using Milerel.API.Generated.UserMenuInfo;
-using Milerel.API.Base.Address;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.API.Generated.CommunityInfo;
 using Milerel.Web.Models.Community.Order;
@@ -26,6 +23,7 @@ using Milerel.Web.Models.Generated;
 using Milerel.Web.Models.Generated.Order;
 using Milerel.Web.Repositories.Generated;
 using Milerel.API.Generated.CustomerInfo;
+using Utility = Milerel.Web.Models.Core.Utility;
 
 namespace Milerel.Web.Repositories.Community
 {

@@ -11,46 +11,26 @@ using Milerel.Common;
 
 
 
-using Milerel.Web.Models.Generated.Product;
 using Milerel.Web.Models.Generated.Order;
-using Milerel.Web.Models.Generated.CustomerInfo;
-using Milerel.Web.Models.Generated.Activity;
-using Milerel.Web.Models.Generated.Membership;
-using Milerel.Web.Models.Generated.GlCoreBook;
-using Milerel.Web.Models.Generated.CommunityInfo;
-using Milerel.Web.Models.Generated.SaleSite;
-using Milerel.Web.Models.Generated.KnowledgeCenter;
-using Milerel.Web.Models.Generated.EventInfo;
-using Milerel.Web.Models.Generated.GlobalDataCacheInfo;
 using Milerel.Web.Repositories.Generated.Interfaces;
-using Milerel.Core;
 using Milerel.Web.Common;
-using Milerel.Web.Models.Shared.Session;
 using Milerel.Web.Models.Core;
 using Milerel.Web.Controllers.Core;
 using Milerel.Web.UI.Action;
 using Milerel.Web.Common.Models;
-using Milerel.Web.Common.Utils;
-using Milerel.Web.Models.Shared.Util;
 using System.Web.Mvc;
 using Milerel.Web.Repositories.Generated.Base;
-using Milerel.Web.Request.Core;
 using Milerel.API.Base;
 using Milerel.API.Core;
 using Milerel.Web.Repositories.Community.Interfaces;
 using Milerel.Web.Models.Community.Order;
 using Milerel.API.Generated.DatabaseInfo.Functions.TableValued;
-using Milerel.API.Base.BulletinInfo;
 using Milerel.API.Base.OrderInfo;
-using System.DirectoryServices;
-using Milerel.Web.Models.Shared.Common;
 using Milerel.Web.Models.Shared.CustomerCreditCard;
 using Milerel.Web.Models.Shared.CustomerEft;
-using Milerel.Web.Models.Generated.CustomerCreditCard;
-using Milerel.API.Generated.DatabaseInfo.Procedures.MultiResultSet;
 using Milerel.Web.Repositories.Shared;
 using Milerel.API.Generated.CustomerInfo;
-using Milerel.API.Generated.DatabaseInfo.Procedures;
+using Utils = Milerel.Web.Common.Utils;
 namespace Milerel.Web.Repositories.Community
 {
     public partial class OrderRepository : Milerel.Web.Repositories.Generated.OrderRepository, Milerel.Web.Repositories.Community.Interfaces.IOrderRepository

@@ -12,7 +12,6 @@ using Milerel.API.Base.Lookups;
 using Milerel.Web.Common;
 using Milerel.API.Generated.GlobalDataCacheInfo;
 using Milerel.API.Community.OrderInfo;
-using Milerel.Web.Models.Core.LookupManager;
 using System.Data;
 using TIMSS.SqlObjects;
 using Milerel.API.Generated.CommunityInfo;

@@ -102,23 +102,45 @@ namespace TIMSS.Server
             return connection;
         }
 
-        /// <summary>Runs the statement; each result set becomes a table named name, name1, name2 ...</summary>
+        /// <summary>
+        /// Runs the statement; each result set becomes a table named name, name1, name2 ... A
+        /// procedure hands back its result sets as cursors (refcursor parameters): they are read in
+        /// their order, inside a transaction of their own when the caller gives none.
+        /// </summary>
         public static DataSet Run(NpgsqlConnection connection, NpgsqlTransaction transaction, string name, string sql, IEnumerable<KeyValuePair<string, object>> parameters, out int rowsAffected)
         {
             var data = new DataSet();
-            using (var command = new NpgsqlCommand(TSqlTranslator.Translate(sql), connection, transaction))
+            var cursors = new List<string>();
+            string text = TSqlTranslator.Translate(sql);
+            using (NpgsqlTransaction own = transaction == null && Regex.IsMatch(text, @"^\s*call\b", RegexOptions.IgnoreCase) ? connection.BeginTransaction() : null)
             {
-                foreach (var parameter in parameters ?? Enumerable.Empty<KeyValuePair<string, object>>())
-                    command.Parameters.Add(Parameter(parameter.Key, parameter.Value));
-                using (NpgsqlDataReader reader = command.ExecuteReader())
+                using (var command = new NpgsqlCommand(text, connection, transaction ?? own))
                 {
-                    do
+                    foreach (var parameter in parameters ?? Enumerable.Empty<KeyValuePair<string, object>>())
+                        command.Parameters.Add(Parameter(parameter.Key, parameter.Value));
+                    using (NpgsqlDataReader reader = command.ExecuteReader())
                     {
-                        if (reader.FieldCount > 0)
-                            data.Tables.Add(ReadTable(reader, data.Tables.Count == 0 ? name : name + data.Tables.Count));
-                    } while (reader.NextResult());
-                    rowsAffected = Math.Max(reader.RecordsAffected, 0);
+                        do
+                        {
+                            if (reader.FieldCount > 0 && Enumerable.Range(0, reader.FieldCount).All(i => reader.GetDataTypeName(i) == "refcursor"))
+                            {
+                                while (reader.Read())
+                                    cursors.AddRange(Enumerable.Range(0, reader.FieldCount).Where(i => !reader.IsDBNull(i)).Select(i => reader.GetString(i)));
+                            }
+                            else if (reader.FieldCount > 0)
+                                data.Tables.Add(ReadTable(reader, data.Tables.Count == 0 ? name : name + data.Tables.Count));
+                        } while (reader.NextResult());
+                        rowsAffected = Math.Max(reader.RecordsAffected, 0);
+                    }
                 }
+                foreach (string cursor in cursors)
+                {
+                    using (var fetch = new NpgsqlCommand("FETCH ALL FROM \"" + cursor.Replace("\"", "\"\"") + "\"", connection, transaction ?? own))
+                    using (NpgsqlDataReader reader = fetch.ExecuteReader())
+                        data.Tables.Add(ReadTable(reader, data.Tables.Count == 0 ? name : name + data.Tables.Count));
+                }
+                if (own != null)
+                    own.Commit();
             }
             return data;
         }

@@ -351,7 +351,9 @@ namespace TIMSS.Enumerations
         EqualsOperator = Equal, NotEqualOperator = NotEqual, StartsWithOperator = BeginLike, EndsWithOperator = EndLike,
         ContainsOperator = Like, GreaterThanOperator = GreaterThan, LesserThanOperator = LessThan,
         GreaterThanOrEqualTo = GreaterThanOrEqual, IsLessThanEquals = LessThanOrEqual, NoEqual = NotEqual, NotEquals = NotEqual,
-        Equals = Equal
+        Equals = Equal,
+        // A list written in parentheses: "column In (value)".
+        InParenthesis = Contains
     }
 
     public enum RelationshipTypeEnum

@@ -31,7 +31,8 @@ namespace TIMSS.Server.BusinessMessages.FileUploadDownload
         Product,
         ProductWebImages,
 
-        PRODUCT = Product, CustomerActivityDocument = CustomerDocuments, Attachment = CustomerActivityDocument
+        PRODUCT = Product, CustomerActivityDocument = CustomerDocuments, Attachment = CustomerActivityDocument,
+        COMMITTEE_MINUTES_GC = CommitteeMinutes, CUSTOMER_RELATED_DOCUMENTS_GC = CustomerRelatedDocument
     }
 
     [Serializable]

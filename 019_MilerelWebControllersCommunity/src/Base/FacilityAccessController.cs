@@ -10,7 +10,6 @@ using Milerel.Web.Controllers.Generated;
 using Milerel.Web.Repositories.Community.Interfaces;
 using Milerel.Web.Models.Community.FacilityAccess;
 using Milerel.Web.Models.Community.FacilityAccess.Contexts;
-using Milerel.Web.Common.Extensions;
 using Milerel.Web.Common.Models;
 
 namespace Milerel.Web.Controllers.Community.Base

@@ -19,6 +19,7 @@ using Milerel.Owin.Security.MixedAuth.FilterAttributes;
 using Milerel.API.Generated.OrderInfo;
 using Milerel.Web.Models.Shared;
 using Milerel.Web.Models.Shared.ValidationIssues;
+using Utility = Milerel.Web.Models.Core.Utility;
 
 #endregion
 

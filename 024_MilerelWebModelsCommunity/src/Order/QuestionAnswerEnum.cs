@@ -22,7 +22,16 @@ namespace Milerel.Web.Models.Community.Order
         EMAIL = 10,
         PHONE = 11,
         SCHOOL = 12,
-        EMPLOYER = 13
+        EMPLOYER = 13,
+        // The answer type codes the order and application questions store, parsed by name.
+        Text = 14, LongText = 15, Number = 16, Decimal = 17, Currency = 18,
+        ExpDate = 19, Phone = 20, PhoneText = 21, PostalCodeText = 22, Date = 23,
+        Time = 24, DatePicker = 25, DateTimePicker = 26, Pricelist = 27, MultiPriceList = 28,
+        DropList = 29, MultiDropList = 30, PickListMulti = 31, DropDownList = 32, CheckboxList = 33,
+        RadioButton = 34, TextBox = 35, TextArea = 36, EmailBox = 37, PasswordBox = 38,
+        ConfirmationPasswordBox = 39, YesNo = 40, DropdownYesNo = 41, CllPIN = 42, SchoolDropdown = 43,
+        Employers = 44, MemberTypeGroup = 45, Membership = 46, Chapter = 47, Committee = 48,
+        Section = 49, Event = 50, MiscCharge = 51, OtherProduct = 52, Survey = 53
     }
 
 }

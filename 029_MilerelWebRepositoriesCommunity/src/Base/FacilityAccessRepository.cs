@@ -25,6 +25,8 @@ namespace Milerel.Web.Repositories.Community.Base
     using Milerel.API.Generated.GlobalDataCacheInfo;
     using Milerel.API.Community.OrderInfo;
     using Milerel.CacheStore.Proxy;
+    using CachedApplicationParameter = Milerel.CacheStore.Proxy.CachedApplicationParameter;
+    using Utils = Milerel.Web.Common.Utils;
 
     /// <summary>
     /// Builds the view models for the facility access screens from session state, the facility
@@ -158,7 +160,7 @@ namespace Milerel.Web.Repositories.Community.Base
                 model = new DetailViewModel();
                 model.ViewModelGuid = contextData.ViewModelGuid;
                 BusinessContext context = new BusinessContext(Utils.LoggedInUserId, Utils.CurrentOrgId, Utils.CurrentOrgUnitId);
-                var facilityVisitsHistory = Global.GetCollectionReadOnly(context, Milerel.API.Generated.NamespaceEnum.CommunityInfo, "DRATATIXFacilityVisits");
+                var facilityVisitsHistory = Global.GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.CommunityInfo, "DRATATIXFacilityVisits");
                 facilityVisitsHistory.Filter.Add("MasterCustomerId", contextData.MasterCustomerId);
                 facilityVisitsHistory.Filter.Add("SubCustomerId", contextData.SubCustomerId);
                 // Sorting by date and then time descending makes the first row the most recent
@@ -266,7 +268,7 @@ namespace Milerel.Web.Repositories.Community.Base
         /// <returns>individual customer object with the given I/P parameters.</returns>
         public IndividualCustomer getIndividualCustomer(string MasterCustomerId, int SubCustomerId, string userId, string orgID, string orgUnitId)
         {
-            IndividualCustomers individualCustomers = (IndividualCustomers)Global.GetCollection(new BusinessContext(userId, orgID, orgUnitId), Milerel.API.Generated.NamespaceEnum.CustomerInfo, "IndividualCustomers");
+            IndividualCustomers individualCustomers = (IndividualCustomers)Global.GetCollection(new BusinessContext(userId, orgID, orgUnitId), TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "IndividualCustomers");
             if (individualCustomers != null)
             {
                 individualCustomers.Filter.Add("MasterCustomerId", MasterCustomerId);

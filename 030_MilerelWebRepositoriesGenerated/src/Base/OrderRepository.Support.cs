@@ -42,6 +42,8 @@ namespace Milerel.Web.Repositories.Generated.Base
                 }
             }
 
+            // Callers that add no product (the order prep screens) pass no result list.
+            context.AddProductResult = context.AddProductResult ?? new List<AddProductInfo>();
             Utility.CopyValues(context, viewModel);
             viewModel.IsNoProductsFound = context.AddProductResult.Any(p => p.ProductQty == 0);
             viewModel.IsMoreThanOneProductFound = context.AddProductResult.Any(p => p.ProductQty > 1);

@@ -177,6 +177,8 @@ Public Class LookupEnums
         Simple = ApiProperty
         Detail = LookupName
         Multiple = LookupName
+        None = ApiProperty
+        Table = LookupName
     End Enum
 
 End Class

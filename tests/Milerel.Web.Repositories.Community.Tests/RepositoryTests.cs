@@ -1,0 +1,161 @@
+using System;
+using System.Configuration;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Security.Claims;
+using System.Web;
+using System.Web.Hosting;
+using System.Web.SessionState;
+using Microsoft.VisualStudio.TestTools.UnitTesting;
+using Milerel.API.Base;
+using Milerel.Web.Common.Infrastructure;
+using Milerel.Web.Models.Community.FacilityAccess;
+using Milerel.Web.Models.Community.Order;
+using TIMSS.Client.Implementation.Security.Authentication;
+using ModuleContext = Milerel.Web.Models.Generated.CRM360.Contexts.ModuleContext;
+
+namespace Milerel.Web.Repositories.Community.Tests
+{
+    /// <summary>
+    /// Part 029's repositories as the site's controllers get them: the API on the database that
+    /// db/pg.sh starts (Robert Smith 000000000078-0 holds a family membership that his wife Mary,
+    /// 000000000078-1, shares), a signed-in ADMIN request with a session, the site's validation issues.
+    /// </summary>
+    [TestClass]
+    public class RepositoryTests
+    {
+        private sealed class Request : SimpleWorkerRequest
+        {
+            private static readonly string Root = AppDomain.CurrentDomain.BaseDirectory;
+            public Request() : base("/", Root, "", "", TextWriter.Null) { }
+            public override string MapPath(string virtualPath) { return Path.Combine(Root, virtualPath.TrimStart('/')); }
+        }
+
+        private static HttpContext Http;
+
+        [ClassInitialize]
+        public static void StartUp(TestContext testContext)
+        {
+            // Starting System.Web swaps in the web configuration system, which finds no Web.config
+            // here: the test's own configuration is put back.
+            var configSystem = typeof(ConfigurationManager).GetField("configSystem", BindingFlags.NonPublic | BindingFlags.Static);
+            var exeConfig = configSystem.GetValue(null);
+            AppDomain.CurrentDomain.SetData(".appVPath", "/");
+            var http = new HttpContext(new Request());
+            configSystem.SetValue(null, exeConfig);
+            SessionStateUtility.AddHttpSessionStateToContext(http, new HttpSessionStateContainer("test", new SessionStateItemCollection(),
+                new HttpStaticObjectsCollection(), 20, true, HttpCookieMode.UseCookies, SessionStateMode.InProc, false));
+            http.User = new ClaimsPrincipal(new ClaimsIdentity(new[] { new Claim("UserId", "ADMIN"), new Claim("OrgId", "MILEREL"), new Claim("OrgUnitId", "MILEREL") }, "ApplicationCookie"));
+            HttpContext.Current = Http = http;
+            Assert.IsTrue(MilerelInitializer.Initialize(AppDomain.CurrentDomain.BaseDirectory, new ImmediateSeatInformationProvider()));
+            StateConfiguration.Initialize();
+        }
+
+        private static T Repository<T>() where T : Milerel.Web.Controllers.Core.BaseControllerRepository, new()
+        {
+            // The signed-in request: HttpContext.Current does not flow into the test methods.
+            HttpContext.Current = Http;
+            return new T { State = StateConfiguration.GetStateInstance() };
+        }
+
+        private static FacilityAccessSummaryModel CheckIn(string masterCustomerId, int subCustomerId)
+        {
+            return Repository<FacilityAccessRepository>().GetFacilityAccessSummaryModel("FacilityAccessSummaryView", false,
+                new FacilityAccessSummaryModel { MasterCustomerId = masterCustomerId, SubCustomerId = subCustomerId, ViewModelGuid = Guid.NewGuid().ToString() });
+        }
+
+        [TestMethod]
+        public void AMemberSharingAMembershipIsCheckedInWithAccess()
+        {
+            var summary = CheckIn("000000000078", 1);
+
+            Assert.AreEqual("GRANTED", summary.AccessStatus);
+            Assert.AreEqual("Family", summary.Membership);
+            Assert.AreEqual("Mary Jones", summary.ConstituentName);
+            var visit = Repository<FacilityAccessRepository>().GetDetailViewModel("DetailView", false, new DetailViewModel { MasterCustomerId = "000000000078", SubCustomerId = "1" });
+            Assert.AreEqual("True", visit.Access);
+            Assert.AreEqual(DateTime.Today, DateTime.Parse(visit.AccessDateTime).Date);
+        }
+
+        [TestMethod]
+        public void SomeoneTheDeskCannotFindIsDenied()
+        {
+            var summary = CheckIn("NOSUCH", 0);
+
+            Assert.AreEqual("DENIED", summary.AccessStatus);
+            Assert.IsNull(summary.ConstituentName);
+        }
+
+        [TestMethod]
+        public void TheFacilityHomeListsTheLastCheckIn()
+        {
+            CheckIn("000000000078", 0);
+
+            var home = Repository<FacilityAccessRepository>().GetHomeViewModel("HomeView", false, new HomeViewModel());
+
+            var last = home.RecentFacilityAccess.First();
+            Assert.AreEqual("000000000078", last.MasterCustomerId);
+            Assert.AreEqual("0", last.SubCustomerId);
+            Assert.IsTrue(last.Access);
+        }
+
+        [TestMethod]
+        public void OrderPrepAddsTheProductFoundByItsCode()
+        {
+            var repository = Repository<OrderRepository>();
+            var prep = repository.GetOrderPrepModel("OrderPrep", new OrderPrepVM { ViewModelGuid = Guid.NewGuid().ToString(), BillToMCID = "000000000078" });
+            var context = new OrderPrepVM { ViewModelGuid = prep.ViewModelGuid, ProductCode = "TSHIRT" };
+            context.AddProductResult = repository.OrderPrepAddProduct(context);
+
+            prep = repository.GetOrderPrepModel("OrderPrep", context);
+
+            Assert.AreEqual("TSHIRT", prep.AllOrderPrepLines.Single().ProductCode);
+            Assert.AreEqual(25m, prep.Total);
+        }
+
+        [TestMethod]
+        public void TheMembershipListsTheMembersSharingIt()
+        {
+            var shared = Repository<OrderRepository>().GetCustomerSharedMemberVM(null, new CustomerSharedMemberInfosVM { OrderNumber = "0000000001", OrderLineNumber = 1, CallerViewModelGuid = Guid.NewGuid().ToString() });
+
+            var member = shared.SharedMemberInfos.Single();
+            Assert.AreEqual("Jones, Mary", member.Name);
+            Assert.AreEqual("Spouse", member.Classification);
+            Assert.AreEqual("01/01/2024", member.MemberStatusDateString);
+        }
+
+        [TestMethod]
+        public void TheFacilityCardsOfAMembershipComeFromItsAssociates()
+        {
+            var cards = Repository<OrderRepository>().GetOrderRelationshipFacilityCardView("0000000001", 1, Guid.NewGuid().ToString());
+
+            Assert.AreEqual("Y0079", cards.OrderRelationshipFacilityCardList.Single().FacilityAccessId);
+        }
+
+        [TestMethod]
+        public void TheConstituentsFamilyAndMembershipUnitAreListed()
+        {
+            var repository = Repository<CRM360Repository>();
+            var context = new ModuleContext { MasterCustomerId = "000000000078", SubCustomerId = 0 };
+
+            var family = repository.GetSummaryFamilyViewModel("SummaryFamilyView", false, context).Items.Single();
+            var unit = repository.GetSummaryAssociatesViewModel("SummaryAssociatesView", false, context).Items.Single();
+
+            Assert.AreEqual("Mary Jones", family.RelatedCustomer);
+            Assert.AreEqual("Spouse", family.RelatedAs);
+            Assert.AreEqual("1", unit.SubCustomerId);
+            Assert.AreEqual("Jones Mary", unit.RelatedCustomer);
+        }
+
+        [TestMethod]
+        public void AProfileWithNameAddressContactAndFamilyIsSixtyPercentComplete()
+        {
+            var profile = Repository<CRM360Repository>().GetCustomerProfileCompletionInfo("ProfileSummaryProgressBar", new Milerel.Web.Models.Community.CRM360.ProfileCompletionVM { MasterCustomerId = "000000000078", SubCustomerId = 0 });
+
+            Assert.IsTrue(profile.RelationshipComplete);
+            Assert.IsFalse(profile.DemographicComplete);
+            Assert.AreEqual(60, profile.ProfileCompletionPercentage);
+        }
+    }
+}
