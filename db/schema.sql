@@ -11680,6 +11680,260 @@ WHERE p.ORG_ID = p_org AND p.ORG_UNIT_ID = p_unit AND coalesce(p.PRODUCT_STATUS_
  AND (p_is_sub <> 'Y' OR p.PARENT_PRODUCT <> p.PRODUCT_CODE) AND (p_order_date IS NULL OR coalesce(p.AVAILABLE_DATE, p_order_date) <= p_order_date)
 ORDER BY p.PRODUCT_CODE, p.PRODUCT_ID OFFSET greatest(p_page - 1, 0) * greatest(p_page_size, 1) LIMIT greatest(p_page_size, 1) $$;
 
+-- A constituent's label name.
+CREATE FUNCTION GetCustomerLabelName(p_mcid varchar, p_scid numeric) RETURNS varchar LANGUAGE sql STABLE AS
+ 'SELECT LABEL_NAME FROM CUSTOMER WHERE MASTER_CUSTOMER_ID = p_mcid AND SUB_CUSTOMER_ID = p_scid';
+-- The ship via a line takes: the rate code's default (domestic or foreign), else the unit's internal
+-- one; domestic when the address's country is one of the unit's domestic ship countries.
+CREATE FUNCTION udf_GetDefaultShipVia(p_org varchar, p_unit varchar, p_address_id bigint, p_product_id bigint, p_rate_structure varchar, p_rate_code varchar)
+ RETURNS varchar LANGUAGE sql STABLE AS $$
+SELECT CASE WHEN EXISTS (SELECT 1 FROM CUS_ADDRESS a JOIN ORD_DOMESTIC_SHIP_COUNTRY k ON k.COUNTRY_CODE = a.COUNTRY_CODE AND k.ORG_ID = p_org AND k.ORG_UNIT_ID = p_unit
+  WHERE a.CUS_ADDRESS_ID = p_address_id) THEN coalesce(nullif(r.DEFAULT_SHIP_VIA_CODE, ''), u.INTERNAL_DOMESTIC_SHIP_VIA)
+ ELSE coalesce(nullif(r.DEFAULT_FOREIGN_SHIP_VIA_CODE, ''), u.INTERNAL_FOREIGN_SHIP_VIA) END
+FROM APP_ORG_UNIT u LEFT JOIN PRODUCT_RATE_CODE r ON r.PRODUCT_ID = p_product_id AND r.RATE_STRUCTURE = p_rate_structure AND r.RATE_CODE = p_rate_code
+WHERE u.ORG_ID = p_org AND u.ORG_UNIT_ID = p_unit $$;
+-- An advertising line's fulfill status: A (may be invoiced) once the date its invoice rule names has
+-- come (order date, the media's own date, the linked product's available or start date, the issue's
+-- fulfill date), else N.
+CREATE FUNCTION udf_GetADVFulfillStatus(p_rule varchar, p_invoice_date timestamp, p_order_date timestamp, p_product_id bigint, p_issue_seq bigint, p_supplement_seq bigint)
+ RETURNS varchar LANGUAGE sql STABLE AS $$
+SELECT CASE WHEN CASE p_rule WHEN 'ORDER_DATE' THEN p_order_date WHEN 'CUSTOM' THEN p_invoice_date
+  WHEN 'AVAILABLE_DATE' THEN (SELECT AVAILABLE_DATE FROM PRODUCT WHERE PRODUCT_ID = p_product_id)
+  WHEN 'MTG_START_DATE' THEN (SELECT START_DATE FROM MTG_PRODUCT WHERE PRODUCT_ID = p_product_id)
+  WHEN 'XBT_START_DATE' THEN (SELECT START_DATE FROM XBT_PRODUCT WHERE PRODUCT_ID = p_product_id)
+  WHEN 'FULFILL_DATE' THEN (SELECT FULFILL_DATE FROM SUB_ISSUE WHERE PRODUCT_ID = p_product_id AND ISSUE_SEQ = p_issue_seq AND SUPPLEMENT_SEQ = p_supplement_seq)
+ END <= current_date THEN 'A' ELSE 'N' END $$;
+-- How many associates (status p_status, or all when it is empty) a membership line has and how many
+-- its dues schedule allows (the line's basis, else the schedule's default); a row only for a line
+-- whose schedule limits associates.
+CREATE FUNCTION DRATATIX_UDF_GET_AssociateMemberCount(p_order_no varchar, p_line integer, p_status varchar)
+ RETURNS TABLE (ASSOCIATE_MEMBER_COUNT integer, ALLOWED_MEMBERSHIPASSOCIATES_COUNT integer) LANGUAGE sql STABLE AS $$
+SELECT (SELECT count(*) FROM ORDER_MBR_ASSOCIATE a WHERE a.ORDER_NO = d.ORDER_NO AND a.ORDER_LINE_NO = d.ORDER_LINE_NO
+  AND (coalesce(p_status, '') = '' OR a.ASSOCIATE_STATUS_CODE = p_status))::integer, coalesce(sd.ASSOCIATES_ALLOWED, s.DEFAULT_ASSOCIATES_ALLOWED, 0)
+FROM ORDER_DETAIL d JOIN MBR_DUES_SCHEDULE s ON s.SCHEDULE_ID = d.DUES_SCHEDULE_ID AND s.LIMIT_ASSOCIATES_FLAG = 'Y'
+LEFT JOIN MBR_DUES_SCHEDULE_DETAIL sd ON sd.SCHEDULE_ID = s.SCHEDULE_ID AND sd.BASIS_FROM = d.DUES_SCHEDULE_BASIS_FROM
+WHERE d.ORDER_NO = p_order_no AND d.ORDER_LINE_NO = p_line $$;
+-- The members sharing a membership line: its associates with their relationship to the holder (or
+-- their associate class), age, facility card and the order's date.
+CREATE FUNCTION USR_UDF_GET_CUSTOMER_SHARING_MEMBERSHIP(p_order_no varchar, p_line integer)
+ RETURNS TABLE ("MasterCustomerId" varchar, "SubCustomerId" integer, "CustomerName" varchar, "Relationship" varchar, "Age" integer,
+  "FacilityAccessId" varchar, "OrderDate" timestamp) LANGUAGE sql STABLE AS $$
+SELECT a.MASTER_CUSTOMER_ID, a.SUB_CUSTOMER_ID, c.LAST_FIRST_NAME, coalesce((SELECT r.RELATIONSHIP_CODE FROM CUS_RELATIONSHIP r
+  WHERE r.MASTER_CUSTOMER_ID = d.SHIP_MASTER_CUSTOMER_ID AND r.SUB_CUSTOMER_ID = d.SHIP_SUB_CUSTOMER_ID AND r.RELATED_MASTER_CUSTOMER_ID = a.MASTER_CUSTOMER_ID
+  AND r.RELATED_SUB_CUSTOMER_ID = a.SUB_CUSTOMER_ID AND coalesce(r.ACTIVE_FLAG, 'Y') = 'Y' LIMIT 1), cl.DESCR, a.ASSOCIATE_CLASS_CODE),
+ date_part('year', age(c.BIRTH_DATE))::integer, c.USR_FACILITY_CARD_NUMBER, m.ORDER_DATE
+FROM ORDER_MBR_ASSOCIATE a JOIN ORDER_MASTER m ON m.ORDER_NO = a.ORDER_NO JOIN ORDER_DETAIL d ON d.ORDER_NO = a.ORDER_NO AND d.ORDER_LINE_NO = a.ORDER_LINE_NO
+JOIN CUSTOMER c ON c.MASTER_CUSTOMER_ID = a.MASTER_CUSTOMER_ID AND c.SUB_CUSTOMER_ID = a.SUB_CUSTOMER_ID
+LEFT JOIN APP_CODE cl ON cl.SUBSYSTEM = 'MBR' AND cl.TYPE = 'ASSOCIATE_CLASS' AND cl.CODE = a.ASSOCIATE_CLASS_CODE
+WHERE a.ORDER_NO = p_order_no AND a.ORDER_LINE_NO = p_line ORDER BY c.LAST_FIRST_NAME $$;
+-- The membership (MBR) products and the packages holding one that the unit's branch sells (all
+-- branches when none is given), of the subsystem asked for, active and on sale today.
+CREATE FUNCTION DRATATIX_UDF_GET_MbrPckDuesProducts(p_org varchar, p_unit varchar, p_branch varchar, p_subsystem varchar)
+ RETURNS TABLE (PRODUCT_ID bigint, SHORT_NAME varchar, PRODUCT_TYPE_CODE varchar) LANGUAGE sql STABLE AS $$
+SELECT p.PRODUCT_ID, p.SHORT_NAME, p.PRODUCT_TYPE_CODE FROM PRODUCT p
+WHERE p.ORG_ID = p_org AND p.ORG_UNIT_ID = p_unit AND (coalesce(p_subsystem, '') = '' OR p.SUBSYSTEM = p_subsystem)
+ AND (coalesce(p_branch, '') = '' OR p.USR_BRANCH = p_branch) AND p.PRODUCT_STATUS_CODE = 'A' AND coalesce(p.AVAILABLE_TO_ORDERS_FLAG, 'Y') = 'Y'
+ AND p.AVAILABLE_DATE <= localtimestamp AND (p.EXPIRATION_DATE IS NULL OR p.EXPIRATION_DATE >= localtimestamp)
+ AND (p.SUBSYSTEM = 'MBR' OR p.SUBSYSTEM = 'PCK' AND EXISTS (SELECT 1 FROM PRODUCT_COMPONENT k JOIN PRODUCT c ON c.PRODUCT_ID = k.COMPONENT_PRODUCT_ID
+  WHERE k.PRODUCT_ID = p.PRODUCT_ID AND c.SUBSYSTEM = 'MBR'))
+ORDER BY p.SHORT_NAME $$;
+-- A childcare order line's participation: the participant's grade, billing cycle and drafts, the
+-- line's rate code, the product's days and payment due dates (the line without a participation yet
+-- has one row with those left empty).
+CREATE FUNCTION DRATATIX_UDF_GET_CHILDCARE_PARTICIPATION_INFO(p_order_no varchar, p_line numeric)
+ RETURNS TABLE (DESCRIPTION varchar, LABEL_NAME varchar, SHIP_MASTER_CUSTOMER_ID varchar, USR_GRADE varchar, USR_Y_MIN_SESSIONS numeric, USR_BILLING_CYCLE varchar,
+  RATE_CODE varchar, USR_DRAFT_DISPLAY_DATE timestamp, USR_NUMBER_OF_PAYMENTS integer, RATE_CODE_MIN_SESSIONS varchar, USR_GRADE_DESCR varchar,
+  USR_BILLING_CYCLE_DESCR varchar, USR_RATE_CODE_DESC varchar, USR_Y_INITIAL_PAYMENT_DUE_DATE timestamp, USR_Y_LAST_PAYMENT_DUE_DATE timestamp,
+  USR_Y_MON varchar, USR_Y_TUE varchar, USR_Y_WED varchar, USR_Y_THU varchar, USR_Y_FRI varchar, USR_Y_SAT varchar, USR_Y_SUN varchar,
+  USR_PARTICIPANT_ID bigint, USR_Y_VARIABLE_PART_SCHEDULE_FLAG varchar, CYCLE_BEGIN_DATE timestamp, CYCLE_END_DATE timestamp, ORDER_DATE timestamp) LANGUAGE sql STABLE AS $$
+SELECT coalesce(d.DESCRIPTION, p.SHORT_NAME), c.LABEL_NAME, d.SHIP_MASTER_CUSTOMER_ID, o.USR_GRADE, NULL::numeric, o.USR_BILLING_CYCLE, d.RATE_CODE,
+ o.USR_DRAFT_DISPLAY_DATE, o.USR_NUMBER_OF_PAYMENTS, NULL::varchar, g.DESCR, b.DESCR, r.DESCR, i.USR_Y_INITIAL_PAYMENT_DUE_DATE, i.USR_Y_LAST_PAYMENT_DUE_DATE,
+ i.USR_Y_MON, i.USR_Y_TUE, i.USR_Y_WED, i.USR_Y_THU, i.USR_Y_FRI, i.USR_Y_SAT, i.USR_Y_SUN, o.USR_PARTICIPANT_ID, 'N'::varchar, d.CYCLE_BEGIN_DATE, d.CYCLE_END_DATE, m.ORDER_DATE
+FROM ORDER_DETAIL d JOIN ORDER_MASTER m ON m.ORDER_NO = d.ORDER_NO LEFT JOIN PRODUCT p ON p.PRODUCT_ID = d.PRODUCT_ID
+LEFT JOIN CUSTOMER c ON c.MASTER_CUSTOMER_ID = d.SHIP_MASTER_CUSTOMER_ID AND c.SUB_CUSTOMER_ID = d.SHIP_SUB_CUSTOMER_ID
+LEFT JOIN USR_Y_CCC_ORD_PARTICIPATION o ON o.ORDER_NO = d.ORDER_NO AND o.ORDER_LINE_NO = d.ORDER_LINE_NO
+LEFT JOIN USR_Y_PRODUCT_INFO i ON i.PRODUCT_ID = d.PRODUCT_ID
+LEFT JOIN PRODUCT_RATE_CODE r ON r.PRODUCT_ID = d.PRODUCT_ID AND r.RATE_STRUCTURE = d.RATE_STRUCTURE AND r.RATE_CODE = d.RATE_CODE
+LEFT JOIN APP_CODE g ON g.SUBSYSTEM = 'MTG' AND g.TYPE = 'USR_SCHOOLGRADE' AND g.CODE = o.USR_GRADE
+LEFT JOIN APP_CODE b ON b.SUBSYSTEM = 'ORD' AND b.TYPE = 'USR_BILLING_CYCLE' AND b.CODE = o.USR_BILLING_CYCLE
+WHERE d.ORDER_NO = p_order_no AND d.ORDER_LINE_NO = p_line ORDER BY o.USR_PARTICIPANT_ID $$;
+-- The sessions of a childcare line with the days chosen in each: the sessions its product offers
+-- and those already chosen.
+CREATE FUNCTION DRATATIX_UDF_GET_CHILDCARE_PARTICIPATION_DETAIL_INFO(p_order_no varchar, p_line numeric)
+ RETURNS TABLE (USR_Y_SESSION_CODE varchar, USR_Y_SESSION_DESCR varchar, USR_Y_MON varchar, USR_Y_TUE varchar, USR_Y_WED varchar, USR_Y_THU varchar,
+  USR_Y_FRI varchar, USR_Y_SAT varchar, USR_Y_SUN varchar, USR_PARTICIPANT_ID bigint) LANGUAGE sql STABLE AS $$
+WITH s AS (SELECT x.USR_SESSION_TYPE AS CODE FROM USR_Y_CCC_ORD_CPART_DETAIL x WHERE x.ORDER_NO = p_order_no AND x.ORDER_LINE_NO = p_line
+ UNION SELECT k.USR_SESSION_CODE FROM USR_Y_CCC_SESSION_CAPACITY k JOIN ORDER_DETAIL d ON d.PRODUCT_ID = k.PRODUCT_ID
+ WHERE d.ORDER_NO = p_order_no AND d.ORDER_LINE_NO = p_line AND coalesce(k.USR_ACTIVE_FLAG, 'Y') = 'Y')
+SELECT s.CODE, coalesce(a.DESCR, s.CODE), coalesce(x.USR_MON, 'N'), coalesce(x.USR_TUE, 'N'), coalesce(x.USR_WED, 'N'), coalesce(x.USR_THURS, 'N'),
+ coalesce(x.USR_FRI, 'N'), coalesce(x.USR_SAT, 'N'), coalesce(x.USR_SUN, 'N'), x.USR_PARTICIPANT_ID
+FROM s LEFT JOIN USR_Y_CCC_ORD_CPART_DETAIL x ON x.ORDER_NO = p_order_no AND x.ORDER_LINE_NO = p_line AND x.USR_SESSION_TYPE = s.CODE
+LEFT JOIN APP_CODE a ON a.SUBSYSTEM = 'USR' AND a.TYPE = 'USR_SESSION_TYPE' AND a.CODE = s.CODE
+ORDER BY a.DISPLAY_ORDER, s.CODE $$;
+-- A constituent's open order lines in the unit (order and line not cancelled) that use his address
+-- p_address_id as the line's or the order's ship-to or as the bill-to.
+CREATE FUNCTION udf_GetOpenOrders(p_address_id bigint, p_mcid varchar, p_scid integer, p_org varchar, p_unit varchar)
+ RETURNS TABLE (ORDER_NO varchar, ORDER_LINE_NO numeric, INVOICE_NO varchar, LINE_SHIP_MASTER_CUSTOMER_ID varchar, LINE_SHIP_SUB_CUSTOMER_ID integer,
+  SHIP_MASTER_CUSTOMER_ID varchar, SHIP_SUB_CUSTOMER_ID integer, BILL_MASTER_CUSTOMER_ID varchar, BILL_SUB_CUSTOMER_ID integer, LAST_FIRST_NAME varchar,
+  LINE_LEVEL_SHIP_ADDRESS_ID bigint, BILL_ADDRESS_ID bigint, DESCRIPTION varchar, SHIP_ADDRESS_ID bigint, SUBSYSTEM varchar, LINE_STATUS_CODE varchar,
+  ORDER_STATUS_CODE varchar, ORDER_DATE timestamp, ORG_ID varchar, ORG_UNIT_ID varchar, FULFILL_STATUS_CODE varchar) LANGUAGE sql STABLE AS $$
+SELECT m.ORDER_NO, d.ORDER_LINE_NO, d.INVOICE_NO, d.SHIP_MASTER_CUSTOMER_ID, d.SHIP_SUB_CUSTOMER_ID, m.SHIP_MASTER_CUSTOMER_ID, m.SHIP_SUB_CUSTOMER_ID,
+ m.BILL_MASTER_CUSTOMER_ID, m.BILL_SUB_CUSTOMER_ID, c.LAST_FIRST_NAME, nullif(d.SHIP_ADDRESS_ID, '')::bigint, m.BILL_ADDRESS_ID, coalesce(d.DESCRIPTION, p.SHORT_NAME),
+ m.SHIP_ADDRESS_ID, d.SUBSYSTEM, d.LINE_STATUS_CODE, m.ORDER_STATUS_CODE, m.ORDER_DATE, m.ORG_ID, m.ORG_UNIT_ID, d.FULFILL_STATUS_CODE
+FROM ORDER_MASTER m JOIN ORDER_DETAIL d ON d.ORDER_NO = m.ORDER_NO LEFT JOIN PRODUCT p ON p.PRODUCT_ID = d.PRODUCT_ID
+LEFT JOIN CUSTOMER c ON c.MASTER_CUSTOMER_ID = d.SHIP_MASTER_CUSTOMER_ID AND c.SUB_CUSTOMER_ID = d.SHIP_SUB_CUSTOMER_ID
+WHERE m.ORG_ID = p_org AND m.ORG_UNIT_ID = p_unit AND m.ORDER_STATUS_CODE <> 'C' AND d.LINE_STATUS_CODE <> 'C'
+ AND (d.SHIP_MASTER_CUSTOMER_ID = p_mcid AND d.SHIP_SUB_CUSTOMER_ID = p_scid AND d.SHIP_ADDRESS_ID = p_address_id::varchar
+  OR m.SHIP_MASTER_CUSTOMER_ID = p_mcid AND m.SHIP_SUB_CUSTOMER_ID = p_scid AND m.SHIP_ADDRESS_ID = p_address_id
+  OR m.BILL_MASTER_CUSTOMER_ID = p_mcid AND m.BILL_SUB_CUSTOMER_ID = p_scid AND m.BILL_ADDRESS_ID = p_address_id)
+ORDER BY m.ORDER_NO, d.ORDER_LINE_NO $$;
+-- A bill customer's order lines in the unit and currency whose transactions (payments negative) leave
+-- a credit, which is the amount available to transfer.
+CREATE FUNCTION udf_GetCustomerCreditBalances(p_mcid varchar, p_scid integer, p_org varchar, p_unit varchar, p_currency varchar)
+ RETURNS TABLE (ORDER_DATE timestamp, ORDER_NO varchar, ORDER_LINE_NO integer, SUBSYSTEM varchar, LINE_STATUS_CODE varchar, DESCRIPTION varchar,
+  SHIP_MASTER_CUSTOMER_ID varchar, SHIP_SUB_CUSTOMER_ID integer, SHIP_LABEL_NAME varchar, XRATE numeric, AVAILABLE_AMOUNT numeric) LANGUAGE sql STABLE AS $$
+SELECT m.ORDER_DATE, d.ORDER_NO, d.ORDER_LINE_NO::integer, d.SUBSYSTEM, d.LINE_STATUS_CODE, coalesce(d.DESCRIPTION, p.SHORT_NAME), d.SHIP_MASTER_CUSTOMER_ID,
+ d.SHIP_SUB_CUSTOMER_ID, c.LABEL_NAME, m.XRATE, -t.BALANCE
+FROM ORDER_MASTER m JOIN ORDER_DETAIL d ON d.ORDER_NO = m.ORDER_NO LEFT JOIN PRODUCT p ON p.PRODUCT_ID = d.PRODUCT_ID
+LEFT JOIN CUSTOMER c ON c.MASTER_CUSTOMER_ID = d.SHIP_MASTER_CUSTOMER_ID AND c.SUB_CUSTOMER_ID = d.SHIP_SUB_CUSTOMER_ID
+JOIN LATERAL (SELECT sum(f.ACTUAL_AMOUNT) AS BALANCE FROM FAR_TXN f WHERE f.ORDER_NO = d.ORDER_NO AND f.ORDER_LINE_NO = d.ORDER_LINE_NO) t ON t.BALANCE < 0
+WHERE m.BILL_MASTER_CUSTOMER_ID = p_mcid AND m.BILL_SUB_CUSTOMER_ID = p_scid AND m.ORG_ID = p_org AND m.ORG_UNIT_ID = p_unit
+ AND coalesce(d.CURRENCY_CODE, m.CURRENCY_CODE) = p_currency
+ORDER BY m.ORDER_DATE, d.ORDER_NO, d.ORDER_LINE_NO $$;
+-- The taxes on a product (its account in force on the date) at the destination (the point of sale's
+-- place, else the address): the sales taxes of its tax category (IS_TAX Y) and the VAT of its VAT
+-- category (N); for shipping (p_shipping 1) only those that tax shipping. The liability account
+-- only when p_liability is 1.
+CREATE FUNCTION udf_GetTaxRatesForProduct(p_product_id bigint, p_date timestamp, p_address_id bigint, p_pos varchar, p_country varchar, p_state varchar,
+  p_postal varchar, p_county varchar, p_city varchar, p_vat_id varchar, p_shipping varchar, p_ship_via varchar, p_liability varchar)
+ RETURNS TABLE (TAX_CATEGORY_CODE varchar, TAX_PCT numeric, LIABILITY_ACCOUNT varchar, IS_TAX varchar) LANGUAGE sql STABLE AS $$
+WITH a AS (SELECT x.*, p.ORG_ID, p.ORG_UNIT_ID FROM PRODUCT_ACCOUNT x JOIN PRODUCT p ON p.PRODUCT_ID = x.PRODUCT_ID
+  WHERE x.PRODUCT_ID = p_product_id AND x.EFFECTIVE_BEGIN_DATE <= p_date AND (x.EFFECTIVE_END_DATE IS NULL OR x.EFFECTIVE_END_DATE >= p_date)
+  ORDER BY x.EFFECTIVE_BEGIN_DATE DESC LIMIT 1),
+ w AS (SELECT CASE WHEN p_pos = 'Y' THEN p_country ELSE c.COUNTRY_CODE END AS COUNTRY, CASE WHEN p_pos = 'Y' THEN p_state ELSE c.STATE END AS STATE,
+  CASE WHEN p_pos = 'Y' THEN p_postal ELSE c.POSTAL_CODE END AS POSTAL, CASE WHEN p_pos = 'Y' THEN p_county ELSE c.COUNTY END AS COUNTY,
+  CASE WHEN p_pos = 'Y' THEN p_city ELSE c.CITY END AS CITY FROM (SELECT 1) o LEFT JOIN CUS_ADDRESS c ON c.CUS_ADDRESS_ID = p_address_id)
+SELECT t.TAX_CATEGORY_CODE, t.TAX_PCT, CASE WHEN p_liability = '1' THEN t.LIABILITY_ACCOUNT END, 'Y'::varchar FROM a, w, ORD_SALES_TAX t
+WHERE t.ORG_ID = a.ORG_ID AND t.ORG_UNIT_ID = a.ORG_UNIT_ID AND t.TAX_CATEGORY_CODE = a.TAX_CATEGORY_CODE AND t.COUNTRY_CODE = w.COUNTRY
+ AND (t.STATE_CODE IS NULL OR t.STATE_CODE = w.STATE) AND (t.COUNTY IS NULL OR t.COUNTY = w.COUNTY) AND (t.CITY IS NULL OR t.CITY = w.CITY)
+ AND (t.POSTAL_LOW IS NULL OR w.POSTAL >= t.POSTAL_LOW) AND (t.POSTAL_HIGH IS NULL OR w.POSTAL <= t.POSTAL_HIGH)
+ AND t.EFFECTIVE_BEGIN_DATE <= p_date AND (t.EFFECTIVE_END_DATE IS NULL OR t.EFFECTIVE_END_DATE >= p_date) AND (p_shipping <> '1' OR t.SHIPPING_TAXABLE_FLAG = 'Y')
+UNION ALL
+SELECT v.VAT_CATEGORY_CODE, v.VAT_PCT, CASE WHEN p_liability = '1' THEN v.LIABILITY_ACCOUNT END, 'N' FROM a, w, ORD_VAT_TAX v
+WHERE v.ORG_ID = a.ORG_ID AND v.ORG_UNIT_ID = a.ORG_UNIT_ID AND v.VAT_CATEGORY_CODE = a.VAT_CATEGORY_CODE AND v.COUNTRY_CODE = w.COUNTRY
+ AND v.EFFECTIVE_BEGIN_DATE <= p_date AND (v.EFFECTIVE_END_DATE IS NULL OR v.EFFECTIVE_END_DATE >= p_date)
+ AND (p_shipping <> '1' OR EXISTS (SELECT 1 FROM ORD_SHIPPING_MASTER s WHERE s.ORG_ID = a.ORG_ID AND s.ORG_UNIT_ID = a.ORG_UNIT_ID
+  AND s.SHIP_VIA_CODE = p_ship_via AND s.COUNTRY_CODE = w.COUNTRY AND s.VAT_TAXABLE_FLAG = 'Y')) $$;
+-- A user's favorite products and packages in the unit, with the list price of the unit's default rate
+-- structure (its default rate code first) in the organization's currency.
+CREATE FUNCTION udf_GetFavoriteItems(p_user varchar, p_org varchar, p_unit varchar, p_batch varchar)
+ RETURNS TABLE (PRODUCT_ID bigint, PRODUCT_CODE varchar, SHORT_NAME varchar, LONG_NAME varchar, AVAILABLE_FROM timestamp, AVAILABLE_TO timestamp,
+  SUBSYSTEM_DESC varchar, DEFAULT_RATE_STRUCTURE_DESC varchar, PRICE numeric, CURRENCY_CODE varchar, CURRENCY_SYMBOL varchar, FAVORITE_TYPE_CODE varchar,
+  MEMBERS_ONLY_FLAG varchar, SUBSYSTEM varchar, SORT_ORDER integer, USR_Y_CCC_FLAG varchar) LANGUAGE sql STABLE AS $$
+SELECT p.PRODUCT_ID, p.PRODUCT_CODE, p.SHORT_NAME, p.LONG_NAME, p.AVAILABLE_DATE, p.EXPIRATION_DATE, s.SUBSYSTEM_NAME, rs.DESCR, pr.PRICE, o.CURRENCY_CODE,
+ cu.CURRENCY_SYMBOL, f.FAVORITE_TYPE_CODE, p.MEMBERS_ONLY_FLAG, p.SUBSYSTEM, f.SORT_ORDER, p.USR_Y_CCC_FLAG
+FROM PSM_USER_FAVORITE f JOIN PRODUCT p ON p.PRODUCT_ID = f.PRODUCT_ID LEFT JOIN APP_SUBSYSTEM s ON s.SUBSYSTEM = p.SUBSYSTEM
+LEFT JOIN APP_ORGANIZATION o ON o.ORG_ID = p.ORG_ID LEFT JOIN APP_CURRENCY cu ON cu.CURRENCY_CODE = o.CURRENCY_CODE
+LEFT JOIN RATE_STRUCTURE rs ON rs.ORG_ID = p.ORG_ID AND rs.ORG_UNIT_ID = p.ORG_UNIT_ID AND rs.DEFAULT_STRUCTURE_FLAG = 'Y'
+LEFT JOIN LATERAL (SELECT x.PRICE FROM PRODUCT_PRICING x LEFT JOIN PRODUCT_RATE_CODE rc ON rc.PRODUCT_ID = x.PRODUCT_ID AND rc.RATE_STRUCTURE = x.RATE_STRUCTURE
+  AND rc.RATE_CODE = x.RATE_CODE WHERE x.PRODUCT_ID = p.PRODUCT_ID AND x.RATE_STRUCTURE = rs.RATE_STRUCTURE AND x.CURRENCY_CODE = o.CURRENCY_CODE
+  AND x.PRICE_BEGIN_DATE <= localtimestamp AND (x.PRICE_END_DATE IS NULL OR x.PRICE_END_DATE >= localtimestamp)
+  ORDER BY rc.DEFAULT_RATE_FLAG = 'Y' DESC, rc.SORT_ORDER LIMIT 1) pr ON true
+WHERE f.PSM_USER_ID = p_user AND p.ORG_ID = p_org AND p.ORG_UNIT_ID = p_unit ORDER BY f.SORT_ORDER $$;
+-- Links an employee (or subsidiary) to his employer (or parent) both ways in CUS_RELATIONSHIP unless
+-- a current link of that type is there; the first employer of an employee is his primary one.
+CREATE PROCEDURE usp_AddEmployeeEmployerRelationship(EmployeeMasterCustomerId varchar, EmployeeSubCustomerId integer, EmployeeRelatedName varchar,
+ EmployerMasterCustomerId varchar, EmployerSubCustomerId integer, RelationshipType varchar, RelationshipCode varchar, ReciprocalCode varchar, addoper varchar,
+ INOUT op_ErrorNo integer DEFAULT NULL, INOUT op_ErrorMessage varchar DEFAULT NULL) LANGUAGE plpgsql AS $$
+#variable_conflict use_variable
+DECLARE id1 bigint; id2 bigint;
+BEGIN
+ op_ErrorNo := 0;
+ IF EXISTS (SELECT 1 FROM CUS_RELATIONSHIP r WHERE r.MASTER_CUSTOMER_ID = EmployeeMasterCustomerId AND r.SUB_CUSTOMER_ID = EmployeeSubCustomerId
+  AND r.RELATED_MASTER_CUSTOMER_ID = EmployerMasterCustomerId AND r.RELATED_SUB_CUSTOMER_ID = EmployerSubCustomerId AND r.RELATIONSHIP_TYPE = RelationshipType
+  AND (r.END_DATE IS NULL OR r.END_DATE >= localtimestamp)) THEN RETURN; END IF;
+ id1 := GetNextId('CUS_RELATIONSHIP', 'CUS_RELATIONSHIP_ID', addoper);
+ id2 := GetNextId('CUS_RELATIONSHIP', 'CUS_RELATIONSHIP_ID', addoper);
+ INSERT INTO CUS_RELATIONSHIP (CUS_RELATIONSHIP_ID, MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, RELATED_MASTER_CUSTOMER_ID, RELATED_SUB_CUSTOMER_ID, RELATED_NAME,
+  RECIPROCAL_ID, BEGIN_DATE, PRIMARY_EMPLOYER_FLAG, ACTIVE_FLAG, RELATIONSHIP_TYPE, RELATIONSHIP_CODE, RECIPROCAL_CODE, ADDOPER, ADDDATE, CONCURRENCY_ID)
+ SELECT id1, EmployeeMasterCustomerId, EmployeeSubCustomerId, EmployerMasterCustomerId, EmployerSubCustomerId, c.LABEL_NAME, id2, current_date,
+  CASE WHEN upper(RelationshipType) = 'EMPLOYMENT' AND NOT EXISTS (SELECT 1 FROM CUS_RELATIONSHIP r WHERE r.MASTER_CUSTOMER_ID = EmployeeMasterCustomerId
+   AND r.SUB_CUSTOMER_ID = EmployeeSubCustomerId AND r.PRIMARY_EMPLOYER_FLAG = 'Y') THEN 'Y' ELSE 'N' END, 'Y', RelationshipType, RelationshipCode, ReciprocalCode,
+  addoper, localtimestamp, 0 FROM CUSTOMER c WHERE c.MASTER_CUSTOMER_ID = EmployerMasterCustomerId AND c.SUB_CUSTOMER_ID = EmployerSubCustomerId
+ UNION ALL SELECT id2, EmployerMasterCustomerId, EmployerSubCustomerId, EmployeeMasterCustomerId, EmployeeSubCustomerId, EmployeeRelatedName, id1, current_date,
+  'N', 'Y', RelationshipType, ReciprocalCode, RelationshipCode, addoper, localtimestamp, 0;
+END $$;
+-- Order transfer: each receipt paid on the line split from gives the new split line its share (the
+-- split line's part of the two lines' total), as a pair of transactions moving it over.
+CREATE PROCEDURE usp_TransferAmountToSplitLine(ip_application varchar, ip_date timestamp, ip_order_no varchar, ip_from_line integer, ip_to_line integer,
+ INOUT op_ErrorNo integer DEFAULT NULL, INOUT op_ErrorMessage varchar DEFAULT NULL) LANGUAGE plpgsql AS $$
+BEGIN
+ op_ErrorNo := 0;
+ INSERT INTO FAR_TXN (FAR_TXN_NO, ORDER_NO, ORDER_LINE_NO, RECEIPT_NO, TXN_TYPE_CODE, TXN_DATE, APPLICATION, ACTUAL_AMOUNT, BASE_AMOUNT, ACTUAL_CURRENCY_CODE,
+  BILL_MASTER_CUSTOMER_ID, BILL_SUB_CUSTOMER_ID, SHIP_MASTER_CUSTOMER_ID, SHIP_SUB_CUSTOMER_ID, ORG_ID, ORG_UNIT_ID, SUBSYSTEM, PRODUCT_ID, XRATE, XRATE_DATE,
+  ADDOPER, ADDDATE, CONCURRENCY_ID)
+ WITH s AS (SELECT sum(ACTUAL_TOTAL_AMOUNT) FILTER (WHERE ORDER_LINE_NO = ip_to_line) / nullif(sum(ACTUAL_TOTAL_AMOUNT), 0) AS SHARE FROM ORDER_DETAIL
+  WHERE ORDER_NO = ip_order_no AND ORDER_LINE_NO IN (ip_from_line, ip_to_line)),
+ r AS (SELECT f.RECEIPT_NO, max(f.TXN_TYPE_CODE) AS TYPE, round(sum(f.ACTUAL_AMOUNT) * s.SHARE, 2) AS ACTUAL, round(sum(f.BASE_AMOUNT) * s.SHARE, 2) AS BASE,
+  max(f.ACTUAL_CURRENCY_CODE) AS CURRENCY, max(f.XRATE) AS XRATE FROM FAR_TXN f, s
+  WHERE f.ORDER_NO = ip_order_no AND f.ORDER_LINE_NO = ip_from_line AND f.RECEIPT_NO IS NOT NULL GROUP BY f.RECEIPT_NO, s.SHARE)
+ SELECT GetNextId('FAR_TXN', 'FAR_TXN_NO'), d.ORDER_NO, d.ORDER_LINE_NO, r.RECEIPT_NO, r.TYPE, ip_date, ip_application,
+  CASE WHEN d.ORDER_LINE_NO = ip_to_line THEN r.ACTUAL ELSE -r.ACTUAL END, CASE WHEN d.ORDER_LINE_NO = ip_to_line THEN r.BASE ELSE -r.BASE END, r.CURRENCY,
+  m.BILL_MASTER_CUSTOMER_ID, m.BILL_SUB_CUSTOMER_ID, d.SHIP_MASTER_CUSTOMER_ID, d.SHIP_SUB_CUSTOMER_ID, m.ORG_ID, m.ORG_UNIT_ID, d.SUBSYSTEM, d.PRODUCT_ID,
+  r.XRATE, ip_date, 'SYSTEM', localtimestamp, 0
+ FROM r CROSS JOIN ORDER_DETAIL d JOIN ORDER_MASTER m ON m.ORDER_NO = d.ORDER_NO
+ WHERE d.ORDER_NO = ip_order_no AND d.ORDER_LINE_NO IN (ip_from_line, ip_to_line) AND r.ACTUAL <> 0;
+END $$;
+-- A line's payment schedule after ip_date: made from its product's schedule when the line has none,
+-- then each unprocessed installment due after ip_date set to its percentage of the line's total.
+-- (ip_application and ip_debug are not used.)
+CREATE PROCEDURE usp_CreateUpdateScheduledPayments(ip_order_no varchar, ip_order_line_no integer, ip_schedule_no varchar, ip_date timestamp,
+ ip_application varchar, ip_user varchar, ip_debug integer) LANGUAGE plpgsql AS $$
+DECLARE n bigint := coalesce(nullif(ip_schedule_no, '')::bigint, (SELECT max(ORDER_PAYMENT_SCHEDULE_NO) FROM ORDER_PAYMENT_SCHEDULE
+ WHERE ORDER_NO = ip_order_no AND ORDER_LINE_NO = ip_order_line_no));
+BEGIN
+ IF n IS NULL THEN
+  n := GetNextId('ORDER_PAYMENT_SCHEDULE', 'ORDER_PAYMENT_SCHEDULE_NO', ip_user);
+  INSERT INTO ORDER_PAYMENT_SCHEDULE (ORDER_PAYMENT_SCHEDULE_NO, ORDER_PAYMENT_SCHEDULE_SEQ, ORDER_NO, ORDER_LINE_NO, DUE_DATE, PERCENTAGE_DUE, DUE_AMOUNT,
+   CURRENCY_CODE, ADDOPER, ADDDATE, CONCURRENCY_ID)
+  SELECT n, row_number() OVER (ORDER BY s.DUE_DATE), d.ORDER_NO, d.ORDER_LINE_NO, s.DUE_DATE, s.PERCENTAGE_DUE, 0, d.CURRENCY_CODE, ip_user, localtimestamp, 0
+  FROM ORDER_DETAIL d JOIN PRODUCT_PAYMENT_SCHEDULE s ON s.PRODUCT_ID = d.PRODUCT_ID
+  WHERE d.ORDER_NO = ip_order_no AND d.ORDER_LINE_NO = ip_order_line_no AND s.DUE_DATE > ip_date;
+ END IF;
+ UPDATE ORDER_PAYMENT_SCHEDULE s SET DUE_AMOUNT = round(coalesce(d.BASE_TOTAL_AMOUNT, 0) * s.PERCENTAGE_DUE / 100, 2),
+  ACTUAL_DUE_AMOUNT = round(coalesce(d.ACTUAL_TOTAL_AMOUNT, 0) * s.PERCENTAGE_DUE / 100, 2), MODOPER = ip_user, MODDATE = localtimestamp
+ FROM ORDER_DETAIL d WHERE s.ORDER_PAYMENT_SCHEDULE_NO = n AND d.ORDER_NO = ip_order_no AND d.ORDER_LINE_NO = ip_order_line_no
+  AND s.PROCESS_DATE IS NULL AND s.DUE_DATE > ip_date;
+END $$;
+-- A receipt's gift certificates (the order lines it pays, as XML ORDER_DETAILS/ORDER_DETAIL with
+-- ORDER_NO, ORDER_LINE_NO, RECEIPT_NO): a certificate issued for each MISC line sold (once), worth the
+-- line's total; and for a receipt of the unit's gift-certificate receipt type, the amount paid
+-- redeemed from the certificate its reference names.
+CREATE PROCEDURE USR_USP_Y_GIFT_CERTIFICATES(ip_order_details text) LANGUAGE sql AS $$
+INSERT INTO USR_Y_GIFT_CERTIFICATES_VW (USR_GIFT_CERT_ID, USR_GIFT_CERT_NUMBER, USR_MASTER_CUSTOMER_ID, USR_SUB_CUSTOMER_ID, USR_SALE_ORDER_NO,
+ USR_SALE_ORDER_LINE_NO, USR_GIFT_CERT_ISSUE_DATE, USR_GIFT_CERT_AMOUNT, USR_PRINTED_FLAG, USR_ACTIVE_FLAG, USR_GIFT_REMAINING_VALUE)
+WITH n AS (SELECT d.*, GetNextId('USR_Y_GIFT_CERTIFICATES', 'USR_GIFT_CERT_ID') AS ID FROM ORDER_DETAIL d
+ WHERE (d.ORDER_NO, d.ORDER_LINE_NO) IN (SELECT x.ORDER_NO, x.ORDER_LINE_NO FROM XMLTABLE('/ORDER_DETAILS/ORDER_DETAIL' PASSING CAST(ip_order_details AS xml)
+  COLUMNS ORDER_NO varchar PATH 'ORDER_NO', ORDER_LINE_NO integer PATH 'ORDER_LINE_NO') x)
+ AND d.SUBSYSTEM = 'MISC' AND NOT EXISTS (SELECT 1 FROM USR_Y_GIFT_CERTIFICATES_VW g WHERE g.USR_SALE_ORDER_NO = d.ORDER_NO AND g.USR_SALE_ORDER_LINE_NO = d.ORDER_LINE_NO))
+SELECT ID, ID::varchar, SHIP_MASTER_CUSTOMER_ID, SHIP_SUB_CUSTOMER_ID, ORDER_NO, ORDER_LINE_NO, current_date, ACTUAL_TOTAL_AMOUNT, 'N', 'Y', ACTUAL_TOTAL_AMOUNT FROM n;
+WITH x AS (SELECT * FROM XMLTABLE('/ORDER_DETAILS/ORDER_DETAIL' PASSING CAST(ip_order_details AS xml)
+  COLUMNS ORDER_NO varchar PATH 'ORDER_NO', ORDER_LINE_NO integer PATH 'ORDER_LINE_NO', RECEIPT_NO bigint PATH 'RECEIPT_NO') x),
+ r AS (SELECT g.USR_GIFT_CERT_ID, g.USR_MASTER_CUSTOMER_ID, g.USR_SUB_CUSTOMER_ID, x.ORDER_NO, x.ORDER_LINE_NO, c.BATCH, c.RECEIPT_NO, c.RECEIPT_DATE,
+  c.BILL_MASTER_CUSTOMER_ID, c.BILL_SUB_CUSTOMER_ID, -(SELECT sum(f.ACTUAL_AMOUNT) FROM FAR_TXN f WHERE f.RECEIPT_NO = x.RECEIPT_NO AND f.ORDER_NO = x.ORDER_NO
+   AND f.ORDER_LINE_NO = x.ORDER_LINE_NO) AS AMOUNT
+  FROM x JOIN FAR_RECEIPT c ON c.RECEIPT_NO = x.RECEIPT_NO
+  JOIN APP_ORG_UNIT u ON u.ORG_ID = c.ORG_ID AND u.ORG_UNIT_ID = c.ORG_UNIT_ID AND u.USR_Y_GIFT_CERTIFICATE_RECEIPT = c.RECEIPT_TYPE_CODE
+  JOIN USR_Y_GIFT_CERTIFICATES_VW g ON g.USR_GIFT_CERT_NUMBER IN (c.RECEIPT_REFERENCE, c.CHECK_REFERENCE) AND g.USR_ACTIVE_FLAG = 'Y'),
+ i AS (INSERT INTO USR_Y_CUSTOMER_GIFT_CERT_REDEMPTIONS (USR_GIFT_CERT_ID, USR_MASTER_CUSTOMER_ID, USR_SUB_CUSTOMER_ID, USR_GIFT_REDEMPTION_ID, USR_ORDER_NO,
+  USR_ORDER_LINE_NO, USR_BATCH_NO, USR_REDEEM_AMOUNT, USR_REDEEM_DATE, USR_RECEIPT_NO, USR_REDEEM_MASTER_CUSTOMER_ID, USR_REDEEM_SUB_CUSTOMER_ID,
+  ADDOPER, ADDDATE, CONCURRENCY_ID)
+  SELECT r.USR_GIFT_CERT_ID, r.USR_MASTER_CUSTOMER_ID, r.USR_SUB_CUSTOMER_ID, coalesce((SELECT max(e.USR_GIFT_REDEMPTION_ID) FROM USR_Y_CUSTOMER_GIFT_CERT_REDEMPTIONS e
+   WHERE e.USR_GIFT_CERT_ID = r.USR_GIFT_CERT_ID), 0) + row_number() OVER (PARTITION BY r.USR_GIFT_CERT_ID ORDER BY r.ORDER_NO, r.ORDER_LINE_NO),
+   r.ORDER_NO, r.ORDER_LINE_NO, r.BATCH, r.AMOUNT, r.RECEIPT_DATE, r.RECEIPT_NO, r.BILL_MASTER_CUSTOMER_ID, r.BILL_SUB_CUSTOMER_ID, 'SYSTEM', localtimestamp, 0
+  FROM r WHERE r.AMOUNT > 0 RETURNING USR_GIFT_CERT_ID, USR_REDEEM_AMOUNT)
+UPDATE USR_Y_GIFT_CERTIFICATES_VW g SET USR_GIFT_REMAINING_VALUE = g.USR_GIFT_REMAINING_VALUE - s.AMOUNT
+FROM (SELECT USR_GIFT_CERT_ID, sum(USR_REDEEM_AMOUNT) AS AMOUNT FROM i GROUP BY 1) s WHERE g.USR_GIFT_CERT_ID = s.USR_GIFT_CERT_ID $$;
 CREATE VIEW CUS_ADDRESS_ALIAS_VW AS
 SELECT c.MASTER_CUSTOMER_ID, c.SUB_CUSTOMER_ID, c.ORG_ID, c.ORG_UNIT_ID, c.RECORD_TYPE, c.CUSTOMER_CLASS_CODE, c.CUSTOMER_STATUS_CODE, c.LABEL_NAME,
  c.FIRST_NAME, c.LAST_NAME, c.PRIMARY_EMAIL_ADDRESS, c.PRIMARY_PHONE, a.ADDRESS_1, a.ADDRESS_2, a.ADDRESS_3, a.ADDRESS_4, a.CITY, a.STATE, a.POSTAL_CODE, a.COUNTRY_CODE

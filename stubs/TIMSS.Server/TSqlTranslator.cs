@@ -26,6 +26,12 @@ namespace TIMSS.Server
             // Begin declare @x ... exec proc args, @x OUTPUT select 'Alias'=@x End -> select proc(args) as "Alias"
             code = Regex.Replace(code, @"\bbegin\s+declare\s+@(\w+)\s+[\w(), ]+?\s+exec\s+([\w.]+)\s+(.+?),\s*@\1\s+output\s+select\s+\u0001(?<n>\d+)\u0001\s*=\s*@\1\s+end\b",
                 m => "select " + m.Groups[2].Value + "(" + m.Groups[3].Value + ") as \"" + literal(m) + "\"", Options | RegexOptions.Singleline);
+            // declare @x int, @y ... exec proc ..., @x output: variables declared only to take output parameters, which go in as null.
+            code = Regex.Replace(code, @"^\s*declare\s+@\w+[\w(), @]*?\s+(?=exec(?:ute)?\s)", "", Options);
+            code = Regex.Replace(code, @"@\w+\s+output\b", "null", Options);
+            // A bare word given to a procedure is text in T-SQL (exec proc 'a', ORD001).
+            code = Regex.Replace(code, @"^(\s*exec(?:ute)?\s+[\w.]+)(.*)$", m => m.Groups[1].Value + Regex.Replace(m.Groups[2].Value,
+                @"(?<=^|,)(\s*)(?!null\b|default\b)([a-z_]\w*)(?=\s*(?:,|$))", "$1'$2'", Options), Options | RegexOptions.Singleline);
             // exec proc @a = x, @b = y -> call proc(a => x, b => y)
             code = Regex.Replace(code, @"^\s*exec(?:ute)?\s+([\w.]+)(.*)$",
                 m => "call " + m.Groups[1].Value + "(" + Regex.Replace(m.Groups[2].Value, @"@(\w+)\s*=", "$1 =>") + ")", Options | RegexOptions.Singleline);
@@ -46,17 +52,22 @@ namespace TIMSS.Server
             code = Regex.Replace(code, @"\bdelete\s+(?!from\b)", "delete from ", Options);
             // Statements run together without a semicolon are split before each insert, update, delete.
             code = Regex.Replace(code, @"(?<![;\s(])(\s+)(?=(?:insert|update|delete)\b)", ";$1", Options);
+            // T-SQL's count is an int (count_big is the bigint).
+            code = Regex.Replace(code, @"\bcount\s*\((\s*(?:distinct\s+)?[\w.*]+\s*)\)", "count($1)::int", Options);
             code = LimitForTop(code);
             return Regex.Replace(code, @"\u0001(\d+)\u0001", m => literals[int.Parse(m.Groups[1].Value, CultureInfo.InvariantCulture)]);
         }
 
-        /// <summary>select [distinct] top n ... -> select [distinct] ... limit n, the limit closing that select's own statement or subquery.</summary>
+        /// <summary>select [distinct] top n ... -> select [distinct] ... limit n, the limit closing that select's own statement or subquery;
+        /// a select of a union (T-SQL's top takes that select only) is put in brackets with its limit.</summary>
         private static string LimitForTop(string code)
         {
             var top = new Regex(@"\bselect(\s+distinct)?\s+top\s*\(?\s*(\d+|@\w+)\s*\)?", Options);
+            var setOp = new Regex(@"\G(?<!\w)(union|except|intersect)\b", Options);
             for (Match m = top.Match(code); m.Success; m = top.Match(code))
             {
                 int depth = 0, end = m.Index + m.Length;
+                bool inSet = Regex.IsMatch(code.Substring(0, m.Index), @"\b(union(\s+all)?|except|intersect)\s*$", Options);
                 for (; end < code.Length; end++)
                 {
                     char c = code[end];
@@ -64,9 +75,14 @@ namespace TIMSS.Server
                         depth++;
                     else if (c == ')' && depth-- == 0 || c == ';' && depth == 0)
                         break;
+                    else if (depth == 0 && setOp.IsMatch(code, end))
+                    {
+                        inSet = true;
+                        break;
+                    }
                 }
-                code = code.Substring(0, end) + " limit " + m.Groups[2].Value + " " + code.Substring(end);
-                code = code.Substring(0, m.Index) + "select" + m.Groups[1].Value + " " + code.Substring(m.Index + m.Length);
+                code = code.Substring(0, end) + " limit " + m.Groups[2].Value + (inSet ? ") " : " ") + code.Substring(end);
+                code = code.Substring(0, m.Index) + (inSet ? "(select" : "select") + m.Groups[1].Value + " " + code.Substring(m.Index + m.Length);
             }
             return code;
         }
