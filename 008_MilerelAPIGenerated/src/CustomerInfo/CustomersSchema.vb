@@ -59,6 +59,7 @@ Namespace CustomerInfo
                 "CreditCards=CustomerInfo.CustomerCreditCards",
                 "CustomerScore=CustomerInfo.CustomerScoreInfoList",
                 "CustomerScoreRollup=CustomerInfo.CustomerScoreRollupInfoList",
+                "CustomerBalance=CustomerInfo.CustomerBalanceInfoList",
                 "SystemActivities=CustomerInfo.SystemActivities",
                 "SegmentMembers=CustomerInfo.CustomerSegmentMembers",
                 "AdvertisingCustomer=AdvertisingInfo.AdvertisingCustomers",
