@@ -1,5 +1,5 @@
 -- Milerel database for PostgreSQL (loaded by db/pg.sh). Tables follow the Schema definitions of
--- 008_MilerelAPIGenerated (one table per TableName; "_VW" names are plain tables standing in for
+-- 008_MilerelAPIGenerated (one table per TableName; most "_VW" names are plain tables standing in for
 -- views); flags are 'Y'/'N'. Everything lives in schema dbo, which is on the search_path, so both
 -- dbo.X and X resolve; unquoted upper-case names fold to lower case.
 CREATE SCHEMA dbo;
@@ -7398,71 +7398,6 @@ CREATE TABLE ORDER_ADV_FAR_DETAIL_VW (
  PRODUCT_ID bigint,
  TAX_SHIP_CANCEL_FEE varchar(8000),
  UNINVOICED_BASE_BALANCE varchar(8000));
-CREATE TABLE ORDER_BALANCE_EBIZ_VW (
- BASE_BALANCE_AMOUNT numeric,
- BILL_MASTER_CUSTOMER_ID varchar(12),
- BILL_SUB_CUSTOMER_ID integer,
- CURRENCY_CODE varchar(24),
- ORG_ID varchar,
- ORG_UNIT_ID varchar);
-CREATE TABLE ORDER_BALANCE_VW (
- ACTUAL_BALANCE_AMOUNT numeric,
- ACTUAL_DEFERRED_AMOUNT numeric,
- ACTUAL_TOTAL_AMOUNT numeric,
- ADDRESS_1 varchar(80),
- ADDRESS_2 varchar(80),
- ALLOW_PAYMENT_FLAG varchar(1),
- AUTO_PAY_METHOD_CODE varchar(24),
- BASE_BALANCE_AMOUNT numeric,
- BASE_DEFERRED_AMOUNT numeric,
- BASE_TOTAL_AMOUNT numeric,
- BILL_LABEL_NAME varchar(8000),
- BILL_MASTER_CUSTOMER_ID varchar(12),
- BILL_SEARCH_NAME varchar(8000),
- BILL_SUB_CUSTOMER_ID integer,
- CREDIT_CARD_BILLING_DESCR varchar(25),
- CREDIT_CARD_CITY_BILLING_DESCR varchar(35),
- CREDIT_CARD_PHONE_BILLING_DESCR varchar(13),
- CREDIT_CARD_URL_BILLING_DESCR varchar(13),
- CITY varchar(40),
- CURRENCY_CODE varchar(24),
- DESCRIPTION varchar(100),
- DUE_DATE timestamp,
- XRATE numeric,
- XRATE_DATE timestamp,
- FIRST_NAME varchar(8000),
- FULFILL_STATUS_CODE varchar(24),
- INVOICE_DATE timestamp,
- INVOICE_NO varchar(10),
- INVOICE_POSTED_FLAG varchar(1),
- LAST_NAME varchar(60),
- LINE_STATUS_CODE varchar(24),
- LINE_TYPE_CODE varchar,
- NO_OF_DAYS integer,
- ORDER_DATE timestamp,
- ORDER_LINE_NO integer,
- ORDER_NO varchar(10),
- ORDER_QTY bigint,
- ORG_ID varchar(8),
- ORG_UNIT_ID varchar(8),
- PARENT_PRODUCT varchar(24),
- PAY_PRIORITY numeric,
- POSTAL_CODE varchar(15),
- PRICING_CURRENCY_CODE varchar(6),
- PRIMARY_EMAIL_ADDRESS varchar(100),
- PRIMARY_FAX varchar(100),
- PRIMARY_PHONE varchar(100),
- PRODUCT_CODE varchar(24),
- PRODUCT_ID bigint,
- SHIP_LABEL_NAME varchar(8000),
- SHIP_MASTER_CUSTOMER_ID varchar(12),
- SHIP_SEARCH_NAME varchar(8000),
- SHIP_SUB_CUSTOMER_ID integer,
- SHORT_NAME varchar(500),
- STATE varchar(40),
- SUBSYSTEM varchar(4),
- TAX_RATIO numeric,
- ACTUAL_WRITEOFF_AMOUNT numeric);
 CREATE TABLE ORDER_DEFERRED_RECEIPTS (
  ADDOPER varchar(20) NOT NULL,
  ADDDATE timestamp NOT NULL,
@@ -10248,36 +10183,6 @@ CREATE TABLE TRS_USER_ORGANIZATIONAL_ONLINE_REPORT_VW (
  ORG_ID varchar(8),
  ORG_UNIT_ID varchar(8),
  USER_ID varchar(20));
-CREATE TABLE TRS_USER_PSM_ONLINE_REPORT_VW (
- ONLINE_REPORT_MASTER_ID integer,
- REPORT_ID varchar,
- REPORT_HELPTEXT varchar,
- REPORT_TITLE varchar,
- FAVORITE_FLAG varchar(1),
- USERID varchar,
- FAVORITES_REPORT_ID integer,
- PARAMETER_NAME varchar,
- PARAMETER_VALUE varchar,
- ORG_ID varchar,
- ORG_UNIT_ID varchar,
- ADVANCED_PARAM_FLAG varchar(1),
- PARAM_CAPTION varchar,
- DISPLAY_ORDER integer);
-CREATE TABLE TRS_USER_PSM_RECENTLY_RUN_ONLINE_REPORT_VW (
- ONLINE_REPORT_MASTER_ID integer,
- REPORT_ID varchar(120),
- REPORT_HELPTEXT varchar(2000),
- REPORT_TITLE varchar(2000),
- FAVORITE_FLAG varchar(1),
- USERID varchar(20),
- FAVORITES_REPORT_ID integer,
- PARAMETER_NAME varchar(30),
- PARAMETER_VALUE varchar(2000),
- ORG_ID varchar(8),
- ORG_UNIT_ID varchar(8),
- ADVANCED_PARAM_FLAG varchar(1),
- PARAM_CAPTION varchar(60),
- DISPLAY_ORDER integer);
 CREATE TABLE TRS_USER_SETUP (
  APPLICATION varchar(120) NOT NULL,
  ORG_ID varchar(8) NOT NULL,
@@ -11920,6 +11825,50 @@ LEFT JOIN APP_CODE ls ON ls.SUBSYSTEM = 'ORD' AND ls.TYPE = 'LINE_STATUS' AND ls
 LEFT JOIN APP_CODE pt ON pt.SUBSYSTEM = d.SUBSYSTEM AND pt.TYPE = 'PRODUCT_TYPE' AND pt.CODE = d.PRODUCT_TYPE_CODE
 CROSS JOIN LATERAL (SELECT coalesce(sum(f.ACTUAL_AMOUNT), 0) AS PAID, coalesce(sum(f.ACTUAL_AMOUNT) FILTER (WHERE f.TXN_TYPE_CODE = '9'), 0) AS DEFERRED FROM FAR_TXN f
  WHERE f.ORDER_NO = d.ORDER_NO AND f.ORDER_LINE_NO = d.ORDER_LINE_NO AND f.TXN_TYPE_CODE IN ('1', '2', '3', '5', '9')) t;
+-- Order balances (ORDER_BALANCE_VW; receipts apply cash through it, FAR's order search lists it):
+-- each order line with its order, bill and ship customers, the bill address and the product. A
+-- line's balance is its total less its receipts and write-offs (FAR_TXN types 1, 2, 3, 9 and 5); the
+-- part its payment schedule makes due after today is deferred (negated), the rest the balance.
+CREATE VIEW ORDER_BALANCE_VW AS
+SELECT o.ACTUAL - z.ACTUAL AS ACTUAL_BALANCE_AMOUNT, -z.ACTUAL AS ACTUAL_DEFERRED_AMOUNT, d.ACTUAL_TOTAL_AMOUNT, a.ADDRESS_1, a.ADDRESS_2,
+ coalesce(d.ALLOW_PAYMENT_FLAG, 'Y') AS ALLOW_PAYMENT_FLAG, d.AUTO_PAY_METHOD_CODE, o.BASE - z.BASE AS BASE_BALANCE_AMOUNT, -z.BASE AS BASE_DEFERRED_AMOUNT,
+ d.BASE_TOTAL_AMOUNT, b.LABEL_NAME AS BILL_LABEL_NAME, m.BILL_MASTER_CUSTOMER_ID, b.SEARCH_NAME AS BILL_SEARCH_NAME, m.BILL_SUB_CUSTOMER_ID,
+ p.CREDIT_CARD_BILLING_DESCR, p.CREDIT_CARD_CITY_BILLING_DESCR, p.CREDIT_CARD_PHONE_BILLING_DESCR, p.CREDIT_CARD_URL_BILLING_DESCR, a.CITY,
+ coalesce(d.CURRENCY_CODE, m.CURRENCY_CODE) AS CURRENCY_CODE, d.DESCRIPTION, d.DUE_DATE, coalesce(d.XRATE, m.XRATE) AS XRATE,
+ coalesce(d.XRATE_DATE, m.XRATE_DATE) AS XRATE_DATE, b.FIRST_NAME, d.FULFILL_STATUS_CODE, d.INVOICE_DATE, d.INVOICE_NO,
+ coalesce(d.INVOICE_POSTED_FLAG, 'N') AS INVOICE_POSTED_FLAG, b.LAST_NAME, d.LINE_STATUS_CODE, d.LINE_TYPE_CODE, m.ORDER_DATE, d.ORDER_LINE_NO::integer AS ORDER_LINE_NO,
+ d.ORDER_NO, d.ORDER_QTY, m.ORG_ID, m.ORG_UNIT_ID, p.PARENT_PRODUCT, coalesce(d.PAY_PRIORITY, 0) AS PAY_PRIORITY, a.POSTAL_CODE, d.PRICING_CURRENCY_CODE,
+ b.PRIMARY_EMAIL_ADDRESS, b.PRIMARY_FAX, b.PRIMARY_PHONE, p.PRODUCT_CODE, d.PRODUCT_ID, s.LABEL_NAME AS SHIP_LABEL_NAME, d.SHIP_MASTER_CUSTOMER_ID,
+ s.SEARCH_NAME AS SHIP_SEARCH_NAME, d.SHIP_SUB_CUSTOMER_ID, p.SHORT_NAME, a.STATE, d.SUBSYSTEM,
+ coalesce(d.ACTUAL_TAX_AMOUNT, 0) / nullif(d.ACTUAL_TOTAL_AMOUNT, 0) AS TAX_RATIO, t.ACTUAL_WRITEOFF AS ACTUAL_WRITEOFF_AMOUNT
+FROM ORDER_MASTER m JOIN ORDER_DETAIL d ON d.ORDER_NO = m.ORDER_NO LEFT JOIN PRODUCT p ON p.PRODUCT_ID = d.PRODUCT_ID
+LEFT JOIN CUSTOMER b ON b.MASTER_CUSTOMER_ID = m.BILL_MASTER_CUSTOMER_ID AND b.SUB_CUSTOMER_ID = m.BILL_SUB_CUSTOMER_ID
+LEFT JOIN CUSTOMER s ON s.MASTER_CUSTOMER_ID = d.SHIP_MASTER_CUSTOMER_ID AND s.SUB_CUSTOMER_ID = d.SHIP_SUB_CUSTOMER_ID
+LEFT JOIN CUS_ADDRESS a ON a.CUS_ADDRESS_ID = m.BILL_ADDRESS_ID
+CROSS JOIN LATERAL (SELECT coalesce(sum(f.BASE_AMOUNT), 0) AS BASE, coalesce(sum(f.ACTUAL_AMOUNT), 0) AS ACTUAL,
+  coalesce(sum(f.ACTUAL_AMOUNT) FILTER (WHERE f.TXN_TYPE_CODE = '5'), 0) AS ACTUAL_WRITEOFF
+ FROM FAR_TXN f WHERE f.ORDER_NO = d.ORDER_NO AND f.ORDER_LINE_NO = d.ORDER_LINE_NO AND f.TXN_TYPE_CODE IN ('1', '2', '3', '5', '9')) t
+CROSS JOIN LATERAL (SELECT coalesce(d.BASE_TOTAL_AMOUNT, 0) + t.BASE AS BASE, coalesce(d.ACTUAL_TOTAL_AMOUNT, 0) + t.ACTUAL AS ACTUAL) o
+CROSS JOIN LATERAL (SELECT least(coalesce(sum(x.DUE_AMOUNT), 0), greatest(o.BASE, 0)) AS BASE, least(coalesce(sum(coalesce(x.ACTUAL_DUE_AMOUNT, x.DUE_AMOUNT)), 0),
+  greatest(o.ACTUAL, 0)) AS ACTUAL FROM ORDER_PAYMENT_SCHEDULE x
+ WHERE x.ORDER_NO = d.ORDER_NO AND x.ORDER_LINE_NO = d.ORDER_LINE_NO AND x.PROCESS_DATE IS NULL AND x.DUE_DATE > localtimestamp) z;
+-- A bill customer's balance per unit and currency (the sum of his lines' balances).
+CREATE VIEW ORDER_BALANCE_EBIZ_VW AS
+SELECT sum(BASE_BALANCE_AMOUNT) AS BASE_BALANCE_AMOUNT, BILL_MASTER_CUSTOMER_ID, BILL_SUB_CUSTOMER_ID, CURRENCY_CODE, ORG_ID, ORG_UNIT_ID
+FROM ORDER_BALANCE_VW GROUP BY BILL_MASTER_CUSTOMER_ID, BILL_SUB_CUSTOMER_ID, CURRENCY_CODE, ORG_ID, ORG_UNIT_ID;
+-- The reports' home page: a user's favorite reports (TRS_USER_PSM_ONLINE_REPORT_VW, with or without
+-- parameters) and recently run ones (_RECENTLY_RUN_, the runs that kept parameters), one row per
+-- parameter kept (ONLINE_REPORT_FAVORITES_RECENTLY_RUN_SP) with the report's caption for it and
+-- whether it is an advanced one; the unit is the user's default one.
+CREATE VIEW TRS_USER_PSM_ONLINE_REPORT_VW AS
+SELECT m.ONLINE_REPORT_MASTER_ID, m.REPORT_ID, m.REPORT_HELPTEXT, m.REPORT_TITLE, m.FAVORITE_FLAG, m.USERID, d.FAVORITES_REPORT_ID, d.PARAMETER_NAME,
+ d.PARAMETER_VALUE, u.ORG_ID, u.ORG_UNIT_ID, coalesce(a.ADVANCED_PARAM_FLAG, 'N') AS ADVANCED_PARAM_FLAG, coalesce(a.PARAM_CAPTION, d.PARAMETER_NAME) AS PARAM_CAPTION,
+ m.DISPLAY_ORDER
+FROM TRS_USER_ONLINE_REPORT_MASTER m LEFT JOIN TRS_USER_ONLINE_REPORT_DETAIL d ON d.ONLINE_REPORT_MASTER_ID = m.ONLINE_REPORT_MASTER_ID
+LEFT JOIN TRS_APPL_PARAMETER a ON a.APPLICATION = m.REPORT_ID AND a.PARAMETER_NAME = d.PARAMETER_NAME
+LEFT JOIN LATERAL (SELECT o.ORG_ID, o.ORG_UNIT_ID FROM PSM_ORGUNIT_MEMBER o WHERE o.USER_ID = m.USERID ORDER BY o.DEFAULT_FLAG = 'Y' DESC LIMIT 1) u ON true;
+CREATE VIEW TRS_USER_PSM_RECENTLY_RUN_ONLINE_REPORT_VW AS
+SELECT * FROM TRS_USER_PSM_ONLINE_REPORT_VW WHERE coalesce(FAVORITE_FLAG, 'N') <> 'Y' AND PARAMETER_NAME IS NOT NULL;
 -- FAR's pay open balance (usp_GetOrderToPay): the lines of the orders billed to the customer in the unit
 -- (of one order, or one line of it, when given), of at most maxRow orders (all when 0), then his totals:
 -- balance and credit (what overpaid lines hold). A line's balance is its total less its receipts and
@@ -12021,6 +11970,95 @@ BEGIN
   COLUMNS NAME varchar PATH '@PARAMETER_NAME', VALUE varchar PATH '@PARAMETER_VALUE') x;
 END $$;
 
+-- A customer's order balances (usp_CustomerOrderBalance, CRM360's credit info): the balance of all
+-- his orders billed in the unit, and that of his active ones (order and line not cancelled). The
+-- output parameters come back as the callers read them: rows of ParameterName and ParameterValue.
+CREATE PROCEDURE usp_CustomerOrderBalance(ip_MasterCustomerId varchar, ip_SubCustomerId integer, ip_OrgId varchar, ip_OrgUnitId varchar,
+ op_OrderBalance numeric DEFAULT 0, op_ActiveOrderBalance numeric DEFAULT 0, INOUT r_output refcursor DEFAULT NULL) LANGUAGE plpgsql AS $$
+BEGIN
+ OPEN r_output FOR WITH b AS (SELECT coalesce(sum(v.ACTUAL_BALANCE_AMOUNT), 0) AS ALL_LINES,
+   coalesce(sum(v.ACTUAL_BALANCE_AMOUNT) FILTER (WHERE m.ORDER_STATUS_CODE <> 'C' AND coalesce(v.LINE_STATUS_CODE, '') <> 'C'), 0) AS ACTIVE
+  FROM ORDER_BALANCE_VW v JOIN ORDER_MASTER m ON m.ORDER_NO = v.ORDER_NO
+  WHERE v.BILL_MASTER_CUSTOMER_ID = ip_MasterCustomerId AND v.BILL_SUB_CUSTOMER_ID = ip_SubCustomerId AND v.ORG_ID = ip_OrgId AND v.ORG_UNIT_ID = ip_OrgUnitId)
+ SELECT '@op_OrderBalance'::varchar AS "ParameterName", ALL_LINES AS "ParameterValue" FROM b
+ UNION ALL SELECT '@op_ActiveOrderBalance', ACTIVE FROM b;
+END $$;
+-- An order's sales transactions (usp_CallSalesTransaction, run when an order or a line is saved): for
+-- each line (or the one given) the part of its total (nothing once cancelled) that its sales
+-- transactions (FAR_TXN type 6) do not yet hold is booked as one more, in the batch and on its date
+-- (today without one), with the line's invoice. (ip_debug, ip_original_invoice_no, ip_is_on_transfer
+-- and ip_return_to_inventory are not used.)
+CREATE PROCEDURE usp_CallSalesTransaction(ip_order_no varchar, ip_order_line_no integer, ip_batch varchar, ip_batch_date timestamp, ip_txn_date timestamp,
+ ip_application varchar, ip_user varchar, ip_debug integer DEFAULT 0, ip_original_invoice_no varchar DEFAULT NULL, ip_is_on_transfer varchar DEFAULT 'NO',
+ ip_return_to_inventory varchar DEFAULT 'N') LANGUAGE sql AS $$
+INSERT INTO FAR_TXN (FAR_TXN_NO, ORDER_NO, ORDER_LINE_NO, TXN_TYPE_CODE, TXN_DATE, BATCH, APPLICATION, ACTUAL_AMOUNT, BASE_AMOUNT, ACTUAL_CURRENCY_CODE,
+ BILL_MASTER_CUSTOMER_ID, BILL_SUB_CUSTOMER_ID, SHIP_MASTER_CUSTOMER_ID, SHIP_SUB_CUSTOMER_ID, ORG_ID, ORG_UNIT_ID, SUBSYSTEM, PRODUCT_ID, XRATE, XRATE_DATE,
+ INVOICE_NO, INVOICE_DATE, POSTED_FLAG, ADDOPER, ADDDATE, CONCURRENCY_ID)
+SELECT GetNextId('FAR_TXN', 'FAR_TXN_NO', ip_user), d.ORDER_NO, d.ORDER_LINE_NO, '6', coalesce(ip_batch_date, ip_txn_date, current_date), nullif(ip_batch, ''),
+ ip_application, x.ACTUAL - t.ACTUAL, x.BASE - t.BASE, coalesce(d.CURRENCY_CODE, m.CURRENCY_CODE), m.BILL_MASTER_CUSTOMER_ID, m.BILL_SUB_CUSTOMER_ID,
+ coalesce(d.SHIP_MASTER_CUSTOMER_ID, m.SHIP_MASTER_CUSTOMER_ID), coalesce(d.SHIP_SUB_CUSTOMER_ID, m.SHIP_SUB_CUSTOMER_ID), m.ORG_ID, m.ORG_UNIT_ID, d.SUBSYSTEM,
+ d.PRODUCT_ID, coalesce(d.XRATE, m.XRATE), coalesce(d.XRATE_DATE, m.XRATE_DATE), d.INVOICE_NO, d.INVOICE_DATE, 'N', ip_user, localtimestamp, 0
+FROM ORDER_MASTER m JOIN ORDER_DETAIL d ON d.ORDER_NO = m.ORDER_NO
+CROSS JOIN LATERAL (SELECT CASE WHEN d.LINE_STATUS_CODE = 'C' THEN 0 ELSE coalesce(d.ACTUAL_TOTAL_AMOUNT, 0) END AS ACTUAL,
+ CASE WHEN d.LINE_STATUS_CODE = 'C' THEN 0 ELSE coalesce(d.BASE_TOTAL_AMOUNT, 0) END AS BASE) x
+CROSS JOIN LATERAL (SELECT coalesce(sum(f.ACTUAL_AMOUNT), 0) AS ACTUAL, coalesce(sum(f.BASE_AMOUNT), 0) AS BASE FROM FAR_TXN f
+ WHERE f.ORDER_NO = d.ORDER_NO AND f.ORDER_LINE_NO = d.ORDER_LINE_NO AND f.TXN_TYPE_CODE = '6') t
+WHERE m.ORDER_NO = ip_order_no AND (ip_order_line_no IS NULL OR d.ORDER_LINE_NO = ip_order_line_no) AND (x.ACTUAL <> t.ACTUAL OR x.BASE <> t.BASE) $$;
+-- A memo on an order line (usp_AddMemoTransaction, an adjustment's or price change's comments): a
+-- sales transaction of no amount that carries the comments, in the batch and on its date (today
+-- without one), with the invoice given. (ip_debug is not used.)
+CREATE PROCEDURE usp_AddMemoTransaction(ip_order_no varchar, ip_order_line_no integer, ip_comments varchar, ip_batch varchar, ip_batch_date timestamp,
+ ip_application varchar, ip_user varchar, ip_debug integer DEFAULT 0, ip_invoice_no varchar DEFAULT NULL, ip_invoice_date timestamp DEFAULT NULL) LANGUAGE sql AS $$
+INSERT INTO FAR_TXN (FAR_TXN_NO, ORDER_NO, ORDER_LINE_NO, TXN_TYPE_CODE, TXN_DATE, BATCH, APPLICATION, ACTUAL_AMOUNT, BASE_AMOUNT, ACTUAL_CURRENCY_CODE,
+ BILL_MASTER_CUSTOMER_ID, BILL_SUB_CUSTOMER_ID, SHIP_MASTER_CUSTOMER_ID, SHIP_SUB_CUSTOMER_ID, ORG_ID, ORG_UNIT_ID, SUBSYSTEM, PRODUCT_ID, XRATE, XRATE_DATE,
+ INVOICE_NO, INVOICE_DATE, COMMENTS, POSTED_FLAG, ADDOPER, ADDDATE, CONCURRENCY_ID)
+SELECT GetNextId('FAR_TXN', 'FAR_TXN_NO', ip_user), d.ORDER_NO, d.ORDER_LINE_NO, '6', coalesce(ip_batch_date, current_date), nullif(ip_batch, ''),
+ coalesce(ip_application, m.APPLICATION), 0, 0, coalesce(d.CURRENCY_CODE, m.CURRENCY_CODE), m.BILL_MASTER_CUSTOMER_ID, m.BILL_SUB_CUSTOMER_ID,
+ coalesce(d.SHIP_MASTER_CUSTOMER_ID, m.SHIP_MASTER_CUSTOMER_ID), coalesce(d.SHIP_SUB_CUSTOMER_ID, m.SHIP_SUB_CUSTOMER_ID), m.ORG_ID, m.ORG_UNIT_ID, d.SUBSYSTEM,
+ d.PRODUCT_ID, coalesce(d.XRATE, m.XRATE), coalesce(d.XRATE_DATE, m.XRATE_DATE), nullif(ip_invoice_no, ''), ip_invoice_date, ip_comments, 'N', ip_user, localtimestamp, 0
+FROM ORDER_MASTER m JOIN ORDER_DETAIL d ON d.ORDER_NO = m.ORDER_NO WHERE m.ORDER_NO = ip_order_no AND d.ORDER_LINE_NO = ip_order_line_no $$;
+-- Moves ip_amount of a receipt from one order line to another (usp_TransferReceipt: receipt transfer,
+-- order transfer): a transaction of the receipt on each line, the from line's undoing part of its
+-- payment (of the type the receipt paid it with), the to line's paying it; the base amount at the
+-- receipt's rate on the from line. A payor given becomes the receipt's. (ip_transfer_mode, the
+-- currencies and ip_lock_profile are not used.)
+CREATE PROCEDURE usp_TransferReceipt(ip_receipt_no bigint, ip_transfer_mode varchar, ip_from_order_no varchar, ip_from_line integer, ip_currency_from varchar,
+ ip_to_order_no varchar, ip_to_line integer, ip_currency_to varchar, ip_amount numeric, ip_payor_master_customer_id varchar, ip_payor_sub_customer_id integer,
+ ip_user varchar, ip_application varchar, ip_batch varchar, ip_lock_profile integer DEFAULT 0) LANGUAGE plpgsql AS $$
+DECLARE r record;
+BEGIN
+ SELECT coalesce(max(f.TXN_TYPE_CODE), '1') AS TYPE, coalesce(sum(f.BASE_AMOUNT) / nullif(sum(f.ACTUAL_AMOUNT), 0), 1) AS RATIO INTO r FROM FAR_TXN f
+  WHERE f.RECEIPT_NO = ip_receipt_no AND f.ORDER_NO = ip_from_order_no AND f.ORDER_LINE_NO = ip_from_line AND f.TXN_TYPE_CODE IN ('1', '2', '3', '9');
+ INSERT INTO FAR_TXN (FAR_TXN_NO, ORDER_NO, ORDER_LINE_NO, RECEIPT_NO, TXN_TYPE_CODE, TXN_DATE, BATCH, APPLICATION, ACTUAL_AMOUNT, BASE_AMOUNT,
+  ACTUAL_CURRENCY_CODE, BILL_MASTER_CUSTOMER_ID, BILL_SUB_CUSTOMER_ID, SHIP_MASTER_CUSTOMER_ID, SHIP_SUB_CUSTOMER_ID, ORG_ID, ORG_UNIT_ID, SUBSYSTEM, PRODUCT_ID,
+  XRATE, XRATE_DATE, POSTED_FLAG, ADDOPER, ADDDATE, CONCURRENCY_ID)
+ SELECT GetNextId('FAR_TXN', 'FAR_TXN_NO', ip_user), d.ORDER_NO, d.ORDER_LINE_NO, ip_receipt_no, r.TYPE, current_date, coalesce(nullif(ip_batch, ''), c.BATCH),
+  ip_application, s.SIGN * ip_amount, round(s.SIGN * ip_amount * r.RATIO, 2), coalesce(d.CURRENCY_CODE, m.CURRENCY_CODE), m.BILL_MASTER_CUSTOMER_ID,
+  m.BILL_SUB_CUSTOMER_ID, coalesce(d.SHIP_MASTER_CUSTOMER_ID, m.SHIP_MASTER_CUSTOMER_ID), coalesce(d.SHIP_SUB_CUSTOMER_ID, m.SHIP_SUB_CUSTOMER_ID), m.ORG_ID,
+  m.ORG_UNIT_ID, d.SUBSYSTEM, d.PRODUCT_ID, c.XRATE, c.XRATE_DATE, 'N', ip_user, localtimestamp, 0
+ FROM (VALUES (ip_from_order_no, ip_from_line, 1), (ip_to_order_no, ip_to_line, -1)) s (ORDER_NO, LINE, SIGN)
+ JOIN ORDER_DETAIL d ON d.ORDER_NO = s.ORDER_NO AND d.ORDER_LINE_NO = s.LINE JOIN ORDER_MASTER m ON m.ORDER_NO = d.ORDER_NO
+ JOIN FAR_RECEIPT c ON c.RECEIPT_NO = ip_receipt_no;
+ UPDATE FAR_RECEIPT SET MASTER_CUSTOMER_ID = ip_payor_master_customer_id, SUB_CUSTOMER_ID = coalesce(ip_payor_sub_customer_id, 0), MODOPER = ip_user,
+  MODDATE = localtimestamp WHERE RECEIPT_NO = ip_receipt_no AND coalesce(ip_payor_master_customer_id, '') <> '';
+END $$;
+-- Posts a receipt (usp_DistributeReceipt: a new one in a posting batch, or its reversal once
+-- cancelled): each of its transactions not yet posted is distributed to the general ledger (FAR_TXN_DETAIL)
+-- as cash, on the unit's cash account for the receipt's type and currency, against receivables, on
+-- the line's AR account (the unit's unapplied receipt account without one); then they and the
+-- receipt are marked posted. (ip_mode tells the two apart only for the caller; ip_debug is not used.)
+CREATE PROCEDURE usp_DistributeReceipt(ip_receipt_no bigint, ip_mode varchar, ip_user varchar, ip_debug integer DEFAULT 0) LANGUAGE sql AS $$
+INSERT INTO FAR_TXN_DETAIL (FAR_TXN_NO, ORG_ID, ACCOUNT, TXN_FUNCTION_CODE, COMPANY_NUMBER, BASE_AMOUNT, ORDER_NO, ORDER_LINE_NO, ADDOPER, ADDDATE)
+SELECT f.FAR_TXN_NO, f.ORG_ID, g.ACCOUNT, g.FUNCTION, a.COMPANY_NUMBER, g.AMOUNT, f.ORDER_NO, f.ORDER_LINE_NO, ip_user, localtimestamp
+FROM FAR_TXN f JOIN FAR_RECEIPT c ON c.RECEIPT_NO = f.RECEIPT_NO
+JOIN LATERAL (SELECT x.DEBIT_ACCOUNT, x.COMPANY_NUMBER FROM FGL_CASH_ACCOUNT x WHERE x.ORG_ID = c.ORG_ID AND x.ORG_UNIT_ID = c.ORG_UNIT_ID
+ AND x.RECEIPT_TYPE_CODE = c.RECEIPT_TYPE_CODE AND x.CURRENCY_CODE = c.CURRENCY_CODE ORDER BY x.DEFAULT_FLAG = 'Y' DESC LIMIT 1) a ON true
+LEFT JOIN ORDER_DETAIL d ON d.ORDER_NO = f.ORDER_NO AND d.ORDER_LINE_NO = f.ORDER_LINE_NO
+LEFT JOIN FGL_SYSTEM_ACCOUNT s ON s.ORG_ID = c.ORG_ID AND s.ORG_UNIT_ID = c.ORG_UNIT_ID AND s.COMPANY_NUMBER = a.COMPANY_NUMBER
+CROSS JOIN LATERAL (VALUES (a.DEBIT_ACCOUNT, 'CASH', -f.BASE_AMOUNT), (coalesce(d.AR_ACCOUNT, s.UNAPPLIED_RECEIPT_ACCOUNT), 'AR', f.BASE_AMOUNT)) g (ACCOUNT, FUNCTION, AMOUNT)
+WHERE f.RECEIPT_NO = ip_receipt_no AND coalesce(f.POSTED_FLAG, 'N') <> 'Y' AND g.ACCOUNT IS NOT NULL;
+UPDATE FAR_TXN SET POSTED_FLAG = 'Y', MODOPER = ip_user, MODDATE = localtimestamp WHERE RECEIPT_NO = ip_receipt_no AND coalesce(POSTED_FLAG, 'N') <> 'Y';
+UPDATE FAR_RECEIPT SET POSTED_FLAG = 'Y', MODOPER = ip_user, MODDATE = localtimestamp WHERE RECEIPT_NO = ip_receipt_no $$;
 -- The staff who take contact-tracking calls per topic and the calls each was given (read by
 -- 005 ContactTrackingActivity.AssignBestStaffToHandleCall; no Schema of 008 defines it).
 CREATE TABLE MRM_STAFF_ASSIGNMENT (

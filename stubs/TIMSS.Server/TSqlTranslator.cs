@@ -23,6 +23,9 @@ namespace TIMSS.Server
             });
             MatchEvaluator literal = m => literals[int.Parse(m.Groups["n"].Value, CultureInfo.InvariantCulture)].Trim('\'');
 
+            // A batch that opens with a procedure's name runs it: T-SQL lets exec be left out there (usp_X 'a', 1).
+            code = Regex.Replace(code, @"^(\s*)(?!(?:select|insert|update|delete|exec|execute|declare|begin|with|if|set|create|alter|drop|truncate|call|values|while|print|return|merge|open|fetch|close|commit|rollback)\b)(?=[a-z_][\w.]*(?:\s|$))", "$1exec ", Options);
+
             // Begin declare @x ... exec proc args, @x OUTPUT select 'Alias'=@x End -> select proc(args) as "Alias"
             code = Regex.Replace(code, @"\bbegin\s+declare\s+@(\w+)\s+[\w(), ]+?\s+exec\s+([\w.]+)\s+(.+?),\s*@\1\s+output\s+select\s+\u0001(?<n>\d+)\u0001\s*=\s*@\1\s+end\b",
                 m => "select " + m.Groups[2].Value + "(" + m.Groups[3].Value + ") as \"" + literal(m) + "\"", Options | RegexOptions.Singleline);
