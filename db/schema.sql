@@ -12068,6 +12068,222 @@ CREATE TABLE MRM_STAFF_ASSIGNMENT (
  CALL_TOPIC_SUBCODE varchar(24),
  STAFF_USER_ID varchar(20) NOT NULL,
  CALLS_ASSIGNED integer NOT NULL DEFAULT 0);
+-- The batch a user's branch takes payments in (USR_USP_Y_Auto_Create_Batch, order entry's "use batch"):
+-- his open batch (available or being edited) of the branch today in the unit, else a new one numbered as
+-- GetBatchNextID does (the date yyyymmdd and a serial); the branch is kept in its comments. The batch
+-- id comes back as the first cell. (ip_CalledFromPGo, ipFromScreen and the op_ parameters are not used.)
+CREATE PROCEDURE USR_USP_Y_Auto_Create_Batch(ipuser_id varchar, ipBranch varchar, ipOrg_id varchar, ipOrg_unit_id varchar,
+ ip_CalledFromPGo varchar DEFAULT 'N', ipFromScreen varchar DEFAULT 'N', op_Error_no varchar DEFAULT NULL, op_Error_message varchar DEFAULT NULL,
+ op_Batch_Name varchar DEFAULT NULL, INOUT r_batch refcursor DEFAULT NULL) LANGUAGE plpgsql AS $$
+DECLARE d timestamp := date_trunc('day', localtimestamp); note varchar := 'Branch ' || coalesce(ipBranch, ''); b varchar;
+BEGIN
+ SELECT BATCH INTO b FROM FAR_BATCH WHERE ORG_ID = ipOrg_id AND ORG_UNIT_ID = ipOrg_unit_id AND BATCH_DATE = d AND COMMENTS = note
+  AND upper(EDITING_OPERATOR) = upper(ipuser_id) AND BATCH_STATUS_CODE IN ('AVAILABLE', 'EDITING') ORDER BY BATCH DESC LIMIT 1;
+ IF b IS NULL THEN
+  SELECT to_char(d, 'YYYYMMDD') || lpad((coalesce(max(substring(BATCH FROM 9)::integer), 0) + 1)::text, 2, '0') INTO b FROM FAR_BATCH
+   WHERE ORG_ID = ipOrg_id AND ORG_UNIT_ID = ipOrg_unit_id AND BATCH ~ ('^' || to_char(d, 'YYYYMMDD') || '[0-9]+$');
+  INSERT INTO FAR_BATCH (ORG_ID, ORG_UNIT_ID, BATCH, BATCH_DATE, BATCH_TYPE_CODE, BATCH_STATUS_CODE, COMMENTS, CC_SETTLED_FLAG, POS_FLAG, EDITING_OPERATOR,
+   ADDOPER, ADDDATE, CONCURRENCY_ID) VALUES (ipOrg_id, ipOrg_unit_id, b, d, 'STD', 'AVAILABLE', note, 'N', 'N', upper(ipuser_id), ipuser_id, localtimestamp, 0);
+ END IF;
+ OPEN r_batch FOR SELECT b AS BATCH;
+END $$;
+-- Reporting jobs submitted to the job queue (TRS_JOB_ID from GetNextId, as OrderCommon takes it), with
+-- the setup they run and their parameters (a PARAMETERS document).
+CREATE TABLE TRS_JOB (TRS_JOB_ID bigint NOT NULL, APPLICATION varchar(120) NOT NULL, ORG_ID varchar(8), ORG_UNIT_ID varchar(8), SETUP_CODE varchar(24),
+ JOB_QUEUE varchar, JOB_PRIORITY numeric, JOB_PARAMETER_XML text, JOB_STATUS_CODE varchar(24) NOT NULL, SUBMITTED_BY varchar(20), SUBMIT_DATE timestamp,
+ ADDOPER varchar(20), ADDDATE timestamp, MODOPER varchar(20), MODDATE timestamp, CONCURRENCY_ID bigint, PRIMARY KEY (TRS_JOB_ID));
+-- A reporting setup's parameter defaults (read by 005 OrderMaster.GetDefaultSetupforRenewal).
+CREATE TABLE TRS_USER_PARAMETER (APPLICATION varchar(120) NOT NULL, ORG_ID varchar(8) NOT NULL, ORG_UNIT_ID varchar(8) NOT NULL, SETUP_CODE varchar(24) NOT NULL,
+ PARAMETER_NAME varchar(30) NOT NULL, DEFAULT_VALUE varchar(2000), ADDOPER varchar(20), ADDDATE timestamp, MODOPER varchar(20), MODDATE timestamp,
+ CONCURRENCY_ID bigint, PRIMARY KEY (APPLICATION, ORG_ID, ORG_UNIT_ID, SETUP_CODE, PARAMETER_NAME));
+-- Submits a job (USR_USP_Y_SUBMIT_TRS_JOB, finalizing a childcare order): queued with the setup's queue
+-- and priority. The output parameters come back as rows of ParameterName and ParameterValue, the job id first.
+CREATE PROCEDURE USR_USP_Y_SUBMIT_TRS_JOB(IP_APPLICATION varchar, ip_ORG_ID varchar, ip_ORG_UNIT_ID varchar, IP_SETUP_CODE varchar, IP_ADDOPER varchar,
+ IP_SUBMITTED_BY varchar, IP_JOB_PARAMETER_XML text, OP_TRS_JOB_ID varchar DEFAULT NULL, OP_ERRORNO varchar DEFAULT NULL, OP_ERRORMESSAGE varchar DEFAULT NULL,
+ INOUT r_output refcursor DEFAULT NULL) LANGUAGE plpgsql AS $$
+DECLARE id bigint := GetNextId('TRS_JOB', 'TRS_JOB_ID', IP_ADDOPER);
+BEGIN
+ INSERT INTO TRS_JOB (TRS_JOB_ID, APPLICATION, ORG_ID, ORG_UNIT_ID, SETUP_CODE, JOB_QUEUE, JOB_PRIORITY, JOB_PARAMETER_XML, JOB_STATUS_CODE, SUBMITTED_BY,
+  SUBMIT_DATE, ADDOPER, ADDDATE, CONCURRENCY_ID)
+ SELECT id, IP_APPLICATION, ip_ORG_ID, ip_ORG_UNIT_ID, IP_SETUP_CODE, s.JOB_QUEUE, s.JOB_PRIORITY, IP_JOB_PARAMETER_XML, 'SUBMITTED', IP_SUBMITTED_BY,
+  localtimestamp, IP_ADDOPER, localtimestamp, 0
+ FROM (SELECT 1) o LEFT JOIN TRS_USER_SETUP s ON s.APPLICATION = IP_APPLICATION AND s.ORG_ID = ip_ORG_ID AND s.ORG_UNIT_ID = ip_ORG_UNIT_ID AND s.SETUP_CODE = IP_SETUP_CODE;
+ OPEN r_output FOR SELECT '@OP_TRS_JOB_ID'::varchar AS "ParameterName", id::varchar AS "ParameterValue"
+  UNION ALL SELECT '@OP_ERRORNO', '0' UNION ALL SELECT '@OP_ERRORMESSAGE', '';
+END $$;
+-- A childcare order line's attendance calendar (USR_USP_Y_GenerateCalendarForShipCus, after its participants'
+-- days are saved): its sessions neither invoiced nor attended are dropped, then each participant gets a
+-- scheduled session on every day of the line's cycle that he takes that session, unless the product's
+-- session is closed that day. The output parameters come back as rows of ParameterName and ParameterValue.
+CREATE PROCEDURE USR_USP_Y_GenerateCalendarForShipCus(ip_order_no varchar, ip_order_line_no numeric, ip_addoper varchar, op_ErrorNo varchar DEFAULT NULL,
+ op_ErrorMessage varchar DEFAULT NULL, INOUT r_output refcursor DEFAULT NULL) LANGUAGE plpgsql AS $$
+DECLARE d record; msg varchar;
+BEGIN
+ SELECT x.PRODUCT_ID, x.CYCLE_BEGIN_DATE, x.CYCLE_END_DATE, x.RATE_STRUCTURE, x.RATE_CODE INTO d FROM ORDER_DETAIL x
+  WHERE x.ORDER_NO = ip_order_no AND x.ORDER_LINE_NO = ip_order_line_no;
+ IF d.CYCLE_BEGIN_DATE IS NULL OR d.CYCLE_END_DATE IS NULL THEN
+  msg := format('Order line %s-%s has no cycle dates to schedule.', ip_order_no, ip_order_line_no);
+ ELSE
+  DELETE FROM USR_Y_CCC_ORD_ATTENDANCE a WHERE a.USR_ORDER_NO = ip_order_no AND a.USR_ORDER_LINE_NO = ip_order_line_no
+   AND coalesce(a.USR_INVOICED_FLAG, 'N') <> 'Y' AND coalesce(a.USR_ATTENDED_FLAG, 'N') <> 'Y';
+  INSERT INTO USR_Y_CCC_ORD_ATTENDANCE (USR_ORDER_NO, USR_ORDER_LINE_NO, USR_ATTENDANCE_ID, USR_PARTICIPANT_ID, USR_DATE, USR_DAY, USR_SCHEDULED_FLAG,
+   USR_ATTENDED_FLAG, USR_INVOICED_FLAG, USR_SESSION_TYPE, USR_RATE_STRUCTURE, USR_RATE_CODE, ADDOPER, ADDDATE, CONCURRENCY_ID)
+  SELECT ip_order_no, ip_order_line_no, GetNextId('USR_Y_CCC_ORD_ATTENDANCE', 'USR_ATTENDANCE_ID', ip_addoper), c.USR_PARTICIPANT_ID, t, trim(to_char(t, 'Day')),
+   'Y', 'N', 'N', c.USR_SESSION_TYPE, d.RATE_STRUCTURE, d.RATE_CODE, ip_addoper, localtimestamp, 0
+  FROM USR_Y_CCC_ORD_CPART_DETAIL c CROSS JOIN generate_series(date_trunc('day', d.CYCLE_BEGIN_DATE), d.CYCLE_END_DATE, interval '1 day') t
+  WHERE c.ORDER_NO = ip_order_no AND c.ORDER_LINE_NO = ip_order_line_no
+   AND (ARRAY[c.USR_SUN, c.USR_MON, c.USR_TUE, c.USR_WED, c.USR_THURS, c.USR_FRI, c.USR_SAT])[extract(dow FROM t)::integer + 1] = 'Y'
+   AND NOT EXISTS (SELECT 1 FROM USR_Y_CCC_SESSION_CAPACITY k WHERE k.PRODUCT_ID = d.PRODUCT_ID AND k.USR_DATE = t AND k.USR_SESSION_CODE = c.USR_SESSION_TYPE
+    AND k.USR_ACTIVE_FLAG = 'N')
+   AND NOT EXISTS (SELECT 1 FROM USR_Y_CCC_ORD_ATTENDANCE a WHERE a.USR_ORDER_NO = ip_order_no AND a.USR_ORDER_LINE_NO = ip_order_line_no
+    AND a.USR_PARTICIPANT_ID = c.USR_PARTICIPANT_ID AND a.USR_DATE = t AND a.USR_SESSION_TYPE = c.USR_SESSION_TYPE);
+ END IF;
+ OPEN r_output FOR SELECT '@op_ErrorNo'::varchar AS "ParameterName", CASE WHEN msg IS NULL THEN '0' ELSE '1' END::varchar AS "ParameterValue"
+  UNION ALL SELECT '@op_ErrorMessage', coalesce(msg, '');
+END $$;
+-- Whether a childcare order can be finalized for billing from ip_DATE_FROM to ip_DATE_TO
+-- (USR_USP_Y_CCC_VALIDATE_ORDER_FOR_FINALIZE): each active billing-eligible childcare meeting line needs a
+-- participant, and one whose cycle overlaps the period needs sessions scheduled in it. One row: what is
+-- missing, line by line, or nothing (NULL) when the order is ready. (op_VALIDATED is not used.)
+CREATE PROCEDURE USR_USP_Y_CCC_VALIDATE_ORDER_FOR_FINALIZE(ip_ORDER_NUMBER varchar, ip_ORG_ID varchar, ip_ORG_UNIT_ID varchar, ip_DATE_FROM timestamp,
+ ip_DATE_TO timestamp, op_VALIDATED varchar DEFAULT NULL, INOUT r_result refcursor DEFAULT NULL) LANGUAGE plpgsql AS $$
+BEGIN
+ OPEN r_result FOR SELECT string_agg(format('Line %s (%s): %s', d.ORDER_LINE_NO, p.SHORT_NAME, CASE WHEN NOT EXISTS (SELECT 1 FROM USR_Y_CCC_ORD_PARTICIPATION o
+   WHERE o.ORDER_NO = d.ORDER_NO AND o.ORDER_LINE_NO = d.ORDER_LINE_NO) THEN 'no participant' ELSE 'no sessions scheduled in the billing period' END), '; '
+   ORDER BY d.ORDER_LINE_NO) AS VALIDATION_MESSAGE
+ FROM ORDER_MASTER m JOIN ORDER_DETAIL d ON d.ORDER_NO = m.ORDER_NO JOIN PRODUCT p ON p.PRODUCT_ID = d.PRODUCT_ID JOIN MTG_PRODUCT t ON t.PRODUCT_ID = d.PRODUCT_ID
+ WHERE m.ORDER_NO = ip_ORDER_NUMBER AND m.ORG_ID = ip_ORG_ID AND m.ORG_UNIT_ID = ip_ORG_UNIT_ID AND d.SUBSYSTEM = 'MTG' AND d.LINE_STATUS_CODE = 'A'
+  AND p.USR_Y_CCC_FLAG = 'Y' AND t.USR_Y_BILLING_ELIGIBLE_FLAG = 'Y'
+  AND (NOT EXISTS (SELECT 1 FROM USR_Y_CCC_ORD_PARTICIPATION o WHERE o.ORDER_NO = d.ORDER_NO AND o.ORDER_LINE_NO = d.ORDER_LINE_NO)
+   OR d.CYCLE_BEGIN_DATE <= ip_DATE_TO AND d.CYCLE_END_DATE >= date_trunc('day', ip_DATE_FROM) AND NOT EXISTS (SELECT 1 FROM USR_Y_CCC_ORD_ATTENDANCE a
+    WHERE a.USR_ORDER_NO = d.ORDER_NO AND a.USR_ORDER_LINE_NO = d.ORDER_LINE_NO AND a.USR_SCHEDULED_FLAG = 'Y'
+     AND a.USR_DATE BETWEEN date_trunc('day', ip_DATE_FROM) AND ip_DATE_TO));
+END $$;
+-- The bank draft dates a childcare participant may choose (USR_USP_Y_GETDRAFTDATES): the unit's draft dates
+-- from the initial payment due date (not before the order date) to the last one, whose cut-off the order
+-- date has not passed; at most the unit's USR_Y_NO_DRAFT_DATES when set. (ip_DatesAvailableAtProductSetup,
+-- which says where the due dates came from, and the op_ parameters are not used.)
+CREATE PROCEDURE USR_USP_Y_GETDRAFTDATES(ip_ORDER_DATE timestamp, ip_INITIAL_PAYMENT_DUE_DATE timestamp, ip_LAST_PAYMENT_DUE_DATE timestamp,
+ ip_DatesAvailableAtProductSetup varchar, ip_ORG_ID varchar, ip_ORG_UNIT_ID varchar, op_Error_txt varchar DEFAULT NULL, op_Error_no varchar DEFAULT NULL,
+ INOUT r_dates refcursor DEFAULT NULL) LANGUAGE plpgsql AS $$
+BEGIN
+ OPEN r_dates FOR SELECT s.USR_DRAFT_DATE FROM USR_Y_EFT_BANK_DRAFT_SCHEDULE s
+  WHERE s.ORG_ID = ip_ORG_ID AND s.ORG_UNIT_ID = ip_ORG_UNIT_ID AND s.USR_DRAFT_DATE >= date_trunc('day', greatest(ip_ORDER_DATE, ip_INITIAL_PAYMENT_DUE_DATE))
+   AND s.USR_DRAFT_DATE <= ip_LAST_PAYMENT_DUE_DATE AND (s.USR_CUT_OFF_DATE IS NULL OR s.USR_CUT_OFF_DATE >= date_trunc('day', ip_ORDER_DATE))
+  ORDER BY s.USR_DRAFT_DATE
+  LIMIT (SELECT nullif(u.USR_Y_NO_DRAFT_DATES, 0) FROM APP_ORG_UNIT u WHERE u.ORG_ID = ip_ORG_ID AND u.ORG_UNIT_ID = ip_ORG_UNIT_ID);
+END $$;
+-- Who gets facility access cards through a constituent's membership (USR_USP_Y_GET_FACILTY_CARD_ACCESS, make
+-- me member without an order in session): the associates of his current memberships (active MBR lines he is
+-- ship customer of whose cycle has not ended), with their card numbers.
+CREATE PROCEDURE USR_USP_Y_GET_FACILTY_CARD_ACCESS(ip_ShipCustomerId varchar, ip_ShipSubCustomerId integer, INOUT r_cards refcursor DEFAULT NULL)
+ LANGUAGE plpgsql AS $$
+BEGIN
+ OPEN r_cards FOR SELECT DISTINCT c.MASTER_CUSTOMER_ID AS "ShipCustomerId", c.LABEL_NAME AS "ShipLabelName", c.USR_FACILITY_CARD_NUMBER AS "CurrentFacilityCardNo"
+  FROM ORDER_DETAIL d JOIN ORDER_MBR_ASSOCIATE a ON a.ORDER_NO = d.ORDER_NO AND a.ORDER_LINE_NO = d.ORDER_LINE_NO
+  JOIN CUSTOMER c ON c.MASTER_CUSTOMER_ID = a.MASTER_CUSTOMER_ID AND c.SUB_CUSTOMER_ID = a.SUB_CUSTOMER_ID
+  WHERE d.SHIP_MASTER_CUSTOMER_ID = ip_ShipCustomerId AND d.SHIP_SUB_CUSTOMER_ID = ip_ShipSubCustomerId AND d.SUBSYSTEM = 'MBR' AND d.LINE_STATUS_CODE = 'A'
+   AND d.CYCLE_END_DATE >= current_date ORDER BY 2;
+END $$;
+-- Families as customer segments (USR_USP_Y_ManageFamilySegment, called positionally when relationships are
+-- deleted): a family is everyone joined by current FAMILY relationships; its members of the unit are segment
+-- members under rule FAMILY, qualified by the first member's id. The constituent's family, and each family he
+-- shared a segment with, are worked out again; one left alone has no family segment. (ip_mode, ip_related and
+-- ip_debug are not used.)
+CREATE PROCEDURE USR_USP_Y_ManageFamilySegment(ip_mode varchar, ip_master_customer_id varchar, ip_sub_customer_id integer, ip_related varchar,
+ ip_org_id varchar, ip_org_unit_id varchar, ip_user varchar, ip_debug varchar) LANGUAGE plpgsql AS $$
+DECLARE p text; fam text[]; usr varchar := coalesce(ip_user, 'SYSTEM');
+BEGIN
+ FOR p IN SELECT ip_master_customer_id || '|' || ip_sub_customer_id UNION SELECT s.MASTER_CUSTOMER_ID || '|' || s.SUB_CUSTOMER_ID FROM CUS_SEGMENT_MEMBER s
+  JOIN CUS_SEGMENT_MEMBER o ON o.SEGMENT_RULE_CODE = s.SEGMENT_RULE_CODE AND o.ORG_ID = s.ORG_ID AND o.ORG_UNIT_ID = s.ORG_UNIT_ID
+   AND o.SEGMENT_QUALIFIER1 = s.SEGMENT_QUALIFIER1 AND o.SEGMENT_QUALIFIER2 = s.SEGMENT_QUALIFIER2
+  WHERE s.SEGMENT_RULE_CODE = 'FAMILY' AND s.ORG_ID = ip_org_id AND s.ORG_UNIT_ID = ip_org_unit_id AND o.MASTER_CUSTOMER_ID = ip_master_customer_id
+   AND o.SUB_CUSTOMER_ID = ip_sub_customer_id LOOP
+  WITH RECURSIVE f(ID) AS (SELECT p UNION SELECT r.RELATED_MASTER_CUSTOMER_ID || '|' || r.RELATED_SUB_CUSTOMER_ID FROM CUS_RELATIONSHIP r
+   JOIN f ON f.ID = r.MASTER_CUSTOMER_ID || '|' || r.SUB_CUSTOMER_ID
+   WHERE r.RELATIONSHIP_TYPE = 'FAMILY' AND r.BEGIN_DATE <= localtimestamp AND (r.END_DATE IS NULL OR r.END_DATE >= localtimestamp))
+  SELECT array_agg(ID ORDER BY ID) INTO fam FROM f;
+  DELETE FROM CUS_SEGMENT_MEMBER s WHERE s.SEGMENT_RULE_CODE = 'FAMILY' AND s.ORG_ID = ip_org_id AND s.ORG_UNIT_ID = ip_org_unit_id
+   AND s.MASTER_CUSTOMER_ID || '|' || s.SUB_CUSTOMER_ID = ANY (fam);
+  INSERT INTO CUS_SEGMENT_MEMBER (CUS_SEGMENT_ID, ORG_ID, ORG_UNIT_ID, MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, SEGMENT_RULE_CODE, SEGMENT_QUALIFIER1,
+   SEGMENT_QUALIFIER2, SEGMENT_LINK_ID1, SEGMENT_LINK_ID2, ADDOPER, ADDDATE, CONCURRENCY_ID)
+  SELECT GetNextId('CUS_SEGMENT_MEMBER', 'CUS_SEGMENT_ID', usr), ip_org_id, ip_org_unit_id, split_part(m, '|', 1), split_part(m, '|', 2)::integer, 'FAMILY',
+   split_part(fam[1], '|', 1), split_part(fam[1], '|', 2), split_part(fam[1], '|', 1), split_part(fam[1], '|', 2), usr, localtimestamp, 0
+  FROM unnest(fam) m WHERE cardinality(fam) > 1;
+ END LOOP;
+END $$;
+-- The age check of new order lines (USR_USP_Y_VALIDATE_AGE_RESTRICTION): the nth ORDER_DETAIL (product, cycle
+-- begin date) of ip_XML_DATA goes with the nth CUSTOMER of ip_CUSTOMER_XML_DATA. A row for each: RETURN_MSG
+-- ERROR (the product enforces its ages) or WARNING when the customer's age at the cycle begin date (today
+-- without one) in years and months is outside the product's (USR_Y_PRODUCT_INFO; a maximum without months
+-- takes the whole year), else empty. (ip_Mast_cust_id, ip_Sub_cust_id and ip_Execute_Ageing_Out_Logic are not used.)
+CREATE PROCEDURE USR_USP_Y_VALIDATE_AGE_RESTRICTION(ip_Mast_cust_id varchar, ip_Sub_cust_id integer, ip_XML_DATA text, ip_Execute_Ageing_Out_Logic integer,
+ ip_CUSTOMER_XML_DATA text, INOUT r_result refcursor DEFAULT NULL) LANGUAGE plpgsql AS $$
+BEGIN
+ OPEN r_result FOR SELECT l.PRODUCT_ID, c.MASTER_CUSTOMER_ID, c.SUB_CUSTOMER_ID,
+  CASE WHEN x.BIRTH_DATE IS NULL OR num_nonnulls(i.USR_Y_MIN_YRS, i.USR_Y_MIN_MON, i.USR_Y_MAX_YRS, i.USR_Y_MAX_MON) = 0
+    OR g.M >= coalesce(i.USR_Y_MIN_YRS, 0) * 12 + coalesce(i.USR_Y_MIN_MON, 0) AND (num_nonnulls(i.USR_Y_MAX_YRS, i.USR_Y_MAX_MON) = 0
+     OR g.M <= coalesce(i.USR_Y_MAX_YRS, 0) * 12 + coalesce(i.USR_Y_MAX_MON, 11)) THEN ''
+   WHEN i.USR_Y_ENFORCE_AGE = 'Y' THEN 'ERROR' ELSE 'WARNING' END::varchar AS RETURN_MSG
+ FROM XMLTABLE('/ORDER_DETAILS/ORDER_DETAIL' PASSING CAST(ip_XML_DATA AS xml) COLUMNS N FOR ORDINALITY, PRODUCT_ID bigint PATH 'PRODUCT_ID',
+  BEGIN_DATE varchar PATH 'CYCLE_BEGIN_DATE') l
+ JOIN XMLTABLE('/CUSTOMERS/CUSTOMER' PASSING CAST(ip_CUSTOMER_XML_DATA AS xml) COLUMNS N FOR ORDINALITY, MASTER_CUSTOMER_ID varchar PATH 'MASTER_CUSTOMER_ID',
+  SUB_CUSTOMER_ID integer PATH 'SUB_CUSTOMER_ID') c ON c.N = l.N
+ LEFT JOIN CUSTOMER x ON x.MASTER_CUSTOMER_ID = c.MASTER_CUSTOMER_ID AND x.SUB_CUSTOMER_ID = c.SUB_CUSTOMER_ID
+ LEFT JOIN USR_Y_PRODUCT_INFO i ON i.PRODUCT_ID = l.PRODUCT_ID
+ CROSS JOIN LATERAL (SELECT (extract(year FROM a) * 12 + extract(month FROM a))::integer AS M
+  FROM age(coalesce(nullif(l.BEGIN_DATE, '')::timestamp, current_date), x.BIRTH_DATE) a) g ORDER BY l.N;
+END $$;
+-- Whether a constituent is active (CUS_STATUS_VW, checked before he is used on a record).
+CREATE VIEW CUS_STATUS_VW AS
+SELECT MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, CUSTOMER_STATUS_CODE, CASE WHEN CUSTOMER_STATUS_CODE = 'ACTIVE' THEN 'Y' ELSE 'N' END::varchar(1) AS ACTIVE_FLAG
+FROM CUSTOMER;
+-- The units in which a constituent's credit card profiles are used: kept on file there (CUS_CREDIT_CARD)
+-- or paying order lines of its orders (ORDER_DETAIL_CC_INFO).
+CREATE VIEW CUS_ORDER_CREDIT_CARD_PROFILE_VW AS
+SELECT DISTINCT u.ORG_ID, u.ORG_UNIT_ID, p.MASTER_CUSTOMER_ID, p.SUB_CUSTOMER_ID, p.CUS_CREDIT_CARD_PROFILE_ID, p.CC_REFERENCE
+FROM (SELECT ORG_ID, ORG_UNIT_ID, CUS_CREDIT_CARD_PROFILE_ID FROM CUS_CREDIT_CARD
+ UNION SELECT m.ORG_ID, m.ORG_UNIT_ID, i.CUS_CREDIT_CARD_PROFILE_ID FROM ORDER_DETAIL_CC_INFO i JOIN ORDER_MASTER m ON m.ORDER_NO = i.ORDER_NO) u
+JOIN CUS_CREDIT_CARD_PROFILE p ON p.CUS_CREDIT_CARD_PROFILE_ID = u.CUS_CREDIT_CARD_PROFILE_ID;
+-- Childcare sessions by the order line that invoiced them (USR_Y_INVOICED_SESSION_ORDER_DETAILS), on its
+-- own order or split to a co-payor's.
+CREATE VIEW USR_Y_INVOICED_SESSION_ORDER_DETAILS AS
+SELECT USR_ATTENDANCE_ID, USR_INVOICED_ORDER_NO AS USR_ORDER_NO, USR_INVOICED_ORDER_LINE_NO AS USR_ORDER_LINE_NO, USR_DATE, USR_SESSION_TYPE
+FROM USR_Y_CCC_ORD_ATTENDANCE WHERE USR_INVOICED_FLAG = 'Y' AND USR_INVOICED_ORDER_NO IS NOT NULL
+UNION ALL SELECT USR_ATTENDANCE_ID, USR_SPLIT_INVOICED_ORDER_NO, USR_SPLIT_INVOICED_ORDER_LINE_NO, USR_DATE, USR_SESSION_TYPE
+FROM USR_Y_CCC_ORD_ATTENDANCE WHERE USR_INVOICED_FLAG = 'Y' AND USR_SPLIT_INVOICED_ORDER_NO IS NOT NULL;
+-- A user's branch in each unit he belongs to (USR_VW_Y_USER_BRANCH, the branches order entry opens batches
+-- for): his branch and whether batches are created for him automatically, once per group of his in the unit
+-- (the group empty when he has none).
+DROP TABLE USR_VW_Y_USER_BRANCH;
+CREATE VIEW USR_VW_Y_USER_BRANCH AS
+SELECT u.USER_ID, coalesce(g.GROUP_ID, '')::varchar(30) AS GROUP_ID, g.GROUP_NAME, g.GROUP_DESCRIPTION, g.ACTIVE_FLAG, g.USE_APP_DESIGNER_FLAG,
+ g.USE_DB_DESIGNER_FLAG, g.USE_TOOLBAR_DESIGNER_FLAG, g.PUBLISH_SCREENS_FLAG, o.ADDOPER, o.ADDDATE, o.MODOPER, o.MODDATE, o.CONCURRENCY_ID, o.ORG_ID,
+ o.ORG_UNIT_ID, g.USE_DEBUG_TOOLS_FLAG, g.USE_STYLE_DESIGNER_FLAG, g.USE_WEB_DESIGNER_FLAG, u.USR_BRANCH::varchar(24) AS USR_BRANCH,
+ coalesce(u.AUTO_CREATE_BATCH_FLAG, 'N') AS USR_AUTO_CREATE_BATCH
+FROM PSM_USER u JOIN PSM_ORGUNIT_MEMBER o ON o.USER_ID = u.USER_ID
+LEFT JOIN PSM_GROUP_MEMBER m ON m.USER_ID = u.USER_ID AND m.ORG_ID = o.ORG_ID AND m.ORG_UNIT_ID = o.ORG_UNIT_ID
+LEFT JOIN PSM_GROUP g ON g.GROUP_ID = m.GROUP_ID AND g.ORG_ID = m.ORG_ID AND g.ORG_UNIT_ID = m.ORG_UNIT_ID
+WHERE coalesce(u.USR_BRANCH, '') <> '';
+-- Activities with the constituent's names (CUS_ACTIVITY_VW: CRM360's activities and contact tracking lists):
+-- contact tracking ones are those of activity code CONTACTTRACKING; a parent activity is one with no parent,
+-- with the count of its children.
+DROP TABLE CUS_ACTIVITY_VW;
+CREATE VIEW CUS_ACTIVITY_VW AS
+SELECT a.CUS_ACTIVITY_ID, a.ORG_ID, a.ORG_UNIT_ID, a.MASTER_CUSTOMER_ID, a.SUB_CUSTOMER_ID, a.ORDER_NO, a.ORDER_LINE_NO, a.LETTER_ID, a.ACTIVITY_DATE, a.ACTIVITY_TEXT,
+ a.ADDRESS_LABEL, a.PERSON_CONTACTED, a.RESOLVED_FLAG, a.REFERENCE_MAST_CUST, a.REFERENCE_SUB_CUST, a.FOLLOWUP_DATE, a.FOLLOWUP_ACTION_DATE, a.PARENT_ACTIVITY_ID,
+ a.COMMENTS, a.KEY_CODE, a.MARKET_CODE, a.LIST_CODE, a.PROSPECT_ID, a.DETAIL_DISPLAY_FLAG, a.BILL_MASTER_CUSTOMER_ID, a.BILL_SUB_CUSTOMER_ID, a.EMPLOYER_MAST_CUST,
+ a.EMPLOYER_SUB_CUST, a.PARENT_PRODUCT, a.PRODUCT_CODE, a.BASE_TOTAL_AMOUNT, a.PRIVATE_CONTACT_FLAG, a.ORDER_QTY, a.RESOLVED_DATE, a.CUS_ACTIVITY_MSG_ID,
+ a.COM_COMMITTEE_MEMBER_ID, a.COMMITTEE_TERM_BEGIN_DATE, a.COMMITTEE_TERM_END_DATE, a.REPRESENTING_MAST_CUST, a.REPRESENTING_SUB_CUST, a.ABS_SUBMISSION_ID, a.PLAN_ID,
+ a.NTS_SENT_MESSAGE_UNIQUE_ID, a.OUTLOOK_CONVERSATION_ID, a.OUTLOOK_ACTIVITY_ID, a.FND_PROSPECT_MOVES_PLAN_ID, a.FND_PROSPECT_MOVES_PLAN_TASK_NAME,
+ a.FND_APPEAL_ACTIVITY_ID, a.RESOLUTION, a.ON_BEHALF_MAST_CUST, a.ON_BEHALF_SUB_CUST, a.EMAIL_HEADER, a.EMAIL_FILE, a.MKT800_EMAIL_MESSAGE_CODE, c.LAST_FIRST_NAME,
+ c.LABEL_NAME, c.SEARCH_NAME, CASE WHEN a.PARENT_ACTIVITY_ID IS NULL THEN 'Y' ELSE 'N' END::varchar(1) AS PARENT_ACTIVITY_FLAG, 'N'::varchar(1) AS ANONYMOUS_FLAG,
+ CASE WHEN a.ACTIVITY_CODE = 'CONTACTTRACKING' THEN 'Y' ELSE 'N' END::varchar(1) AS CONTACT_TRACKING_FLAG,
+ (SELECT count(*) FROM CUS_ACTIVITY k WHERE k.PARENT_ACTIVITY_ID = a.CUS_ACTIVITY_ID)::integer AS CHILD_COUNT, a.ADDOPER, a.ADDDATE, a.MODOPER, a.MODDATE,
+ a.CONCURRENCY_ID, a.ACTIVITY_CODE, a.ACTIVITY_SUBCODE, a.SUBSYSTEM, a.CALL_TYPE_CODE, a.CALL_TOPIC_CODE, a.CALL_TOPIC_SUBCODE, a.STAFF_USER_ID,
+ a.CUSTOMER_CLASS_CODE, a.CUSTOMER_STATUS_CODE, a.RATE_STRUCTURE, a.RATE_CODE, a.COMMITTEE_POSITION_CODE, a.COMMITTEE_POSITION_SUBCODE, a.AUTHOR_ROLE_CODE,
+ a.FUND, a.CAMPAIGN, a.APPEAL, a.APPEAL_ACTIVITY_CODE
+FROM CUS_ACTIVITY a LEFT JOIN CUSTOMER c ON c.MASTER_CUSTOMER_ID = a.MASTER_CUSTOMER_ID AND c.SUB_CUSTOMER_ID = a.SUB_CUSTOMER_ID;
 -- The inserts leave ADDDATE out (BusinessObject.GetInsertCommand): the database stamps it.
 DO $$ DECLARE t text; BEGIN
  FOR t IN SELECT table_name FROM information_schema.columns WHERE table_schema = 'dbo' AND column_name = 'adddate' LOOP
