@@ -53,6 +53,10 @@ namespace TIMSS.Server
             code = Regex.Replace(code, @"(?<![\w.])(?!not\b)([a-z_][\w.]*)(\s+ilike\b)", "$1::text$2", Options);
             code = Regex.Replace(code, @"\binsert\s+(?!into\b)", "insert into ", Options);
             code = Regex.Replace(code, @"\bdelete\s+(?!from\b)", "delete from ", Options);
+            // update a set ... from t a join u on c where w -> update t a set ... from u where c and w; "< =" is "<=".
+            code = Regex.Replace(code, @"\bupdate\s+(\w+)\s+set\s+(.+?)\s+from\s+([\w.]+)\s+(?:as\s+)?\1\s+(?:inner\s+)?join\s+([\w.]+(?:\s+(?:as\s+)?\w+)?)\s+on\s+(.+?)\s+where\s+",
+                "update $3 $1 set $2 from $4 where $5 and ", Options | RegexOptions.Singleline);
+            code = Regex.Replace(code, @"([<>!])\s+=", "$1=");
             // Statements run together without a semicolon are split before each insert, update, delete.
             code = Regex.Replace(code, @"(?<![;\s(])(\s+)(?=(?:insert|update|delete)\b)", ";$1", Options);
             // T-SQL's count is an int (count_big is the bigint).
