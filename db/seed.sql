@@ -10,7 +10,7 @@ INSERT INTO APP_SUBSYSTEM (SUBSYSTEM, SUBSYSTEM_NAME, ACTIVE_FLAG, PRODUCT_FLAG,
  ('ORD', 'Orders', 'Y', 'N', 'Y', 'SYSTEM', localtimestamp), ('FAR', 'Accounts Receivable', 'Y', 'N', 'Y', 'SYSTEM', localtimestamp),
  ('MBR', 'Membership', 'Y', 'Y', 'Y', 'SYSTEM', localtimestamp), ('MTG', 'Meetings', 'Y', 'Y', 'Y', 'SYSTEM', localtimestamp),
  ('MRM', 'Relationship Management', 'Y', 'N', 'N', 'SYSTEM', localtimestamp), ('COM', 'Committees', 'Y', 'N', 'N', 'SYSTEM', localtimestamp),
- ('MSC', 'Miscellaneous', 'Y', 'Y', 'Y', 'SYSTEM', localtimestamp);
+ ('MSC', 'Miscellaneous', 'Y', 'Y', 'Y', 'SYSTEM', localtimestamp), ('ABS', 'Abstracts', 'Y', 'N', 'N', 'SYSTEM', localtimestamp);
 INSERT INTO APP_CURRENCY (CURRENCY_CODE, DESCR, CURRENCY_SYMBOL, CURRENCY_PRECISION, ADDOPER, ADDDATE) VALUES ('USD', 'US Dollar', '$', 2, 'SYSTEM', localtimestamp);
 INSERT INTO APP_EXCHANGE_RATE (CURRENCY_CODE, BASE_CURRENCY_CODE, XRATE_DATE, XRATE, ADDOPER, ADDDATE) VALUES ('USD', 'USD', '2020-01-01', 1, 'SYSTEM', localtimestamp);
 INSERT INTO APP_LANGUAGE (LANGUAGE, LANGUAGE_NAME, ACTIVE_FLAG, ADDOPER, ADDDATE) VALUES ('ENG', 'English', 'Y', 'SYSTEM', localtimestamp);

@@ -93,6 +93,7 @@ namespace Milerel.Web.Repositories.Generated.Tests
             Assert.AreEqual(ResultType.Success, saved.ResultType, saved.ResultMessage);
             var customer = Collection<API.Generated.CustomerInfo.IndividualCustomers>("IndividualCustomers", "LastName", lastName).Single();
             Assert.AreEqual("5 Elm Street", ((API.Generated.CustomerInfo.Customer)customer).PrimaryAddress.Address.Address1);
+            Assert.AreEqual(((API.Generated.CustomerInfo.Customer)customer).MasterCustomerId, saved.MasterCustomerId);
         }
 
         private static ConstituentCreateOrEditContactTrackingViewModel ContactTracking(string details, DateTime? dueDate)

@@ -35,9 +35,11 @@ Namespace CustomerInfo
                 "SegmentRuleCode,OriginalSourceCode,CurrencyCode",
                 "MasterCustomerId", "SubCustomerId")
             ' A new customer's master id is the next CUSTOMER.MASTER_CUSTOMER_ID, zero-padded to the
-            ' column's width, 12 (as application parameter CUS/CUSTOMER_ID_LENGTH says).
+            ' column's width, 12 (as application parameter CUS/CUSTOMER_ID_LENGTH says), drawn when
+            ' the customer is created: the create screens show it as the constituent id.
             With DirectCast(s("MasterCustomerId"), StringValuePropertyInfo)
                 .IsAutoNumbered = True
+                .IsNumberGeneratedUpfront = True
                 .MaxLength = 12
                 .PaddingDirection = TIMSS.Enumerations.StringPaddingDirectionEnum.Left
                 .PaddingCharacter = "0"c

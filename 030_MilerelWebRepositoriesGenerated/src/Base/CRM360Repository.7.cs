@@ -346,7 +346,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             individual.MiddleName = viewModel.MiddleName;
             individual.LastName = viewModel.LastName;
             individual.NamePrefix = viewModel.Prefix;
-            individual.NameSuffix = viewModel.Prefix;
+            individual.NameSuffix = viewModel.Suffix;
         }
     }
 }
