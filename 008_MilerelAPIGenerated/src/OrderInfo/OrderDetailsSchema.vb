@@ -89,6 +89,11 @@ Namespace OrderInfo
                 "CMTYCCCOrderParticipations=CommunityInfo.DRATATIXCccOrderParticipations",
                 "DRATATIXSplitBilling=CommunityInfo.DRATATIXCccOrdsplitBillings:OrderNumber>DRATATIXOrderNumber,OrderLineNumber>DRATATIXOrderLineNumber",
                 "DRATATIXOrderAttendance=CommunityInfo.DRATATIXCccOrderAttendances:OrderNumber>CmtOrderNumber,OrderLineNumber>CmtOrderLineNumber")
+            ' The meeting's location and room are worked out by the line, not read from a column.
+            For Each computed As String In {"MeetingFacilityLocation", "MeetingRoomDescription"}
+                s.Add(New StringValuePropertyInfo() With {.Name = computed, .Type = GetType(String), .PropertyType = PropertyTypeEnum.DataValue,
+                    .IsValueType = True, .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read})
+            Next
             Schemas.Add(s)
         End Sub
 
