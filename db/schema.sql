@@ -11825,10 +11825,11 @@ LEFT JOIN APP_CODE ls ON ls.SUBSYSTEM = 'ORD' AND ls.TYPE = 'LINE_STATUS' AND ls
 LEFT JOIN APP_CODE pt ON pt.SUBSYSTEM = d.SUBSYSTEM AND pt.TYPE = 'PRODUCT_TYPE' AND pt.CODE = d.PRODUCT_TYPE_CODE
 CROSS JOIN LATERAL (SELECT coalesce(sum(f.ACTUAL_AMOUNT), 0) AS PAID, coalesce(sum(f.ACTUAL_AMOUNT) FILTER (WHERE f.TXN_TYPE_CODE = '9'), 0) AS DEFERRED FROM FAR_TXN f
  WHERE f.ORDER_NO = d.ORDER_NO AND f.ORDER_LINE_NO = d.ORDER_LINE_NO AND f.TXN_TYPE_CODE IN ('1', '2', '3', '5', '9')) t;
--- Order balances (ORDER_BALANCE_VW; receipts apply cash through it, FAR's order search lists it):
--- each order line with its order, bill and ship customers, the bill address and the product. A
--- line's balance is its total less its receipts and write-offs (FAR_TXN types 1, 2, 3, 9 and 5); the
--- part its payment schedule makes due after today is deferred (negated), the rest the balance.
+-- Order balances (ORDER_BALANCE_VW; receipts apply cash through it, FAR's order search and pay open
+-- balance list it): each order line with its order, bill and ship customers, the bill address and
+-- the product. A line's balance is its total less its receipts and write-offs (FAR_TXN types 1, 2,
+-- 3, 9 and 5); the part its payment schedule makes due after today is deferred (negated), the rest
+-- the balance.
 CREATE VIEW ORDER_BALANCE_VW AS
 SELECT o.ACTUAL - z.ACTUAL AS ACTUAL_BALANCE_AMOUNT, -z.ACTUAL AS ACTUAL_DEFERRED_AMOUNT, d.ACTUAL_TOTAL_AMOUNT, a.ADDRESS_1, a.ADDRESS_2,
  coalesce(d.ALLOW_PAYMENT_FLAG, 'Y') AS ALLOW_PAYMENT_FLAG, d.AUTO_PAY_METHOD_CODE, o.BASE - z.BASE AS BASE_BALANCE_AMOUNT, -z.BASE AS BASE_DEFERRED_AMOUNT,
@@ -11840,13 +11841,13 @@ SELECT o.ACTUAL - z.ACTUAL AS ACTUAL_BALANCE_AMOUNT, -z.ACTUAL AS ACTUAL_DEFERRE
  d.ORDER_NO, d.ORDER_QTY, m.ORG_ID, m.ORG_UNIT_ID, p.PARENT_PRODUCT, coalesce(d.PAY_PRIORITY, 0) AS PAY_PRIORITY, a.POSTAL_CODE, d.PRICING_CURRENCY_CODE,
  b.PRIMARY_EMAIL_ADDRESS, b.PRIMARY_FAX, b.PRIMARY_PHONE, p.PRODUCT_CODE, d.PRODUCT_ID, s.LABEL_NAME AS SHIP_LABEL_NAME, d.SHIP_MASTER_CUSTOMER_ID,
  s.SEARCH_NAME AS SHIP_SEARCH_NAME, d.SHIP_SUB_CUSTOMER_ID, p.SHORT_NAME, a.STATE, d.SUBSYSTEM,
- coalesce(d.ACTUAL_TAX_AMOUNT, 0) / nullif(d.ACTUAL_TOTAL_AMOUNT, 0) AS TAX_RATIO, t.ACTUAL_WRITEOFF AS ACTUAL_WRITEOFF_AMOUNT
+ coalesce(d.ACTUAL_TAX_AMOUNT, 0) / nullif(d.ACTUAL_TOTAL_AMOUNT, 0) AS TAX_RATIO, t.ACTUAL_WRITEOFF AS ACTUAL_WRITEOFF_AMOUNT, t.BASE_WRITEOFF AS BASE_WRITEOFF_AMOUNT
 FROM ORDER_MASTER m JOIN ORDER_DETAIL d ON d.ORDER_NO = m.ORDER_NO LEFT JOIN PRODUCT p ON p.PRODUCT_ID = d.PRODUCT_ID
 LEFT JOIN CUSTOMER b ON b.MASTER_CUSTOMER_ID = m.BILL_MASTER_CUSTOMER_ID AND b.SUB_CUSTOMER_ID = m.BILL_SUB_CUSTOMER_ID
 LEFT JOIN CUSTOMER s ON s.MASTER_CUSTOMER_ID = d.SHIP_MASTER_CUSTOMER_ID AND s.SUB_CUSTOMER_ID = d.SHIP_SUB_CUSTOMER_ID
 LEFT JOIN CUS_ADDRESS a ON a.CUS_ADDRESS_ID = m.BILL_ADDRESS_ID
 CROSS JOIN LATERAL (SELECT coalesce(sum(f.BASE_AMOUNT), 0) AS BASE, coalesce(sum(f.ACTUAL_AMOUNT), 0) AS ACTUAL,
-  coalesce(sum(f.ACTUAL_AMOUNT) FILTER (WHERE f.TXN_TYPE_CODE = '5'), 0) AS ACTUAL_WRITEOFF
+  coalesce(sum(f.BASE_AMOUNT) FILTER (WHERE f.TXN_TYPE_CODE = '5'), 0) AS BASE_WRITEOFF, coalesce(sum(f.ACTUAL_AMOUNT) FILTER (WHERE f.TXN_TYPE_CODE = '5'), 0) AS ACTUAL_WRITEOFF
  FROM FAR_TXN f WHERE f.ORDER_NO = d.ORDER_NO AND f.ORDER_LINE_NO = d.ORDER_LINE_NO AND f.TXN_TYPE_CODE IN ('1', '2', '3', '5', '9')) t
 CROSS JOIN LATERAL (SELECT coalesce(d.BASE_TOTAL_AMOUNT, 0) + t.BASE AS BASE, coalesce(d.ACTUAL_TOTAL_AMOUNT, 0) + t.ACTUAL AS ACTUAL) o
 CROSS JOIN LATERAL (SELECT least(coalesce(sum(x.DUE_AMOUNT), 0), greatest(o.BASE, 0)) AS BASE, least(coalesce(sum(coalesce(x.ACTUAL_DUE_AMOUNT, x.DUE_AMOUNT)), 0),
@@ -11871,33 +11872,23 @@ CREATE VIEW TRS_USER_PSM_RECENTLY_RUN_ONLINE_REPORT_VW AS
 SELECT * FROM TRS_USER_PSM_ONLINE_REPORT_VW WHERE coalesce(FAVORITE_FLAG, 'N') <> 'Y' AND PARAMETER_NAME IS NOT NULL;
 -- FAR's pay open balance (usp_GetOrderToPay): the lines of the orders billed to the customer in the unit
 -- (of one order, or one line of it, when given), of at most maxRow orders (all when 0), then his totals:
--- balance and credit (what overpaid lines hold). A line's balance is its total less its receipts and
--- write-offs (FAR_TXN types 1, 2, 3, 9 and 5); the part its payment schedule makes due after today is
--- deferred (negated), the rest current. balanceOnly Y keeps the lines with a current balance, and with
+-- balance and credit (what overpaid lines hold). A line's current and deferred balances are
+-- ORDER_BALANCE_VW's. balanceOnly Y keeps the lines with a current balance, and with
 -- withFutureBalance Y those with a deferred one. The result sets come back as cursors.
 CREATE PROCEDURE usp_GetOrderToPay(org varchar, orgUnit varchar, maxRow integer, masterCustomer varchar, subCustomer integer, orderNo varchar DEFAULT NULL,
  orderLineNo integer DEFAULT 0, balanceOnly varchar DEFAULT 'N', withFutureBalance varchar DEFAULT 'N',
  INOUT r_orders refcursor DEFAULT NULL, INOUT r_totals refcursor DEFAULT NULL) LANGUAGE plpgsql AS $$
 BEGIN
  CREATE TEMP TABLE ORDER_TO_PAY ON COMMIT DROP AS
- SELECT d.ORDER_NO, d.ORDER_LINE_NO::integer AS ORDER_LINE_NO, m.ORDER_DATE, d.LINE_TYPE_CODE, d.PRODUCT_ID, p.PRODUCT_CODE, p.PARENT_PRODUCT, p.SHORT_NAME, p.LONG_NAME,
-  d.SUBSYSTEM, d.INVOICE_NO, d.INVOICE_DATE, d.FULFILL_STATUS_CODE, coalesce(d.CURRENCY_CODE, m.CURRENCY_CODE) AS CURRENCY_CODE,
-  coalesce(d.INVOICE_POSTED_FLAG, 'N') AS INVOICE_POSTED_FLAG, coalesce(d.XRATE_DATE, m.XRATE_DATE) AS XRATE_DATE, coalesce(d.XRATE, m.XRATE) AS XRATE,
-  coalesce(d.ACTUAL_TAX_AMOUNT, 0) / nullif(d.ACTUAL_TOTAL_AMOUNT, 0) AS TAX_RATIO, d.SHIP_MASTER_CUSTOMER_ID, d.SHIP_SUB_CUSTOMER_ID, c.LAST_FIRST_NAME,
-  c.LABEL_NAME, d.LINE_STATUS_CODE, coalesce(d.PAY_PRIORITY, 0) AS PAY_PRIORITY, m.BILL_MASTER_CUSTOMER_ID, m.BILL_SUB_CUSTOMER_ID,
-  o.BASE - z.BASE AS BASE_BALANCE_AMOUNT, o.ACTUAL - z.ACTUAL AS ACTUAL_BALANCE_AMOUNT, -z.BASE AS BASE_DEFERRED_AMOUNT, -z.ACTUAL AS ACTUAL_DEFERRED_AMOUNT,
-  t.BASE_WRITEOFF AS BASE_WRITEOFF_AMOUNT, t.ACTUAL_WRITEOFF AS ACTUAL_WRITEOFF_AMOUNT
- FROM ORDER_MASTER m JOIN ORDER_DETAIL d ON d.ORDER_NO = m.ORDER_NO LEFT JOIN PRODUCT p ON p.PRODUCT_ID = d.PRODUCT_ID
- LEFT JOIN CUSTOMER c ON c.MASTER_CUSTOMER_ID = d.SHIP_MASTER_CUSTOMER_ID AND c.SUB_CUSTOMER_ID = d.SHIP_SUB_CUSTOMER_ID
- CROSS JOIN LATERAL (SELECT coalesce(sum(f.BASE_AMOUNT), 0) AS BASE, coalesce(sum(f.ACTUAL_AMOUNT), 0) AS ACTUAL,
-   coalesce(sum(f.BASE_AMOUNT) FILTER (WHERE f.TXN_TYPE_CODE = '5'), 0) AS BASE_WRITEOFF, coalesce(sum(f.ACTUAL_AMOUNT) FILTER (WHERE f.TXN_TYPE_CODE = '5'), 0) AS ACTUAL_WRITEOFF
-  FROM FAR_TXN f WHERE f.ORDER_NO = d.ORDER_NO AND f.ORDER_LINE_NO = d.ORDER_LINE_NO AND f.TXN_TYPE_CODE IN ('1', '2', '3', '5', '9')) t
- CROSS JOIN LATERAL (SELECT coalesce(d.BASE_TOTAL_AMOUNT, 0) + t.BASE AS BASE, coalesce(d.ACTUAL_TOTAL_AMOUNT, 0) + t.ACTUAL AS ACTUAL) o
- CROSS JOIN LATERAL (SELECT least(coalesce(sum(x.DUE_AMOUNT), 0), greatest(o.BASE, 0)) AS BASE, least(coalesce(sum(coalesce(x.ACTUAL_DUE_AMOUNT, x.DUE_AMOUNT)), 0),
-   greatest(o.ACTUAL, 0)) AS ACTUAL FROM ORDER_PAYMENT_SCHEDULE x
-  WHERE x.ORDER_NO = d.ORDER_NO AND x.ORDER_LINE_NO = d.ORDER_LINE_NO AND x.PROCESS_DATE IS NULL AND x.DUE_DATE > localtimestamp) z
- WHERE m.ORG_ID = org AND m.ORG_UNIT_ID = orgUnit AND m.BILL_MASTER_CUSTOMER_ID = masterCustomer AND m.BILL_SUB_CUSTOMER_ID = subCustomer
-  AND (coalesce(orderNo, '') = '' OR m.ORDER_NO = orderNo) AND (coalesce(orderLineNo, 0) = 0 OR d.ORDER_LINE_NO = orderLineNo);
+ SELECT v.ORDER_NO, v.ORDER_LINE_NO, v.ORDER_DATE, v.LINE_TYPE_CODE, v.PRODUCT_ID, v.PRODUCT_CODE, v.PARENT_PRODUCT, v.SHORT_NAME, p.LONG_NAME,
+  v.SUBSYSTEM, v.INVOICE_NO, v.INVOICE_DATE, v.FULFILL_STATUS_CODE, v.CURRENCY_CODE, v.INVOICE_POSTED_FLAG, v.XRATE_DATE, v.XRATE, v.TAX_RATIO,
+  v.SHIP_MASTER_CUSTOMER_ID, v.SHIP_SUB_CUSTOMER_ID, c.LAST_FIRST_NAME, v.SHIP_LABEL_NAME AS LABEL_NAME, v.LINE_STATUS_CODE, v.PAY_PRIORITY,
+  v.BILL_MASTER_CUSTOMER_ID, v.BILL_SUB_CUSTOMER_ID, v.BASE_BALANCE_AMOUNT, v.ACTUAL_BALANCE_AMOUNT, v.BASE_DEFERRED_AMOUNT, v.ACTUAL_DEFERRED_AMOUNT,
+  v.BASE_WRITEOFF_AMOUNT, v.ACTUAL_WRITEOFF_AMOUNT
+ FROM ORDER_BALANCE_VW v LEFT JOIN PRODUCT p ON p.PRODUCT_ID = v.PRODUCT_ID
+ LEFT JOIN CUSTOMER c ON c.MASTER_CUSTOMER_ID = v.SHIP_MASTER_CUSTOMER_ID AND c.SUB_CUSTOMER_ID = v.SHIP_SUB_CUSTOMER_ID
+ WHERE v.ORG_ID = org AND v.ORG_UNIT_ID = orgUnit AND v.BILL_MASTER_CUSTOMER_ID = masterCustomer AND v.BILL_SUB_CUSTOMER_ID = subCustomer
+  AND (coalesce(orderNo, '') = '' OR v.ORDER_NO = orderNo) AND (coalesce(orderLineNo, 0) = 0 OR v.ORDER_LINE_NO = orderLineNo);
  OPEN r_orders FOR SELECT * FROM (SELECT o.*, dense_rank() OVER (ORDER BY o.ORDER_DATE, o.ORDER_NO) AS ORDER_RANK FROM ORDER_TO_PAY o
   WHERE coalesce(balanceOnly, 'N') <> 'Y' OR o.ACTUAL_BALANCE_AMOUNT <> 0 OR withFutureBalance = 'Y' AND o.ACTUAL_DEFERRED_AMOUNT <> 0) o
   WHERE coalesce(maxRow, 0) <= 0 OR o.ORDER_RANK <= maxRow ORDER BY o.ORDER_DATE, o.ORDER_NO, o.PAY_PRIORITY, o.ORDER_LINE_NO;
