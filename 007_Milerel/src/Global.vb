@@ -638,8 +638,22 @@ Public NotInheritable Class [Global]
         Return If(member Is Nothing, Nothing, member.Name)
     End Function
 
+    ''' <summary>
+    ''' The namespace that holds TypeName: the one the NamespaceEnum value names or, where the
+    ''' caller's name stands for no one namespace (TIMSS: ApplicationInfo's organizations,
+    ''' AccountingInfo's receipts), the first one holding a type of that name.
+    ''' </summary>
+    Public Shared Function NamespaceName(ByVal [Namespace] As NamespaceEnum, ByVal TypeName As String) As String
+        Dim sName As String = NamespaceName([Namespace])
+        If GetAPIType(sName & "." & TypeName) IsNot Nothing Then Return sName
+        For Each value As NamespaceEnum In System.Enum.GetValues(GetType(NamespaceEnum)).Cast(Of NamespaceEnum)().Distinct()
+            If GetAPIType(NamespaceName(value) & "." & TypeName) IsNot Nothing Then Return NamespaceName(value)
+        Next
+        Return sName
+    End Function
+
     Public Shared Function GetCollection(businessContext As BusinessContext, ByVal [Namespace] As NamespaceEnum, ByVal TypeName As String) As BusinessObjectCollection
-        Return [Global].GetCollection(businessContext, NamespaceName([Namespace]) & "." & TypeName)
+        Return [Global].GetCollection(businessContext, NamespaceName([Namespace], TypeName) & "." & TypeName)
     End Function
 
 
@@ -717,7 +731,7 @@ Public NotInheritable Class [Global]
     Public Shared Function GetHelperSingleton(Of T)(ByVal [Namespace] As NamespaceEnum, ByVal ClassName As String) As T
 
         Dim sFullMame As String
-        sFullMame = NamespaceName([Namespace]) & "." & ClassName
+        sFullMame = NamespaceName([Namespace], ClassName) & "." & ClassName
         Dim sKey As String = $"Global.GetHelper.{sFullMame}"
         Dim oObject As T = Nothing
         If Not [Global].CacheManager.Provider.Exists(Of T)(sKey) Then
@@ -748,7 +762,7 @@ Public NotInheritable Class [Global]
     ''' </summary>
     Public Shared Function GetHelperObject(Of T)(ByVal [Namespace] As NamespaceEnum, ByVal ClassName As String) As T
         Dim sFullMame As String
-        sFullMame = NamespaceName([Namespace]) & "." & ClassName
+        sFullMame = NamespaceName([Namespace], ClassName) & "." & ClassName
         Dim oObject As T = Nothing
 
         Try
@@ -775,7 +789,7 @@ Public NotInheritable Class [Global]
     End Function
 
     Public Shared Function GetCollectionReadOnly(businessContext As BusinessContext, ByVal [Namespace] As NamespaceEnum, ByVal TypeName As String) As BusinessObjectCollection
-        Dim oCollection As BusinessObjectCollection = [Global].GetCollection(businessContext, NamespaceName([Namespace]) & "." & TypeName)
+        Dim oCollection As BusinessObjectCollection = [Global].GetCollection(businessContext, NamespaceName([Namespace], TypeName) & "." & TypeName)
         If Not oCollection Is Nothing Then
             _logger.Debug(businessContext, String.Format("Setting collection readonly in GetCollectionReadOnly for TypeName: {0}", TypeName))
             oCollection.SetCollectionReadOnly()

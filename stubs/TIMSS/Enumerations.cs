@@ -140,7 +140,8 @@ namespace TIMSS.Enumerations
     /// <summary>
     /// The API namespaces; a member's name is the namespace part of a business-object type name.
     /// The other names callers use stand for one of them and carry its value; the name of a value is
-    /// the first member declared with it (see Milerel.Global.NamespaceName).
+    /// the first member declared with it (see Milerel.Global.NamespaceName). TIMSS names the whole
+    /// platform: a type asked for under it is found in the namespace that holds it.
     /// </summary>
     public enum NamespaceEnum
     {
@@ -364,31 +365,33 @@ namespace TIMSS.Enumerations
         Cascading,
         Prerequisite,
 
-        // The names the generated schemas give the relationships, each standing for OneToOne where
-        // most of its relationships allow one target (MaxOccurs 1), else for OneToMany.
-        Aggregation = OneToOne, Association = OneToOne, BusinessObject = OneToOne, ChildFetch = OneToOne,
-        ChildReference = OneToOne, DataReference = OneToOne, Directional = OneToOne,
-        DirectRelationship = OneToOne, Embedded = OneToOne, ExpandOnNavigate = OneToOne, Foreign = OneToOne,
-        ForeignReference = OneToOne, Join = OneToOne, LinkList = OneToOne,
-        Lookup = OneToOne, ManyToOne = OneToOne, Master = OneToOne, MasterDetail = OneToOne,
-        One_To_One = OneToOne, OneAndOnly = OneToOne, OneToOneInverse = OneToOne, OneTOOneOrMore = OneToOne,
-        OneToZeroOrOne = OneToOne, Owned = OneToOne, OwnedObjectValue = OneToOne, Parent = OneToOne,
-        ParentChild = OneToOne, Peer = OneToOne, Reference = OneToOne,
-        Reference_Single_Target = OneToOne, ReferenceLookup = OneToOne, Weak = OneToOne,
-        ZeroOrOneToExactlyOne = OneToOne,
-        Any = OneToMany, Auto = OneToMany, Autofill = OneToMany, Child = OneToMany,
-        Composite = OneToMany, CompositeReference = OneToMany,
-        Composition = OneToMany, CompositionManyToOne = OneToMany, Default = OneToMany, Detail = OneToMany,
-        Extension = OneToMany, External = OneToMany, One_To_Many = OneToMany,
-        OneOrMoreToZeroOrMore = OneToMany, OneWay = OneToMany, Optional = OneToMany,
-        OwnedByReference = OneToMany, OwnedChild = OneToMany, OwningPersistent = OneToMany,
-        ParentOf = OneToMany, RelationshipWithCode = OneToMany, RelationshipWithForeignKey = OneToMany,
-        // OrderMasters' owned lines and the customers they point at.
-        ForeignPeer = Cascading, ForeignAggregation = Prerequisite,
-        // The activities' own documents and products, and their lookups of the records they point at
-        // (customer, parent activity, letter, staff).
-        ChildCollection = Cascading,
-        ParentCollection = Prerequisite
+        // The names the generated schemas give the relationships, each read off what its
+        // relationships join. Rows the parent owns (joined on its key), written and removed with it:
+        Auto = Cascading, Autofill = Cascading, Child = Cascading, ChildCollection = Cascading,
+        ChildFetch = Cascading, Composite = Cascading, Composition = Cascading,
+        CompositionManyToOne = Cascading, Default = Cascading, Detail = Cascading, Extension = Cascading,
+        ForeignPeer = Cascading, One_To_Many = Cascading, OneAndOnly = Cascading, OneWay = Cascading,
+        Owned = Cascading, OwnedChild = Cascading, OwningPersistent = Cascading, ParentOf = Cascading,
+        RelationshipWithForeignKey = Cascading,
+        // records looked up by a value the object holds (customer, product, batch, code, its own
+        // parent), neither written nor removed with it, read even while the object is new:
+        Aggregation = Prerequisite, Association = Prerequisite, BusinessObject = Prerequisite,
+        ChildReference = Prerequisite, CompositeReference = Prerequisite,
+        DataReference = Prerequisite, Directional = Prerequisite, DirectRelationship = Prerequisite,
+        Embedded = Prerequisite, ExpandOnNavigate = Prerequisite, External = Prerequisite,
+        Foreign = Prerequisite, ForeignAggregation = Prerequisite, ForeignReference = Prerequisite,
+        Join = Prerequisite, LinkList = Prerequisite, Lookup = Prerequisite, ManyToOne = Prerequisite,
+        Master = Prerequisite, MasterDetail = Prerequisite, One_To_One = Prerequisite,
+        OneToOneInverse = Prerequisite, OneTOOneOrMore = Prerequisite, OneToZeroOrOne = Prerequisite,
+        Optional = Prerequisite, OwnedByReference = Prerequisite, OwnedObjectValue = Prerequisite,
+        Parent = Prerequisite, ParentChild = Prerequisite, ParentCollection = Prerequisite, Peer = Prerequisite,
+        Reference = Prerequisite, Reference_Single_Target = Prerequisite, ReferenceLookup = Prerequisite,
+        RelationshipWithCode = Prerequisite, Weak = Prerequisite, ZeroOrOneToExactlyOne = Prerequisite,
+        // rows another parent owns that this one lists too (a location's room schedules),
+        OneOrMoreToZeroOrMore = ManyToMany,
+        // and an address's details and customer, which the customer's own lists hold and check
+        // (as lookups the address would check its new detail apart from the detail's own address).
+        Any = OneToMany
     }
 
     public enum AMPM_TIME

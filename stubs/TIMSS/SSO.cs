@@ -184,13 +184,14 @@ namespace TIMSS
             }
         }
 
-        /// <summary>"Y" disables the login, anything else enables it.</summary>
+        /// <summary>"Y" or "true" (the flag as a boolean) disables the login, anything else enables it.</summary>
         public bool SSOEnableDisableAccount(string userName, string disableFlagValue)
         {
             lock (_logins)
             {
                 if (userName == null || !_logins.ContainsKey(userName)) return false;
-                if (disableFlagValue == "Y") _disabled.Add(userName); else _disabled.Remove(userName);
+                bool disable;
+                if (disableFlagValue == "Y" || bool.TryParse(disableFlagValue, out disable) && disable) _disabled.Add(userName); else _disabled.Remove(userName);
                 return true;
             }
         }

@@ -73,5 +73,15 @@ namespace Milerel.API.Base.Tests
             Generated.CustomerInfo.Customer customer = customers[0];
             Assert.AreEqual("Springfield", customer.Addresses.Find(a => a.CustomerAddressId == customer.PrimaryAddress.CustomerAddressId).City);
         }
+        [TestMethod]
+        public void ANewMeetingsOwnRowIsTheProductItsMeetingDetailsBelongTo()
+        {
+            var meetings = (Generated.MeetingInfo.ProductMeetings)Global.GetCollection(Context, NamespaceEnum.MeetingInfo, "ProductMeetings");
+            Generated.MeetingInfo.ProductMeeting meeting = meetings.Add();
+            meeting.Subsystem = "MTG";
+
+            Assert.AreEqual(meeting.ProductId, meeting.MeetingProduct.Product.ProductId);
+            Assert.AreEqual("MTG", meeting.MeetingProduct.Product.Subsystem);
+        }
     }
 }

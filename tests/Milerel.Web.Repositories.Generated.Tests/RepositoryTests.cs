@@ -167,5 +167,25 @@ namespace Milerel.Web.Repositories.Generated.Tests
             Assert.AreEqual("AVAILABLE", summary.BatchStatusCode);
             Assert.AreEqual(0, summary.BatchDetailInfo.Count);
         }
+        [TestMethod]
+        public void ANewCashLineIsSavedWithItsBatch()
+        {
+            // The unit's cash account for cash receipts, which a batch line must debit.
+            Milerel.Global.Execute(new BusinessContext("ADMIN", "MILEREL", "MILEREL"), new Milerel.DataAccess.SimpleRequest("CashAccount",
+                "INSERT INTO FGL_CASH_ACCOUNT (COMPANY_NUMBER, ORG_ID, ORG_UNIT_ID, RECEIPT_TYPE_CODE, DEBIT_ACCOUNT, CURRENCY_CODE, DEFAULT_FLAG, ADDOPER) VALUES (@company, @org, @org, @type, @account, @currency, @flag, @user) ON CONFLICT DO NOTHING"),
+                "company", "1", "org", "MILEREL", "type", "CASH", "account", "1000", "currency", "USD", "flag", "Y", "user", "ADMIN");
+            var repository = Repository<AccountingBatchRepository>();
+            var guid = Guid.NewGuid().ToString();
+            var line = repository.GetAccountingBatchDetailModel("BatchDetailEditView", true, new AccountingBatchDetailModel { ViewModelGuid = guid, Batch = "B0001", ReceiptTypeCode = "CASH", CurrencyCode = "USD" });
+
+            var saved = repository.SaveAccountingBatchDetailModel("BatchDetailEditView", true, new AccountingBatchDetailModel { ViewModelGuid = guid, Batch = "B0001", EditingDetailIndex = line.EditingDetailIndex,
+                ReceiptTypeCode = "CASH", CurrencyCode = "USD", DebitAccount = "1000", ControlCount = 2, ActualControlAmount = 50m, Xrate = 1m });
+            Assert.AreEqual(0, saved.Issues.Count, string.Join("|", saved.Issues.Select(i => i.Message)));
+            var batch = repository.GetAccountingBatchModel("BatchEditView", true, new AccountingBatchModel { ViewModelGuid = guid, Batch = "B0001" });
+            Assert.AreEqual(0, repository.SaveAccountingBatchModel("BatchEditView", true, batch).Issues.Count);
+
+            var summary = repository.GetSummaryViewModel("BatchSummaryView", false, new BatchSummaryInfoModel { Batch = "B0001" });
+            Assert.AreEqual(2, summary.BatchDetailInfo.Count);
+        }
     }
 }

@@ -10,11 +10,15 @@ using System.Web.Hosting;
 using System.Web.SessionState;
 using Microsoft.VisualStudio.TestTools.UnitTesting;
 using Milerel.API.Base;
+using Milerel.API.Core;
 using Milerel.Web.Common.Infrastructure;
 using Milerel.Web.Common.Models;
+using Milerel.Web.Models.Shared.Financials;
 using Milerel.Web.Models.Shared.Search.CRM360;
 using Milerel.Web.Models.Shared.WebLogin;
+using Milerel.Web.Models.Shared.WebLogin.Context;
 using TIMSS.Client.Implementation.Security.Authentication;
+using TIMSS.Enumerations;
 
 namespace Milerel.Web.Repositories.Shared.Tests
 {
@@ -100,6 +104,75 @@ namespace Milerel.Web.Repositories.Shared.Tests
             Assert.IsFalse(second.IsAccountCreated);
             Assert.AreEqual(1, second.Issues.Count);
             Assert.AreEqual(string.Empty, second.Password);
+        }
+        /// <summary>
+        /// A new order of one T-shirt (25.00) paid by check at the desk: batch B0001 opened for
+        /// edit (the claim the site sets), then the payment screen's steps. Gives the receipt.
+        /// </summary>
+        private static long PayByCheck(decimal amount, out string orderNumber)
+        {
+            var context = new BusinessContext("ADMIN", "MILEREL", "MILEREL");
+            var orders = (API.Generated.OrderInfo.OrderMasters)Global.GetCollection(context, NamespaceEnum.OrderInfo, "OrderMasters");
+            var order = orders.CreateNewOrder("000000000078", 0, "", 0, "ORD001");
+            order.AddProduct(1, 1);
+            Assert.IsTrue(order.ValidateOrderAndCalculatePrice() && orders.Save());
+            orderNumber = order.OrderNumber;
+            var batches = (API.Generated.AccountingInfo.ARBatches)Global.GetCollection(context, NamespaceEnum.AccountingInfo, "ARBatches");
+            batches.Filter.Add("Batch", "B0001");
+            batches.Fill();
+            Assert.IsTrue(batches[0].OpenBatchForEdit());
+            var identity = (ClaimsIdentity)Http.User.Identity;
+            if (!identity.HasClaim("CurrentOpenBatchId", "B0001")) identity.AddClaim(new Claim("CurrentOpenBatchId", "B0001"));
+
+            var far = Repository<FARRepository>();
+            var screen = far.CheckValidPaymentBatch(true, new AcceptPaymentModel { OrderNumber = orderNumber, ViewModelGuid = Guid.NewGuid().ToString() });
+            screen.CallerViewModelGuid = Guid.NewGuid().ToString();
+            screen = far.GetAcceptPaymentModel("AcceptPayment", true, screen);
+            var payment = far.GetAcceptPaymentModel("AcceptPayment", true, new AcceptPaymentModel { ViewModelGuid = screen.ViewModelGuid, CallerViewModelGuid = screen.CallerViewModelGuid,
+                OrderNumber = orderNumber, Amount = amount, PaymentType = "CHECK", CheckNo = "101", PayorMCID = "000000000078" });
+            Assert.IsTrue(far.ApplyPayment("AcceptPayment", true, payment), string.Join("|", payment.Issues.Select(i => i.Message)));
+            return long.Parse(payment.ReceiptNo);
+        }
+
+        [TestMethod]
+        public void ACheckPaymentWritesItsTransactionAndLowersTheLineBalance()
+        {
+            string orderNumber;
+            long receipt = PayByCheck(10m, out orderNumber);
+
+            var transactions = (API.Generated.AccountingInfo.ARTransactions)Global.GetCollection(new BusinessContext("ADMIN", "MILEREL", "MILEREL"), NamespaceEnum.AccountingInfo, "ARTransactions");
+            transactions.Filter.Add("ReceiptNumber", receipt.ToString());
+            transactions.Fill();
+            Assert.AreEqual(-10m, transactions.Cast<API.Generated.AccountingInfo.ARTransaction>().Single().ActualAmount);
+            var balances = (API.Generated.OrderInfo.OrderBalanceViewList)Global.GetCollection(new BusinessContext("ADMIN", "MILEREL", "MILEREL"), NamespaceEnum.OrderInfo, "OrderBalanceViewList");
+            balances.Filter.Add("OrderNumber", orderNumber);
+            balances.Fill();
+            Assert.AreEqual(15m, balances[0].ActualBalanceAmount);
+        }
+
+        [TestMethod]
+        public void ReceiptReviewShowsTheReceiptAndTheLineItPaid()
+        {
+            string orderNumber;
+            long receipt = PayByCheck(10m, out orderNumber);
+
+            var review = Global.GetHelperObject<API.Base.AccountingInfo.ReceiptReviewHelper>(NamespaceEnum.AccountingInfo, "ReceiptReviewHelper").CreateReceiptReview(new BusinessContext("ADMIN", "MILEREL", "MILEREL"), receipt);
+
+            Assert.AreEqual(10m, review.Receipt.ActualAmount);
+            Assert.AreEqual(orderNumber, review.Details.Single().OrderNumber);
+            Assert.AreEqual(10m, review.Details.Single().ReceiptAmount);
+        }
+
+        [TestMethod]
+        public void ADisabledWebLoginReadsBackDisabled()
+        {
+            var repository = Repository<WebLoginRepository>();
+            repository.SaveWebCredentials("WebLogin", false, new WebLoginViewModel { MasterCustomerId = "000000000078", SubCustomerId = 1, WebUserName = "jsmith", NewEmailAddress = "jane.smith@example.org", PrimaryEmailAddress = "jane.smith@example.org", Password = "Secret1!" });
+
+            var disabled = repository.EnableDisableAccountWebCredentials(new WebLoginViewModel { WebUserName = "jsmith", DisableAccount = "true" });
+
+            Assert.AreEqual(0, disabled.Issues.Count);
+            Assert.IsFalse(repository.GetWebCredentials("WebLogin", false, new WebLoginContext { MasterCustomerId = "000000000078", SubCustomerId = 1 }).IsAccountEnabled);
         }
     }
 }
