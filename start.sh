@@ -16,7 +16,9 @@ dotnet build site/Milerel.Web.Site.csproj -nologo -v q || exit 1
 sh db/pg.sh || exit 1
 mkdir -p "$run"
 [ -f "$run/nginx.pid" ] && nginx -p "$run/" -c "$run/nginx.conf" -s stop 2>/dev/null
-[ -f "$run/fastcgi.pid" ] && kill "$(cat "$run/fastcgi.pid")" 2>/dev/null
+if [ -f "$run/fastcgi.pid" ] && kill "$(cat "$run/fastcgi.pid")" 2>/dev/null; then
+  while kill -0 "$(cat "$run/fastcgi.pid")" 2>/dev/null; do sleep 0.2; done
+fi
 cat > "$run/nginx.conf" <<CONF
 $( [ "$(id -u)" = 0 ] && echo "user root;" )
 worker_processes 1;

@@ -2,6 +2,8 @@ using Microsoft.VisualStudio.TestTools.UnitTesting;
 using Milerel.Logging;
 using NLog.Config;
 using NLog.Targets;
+using System;
+using System.IO;
 using System.Linq;
 
 namespace Milerel.Logging.Tests
@@ -46,6 +48,16 @@ namespace Milerel.Logging.Tests
             LogManager.GetLogger("Company.Module.Worker").Debug("x");
             LogManager.GetLogger("NoDotsButLongName").Debug("x");
             CollectionAssert.AreEqual(new[] { "App.Main    ", "Com...Worker", "NoDotsButLon" }, target.Logs.ToArray());
+        }
+
+        [TestMethod]
+        public void SiteConfigurationWritesErrorsWithTheirExceptionToTheLogFile()
+        {
+            NLog.LogManager.Configuration = new XmlLoggingConfiguration("NLog.config");
+            LogManager.GetLogger("Milerel.Web.Repositories.ReportingRepository").Error("report failed", new InvalidOperationException("no handler"));
+            NLog.LogManager.Flush();
+            string log = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "App_Data", "milerel.log"));
+            StringAssert.Contains(log, "ERROR ReportingRepository report failed System.InvalidOperationException: no handler");
         }
 
         [TestMethod]
