@@ -12,6 +12,7 @@ using Milerel.API.Base;
 using Milerel.API.Core;
 using Milerel.Web.Common.Infrastructure;
 using Milerel.Web.Models.Generated.AccountingBatch;
+using Milerel.Web.Models.Generated.Committee;
 using Milerel.Web.Models.Generated.CRM360;
 using Milerel.Web.Models.Generated.CRM360.Contexts;
 using Milerel.Web.Models.Generated.Order;
@@ -166,6 +167,24 @@ namespace Milerel.Web.Repositories.Generated.Tests
             Assert.AreEqual("Adjustment", summary.BatchtTypeDesc);
             Assert.AreEqual("AVAILABLE", summary.BatchStatusCode);
             Assert.AreEqual(0, summary.BatchDetailInfo.Count);
+        }
+
+        [TestMethod]
+        public void ACommitteeKeepsItsNameWhenItsPrimaryContactChanges()
+        {
+            var repository = Repository<CommitteeRepository>();
+            var form = new CommitteePrimaryContactViewModel { ViewModelGuid = Guid.NewGuid().ToString(), MasterCustomerId = "BOARD" };
+            repository.GetCommitteePrimaryContactViewModel("CommittePrimaryContactEditView", true, form);
+
+            var saved = repository.UpdatePrimaryContact("CommittePrimaryContactEditView", true, new CommitteePrimaryContactViewModel
+            {
+                ViewModelGuid = form.ViewModelGuid, MasterCustomerId = "BOARD", PrimaryContactMasterCustomerId = "000000000078", PrimaryContactSubCustomerId = 1
+            });
+
+            Assert.AreEqual(0, saved.Issues.Count, string.Join("|", saved.Issues.Select(i => i.Message)));
+            var committee = Collection<API.Generated.CustomerInfo.CommitteeCustomers>("CommitteeCustomers", "MasterCustomerId", "BOARD").Cast<API.Generated.CustomerInfo.Customer>().Single();
+            Assert.AreEqual("Board of Directors", committee.LabelName);
+            Assert.AreEqual(1, committee.PrimaryContactSubCustomerId);
         }
     }
 }

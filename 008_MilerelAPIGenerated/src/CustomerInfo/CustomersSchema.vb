@@ -44,6 +44,10 @@ Namespace CustomerInfo
                 .PaddingDirection = TIMSS.Enumerations.StringPaddingDirectionEnum.Left
                 .PaddingCharacter = "0"c
             End With
+            ' The name fields that the base layer computes are cut to their columns' width, 80.
+            For Each nameField As String In {"SearchName", "LabelName", "LastFirstName"}
+                DirectCast(s(nameField), StringValuePropertyInfo).MaxLength = 80
+            Next
             SchemaColumns.AddLists(s, GetType(Customer),
                 "PrimaryAddress=CustomerInfo.CustomerAddressDetails:MasterCustomerId,SubCustomerId,0>PrioritySeq",
                 "AddressDetails=CustomerInfo.CustomerAddressDetails",
