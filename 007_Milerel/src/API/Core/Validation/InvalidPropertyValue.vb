@@ -12,9 +12,9 @@ Namespace API.Core.Validation
       _PropertyName = propertyName
     End Sub
     Public Sub New(ByVal businessObject As BusinessObject, ByVal propertyOwner As Object, ByVal propertyName As String)
-      ' propertyOwner must not be Nothing. Its ToString text is the first message parameter,
-      ' placed before the property name.
-      MyBase.New(C_ISSUE_TYPE, businessObject, propertyName, New String() {propertyOwner.ToString(), propertyName})
+      ' propertyOwner must not be Nothing. Its ToString text is the second message parameter,
+      ' after the property name that the message shows first.
+      MyBase.New(C_ISSUE_TYPE, businessObject, propertyName, New String() {propertyName, propertyOwner.ToString()})
       _PropertyName = propertyName
     End Sub
 #End Region
