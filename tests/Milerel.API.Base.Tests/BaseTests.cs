@@ -64,6 +64,19 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AnOrderLineTakesTheNegativeAdjustmentOfItsCancellationButNoNegativeQuantity()
+        {
+            var details = Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderDetails");
+            var line = (Generated.OrderInfo.OrderDetail)details.Add();
+            line.ActualAdjustment = -150m;
+            line.OrderQuantity = -1;
+
+            Assert.AreEqual(-150m, line.ActualAdjustment);
+            Assert.AreEqual(1, details.ValidationIssues.Count);
+            Assert.AreEqual("OrderQuantity", ((Milerel.API.Core.Validation.InvalidPropertyValue)details.ValidationIssues[0]).PropertyName);
+        }
+
+        [TestMethod]
         public void ConstituentsPrimaryAddressIsOneOfItsAddresses()
         {
             var customers = (Generated.CustomerInfo.Customers)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers");

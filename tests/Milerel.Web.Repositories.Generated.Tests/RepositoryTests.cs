@@ -16,6 +16,7 @@ using Milerel.Web.Models.Generated.CRM360;
 using Milerel.Web.Models.Generated.CRM360.Contexts;
 using Milerel.Web.Models.Generated.Order;
 using Milerel.Web.Models.Shared;
+using Milerel.Web.Models.Shared.ValidationIssues;
 using TIMSS.Enumerations;
 using TIMSS.Client.Implementation.Security.Authentication;
 using ModuleContext = Milerel.Web.Models.Generated.CRM360.Contexts.ModuleContext;
@@ -150,6 +151,63 @@ namespace Milerel.Web.Repositories.Generated.Tests
 
             Assert.IsTrue(order.IsNoProductsFound);
             Assert.AreEqual(0, order.LineItems.Count);
+        }
+
+        /// <summary>A new order for Robert Smith with the products added as the order entry screen adds them.</summary>
+        private static OrderEntryModel NewOrder(OrderRepository repository, params string[] productCodes)
+        {
+            var order = repository.GetOrderEntryModel("OrderEntryView", new OrderEntryModel { BillToMCID = "000000000078" });
+            foreach (var productCode in productCodes)
+            {
+                var context = new OrderEntryModel { ViewModelGuid = order.ViewModelGuid, ProductCode = productCode };
+                context.AddProductResult = repository.AddProduct(context);
+                order = repository.GetOrderEntryModel("OrderEntryView", context);
+            }
+            return order;
+        }
+
+        [TestMethod]
+        public void AnOrderLineIsRemoved()
+        {
+            var repository = Repository<OrderRepository>();
+            var order = NewOrder(repository, "TSHIRT", "CONF");
+
+            repository.DeleteOrderLine(new OrderEntryModel { ViewModelGuid = order.ViewModelGuid, SelectedOrderLineNum = 2 });
+            order = repository.GetOrderEntryModel("OrderEntryView", new OrderEntryModel { ViewModelGuid = order.ViewModelGuid });
+
+            Assert.AreEqual("TSHIRT", order.LineItems.Single().ProductCode);
+            Assert.AreEqual(25m, order.Total);
+        }
+
+        [TestMethod]
+        public void ASavedOrderOpensReadOnlyWithItsLinesAndBalance()
+        {
+            var repository = Repository<OrderRepository>();
+            var order = NewOrder(repository, "TSHIRT", "CONF");
+            Assert.IsTrue(repository.SaveOrder(order));
+
+            var summary = repository.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = order.OrderNumber });
+
+            CollectionAssert.AreEqual(new[] { "TSHIRT", "CONF" }, summary.OrderSummaryLineItems.Select(l => l.ProductCode).ToArray());
+            CollectionAssert.AreEqual(new[] { 25m, 150m }, summary.OrderSummaryLineItems.Select(l => l.ActualTotalAmount).ToArray());
+            Assert.AreEqual(175m, summary.OrderBalanceAmount);
+        }
+
+        [TestMethod]
+        public void TheAnswerPostedToAQuestionIsTakenBySave()
+        {
+            var repository = Repository<OrderRepository>();
+            var order = NewOrder(repository, "FAMILY", "FAMILY");
+            Assert.IsFalse(repository.SaveOrder(order));
+            var asked = repository.GetOrderEntryModel("OrderEntryView", new OrderEntryModel { ViewModelGuid = order.ViewModelGuid });
+            Assert.IsTrue(asked.QuestionIssues.Any(q => q.IssueKey.Contains("ORD_MBR_DUPLICATE_EXISTS_IN_ORDER_ISSUE")));
+
+            var answered = repository.GetOrderEntryModel("OrderEntryView", new OrderEntryModel { ViewModelGuid = order.ViewModelGuid,
+                Issues = asked.QuestionIssues.Select(q => (BaseIssueViewModel)new QuestionIssueViewModel { IssueKey = q.IssueKey, SelectedResponse = "Yes" }).ToList() });
+
+            Assert.IsTrue(repository.SaveOrder(answered));
+            var summary = repository.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = order.OrderNumber });
+            CollectionAssert.AreEqual(new[] { "FAMILY", "FAMILY" }, summary.OrderSummaryLineItems.Select(l => l.ProductCode).ToArray());
         }
 
         [TestMethod]

@@ -53,6 +53,10 @@ Namespace OrderInfo
                 "ShippingVatCategoryCode,ShipViaCode:ORD/SHIP_VIA,SolicitorTeam,TaxCategoryCode:ORD/TAX_CATEGORY,TransferPrintDigitalCode," &
                 "VATCategoryCode:ORD/VAT_CATEGORY,WarehouseId",
                 "OrderNumber", "OrderLineNumber")
+            ' Amounts go below zero (adjustments and cancellations), within the range of the generated amount columns.
+            For Each amount As DecimalValuePropertyInfo In s.OfType(Of DecimalValuePropertyInfo)().Where(Function(p) p.Name Like "*Amount" OrElse p.Name Like "*Adjustment")
+                amount.MinValue = -9999999999999.99D
+            Next
             SchemaColumns.AddLists(s, GetType(OrderDetail),
                 "Product=ProductInfo.Products:ProductId",
                 "RateCodeItem=ProductInfo.ProductRateCodes:ProductId,RateStructure,RateCode",
@@ -88,10 +92,16 @@ Namespace OrderInfo
                 "DRATATIXOrderExtraQuestionAnswer=CommunityInfo.DRATATIXOrderExtraQuestionAnswers",
                 "CMTYCCCOrderParticipations=CommunityInfo.DRATATIXCccOrderParticipations",
                 "DRATATIXSplitBilling=CommunityInfo.DRATATIXCccOrdsplitBillings:OrderNumber>DRATATIXOrderNumber,OrderLineNumber>DRATATIXOrderLineNumber",
-                "DRATATIXOrderAttendance=CommunityInfo.DRATATIXCccOrderAttendances:OrderNumber>CmtOrderNumber,OrderLineNumber>CmtOrderLineNumber")
+                "DRATATIXOrderAttendance=CommunityInfo.DRATATIXCccOrderAttendances:OrderNumber>CmtOrderNumber,OrderLineNumber>CmtOrderLineNumber",
+                "AddressHistories=OrderInfo.OrderAddressHistories")
             ' The meeting's location and room are worked out by the line, not read from a column.
             For Each computed As String In {"MeetingFacilityLocation", "MeetingRoomDescription"}
                 s.Add(New StringValuePropertyInfo() With {.Name = computed, .Type = GetType(String), .PropertyType = PropertyTypeEnum.DataValue,
+                    .IsValueType = True, .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read})
+            Next
+            ' So are the line's balance, payments, refunds, deferred and written-off amounts.
+            For Each computed As String In {"CurrentActualLineBalance", "ActualLinePaymentAmount", "ActualTotalRefundAmount", "DeferredAmount", "WriteOffAmount"}
+                s.Add(New DecimalValuePropertyInfo() With {.Name = computed, .Type = GetType(Decimal), .PropertyType = PropertyTypeEnum.DataValue,
                     .IsValueType = True, .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read})
             Next
             Schemas.Add(s)

@@ -127,7 +127,7 @@ namespace Milerel.Web.Repositories.Generated.Base
       // RelatedLineNumber; the same duplicate and level rules apply.
       if (relatedLineNumber == 0)
       {
-        foreach (var firstLevelItem in orderSummaryLineItems.Where(l => l.LineLevel == 0).OrderBy(m => m.OrderLineNumber))
+        foreach (var firstLevelItem in orderSummaryLineItems.Where(l => l.LineLevel == lineLevel).OrderBy(m => m.OrderLineNumber))
         {
           GetOrderedLineItems(orderSummaryLineItems, orderedLines, firstLevelItem.LineLevel, firstLevelItem.OrderLineNumber);
         }

@@ -61,6 +61,8 @@ namespace Milerel.Web.Repositories.Generated.Base
                     .Select((d, i) => ConvertToVMLineItem(d, i, context.UserID, context.ORGID, context.ORGUNITID, viewModel.ViewModelGuid, vmPath, false)).ToList();
             }
 
+            // The answers posted to the questions go onto the order's issues, where the save reads them.
+            sharedRepository.CopyValidationQuestionAnswersToAPI(context.Issues, orderMasters.ValidationIssues);
             var respondedIssueKeys = State.Session.Get<List<string>>(sessionKey + "_respondedIssueKeys") ?? new List<string>();
             viewModel.Issues.Clear();
             sharedRepository.AddNonRespondedVIsToVM(viewModel.Issues, orderMasters, respondedIssueKeys);
