@@ -12,6 +12,8 @@ using Milerel.API.Base;
 using Milerel.Web.Common.Infrastructure;
 using Milerel.Web.Models.Community.FacilityAccess;
 using Milerel.Web.Models.Community.Order;
+using AddProductToOrder = Milerel.Web.Models.Generated.Order.AddProductToOrder;
+using ValidationViewModel = Milerel.Web.Models.Generated.AccountingBatch.ValidationViewModel;
 using TIMSS.Client.Implementation.Security.Authentication;
 using ModuleContext = Milerel.Web.Models.Generated.CRM360.Contexts.ModuleContext;
 
@@ -146,6 +148,54 @@ namespace Milerel.Web.Repositories.Community.Tests
             Assert.AreEqual("Spouse", family.RelatedAs);
             Assert.AreEqual("1", unit.SubCustomerId);
             Assert.AreEqual("Jones Mary", unit.RelatedCustomer);
+        }
+
+        [TestMethod]
+        public void TheCoPayorFormFindsAnOrderWhoseNumberStartsWithZeros()
+        {
+            var form = Repository<OrderRepository>().GetSplitBillCoPayor(null, new SplitBillCoPayorVM { OrderNo = 1, OrderLineNo = 1, ViewModelGuid = Guid.NewGuid().ToString() });
+
+            Assert.AreEqual("Robert J Smith", form.ShipToLabelName);
+            StringAssert.StartsWith(form.UniqueKey, "0000000001|1|");
+        }
+
+        [TestMethod]
+        public void AMeetingLineAsksItsClassQuestions()
+        {
+            var repository = Repository<OrderRepository>();
+            var prep = repository.GetOrderPrepModel("OrderPrep", new OrderPrepVM { ViewModelGuid = Guid.NewGuid().ToString(), BillToMCID = "000000000078" });
+            var context = new OrderPrepVM { ViewModelGuid = prep.ViewModelGuid, ProductCode = "CONF", SelectedOrderLineNum = 1 };
+            context.AddProductResult = repository.OrderPrepAddProduct(context);
+
+            var questions = repository.SaveOrderPrepAndGradeAdditionalInfo("OrderPrep", context).QuestionList.Select(q => q.QuestionText).ToList();
+
+            CollectionAssert.AreEquivalent(new[] { "T-shirt size", "Allergies or health notes" }, questions);
+        }
+
+        [TestMethod]
+        public void TheProgramOffersItsRelatedProductAndTheBranchItsPackage()
+        {
+            var repository = Repository<OrderRepository>();
+
+            var related = repository.SaveAddtoProductAndGetRelatedProducts(null, new AddProductToOrder { ProductId = 241, CallerViewModelGuid = Guid.NewGuid().ToString() });
+            var packages = repository.GetProductsByBranchList("MAIN", "PCK").Collection;
+
+            Assert.AreEqual("TSHIRT", related.RelatedProducts.Single().ProductCode);
+            Assert.AreEqual("Family package", packages.Single().Desc);
+        }
+
+        [TestMethod]
+        public void ADeferredBatchIsMarkedForPostingButADirectOneIsNot()
+        {
+            var batches = new Milerel.Web.Repositories.Generated.Base.AccountingBatchRepository { State = StateConfiguration.GetStateInstance() };
+            HttpContext.Current = Http;
+
+            var direct = batches.GetValidationViewModelViewModel("ValidationView", false, new ValidationViewModel { ViewModelGuid = Guid.NewGuid().ToString(), Batch = "B0001", BatchAction = "MarkBatchForPosting" });
+            batches.GetValidationViewModelViewModel("ValidationView", false, new ValidationViewModel { ViewModelGuid = Guid.NewGuid().ToString(), Batch = "B2401", BatchAction = "MarkBatchForPosting" });
+
+            Assert.IsTrue(direct.ErrorIssues.Any());
+            CollectionAssert.Contains(batches.BatchActions("B2401"), "UnmarkDeferredBatch");
+            CollectionAssert.Contains(batches.BatchActions("B0001"), "FinalizeBatch");
         }
 
         [TestMethod]

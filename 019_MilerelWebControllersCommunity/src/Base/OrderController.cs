@@ -669,8 +669,8 @@ namespace Milerel.Web.Controllers.Community.Base
             else
             {
                 var frmData = new SplitBillingOrderLineInformationVM();
-                // The order number is turned into a string for the split billing view model.
-                frmData.OrderNumber = copayorAddEditVM.OrderNo.ToString();
+                // The order number is turned into its ten characters for the split billing view model.
+                frmData.OrderNumber = copayorAddEditVM.OrderNo.ToString().PadLeft(10, '0');
                 frmData.OrderLineNumber = copayorAddEditVM.OrderLineNo;
                 frmData.ViewModelGuid = contextData.ViewModelGuid;
                 frmData.CallerViewModelGuid = contextData.CallerViewModelGuid;
