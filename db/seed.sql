@@ -10,7 +10,7 @@ INSERT INTO APP_SUBSYSTEM (SUBSYSTEM, SUBSYSTEM_NAME, ACTIVE_FLAG, PRODUCT_FLAG,
  ('ORD', 'Orders', 'Y', 'N', 'Y', 'SYSTEM', localtimestamp), ('FAR', 'Accounts Receivable', 'Y', 'N', 'Y', 'SYSTEM', localtimestamp),
  ('MBR', 'Membership', 'Y', 'Y', 'Y', 'SYSTEM', localtimestamp), ('MTG', 'Meetings', 'Y', 'Y', 'Y', 'SYSTEM', localtimestamp),
  ('MRM', 'Relationship Management', 'Y', 'N', 'N', 'SYSTEM', localtimestamp), ('COM', 'Committees', 'Y', 'N', 'N', 'SYSTEM', localtimestamp),
- ('MSC', 'Miscellaneous', 'Y', 'Y', 'Y', 'SYSTEM', localtimestamp), ('ABS', 'Abstracts', 'Y', 'N', 'N', 'SYSTEM', localtimestamp);
+ ('MISC', 'Miscellaneous', 'Y', 'Y', 'Y', 'SYSTEM', localtimestamp), ('ABS', 'Abstracts', 'Y', 'N', 'N', 'SYSTEM', localtimestamp);
 INSERT INTO APP_CURRENCY (CURRENCY_CODE, DESCR, CURRENCY_SYMBOL, CURRENCY_PRECISION, ADDOPER, ADDDATE) VALUES ('USD', 'US Dollar', '$', 2, 'SYSTEM', localtimestamp);
 INSERT INTO APP_EXCHANGE_RATE (CURRENCY_CODE, BASE_CURRENCY_CODE, XRATE_DATE, XRATE, ADDOPER, ADDDATE) VALUES ('USD', 'USD', '2020-01-01', 1, 'SYSTEM', localtimestamp);
 INSERT INTO APP_LANGUAGE (LANGUAGE, LANGUAGE_NAME, ACTIVE_FLAG, ADDOPER, ADDDATE) VALUES ('ENG', 'English', 'Y', 'SYSTEM', localtimestamp);
@@ -34,7 +34,8 @@ INSERT INTO APP_PARAMETER (SUBSYSTEM, PARAMETER_NAME, PARAMETER_VALUE, DESCRIPTI
  ('APP', 'PASSWORD_EXPIRATION_PERIOD', '0', 'Days a password lasts (0 = no expiry)', 'SYSTEM', localtimestamp),
  ('APP', 'PASSWORD_REMINDER_PERIOD', '0', 'Days before expiry to remind', 'SYSTEM', localtimestamp),
  ('MRM', 'ORDERVIEWMONTHLIMIT', '12', 'Months of orders shown', 'SYSTEM', localtimestamp),
- ('CUS', 'CRM360_OVERVIEW_YEARS', '5', 'Years the CRM360 overview covers', 'SYSTEM', localtimestamp);
+ ('CUS', 'CRM360_OVERVIEW_YEARS', '5', 'Years the CRM360 overview covers', 'SYSTEM', localtimestamp),
+ ('CUS', 'PRIMARY_ADDR_PROPAGATION', 'NONE', 'A new primary address reaches open orders: NONE, SELECT (the user picks) or AUTO', 'SYSTEM', localtimestamp);
 INSERT INTO APP_APPLICATION (APPLICATION_ID, APPLICATION_NAME, DEFAULT_FLAG) VALUES (1, 'General', 'Y');
 
 -- Code lists (APP_TYPE / APP_CODE / APP_SUBCODE), all active.
@@ -44,7 +45,8 @@ SELECT DISTINCT s, t, initcap(replace(t, '_', ' ')), 24, 'Y', 'SYSTEM', localtim
  ('CUS','NAME_PREFIX'), ('CUS','NAME_SUFFIX'), ('CUS','GENDER'), ('CUS','CUSTOMER_DOCS'), ('MRM','CALL_TYPE'), ('MRM','CALL_TOPIC'),
  ('FAR','BATCH_TYPE'), ('FAR','BATCH_STATUS'), ('ORD','ORDER_STATUS'), ('ORD','LINE_STATUS'), ('ORD','FULFILL_STATUS'), ('ORD','PRODUCT_STATUS'),
  ('ORD','UNIT_OF_MEASURE'), ('MTG','EVENT_FORMAT'), ('MTG','TIME_ZONE'), ('MTG','PRODUCT_TYPE'), ('MTG','PRODUCT_CLASS'), ('MBR','RECORD_TYPE'),
- ('COM','POSITION'), ('COM','PARTICIPATION_STATUS')) v(s, t);
+ ('COM','POSITION'), ('COM','PARTICIPATION_STATUS'), ('ORD','ACCOUNT_TYPE'), ('EFT','PRENOTE_STATUS'), ('EFT','BANK_ACCOUNT_STATUS'), ('ORD','FAVORITE_TYPE'),
+ ('ORD','PRODUCT_CATEGORY'), ('MISC','RATE'), ('MTG','RATE'), ('MBR','RATE'), ('CCP','PAYMENT_HANDLER')) v(s, t);
 INSERT INTO APP_CODE (SUBSYSTEM, TYPE, CODE, DESCR, DISPLAY_ORDER, ACTIVE_FLAG, AVAILABLE_TO_WEB_FLAG, ADDOPER, ADDDATE)
 SELECT s, t, c, d, row_number() OVER (PARTITION BY s, t), 'Y', 'Y', 'SYSTEM', localtimestamp FROM (VALUES
  ('CUS','ADDRESS_TYPE','HOME','Home'), ('CUS','ADDRESS_TYPE','WORK','Work'), ('CUS','ADDRESS_STATUS','GOOD','Good'), ('CUS','ADDRESS_STATUS','BAD','Bad'),
@@ -61,10 +63,18 @@ SELECT s, t, c, d, row_number() OVER (PARTITION BY s, t), 'Y', 'Y', 'SYSTEM', lo
  ('MTG','EVENT_FORMAT','INPERSON','In person'), ('MTG','EVENT_FORMAT','VIRTUAL','Virtual'), ('MTG','TIME_ZONE','EST','Eastern'), ('MTG','TIME_ZONE','CST','Central'),
  ('MTG','PRODUCT_TYPE','MEETING','Meeting'), ('MTG','PRODUCT_TYPE','SESSION','Session'), ('MTG','PRODUCT_CLASS','CONF','Conference'),
  ('MBR','RECORD_TYPE','I','Individual'), ('MBR','RECORD_TYPE','C','Company'), ('COM','POSITION','CHAIR','Chair'), ('COM','POSITION','MEMBER','Member'),
- ('COM','PARTICIPATION_STATUS','ACTIVE','Active')) v(s, t, c, d);
+ ('COM','PARTICIPATION_STATUS','ACTIVE','Active'), ('ORD','ACCOUNT_TYPE','CHECKING','Checking'), ('ORD','ACCOUNT_TYPE','SAVINGS','Savings'),
+ ('EFT','PRENOTE_STATUS','PENDING','Pending'), ('EFT','PRENOTE_STATUS','PRENOTED','Prenoted'), ('EFT','PRENOTE_STATUS','PRENOTE_FAILED','Prenote failed'),
+ ('EFT','BANK_ACCOUNT_STATUS','GOOD','Good'), ('EFT','BANK_ACCOUNT_STATUS','CLOSED','Closed'), ('EFT','BANK_ACCOUNT_STATUS','DO_NOT_USE','Do not use'),
+ ('ORD','FAVORITE_TYPE','PRODUCT','Product'), ('ORD','FAVORITE_TYPE','PACKAGE','Package'), ('ORD','PRODUCT_CATEGORY','EDUCATION','Education'),
+ ('MISC','RATE','STD','Standard'), ('MTG','RATE','STD','Standard'), ('MBR','RATE','STD','Standard'), ('CCP','PAYMENT_HANDLER','CYBERSOURCE','CyberSource'),
+ ('CCP','PAYMENT_HANDLER','VANTIV','Vantiv'), ('CCP','PAYMENT_HANDLER','VERISIGN','PayPal Payflow Pro')) v(s, t, c, d);
+-- A user keeps at most 20 favorites of each kind (OPTION_1).
+UPDATE APP_CODE SET OPTION_1 = '20' WHERE SUBSYSTEM = 'ORD' AND TYPE = 'FAVORITE_TYPE';
 INSERT INTO APP_SUBCODE (SUBSYSTEM, TYPE, CODE, SUBCODE, DESCR, DISPLAY_ORDER, ACTIVE_FLAG, ADDOPER, ADDDATE) VALUES
  ('MRM', 'CALL_TOPIC', 'GENERAL', 'INFO', 'Information request', 1, 'Y', 'SYSTEM', localtimestamp),
- ('MRM', 'CALL_TOPIC', 'BILLING', 'INVOICE', 'Invoice question', 1, 'Y', 'SYSTEM', localtimestamp);
+ ('MRM', 'CALL_TOPIC', 'BILLING', 'INVOICE', 'Invoice question', 1, 'Y', 'SYSTEM', localtimestamp),
+ ('ORD', 'PRODUCT_CATEGORY', 'EDUCATION', 'WORKSHOP', 'Workshop', 1, 'Y', 'SYSTEM', localtimestamp);
 
 -- Staff user ADMIN: member of the unit, default persona STAFF.
 INSERT INTO PSM_USER (USER_ID, USER_NAME, DESCRIPTION, ACTIVE_FLAG, SUPER_USER_FLAG, LANGUAGE_CODE, EMAIL_ADDRESS, PASSWORD_CHANGE_REQ_FLAG, LAST_PASSWORD_CHANGE_DATE,
@@ -119,7 +129,7 @@ INSERT INTO RATE_STRUCTURE (ORG_ID, ORG_UNIT_ID, RATE_STRUCTURE, DESCR, SORT_ORD
 INSERT INTO PRODUCT (PRODUCT_ID, ORG_ID, ORG_UNIT_ID, SUBSYSTEM, PRODUCT_CODE, PARENT_PRODUCT, SHORT_NAME, LONG_NAME, PRODUCT_TYPE_CODE, PRODUCT_CLASS_CODE,
  PRODUCT_STATUS_CODE, PRODUCT_STATUS_DATE, AVAILABLE_DATE, AVAILABLE_TO_ORDERS_FLAG, ZEROPRICE_FLAG, MEMBERS_ONLY_FLAG, RETURNABLE_FLAG, RENEWABLE_FLAG,
  MASTER_PRODUCT_FLAG, ONE_PRICE_ONLY_FLAG, VALID_FLAG, QUANTITY_PER_UNIT, UNIT_OF_MEASURE_CODE, PRICING_METHOD_CODE, ADDOPER, ADDDATE, CONCURRENCY_ID)
- VALUES (1, 'MILEREL', 'MILEREL', 'MSC', 'TSHIRT', 'TSHIRT', 'T-shirt', 'Milerel T-shirt', 'MISC', 'MERCH', 'A', '2020-01-01', '2020-01-01', 'Y', 'N', 'N', 'Y', 'N',
+ VALUES (1, 'MILEREL', 'MILEREL', 'MISC', 'TSHIRT', 'TSHIRT', 'T-shirt', 'Milerel T-shirt', 'MISC', 'MERCH', 'A', '2020-01-01', '2020-01-01', 'Y', 'N', 'N', 'Y', 'N',
  'Y', 'N', 'Y', 1, 'EACH', 'STANDARD', 'SYSTEM', localtimestamp, 0);
 INSERT INTO PRODUCT_RATE_CODE (PRODUCT_ID, RATE_STRUCTURE, RATE_CODE, DESCR, SORT_ORDER, ACTIVE_FLAG, DEFAULT_RATE_FLAG, DEFAULT_RATE_WEB_FLAG, AGENCY_COMMISSION_PCT,
  SALES_COMMISSION_PCT, SHORT_PAY_PROC_CODE, ADDOPER, ADDDATE, CONCURRENCY_ID)
@@ -136,7 +146,8 @@ INSERT INTO PRODUCT_REVENUE_DISTRIBUTION (PRODUCT_ID, LINKED_PRODUCT_ID, EFFECTI
 
 -- Next numbers continue after the seeded rows.
 INSERT INTO APP_NEXT_NUMBER (TABLE_NAME, COLUMN_NAME, NEXT_ID, ADDOPER, ADDDATE, CONCURRENCY_ID) VALUES
- ('CUSTOMER', 'MASTER_CUSTOMER_ID', 79, 'SYSTEM', localtimestamp, 0), ('CUS_ADDRESS', 'CUS_ADDRESS_ID', 2, 'SYSTEM', localtimestamp, 0);
+ ('CUSTOMER', 'MASTER_CUSTOMER_ID', 79, 'SYSTEM', localtimestamp, 0), ('CUS_ADDRESS', 'CUS_ADDRESS_ID', 73, 'SYSTEM', localtimestamp, 0),
+ ('PRODUCT', 'PRODUCT_ID', 4, 'SYSTEM', localtimestamp, 0), ('COM_COMMITTEE_MEMBER', 'COM_COMMITTEE_MEMBER_ID', 2, 'SYSTEM', localtimestamp, 0);
 
 -- Rows part 034's tests (034_MilerelWebUIActionTest) use: a business address (id 72) of
 -- 000000000078 that his membership of committee BOARD uses, company constituent COTTONWOOD, call
@@ -166,6 +177,14 @@ INSERT INTO COM_COMMITTEE_MEMBER (COM_COMMITTEE_MEMBER_ID, COMMITTEE_MAST_CUST, 
 INSERT INTO CUS_PHONE_STRUCTURE (COUNTRY_CODE, FIELD_NAME, PREFIX, SUFFIX, MIN_LENGTH, MAX_LENGTH, FORMAT, AVAILABLE_FLAG, ADDOPER, ADDDATE, CONCURRENCY_ID)
 SELECT c, f, p, s, n, n, fmt, a, 'SYSTEM', localtimestamp, 0 FROM (VALUES ('USA'), ('[ALL]')) countries(c) CROSS JOIN (VALUES
  ('PHONE_AREA_CODE', '(', ') ', 3, '###', 'Y'), ('PHONE_NUMBER', '', '', 7, '###-####', 'Y'), ('PHONE_EXTENSION', ' x', '', 5, '#####', 'Y')) fields(f, p, s, n, fmt, a);
+-- The address lines of USA (a new address's formatted lines): street lines 1 to 4, then "City, ST 62701", then the
+-- country when it is not the organization's; a line's fields follow their captions' order.
+INSERT INTO CUS_ADDRESS_STRUCTURE (COUNTRY_CODE, FIELD_NAME, ACTIVE_FLAG, CAPTION, LINE_NO, POSITION, DELIMITER, SCREEN_FLAG, LABEL_FLAG, REQUIRED_FLAG, MAX_LENGTH,
+ ADDOPER, ADDDATE, CONCURRENCY_ID)
+SELECT 'USA', f, 'Y', c, l, p, d, 'Y', 'Y', r, n, 'SYSTEM', localtimestamp, 0 FROM (VALUES ('ADDRESS_1', 'Address Line 1', 1, 1, '', 'Y', 80),
+ ('ADDRESS_2', 'Address Line 2', 2, 1, '', 'N', 80), ('ADDRESS_3', 'Address Line 3', 3, 1, '', 'N', 80), ('ADDRESS_4', 'Address Line 4', 4, 1, '', 'N', 80),
+ ('CITY', 'City', 5, 1, ', ', 'Y', 40), ('STATE', 'State', 5, 2, ' ', 'Y', 40), ('POSTAL_CODE', 'ZIP Code', 5, 3, '', 'Y', 15),
+ ('COUNTRY_CODE', 'Country', 6, 1, '', 'Y', 5)) v(f, c, l, p, d, r, n);
 
 -- The users' recent items the home pages list (CRM360 constituents, orders): one row per user,
 -- unit, screen and item, the time it was last opened.
@@ -442,6 +461,32 @@ INSERT INTO FAR_BATCH_DETAIL (ORG_ID, ORG_UNIT_ID, BATCH, RECEIPT_TYPE_CODE, CUR
  ACTUAL_CONTROL_AMOUNT, ACTUAL_CALCULATED_AMOUNT, BASE_CONTROL_AMOUNT, BASE_CALCULATED_AMOUNT, BASE_CURRENCY_ADJUSTMENT_AMOUNT, ADDOPER, ADDDATE, CONCURRENCY_ID)
  VALUES ('MILEREL', 'MILEREL', 'B0001', 'CHECK', 'USD', '1000', 1, '2020-01-01', 0, 0, 0, 0, 0, 0, 0, 'ADMIN', localtimestamp, 0);
 UPDATE APP_ORGANIZATION SET GL_CLOSE_DATE = '2019-12-31' WHERE ORG_ID = 'MILEREL';
+-- Credit cards: receipt type VISA, paid through handler VERISIGN into cash account 1010 with merchant MILEREL, a VISA
+-- line in batch B0001, and the card form offers every credit-card receipt type (ORD USR_CC_RECEIPT_PREFIX ALL). The
+-- payment handler interfaces read the handler's and the merchant's parameters under organization STARTUP.
+INSERT INTO FAR_RECEIPT_TYPE (ORG_ID, ORG_UNIT_ID, RECEIPT_TYPE_CODE, DESCR, WEB_DESCR, DISPLAY_ORDER, WEB_USAGE, AVAILABILITY_CODE, ACTIVE_FLAG,
+ CREDIT_CARD_RECEIPT_FLAG, ECHECK_RECEIPT_FLAG, DEFAULT_FOR_NEW_BATCH_FLAG, VALIDATE_CHECK_DIGIT_FLAG, PAYMENT_HANDLER_CODE, ADDOPER, ADDDATE, CONCURRENCY_ID)
+ VALUES ('MILEREL', 'MILEREL', 'VISA', 'Visa', 'Visa', 3, 0, 'BOTH', 'Y', 'Y', 'N', 'N', 'N', 'VERISIGN', 'SYSTEM', localtimestamp, 0);
+INSERT INTO FGL_CASH_ACCOUNT (ORG_ID, ORG_UNIT_ID, RECEIPT_TYPE_CODE, DEBIT_ACCOUNT, COMPANY_NUMBER, CURRENCY_CODE, DEFAULT_FLAG, DEFAULT_FOR_WEB_FLAG, MERCHANT_ID,
+ ADDOPER, ADDDATE, CONCURRENCY_ID) VALUES ('MILEREL', 'MILEREL', 'VISA', '1010', '01', 'USD', 'Y', 'Y', 'MILEREL', 'SYSTEM', localtimestamp, 0);
+INSERT INTO FAR_BATCH_DETAIL (ORG_ID, ORG_UNIT_ID, BATCH, RECEIPT_TYPE_CODE, CURRENCY_CODE, DEBIT_ACCOUNT, MERCHANT_ID, PAYMENT_HANDLER_CODE, XRATE, XRATE_DATE,
+ CONTROL_COUNT, CALCULATED_COUNT, ACTUAL_CONTROL_AMOUNT, ACTUAL_CALCULATED_AMOUNT, BASE_CONTROL_AMOUNT, BASE_CALCULATED_AMOUNT, BASE_CURRENCY_ADJUSTMENT_AMOUNT,
+ ADDOPER, ADDDATE, CONCURRENCY_ID)
+ VALUES ('MILEREL', 'MILEREL', 'B0001', 'VISA', 'USD', '1010', 'MILEREL', 'VERISIGN', 1, '2020-01-01', 0, 0, 0, 0, 0, 0, 0, 'ADMIN', localtimestamp, 0);
+INSERT INTO USR_Y_APP_PARAMETER (ORG_ID, ORG_UNIT_ID, SUBSYSTEM, PARAMETER_NAME, PARAMETER_VALUE, DESCRIPTION, ADDOPER, ADDDATE, CONCURRENCY_ID)
+ VALUES ('MILEREL', 'MILEREL', 'ORD', 'USR_CC_RECEIPT_PREFIX', 'ALL', 'Receipt types a saved card may use: ALL, or the text their codes contain', 'SYSTEM', localtimestamp, 0);
+INSERT INTO APP_INTERFACE_PARAMETER (ORG_ID, ORG_UNIT_ID, INTERFACE, PARAMETER_NAME, PARAMETER_VALUE, ADDOPER, ADDDATE, CONCURRENCY_ID)
+ VALUES ('STARTUP', 'STARTUP', 'VERISIGN', 'TEST', 'Y', 'SYSTEM', localtimestamp, 0);
+INSERT INTO APP_INTERFACE_PARAMETER_DTL (ORG_ID, ORG_UNIT_ID, INTERFACE, RECORD_TYPE, INTERFACE_EXT, PARAMETER_NAME, PARAMETER_VALUE, ADDOPER, ADDDATE, CONCURRENCY_ID) VALUES
+ ('STARTUP', 'STARTUP', 'VERISIGN', 'M', 'MILEREL', 'MERCHANT LOGON', 'MILEREL', 'SYSTEM', localtimestamp, 0),
+ ('STARTUP', 'STARTUP', 'VERISIGN', 'M', 'MILEREL', 'PARTNER', 'PayPal', 'SYSTEM', localtimestamp, 0),
+ ('STARTUP', 'STARTUP', 'VERISIGN', 'M', 'MILEREL', 'VENDOR', 'MILEREL', 'SYSTEM', localtimestamp, 0);
+-- The organization's general ledger accounts the products, batches and cash accounts use, all of company 01.
+INSERT INTO FGL_COMPANY (ORG_ID, ORG_UNIT_ID, COMPANY_NUMBER, COMPANY_NAME, ADDOPER, ADDDATE, CONCURRENCY_ID)
+ VALUES ('MILEREL', 'MILEREL', '01', 'Milerel Association', 'SYSTEM', localtimestamp, 0);
+INSERT INTO FGL_ACCOUNT_MASTER (ORG_ID, ACCOUNT, DESCRIPTION, COMPANY_NUMBER, ACTIVE_FLAG, ADDOPER, ADDDATE, CONCURRENCY_ID)
+SELECT 'MILEREL', a, d, '01', 'Y', 'SYSTEM', localtimestamp, 0 FROM (VALUES ('1000', 'Cash'), ('1010', 'Cash - credit cards'), ('1200', 'Accounts receivable'),
+ ('2400', 'Deferred revenue'), ('4000', 'Revenue')) v(a, d);
 -- The board does not enforce a committee structure (the committee's save reads the flag's old value).
 UPDATE CUSTOMER SET ENFORCE_COM_STRUCT_FLAG = 'N' WHERE MASTER_CUSTOMER_ID = 'BOARD' AND SUB_CUSTOMER_ID = 0;
 -- The report CUS_LIST as an application the report server runs (no parameters).
@@ -451,3 +496,17 @@ INSERT INTO TRS_APPLICATION (APPLICATION, PROGRAM_NAME, HELP_TEXT, JOB_PRIORITY,
 -- A linked associate takes his relationship type as his class (family members).
 INSERT INTO APP_CODE (SUBSYSTEM, TYPE, CODE, DESCR, DISPLAY_ORDER, ACTIVE_FLAG, AVAILABLE_TO_WEB_FLAG, ADDOPER, ADDDATE) VALUES
  ('MBR', 'ASSOCIATE_CLASS', 'FAMILY', 'Family', 3, 'Y', 'Y', 'SYSTEM', localtimestamp);
+-- Purchasing group STAFF of the unit, which constituents can be added to.
+INSERT INTO ORD_PURCHASING_GROUP (ORG_ID, ORG_UNIT_ID, PURCHASING_GROUP, DESCRIPTION, ADDOPER, ADDDATE, CONCURRENCY_ID)
+ VALUES ('MILEREL', 'MILEREL', 'STAFF', 'Staff purchasing', 'SYSTEM', localtimestamp, 0);
+-- The seeded constituents' balances (none owed yet), in the unit and under STARTUP, the organization of a BusinessContext
+-- made without one (the demo CRM360 overview reads them so).
+INSERT INTO CUS_BALANCE_INFO (MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, ORG_ID, ORG_UNIT_ID, TOTAL_BALANCE, CURRENT_BALANCE, PROFORMA_BALANCE, TRANSACTIONS_LIFETIME,
+ TRANSACTIONS_FYTD, ADDDATE)
+SELECT c.MASTER_CUSTOMER_ID, c.SUB_CUSTOMER_ID, o, o, 0, 0, 0, 0, 0, localtimestamp FROM CUSTOMER c CROSS JOIN (VALUES ('MILEREL'), ('STARTUP')) v(o);
+-- Their involvement scores (every score 0; the CRM360 overviews read them by constituent).
+INSERT INTO CUS_SCORE_INFO
+SELECT (jsonb_populate_record(NULL::CUS_SCORE_INFO, (SELECT jsonb_object_agg(column_name, 0) FROM information_schema.columns
+ WHERE table_schema = 'dbo' AND table_name = 'cus_score_info' AND data_type = 'numeric') || jsonb_build_object('master_customer_id', c.MASTER_CUSTOMER_ID,
+ 'sub_customer_id', c.SUB_CUSTOMER_ID, 'cus_score_info_id', row_number() OVER (ORDER BY c.MASTER_CUSTOMER_ID, c.SUB_CUSTOMER_ID), 'adddate', localtimestamp))).*
+FROM CUSTOMER c;

@@ -57,6 +57,8 @@ namespace TIMSS.Server
             code = Regex.Replace(code, @"\bupdate\s+(\w+)\s+set\s+(.+?)\s+from\s+([\w.]+)\s+(?:as\s+)?\1\s+(?:inner\s+)?join\s+([\w.]+(?:\s+(?:as\s+)?\w+)?)\s+on\s+(.+?)\s+where\s+",
                 "update $3 $1 set $2 from $4 where $5 and ", Options | RegexOptions.Singleline);
             code = Regex.Replace(code, @"([<>!])\s+=", "$1=");
+            // User ids compare without regard to case in T-SQL (the sign-in and the password change look them up as typed or lower-cased).
+            code = Regex.Replace(code, @"(?<=\b(?:where|and|or|on)[\s(]+)((?:\w+\.)?user_id)\s*=\s*(@\w+|\u0001\d+\u0001)", "upper($1) = upper($2)", Options);
             // Statements run together without a semicolon are split before each insert, update, delete.
             code = Regex.Replace(code, @"(?<![;\s(])(\s+)(?=(?:insert|update|delete)\b)", ";$1", Options);
             // T-SQL's count is an int (count_big is the bigint).

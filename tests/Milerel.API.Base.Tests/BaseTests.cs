@@ -1,3 +1,4 @@
+using System.Linq;
 using Microsoft.VisualStudio.TestTools.UnitTesting;
 using Milerel.API.Core;
 using TIMSS.Client.Implementation.Security.Authentication;
@@ -72,6 +73,66 @@ namespace Milerel.API.Base.Tests
 
             Generated.CustomerInfo.Customer customer = customers[0];
             Assert.AreEqual("Springfield", customer.Addresses.Find(a => a.CustomerAddressId == customer.PrimaryAddress.CustomerAddressId).City);
+        }
+
+        [TestMethod]
+        public void ANewProductTakesAnIdNoProductHolds()
+        {
+            long id = ((Generated.ProductInfo.Products)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "Products")).Add().ProductId;
+
+            var holders = (Generated.ProductInfo.Products)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "Products");
+            holders.Filter.Add("ProductId", id.ToString());
+            holders.Fill();
+            Assert.AreEqual(0, holders.Count);
+        }
+
+        [TestMethod]
+        public void TheConferenceRateIsAValidMeetingRate()
+        {
+            var rates = (Generated.ProductInfo.ProductRateCodes)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "ProductRateCodes");
+            rates.Filter.Add("ProductId", "2");
+            rates.Fill();
+
+            rates[0].Validate();
+
+            Assert.AreEqual(0, rates[0].ValidationIssues.Count);
+            Assert.AreEqual("Standard", rates[0].RateCodeDescription);
+        }
+
+        [TestMethod]
+        public void ANewAddressIsFormattedInTheLinesOfItsCountry()
+        {
+            var customers = (Generated.CustomerInfo.Customers)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers");
+            customers.Filter.Add("MasterCustomerId", "000000000078");
+            customers.Filter.Add("SubCustomerId", "0");
+            customers.Fill();
+            Generated.CustomerInfo.CustomerAddressDetail address = CustomerInfo.CustomerCommon.HelperObject.CreateDefaultAddress(customers[0]);
+            address.AddressTypeCode = "WORK";
+            address.LabelName = customers[0].LabelName;
+            address.Address.Address1 = "77 Oak Avenue";
+            address.Address.City = "Evanston";
+            address.Address.State = "IL";
+            address.Address.PostalCode = "60201";
+            address.Address.CountryCode = "USA";
+
+            Assert.IsTrue(customers.Save(), string.Join("|", Enumerable.Range(0, customers.ValidationIssues.Count).Select(i => customers.ValidationIssues[i].Key)));
+
+            Assert.AreEqual("77 Oak Avenue" + System.Environment.NewLine + "Evanston, IL 60201", address.Address.FormattedAddress);
+        }
+
+        [TestMethod]
+        public void AnotherAddressIsMadePrimaryAndBack()
+        {
+            var addresses = (Generated.CustomerInfo.CustomerAddressDetails)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "CustomerAddressDetails");
+            addresses.Filter.Add("MasterCustomerId", "000000000078");
+            addresses.Filter.Add("SubCustomerId", "0");
+            addresses.Fill();
+            Generated.CustomerInfo.CustomerAddressDetail business = addresses.Find(a => a.CustomerAddressId == 72), home = addresses.Find(a => a.CustomerAddressId == 1);
+
+            Assert.IsTrue(business.MakeAddressPrimary() && addresses.Save());
+            Assert.AreEqual(0, business.PrioritySeq);
+            Assert.IsTrue(home.MakeAddressPrimary() && addresses.Save());
+            Assert.AreEqual(0, home.PrioritySeq);
         }
     }
 }

@@ -64,6 +64,22 @@ namespace Milerel.Web.Controllers.Core.Tests
         }
 
         [TestMethod]
+        public void AfterAPasswordChangeTheNewPasswordSignsInAndTheOldOneIsRefused()
+        {
+            var repository = new MilerelRepository();
+            Assert.IsTrue(repository.ChangePassword("ADMIN", "milerel", "Changed#1", "Changed#1"));
+            try
+            {
+                Assert.IsInstanceOfType(Controller("/Account/Login").Login(new LoginViewModel { UserName = "ADMIN", Password = "Changed#1" }, "/").Result, typeof(RedirectToRouteResult));
+                Assert.IsInstanceOfType(Controller("/Account/Login").Login(new LoginViewModel { UserName = "ADMIN", Password = "milerel" }, "/").Result, typeof(ViewResult));
+            }
+            finally
+            {
+                repository.ChangePassword("ADMIN", "Changed#1", "milerel", "milerel");
+            }
+        }
+
+        [TestMethod]
         public void SigningOutRevokesTheApplicationCookie()
         {
             var result = (RedirectToRouteResult)Controller("/Account/Logout").Logout();

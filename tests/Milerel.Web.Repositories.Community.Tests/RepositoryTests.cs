@@ -9,10 +9,13 @@ using System.Web.Hosting;
 using System.Web.SessionState;
 using Microsoft.VisualStudio.TestTools.UnitTesting;
 using Milerel.API.Base;
+using Milerel.API.Core;
 using Milerel.Web.Common.Infrastructure;
+using Milerel.Web.Models.Community.CRM360;
 using Milerel.Web.Models.Community.FacilityAccess;
 using Milerel.Web.Models.Community.Order;
 using TIMSS.Client.Implementation.Security.Authentication;
+using TIMSS.Enumerations;
 using ModuleContext = Milerel.Web.Models.Generated.CRM360.Contexts.ModuleContext;
 
 namespace Milerel.Web.Repositories.Community.Tests
@@ -156,6 +159,35 @@ namespace Milerel.Web.Repositories.Community.Tests
             Assert.IsTrue(profile.RelationshipComplete);
             Assert.IsFalse(profile.DemographicComplete);
             Assert.AreEqual(60, profile.ProfileCompletionPercentage);
+        }
+
+        [TestMethod]
+        public void AnAlertOnTheConstituentShowsAtTheFacilityDesk()
+        {
+            var alerts = (API.Generated.CustomerInfo.CustomerAlerts)Milerel.Global.GetCollection(new BusinessContext("ADMIN", "MILEREL", "MILEREL"), NamespaceEnum.CustomerInfo, "CustomerAlerts");
+            var alert = alerts.Add();
+            alert.MasterCustomerId = "000000000078";
+            alert.OrganizationId = "MILEREL";
+            alert.OrganizationUnitId = "MILEREL";
+            alert.AlertMessage = "Locker key not returned";
+            Assert.IsTrue(alerts.Save());
+
+            Assert.AreEqual("Locker key not returned", CheckIn("000000000078", 0).AlertMessage);
+        }
+
+        [TestMethod]
+        public void AConstituentAddedToAPurchasingGroupIsAnActiveMember()
+        {
+            var repository = Repository<CRM360Repository>();
+            var groups = repository.GetAddToPurchasingGroups(null, new AddToPurchasingGroupListVM { ViewModelGuid = Guid.NewGuid().ToString() });
+            Assert.AreEqual("STAFF", groups.PurchasingGroups.Single().PurchasingGroup);
+
+            var saved = repository.SavePurchasingGroup(new AddToPurchasingGroupListVM { MasterCustomerId = "000000000078", SubCustomerId = 1, SelectedPurchasingGroup = "STAFF" });
+
+            Assert.IsFalse(string.IsNullOrEmpty(saved.ObjectId));
+            var member = repository.GetPurchasingGroupViewModel(new ModuleContext { MasterCustomerId = "000000000078", SubCustomerId = 1 }, false).PurchasingGroups.Single();
+            Assert.AreEqual("STAFF", member.PurchasingGroup);
+            Assert.IsTrue(member.ActiveFlag);
         }
     }
 }

@@ -101,7 +101,7 @@ namespace Milerel.Web.Repositories.Generated.Tests
             return Repository<CRM360Repository>().UpdateContactTrackingVMAndAPIObj("UpdateConstituentContactTrackingView", true, new ConstituentCreateOrEditContactTrackingViewModel
             {
                 MasterCustomerId = "000000000078", ContactType = "PHONE", Topic = "GENERAL", Subject = "INFO", DRATATIXStaffBranchCode = "MAIN",
-                StaffAssigned = "ADMIN", ContactDate = DateTime.Today, DueDate = dueDate, Completed = false, Details = details
+                StaffAssigned = "ADMIN", ContactDate = DateTime.Now, DueDate = dueDate, Completed = false, Details = details
             });
         }
 
@@ -114,6 +114,18 @@ namespace Milerel.Web.Repositories.Generated.Tests
 
             var activities = Collection<API.Base.CustomerInfo.ContactTrackingActivities>("ContactTrackingActivities", "MasterCustomerId", "000000000078");
             Assert.IsTrue(activities.Cast<API.Generated.CustomerInfo.ContactTrackingActivity>().Any(a => a.ActivityText == details && a.StaffUserId == "ADMIN"));
+        }
+
+        [TestMethod]
+        public void TheContactTrackingListShowsTodaysEntry()
+        {
+            var details = "Called back " + Guid.NewGuid();
+            ContactTracking(details, null);
+
+            var list = Repository<CRM360Repository>().GetConstituentContactTrackingListModel("ConstituentContactTrackingListView",
+                new ConstituentContactTrackingList { MasterCustomerId = "000000000078", ViewModelGuid = Guid.NewGuid().ToString() }, null);
+
+            Assert.IsTrue(list.Items.Any(i => i.ActivityText == details));
         }
 
         [TestMethod]
@@ -166,6 +178,21 @@ namespace Milerel.Web.Repositories.Generated.Tests
             Assert.AreEqual("Adjustment", summary.BatchtTypeDesc);
             Assert.AreEqual("AVAILABLE", summary.BatchStatusCode);
             Assert.AreEqual(0, summary.BatchDetailInfo.Count);
+        }
+
+        [TestMethod]
+        public void ASavedOrdersLineIsOfferedForCancellation()
+        {
+            var repository = Repository<OrderRepository>();
+            var order = repository.GetOrderEntryModel("OrderEntryView", new OrderEntryModel { BillToMCID = "000000000078" });
+            var context = new OrderEntryModel { ViewModelGuid = order.ViewModelGuid, ProductCode = "TSHIRT" };
+            context.AddProductResult = repository.AddProduct(context);
+            order = repository.GetOrderEntryModel("OrderEntryView", context);
+            Assert.IsTrue(repository.SaveOrder(order), string.Join("|", order.Issues.Select(i => i.Message)));
+
+            var cancellation = repository.GetCancellationOrderVM("CancellationOrderView", true, new CancellationOrderVM { OrderNumber = order.OrderNumber, ViewModelGuid = Guid.NewGuid().ToString() });
+
+            Assert.AreEqual("Milerel T-shirt", cancellation.CancellationLineDetailList.Single().ProdName);
         }
     }
 }

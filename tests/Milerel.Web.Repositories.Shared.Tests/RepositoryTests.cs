@@ -10,11 +10,15 @@ using System.Web.Hosting;
 using System.Web.SessionState;
 using Microsoft.VisualStudio.TestTools.UnitTesting;
 using Milerel.API.Base;
+using Milerel.API.Core;
 using Milerel.Web.Common.Infrastructure;
 using Milerel.Web.Common.Models;
+using Milerel.Web.Models.Shared.CustomerCreditCard;
+using Milerel.Web.Models.Shared.CustomerEft;
 using Milerel.Web.Models.Shared.Search.CRM360;
 using Milerel.Web.Models.Shared.WebLogin;
 using TIMSS.Client.Implementation.Security.Authentication;
+using TIMSS.Enumerations;
 
 namespace Milerel.Web.Repositories.Shared.Tests
 {
@@ -100,6 +104,36 @@ namespace Milerel.Web.Repositories.Shared.Tests
             Assert.IsFalse(second.IsAccountCreated);
             Assert.AreEqual(1, second.Issues.Count);
             Assert.AreEqual(string.Empty, second.Password);
+        }
+
+        [TestMethod]
+        public void ANewBankDraftAccountIsSavedActive()
+        {
+            var repository = Repository<SharedRepository>();
+            var form = repository.GetAddCustomerEftVM("AddCustomerEft", true, new CustomerEftVM { MasterCustomerId = "000000000078", ViewModelGuid = Guid.NewGuid().ToString() });
+            Assert.IsTrue(form.AcctTypeList.Any(a => a.Code == "CHECKING"));
+            form.AccountDescription = "Household " + form.ViewModelGuid.Substring(0, 8);
+            form.AccountTypeCode = "CHECKING";
+            form.BankName = "First Bank";
+            form.BankAccountNumber = "123456789";
+            form.RoutingNumber = "071000013";
+            form.PrenoteStatusCode = "PENDING";
+
+            var posted = repository.GetAddCustomerEftVM("AddCustomerEft", true, form);
+            Assert.IsTrue(repository.SaveCustomerEft(posted), string.Join("|", posted.Issues.Select(i => i.Message)));
+
+            var accounts = (API.Generated.CustomerInfo.CustomerEftInfoList)Milerel.Global.GetCollection(new BusinessContext("ADMIN", "MILEREL", "MILEREL"), NamespaceEnum.CustomerInfo, "CustomerEftInfoList");
+            accounts.Filter.Add("MasterCustomerId", "000000000078");
+            accounts.Fill();
+            Assert.AreEqual("Y", accounts.Cast<API.Generated.CustomerInfo.CustomerEftInfo>().Single(a => a.AccountDescription == form.AccountDescription).ActiveFlag);
+        }
+
+        [TestMethod]
+        public void TheCardFormOffersTheCreditCardReceiptTypes()
+        {
+            var form = Repository<SharedRepository>().GetAddOrEditCustomerCreditCardVM("AddCustomerCreditCard", false, new CustomerCreditCardVM { MasterCustomerId = "000000000078" });
+
+            CollectionAssert.AreEqual(new[] { "VISA" }, form.ReceiptTypeList.Select(r => r.Code).ToArray());
         }
     }
 }

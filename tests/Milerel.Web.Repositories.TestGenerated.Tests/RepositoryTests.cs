@@ -73,6 +73,15 @@ namespace Milerel.Web.Repositories.TestGenerated.Tests
         }
 
         [TestMethod]
+        public void TheOverviewShowsTheConstituentsBalanceAndScore()
+        {
+            var overview = Repository<DemoCRM360Repository>().GetSummaryOverviewViewModel("SummaryOverviewView", false, Smith);
+
+            Assert.AreEqual(0m, overview.CurrentBalance);
+            Assert.AreEqual(0m, overview.LifeTimeScore);
+        }
+
+        [TestMethod]
         public void TheSummaryCarriesTheConstituentsNames()
         {
             var summary = Repository<DemoCRM360SummaryRepository>().Index("Main", false,
