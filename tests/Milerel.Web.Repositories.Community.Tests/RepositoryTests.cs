@@ -9,10 +9,15 @@ using System.Web.Hosting;
 using System.Web.SessionState;
 using Microsoft.VisualStudio.TestTools.UnitTesting;
 using Milerel.API.Base;
+using Milerel.API.Core;
 using Milerel.Web.Common.Infrastructure;
+using Milerel.Web.Models.Community.CRM360;
 using Milerel.Web.Models.Community.FacilityAccess;
 using Milerel.Web.Models.Community.Order;
+using AddProductToOrder = Milerel.Web.Models.Generated.Order.AddProductToOrder;
+using ValidationViewModel = Milerel.Web.Models.Generated.AccountingBatch.ValidationViewModel;
 using TIMSS.Client.Implementation.Security.Authentication;
+using TIMSS.Enumerations;
 using ModuleContext = Milerel.Web.Models.Generated.CRM360.Contexts.ModuleContext;
 
 namespace Milerel.Web.Repositories.Community.Tests
@@ -149,6 +154,54 @@ namespace Milerel.Web.Repositories.Community.Tests
         }
 
         [TestMethod]
+        public void TheCoPayorFormFindsAnOrderWhoseNumberStartsWithZeros()
+        {
+            var form = Repository<OrderRepository>().GetSplitBillCoPayor(null, new SplitBillCoPayorVM { OrderNo = 1, OrderLineNo = 1, ViewModelGuid = Guid.NewGuid().ToString() });
+
+            Assert.AreEqual("Robert J Smith", form.ShipToLabelName);
+            StringAssert.StartsWith(form.UniqueKey, "0000000001|1|");
+        }
+
+        [TestMethod]
+        public void AMeetingLineAsksItsClassQuestions()
+        {
+            var repository = Repository<OrderRepository>();
+            var prep = repository.GetOrderPrepModel("OrderPrep", new OrderPrepVM { ViewModelGuid = Guid.NewGuid().ToString(), BillToMCID = "000000000078" });
+            var context = new OrderPrepVM { ViewModelGuid = prep.ViewModelGuid, ProductCode = "CONF", SelectedOrderLineNum = 1 };
+            context.AddProductResult = repository.OrderPrepAddProduct(context);
+
+            var questions = repository.SaveOrderPrepAndGradeAdditionalInfo("OrderPrep", context).QuestionList.Select(q => q.QuestionText).ToList();
+
+            CollectionAssert.AreEquivalent(new[] { "T-shirt size", "Allergies or health notes" }, questions);
+        }
+
+        [TestMethod]
+        public void TheProgramOffersItsRelatedProductAndTheBranchItsPackage()
+        {
+            var repository = Repository<OrderRepository>();
+
+            var related = repository.SaveAddtoProductAndGetRelatedProducts(null, new AddProductToOrder { ProductId = 241, CallerViewModelGuid = Guid.NewGuid().ToString() });
+            var packages = repository.GetProductsByBranchList("MAIN", "PCK").Collection;
+
+            Assert.AreEqual("TSHIRT", related.RelatedProducts.Single().ProductCode);
+            Assert.AreEqual("Family package", packages.Single().Desc);
+        }
+
+        [TestMethod]
+        public void ADeferredBatchIsMarkedForPostingButADirectOneIsNot()
+        {
+            var batches = new Milerel.Web.Repositories.Generated.Base.AccountingBatchRepository { State = StateConfiguration.GetStateInstance() };
+            HttpContext.Current = Http;
+
+            var direct = batches.GetValidationViewModelViewModel("ValidationView", false, new ValidationViewModel { ViewModelGuid = Guid.NewGuid().ToString(), Batch = "B0001", BatchAction = "MarkBatchForPosting" });
+            batches.GetValidationViewModelViewModel("ValidationView", false, new ValidationViewModel { ViewModelGuid = Guid.NewGuid().ToString(), Batch = "B2401", BatchAction = "MarkBatchForPosting" });
+
+            Assert.IsTrue(direct.ErrorIssues.Any());
+            CollectionAssert.Contains(batches.BatchActions("B2401"), "UnmarkDeferredBatch");
+            CollectionAssert.Contains(batches.BatchActions("B0001"), "FinalizeBatch");
+        }
+
+        [TestMethod]
         public void AProfileWithNameAddressContactAndFamilyIsSixtyPercentComplete()
         {
             var profile = Repository<CRM360Repository>().GetCustomerProfileCompletionInfo("ProfileSummaryProgressBar", new Milerel.Web.Models.Community.CRM360.ProfileCompletionVM { MasterCustomerId = "000000000078", SubCustomerId = 0 });
@@ -156,6 +209,35 @@ namespace Milerel.Web.Repositories.Community.Tests
             Assert.IsTrue(profile.RelationshipComplete);
             Assert.IsFalse(profile.DemographicComplete);
             Assert.AreEqual(60, profile.ProfileCompletionPercentage);
+        }
+
+        [TestMethod]
+        public void AnAlertOnTheConstituentShowsAtTheFacilityDesk()
+        {
+            var alerts = (API.Generated.CustomerInfo.CustomerAlerts)Milerel.Global.GetCollection(new BusinessContext("ADMIN", "MILEREL", "MILEREL"), NamespaceEnum.CustomerInfo, "CustomerAlerts");
+            var alert = alerts.Add();
+            alert.MasterCustomerId = "000000000078";
+            alert.OrganizationId = "MILEREL";
+            alert.OrganizationUnitId = "MILEREL";
+            alert.AlertMessage = "Locker key not returned";
+            Assert.IsTrue(alerts.Save());
+
+            Assert.AreEqual("Locker key not returned", CheckIn("000000000078", 0).AlertMessage);
+        }
+
+        [TestMethod]
+        public void AConstituentAddedToAPurchasingGroupIsAnActiveMember()
+        {
+            var repository = Repository<CRM360Repository>();
+            var groups = repository.GetAddToPurchasingGroups(null, new AddToPurchasingGroupListVM { ViewModelGuid = Guid.NewGuid().ToString() });
+            Assert.AreEqual("STAFF", groups.PurchasingGroups.Single().PurchasingGroup);
+
+            var saved = repository.SavePurchasingGroup(new AddToPurchasingGroupListVM { MasterCustomerId = "000000000078", SubCustomerId = 1, SelectedPurchasingGroup = "STAFF" });
+
+            Assert.IsFalse(string.IsNullOrEmpty(saved.ObjectId));
+            var member = repository.GetPurchasingGroupViewModel(new ModuleContext { MasterCustomerId = "000000000078", SubCustomerId = 1 }, false).PurchasingGroups.Single();
+            Assert.AreEqual("STAFF", member.PurchasingGroup);
+            Assert.IsTrue(member.ActiveFlag);
         }
     }
 }

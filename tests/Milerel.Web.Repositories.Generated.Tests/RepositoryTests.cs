@@ -12,10 +12,12 @@ using Milerel.API.Base;
 using Milerel.API.Core;
 using Milerel.Web.Common.Infrastructure;
 using Milerel.Web.Models.Generated.AccountingBatch;
+using Milerel.Web.Models.Generated.Committee;
 using Milerel.Web.Models.Generated.CRM360;
 using Milerel.Web.Models.Generated.CRM360.Contexts;
 using Milerel.Web.Models.Generated.Order;
 using Milerel.Web.Models.Shared;
+using Milerel.Web.Models.Shared.ValidationIssues;
 using TIMSS.Enumerations;
 using TIMSS.Client.Implementation.Security.Authentication;
 using ModuleContext = Milerel.Web.Models.Generated.CRM360.Contexts.ModuleContext;
@@ -101,7 +103,7 @@ namespace Milerel.Web.Repositories.Generated.Tests
             return Repository<CRM360Repository>().UpdateContactTrackingVMAndAPIObj("UpdateConstituentContactTrackingView", true, new ConstituentCreateOrEditContactTrackingViewModel
             {
                 MasterCustomerId = "000000000078", ContactType = "PHONE", Topic = "GENERAL", Subject = "INFO", DRATATIXStaffBranchCode = "MAIN",
-                StaffAssigned = "ADMIN", ContactDate = DateTime.Today, DueDate = dueDate, Completed = false, Details = details
+                StaffAssigned = "ADMIN", ContactDate = DateTime.Now, DueDate = dueDate, Completed = false, Details = details
             });
         }
 
@@ -114,6 +116,18 @@ namespace Milerel.Web.Repositories.Generated.Tests
 
             var activities = Collection<API.Base.CustomerInfo.ContactTrackingActivities>("ContactTrackingActivities", "MasterCustomerId", "000000000078");
             Assert.IsTrue(activities.Cast<API.Generated.CustomerInfo.ContactTrackingActivity>().Any(a => a.ActivityText == details && a.StaffUserId == "ADMIN"));
+        }
+
+        [TestMethod]
+        public void TheContactTrackingListShowsTodaysEntry()
+        {
+            var details = "Called back " + Guid.NewGuid();
+            ContactTracking(details, null);
+
+            var list = Repository<CRM360Repository>().GetConstituentContactTrackingListModel("ConstituentContactTrackingListView",
+                new ConstituentContactTrackingList { MasterCustomerId = "000000000078", ViewModelGuid = Guid.NewGuid().ToString() }, null);
+
+            Assert.IsTrue(list.Items.Any(i => i.ActivityText == details));
         }
 
         [TestMethod]
@@ -152,6 +166,63 @@ namespace Milerel.Web.Repositories.Generated.Tests
             Assert.AreEqual(0, order.LineItems.Count);
         }
 
+        /// <summary>A new order for Robert Smith with the products added as the order entry screen adds them.</summary>
+        private static OrderEntryModel NewOrder(OrderRepository repository, params string[] productCodes)
+        {
+            var order = repository.GetOrderEntryModel("OrderEntryView", new OrderEntryModel { BillToMCID = "000000000078" });
+            foreach (var productCode in productCodes)
+            {
+                var context = new OrderEntryModel { ViewModelGuid = order.ViewModelGuid, ProductCode = productCode };
+                context.AddProductResult = repository.AddProduct(context);
+                order = repository.GetOrderEntryModel("OrderEntryView", context);
+            }
+            return order;
+        }
+
+        [TestMethod]
+        public void AnOrderLineIsRemoved()
+        {
+            var repository = Repository<OrderRepository>();
+            var order = NewOrder(repository, "TSHIRT", "CONF");
+
+            repository.DeleteOrderLine(new OrderEntryModel { ViewModelGuid = order.ViewModelGuid, SelectedOrderLineNum = 2 });
+            order = repository.GetOrderEntryModel("OrderEntryView", new OrderEntryModel { ViewModelGuid = order.ViewModelGuid });
+
+            Assert.AreEqual("TSHIRT", order.LineItems.Single().ProductCode);
+            Assert.AreEqual(25m, order.Total);
+        }
+
+        [TestMethod]
+        public void ASavedOrderOpensReadOnlyWithItsLinesAndBalance()
+        {
+            var repository = Repository<OrderRepository>();
+            var order = NewOrder(repository, "TSHIRT", "CONF");
+            Assert.IsTrue(repository.SaveOrder(order));
+
+            var summary = repository.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = order.OrderNumber });
+
+            CollectionAssert.AreEqual(new[] { "TSHIRT", "CONF" }, summary.OrderSummaryLineItems.Select(l => l.ProductCode).ToArray());
+            CollectionAssert.AreEqual(new[] { 25m, 150m }, summary.OrderSummaryLineItems.Select(l => l.ActualTotalAmount).ToArray());
+            Assert.AreEqual(175m, summary.OrderBalanceAmount);
+        }
+
+        [TestMethod]
+        public void TheAnswerPostedToAQuestionIsTakenBySave()
+        {
+            var repository = Repository<OrderRepository>();
+            var order = NewOrder(repository, "FAMILY", "FAMILY");
+            Assert.IsFalse(repository.SaveOrder(order));
+            var asked = repository.GetOrderEntryModel("OrderEntryView", new OrderEntryModel { ViewModelGuid = order.ViewModelGuid });
+            Assert.IsTrue(asked.QuestionIssues.Any(q => q.IssueKey.Contains("ORD_MBR_DUPLICATE_EXISTS_IN_ORDER_ISSUE")));
+
+            var answered = repository.GetOrderEntryModel("OrderEntryView", new OrderEntryModel { ViewModelGuid = order.ViewModelGuid,
+                Issues = asked.QuestionIssues.Select(q => (BaseIssueViewModel)new QuestionIssueViewModel { IssueKey = q.IssueKey, SelectedResponse = "Yes" }).ToList() });
+
+            Assert.IsTrue(repository.SaveOrder(answered));
+            var summary = repository.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = order.OrderNumber });
+            CollectionAssert.AreEqual(new[] { "FAMILY", "FAMILY" }, summary.OrderSummaryLineItems.Select(l => l.ProductCode).ToArray());
+        }
+
         [TestMethod]
         public void AnAdjustmentBatchIsCreatedAndSummed()
         {
@@ -167,13 +238,14 @@ namespace Milerel.Web.Repositories.Generated.Tests
             Assert.AreEqual("AVAILABLE", summary.BatchStatusCode);
             Assert.AreEqual(0, summary.BatchDetailInfo.Count);
         }
+
         [TestMethod]
         public void ANewCashLineIsSavedWithItsBatch()
         {
             // The unit's cash account for cash receipts, which a batch line must debit.
             Milerel.Global.Execute(new BusinessContext("ADMIN", "MILEREL", "MILEREL"), new Milerel.DataAccess.SimpleRequest("CashAccount",
                 "INSERT INTO FGL_CASH_ACCOUNT (COMPANY_NUMBER, ORG_ID, ORG_UNIT_ID, RECEIPT_TYPE_CODE, DEBIT_ACCOUNT, CURRENCY_CODE, DEFAULT_FLAG, ADDOPER) VALUES (@company, @org, @org, @type, @account, @currency, @flag, @user) ON CONFLICT DO NOTHING"),
-                "company", "1", "org", "MILEREL", "type", "CASH", "account", "1000", "currency", "USD", "flag", "Y", "user", "ADMIN");
+                "company", "01", "org", "MILEREL", "type", "CASH", "account", "1000", "currency", "USD", "flag", "Y", "user", "ADMIN");
             var repository = Repository<AccountingBatchRepository>();
             var guid = Guid.NewGuid().ToString();
             var line = repository.GetAccountingBatchDetailModel("BatchDetailEditView", true, new AccountingBatchDetailModel { ViewModelGuid = guid, Batch = "B0001", ReceiptTypeCode = "CASH", CurrencyCode = "USD" });
@@ -185,7 +257,40 @@ namespace Milerel.Web.Repositories.Generated.Tests
             Assert.AreEqual(0, repository.SaveAccountingBatchModel("BatchEditView", true, batch).Issues.Count);
 
             var summary = repository.GetSummaryViewModel("BatchSummaryView", false, new BatchSummaryInfoModel { Batch = "B0001" });
-            Assert.AreEqual(2, summary.BatchDetailInfo.Count);
+            Assert.AreEqual(2, summary.BatchDetailInfo.Single(d => d.ReceiptType == "CASH").ControlCount);
+        }
+
+        [TestMethod]
+        public void ASavedOrdersLineIsOfferedForCancellation()
+        {
+            var repository = Repository<OrderRepository>();
+            var order = repository.GetOrderEntryModel("OrderEntryView", new OrderEntryModel { BillToMCID = "000000000078" });
+            var context = new OrderEntryModel { ViewModelGuid = order.ViewModelGuid, ProductCode = "TSHIRT" };
+            context.AddProductResult = repository.AddProduct(context);
+            order = repository.GetOrderEntryModel("OrderEntryView", context);
+            Assert.IsTrue(repository.SaveOrder(order), string.Join("|", order.Issues.Select(i => i.Message)));
+
+            var cancellation = repository.GetCancellationOrderVM("CancellationOrderView", true, new CancellationOrderVM { OrderNumber = order.OrderNumber, ViewModelGuid = Guid.NewGuid().ToString() });
+
+            Assert.AreEqual("Milerel T-shirt", cancellation.CancellationLineDetailList.Single().ProdName);
+        }
+
+        [TestMethod]
+        public void ACommitteeKeepsItsNameWhenItsPrimaryContactChanges()
+        {
+            var repository = Repository<CommitteeRepository>();
+            var form = new CommitteePrimaryContactViewModel { ViewModelGuid = Guid.NewGuid().ToString(), MasterCustomerId = "BOARD" };
+            repository.GetCommitteePrimaryContactViewModel("CommittePrimaryContactEditView", true, form);
+
+            var saved = repository.UpdatePrimaryContact("CommittePrimaryContactEditView", true, new CommitteePrimaryContactViewModel
+            {
+                ViewModelGuid = form.ViewModelGuid, MasterCustomerId = "BOARD", PrimaryContactMasterCustomerId = "000000000078", PrimaryContactSubCustomerId = 1
+            });
+
+            Assert.AreEqual(0, saved.Issues.Count, string.Join("|", saved.Issues.Select(i => i.Message)));
+            var committee = Collection<API.Generated.CustomerInfo.CommitteeCustomers>("CommitteeCustomers", "MasterCustomerId", "BOARD").Cast<API.Generated.CustomerInfo.Customer>().Single();
+            Assert.AreEqual("Board of Directors", committee.LabelName);
+            Assert.AreEqual(1, committee.PrimaryContactSubCustomerId);
         }
     }
 }
