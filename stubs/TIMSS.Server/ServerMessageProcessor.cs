@@ -1,12 +1,15 @@
 // Stand-in for the TIMSS application server: its message processor, run in the client's process.
 // It does the server's work for each request message: runs the requests' SQL on PostgreSQL
 // (through Npgsql, T-SQL rewritten by TSqlTranslator), hands out next numbers, reads the user's
-// options, writes e-mail to a pickup folder and keeps uploaded files (ResourceStorage.cs).
+// options, writes e-mail to a pickup folder, keeps uploaded files (ResourceStorage.cs), writes
+// online reports as plain files (ReportServer.cs) and hands payments to the payment handler
+// plug-in (PaymentHandler.cs).
 // Settings (TIMSS configuration section):
 //   ApplicationServer.ConnectionString     the Npgsql connection string of the Milerel database
 //   ApplicationServer.MailPickupDirectory  the folder e-mail is written to as .eml files
 //                                          (a relative path is taken from the application folder)
 //   ApplicationServer.ResourceDirectory    the folder uploaded files are kept in (likewise)
+//   ApplicationServer.ReportDirectory      the folder online reports are written to (likewise)
 // The setting Remoting.MessageProcessor names this type as the process's delivery strategy. A
 // message it has no handler for goes to ProcessOtherMessage; other parts of the stand-in (such as
 // the address and duplicate-matching messages, CDQP/) add handlers with Handle<T> in AddHandlers.
@@ -63,6 +66,8 @@ namespace TIMSS.Server
             Handle<ChunkedDownloadResourceRequest>(DownloadResourceChunk);
             Handle<DeleteResourceRequest>(DeleteResource);
             Handle<ResourceExistRequest>(ResourceExists);
+            Handle<Reporting.Messages.OnlineReportRequest>(OnlineReport);
+            AddPaymentHandlers();
             AddHandlers();
         }
 

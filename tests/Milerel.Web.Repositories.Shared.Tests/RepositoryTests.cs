@@ -89,6 +89,19 @@ namespace Milerel.Web.Repositories.Shared.Tests
         }
 
         [TestMethod]
+        public void TheSqlChooserListsThePostedQuerysRowsThatMatchTheDescription()
+        {
+            var context = new GenericLookUpViewModel { ChooserName = "SQLChooser", LoadResults = true };
+            context.FormCollection["SQLQuery"] = "SELECT CODE, DESCR FROM APP_CODE WHERE SUBSYSTEM = 'CUS' AND TYPE = 'CUSTOMER_STATUS'";
+            context.FormCollection["Desc"] = "inact";
+
+            var chooser = Repository<ChooserRepository>().GetGenericLookUpViewModel("Reporting-ReportDetail", true, false, context);
+
+            Assert.AreEqual("INACTIVE", chooser.DataSource.Rows.Cast<System.Data.DataRow>().Single()["CODE"]);
+            Assert.AreEqual("CODE", ((Milerel.Web.Models.Shared.Chooser.GenericLookUpTextBoxControlInfoViewModel)chooser.Controls[0][0][0]).LabelText);
+        }
+
+        [TestMethod]
         public void AWebLoginNameAlreadyTakenIsPassedBackAsAnIssue()
         {
             var repository = Repository<WebLoginRepository>();

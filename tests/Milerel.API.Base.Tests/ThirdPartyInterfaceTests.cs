@@ -1,0 +1,79 @@
+using System;
+using System.Collections.Specialized;
+using System.IO;
+using Microsoft.VisualStudio.TestTools.UnitTesting;
+using Milerel.API.Base.ReportingInfo;
+using Milerel.API.Core;
+using Milerel.ThirdPartyInterfaces.PaymentHandlerInterface;
+using TIMSS.Client.Implementation.Security.Authentication;
+using TIMSS.Server.UniversalPaymentHandler.Messages;
+
+namespace Milerel.API.Base.Tests
+{
+    /// <summary>
+    /// Reports and card payments, which 007 hands to the application server: the report server and
+    /// the payment handler plug-in (part 015, named in App.config) behind it.
+    /// </summary>
+    [TestClass]
+    public class ThirdPartyInterfaceTests
+    {
+        private static BusinessContext Context;
+
+        [ClassInitialize]
+        public static void StartUp(TestContext testContext)
+        {
+            Assert.IsTrue(MilerelInitializer.Initialize(AppDomain.CurrentDomain.BaseDirectory, new ImmediateSeatInformationProvider()));
+            Context = new BusinessContext("ADMIN", "MILEREL", "MILEREL");
+            // CYBERSOURCE's settings (unless the database holds them already) and a merchant of the test's own.
+            Keep("APP_INTERFACE_PARAMETER", "", "PAYMENT HANDLER SERVER", "TEST");
+            Keep("APP_INTERFACE_PARAMETER", "", "HOST URL TEST", "https://gateway.test");
+            Keep("APP_INTERFACE_PARAMETER", "", "KEYS FOLDER", "..");
+            Keep("APP_INTERFACE_PARAMETER_DTL", "TESTMERCHANT", "MERCHANT LOGON", "milerel");
+        }
+
+        private static void Keep(string table, string merchant, string name, string value)
+        {
+            bool detail = merchant.Length > 0;
+            Global.Execute(Context, new DataAccess.SimpleRequest("Setting", "INSERT INTO " + table + " (ORG_ID, ORG_UNIT_ID, INTERFACE" + (detail ? ", RECORD_TYPE, INTERFACE_EXT" : "") +
+                ", PARAMETER_NAME, PARAMETER_VALUE, ADDOPER, ADDDATE, CONCURRENCY_ID) SELECT 'STARTUP', 'STARTUP', 'CYBERSOURCE'" + (detail ? ", 'M', CAST(@merchant AS varchar)" : "") +
+                ", CAST(@name AS varchar), CAST(@value AS varchar), 'TEST', localtimestamp, 0 WHERE NOT EXISTS (SELECT 1 FROM " + table +
+                " WHERE ORG_ID = 'STARTUP' AND INTERFACE = 'CYBERSOURCE'" + (detail ? " AND INTERFACE_EXT = CAST(@merchant AS varchar)" : "") +
+                " AND PARAMETER_NAME = CAST(@name AS varchar))"), "merchant", merchant, "name", name, "value", value);
+        }
+
+        private static string OutputFile(OnlineReportResult result)
+        {
+            return new Uri(result.ReportURL).LocalPath;
+        }
+
+        [TestMethod]
+        public void EachRunOfAReportGivesItsOwnOutputOfTheParametersGiven()
+        {
+            var parameters = new NameValueCollection { { "CITY", "Springfield" } };
+
+            OnlineReportResult first = ReportingCommon.HelperObject.RunReport(Context, "CUS_LIST", string.Empty, "Constituent list", false, 0, parameters);
+            OnlineReportResult second = ReportingCommon.HelperObject.RunReport(Context, "CUS_LIST", string.Empty, "Constituent list", false, 0, parameters);
+
+            Assert.IsTrue(first.Status && second.Status, first.ValidationMessage + second.ValidationMessage);
+            Assert.AreNotEqual(OutputFile(first), OutputFile(second));
+            StringAssert.Contains(File.ReadAllText(OutputFile(first)), "<tr><th>CITY</th><td>Springfield</td></tr>");
+        }
+
+        [TestMethod]
+        public void ACardAuthorizationComesBackWithThePaymentHandlersDecline()
+        {
+            var authorization = new Authorization
+            {
+                CustomerFirstName = "Robert", CustomerLastName = "Smith", CustomerStreetAddressLine1 = "12 Main Street", CustomerCity = "Springfield",
+                CustomerState = "IL", CustomerPostalCode = "62701", CustomerCountry = "USA", PaymentHandler = "CYBERSOURCE", MerchantID = "TESTMERCHANT",
+                MerchantLogon = "milerel", CreditCardNumber = "4111111111111111", CreditCardExpMonth = "12", CreditCardExpYear = "2029", CardType = "001",
+                CreditCardTransactionCurrency = "USD", CreditCardTransactionAmount = 50m, TimssReferenceCode = "1"
+            };
+            Response response = null;
+
+            Assert.AreEqual("SUCCESS", authorization.Process(Context, ref response));
+            Assert.AreNotEqual("SUCCESS", response.TransactionStatus);
+            StringAssert.StartsWith((string)response.ResponseMessage, "The card was declined by the issuing bank.");
+        }
+    }
+}
