@@ -195,13 +195,16 @@ namespace TIMSS.Server
             var data = new DataSet();
             using (NpgsqlConnection connection = OpenConnection())
             {
-                foreach (IRequest request in message.Request)
+                foreach (object item in message.Request)
                 {
+                    // A collection's prefetch adds its look-ups to the set as query requests.
+                    var query = item as IQueryRequest;
+                    IBaseRequest request = query != null ? query.Request : (IRequest)item;
                     int rows;
                     DataSet result;
                     try
                     {
-                        result = Run(connection, null, NameOf(request), request.SQL, null, out rows);
+                        result = Run(connection, null, NameOf(request), request.SQL, query == null ? null : query.Parameters, out rows);
                     }
                     catch (PostgresException ex)
                     {

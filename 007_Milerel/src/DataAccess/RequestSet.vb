@@ -1,10 +1,11 @@
 Namespace DataAccess
 ''' <summary>
-''' Ordered list of requests, reachable by index or by name ignoring case.
+''' Ordered list of requests, reachable by index or by name ignoring case. A collection's fetch
+''' appends its prefetch look-ups to it as a QueryRequestCollection.
 ''' </summary>
 <Serializable()> _
 Public Class RequestSet
-    Inherits CollectionBase
+    Inherits TIMSS.SqlObjects.QueryRequestCollection
     Implements TIMSS.Interfaces.IRequestSet
 
 #Region "Public Methods and Properties"

@@ -68,7 +68,8 @@ Namespace API.Core
                     PropertyInfo = _Schema.FindAll(PropertyName)
                 End If
                 If PropertyInfo IsNot Nothing Then
-                    Return Add(New FilterItem(PropertyInfo, [Operator], PropertyInfo.SQLValue(Value)))
+                    ' Is Null and Is Not Null take no value: the one given is not converted.
+                    Return Add(New FilterItem(PropertyInfo, [Operator], If([Operator] = QueryOperatorEnum.IsNull OrElse [Operator] = QueryOperatorEnum.IsNotNull, Value, PropertyInfo.SQLValue(Value))))
                 End If
             End If
         End Function
