@@ -239,5 +239,18 @@ namespace Milerel.Web.Repositories.Community.Tests
             Assert.AreEqual("STAFF", member.PurchasingGroup);
             Assert.IsTrue(member.ActiveFlag);
         }
+
+        [TestMethod]
+        public void RemovingAMemberKeepsThePurchasingGroup()
+        {
+            var repository = Repository<CRM360Repository>();
+            var saved = repository.SavePurchasingGroup(new AddToPurchasingGroupListVM { MasterCustomerId = "COTTONWOOD", SubCustomerId = 0, SelectedPurchasingGroup = "STAFF" });
+
+            var left = repository.DeletePurchasingGroup(new ModuleContext { MasterCustomerId = "COTTONWOOD" }, saved.ObjectId);
+
+            Assert.AreEqual(0, left.PurchasingGroups.Count);
+            var groups = repository.GetAddToPurchasingGroups(null, new AddToPurchasingGroupListVM { ViewModelGuid = Guid.NewGuid().ToString() });
+            Assert.AreEqual("STAFF", groups.PurchasingGroups.Single().PurchasingGroup);
+        }
     }
 }

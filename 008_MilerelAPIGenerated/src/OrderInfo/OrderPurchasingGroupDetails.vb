@@ -421,11 +421,11 @@ Namespace OrderInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
             }
             propertyd5735445f57e4c439f1220cbf2012cdf.Relationship.TargetCollectionInterface = GetType(OrderInfo.OrderPurchasingGroups)
-            ' MinOccurs 0 allows a detail with no matching purchasing group. MaxOccurs 1 together
-            ' with OneToOne allows at most one.
+            ' MinOccurs 0 allows a detail with no matching purchasing group. MaxOccurs 1 allows at
+            ' most one. The group is looked up, not owned: removing a member keeps it.
             propertyd5735445f57e4c439f1220cbf2012cdf.Relationship.MinOccurs = 0
             propertyd5735445f57e4c439f1220cbf2012cdf.Relationship.MaxOccurs = 1
-            propertyd5735445f57e4c439f1220cbf2012cdf.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToOne
+            propertyd5735445f57e4c439f1220cbf2012cdf.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
             ' The link joins this record's PurchasingGroup to the group's PurchasingGroup. With
             ' ValuePropogationFlags.None, no values are copied along the link.
             propertyd5735445f57e4c439f1220cbf2012cdf.Relationship.Add(New Milerel.API.Core.RelationshipPair("PurchasingGroup", "PurchasingGroup", True, TIMSS.Enumerations.ValuePropogationFlags.None))
