@@ -451,3 +451,5 @@ INSERT INTO TRS_APPLICATION (APPLICATION, PROGRAM_NAME, HELP_TEXT, JOB_PRIORITY,
 -- A linked associate takes his relationship type as his class (family members).
 INSERT INTO APP_CODE (SUBSYSTEM, TYPE, CODE, DESCR, DISPLAY_ORDER, ACTIVE_FLAG, AVAILABLE_TO_WEB_FLAG, ADDOPER, ADDDATE) VALUES
  ('MBR', 'ASSOCIATE_CLASS', 'FAMILY', 'Family', 3, 'Y', 'Y', 'SYSTEM', localtimestamp);
+-- Addresses in the United States are validated through plug-in 004 (the CDQP universal address service).
+UPDATE APP_COUNTRY SET ADDRESS_INTERFACE = 'UNIVERSAL_ADDRESS' WHERE COUNTRY_CODE = 'USA';

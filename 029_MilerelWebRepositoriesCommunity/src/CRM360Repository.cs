@@ -75,6 +75,10 @@ namespace Milerel.Web.Repositories.Community
             {
                 var item = individualCustomers.Add();
                 Milerel.Web.UI.Action.CommonHelper.UpdateViewModel(item, returnViewModel, true);
+                // The form works on the household's head: the new member's own (drawn) id stays on
+                // his record.
+                returnViewModel.MasterCustomerId = contextData.MasterCustomerId;
+                returnViewModel.SubCustomerId = contextData.SubCustomerId;
                 UpdateViewModelWithAdditionalProperty(returnViewModel);
             }
             UpdateVmConstituentAddition(returnViewModel, contextData.MasterCustomerId, contextData.SubCustomerId, contextData.UserID, contextData.ORGID, contextData.ORGUNITID, true);
@@ -135,6 +139,8 @@ namespace Milerel.Web.Repositories.Community
 
             UpdateVmConstituentAddition(storeObj, context.MasterCustomerId, context.SubCustomerId, context.UserID, context.ORGID, context.ORGUNITID, false);
             Milerel.Web.UI.Action.CommonHelper.UpdateViewModel(apiCollection[0], storeObj, true);
+            storeObj.MasterCustomerId = context.MasterCustomerId;
+            storeObj.SubCustomerId = context.SubCustomerId;
             UpdateViewModelWithAdditionalProperty(storeObj);
             UpdateChooserVMs(vmpath, storeObj, context.MasterCustomerId, context.SubCustomerId, context);
             State.Session.Set(sessionKey, storeObj);

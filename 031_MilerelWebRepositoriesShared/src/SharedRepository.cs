@@ -1153,15 +1153,23 @@ namespace Milerel.Web.Repositories.Shared
             long cusAddressId = addressDetailInfoVM.CurrentAddressId != 0 ? addressDetailInfoVM.CurrentAddressId : addressDetailInfoVM.AddressDetail.CusAddressID;
             string addressTypeCode = string.IsNullOrEmpty(addressDetailInfoVM.CurrentAddressTypeCode) ? addressDetailInfoVM.AddressDetail.AddressTypeCode : addressDetailInfoVM.CurrentAddressTypeCode;
 
-            API.Base.CustomerInfo.CustomerAddressDetails customerAddressCollection = (API.Base.CustomerInfo.CustomerAddressDetails)Global.GetCollection(new BusinessContext(retVal.UserID, retVal.ORGID,
+            // The objects of a save that asked questions are kept (queryKey + "_APIObj"), so that
+            // the answers posted next go to the same issues.
+            BusinessObjectCollection saved = persistState ? State.Session.Get<BusinessObjectCollection>(queryKey + "_APIObj") : null;
+            API.Base.CustomerInfo.CustomerAddressDetails customerAddressCollection = saved as API.Base.CustomerInfo.CustomerAddressDetails;
+            if (saved == null)
+            {
+                customerAddressCollection = (API.Base.CustomerInfo.CustomerAddressDetails)Global.GetCollection(new BusinessContext(retVal.UserID, retVal.ORGID,
                                            retVal.ORGUNITID), NamespaceEnum.CustomerInfo, CustomerAddressDetails.ClassName);
-            customerAddressCollection.Filter.Add(CustomerAddressDetail.Properties.MasterCustomerId, retVal.MasterCustomerId);
-            customerAddressCollection.Filter.Add(CustomerAddressDetail.Properties.SubCustomerId, retVal.SubCustomerId.ToString());
-            customerAddressCollection.Filter.Add(CustomerAddressDetail.Properties.CustomerAddressId, cusAddressId.ToString());
-            customerAddressCollection.Fill();
+                customerAddressCollection.Filter.Add(CustomerAddressDetail.Properties.MasterCustomerId, retVal.MasterCustomerId);
+                customerAddressCollection.Filter.Add(CustomerAddressDetail.Properties.SubCustomerId, retVal.SubCustomerId.ToString());
+                customerAddressCollection.Filter.Add(CustomerAddressDetail.Properties.CustomerAddressId, cusAddressId.ToString());
+                customerAddressCollection.Fill();
+                saved = customerAddressCollection;
+            }
 
-            CustomerAddressDetail apiObj = customerAddressCollection.Find(c => c.AddressTypeCode.Equals(addressTypeCode));
-            BusinessObjectCollection saved = customerAddressCollection;
+            CustomerAddressDetail apiObj = customerAddressCollection == null ? ((Customers)saved)[0].AddressDetails.Find(c => c.IsNewObjectFlag)
+                : customerAddressCollection.Find(c => c.AddressTypeCode.Equals(addressTypeCode));
             // An address not saved yet (no id) is added to the constituent (an individual, or a
             // company: CustomerType C) as his next address.
             if (apiObj == null && cusAddressId == 0)
@@ -1195,7 +1203,10 @@ namespace Milerel.Web.Repositories.Shared
                 apiObj.ConfidentialFlag = options.IsConfidential.GetValueOrDefault(apiObj.ConfidentialFlag);
                 apiObj.WebMobileDirectory = options.IncludeWebMobileDirectory.GetValueOrDefault(apiObj.WebMobileDirectory);
 
-                SaveBusinessObjectCollection(retVal, saved, new List<string>());
+                if (SaveBusinessObjectCollection(retVal, saved, new List<string>()))
+                    State.Session.Remove(queryKey + "_APIObj");
+                else if (persistState)
+                    State.Session.Set(queryKey + "_APIObj", saved);
             }
 
             retVal.VmPath = vmPath;
@@ -1490,6 +1501,18 @@ namespace Milerel.Web.Repositories.Shared
             customers.Filter.Add(Customer.Properties.MasterCustomerId, contextData.MasterCustomerId);
             customers.Filter.Add(Customer.Properties.SubCustomerId, contextData.SubCustomerId.ToString());
             customers.Fill();
+
+            // The address is deleted by the customer's own class (individual, company, committee
+            // or subgroup), which queues the delete with his save.
+            if (customers.Count > 0)
+            {
+                string recordType = customers[0].RecordType;
+                customers = (Customers)Global.GetCollection(customers.BusinessContext, NamespaceEnum.CustomerInfo,
+                    recordType == "C" ? "CompanyCustomers" : recordType == "T" ? "CommitteeCustomers" : recordType == "S" ? "SubgroupCustomers" : "IndividualCustomers");
+                customers.Filter.Add(Customer.Properties.MasterCustomerId, contextData.MasterCustomerId);
+                customers.Filter.Add(Customer.Properties.SubCustomerId, contextData.SubCustomerId.ToString());
+                customers.Fill();
+            }
 
             if (customers.Count > 0)
             {

@@ -190,7 +190,7 @@ namespace Milerel.API.Base.CustomerInfo
         /// <param name="originalMasterCustomerId"></param>
         public virtual void ValidateDuplicateCustomer(Customer oCustomer, string originalMasterCustomerId)
         {
-            if (oCustomer.ObjectState != BusinessObjectState.Deleted)
+            if (oCustomer.ObjectState == BusinessObjectState.Deleted)
             {
                 return;
             }
@@ -242,6 +242,74 @@ namespace Milerel.API.Base.CustomerInfo
                 oCustomer.OrganizationId = string.Empty;
                 oCustomer.OrganizationUnitId = string.Empty;
             }
+        }
+
+        /// <summary>
+        /// Runs the duplicate check plug-in ("DuplicateCustomerCheck", activity PBBI) once for a new
+        /// customer, on his name, e-mail and first address, and raises the matches-found question
+        /// with the constituents it returns. Skipped when the check is overridden or already done.
+        /// </summary>
+        /// <param name="oCustomer"></param>
+        public virtual void IsDuplicateMatchCheckComplete(Customer oCustomer)
+        {
+            if (!oCustomer.IsNewObjectFlag || oCustomer.OverrideDuplicateCheck || oCustomer.IsDuplicateMatchCheckCompleteFlag)
+            {
+                return;
+            }
+            Milerel.Contract.CustomerInput input = new Milerel.Contract.CustomerInput
+            {
+                MasterCustomerId = oCustomer.MasterCustomerId,
+                SubCustomerId = oCustomer.SubCustomerId.ToString(),
+                RecordType = oCustomer.RecordType,
+                FirstName = oCustomer.FirstName,
+                LastName = oCustomer.LastName,
+                LabelName = oCustomer.LabelName,
+                EmailAddress = oCustomer.PrimaryEmailAddress
+            };
+            string address = string.Empty;
+            if (oCustomer.AddressDetails.Count > 0 && oCustomer.AddressDetails[0].Address != null)
+            {
+                var oAddress = oCustomer.AddressDetails[0].Address;
+                input.Address1 = oAddress.Address1;
+                input.Address2 = oAddress.Address2;
+                input.City = oAddress.City;
+                input.State = oAddress.State;
+                input.PostalCode = oAddress.PostalCode;
+                input.Country = oAddress.CountryCode;
+                address = string.Join(", ", new[] { oAddress.Address1, oAddress.City, (oAddress.State + " " + oAddress.PostalCode).Trim() }.Where(x => !string.IsNullOrWhiteSpace(x)));
+            }
+            Milerel.Contract.BusinessContext localContext = new Milerel.Contract.BusinessContext { UserId = oCustomer.BusinessContext.UserId, OrgId = oCustomer.BusinessContext.OrgId, OrgUnitId = oCustomer.BusinessContext.OrgUnitId };
+            Milerel.Contract.DuplicateMatchingResponse response = DuplicateCustomerManager.DuplicateCheck(oCustomer.BusinessContext, "PBBI", input, localContext) as Milerel.Contract.DuplicateMatchingResponse;
+
+            // A failed call comes back as one record without a customer id: no match.
+            List<Milerel.ValidationIssueAdditionalInfo.DuplicateCustomerInfo> matches = new List<Milerel.ValidationIssueAdditionalInfo.DuplicateCustomerInfo>();
+            foreach (Milerel.Contract.DuplicateRecord record in response == null ? new List<Milerel.Contract.DuplicateRecord>() : response.DuplicateRecords.Where(r => !string.IsNullOrEmpty(r.MasterCustomerId)))
+            {
+                Customers existing = (Customers)oCustomer.GetCollection(NamespaceEnum.CustomerInfo, "Customers");
+                existing.Filter.Add("MasterCustomerId", record.MasterCustomerId);
+                existing.Filter.Add("SubCustomerId", record.SubCustomerId);
+                existing.Fill();
+                matches.Add(new Milerel.ValidationIssueAdditionalInfo.DuplicateCustomerInfo
+                {
+                    MasterCustomerId = record.MasterCustomerId,
+                    SubCustomerId = record.SubCustomerId,
+                    FirstName = record.FirstName,
+                    LastName = record.LastName,
+                    Address1 = record.AddressLine1,
+                    RecordType = record.RecordType,
+                    LabelName = existing.Count > 0 ? existing[0].LabelName : ConcatLabelNameORSalutationComponents("", record.FirstName ?? "", "", record.LastName ?? "", "", ""),
+                    WorkPhone = existing.Count > 0 ? existing[0].WorkPhone : null,
+                    CustomerStatus = existing.Count > 0 && string.Equals(existing[0].CustomerStatusCode, "ACTIVE", StringComparison.InvariantCultureIgnoreCase)
+                });
+            }
+            if (matches.Count > 0)
+            {
+                IssueBase issue = new IssueBase("DUPLICATE_CUSTOMER_MATCHES_FOUND_ISSUE", oCustomer, "DuplicateCustomers", new string[] { matches.Count.ToString() });
+                issue.SetAdditionalInfoValue<List<Milerel.ValidationIssueAdditionalInfo.DuplicateCustomerInfo>>("AdditionalDataAsCollection", matches);
+                issue.SetAdditionalInfoValue<string>("AdditionalDataAsString", address);
+                oCustomer.ValidationIssues.Assert(true, issue);
+            }
+            oCustomer.IsDuplicateMatchCheckCompleteFlag = true;
         }
 
         /// <summary>

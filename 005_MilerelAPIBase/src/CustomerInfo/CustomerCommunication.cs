@@ -1,5 +1,6 @@
 using System;
 using System.Data;
+using System.Linq;
 using Milerel.API.Core;
 using TIMSS.Common;
 
@@ -19,6 +20,29 @@ namespace Milerel.API.Base.CustomerInfo
         { }
         public CustomerCommunication(Schema Schema) : base(Schema)
         { }
+
+        /// <summary>
+        /// A record marked SkipSave (a blank row of a form) is neither checked nor saved. The
+        /// search form of the address is derived from it: a phone or fax number's digits, an
+        /// e-mail or web address in upper case.
+        /// </summary>
+        public override void Validate()
+        {
+            if (SkipSave)
+                return;
+            if (!string.IsNullOrEmpty(FormattedPhoneAddress))
+            {
+                SearchPhoneAddress = Utilities.StringsEqual(CommTypeCode, "EMAIL") || Utilities.StringsEqual(CommTypeCode, "WEB")
+                    ? FormattedPhoneAddress.Trim().ToUpper()
+                    : new string(FormattedPhoneAddress.Where(char.IsDigit).ToArray());
+            }
+            base.Validate();
+        }
+
+        public override TIMSS.Interfaces.IRequestSet GetCommands()
+        {
+            return SkipSave ? new Milerel.DataAccess.RequestSet() : base.GetCommands();
+        }
 
         /// <summary>A changed primary e-mail address is given to the customer's single sign-on login as well.</summary>
         public virtual void PerformSSOSyncOperation()

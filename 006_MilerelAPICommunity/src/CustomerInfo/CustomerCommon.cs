@@ -41,6 +41,88 @@ namespace Milerel.API.Community.CustomerInfo
 
 
         /// <summary>
+        /// The label name of an individual or a company (first name, for a company its name prefix,
+        /// middle and last name, suffix), fitted to the column: with the first name's initial, then
+        /// the last name alone, then cut.
+        /// </summary>
+        public virtual string BuildLabelName(Customer oCustomer, string middleName, string suffix)
+        {
+            string first = oCustomer.FirstName ?? string.Empty, last = oCustomer.LastName ?? string.Empty;
+            return FitName(oCustomer, "LabelName",
+                ConcatLabelNameORSalutationComponents("", first, middleName ?? string.Empty, last, suffix ?? string.Empty, ""),
+                ConcatLabelNameORSalutationComponents("", first.Trim().Length == 0 ? "" : first.Substring(0, 1), "", last, "", ""),
+                last);
+        }
+
+        /// <summary>
+        /// "Last, First Middle", fitted to the column: with the first name's initial, then the last
+        /// name alone, then cut.
+        /// </summary>
+        public virtual string BuildLastFirstName(Customer oCustomer, string middleName)
+        {
+            string first = oCustomer.FirstName ?? string.Empty, last = oCustomer.LastName ?? string.Empty;
+            string given = (first + " " + (middleName ?? string.Empty)).Trim();
+            return FitName(oCustomer, "LastFirstName",
+                given.Length == 0 ? last : last + ", " + given,
+                first.Trim().Length == 0 ? last : last + ", " + first.Substring(0, 1),
+                last);
+        }
+
+        /// <summary>
+        /// The search name ("LAST;FIRST;MIDDLE;;;"), or the last name alone when that does not fit
+        /// the column.
+        /// </summary>
+        public virtual string BuildSearchName(Customer oCustomer, string middleName)
+        {
+            string last = oCustomer.LastName ?? string.Empty;
+            return FitName(oCustomer, "SearchName",
+                ConcatenateSearchNameComponents("", oCustomer.FirstName ?? string.Empty, middleName ?? string.Empty, last, "", ""),
+                last.ToUpper());
+        }
+
+        /// <summary>
+        /// The customer's label name given to his addresses: on a new customer to those without
+        /// one, on a changed customer to those that carried his previous label name.
+        /// </summary>
+        public virtual void SetAddressLabelNames(Customer oCustomer)
+        {
+            object originalLabelName = oCustomer.get_GetOriginalPropertyValue("LabelName");
+            if (oCustomer.ObjectState != BusinessObjectState.New && (originalLabelName == null || Equals(originalLabelName, oCustomer.LabelName)))
+            {
+                return;
+            }
+            if (oCustomer.ObjectState != BusinessObjectState.New)
+            {
+                oCustomer.AddressDetails.Expand();
+            }
+            foreach (CustomerAddressDetail addressDetail in oCustomer.AddressDetails)
+            {
+                if (oCustomer.ObjectState == BusinessObjectState.New ? string.IsNullOrEmpty(addressDetail.LabelName) : Equals(originalLabelName, addressDetail.get_GetOriginalPropertyValue("LabelName")))
+                {
+                    addressDetail.LabelName = oCustomer.LabelName;
+                }
+            }
+        }
+
+        /// <summary>The customer's requests with the deletes of the addresses DeleteCustomerAddress marked.</summary>
+        public virtual IRequestSet AddDeleteCommandsForAddress(Customer oCustomer, IRequestSet requests, ref string AddressIdString, ref string AddressTypeString)
+        {
+            if (!string.IsNullOrEmpty(AddressIdString) && !string.IsNullOrEmpty(AddressTypeString))
+            {
+                requests.Add(GetDeleteCommandsForAddress(oCustomer.MasterCustomerId, oCustomer.SubCustomerId, ref AddressIdString, ref AddressTypeString));
+            }
+            return requests;
+        }
+
+        /// <summary>The first of the names that fits the property's column, or the last one cut to it.</summary>
+        private static string FitName(Customer oCustomer, string propertyName, params string[] names)
+        {
+            int width = ((StringValuePropertyInfo)oCustomer.Schema.ValueProperties[propertyName]).MaxLength;
+            string name = names.FirstOrDefault(n => width <= 0 || n.Length <= width) ?? names[names.Length - 1].Substring(0, width);
+            return name;
+        }
+
+        /// <summary>
         ///     This functions gets latest orders with new or paid etc. status of a customer on the basis of the following parameters:
         ///     -MasterCustomerId
         ///     -Sub CustomerId

@@ -121,6 +121,9 @@ namespace Milerel.API.Community.CustomerInfo
         {
 
             _logger.Debug("Start method: Validate");
+            // The name fields are not on the screens: they are built before the required values
+            // are checked.
+            ComputeNameFields();
             // Assert raises the issue when its condition is true; here that means an individual
             // record ("I") that carries a VAT ID.
             base.ValidationIssues.Assert(this.RecordType == "I" && !string.IsNullOrEmpty(this.VATId), new Core.Validation.IssueBase("GENERIC_ERROR_ISSUE", this, null, new string[] { "VAT ID Cannot be set for Individual Customers." }));
@@ -130,6 +133,64 @@ namespace Milerel.API.Community.CustomerInfo
             // Card validation runs after base.Validate, and it can add, change or remove a CARD
             // alias as a side effect of validating.
             ValidateDuplicateFacilityAccessCard();
+            ValidateDuplicateCustomer();
+        }
+
+        /// <summary>
+        /// Search, label and last-first names from the person's name; a new constituent's
+        /// addresses without a label name take his.
+        /// </summary>
+        public override void ComputeNameFields()
+        {
+            ComputeSearchName();
+            ComputeLabelName();
+            ComputeLastFirstName();
+            CustomerCommon.HelperObject.SetAddressLabelNames(this);
+        }
+
+        protected override void ComputeSearchName()
+        {
+            this.SearchName = CustomerCommon.HelperObject.BuildSearchName(this, this.MiddleName);
+        }
+
+        protected override void ComputeLabelName()
+        {
+            string suffix = string.IsNullOrEmpty(this.NameSuffix) ? "" : CustomerCommon.HelperObject.GetCodeDescription("CUS", "NAME_SUFFIX", this.NameSuffix).Trim();
+            this.LabelName = CustomerCommon.HelperObject.BuildLabelName(this, this.MiddleName, suffix);
+        }
+
+        protected override void ComputeLastFirstName()
+        {
+            this.LastFirstName = CustomerCommon.HelperObject.BuildLastFirstName(this, this.MiddleName);
+        }
+
+        public override void ValidateDuplicateCustomer()
+        {
+            CustomerCommon.HelperObject.ValidateDuplicateCustomer(this, Convert.ToString(this.get_GetOriginalPropertyValue("MasterCustomerId")));
+        }
+
+        public override void IsDuplicateMatchCheckComplete()
+        {
+            CustomerCommon.HelperObject.IsDuplicateMatchCheckComplete(this);
+        }
+
+        /// <summary>Address ids and types deleted, sent with the customer's save (see GetCommands).</summary>
+        public string _AddressIdString = "";
+        public string _AddressTypeString = "";
+
+        public override bool DeleteCustomerAddress(long CusAddressId, string AddressType)
+        {
+            bool deleted = CustomerCommon.HelperObject.DeleteCustomerAddress(this, CusAddressId, AddressType, ref _AddressIdString, ref _AddressTypeString);
+            if (deleted)
+            {
+                CustomerCommon.HelperObject.MakeCustomerDirty(this);
+            }
+            return deleted;
+        }
+
+        public override TIMSS.Interfaces.IRequestSet GetCommands()
+        {
+            return CustomerCommon.HelperObject.AddDeleteCommandsForAddress(this, base.GetCommands(), ref _AddressIdString, ref _AddressTypeString);
         }
 
         public override bool CanCreateSSOLogin

@@ -263,6 +263,23 @@ namespace Milerel.Web.Controllers.Generated.Base
             var repository = Repository as ICRM360Repository;
             if (ModelState.IsValid)
             {
+                // The constituent is the one the edit form was opened for (its request context,
+                // kept under the form's path).
+                var vmPath = (model.VmPath ?? string.Empty).Replace(".", "-");
+                var editIndividualNameInfoRequestDetails = State.Session.Get<ModuleContext>(repository.SessionKey + "." + vmPath + ".EditIndividualNameInfoRequestContext");
+                if (editIndividualNameInfoRequestDetails == null)
+                {
+                    ModelState.AddModelError(string.Empty, "Open the name for editing first.");
+                    return PartialView("IndividualNameInfoEdit", model);
+                }
+                foreach (var message in repository.SaveIndividualNameInfo(model.VmPath, editIndividualNameInfoRequestDetails, model.IndividualNameInfoViewModel))
+                {
+                    ModelState.AddModelError(string.Empty, message);
+                }
+                if (ModelState.IsValid)
+                {
+                    model.IndividualNameInfoViewModel = repository.GetIndividualNameInfoViewModel(model.VmPath, false, editIndividualNameInfoRequestDetails);
+                }
             }
             else
             {

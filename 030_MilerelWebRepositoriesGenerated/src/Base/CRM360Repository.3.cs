@@ -363,6 +363,37 @@ namespace Milerel.Web.Repositories.Generated.Base
         }
 
         /// <summary>
+        /// Writes the edited name onto the individual the context names and saves him. Prefix and
+        /// suffix are taken as codes, or as the descriptions the edit form shows them by; the
+        /// messages of a failed save come back.
+        /// </summary>
+        public List<string> SaveIndividualNameInfo(string vmPath, ModuleContext contextData, IndividualNameInfoViewModel viewModel)
+        {
+            string defaultCode;
+            var clsIndividualCustomers = (Milerel.API.Base.CustomerInfo.IndividualCustomers)Global.GetCollection(new BusinessContext(UserID, ORGID, ORGUNITID), NamespaceEnum.CustomerInfo, "IndividualCustomers");
+            clsIndividualCustomers.Filter.Add("MasterCustomerId", contextData.MasterCustomerId);
+            clsIndividualCustomers.Filter.Add("SubCustomerId", contextData.SubCustomerId.ToString());
+            clsIndividualCustomers.Fill();
+            if (clsIndividualCustomers.Count == 0)
+                return new List<string> { "The constituent " + contextData.MasterCustomerId + "-" + contextData.SubCustomerId + " was not found." };
+
+            Func<List<LookUpTypeViewModel>, string, string> code = (codes, value) => string.IsNullOrEmpty(value) ? value
+                : (codes ?? new List<LookUpTypeViewModel>()).Where(c => c.Code == value || c.Desc == value).Select(c => c.Code).FirstOrDefault() ?? value;
+            var individual = clsIndividualCustomers[0];
+            individual.FirstName = viewModel.FirstName;
+            individual.MiddleName = viewModel.MiddleName;
+            individual.LastName = viewModel.LastName;
+            individual.Nickname = viewModel.NickName;
+            individual.NamePrefix = code(GetPrefixes(vmPath + ".GetPrefixesView", false, contextData, out defaultCode), viewModel.Prefix);
+            individual.NameSuffix = code(GetSuffixes(vmPath + ".GetSuffixesView", false, contextData, out defaultCode), viewModel.Suffix);
+
+            if (clsIndividualCustomers.Save())
+                return new List<string>();
+            return Enumerable.Range(0, clsIndividualCustomers.ValidationIssues.Count).Select(i => clsIndividualCustomers.ValidationIssues[i])
+                .Where(issue => !issue.Responded).Select(issue => issue.Message).ToList();
+        }
+
+        /// <summary>
         /// Builds the display name of a company customer.
         /// </summary>
         public CompanyNameInfoViewModel GetCompanyNameInfoViewModel(string vmPath, bool persistState, ModuleContext context)

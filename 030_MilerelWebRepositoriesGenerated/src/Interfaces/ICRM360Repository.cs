@@ -50,6 +50,8 @@ namespace Milerel.Web.Repositories.Generated.Interfaces
         IndividualNameInfoMainViewModel GetIndividualNameInfoMainViewModel(
                 string vmPath, bool persistState, ModuleContext contextData);
         IndividualNameInfoViewModel GetIndividualNameInfoViewModel(string vmPath, bool persistState, ModuleContext contextData);
+        /// <summary>Saves the edited name of the individual; the messages of a failed save come back.</summary>
+        List<string> SaveIndividualNameInfo(string vmPath, ModuleContext contextData, IndividualNameInfoViewModel viewModel);
         CompanyNameInfoViewModel GetCompanyNameInfoViewModel(string vmPath, bool persistState, ModuleContext contextData);
 
         List<ConstituentAliasViewModel> GetConstituentAliasViewModels(string vmPath, bool persistState, ModuleContext contextData);
