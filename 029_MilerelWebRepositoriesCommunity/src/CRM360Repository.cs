@@ -295,6 +295,8 @@ namespace Milerel.Web.Repositories.Community
                     address.CompanySubCustomer = context.SubCustomerId;
                     address.LinkAddress(context.MasterCustomerId, context.SubCustomerId, cusObj.RecordType,
                     cusObj.LabelName, cusObj.PrimaryAddress.AddressStatusCode, cusObj.PrimaryAddress.CustomerAddressId);
+                    // The member's address is the head's primary address, under its type.
+                    address.AddressTypeCode = cusObj.PrimaryAddress.AddressTypeCode;
                 }
 
                 if (context.DefaultBilltoFlag.GetValueOrDefault() && string.IsNullOrEmpty(context.DefaultBilltoCustomerID))
@@ -354,6 +356,8 @@ namespace Milerel.Web.Repositories.Community
                     relationship.BeginDate = Global.App.ServerDateTime.Date;
                     relationship.RelatedMasterCustomerId = customer.MasterCustomerId;
                     relationship.RelatedSubCustomerId = customer.SubCustomerId;
+                    // The new member is not saved yet, so the relationship cannot look his name up.
+                    relationship.RelatedName = API.Community.CustomerInfo.CustomerCommon.HelperObject.BuildLastFirstName(customer, customer.MiddleName);
                     relationship.DRATATIXAffiliateManagerFlag = context.DRATATIXAffiliateManager.GetValueOrDefault(false);
                 }
             }

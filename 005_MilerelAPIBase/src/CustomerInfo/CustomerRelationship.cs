@@ -210,10 +210,20 @@ namespace Milerel.API.Base.CustomerInfo
             }
 
             // RELATED_NAME on the mirror is this record's customer name, because from the mirror's
-            // side this customer is the related one.
-            if (!string.IsNullOrEmpty(Customer.LastFirstName))
+            // side this customer is the related one. Held by a customer being created, the record
+            // finds no customer through its Customer lookup: he is read on his own.
+            Milerel.API.Generated.CustomerInfo.Customer customer = Customer;
+            if (customer == null)
             {
-                insertRequest.AddColumn("RELATED_NAME", Functions.QuoteString(Customer.LastFirstName));
+                var customers = (Milerel.API.Generated.CustomerInfo.Customers)GetCollection(TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "Customers");
+                customers.Filter.Add("MasterCustomerId", MasterCustomerId);
+                customers.Filter.Add("SubCustomerId", SubCustomerId.ToString());
+                customers.Fill();
+                customer = customers.Count > 0 ? customers[0] : null;
+            }
+            if (customer != null && !string.IsNullOrEmpty(customer.LastFirstName))
+            {
+                insertRequest.AddColumn("RELATED_NAME", Functions.QuoteString(customer.LastFirstName));
             }
 
             insertRequest.AddColumn("RELATIONSHIP_TYPE", Functions.QuoteString(RelationshipType));

@@ -232,7 +232,9 @@ namespace Milerel.Web.Controllers.Generated.Base
             {
                 string sessionKey = repository.SessionKey + "." + vmPath;
                 var editIndividualNameInfoRequestDetails = State.Session.Get<ModuleContext>(sessionKey+ ".EditIndividualNameInfoRequestContext");
-                if (editIndividualNameInfoRequestDetails == null)
+                // A request naming a constituent starts a new context: the name saved is his (a
+                // sub customer id of 0 is not copied over an earlier one).
+                if (editIndividualNameInfoRequestDetails == null || !string.IsNullOrEmpty(contextData.MasterCustomerId))
                 {
                     editIndividualNameInfoRequestDetails = new ModuleContext();
                 }
@@ -256,7 +258,7 @@ namespace Milerel.Web.Controllers.Generated.Base
             return PartialView("IndividualNameInfoEdit", viewModel);
         }
 
-        [Route("EditIndividualNameInfo/{model}")]
+        [Route("EditIndividualNameInfo/{vmPath}")]
         [HttpPost()]
         public virtual ActionResult EditIndividualNameInfo(IndividualNameInfoMainViewModel model)
         {
