@@ -91,6 +91,31 @@ namespace Milerel.Web.Controllers.Generated.Tests
         }
 
         [TestMethod]
+        public void AnEditedNameIsSavedAndAPrefixNotInTheListIsRefused()
+        {
+            var customers = (API.Generated.CustomerInfo.IndividualCustomers)Global.GetCollection(new API.Core.BusinessContext("ADMIN", "MILEREL", "MILEREL"), TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "IndividualCustomers");
+            var customer = (API.Generated.CustomerInfo.IndividualCustomer)customers.Add();
+            customer.RecordType = "I";
+            customer.FirstName = "Ben";
+            customer.LastName = "Edit" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            Assert.IsTrue(customers.Save());
+            var form = (IndividualNameInfoMainViewModel)((PartialViewResult)Controller<CRM360Controller>("CRM360").EditIndividualNameInfo("IndividualNameInfoEditView", new ModuleContext { MasterCustomerId = customer.MasterCustomerId })).Model;
+
+            form.IndividualNameInfoViewModel.FirstName = "Benjamin";
+            var saved = (IndividualNameInfoMainViewModel)((PartialViewResult)Controller<CRM360Controller>("CRM360").EditIndividualNameInfo(form)).Model;
+            form.IndividualNameInfoViewModel.Prefix = "SIR";
+            var controller = Controller<CRM360Controller>("CRM360");
+            controller.EditIndividualNameInfo(form);
+
+            var reloaded = (API.Generated.CustomerInfo.IndividualCustomers)Global.GetCollection(new API.Core.BusinessContext("ADMIN", "MILEREL", "MILEREL"), TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "IndividualCustomers");
+            reloaded.Filter.Add("MasterCustomerId", customer.MasterCustomerId);
+            reloaded.Fill();
+            Assert.AreEqual("Benjamin", saved.IndividualNameInfoViewModel.FirstName);
+            Assert.AreEqual("Benjamin " + customer.LastName, reloaded[0].LabelName);
+            Assert.AreEqual("Prefix is not valid.", controller.ModelState[string.Empty].Errors.Single().ErrorMessage);
+        }
+
+        [TestMethod]
         public void TheMeetingsWeekListsTheSeededConference()
         {
             var result = (PartialViewResult)Controller<MeetingController>("Meeting").UpcomingEvents(null, new UpcomingEventsViewModel());

@@ -10,6 +10,7 @@ using System.Web.SessionState;
 using Microsoft.VisualStudio.TestTools.UnitTesting;
 using Milerel.API.Base;
 using Milerel.Web.Common.Infrastructure;
+using Milerel.Web.Models.Community.CRM360;
 using Milerel.Web.Models.Community.FacilityAccess;
 using Milerel.Web.Models.Community.Order;
 using TIMSS.Client.Implementation.Security.Authentication;
@@ -157,5 +158,44 @@ namespace Milerel.Web.Repositories.Community.Tests
             Assert.IsFalse(profile.DemographicComplete);
             Assert.AreEqual(60, profile.ProfileCompletionPercentage);
         }
-    }
+    
+        [TestMethod]
+        public void AMemberAddedToAHouseholdSharesTheHeadsAddressAndIsRelatedToHim()
+        {
+            // The head: a new constituent at an address, its validated form taken.
+            var customers = (API.Generated.CustomerInfo.IndividualCustomers)Milerel.Global.GetCollection(new API.Core.BusinessContext("ADMIN", "MILEREL", "MILEREL"), TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "IndividualCustomers");
+            var head = (API.Generated.CustomerInfo.IndividualCustomer)customers.Add();
+            head.RecordType = "I";
+            head.FirstName = "Hal";
+            head.LastName = "Home" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            var address = head.CreateDefaultAddress();
+            address.AddressTypeCode = "HOME";
+            address.Address.Address1 = "4 Oak Street";
+            address.Address.City = "Springfield";
+            address.Address.State = "IL";
+            address.Address.PostalCode = "62704";
+            customers.Save();
+            var question = customers.ValidationIssues[0];
+            question.Responses.SelectedResponse = question.Responses["None"];
+            Assert.IsTrue(customers.Save());
+            var repository = Repository<CRM360Repository>();
+            var context = new ModuleContext { MasterCustomerId = head.MasterCustomerId, ViewModelGuid = Guid.NewGuid().ToString() };
+            var form = repository.GetConstituentAdditionViewModel("HouseholdView", context);
+
+            var posted = new ConstituentAdditionViewModel { ViewModelGuid = form.ViewModelGuid, MasterCustomerId = form.MasterCustomerId, FirstName = "Liz", LastName = head.LastName,
+                RelationshipType = "FAMILY", RelationshipCode = "SPOUSE", ReciprocalCode = "SPOUSE", ConstituentClass = "INDIV" };
+            var saved = repository.SaveSharedAddressConstituent("HouseholdView", posted, true);
+            if (saved.QuestionIssues.Any())
+            {
+                posted.Issues.Add(new Milerel.Web.Models.Shared.ValidationIssues.DuplicateCustomerIssueViewModel { IssueKey = saved.QuestionIssues.Single().IssueKey });
+                saved = repository.SaveSharedAddressConstituent("HouseholdView", posted, true);
+            }
+
+            Assert.AreEqual(head.MasterCustomerId, form.MasterCustomerId);
+            Assert.IsTrue(saved.IsSaved.GetValueOrDefault(), string.Join("|", saved.Issues.Select(i => i.Message)));
+            var member = repository.GetConstituentSharedAddressViewModel("HouseholdView", context).ConstituentList.Single();
+            Assert.AreEqual("Liz " + head.LastName, member.ConstituentName);
+            Assert.AreEqual("SPOUSE", member.RelationshipCode);
+        }
+}
 }

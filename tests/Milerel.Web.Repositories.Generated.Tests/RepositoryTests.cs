@@ -16,6 +16,10 @@ using Milerel.Web.Models.Generated.CRM360;
 using Milerel.Web.Models.Generated.CRM360.Contexts;
 using Milerel.Web.Models.Generated.Order;
 using Milerel.Web.Models.Shared;
+using Milerel.Web.Repositories.Shared;
+using Milerel.Web.Models.Shared.CustomerAddress.Context;
+using Milerel.Web.Models.Shared.CustomerAddress;
+using Milerel.Web.Models.Shared.ValidationIssues;
 using TIMSS.Enumerations;
 using TIMSS.Client.Implementation.Security.Authentication;
 using ModuleContext = Milerel.Web.Models.Generated.CRM360.Contexts.ModuleContext;
@@ -72,28 +76,184 @@ namespace Milerel.Web.Repositories.Generated.Tests
             return collection;
         }
 
-        [TestMethod]
-        public void ANewIndividualIsSavedWithHisAddress()
+        /// <summary>
+        /// The create screen's save of a new constituent (I or C) at an address, the questions it
+        /// asks answered as the screen posts them back: the validated address is taken, a possible
+        /// duplicate is saved anyway.
+        /// </summary>
+        private static ConstituentNameAndAddressViewModel Create(string customerType, Action<ConstituentNameAndAddressViewModel> name, string street, string postalCode)
         {
             var repository = Repository<CRM360Repository>();
-            var form = repository.GetIndividualNameAndAddressViewModel("CreateIndividualNameAndAddressView", true, new ModuleContext { CustomerType = "I" });
-            var lastName = "Doe" + Guid.NewGuid().ToString("N").Substring(0, 8);
-            form.FirstName = "Jane";
-            form.LastName = lastName;
+            ConstituentNameAndAddressViewModel form = customerType == "I"
+                ? (ConstituentNameAndAddressViewModel)repository.GetIndividualNameAndAddressViewModel("CreateIndividualNameAndAddressView", true, new ModuleContext { CustomerType = "I" })
+                : repository.GetCompanyNameAndAddressViewModel("CreateCompanyNameAndAddressView", true, new ModuleContext { CustomerType = "C" });
+            name(form);
             var address = form.CustomerAddressPlaceHolderInfoViewModel.AddressDetailInfoVM.AddressDetail;
-            address.AddressTypeCode = "HOME";
-            address.AddressLine1 = "5 Elm Street";
+            address.AddressTypeCode = customerType == "I" ? "HOME" : "BUSINESS";
+            address.AddressLine1 = street;
             address.City = "Springfield";
             address.State = "IL";
-            address.PostalCode = "62704";
-            address.LabelName = "Jane " + lastName;
-
+            address.PostalCode = postalCode;
             var saved = repository.SaveConstituentNameAndAddressViewModel("CreateIndividualNameAndAddressView", form);
+            for (int round = 0; round < 2 && saved.QuestionIssues.Any(i => i is AddressIssueViewModel); round++)
+                saved = repository.SaveConstituentNameAndAddressViewModel("CreateIndividualNameAndAddressView", Answer(form, saved, i => ((AddressIssueViewModel)i).UseUserAddess = false));
+            return saved;
+        }
+
+        /// <summary>The form posted back with the save's questions, each answered.</summary>
+        private static ConstituentNameAndAddressViewModel Answer(ConstituentNameAndAddressViewModel form, ConstituentNameAndAddressViewModel saved, Action<BaseIssueViewModel> answer)
+        {
+            var posted = form is IndividualNameAndAddressViewModel ? (ConstituentNameAndAddressViewModel)new IndividualNameAndAddressViewModel() : new CompanyNameAndAddressViewModel();
+            posted.ViewModelGuid = form.ViewModelGuid;
+            posted.CustomerType = form.CustomerType;
+            // As the screen posts them: the question's type and key, and the answer.
+            posted.Issues.AddRange(saved.QuestionIssues.Select(i => { var q = (BaseIssueViewModel)Activator.CreateInstance(i.GetType()); q.IssueKey = i.IssueKey; return q; }));
+            posted.Issues.ForEach(answer);
+            return posted;
+        }
+
+        /// <summary>An individual's first and last name on the create form.</summary>
+        private static Action<ConstituentNameAndAddressViewModel> Person(string firstName, string lastName, string middleName = null)
+        {
+            return f => { var i = (IndividualNameAndAddressViewModel)f; i.FirstName = firstName; i.LastName = lastName; i.MiddleName = middleName; };
+        }
+
+        private static T Customer<T>(string collection, string masterCustomerId) where T : API.Generated.CustomerInfo.Customer
+        {
+            return Collection<API.Generated.CustomerInfo.Customers>(collection, "MasterCustomerId", masterCustomerId).Cast<T>().Single();
+        }
+
+        [TestMethod]
+        public void ANewIndividualIsSavedWithHisNamesAndTheValidatedAddress()
+        {
+            var lastName = "Doe" + Guid.NewGuid().ToString("N").Substring(0, 8);
+
+            var saved = Create("I", Person("Jane", lastName, "Q"), "5 elm street", "62704");
 
             Assert.AreEqual(ResultType.Success, saved.ResultType, saved.ResultMessage);
-            var customer = Collection<API.Generated.CustomerInfo.IndividualCustomers>("IndividualCustomers", "LastName", lastName).Single();
-            Assert.AreEqual("5 Elm Street", ((API.Generated.CustomerInfo.Customer)customer).PrimaryAddress.Address.Address1);
-            Assert.AreEqual(((API.Generated.CustomerInfo.Customer)customer).MasterCustomerId, saved.MasterCustomerId);
+            var customer = Customer<API.Generated.CustomerInfo.Customer>("IndividualCustomers", saved.MasterCustomerId);
+            Assert.AreEqual("Jane Q " + lastName, customer.LabelName);
+            Assert.AreEqual(lastName + ", Jane Q", customer.LastFirstName);
+            Assert.AreEqual(lastName.ToUpper() + ";JANE;Q;;;", customer.SearchName);
+            Assert.AreEqual("5 ELM ST", customer.PrimaryAddress.Address.Address1);
+            Assert.AreEqual(customer.LabelName, customer.PrimaryAddress.LabelName);
+        }
+
+        [TestMethod]
+        public void ANewCompanyIsNamedAfterItsNameAndPrefix()
+        {
+            var name = "Acme " + Guid.NewGuid().ToString("N").Substring(0, 8);
+
+            var saved = Create("C", f => { ((CompanyNameAndAddressViewModel)f).CompanyName = name; ((CompanyNameAndAddressViewModel)f).Prefix = "The"; }, "9 Mill Road", "62702");
+
+            Assert.AreEqual(ResultType.Success, saved.ResultType, saved.ResultMessage);
+            var company = Customer<API.Generated.CustomerInfo.Customer>("CompanyCustomers", saved.MasterCustomerId);
+            Assert.AreEqual("The " + name, company.LabelName);
+            Assert.AreEqual(name + ", The", company.LastFirstName);
+        }
+
+        [TestMethod]
+        public void ACopyOfAConstituentIsAskedAboutWithTheMatchAndSavedWhenTheUserGoesOn()
+        {
+            var lastName = "Twin" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            var first = Create("I", Person("Ada", lastName), "7 Birch Lane", "62703");
+            var repository = Repository<CRM360Repository>();
+            IndividualNameAndAddressViewModel form = null;
+
+            var asked = Create("I", f => { form = (IndividualNameAndAddressViewModel)f; Person("Ada", lastName)(f); }, "7 Birch Lane", "62703");
+
+            var question = (DuplicateCustomerIssueViewModel)asked.QuestionIssues.Single();
+            Assert.AreEqual(first.MasterCustomerId, question.ExistingCustomers.Single().MasterCustomerId);
+            Assert.AreEqual("Ada " + lastName, question.ExistingCustomers.Single().Name);
+            var saved = repository.SaveConstituentNameAndAddressViewModel("CreateIndividualNameAndAddressView", Answer(form, asked, i => { }));
+            Assert.AreEqual(ResultType.Success, saved.ResultType, saved.ResultMessage);
+            Assert.AreEqual(2, Collection<API.Generated.CustomerInfo.IndividualCustomers>("IndividualCustomers", "LastName", lastName).Count);
+        }
+
+        [TestMethod]
+        public void APhoneAndAnEmailAreSavedWithTheirSearchFormsAndTheBlankRowsLeftOut()
+        {
+            var repository = Repository<CRM360Repository>();
+            var saved = Create("I", Person("Cy", "Comm" + Guid.NewGuid().ToString("N").Substring(0, 8)), "8 Ash Street", "62701");
+            var form = repository.GetIndividualContactInformationViewModel("CreateIndividualContactInformationView", true, new ModuleContext { MasterCustomerId = saved.MasterCustomerId });
+            form.PhoneCommunicationDetail.FormattedAddress = "(217) 555-0142";
+            form.PhoneCommunicationDetail.Location = "HOME";
+            form.EmailCommunicationDetail.FormattedAddress = "cy@example.com";
+            form.EmailCommunicationDetail.Location = "WORK";
+
+            var result = repository.SaveIndividualContactInformation("CreateIndividualContactInformationView", form);
+
+            Assert.AreEqual(0, result.Issues.Count, string.Join("|", result.Issues.Select(i => i.Message)));
+            var communications = Collection<API.Generated.CustomerInfo.CustomerCommunications>("CustomerCommunications", "MasterCustomerId", saved.MasterCustomerId)
+                .Cast<API.Generated.CustomerInfo.CustomerCommunication>().OrderBy(c => c.CommTypeCode).Select(c => c.CommTypeCode + " " + c.SearchPhoneAddress);
+            CollectionAssert.AreEqual(new[] { "EMAIL CY@EXAMPLE.COM", "PHONE 2175550142" }, communications.ToArray());
+        }
+
+        /// <summary>
+        /// The address screen's save of a new address of the constituent; a question it asks is
+        /// answered (the validated address taken) when answer is set, as the screen posts it back.
+        /// </summary>
+        private static CustomerAddressPlaceHolderInfoVM AddAddress(string masterCustomerId, string addressType, string street, string state, string postalCode, bool answer)
+        {
+            var repository = new SharedRepository { State = StateConfiguration.GetStateInstance() };
+            var form = repository.CreateCustomerAddressPlaceHolder("AddAddressView", true, new AddNewCustomerAddressPlaceHolderRequestContext { MasterCustomerId = masterCustomerId, CustomerType = "I" });
+            Func<CustomerAddressPlaceHolderInfoVM> posted = () =>
+            {
+                var post = new CustomerAddressPlaceHolderInfoVM { ViewModelGuid = form.ViewModelGuid, MasterCustomerId = masterCustomerId, CustomerType = "I" };
+                var address = post.AddressDetailInfoVM.AddressDetail;
+                address.AddressTypeCode = addressType;
+                address.AddressLine1 = street;
+                address.City = "springfield";
+                address.State = state;
+                address.PostalCode = postalCode;
+                address.CountryCode = "USA";
+                return post;
+            };
+            var saved = repository.UpdateAddress("AddAddressView", true, posted());
+            if (answer && saved.QuestionIssues.Any())
+            {
+                var post = posted();
+                post.Issues.Add(new AddressIssueViewModel { IssueKey = saved.QuestionIssues.Single().IssueKey, UseUserAddess = false });
+                saved = repository.UpdateAddress("AddAddressView", true, post);
+            }
+            return saved;
+        }
+
+        private static API.Generated.CustomerInfo.CustomerAddressDetail[] Addresses(string masterCustomerId)
+        {
+            return Collection<API.Generated.CustomerInfo.CustomerAddressDetails>("CustomerAddressDetails", "MasterCustomerId", masterCustomerId).Cast<API.Generated.CustomerInfo.CustomerAddressDetail>().ToArray();
+        }
+
+        private static ConstituentAddressInfoViewModel DeleteAddress(string masterCustomerId, API.Generated.CustomerInfo.CustomerAddressDetail address)
+        {
+            return new SharedRepository { State = StateConfiguration.GetStateInstance() }.DeleteAddress("ConstituentAddressInfoView", false,
+                new ConstituentAddressInfoViewModel { MasterCustomerId = masterCustomerId, SelectedCusAddressID = address.CustomerAddressId, SelectedAddressType = address.AddressTypeCode });
+        }
+
+        [TestMethod]
+        public void AnAddedAddressIsSavedAsTheValidatorGivesItAndCanBeDeletedButNotThePrimary()
+        {
+            var saved = Create("I", Person("Al", "Addr" + Guid.NewGuid().ToString("N").Substring(0, 8)), "5 Elm Street", "62704");
+
+            Assert.AreEqual(0, AddAddress(saved.MasterCustomerId, "WORK", "977 north oak street", "IL", "62701", true).Issues.Count);
+            var work = Addresses(saved.MasterCustomerId).Single(a => a.AddressTypeCode == "WORK");
+            Assert.AreEqual("977 N OAK ST SPRINGFIELD IL 62701", string.Join(" ", work.Address.Address1, work.Address.City, work.Address.State, work.Address.PostalCode));
+            Assert.AreEqual(0, DeleteAddress(saved.MasterCustomerId, work).Issues.Count);
+            var primary = DeleteAddress(saved.MasterCustomerId, Addresses(saved.MasterCustomerId).Single());
+
+            Assert.AreEqual("The primary address cannot be deleted.", primary.Issues.Single().Message);
+            Assert.AreEqual("HOME", Addresses(saved.MasterCustomerId).Single().AddressTypeCode);
+        }
+
+        [TestMethod]
+        public void AnAddressInAStateTheCountryDoesNotHaveIsAskedAboutWithTheValidatorsMessage()
+        {
+            var saved = Create("I", Person("Zed", "Addr" + Guid.NewGuid().ToString("N").Substring(0, 8)), "5 Elm Street", "62704");
+
+            var asked = AddAddress(saved.MasterCustomerId, "WORK", "977 north oak street", "ZZ", "62704", false);
+
+            StringAssert.Contains(asked.QuestionIssues.Single().Message, "The state ZZ is not a state of USA");
+            Assert.AreEqual(1, Addresses(saved.MasterCustomerId).Length);
         }
 
         private static ConstituentCreateOrEditContactTrackingViewModel ContactTracking(string details, DateTime? dueDate)
