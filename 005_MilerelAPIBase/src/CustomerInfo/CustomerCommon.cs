@@ -190,7 +190,9 @@ namespace Milerel.API.Base.CustomerInfo
         /// <param name="originalMasterCustomerId"></param>
         public virtual void ValidateDuplicateCustomer(Customer oCustomer, string originalMasterCustomerId)
         {
-            if (oCustomer.ObjectState == BusinessObjectState.Deleted)
+            // Only a customer being created is checked (a loaded committee or subgroup keeps no
+            // original id, and an existing customer is not a new duplicate).
+            if (oCustomer.ObjectState != BusinessObjectState.New)
             {
                 return;
             }
