@@ -127,6 +127,10 @@ namespace Milerel.API.Base.Tests
             address.Address.State = "IL";
             address.Address.PostalCode = "60201";
             address.Address.CountryCode = "USA";
+            // The address as entered is kept (plug-in 004 asks first).
+            customers.Save();
+            var question = customers.ValidationIssues[0];
+            question.Responses.SelectedResponse = question.Responses["Yes"];
 
             Assert.IsTrue(customers.Save(), string.Join("|", Enumerable.Range(0, customers.ValidationIssues.Count).Select(i => customers.ValidationIssues[i].Key)));
 
