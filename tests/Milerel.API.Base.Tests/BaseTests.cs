@@ -89,6 +89,17 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void ANewMeetingsOwnRowIsTheProductItsMeetingDetailsBelongTo()
+        {
+            var meetings = (Generated.MeetingInfo.ProductMeetings)Global.GetCollection(Context, NamespaceEnum.MeetingInfo, "ProductMeetings");
+            Generated.MeetingInfo.ProductMeeting meeting = meetings.Add();
+            meeting.Subsystem = "MTG";
+
+            Assert.AreEqual(meeting.ProductId, meeting.MeetingProduct.Product.ProductId);
+            Assert.AreEqual("MTG", meeting.MeetingProduct.Product.Subsystem);
+        }
+
+        [TestMethod]
         public void ANewProductTakesAnIdNoProductHolds()
         {
             long id = ((Generated.ProductInfo.Products)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "Products")).Add().ProductId;
