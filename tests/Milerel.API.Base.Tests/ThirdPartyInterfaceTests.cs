@@ -29,6 +29,8 @@ namespace Milerel.API.Base.Tests
             Keep("APP_INTERFACE_PARAMETER", "", "HOST URL TEST", "https://gateway.test");
             Keep("APP_INTERFACE_PARAMETER", "", "KEYS FOLDER", "..");
             Keep("APP_INTERFACE_PARAMETER_DTL", "TESTMERCHANT", "MERCHANT LOGON", "milerel");
+            // Read again: an earlier test of the run (an address validated) may have cached the settings.
+            Generated.GlobalDataCacheInfo.CachedApplicationInterfaceParameter.ClearCachedData(Context);
         }
 
         private static void Keep(string table, string merchant, string name, string value)
