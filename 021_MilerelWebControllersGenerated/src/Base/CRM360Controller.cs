@@ -232,7 +232,9 @@ namespace Milerel.Web.Controllers.Generated.Base
             {
                 string sessionKey = repository.SessionKey + "." + vmPath;
                 var editIndividualNameInfoRequestDetails = State.Session.Get<ModuleContext>(sessionKey+ ".EditIndividualNameInfoRequestContext");
-                if (editIndividualNameInfoRequestDetails == null)
+                // A request naming a constituent starts a new context: the name saved is his (a
+                // sub customer id of 0 is not copied over an earlier one).
+                if (editIndividualNameInfoRequestDetails == null || !string.IsNullOrEmpty(contextData.MasterCustomerId))
                 {
                     editIndividualNameInfoRequestDetails = new ModuleContext();
                 }
@@ -256,13 +258,30 @@ namespace Milerel.Web.Controllers.Generated.Base
             return PartialView("IndividualNameInfoEdit", viewModel);
         }
 
-        [Route("EditIndividualNameInfo/{model}")]
+        [Route("EditIndividualNameInfo/{vmPath}")]
         [HttpPost()]
         public virtual ActionResult EditIndividualNameInfo(IndividualNameInfoMainViewModel model)
         {
             var repository = Repository as ICRM360Repository;
             if (ModelState.IsValid)
             {
+                // The constituent is the one the edit form was opened for (its request context,
+                // kept under the form's path).
+                var vmPath = (model.VmPath ?? string.Empty).Replace(".", "-");
+                var editIndividualNameInfoRequestDetails = State.Session.Get<ModuleContext>(repository.SessionKey + "." + vmPath + ".EditIndividualNameInfoRequestContext");
+                if (editIndividualNameInfoRequestDetails == null)
+                {
+                    ModelState.AddModelError(string.Empty, "Open the name for editing first.");
+                    return PartialView("IndividualNameInfoEdit", model);
+                }
+                foreach (var message in repository.SaveIndividualNameInfo(model.VmPath, editIndividualNameInfoRequestDetails, model.IndividualNameInfoViewModel))
+                {
+                    ModelState.AddModelError(string.Empty, message);
+                }
+                if (ModelState.IsValid)
+                {
+                    model.IndividualNameInfoViewModel = repository.GetIndividualNameInfoViewModel(model.VmPath, false, editIndividualNameInfoRequestDetails);
+                }
             }
             else
             {
