@@ -51,7 +51,7 @@ SELECT DISTINCT s, t, initcap(replace(t, '_', ' ')), 24, 'Y', 'SYSTEM', localtim
 INSERT INTO APP_CODE (SUBSYSTEM, TYPE, CODE, DESCR, DISPLAY_ORDER, ACTIVE_FLAG, AVAILABLE_TO_WEB_FLAG, ADDOPER, ADDDATE)
 SELECT s, t, c, d, row_number() OVER (PARTITION BY s, t), 'Y', 'Y', 'SYSTEM', localtimestamp FROM (VALUES
  ('CUS','ADDRESS_TYPE','HOME','Home'), ('CUS','ADDRESS_TYPE','WORK','Work'), ('CUS','ADDRESS_STATUS','GOOD','Good'), ('CUS','ADDRESS_STATUS','BAD','Bad'),
- ('CUS','COMM_TYPE','EMAIL','E-mail'), ('CUS','COMM_TYPE','PHONE','Phone'), ('CUS','COMM_TYPE','FAX','Fax'), ('CUS','COMM_TYPE','WEB','Web'),
+ ('CUS','COMM_TYPE','EMAIL','E-mail'), ('CUS','COMM_TYPE','PHONE','Phone'), ('CUS','COMM_TYPE','FAX','Fax'), ('CUS','COMM_TYPE','WEB','Web'), ('CUS','COMM_TYPE','MOBILE','Mobile'),
  ('CUS','COMM_LOCATION','HOME','Home'), ('CUS','COMM_LOCATION','WORK','Work'), ('CUS','CUSTOMER_CLASS','INDIV','Individual'), ('CUS','CUSTOMER_CLASS','MEMBER','Member'),
  ('CUS','CUSTOMER_STATUS','ACTIVE','Active'), ('CUS','CUSTOMER_STATUS','INACTIVE','Inactive'), ('CUS','NAME_PREFIX','MR','Mr.'), ('CUS','NAME_PREFIX','MS','Ms.'),
  ('CUS','NAME_PREFIX','DR','Dr.'), ('CUS','NAME_SUFFIX','JR','Jr.'), ('CUS','NAME_SUFFIX','SR','Sr.'), ('CUS','GENDER','M','Male'), ('CUS','GENDER','F','Female'),
