@@ -288,9 +288,9 @@ namespace Milerel.Web.Repositories.Shared
         private void GetImageData(PictureContainerViewModel model, string imageDataType)
         {
             WebRequest request = WebRequest.Create(new System.Uri(model.ImageURL));
-            WebResponse response = request.GetResponse();
-            Stream responseStream = response.GetResponseStream();
-
+            // The response is closed once read: an open one holds one of the few connections to the site.
+            using (WebResponse response = request.GetResponse())
+            using (Stream responseStream = response.GetResponseStream())
             // Check max File size
             if (response.ContentLength < model.MaxImageSize * 1024 * 1024)
             {

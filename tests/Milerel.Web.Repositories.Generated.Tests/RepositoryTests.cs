@@ -257,6 +257,24 @@ namespace Milerel.Web.Repositories.Generated.Tests
             Assert.AreEqual(1, Addresses(saved.MasterCustomerId).Length);
         }
 
+        [TestMethod]
+        public void AnEditedAddressChangesTheAddressRecordAsTheValidatorGivesIt()
+        {
+            var saved = Create("I", Person("Ed", "Addr" + Guid.NewGuid().ToString("N").Substring(0, 8)), "5 Elm Street", "62704");
+            var home = Addresses(saved.MasterCustomerId).Single();
+            var repository = new SharedRepository { State = StateConfiguration.GetStateInstance() };
+            var opened = new CustomerAddressPlaceHolderInfoVM { MasterCustomerId = saved.MasterCustomerId, CustomerType = "I" };
+            opened.AddressDetailInfoVM.AddressDetail.CusAddressID = home.CustomerAddressId;
+            var form = repository.GetEditAddressPlaceHolderVM("EditAddressView", true, opened);
+            form.AddressDetailInfoVM.AddressDetail.AddressLine1 = "7 north elm street";
+
+            var asked = repository.UpdateAddress("EditAddressView", true, form);
+            form.Issues.Add(new AddressIssueViewModel { IssueKey = asked.QuestionIssues.Single().IssueKey, UseUserAddess = false });
+            Assert.AreEqual(0, repository.UpdateAddress("EditAddressView", true, form).Issues.Count);
+
+            Assert.AreEqual("7 N ELM ST", Addresses(saved.MasterCustomerId).Single().Address.Address1);
+        }
+
         private static ConstituentCreateOrEditContactTrackingViewModel ContactTracking(string details, DateTime? dueDate)
         {
             return Repository<CRM360Repository>().UpdateContactTrackingVMAndAPIObj("UpdateConstituentContactTrackingView", true, new ConstituentCreateOrEditContactTrackingViewModel

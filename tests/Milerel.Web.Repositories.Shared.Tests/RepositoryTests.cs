@@ -219,5 +219,44 @@ namespace Milerel.Web.Repositories.Shared.Tests
 
             CollectionAssert.AreEqual(new[] { "VISA" }, form.ReceiptTypeList.Select(r => r.Code).ToArray());
         }
+
+        [TestMethod]
+        public void APictureIsReadFromItsAddressEachTimeItIsOpened()
+        {
+            // The picture screen reads the stored picture back over HTTP, from a server here.
+            byte[] png = Convert.FromBase64String("iVBORw0KGgoAAAANSUhEUgAAAAQAAAAECAIAAAAmkwkpAAAAEElEQVR4nGM4IScHRwzEcQCxYxBBO0tjggAAAABJRU5ErkJggg==");
+            var listener = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+            listener.Start();
+            int port = ((System.Net.IPEndPoint)listener.LocalEndpoint).Port;
+            listener.Stop();
+            var server = new System.Net.HttpListener();
+            server.Prefixes.Add("http://127.0.0.1:" + port + "/");
+            server.Start();
+            System.Threading.Tasks.Task.Run(() =>
+            {
+                while (server.IsListening)
+                {
+                    var context = server.GetContext();
+                    context.Response.ContentType = "image/png";
+                    context.Response.ContentLength64 = png.Length;
+                    context.Response.OutputStream.Write(png, 0, png.Length);
+                    context.Response.Close();
+                }
+            });
+            try
+            {
+                for (int i = 0; i < 3; i++)
+                {
+                    var picture = Repository<PictureRepository>().GetImageFromHttpUrl("PictureContainerView", false,
+                        new Milerel.Web.Models.Shared.Picture.PictureContainerViewModel { ImageURL = "http://127.0.0.1:" + port + "/1.profile.png" });
+                    Assert.AreEqual(0, picture.Issues.Count, string.Join("|", picture.Issues.Select(x => x.Message)));
+                    Assert.AreEqual(Milerel.Web.Models.Shared.Picture.PictureStep.CropText, picture.PictureStep);
+                }
+            }
+            finally
+            {
+                server.Stop();
+            }
+        }
     }
 }

@@ -1037,6 +1037,11 @@ namespace Milerel.API.Base.CustomerInfo
                 IRequestSet addCommand = null;
                 addCommand = this.Children["Address"].GetCommands();
                 oRequestSet.Add(addCommand);
+                // An address record changed through its detail is updated with it: the detail's
+                // Address list is not a cascading one, so the list's commands hold no update of it.
+                foreach (BusinessObject address in this.Children["Address"])
+                    if (address.ObjectState == TIMSS.Enumerations.BusinessObjectState.Modified)
+                        oRequestSet.Add(address.GetUpdateCommand());
             }
 
             switch (this.ObjectState)

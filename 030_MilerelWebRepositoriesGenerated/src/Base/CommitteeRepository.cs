@@ -294,9 +294,8 @@ namespace Milerel.Web.Repositories.Generated.Base
                     CommonHelper.UpdateViewModel(committeeCustomersObject, committeePrimaryContactViewModel, true);
                     if (committeeCustomersObject.PrimaryContactCustomer != null)
                     {
-                        // Reads PrimaryAddress.Address without a null check, so a primary contact
-                        // with no primary address fails here.
-                        committeePrimaryContactViewModel.FormattedAddress = committeeCustomersObject.PrimaryContactCustomer.PrimaryAddress.Address.FormattedAddress;
+                        // A primary contact with no primary address shows none.
+                        committeePrimaryContactViewModel.FormattedAddress = committeeCustomersObject.PrimaryContactCustomer.PrimaryAddress?.Address?.FormattedAddress;
                     }
                 }
                 committeePrimaryContactViewModel.VmPath = vmPath;
