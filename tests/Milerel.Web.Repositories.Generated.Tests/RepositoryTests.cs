@@ -435,6 +435,17 @@ namespace Milerel.Web.Repositories.Generated.Tests
         }
 
         [TestMethod]
+        public void AChangeToTheSeededConferenceIsSaved()
+        {
+            var saved = Repository<MeetingRepository>().SaveOrderDescriptionModel("OrderDescriptionEditView", true, new Milerel.Web.Models.Generated.Meeting.OrderDescriptionModel
+            {
+                ViewModelGuid = Guid.NewGuid().ToString(), ProductId = 2, OrderConfirmationText = "Welcome to the conference", UseProductClassConfTextFlag = false
+            });
+
+            Assert.AreEqual(0, saved.Issues.Count, string.Join("|", saved.Issues.Select(i => i.Message)));
+        }
+
+        [TestMethod]
         public void ACommitteeKeepsItsNameWhenItsPrimaryContactChanges()
         {
             var repository = Repository<CommitteeRepository>();

@@ -179,6 +179,26 @@ namespace Milerel.Web.Repositories.Shared.Tests
         }
 
         [TestMethod]
+        public void AWebLoginIsMadeForAConstituentWithoutAnEmailWithTheOneGiven()
+        {
+            var created = Repository<WebLoginRepository>().SaveWebCredentials("WebLogin", false, new WebLoginViewModel { MasterCustomerId = "COTTONWOOD", SubCustomerId = 0, WebUserName = "cottonwood", NewEmailAddress = "orders@cottonwood.example.org", Password = "Secret1!" });
+
+            Assert.IsTrue(created.IsAccountCreated, string.Join("|", created.Issues.Select(i => i.Message)));
+        }
+
+        [TestMethod]
+        public void AnAddressMarkedPrimaryHeadsTheAddressList()
+        {
+            Func<long, string, Milerel.Web.Models.Shared.CustomerAddress.ConstituentAddressInfoViewModel> mark = (id, type) => Repository<SharedRepository>().MarkAddressAsPrimary("ConstituentAddressInfoView", true,
+                new Milerel.Web.Models.Shared.CustomerAddress.ConstituentAddressInfoViewModel { MasterCustomerId = "000000000078", SelectedCusAddressID = id, SelectedAddressType = type, ViewModelGuid = Guid.NewGuid().ToString() });
+
+            Assert.AreEqual("BUSINESS", mark(72, "BUSINESS").CustomerAddresses.Single(a => a.PrioritySeq == 0).AddressTypeCode);
+            var list = mark(1, "HOME");
+            Assert.AreEqual("HOME", list.CustomerAddresses.Single(a => a.PrioritySeq == 0).AddressTypeCode);
+            Assert.AreEqual(2, list.CustomerAddresses.Count);
+        }
+
+        [TestMethod]
         public void ADisabledWebLoginReadsBackDisabled()
         {
             var repository = Repository<WebLoginRepository>();
