@@ -435,7 +435,7 @@ namespace Milerel.Web.Repositories.Generated.Tests
         }
 
         [TestMethod]
-        public void AChangeToTheSeededConferenceIsSaved()
+        public void AChangeToTheSeededConferenceIsSavedAndKeepsItValid()
         {
             var saved = Repository<MeetingRepository>().SaveOrderDescriptionModel("OrderDescriptionEditView", true, new Milerel.Web.Models.Generated.Meeting.OrderDescriptionModel
             {
@@ -443,6 +443,10 @@ namespace Milerel.Web.Repositories.Generated.Tests
             });
 
             Assert.AreEqual(0, saved.Issues.Count, string.Join("|", saved.Issues.Select(i => i.Message)));
+            var products = (API.Generated.ProductInfo.Products)Milerel.Global.GetCollection(new BusinessContext("ADMIN", "MILEREL", "MILEREL"), NamespaceEnum.ProductInfo, "Products");
+            products.Filter.Add("ProductId", "2");
+            products.Fill();
+            Assert.IsTrue(products.Cast<API.Generated.ProductInfo.Product>().Single().ValidFlag);
         }
 
         [TestMethod]

@@ -179,11 +179,15 @@ namespace Milerel.Web.Repositories.Shared.Tests
         }
 
         [TestMethod]
-        public void AWebLoginIsMadeForAConstituentWithoutAnEmailWithTheOneGiven()
+        public void TheEmailAWebLoginIsMadeWithIsSavedAtTheDefaultLocation()
         {
             var created = Repository<WebLoginRepository>().SaveWebCredentials("WebLogin", false, new WebLoginViewModel { MasterCustomerId = "COTTONWOOD", SubCustomerId = 0, WebUserName = "cottonwood", NewEmailAddress = "orders@cottonwood.example.org", Password = "Secret1!" });
 
             Assert.IsTrue(created.IsAccountCreated, string.Join("|", created.Issues.Select(i => i.Message)));
+            var emails = (API.Generated.CustomerInfo.CustomerCommunications)Milerel.Global.GetCollection(new BusinessContext("ADMIN", "MILEREL", "MILEREL"), NamespaceEnum.CustomerInfo, "CustomerCommunications");
+            emails.Filter.Add("MasterCustomerId", "COTTONWOOD");
+            emails.Fill();
+            Assert.AreEqual("HOME", emails.Cast<API.Generated.CustomerInfo.CustomerCommunication>().Single().CommLocationCode);
         }
 
         [TestMethod]

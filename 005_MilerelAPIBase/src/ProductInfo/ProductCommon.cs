@@ -301,9 +301,8 @@ namespace Milerel.API.Base.ProductInfo
                 compositeProduct.ValidationIssues.Assert(true, new IssueBase("PRODUCT_RATE_CODE_INVALID_ISSUE", compositeProduct, string.Empty, new string[] { errorMessage }));
             }
 
-            // The result is true when issues exist, including ones left by other checks, so it
-            // runs the other way from the early returns above, which give false for a failure.
-            return compositeProduct.ValidationIssues.Count > 0;
+            // Valid when no issue is left, including ones left by other checks.
+            return compositeProduct.ValidationIssues.Count == 0;
         }
 
         /// <summary>
@@ -340,8 +339,8 @@ namespace Milerel.API.Base.ProductInfo
             {
                 compositeProduct.ValidationIssues.Assert(true, new IssueBase("PRODUCT_REVENUE_RECOGNITION_ISSUE", compositeProduct, string.Empty, new string[] { "Product revenue distribution is not defined" }));
             }
-            // Like ValidateRateCode, this returns true when any issue at all is present.
-            return compositeProduct.ValidationIssues.Count > 0;
+            // Like ValidateRateCode, this returns false when any issue at all is present.
+            return compositeProduct.ValidationIssues.Count == 0;
         }
 
         /// <summary>
