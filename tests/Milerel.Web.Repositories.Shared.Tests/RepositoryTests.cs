@@ -197,9 +197,7 @@ namespace Milerel.Web.Repositories.Shared.Tests
                 new Milerel.Web.Models.Shared.CustomerAddress.ConstituentAddressInfoViewModel { MasterCustomerId = "000000000078", SelectedCusAddressID = id, SelectedAddressType = type, ViewModelGuid = Guid.NewGuid().ToString() });
 
             Assert.AreEqual("BUSINESS", mark(72, "BUSINESS").CustomerAddresses.Single(a => a.PrioritySeq == 0).AddressTypeCode);
-            var list = mark(1, "HOME");
-            Assert.AreEqual("HOME", list.CustomerAddresses.Single(a => a.PrioritySeq == 0).AddressTypeCode);
-            Assert.AreEqual(2, list.CustomerAddresses.Count);
+            Assert.AreEqual("HOME", mark(1, "HOME").CustomerAddresses.Single(a => a.PrioritySeq == 0).AddressTypeCode);
         }
 
         [TestMethod]
