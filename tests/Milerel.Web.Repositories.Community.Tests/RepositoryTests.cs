@@ -153,6 +153,43 @@ namespace Milerel.Web.Repositories.Community.Tests
             Assert.AreEqual("Jones Mary", unit.RelatedCustomer);
         }
 
+        /// <summary>An order for Robert Smith saved through order prep with one childcare line (its grade question answered).</summary>
+        private static string SavedChildcareOrder(OrderRepository repository)
+        {
+            var prep = repository.GetOrderPrepModel("OrderPrep", new OrderPrepVM { ViewModelGuid = Guid.NewGuid().ToString(), BillToMCID = "000000000078" });
+            var context = new OrderPrepVM { ViewModelGuid = prep.ViewModelGuid, ProductCode = "AFTERCARE" };
+            context.AddProductResult = repository.OrderPrepAddProduct(context);
+            repository.GetOrderPrepModel("OrderPrep", context);
+            var save = new OrderPrepVM { ViewModelGuid = prep.ViewModelGuid };
+            if (!repository.SaveOrderPrep("OrderPrep", save))
+            {
+                save.Issues.AddRange(repository.GetOrderPrepModel("OrderPrep", new OrderPrepVM { ViewModelGuid = prep.ViewModelGuid }).Issues
+                    .Select(i => new Milerel.Web.Models.Shared.ValidationIssues.GradeIssueViewModel { IssueKey = i.IssueKey, AssignGrade = true, Grade = "03" }));
+                Assert.IsTrue(repository.SaveOrderPrep("OrderPrep", save));
+            }
+            return save.OrderNumber;
+        }
+
+        [TestMethod]
+        public void ThreeChildcareDaysGiveTheirSessionRowAndACalendar()
+        {
+            var repository = Repository<OrderRepository>();
+            string orderNo = SavedChildcareOrder(repository);
+
+            var days = new ChildCareOrderParticipation { SessionType = "AM", Monday = true, Wednesday = true, Friday = true };
+            var saved = repository.ChildCareParticipationUpdateInfo("Order.ChildCareParticipationDetailEdit", new ChildCareParticipationInfo { OrderNo = orderNo, OrderLineNo = 1,
+                BillingCycle = "MONTHLY", ParticipationDetails = new System.Collections.Generic.List<ChildCareOrderParticipation> { days }, CallerViewModelGuid = Guid.NewGuid().ToString() });
+
+            Assert.AreEqual(0, saved.Issues.Count, string.Join("|", saved.Issues.Select(i => i.Message)));
+            var edit = repository.GetChildCareParticipationInfo("Order.ChildCareParticipationDetailEdit", new ChildCareParticipationInfo { OrderNo = orderNo, OrderLineNo = 1, CallerViewModelGuid = Guid.NewGuid().ToString() }, true);
+            var am = edit.ParticipationDetails.Single(d => d.SessionType == "AM");
+            Assert.IsTrue(am.Monday && am.Wednesday && am.Friday && !am.Tuesday && !am.Thursday);
+            var firstDay = repository.GetChildCareOrderAttendance("Order.ChildCareOrderAttendanceEdit", new ChildCareOrderAttendance { ObjectID = orderNo + "|1", CallerViewModelGuid = Guid.NewGuid().ToString() });
+            Assert.IsFalse(firstDay.MoveToDetailPage);
+            CollectionAssert.Contains(new[] { "Monday", "Wednesday", "Friday" }, firstDay.Day);
+            Assert.IsTrue(firstDay.Scheduled);
+        }
+
         [TestMethod]
         public void TheCoPayorFormFindsAnOrderWhoseNumberStartsWithZeros()
         {
@@ -160,6 +197,22 @@ namespace Milerel.Web.Repositories.Community.Tests
 
             Assert.AreEqual("Robert J Smith", form.ShipToLabelName);
             StringAssert.StartsWith(form.UniqueKey, "0000000001|1|");
+        }
+
+        [TestMethod]
+        public void ACoPayorLeftOutIsAskedForAndTheCorrectedLineSaves()
+        {
+            var repository = Repository<OrderRepository>();
+            long orderNo = long.Parse(SavedChildcareOrder(repository));
+            var form = repository.GetSplitBillCoPayor(null, new SplitBillCoPayorVM { OrderNo = orderNo, OrderLineNo = 1, ViewModelGuid = Guid.NewGuid().ToString() });
+            form.SplitBillPercentage = 50;
+
+            var missing = repository.UpdateSplitBillCoPayor(null, form).Issues.Select(i => i.Message).ToList();
+            form.CoPayorMCID = "COTTONWOOD";
+            var saved = repository.UpdateSplitBillCoPayor(null, form);
+
+            CollectionAssert.AreEqual(new[] { "CoPayor cannot be empty." }, missing);
+            Assert.AreEqual(0, saved.Issues.Count, string.Join("|", saved.Issues.Select(i => i.Message)));
         }
 
         [TestMethod]

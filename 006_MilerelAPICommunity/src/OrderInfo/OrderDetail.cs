@@ -1037,9 +1037,9 @@ namespace Milerel.API.Community.OrderInfo
             DateTime minScheduleDate = DateTime.MinValue;
             DateTime maxScheduleDate = DateTime.MinValue;
             string msg = string.Empty;
-            // Starts from whether a GENERIC_ERROR_ISSUE is already recorded, so when the checks
-            // below do not run, the existing issue state is asserted unchanged.
-            bool hasErrors = ValidationIssues.Cast<IssueBase>().Where(vi => vi.UniqueIssueKey.Equals("GENERIC_ERROR_ISSUE", StringComparison.InvariantCultureIgnoreCase)).Any();
+            // Starts from whether this line already has a GENERIC_ERROR_ISSUE, so when the checks
+            // below do not run, its issue state is asserted unchanged.
+            bool hasErrors = ValidationIssuesForMe.Cast<IssueBase>().Where(vi => vi.UniqueIssueKey.Equals("GENERIC_ERROR_ISSUE", StringComparison.InvariantCultureIgnoreCase)).Any();
 
             DRATATIXProductInfo oDRATATIXProductInfo = null;
 
