@@ -453,6 +453,21 @@ namespace Milerel.Web.Repositories.Generated.Tests
         }
 
         [TestMethod]
+        public void AChangeToTheSeededConferenceIsSavedAndKeepsItValid()
+        {
+            var saved = Repository<MeetingRepository>().SaveOrderDescriptionModel("OrderDescriptionEditView", true, new Milerel.Web.Models.Generated.Meeting.OrderDescriptionModel
+            {
+                ViewModelGuid = Guid.NewGuid().ToString(), ProductId = 2, OrderConfirmationText = "Welcome to the conference", UseProductClassConfTextFlag = false
+            });
+
+            Assert.AreEqual(0, saved.Issues.Count, string.Join("|", saved.Issues.Select(i => i.Message)));
+            var products = (API.Generated.ProductInfo.Products)Milerel.Global.GetCollection(new BusinessContext("ADMIN", "MILEREL", "MILEREL"), NamespaceEnum.ProductInfo, "Products");
+            products.Filter.Add("ProductId", "2");
+            products.Fill();
+            Assert.IsTrue(products.Cast<API.Generated.ProductInfo.Product>().Single().ValidFlag);
+        }
+
+        [TestMethod]
         public void ACommitteeKeepsItsNameWhenItsPrimaryContactChanges()
         {
             var repository = Repository<CommitteeRepository>();
