@@ -504,10 +504,11 @@ SELECT 'MILEREL', a, d, '01', 'Y', 'SYSTEM', localtimestamp, 0 FROM (VALUES ('10
  ('2400', 'Deferred revenue'), ('4000', 'Revenue')) v(a, d);
 -- The board does not enforce a committee structure (the committee's save reads the flag's old value).
 UPDATE CUSTOMER SET ENFORCE_COM_STRUCT_FLAG = 'N' WHERE MASTER_CUSTOMER_ID = 'BOARD' AND SUB_CUSTOMER_ID = 0;
--- The report CUS_LIST as an application the report server runs (no parameters).
+-- The report CUS_LIST as an application the report server runs (no parameters): its definition is the query of its rows.
 INSERT INTO PSM_APPLICATION (APPLICATION, APPLICATION_DESCR) VALUES ('CUS_LIST', 'Constituent list');
 INSERT INTO TRS_APPLICATION (APPLICATION, PROGRAM_NAME, HELP_TEXT, JOB_PRIORITY, ALLOW_KILL_FLAG, ALLOW_CONCURRENT_RUNS_FLAG, IS_ORG_LEVEL_REPORT_FLAG, ADDOPER, ADDDATE, CONCURRENCY_ID)
- VALUES ('CUS_LIST', 'CUS_LIST', 'The constituents of the unit with their primary address.', 1, 'Y', 'Y', 'N', 'SYSTEM', localtimestamp, 0);
+ VALUES ('CUS_LIST', 'SELECT MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, LABEL_NAME, CITY, STATE FROM CUS_PRIMARY_CONTACT_ADDRESS_VW ORDER BY LABEL_NAME',
+ 'The constituents of the unit with their primary address.', 1, 'Y', 'Y', 'N', 'SYSTEM', localtimestamp, 0);
 -- A linked associate takes his relationship type as his class (family members).
 INSERT INTO APP_CODE (SUBSYSTEM, TYPE, CODE, DESCR, DISPLAY_ORDER, ACTIVE_FLAG, AVAILABLE_TO_WEB_FLAG, ADDOPER, ADDDATE) VALUES
  ('MBR', 'ASSOCIATE_CLASS', 'FAMILY', 'Family', 3, 'Y', 'Y', 'SYSTEM', localtimestamp);
