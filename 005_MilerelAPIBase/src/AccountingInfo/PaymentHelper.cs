@@ -196,6 +196,7 @@ namespace Milerel.API.Base.AccountingInfo
             // Order mode sets the whole receipt amount in one call. No per-line split or unapplied
             // handling is done here.
             receipt.SetAmount(inputProcessResult.Payment.RequestedActualReceiptAmount);
+            receipt.CheckReference = inputProcessResult.Payment.CheckReference;
             receipt.Comments = inputProcessResult.Payment.Comments;
             return inputProcessResult;
         }

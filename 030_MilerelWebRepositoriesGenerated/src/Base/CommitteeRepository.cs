@@ -348,7 +348,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                 // GetCommitteePrimaryContactViewModel, so an empty or expired "_APIOBJ" entry
                 // fails here.
                 committeeCustomersObject = committeeCustomersColl[0];
-                Milerel.Web.Models.Core.Utility.CopyValues(contextData, committeePrimaryContactViewModel);
+                Milerel.Web.Models.Core.Utility.CopyValues(contextData, committeePrimaryContactViewModel, true);
                 // Order matters: incoming form values are merged into the stored model first, then
                 // pushed onto the cached business object, and only then is the collection saved.
                 CommonHelper.UpdateBusinessObject(committeePrimaryContactViewModel, committeeCustomersObject);
@@ -399,7 +399,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             // Relies on a stored model existing; with persistState false or an expired session,
             // committeePrimaryContactViewModel is null and both UpdateChooserVMs and this copy
             // fail.
-            Milerel.Web.Models.Core.Utility.CopyValues(contextData, committeePrimaryContactViewModel);
+            Milerel.Web.Models.Core.Utility.CopyValues(contextData, committeePrimaryContactViewModel, true);
             // Defaults to the edit view when no path is given.
             committeePrimaryContactViewModel.VmPath = string.IsNullOrEmpty(vmPath) ? "CommittePrimaryContactEditView" : vmPath.Replace("-", ".");
             if (persistState)

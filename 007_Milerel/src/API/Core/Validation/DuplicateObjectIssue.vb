@@ -8,11 +8,11 @@ Namespace API.Core.Validation
 
 #Region " Constructors "
     ''' <summary>
-    ''' Duplicate of the whole object: the message names the item caption and the UniqueKey, and
-    ''' _PropertyName stays Nothing.
+    ''' Duplicate of the whole object: the message names the item caption and the UniqueKey (a plain
+    ''' message where the object is not known), and _PropertyName stays Nothing.
     ''' </summary>
     Public Sub New(ByVal businessObject As BusinessObject)
-      MyBase.New(C_DUPLICATE_OBJECT_ISSUE, businessObject, String.Empty, New String() {String.Format("Another {0} already exists with the same key ({1}).", businessObject.Schema.ItemCaption, businessObject.UniqueKey)})
+      MyBase.New(C_DUPLICATE_OBJECT_ISSUE, businessObject, String.Empty, New String() {If(businessObject Is Nothing, "Another item already exists with the same key.", String.Format("Another {0} already exists with the same key ({1}).", businessObject.Schema.ItemCaption, businessObject.UniqueKey))})
     End Sub
 
     ''' <summary>
