@@ -190,6 +190,22 @@ namespace Milerel.Web.Repositories.Generated.Tests
             CollectionAssert.AreEqual(new[] { "EMAIL CY@EXAMPLE.COM", "PHONE 2175550142" }, communications.ToArray());
         }
 
+        [TestMethod]
+        public void ASecondEmailAtALocationTheConstituentHasIsRefusedAsADuplicate()
+        {
+            var repository = Repository<CRM360Repository>();
+            var saved = Create("I", Person("Di", "Dup" + Guid.NewGuid().ToString("N").Substring(0, 8)), "9 Ash Street", "62701");
+            var messages = new System.Collections.Generic.List<string>();
+            for (int i = 0; i < 2; i++)
+            {
+                var form = repository.GetIndividualContactInformationViewModel("CreateIndividualContactInformationView", true, new ModuleContext { MasterCustomerId = saved.MasterCustomerId });
+                form.EmailCommunicationDetail.FormattedAddress = "di" + i + "@example.com";
+                form.EmailCommunicationDetail.Location = "WORK";
+                messages.Add(string.Join("|", repository.SaveIndividualContactInformation("CreateIndividualContactInformationView", form).Issues.Select(x => x.Message)));
+            }
+            CollectionAssert.AreEqual(new[] { "", "Another item already exists with the same key." }, messages);
+        }
+
         /// <summary>
         /// The address screen's save of a new address of the constituent; a question it asks is
         /// answered (the validated address taken) when answer is set, as the screen posts it back.

@@ -163,6 +163,10 @@ namespace Milerel.Web.Repositories.Shared.Tests
             balances.Filter.Add("OrderNumber", orderNumber);
             balances.Fill();
             Assert.AreEqual(15m, balances[0].ActualBalanceAmount);
+            var receipts = (API.Generated.AccountingInfo.ARReceipts)Global.GetCollection(new BusinessContext("ADMIN", "MILEREL", "MILEREL"), NamespaceEnum.AccountingInfo, "ARReceipts");
+            receipts.Filter.Add("ReceiptNumber", receipt.ToString());
+            receipts.Fill();
+            Assert.AreEqual("101", receipts[0].CheckReference);
         }
 
         [TestMethod]
