@@ -3,6 +3,7 @@ using Microsoft.VisualStudio.TestTools.UnitTesting;
 using Milerel.API.Core;
 using TIMSS.Client.Implementation.Security.Authentication;
 using TIMSS.Enumerations;
+using Generated = Milerel.API.Generated;
 
 namespace Milerel.API.Community.Tests
 {
@@ -33,6 +34,39 @@ namespace Milerel.API.Community.Tests
 
             Assert.AreEqual("9 yrs 5 months", CustomerInfo.CustomerCommon.CalculateAgeMonthsAndYears(today.AddYears(-9).AddMonths(-5)));
             Assert.AreEqual("40 yrs", CustomerInfo.CustomerCommon.CalculateAgeMonthsAndYears(today.AddYears(-40)));
+        }
+
+        private static Generated.CustomerInfo.CustomerCommunications WebLoginEmail(string location, string webUserId, string password)
+        {
+            var communications = (Generated.CustomerInfo.CustomerCommunications)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "CustomerCommunications");
+            Generated.CustomerInfo.CustomerCommunication email = communications.Add();
+            email.MasterCustomerId = "NOMAIL";
+            email.SubCustomerId = 0;
+            email.CommTypeCode = "EMAIL";
+            email.CommLocationCode = location;
+            email.FormattedPhoneAddress = webUserId + "@example.org";
+            email.PrimaryFlag = true;
+            email.WebUserID = webUserId;
+            email.WebPassword = password;
+            return communications;
+        }
+
+        [TestMethod]
+        public void AnEmailSavedWithAWebUserIdBecomesTheConstituentsLogin()
+        {
+            string message = string.Empty, name = string.Empty;
+
+            Assert.IsTrue(WebLoginEmail("HOME", "noran", "Secret123").Save());
+            Assert.AreEqual(SSOUserNameExistsResponse.Exists, new TIMSS.SSOLoginManager("", "", "sso", "", true).DoesSSOUserNameExists("noran", "000000000078|0", ref message, ref name));
+        }
+
+        [TestMethod]
+        public void AnEmailWhoseLoginIsRefusedIsNotSaved()
+        {
+            var communications = WebLoginEmail("WORK", "noraw", "");
+
+            Assert.IsFalse(communications.Save());
+            StringAssert.Contains(communications.ValidationIssues[0].Key, "SSO_GENERIC_ERROR_ISSUE");
         }
     }
 }

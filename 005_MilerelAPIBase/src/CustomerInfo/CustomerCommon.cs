@@ -1002,7 +1002,7 @@ namespace Milerel.API.Base.CustomerInfo
             string ssoVendorIdValue = null;
 
             TIMSS.SSOLoginManager ssoLoginManager = null;
-            BusinessContext businessContext = new BusinessContext();
+            BusinessContext businessContext = Customer.BusinessContext;
             try
             {
                 ssoUserName = CachedApplicationInterfaceParameterDetail.GetCachedData(businessContext, businessContext.OrgId, businessContext.OrgUnitId, "SSO", "M", "SSO", "SSO USERNAME").ParameterValue;
