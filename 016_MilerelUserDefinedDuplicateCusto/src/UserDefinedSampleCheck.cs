@@ -226,7 +226,7 @@ namespace Milerel.UserDefinedDuplicateCustomerCheck.Plugin
             {
                 dt = ds.Tables[0];
 
-                for (int i = 0; i < dt.Columns.Count - 1; i++)
+                for (int i = 0; i < dt.Columns.Count; i++)
                 {
                     fieldFound = false;
                     columnName = dt.Columns[i].ColumnName;

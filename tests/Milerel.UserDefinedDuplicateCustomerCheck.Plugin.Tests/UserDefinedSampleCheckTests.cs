@@ -49,6 +49,12 @@ namespace Milerel.UserDefinedDuplicateCustomerCheck.Plugin.Tests
         }
 
         [TestMethod]
+        public void AConstituentOfTheSameNameInAnotherStateIsNoMatch()
+        {
+            Assert.AreEqual(0, DuplicateCheck(new UserDefinedCustomerInput { RecordType = "I", FirstName = "Robert", LastName = "Smith", State = "NY" }).UserDefinedDuplicateRecords.Count);
+        }
+
+        [TestMethod]
         public void SegmentControlLimitsTheCheckToTheUnitsMembers()
         {
             var input = new UserDefinedCustomerInput { RecordType = "I", FirstName = "Robert", LastName = "Smith", OrgId = "MILEREL", OrgUnitId = "MILEREL", SegmentControlFlag = true };
