@@ -149,6 +149,23 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void ANewConstituentIsAskedAboutTheUserDefinedChecksMatchesWhenTheSettingIsOn()
+        {
+            var customer = (Generated.CustomerInfo.Customer)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "IndividualCustomers").Add();
+            customer.RecordType = "I";
+            customer.FirstName = "Robert";
+            customer.LastName = "Smith";
+            CustomerInfo.CustomerCommon.HelperObject.CreateDefaultAddress(customer).Address.State = "IL";
+
+            CustomerInfo.CustomerCommon.HelperObject.IsDuplicateMatchCheckComplete(customer);
+
+            var question = customer.ValidationIssues[Milerel.API.Core.Validation.IssueBase.GetIssueKey("DUPLICATE_CUSTOMER_MATCHES_FOUND_ISSUE", customer, "DuplicateCustomers")];
+            var matches = question.GetAdditionalInfoValue<System.Collections.Generic.List<Milerel.ValidationIssueAdditionalInfo.DuplicateCustomerInfo>>("AdditionalDataAsCollection");
+            Assert.AreEqual("000000000078", matches[0].MasterCustomerId);
+            Assert.AreEqual("Robert J Smith", matches[0].LabelName);
+        }
+
+        [TestMethod]
         public void AnotherAddressIsMadePrimaryAndBack()
         {
             var addresses = (Generated.CustomerInfo.CustomerAddressDetails)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "CustomerAddressDetails");

@@ -247,7 +247,9 @@ namespace Milerel.API.Base.CustomerInfo
         }
 
         /// <summary>
-        /// Runs the duplicate check plug-in ("DuplicateCustomerCheck", activity PBBI) once for a new
+        /// Runs the duplicate check plug-in ("DuplicateCustomerCheck", activity PBBI; with the setting
+        /// ThirdPartyInterfaces/UserDefinedDuplicateCheckService on, "UserDefinedDuplicateCustomerCheck",
+        /// activity UserDefinedSampleCheck) once for a new
         /// customer, on his name, e-mail and first address, and raises the matches-found question
         /// with the constituents it returns. Skipped when the check is overridden or already done.
         /// </summary>
@@ -258,8 +260,10 @@ namespace Milerel.API.Base.CustomerInfo
             {
                 return;
             }
-            Milerel.Contract.CustomerInput input = new Milerel.Contract.CustomerInput
+            bool userDefined = TIMSS.Configuration.Settings.GetStringValue("ThirdPartyInterfaces", "UserDefinedDuplicateCheckService", "Enabled").ToLower() == "true";
+            Milerel.Contract.User.UserDefinedCustomerInput input = new Milerel.Contract.User.UserDefinedCustomerInput
             {
+                OrgId = oCustomer.BusinessContext.OrgId, OrgUnitId = oCustomer.BusinessContext.OrgUnitId, SegmentControlFlag = Common.IsSegmentationEnforced(oCustomer.BusinessContext),
                 MasterCustomerId = oCustomer.MasterCustomerId,
                 SubCustomerId = oCustomer.SubCustomerId.ToString(),
                 RecordType = oCustomer.RecordType,
@@ -281,11 +285,14 @@ namespace Milerel.API.Base.CustomerInfo
                 address = string.Join(", ", new[] { oAddress.Address1, oAddress.City, (oAddress.State + " " + oAddress.PostalCode).Trim() }.Where(x => !string.IsNullOrWhiteSpace(x)));
             }
             Milerel.Contract.BusinessContext localContext = new Milerel.Contract.BusinessContext { UserId = oCustomer.BusinessContext.UserId, OrgId = oCustomer.BusinessContext.OrgId, OrgUnitId = oCustomer.BusinessContext.OrgUnitId };
-            Milerel.Contract.DuplicateMatchingResponse response = DuplicateCustomerManager.DuplicateCheck(oCustomer.BusinessContext, "PBBI", input, localContext) as Milerel.Contract.DuplicateMatchingResponse;
+            Milerel.Contract.DuplicateMatchingResponse response = (userDefined
+                ? new Milerel.PluginManager.PluginExecutor().Execute(new Milerel.Contract.ProcessContext { BusinessContext = localContext, PluginName = "UserDefinedDuplicateCustomerCheck", ActivityName = "UserDefinedSampleCheck", Parameter = input })
+                : DuplicateCustomerManager.DuplicateCheck(oCustomer.BusinessContext, "PBBI", input, localContext)) as Milerel.Contract.DuplicateMatchingResponse;
+            IEnumerable<Milerel.Contract.DuplicateRecord> records = response is Milerel.Contract.User.UserDefinedDuplicateMatchingResponse ? ((Milerel.Contract.User.UserDefinedDuplicateMatchingResponse)response).UserDefinedDuplicateRecords : response == null ? new List<Milerel.Contract.DuplicateRecord>() : response.DuplicateRecords;
 
             // A failed call comes back as one record without a customer id: no match.
             List<Milerel.ValidationIssueAdditionalInfo.DuplicateCustomerInfo> matches = new List<Milerel.ValidationIssueAdditionalInfo.DuplicateCustomerInfo>();
-            foreach (Milerel.Contract.DuplicateRecord record in response == null ? new List<Milerel.Contract.DuplicateRecord>() : response.DuplicateRecords.Where(r => !string.IsNullOrEmpty(r.MasterCustomerId)))
+            foreach (Milerel.Contract.DuplicateRecord record in records.Where(r => !string.IsNullOrEmpty(r.MasterCustomerId)))
             {
                 Customers existing = (Customers)oCustomer.GetCollection(NamespaceEnum.CustomerInfo, "Customers");
                 existing.Filter.Add("MasterCustomerId", record.MasterCustomerId);
