@@ -622,3 +622,6 @@ INSERT INTO FAR_BATCH_DETAIL (ORG_ID, ORG_UNIT_ID, BATCH, RECEIPT_TYPE_CODE, CUR
  VALUES ('MILEREL', 'MILEREL', 'B2401', 'CHECK', 'USD', '1000', 1, '2020-01-01', 0, 0, 0, 0, 0, 0, 0, 'ADMIN', localtimestamp, 0);
 -- Addresses in the United States are validated through plug-in 004 (the CDQP universal address service).
 UPDATE APP_COUNTRY SET ADDRESS_INTERFACE = 'UNIVERSAL_ADDRESS' WHERE COUNTRY_CODE = 'USA';
+-- A new constituent is active and of the individual class by default (the code lists' primary codes).
+UPDATE APP_TYPE SET PRIMARY_CODE = 'ACTIVE' WHERE SUBSYSTEM = 'CUS' AND TYPE = 'CUSTOMER_STATUS';
+UPDATE APP_TYPE SET PRIMARY_CODE = 'INDIV' WHERE SUBSYSTEM = 'CUS' AND TYPE = 'CUSTOMER_CLASS';

@@ -453,6 +453,19 @@ namespace Milerel.Web.Repositories.Generated.Tests
         }
 
         [TestMethod]
+        public void ANewCompanyGetsAnOrderSaved()
+        {
+            var company = Create("C", f => ((CompanyNameAndAddressViewModel)f).CompanyName = "Works " + Guid.NewGuid().ToString("N").Substring(0, 8), "3 Pine Road", "62702");
+            var repository = Repository<OrderRepository>();
+            var order = repository.GetOrderEntryModel("OrderEntryView", new OrderEntryModel { BillToMCID = company.MasterCustomerId });
+            var context = new OrderEntryModel { ViewModelGuid = order.ViewModelGuid, ProductCode = "TSHIRT" };
+            context.AddProductResult = repository.AddProduct(context);
+            order = repository.GetOrderEntryModel("OrderEntryView", context);
+
+            Assert.IsTrue(repository.SaveOrder(order), string.Join("|", order.Issues.Select(i => i.Message)));
+        }
+
+        [TestMethod]
         public void AChangeToTheSeededConferenceIsSavedAndKeepsItValid()
         {
             var saved = Repository<MeetingRepository>().SaveOrderDescriptionModel("OrderDescriptionEditView", true, new Milerel.Web.Models.Generated.Meeting.OrderDescriptionModel

@@ -34,6 +34,8 @@ namespace Milerel.API.Community.CustomerInfo
         public override void SetDefaults()
         {
             base.SetDefaults();
+            this.RecordType = "C";
+            this.CurrencyCode = Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationOrganization.GetCachedData(BusinessContext, BusinessContext.OrgId).CurrencyCode;
 
             // Makes sure every company customer has a demographics child to edit once defaults are
             // set.

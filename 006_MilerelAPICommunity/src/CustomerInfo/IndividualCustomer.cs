@@ -221,6 +221,8 @@ namespace Milerel.API.Community.CustomerInfo
             // Each child collection is created empty only when it is absent, so calling
             // SetDefaults again adds no duplicates.
             base.SetDefaults();         
+            this.RecordType = "I";
+            this.CurrencyCode = Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationOrganization.GetCachedData(BusinessContext, BusinessContext.OrgId).CurrencyCode;
             if (this.DRATATIXCusDemographics == null)
             {
                 Children["DRATATIXCusDemographics"].Add();
