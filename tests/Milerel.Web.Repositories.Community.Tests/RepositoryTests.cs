@@ -306,13 +306,11 @@ namespace Milerel.Web.Repositories.Community.Tests
             Assert.AreEqual("STAFF", groups.PurchasingGroups.Single().PurchasingGroup);
         }
 
-        [TestMethod]
-        public void AMemberAddedToAHouseholdSharesTheHeadsAddressAndIsRelatedToHim()
+        /// <summary>The head of a household: a new constituent at an address, its validated form taken.</summary>
+        private static API.Generated.CustomerInfo.IndividualCustomer NewHead()
         {
-            // The head: a new constituent at an address, its validated form taken.
             var customers = (API.Generated.CustomerInfo.IndividualCustomers)Milerel.Global.GetCollection(new API.Core.BusinessContext("ADMIN", "MILEREL", "MILEREL"), TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "IndividualCustomers");
             var head = (API.Generated.CustomerInfo.IndividualCustomer)customers.Add();
-            head.RecordType = "I";
             head.FirstName = "Hal";
             head.LastName = "Home" + Guid.NewGuid().ToString("N").Substring(0, 8);
             var address = head.CreateDefaultAddress();
@@ -325,11 +323,15 @@ namespace Milerel.Web.Repositories.Community.Tests
             var question = customers.ValidationIssues[0];
             question.Responses.SelectedResponse = question.Responses["None"];
             Assert.IsTrue(customers.Save());
-            var repository = Repository<CRM360Repository>();
-            var context = new ModuleContext { MasterCustomerId = head.MasterCustomerId, ViewModelGuid = Guid.NewGuid().ToString() };
-            var form = repository.GetConstituentAdditionViewModel("HouseholdView", context);
+            return head;
+        }
 
-            var posted = new ConstituentAdditionViewModel { ViewModelGuid = form.ViewModelGuid, MasterCustomerId = form.MasterCustomerId, FirstName = "Liz", LastName = head.LastName,
+        /// <summary>A member added to the household of a new head as the household screen saves him.</summary>
+        private static ConstituentAdditionViewModel AddMember(CRM360Repository repository, ModuleContext context, string firstName, string lastName)
+        {
+            var form = repository.GetConstituentAdditionViewModel("HouseholdView", context);
+            Assert.AreEqual(context.MasterCustomerId, form.MasterCustomerId);
+            var posted = new ConstituentAdditionViewModel { ViewModelGuid = form.ViewModelGuid, MasterCustomerId = form.MasterCustomerId, FirstName = firstName, LastName = lastName,
                 RelationshipType = "FAMILY", RelationshipCode = "SPOUSE", ReciprocalCode = "SPOUSE", ConstituentClass = "INDIV" };
             var saved = repository.SaveSharedAddressConstituent("HouseholdView", posted, true);
             if (saved.QuestionIssues.Any())
@@ -337,12 +339,52 @@ namespace Milerel.Web.Repositories.Community.Tests
                 posted.Issues.Add(new Milerel.Web.Models.Shared.ValidationIssues.DuplicateCustomerIssueViewModel { IssueKey = saved.QuestionIssues.Single().IssueKey });
                 saved = repository.SaveSharedAddressConstituent("HouseholdView", posted, true);
             }
+            return saved;
+        }
 
-            Assert.AreEqual(head.MasterCustomerId, form.MasterCustomerId);
+        [TestMethod]
+        public void AMemberAddedToAHouseholdSharesTheHeadsAddressAndIsRelatedToHim()
+        {
+            var head = NewHead();
+            var repository = Repository<CRM360Repository>();
+            var context = new ModuleContext { MasterCustomerId = head.MasterCustomerId, ViewModelGuid = Guid.NewGuid().ToString() };
+
+            var saved = AddMember(repository, context, "Liz", head.LastName);
+
             Assert.IsTrue(saved.IsSaved.GetValueOrDefault(), string.Join("|", saved.Issues.Select(i => i.Message)));
             var member = repository.GetConstituentSharedAddressViewModel("HouseholdView", context).ConstituentList.Single();
             Assert.AreEqual("Liz " + head.LastName, member.ConstituentName);
             Assert.AreEqual("SPOUSE", member.RelationshipCode);
+        }
+
+        [TestMethod]
+        public void AMemberAddedToAHouseholdIsFoundByTheConstituentSearch()
+        {
+            var head = NewHead();
+            var lastName = "Kin" + Guid.NewGuid().ToString("N").Substring(0, 8);
+
+            Assert.IsTrue(AddMember(Repository<CRM360Repository>(), new ModuleContext { MasterCustomerId = head.MasterCustomerId, ViewModelGuid = Guid.NewGuid().ToString() }, "Liz", lastName).IsSaved.GetValueOrDefault());
+
+            var found = Repository<Milerel.Web.Repositories.Shared.CRM360SearchRepository>().GetSearchResultsViewModel("SearchResultsView", false,
+                new Milerel.Web.Models.Shared.Search.CRM360.CRM360SearchVM { SearchString = lastName }, "SearchDataView").Results.Single();
+            Assert.AreEqual("Liz " + lastName, found.LabelName);
+        }
+
+        [TestMethod]
+        public void ANewConstituentBecomesAMemberFromTheMakeMeMemberPage()
+        {
+            var repository = Repository<OrderRepository>();
+            var guid = Guid.NewGuid().ToString();
+            // The page as it is posted: its own guid is the shared one.
+            var page = new MakeMeMemberVM { ViewModelGuid = guid, SharedViewModelGuid = guid, MasterCustomerId = NewHead().MasterCustomerId,
+                CustomerSection = new MakeMeMemberCustomerInfoSectionViewModel { ProductId = 3 } };
+
+            repository.MakeMeMemberInitOrderEntryVM("MakeMeMember", page);
+
+            Assert.IsTrue(repository.IsMakeMeMemberOrderValid(page), string.Join("|", page.Issues.Select(i => i.Message)));
+            var order = repository.State.Session.Get<API.Generated.OrderInfo.OrderMasters>(repository.SessionKey + "." + guid + "_APIObj");
+            Assert.IsTrue(repository.SaveOrder(page, order, new System.Collections.Generic.List<string>(), false), string.Join("|", page.Issues.Select(i => i.Message)));
+            Assert.AreEqual("FAMILY", order[0].Details[0].ProductCode);
         }
     }
 }

@@ -20,12 +20,12 @@ namespace Milerel.Web.Repositories.Generated.Base
         /// the first time a new order for the ship-to (else bill-to) constituent billed to the
         /// bill-to one, or the order OrderNumber names. Each product the context's AddProductResult
         /// found exactly once is added and the order repriced; none or several found are flagged.
-        /// The model and the order go back to session.
+        /// The model and the order go back to session under the model's guid, a new one for a new model.
         /// </summary>
         public virtual OrderEntryModel GetOrderEntryModel(string vmPath, OrderEntryModel context)
         {
             string sessionKey = SessionKey + "." + context.ViewModelGuid;
-            var viewModel = State.Session.Get<OrderEntryModel>(sessionKey) ?? new OrderEntryModel { ViewModelGuid = context.ViewModelGuid };
+            var viewModel = State.Session.Get<OrderEntryModel>(sessionKey) ?? new OrderEntryModel();
             var orderMasters = State.Session.Get<OrderMasters>(sessionKey + "_APIObj");
             if (orderMasters == null)
             {
@@ -69,6 +69,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             UpdateChooserVMs(vmPath, viewModel, context);
             viewModel.VmPath = vmPath;
 
+            sessionKey = SessionKey + "." + viewModel.ViewModelGuid;
             State.Session.Set(sessionKey, viewModel);
             State.Session.Set(sessionKey + "_APIObj", orderMasters);
             return viewModel;
