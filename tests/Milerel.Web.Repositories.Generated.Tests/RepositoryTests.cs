@@ -484,5 +484,75 @@ namespace Milerel.Web.Repositories.Generated.Tests
             Assert.AreEqual("Board of Directors", committee.LabelName);
             Assert.AreEqual(1, committee.PrimaryContactSubCustomerId);
         }
+
+        /// <summary>A new order for Robert Smith saved as the order entry screen saves it, the questions it asks answered Yes.</summary>
+        private static OrderEntryModel SavedOrder(OrderRepository repository, params string[] productCodes)
+        {
+            var order = NewOrder(repository, productCodes);
+            if (!repository.SaveOrder(order))
+            {
+                var asked = repository.GetOrderEntryModel("OrderEntryView", new OrderEntryModel { ViewModelGuid = order.ViewModelGuid });
+                var answered = repository.GetOrderEntryModel("OrderEntryView", new OrderEntryModel { ViewModelGuid = order.ViewModelGuid,
+                    Issues = asked.QuestionIssues.Select(q => (BaseIssueViewModel)new QuestionIssueViewModel { IssueKey = q.IssueKey, SelectedResponse = "Yes" }).ToList() });
+                Assert.IsTrue(repository.SaveOrder(answered), string.Join("|", answered.Issues.Select(i => i.Message)));
+            }
+            return order;
+        }
+
+        [TestMethod]
+        public void AThreePaymentMonthlyScheduleIsSavedForTheConferenceLineAndReadsBack()
+        {
+            var repository = Repository<OrderRepository>();
+            var order = SavedOrder(repository, "CONF");
+            var guid = Guid.NewGuid().ToString();
+            Func<string, OrderLinePayementScheduleVM, OrderLinePayementScheduleVM> post = (g, vm) => { vm.ViewModelGuid = g; vm.OrderNumber = order.OrderNumber; vm.OrderLineNumber = 1;
+                return repository.GetOrderLinePayementSchedule("OrderLinePayementScheduleView", true, vm); };
+            Assert.IsTrue(post(guid, new OrderLinePayementScheduleVM()).PayFreqList.Any(f => f.Code == "MONTHLY"));
+            post(guid, new OrderLinePayementScheduleVM { PayFreq = "MONTHLY", UpdatePayFrequency = true });
+            var schedule = post(guid, new OrderLinePayementScheduleVM { PayFreq = "MONTHLY", LineNoOfPayements = 3, ApplyPaymentSchedule = true });
+            Assert.IsTrue(repository.SaveOrderLinePayementSchedule(schedule, schedule), string.Join("|", schedule.Issues.Select(i => i.Message)));
+
+            var saved = post(Guid.NewGuid().ToString(), new OrderLinePayementScheduleVM());
+            CollectionAssert.AreEqual(new[] { 50m, 50m, 50m }, saved.PaymentScheduleDetailList.Select(d => d.AmountDue).ToArray());
+            Assert.AreEqual("MONTHLY", saved.PayFreqUserEntered);
+        }
+
+        [TestMethod]
+        public void AnOrderedSubscriptionListsItsIssues()
+        {
+            var repository = Repository<OrderRepository>();
+            var order = NewOrder(repository, "NEWS");
+
+            var issues = repository.GetSubscriptionIssues("SubscriptionIssuesView", false, new SubscriptionIssuesList { ViewModelGuid = order.ViewModelGuid, LineNumber = 1 });
+            Assert.IsTrue(repository.SaveOrder(order), string.Join("|", order.Issues.Select(i => i.Message)));
+
+            CollectionAssert.AreEqual(new[] { "N1", "N2", "N3" }, issues.StartAndEndIssueList.Select(i => i.Issue).ToArray());
+            Assert.IsTrue(issues.IsIssueBased);
+        }
+
+        [TestMethod]
+        public void TwoBadgesAreAddedToAConferenceLineListedEditedAndOneRemoved()
+        {
+            var repository = Repository<OrderRepository>();
+            var order = SavedOrder(repository, "CONF");
+            var list = Guid.NewGuid().ToString();
+            Func<BadgeMaintenance> load = () => repository.LoadBadgeMaintenance("BadgeMaintenanceView", true, new BadgeMaintenance { ViewModelGuid = list, OrderNumber = order.OrderNumber, OrderLineNumber = 1 });
+            Func<string, long, bool, BadgeInfo> save = (name, seq, update) =>
+            {
+                load();
+                var form = repository.AddUpdateBadgeToOrder("AddBadgeToOrderView", true, new BadgeInfo { ViewModelGuid = Guid.NewGuid().ToString(), CallerViewModelGuid = list, OrderNumber = order.OrderNumber, OrderLineNumber = 1, BadgeSeq = seq }, update);
+                return repository.SaveBadge("AddBadgeToOrderView", true, new BadgeInfo { ViewModelGuid = form.ViewModelGuid, CallerViewModelGuid = list, FullName = name, BadgeType = form.BadgeType });
+            };
+            var badges = load().BadgeSearchResults.Count;
+            foreach (var name in new[] { "Ann Lee", "Bob Ray" })
+                Assert.AreEqual(0, save(name, 0, false).Issues.Count);
+            var added = load().BadgeSearchResults.Skip(badges).ToList();
+            CollectionAssert.AreEqual(new[] { "Ann Lee", "Bob Ray" }, added.Select(b => b.FullName).ToArray());
+
+            Assert.AreEqual(0, save("Ann Lee-Smith", added[0].BadgeSeq, true).Issues.Count);
+            load();
+            Assert.IsTrue(repository.DeleteBadge(new BadgeInfo { ViewModelGuid = list, OrderLineNumber = 1, BadgeSeq = added[1].BadgeSeq }));
+            CollectionAssert.AreEqual(new[] { "Ann Lee-Smith" }, load().BadgeSearchResults.Skip(badges).Select(b => b.FullName).ToArray());
+        }
     }
 }

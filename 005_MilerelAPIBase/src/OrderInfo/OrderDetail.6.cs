@@ -462,6 +462,8 @@ namespace Milerel.API.Base.OrderInfo
             return true;
         }
 
+        public override long TotalFreeBadges => CalculateTotalFreeBadges();
+
         /// <summary>
         /// Custom Services Level Functions
         /// </summary>

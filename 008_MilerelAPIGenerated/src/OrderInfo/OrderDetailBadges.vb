@@ -243,6 +243,7 @@ Public Class OrderDetailBadges
                             ' BadgeSeq is the third key part. A badge is identified by order
                             ' number, line number and this sequence together.
                             .KeyPosition = 3
+                            .IsAutoNumbered = True
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "SUB_SEQUENCE"

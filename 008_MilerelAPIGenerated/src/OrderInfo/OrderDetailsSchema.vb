@@ -48,7 +48,7 @@ Namespace OrderInfo
                 "TransferFromOrder,TransferFromOrderLineNumber,TransferToOrder,TransferToOrderLineNumber,VATPct," &
                 "Xrate,XrateDate,DrataTixSplitBillMasterCustomerId,DrataTixSplitBillSubCustomerId,AppealActivityCode," &
                 "AutoPayMethodCode,DRATATIXDiscountReasonCode,FulfillStatusCode:ORD/FULFILL_STATUS,GradeCode,InvoiceMethodCode," &
-                "LineStatusCode:ORD/LINE_STATUS,LineStatusReasonCode,LineTypeCode,OriginalShipAddressTypeCode,PayFrequencyCode," &
+                "LineStatusCode:ORD/LINE_STATUS,LineStatusReasonCode,LineTypeCode,OriginalShipAddressTypeCode,PayFrequencyCode:ORD/PAY_FREQUENCY," &
                 "ProductTypeCode,RateCode,RateStructure,RecognitionStatusCode,RecurringCode,ShipAddressTypeCode:CUS/ADDRESS_TYPE," &
                 "ShippingVatCategoryCode,ShipViaCode:ORD/SHIP_VIA,SolicitorTeam,TaxCategoryCode:ORD/TAX_CATEGORY,TransferPrintDigitalCode," &
                 "VATCategoryCode:ORD/VAT_CATEGORY,WarehouseId",

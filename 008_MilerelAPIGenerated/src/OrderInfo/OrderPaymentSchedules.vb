@@ -517,9 +517,7 @@ Namespace OrderInfo
                 .Name = "PaymentStatusCode"
                 .ColumnName = "PAYMENT_STATUS_CODE"
                 .Type = GetType(String)
-                ' Unlike the plain value columns, this property is declared as an Object property
-                ' type.
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.[Object]
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Payment Status"
                 .IsValueType = True
                 .Unicode = False
