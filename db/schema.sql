@@ -12433,3 +12433,56 @@ BEGIN
   RETURN NEW;
 END $$;
 CREATE TRIGGER CUSTOMER_PRIMARY_ALIAS AFTER INSERT OR UPDATE OF SEARCH_NAME ON CUSTOMER FOR EACH ROW EXECUTE FUNCTION CUS_PRIMARY_ALIAS();
+-- Set-up the renewal procedures run first (AddUserDefinedTypeToTempDB, before ORD650 and ORD660): nothing is needed here.
+CREATE PROCEDURE AddUserDefinedTypeToTempDB() LANGUAGE sql AS $$ $$;
+-- Renews an order (usp_ORD650_Process_SP, the order summary's renew): its renewable lines (or the one given: MBR and SUB
+-- lines of a renewable product not yet renewed) whose cycle ends from ip_end_date_from to ip_end_date_to become a new order,
+-- numbered as order entry numbers them, for the next cycle (as long, from the day after the old one ends), each line
+-- keeping its original order and line; the new order's sales transactions are booked as other orders' are and the old
+-- lines marked renewed. The output parameters come back as rows of ParameterName and ParameterValue: the error number
+-- ('0' on success), then the new order number or the message. (The renewal set-up's other parameters are not used.)
+CREATE PROCEDURE usp_ORD650_Process_SP(ip_trs_job_id integer, ip_called_from varchar, ip_user varchar, ip_run_mode varchar, ip_org_id varchar,
+ ip_org_unit_id varchar, ip_order_no_to_renew varchar, ip_order_line_no_to_renew integer, ip_parent_product varchar, ip_product_code varchar,
+ ip_end_date_from timestamp, ip_end_date_to timestamp, ip_market_code varchar, ip_order_method_code varchar, ip_cc_on_file varchar,
+ ip_renew_proforma_orders varchar, ip_create_invoiced_order varchar, ip_activate_complementary_orders varchar, ip_use_rate_structure_default varchar,
+ ip_renew_by_billto varchar, ip_refresh_ziplink varchar, ip_add_donation_line varchar, ip_Copy_Ship_Via_From_Order_Line varchar,
+ ip_donation_parent_product varchar, ip_donation_parent_code varchar, ip_donation_rate_structure varchar, ip_donation_rate_code varchar,
+ ip_donation_override_amount numeric, ip_renew_expired_cc_info varchar, ip_filter_criteria varchar, ip_invoice_on_start_date varchar,
+ ip_batch_id varchar, ip_POS_BATCH varchar, op_ErrorNo varchar, op_ErrorMessage varchar, ip_TransferRenewalOrderNumber varchar,
+ INOUT r_output refcursor DEFAULT NULL) LANGUAGE plpgsql AS $$
+DECLARE n varchar;
+BEGIN
+ CREATE TEMP TABLE ORD650_LINES ON COMMIT DROP AS SELECT d.* FROM ORDER_DETAIL d JOIN PRODUCT p ON p.PRODUCT_ID = d.PRODUCT_ID
+  WHERE d.ORDER_NO = ip_order_no_to_renew AND ip_order_line_no_to_renew IN (0, d.ORDER_LINE_NO) AND d.SUBSYSTEM IN ('MBR', 'SUB')
+   AND coalesce(d.RENEWAL_CREATED_FLAG, 'N') <> 'Y' AND p.RENEWABLE_FLAG = 'Y' AND d.CYCLE_END_DATE BETWEEN ip_end_date_from AND ip_end_date_to;
+ IF EXISTS (SELECT 1 FROM ORD650_LINES) THEN
+  n := '1' || lpad(GetNextId('ORDER_MASTER', 'ORDER_NO', ip_user)::text, 9, '0');
+  INSERT INTO ORDER_MASTER SELECT (jsonb_populate_record(m, jsonb_build_object('order_no', n, 'order_date', current_date, 'order_status_code', 'A',
+   'order_status_date', current_date, 'addoper', ip_user, 'adddate', localtimestamp, 'modoper', NULL, 'moddate', NULL, 'concurrency_id', 0))).*
+  FROM ORDER_MASTER m WHERE m.ORDER_NO = ip_order_no_to_renew;
+  INSERT INTO ORDER_DETAIL SELECT (jsonb_populate_record(d, jsonb_build_object('order_no', n, 'original_order_no', d.ORDER_NO,
+   'original_order_line_no', d.ORDER_LINE_NO, 'order_date', current_date, 'cycle_begin_date', d.CYCLE_END_DATE + interval '1 day',
+   'cycle_end_date', d.CYCLE_END_DATE + age(d.CYCLE_END_DATE + interval '1 day', d.CYCLE_BEGIN_DATE), 'line_status_code', 'A',
+   'line_status_date', current_date, 'invoice_no', NULL, 'invoice_date', NULL, 'addoper', ip_user, 'adddate', localtimestamp, 'modoper', NULL,
+   'moddate', NULL, 'concurrency_id', 0))).* FROM ORD650_LINES d;
+  UPDATE ORDER_DETAIL d SET RENEWAL_CREATED_FLAG = 'Y', MODOPER = ip_user, MODDATE = localtimestamp, CONCURRENCY_ID = coalesce(d.CONCURRENCY_ID, 0) + 1
+  FROM ORD650_LINES l WHERE d.ORDER_NO = l.ORDER_NO AND d.ORDER_LINE_NO = l.ORDER_LINE_NO;
+  CALL usp_CallSalesTransaction(n, NULL, ip_batch_id, NULL, localtimestamp, ip_called_from, ip_user);
+ END IF;
+ OPEN r_output FOR SELECT '@op_ErrorNo'::varchar AS "ParameterName", CASE WHEN n IS NULL THEN '1' ELSE '0' END::varchar AS "ParameterValue"
+  UNION ALL SELECT '@op_ErrorMessage', coalesce(n, 'The order has no lines to renew in the period.');
+END $$;
+-- The general ledger rows of a receipt's transaction (usp_CreateReceiptTransactionDetail, each transaction of a new refund voucher,
+-- mode REVERSE_RECEIPT): distributed as usp_DistributeReceipt distributes a receipt's, cash on the unit's cash account for the
+-- receipt's type and currency against receivables on the line's AR account (the unit's unapplied receipt account without one),
+-- so that a refund reverses its part of the payment. (ip_debug and ip_mode are not used.)
+CREATE PROCEDURE usp_CreateReceiptTransactionDetail(ip_far_txn_no bigint, ip_debug integer, ip_mode varchar) LANGUAGE sql AS $$
+INSERT INTO FAR_TXN_DETAIL (FAR_TXN_NO, ORG_ID, ACCOUNT, TXN_FUNCTION_CODE, COMPANY_NUMBER, BASE_AMOUNT, ORDER_NO, ORDER_LINE_NO, ADDOPER, ADDDATE)
+SELECT f.FAR_TXN_NO, f.ORG_ID, g.ACCOUNT, g.FUNCTION, a.COMPANY_NUMBER, g.AMOUNT, f.ORDER_NO, f.ORDER_LINE_NO, f.ADDOPER, localtimestamp
+FROM FAR_TXN f JOIN FAR_RECEIPT c ON c.RECEIPT_NO = f.RECEIPT_NO
+JOIN LATERAL (SELECT x.DEBIT_ACCOUNT, x.COMPANY_NUMBER FROM FGL_CASH_ACCOUNT x WHERE x.ORG_ID = c.ORG_ID AND x.ORG_UNIT_ID = c.ORG_UNIT_ID
+ AND x.RECEIPT_TYPE_CODE = c.RECEIPT_TYPE_CODE AND x.CURRENCY_CODE = c.CURRENCY_CODE ORDER BY x.DEFAULT_FLAG = 'Y' DESC LIMIT 1) a ON true
+LEFT JOIN ORDER_DETAIL d ON d.ORDER_NO = f.ORDER_NO AND d.ORDER_LINE_NO = f.ORDER_LINE_NO
+LEFT JOIN FGL_SYSTEM_ACCOUNT s ON s.ORG_ID = c.ORG_ID AND s.ORG_UNIT_ID = c.ORG_UNIT_ID AND s.COMPANY_NUMBER = a.COMPANY_NUMBER
+CROSS JOIN LATERAL (VALUES (a.DEBIT_ACCOUNT, 'CASH', -f.BASE_AMOUNT), (coalesce(d.AR_ACCOUNT, s.UNAPPLIED_RECEIPT_ACCOUNT), 'AR', f.BASE_AMOUNT)) g (ACCOUNT, FUNCTION, AMOUNT)
+WHERE f.FAR_TXN_NO = ip_far_txn_no AND g.ACCOUNT IS NOT NULL $$;

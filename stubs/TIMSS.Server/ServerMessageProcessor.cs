@@ -114,6 +114,11 @@ namespace TIMSS.Server
         /// </summary>
         public static DataSet Run(NpgsqlConnection connection, NpgsqlTransaction transaction, string name, string sql, IEnumerable<KeyValuePair<string, object>> parameters, out int rowsAffected)
         {
+            // IF (condition) BEGIN ... END ELSE BEGIN ... END: the branch the condition chooses is run.
+            Match branch = Regex.Match(sql, @"^\s*if\s*(\(.*?\))\s*begin\b(.*?)\bend\s+else\s+begin\b(.*)\bend\s*$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
+            if (branch.Success)
+                return Run(connection, transaction, name, (bool)Run(connection, transaction, name, "SELECT " + branch.Groups[1].Value, parameters, out rowsAffected).Tables[0].Rows[0][0]
+                    ? branch.Groups[2].Value : branch.Groups[3].Value, parameters, out rowsAffected);
             var data = new DataSet();
             var cursors = new List<string>();
             string text = TSqlTranslator.Translate(sql);
@@ -303,6 +308,10 @@ namespace TIMSS.Server
                     {
                         int rows;
                         DataSet data = Run(connection, null, NameOf(request.Request), request.Request.SQL, request.Parameters, out rows);
+                        // A procedure's output parameters (its rows of ParameterName and ParameterValue) are the table ParameterReturnValues.
+                        foreach (DataTable table in data.Tables)
+                            if (request.Request is IStoredProcedureRequest && table.Columns.Contains("ParameterValue"))
+                                table.TableName = "ParameterReturnValues";
                         results.Add(new QueryResult(data, rows));
                     }
                     catch (PostgresException ex)

@@ -400,6 +400,67 @@ namespace Milerel.Web.Repositories.Generated.Tests
             CollectionAssert.AreEqual(new[] { "FAMILY", "FAMILY" }, summary.OrderSummaryLineItems.Select(l => l.ProductCode).ToArray());
         }
 
+        /// <summary>A saved membership order for Robert Smith, a question about his other membership answered yes.</summary>
+        private static string SavedMembershipOrder(OrderRepository repository)
+        {
+            var order = NewOrder(repository, "FAMILY");
+            if (!repository.SaveOrder(order))
+                Assert.IsTrue(repository.SaveOrder(repository.GetOrderEntryModel("OrderEntryView", new OrderEntryModel { ViewModelGuid = order.ViewModelGuid,
+                    Issues = order.QuestionIssues.Select(q => (BaseIssueViewModel)new QuestionIssueViewModel { IssueKey = q.IssueKey, SelectedResponse = "Yes" }).ToList() })));
+            return order.OrderNumber;
+        }
+
+        [TestMethod]
+        public void AMembershipOrderIsRenewedIntoANewOrderForTheNextCycle()
+        {
+            var repository = Repository<OrderRepository>();
+            string number = SavedMembershipOrder(repository);
+
+            var renewed = repository.RenewOrder("OrderSummaryView", new OrderSummaryModel { OrderNumber = number });
+
+            Assert.AreEqual(0, renewed.Issues.Count, string.Join("|", renewed.Issues.Select(i => i.Message)));
+            Assert.AreNotEqual(number, renewed.OrderNumber);
+            var summary = repository.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = renewed.OrderNumber });
+            Assert.AreEqual("FAMILY", summary.OrderSummaryLineItems.Single().ProductCode);
+        }
+
+        [TestMethod]
+        public void AMembershipLineIsTransferredToANewLineAsTheTransferScreenOffers()
+        {
+            var repository = Repository<OrderRepository>();
+            string number = SavedMembershipOrder(repository);
+            var transfer = repository.OrderTransfer("OrderTransferView", true, new OrderTransferModel { OrderNumber = number, OrderLineNumber = 1 }, false);
+            transfer.CallerViewModelGuid = transfer.ViewModelGuid;
+
+            var saved = repository.SaveOrderTransfer("OrderTransferView", true, repository.OrderTransferReview("OrderTransferView", true, repository.OrderTransfer("OrderTransferView", true, transfer, true)));
+
+            Assert.AreEqual(0, saved.Issues.Count, string.Join("|", saved.Issues.Select(i => i.Message)));
+            var summary = repository.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = number });
+            CollectionAssert.AreEqual(new[] { "X", "A" }, summary.OrderSummaryLineItems.Select(l => l.FulfillStatusCode).ToArray());
+        }
+
+        [TestMethod]
+        public void ATenDollarRefundOfACheckPaymentIsSavedOnTheOrder()
+        {
+            var repository = Repository<OrderRepository>();
+            var refund = repository.GetRefundOrderVM("RefundOrderView", true, new RefundOrderVM { OrderNumber = "0000000311" });
+            refund.RefundOrderLineDetailList[0].IsSelected = true;
+            refund.RefreshReceipts = true;
+            refund = repository.RefreshReceipts("RefundOrderView", true, refund);
+            refund.EditReceiptNum = (int)refund.ReceiptOrderLineDetailList[0].ReceiptNum;
+            var check = repository.SaveRefundOrderDetailsAndLoadReceiptDetails("RefundOrderView", true, refund);
+            // The check's row posted back as the screen posts it, with the amount changed.
+            var posted = new RefundCheckReceiptOrderLineDetail { ViewModelGuid = check.ViewModelGuid };
+            Milerel.Web.Models.Core.Utility.CopyValues((RefundCheckReceiptOrderLineDetail)check, posted);
+            posted.RefundAmount = 10m;
+            repository.GetRefundReceiptOrderLineDetail("RefundOrderView.RefundOrderCheckEditRow", true, posted);
+
+            refund = repository.ProcessRefund("RefundOrderView", true, refund);
+
+            Assert.IsTrue(refund.IsRefundSucessfully == true, string.Join("|", refund.Issues.Select(i => i.Message)));
+            Assert.AreEqual(10m, repository.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = "0000000311" }).OrderTotalRefundAmount);
+        }
+
         [TestMethod]
         public void AnAdjustmentBatchIsCreatedAndSummed()
         {
