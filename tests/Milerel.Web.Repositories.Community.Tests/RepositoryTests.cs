@@ -25,7 +25,7 @@ namespace Milerel.Web.Repositories.Community.Tests
     /// <summary>
     /// Part 029's repositories as the site's controllers get them: the API on the database that
     /// db/pg.sh starts (Robert Smith 000000000078-0 holds a family membership that his wife Mary,
-    /// 000000000078-1, shares), a signed-in ADMIN request with a session, the site's validation issues.
+    /// 000000000079-0, shares), a signed-in ADMIN request with a session, the site's validation issues.
     /// </summary>
     [TestClass]
     public class RepositoryTests
@@ -73,12 +73,12 @@ namespace Milerel.Web.Repositories.Community.Tests
         [TestMethod]
         public void AMemberSharingAMembershipIsCheckedInWithAccess()
         {
-            var summary = CheckIn("000000000078", 1);
+            var summary = CheckIn("000000000079", 0);
 
             Assert.AreEqual("GRANTED", summary.AccessStatus);
             Assert.AreEqual("Family", summary.Membership);
             Assert.AreEqual("Mary Jones", summary.ConstituentName);
-            var visit = Repository<FacilityAccessRepository>().GetDetailViewModel("DetailView", false, new DetailViewModel { MasterCustomerId = "000000000078", SubCustomerId = "1" });
+            var visit = Repository<FacilityAccessRepository>().GetDetailViewModel("DetailView", false, new DetailViewModel { MasterCustomerId = "000000000079", SubCustomerId = "0" });
             Assert.AreEqual("True", visit.Access);
             Assert.AreEqual(DateTime.Today, DateTime.Parse(visit.AccessDateTime).Date);
         }
@@ -149,7 +149,7 @@ namespace Milerel.Web.Repositories.Community.Tests
 
             Assert.AreEqual("Mary Jones", family.RelatedCustomer);
             Assert.AreEqual("Spouse", family.RelatedAs);
-            Assert.AreEqual("1", unit.SubCustomerId);
+            Assert.AreEqual("000000000079", unit.MasterCustomerId);
             Assert.AreEqual("Jones Mary", unit.RelatedCustomer);
         }
 
@@ -285,10 +285,10 @@ namespace Milerel.Web.Repositories.Community.Tests
             var groups = repository.GetAddToPurchasingGroups(null, new AddToPurchasingGroupListVM { ViewModelGuid = Guid.NewGuid().ToString() });
             Assert.AreEqual("STAFF", groups.PurchasingGroups.Single().PurchasingGroup);
 
-            var saved = repository.SavePurchasingGroup(new AddToPurchasingGroupListVM { MasterCustomerId = "000000000078", SubCustomerId = 1, SelectedPurchasingGroup = "STAFF" });
+            var saved = repository.SavePurchasingGroup(new AddToPurchasingGroupListVM { MasterCustomerId = "000000000079", SubCustomerId = 0, SelectedPurchasingGroup = "STAFF" });
 
             Assert.IsFalse(string.IsNullOrEmpty(saved.ObjectId));
-            var member = repository.GetPurchasingGroupViewModel(new ModuleContext { MasterCustomerId = "000000000078", SubCustomerId = 1 }, false).PurchasingGroups.Single();
+            var member = repository.GetPurchasingGroupViewModel(new ModuleContext { MasterCustomerId = "000000000079", SubCustomerId = 0 }, false).PurchasingGroups.Single();
             Assert.AreEqual("STAFF", member.PurchasingGroup);
             Assert.IsTrue(member.ActiveFlag);
         }
@@ -343,6 +343,21 @@ namespace Milerel.Web.Repositories.Community.Tests
             var member = repository.GetConstituentSharedAddressViewModel("HouseholdView", context).ConstituentList.Single();
             Assert.AreEqual("Liz " + head.LastName, member.ConstituentName);
             Assert.AreEqual("SPOUSE", member.RelationshipCode);
+        }
+
+        [TestMethod]
+        public void AMembersFacilityCardIsSavedOnHerAlone()
+        {
+            Repository<OrderRepository>().SaveOrderRelationshipFacilityCardView(new OrderRelationshipFacilityCardViewModelList
+            {
+                MasterCustomerId = "000000000078", OrderNumber = "0000000001", OrderLineNumber = 1, SharedViewModelGuid = Guid.NewGuid().ToString(),
+                OrderRelationshipFacilityCardList = new System.Collections.Generic.List<OrderRelationshipFacilityCardViewModel> { new OrderRelationshipFacilityCardViewModel { MasterCustomerId = "000000000079", FacilityAccessId = "Y0079" } }
+            });
+
+            var customers = (API.Generated.CustomerInfo.Customers)Milerel.Global.GetCollection(new BusinessContext("ADMIN", "MILEREL", "MILEREL"), NamespaceEnum.CustomerInfo, "Customers");
+            customers.Filter.Add("MasterCustomerId", "000000000078");
+            customers.Fill();
+            Assert.AreEqual("Y0078", customers.Cast<API.Generated.CustomerInfo.Customer>().Single().DRATATIXFacilityCardNumber);
         }
     }
 }

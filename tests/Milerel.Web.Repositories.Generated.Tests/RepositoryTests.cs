@@ -476,13 +476,59 @@ namespace Milerel.Web.Repositories.Generated.Tests
 
             var saved = repository.UpdatePrimaryContact("CommittePrimaryContactEditView", true, new CommitteePrimaryContactViewModel
             {
-                ViewModelGuid = form.ViewModelGuid, MasterCustomerId = "BOARD", PrimaryContactMasterCustomerId = "000000000078", PrimaryContactSubCustomerId = 1
+                ViewModelGuid = form.ViewModelGuid, MasterCustomerId = "BOARD", PrimaryContactMasterCustomerId = "000000000079", PrimaryContactSubCustomerId = 0
             });
 
             Assert.AreEqual(0, saved.Issues.Count, string.Join("|", saved.Issues.Select(i => i.Message)));
             var committee = Collection<API.Generated.CustomerInfo.CommitteeCustomers>("CommitteeCustomers", "MasterCustomerId", "BOARD").Cast<API.Generated.CustomerInfo.Customer>().Single();
             Assert.AreEqual("Board of Directors", committee.LabelName);
-            Assert.AreEqual(1, committee.PrimaryContactSubCustomerId);
+            Assert.AreEqual("000000000079", committee.PrimaryContactMasterCustomerId);
+        }
+
+        [TestMethod]
+        public void TheOverviewsRefreshTakesInANewOrderLinesBalance()
+        {
+            var repository = Repository<CRM360Repository>();
+            var smith = new ModuleContext { MasterCustomerId = "000000000078", SubCustomerId = 0 };
+            repository.RefreshSummaryAndGetSummaryViewModel("SummaryView", false, smith);
+            decimal before = repository.GetSummaryOverviewViewModel("SummaryOverviewView", false, smith).TotalBalance;
+            var orders = Repository<OrderRepository>();
+            Assert.IsTrue(orders.SaveOrder(NewOrder(orders, "TSHIRT")));
+
+            repository.RefreshSummaryAndGetSummaryViewModel("SummaryView", false, smith);
+
+            Assert.AreEqual(before + 25m, repository.GetSummaryOverviewViewModel("SummaryOverviewView", false, smith).TotalBalance);
+        }
+
+        [TestMethod]
+        public void OrderHistorysTotalDueIsTheSumOfItsLinesBalances()
+        {
+            var orders = Repository<OrderRepository>();
+            Assert.IsTrue(orders.SaveOrder(NewOrder(orders, "TSHIRT", "TSHIRT")));
+
+            var history = Repository<CRM360Repository>().GetOrdersAndDonationsViewModel("OrdersAndDonationsView", false, new OrdersAndDonationsViewModel
+            {
+                ViewModelGuid = Guid.NewGuid().ToString(), MasterCustomerId = "000000000078", OrderDateFrom = DateTime.Today, OrderDateTo = DateTime.Today
+            }, null);
+
+            Assert.IsTrue(history.Orders.Count >= 2);
+            Assert.AreEqual(history.Orders.Sum(o => o.LineBalance), history.CurrentBalanceDue);
+        }
+
+        [TestMethod]
+        public void AMobileControlIsAddedToTheConferenceAndSaved()
+        {
+            var repository = Repository<MeetingRepository>();
+            var added = repository.AddProductMobileControlModel("ProductMobileControlEditView", true,
+                new Milerel.Web.Models.Generated.Meeting.ProductMobileControlModel { ViewModelGuid = Guid.NewGuid().ToString(), ProductId = 2 });
+            added.MobileBeginDate = DateTime.Today;
+            added.MobileShortText = "Annual conference";
+
+            var saved = repository.SaveProductMobileControlModel("ProductMobileControlEditView", true, added);
+
+            Assert.AreEqual(0, saved.Issues.Count, string.Join("|", saved.Issues.Select(i => i.Message)));
+            Assert.AreEqual("Annual conference", repository.GetProductMobileControlModel("ProductMobileControlReadOnlyView", false,
+                new Milerel.Web.Models.Generated.Meeting.ProductMobileControlModel { ViewModelGuid = Guid.NewGuid().ToString(), ProductId = 2 }).MobileShortText);
         }
     }
 }

@@ -204,12 +204,12 @@ namespace Milerel.Web.Repositories.Shared.Tests
         public void ADisabledWebLoginReadsBackDisabled()
         {
             var repository = Repository<WebLoginRepository>();
-            repository.SaveWebCredentials("WebLogin", false, new WebLoginViewModel { MasterCustomerId = "000000000078", SubCustomerId = 1, WebUserName = "jsmith", NewEmailAddress = "jane.smith@example.org", PrimaryEmailAddress = "jane.smith@example.org", Password = "Secret1!" });
+            repository.SaveWebCredentials("WebLogin", false, new WebLoginViewModel { MasterCustomerId = "000000000079", SubCustomerId = 0, WebUserName = "jsmith", NewEmailAddress = "jane.smith@example.org", PrimaryEmailAddress = "jane.smith@example.org", Password = "Secret1!" });
 
             var disabled = repository.EnableDisableAccountWebCredentials(new WebLoginViewModel { WebUserName = "jsmith", DisableAccount = "true" });
 
             Assert.AreEqual(0, disabled.Issues.Count);
-            Assert.IsFalse(repository.GetWebCredentials("WebLogin", false, new WebLoginContext { MasterCustomerId = "000000000078", SubCustomerId = 1 }).IsAccountEnabled);
+            Assert.IsFalse(repository.GetWebCredentials("WebLogin", false, new WebLoginContext { MasterCustomerId = "000000000079", SubCustomerId = 0 }).IsAccountEnabled);
         }
 
         [TestMethod]
@@ -279,6 +279,33 @@ namespace Milerel.Web.Repositories.Shared.Tests
             {
                 server.Stop();
             }
+        }
+
+        [TestMethod]
+        public void AVisaNumberFailingItsCheckDigitIsRefused()
+        {
+            var repository = Repository<SharedRepository>();
+            var form = repository.GetAddOrEditCustomerCreditCardVM("AddCustomerCreditCard", true, new CustomerCreditCardVM { MasterCustomerId = "000000000078", ViewModelGuid = Guid.NewGuid().ToString() });
+            form.ReceiptType = "VISA";
+            form.CardNum = "4111111111111112";
+            form.ExpirationDate = new DateTime(2029, 12, 31);
+            form.SecNum = "123";
+
+            var posted = repository.GetAddOrEditCustomerCreditCardVM("AddCustomerCreditCard", true, form);
+
+            Assert.IsFalse(repository.SaveCustomerCreditCard(posted));
+            StringAssert.Contains(posted.ErrorIssues.Single().IssueKey, "PAYMENT_INVALID_CREDIT_CARD_NUMBER_ISSUE");
+        }
+
+        [TestMethod]
+        public void TheFamilyChooserListsTheConstituentAndHisHousehold()
+        {
+            var context = new GenericLookUpViewModel { ChooserName = "FamilyChooser", LoadResults = true };
+            context.FormCollection["MasterCustomerId"] = "000000000078";
+
+            var chooser = Repository<ChooserRepository>().GetGenericLookUpViewModel("Order-OrderPrep", true, false, context);
+
+            CollectionAssert.AreEquivalent(new[] { "Robert J Smith", "Mary Jones" }, chooser.DataSource.Rows.Cast<System.Data.DataRow>().Select(r => r["LabelName"]).ToArray());
         }
     }
 }
