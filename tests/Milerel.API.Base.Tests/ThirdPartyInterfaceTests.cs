@@ -51,14 +51,14 @@ namespace Milerel.API.Base.Tests
         [TestMethod]
         public void EachRunOfAReportGivesItsOwnOutputOfTheParametersGiven()
         {
-            var parameters = new NameValueCollection { { "CITY", "Springfield" } };
+            var parameters = new NameValueCollection { { "STATE", "IL" } };
 
             OnlineReportResult first = ReportingCommon.HelperObject.RunReport(Context, "CUS_LIST", string.Empty, "Constituent list", false, 0, parameters);
             OnlineReportResult second = ReportingCommon.HelperObject.RunReport(Context, "CUS_LIST", string.Empty, "Constituent list", false, 0, parameters);
 
             Assert.IsTrue(first.Status && second.Status, first.ValidationMessage + second.ValidationMessage);
             Assert.AreNotEqual(OutputFile(first), OutputFile(second));
-            StringAssert.Contains(File.ReadAllText(OutputFile(first)), "<tr><th>CITY</th><td>Springfield</td></tr>");
+            StringAssert.Contains(File.ReadAllText(OutputFile(first)), "<tr><th>STATE</th><td>IL</td></tr>");
         }
 
         [TestMethod]
