@@ -27,6 +27,15 @@ namespace Milerel.API.Community.Tests
         }
 
         [TestMethod]
+        public void ALineReadBackWithoutAnswersGetsNoQuestions()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            orders.Fill("0000000001");
+
+            Assert.AreEqual(0, orders[0].Details[0].OrderQuestions.Count);
+        }
+
+        [TestMethod]
         public void AgeOfAMinorIsGivenInYearsAndMonths()
         {
             DateTime today = Global.App.ServerDateTime.Date;

@@ -229,6 +229,23 @@ namespace Milerel.Web.Repositories.Community.Tests
         }
 
         [TestMethod]
+        public void ASavedOrdersAnswerOpensAgain()
+        {
+            var repository = Repository<OrderRepository>();
+            string orderNo = SavedChildcareOrder(repository);
+            var prep = repository.GetOrderPrepModel("OrderPrep", new OrderPrepVM { ViewModelGuid = Guid.NewGuid().ToString(), OrderNumber = orderNo });
+            var size = repository.SaveOrderPrepAndGradeAdditionalInfo("OrderPrep", new OrderPrepVM { ViewModelGuid = prep.ViewModelGuid, SelectedOrderLineNum = 1 })
+                .QuestionList.Single(q => q.QuestionText == "T-shirt size");
+            repository.SaveAllAnswerInfo(null, new PreferencesVM { ViewModelGuid = prep.ViewModelGuid, OrderNumber = orderNo, OrderLineNumber = 1,
+                QuestionAnswerID = size.QuestionAnswerID, QuestionList = new System.Collections.Generic.List<Question> { new Question { AnswerSubcode = "M" } } });
+            Assert.IsTrue(repository.SaveOrderPrep("OrderPrep", new OrderPrepVM { ViewModelGuid = prep.ViewModelGuid }));
+
+            var reopened = repository.GetQuestionData(null, new PreferencesVM { ViewModelGuid = Guid.NewGuid().ToString(), OrderNumber = orderNo, OrderLineNumber = 1, QuestionAnswerID = size.QuestionAnswerID });
+
+            Assert.AreEqual("Medium", reopened.AnswerText);
+        }
+
+        [TestMethod]
         public void TheProgramOffersItsRelatedProductAndTheBranchItsPackage()
         {
             var repository = Repository<OrderRepository>();

@@ -291,6 +291,14 @@ namespace Milerel.API.Community.OrderInfo
                 ValidateAdditionalInfoAnswers();
         }
 
+        public override void OnFillComplete()
+        {
+            base.OnFillComplete();
+            // A line read back gives its saved answers their class questions' type and settings.
+            if (OrderQuestions.Count > 0)
+                SynchProductClassQuestions();
+        }
+
         public override void SetDefaults()
         {
             base.SetDefaults();
