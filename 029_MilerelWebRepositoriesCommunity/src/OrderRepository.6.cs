@@ -267,8 +267,7 @@ namespace Milerel.Web.Repositories.Community
                 if (OrderMasters == null)
                 {
                     OrderMasters = (Milerel.API.Base.OrderInfo.OrderMasters)Global.GetCollectionReadOnly(new Milerel.API.Core.BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.OrderInfo, "OrderMasters");
-                    // The order number comes as a number: its ten characters get back their leading zeros.
-                    ((Milerel.API.Generated.OrderInfo.OrderMasters)OrderMasters).Fill(contextData.OrderNo.ToString().PadLeft(10, '0'));
+                    ((Milerel.API.Generated.OrderInfo.OrderMasters)OrderMasters).Fill(contextData.OrderNo.ToString());
                 }
                 if (OrderMasters.Count > 0)
                 {

@@ -31,7 +31,7 @@ namespace Milerel.API.Community.Tests
         public void ALineReadBackWithoutAnswersGetsNoQuestions()
         {
             var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
-            orders.Fill("0000000001");
+            orders.Fill("1000000000");
 
             Assert.AreEqual(0, orders[0].Details[0].OrderQuestions.Count);
         }

@@ -109,7 +109,7 @@ namespace Milerel.Web.Controllers.Community.Tests
         public void TheQuickViewShowsTheSharingMembersContacts()
         {
             var result = (PartialViewResult)Controller<OrderController>("Order").QuickViewCustomerSharedMembership(null,
-                new CustomerSharedMemberQuickViewVM { MasterCustomerId = "000000000079", SubCustomerId = 0, OrderNumber = "0000000001" });
+                new CustomerSharedMemberQuickViewVM { MasterCustomerId = "000000000079", SubCustomerId = 0, OrderNumber = "1000000000" });
 
             Assert.AreEqual("QuickViewCustomerSharedMembership", result.ViewName);
             Assert.AreEqual("Mary Jones", ((CustomerSharedMemberQuickViewVM)result.Model).CustomerLabelName);

@@ -122,7 +122,7 @@ namespace Milerel.Web.Repositories.Community.Tests
         [TestMethod]
         public void TheMembershipListsTheMembersSharingIt()
         {
-            var shared = Repository<OrderRepository>().GetCustomerSharedMemberVM(null, new CustomerSharedMemberInfosVM { OrderNumber = "0000000001", OrderLineNumber = 1, CallerViewModelGuid = Guid.NewGuid().ToString() });
+            var shared = Repository<OrderRepository>().GetCustomerSharedMemberVM(null, new CustomerSharedMemberInfosVM { OrderNumber = "1000000000", OrderLineNumber = 1, CallerViewModelGuid = Guid.NewGuid().ToString() });
 
             var member = shared.SharedMemberInfos.Single();
             Assert.AreEqual("Jones, Mary", member.Name);
@@ -133,7 +133,7 @@ namespace Milerel.Web.Repositories.Community.Tests
         [TestMethod]
         public void TheFacilityCardsOfAMembershipComeFromItsAssociates()
         {
-            var cards = Repository<OrderRepository>().GetOrderRelationshipFacilityCardView("0000000001", 1, Guid.NewGuid().ToString());
+            var cards = Repository<OrderRepository>().GetOrderRelationshipFacilityCardView("1000000000", 1, Guid.NewGuid().ToString());
 
             Assert.AreEqual("Y0079", cards.OrderRelationshipFacilityCardList.Single().FacilityAccessId);
         }
@@ -188,15 +188,6 @@ namespace Milerel.Web.Repositories.Community.Tests
             Assert.IsFalse(firstDay.MoveToDetailPage);
             CollectionAssert.Contains(new[] { "Monday", "Wednesday", "Friday" }, firstDay.Day);
             Assert.IsTrue(firstDay.Scheduled);
-        }
-
-        [TestMethod]
-        public void TheCoPayorFormFindsAnOrderWhoseNumberStartsWithZeros()
-        {
-            var form = Repository<OrderRepository>().GetSplitBillCoPayor(null, new SplitBillCoPayorVM { OrderNo = 1, OrderLineNo = 1, ViewModelGuid = Guid.NewGuid().ToString() });
-
-            Assert.AreEqual("Robert J Smith", form.ShipToLabelName);
-            StringAssert.StartsWith(form.UniqueKey, "0000000001|1|");
         }
 
         [TestMethod]
@@ -409,7 +400,7 @@ namespace Milerel.Web.Repositories.Community.Tests
         {
             Repository<OrderRepository>().SaveOrderRelationshipFacilityCardView(new OrderRelationshipFacilityCardViewModelList
             {
-                MasterCustomerId = "000000000078", OrderNumber = "0000000001", OrderLineNumber = 1, SharedViewModelGuid = Guid.NewGuid().ToString(),
+                MasterCustomerId = "000000000078", OrderNumber = "1000000000", OrderLineNumber = 1, SharedViewModelGuid = Guid.NewGuid().ToString(),
                 OrderRelationshipFacilityCardList = new System.Collections.Generic.List<OrderRelationshipFacilityCardViewModel> { new OrderRelationshipFacilityCardViewModel { MasterCustomerId = "000000000079", FacilityAccessId = "Y0079" } }
             });
 

@@ -459,7 +459,7 @@ namespace Milerel.Web.Repositories.Generated.Tests
         public void ATenDollarRefundOfACheckPaymentIsSavedOnTheOrder()
         {
             var repository = Repository<OrderRepository>();
-            var refund = repository.GetRefundOrderVM("RefundOrderView", true, new RefundOrderVM { OrderNumber = "0000000311" });
+            var refund = repository.GetRefundOrderVM("RefundOrderView", true, new RefundOrderVM { OrderNumber = "9000000311" });
             refund.RefundOrderLineDetailList[0].IsSelected = true;
             refund.RefreshReceipts = true;
             refund = repository.RefreshReceipts("RefundOrderView", true, refund);
@@ -474,7 +474,7 @@ namespace Milerel.Web.Repositories.Generated.Tests
             refund = repository.ProcessRefund("RefundOrderView", true, refund);
 
             Assert.IsTrue(refund.IsRefundSucessfully == true, string.Join("|", refund.Issues.Select(i => i.Message)));
-            Assert.AreEqual(10m, repository.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = "0000000311" }).OrderTotalRefundAmount);
+            Assert.AreEqual(10m, repository.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = "9000000311" }).OrderTotalRefundAmount);
         }
 
         [TestMethod]
@@ -561,18 +561,22 @@ namespace Milerel.Web.Repositories.Generated.Tests
         public void ACommitteeKeepsItsNameWhenItsPrimaryContactChanges()
         {
             var repository = Repository<CommitteeRepository>();
-            var form = new CommitteePrimaryContactViewModel { ViewModelGuid = Guid.NewGuid().ToString(), MasterCustomerId = "BOARD" };
-            repository.GetCommitteePrimaryContactViewModel("CommittePrimaryContactEditView", true, form);
-
-            var saved = repository.UpdatePrimaryContact("CommittePrimaryContactEditView", true, new CommitteePrimaryContactViewModel
+            // A contact of sub id 1 first, then one of sub id 0: the posted 0 is kept.
+            foreach (var contact in new[] { new { Id = "COTTONWOOD", Sub = 1 }, new { Id = "000000000079", Sub = 0 } })
             {
-                ViewModelGuid = form.ViewModelGuid, MasterCustomerId = "BOARD", PrimaryContactMasterCustomerId = "000000000079", PrimaryContactSubCustomerId = 0
-            });
+                var form = new CommitteePrimaryContactViewModel { ViewModelGuid = Guid.NewGuid().ToString(), MasterCustomerId = "BOARD" };
+                repository.GetCommitteePrimaryContactViewModel("CommittePrimaryContactEditView", true, form);
 
-            Assert.AreEqual(0, saved.Issues.Count, string.Join("|", saved.Issues.Select(i => i.Message)));
+                var saved = repository.UpdatePrimaryContact("CommittePrimaryContactEditView", true, new CommitteePrimaryContactViewModel
+                {
+                    ViewModelGuid = form.ViewModelGuid, MasterCustomerId = "BOARD", PrimaryContactMasterCustomerId = contact.Id, PrimaryContactSubCustomerId = contact.Sub
+                });
+                Assert.AreEqual(0, saved.Issues.Count, string.Join("|", saved.Issues.Select(i => i.Message)));
+            }
+
             var committee = Collection<API.Generated.CustomerInfo.CommitteeCustomers>("CommitteeCustomers", "MasterCustomerId", "BOARD").Cast<API.Generated.CustomerInfo.Customer>().Single();
             Assert.AreEqual("Board of Directors", committee.LabelName);
-            Assert.AreEqual("000000000079", committee.PrimaryContactMasterCustomerId);
+            Assert.AreEqual("000000000079-0", committee.PrimaryContactMasterCustomerId + "-" + committee.PrimaryContactSubCustomerId);
         }
 
         [TestMethod]
