@@ -458,6 +458,7 @@ namespace Milerel.Web.Repositories.Community
                             case QuestionAnswerEnum.Currency:
                             case QuestionAnswerEnum.ExpDate:
                             case QuestionAnswerEnum.Phone:
+                            case QuestionAnswerEnum.TextBox:
                                 if (!string.IsNullOrWhiteSpace(oQuestion.AnswerText))
                                 {
                                     // Posted "|" separators are stored as commas. For example
