@@ -246,6 +246,25 @@ namespace Milerel.Web.Repositories.Community.Tests
         }
 
         [TestMethod]
+        public void ASavedShirtLinesAnswerOpensAgainWithAllItsAnswers()
+        {
+            var repository = Repository<OrderRepository>();
+            var prep = repository.GetOrderPrepModel("OrderPrep", new OrderPrepVM { ViewModelGuid = Guid.NewGuid().ToString(), BillToMCID = "000000000078" });
+            var context = new OrderPrepVM { ViewModelGuid = prep.ViewModelGuid, ProductCode = "TSHIRT" };
+            context.AddProductResult = repository.OrderPrepAddProduct(context);
+            repository.GetOrderPrepModel("OrderPrep", context);
+            var save = new OrderPrepVM { ViewModelGuid = prep.ViewModelGuid };
+            Assert.IsTrue(repository.SaveOrderPrep("OrderPrep", save));
+            repository.SaveAllAnswerInfo(null, new PreferencesVM { ViewModelGuid = prep.ViewModelGuid, OrderNumber = save.OrderNumber, OrderLineNumber = 1, IsAllQuestionAnswerWorkFlow = true,
+                QuestionList = new System.Collections.Generic.List<Question> { new Question { AnswerText = "ROBERT" } } });
+            Assert.IsTrue(repository.SaveOrderPrep("OrderPrep", new OrderPrepVM { ViewModelGuid = prep.ViewModelGuid }));
+
+            var reopened = repository.GetAllQuestionAnswerInfo(null, new PreferencesVM { ViewModelGuid = Guid.NewGuid().ToString(), OrderNumber = save.OrderNumber, OrderLineNumber = 1, IsAllQuestionAnswerWorkFlow = true });
+
+            Assert.AreEqual("ROBERT", reopened.QuestionList.Single().AnswerText);
+        }
+
+        [TestMethod]
         public void TheProgramOffersItsRelatedProductAndTheBranchItsPackage()
         {
             var repository = Repository<OrderRepository>();
