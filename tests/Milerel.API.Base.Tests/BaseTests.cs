@@ -65,6 +65,20 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AConferenceLinesBadgeIsMadeOutToTheAttendeeItIsShippedTo()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            Generated.OrderInfo.OrderMaster order = orders.CreateNewOrder("000000000078", 0, "", 0, "ORD001");
+            order.AddProduct(2, 1);
+            order.Validate();
+            Assert.AreEqual("Robert J Smith", order.Details[0].Badges[0].FullName);
+
+            order.Details[0].SetShipCustomer("000000000079", 0);
+
+            Assert.AreEqual("000000000079 Mary Jones", order.Details[0].Badges[0].MasterCustomerId + " " + order.Details[0].Badges[0].FullName);
+        }
+
+        [TestMethod]
         public void AnOrderLineTakesTheNegativeAdjustmentOfItsCancellationButNoNegativeQuantity()
         {
             var details = Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderDetails");

@@ -626,7 +626,7 @@ namespace Milerel.API.Base.OrderInfo
                     if (this.Badges.Count == 0)
                     {
                         Milerel.API.Generated.OrderInfo.OrderDetailBadge oBadge = this.Badges.Add();
-                        oBadge.FullName = this.ShipCustomer.LabelName;
+                        oBadge.SetDefaultsFromOrderDetail(this);
                         oBadge.Validate();
                     }
                 }
