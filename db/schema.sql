@@ -12047,18 +12047,15 @@ END $$;
 -- as cash, on the unit's cash account for the receipt's type and currency, against receivables, on
 -- the line's AR account (the unit's unapplied receipt account without one); then they and the
 -- receipt are marked posted. (ip_mode tells the two apart only for the caller; ip_debug is not used.)
-CREATE PROCEDURE usp_DistributeReceipt(ip_receipt_no bigint, ip_mode varchar, ip_user varchar, ip_debug integer DEFAULT 0) LANGUAGE sql AS $$
-INSERT INTO FAR_TXN_DETAIL (FAR_TXN_NO, ORG_ID, ACCOUNT, TXN_FUNCTION_CODE, COMPANY_NUMBER, BASE_AMOUNT, ORDER_NO, ORDER_LINE_NO, ADDOPER, ADDDATE)
-SELECT f.FAR_TXN_NO, f.ORG_ID, g.ACCOUNT, g.FUNCTION, a.COMPANY_NUMBER, g.AMOUNT, f.ORDER_NO, f.ORDER_LINE_NO, ip_user, localtimestamp
-FROM FAR_TXN f JOIN FAR_RECEIPT c ON c.RECEIPT_NO = f.RECEIPT_NO
-JOIN LATERAL (SELECT x.DEBIT_ACCOUNT, x.COMPANY_NUMBER FROM FGL_CASH_ACCOUNT x WHERE x.ORG_ID = c.ORG_ID AND x.ORG_UNIT_ID = c.ORG_UNIT_ID
- AND x.RECEIPT_TYPE_CODE = c.RECEIPT_TYPE_CODE AND x.CURRENCY_CODE = c.CURRENCY_CODE ORDER BY x.DEFAULT_FLAG = 'Y' DESC LIMIT 1) a ON true
-LEFT JOIN ORDER_DETAIL d ON d.ORDER_NO = f.ORDER_NO AND d.ORDER_LINE_NO = f.ORDER_LINE_NO
-LEFT JOIN FGL_SYSTEM_ACCOUNT s ON s.ORG_ID = c.ORG_ID AND s.ORG_UNIT_ID = c.ORG_UNIT_ID AND s.COMPANY_NUMBER = a.COMPANY_NUMBER
-CROSS JOIN LATERAL (VALUES (a.DEBIT_ACCOUNT, 'CASH', -f.BASE_AMOUNT), (coalesce(d.AR_ACCOUNT, s.UNAPPLIED_RECEIPT_ACCOUNT), 'AR', f.BASE_AMOUNT)) g (ACCOUNT, FUNCTION, AMOUNT)
-WHERE f.RECEIPT_NO = ip_receipt_no AND coalesce(f.POSTED_FLAG, 'N') <> 'Y' AND g.ACCOUNT IS NOT NULL;
-UPDATE FAR_TXN SET POSTED_FLAG = 'Y', MODOPER = ip_user, MODDATE = localtimestamp WHERE RECEIPT_NO = ip_receipt_no AND coalesce(POSTED_FLAG, 'N') <> 'Y';
-UPDATE FAR_RECEIPT SET POSTED_FLAG = 'Y', MODOPER = ip_user, MODDATE = localtimestamp WHERE RECEIPT_NO = ip_receipt_no $$;
+CREATE PROCEDURE usp_DistributeReceipt(ip_receipt_no bigint, ip_mode varchar, ip_user varchar, ip_debug integer DEFAULT 0) LANGUAGE plpgsql AS $$
+DECLARE t bigint;
+BEGIN
+ FOR t IN SELECT FAR_TXN_NO FROM FAR_TXN WHERE RECEIPT_NO = ip_receipt_no AND coalesce(POSTED_FLAG, 'N') <> 'Y' LOOP
+  CALL usp_CreateReceiptTransactionDetail(t, ip_debug, ip_mode, ip_user);
+ END LOOP;
+ UPDATE FAR_TXN SET POSTED_FLAG = 'Y', MODOPER = ip_user, MODDATE = localtimestamp WHERE RECEIPT_NO = ip_receipt_no AND coalesce(POSTED_FLAG, 'N') <> 'Y';
+ UPDATE FAR_RECEIPT SET POSTED_FLAG = 'Y', MODOPER = ip_user, MODDATE = localtimestamp WHERE RECEIPT_NO = ip_receipt_no;
+END $$;
 -- The staff who take contact-tracking calls per topic and the calls each was given (read by
 -- 005 ContactTrackingActivity.AssignBestStaffToHandleCall; no Schema of 008 defines it).
 CREATE TABLE MRM_STAFF_ASSIGNMENT (
@@ -12478,12 +12475,13 @@ BEGIN
   UNION ALL SELECT '@op_ErrorMessage', coalesce(n, 'The order has no lines to renew in the period.');
 END $$;
 -- The general ledger rows of a receipt's transaction (usp_CreateReceiptTransactionDetail, each transaction of a new refund voucher,
--- mode REVERSE_RECEIPT): distributed as usp_DistributeReceipt distributes a receipt's, cash on the unit's cash account for the
+-- mode REVERSE_RECEIPT, and each of a receipt's that usp_DistributeReceipt posts): cash on the unit's cash account for the
 -- receipt's type and currency against receivables on the line's AR account (the unit's unapplied receipt account without one),
--- so that a refund reverses its part of the payment. (ip_debug and ip_mode are not used.)
-CREATE PROCEDURE usp_CreateReceiptTransactionDetail(ip_far_txn_no bigint, ip_debug integer, ip_mode varchar) LANGUAGE sql AS $$
+-- so that a refund reverses its part of the payment; the rows are added by ip_user (usp_DistributeReceipt's), else by the
+-- transaction's own. (ip_debug and ip_mode are not used.)
+CREATE PROCEDURE usp_CreateReceiptTransactionDetail(ip_far_txn_no bigint, ip_debug integer, ip_mode varchar, ip_user varchar DEFAULT NULL) LANGUAGE sql AS $$
 INSERT INTO FAR_TXN_DETAIL (FAR_TXN_NO, ORG_ID, ACCOUNT, TXN_FUNCTION_CODE, COMPANY_NUMBER, BASE_AMOUNT, ORDER_NO, ORDER_LINE_NO, ADDOPER, ADDDATE)
-SELECT f.FAR_TXN_NO, f.ORG_ID, g.ACCOUNT, g.FUNCTION, a.COMPANY_NUMBER, g.AMOUNT, f.ORDER_NO, f.ORDER_LINE_NO, f.ADDOPER, localtimestamp
+SELECT f.FAR_TXN_NO, f.ORG_ID, g.ACCOUNT, g.FUNCTION, a.COMPANY_NUMBER, g.AMOUNT, f.ORDER_NO, f.ORDER_LINE_NO, coalesce(ip_user, f.ADDOPER), localtimestamp
 FROM FAR_TXN f JOIN FAR_RECEIPT c ON c.RECEIPT_NO = f.RECEIPT_NO
 JOIN LATERAL (SELECT x.DEBIT_ACCOUNT, x.COMPANY_NUMBER FROM FGL_CASH_ACCOUNT x WHERE x.ORG_ID = c.ORG_ID AND x.ORG_UNIT_ID = c.ORG_UNIT_ID
  AND x.RECEIPT_TYPE_CODE = c.RECEIPT_TYPE_CODE AND x.CURRENCY_CODE = c.CURRENCY_CODE ORDER BY x.DEFAULT_FLAG = 'Y' DESC LIMIT 1) a ON true
