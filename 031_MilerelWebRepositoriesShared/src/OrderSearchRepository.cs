@@ -244,20 +244,20 @@ namespace Milerel.Web.Repositories.Shared
             {
                 // The customer ID filter only applies when SearchMCID is given. Otherwise the
                 // column is just returned.
-                search.Parameters.Add(GetSearchProperty("BillMasterCustomerId", "BillMasterCustomerId", QueryOperatorEnum.IsNotNull, !string.IsNullOrEmpty(searchContext.SearchMCID), true, true, 0, SortDirection.None, searchContext.SearchMCID));
+                search.Parameters.Add(GetSearchProperty("BillMasterCustomerId", "BillMasterCustomerId", QueryOperatorEnum.EqualTo, !string.IsNullOrEmpty(searchContext.SearchMCID), true, true, 0, SortDirection.None, searchContext.SearchMCID));
                 search.Parameters.Add(GetSearchProperty("BillToCustomer.SearchName", "BillToCustomerSearchName", QueryOperatorEnum.StartsWith, true, false, false, 0, SortDirection.None, searchContext.SearchName));
-                search.Parameters.Add(GetSearchProperty("BillToCustomer.Communications.SearchPhoneAddress", "BillToCustomerPrimaryPhone", QueryOperatorEnum.IsNotNull, !string.IsNullOrEmpty(searchContext.SearchPhone), true, false, 0, SortDirection.None, searchContext.SearchPhone));
-                search.Parameters.Add(GetSearchProperty("BillAddressInfo.PostalCode", "BillToPostalCode", QueryOperatorEnum.IsNotNull, true, false, false, 0, SortDirection.None, searchContext.SearchPostalCode));
+                search.Parameters.Add(GetSearchProperty("BillToCustomer.Communications.SearchPhoneAddress", "BillToCustomerPrimaryPhone", QueryOperatorEnum.BeginsWith, !string.IsNullOrEmpty(searchContext.SearchPhone), true, false, 0, SortDirection.None, searchContext.SearchPhone));
+                search.Parameters.Add(GetSearchProperty("BillAddressInfo.PostalCode", "BillToPostalCode", QueryOperatorEnum.BeginsWith, true, false, false, 0, SortDirection.None, searchContext.SearchPostalCode));
                 // The opposite side's customer ID is still returned, because the result mapping
                 // reads both BillMasterCustomerId and ShipMasterCustomerId.
                 search.Parameters.Add(GetSearchProperty("ShipMasterCustomerId", "ShipMasterCustomerId", QueryOperatorEnum.IsNotNull, false, false, true, 0, SortDirection.None, string.Empty));
             }
             else
             {
-                search.Parameters.Add(GetSearchProperty("Details.ShipMasterCustomerId", "ShipMasterCustomerId", QueryOperatorEnum.IsNotNull, !string.IsNullOrEmpty(searchContext.SearchMCID), true, true, 0, SortDirection.None, searchContext.SearchMCID));
-                search.Parameters.Add(GetSearchProperty("Details.ShipCustomer.Communications.SearchPhoneAddress", "ShipToCustomerPrimaryPhone", QueryOperatorEnum.IsNotNull, !string.IsNullOrEmpty(searchContext.SearchPhone), true, false, 0, SortDirection.None, searchContext.SearchPhone));
+                search.Parameters.Add(GetSearchProperty("Details.ShipMasterCustomerId", "ShipMasterCustomerId", QueryOperatorEnum.EqualTo, !string.IsNullOrEmpty(searchContext.SearchMCID), true, true, 0, SortDirection.None, searchContext.SearchMCID));
+                search.Parameters.Add(GetSearchProperty("Details.ShipCustomer.Communications.SearchPhoneAddress", "ShipToCustomerPrimaryPhone", QueryOperatorEnum.BeginsWith, !string.IsNullOrEmpty(searchContext.SearchPhone), true, false, 0, SortDirection.None, searchContext.SearchPhone));
                 search.Parameters.Add(GetSearchProperty("Details.ShipCustomer.SearchName", "ShipToCustomerSearchName", QueryOperatorEnum.StartsWith, true, false, false, 0, SortDirection.None, searchContext.SearchName));
-                search.Parameters.Add(GetSearchProperty("Details.ShipAddress.PostalCode", "ShipToPostalCode", QueryOperatorEnum.IsNotNull, true, false, false, 0, SortDirection.None, searchContext.SearchPostalCode));
+                search.Parameters.Add(GetSearchProperty("Details.ShipAddress.PostalCode", "ShipToPostalCode", QueryOperatorEnum.BeginsWith, true, false, false, 0, SortDirection.None, searchContext.SearchPostalCode));
                 search.Parameters.Add(GetSearchProperty("BillMasterCustomerId", "BillMasterCustomerId", QueryOperatorEnum.IsNotNull, false, false, true, 0, SortDirection.None, string.Empty));
             }
            
@@ -300,8 +300,8 @@ namespace Milerel.Web.Repositories.Shared
             search.Parameters.Add(GetSearchProperty("Details.LineStatusCode", "LineStatusCode", QueryOperatorEnum.IsNotNull, false, false, true, 0, SortDirection.None, string.Empty));
             // The order status and subsystem filters only apply when a value was chosen in the
             // box.
-            search.Parameters.Add(GetSearchProperty("OrderStatusCode", "OrderStatusCode", QueryOperatorEnum.IsNotNull, !string.IsNullOrEmpty(searchContext.OrderStatus), true, true, 0, SortDirection.None, searchContext.OrderStatus));
-            search.Parameters.Add(GetSearchProperty("Details.Subsystem", "Subsystem", QueryOperatorEnum.IsNotNull, !string.IsNullOrEmpty(searchContext.SubSystem), false, true, 0, SortDirection.None, searchContext.SubSystem));
+            search.Parameters.Add(GetSearchProperty("OrderStatusCode", "OrderStatusCode", QueryOperatorEnum.EqualTo, !string.IsNullOrEmpty(searchContext.OrderStatus), true, true, 0, SortDirection.None, searchContext.OrderStatus));
+            search.Parameters.Add(GetSearchProperty("Details.Subsystem", "Subsystem", QueryOperatorEnum.EqualTo, !string.IsNullOrEmpty(searchContext.SubSystem), false, true, 0, SortDirection.None, searchContext.SubSystem));
             search.Parameters.Add(GetSearchProperty("Details.Description", "Description", QueryOperatorEnum.IsNotNull, false, false, true, 0, SortDirection.None, string.Empty));
             search.Parameters.Add(GetSearchProperty("Details.ActualTotalAmount", "ActualTotalAmount", QueryOperatorEnum.IsNotNull, false, false, true, 0, SortDirection.None, string.Empty));
             search.Parameters.Add(GetSearchProperty("Details.Product.DRATATIXCccFlag", "DRATATIXCccFlag", QueryOperatorEnum.IsNotNull, false, false, true, 0, SortDirection.None, string.Empty));
