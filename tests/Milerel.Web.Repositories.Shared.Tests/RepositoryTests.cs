@@ -17,6 +17,7 @@ using Milerel.Web.Models.Shared.Financials;
 using Milerel.Web.Models.Shared.CustomerCreditCard;
 using Milerel.Web.Models.Shared.CustomerEft;
 using Milerel.Web.Models.Shared.Search.CRM360;
+using Milerel.Web.Models.Shared.Search.Order;
 using Milerel.Web.Models.Shared.WebLogin;
 using Milerel.Web.Models.Shared.WebLogin.Context;
 using TIMSS.Client.Implementation.Security.Authentication;
@@ -74,6 +75,15 @@ namespace Milerel.Web.Repositories.Shared.Tests
             Assert.AreEqual("000000000078", smith.Mcid);
             Assert.AreEqual(0, smith.Scid);
             Assert.AreEqual("Robert J Smith", smith.LabelName);
+        }
+
+        [TestMethod]
+        public void TheOrderSearchListsOnlyTheLinesOfTheConstituentAndSubsystemGiven()
+        {
+            var results = Repository<OrderSearchRepository>().GetSearchResultsViewModel("SearchResultsView", false, new OrderSearchVM { SearchString = "", SearchMCID = "000000000078", SubSystem = "MBR", PageSize = 20 }, "SearchDataView");
+
+            Assert.IsTrue(results.Results.Any(r => r.OrderNo == "1000000000"));
+            Assert.IsTrue(results.Results.All(r => r.ShipToMCID == "000000000078" && r.OrderLineSubSystem == "MBR"));
         }
 
         [TestMethod]
