@@ -604,7 +604,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             ProductMobileControls mobileControlCollection = FetchCollection<Milerel.API.Generated.ProductInfo.ProductMobileControls>(persistState, sessionKey + "_APIMobileControl", BusinessContext, NamespaceEnum.ProductInfo, containedKeyFields);
             ProductMobileControl mobileControl = mobileControlCollection[0];
             ProductMobileControlModel retVal = FetchModel<ProductMobileControlModel>(persistState, sessionKey);
-            ProductMobileImages mobileImages = FetchCollection<ProductMobileImages>(persistState, sessionKey + "_MobileImages", BusinessContext, NamespaceEnum.ProductInfo, containedKeyFields);
+            ProductMobileImages mobileImages = FetchCollection<ProductMobileImages>(persistState, sessionKey + "_APIMobileImages", BusinessContext, NamespaceEnum.ProductInfo, containedKeyFields);
             ProductMobileImage mobileImage = mobileImages[0];
 
             // if the caller passed in an object to use as a basis for retVal, copy its properties over to retVal
