@@ -12439,10 +12439,13 @@ CREATE TRIGGER CUSTOMER_PRIMARY_ALIAS AFTER INSERT OR UPDATE OF SEARCH_NAME ON C
 CREATE PROCEDURE AddUserDefinedTypeToTempDB() LANGUAGE sql AS $$ $$;
 -- Renews an order (usp_ORD650_Process_SP, the order summary's renew): its renewable lines (or the one given: MBR and SUB
 -- lines of a renewable product not yet renewed) whose cycle ends from ip_end_date_from to ip_end_date_to become a new order,
--- numbered as order entry numbers them, for the next cycle (as long, from the day after the old one ends), each line
--- keeping its original order and line; the new order's sales transactions are booked as other orders' are and the old
--- lines marked renewed. The output parameters come back as rows of ParameterName and ParameterValue: the error number
--- ('0' on success), then the new order number or the message. (The renewal set-up's other parameters are not used.)
+-- numbered as order entry numbers them, for the next cycle from the day after the old one ends (a membership line's ends where
+-- order entry ends a cycle begun that day, ComputeMembershipEndDate by the product's end mask: ENDxx on the last day of month
+-- xx on or after the begin, plus the line's rate code's units beyond 12 in months; 1YR- from the first of the begin's month,
+-- 1YR+ from the first of the next (the begin when a first), another from the begin, plus the units in months less a day;
+-- other lines run as long as the old one), each line keeping its original order and line; the new order's sales transactions
+-- are booked as other orders' are and the old lines marked renewed. The output parameters come back as rows of ParameterName
+-- and ParameterValue: the error number ('0' on success), then the new order number or the message. (The renewal set-up's other parameters are not used.)
 CREATE PROCEDURE usp_ORD650_Process_SP(ip_trs_job_id integer, ip_called_from varchar, ip_user varchar, ip_run_mode varchar, ip_org_id varchar,
  ip_org_unit_id varchar, ip_order_no_to_renew varchar, ip_order_line_no_to_renew integer, ip_parent_product varchar, ip_product_code varchar,
  ip_end_date_from timestamp, ip_end_date_to timestamp, ip_market_code varchar, ip_order_method_code varchar, ip_cc_on_file varchar,
@@ -12463,10 +12466,18 @@ BEGIN
    'order_status_date', current_date, 'addoper', ip_user, 'adddate', localtimestamp, 'modoper', NULL, 'moddate', NULL, 'concurrency_id', 0))).*
   FROM ORDER_MASTER m WHERE m.ORDER_NO = ip_order_no_to_renew;
   INSERT INTO ORDER_DETAIL SELECT (jsonb_populate_record(d, jsonb_build_object('order_no', n, 'original_order_no', d.ORDER_NO,
-   'original_order_line_no', d.ORDER_LINE_NO, 'order_date', current_date, 'cycle_begin_date', d.CYCLE_END_DATE + interval '1 day',
-   'cycle_end_date', d.CYCLE_END_DATE + age(d.CYCLE_END_DATE + interval '1 day', d.CYCLE_BEGIN_DATE), 'line_status_code', 'A',
+   'original_order_line_no', d.ORDER_LINE_NO, 'order_date', current_date, 'cycle_begin_date', b.BEGIN_DATE,
+   'cycle_end_date', coalesce(CASE WHEN x.DEFAULT_END_MASK LIKE 'END%' THEN make_date(extract(year FROM b.BEGIN_DATE)::int
+    + (extract(month FROM b.BEGIN_DATE) > substr(x.DEFAULT_END_MASK, 4)::int)::int, substr(x.DEFAULT_END_MASK, 4)::int, 1) + interval '1 month -1 day'
+    + make_interval(months => greatest(coalesce(r.NO_OF_UNITS, 0) - 12, 0)) WHEN r.PRODUCT_ID IS NOT NULL THEN CASE
+    WHEN x.DEFAULT_END_MASK = '1YR-' OR x.DEFAULT_END_MASK = '1YR+' AND extract(day FROM b.BEGIN_DATE) = 1 THEN date_trunc('month', b.BEGIN_DATE)
+    WHEN x.DEFAULT_END_MASK = '1YR+' THEN date_trunc('month', b.BEGIN_DATE) + interval '1 month' ELSE b.BEGIN_DATE END
+    + make_interval(months => coalesce(r.NO_OF_UNITS, 0)) - interval '1 day' END,
+    d.CYCLE_END_DATE + age(b.BEGIN_DATE, d.CYCLE_BEGIN_DATE)), 'line_status_code', 'A',
    'line_status_date', current_date, 'invoice_no', NULL, 'invoice_date', NULL, 'addoper', ip_user, 'adddate', localtimestamp, 'modoper', NULL,
-   'moddate', NULL, 'concurrency_id', 0))).* FROM ORD650_LINES d;
+   'moddate', NULL, 'concurrency_id', 0))).* FROM ORD650_LINES d CROSS JOIN LATERAL (SELECT d.CYCLE_END_DATE + interval '1 day' AS BEGIN_DATE) b
+  LEFT JOIN MBR_PRODUCT x ON x.PRODUCT_ID = d.PRODUCT_ID AND d.SUBSYSTEM = 'MBR'
+  LEFT JOIN PRODUCT_RATE_CODE r ON r.PRODUCT_ID = x.PRODUCT_ID AND r.RATE_STRUCTURE = d.RATE_STRUCTURE AND r.RATE_CODE = d.RATE_CODE;
   UPDATE ORDER_DETAIL d SET RENEWAL_CREATED_FLAG = 'Y', MODOPER = ip_user, MODDATE = localtimestamp, CONCURRENCY_ID = coalesce(d.CONCURRENCY_ID, 0) + 1
   FROM ORD650_LINES l WHERE d.ORDER_NO = l.ORDER_NO AND d.ORDER_LINE_NO = l.ORDER_LINE_NO;
   CALL usp_CallSalesTransaction(n, NULL, ip_batch_id, NULL, localtimestamp, ip_called_from, ip_user);

@@ -575,9 +575,10 @@ SELECT 241, t, s, CASE WHEN s = 'PM' AND extract(dow FROM t) = 1 AND extract(day
 FROM generate_series(date_trunc('month', localtimestamp), date_trunc('month', localtimestamp) + interval '2 months' - interval '1 day', interval '1 day') t
 CROSS JOIN (VALUES ('AM'), ('PM')) v(s);
 -- The family membership's order line belongs to the unit, as order lines are filled by it, and is
--- a whole line: one at the standard price, shipped to his home address, fulfilled (he holds it).
+-- a whole line: one at the standard price, shipped to his home address, fulfilled (he holds it), receivable on the product's
+-- AR account as order entry sets it.
 UPDATE ORDER_DETAIL SET ORG_ID = 'MILEREL', ORG_UNIT_ID = 'MILEREL', ORDER_QTY = 1, FULFILL_STATUS_CODE = 'A', RATE_STRUCTURE = 'LIST',
- RATE_CODE = 'STD', CURRENCY_CODE = 'USD', SHIP_ADDRESS_ID = 1, SHIP_ADDRESS_TYPE_CODE = 'HOME', ACTUAL_UNIT_PRICE = 120, BASE_UNIT_PRICE = 120,
+ RATE_CODE = 'STD', CURRENCY_CODE = 'USD', AR_ACCOUNT = '1200', SHIP_ADDRESS_ID = 1, SHIP_ADDRESS_TYPE_CODE = 'HOME', ACTUAL_UNIT_PRICE = 120, BASE_UNIT_PRICE = 120,
  ACTUAL_EXTENDED_AMOUNT = 120, BASE_EXTENDED_AMOUNT = 120, ACTUAL_TOTAL_AMOUNT = 120, BASE_TOTAL_AMOUNT = 120 WHERE ORDER_NO = '1000000000';
 -- A camper in the program's Red group, so its view group lists him.
 INSERT INTO USR_Y_CAMP_STUDENT (PRODUCT_ID, USR_SEQ_NO, USR_MASTER_CUSTOMER_ID, USR_SUB_CUSTOMER_ID, USR_GROUPCODE, USR_GROUP_VALUE, USR_GROUP_NAME, ADDOPER, ADDDATE, CONCURRENCY_ID)

@@ -431,6 +431,7 @@ namespace Milerel.Web.Repositories.Generated.Tests
         {
             var repository = Repository<OrderRepository>();
             string number = SavedMembershipOrder(repository);
+            var bought = (MBROrderSummaryLineItem)repository.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = number }).OrderSummaryLineItems.Single();
 
             var renewed = repository.RenewOrder("OrderSummaryView", new OrderSummaryModel { OrderNumber = number });
 
@@ -438,6 +439,10 @@ namespace Milerel.Web.Repositories.Generated.Tests
             Assert.AreNotEqual(number, renewed.OrderNumber);
             var summary = repository.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = renewed.OrderNumber });
             Assert.AreEqual("FAMILY", summary.OrderSummaryLineItems.Single().ProductCode);
+            // The family membership's end mask END12: the next cycle runs from the day after the bought one ends to 31 December.
+            var line = (MBROrderSummaryLineItem)summary.OrderSummaryLineItems.Single();
+            Assert.AreEqual(bought.MemberShipEndtDate.AddDays(1), line.MemberShipStartDate);
+            Assert.AreEqual(new DateTime(line.MemberShipStartDate.Year, 12, 31), line.MemberShipEndtDate);
         }
 
         [TestMethod]
