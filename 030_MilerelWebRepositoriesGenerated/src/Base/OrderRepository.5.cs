@@ -411,6 +411,9 @@ namespace Milerel.Web.Repositories.Generated.Base
       // the order gives null and the next line throws.
       var orderDetail = orderMaster.Details.Expand().Where(line => ((Milerel.API.Generated.OrderInfo.OrderDetail)line).OrderLineNumber == contextData.OrderLineNumber).FirstOrDefault() as Milerel.API.Generated.OrderInfo.OrderDetail;
       context.ProductName = orderDetail.Product.LongName;
+      // A context kept from an earlier load of this page is listed afresh, not added to.
+      context.BadgeDescriptionResults.Clear();
+      context.BadgeSearchResults.Clear();
         AddingBadgeInfo(orderDetail, context);
         //find all applicable child order lines for the given orderdetail to display badge info
         //first check if event orderline 
