@@ -193,5 +193,19 @@ namespace Milerel.API.Base.Tests
             Assert.IsTrue(home.MakeAddressPrimary() && addresses.Save());
             Assert.AreEqual(0, home.PrioritySeq);
         }
+
+        [TestMethod]
+        public void ABatchWhoseCountsAreCorrectedAfterAFailedPostingIsPostedWithoutTheOldIssue()
+        {
+            var batches = (Generated.AccountingInfo.ARBatches)Global.GetCollection(Context, NamespaceEnum.AccountingInfo, "ARBatches");
+            batches.Filter.Add("Batch", "B2401");
+            batches.Fill();
+            batches[0].Details[0].ControlCount = 1;
+            Assert.IsFalse(batches[0].SetBatchStatusCode("POSTED"));
+            batches[0].Details[0].ControlCount = 0;
+
+            Assert.IsTrue(batches[0].SetBatchStatusCode("POSTED"));
+            Assert.AreEqual(0, batches[0].ValidationIssues.ErrorCount());
+        }
     }
 }

@@ -402,12 +402,14 @@ namespace Milerel.API.Base.AccountingInfo
                         return false;
                     }
 
-                    // Unlike marking, stale unequal issues are not removed here before the check.
+                    // As with marking, stale unequal issues are removed here before the check.
                     if (this.BatchType == BatchType.DeferredPosting || this.BatchType == BatchType.RapidDeferred || this.BatchType == BatchType.LockBox)
                     {
                         bool IsPostingInterfaceUnequalAmounts = (Details.Expand().Cast<ARBatchDetail>().Any(o => o.ActualControlAmount != o.ActualCalculatedAmount));
                         bool IsPostingInterfaceUnequalCounts = (Details.Expand().Cast<ARBatchDetail>().Any(o => o.ControlCount != o.CalculatedCount));
 
+                        ValidationIssues.Remove(IssueBase.GetIssueKey("BATCH_TO_BE_POSTED_HAS_UNEQUAL_AMOUNTS_ISSUE", this, null));
+                        ValidationIssues.Remove(IssueBase.GetIssueKey("BATCH_TO_BE_POSTED_HAS_UNEQUAL_COUNTS_ISSUE", this, null));
                         if (IsPostingInterfaceUnequalAmounts)
                         {
                             ValidationIssues.Assert(true, new IssueBase("BATCH_TO_BE_POSTED_HAS_UNEQUAL_AMOUNTS_ISSUE", this, null, new string[] { "Control Amounts and Calculated Amounts" }));
