@@ -619,13 +619,13 @@ namespace Milerel.API.Base.AccountingInfo
             str_Sql.Append("Update FAR_BATCH_DETAIL set CALCULATED_COUNT = ");
             str_Sql.Append(_CalculatedCount);
             str_Sql.Append(", BASE_CALCULATED_AMOUNT = ");
-            str_Sql.Append(_BaseCalculatedAmount);
+            str_Sql.Append(Functions.InvariantDecimal(_BaseCalculatedAmount));
             str_Sql.Append(", ACTUAL_CALCULATED_AMOUNT = ");
-            str_Sql.Append(_ActualCalculatedAmount);
+            str_Sql.Append(Functions.InvariantDecimal(_ActualCalculatedAmount));
             str_Sql.Append(", BASE_DEFERRED_AMOUNT = ");
-            str_Sql.Append(_BaseDeferredAmount);
+            str_Sql.Append(Functions.InvariantDecimal(_BaseDeferredAmount));
             str_Sql.Append(", ACTUAL_DEFERRED_AMOUNT = ");
-            str_Sql.Append(_ActualDeferredAmount);
+            str_Sql.Append(Functions.InvariantDecimal(_ActualDeferredAmount));
             str_Sql.Append(" where ORG_ID = ");
             str_Sql.Append(Functions.QuoteString(this.OrganizationId));
             str_Sql.Append(" and ORG_UNIT_ID = ");
@@ -1813,8 +1813,10 @@ namespace Milerel.API.Base.AccountingInfo
             ds = Global.GetDataSet(this.BusinessContext, new Milerel.DataAccess.SimpleRequest("DueAmountAndRatio", sqlStatement.ToString()));
             if (ds != null && ds.Tables.Count == 1 && ds.Tables[0].Rows.Count == 1)
             {
-                dueAmount = Convert.ToDecimal(ds.Tables[0].Rows[0]["DueAmount"]);
-                dueAmountTaxRatio = Convert.ToDecimal(ds.Tables[0].Rows[0]["TaxRatio"]);
+                if (ds.Tables[0].Rows[0]["DueAmount"] != System.DBNull.Value)
+                    dueAmount = Convert.ToDecimal(ds.Tables[0].Rows[0]["DueAmount"]);
+                if (ds.Tables[0].Rows[0]["TaxRatio"] != System.DBNull.Value)
+                    dueAmountTaxRatio = Convert.ToDecimal(ds.Tables[0].Rows[0]["TaxRatio"]);
             }
 
             return new Tuple<decimal, decimal>(dueAmount, dueAmountTaxRatio);
