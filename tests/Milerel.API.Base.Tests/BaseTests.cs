@@ -207,5 +207,20 @@ namespace Milerel.API.Base.Tests
             Assert.IsTrue(batches[0].SetBatchStatusCode("POSTED"));
             Assert.AreEqual(0, batches[0].ValidationIssues.ErrorCount());
         }
+        [TestMethod]
+        public void ALineIsNotRefundedBeyondWhatTheReceiptPaidOnIt()
+        {
+            // Receipt 2 pays 10.00 on line 1 of order 9000000312, and here 5.00 more on a second line of it.
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("SecondLine",
+                "INSERT INTO ORDER_DETAIL SELECT r.* FROM ORDER_DETAIL d, LATERAL jsonb_populate_record(d, jsonb_build_object('order_line_no', @line::int)) r WHERE d.ORDER_NO = @order;" +
+                " INSERT INTO FAR_TXN SELECT r.* FROM FAR_TXN t, LATERAL jsonb_populate_record(t, jsonb_build_object('far_txn_no', GetNextId('FAR_TXN', 'FAR_TXN_NO'), 'order_line_no', @line::int, 'actual_amount', @paid::numeric, 'base_amount', @paid::numeric, 'payment_amount', @paid::numeric)) r WHERE t.RECEIPT_NO = @receipt"),
+                "line", 2, "order", "9000000312", "paid", -5m, "receipt", 2).Success);
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            orders.Filter.Add("OrderNumber", "9000000312");
+            orders.Fill();
+            var vouchers = (Generated.AccountingInfo.ARVouchers)Global.GetCollection(Context, NamespaceEnum.AccountingInfo, "ARVouchers");
+
+            Assert.AreEqual(0, vouchers.CreateRefundForSingleReceiptAndMultipleOrderLines(2, "9000000312", new[] { 1, 2 }, new[] { 5m, 10m }, true, false, null, orders[0], 15m, 15m).Count);
+        }
     }
 }

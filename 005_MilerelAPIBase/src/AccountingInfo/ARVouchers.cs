@@ -81,14 +81,16 @@ namespace Milerel.API.Base.AccountingInfo
                         return oVouchers;
                     }
 
+                    receiptCurrTotalAmountAssigned = 0.0M;
+                    receiptBaseTotalAmountAssigned = 0.0M;
                     foreach (Generated.AccountingInfo.ARTransaction oReceiptTransaction in oReceipts[0].Transactions)
                     {
                         var arTransaction = oReceiptTransaction as ARTransaction;
                         if (arTransaction.OrderLineNumber == OrderLineNumbers[intTransactionIndex])
                         {
                             // receiptCurrTotalAmountAssigned and receiptBaseTotalAmountAssigned
-                            // are never reset between lines, so the balance carries over from one
-                            // requested line to the next. Receipt transactions are subtracted, so
+                            // are reset for each line, so the balance covers only the requested
+                            // line. Receipt transactions are subtracted, so
                             // payments are expected to be stored as negative amounts to make this
                             // total positive.
                             receiptCurrTotalAmountAssigned -= arTransaction.ActualAmount;
@@ -96,10 +98,9 @@ namespace Milerel.API.Base.AccountingInfo
                         }
                     }
 
-                    // The refund is checked against the running total of every requested line seen
-                    // so far, not against this line alone. For example, with payments of 50 on
-                    // line 1 and 30 on line 2, refunding 60 on line 2 passes because the total
-                    // available is 80.
+                    // The refund is checked against this line's balance alone. For example, with
+                    // payments of 50 on line 1 and 30 on line 2, refunding 60 on line 2 fails
+                    // because only 30 is available on that line.
                     if (receiptCurrTotalAmountAssigned < OrderLineAmountToRefund[intTransactionIndex])
                     {
                         baseOrderDetail.ValidationIssues.Assert(true
