@@ -405,7 +405,7 @@ namespace Milerel.API.Base.AccountingInfo
                 // original receipt; the merchant is compared against the receipt's Vendor.
                 if (this.ReceiptInfo != null && oCustomerCreditCardProfile.CCReference == this.ReceiptInfo.CCReference && oCustomerCreditCardProfile.PaymentHandler == this.ReceiptInfo.PaymentHandler && oCustomerCreditCardProfile.MerchantId == this.ReceiptInfo.Vendor)
                 {
-                    sProfileValidPeriod = Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationInterfaceParameter.GetCachedData(this.BusinessContext, this.BusinessContext.OrgId, this.BusinessContext.OrgUnitId, oCustomerCreditCardProfile.PaymentHandler, "CREDIT_CARD_PROFILE_VALID_PERIOD").ParameterValue;
+                    sProfileValidPeriod = Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationInterfaceParameter.GetCachedData(this.BusinessContext, this.BusinessContext.OrgId, this.BusinessContext.OrgUnitId, oCustomerCreditCardProfile.PaymentHandler, "CREDIT_CARD_PROFILE_VALID_PERIOD")?.ParameterValue;
                     if (sProfileValidPeriod != "ALWAYS")
                     {
                         if (int.TryParse(sProfileValidPeriod, out iProfileValidPeriod) == false)

@@ -162,10 +162,10 @@ namespace Milerel.API.Base.AccountingInfo
             {
                 if (!string.IsNullOrEmpty(strarrCCLength[intCount].Trim()))
                 {
-                    intHyphenPos = strarrCCLength[intCount].IndexOf("-");
+                    intHyphenPos = strarrCCLength[intCount].Trim().IndexOf("-");
                     // A hyphen after the first character marks a range such as "13-16", which
-                    // gives lower 13 and upper 16. The untrimmed hyphen index is used on the
-                    // trimmed text, so leading spaces shift the cut.
+                    // gives lower 13 and upper 16. The hyphen index is taken from the trimmed
+                    // text that is cut.
                     if (intHyphenPos > 0)
                     {
                         // A failed parse only logs, and the bound keeps its value from an earlier
@@ -174,7 +174,7 @@ namespace Milerel.API.Base.AccountingInfo
                         {
                             _logger.Error("Error parsing credit card lower limit with hyphen in CheckCCLength");
                         }
-                        intHyphenPos = strarrCCLength[intCount].LastIndexOf("-");
+                        intHyphenPos = strarrCCLength[intCount].Trim().LastIndexOf("-");
                         if(!Int32.TryParse(strarrCCLength[intCount].Trim().Substring(intHyphenPos + 1),out intCCUpper))
                         {
                             _logger.Error("Error parsing credit card upper limit with hyphen in CheckCCLength");
@@ -239,7 +239,7 @@ namespace Milerel.API.Base.AccountingInfo
             {
                 if (!string.IsNullOrEmpty(strarrCCStartDigit[intCount].Trim()))
                 {
-                    intHyphenPos = strarrCCStartDigit[intCount].IndexOf("-");
+                    intHyphenPos = strarrCCStartDigit[intCount].Trim().IndexOf("-");
                     if (intHyphenPos > 0)
                     {
                         // The prefix width is the longer of the two bounds. For "51-55", two
@@ -250,7 +250,7 @@ namespace Milerel.API.Base.AccountingInfo
                         {
                             _logger.Error("Error parsing credit card lower limit with hyphen in CheckStartDigits");
                         }
-                        intHyphenPos = strarrCCStartDigit[intCount].LastIndexOf("-");
+                        intHyphenPos = strarrCCStartDigit[intCount].Trim().LastIndexOf("-");
                         strCheckSubstring = strarrCCStartDigit[intCount].Trim().Substring(intHyphenPos + 1);
                         if (strCheckSubstring.Length > intCheckCCLength)
                         {
@@ -441,10 +441,11 @@ namespace Milerel.API.Base.AccountingInfo
                 {
                     return "NONE";
                 }
-                // This parameter is dereferenced without a null check. The value is "ALWAYS" or a
+                // A missing parameter or value is treated as empty. The value is "ALWAYS" or a
                 // day count. For example, 30 with a profile date of the 1st allows edits through
                 // the 31st of server time.
-                blnReturnValue = CachedApplicationInterfaceParameter.GetCachedData(BusinessContext, BusinessContext.OrgId, BusinessContext.OrgUnitId, PaymentHandler, "CREDIT_CARD_PROFILE_VALID_PERIOD").ParameterValue;
+                cachedAdministrationRecord = CachedApplicationInterfaceParameter.GetCachedData(BusinessContext, BusinessContext.OrgId, BusinessContext.OrgUnitId, PaymentHandler, "CREDIT_CARD_PROFILE_VALID_PERIOD");
+                blnReturnValue = (cachedAdministrationRecord != null ? cachedAdministrationRecord.ParameterValue : null) ?? string.Empty;
                 Int32 intDaysToVaild = 0;
                 if (blnReturnValue.ToUpper() == "ALWAYS" || (Int32.TryParse(blnReturnValue, out intDaysToVaild) && ProfileDate.AddDays(intDaysToVaild) >= Global.ServerDateTime.Date))
                 {

@@ -602,7 +602,7 @@ namespace Milerel.API.Base.OrderInfo
                     profile.PaymentHandler == oReceipt.BatchDetailInfo.PaymentHandler &&
                     profile.MerchantId == oReceipt.BatchDetailInfo.Vendor)
                 {
-                    var validPeriod = CachedApplicationInterfaceParameter.GetCachedData(oReceipt.BusinessContext, oReceipt.BusinessContext.OrgId, oReceipt.BusinessContext.OrgUnitId, profile.PaymentHandler, "CREDIT_CARD_PROFILE_VALID_PERIOD").ParameterValue;
+                    var validPeriod = CachedApplicationInterfaceParameter.GetCachedData(oReceipt.BusinessContext, oReceipt.BusinessContext.OrgId, oReceipt.BusinessContext.OrgUnitId, profile.PaymentHandler, "CREDIT_CARD_PROFILE_VALID_PERIOD")?.ParameterValue;
                     var validPeriodNumber = 0;
                     // "ALWAYS" means a matching profile never expires. Otherwise the setting is a
                     // number of days, and text that will not parse counts as 1 day.

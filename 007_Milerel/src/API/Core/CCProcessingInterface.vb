@@ -1081,14 +1081,14 @@ Namespace API.Core
 
             For idx = 0 To intCount
                 If arrStartDigit(idx).Trim <> "" Then
-                    intPos = arrStartDigit(idx).IndexOf("-")
+                    intPos = arrStartDigit(idx).Trim.IndexOf("-")
                     If intPos > 0 Then
                         strCCCheck = arrStartDigit(idx).Trim.Substring(0, intPos)
                         intLength = strCCCheck.Length
                         ' Bounds are parsed as Integer, so a bound outside Integer range makes
                         ' Parse throw.
                         longNumber = Integer.Parse(strCCCheck)
-                        intPos = arrStartDigit(idx).LastIndexOf("-")
+                        intPos = arrStartDigit(idx).Trim.LastIndexOf("-")
                         strCCCheck = arrStartDigit(idx).Trim.Substring(intPos + 1)
                         If strCCCheck.Length > intLength Then
                             intLength = strCCCheck.Length
@@ -1145,10 +1145,10 @@ Namespace API.Core
 
             For idx = 0 To intLength
                 If (arrCCLength(idx).Trim <> "") Then
-                    intPos = arrCCLength(idx).IndexOf("-")
+                    intPos = arrCCLength(idx).Trim.IndexOf("-")
                     If intPos > 0 Then
                         LenStart = CType(arrCCLength(idx).Trim.Substring(0, intPos), Integer)
-                        intPos = arrCCLength(idx).LastIndexOf("-")
+                        intPos = arrCCLength(idx).Trim.LastIndexOf("-")
                         LenEnd = CType(arrCCLength(idx).Trim.Substring(intPos + 1), Integer)
                     Else
                         If TIMSS.Common.Functions.IsNumeric(arrCCLength(idx).Trim) Then
