@@ -94,7 +94,10 @@ namespace Milerel.API.Base.AdvertisingInfo
         public override void Validate()
         {
             if (_CustomerChanged)
+            {
                 ActionsOnCustomerChange();
+                _CustomerChanged = false;
+            }
 
             ValidateStatusCode();
             base.Validate();
