@@ -160,7 +160,7 @@ namespace Milerel.API.Base.AdvertisingInfo
             LinkedProductId = value;
             // A link of 0 is treated as no link, and the related column is nulled.
             if (LinkedProductId == 0)
-                SetNull("LinkedPropertyId");
+                SetNull("LinkedProductId");
             _LinkedProductIdChanged = true;
             // The flag is set even when the value is unchanged. Product fields are re-derived only
             // on an actual change.
