@@ -288,11 +288,11 @@ namespace Milerel.API.Base.AdvertisingInfo
                 // The answered issue is removed so that it is not prompted again on the next
                 // validation.
                 this.ValidationIssues.Remove(issue);
-                if (!isTheUserResponseIsNo && !this.UseAdvertisingRateCardPricingFlag)
+                if (isTheUserResponseIsNo)
                 {
-                    this.UseAdvertisingRateCardPricingFlag = true;
+                    this.UseAdvertisingRateCardPricingFlag = !this.UseAdvertisingRateCardPricingFlag;
                 }
-                else if (isTheUserResponseIsNo)
+                else
                 {
                     foreach (Milerel.API.Generated.ProductInfo.ProductRateCode oRateCode in oProduct.RateCodes)
                     {
