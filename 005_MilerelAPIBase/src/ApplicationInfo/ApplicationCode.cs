@@ -106,6 +106,10 @@ namespace Milerel.API.Base.ApplicationInfo
 
 					tempRes.FullLocalPath = FilePath;
 					tempRes.ImageResizeCode = oAppType.ImageResizeCode;
+					tempRes.set_ReadOnly("FileName", false);
+					tempRes.FileName = System.IO.Path.GetFileName(FilePath);
+					tempRes.Subfolder = Subsystem + "_" + Type;
+					tempRes.set_ReadOnly("FileName", true);
 					tempRes.IsFileUploadRequired = true;
 				}
 			}
