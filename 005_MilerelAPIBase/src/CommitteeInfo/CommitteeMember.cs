@@ -184,8 +184,8 @@ namespace Milerel.API.Base.CommitteeInfo
 			{
 				if (RepresentedCustomer != null)
 				{
-					blnOrgUnitValid = (RepresentedCustomer.OrganizationId == RepresentedCustomer.OrganizationId) &
-					                  (RepresentedCustomer.OrganizationUnitId == RepresentedCustomer.OrganizationUnitId);
+					blnOrgUnitValid = (RepresentedCustomer.OrganizationId == customer.OrganizationId) &
+					                  (RepresentedCustomer.OrganizationUnitId == customer.OrganizationUnitId);
 				}
 			}	
 			ValidationIssues.Assert(!blnOrgUnitValid, new Validation.IssueBase("DIFFERENT_ORG_UNIT_ISSUE", this, "OrgUnit"));
@@ -596,7 +596,7 @@ namespace Milerel.API.Base.CommitteeInfo
 			// Any earlier address issue is cleared first so that each Validate pass reports the
 			// current state.
 			ValidationIssues.Remove(Milerel.API.Core.Validation.IssueBase.GetIssueKey("NO_GOOD_PRIMARY_ADDRESS_FOUND_ISSUE", this, "PrimaryAddress"));
-			if (MemberMasterCustomer.Length > 0)
+			if (MemberMasterCustomer.Length > 0 && MemberCustomer != null)
 			{
 				ValidationIssues.Assert(MemberCustomer.PrimaryAddress == null, new Validation.IssueBase("NO_GOOD_PRIMARY_ADDRESS_FOUND_ISSUE", this, "PrimaryAddress", MemberCustomer.LabelName));
 				if (MemberCustomer.PrimaryAddress != null)
@@ -617,7 +617,7 @@ namespace Milerel.API.Base.CommitteeInfo
 			// This default applies only to new records that have no representing customer, and
 			// only when the COM_MBR_REPS_EMPLOYER_FLAG parameter is on. It fills in the member's
 			// primary employer.
-			if (blnDefault && IsNewObjectFlag && String.IsNullOrEmpty(RepresentingMasterCustomer))
+			if (blnDefault && IsNewObjectFlag && String.IsNullOrEmpty(RepresentingMasterCustomer) && MemberCustomer != null)
 			{
 				Milerel.API.Generated.DatabaseInfo.Functions.TableValued.GetPrimaryEmployerOutput oEmployers = 
 					Milerel.API.Base.CustomerInfo.ActivitiesCommon.HelperObject.GetPrimaryEmployerInformation(MemberCustomer.BusinessContext, MemberCustomer.MasterCustomerId, MemberCustomer.SubCustomerId, MemberCustomer.RecordType);
