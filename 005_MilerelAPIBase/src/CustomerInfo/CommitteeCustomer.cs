@@ -300,10 +300,10 @@ namespace Milerel.API.Base.CustomerInfo
 
             if (CustomerCommon.HelperObject.CanChangeSegmentMemberExist(this, this.SegmentRuleCode))
             {
-                // With an empty description the segment qualifiers are cleared; otherwise they
+                // With an empty rule code the segment qualifiers are cleared; otherwise they
                 // point at this customer and the description is rebuilt from the rule code and
                 // label name.
-                if (this.SegmentDescription == "")
+                if (string.IsNullOrEmpty(this.SegmentRuleCode))
                 {
                     this.SegmentQualifier1 = "";
                     this.SegmentQualifier2 = "";
