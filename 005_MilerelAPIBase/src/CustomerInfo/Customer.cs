@@ -582,7 +582,7 @@ public class CustomerRelationships : Milerel.API.Generated.CustomerInfo.Customer
     protected override bool Validate()
     {
         bool blnValidNewIttems = this.ValidateNewOrModifiedItems();
-        this.ValidationIssues.Assert(blnValidNewIttems,
+        this.ValidationIssues.Assert(!blnValidNewIttems,
             new Milerel.API.Core.Validation.IssueBase("INVALID_CUSTOMER_RELATIONSHIP_ISSUE", null, "CustomerRelationshipIssue"));
         if (!base.Validate() || !blnValidNewIttems)
             return false;
@@ -592,12 +592,12 @@ public class CustomerRelationships : Milerel.API.Generated.CustomerInfo.Customer
     /// <summary>
     /// Compares every added or modified relationship with each later added or modified one. Two
     /// rows match when they duplicate the same customer, related party and codes, or when both
-    /// claim the primary contact or primary employer flag. The result is the overlap test of the
-    /// last matching pair only, and stays false when no pair matches.
+    /// claim the primary contact or primary employer flag. The result is false when any matching
+    /// pair overlaps, and stays true when no pair matches.
     /// </summary>
     public override bool ValidateNewOrModifiedItems()
     {
-        bool blnIsDataValid = false;
+        bool blnIsDataValid = true;
         for (int intRelationshipCount = 0; intRelationshipCount <= this.Count - 1; intRelationshipCount++)
         {
             if (this[intRelationshipCount].ObjectState == BusinessObjectState.Added
@@ -616,7 +616,7 @@ public class CustomerRelationships : Milerel.API.Generated.CustomerInfo.Customer
                         if ((string.Equals(oNewRelationship.MasterCustomerId, oRelationshipCheckAgainst.MasterCustomerId)
                                 && oNewRelationship.SubCustomerId == oRelationshipCheckAgainst.SubCustomerId
                                 && (
-                                        (string.IsNullOrEmpty(oNewRelationship.RelatedMasterCustomerId) && string.IsNullOrEmpty(oNewRelationship.MasterCustomerId) && string.Equals(oNewRelationship.RelatedName, oRelationshipCheckAgainst.RelatedName))
+                                        (string.IsNullOrEmpty(oNewRelationship.RelatedMasterCustomerId) && string.IsNullOrEmpty(oRelationshipCheckAgainst.RelatedMasterCustomerId) && string.Equals(oNewRelationship.RelatedName, oRelationshipCheckAgainst.RelatedName))
                                         || (!string.IsNullOrEmpty(oNewRelationship.RelatedMasterCustomerId)
                                             && oNewRelationship.RelatedMasterCustomerId == oRelationshipCheckAgainst.RelatedMasterCustomerId
                                             && oNewRelationship.RelatedSubCustomerId == oRelationshipCheckAgainst.RelatedSubCustomerId)
@@ -628,7 +628,8 @@ public class CustomerRelationships : Milerel.API.Generated.CustomerInfo.Customer
                             || (oNewRelationship.PrimaryEmployerFlag && oRelationshipCheckAgainst.PrimaryEmployerFlag)
                             )
                         {
-                            blnIsDataValid = this.AreRelationshipsConcurrent(oNewRelationship.BeginDate, oRelationshipCheckAgainst.BeginDate, oNewRelationship.EndDate, oRelationshipCheckAgainst.EndDate);
+                            if (this.AreRelationshipsConcurrent(oNewRelationship.BeginDate, oRelationshipCheckAgainst.BeginDate, oNewRelationship.EndDate, oRelationshipCheckAgainst.EndDate))
+                                blnIsDataValid = false;
 
                         }
                     }
