@@ -651,6 +651,7 @@ namespace Milerel.API.Base.CustomerInfo
 						_ValidatedAddressResponse = response;
 					}
 
+					response = _ValidatedAddressResponse;
 					// An empty Status and StatusCode mean success. Success raises a confirmation
 					// that shows both the entered address and the address as the service would
 					// format it.
@@ -1430,7 +1431,7 @@ namespace Milerel.API.Base.CustomerInfo
 						var poDataSet =
 							CachedCustomerAddressStructure.GetCachedData(BusinessContext, CountryCode);
 
-						foreach (CachedCustomerAddressStructure poRow in poDataSet)
+						foreach (CachedCustomerAddressStructure poRow in poDataSet ?? new List<CachedCustomerAddressStructure>())
 						{
 							PropertyInfo myPropertyInfo = null;
 							bool blnFoundFlag = false;
