@@ -163,6 +163,20 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AnIndividualIsTakenAsTheAttentionOfAnAddress()
+        {
+            var addresses = (Generated.CustomerInfo.CustomerAddressDetails)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "CustomerAddressDetails");
+            addresses.Filter.Add("MasterCustomerId", "000000000078");
+            addresses.Filter.Add("SubCustomerId", "0");
+            addresses.Fill();
+
+            addresses[0].AttentionMasterCustomer = "000000000079";
+
+            Assert.AreEqual("000000000079", addresses[0].AttentionMasterCustomer);
+            Assert.AreEqual(0, addresses[0].ValidationIssues.Count);
+        }
+
+        [TestMethod]
         public void ANewConstituentIsAskedAboutTheUserDefinedChecksMatchesWhenTheSettingIsOn()
         {
             var customer = (Generated.CustomerInfo.Customer)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "IndividualCustomers").Add();

@@ -112,10 +112,9 @@ namespace Milerel.API.Base.CustomerInfo
             {
                 if (this.AttentionCustomer != null)
                 {
-                    // The issue is asserted as soon as an attention customer resolves, whatever
-                    // its RecordType; only the RecordType check below decides whether the ID is
-                    // kept.
-                    this.ValidationIssues.Assert(true, new Milerel.API.Core.Validation.IssueBase("ATTENTION_CUSTOMER_HAS_TO_BE_AN_INDIVIDUAL_ISSUE", this, "AttentionCustomer"));
+                    // The issue is asserted only when the resolved attention customer is not an
+                    // individual; the RecordType check below decides whether the ID is kept.
+                    this.ValidationIssues.Assert(this.AttentionCustomer.RecordType != "I", new Milerel.API.Core.Validation.IssueBase("ATTENTION_CUSTOMER_HAS_TO_BE_AN_INDIVIDUAL_ISSUE", this, "AttentionCustomer"));
                     if (this.AttentionCustomer.RecordType == "I")
                     {
                         this.AttentionLine = this.AttentionCustomer.LabelName;
@@ -572,9 +571,8 @@ namespace Milerel.API.Base.CustomerInfo
 
             ImposeRequiredAndMaxLength();
 
-            // The cast throws InvalidCastException when the parent is something other than a
-            // Customer.
-            var oCustomer = (Milerel.API.Generated.CustomerInfo.Customer)this.ParentObject;
+            // The job title is copied only when the parent is a Customer.
+            var oCustomer = this.ParentObject as Milerel.API.Generated.CustomerInfo.Customer;
             if (oCustomer != null)
                 this.JobTitle = oCustomer.PrimaryJobTitle;
 
@@ -1655,7 +1653,7 @@ namespace Milerel.API.Base.CustomerInfo
 
             if (this._oCommitteeMembers.Count > 0)
             {
-                this.ValidationIssues.Assert(true, new Milerel.API.Core.Validation.IssueBase("BAD_ADDRESS_ISSUE", this, "BadAddresss"));
+                this.ValidationIssues.Assert(true, new Milerel.API.Core.Validation.IssueBase("BAD_ADDRESS_ISSUE", this, "BadAddress"));
                 blnAllowUserToMarkBad = ProcessUserResponse();
             }
             _logger.Debug("End method: CanMarkAddressBad");
@@ -1672,15 +1670,20 @@ namespace Milerel.API.Base.CustomerInfo
             bool blnReturn = true;
             string strKey = string.Empty;
 
-            // This key uses "BadAddress", while CanMarkAddressBad asserts the issue with
-            // "BadAddresss"; the lookup finds only an issue whose key matches exactly.
+            // This key uses "BadAddress", the same as CanMarkAddressBad uses when it asserts the
+            // issue; the lookup finds only an issue whose key matches exactly.
             strKey = IssueBase.GetIssueKey("BAD_ADDRESS_ISSUE", this, "BadAddress");
             IssueBase oIssue = this.ValidationIssues[strKey];
 
-            // No response yet, or Cancel, stops the caller; No falls through and returns true
+            // No response yet, or Cancel, stops the caller; No clears the issue and returns false
             // without marking the address bad.
             if (((oIssue != null) && (oIssue.Responded == false)) || ((oIssue != null) && (oIssue.Responded == true) && (oIssue.Response.StandardResponseValue == StandardResponseEnum.Cancel)))
             {
+                blnReturn = false;
+            }
+            else if ((oIssue != null) && (oIssue.Responded == true) && (oIssue.Response.StandardResponseValue == StandardResponseEnum.No))
+            {
+                this.ValidationIssues.Remove(oIssue);
                 blnReturn = false;
             }
             else if ((oIssue != null) && (oIssue.Responded == true) && (oIssue.Response.StandardResponseValue == StandardResponseEnum.Yes))
