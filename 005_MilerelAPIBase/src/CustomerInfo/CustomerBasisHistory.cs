@@ -226,7 +226,7 @@ namespace Milerel.API.Base.CustomerInfo
                 string strResponseValue = "";
                 
                 // The first pass raises the question and returns true; a later pass reads the
-                // answer and returns false.
+                // answer and returns false once it has been given.
                 if(!ValidationIssues.Contains(strIssueKey))
                 {
                     ValidationIssues.Assert(true, new IssueBase("CONFIRM_RENEWED_PROFORMA_ORDER_RECALCULATION_ISSUE", this));
@@ -245,6 +245,10 @@ namespace Milerel.API.Base.CustomerInfo
                             oCustomerBasisHistoriesCollection.MasterCustomerId = MasterCustomerId;
                             oCustomerBasisHistoriesCollection.SubCustomerId = SubCustomerId;
                         }
+                    }
+                    else
+                    {
+                        blnIssueExists = true;
                     }
                 }
             }
