@@ -158,6 +158,11 @@ namespace Milerel.API.Base.CustomerInfo
 
             CustomerCommunicationEmergencyContacts cces = null;
             cces = this.GetCollection(NamespaceEnum.CustomerInfo, "CustomerCommunicationEmergencyContacts") as CustomerCommunicationEmergencyContacts;
+            if (this.Container == null)
+            {
+                _logger.Debug("End method: GetNextPrioritySeq");
+                return -1;
+            }
             // A lone record in the container with a usable customer key gets its priority from the
             // records already stored for that customer.
             if ((this.Container as CustomerCommunicationEmergencyContacts).Count == 1 &&  !String.IsNullOrEmpty(this.MasterCustomerId) && this.SubCustomerId > -1)
