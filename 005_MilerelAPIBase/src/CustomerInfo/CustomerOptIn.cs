@@ -132,10 +132,11 @@ namespace Milerel.API.Base.CustomerInfo
 
         public void SetOptionDescription()
         {
-	        // First throws when OptionShortName has no matching cached code.
-	        OptionDescription =
+	        // The description is left empty when OptionShortName has no matching cached code.
+	        var match =
 		        CachedApplicationCode.GetCachedData(BusinessContext, "CUS", "OPT_IN_INTEREST_AREA")
-			        .First(code => code.Code == OptionShortName).Description;
+			        .FirstOrDefault(code => code.Code == OptionShortName);
+	        OptionDescription = match != null ? match.Description : string.Empty;
         }
 
         public void SetOptionTypeCode()
