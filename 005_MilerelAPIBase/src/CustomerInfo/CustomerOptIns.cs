@@ -71,6 +71,7 @@ namespace Milerel.API.Base.CustomerInfo
                 Milerel.API.Generated.CustomerInfo.Customers oCustomer = null;
                 _MasterCustomerID = MasterCustomerID;
                 _SubCustomerID = SubCustomerID;
+                _CustomerPreferredDefault = string.Empty;
                 oCustomer = this.GetCollection(TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "Customers") as Milerel.API.Generated.CustomerInfo.Customers;
                 oCustomer.Fill(_MasterCustomerID, _SubCustomerID);
                 if (oCustomer.Count == 1 && oCustomer[0].PreferredCommMethodCode.Length > 0)
