@@ -422,10 +422,11 @@ namespace Milerel.API.Base.CustomerInfo
                 contacts.Filter.Add("SubCustomerID", SubCustomerId.ToString());
                 contacts.Filter.Add("CustomerRelationshipType", "Contact");
                 contacts.Filter.Add("PrimaryContactFlag", "Y");
+                contacts.Filter.Add("CustomerRelationshipId", QueryOperatorEnum.NotEqual, CustomerRelationshipId.ToString());
                 contacts.Fill();
                 // Existing primary contacts are checked only when this link claims to be primary.
-                // The fill runs either way. Because the filter does not exclude this row,
-                // re-saving a link that is already primary finds itself and asks again.
+                // The fill runs either way. The filter excludes this row, so re-saving a link
+                // that is already primary does not find itself.
                 if (PrimaryContactFlag && contacts.Count > 0)
                 {
                     issueKey = IssueBase.GetIssueKey("ANOTHER_PRIMARY_CONTACT_EXISTS_ISSUE", this, string.Empty);
@@ -719,10 +720,8 @@ namespace Milerel.API.Base.CustomerInfo
                             if (issueResponse.ToLower() == "yes")
                             {
                                 _UpdateEndDateForOtherCorporateSubsidiaryRelationships = true;
-                                // Only the first row found is remembered for ending, even when
-                                // several rows overlap, because the same field is overwritten on
-                                // each pass with row 0's id.
-                                _UpdateEndDateForOtherCorporateSubsidiaryRelationshipsCusRelationshipId = customerRelationships[0].CustomerRelationshipId;
+                                // The id of the overlapping row is remembered for ending.
+                                _UpdateEndDateForOtherCorporateSubsidiaryRelationshipsCusRelationshipId = row.CustomerRelationshipId;
                             }
                             else
                             {
@@ -761,6 +760,7 @@ namespace Milerel.API.Base.CustomerInfo
             customerRelationships.Fill();
             if (customerRelationships.Count > 0)
             {
+                ValidationIssues.Remove(Milerel.API.Core.Validation.IssueBase.GetIssueKey("DUPLICATE_RELATIONSHIP_ISSUE", this, null));
                 foreach (CustomerRelationship row in customerRelationships)
                 {
                     // Two periods clash if an existing one is still running on this begin date, or
@@ -776,7 +776,7 @@ namespace Milerel.API.Base.CustomerInfo
             else
             {
                 // With no matching rows, any duplicate issue left from an earlier validation is
-                // cleared. When rows exist but none overlap, an earlier issue is not cleared here.
+                // cleared. When rows exist, it is cleared before the loop and raised only on overlap.
                 ValidationIssues.Remove(Milerel.API.Core.Validation.IssueBase.GetIssueKey("DUPLICATE_RELATIONSHIP_ISSUE", this, null));
             }
             _logger.Debug("End method: CheckDuplicateRelationship");
