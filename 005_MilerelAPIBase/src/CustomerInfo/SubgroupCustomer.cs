@@ -102,7 +102,7 @@ namespace Milerel.API.Base.CustomerInfo
                 //NULL out the segment fields which will occur during post-create/update processing. 
                 //If it was null and never created, just NULL out the values
 
-                if (this.SegmentDescription == "")
+                if (string.IsNullOrEmpty(this.SegmentRuleCode))
                 {
                     this.SegmentQualifier1 = "";
                     this.SegmentQualifier2 = "";
