@@ -177,6 +177,19 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AOneDayShowKeepsItsEndDateAsLastRegistrationDate()
+        {
+            var show = (ExhibitionInfo.ExhibitionProduct)Global.GetCollection(Context, NamespaceEnum.ExhibitionInfo, "ExhibitionProducts").Add();
+            show.StartDate = new System.DateTime(2030, 5, 10);
+            show.EndDate = new System.DateTime(2030, 5, 10);
+
+            show.SetLastRefundAndRegistrationDate();
+
+            Assert.AreEqual(new System.DateTime(2030, 5, 10), show.EndDate);
+            Assert.AreEqual(new System.DateTime(2030, 5, 10), show.LastRegistrationDate);
+        }
+
+        [TestMethod]
         public void ANewConstituentIsAskedAboutTheUserDefinedChecksMatchesWhenTheSettingIsOn()
         {
             var customer = (Generated.CustomerInfo.Customer)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "IndividualCustomers").Add();

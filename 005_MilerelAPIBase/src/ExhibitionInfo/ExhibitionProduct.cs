@@ -82,7 +82,7 @@ namespace Milerel.API.Base.ExhibitionInfo
             }
 
             // Runs after the start-date check, so an end date just raised to equal the start date
-            // is then cleared by SetLastRefundAndRegistrationDate.
+            // is then kept and copied by SetLastRefundAndRegistrationDate.
             if (this.get_IsPropertyValueChanged("EndDate"))
             {
                 this.SetLastRefundAndRegistrationDate();
@@ -191,9 +191,9 @@ namespace Milerel.API.Base.ExhibitionInfo
         public virtual void SetLastRefundAndRegistrationDate()
         {
             _logger.Debug("Start method: SetLastRefundAndRegistrationDate");
-            // An end date not after the start date is cleared to MinValue rather than kept, e.g.
-            // start and end both 10 May clears the end date.
-            if (this.EndDate > this.StartDate)
+            // An end date before the start date is cleared to MinValue rather than kept, e.g.
+            // start 10 May and end 8 May clears the end date.
+            if (this.EndDate >= this.StartDate)
             {
                 this.LastRefundDate = this.EndDate;
                 this.LastRegistrationDate = this.EndDate;
