@@ -348,7 +348,7 @@ namespace Milerel.API.Base.ExhibitionInfo
                 {
                     // if the user has confirmed to re-calculate, that should handle it, because we had to have a new issue key to
                     //  trigger to dialog response... so the issue should no longer be valid
-                    if (oIssue.Responded == true && oIssue.Responses[StandardResponseEnum.YesNo] != null && oIssue.Response.Value == oIssue.Responses[StandardResponseEnum.YesNo].Value)
+                    if (oIssue.Responded == true && oIssue.Responses[StandardResponseEnum.Yes] != null && oIssue.Response.Value == oIssue.Responses[StandardResponseEnum.Yes].Value)
                     {
                         blnOption = true;
                         ValidationIssues.Remove(oIssue);
