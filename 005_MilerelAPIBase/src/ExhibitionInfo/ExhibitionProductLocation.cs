@@ -72,8 +72,8 @@ namespace Milerel.API.Base.ExhibitionInfo
         {
             get
             {
-                // Throws when CustomerInfo is null.
-                return this.CustomerInfo.LabelName;
+                // Returns null when CustomerInfo is null.
+                return this.CustomerInfo != null ? this.CustomerInfo.LabelName : null;
             }
         }
         #endregion
