@@ -150,7 +150,7 @@ namespace Milerel.API.Base.Lookups
             queryConfig.QueryParams = new TIMSS.SqlObjects.ParameterItems();
 
             string originalHashKey = databaseQuery;
-            originalHashKey = queryConfig.DependencyProperties == null ? originalHashKey : queryConfig.DependencyProperties.Keys.Aggregate(originalHashKey, (current, keyName) => current.Replace(string.Format("#{0}#", keyName), queryConfig.DependencyProperties[keyName].ToString()));
+            originalHashKey = queryConfig.DependencyProperties == null ? originalHashKey : queryConfig.DependencyProperties.Keys.Aggregate(originalHashKey, (current, keyName) => current.Replace(string.Format("#{0}#", keyName), queryConfig.DependencyProperties[keyName].ToString().Replace("'", "''")));
             hashKeyBuilder.AppendFormat("{0}.{1}.{2}.{3}.{4}", "QUERYLOOKUP", businessContext.OrgId, businessContext.OrgUnitId, businessContext.UserId, originalHashKey);
 
             queryConfig.HashKey = hashKeyBuilder.ToString();
