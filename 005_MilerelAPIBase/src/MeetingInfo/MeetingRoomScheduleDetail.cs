@@ -90,12 +90,12 @@ namespace Milerel.API.Base.MeetingInfo
 		/// <returns>Returns true if the room selected assignments are valid, false otherwise.</returns>
 		public virtual bool IsRoomAssignmentValid()
 		{
-			// New objects return before the query is run, so only saved schedule rows are checked
+			// Deleted objects return before the query is run, so new and saved schedule rows are checked
 			// against the other bookings of the same facility room.
 			MeetingRoomScheduleDetails oRoomScheduleDetails = (MeetingRoomScheduleDetails)Global.GetCollection(this.BusinessContext, NamespaceEnum.MeetingInfo, "MeetingRoomScheduleDetails");
 
-			//No need for validation, if object state is NEW
-			if (ObjectState == TIMSS.Enumerations.BusinessObjectState.BO_New)
+			//No need for validation, if object state is DELETED
+			if (ObjectState == TIMSS.Enumerations.BusinessObjectState.BO_Deleted)
 			{
 				return true;
 			}
