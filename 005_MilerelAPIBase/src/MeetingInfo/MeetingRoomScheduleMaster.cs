@@ -117,9 +117,9 @@ namespace Milerel.API.Base.MeetingInfo
 		{
 			this.FacilityRoomID = value;
 			set_ReadOnly("ConfigurationCode", string.IsNullOrEmpty(this.FacilityRoomID));
-			// Unlike the same rule in Validate, this line reads ProductInfo without a null check
+			// Like the same rule in Validate, this line checks ProductInfo for null
 			// first.
-			set_Required("ConfigurationCode", !string.IsNullOrEmpty(FacilityRoomID) && ProductId > 0 && !this.ProductInfo.IsFACProduct && this.MeetingProduct != null && !this.MeetingProduct.EnforceMasterBlockFlag);
+			set_Required("ConfigurationCode", !string.IsNullOrEmpty(FacilityRoomID) && ProductId > 0 && this.ProductInfo != null && !this.ProductInfo.IsFACProduct && this.MeetingProduct != null && !this.MeetingProduct.EnforceMasterBlockFlag);
 
 			// A new booking gets a room-schedule collection from the business context, and any
 			// entries it already has are copied into that collection.
@@ -181,10 +181,10 @@ namespace Milerel.API.Base.MeetingInfo
 					((this.ParentObject is Model.ProductMeeting && ((Model.ProductMeeting)this.ParentObject).RoomScheduleMasters != null) ||
 					(this.ParentObject is Model.MeetingProductLocation && ((Model.MeetingProductLocation)this.ParentObject).RoomScheduleMasters != null)))
 				{
-					// Each window here is widened by this booking's set-up and breakdown times on
-					// both sides. The check is a half-open interval test, so a window that starts
+					// Each window here is widened by its own booking's set-up and breakdown times.
+					// The check is a half-open interval test, so a window that starts
 					// exactly when the other one ends does not clash.
-					bool isNewDatesValidated = (((StartDate.AddMinutes(-SetupTime) >= masterRoom.StartDate.AddMinutes(-SetupTime)) && (StartDate.AddMinutes(-SetupTime) < masterRoom.EndDate.AddMinutes(BreakdownTime))) || ((masterRoom.StartDate.AddMinutes(-SetupTime) >= StartDate.AddMinutes(-SetupTime)) && (masterRoom.StartDate.AddMinutes(-SetupTime) < EndDate.AddMinutes(BreakdownTime)))) ? true : false;
+					bool isNewDatesValidated = (((StartDate.AddMinutes(-SetupTime) >= masterRoom.StartDate.AddMinutes(-masterRoom.SetupTime)) && (StartDate.AddMinutes(-SetupTime) < masterRoom.EndDate.AddMinutes(masterRoom.BreakdownTime))) || ((masterRoom.StartDate.AddMinutes(-masterRoom.SetupTime) >= StartDate.AddMinutes(-SetupTime)) && (masterRoom.StartDate.AddMinutes(-masterRoom.SetupTime) < EndDate.AddMinutes(BreakdownTime)))) ? true : false;
 
 					if (isNewDatesValidated)
 					{
