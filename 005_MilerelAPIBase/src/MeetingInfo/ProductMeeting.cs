@@ -60,10 +60,10 @@ namespace Milerel.API.Base.MeetingInfo {
             ValidationIssues.Assert(Capacity < Registrations, new Milerel.API.Core.Validation.IssueBase("MTG_CAPACITY_LESS_THAN_REGISTRATION_ISSUE", this, string.Empty));
             ValidationIssues.Assert(WaitListCapacity < WaitListRegistrations, new Milerel.API.Core.Validation.IssueBase("MTG_WAITLIST_CAPACITY_LESS_THAN_WAITLIST_REGISTRATION_ISSUE", this, string.Empty));
 
-            // TotalDays is fractional, so any end later than the start sets the flag (09:00 to
-            // 17:00 on one day gives 0.33). Only an end equal to or before the start leaves it
-            // false.
-            MultiDayFlag = (EndDate - StartDate).TotalDays > 0 || (EndDate.Date > StartDate.Date && (EndDate - StartDate).TotalHours < 24);
+            // TotalDays is fractional, so a span of at least one full day sets the flag, and a
+            // shorter span sets it only when the end falls on a later date (09:00 to 17:00 on one
+            // day gives 0.33 and leaves it false).
+            MultiDayFlag = (EndDate - StartDate).TotalDays >= 1 || (EndDate.Date > StartDate.Date && (EndDate - StartDate).TotalHours < 24);
             // ValidFlag is set here from the setup check, and AfterValidate may overwrite it
             // again.
             ValidFlag = ProductCommon.HelperObject.IsProductSetUpValid(this, MeetingProduct.Product);
@@ -287,6 +287,9 @@ namespace Milerel.API.Base.MeetingInfo {
                 else {
                     this.ValidationIssues.Assert(true, new Milerel.API.Core.Validation.IssueBase("MTG_ATTENDANCE_DEFAULT_FLAG_CHANGE_ISSUE", this, string.Empty));
                 }
+            }
+            else {
+                AttendanceDefaultFlag = _AttendanceDefaultFlagNewValue;
             }
         }
 
