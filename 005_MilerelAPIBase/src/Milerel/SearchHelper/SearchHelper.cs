@@ -429,9 +429,9 @@ namespace Milerel.SearchHelper
                     queryProperty.ShowInResults = param.ShowInResults;
                     queryProperty.SortOrder = param.SortOrder;
                     queryProperty.SortDirection = param.SortDirection;
-                    // A non-empty DefaultValue wins over SearchValue, so a user-entered value is
-                    // ignored whenever a default is configured.
-                    queryProperty.Value = String.IsNullOrEmpty(param.DefaultValue) ? param.SearchValue : param.DefaultValue;
+                    // A non-empty SearchValue wins over DefaultValue; the default is used only
+                    // when no search value was entered.
+                    queryProperty.Value = String.IsNullOrEmpty(param.SearchValue) ? param.DefaultValue : param.SearchValue;
                     _SearchObject.Parameters.Add(queryProperty);
                 }
             }
