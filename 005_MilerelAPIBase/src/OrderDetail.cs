@@ -220,7 +220,7 @@ namespace Milerel.API.Base
             /// </summary>
             public virtual bool SetCertificationValues()
             {
-                if (IsCertificationExists())
+                if (!IsCertificationExists())
                 {
                     return false;
                 }
