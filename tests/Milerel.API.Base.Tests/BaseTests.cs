@@ -249,5 +249,18 @@ namespace Milerel.API.Base.Tests
 
             Assert.AreEqual(0, vouchers.CreateRefundForSingleReceiptAndMultipleOrderLines(2, "9000000312", new[] { 1, 2 }, new[] { 5m, 10m }, true, false, null, orders[0], 15m, 15m).Count);
         }
+
+        [TestMethod]
+        public void ACancellationKeepsTheDateItIsAskedFor()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            orders.Filter.Add("OrderNumber", "1000000000");
+            orders.Fill();
+            var date = new System.DateTime(2024, 6, 15);
+
+            var result = new OrderInfo.CancellationHelper().CreateCancellation((OrderInfo.OrderMaster)orders[0], null, 1, date);
+
+            Assert.AreEqual(date, result.CancellationValue.CancellationDate);
+        }
     }
 }

@@ -76,11 +76,10 @@ namespace Milerel.API.Base.OrderInfo
             oCancellation.CancellationDetails = new List<CancellationDetailDTO>();
             oCancellation.OrderNumber = oOrderMaster.OrderNumber;
             oCancellation.InvoiceCurrency = oOrderMaster.CurrencyCode;
-            // Last day of the current server month: add one month, then step back by today's day
-            // number. Example: on 14 March, 14 April minus 14 days gives 31 March. On 31 January,
-            // AddMonths clamps to 28 or 29 February, and subtracting 31 days lands on 28 or 29
-            // January rather than 31 January.
-            oCancellation.CancellationDate = Global.ServerDateTime.Date.AddMonths(1).AddDays(Global.ServerDateTime.Date.Day * -1);
+            // Last day of the current server month: go back to the first of the month, add one
+            // month, then step back one day. Example: on 14 March, 1 April minus 1 day gives
+            // 31 March. On 31 January, 1 February minus 1 day gives 31 January.
+            oCancellation.CancellationDate = Global.ServerDateTime.Date.AddDays(1 - Global.ServerDateTime.Date.Day).AddMonths(1).AddDays(-1);
             oCancellation.DefaultWriteOffFlag = CachedApplicationParameter.GetParameterValue<bool>("ORD", "DEFAULT_WRITE_OFF_ON_CANCEL");
         }
 
@@ -409,8 +408,8 @@ namespace Milerel.API.Base.OrderInfo
             this.CancellationOrderMaster = oOrderMaster;
             this.Cancellation = oCancellation;
 
-            // This is set before AssignCancellationValues runs, and that method overwrites
-            // CancellationDate with month end. So a date passed in here does not survive.
+            // AssignCancellationValues overwrites CancellationDate with month end, so a date
+            // passed in here is set again after that method runs.
             if (cancellationDate != DateTime.MinValue)
                 this.Cancellation.CancellationDate = cancellationDate;
 
@@ -428,6 +427,8 @@ namespace Milerel.API.Base.OrderInfo
             // The order matters: header values and the discount setting first, then the line
             // entries, then the amounts that depend on both.
             AssignCancellationValues(oOrderMaster, oCancellation);
+            if (cancellationDate != DateTime.MinValue)
+                this.Cancellation.CancellationDate = cancellationDate;
             AddNewCancellationDetails(TerminateStandingOrder, IncludeStandingOrderUnshippedLines);
             AssignCancellationDetailValues(oOrderMaster, oCancellation, computableOrderMaster);
 
@@ -660,7 +661,7 @@ namespace Milerel.API.Base.OrderInfo
 
         /// <summary>
         /// Looks up the GL company for an account in the order's organisation. It asserts an issue
-        /// when no account is found and then indexes [0] anyway.
+        /// and returns null when no account is found.
         /// </summary>
         protected virtual string GetCompanyForAccount(string pstrAccount)
         {
@@ -670,7 +671,7 @@ namespace Milerel.API.Base.OrderInfo
                 var glAccountMasters = this.CancellationOrderMaster.GetCollection(Enums.NamespaceEnum.GeneralLedgerInformation, "GLAccountMasters") as GLAccountMasters;
                 glAccountMasters.Fill(this.CancellationOrderMaster.BusinessContext.OrgId, pstrAccount);
                 this.CancellationOrderMaster.ValidationIssues.Assert(glAccountMasters.Count == 0, new IssueBase("INVALID_GL_ACCOUNT_SETUP_ISSUE", this.CancellationOrderMaster, "pstrAccount"));
-                strReturnValue = glAccountMasters[0].CompanyNumber;
+                strReturnValue = glAccountMasters.Count > 0 ? glAccountMasters[0].CompanyNumber : null;
             }
 
             return strReturnValue;
@@ -929,10 +930,10 @@ namespace Milerel.API.Base.OrderInfo
                     if (cancellationDetail.CancellationMode == CancelMode.RETURN && cancellationDetail.IsSelectedForCancellation)
                     {
                         // Sub-line return quantity is scaled by the parent's ratio. Example: sub
-                        // 4, parent 2, parent returning 1 gives 4 / 2 × 1 = 2. These are long
-                        // integers, so the division truncates: sub 3 with parent 2 gives 3 / 2 × 1
-                        // = 1.
-                        cancellationDetail.RequestedReturnQuantity = cancellationDetail.OriginalQuantity / cancelDetail.OriginalQuantity * cancelDetail.RequestedReturnQuantity;
+                        // 4, parent 2, parent returning 1 gives 4 × 1 / 2 = 2. These are long
+                        // integers, so the multiplication comes first and only the final division
+                        // truncates: sub 3 with parent 2 gives 3 × 1 / 2 = 1.
+                        cancellationDetail.RequestedReturnQuantity = cancellationDetail.OriginalQuantity * cancelDetail.RequestedReturnQuantity / cancelDetail.OriginalQuantity;
                     }
                 }
             }
@@ -2525,7 +2526,7 @@ namespace Milerel.API.Base.OrderInfo
                 {
                     orderDetail.PackageDiscount = orderDetail.Product.PackageDiscountPct;
                 }
-                orderDetail.ActualExtendedAmount = orderDetail.ActualUnitPrice * remainingQty - orderDetail.ActualUnitDiscount * remainingQty - orderDetail.AgencyUnitDiscount * remainingQty - orderDetail.ActualCouponAmount;
+                orderDetail.ActualExtendedAmount = orderDetail.ActualUnitPrice * remainingQty - orderDetail.ActualUnitDiscount * remainingQty - orderDetail.ActualAgencyUnitDiscount * remainingQty - orderDetail.ActualCouponAmount;
             }
             else
             {
@@ -2899,9 +2900,9 @@ namespace Milerel.API.Base.OrderInfo
                                                 }
                                             }
                                             // Here RequestedReturnQuantity / ReturnedQuantity
-                                            // divides two integer quantities before the
-                                            // multiplication. Any ratio below 1 becomes 0.
-                                            dTaxAmount = Currency.Round((oFarTxnDetail.BaseAmount + dVatAmount) * (cancelDetail.RequestedReturnQuantity / orderDetail.ReturnedQuantity), Cancellation.InvoiceCurrency);
+                                            // is divided in decimal before the
+                                            // multiplication, so a ratio below 1 keeps its fraction.
+                                            dTaxAmount = Currency.Round((oFarTxnDetail.BaseAmount + dVatAmount) * (Convert.ToDecimal(cancelDetail.RequestedReturnQuantity) / orderDetail.ReturnedQuantity), Cancellation.InvoiceCurrency);
                                         }
                                         else if (orderDetail.BaseShipTaxAmount > decimal.Zero && oFarTxnDetail.TransactionFunctionCode.StringsEqual("VAT") && !oAllCurrentTxn.TransactionTypeCode.StringsEqual("6"))
                                         {
@@ -3112,7 +3113,7 @@ namespace Milerel.API.Base.OrderInfo
                 orderDetail.SetLineStatusDate(Global.App.ServerDateTime.Date);
 
                 orderDetail.set_ReadOnly("ReturnedQuantity", false);
-                orderDetail.ReturnedQuantity = orderDetail.ReturnedQuantity + orderDetail.OrderQuantity;
+                orderDetail.ReturnedQuantity = orderDetail.RequestedQuantity;
 
                 orderDetail.ActualUnitPrice = decimal.Zero;
                 orderDetail.ActualUnitDiscount = decimal.Zero;
