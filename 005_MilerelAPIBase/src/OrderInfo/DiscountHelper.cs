@@ -53,11 +53,12 @@ namespace Milerel.API.Base.OrderInfo
             DiscountOrderMaster = orderMaster;
             RefetchDiscountOnInvoicedLine = boolRefetchLineLevelDiscountOnInvoicedLine;
             OrderDiscounts = new List<QualifiedDiscount>();
+            ErrorExists = false;
 
             FetchAllDiscounts();
             ValidateDiscounts();
             ApplyDiscounts();
-            return true;
+            return !ErrorExists;
         }
 
         /// <summary>
