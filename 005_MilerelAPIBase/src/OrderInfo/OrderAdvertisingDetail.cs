@@ -125,7 +125,7 @@ namespace Milerel.API.Base.OrderInfo
                 {
                     // Earned page percent is only set for rate codes that credit earned pages; the
                     // frequency credit quantity is set either way.
-                    if (ParentDetailObject.RateCodeItem.CreditsAdvertisingEarnedPageFlag)
+                    if (ParentDetailObject.RateCodeItem != null && ParentDetailObject.RateCodeItem.CreditsAdvertisingEarnedPageFlag)
                         this.EarnedPagePercent = ParentDetailObject.Product.AdvertisingProduct.AdSize.AdSizePercent;
                     this.FrequencyCreditQuantity = ParentDetailObject.Product.AdvertisingProduct.AdSize.FrequencyCreditQuantity;
                 }
@@ -141,8 +141,9 @@ namespace Milerel.API.Base.OrderInfo
             }
             if (ParentDetailObject.AdvertisingMedia != null)
             {
-                // This reads Product.AdvertisingProduct without the null check used above.
-                this.InvoiceRuleCode = ParentDetailObject.Product.AdvertisingProduct.InvoiceRuleCode;
+                // InvoiceRuleCode is taken from Product.AdvertisingProduct when the product has one.
+                if (ParentDetailObject.Product.AdvertisingProduct != null)
+                    this.InvoiceRuleCode = ParentDetailObject.Product.AdvertisingProduct.InvoiceRuleCode;
                 // Done before GetAdDate, which returns MinValue for linked media types unless
                 // LinkedProductId is already set.
                 if (ParentDetailObject.AdvertisingMedia.LinkedProductId > 0)
@@ -270,12 +271,12 @@ namespace Milerel.API.Base.OrderInfo
             set_ReadOnly("PsaAdFlag", !this.MasterProductFlag);
             // The issue and supplement sequence can be edited only on master lines for issue-based
             // media.
-            set_ReadOnly("IssueSeq", !this.MasterProductFlag || !string.Equals(ParentDetailObject.AdvertisingMedia.MediaTypeCode, "ISSUE_BASED"));
-            set_ReadOnly("SupplementSeq", !this.MasterProductFlag || !string.Equals(ParentDetailObject.AdvertisingMedia.MediaTypeCode, "ISSUE_BASED"));
+            set_ReadOnly("IssueSeq", !this.MasterProductFlag || ParentDetailObject.AdvertisingMedia == null || !string.Equals(ParentDetailObject.AdvertisingMedia.MediaTypeCode, "ISSUE_BASED"));
+            set_ReadOnly("SupplementSeq", !this.MasterProductFlag || ParentDetailObject.AdvertisingMedia == null || !string.Equals(ParentDetailObject.AdvertisingMedia.MediaTypeCode, "ISSUE_BASED"));
             set_ReadOnly("AdvertisementId", !this.MasterProductFlag);
             // Web delivery method can be edited only for term-based internet media, whatever the
             // line type.
-            set_ReadOnly("WebDeliveryMethodCode", (!string.Equals(ParentDetailObject.AdvertisingMedia.MediaTypeCode, "TERM_BASED") || !ParentDetailObject.AdvertisingMedia.InternetMediaFlag));
+            set_ReadOnly("WebDeliveryMethodCode", (ParentDetailObject.AdvertisingMedia == null || !string.Equals(ParentDetailObject.AdvertisingMedia.MediaTypeCode, "TERM_BASED") || !ParentDetailObject.AdvertisingMedia.InternetMediaFlag));
             set_ReadOnly("AdvertisementStatusCode", !this.MasterProductFlag);
             set_ReadOnly("SignatureDate", !this.MasterProductFlag);
             // Received dates follow CanUpdateReceivedDate, so a date already recorded on the
