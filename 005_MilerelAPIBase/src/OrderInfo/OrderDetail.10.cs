@@ -459,7 +459,7 @@ namespace Milerel.API.Base.OrderInfo
                             # endregion
                         #region case "A":
 						case "A":
-                            if (this.InvoiceNumber.Length >= 0 && !StringsEqual(this.LineStatusCode, "H"))
+                            if (this.InvoiceNumber.Length > 0 && !StringsEqual(this.LineStatusCode, "H"))
                             {
                                 _isInvalidStatusChange = IsInvalidStatusChangeIssueReqd(IsMasterChange, "");
                                 return !_isInvalidStatusChange;
