@@ -240,9 +240,11 @@ namespace Milerel.API.Base.OrderInfo
                     OrderFundRaisingDetail.PledgePeriods = PledgePeriods;
                     OrderFundRaisingDetail.PledgeStartDate = PledgeStartDate;
                     OrderFundRaisingDetail.PledgeEndDate = PledgeEndDate;
-                    // The installment amount is set to the whole line total, not the total divided
-                    // by the number of periods.
-                    OrderFundRaisingDetail.InstallmentAmount = this.BaseTotalAmount;
+                    // The installment amount is the line total divided by the number of periods.
+                    // With no counted periods it stays at the whole line total.
+                    OrderFundRaisingDetail.InstallmentAmount = PledgePeriods > 0
+                        ? TIMSS.Common.Currency.Round(this.BaseTotalAmount / PledgePeriods, BaseCurrency)
+                        : this.BaseTotalAmount;
                 }
             }
         }
