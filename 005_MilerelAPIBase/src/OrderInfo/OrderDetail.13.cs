@@ -408,8 +408,8 @@ namespace Milerel.API.Base.OrderInfo
             }
 
             //Production bug #TI 7176
-            if (success && ( OrderDate < oCachedOrderCoupon.EffectiveBeginDate.Date || 
-                              (oCachedOrderCoupon.EffectiveEndDate.Date != DateTime.MinValue && oCachedOrderCoupon.EffectiveEndDate.Date < OrderDate) ) )  
+            if (success && ( OrderDate.Date < oCachedOrderCoupon.EffectiveBeginDate.Date || 
+                              (oCachedOrderCoupon.EffectiveEndDate.Date != DateTime.MinValue && oCachedOrderCoupon.EffectiveEndDate.Date < OrderDate.Date) ) )  
             {
                 if (checkCouponValidtyMsg)
                 {

@@ -190,8 +190,8 @@ namespace Milerel.API.Base.OrderInfo
                 {
                     // An end date of DateTime.MinValue means the discount has no end. Both dates
                     // are compared without their time part.
-                    if (OrderDate < productDiscountItem.EffectiveBeginDate.Date ||
-                        (productDiscountItem.EffectiveEndDate.Date != DateTime.MinValue && productDiscountItem.EffectiveEndDate.Date < OrderDate))
+                    if (OrderDate.Date < productDiscountItem.EffectiveBeginDate.Date ||
+                        (productDiscountItem.EffectiveEndDate.Date != DateTime.MinValue && productDiscountItem.EffectiveEndDate.Date < OrderDate.Date))
                     {
                         // Discount ID selected does not apply between this date.
                         string strDates = "";
