@@ -269,7 +269,7 @@ namespace Milerel.API.Base.OrderInfo
 		{
 			CancellationHelper oCancel = Global.GetHelperObject<CancellationHelper>( NamespaceEnum.Core , "CancellationHelper" ) ;
 			// A cancellation is built for this one line only. The flag selects its mode: true
-			// means prorate by server date with no write-off, and false means a full cancel with
+			// means prorate by the effective date with no write-off, and false means a full cancel with
 			// write-off.
 			CancellationProcessResult oCancellationProcessResult = oCancel.CreateCancellation( (OrderMaster)this.OrderMaster , null , OrderLineNumber , EffectiveDate , false , false , false ) ;
 			CancellationDTO oCancellationDto = oCancellationProcessResult.CancellationValue;
@@ -280,7 +280,7 @@ namespace Milerel.API.Base.OrderInfo
 			if(IsProrateFlag)
 			{
 				oCancelDataContract.RequestedRecognitionCode = "PRORATE";
-				oCancelDataContract.RequestedProrationDate = Global.App.ServerDateTime.Date;
+				oCancelDataContract.RequestedProrationDate = EffectiveDate;
 			}
 			oCancelDataContract.IsSelectedForCancellation = true;
 			
@@ -402,12 +402,12 @@ namespace Milerel.API.Base.OrderInfo
 			}
 			else
 			{
-				// No next issue means no end can be found. CycleEndDate becomes MinValue, which
+				// No next issue means no end can be found. The new end date becomes MinValue, which
 				// the check below turns into a failure.
-				CycleEndDate = DateTime.MinValue;
+				_NewCycleEndDateForTransferedFromLine = DateTime.MinValue;
 			}
 
-			if(CycleEndDate == DateTime.MinValue)
+			if(_NewCycleEndDateForTransferedFromLine == DateTime.MinValue)
 			{
 				ValidationIssues.Assert(true, new IssueBase("ORD_TRANSFER_OF_SUBSCRIPTION_FAILED", this, null,"Unable to determine new end date for source order line."));
 				return false;
@@ -660,7 +660,7 @@ namespace Milerel.API.Base.OrderInfo
 			{
 
 				oDetail = oBOC.Add();
-				for( int i = 0 ; i <= in_oDetail.Schema.ValueProperties.Count ; i++ )
+				for( int i = 0 ; i < in_oDetail.Schema.ValueProperties.Count ; i++ )
 				{
 					sColumnName = in_oDetail.SourceRow.Table.Columns[i].ColumnName.ToUpper();
 					oDetail.SourceRow[i] = in_oDetail.SourceRow[i];
