@@ -563,19 +563,24 @@ namespace Milerel.API.Base.OrderInfo {
 
 				strKey = string.Format("{0}|{1}|{2}", oInvProdDetail.ProductId, oInvProdDetail.WarehouseId, oInvProdDetail.BinLocation);
 				// Stock left in this bin after earlier lines of the order. For example, a net
-				// available quantity of 10 with 4 already used leaves 6. A negative result would
-				// make the back-order split below larger than the order quantity.
-				iUsedCurrentQuantity = iCurrentAvailableQty - OrderMaster.GetUsedInventoryQuantity(strKey);
+				// available quantity of 10 with 4 already used leaves 6. The result
+				// is kept between 0 and the line's quantity.
+				iUsedCurrentQuantity = Math.Max(0, Math.Min(iOrderQty, iCurrentAvailableQty - OrderMaster.GetUsedInventoryQuantity(strKey)));
 				ProrateLineForAvailableQuantity(iUsedCurrentQuantity, oInvProdDetail.WarehouseId, oInvProdDetail.BinLocation);
 				AddToUsedInventory(strKey, iUsedCurrentQuantity);
 				// With a manual warehouse everything the bin can't cover goes to a back-order line
 				// in that same warehouse and bin. For example, an order of 8 with 6 usable gives a
 				// back order of 2.
-				SplitDetailLine((iOrderQty - iUsedCurrentQuantity), "B", oInvProdDetail.WarehouseId, oInvProdDetail.BinLocation);
+				if (iOrderQty > iUsedCurrentQuantity) {
+					SplitDetailLine((iOrderQty - iUsedCurrentQuantity), "B", oInvProdDetail.WarehouseId, oInvProdDetail.BinLocation);
+				}
 			}
 			else {
 				if (IsFetchNonPosWarehouse) {
-						oInvProdDetails = GetInventoryDetails(ProductId, false);
+						var oNonPosInvProdDetails = GetInventoryDetails(ProductId, false);
+						if (oNonPosInvProdDetails != null) {
+							oInvProdDetails = oNonPosInvProdDetails;
+						}
 						//189 reset fulfillment code for non pos warehouse
 						FulfillStatusCode = "N";
 					}

@@ -216,7 +216,7 @@ namespace Milerel.API.Base.OrderInfo
                 if ((AvailableQuantity - tUsedQty) <= 0 && Product.InventoryProduct.InventoriedFlag)
                 {
                     if (this.OrderMaster.PosFlag & IsPOSWarehouse)
-                        oInvProdDetails = GetInventoryDetails(this.ProductId, false); //In POS, if there is no inventory for the product we need to get the default warehouse and bin.
+                        oInvProdDetails = GetInventoryDetails(this.ProductId, false) ?? oInvProdDetails; //In POS, if there is no inventory for the product we need to get the default warehouse and bin.
             
                     WarehouseId = oInvProdDetails[0].WarehouseId;
                     BinLocation = oInvProdDetails[0].BinLocation;
