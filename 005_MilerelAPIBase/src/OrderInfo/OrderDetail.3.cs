@@ -474,7 +474,7 @@ namespace Milerel.API.Base.OrderInfo
                     // For a saved line outside that case, no issue is raised. The quantity becomes
                     // the original quantity plus the available amount, for example original 3 plus
                     // 2 available gives 5.
-                    OrderQuantity = Convert.ToInt64(get_GetOriginalPropertyValue("OrderQuantity")) + IntAvailableQuantity;
+                    OrderQuantity = Convert.ToInt64(get_GetOriginalPropertyValue("OrderQuantity")) + tAQuantity;
                 }
 
                 retVal = true;
