@@ -262,5 +262,19 @@ namespace Milerel.API.Base.Tests
 
             Assert.AreEqual(date, result.CancellationValue.CancellationDate);
         }
+
+        [TestMethod]
+        public void AOneYearMinusMembershipBeginningInDecemberEndsAYearLater()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            Generated.OrderInfo.OrderMaster order = orders.CreateNewOrder("000000000078", 0, "", 0, "ORD001");
+            order.AddProduct(3, 1);
+            var line = (OrderInfo.OrderDetail)order.Details[0];
+            line.Product.MembershipProduct.DefaultEndMask = "1YR-";
+            line.CycleBeginDate = new System.DateTime(2025, 12, 1);
+            line.IsProrationRequired = false;
+
+            Assert.AreEqual(new System.DateTime(2026, 11, 30), line.ComputeMembershipEndDate());
+        }
     }
 }

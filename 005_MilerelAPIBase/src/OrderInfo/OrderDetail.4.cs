@@ -217,7 +217,7 @@ namespace Milerel.API.Base.OrderInfo
             {
                 case BusinessCommon.MembershipEndMask.OneYearMinus:
                    lTmpDateStr = Functions.InvariantDateFormat(lTmpYear.ToString(), lTmpMonth.ToString(),
-                       new System.DateTime(lTmpYear, lTmpMonth + 1, 1).Day.ToString());
+                       new System.DateTime(lTmpYear, lTmpMonth, 1).Day.ToString());
                    if (!DateTime.TryParseExact(lTmpDateStr, _dateFormats, CultureInfo.InvariantCulture, DateTimeStyles.None, out lTmpEndDate))
                    {
                        _logger.Error(this.BusinessContext,
@@ -655,7 +655,7 @@ namespace Milerel.API.Base.OrderInfo
             if (oScheduleDetail != null)
             {
                 oSchedule = PriceItem.Schedules.Find(x => x.ScheduleId == oScheduleDetail.ScheduleId);
-                if (oSchedule != null && !oSchedule.LimitAssociatesFlag)
+                if (oSchedule != null && oSchedule.LimitAssociatesFlag)
                 {
                     if (this.AssociateMemberCount() < oScheduleDetail.AssociatesAllowed)
                     {
