@@ -25,7 +25,7 @@ namespace Milerel.API.Base.OrderInfo
         {
             // Only live meeting session lines for non-guest rates are checked. Guest rates are
             // excluded on both sides of the comparison.
-            if ((Subsystem != "MTG" && !TIMSS.Common.Utilities.StringsEqual(ProductTypeCode, "S") && TIMSS.Common.Utilities.StringsEqual(LineStatusCode, "C")) ||
+            if ((Subsystem != "MTG" || !TIMSS.Common.Utilities.StringsEqual(ProductTypeCode, "S") || TIMSS.Common.Utilities.StringsEqual(LineStatusCode, "C")) ||
                  RateCode.ToLower() == "guest")
                 return false;
 
