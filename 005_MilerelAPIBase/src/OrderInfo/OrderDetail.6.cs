@@ -423,7 +423,7 @@ namespace Milerel.API.Base.OrderInfo
             }
             else
             {
-                if (!this.SetCurrencyUnitPrice(this.PriceItem.Price, this.PriceItem.FairMarketValue))
+                if (this.PriceItem != null && !this.SetCurrencyUnitPrice(this.PriceItem.Price, this.PriceItem.FairMarketValue))
                     retVal = false;
             }
             this.SetAgencyDiscount();
@@ -717,8 +717,12 @@ namespace Milerel.API.Base.OrderInfo
                 }
                 else
                 {
-                    // tempProductBoothRequest is only set in the inventory branch, so this branch
-                    // leaves blnAssigned false.
+                    // Without inventory enforcement the request's details are copied onto the
+                    // line's own booth, if both exist.
+                    if (oBoothRequest != null && oBoothRequest.Count > 0)
+                    {
+                        tempProductBoothRequest = oBoothRequest[0];
+                    }
                     oBooth = ProductBooth;
                     if (tempProductBoothRequest != null && oBooth != null)
                     {
