@@ -275,7 +275,7 @@ public override bool ValidateCurrencyCode()
     if (this.OrderMaster.IsOrderCurrencyLocked && CurrencyCode != OrderMaster.CurrencyCode)
     { 
         this.ValidationIssues.Assert(true, new Milerel.API.Core.Validation.IssueBase("ORD_ORDER_CURRENCY_ALREADY_LOCKED_ISSUE", this, null, new string[]{Convert.ToString(this.GetOriginalValue("CurrencyCode"))}));
-        return true;
+        return false;
     }
 
     return true;
