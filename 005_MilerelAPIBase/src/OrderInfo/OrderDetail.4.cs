@@ -684,7 +684,7 @@ namespace Milerel.API.Base.OrderInfo
                 }
                 else
                 {
-                    lBasisValue = (lCustomerBasisHistory.BasisDate.Year - this.CycleBeginDate.Year) * 12 + lCustomerBasisHistory.BasisDate.Month - this.CycleBeginDate.Month;
+                    lBasisValue = (this.CycleBeginDate.Year - lCustomerBasisHistory.BasisDate.Year) * 12 + this.CycleBeginDate.Month - lCustomerBasisHistory.BasisDate.Month;
                 }
 
                 if (lBasisValue < 0)
@@ -745,7 +745,7 @@ namespace Milerel.API.Base.OrderInfo
                         if (oBasis == null) return null;
                         lBasis = (oBasis.BasisTypeCode == BusinessCommon.DueBasisType.Value)
                                             ? oBasis.BasisValue
-                                            : (oBasis.BasisDate.Year - this.CycleBeginDate.Year) * 12 + oBasis.BasisDate.Month - this.CycleBeginDate.Month;
+                                            : (this.CycleBeginDate.Year - oBasis.BasisDate.Year) * 12 + this.CycleBeginDate.Month - oBasis.BasisDate.Month;
                         oScheduleDetail = GetScheduleDetailForBasisValue(lBasis);
                         if (oScheduleDetail == null) return null;
                         iAssociatesAllowed = oScheduleDetail.AssociatesAllowed;

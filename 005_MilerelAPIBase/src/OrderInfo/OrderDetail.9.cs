@@ -393,11 +393,9 @@ namespace Milerel.API.Base.OrderInfo
 
                             if (exchRate != null)
                             {
-                                decimal unitPrice = decimal.Multiply(BaseUnitPrice, exchRate.Xrate);
-                                // The second argument is BaseTaxAmount, which is converted by the
-                                // same exchange rate.
-                                decimal taxableUnitPrice = decimal.Multiply(BaseTaxAmount, exchRate.Xrate);
-                                SetCurrencyUnitPrice(unitPrice, taxableUnitPrice);
+                                // SetCurrencyUnitPrice converts the base price to the order
+                                // currency itself.
+                                SetCurrencyUnitPrice(BaseUnitPrice, BaseTaxAmount);
                             }
                         }
                         else
@@ -619,11 +617,11 @@ namespace Milerel.API.Base.OrderInfo
             else
             {
                 // For non-VALUE basis types the basis is a month count between the basis date and
-                // the cycle begin date. For example, a basis date of March 2023 and a cycle begin
-                // of January 2022 give 2 + 12 = 14 months. A basis date before the cycle start
+                // the cycle begin date. For example, a basis date of January 2022 and a cycle begin
+                // of March 2023 give 2 + 12 = 14 months. A basis date after the cycle start
                 // comes out negative and is clamped to zero below.
                 basisValue =
-                    ((obh.BasisDate.Month - CycleBeginDate.Month) + 12 * (obh.BasisDate.Year - CycleBeginDate.Year));
+                    ((CycleBeginDate.Month - obh.BasisDate.Month) + 12 * (CycleBeginDate.Year - obh.BasisDate.Year));
             }
 
             if (basisValue < 0)
@@ -786,8 +784,8 @@ namespace Milerel.API.Base.OrderInfo
         protected virtual bool RecalculatePricing()
         {
             // An unpriced, uninvoiced direct-update product whose price record is zero is repriced
-            // even when IsPricingRequired is false. This requires PriceItem to be non-null.
-            if (IsPricingRequired || (InvoiceNumber.Length == 0 && Product.DirectPriceUpdateFlag && PriceItem.Price == 0M))
+            // even when IsPricingRequired is false. A missing price record does not qualify.
+            if (IsPricingRequired || (InvoiceNumber.Length == 0 && Product.DirectPriceUpdateFlag && PriceItem != null && PriceItem.Price == 0M))
             {
                 if (!SetPricing())
                 {
