@@ -145,6 +145,7 @@ namespace Milerel.API.Base.OrderInfo
 
                     while (iRow <= oDS.Tables[0].Rows.Count - 1)
                     {
+                        strCurrencyLockCode = string.Empty;
                         if (oDS.Tables[0].Rows[iRow]["currency_lock_code"] != DBNull.Value)
                         {
                             strCurrencyLockCode = oDS.Tables[0].Rows[iRow]["currency_lock_code"].ToString();
@@ -349,7 +350,7 @@ namespace Milerel.API.Base.OrderInfo
 
             // A transferred child line past the last registration date is only marked dirty.
             // Capacity and fulfillment values are left unchanged.
-            if (this.OrderDate > oMeetingProduct.LastRegistrationDate && ParentDetail.OrderLineNumber != OrderLineNumber
+            if (this.OrderDate > oMeetingProduct.LastRegistrationDate && ParentDetail != null && ParentDetail.OrderLineNumber != OrderLineNumber
                 && !String.IsNullOrEmpty(ParentDetail.TransferFromOrder))
             {
                 IsLineDirty = true;
