@@ -344,9 +344,8 @@ namespace Milerel.API.Base.OrderInfo
                         default:
                             if (oCopyFromDetail.SourceRow.Table.Columns.Contains(sSourceColumnName))
                             {
-                                // The value is read from this object's SourceRow, while only the
-                                // column's presence is checked on oCopyFromDetail.
-                                oCopyToDetail.SourceRow[oValueProperties.ColumnName] = SourceRow[sSourceColumnName];
+                                // The value is read from oCopyFromDetail's SourceRow.
+                                oCopyToDetail.SourceRow[oValueProperties.ColumnName] = oCopyFromDetail.SourceRow[sSourceColumnName];
                             }
                             break;
                     }
