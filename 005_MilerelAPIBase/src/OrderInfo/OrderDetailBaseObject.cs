@@ -105,8 +105,11 @@ namespace Milerel.API.Base.OrderInfo
                         }
                         else
                         {
-                            //Remove previous schedules.
-                            PaymentSchedules.Expand().RemoveAll();
+                            //Remove previous schedules now only when the schedule is forced.
+                            if (IsScheduleForced)
+                            {
+                                PaymentSchedules.Expand().RemoveAll();
+                            }
                         }
                     }
                     else
@@ -192,6 +195,8 @@ namespace Milerel.API.Base.OrderInfo
                     {
                         if (Product.PaymentSchedules.Expand().Count > 0)
                         {
+                            //Remove previous schedules.
+                            PaymentSchedules.Expand().RemoveAll();
                             CreateExhibitionPaymentSchedule();
                         }
                         else
