@@ -43,9 +43,11 @@ namespace Milerel.API.Base.OrderInfo
 			// Cannot renew consolidated associate products at the product level
 			if (OrderLineNumber > 0)
 			{
-				OrderDetail tempOrderDetail = (OrderDetail)this.Details.Find(x => x.OrderLineNumber == OrderLineNumber);
+				OrderDetail tempOrderDetail = (OrderDetail)this.Details.Expand().Find(x => x.OrderLineNumber == OrderLineNumber);
+				if (tempOrderDetail == null)
+					return RenewedOrder;
 
-				if (Utilities.StringsEqual(tempOrderDetail.Product.ProductTypeCode, "CAC"))
+				if (tempOrderDetail.Product != null && Utilities.StringsEqual(tempOrderDetail.Product.ProductTypeCode, "CAC"))
 				{
 					this.ValidationIssues.Assert(true, new IssueBase("ORD_ON_RENEWAL_ERROR", this, null, "Consolidated Associate products can only be renewed at the membership level."));
 					return RenewedOrder;
@@ -82,11 +84,12 @@ namespace Milerel.API.Base.OrderInfo
 				// An empty response means the expired-card issue has only just been raised and is
 				// waiting for an answer. Renewal stops and the caller retries after the user
 				// responds.
-				if (IsExpiredCreditCardResponded().Length == 0)
+				string expiredCreditCardAnswer = IsExpiredCreditCardResponded();
+				if (expiredCreditCardAnswer.Length == 0)
 				{
 					return RenewedOrder;
 				}
-				else if (IsExpiredCreditCardResponded() == "YES")
+				else if (expiredCreditCardAnswer == "YES")
 				{
 					// go ahead and renew
 					ExpiredCreditCardResponse = "Y";
