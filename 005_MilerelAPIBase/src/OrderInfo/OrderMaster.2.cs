@@ -1022,9 +1022,9 @@ namespace Milerel.API.Base.OrderInfo
             string[] arrComponent = null;
             bool success = true;
 
-            // A trailing comma yields an empty last element that Convert.ToInt32 turns into 0.
+            // Empty elements, such as the one after a trailing comma, are dropped by the split.
             // Lines are deleted from last to first, and the loop stops at the first failed delete.
-            arrComponent = ComponentsToRemove.Split(',');
+            arrComponent = ComponentsToRemove.Split(new char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
             this.ValidationIssues.TriggerValidationIssueEvent = true;
 
             for (int i = arrComponent.Length - 1; i >= 0; i += -1)
