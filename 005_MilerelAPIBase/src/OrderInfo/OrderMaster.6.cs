@@ -313,12 +313,13 @@ namespace Milerel.API.Base.OrderInfo
                         else
                         {
                             //Immediate and Scheduled orders have no need for a payment schedule
-                            //Any other type should have at least 1 payment schedule
-                            if (!Utilities.StringsEqual(detail.PayFrequencyCode, "IMMEDIATE") &&
+                            //Any other type should have at least 1 payment schedule; a line without a pay frequency has none to check
+                            if (!string.IsNullOrEmpty(detail.PayFrequencyCode) &&
+                                !Utilities.StringsEqual(detail.PayFrequencyCode, "IMMEDIATE") &&
                                 !Utilities.StringsEqual(detail.PayFrequencyCode, "SCHEDULE") &&
                                 !Utilities.StringsEqual(detail.LineTypeCode, "PK") &&
                                 !Utilities.StringsEqual(detail.LineStatusCode, "C") &&
-                                detail.PaymentSchedules.Expand().Count > 0)
+                                detail.PaymentSchedules.Expand().Count == 0)
                             {
                                 this.ValidationIssues.Assert(true, new IssueBase("ORD_INVALID_PAYMENT_SCHEDULE_ISSUE", detail, null, new string[] { detail.ProductName() }));
                                 valid = false;
