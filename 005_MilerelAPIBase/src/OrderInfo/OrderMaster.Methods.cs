@@ -527,9 +527,10 @@ namespace Milerel.API.Base.OrderInfo
                         return true;
                     }
 
-                    if (sKey == "RENEW")
+                    if (!bRenewed && PostSaveRequestList.ContainsKey("RENEW"))
                     {
-                        tranferToOrder = PostSaveRenewOperations(strOrderNo, orderLineNo);
+                        string[] renewInfo = PostSaveRequestList["RENEW"].ToString().Split(':');
+                        tranferToOrder = PostSaveRenewOperations(renewInfo[0], Convert.ToInt32(renewInfo[1]));
                         if (tranferToOrder == null)
                             return false;
                         bRenewed = true;
@@ -721,7 +722,7 @@ namespace Milerel.API.Base.OrderInfo
                         totalLineReceiptAmount = default(decimal);
                         foreach (ARTransaction receiptTransaction in thisReceipt.Transactions)
                         {
-                            if (receiptTransaction.OrderLineNumber == transferFromDetailLine.OrderLineNumber)
+                            if (receiptTransaction.OrderNumber == transferFromDetailLine.OrderNumber && receiptTransaction.OrderLineNumber == transferFromDetailLine.OrderLineNumber)
                             {
                                 totalLineReceiptAmount += receiptTransaction.ActualAmount;
                             }

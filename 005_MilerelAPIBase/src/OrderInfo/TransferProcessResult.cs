@@ -345,7 +345,7 @@ namespace Milerel.API.Base.OrderInfo{
                             // cancelled unless it is already cancelled.
                             if (orderStatusCode == "A" | hasPayments)
                             {
-                                postSaveRequests.Add("RECEIPTRANSFER", originalOrderNo + ":" + originalLineNo);
+                                postSaveRequests.Add("RECEIPTTRANSFER", originalOrderNo + ":" + originalLineNo);
                                 if (orderStatusCode != "C")
                                 {
                                     postSaveRequests.Add("CANCEL", originalOrderNo + ":" + originalLineNo);
