@@ -141,7 +141,7 @@ namespace Milerel.API.Base.OrderInfo
             LinesAdded.Add(this._ParentDetail.OrderLineNumber);
 
             //Add components
-            LinesAdded = CreateAdditionalLines(this._ParentDetail);
+            LinesAdded.AddRange(CreateAdditionalLines(this._ParentDetail));
 
            //Apply Coupon to details - Order level Skip after Create products rule
             this.ApplyOrderLevelCouponToDetails(LinesAdded);
@@ -199,7 +199,7 @@ namespace Milerel.API.Base.OrderInfo
             LinesAdded.Add(this._SubProductDetail.OrderLineNumber);
 
             //Add components
-            LinesAdded = CreateAdditionalLines(this._SubProductDetail);
+            LinesAdded.AddRange(CreateAdditionalLines(this._SubProductDetail));
 
 
             //Apply Coupon to details
@@ -839,15 +839,16 @@ namespace Milerel.API.Base.OrderInfo
                         {
                             // Recursion expands nested packages depth-first, so a sub-package's
                             // components take the line numbers directly after it. OrderLineNo is
-                            // passed by value, so this loop's counter does not see the numbers the
-                            // recursion used, and later keys can collide. SortedList.Add throws on
-                            // a duplicate key.
+                            // passed by value, so this loop's counter is advanced past the numbers
+                            // the recursion used, keeping the SortedList keys unique.
                             slComponents = this.GetComponents(Convert.ToInt64(Fields[1]), OrderLineNo, OrderLineNo, string.Empty, string.Empty);
                             //Loop through each compnent and add it to the SortedList
                             for (int iComp = 0; iComp <= slComponents.Count - 1; iComp++)
                             {
                                 slComponentsSelected.Add(slComponents.GetKey(iComp), slComponents.GetByIndex(iComp));
                             }
+                            if (slComponents.Count > 0)
+                                OrderLineNo = Convert.ToInt32(slComponents.GetKey(slComponents.Count - 1));
                         }
                         slComponents.Clear();
                         //this is a loop if quantity is > 1 - add as many lines
@@ -864,6 +865,8 @@ namespace Milerel.API.Base.OrderInfo
                             {
                                 slComponentsSelected.Add(slComponents.GetKey(iComp), slComponents.GetByIndex(iComp));
                             }
+                            if (slComponents.Count > 0)
+                                OrderLineNo = Convert.ToInt32(slComponents.GetKey(slComponents.Count - 1));
                             slComponents.Clear();
                         }
                     }
