@@ -65,6 +65,15 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void NoOrderIsKeptForAConstituentNotFound()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+
+            Assert.IsNull(orders.CreateNewOrder("000000000999", 0, "", 0, "ORD001"));
+            Assert.AreEqual(0, orders.Count);
+        }
+
+        [TestMethod]
         public void AConferenceLinesBadgeIsMadeOutToTheAttendeeItIsShippedTo()
         {
             var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");

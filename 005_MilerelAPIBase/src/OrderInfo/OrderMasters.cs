@@ -113,8 +113,8 @@ namespace Milerel.API.Base.OrderInfo
             }
 
             // The order row is added before the customer lookup because the lookup uses its
-            // organization and date; on failure the row stays in the collection while null is
-            // returned.
+            // organization and date; on failure the row is removed from the collection before null
+            // is returned.
             OrderMaster orderMaster = (OrderMaster)Add();
 
             cust =
@@ -122,12 +122,14 @@ namespace Milerel.API.Base.OrderInfo
 
             if (cust == null)
             {
+                this.Remove(orderMaster);
                 return null;
             }
             else if (cust.ErrorMsg != "")
             {
                 this.ValidationIssues.Assert(true, new IssueBase("ORD_CREATE_NEW_ORDER_ISSUE", null,
                                              "CreateNewOrderError", cust.ErrorMsg));
+                this.Remove(orderMaster);
                 return null;
             }
             else
