@@ -33,11 +33,13 @@ namespace Milerel.API.Base.OrderInfo
 
 
         /// <summary>
-        /// These fields are static, so the last call of GetRateStructuresForCustomer sets
-        /// RateStructure and CustomerQualificationMode for every instance and thread that reads
-        /// them afterwards.
+        /// These fields are thread static, so the last call of GetRateStructuresForCustomer on a thread sets
+        /// RateStructure and CustomerQualificationMode for every instance that reads
+        /// them afterwards on that thread.
         /// </summary>
+        [ThreadStatic]
         static string _RateStructure;
+        [ThreadStatic]
         static string _CustomerQualificationMode;
 
         public virtual string RateStructure { get { return _RateStructure; } }
@@ -114,6 +116,8 @@ namespace Milerel.API.Base.OrderInfo
             _Rs.Add(_Req);
             _ds = Global.GetDataSet(BusinessContext, _Rs);
 
+            _RateStructure = null;
+            _CustomerQualificationMode = null;
             if (_ds.Tables[0].Rows.Count > 0)
             {
                 string _RateStructureID = "";
@@ -158,7 +162,7 @@ namespace Milerel.API.Base.OrderInfo
                     }
                 }
             }
-            // With no rows the static RateStructure and mode keep the values from an earlier call.
+            // With no rows RateStructure and mode are left empty (null).
             return RateStructureList;
         }
 
