@@ -90,9 +90,9 @@ namespace Milerel.API.Base.OrderInfo
 							DiscountPercentage = oDiscount.DiscountPercentage;
 							// The per-unit base is the unit price plus the net adjustment per
 							// unit; for example price 10, adjustment 6, credits 0, quantity 3
-							// gives (10 + 2) × 20% = 2.40. A zero quantity makes this divide by
-							// zero.
-							DiscountAmount = (oDetail.BaseUnitPrice + (oDetail.BaseAdjustment - oDetail.BaseSpaceCreditAmount - oDetail.BaseTradeForServiceAmount) / oDetail.OrderQuantity) * DiscountPercentage / 100;
+							// gives (10 + 2) × 20% = 2.40. A zero quantity leaves out the
+							// adjustment.
+							DiscountAmount = (oDetail.BaseUnitPrice + (oDetail.OrderQuantity == 0 ? 0 : (oDetail.BaseAdjustment - oDetail.BaseSpaceCreditAmount - oDetail.BaseTradeForServiceAmount) / oDetail.OrderQuantity)) * DiscountPercentage / 100;
 						}
 						LineNumber = oDetail.OrderLineNumber;
 						LineQuantity = (int)oDetail.OrderQuantity;
