@@ -180,7 +180,7 @@ namespace Milerel.API.Base.OrderInfo
 
             // Issues left from earlier runs are cleared before new receipt details are built.
             orderMaster.ValidationIssues.Clear();
-            refundDto.ReceiptDetails = CreateReceiptDetail(orderMaster, refundDto.RefundDetails);
+            refundDto.ReceiptDetails = CreateReceiptDetail(orderMaster, refundDto.RefundDetails) ?? new List<ReceiptDetailDTO>();
             foreach (ReceiptDetailDTO rcpt in refundDto.ReceiptDetails)
             {
                 // A receipt's available total is the sum of its per-line available amounts, and
@@ -323,8 +323,8 @@ namespace Milerel.API.Base.OrderInfo
         /// <returns>ReceiptDetailDTO list</returns>
         protected virtual List<ReceiptDetailDTO> CreateReceiptDetail(OrderMaster orderMaster, List<RefundDetailDTO> refundDetails)
         {
-            // Null is returned when nothing is selected, and the caller then iterates
-            // ReceiptDetails.
+            // Null is returned when nothing is selected, and the caller then takes an empty
+            // list for ReceiptDetails.
             if (orderMaster == null || refundDetails == null || refundDetails.Count == 0)
             {
                 return null;
@@ -897,11 +897,10 @@ namespace Milerel.API.Base.OrderInfo
                             if (string.IsNullOrEmpty(rcpt.RequestedCreditCardNumber) || (Regex.Match(rcpt.RequestedCreditCardNumber, "^[0-9]*$").Success && !this.IsCreditCardNumberValid(orderMaster.BusinessContext, rcpt.RequestedCreditCardNumber, rcpt.ReceiptTypeCode)))
                             {
                                 receiptNumberToMeetInvalidCreditCardNumber = string.IsNullOrEmpty(receiptNumberToMeetInvalidCreditCardNumber) ? rcpt.ReceiptNumber.ToString() : string.Format("{0},{1}", receiptNumberToMeetInvalidCreditCardNumber, rcpt.ReceiptNumber.ToString());
-                            }
-
-                            if (retStatus)
-                            {
-                                retStatus = false;
+                                if (retStatus)
+                                {
+                                    retStatus = false;
+                                }
                             }
                         }
                     }
@@ -926,7 +925,7 @@ namespace Milerel.API.Base.OrderInfo
                 string issueKey = IssueBase.GetIssueKey("UNFINALIZED_RECEIPT_BEING_REFUNDED_BYCHECK_ISSUE", orderMaster);
                 if (!orderMaster.ValidationIssues.HandleResponseRequiredIssue(issueKey))
                 {
-                    orderMaster.ValidationIssues.Assert(true, new global::Milerel.API.Core.Validation.IssueBase("PAID_AMOUNT_LESS_THAN_CANCELLATION_FEE_ISSUE", orderMaster, null, null));
+                    orderMaster.ValidationIssues.Assert(true, new global::Milerel.API.Core.Validation.IssueBase("UNFINALIZED_RECEIPT_BEING_REFUNDED_BYCHECK_ISSUE", orderMaster, null, null));
                 }
 
                 if (retStatus && orderMaster.ValidationIssues[issueKey] != null)
