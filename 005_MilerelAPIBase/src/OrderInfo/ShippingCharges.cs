@@ -561,8 +561,8 @@ namespace Milerel.API.Base.OrderInfo
 
 		/// <summary>
 		/// Adds up per-line, per-order and surcharge × quantity for every component whose
-		/// related_line_no is this line, going down recursively. Actual amounts use the unconverted
-		/// surcharge.
+		/// related_line_no is this line, going down recursively. Actual amounts convert the
+		/// surcharge with the component's XRate.
 		/// </summary>
 		private void GetAllComponentsShipTotal(DataTable ShippingAmtTable, int OrderLineNumber,
 									   ref decimal BaseAmount, ref decimal ActualAmount)
@@ -577,7 +577,7 @@ namespace Milerel.API.Base.OrderInfo
 					(Convert.ToDecimal(component["surcharge_amount"]) * (Convert.ToInt16(component["order_qty"])));
 				ActualAmount = ActualAmount + Convert.ToDecimal(component["actual_ship_amt_perline"]) +
 					Convert.ToDecimal(component["actual_ship_amt_perorder"]) +
-					(Convert.ToDecimal(component["surcharge_amount"]) * (Convert.ToInt16(component["order_qty"])));
+					(Convert.ToDecimal(component["surcharge_amount"]) * (Convert.ToInt16(component["order_qty"])) * Convert.ToDecimal(component["XRate"]));
 				GetAllComponentsShipTotal(ShippingAmtTable, Convert.ToInt16(component["order_line_no"]),
 										  ref BaseAmount, ref ActualAmount);
 			}
@@ -644,9 +644,9 @@ namespace Milerel.API.Base.OrderInfo
             {
                 if ((CheckUnInvoicedLineOnly == true && string.IsNullOrEmpty(Convert.ToString(row["invoice_no"]))) || CheckUnInvoicedLineOnly == false)
                 {
-                    // Weight is cut to Int16 before multiplying, so fractions of a unit weight are
-                    // dropped. Example: 2.7 × 3 counts as 6, not 8.1.
-                    TotalWeight = TotalWeight + (Convert.ToInt16(row["Weight"]) * Convert.ToInt16(row["order_qty"]));
+                    // Weight is kept as a decimal before multiplying, so fractions of a unit weight
+                    // count. Example: 2.7 × 3 counts as 8.1.
+                    TotalWeight = TotalWeight + (Convert.ToDecimal(row["Weight"]) * Convert.ToDecimal(row["order_qty"]));
                     decLineBaseTot = Convert.ToDecimal(row["base_extended_amount"]) + Convert.ToDecimal(row["base_adjustment"]) - Convert.ToDecimal(row["base_trade_for_service_amount"]) - Convert.ToDecimal(row["base_space_credit_amount"]);
                     BaseTotalAmount = BaseTotalAmount + decLineBaseTot;
                     decLineActTot = Convert.ToDecimal(row["actual_extended_amount"]) + Convert.ToDecimal(row["actual_adjustment"]) - Convert.ToDecimal(row["actual_trade_for_service_amount"]) - Convert.ToDecimal(row["actual_space_credit_amount"]);
@@ -728,7 +728,7 @@ namespace Milerel.API.Base.OrderInfo
 									if (decBaseTotWeight == 0)
 										decBaseTotWeight = 1;
 
-									dr["line_percentage"] = ((Convert.ToInt16(dr["Weight"]) * Convert.ToInt16(dr["order_qty"])) / decBaseTotWeight) * 100;
+									dr["line_percentage"] = ((Convert.ToDecimal(dr["Weight"]) * Convert.ToDecimal(dr["order_qty"])) / decBaseTotWeight) * 100;
 								}
 								else if (Convert.ToString(otblOrderAmt.Rows[intLine]["ship_calculation_code"]) == "FLAT_RATE")
 								{
