@@ -381,12 +381,12 @@ namespace Milerel.API.Base.OrderInfo
                 {
                     //"Discount Code" check box is checked & we have discount code on source order (existing 
                     //      OR ALready Copied part) & Manual flag is "Y".
-                    if (TransferInput.IsTransferDiscount && !string.IsNullOrWhiteSpace(TransferRequestedDetail.ProductDiscountId) && SourceDiscount.ManualFlag)
+                    if (TransferInput.IsTransferDiscount && !string.IsNullOrWhiteSpace(TransferRequestedDetail.ProductDiscountId) && SourceDiscount != null && SourceDiscount.ManualFlag)
                     {
                         if (!orderDetailLocal.SetProductDiscountId(TransferRequestedDetail.ProductDiscountId))
                             return false;
                     }
-                    else if (!TransferInput.IsTransferDiscount && !String.IsNullOrEmpty(orderDetailLocal.ProductDiscountId) && orderDetailLocal.ProductDiscountId.Equals(TransferRequestedDetail.ProductDiscountId, StringComparison.InvariantCultureIgnoreCase) && SourceDiscount.ManualFlag)
+                    else if (!TransferInput.IsTransferDiscount && !String.IsNullOrEmpty(orderDetailLocal.ProductDiscountId) && orderDetailLocal.ProductDiscountId.Equals(TransferRequestedDetail.ProductDiscountId, StringComparison.InvariantCultureIgnoreCase) && SourceDiscount != null && SourceDiscount.ManualFlag)
                     {
                         if (!orderDetailLocal.SetProductDiscountId(string.Empty))
                             return false;
