@@ -393,7 +393,7 @@ namespace Milerel.API.Base.OrderInfo
                         detailLine.OrganizationId,
                         detailLine.OrganizationUnitId,
                         detailLine.ParentProduct);
-                        var prorateIntervalCode = mmgroup.ProrationIntervalCode.ToUpper();
+                        var prorateIntervalCode = string.IsNullOrEmpty(mmgroup.ProrationIntervalCode) ? prorationIntervalCode : mmgroup.ProrationIntervalCode.ToUpper();
                         if (
                               detailLine.RateCodeItem != null && detailLine.RateCodeItem.ProrateAmountFlag
                               )
@@ -574,7 +574,7 @@ namespace Milerel.API.Base.OrderInfo
             extraTransferShipAmount = transferredDetail.ActualShipAmount + transferToDetail.ActualShipAmount - origOrderDetail.ActualShipAmount;
             extraTransferAgencyDiscountAmt = transferredDetail.ActualAgencyUnitDiscount + transferToDetail.ActualAgencyUnitDiscount - origOrderDetail.ActualAgencyUnitDiscount;
             //To adjust the unit discount amount due to round up or round down
-            transferToDetail.ActualTotalAmount = transferToDetail.ActualTotalAmount - extraTransferedUnitDiscount - extraTransferedTaxAmount - extraTransferShipAmount - extraTransferAgencyDiscountAmt;
+            transferToDetail.ActualTotalAmount = transferToDetail.ActualTotalAmount + extraTransferedUnitDiscount - extraTransferedTaxAmount - extraTransferShipAmount + extraTransferAgencyDiscountAmt;
             transferToDetail.ActualUnitDiscount -= extraTransferedUnitDiscount;
             transferToDetail.ActualTaxAmount -= extraTransferedTaxAmount;
             transferToDetail.ActualShipAmount -= extraTransferShipAmount;
