@@ -192,9 +192,12 @@ namespace Milerel.API.Base.OrderInfo
                             {
                                 // Here the proration is by the target line's price, not the
                                 // transferred line's.
-                                decNewBaseDiscount = decimal.Round(decBaseUnitDiscount * transferToDetail.BaseUnitPrice / decOldBaseUnitPrice, 2);
-                                decNewActualDiscount = decimal.Round(decActualUnitDiscount * transferToDetail.ActualUnitPrice / decOldActualUnitPrice, 2);
-                                SetBaseActualUnitDiscount(null, transferToDetail, decNewBaseDiscount, decNewActualDiscount);
+                                if (decOldBaseUnitPrice != decimal.Zero)
+                                {
+                                    decNewBaseDiscount = decimal.Round(decBaseUnitDiscount * transferToDetail.BaseUnitPrice / decOldBaseUnitPrice, 2);
+                                    decNewActualDiscount = decimal.Round(decActualUnitDiscount * transferToDetail.ActualUnitPrice / decOldActualUnitPrice, 2);
+                                    SetBaseActualUnitDiscount(null, transferToDetail, decNewBaseDiscount, decNewActualDiscount);
+                                }
                             }
                             else if (SourceDiscount.ManualFlag && string.IsNullOrEmpty(transferToDetail.ProductDiscountId))
                             {
@@ -480,7 +483,7 @@ namespace Milerel.API.Base.OrderInfo
                 {
                     sbCommand.Append(" and    issue_date < =  ");
                 }
-                sbCommand.Append(Functions.QuoteString(asOfDate.ToString()));
+                sbCommand.Append(Functions.QuoteString(Functions.InvariantDateFormat(asOfDate)));
                 sbCommand.Append(" and  supplement_seq  = 0 ) ");
 
                 req = new SimpleRequest("StartDate", sbCommand.ToString());
@@ -574,9 +577,9 @@ namespace Milerel.API.Base.OrderInfo
                 TransferRequestedDetail.ValidationIssues.Remove((Milerel.API.Core.Validation.IssueBase.GetIssueKey("ORD_XFR_TRANSFER_DATE_CANNOT_BE_LESS_THAN_MTG_INV_DATE_ISSUE", TransferRequestedDetail)));
                 TransferRequestedDetail.ValidationIssues.Remove((Milerel.API.Core.Validation.IssueBase.GetIssueKey("ORD_XFR_TRANSFER_DATE_CANNOT_BE_LESS_THAN_ORIGINAL_BEGIN_DATE_ISSUE", TransferRequestedDetail)));
                 TransferRequestedDetail.ValidationIssues.Remove((Milerel.API.Core.Validation.IssueBase.GetIssueKey("ORD_XFR_TRANSFER_DATE_GREATER_THAN_END_DATE_ISSUE", TransferRequestedDetail)));
-                // This key is built from the new detail, although it is asserted on the requested
-                // detail in ValidateTransferDate.
-                TransferRequestedDetail.ValidationIssues.Remove((Milerel.API.Core.Validation.IssueBase.GetIssueKey("ORD_XFR_SUB_ISSUE_FULFILLED_ON_TRANSFER_DATE_ISSUE", TransferredNewOrderDetail)));
+                // This key is built from the requested detail, on which it is asserted in
+                // ValidateTransferDate.
+                TransferRequestedDetail.ValidationIssues.Remove((Milerel.API.Core.Validation.IssueBase.GetIssueKey("ORD_XFR_SUB_ISSUE_FULFILLED_ON_TRANSFER_DATE_ISSUE", TransferRequestedDetail)));
             }
             if (TransferredNewOrderDetail != null)
             {
