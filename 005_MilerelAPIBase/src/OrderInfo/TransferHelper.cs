@@ -188,18 +188,20 @@ namespace Milerel.API.Base.OrderInfo
 
             //BR-01324 - Rule 1, This needs to be default to the same as the existing line.
             RateStructureRateCode targetRateCode = TransferInput.TargetRateStrureRateCodeList.Find(a => a.RateStructure.Equals(TransferRequestedDetail.RateStructure, StringComparison.InvariantCultureIgnoreCase) && a.RateCode.Equals(TransferRequestedDetail.RateCode, StringComparison.InvariantCultureIgnoreCase));
-            // targetRateCode is read without a null check, so this assumes the source line's own
-            // rate structure and rate code pair is always among the rates returned for its
-            // product.
-            TransferInput.DefaultTargetLineRateStructure = targetRateCode.RateStructure;
-            TransferInput.DefaultTargetLineRateCode = targetRateCode.RateCode;
-            TransferInput.TargetLineRateStructure = targetRateCode.RateStructure;
-            TransferInput.TargetLineRateStructureDesc = targetRateCode.RateStructureDesc;
-            TransferInput.TargetLineRateCode = targetRateCode.RateCode;
-            TransferInput.TargetLineRateCodeDesc = targetRateCode.RateCodeDesc;
-            // Prorating may be changed by the user only when the rate itself is not flagged for
-            // prorating; CanProrate itself always starts out true.
-            TransferInput.CanChangeProrate = !targetRateCode.IsProrable;
+            // The target rate fields are filled only when the source line's own rate structure
+            // and rate code pair is among the rates returned for its product.
+            if (targetRateCode != null)
+            {
+                TransferInput.DefaultTargetLineRateStructure = targetRateCode.RateStructure;
+                TransferInput.DefaultTargetLineRateCode = targetRateCode.RateCode;
+                TransferInput.TargetLineRateStructure = targetRateCode.RateStructure;
+                TransferInput.TargetLineRateStructureDesc = targetRateCode.RateStructureDesc;
+                TransferInput.TargetLineRateCode = targetRateCode.RateCode;
+                TransferInput.TargetLineRateCodeDesc = targetRateCode.RateCodeDesc;
+                // Prorating may be changed by the user only when the rate itself is not flagged for
+                // prorating; CanProrate itself always starts out true.
+                TransferInput.CanChangeProrate = !targetRateCode.IsProrable;
+            }
             TransferInput.CanProrate = true;
 
             TransferInput.IsMeetingTransfer = Utilities.StringsEqual(TransferRequestedDetail.Subsystem, "MTG") == true;
@@ -662,9 +664,11 @@ namespace Milerel.API.Base.OrderInfo
                         TransferInput.ActualRecognizedService += transferredline.OrderLineTransactions.Expand().Cast<ARTransaction>().Where(oTxn => transferredline.OrderNumber == oTxn.OrderNumber && transferredline.OrderLineNumber == oTxn.OrderLineNumber && Utilities.StringsEqual(oTxn.TransactionTypeCode, "7") == true).SelectMany(oTxn => oTxn.Details.Expand().Cast<ARTransactionDetail>(), (oTxn, oTxnDetail) => new { oTxn, oTxnDetail }).Where(a => a.oTxnDetail.ARTransactionNumber == a.oTxn.ARTransactionNumber && Utilities.StringsEqual(a.oTxnDetail.TransactionFunctionCode, "DEFREV") == true).Sum(a => Currency.Round(a.oTxnDetail.BaseAmount * a.oTxn.Xrate, a.oTxn.ActualCurrencyCode));
                     }
                 }
-                // Set outside the line match on purpose, so it ends up holding the balance of the
-                // last line in the expanded list.
-                TransferInput.OriginalLineBalance = transferredline.LineBalanceAmount;
+                // Holds the balance of the requested line itself.
+                if (transferredline.OrderLineNumber == TransferRequestedDetail.OrderLineNumber)
+                {
+                    TransferInput.OriginalLineBalance = transferredline.LineBalanceAmount;
+                }
             }
 
             // Never negative. For example, 120 total with 150 recognized gives 0, while 120 with
