@@ -219,7 +219,10 @@ namespace Milerel.API.Base.OrderInfo{
             TargetOrderMaster.SetNull("AdvertisingContractId");
 
             // Cancel Items Being Transferred Off
-            CancelTransferredLines();
+            if (!CancelTransferredLines())
+            {
+                return false;
+            }
             
             // Update Deferred Transactions
             UpdateDeferredTransactions();
@@ -985,10 +988,10 @@ namespace Milerel.API.Base.OrderInfo{
                     }
 
                     // make sure transferred order detail actually has been canceled to transfer statuses to this line
-                    if (oDetail.Subsystem != "MBR" && oDetail.Subsystem != "SUB")
+                    if (oDetail.OrderLineNumber == TransferredOrderLineNo && oDetail.Subsystem != "MBR" && oDetail.Subsystem != "SUB")
                     {
-                        // Lines in W or B keep their status when the new status is A. Every other
-                        // line outside membership and subscription takes the new status.
+                        // Lines in W or B keep their status when the new status is A. Otherwise the
+                        // transferred-off line outside membership and subscription takes the new status.
                         if (oDetail.LineStatusCode == "W" & tempStatus == "A" | oDetail.LineStatusCode == "B" & tempStatus == "A")
                         {
 
@@ -1083,6 +1086,13 @@ namespace Milerel.API.Base.OrderInfo{
 
                 if (oDetail.PaymentSchedules.Expand().Count > 0)
                 {
+                    dueAmount = 0;
+                    actualDueAmount = 0;
+                    dueAmountToDate = 0;
+                    actualDueAmountToDate = 0;
+                    orderLineTransactionsDueAmount = 0;
+                    actualOrderLineTransactionsDueAmount = 0;
+
                     for (int j = 0; j <= oDetail.PaymentSchedules.Expand().Count - 1; j++)
                     {
                         payment = (OrderPaymentSchedule)oDetail.PaymentSchedules[j];
@@ -1233,7 +1243,7 @@ namespace Milerel.API.Base.OrderInfo{
 
         private bool IsExistMBRAssociate(string MasterCustomerId, int SubCustomerId)
         {
-            List<OrderMembershipAssociate> orderMembershipAssociates = TransferredNewOrderDetail.MembershipAssociates.Expand().FindAll(x => x.OrderNumber == TransferRequestedDetail.OrderNumber && x.OrderLineNumber == TransferRequestedDetail.OrderLineNumber
+            List<OrderMembershipAssociate> orderMembershipAssociates = TransferredNewOrderDetail.MembershipAssociates.Expand().FindAll(x => x.OrderNumber == TransferredNewOrderDetail.OrderNumber && x.OrderLineNumber == TransferredNewOrderDetail.OrderLineNumber
                 && x.MasterCustomerId == MasterCustomerId && x.SubCustomerId == SubCustomerId);
 
             return orderMembershipAssociates != null && orderMembershipAssociates.Count > 0;
