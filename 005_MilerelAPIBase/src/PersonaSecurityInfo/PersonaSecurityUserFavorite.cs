@@ -103,7 +103,7 @@ namespace Milerel.API.Base.PersonaSecurityInfo
             // assigned.
             base.BeforeValidate();
 
-            if (IsNewObjectFlag && SortOrder == 0)
+            if (IsNewObjectFlag)
             {
                 // Element 0 is the highest stored sort order (0 when none) and element 1 is the
                 // number of stored rows.
@@ -123,7 +123,10 @@ namespace Milerel.API.Base.PersonaSecurityInfo
                         sortOrder = maxSortOrder;
                     }
                 }
-                SortOrder = sortOrder + 1;
+                if (SortOrder == 0)
+                {
+                    SortOrder = sortOrder + 1;
+                }
             }
         }
 
