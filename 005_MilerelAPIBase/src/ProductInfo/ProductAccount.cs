@@ -819,7 +819,10 @@ namespace Milerel.API.Base.ProductInfo
                             // whether or not it has been saved.
                             if (ProductInfo.ParentProductInfo.Accounts.Count(o => o.IsNewObjectFlag == false) == 0)
                             {
-                                oParentProductAccountToBeCopied = (ProductAccount) ProductInfo.ParentProductInfo.Accounts[0];
+                                if (ProductInfo.ParentProductInfo.Accounts.Count > 0)
+                                {
+                                    oParentProductAccountToBeCopied = (ProductAccount) ProductInfo.ParentProductInfo.Accounts[0];
+                                }
                             }
                             else
                             {
