@@ -54,6 +54,7 @@ namespace Milerel.API.Base.ProductInfo
                 // The sort order is captured before removal because the link is gone from the
                 // collection once base.Remove runs.
                 int oldSortOrder = link.SortOrder;
+                _removedLinkId = link.ProductRelatedLinkId.ToString();
                 base.Remove(link);
                 FixSortOrderGap(oldSortOrder);
             }
@@ -69,9 +70,10 @@ namespace Milerel.API.Base.ProductInfo
         {
 
             ProductRelatedLinks links = (ProductRelatedLinks)this.GetCollection(NamespaceEnum.ProductInfo, "ProductRelatedLinks");
-            string gapFinderProductId = "0"; string gapFinderRelatedLinkId = "0";
+            string gapFinderProductId = "0"; string gapFinderRelatedLinkId = _removedLinkId;
             // Reuses this collection's own ProductId and ProductRelatedLinkId filter values for a
-            // fresh query. When a filter is absent, "0" is used.
+            // fresh query. When the ProductId filter is absent, "0" is used, and when the
+            // ProductRelatedLinkId filter is absent, the removed link's id is used.
             foreach (FilterItem fItem in this.Filter)
             {
                 if (string.Equals(fItem.Property.Name, "ProductId", System.StringComparison.InvariantCultureIgnoreCase))
@@ -114,6 +116,8 @@ namespace Milerel.API.Base.ProductInfo
         }
 
         private static Logger _logger = LogManager.GetLogger("Milerel.API.Base");
+
+        private string _removedLinkId = "0";
     }
 
 
