@@ -360,7 +360,7 @@ namespace Milerel.API.Base.ProductInfo
 
             bool bRateCodeExists = IsKeyExists(ChangeRateStructure, RateCode);
             string message = string.Empty;
-            ValidationIssues.Assert(true, new IssueBase("PRODUCT_RATESTRUCTURE_RATECODE_EXISTS_ISSUE", this, null));
+            ValidationIssues.Assert(bRateCodeExists, new IssueBase("PRODUCT_RATESTRUCTURE_RATECODE_EXISTS_ISSUE", this, null));
 
             // The change is applied only if no other row already has this structure and code,
             // which keeps the pair unique within the container. The renewal structure follows the
@@ -387,7 +387,7 @@ namespace Milerel.API.Base.ProductInfo
 
             bool bRateCodeExists = IsKeyExists(RateStructure, ChangeRateCode);
             string message = string.Empty;
-            ValidationIssues.Assert(true, new IssueBase("PRODUCT_RATESTRUCTURE_RATECODE_EXISTS_ISSUE", this, null));
+            ValidationIssues.Assert(bRateCodeExists, new IssueBase("PRODUCT_RATESTRUCTURE_RATECODE_EXISTS_ISSUE", this, null));
 
 
             // Same uniqueness rule as SetRateStructure, checked against the current structure. The
@@ -773,11 +773,14 @@ namespace Milerel.API.Base.ProductInfo
                     // Advertising Schedule
                     set_ReadOnly("AdvertisingScheduleId", false);
 
-                    // The percent values on every pricing row are cleared each time this runs,
-                    // whatever the flag is. They are then locked unless PercentFeeFlag is set.
-                    objProductPricing.PercentCalculationMethodCode = "";
-                    objProductPricing.PricePercent = 0.00m;
-                    objProductPricing.AdvertisingScheduleId = "";
+                    // The percent values on every pricing row are cleared when PercentFeeFlag is
+                    // off. They are then locked unless PercentFeeFlag is set.
+                    if (!PercentFeeFlag)
+                    {
+                        objProductPricing.PercentCalculationMethodCode = "";
+                        objProductPricing.PricePercent = 0.00m;
+                        objProductPricing.AdvertisingScheduleId = "";
+                    }
 
                     set_ReadOnly("PercentCalculationMethodCode", !PercentFeeFlag);
                     set_ReadOnly("PricePercent", !PercentFeeFlag);
