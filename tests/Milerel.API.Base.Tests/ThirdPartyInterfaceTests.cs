@@ -62,6 +62,16 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AReportRunWithAnAmpersandInAParameterIsKeptAsRecentlyRun()
+        {
+            var parameters = new NameValueCollection { { "STATE", "IL" }, { "COMPANY", "Smith & Sons" } };
+
+            OnlineReportResult result = ReportingCommon.HelperObject.RunReport(Context, "CUS_LIST", string.Empty, "Constituent list", false, 0, parameters);
+
+            Assert.IsTrue(result.Status, result.ValidationMessage);
+        }
+
+        [TestMethod]
         public void ACardAuthorizationComesBackWithThePaymentHandlersDecline()
         {
             var authorization = new Authorization

@@ -180,12 +180,11 @@ namespace Milerel.API.Base.ReportingInfo
                     sbParamString = new StringBuilder();
                 }
                 sbParamString.AppendFormat("<{0} ", "FAVORITEDATA");
-                // Keys and values are written without XML escaping, so a quote or angle bracket in
-                // them breaks the markup.
-                sbParamString.AppendFormat("PARAMETER_NAME={1}{0}{1}", key, "\"");
+                // Keys and values are XML escaped before being written as attribute values.
+                sbParamString.AppendFormat("PARAMETER_NAME={1}{0}{1}", System.Security.SecurityElement.Escape(key), "\"");
                 sbParamString.Append(" ");
                 // Only the first value of a key with several values is kept.
-                sbParamString.AppendFormat("PARAMETER_VALUE={1}{0}{1}", nvReportParameters.GetValues(key)[0], "\"");
+                sbParamString.AppendFormat("PARAMETER_VALUE={1}{0}{1}", System.Security.SecurityElement.Escape(nvReportParameters.GetValues(key)[0]), "\"");
                 sbParamString.Append(" />");
             }
 
