@@ -457,13 +457,15 @@ namespace Milerel.API.Base
 			StringBuilder clause = new StringBuilder();
 			foreach (ICodeItemEntry entry in codeList.CodeList)
 			{
-				//If no call topic code apply or found, add comma, ready to add next code
+				//If no call topic code apply or found, add the code, separated by a comma
 				if (string.IsNullOrWhiteSpace(callTypeCode) || string.Equals(entry.Code, callTypeCode, StringComparison.InvariantCultureIgnoreCase))
 				{
-					clause.Append(",");
+					if (clause.Length > 0)
+					{
+						clause.Append(",");
+					}
+					clause.Append(entry.Code);
 				}
-				
-				clause.Append(entry.Code);
 			}
 			if (clause.Length <= 0 )
 			{
@@ -678,6 +680,8 @@ namespace Milerel.API.Base
 						{
 							clause.Append(string.Format("<'{0}' OR {1} >='{2}'", colProperty.SQLValue(Convert.ToDateTime(strValue)), clauseFieldName, colProperty.SQLValue(Convert.ToDateTime(strValue).AddDays(1))));
 						}
+						clause.Insert(0, "(");
+						clause.Append(")");
 					}
 					else
 					{
