@@ -107,12 +107,12 @@ namespace Milerel.API.Base.SubscriptionInfo
                     // 1,1,2,2,3 give the first issue of volumes 1, 2 and 3.
                     foreach (SubscriptionIssue Iss in this.Issues)
                     {
-                        // Issue counts the volumes taken so far, so an issue is added only when
-                        // its volume is past that count.
+                        // Issue holds the last volume taken, so an issue is added only when
+                        // its volume is past that one.
                         if (Iss.Volume > Issue)
                         {
                             IssueCollection.Add(Iss);
-                            Issue++;
+                            Issue = (int)Iss.Volume;
                         }
                     }
                 }
