@@ -85,18 +85,19 @@ namespace Milerel.API.Community.CustomerInfo
         }
 
         /// <summary>
-        /// After the base removal, the item now at this index is checked. If it is authorized for
-        /// pickup, its child pickup record is removed.
+        /// The item at this index is captured before the base removal and then checked. If it is
+        /// authorized for pickup, its child pickup record is removed.
         /// </summary>
         protected override void RemoveItem(int index)
         {
+            var removedItem = this[index];
             base.RemoveItem(index);
 
-            if (this[index] != null && this[index].DRATATIXAuthorizeToPickupFlag)
+            if (removedItem != null && removedItem.DRATATIXAuthorizeToPickupFlag)
             {
-                DRATATIXChildPickup childpickup = this[index].DRATATIXChildPickup;
+                DRATATIXChildPickup childpickup = removedItem.DRATATIXChildPickup;
                 if (childpickup != null)
-                    this[index].Children["DRATATIXChildPickup"].Remove(childpickup);
+                    removedItem.Children["DRATATIXChildPickup"].Remove(childpickup);
             }
         }
 
