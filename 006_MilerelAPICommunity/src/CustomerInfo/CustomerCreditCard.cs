@@ -387,9 +387,9 @@ namespace Milerel.API.Community.CustomerInfo
                             if (art.ActiveFlag && art.CreditCardReceiptFlag && art.PaymentHandler == Convert.ToString(row["PAYMENT_HANDLER"])
                                 && art.CreditCardTypeCode == NewCardType)
                             {
-                                // Quotes are doubled in NewCardType because it is placed inside a
+                                // Quotes are doubled in the receipt type code because it is placed inside a
                                 // DataTable filter string.
-                                DataRow[] dr = resultSet.Tables[1].Select("RECEIPT_TYPE_CODE = '" + NewCardType.Replace("'", "''") + "'");
+                                DataRow[] dr = resultSet.Tables[1].Select("RECEIPT_TYPE_CODE = '" + art.ReceiptTypeCode.Replace("'", "''") + "'");
                                 foreach (DataRow dRow in dr)
                                 {
                                     string currentMerchantId = acctobj.GetCreditCardVendor(BusinessContext, art.PaymentHandler, Convert.ToString(dRow["MERCHANT_ID"]));
