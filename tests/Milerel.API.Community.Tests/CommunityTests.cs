@@ -77,5 +77,20 @@ namespace Milerel.API.Community.Tests
             Assert.IsFalse(communications.Save());
             StringAssert.Contains(communications.ValidationIssues[0].Key, "SSO_GENERIC_ERROR_ISSUE");
         }
+
+        [TestMethod]
+        public void ClearingAFacilityCardThatHasNoAliasAddsNoAlias()
+        {
+            var customers = (Generated.CustomerInfo.IndividualCustomers)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "IndividualCustomers");
+            customers.Filter.Add("MasterCustomerId", "000000000078");
+            customers.Fill();
+            var robert = (CustomerInfo.IndividualCustomer)customers[0];
+            int aliases = robert.Aliases.Count;
+
+            robert.DRATATIXFacilityCardNumber = string.Empty;
+            robert.Validate();
+
+            Assert.AreEqual(aliases, robert.Aliases.Count);
+        }
     }
 }

@@ -263,11 +263,11 @@ namespace Milerel.API.Community.CustomerInfo
                    objCustomerAlias = this.Aliases.Where(a => string.Equals(((CustomerAlias)a).SearchName, sExistingCardNumber, StringComparison.CurrentCultureIgnoreCase)).FirstOrDefault() as CustomerAlias;
                 
                    // When the card number is cleared, the alias that held the old number is
-                   // dropped. If no such alias exists, the else branch adds one with an empty
-                   // search name.
-                   if ( string.IsNullOrWhiteSpace( this.DRATATIXFacilityCardNumber ) && objCustomerAlias != null  )
+                   // dropped. If no such alias exists, nothing is changed.
+                   if ( string.IsNullOrWhiteSpace( this.DRATATIXFacilityCardNumber ) )
                    {               
-                        this.Aliases.Remove(objCustomerAlias);                
+                        if ( objCustomerAlias != null )
+                            this.Aliases.Remove(objCustomerAlias);                
                    }else
                    {
 
