@@ -332,7 +332,7 @@ namespace Milerel.API.Community.OrderInfo
         #region Handling Batch
         /// <summary>
         /// With no branch given, the user's first cached branch is used. A user with no branches
-        /// would fail on the index.
+        /// gets an empty batch id.
         /// </summary>
         public static string OpenBatchforBranch(string UserID, string OrgID, string OrgUnitID, string BranchID = "")
         {
@@ -340,7 +340,7 @@ namespace Milerel.API.Community.OrderInfo
             List<CachedDRATATIXUserBranch> cBranch = Milerel.API.Generated.GlobalDataCacheInfo.CachedDRATATIXUserBranch.GetCachedData(new BusinessContext(UserID, OrgID, OrgUnitID), UserID, OrgID, OrgUnitID);
        
             if(string.IsNullOrEmpty(BranchID)) //When Single Branch false & Use Batch also
-                BatchID = OpenBatch(cBranch[0].DRATATIXBranch, UserID, OrgID, OrgUnitID);//Open whatever the branch first
+                BatchID = cBranch.Count > 0 ? OpenBatch(cBranch[0].DRATATIXBranch, UserID, OrgID, OrgUnitID) : string.Empty;//Open whatever the branch first
             else
                 BatchID = OpenBatch(BranchID, UserID, OrgID, OrgUnitID);//Open with Passed Branch
                 return BatchID;
@@ -390,15 +390,15 @@ namespace Milerel.API.Community.OrderInfo
 
         /// <summary>
         /// With no branch given, the first cached branch decides. With a branch given, an unknown
-        /// branch makes FirstOrDefault null and the access throws.
+        /// branch returns false.
         /// </summary>
         public static bool IsUserAccessToCreateBatch(string UserID, string OrgID, string OrgUnitID, string BranchID = "")
         {
             List<CachedDRATATIXUserBranch> cBranch = Milerel.API.Generated.GlobalDataCacheInfo.CachedDRATATIXUserBranch.GetCachedData(new BusinessContext(UserID, OrgID, OrgUnitID), UserID, OrgID, OrgUnitID);
             if(string.IsNullOrEmpty(BranchID))//Single Branch for multiple Branch access case
-                return cBranch[0].DRATATIXAutoCreateBatch == true; //Open certain Branch with Auto Create Batch
+                return cBranch.Count > 0 && cBranch[0].DRATATIXAutoCreateBatch == true; //Open certain Branch with Auto Create Batch
             else //Multiple For single Branch access case 
-                return cBranch.Where(x=>x.DRATATIXBranch==BranchID).FirstOrDefault().DRATATIXAutoCreateBatch;
+                return cBranch.Where(x=>x.DRATATIXBranch==BranchID).Select(x=>x.DRATATIXAutoCreateBatch).FirstOrDefault();
         }
         #endregion
     }
