@@ -234,12 +234,12 @@ namespace Milerel.API.Community.OrderInfo
                         {
                             if (oProductPaymentSchedules[i].DRATATIXMinimumAmount <= dExhibitionActualTotalAmount)
                             {
-                                oPaymentSchedule.PercentageDue = Math.Round((oProductPaymentSchedules[i].DRATATIXMinimumAmount * 100) / dExhibitionActualTotalAmount, 3);
+                                oPaymentSchedule.PercentageDue = Math.Round((oProductPaymentSchedules[i].DRATATIXMinimumAmount * 100) / ActualTotalAmount, 3);
                                 oPaymentSchedule.ActualDueAmount = oProductPaymentSchedules[i].DRATATIXMinimumAmount;
                             }
                             else
                             {
-                                oPaymentSchedule.PercentageDue = Math.Round((dExhibitionActualTotalAmount * 100) / dExhibitionActualTotalAmount, 3);
+                                oPaymentSchedule.PercentageDue = Math.Round((dExhibitionActualTotalAmount * 100) / ActualTotalAmount, 3);
                                 oPaymentSchedule.ActualDueAmount = dExhibitionActualTotalAmount;
                             }
                             dExhibitionActualTotalAmount -= oPaymentSchedule.ActualDueAmount;
@@ -930,7 +930,7 @@ namespace Milerel.API.Community.OrderInfo
                 switch (gracePeriod)
                 {
                     case "MONTH":
-                        if (Global.ServerDateTime.Day == daysInMonth)
+                        if (this.CycleEndDate.Day == daysInMonth)
                         {
                             graceDate = graceDate.AddDays(1);
                             graceDate = graceDate.AddMonths(numUnits);
