@@ -154,7 +154,7 @@ namespace Milerel.API.Community.OrderInfo
                     if ((oDetail.Subsystem == "MTG"
                           || oDetail.Subsystem == "MBR"
                           || oDetail.Subsystem == "PCK")
-                          && (oDetail.IsNewObjectFlag
+                          && ((oDetail.IsNewObjectFlag && oDetail.ProductId > 0 && !string.IsNullOrEmpty(oDetail.ShipMasterCustomerId))
                             || (!oDetail.IsNewObjectFlag && oDetail.get_IsPropertyValueChanged("ShipMasterCustomerId"))
                           ))
                     {
@@ -170,6 +170,7 @@ namespace Milerel.API.Community.OrderInfo
                         // Results are matched on product, master customer and sub customer. The
                         // first matching row's RETURN_MSG is used.
                         dRowMatch = Agedataset.Tables[0].Select(string.Format("PRODUCT_ID={0} AND MASTER_CUSTOMER_ID='{1}' AND SUB_CUSTOMER_ID={2}", oDetail.ProductId, oDetail.ShipMasterCustomerId, oDetail.ShipSubCustomerId));
+                        returnMsg = string.Empty;
                         if (dRowMatch.Count() > 0)
                         {
                             returnMsg = Convert.ToString(dRowMatch[0]["RETURN_MSG"]);
