@@ -14,8 +14,8 @@ namespace Milerel.DataServices.Common.Helpers
 {
 	/// <summary>
 	/// Message inspector that wraps JSON replies in a JSONP callback and turns FileDownload replies
-	/// into raw bytes. It keeps per-request state in a field, so the pair
-	/// AfterReceiveRequest/BeforeSendReply relies on one instance handling one request at a time.
+	/// into raw bytes. Per-request state travels in the correlation state, so the pair
+	/// AfterReceiveRequest/BeforeSendReply does not rely on one instance handling one request at a time.
 	/// </summary>
 	internal class JSONPSupportInspector : IDispatchMessageInspector
 	{
@@ -31,13 +31,13 @@ namespace Milerel.DataServices.Common.Helpers
 		/// of "(".
 		/// </summary>
 		private static readonly Regex CallbackNamePattern = new Regex(@"^[A-Za-z_$][A-Za-z0-9_$]*(\.[A-Za-z_$][A-Za-z0-9_$]*)*$", RegexOptions.CultureInvariant);
-		private bool _isFileDownloadOperation;
+		private static readonly object FileDownloadCorrelationState = new object();
 
         #region IDispatchMessageInspector methods
 
         /// <summary>
         /// Returns the callback name as correlation state when JSON is requested with a usable
-        /// $callback; otherwise returns null and BeforeSendReply does not wrap the reply.
+        /// $callback; otherwise returns a file download marker or null, and BeforeSendReply does not wrap the reply.
         /// </summary>
         public object AfterReceiveRequest(ref Message request, IClientChannel channel, InstanceContext instanceContext)
 		{
@@ -83,16 +83,14 @@ namespace Milerel.DataServices.Common.Helpers
 					uriTemplateMatch.QueryParameters.Remove("$format");
 			}
 
-			// Reset on every request because the inspector instance is reused across requests.
-			_isFileDownloadOperation = false;
 			Uri viaUri = request.Properties.Via;
 			_requestLogger.Debug("In AfterReceiveRequest() URI: {0}", viaUri.OriginalString);
 			_logger.Trace("Headers: {0}", GetHeaders(httpRequest));
 
 			// True only when a path segment equals "FileDownload" exactly; Segments keep their
 			// trailing "/", so a middle segment such as "FileDownload/" does not match.
-			if (viaUri != null)
-				_isFileDownloadOperation = viaUri.Segments.Contains(FileDownloadOperationName);
+			if (viaUri != null && viaUri.Segments.Contains(FileDownloadOperationName))
+				return FileDownloadCorrelationState;
 
 			return null;
 		}
@@ -170,7 +168,7 @@ namespace Milerel.DataServices.Common.Helpers
                     writer.Properties.CopyProperties(reply.Properties);
                     reply = writer;
                 }
-                else if (_isFileDownloadOperation)
+                else if (ReferenceEquals(correlationState, FileDownloadCorrelationState))
                 {
                     var httpResponse = reply.Properties[HttpResponseMessageProperty.Name] as HttpResponseMessageProperty;
                     if (httpResponse != null)
