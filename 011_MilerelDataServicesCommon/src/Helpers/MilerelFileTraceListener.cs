@@ -22,7 +22,7 @@ namespace Milerel.DataServices.Common.Helpers
                 {
                     _fileName = fileName;
                     var dir = Path.GetDirectoryName(fileName);
-                    if (!Directory.Exists(dir))
+                    if (!string.IsNullOrEmpty(dir) && !Directory.Exists(dir))
                     {
                         Directory.CreateDirectory(dir);
                     }
