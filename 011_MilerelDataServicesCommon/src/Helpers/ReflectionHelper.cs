@@ -252,7 +252,7 @@ namespace Milerel.DataServices.Common.Helpers
 				// Empty or whitespace values leave the property unchanged; value is converted to
 				// the property type with Convert.ChangeType.
 				if (!string.IsNullOrEmpty(value.Trim()))
-					prop.SetValue(o, Convert.ChangeType(value, prop.PropertyType), null);
+					prop.SetValue(o, Convert.ChangeType(value, Nullable.GetUnderlyingType(prop.PropertyType) ?? prop.PropertyType), null);
 			}
 			catch (Exception ex)
 			{
