@@ -215,16 +215,21 @@ namespace Milerel.DataServices.Common.Helpers
             if (!String.IsNullOrEmpty(efModelNamespace) && !string.IsNullOrEmpty(serviceName))
             {
                 //using cache since this method gets accessed multiple times
-                if (_apiVersionCheckResults == null)
-                {
-                    _apiVersionCheckResults = new Dictionary<string, string>();
-                }
-
                 string result = "";
                 string key = efModelNamespace + serviceName + serviceType;
-                if (_apiVersionCheckResults.ContainsKey(key))
+                string cached;
+                bool found;
+                lock (_syncLockCheckAPIFloorVersion)
                 {
-                    result = _apiVersionCheckResults[key];
+                    if (_apiVersionCheckResults == null)
+                    {
+                        _apiVersionCheckResults = new Dictionary<string, string>();
+                    }
+                    found = _apiVersionCheckResults.TryGetValue(key, out cached);
+                }
+                if (found)
+                {
+                    result = cached;
                 }
                 else
                 {
