@@ -136,7 +136,8 @@ namespace Milerel.DataServices.Common.Interfaces
 		{
 			var s = root.Render();
 
-			return s.Remove(s.IndexOf("And"), 3);
+			var i = s.IndexOf("And", StringComparison.OrdinalIgnoreCase);
+			return i >= 0 ? s.Remove(i, 3) : s;
 		}
 	}
 }
