@@ -21,8 +21,8 @@ namespace Milerel.DataServices.Common.Interfaces
         [Browsable(false)]
         public EntityKey EntityKey
         {
-            get { return _entityKey; }
-            set { _entityKey = value; }
+            get { return base.EntityKey; }
+            set { base.EntityKey = value; }
         }
     }
 }
