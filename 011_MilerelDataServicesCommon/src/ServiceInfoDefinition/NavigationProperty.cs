@@ -67,9 +67,14 @@ namespace Milerel.DataServices.Common.ServiceInfoDefinition
         /// </summary>
         public AssociatedEntity AssociatedEntityRef( ServiceInformation currentServiceInfo, string parentEntityName )
         {
-            // AssociationRef can return null, and Dependent can be null as well; neither case is
-            // guarded before the dereference below.
+            // AssociationRef can return null, in which case null is returned. Dependent can be null
+            // as well; that case is not guarded before the dereference below.
             Association assocRef = AssociationRef(currentServiceInfo);
+
+            if( assocRef == null )
+            {
+                return null;
+            }
 
             // If the dependent is the same name as this is the parent, the associated entity is the principal, otherwise, it's the dependent.
             return ( assocRef.Dependent.Name == parentEntityName ) ? assocRef.Principal : assocRef.Dependent;
