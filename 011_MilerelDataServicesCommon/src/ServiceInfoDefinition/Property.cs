@@ -11,6 +11,10 @@ namespace Milerel.DataServices.Common.ServiceInfoDefinition
     [XmlRoot(ElementName = "Property")]
     public class Property
     {
+        public Property()
+        {
+            IsPrimitive = true;
+        }
 
         /// <summary>
         /// The priority sequence that an multi-property EntitySet should be given to determine default sort (e.g. alphabetical by default).
