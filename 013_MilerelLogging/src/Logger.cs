@@ -127,10 +127,9 @@ namespace Milerel.Logging
 		/// <returns>NLog LogEventInfo object initialized with the passed in parameters</returns>
 		protected virtual LogEventInfo CreateLogEventInfo(Common.Core.IBusinessContext context, LogLevel logLevel, string loggerName, IFormatProvider formatProvider, object message)
 		{
-			// The context prefix is applied here and ModifyLogEventInfo with a context prefixes
-			// the "{0}" template again, so the rendered text carries the context twice; with a
-			// null context GetLogMessage throws.
-			return ModifyLogEventInfo(context, new LogEventInfo(logLevel, loggerName, formatProvider, "{0}", new object[] { LogManager.GetLogMessage(context, message) }));
+			// The context prefix is applied once, by ModifyLogEventInfo with a context, to the
+			// "{0}" template; with a null context GetLogMessage throws.
+			return ModifyLogEventInfo(context, new LogEventInfo(logLevel, loggerName, formatProvider, "{0}", new object[] { message }));
 		}
 		/// <summary>
 		/// Method which creates a LogEventInfo object to pass through to the NLog Logger to ensure that we automatically format the information in a specific way.
