@@ -66,10 +66,11 @@ namespace Milerel.Logging
 				}
 				else
 				{
+					int start = builder.Length;
 					builder.Append( GetShortClassName( logEvent, lastDot ) );
-					// Measured against the whole builder, so any text already in it before this
-					// renderer reduces the room left.
-					int remainingLength = this.FixedLength - builder.Length;
+					// Measured against this renderer's own output only, so text already in the
+					// builder does not reduce the room left.
+					int remainingLength = this.FixedLength - ( builder.Length - start );
 					// When the class name alone exceeds the width it is kept whole and the output
 					// is longer than FixedLength.
 					if ( remainingLength < 0 ) return;
@@ -79,11 +80,11 @@ namespace Milerel.Logging
 						// leaving at least one prefix character after it. E.g.
 						// "Company.Module.Worker" width 12: "Worker" leaves 6, "..." uses 3,
 						// giving "Com...Worker".
-						builder.Insert( 0, "..." );
+						builder.Insert( start, "..." );
 						remainingLength -= 3;
 					}
-					// Inserted at position 0, so the prefix lands before the ellipsis.
-					builder.Insert( 0, logEvent.LoggerName.Substring( 0, remainingLength ) );
+					// Inserted at the start of this renderer's output, so the prefix lands before the ellipsis.
+					builder.Insert( start, logEvent.LoggerName.Substring( 0, remainingLength ) );
 				}
 			}
 			else
