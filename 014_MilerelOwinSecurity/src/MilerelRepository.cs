@@ -410,10 +410,11 @@ namespace Milerel.Owin.Security
                     }
                 }
             }
-            // Keys missing from the cached dictionary are filled and added on the later path
-            // outside the lock. Two requests adding the same key at the same time can collide on
-            // Dictionary.Add.
+            // Keys missing from the cached dictionary are filled and added on the later path,
+            // under the same lock, so the shared dictionary is read and changed by one request at a time.
             AllGroups = Global.CacheManager.Provider.GetItem<Dictionary<string, Dictionary<string, Dictionary<string, List<string>>>>>(ALLSECURITYGROUPSKEY);
+            lock (_lockObject)
+            {
                 if (AllGroups.ContainsKey(key))
                 {
                     FillGroupItems = AllGroups[key];
@@ -423,6 +424,7 @@ namespace Milerel.Owin.Security
                     FillGroupItems = FillGroupInfo(userId, orgId, orgUnitid, groupId);
                     AllGroups.Add(key, FillGroupItems);
                 }
+            }
             return FillGroupItems;
         }
 
