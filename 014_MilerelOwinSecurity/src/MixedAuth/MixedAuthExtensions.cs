@@ -41,9 +41,11 @@ namespace Milerel.Owin.Security.MixedAuth
             result.Expires = expires;
             result.HttpOnly = cookieOptions.CookieHttpOnly;
             result.Path = cookieOptions.CookiePath;
-            // Secure is set to the opposite of HttpOnly, so an HttpOnly cookie is sent without the
-            // Secure flag.
-            result.Secure = !result.HttpOnly;
+            // Secure follows the configured CookieSecure option; SameAsRequest uses the current request's scheme.
+            result.Secure = cookieOptions.CookieSecure == CookieSecureOption.Always
+                || (cookieOptions.CookieSecure == CookieSecureOption.SameAsRequest
+                    && HttpContext.Current != null
+                    && HttpContext.Current.Request.IsSecureConnection);
             return result;
         }
 

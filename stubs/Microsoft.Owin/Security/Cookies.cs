@@ -13,6 +13,8 @@ using Microsoft.Owin.Security.Infrastructure;
 
 namespace Microsoft.Owin.Security.Cookies
 {
+    public enum CookieSecureOption { SameAsRequest, Never, Always }
+
     public class CookieAuthenticationOptions : AuthenticationOptions
     {
         private string cookieName;
@@ -36,6 +38,8 @@ namespace Microsoft.Owin.Security.Cookies
         public string CookieDomain { get; set; }
         public string CookiePath { get; set; }
         public bool CookieHttpOnly { get; set; }
+        /// <summary>Defaults to SameAsRequest, as the cookie this middleware issues.</summary>
+        public CookieSecureOption CookieSecure { get; set; }
         public TimeSpan ExpireTimeSpan { get; set; }
         public bool SlidingExpiration { get; set; }
         /// <summary>Where an unauthenticated request (401) is sent; none leaves the 401 as is.</summary>
