@@ -13,9 +13,10 @@ namespace Milerel.Web.Common.Infrastructure
             // Areas are registered only once; the lock object is nulled as a marker. A thread that
             // read the lock before it was nulled still locks the old object and sees null on the
             // second check.
-            if (AreaRegistration.syncLock != null)
+            object currentLock = AreaRegistration.syncLock;
+            if (currentLock != null)
             {
-                lock (AreaRegistration.syncLock)
+                lock (currentLock)
                 {
                     if (AreaRegistration.syncLock != null)
                     {
