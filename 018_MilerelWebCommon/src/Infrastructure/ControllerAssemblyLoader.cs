@@ -19,6 +19,7 @@ namespace Milerel.Web.Common.Infrastructure
     {
         private static Logger _logger = LogManager.GetCurrentClassLogger();
         private static object synclockLoadAssemblies = new object();
+        private static volatile bool _controllerAssembliesLoaded;
         static Dictionary<string, LayerMapItem> ControllerLayerMap;
         static Dictionary<string, Type> AreaRegistrationMap;
         private static Dictionary<int, LayerItem> _ControllerAssemblyList = null;
@@ -26,19 +27,19 @@ namespace Milerel.Web.Common.Infrastructure
 
         public static void Initialize()
         {
-            // Double-checked guard: nulling the lock object marks initialization as started, so
-            // later calls skip the lock entirely and loading runs at most once.
-            if (synclockLoadAssemblies != null)
+            // Double-checked guard: the flag is set only after loading completes, so later calls
+            // skip the lock entirely once loading has succeeded.
+            if (!_controllerAssembliesLoaded)
             {
                 lock (synclockLoadAssemblies)
                 {
-                    if (synclockLoadAssemblies != null)
+                    if (!_controllerAssembliesLoaded)
                     {
-                        // Cleared before loading, so if LoadControllerAssemblies throws, later
-                        // calls do not retry and the map stays partly filled.
-                        synclockLoadAssemblies = null;
+                        // Set after loading, so if LoadControllerAssemblies throws, later
+                        // calls retry and the map is rebuilt from scratch.
                         _logger.Debug("\nLoading Controller Assemblies..");
                         LoadControllerAssemblies();
+                        _controllerAssembliesLoaded = true;
                         _logger.Debug("Controller Assemblies loaded successfully..\n");                       
                     }
                 }
