@@ -16,6 +16,7 @@ namespace Milerel.Web.Common.Infrastructure
     {
         private static Logger _logger = LogManager.GetCurrentClassLogger();
         private static object synclockLoadAssemblies = new object();
+        private static bool _modelAssembliesLoadStarted = false;
         static Dictionary<string, LayerMapItem> ModelLayerMap;
         private static Dictionary<int, LayerItem> _ModelAssemblyList = null;
 
@@ -26,10 +27,10 @@ namespace Milerel.Web.Common.Infrastructure
             {
                 lock (synclockLoadAssemblies)
                 {
-                    if (synclockLoadAssemblies != null)
+                    if (!_modelAssembliesLoadStarted)
                     {
                         // Set before loading, so a failure below is not retried on later calls.
-                        synclockLoadAssemblies = null;
+                        _modelAssembliesLoadStarted = true;
                         _logger.Debug("\nLoading Model Assemblies..");
                         LoadModelAssemblies();
                         _logger.Debug("Model Assemblies loaded successfully..\n");                       
