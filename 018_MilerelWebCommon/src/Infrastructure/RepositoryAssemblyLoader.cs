@@ -17,22 +17,25 @@ namespace Milerel.Web.Common.Infrastructure
     {
         private static Logger _logger = LogManager.GetCurrentClassLogger();
         private static object synclockLoadAssemblies = new object();
+        private static bool _loadAttempted = false;
+        private static volatile bool _loadFinished = false;
         static Dictionary<string, LayerMapItem> RepositoryLayerMap;
         private static Dictionary<int, LayerItem> _RepositoryAssemblyList = null;
 
         
         public static void Initialize()
         {
-            if (synclockLoadAssemblies != null)
+            if (!_loadFinished)
             {
                 lock (synclockLoadAssemblies)
                 {
-                    if (synclockLoadAssemblies != null)
+                    if (!_loadAttempted)
                     {
                         // Set before loading, so a failure is not retried on later calls.
-                        synclockLoadAssemblies = null;
+                        _loadAttempted = true;
                         _logger.Debug("\nLoading Repository Assemblies..");
                         LoadRepositoryAssemblies();
+                        _loadFinished = true;
                         _logger.Debug("Repository Assemblies loaded successfully..\n");
                     }
                 }
