@@ -17,6 +17,7 @@ namespace Milerel.Web.Common.Infrastructure
     {
         private static Logger _logger = LogManager.GetCurrentClassLogger();
         private static object syncLock = new object();
+        private static bool initialized = false;
         private static Type resolvedICacheStateType = null;
         private static Type resolvedILocalStateType = null;
         private static Type resolvedIApplicationStateType = null;
@@ -72,11 +73,11 @@ namespace Milerel.Web.Common.Infrastructure
             {
                 lock (syncLock)
                 {
-                    if (syncLock != null)
+                    if (!initialized)
                     {
                         // Set before resolving, so a configuration error is thrown once and later
                         // calls do not retry.
-                        syncLock = null;
+                        initialized = true;
                         var thisAssembly = Assembly.GetExecutingAssembly();
 
                         _logger.Debug("Fetching Unity configuration..");
