@@ -185,10 +185,10 @@ namespace Milerel.Web.Common.ResourceLocalization
                 // Handles a lambda that reads a captured local or constant field, such as () =>
                 // someKey, and uses that field's value as the key rather than its name.
                 System.Linq.Expressions.MemberExpression memberExpression = ((System.Linq.Expressions.MemberExpression)(expression.Body));
-                System.Linq.Expressions.ConstantExpression constantExpression = ((System.Linq.Expressions.ConstantExpression)(memberExpression.Expression));
-                // Assumes the member is a field on a closure constant; a property access or a
-                // member of the lambda parameter throws InvalidCastException here.
-                resourceKey = ((FieldInfo)(memberExpression.Member)).GetValue(constantExpression.Value).ToString();
+                System.Linq.Expressions.ConstantExpression constantExpression = memberExpression.Expression as System.Linq.Expressions.ConstantExpression;
+                // A field on a closure constant gives its value; any other member, such as a
+                // property of the lambda parameter, gives the member name.
+                resourceKey = constantExpression != null ? ((FieldInfo)(memberExpression.Member)).GetValue(constantExpression.Value).ToString() : memberExpression.Member.Name;
             }
             else
             {
