@@ -42,10 +42,10 @@ namespace Milerel.Web.Common.ResourceLocalization
                 {
                     uiCulture = glbSection.UICulture;
                 }
-                // createIfNotExists true, tryParents false: no fallback to parent cultures, so a
-                // missing culture set leaves rs null, and the resulting exception is logged and
+                // createIfNotExists true, tryParents true: a missing culture set falls back to
+                // parent cultures and the neutral resources; any resulting exception is logged and
                 // null is returned.
-                ResourceSet rs = rm.GetResourceSet(CultureInfo.CreateSpecificCulture(uiCulture), true, false);
+                ResourceSet rs = rm.GetResourceSet(CultureInfo.CreateSpecificCulture(uiCulture), true, true);
 
                 IDictionaryEnumerator enumerator = rs.GetEnumerator();
 
