@@ -100,11 +100,12 @@ namespace Milerel.Web.Common.State.Impl.BOCPersistence
                             // Data comes from the first column of the first row. Only when that
                             // gives nothing is the @itemShort output parameter used.
                             if (dr.Read()) data = (byte[])dr[0];
-                            if (data == null)
-                                if (cmd.Parameters[1].Value != null && cmd.Parameters[1].Value != DBNull.Value)
-                                    data = (byte[])cmd.Parameters[1].Value;
                         }
                     }
+                    // Output parameters are only filled in once the reader is closed.
+                    if (data == null)
+                        if (cmd.Parameters[1].Value != null && cmd.Parameters[1].Value != DBNull.Value)
+                            data = (byte[])cmd.Parameters[1].Value;
 
                     // The reader uses CommandBehavior.Default, so disposing it leaves the
                     // connection open. It has to be closed here.
@@ -369,7 +370,7 @@ namespace Milerel.Web.Common.State.Impl.BOCPersistence
         /// <returns>Existenc Flag</returns>
         public bool ContainsKey<T>(string key)
         {
-            if (StateItems.ContainsKey(key))
+            if (StateItems.ContainsKey(key) && StateItems[key] != null)
             {
                 return true;
             }
