@@ -189,9 +189,9 @@ namespace Milerel.Web.Common
                 {
                     if (allowOverwrite)
                     {
-                        // Calls Equals on first's value, so a null stored in first throws
-                        // NullReferenceException here when overwriting is on.
-                        if (!first[item].Equals(second[item]))
+                        // Uses the static Equals, so a null stored in either dictionary is
+                        // compared safely when overwriting is on.
+                        if (!Equals(first[item], second[item]))
                         {
                             first[item] = second[item];
                         }
@@ -229,15 +229,14 @@ namespace Milerel.Web.Common
                     {
                         if (colNames.Contains(prop.Name))
                         {
-                            // Assigning null to a DataRow column throws ArgumentException. Null
-                            // property values therefore fail here unless the column allows DBNull
-                            // conversion.
-                            row[prop.Name] = prop.GetValue(item);
+                            // A DataRow column takes DBNull, not null, so a null property value
+                            // (such as an empty Nullable<T>) is stored as DBNull.
+                            row[prop.Name] = prop.GetValue(item) ?? DBNull.Value;
                         }
                     }
                     else
                     {
-                        row[prop.Name] = prop.GetValue(item);
+                        row[prop.Name] = prop.GetValue(item) ?? DBNull.Value;
                     }
                 }
 
@@ -263,7 +262,7 @@ namespace Milerel.Web.Common
             var jsonString = new System.Text.StringBuilder();
             jsonString.Append("[");
             // Every value is written as a JSON string via ToString(), so numbers and booleans come
-            // out quoted and DBNull becomes "". Quotes and backslashes in data are not escaped.
+            // out quoted and DBNull becomes "". Quotes and backslashes in values are escaped.
             for (var i = 0; i < myDataSet.Tables[0].Rows.Count; i++)
             {
                 jsonString.Append("{");
@@ -273,11 +272,11 @@ namespace Milerel.Web.Common
                     // object has no trailing comma.
                     if (j < myDataSet.Tables[0].Columns.Count - 1)
                     {
-                        jsonString.Append("\"" + myDataSet.Tables[0].Columns[j].ColumnName.ToString() + "\":" + "\"" + myDataSet.Tables[0].Rows[i][j].ToString() + "\",");
+                        jsonString.Append("\"" + myDataSet.Tables[0].Columns[j].ColumnName.ToString() + "\":" + "\"" + HttpUtility.JavaScriptStringEncode(myDataSet.Tables[0].Rows[i][j].ToString()) + "\",");
                     }
                     else if (j == myDataSet.Tables[0].Columns.Count - 1)
                     {
-                        jsonString.Append("\"" + myDataSet.Tables[0].Columns[j].ColumnName.ToString() + "\":" + "\"" + myDataSet.Tables[0].Rows[i][j].ToString() + "\"");
+                        jsonString.Append("\"" + myDataSet.Tables[0].Columns[j].ColumnName.ToString() + "\":" + "\"" + HttpUtility.JavaScriptStringEncode(myDataSet.Tables[0].Rows[i][j].ToString()) + "\"");
                     }
                 }
 
@@ -315,14 +314,14 @@ namespace Milerel.Web.Common
                 {
                     if (colNames.Contains(prop.Name))
                     {
-                        // Nullable property types are passed straight to Columns.Add, which
-                        // rejects Nullable<T>. Such properties throw here.
-                        table.Columns.Add(prop.Name, prop.PropertyType);
+                        // Nullable property types are added as their underlying type, since
+                        // Columns.Add rejects Nullable<T>.
+                        table.Columns.Add(prop.Name, Nullable.GetUnderlyingType(prop.PropertyType) ?? prop.PropertyType);
                     }
                 }
                 else
                 {
-                    table.Columns.Add(prop.Name, prop.PropertyType);
+                    table.Columns.Add(prop.Name, Nullable.GetUnderlyingType(prop.PropertyType) ?? prop.PropertyType);
                 }
                 
             }
