@@ -114,5 +114,19 @@ namespace Milerel.Web.Controllers.Community.Tests
             Assert.AreEqual("QuickViewCustomerSharedMembership", result.ViewName);
             Assert.AreEqual("Mary Jones", ((CustomerSharedMemberQuickViewVM)result.Model).CustomerLabelName);
         }
+
+        [TestMethod]
+        public void TheMemberAssociatesOpenForTheOrderTheMakeMemberStepsAlreadyHold()
+        {
+            var controller = Controller<OrderController>("Order");
+            var guid = Guid.NewGuid().ToString();
+            controller.State.Session.Set(controller.Repository.SessionKey + "." + guid, new MakeMeMemberVM { OrderNumber = "1000000000" });
+
+            var result = (PartialViewResult)controller.SaveFinalOrderAndAddLinkedMemberAssociates("OrderEntryView",
+                new Milerel.Web.Models.Generated.Order.OrderEntryModel { SharedViewModelGuid = guid, ShipToMCID = "000000000078" });
+
+            Assert.AreEqual("LinkedMemberAssociatesList", result.ViewName);
+            Assert.AreEqual("1000000000", ((LinkedNonLinkedMemberAssociatesViewModel)result.Model).OrderNumber);
+        }
     }
 }

@@ -1183,7 +1183,7 @@ namespace Milerel.Web.Controllers.Community.Base
 
                         if (contextDataForMakeMemberWorkflow.AutoPaySection.MonthlyDraftDate != DateTime.MinValue)
                         {
-                            repository.SaveAutoPayAndDraftInformation(contextData.OrderNumber, string.Empty, 0, string.Empty, contextDataForMakeMemberWorkflow.AutoPaySection.MonthlyDraftDate, contextData.SharedViewModelGuid);
+                            repository.SaveAutoPayAndDraftInformation(orderVM.OrderNumber, string.Empty, 0, string.Empty, contextDataForMakeMemberWorkflow.AutoPaySection.MonthlyDraftDate, contextData.SharedViewModelGuid);
                         }
                     }
                 }
@@ -1198,9 +1198,9 @@ namespace Milerel.Web.Controllers.Community.Base
 
             var viewModel = new LinkedNonLinkedMemberAssociatesViewModel
             {
-                MasterCustomerId = orderVM.ShipToMCID,
-                SubCustomerId = orderVM.ShipToSCID,
-                OrderNumber = orderVM.OrderNumber,
+                MasterCustomerId = (orderVM ?? contextData).ShipToMCID,
+                SubCustomerId = (orderVM ?? contextData).ShipToSCID,
+                OrderNumber = contextDataForMakeMemberWorkflow.OrderNumber,
                 OrderLineNumber = 1,
                 IsNonLinkedCustomer = false,
                 CallerType = "MakeMember",
@@ -1269,7 +1269,7 @@ namespace Milerel.Web.Controllers.Community.Base
                     }
                     else if (contextDataForMakeMemberWorkflow.AutoPaySection.MonthlyDraftDate != DateTime.MinValue)
                     {
-                        repository.SaveAutoPayAndDraftInformation(contextData.OrderNumber, string.Empty, 0, string.Empty, contextDataForMakeMemberWorkflow.AutoPaySection.MonthlyDraftDate, contextData.SharedViewModelGuid);
+                        repository.SaveAutoPayAndDraftInformation(orderVM.OrderNumber, string.Empty, 0, string.Empty, contextDataForMakeMemberWorkflow.AutoPaySection.MonthlyDraftDate, contextData.SharedViewModelGuid);
                     }
                 }
             }
@@ -2051,7 +2051,7 @@ namespace Milerel.Web.Controllers.Community.Base
                 else
                 {
                     context.OrderLinesWithValidation = null;
-                    OrderPrepSaveOrder(vmPath, context);
+                    return OrderPrepSaveOrder(vmPath, context);
                 }
             }
             // The flag is cleared so the reloaded model does not ask for validation again.
@@ -2113,7 +2113,7 @@ namespace Milerel.Web.Controllers.Community.Base
                 else
                 {
                     context.OrderLinesWithValidation = null;
-                    OrderPrepPlaceOrder(vmPath, context);
+                    return OrderPrepPlaceOrder(vmPath, context);
                 }
             }
             context.OrderLinesWithValidation = null;
