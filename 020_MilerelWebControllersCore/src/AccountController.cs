@@ -309,7 +309,9 @@ namespace Milerel.Web.Controllers.Core
         [Route("WindowsAuthentication")]
         public ActionResult WindowsAuthentication(LoginViewModel model, string returnUrl)
         {
-            var challengeResult = new ChallengeResult("Windows", Url.Action("ExternalLoginCallback", "Account", model, returnUrl));
+            var routeValues = new System.Web.Routing.RouteValueDictionary(model);
+            routeValues["returnUrl"] = returnUrl;
+            var challengeResult = new ChallengeResult("Windows", Url.Action("ExternalLoginCallback", "Account", routeValues));
             return challengeResult;
         }
 
