@@ -18,10 +18,17 @@ namespace Milerel.Web.Controllers.Core
             {
                 relativePath = EnvironmentConfig.Instance.JSConfig.DebugMode ? scriptLayer.DebugPath : scriptLayer.ReleasePath;
 
-                if (System.IO.File.Exists(HostingEnvironment.MapPath(string.Format("~/{0}/{1}", relativePath, pathInfo))))
+                if (IsInsideLayer(relativePath, pathInfo) && System.IO.File.Exists(HostingEnvironment.MapPath(string.Format("~/{0}/{1}", relativePath, pathInfo))))
                     return relativePath;
             }
             return null;
+        }
+
+        private static bool IsInsideLayer(string relativePath, string pathInfo)
+        {
+            string root = Path.GetFullPath(HostingEnvironment.MapPath(string.Format("~/{0}", relativePath))).TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar;
+            string full = Path.GetFullPath(HostingEnvironment.MapPath(string.Format("~/{0}/{1}", relativePath, pathInfo)));
+            return full.StartsWith(root, System.StringComparison.OrdinalIgnoreCase);
         }
 
         public virtual ActionResult JS(string pathInfo)
@@ -52,7 +59,7 @@ namespace Milerel.Web.Controllers.Core
             foreach (var scriptLayer in EnvironmentConfig.Instance.ContentLayers)
             {
                 relativePath = scriptLayer.ReleasePath;
-                if (System.IO.File.Exists(HostingEnvironment.MapPath(string.Format("~/{0}/{1}", relativePath, pathInfo))))
+                if (IsInsideLayer(relativePath, pathInfo) && System.IO.File.Exists(HostingEnvironment.MapPath(string.Format("~/{0}/{1}", relativePath, pathInfo))))
                     return relativePath;
             }
             return null;
