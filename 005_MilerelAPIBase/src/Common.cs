@@ -189,7 +189,7 @@ namespace Milerel.API.Base
         {
             byte[] buffer = null;
 
-            using (FileStream fs = new FileStream(filePath, FileMode.Open))
+            using (FileStream fs = new FileStream(filePath, FileMode.Open, FileAccess.Read))
             {
                 buffer = new byte[fs.Length];
                 // A single Read with a cast to int limits files to under 2 GB.

@@ -40,7 +40,7 @@ namespace Milerel.Web.Controllers.Core
             string imagebytes = string.Empty;
             if (File.Exists(filepath))
             {
-                FileStream fs = new FileStream(filepath, FileMode.Open);
+                FileStream fs = new FileStream(filepath, FileMode.Open, FileAccess.Read);
                 Byte[] bytes = new Byte[fs.Length];
 
                 fs.Read(bytes, 0, (int)fs.Length);

@@ -102,7 +102,7 @@ namespace Milerel.API.Base.ProductInfo
         public override void SetImagePath(string FullLocalPath)
         {
             string image = FullLocalPath;
-            FileStream fs = new FileStream(image, FileMode.Open);
+            FileStream fs = new FileStream(image, FileMode.Open, FileAccess.Read);
             Byte[] imgbyte = new Byte[fs.Length];
             fs.Read(imgbyte, 0, (int)fs.Length);
             fs.Close();

@@ -186,7 +186,7 @@ namespace Milerel.API.Base.ProductInfo
         {
             // The stream is not in a using block, so an exception from Read leaves the file open
             // until finalization.
-            FileStream stream = new FileStream(FilePath, FileMode.Open);
+            FileStream stream = new FileStream(FilePath, FileMode.Open, FileAccess.Read);
             byte[] content = new byte[(int)stream.Length];
             // A single Read call is assumed to fill the buffer; the cast to int limits files to
             // about 2 GB.
@@ -217,7 +217,7 @@ namespace Milerel.API.Base.ProductInfo
         /// </summary>
         public override void SetAlt1Image(string FilePath)
         {
-            FileStream stream = new FileStream(FilePath, FileMode.Open);
+            FileStream stream = new FileStream(FilePath, FileMode.Open, FileAccess.Read);
             byte[] content = new byte[(int)stream.Length];
             stream.Read(content, 0, (int)stream.Length);
             stream.Close();
@@ -241,7 +241,7 @@ namespace Milerel.API.Base.ProductInfo
         /// </summary>
         public override void SetAlt2Image(string FilePath)
         {
-            FileStream stream = new FileStream(FilePath, FileMode.Open);
+            FileStream stream = new FileStream(FilePath, FileMode.Open, FileAccess.Read);
             byte[] content = new byte[(int)stream.Length];
             stream.Read(content, 0, (int)stream.Length);
             stream.Close();
