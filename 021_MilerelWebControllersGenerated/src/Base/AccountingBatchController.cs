@@ -179,7 +179,7 @@ namespace Milerel.Web.Controllers.Generated.Base
 			if (returnModel.QuestionIssues.Any())
 			{
                 string directory = returnModel.VmPath.Replace("-", ".") + ".ResponsesContainer";
-			    ResponsesContainerViewModel resContainerModel = new SharedRepository().GetResponsesContainerViewModel(directory, directory + ".SaveAccountingBatchDetail", directory + ".CancelSaveAccountingBatchDetail", returnModel);
+			    ResponsesContainerViewModel resContainerModel = new SharedRepository().GetResponsesContainerViewModel(directory, directory + ".DeleteAccountingBatchDetail", directory + ".CancelSaveAccountingBatchDetail", returnModel);
 
 				return PartialView("ValidationIssues/ResponsesContainer", resContainerModel);
 			}
