@@ -96,6 +96,7 @@ namespace Milerel.Web.Controllers.Generated.Base
 		}
 		
 
+        [FiltersAttributes.AuthorizedAction("CommittePrimaryContact", PermissionType.Write)]
         [RouteAttributes("SaveAndLoadChooser/{vmPath}")]
         public virtual ActionResult SaveAndLoadChooser(string vmPath, CommitteePrimaryContactViewModel contextData)
 		{
