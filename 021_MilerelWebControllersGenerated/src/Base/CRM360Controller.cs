@@ -336,7 +336,8 @@ namespace Milerel.Web.Controllers.Generated.Base
             }                
             else
             {
-                contextData.MasterCustomerId = "LKPROMEO";
+                contextData = new ModuleContext();
+                contextData.MasterCustomerId = null;
                 contextData.SubCustomerId = 0;
             }
             

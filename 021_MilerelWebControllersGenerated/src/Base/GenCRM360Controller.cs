@@ -183,11 +183,11 @@ namespace Milerel.Web.Controllers.Generated.Base
 			}
 			else
 			{
-				// When no context data binds, a new ModuleContext with a fixed master customer id
+				// When no context data binds, a new ModuleContext with no master customer id
 				// and a sub customer id of 0 is used. This means the repository never receives a
 				// null context.
 				contextData = new ModuleContext();
-				contextData.MasterCustomerId = "LKPROMEO";
+				contextData.MasterCustomerId = null;
 				contextData.SubCustomerId = 0;
 			}
 
