@@ -325,7 +325,7 @@ namespace Milerel.Web.Controllers.Generated.Base
 		        var sharedRepository = new SharedRepository();
 		        var responseContainerPath = viewModel.VmPath.Replace("-", ".") + ".ResponsesContainer";
 		        var container = sharedRepository.GetResponsesContainerViewModel(responseContainerPath,
-			        responseContainerPath + ".SaveProductCategory", responseContainerPath + ".CancelSaveProductCategory",
+			        responseContainerPath + ".DeleteProductCategory", responseContainerPath + ".CancelSaveProductCategory",
 			        returnView);
 		        return PartialView("ValidationIssues/ResponsesContainer", container);
 	        }
