@@ -526,6 +526,7 @@ namespace Milerel.Web.Controllers.Generated.Base
 			return result;
 		}
 
+		[AuthorizedAction("Cancel", PermissionType.Update)]
 		[Route("ProcessCancellation/{vmPath}")]
 		public virtual ActionResult ProcessCancellation(string vmPath, CancellationOrderVM contextData)
 		{
@@ -812,6 +813,7 @@ namespace Milerel.Web.Controllers.Generated.Base
 			return PartialView("RefundOrderCheckEditRow", viewModel as RefundCheckReceiptOrderLineDetail);
 		}
 
+		[AuthorizedAction("Refund", PermissionType.Update)]
 		[Route("ProcessRefund/{vmPath}")]
 		public virtual ActionResult ProcessRefund(string vmPath, RefundOrderVM contextData)
 		{
@@ -860,6 +862,7 @@ namespace Milerel.Web.Controllers.Generated.Base
 			return result;
 		}
 
+		[AuthorizedAction("Cancel", PermissionType.Update)]
 		[Route("ProcessCancellationAndRefundOrder/{vmPath}")]
 		public virtual ActionResult ProcessCancellationAndRefundOrder(string vmPath, CancellationOrderVM contextData)
 		{
