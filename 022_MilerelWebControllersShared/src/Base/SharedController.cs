@@ -83,6 +83,12 @@ namespace Milerel.Web.Controllers.Shared.Base
         [Route("UpdateAddress/{vmPath}")]
         public virtual ActionResult UpdateAddress(string vmPath, CustomerAddressPlaceHolderInfoVM contextData)
         {
+            // A new address (no id yet) is saved here too, so it needs the create right and an
+            // existing one the update right, as the placeholder actions that open them.
+            var addressDetailInfoVM = contextData.AddressDetailInfoVM;
+            var permission = addressDetailInfoVM.CurrentAddressId != 0 || addressDetailInfoVM.AddressDetail.CusAddressID != 0 ? PermissionType.Update : PermissionType.Create;
+            if (!new AuthorizedSharedActionAttribute("ConstituentAddressInfo", permission).UserHasPermissions(vmPath.Split(new[] { "-" }, StringSplitOptions.RemoveEmptyEntries)[0] + ".ConstituentAddressInfo"))
+                return new HttpUnauthorizedResult();
             var repo = Repository as ISharedRepository;
             var updatedInfoVM = repo.UpdateAddress(string.IsNullOrEmpty(vmPath) ? "CustomerAddressPlaceHolderView" : vmPath.Replace("-", "."), true, contextData);
             if (updatedInfoVM.ErrorIssues.Any())
