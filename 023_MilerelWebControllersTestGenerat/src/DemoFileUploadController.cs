@@ -1,3 +1,4 @@
+using System;
 using System.IO;
 using System.Web;
 using System.Web.Mvc;
@@ -24,9 +25,9 @@ namespace Milerel.Web.Controllers.TestGenerated.Base
 
             foreach (var file in attachments)
             {
-                // Some browsers send file names with full path.
-                // We are only interested in the file name.
-                var fileName = Path.GetFileName(file.FileName);
+                // The stored file gets a server-generated name, so the
+                // client-supplied name and extension are not used on disk.
+                var fileName = Guid.NewGuid().ToString("N");
                 var physicalPath = Path.Combine(Server.MapPath("~/App_Data"), fileName);
 
                 file.SaveAs(physicalPath);
