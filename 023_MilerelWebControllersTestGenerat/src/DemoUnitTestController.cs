@@ -17,8 +17,7 @@ namespace Milerel.Web.Controllers.TestGenerated.Base
 
 
         /// <summary>
-        /// The same route is declared on three actions, so a request to it cannot pick one action
-        /// by route alone.
+        /// Each action declares its own route, so a request to it picks one action by route alone.
         /// </summary>
         [Route("Redirection")]
         public virtual RedirectResult Redirect()
@@ -27,13 +26,13 @@ namespace Milerel.Web.Controllers.TestGenerated.Base
             return Redirect("~/Test/Redirect");
         }
 
-        [Route("Redirection")]
+        [Route("UnAuthorizedCall")]
         public virtual ActionResult UnAuthorizedCall()
         {
             return new HttpUnauthorizedResult();
         }
 
-        [Route("Redirection")]
+        [Route("DataReturnedAsJson")]
         public virtual ActionResult DataReturnedAsJson()
         {
             // Json without JsonRequestBehavior.AllowGet, so MVC refuses to serve this result for
