@@ -151,7 +151,7 @@ namespace Milerel.Web.Models.Community.Order
             Description = string.Empty;
             LabelName = string.Empty;
             GradeDescription = string.Empty;
-            ShipMasterCustomerId = string.Empty;
+            ShipMasterCustomerId = ShipMasterCustomerId ?? string.Empty;
             BillingCycleDescription = string.Empty;
             RateCodeDescription = string.Empty;
             DraftDisplayDateString = string.Empty;
