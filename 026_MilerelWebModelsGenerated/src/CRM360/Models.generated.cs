@@ -356,9 +356,9 @@ namespace Milerel.Web.Models.Generated.CRM360.Contexts
         /// </summary>
         public DateTime BirthDate { get; set; }
         /// <summary>
-        /// ConstituentBranch is typed DateTime here.
+        /// ConstituentBranch holds the branch code as text.
         /// </summary>
-        public DateTime ConstituentBranch { get; set; }
+        public string ConstituentBranch { get; set; }
         public string ConstituentStatus { get; set; }
     }
 
