@@ -288,7 +288,7 @@ namespace Milerel.Web.Repositories.Community
                     context.DefaultBilltoCustomerName = String.Empty;
                 }
                 Milerel.API.Generated.CustomerInfo.IndividualCustomer cusObj = getIndividualCustomer(context.MasterCustomerId, context.SubCustomerId, context.UserID, context.ORGID, context.ORGUNITID);
-                if (customer.AddressDetails.Count == 0)
+                if (customer.AddressDetails.Count == 0 && cusObj != null && cusObj.PrimaryAddress != null)
                 {
                     var address = customer.CreateDefaultAddress();
                     address.CompanyMasterCustomer = context.MasterCustomerId;
