@@ -95,8 +95,8 @@ namespace Milerel.Web.Repositories.Community
 
       OrderPrepAdditionalData.BillToCoPayPaymentTypes = GetCodeListByProperty(context.UserID, context.ORGID, context.ORGUNITID, "CommunityInfo.DRATATIXCccOrdsplitBillings.DRATATIXPrimaryCopayTypeCode").Collection;
       var gradeList = Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationCode.GetCachedData(new BusinessContext(Utils.LoggedInUserId, Utils.CurrentOrgId, Utils.CurrentOrgUnitId), "MTG", "USR_SCHOOLGRADE");
-      // Grades are appended on every call to the list already stored, so a reused object gets the
-      // grades added again on each call.
+      // The stored grade list is cleared and filled again on every call.
+      OrderPrepAdditionalData.DRATATIXGradeList.Clear();
       foreach (var grade in gradeList)
         OrderPrepAdditionalData.DRATATIXGradeList.Add(new LookUpTypeViewModel() { Code = grade.Code, Desc = grade.Description });
       OrderPrepAdditionalData.DRATATIXDiscountReasonCodeList = GetCodeListByProperty(context.UserID, context.ORGID, context.ORGUNITID, "OrderInfo.OrderDetails.DRATATIXDiscountReasonCode").Collection;
@@ -474,12 +474,13 @@ namespace Milerel.Web.Repositories.Community
         viewModel.ShipToAddressList = OrderPrepGetAddressList(viewModel, viewModel.ShipToMCID, viewModel.ShipToSCID, out defaultShipAddressId, out defaultBillAddressId);
         viewModel.ShipToAddressId = defaultShipAddressId;
       }
-      // When bill-to and ship-to are the same customer, the ship-to list and address are reused,
+      // When bill-to and ship-to are the same customer, the ship-to list is reused,
       // so the addresses are not read twice.
       if (!string.IsNullOrEmpty(viewModel.ShipToMCID) && viewModel.ShipToMCID == viewModel.BillToMCID)
       {
         viewModel.BillToAddressList = viewModel.ShipToAddressList;
-        viewModel.BillToAddressId = viewModel.ShipToAddressId;
+        if (defaultBillAddressId != 0)
+          viewModel.BillToAddressId = defaultBillAddressId;
       }
       else if (viewModel.BillToAddressList == null && !string.IsNullOrEmpty(viewModel.BillToMCID))
       {
