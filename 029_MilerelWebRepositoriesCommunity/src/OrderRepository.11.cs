@@ -411,6 +411,8 @@ namespace Milerel.Web.Repositories.Community
                     }
                 }
             }
+            if (returnData == null)
+                returnData = context;
             //Value of auto pay may have been changed by user. Give preference to current object.
             var masterCustomerId =  string.IsNullOrEmpty(context.CoPayorMCID) ? returnData.CoPayorMCID : context.CoPayorMCID;
             var subCustomerId =  string.IsNullOrEmpty(context.CoPayorSCID.ToString()) ? returnData.CoPayorSCID : context.CoPayorSCID;
