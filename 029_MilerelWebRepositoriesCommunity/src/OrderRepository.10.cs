@@ -191,6 +191,8 @@ namespace Milerel.Web.Repositories.Community
       else if (orderPrepVM.AllOrderPrepLines.Count != orderEntryModel.LineItems.Count)
       {
         OrderPrepUpdateOrderPrepVMFLineItemsFromOrderApi(orderMaster, orderPrepVM);
+        // The shown lines are filtered again below, so added lines appear and removed ones go.
+        orderPrepVM.OrderPrepLines = null;
       }
       OrderPrepResetFilter(orderPrepVM, context);
       string postAction;

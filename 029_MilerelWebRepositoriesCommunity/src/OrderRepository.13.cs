@@ -89,9 +89,8 @@ namespace Milerel.Web.Repositories.Community
                     .Where(i => i.UniqueIssueKey == "ADDITIONAL_INFO_VALIDATION_ISSUE" || i.UniqueIssueKey == "EMAIL_ADDRESS_INCOMPLETE_ISSUE")
                     .Any();
             }
-            // The ordered list is built from OrderPrepLines, not from AllOrderPrepLines filled
-            // above, and is started at level 1 with related line 0 so that the top-level lines
-            // drive the order.
+            // The ordered list is built from OrderPrepLines, the lines the filter shows, and is
+            // started at level 1 with related line 0 so that the top-level lines drive the order.
             viewModel.OrderPrepLines = GetOrderedOrderPrepLineItems(viewModel.OrderPrepLines, new List<Milerel.Web.Models.Community.Order.OrderPrepLineItemVM>(), 1, 0);
         }
         /// <summary>
@@ -105,15 +104,16 @@ namespace Milerel.Web.Repositories.Community
         {
             // Called with relatedLineNumber 0 only from the top; each top-level line (a line whose
             // RelatedLineNumber equals its own OrderLineNumber) then starts its own pass, in
-            // ascending line number. A line that is its own related line is never added to the
-            // result here, only its children are.
+            // ascending line number. A line that is its own related line is added to the result
+            // here, before its children.
             if (relatedLineNumber == 0)
             {
                 // Example: lines 1 (related 1, level 1), 2 (related 1, level 1) and 3 (related 2,
-                // level 2) give the pass for 1, which adds 2 and then recurses to add 3, so the
-                // result is 2, 3.
+                // level 2) add 1 and then give the pass for 1, which adds 2 and then recurses to
+                // add 3, so the result is 1, 2, 3.
                 foreach (var lineLevelItem in lineItems.Where(l => l.LineLevel == lineLevel && l.OrderLineNumber == l.RelatedLineNumber).OrderBy(k => k.OrderLineNumber))
                 {
+                    orderedLineItems.Add(lineLevelItem);
                     GetOrderedOrderPrepLineItems(lineItems, orderedLineItems, lineLevelItem.LineLevel, lineLevelItem.OrderLineNumber);
                 }
             }
@@ -311,8 +311,9 @@ namespace Milerel.Web.Repositories.Community
             System.Collections.Generic.List<Milerel.Web.Models.Core.LookUpTypeViewModel> list = GetCodeListByProperty
                 (contextData.UserID, contextData.ORGID, contextData.ORGUNITID,
                 "CustomerInfo.CustomerEftInfoList.AccountTypeCode", additionalParamList).Collection;
-            // Each code list adds its entries to whatever the lists on vm already hold; a view
-            // model read back from session may already contain them.
+            // Each code list is cleared before its entries are added, since a view model read
+            // back from session may already contain them.
+            vm.AcctTypeList.Clear();
             if (list != null)
             {
                 if (list.Count > 0)
@@ -330,6 +331,7 @@ namespace Milerel.Web.Repositories.Community
             list = GetCodeListByProperty
                 (contextData.UserID, contextData.ORGID, contextData.ORGUNITID,
                 "CustomerInfo.CustomerEftInfoList.PrenoteStatusCode", additionalParamList).Collection;
+            vm.PrenoteStatusList.Clear();
             if (list != null)
             {
                 if (list.Count > 0)
@@ -347,6 +349,7 @@ namespace Milerel.Web.Repositories.Community
             list = GetCodeListByProperty
                 (contextData.UserID, contextData.ORGID, contextData.ORGUNITID,
                 "CustomerInfo.CustomerEftInfoList.BankAccountStatusCode", additionalParamList).Collection;
+            vm.BankAcctStatusList.Clear();
             if (list != null)
             {
                 if (list.Count > 0)

@@ -96,6 +96,10 @@ namespace Milerel.Web.Repositories.Community
             viewModel.SubCustomerId = _orderLinePayementSchedule.SubCustomerId;
 
             Dictionary<string, object> dict = new Dictionary<string, object>() { { "OrganizationId", contextData.ORGID }, { "OrganizationUnitId", contextData.ORGUNITID } };
+            // A view model read back from session already holds the code lists filled below.
+            viewModel.AcctTypeList.Clear();
+            viewModel.PrenoteStatusList.Clear();
+            viewModel.BankAcctStatusList.Clear();
 
             var acctNameList = GetCodeListByProperty(contextData.UserID, contextData.ORGID, contextData.ORGUNITID, "CustomerInfo.CustomerEftInfoList.AccountTypeCode", dict).Collection;
             if (acctNameList != null && acctNameList.Count > 0)
@@ -429,6 +433,10 @@ namespace Milerel.Web.Repositories.Community
             viewModel.SubCustomerId = contextData.BillToSubCustomerId;
                         
             Dictionary<string, object> dict = new Dictionary<string, object>() { { "OrganizationId", contextData.ORGID }, { "OrganizationUnitId", contextData.ORGUNITID } };
+            // A view model read back from session already holds the code lists filled below.
+            viewModel.AcctTypeList.Clear();
+            viewModel.PrenoteStatusList.Clear();
+            viewModel.BankAcctStatusList.Clear();
 
             var acctNameList = GetCodeListByProperty(contextData.UserID, contextData.ORGID, contextData.ORGUNITID, "CustomerInfo.CustomerEftInfoList.AccountTypeCode", dict).Collection;
             if (acctNameList != null && acctNameList.Count > 0)

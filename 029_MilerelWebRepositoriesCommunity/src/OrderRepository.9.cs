@@ -336,6 +336,10 @@ namespace Milerel.Web.Repositories.Community
             contextValues.Add("OrganizationId", contextData.ORGID);
             contextValues.Add("OrganizationUnitId", contextData.ORGUNITID);
             
+            // A view model read back from session already holds the code lists filled below.
+            oViewModel.AcctTypeList.Clear();
+            oViewModel.PrenoteStatusList.Clear();
+            oViewModel.BankAcctStatusList.Clear();
             List<LookUpTypeViewModel> oCommonLookupList = base.GetCodeListByProperty(contextData.UserID, contextData.ORGID, contextData.ORGUNITID,  "CustomerInfo.CustomerEftInfoList.AccountTypeCode", contextValues).Collection;
             if (oCommonLookupList != null)
             {

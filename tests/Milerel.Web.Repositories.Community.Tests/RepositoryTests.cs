@@ -120,6 +120,19 @@ namespace Milerel.Web.Repositories.Community.Tests
         }
 
         [TestMethod]
+        public void OrderPrepShowsTheProductLineAdded()
+        {
+            var repository = Repository<OrderRepository>();
+            var prep = repository.GetOrderPrepModel("OrderPrep", new OrderPrepVM { ViewModelGuid = Guid.NewGuid().ToString(), BillToMCID = "000000000078" });
+            var context = new OrderPrepVM { ViewModelGuid = prep.ViewModelGuid, ProductCode = "TSHIRT" };
+            context.AddProductResult = repository.OrderPrepAddProduct(context);
+
+            prep = repository.GetOrderPrepModel("OrderPrep", context);
+
+            Assert.AreEqual("TSHIRT", prep.OrderPrepLines.Single().ProductCode);
+        }
+
+        [TestMethod]
         public void TheMembershipListsTheMembersSharingIt()
         {
             var shared = Repository<OrderRepository>().GetCustomerSharedMemberVM(null, new CustomerSharedMemberInfosVM { OrderNumber = "1000000000", OrderLineNumber = 1, CallerViewModelGuid = Guid.NewGuid().ToString() });
