@@ -415,7 +415,7 @@ namespace Milerel.Web.Repositories.Community
             if (string.IsNullOrEmpty(vmpath))
                 vmpath = "Order.CustomerSharedMembership";
 
-            var oOrderMembershipAssociate = (Milerel.API.Generated.OrderInfo.OrderMembershipAssociates)Global.GetCollectionReadOnly(new Milerel.API.Core.BusinessContext(Milerel.Web.Common.Utils.LoggedInUserId, Milerel.Web.Common.Utils.CurrentOrgId, Milerel.Web.Common.Utils.CurrentOrgUnitId), TIMSS.Enumerations.NamespaceEnum.OrderInfo, "OrderMembershipAssociates");
+            var oOrderMembershipAssociate = (Milerel.API.Generated.OrderInfo.OrderMembershipAssociates)Global.GetCollection(new Milerel.API.Core.BusinessContext(Milerel.Web.Common.Utils.LoggedInUserId, Milerel.Web.Common.Utils.CurrentOrgId, Milerel.Web.Common.Utils.CurrentOrgUnitId), TIMSS.Enumerations.NamespaceEnum.OrderInfo, "OrderMembershipAssociates");
             oOrderMembershipAssociate.Fill(contextData.OrderNumber, contextData.OrderLineNumber, contextData.MasterCustomerId, contextData.SubCustomerId);
             // The delete runs only when exactly one associate matches. Zero or several matches
             // change nothing.
