@@ -119,6 +119,11 @@ namespace Milerel.Web.Repositories.Community
             {
                 // A view model stored in session wins over a fresh build, which keeps the code
                 // lists and values from the earlier request.
+                if (contextData.IsEditMode)
+                {
+                    SharedMemberInfosVMObj.Issues.Clear();
+                    SharedMemberInfosVMObj.Issues.AddRange(viewModel.Issues);
+                }
                 viewModel = SharedMemberInfosVMObj;
 
                 //For the error case, thus populate the Status and Classification from ContextData
