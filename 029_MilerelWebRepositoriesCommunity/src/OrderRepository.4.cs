@@ -244,9 +244,9 @@ namespace Milerel.Web.Repositories.Community
                 case QuestionAnswerEnum.CheckboxList:
                     oQuestion = new AnswerCheckboxInfo();
                     oQuestion.QuestionTypeControl = (QuestionAnswerEnum)Enum.Parse(typeof(QuestionAnswerEnum), oApplicationQuestionAnswer.DRATATIXAnswerTypeCodeString);
-                    if (!string.IsNullOrWhiteSpace(oQuestion.AnswerText))
+                    if (!string.IsNullOrWhiteSpace(oApplicationQuestionAnswer.AnswerText))
                     {
-                        oQuestion.AnswerText = oQuestion.AnswerText.Replace("|", ",");
+                        oQuestion.AnswerText = oApplicationQuestionAnswer.AnswerText.Replace("|", ",");
                     }
                     else
                     {
