@@ -20,9 +20,13 @@ namespace Milerel.Web.Repositories.Community
             Milerel.Web.Models.Core.Utility.CopyValues<Milerel.Web.Models.Community.Order.PreferencesVM>(contextData, storeObj);
             storeObj.ViewModelGuid = contextData.ViewModelGuid;
             Milerel.API.Generated.OrderInfo.OrderDetail OrderDetailAPIObj = GetSelectedOrderLineItemForGrade(contextData);
-            OrderDetailAPIObj.DRATATIXPreferences.DRATATIXGrade = contextData.Grade;
-            OrderDetailAPIObj.DRATATIXGrade = contextData.Grade;
-            InitGrade(OrderDetailAPIObj, storeObj);
+            if (OrderDetailAPIObj != null)
+            {
+                if (OrderDetailAPIObj.DRATATIXPreferences != null)
+                    OrderDetailAPIObj.DRATATIXPreferences.DRATATIXGrade = contextData.Grade;
+                OrderDetailAPIObj.DRATATIXGrade = contextData.Grade;
+                InitGrade(OrderDetailAPIObj, storeObj);
+            }
             return storeObj;
         }
 
@@ -71,8 +75,8 @@ namespace Milerel.Web.Repositories.Community
             {
                 Milerel.API.Generated.ApplicationInfo.ApplicationQuestionAnswer item = (Milerel.API.Generated.ApplicationInfo.ApplicationQuestionAnswer)orderQuestionItem;
                 // Check QuestionAnswer's AQC with ViewModel's AQC
-                if ((string.IsNullOrWhiteSpace(item.DRATATIXAnswerTypeCodeString) || !string.IsNullOrEmpty(viewModel.CategoryCode))
-                    && viewModel.CategoryCode != item.DRATATIXQuestionCategoryCode)
+                if (string.IsNullOrWhiteSpace(item.DRATATIXAnswerTypeCodeString) || (!string.IsNullOrEmpty(viewModel.CategoryCode)
+                    && viewModel.CategoryCode != item.DRATATIXQuestionCategoryCode))
                 {
                     continue;
                 }
