@@ -195,6 +195,10 @@ namespace Milerel.Web.Repositories.Community
 				}
 				base.State.Session.Set<CustomerSharingMembershipListVM>(sessionKey, contextData);
             }
+            else
+            {
+                contextData.CustomerSharingMembershipListItems = oCustomerSharingMembershipListVM.CustomerSharingMembershipListItems;
+            }
             return contextData;
         }
 
