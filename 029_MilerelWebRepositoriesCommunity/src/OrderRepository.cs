@@ -289,6 +289,8 @@ namespace Milerel.Web.Repositories.Community
                 GetParticipationInfoFilterParams(contextData, out orderNo, out orderLineNo);
 
                 Utility.CopyValues<ChildCareParticipationInfo>(contextData, participationInfo, false);
+                participationInfo.OrderNo = orderNo;
+                participationInfo.OrderLineNo = orderLineNo;
 
                 var ChildCareDetail = API.Generated.DatabaseInfo.Functions.TableValued.CMTGetChildcareParticipationInfo.GetData(
                                                 new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), orderNo, orderLineNo);
