@@ -874,6 +874,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 			// Responded keys are kept between save attempts, so a question that has been answered
 			// is not asked again.
 			var respondedIssueKeys = State.Session.Get<List<string>>($"{vmSessionKey}_respondedIssueKeys") ?? new List<string>();
+			var stateCleared = false;
 
 			contextData.IsEditMode = viewModel.IsEditMode;
 			viewModel.CopyValuesFrom(contextData);
@@ -890,6 +891,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 					State.Session.Remove($"{vmSessionKey}_APIObjTemp");
 					State.Session.Remove($"{vmSessionKey}_respondedIssueKeys");
 					State.Session.Remove($"{vmSessionKey}");
+					stateCleared = true;
 				}
 			}
 			else
@@ -922,7 +924,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 				}
 			}
 
-			if (persistState)
+			if (persistState && !stateCleared)
 			{
 				State.Session.Set($"{vmSessionKey}_APIObj", boarchs);
 				State.Session.Set($"{vmSessionKey}_respondedIssueKeys", respondedIssueKeys);
