@@ -1,5 +1,6 @@
 using System;
 using System.Data;
+using System.Globalization;
 using System.Linq;
 using System.Collections.Generic;
 using TIMSS.Enumerations;
@@ -121,8 +122,8 @@ namespace Milerel.Web.Repositories.Generated.Base
 
                     // Only relationships in effect now are counted: begun on or before now and
                     // with no end date or one on or after now. The dates are written into the
-                    // filter text in the server's local string form.
-                    individualCustomer.Relationships.Filter.Add(new FilterItem("(BEGIN_DATE <= '" + DateTime.Now + "' AND (END_DATE IS NULL OR END_DATE >= '" + DateTime.Now + "'))"));
+                    // filter text in the culture-independent sortable form.
+                    individualCustomer.Relationships.Filter.Add(new FilterItem("(BEGIN_DATE <= '" + DateTime.Now.ToString("s", CultureInfo.InvariantCulture) + "' AND (END_DATE IS NULL OR END_DATE >= '" + DateTime.Now.ToString("s", CultureInfo.InvariantCulture) + "'))"));
                     individualCustomer.Relationships.Fill();
                     returnVal.Relationships = individualCustomer.Relationships.Count;
 
