@@ -100,17 +100,17 @@ namespace Milerel.Web.Repositories.Generated.Base
                         }
 
                         // The code list is fetched again for every row. A code that has no entry
-                        // in the list makes FirstOrDefault return null before Desc is read.
+                        // in the list leaves the description null.
                         if (!string.IsNullOrEmpty(cusCommList[count].CommTypeCode))
-                            commItem.Type = (GetCodeListByProperty(contextData.UserID, contextData.ORGID, contextData.ORGUNITID, "CustomerInfo.CustomerCommunications.CommTypeCode").Collection).FirstOrDefault(c => c.Code.Equals(cusCommList[count].CommTypeCode, StringComparison.InvariantCultureIgnoreCase)).Desc;
+                            commItem.Type = (GetCodeListByProperty(contextData.UserID, contextData.ORGID, contextData.ORGUNITID, "CustomerInfo.CustomerCommunications.CommTypeCode").Collection).Where(c => c.Code.Equals(cusCommList[count].CommTypeCode, StringComparison.InvariantCultureIgnoreCase)).Select(c => c.Desc).FirstOrDefault();
 
                         if (!string.IsNullOrEmpty(cusCommList[count].CommLocationCode))
-                            commItem.Location = (GetCodeListByProperty(contextData.UserID, contextData.ORGID, contextData.ORGUNITID, "CustomerInfo.CustomerCommunications.CommLocationCode").Collection).FirstOrDefault(c => c.Code.Equals(cusCommList[count].CommLocationCode, StringComparison.InvariantCultureIgnoreCase)).Desc;
+                            commItem.Location = (GetCodeListByProperty(contextData.UserID, contextData.ORGID, contextData.ORGUNITID, "CustomerInfo.CustomerCommunications.CommLocationCode").Collection).Where(c => c.Code.Equals(cusCommList[count].CommLocationCode, StringComparison.InvariantCultureIgnoreCase)).Select(c => c.Desc).FirstOrDefault();
 
                         // The country description comes from the address code list, not the
                         // communication list.
                         if (!string.IsNullOrEmpty(cusCommList[count].CountryCode))
-                            commItem.CountryCode = (GetCodeListByProperty(contextData.UserID, contextData.ORGID, contextData.ORGUNITID, "CustomerInfo.CustomerAddresses.CountryCode").Collection).FirstOrDefault(c => c.Code.Equals(cusCommList[count].CountryCode, StringComparison.InvariantCultureIgnoreCase)).Desc;
+                            commItem.CountryCode = (GetCodeListByProperty(contextData.UserID, contextData.ORGID, contextData.ORGUNITID, "CustomerInfo.CustomerAddresses.CountryCode").Collection).Where(c => c.Code.Equals(cusCommList[count].CountryCode, StringComparison.InvariantCultureIgnoreCase)).Select(c => c.Desc).FirstOrDefault();
 
                         vm.CustomerCommunications.Add(commItem);
 
@@ -122,10 +122,10 @@ namespace Milerel.Web.Repositories.Generated.Base
             vm.VmPath = vmPath;
             vm.SelectedCommFilter = model.SelectedCommFilter;
 
-            // The view model is stored under the key built from the view model GUID, not the
-            // context type that was read from that key.
+            // The request context is stored back under the key built from the view model GUID,
+            // the same key and type that were read above.
             if (persistState)
-                State.Session.Set(sessionKeyText, vm);
+                State.Session.Set(sessionKeyText, model);
 
             return vm;
         }
@@ -282,8 +282,8 @@ namespace Milerel.Web.Repositories.Generated.Base
         }
 
         /// <summary>
-        /// Combines the name, alias and salutation parts. Each part is built with the same path and
-        /// persistState value as this model.
+        /// Combines the name, alias and salutation parts. Each part is built with a path below this
+        /// model's path and the same persistState value.
         /// </summary>
         public IndividualNameInfoMainViewModel GetIndividualNameInfoMainViewModel(string vmPath, bool persistState, ModuleContext context)
         {
@@ -300,9 +300,9 @@ namespace Milerel.Web.Repositories.Generated.Base
                 model = new IndividualNameInfoMainViewModel();
 
                 model.VmPath = vmPath;
-                model.IndividualNameInfoViewModel = GetIndividualNameInfoViewModel(vmPath, persistState, context);
-                model.ConstituentAliasViewModels = GetConstituentAliasViewModels(vmPath, persistState, context);
-                model.ConstituentSalutationViewModels = GetConstituentSalutationViewModels(vmPath, persistState, context);
+                model.IndividualNameInfoViewModel = GetIndividualNameInfoViewModel(vmPath + ".IndividualNameInfoViewModel", persistState, context);
+                model.ConstituentAliasViewModels = GetConstituentAliasViewModels(vmPath + ".ConstituentAliasViewModels", persistState, context);
+                model.ConstituentSalutationViewModels = GetConstituentSalutationViewModels(vmPath + ".ConstituentSalutationViewModels", persistState, context);
             }
 
             // The combined model is written back to the session even when it was just read from
