@@ -234,7 +234,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             var appcountries = Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationCountry.GetCachedData(new BusinessContext(input.UserID, input.ORGID, input.ORGUNITID));
             if (appcountries != null && appcountries.Count > 0)
             {
-                for (int i = 0; i < appcountries.Count - 1; i++)
+                for (int i = 0; i < appcountries.Count; i++)
                 {
                     string finalStr = GetFormattedPhoneStructStr(new GetFormattedPhoneStructStrInputType() { CountryCode = appcountries[i].CountryCode, MasterCustomerId = input.MasterCustomerId, ORGID = input.ORGID, ORGUNITID = input.ORGUNITID, PersistState = input.PersistState, SubCustomerId = input.SubCustomerId, UserID = input.UserID, VMPath = input.VMPath });
                     countryCodesList.Add(new LookUpTypeViewModel() { Code = appcountries[i].CountryCode, Desc = appcountries[i].CountryDescription, ExtraInfo = finalStr });
