@@ -155,6 +155,11 @@ namespace Milerel.Web.Repositories.Generated.Base
                 
                 // The session copies are removed only after a save with no issues; when issues
                 // remain they stay, so the next request edits the same activity objects.
+                if (persistState && activities.ValidationIssues.Count > 0)
+                {
+                    State.Session.Set<ConstituentCreateOrEditContactTrackingViewModel>(sessionKey, storeObj);
+                    State.Session.Set<ContactTrackingActivities>(sessionKey + "_APIObj", activities);
+                }
                 if (activities.ValidationIssues.Count == 0)
                 {
 					State.Session.Remove(sessionKey  + "_APIObj");
