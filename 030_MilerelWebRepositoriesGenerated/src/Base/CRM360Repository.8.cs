@@ -387,6 +387,12 @@ namespace Milerel.Web.Repositories.Generated.Base
 					    State.Session.Set(vmGuid + "_APIObj", apiObj);
 				    }
 			    }
+			    else
+			    {
+					viewModel.ResultType = ResultType.error;
+					viewModel.ResultMessage = "Communication records could not be saved because the form data is no longer available.";
+					viewModel.Issues.Add(new ErrorIssueViewModel { Message = viewModel.ResultMessage });
+			    }
 		    }
 		    catch (Exception ex)
 		    {
