@@ -612,7 +612,7 @@ namespace Milerel.Web.Repositories.Shared
 
             if (lstCountryCodesByIso != null && lstCountryCodesByIso.Count > 0)
             {
-                for (int i = 0; i < lstCountryCodesByIso.Count - 1; i++)
+                for (int i = 0; i < lstCountryCodesByIso.Count; i++)
                 {
                     countries.Add(new LookUpTypeViewModel() { Code = lstCountryCodesByIso[i].Code, Desc = lstCountryCodesByIso[i].Description });
                 }

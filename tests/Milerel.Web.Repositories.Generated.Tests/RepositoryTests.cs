@@ -191,6 +191,18 @@ namespace Milerel.Web.Repositories.Generated.Tests
         }
 
         [TestMethod]
+        public void TheAddressAndContactFormsOfferTheOneActiveCountry()
+        {
+            var repository = Repository<CRM360Repository>();
+
+            var create = repository.GetIndividualNameAndAddressViewModel("CreateIndividualNameAndAddressView", false, new ModuleContext { CustomerType = "I" });
+            var contact = repository.GetIndividualContactInformationViewModel("CreateIndividualContactInformationView", false, new ModuleContext { MasterCustomerId = "000000000078" });
+
+            Assert.AreEqual("USA", create.CustomerAddressPlaceHolderInfoViewModel.AddressDetailInfoVM.CountriesDataSource.Single().Code);
+            Assert.AreEqual("USA", contact.Countries.Single().Code);
+        }
+
+        [TestMethod]
         public void ASecondEmailAtALocationTheConstituentHasIsRefusedAsADuplicate()
         {
             var repository = Repository<CRM360Repository>();

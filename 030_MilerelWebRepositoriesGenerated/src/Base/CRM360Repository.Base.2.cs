@@ -429,7 +429,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             var entryList = codeList.CodeList;
             if (entryList != null && entryList.Count > 0)
             {
-                for (int i = 0; i < entryList.Count-1; i++)
+                for (int i = 0; i < entryList.Count; i++)
                 {
                     viewmodelLookup.Add(
                         new LookUpTypeViewModel
