@@ -202,10 +202,9 @@ namespace Milerel.Web.Repositories.Generated.Base
 					{
 						orderModel.OrderDate = Convert.ToDateTime(searchObj.Results[i]["OrderDate"]);
 					}
-					// Unlike the assignment above, this line is not guarded by the DBNull check,
-					// so a row with a null OrderDate fails here rather than getting an empty
-					// string.
-					orderModel.OrderDateString = Convert.ToDateTime(searchObj.Results[i]["OrderDate"]).GetDateAsFormattedString();
+					// Like the assignment above, this line checks for DBNull, so a row with a
+					// null OrderDate gets an empty string.
+					orderModel.OrderDateString = Convert.IsDBNull(searchObj.Results[i]["OrderDate"]) ? "" : Convert.ToDateTime(searchObj.Results[i]["OrderDate"]).GetDateAsFormattedString();
 					orderModel.OrderNumber = Convert.ToString(searchObj.Results[i]["OrderNumber"]);
 					orderModel.OrderLineNumber = Convert.ToDecimal(searchObj.Results[i]["OrderLineNumber"]);
 					orderModel.ShortName = Convert.ToString(searchObj.Results[i]["ShortName"]);
