@@ -56,12 +56,12 @@ namespace Milerel.Web.Repositories.Generated.Base
                 homeViewModel.ViewModelGuid = contextData.ViewModelGuid;
                 homeViewModel.RecentConstituents = new List<RecentConstituent>();
             }
-            // Caps the recent list at 10 entries; a model restored from session that already holds
-            // 10 or more gets no new entries.
+            // Caps the recent list at 10 entries; the list is rebuilt on every call, so a model
+            // restored from session is refilled rather than extended.
             int maxRecentPagesRecords = 10;
+            homeViewModel.RecentConstituents.Clear();
             var rcntPages = Milerel.BusinessHelper.RecentItemHistory.GetRecentItemsForUser(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), contextData.UserID, contextData.ORGID, contextData.ORGUNITID, "Committee");
-            // Newest first, so the cap keeps the most recently accessed committees. Items are
-            // appended to the existing list, so a restored model can receive repeated entries.
+            // Newest first, so the cap keeps the most recently accessed committees.
             foreach (var rcntPg in rcntPages.OrderByDescending(ih => ih.LastAccessTimestamp))
             {
                 if (homeViewModel.RecentConstituents.Count >= maxRecentPagesRecords)
