@@ -473,6 +473,15 @@ namespace Milerel.Web.Repositories.Generated.Tests
         }
 
         [TestMethod]
+        public void APartlyPaidLineOffersItsLineTotalForCancellation()
+        {
+            var cancellation = Repository<OrderRepository>().GetCancellationOrderVM("CancellationOrderView", true, new CancellationOrderVM { OrderNumber = "9000000312", ViewModelGuid = Guid.NewGuid().ToString() });
+
+            var line = cancellation.CancellationLineDetailList.Single(l => l.OrderLineNumber == 1);
+            StringAssert.Contains(line.LineTotalStr, "25.00");
+        }
+
+        [TestMethod]
         public void ATenDollarRefundOfACheckPaymentIsSavedOnTheOrder()
         {
             var repository = Repository<OrderRepository>();

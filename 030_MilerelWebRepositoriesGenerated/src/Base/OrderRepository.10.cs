@@ -50,7 +50,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                         OrderLineNumber = cancelDetailDTOList[count].OrderLineNumber,
                         ProdName = childLine.Product.LongName,
                         LineTotal = cancelDetailDTOList[count].LineTotalAmont,
-                        LineTotalStr = GetFormattedDecimalValue(cancelDetailDTOList[count].LineInvoicedAmount,
+                        LineTotalStr = GetFormattedDecimalValue(cancelDetailDTOList[count].LineTotalAmont,
                             orderMaster.CurrencyCode),
                         CancellationFee = cancelDetailDTOList[count].RequestedLineCancellationFeeAmount,
                         CancellationFeeStr = GetFormattedDecimalValue(
