@@ -201,6 +201,8 @@ namespace Milerel.Web.Repositories.Generated.Base
        }
        // storeObj is still null here if no caller view model exists or it holds no line with
        // contextData.OrderLineNumber.
+       if (storeObj == null)
+         return null;
        storeObj.ViewModelGuid = contextData.ViewModelGuid;
      }
 
@@ -365,7 +367,13 @@ namespace Milerel.Web.Repositories.Generated.Base
 
 
      // vm is still null here when persistState is false or no cancellation view model was in
-     // session, because only the session copy is ever assigned to vm.
+     // session, because only the session copy is ever assigned to vm; the posted model is then
+     // returned, as ProcessRefund does.
+     if (vm == null)
+     {
+       contextData.VmPath = vmPath.Replace("-", ".");
+       return contextData;
+     }
      vm.VmPath = vmPath.Replace("-", ".");
      //store changes to the view model in Session object
      if (persistState && !vm.IsOrderCancelledSucessfully)
