@@ -260,6 +260,11 @@ namespace Milerel.Web.Repositories.Generated.Base
                 }
             }
 
+            if (contextData_ReceiptDetail == null)
+            {
+                return null;
+            }
+
             string contextData_sessionKey = SessionKey + "." + contextData_ReceiptDetail.ViewModelGuid;
 
             if (persistState)
@@ -297,6 +302,10 @@ namespace Milerel.Web.Repositories.Generated.Base
                     {
                         retVal = callerRefundOrderVM.ReceiptOrderLineDetailList.First(l => l.ReceiptNum == contextData.ReceiptNum);
                     }
+                }
+                if (retVal == null)
+                {
+                    return null;
                 }
                 // The entry taken from the parent order carries the parent's own guid, so it is
                 // given the guid of this receipt screen before being stored under this screen's
