@@ -59,8 +59,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             }
 
             // Everything below depends on the saved view model; with persistState false or an
-            // expired session it stays null, and the VmPath assignment after this block then
-            // dereferences null.
+            // expired session it stays null, and the posted context data is returned instead.
             if (refundOrderVM != null)
             {
                 Utility.CopyValues(contextData, refundOrderVM); //back up context data -- otherwise we screw up API objects
@@ -110,6 +109,11 @@ namespace Milerel.Web.Repositories.Generated.Base
 
             // The incoming path uses dashes where the view model path expects dots, e.g. "a-b-c"
             // becomes "a.b.c".
+            if (refundOrderVM == null)
+            {
+                contextData.VmPath = vmPath.Replace("-", ".");
+                return contextData;
+            }
             refundOrderVM.VmPath = vmPath.Replace("-", ".");
             //Update session object
             if (persistState && (!refundOrderVM.IsRefundSucessfully.GetValueOrDefault()))
@@ -167,8 +171,13 @@ namespace Milerel.Web.Repositories.Generated.Base
                 UpdateSelectedRefundLineBalances(refundOrderVM, refundDTO, refundHelper, orderMaster, true);
             }
 
-            // Like ProcessRefund, this needs the saved view model and throws on null when
-            // persistState is false or the session entry is gone.
+            // Like ProcessRefund, this needs the saved view model and returns the posted context
+            // data when persistState is false or the session entry is gone.
+            if (refundOrderVM == null)
+            {
+                contextData.VmPath = vmPath.Replace("-", ".");
+                return contextData;
+            }
             refundOrderVM.VmPath = vmPath.Replace("-", ".");
             //Update session object
             if (persistState)
