@@ -228,6 +228,9 @@ namespace Milerel.Web.Repositories.Generated.Base
                 }
             }
 
+            if (paymentScheduleDetailModel == null)
+                return null;
+
             // Each detail view model gets its own session slot, keyed as SessionKey + "." +
             // ViewModelGuid.
             var sessionKey = SessionKey + "." + paymentScheduleDetailModel.ViewModelGuid;
@@ -266,6 +269,9 @@ namespace Milerel.Web.Repositories.Generated.Base
                     }
 
                 }
+                if (storeObj == null)
+                    return null;
+
                 // The row takes the caller's ViewModelGuid so that later requests find it under
                 // the same session key.
                 storeObj.ViewModelGuid = contextData.ViewModelGuid;
@@ -307,7 +313,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                 UpdateOrderDetailBOForPayementDetails(orderLine, contextData, storeObj);
 
                 //Persisting in session
-                this.State.Session.Set(sessionKey + "_APIObj", orderMasters);
+                this.State.Session.Set(apiBusinessObjectKey, orderMasters);
             }
 
             Utility.CopyValues(contextData, storeObj);
@@ -405,6 +411,9 @@ namespace Milerel.Web.Repositories.Generated.Base
                             orderMaster = (OrderMaster)orderMasters[0];
                         }
 
+
+                        if (orderMaster == null)
+                            return null;
 
                         // Expand is called before Find so that Details is populated.
                         OrderDetail orderLine = orderMaster.Details.Expand().Find(line => line.OrderLineNumber.Equals(contextData.OrderLineNumber));
