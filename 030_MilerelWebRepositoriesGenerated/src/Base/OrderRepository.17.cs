@@ -187,11 +187,13 @@ namespace Milerel.Web.Repositories.Generated.Base
 
                 // This step runs after every recalculation above, so the page shows the rate
                 // fields the helper produced rather than the ones loaded earlier or posted back.
+                if (transferInputDTO != null) {
                 retVal.RateStructure = transferInputDTO.TargetLineRateStructure;
                 retVal.RateCode = transferInputDTO.TargetLineRateCode;
                 retVal.CanChangeProrate = transferInputDTO.CanChangeProrate;
                 retVal.ProrateFlag = transferInputDTO.CanProrate;
                 retVal.ResetInitialStartFlag = transferInputDTO.IsInitialStartDateResetRequested;
+                }
 
                 // The rate lists are keyed on the target product when one is chosen and the
                 // original product otherwise. The rate code list also depends on the rate
@@ -353,10 +355,10 @@ namespace Milerel.Web.Repositories.Generated.Base
             OrderTransferModel orderTransferModel = base.State.Session.Get<OrderTransferModel>(SessionName2);
             if(orderTransferModel != null) {
                 TransferInputDTO transferInputDTO = base.State.Session.Get<TransferInputDTO>(SessionName + "_" + "transferInputDTO");
+                transferHelper = base.State.Session.Get<TransferHelper>(SessionName + "_" + "TransferHelper");
                 if(persistState) {
                     retVal = base.State.Session.Get<OrderTransferReviewModel>(SessionName2);
-                    transferHelper = base.State.Session.Get<TransferHelper>(SessionName + "_" + "TransferHelper");
-                    transferProcessResult = base.State.Session.Get<TransferProcessResult>(SessionName2 + "_" + "transferProcessResult");
+                    transferProcessResult = base.State.Session.Get<TransferProcessResult>(SessionName + "_" + "transferProcessResult");
                     respondedIssueKeys = (base.State.Session.Get<List<string>>(SessionName2 + "_" + "respondedIssueKeys") ?? new List<string>());
                 }
                 if(retVal == null) {
