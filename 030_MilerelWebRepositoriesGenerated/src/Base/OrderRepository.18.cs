@@ -385,6 +385,8 @@ namespace Milerel.Web.Repositories.Generated.Base
             (this.sharedRepository as Milerel.Web.Repositories.Shared.SharedRepository).State = this.State;
 
             contextData.CustomerEftVM.CallerViewModelGuid = contextData.ViewModelGuid;
+            contextData.CustomerEftVM.MasterCustomerId = storeObj.MasterCustomerId;
+            contextData.CustomerEftVM.SubCustomerId = storeObj.SubCustomerId;
 
             var addCustmEftVm = this.sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
 
