@@ -62,7 +62,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                 // bank record id parsed as long. For example, "DD-42-X" gives id 42. Any other
                 // shape leaves the existing EftInfo as it is. A non-numeric middle part throws
                 // FormatException.
-                string[] bankValue = contextData.AutoPay.Split('-');
+                string[] bankValue = (contextData.AutoPay ?? string.Empty).Split('-');
                 if (bankValue.Length == 3)
                 {
                     // A different bank id drops the current EftInfo, so the block below rebuilds
@@ -113,7 +113,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                 // A card choice must split into exactly three parts,
                 // "method-profileId-receiptType". For example, "CC-7-R" gives profile 7 and
                 // receipt type "R". Other shapes leave the card record unchanged.
-                string[] creditCardValue = contextData.AutoPay.Split('-');
+                string[] creditCardValue = (contextData.AutoPay ?? string.Empty).Split('-');
                 if (creditCardValue.Length == 3)
                 {
                     // The card record is replaced when either the profile id or the receipt type
@@ -326,7 +326,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                                 orderLine.SetCycleEndDate(subLine.SubEndDate);
                             if (subLine.IssueStartNum != 0 && !orderLine.StartIssueInfo.SupplementSeq.Equals(subLine.IssueStartNum))
                                 orderLine.StartIssueInfo.SupplementSeq = subLine.IssueStartNum;
-                            if (subLine.IssueEndNum != 0 && !orderLine.EndIssueInfo.SupplementSeq.Equals(subLine.IssueEndNum))
+                            if (subLine.IssueEndNum != 0 && orderLine.EndIssueInfo != null && !orderLine.EndIssueInfo.SupplementSeq.Equals(subLine.IssueEndNum))
                                 orderLine.EndIssueInfo.SupplementSeq = subLine.IssueEndNum;
                             if (subLine.InitialBeginDate != DateTime.MinValue && orderLine.InitialBeginDate != subLine.InitialBeginDate)
                                 orderLine.InitialBeginDate = subLine.InitialBeginDate;
