@@ -482,6 +482,14 @@ namespace Milerel.Web.Repositories.Generated.Tests
         }
 
         [TestMethod]
+        public void AnOrderNumberNoOrderHasOpensAnEmptySummary()
+        {
+            var summary = Repository<OrderRepository>().GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = "1234" });
+
+            Assert.AreEqual(0, summary.OrderSummaryLineItems.Count);
+        }
+
+        [TestMethod]
         public void ATenDollarRefundOfACheckPaymentIsSavedOnTheOrder()
         {
             var repository = Repository<OrderRepository>();

@@ -177,7 +177,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             Milerel.Web.Models.Core.Utility.CopyValues<OrderSummaryModel>(contextData, model, false);
 
             // check if invoice URL enabled                              
-            model.HasInvoiceURL = orders[0].Details.Expand().Any(d => !string.IsNullOrEmpty((d as Milerel.API.Generated.OrderInfo.OrderDetail).InvoiceNumber) && (Convert.ToInt64((d as Milerel.API.Generated.OrderInfo.OrderDetail).InvoiceNumber) > 0));
+            model.HasInvoiceURL = orders != null && orders.Count > 0 && orders[0].Details.Expand().Any(d => !string.IsNullOrEmpty((d as Milerel.API.Generated.OrderInfo.OrderDetail).InvoiceNumber) && (Convert.ToInt64((d as Milerel.API.Generated.OrderInfo.OrderDetail).InvoiceNumber) > 0));
 
             if (model.GenerateInvoiceURL ?? false)
             {                
@@ -204,7 +204,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             // A childcare order needs at least one active meeting line whose product has the CCC
             // flag and a billing-eligible meeting product. The same condition is repeated in the
             // two queries below and must be kept in step with this one.
-            model.IsChildCareOrder = order.Details.Cast<OrderDetail>().Any(o => o.Subsystem == "MTG" && o.LineStatusCode.Equals("A") && o.Product.DRATATIXCccFlag && o.Product.MeetingProduct != null && o.Product.MeetingProduct.DRATATIXBillingEligibleFlag);
+            model.IsChildCareOrder = order != null && order.Details.Cast<OrderDetail>().Any(o => o.Subsystem == "MTG" && o.LineStatusCode.Equals("A") && o.Product.DRATATIXCccFlag && o.Product.MeetingProduct != null && o.Product.MeetingProduct.DRATATIXBillingEligibleFlag);
             if (model.IsChildCareOrder)
             {
                 // Billing starts at the earliest cycle begin date among the qualifying childcare
@@ -224,7 +224,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             // A cancelled order (status C) cannot be cancelled again. Otherwise cancelling is
             // blocked when every line is already R or every line is already C; a mix of the two
             // still allows it.
-            if (order.OrderStatusCode == "C")
+            if (order == null || order.OrderStatusCode == "C")
             {
                 model.CanCancelOrder = false;
 
@@ -275,7 +275,8 @@ namespace Milerel.Web.Repositories.Generated.Base
             }
 
             // The recent item label is the bill-to name and the order date joined by a semicolon.
-            Milerel.BusinessHelper.RecentItemHistory.SaveRecentItemsForUser(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), "Order", model.BillToLastFirstName + ";" + model.OrderDate.ToString("MM/dd/yyyy"), model.OrderNumber);
+            if (order != null)
+                Milerel.BusinessHelper.RecentItemHistory.SaveRecentItemsForUser(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), "Order", model.BillToLastFirstName + ";" + model.OrderDate.ToString("MM/dd/yyyy"), model.OrderNumber);
 
             return model;
         }
