@@ -91,7 +91,7 @@ namespace Milerel.Web.Repositories.Generated.Base {
 							}
 						}
 					}
-					_SubscriptionIssuesList.IsIssueBased = _OrderDetail.Product.SubscriptionProduct.FulfillmentTypeCode.Equals("ISSUE");
+					_SubscriptionIssuesList.IsIssueBased = _OrderDetail.Product.SubscriptionProduct != null && _OrderDetail.Product.SubscriptionProduct.FulfillmentTypeCode.Equals("ISSUE");
 					_SubscriptionIssuesList.IsEndDate = contextData.IsEndDate;
 					_SubscriptionIssuesList.ViewModelGuid = contextData.ViewModelGuid;
 					_SubscriptionIssuesList.CallerViewModelGuid = contextData.CallerViewModelGuid;
