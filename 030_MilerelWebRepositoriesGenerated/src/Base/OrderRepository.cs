@@ -85,8 +85,8 @@ namespace Milerel.Web.Repositories.Generated.Base
 			List<GetRecentItemHistoryOutput> recentOrders = RecentItemHistory.GetRecentItemsForUser(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), contextData.UserID, contextData.ORGID, contextData.ORGUNITID, "Order");
 
 			// The newest entries are taken first and the list stops at numberOfOrders; entries
-			// already in a model restored from session count toward that limit, so a restored
-			// model gains no more than the room left.
+			// already in a model restored from session are replaced by the current history.
+			viewModel.RecentOrders.Clear();
 			foreach (GetRecentItemHistoryOutput recentOrder in recentOrders.OrderByDescending(ih => ih.LastAccessTimestamp))
 			{
 				if (viewModel.RecentOrders.Count >= numberOfOrders)
