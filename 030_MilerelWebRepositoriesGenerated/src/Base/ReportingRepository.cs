@@ -96,9 +96,9 @@ namespace Milerel.Web.Repositories.Generated.Base
                         if (item.ParamCaption != null && item.ParamCaption.Trim().Length > 0)
                         {
                             if (item.AdvancedParamFlag)
-                                reportDetail.AdvanceParameters.Add(item.ParamCaption, item.ParameterValue);
+                                reportDetail.AdvanceParameters[item.ParamCaption] = item.ParameterValue;
                             else
-                                reportDetail.BasicParameters.Add(item.ParamCaption, item.ParameterValue);
+                                reportDetail.BasicParameters[item.ParamCaption] = item.ParameterValue;
                         }
                     }
                     lastOnlineReportMasterId = item.OnlineReportMasterId;
@@ -136,10 +136,10 @@ namespace Milerel.Web.Repositories.Generated.Base
                         reportDetail.AdvanceParameters = new Dictionary<string, string>();
                         retVal.Add(reportDetail);
                     }
-                    if (item.AdvancedParamFlag)
-                        reportDetail.AdvanceParameters.Add(item.ParamCaption, item.ParameterValue);
-                    else
-                        reportDetail.BasicParameters.Add(item.ParamCaption, item.ParameterValue);
+                    if (item.ParamCaption != null && item.AdvancedParamFlag)
+                        reportDetail.AdvanceParameters[item.ParamCaption] = item.ParameterValue;
+                    else if (item.ParamCaption != null)
+                        reportDetail.BasicParameters[item.ParamCaption] = item.ParameterValue;
                     lastOnlineReportMasterId = item.OnlineReportMasterId;
                 }
             }
@@ -773,6 +773,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                 retVal.ViewModelGuid = contextData.ViewModelGuid;
                 favorites = (ReportingUserPersonaSecurityOnlineReportViewList)Global.GetCollection(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.ReportingInfo, "ReportingUserPersonaSecurityOnlineReportViewList");
                 favorites.Filter.Add("FavoriteFlag", "Y");
+                favorites.Filter.Add("UserId", contextData.UserID);
                 favorites.Fill();
 
                 if (favorites != null)
@@ -883,7 +884,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                 retVal.ReportDescription = searchContext.ReportDescription;
                 if (persistState)
                     State.Session.Set(sessionKey, retVal);
-                State.Session.Set(sessionKey, searchContext);
+                State.Session.Set(sessionKey + ".SearchContext", searchContext);
             }
             return retVal;
         }
@@ -891,8 +892,9 @@ namespace Milerel.Web.Repositories.Generated.Base
         public AllReportVM AllReportsLoadMore(string vmPath, bool persistState, AllReportVM searchContext)
         {
             string sessionKey = SessionKey + "." + vmPath;
-            searchContext = State.Session.Get<AllReportVM>(sessionKey);
+            searchContext = State.Session.Get<AllReportVM>(sessionKey + ".SearchContext");
             searchContext.PageSize += 20;
+            State.Session.Remove(sessionKey);
             return GetAllReports(vmPath, persistState, searchContext);
         }
 
