@@ -307,7 +307,7 @@ namespace Milerel.Web.Repositories.Shared
             }
 
             // BO not in session, create new BO
-            if (retVal == null || apiCollection.Count == 0)
+            if (retVal == null || apiCollection == null || apiCollection.Count == 0)
             {
                 retVal = new CRUDViewModel() { ViewModelGuid = contextData.ViewModelGuid, CallerViewModelGuid = contextData.CallerViewModelGuid };  // takes the CRUD Control's ViewModelGuid
 
@@ -459,7 +459,7 @@ namespace Milerel.Web.Repositories.Shared
         {
             foreach (var chooserField in chooserFields)
             {
-                if (!string.IsNullOrWhiteSpace(chooserField) && apiObj.Schema.Contains(chooserField))
+                if (!string.IsNullOrWhiteSpace(chooserField) && apiObj != null && apiObj.Schema.Contains(chooserField))
                 {
                     if (!model.RecordDetail.Values.ContainsKey(chooserField + "Desc"))
                     {
@@ -596,7 +596,7 @@ namespace Milerel.Web.Repositories.Shared
             }
 
             // BO not in session, create new BO
-            if (retVal == null)
+            if (retVal == null || apiCollection == null)
             {
                 apiCollection = Global.GetCollection(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), (TIMSS.Enumerations.NamespaceEnum)Enum.Parse(typeof(TIMSS.Enumerations.NamespaceEnum), contextData.NamespaceName, true), contextData.TypeName);
 
@@ -677,7 +677,7 @@ namespace Milerel.Web.Repositories.Shared
             }
 
             // BO not in session, create new BO
-            if (retVal == null)
+            if (retVal == null || apiCollection == null)
             {
                 apiCollection = Global.GetCollection(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), (TIMSS.Enumerations.NamespaceEnum)Enum.Parse(typeof(TIMSS.Enumerations.NamespaceEnum), contextData.NamespaceName, true), contextData.TypeName);
 
@@ -689,7 +689,7 @@ namespace Milerel.Web.Repositories.Shared
             }
 
             // sets the main grid back to view mode, from edit mode - so that if an exception occurs, form switches back to grid view
-            contextData.IsEditMode = retVal.IsEditMode;
+            contextData.IsEditMode = (retVal ?? new CRUDViewModel()).IsEditMode;
 
             // should delete one item in datasource but provide the rest to the view
             if (apiCollection.Count > 0)
