@@ -1010,7 +1010,7 @@ namespace Milerel.Web.Repositories.Shared
                             }
                             if (ctlControl != null && ctlControl.DefaultControlValue != null && !string.IsNullOrEmpty(ctlControl.DefaultControlValue.Value))
                             {
-                                canApplyParam |= IsConditionOperatorPassed(requiredValue, ctlControl.DefaultControlValue.Value, operatorToApply);
+                                canApplyParam &= IsConditionOperatorPassed(requiredValue, ctlControl.DefaultControlValue.Value, operatorToApply);
                             }
                             else
                             {
@@ -1105,13 +1105,13 @@ namespace Milerel.Web.Repositories.Shared
                         ret = !(requiredValue.Equals(checkValue, StringComparison.OrdinalIgnoreCase));
                         break;
                     case OperatorEnum.EndsWithOperator:
-                        ret = !requiredValue.EndsWith(checkValue, StringComparison.OrdinalIgnoreCase);
+                        ret = requiredValue.EndsWith(checkValue, StringComparison.OrdinalIgnoreCase);
                         break;
                     case OperatorEnum.ContainsOperator:
-                        ret = !requiredValue.Contains(checkValue);
+                        ret = requiredValue.Contains(checkValue);
                         break;
                     case OperatorEnum.StartsWithOperator:
-                        ret = !requiredValue.StartsWith(checkValue, StringComparison.OrdinalIgnoreCase);
+                        ret = requiredValue.StartsWith(checkValue, StringComparison.OrdinalIgnoreCase);
                         break;
                     case OperatorEnum.GreaterThanOperator:
                         break;
