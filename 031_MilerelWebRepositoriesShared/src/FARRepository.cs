@@ -322,6 +322,9 @@ namespace Milerel.Web.Repositories.Shared
 
             if (retVal != null)
             {
+                retVal.SelectedOrderLineNumber = contextData.SelectedOrderLineNumber;
+                retVal.SelectedOrderLine = contextData.SelectedOrderLine;
+
                 // The line is matched on both order number and line number. The payment detail is
                 // only flagged IsRemoved rather than deleted, so it stays in the API result while
                 // the view-model line is removed.
@@ -500,9 +503,9 @@ namespace Milerel.Web.Repositories.Shared
                 apiObjSessionKey = this.SessionKey + "." + contextData.CallerViewModelGuid;
             }
 
-            // Whenever a model is given, its caller guid is used even if it is empty. In that case
-            // the key becomes the session prefix followed by a trailing dot, not the fallback key.
-            if (model != null)
+            // When a model is given with a caller guid, that guid is used. An empty caller guid on
+            // the model leaves the earlier choice or the fallback key in place.
+            if (model != null && !string.IsNullOrEmpty(model.CallerViewModelGuid))
             {
                 apiObjSessionKey = this.SessionKey + "." + model.CallerViewModelGuid;
             }
@@ -1295,15 +1298,14 @@ namespace Milerel.Web.Repositories.Shared
         }
 
         /// <summary>
-        /// Only selected lines are pushed, and their flag is always true here. Lines the user
-        /// deselects are never reset on the DTO.
+        /// Every line's selection is pushed, so lines the user deselects are reset on the DTO.
         /// </summary>
         private void UpdateTransferDTO(TransferCreditBalanceViewModel retVal, API.Base.AccountingInfo.CreditTransferDTO creditTransfer)
         {
             creditTransfer.CanApplyTransferToDeferredBalance = retVal.ApplyCreditToFutureDeffered.GetValueOrDefault();
-            if (retVal.BalancesLines != null && retVal.BalancesLines.Any(item => item.IsSelected))
+            if (retVal.BalancesLines != null)
             {
-                foreach (PayOpenBalanceDetailViewModel vmItem in retVal.BalancesLines.Where(item => item.IsSelected))
+                foreach (PayOpenBalanceDetailViewModel vmItem in retVal.BalancesLines)
                 {
                     if (creditTransfer.CreditTransferDetails.Any(item => item.OrderLineNumber == vmItem.OrderLineNumber && item.OrderNumber.Equals(vmItem.OrderNumber)))
                     {
