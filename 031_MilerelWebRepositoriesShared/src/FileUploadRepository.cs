@@ -232,6 +232,7 @@ namespace Milerel.Web.Repositories.Shared
 
             foreach (var file in contextData.Files)
             {
+                retVal = new FileDetailViewModel();
                 try
                 {
                     string fileName;
