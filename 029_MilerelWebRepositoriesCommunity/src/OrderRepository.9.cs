@@ -195,6 +195,10 @@ namespace Milerel.Web.Repositories.Community
 				}
 				base.State.Session.Set<CustomerSharingMembershipListVM>(sessionKey, contextData);
             }
+            else
+            {
+                contextData.CustomerSharingMembershipListItems = oCustomerSharingMembershipListVM.CustomerSharingMembershipListItems;
+            }
             return contextData;
         }
 
@@ -336,6 +340,10 @@ namespace Milerel.Web.Repositories.Community
             contextValues.Add("OrganizationId", contextData.ORGID);
             contextValues.Add("OrganizationUnitId", contextData.ORGUNITID);
             
+            // A view model read back from session already holds the code lists filled below.
+            oViewModel.AcctTypeList.Clear();
+            oViewModel.PrenoteStatusList.Clear();
+            oViewModel.BankAcctStatusList.Clear();
             List<LookUpTypeViewModel> oCommonLookupList = base.GetCodeListByProperty(contextData.UserID, contextData.ORGID, contextData.ORGUNITID,  "CustomerInfo.CustomerEftInfoList.AccountTypeCode", contextValues).Collection;
             if (oCommonLookupList != null)
             {

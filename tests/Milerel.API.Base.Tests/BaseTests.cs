@@ -65,6 +65,15 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void NoOrderIsKeptForAConstituentNotFound()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+
+            Assert.IsNull(orders.CreateNewOrder("000000000999", 0, "", 0, "ORD001"));
+            Assert.AreEqual(0, orders.Count);
+        }
+
+        [TestMethod]
         public void AConferenceLinesBadgeIsMadeOutToTheAttendeeItIsShippedTo()
         {
             var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
@@ -163,6 +172,33 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AnIndividualIsTakenAsTheAttentionOfAnAddress()
+        {
+            var addresses = (Generated.CustomerInfo.CustomerAddressDetails)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "CustomerAddressDetails");
+            addresses.Filter.Add("MasterCustomerId", "000000000078");
+            addresses.Filter.Add("SubCustomerId", "0");
+            addresses.Fill();
+
+            addresses[0].AttentionMasterCustomer = "000000000079";
+
+            Assert.AreEqual("000000000079", addresses[0].AttentionMasterCustomer);
+            Assert.AreEqual(0, addresses[0].ValidationIssues.Count);
+        }
+
+        [TestMethod]
+        public void AOneDayShowKeepsItsEndDateAsLastRegistrationDate()
+        {
+            var show = (ExhibitionInfo.ExhibitionProduct)Global.GetCollection(Context, NamespaceEnum.ExhibitionInfo, "ExhibitionProducts").Add();
+            show.StartDate = new System.DateTime(2030, 5, 10);
+            show.EndDate = new System.DateTime(2030, 5, 10);
+
+            show.SetLastRefundAndRegistrationDate();
+
+            Assert.AreEqual(new System.DateTime(2030, 5, 10), show.EndDate);
+            Assert.AreEqual(new System.DateTime(2030, 5, 10), show.LastRegistrationDate);
+        }
+
+        [TestMethod]
         public void ANewConstituentIsAskedAboutTheUserDefinedChecksMatchesWhenTheSettingIsOn()
         {
             var customer = (Generated.CustomerInfo.Customer)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "IndividualCustomers").Add();
@@ -192,6 +228,62 @@ namespace Milerel.API.Base.Tests
             Assert.AreEqual(0, business.PrioritySeq);
             Assert.IsTrue(home.MakeAddressPrimary() && addresses.Save());
             Assert.AreEqual(0, home.PrioritySeq);
+        }
+
+        [TestMethod]
+        public void ABatchWhoseCountsAreCorrectedAfterAFailedPostingIsPostedWithoutTheOldIssue()
+        {
+            var batches = (Generated.AccountingInfo.ARBatches)Global.GetCollection(Context, NamespaceEnum.AccountingInfo, "ARBatches");
+            batches.Filter.Add("Batch", "B2401");
+            batches.Fill();
+            batches[0].Details[0].ControlCount = 1;
+            Assert.IsFalse(batches[0].SetBatchStatusCode("POSTED"));
+            batches[0].Details[0].ControlCount = 0;
+
+            Assert.IsTrue(batches[0].SetBatchStatusCode("POSTED"));
+            Assert.AreEqual(0, batches[0].ValidationIssues.ErrorCount());
+        }
+        [TestMethod]
+        public void ALineIsNotRefundedBeyondWhatTheReceiptPaidOnIt()
+        {
+            // Receipt 2 pays 10.00 on line 1 of order 9000000312, and here 5.00 more on a second line of it.
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("SecondLine",
+                "INSERT INTO ORDER_DETAIL SELECT r.* FROM ORDER_DETAIL d, LATERAL jsonb_populate_record(d, jsonb_build_object('order_line_no', @line::int)) r WHERE d.ORDER_NO = @order;" +
+                " INSERT INTO FAR_TXN SELECT r.* FROM FAR_TXN t, LATERAL jsonb_populate_record(t, jsonb_build_object('far_txn_no', GetNextId('FAR_TXN', 'FAR_TXN_NO'), 'order_line_no', @line::int, 'actual_amount', @paid::numeric, 'base_amount', @paid::numeric, 'payment_amount', @paid::numeric)) r WHERE t.RECEIPT_NO = @receipt"),
+                "line", 2, "order", "9000000312", "paid", -5m, "receipt", 2).Success);
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            orders.Filter.Add("OrderNumber", "9000000312");
+            orders.Fill();
+            var vouchers = (Generated.AccountingInfo.ARVouchers)Global.GetCollection(Context, NamespaceEnum.AccountingInfo, "ARVouchers");
+
+            Assert.AreEqual(0, vouchers.CreateRefundForSingleReceiptAndMultipleOrderLines(2, "9000000312", new[] { 1, 2 }, new[] { 5m, 10m }, true, false, null, orders[0], 15m, 15m).Count);
+        }
+
+        [TestMethod]
+        public void ACancellationKeepsTheDateItIsAskedFor()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            orders.Filter.Add("OrderNumber", "1000000000");
+            orders.Fill();
+            var date = new System.DateTime(2024, 6, 15);
+
+            var result = new OrderInfo.CancellationHelper().CreateCancellation((OrderInfo.OrderMaster)orders[0], null, 1, date);
+
+            Assert.AreEqual(date, result.CancellationValue.CancellationDate);
+        }
+
+        [TestMethod]
+        public void AOneYearMinusMembershipBeginningInDecemberEndsAYearLater()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            Generated.OrderInfo.OrderMaster order = orders.CreateNewOrder("000000000078", 0, "", 0, "ORD001");
+            order.AddProduct(3, 1);
+            var line = (OrderInfo.OrderDetail)order.Details[0];
+            line.Product.MembershipProduct.DefaultEndMask = "1YR-";
+            line.CycleBeginDate = new System.DateTime(2025, 12, 1);
+            line.IsProrationRequired = false;
+
+            Assert.AreEqual(new System.DateTime(2026, 11, 30), line.ComputeMembershipEndDate());
         }
     }
 }

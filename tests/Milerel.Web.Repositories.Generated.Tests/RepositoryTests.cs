@@ -191,6 +191,18 @@ namespace Milerel.Web.Repositories.Generated.Tests
         }
 
         [TestMethod]
+        public void TheAddressAndContactFormsOfferTheOneActiveCountry()
+        {
+            var repository = Repository<CRM360Repository>();
+
+            var create = repository.GetIndividualNameAndAddressViewModel("CreateIndividualNameAndAddressView", false, new ModuleContext { CustomerType = "I" });
+            var contact = repository.GetIndividualContactInformationViewModel("CreateIndividualContactInformationView", false, new ModuleContext { MasterCustomerId = "000000000078" });
+
+            Assert.AreEqual("USA", create.CustomerAddressPlaceHolderInfoViewModel.AddressDetailInfoVM.CountriesDataSource.Single().Code);
+            Assert.AreEqual("USA", contact.Countries.Single().Code);
+        }
+
+        [TestMethod]
         public void ASecondEmailAtALocationTheConstituentHasIsRefusedAsADuplicate()
         {
             var repository = Repository<CRM360Repository>();
@@ -458,6 +470,23 @@ namespace Milerel.Web.Repositories.Generated.Tests
             Assert.AreEqual(0, saved.Issues.Count, string.Join("|", saved.Issues.Select(i => i.Message)));
             var summary = repository.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = number });
             CollectionAssert.AreEqual(new[] { "X", "A" }, summary.OrderSummaryLineItems.Select(l => l.FulfillStatusCode).ToArray());
+        }
+
+        [TestMethod]
+        public void APartlyPaidLineOffersItsLineTotalForCancellation()
+        {
+            var cancellation = Repository<OrderRepository>().GetCancellationOrderVM("CancellationOrderView", true, new CancellationOrderVM { OrderNumber = "9000000312", ViewModelGuid = Guid.NewGuid().ToString() });
+
+            var line = cancellation.CancellationLineDetailList.Single(l => l.OrderLineNumber == 1);
+            StringAssert.Contains(line.LineTotalStr, "25.00");
+        }
+
+        [TestMethod]
+        public void AnOrderNumberNoOrderHasOpensAnEmptySummary()
+        {
+            var summary = Repository<OrderRepository>().GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = "1234" });
+
+            Assert.AreEqual(0, summary.OrderSummaryLineItems.Count);
         }
 
         [TestMethod]
