@@ -243,6 +243,7 @@ namespace Milerel.API.Base.Tests
             Assert.IsTrue(batches[0].SetBatchStatusCode("POSTED"));
             Assert.AreEqual(0, batches[0].ValidationIssues.ErrorCount());
         }
+
         [TestMethod]
         public void ALineIsNotRefundedBeyondWhatTheReceiptPaidOnIt()
         {
