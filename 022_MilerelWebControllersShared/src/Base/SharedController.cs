@@ -87,7 +87,7 @@ namespace Milerel.Web.Controllers.Shared.Base
             // existing one the update right, as the placeholder actions that open them.
             var addressDetailInfoVM = contextData.AddressDetailInfoVM;
             var permission = addressDetailInfoVM.CurrentAddressId != 0 || addressDetailInfoVM.AddressDetail.CusAddressID != 0 ? PermissionType.Update : PermissionType.Create;
-            if (!new AuthorizedSharedActionAttribute("ConstituentAddressInfo", permission).UserHasPermissions(vmPath.Split(new[] { "-" }, StringSplitOptions.RemoveEmptyEntries)[0] + ".ConstituentAddressInfo"))
+            if (!User.Identity.CanAccessApplication(vmPath.Split(new[] { "-" }, StringSplitOptions.RemoveEmptyEntries)[0] + ".ConstituentAddressInfo", permission))
                 return new HttpUnauthorizedResult();
             var repo = Repository as ISharedRepository;
             var updatedInfoVM = repo.UpdateAddress(string.IsNullOrEmpty(vmPath) ? "CustomerAddressPlaceHolderView" : vmPath.Replace("-", "."), true, contextData);
