@@ -91,6 +91,8 @@ namespace Milerel.Web.Repositories.Shared
             // re-fetches from the start. For example, 20 rows become 40, then 60, rather than
             // fetching page 2.
             searchContext.PageSize += 20;
+            if (persistState)
+                State.Session.Remove(SessionKey + "." + vmPath);
             return GetSearchResultsViewModel(vmPath, persistState, searchContext, searchVMPath);
         }
         /// <summary>
