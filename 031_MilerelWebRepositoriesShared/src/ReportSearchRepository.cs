@@ -122,6 +122,8 @@ namespace Milerel.Web.Repositories.Shared
             // request returns every row loaded so far. Example: a page size of 20 becomes 40, then
             // 60. Throws if no search context was stored under searchVMPath first.
             searchContext.PageSize += 20;
+            if (persistState)
+                this.State.Session.Remove(this.SessionKey + "." + vmPath);
             return GetSearchResultsViewModel(vmPath, persistState, searchContext, searchVMPath);
         }
         #region Populate Search Results View Model
