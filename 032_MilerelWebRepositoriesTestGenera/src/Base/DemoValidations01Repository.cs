@@ -66,6 +66,8 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
 				viewModel.VmPath = vmPath;
 
 				Customer customer = this.getCustomer(contextData.MasterCustomerId.ToString(), contextData.SubCustomerId.ToString());
+				if (customer == null)
+					return viewModel;
 				viewModel.FirstName = customer.FirstName;
 				viewModel.LastName = customer.LastName;
 
