@@ -331,7 +331,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
 			contactTrackingAPIObj.OnBehalfSubCustomer				= 0;
 			contactTrackingAPIObj.StaffUserId						= storeObj.StaffAssigned ;
 			contactTrackingAPIObj.ResolvedDate						= storeObj.Date ;
-			contactTrackingAPIObj.ResolvedFlag						= (bool)(storeObj.Completed ?? storeObj.Completed) ;
+			contactTrackingAPIObj.ResolvedFlag						= (bool)(storeObj.Completed ?? false) ;
 			contactTrackingAPIObj.ActivityDate						= storeObj.ContactDate ;
 			contactTrackingAPIObj.FollowupDate						= storeObj.DueDate ;
 			contactTrackingAPIObj.CallTopicCode						= storeObj.Topic ;
