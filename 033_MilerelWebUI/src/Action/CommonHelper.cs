@@ -842,9 +842,9 @@ namespace Milerel.Web.UI.Action
             var dt = new DataTable("CRUDDT");
             foreach (var field in fields)
             {
-                BusinessObject item = collection.Count > 0 ? collection[0] : null;
-                var propTuple = item != null
-                    ? CommonHelper.GetPropertyInfo(field, item, collection) : null;
+                var propTuple = collection
+                    .Select(item => CommonHelper.GetPropertyInfo(field, item, collection))
+                    .FirstOrDefault(tuple => tuple != null);
 
                 if (propTuple != null)
                 {
