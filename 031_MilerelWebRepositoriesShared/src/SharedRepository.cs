@@ -110,7 +110,7 @@ namespace Milerel.Web.Repositories.Shared
                 }
             }
 
-            retVal.VmPath = vmPath;
+            if (retVal != null) retVal.VmPath = vmPath;
 
             if (persistState) State.Session.Set(queryKey, retVal);
 
@@ -152,7 +152,7 @@ namespace Milerel.Web.Repositories.Shared
                 retVal.AddressDetailInfoVM.DisableFields = contextData.ParentConstituentInfoVM.LinkCustToParentAddrs.GetValueOrDefault();
             }
 
-            retVal.VmPath = vmPath;
+            if (retVal != null) retVal.VmPath = vmPath;
 
             if (persistState) State.Session.Set(queryKey, retVal);
 
@@ -201,13 +201,13 @@ namespace Milerel.Web.Repositories.Shared
                     addressInfoVM.City = apiAddress.City;
                     addressInfoVM.County = apiAddress.County;
                     addressInfoVM.PostalCode = apiAddress.PostalCode;
-                    addressInfoVM.MailStop = apiCollection[0].MailStop;
-                    addressInfoVM.PersonalLine = apiCollection[0].PersonalLine;
-                    addressInfoVM.AttentionLine = apiCollection[0].AttentionLine;
-                    addressInfoVM.LabelName = apiCollection[0].LabelName;
+                    addressInfoVM.MailStop = apiCollection[i].MailStop;
+                    addressInfoVM.PersonalLine = apiCollection[i].PersonalLine;
+                    addressInfoVM.AttentionLine = apiCollection[i].AttentionLine;
+                    addressInfoVM.LabelName = apiCollection[i].LabelName;
                     addressInfoVM.State = apiAddress.State;
-                    addressInfoVM.JobTitle = apiCollection[0].JobTitle;
-                    addressInfoVM.CompanyName = apiCollection[0].CompanyName;
+                    addressInfoVM.JobTitle = apiCollection[i].JobTitle;
+                    addressInfoVM.CompanyName = apiCollection[i].CompanyName;
                     addressInfoVM.AddressStatus = apiAddress.AddressStatusCode;
                     addressInfoVM.AddressTypeCode = apiCollection[i].AddressTypeCode;
 
@@ -244,7 +244,7 @@ namespace Milerel.Web.Repositories.Shared
                 Utility.CopyValues(contextData, retVal, false);
             }
 
-            retVal.VmPath = string.IsNullOrEmpty(vmPath) ? "CustomerAddressPlaceHolderView" : vmPath.Replace("-", ".");
+            if (retVal != null) retVal.VmPath = string.IsNullOrEmpty(vmPath) ? "CustomerAddressPlaceHolderView" : vmPath.Replace("-", ".");
 
             if (persistState) State.Session.Set(queryKey, retVal);
 
@@ -1311,13 +1311,13 @@ namespace Milerel.Web.Repositories.Shared
                         if (!string.IsNullOrEmpty(address.AddressStatusCode))
                         {
                             addressVM.AddressStatus = GetCodeListByProperty(((BaseViewModel)contextData).UserID, ((BaseViewModel)contextData).ORGID, ((BaseViewModel)contextData).ORGUNITID,
-                                "CustomerInfo.CustomerAddressDetails.AddressStatusCode").Collection.FirstOrDefault(c => c.Code.Equals(address.AddressStatusCode, StringComparison.InvariantCultureIgnoreCase)).Desc;
+                                "CustomerInfo.CustomerAddressDetails.AddressStatusCode").Collection.FirstOrDefault(c => c.Code.Equals(address.AddressStatusCode, StringComparison.InvariantCultureIgnoreCase))?.Desc;
                         }
 
                         if (!string.IsNullOrEmpty(address.AddressTypeCode))
                         {
                             addressVM.AddressType = GetCodeListByProperty(((BaseViewModel)contextData).UserID, ((BaseViewModel)contextData).ORGID, ((BaseViewModel)contextData).ORGUNITID,
-                                "CustomerInfo.CustomerAddressDetails.AddressTypeCode").Collection.FirstOrDefault(c => c.Code.Equals(address.AddressTypeCode, StringComparison.InvariantCultureIgnoreCase)).Desc;
+                                "CustomerInfo.CustomerAddressDetails.AddressTypeCode").Collection.FirstOrDefault(c => c.Code.Equals(address.AddressTypeCode, StringComparison.InvariantCultureIgnoreCase))?.Desc;
                         }
 
                         if (addressVM.BillTo == true && addressVM.ShipTo == true)
@@ -1634,7 +1634,7 @@ namespace Milerel.Web.Repositories.Shared
 
                     foreach (var appCode in rcptTypelst)
                     {
-                        if ((!contextData.FilterReceipt.HasValue && !string.Equals(restrictCCProfileReceiptType, "ALL", StringComparison.InvariantCultureIgnoreCase)) && !appCode.Code.Contains(restrictCCProfileReceiptType))
+                        if ((!contextData.FilterReceipt.HasValue && !string.Equals(restrictCCProfileReceiptType, "ALL", StringComparison.InvariantCultureIgnoreCase)) && !appCode.Code.Contains(restrictCCProfileReceiptType ?? string.Empty))
                             continue;
 
                         isReceiptTypeAllowed = lstReceiptType.Where(obj => obj.ReceiptTypeCode == appCode.Code).Select(obj => obj.DRATATIXAoReceipt).FirstOrDefault(); 
@@ -2541,6 +2541,8 @@ namespace Milerel.Web.Repositories.Shared
             if(retVal==null)
             {
                 retVal = GetFavoriteDetails(vmPath, true, contextData);
+                queryKey = SessionKey + "." + retVal.ViewModelGuid;
+                apiCollection = State.Session.Get<PersonaSecurityUserFavorites>(queryKey + "_APIObj");
             }
             if (apiCollection != null)
             {
@@ -2600,6 +2602,9 @@ namespace Milerel.Web.Repositories.Shared
             if(retVal==null)
             {
                 retVal = GetFavoriteDetails(vmPath, true, contextData);
+                queryKey = SessionKey + "." + retVal.ViewModelGuid;
+                apiCollection = State.Session.Get<PersonaSecurityUserFavorites>(queryKey + "_APIObj");
+                respondedIssueKeys = respondedIssueKeys ?? new List<string>();
             }
             if (apiCollection != null)
             {
