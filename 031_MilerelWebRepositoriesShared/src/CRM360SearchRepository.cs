@@ -143,6 +143,8 @@ namespace Milerel.Web.Repositories.Shared
             // Just increase the page size. 
             // This should not affect the search criteria
             searchContext.PageSize = searchContext.PageSize + 20;
+            if (persistState)
+                State.Session.Remove(SessionKey + "." + vmPath);
 
             return GetSearchResultsViewModel(vmPath, persistState, searchContext, searchVMPath);
         }

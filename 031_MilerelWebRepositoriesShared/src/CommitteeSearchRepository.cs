@@ -116,9 +116,9 @@ namespace Milerel.Web.Repositories.Shared
 			// line fails.
 			searchContext.PageSize = searchContext.PageSize + 20;
 
-			// The same vmPath is passed back, so if persistState is true and results are already
-			// cached under it, the cached results are returned and the enlarged PageSize is not
-			// used. Callers need to clear that session entry first for more rows to appear.
+			// Results cached under the same vmPath are dropped, so the enlarged page is fetched.
+			if (persistState)
+				base.State.Session.Remove(base.SessionKey + "." + vmPath);
 			var model = GetSearchResultsViewModel(vmPath, persistState, searchContext, searchVMPath);
 
 			return model;

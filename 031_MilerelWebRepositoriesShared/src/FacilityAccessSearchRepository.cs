@@ -32,6 +32,8 @@ namespace Milerel.Web.Repositories.Shared
             // so the size grows with every call. A missing session entry under searchVMPath makes
             // searchContext null and this line throws.
             searchContext.PageSize = searchContext.PageSize + 20;
+            if (persistState)
+                State.Session.Remove(SessionKey + '.' + vmPath);
             return GetSearchResultsViewModel(vmPath, persistState, searchContext, searchVMPath);
         }
 
@@ -109,6 +111,8 @@ namespace Milerel.Web.Repositories.Shared
             // Same rule as the explicit interface member above: the page grows by 20 per call, and
             // a search context must already be in session.
             searchContext.PageSize = searchContext.PageSize + 20;
+            if (persistState)
+                State.Session.Remove(SessionKey + '.' + vmPath);
             return GetSearchResultsViewModel(vmPath, persistState, searchContext, searchVMPath);
         }
 

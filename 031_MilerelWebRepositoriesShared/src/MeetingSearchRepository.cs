@@ -40,6 +40,8 @@ namespace Milerel.Web.Repositories.Shared
             // Same as the public load-more method: the page size stored in session grows by 20 on
             // each call, so repeated calls return ever larger first pages rather than new pages.
             meetingSearchVM.PageSize = (int)meetingSearchVM.PageSize + 20;
+            if (persistState)
+                this.State.Session.Remove(this.SessionKey + "." + vmPath);
             return GetSearchResultsViewModel(vmPath, persistState, meetingSearchVM, searchVMPath);
         }
 
@@ -116,9 +118,9 @@ namespace Milerel.Web.Repositories.Shared
             // page is fetched again with more rows. For example, a page size of 20 becomes 40,
             // then 60.
             meetingSearchVM.PageSize = (int)meetingSearchVM.PageSize + 20;
-            // If persistState is true and results are already cached under vmPath, that cached set
-            // is returned and the larger page size has no effect until the cached entry is
-            // removed.
+            // Results cached under vmPath are dropped, so the larger page is fetched.
+            if (persistState)
+                this.State.Session.Remove(this.SessionKey + "." + vmPath);
             return GetSearchResultsViewModel(vmPath, persistState, meetingSearchVM, searchVMPath);
 
 
