@@ -215,6 +215,22 @@ namespace Milerel.Web.Repositories.Shared.Tests
         }
 
         [TestMethod]
+        public void EachListedAddressCarriesItsOwnJobTitle()
+        {
+            var details = (API.Generated.CustomerInfo.CustomerAddressDetails)Milerel.Global.GetCollection(new BusinessContext("ADMIN", "MILEREL", "MILEREL"), NamespaceEnum.CustomerInfo, "CustomerAddressDetails");
+            details.Filter.Add("MasterCustomerId", "000000000078");
+            details.Fill();
+            details.Cast<API.Generated.CustomerInfo.CustomerAddressDetail>().Single(d => d.CustomerAddressId == 72).JobTitle = "Treasurer";
+            Assert.IsTrue(details.Save());
+
+            var listed = Repository<SharedRepository>().GetAllAddressListingForCustomer("AddressesListView", false, new Milerel.Web.Models.Shared.ModuleContext { MasterCustomerId = "000000000078" });
+
+            var addresses = listed.SecondaryAddresses.Concat(new[] { listed.PrimaryAddress }).ToList();
+            Assert.AreEqual("Treasurer", addresses.Single(a => a.CusAddressID == 72).JobTitle);
+            Assert.AreNotEqual("Treasurer", addresses.Single(a => a.CusAddressID == 1).JobTitle);
+        }
+
+        [TestMethod]
         public void ADisabledWebLoginReadsBackDisabled()
         {
             var repository = Repository<WebLoginRepository>();

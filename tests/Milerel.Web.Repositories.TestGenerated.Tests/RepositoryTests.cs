@@ -103,6 +103,15 @@ namespace Milerel.Web.Repositories.TestGenerated.Tests
         }
 
         [TestMethod]
+        public void TheValidationDetailOfAConstituentNotFoundComesBackWithoutNames()
+        {
+            var detail = Repository<DemoValidations01Repository>().GetDetailViewModel("Detail", false,
+                new Milerel.Web.Models.TestGenerated.DemoValidations01.ModuleContext { MasterCustomerId = "999999999999", SubCustomerId = "0" });
+
+            Assert.IsNull(detail.LastName);
+        }
+
+        [TestMethod]
         public void AnActivityOfTheDemoOrganisationIsEditedAndASaveWithoutIssuesEndsTheEdit()
         {
             var activities = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(new BusinessContext("admin", "demoorg", "demoorg"), NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
