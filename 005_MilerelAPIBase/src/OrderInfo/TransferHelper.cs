@@ -192,16 +192,9 @@ namespace Milerel.API.Base.OrderInfo
             // and rate code pair is among the rates returned for its product.
             if (targetRateCode != null)
             {
-                TransferInput.DefaultTargetLineRateStructure = targetRateCode.RateStructure;
-                TransferInput.DefaultTargetLineRateCode = targetRateCode.RateCode;
-                TransferInput.TargetLineRateStructure = targetRateCode.RateStructure;
-                TransferInput.TargetLineRateStructureDesc = targetRateCode.RateStructureDesc;
-                TransferInput.TargetLineRateCode = targetRateCode.RateCode;
-                TransferInput.TargetLineRateCodeDesc = targetRateCode.RateCodeDesc;
-                // Prorating may be changed by the user only when the rate itself is not flagged for
-                // prorating; CanProrate itself always starts out true.
-                TransferInput.CanChangeProrate = !targetRateCode.IsProrable;
+                SetTargetLineRate(targetRateCode);
             }
+            // CanProrate always starts out true.
             TransferInput.CanProrate = true;
 
             TransferInput.IsMeetingTransfer = Utilities.StringsEqual(TransferRequestedDetail.Subsystem, "MTG") == true;
@@ -428,16 +421,25 @@ namespace Milerel.API.Base.OrderInfo
 
             if (targetRateCode != null)
             {
-                TransferInput.DefaultTargetLineRateStructure = targetRateCode.RateStructure;
-                TransferInput.DefaultTargetLineRateCode = targetRateCode.RateCode;
-                TransferInput.TargetLineRateStructure = targetRateCode.RateStructure;
-                TransferInput.TargetLineRateStructureDesc = targetRateCode.RateStructureDesc;
-                TransferInput.TargetLineRateCode = targetRateCode.RateCode;
-                TransferInput.TargetLineRateCodeDesc = targetRateCode.RateCodeDesc;
-                TransferInput.CanChangeProrate = !targetRateCode.IsProrable; //Can change is true if targetRateCode.IsProrable is false;
+                SetTargetLineRate(targetRateCode);
                 TransferInput.CanProrate = true;
             }
 
+        }
+
+        /// <summary>
+        /// Fills the target line's rate from the chosen rate. Prorating may be changed by the user
+        /// only when the rate itself is not flagged for prorating.
+        /// </summary>
+        private void SetTargetLineRate(RateStructureRateCode targetRateCode)
+        {
+            TransferInput.DefaultTargetLineRateStructure = targetRateCode.RateStructure;
+            TransferInput.DefaultTargetLineRateCode = targetRateCode.RateCode;
+            TransferInput.TargetLineRateStructure = targetRateCode.RateStructure;
+            TransferInput.TargetLineRateStructureDesc = targetRateCode.RateStructureDesc;
+            TransferInput.TargetLineRateCode = targetRateCode.RateCode;
+            TransferInput.TargetLineRateCodeDesc = targetRateCode.RateCodeDesc;
+            TransferInput.CanChangeProrate = !targetRateCode.IsProrable;
         }
 
         private void GetRateInfo(long productId)
