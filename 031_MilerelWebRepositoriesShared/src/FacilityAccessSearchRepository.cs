@@ -24,17 +24,8 @@ namespace Milerel.Web.Repositories.Shared
         #endregion
         Milerel.Web.Models.Shared.Search.SearchResults<Milerel.Web.Models.Shared.Search.FacilityAccess.FacilityAccessSearchResultVM> IFacilityAccessSearchRepository.GetSearchResultsViewModelMoreData(string vmPath, bool persistState, string searchVMPath)
         {
-            // This explicit interface implementation repeats the public method below. Callers
-            // going through IFacilityAccessSearchRepository reach this copy, so both copies must
-            // be kept in step.
-            FacilityAccessSearchVM searchContext = State.Session.Get<FacilityAccessSearchVM>(SessionKey + '.' + searchVMPath);
-            // Each "more data" request enlarges the page by 20 rows and saves the new size back,
-            // so the size grows with every call. A missing session entry under searchVMPath makes
-            // searchContext null and this line throws.
-            searchContext.PageSize = searchContext.PageSize + 20;
-            if (persistState)
-                State.Session.Remove(SessionKey + '.' + vmPath);
-            return GetSearchResultsViewModel(vmPath, persistState, searchContext, searchVMPath);
+            // Callers going through IFacilityAccessSearchRepository get the public method below.
+            return GetSearchResultsViewModelMoreData(vmPath, persistState, searchVMPath);
         }
 
         /// <summary>
@@ -108,8 +99,9 @@ namespace Milerel.Web.Repositories.Shared
         public Milerel.Web.Models.Shared.Search.SearchResults<Milerel.Web.Models.Shared.Search.FacilityAccess.FacilityAccessSearchResultVM> GetSearchResultsViewModelMoreData(string vmPath, bool persistState, string searchVMPath)
         {
             FacilityAccessSearchVM searchContext = State.Session.Get<Milerel.Web.Models.Shared.Search.FacilityAccess.FacilityAccessSearchVM>(SessionKey + '.' + searchVMPath);
-            // Same rule as the explicit interface member above: the page grows by 20 per call, and
-            // a search context must already be in session.
+            // Each "more data" request enlarges the page by 20 rows and saves the new size back,
+            // so the size grows with every call. A missing session entry under searchVMPath makes
+            // searchContext null and this line throws.
             searchContext.PageSize = searchContext.PageSize + 20;
             if (persistState)
                 State.Session.Remove(SessionKey + '.' + vmPath);

@@ -34,15 +34,8 @@ namespace Milerel.Web.Repositories.Shared
 
         SearchResults<MeetingSearchResultVM> IMeetingSearchRepository.GetSearchResultsViewModelMoreData(string vmPath, bool persistState, string searchVMPath)
         {
-            // The stored search context must already exist under this key, written by
-            // GetSearchResultsViewModel; if it is missing, the PageSize access throws.
-            MeetingSearchVM meetingSearchVM = this.State.Session.Get<MeetingSearchVM>(this.SessionKey + "." + searchVMPath);
-            // Same as the public load-more method: the page size stored in session grows by 20 on
-            // each call, so repeated calls return ever larger first pages rather than new pages.
-            meetingSearchVM.PageSize = (int)meetingSearchVM.PageSize + 20;
-            if (persistState)
-                this.State.Session.Remove(this.SessionKey + "." + vmPath);
-            return GetSearchResultsViewModel(vmPath, persistState, meetingSearchVM, searchVMPath);
+            // Callers through the interface get the public load-more method below.
+            return GetSearchResultsViewModelMoreData(vmPath, persistState, searchVMPath);
         }
 
         public MeetingSearchVM GetSearchBoxViewModel(string vmPath, bool persistState)
