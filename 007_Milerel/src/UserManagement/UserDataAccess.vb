@@ -705,7 +705,7 @@ Namespace UserManagement
         Private Shared Sub UpdateEncryptedPassword(strUserId As String,
                                         password As String)
 
-            Dim strEncryptedPassword As String = CALNENIX.Common.Encryption.Encrypt(password)
+            Dim strEncryptedPassword As String = TIMSS.Common.Encryption.Encrypt(password)
             Dim oRequest As IUpdateRequest = New UpdateRequest("PSM_USER_PASSWORD")
 
             ' Encrypt runs before this test even for an empty value. An empty password stores NULL

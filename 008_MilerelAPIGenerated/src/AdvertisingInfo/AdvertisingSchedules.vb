@@ -34,7 +34,7 @@ Namespace AdvertisingInfo
 			If Me.Name.Length = 0 Then
 				Me.Name = "AdvertisingSchedules"
 			End If
-			Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.AdvertisingInfo
+			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.AdvertisingInfo
 			Me._List = GetType(AdvertisingSchedules)
 			' The list and item types are resolved through App.GetAPITypeForInterface, so the
 			' concrete types may differ from AdvertisingSchedules and AdvertisingSchedule.
@@ -153,7 +153,7 @@ Namespace AdvertisingInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				.IsValueType = True
 				' Key positions 1 to 3 give the composite key order: organization, unit, schedule
@@ -162,10 +162,10 @@ Namespace AdvertisingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
-				.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.Lowercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Lowercase
 			End With
 			objSchema.Add(propertyInfo0)
 			Dim propertyInfo1 As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -173,17 +173,17 @@ Namespace AdvertisingInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.KeyPosition = 2
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
-				.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.Lowercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Lowercase
 			End With
 			objSchema.Add(propertyInfo1)
 			Dim propertyInfo2 As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -191,7 +191,7 @@ Namespace AdvertisingInfo
 				.Name = "AdvertisingScheduleId"
 				.ColumnName = "ADV_SCHEDULE_ID"
 				.Type = GetType(String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Advertising Schedule Id"
 				' The schedule id is auto-numbered. It is not generated up front, so it has no
 				' value until the number is assigned.
@@ -201,10 +201,10 @@ Namespace AdvertisingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
-				.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.Lowercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Lowercase
 			End With
 			objSchema.Add(propertyInfo2)
 			Dim propertyInfo3 As BooleanValuePropertyInfo = New BooleanValuePropertyInfo
@@ -212,13 +212,13 @@ Namespace AdvertisingInfo
 				.Name = "ActiveFlag"
 				.ColumnName = "ACTIVE_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Active Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = True
 			End With
 			objSchema.Add(propertyInfo3)
@@ -227,16 +227,16 @@ Namespace AdvertisingInfo
 				.Name = "Description"
 				.ColumnName = "DESCR"
 				.Type = GetType(String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Description"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "MEDIUM_DESCRIPTION"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 50
-				.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.Lowercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Lowercase
 			End With
 			objSchema.Add(propertyInfo4)
 			Dim propertyInfo5 As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -244,16 +244,16 @@ Namespace AdvertisingInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.Lowercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Lowercase
 			End With
 			objSchema.Add(propertyInfo5)
 			Dim propertyInfo6 As DateValuePropertyInfo = New DateValuePropertyInfo
@@ -261,13 +261,13 @@ Namespace AdvertisingInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' This default is read once, when the schema is built, and keeps only the date
 				' part. For example, a server time of 14:30 on a given day becomes midnight of
 				' that day.
@@ -279,16 +279,16 @@ Namespace AdvertisingInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.Lowercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Lowercase
 			End With
 			objSchema.Add(propertyInfo7)
 			Dim propertyInfo8 As DateValuePropertyInfo = New DateValuePropertyInfo
@@ -296,13 +296,13 @@ Namespace AdvertisingInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(propertyInfo8)
 			Dim propertyInfo9 As LongValuePropertyInfo = New LongValuePropertyInfo
@@ -310,13 +310,13 @@ Namespace AdvertisingInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = 0
 				' This allows 0 to 999999999999, twelve nines, with new rows starting at 0.
@@ -330,12 +330,12 @@ Namespace AdvertisingInfo
 				.Name = "ScheduleTypeCode"
 				.ColumnName = "SCHEDULE_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Code
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Schedule Type Code"
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' These parameters narrow AppCodeLookup to codes of subsystem ADV and type
 				' SCHEDULE_TYPE.
 				.Parameters.Add(New CodeParameter("Subsystem", "ADV", False))

@@ -409,7 +409,7 @@ Public Class ApplicationQuestionAnswers
             .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Core.BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
             ' Only this customer id is forced to upper case. MasterCustomerId shares its length
             ' rule but has no capitalization rule.
-            .Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.ToUpper
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ToUpper
         End With
         objSchema.Add(objDratatixAnswerMcidPropInfo)
 

@@ -280,7 +280,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
             End With
             sch.Add(pInfo)
 
@@ -296,7 +296,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -316,7 +316,7 @@ Namespace CommitteeInfo
                 ' Comments are capped at 2000 characters, below the 8000 allowed for the plain
                 ' varchar columns.
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 .MinLength = 0
                 .MaxLength = 2000
             End With
@@ -338,7 +338,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 .MinLength = 0
                 ' The maximum length is not fixed here. It is read from the cached application
                 ' parameter CUSTOMER_ID_LENGTH in the CUS subsystem each time the schema is built.
@@ -360,7 +360,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "LAST_NAME"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
             End With
             sch.Add(pInfo4)
 
@@ -377,7 +377,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 .MinValue = 0
                 ' The allowed range is 0 to 999,999,999,999, twelve digits, which fits in an
                 ' Int64.
@@ -397,7 +397,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -416,7 +416,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
             End With
             sch.Add(pInfo7)
 
@@ -432,7 +432,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
             End With
             sch.Add(pInfo8)
 
@@ -448,7 +448,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -466,7 +466,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "LAST_NAME"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
             End With
             sch.Add(pInfo10)
 
@@ -483,7 +483,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 .MinLength = 0
                 ' Member customer ids take the same configured length as committee ids, so both
                 ' key columns follow one setting.
@@ -503,7 +503,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -522,7 +522,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
             End With
             sch.Add(pInfo13)
 
@@ -538,7 +538,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
             End With
             sch.Add(pInfo14)
 
@@ -554,7 +554,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
             End With
             sch.Add(pInfo15)
 
@@ -570,7 +570,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
             End With
             sch.Add(pInfo16)
 
@@ -586,7 +586,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
             End With
             sch.Add(pInfo17)
 
@@ -602,7 +602,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -620,7 +620,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -638,7 +638,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 ' The representing customer id follows the same configured customer id length as
                 ' the key columns.
                 .MaxLength = CType(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
@@ -657,7 +657,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
             End With
             sch.Add(pInfo21)
 
@@ -673,7 +673,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
             End With
             sch.Add(pInfo22)
 
@@ -689,7 +689,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -707,7 +707,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 .MinValue = 0
                 ' Priority is kept in 0 to 999, at most three digits.
                 .MaxValue = 999
@@ -729,7 +729,7 @@ Namespace CommitteeInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
             End With
             sch.Add(pInfo25)
 
@@ -748,7 +748,7 @@ Namespace CommitteeInfo
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 ' These two parameters narrow the position lookup to subsystem COM and type
                 ' POSITION.
                 .Parameters.Add(New CodeParameter("Subsystem", "COM", False))
@@ -771,7 +771,7 @@ Namespace CommitteeInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
             End With
             sch.Add(pInfo27)
 
@@ -788,7 +788,7 @@ Namespace CommitteeInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 .Parameters.Add(New CodeParameter("Subsystem", "COM", False))
                 ' Voting status uses the same code lookup, narrowed to subsystem COM and type
                 ' VOTING_STATUS.
@@ -811,11 +811,11 @@ Namespace CommitteeInfo
                 .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ComplexProperty
                 .Caption = "CommitteeInfo"
                 .IsValueType = False
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.OneToOne
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToOne
                 ' Each pair maps a column of this view to a column of Customer, and both the sub
                 ' id and the master id take part in the link. MinOccurs 0 lets a row have no
                 ' matching customer, and MaxOccurs 1 allows at most one.
@@ -832,11 +832,11 @@ Namespace CommitteeInfo
                 .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ComplexProperty
                 .Caption = "Member Customer Info"
                 .IsValueType = False
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.OneToOne
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToOne
                 ' The member link uses the member's master and sub customer ids, the last two key
                 ' columns, to reach its Customer.
                 .Relationship.Add(New RelationshipPair("MemberSubCustomerId", "SubCustomerId", True, 0))
@@ -851,11 +851,11 @@ Namespace CommitteeInfo
                 .Type = GetType(CustomerInfo.Customer)
                 .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ComplexProperty
                 .IsValueType = False
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
                 .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.OneToOne
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToOne
                 ' The representing link uses the representing columns, which are not key columns,
                 ' so this link can lead to a different customer than the member link.
                 .Relationship.Add(New RelationshipPair("RepresentingSubCustomer", "SubCustomerId", True, 0))

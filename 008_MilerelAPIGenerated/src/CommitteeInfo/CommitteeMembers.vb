@@ -46,7 +46,7 @@ Namespace CommitteeInfo
             If (Me.Name.Length = 0) Then Me.Name = "CommitteeMembers"
 
             ' Place Namespace in which Object belongs
-            Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.CommitteeInfo
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CommitteeInfo
 
             ' Set the Type of this list object
             _List = GetType(CommitteeMembers)
@@ -772,13 +772,13 @@ Namespace CommitteeInfo
                        .Relationship.TargetCollectionInterface = GetType(CustomerInfo.CommitteeCustomers)
                             .Relationship.MinOccurs = 0
                             .Relationship.MaxOccurs = 1
-                            .Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.Join
+                            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Join
                             ' This joins on both the master and the sub customer ID. Both pairs
                             ' are needed because a customer is identified by the two values
                             ' together, and with only one pair the join could match other
                             ' sub-customers of the same master.
-                            .Relationship.Add(New RelationshipPair("CommitteeMasterCustomer", "MasterCustomerId", True, CALNENIX.Enumerations.ValuePropogationFlags.ValueFromParent + CALNENIX.Enumerations.ValuePropogationFlags.Flow))
-                            .Relationship.Add(New RelationshipPair("CommitteeSubCustomer", "SubCustomerId", True, CALNENIX.Enumerations.ValuePropogationFlags.ValueFromParent + CALNENIX.Enumerations.ValuePropogationFlags.Flow))
+                            .Relationship.Add(New RelationshipPair("CommitteeMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
+                            .Relationship.Add(New RelationshipPair("CommitteeSubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
                                  End With
                 _schema.Add(pi_CommitteeCustomer)
 
@@ -794,11 +794,11 @@ Namespace CommitteeInfo
                        .Relationship.TargetCollectionInterface = GetType(CustomerInfo.CustomerAddresses)
                             .Relationship.MinOccurs = 0
                             .Relationship.MaxOccurs = 1
-                            .Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.Join
+                            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Join
                             ' The address joins on the single MemberAddressId value.
                             ' MemberAddressTypeCode is a separate column and is not part of this
                             ' join.
-                            .Relationship.Add(New RelationshipPair("MemberAddressId", "CustomerAddressId", True, CALNENIX.Enumerations.ValuePropogationFlags.ValueFromParent + CALNENIX.Enumerations.ValuePropogationFlags.Flow))
+                            .Relationship.Add(New RelationshipPair("MemberAddressId", "CustomerAddressId", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
                                  End With
                 _schema.Add(pi_MemberAddress)
 
@@ -814,12 +814,12 @@ Namespace CommitteeInfo
                        .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
                             .Relationship.MinOccurs = 0
                             .Relationship.MaxOccurs = 1
-                            .Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.Join
+                            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Join
                             ' The member is joined by the MemberMasterCustomer and
                             ' MemberSubCustomer pair, the same two-part key that CommitteeCustomer
                             ' uses.
-                            .Relationship.Add(New RelationshipPair("MemberMasterCustomer", "MasterCustomerId", True, CALNENIX.Enumerations.ValuePropogationFlags.ValueFromParent + CALNENIX.Enumerations.ValuePropogationFlags.Flow))
-                            .Relationship.Add(New RelationshipPair("MemberSubCustomer", "SubCustomerId", True, CALNENIX.Enumerations.ValuePropogationFlags.ValueFromParent + CALNENIX.Enumerations.ValuePropogationFlags.Flow))
+                            .Relationship.Add(New RelationshipPair("MemberMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
+                            .Relationship.Add(New RelationshipPair("MemberSubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
                                  End With
                 _schema.Add(pi_MemberCustomer)
 
@@ -835,11 +835,11 @@ Namespace CommitteeInfo
                        .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
                             .Relationship.MinOccurs = 0
                             .Relationship.MaxOccurs = 1
-                            .Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.Join
+                            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Join
                             ' RepresentingMasterCustomer and RepresentingSubCustomer are optional,
                             ' so this join can have no partner for members who represent no one.
-                            .Relationship.Add(New RelationshipPair("RepresentingMasterCustomer", "MasterCustomerId", True, CALNENIX.Enumerations.ValuePropogationFlags.ValueFromParent + CALNENIX.Enumerations.ValuePropogationFlags.Flow))
-                            .Relationship.Add(New RelationshipPair("RepresentingSubCustomer", "SubCustomerId", True, CALNENIX.Enumerations.ValuePropogationFlags.ValueFromParent + CALNENIX.Enumerations.ValuePropogationFlags.Flow))
+                            .Relationship.Add(New RelationshipPair("RepresentingMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
+                            .Relationship.Add(New RelationshipPair("RepresentingSubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
                                  End With
                 _schema.Add(pi_RepresentedCustomer)
 
@@ -855,11 +855,11 @@ Namespace CommitteeInfo
                        .Relationship.TargetCollectionInterface = GetType(CommitteeStructureMasters)
                             .Relationship.MinOccurs = 0
                             .Relationship.MaxOccurs = 0
-                            .Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.Join
+                            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Join
                             ' The property names are the same on both sides, so structure masters
                             ' are matched on the committee's own master and sub customer pair.
-                            .Relationship.Add(New RelationshipPair("CommitteeMasterCustomer", "CommitteeMasterCustomer", True, CALNENIX.Enumerations.ValuePropogationFlags.ValueFromParent + CALNENIX.Enumerations.ValuePropogationFlags.Flow))
-                            .Relationship.Add(New RelationshipPair("CommitteeSubCustomer", "CommitteeSubCustomer", True, CALNENIX.Enumerations.ValuePropogationFlags.ValueFromParent + CALNENIX.Enumerations.ValuePropogationFlags.Flow))
+                            .Relationship.Add(New RelationshipPair("CommitteeMasterCustomer", "CommitteeMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
+                            .Relationship.Add(New RelationshipPair("CommitteeSubCustomer", "CommitteeSubCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
                                  End With
                 _schema.Add(pi_StructureMasters)
 

@@ -56,7 +56,7 @@ Namespace CommunityInfo
             If Me.Name.Length = 0 Then
                 Me.Name = "CMTYCCCSessionCapacities"
             End If
-            Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.CMT
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CMT
             ' _List and _Item are the types handed to App.GetAPITypeForInterface. InitializeSchema
             ' also falls back to _List.FullName when no name is passed.
             _List = GetType(CMTYCCCSessionCapacities)
@@ -246,7 +246,7 @@ Namespace CommunityInfo
                     .Name = "ProductId"
                     .ColumnName = "PRODUCT_ID"
                     .Type = GetType(Long)
-                    .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
                     .Caption = "Product Id"
                     .IsValueType = True
                     ' ProductId, DRATATIXDate (KeyPosition 2) and DRATATIXSessionCode (KeyPosition 3)
@@ -268,7 +268,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXDate"
                     .ColumnName = "USR_DATE"
                     .Type = GetType(Date)
-                    .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
                     .Caption = "Date"
                     .IsValueType = True
                     .KeyPosition = 2
@@ -283,7 +283,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXActiveFlag"
                     .ColumnName = "USR_ACTIVE_FLAG"
                     .Type = GetType(Boolean)
-                    .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
                     .Caption = "Cmt Active Flag"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -299,7 +299,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXCapacity"
                     .ColumnName = "USR_CAPACITY"
                     .Type = GetType(Integer)
-                    .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
                     .Caption = "Capacity"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -319,7 +319,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXRegistered"
                     .ColumnName = "USR_REGISTERED"
                     .Type = GetType(Integer)
-                    .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
                     .Caption = "Registered"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -336,7 +336,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXWaitlisted"
                     .ColumnName = "USR_WAITLISTED"
                     .Type = GetType(Integer)
-                    .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
                     .Caption = "Waitlisted"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -353,7 +353,7 @@ Namespace CommunityInfo
                     .Name = "AddedBy"
                     .ColumnName = "ADDOPER"
                     .Type = GetType(String)
-                    .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
                     .Caption = "Added By"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -372,7 +372,7 @@ Namespace CommunityInfo
                     .Name = "AddedOn"
                     .ColumnName = "ADDDATE"
                     .Type = GetType(Date)
-                    .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
                     .Caption = "Added On"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -391,7 +391,7 @@ Namespace CommunityInfo
                     .Name = "ChangedBy"
                     .ColumnName = "MODOPER"
                     .Type = GetType(String)
-                    .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
                     .Caption = "Changed By"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -408,7 +408,7 @@ Namespace CommunityInfo
                     .Name = "ChangedOn"
                     .ColumnName = "MODDATE"
                     .Type = GetType(Date)
-                    .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
                     .Caption = "Changed On"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -422,7 +422,7 @@ Namespace CommunityInfo
                     .Name = "ConcurrencyId"
                     .ColumnName = "CONCURRENCY_ID"
                     .Type = GetType(Long)
-                    .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
                     .Caption = "Concurrency Id"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -441,7 +441,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSessionCode"
                     .ColumnName = "USR_SESSION_CODE"
                     .Type = GetType(String)
-                    .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Code
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                     .Caption = "Session"
                     .IsValueType = True
                     .KeyPosition = 3
@@ -462,7 +462,7 @@ Namespace CommunityInfo
                     ' from or written to this table through this mapping.
                     .Name = "DRATATIXAvailable"
                     .Type = GetType(Integer)
-                    .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
                     .IsValueType = True
                     .AccessModifier = AccessModifiers.None
                 End With
@@ -471,7 +471,7 @@ Namespace CommunityInfo
                 With member13
                     .Name = "ProductInfo"
                     .Type = GetType(ProductInfo.Product)
-                    .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.List
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                     .Caption = "ProductInfo"
                     .IsValueType = False
                     .AccessModifier = AccessModifiers.None

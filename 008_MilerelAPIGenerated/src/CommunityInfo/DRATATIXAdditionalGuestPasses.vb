@@ -49,7 +49,7 @@ Public Class DRATATIXAdditionalGuestPasses
         If Me.Name.Length = 0 Then
             Me.Name = "DRATATIXAdditionalGuestPasses"
         End If
-        Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.CommunityInfo
+        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CommunityInfo
         ' Both the interface types and the types resolved from them are recorded for the list and
         ' for its items.
         Me._List = GetType(DRATATIXAdditionalGuestPasses)
@@ -216,7 +216,7 @@ Public Class DRATATIXAdditionalGuestPasses
             .Name = "MasterCustomerId"
             .ColumnName = "MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Master Customer Id"
             .IsValueType = True
             ' Key parts 1 to 3 are MasterCustomerId, SubCustomerId and DRATATIXSequenceId, in the same
@@ -225,12 +225,12 @@ Public Class DRATATIXAdditionalGuestPasses
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' The customer id length is read from the cached CUS application parameter each time
             ' the schema is built; CInt throws if that value is not numeric.
             .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-            .Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.NoCapitalization
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoCapitalization
         End With
         schema.Add(pi_DRATATIXAdditionalGuestPasses_MasterCustomerId)
         Dim pi_DRATATIXAdditionalGuestPasses_SubCustomerId As New IntegerValuePropertyInfo
@@ -239,14 +239,14 @@ Public Class DRATATIXAdditionalGuestPasses
             .Name = "SubCustomerId"
             .ColumnName = "SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Subcustomer Id"
             .IsValueType = True
             .KeyPosition = 2
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Sub customer ids are limited to the range 0 to 999.
             .MinValue = 0
             .MaxValue = 999
@@ -258,14 +258,14 @@ Public Class DRATATIXAdditionalGuestPasses
             .Name = "DRATATIXGuestPassCount"
             .ColumnName = "USR_GUEST_PASS_COUNT"
             .Type = GetType(Integer)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Add Guest Passes"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "int"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' At least one pass must be added; zero or a negative count is outside the allowed
             ' range.
             .MinValue = 1
@@ -278,16 +278,16 @@ Public Class DRATATIXAdditionalGuestPasses
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.NoCapitalization
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoCapitalization
         End With
         schema.Add(pi_DRATATIXAdditionalGuestPasses_AddedBy)
         Dim pi_DRATATIXAdditionalGuestPasses_AddedOn As New DateValuePropertyInfo
@@ -296,13 +296,13 @@ Public Class DRATATIXAdditionalGuestPasses
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(Date)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Only the date part is kept, and it is taken when the schema is built, not when a
             ' record is added.
             .DefaultValue = [Global].App.ServerDateTime.Date
@@ -314,16 +314,16 @@ Public Class DRATATIXAdditionalGuestPasses
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.NoCapitalization
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoCapitalization
         End With
         schema.Add(pi_DRATATIXAdditionalGuestPasses_ChangedBy)
         Dim pi_DRATATIXAdditionalGuestPasses_ChangedOn As New DateValuePropertyInfo
@@ -332,13 +332,13 @@ Public Class DRATATIXAdditionalGuestPasses
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(Date)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schema.Add(pi_DRATATIXAdditionalGuestPasses_ChangedOn)
         Dim pi_DRATATIXAdditionalGuestPasses_ConcurrencyId As New LongValuePropertyInfo
@@ -347,13 +347,13 @@ Public Class DRATATIXAdditionalGuestPasses
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
             .MinValue = 0
             ' Twelve digits exceed the Integer range, which is why this column and the sequence id
@@ -367,7 +367,7 @@ Public Class DRATATIXAdditionalGuestPasses
             .Name = "DRATATIXSequenceId"
             .ColumnName = "USR_SEQUENCE_ID"
             .Type = GetType(Long)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Cmt Sequence Id"
             ' This is the only key part numbered by the system, and it is generated up front, so
             ' it is known before the record is saved.
@@ -377,7 +377,7 @@ Public Class DRATATIXAdditionalGuestPasses
             .IsNumberGeneratedUpfront = True
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
         End With
@@ -391,14 +391,14 @@ Public Class DRATATIXAdditionalGuestPasses
             .Name = "DRATATIXReasonCode"
             .ColumnName = "USR_REASON_CODE"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Code
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Reason for Change"
             .IsValueType = True
             .IsRequired = True
 
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Reason codes are limited to active MBR codes of type USR_GUEST_PASS_REASON; all
             ' three parameters apply together.
             .Parameters.Add(New Milerel.API.Core.CodeParameter("ActiveFlag", "Y", False))
@@ -412,11 +412,11 @@ Public Class DRATATIXAdditionalGuestPasses
             ' Has no ColumnName, so this total is not mapped to a table column.
             .Name = "DRATATIXTotalAvailableGuestPasses"
             .Type = GetType(Integer)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Total Available Guest Passes"
             .IsValueType = True
 
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
 
         End With
@@ -427,11 +427,11 @@ Public Class DRATATIXAdditionalGuestPasses
             ' Has no ColumnName, so this total is not mapped to a table column.
             .Name = "DRATATIXTotalGuestPasses"
             .Type = GetType(Integer)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Total Guest Passes"
             .IsValueType = True
 
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
 
         End With
@@ -442,11 +442,11 @@ Public Class DRATATIXAdditionalGuestPasses
             ' Has no ColumnName, so this total is not mapped to a table column.
             .Name = "DRATATIXTotalUsedGuestPasses"
             .Type = GetType(Integer)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Total Used Guest Passes"
             .IsValueType = True
 
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
 
         End With
@@ -455,19 +455,19 @@ Public Class DRATATIXAdditionalGuestPasses
         With pi_DRATATIXAdditionalGuestPasses_CustomerInfo
             .Name = "CustomerInfo"
             .Type = GetType(CustomerInfo.Customer)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Link
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Link
             .Caption = "CustomerInfo"
             .IsValueType = False
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
             .Relationship.MinOccurs = 0
             ' A record links to at most one customer and may have none.
             .Relationship.MaxOccurs = 1
-            .Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.ParentChild
+            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ParentChild
             ' Customer key values flow from the parent customer into this record, keeping both key
             ' parts in step.
-            .Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, CALNENIX.Enumerations.ValuePropogationFlags.ParentToChild))
-            .Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, CALNENIX.Enumerations.ValuePropogationFlags.ParentToChild))
+            .Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
+            .Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
         End With
         schema.Add(pi_DRATATIXAdditionalGuestPasses_CustomerInfo)
         Me.Schemas.Add(schema)

@@ -48,7 +48,7 @@ Namespace CommunityInfo
 			If Me.Name.Length = 0 Then
 				Me.Name = "DRATATIXOrderExtraQuestionAnswers"
 			End If
-			Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.CommunityInfo
+			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CommunityInfo
 
 			' InitializeSchema falls back to _List.FullName when no name is passed, so _List has
 			' to be set before the schema is built that way.
@@ -188,14 +188,14 @@ Namespace CommunityInfo
 						{.Name = "OrderNumber",
 						.ColumnName = "ORDER_NO",
 						.Type = GetType(System.String),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Order Number",
 						.IsValueType = True,
 						.KeyPosition = 1,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "ORDER_NO",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public,
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 						.MinLength = 0,
 						.MaxLength = 10}
 			' Key part 1: order number, up to 10 characters.
@@ -207,14 +207,14 @@ Namespace CommunityInfo
 						{.Name = "OrderLineNumber",
 						.ColumnName = "ORDER_LINE_NO",
 						.Type = GetType(System.Decimal),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Order Line Number",
 						.IsValueType = True,
 						.KeyPosition = 2,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "numeric",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public,
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 						.MinValue = -999999999999999999D,
 						.MaxValue = 999999999999999999D}
 			' Key part 2: order line number, allowed from -999999999999999999 to
@@ -228,16 +228,16 @@ Namespace CommunityInfo
 						{.Name = "DRATATIXQuestion1",
 						.ColumnName = "USR_Y_QUESTION1",
 						.Type = GetType(System.String),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Cmt Y Question1",
 						.IsValueType = True,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "CODE_CODE",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public,
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 						.MinLength = 0,
 						.MaxLength = 24,
-						.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.UpperCase}
+						.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase}
 			' Questions 1 to 5 and answers 1 to 3 share the CODE_CODE type: at most 24 characters,
 			' stored upper-case.
 			objSchema.PropertyInfoList.Add(pi_DRATATIXQuestion1)
@@ -248,16 +248,16 @@ Namespace CommunityInfo
 						{.Name = "DRATATIXQuestion2",
 						.ColumnName = "USR_Y_QUESTION2",
 						.Type = GetType(System.String),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Cmt Y Question2",
 						.IsValueType = True,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "CODE_CODE",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public,
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 						.MinLength = 0,
 						.MaxLength = 24,
-						.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.UpperCase}
+						.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase}
 			objSchema.PropertyInfoList.Add(pi_DRATATIXQuestion2)
 			'#End Region
 
@@ -266,16 +266,16 @@ Namespace CommunityInfo
 						{.Name = "DRATATIXQuestion3",
 						.ColumnName = "USR_Y_QUESTION3",
 						.Type = GetType(System.String),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Cmt Y Question3",
 						.IsValueType = True,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "CODE_CODE",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public,
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 						.MinLength = 0,
 						.MaxLength = 24,
-						.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.UpperCase}
+						.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase}
 			objSchema.PropertyInfoList.Add(pi_DRATATIXQuestion3)
 			'#End Region
 
@@ -284,16 +284,16 @@ Namespace CommunityInfo
 						{.Name = "DRATATIXQuestion4",
 						.ColumnName = "USR_Y_QUESTION4",
 						.Type = GetType(System.String),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Cmt Y Question4",
 						.IsValueType = True,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "CODE_CODE",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public,
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 						.MinLength = 0,
 						.MaxLength = 24,
-						.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.UpperCase}
+						.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase}
 			objSchema.PropertyInfoList.Add(pi_DRATATIXQuestion4)
 			'#End Region
 
@@ -302,16 +302,16 @@ Namespace CommunityInfo
 						{.Name = "DRATATIXQuestion5",
 						.ColumnName = "USR_Y_QUESTION5",
 						.Type = GetType(System.String),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Cmt Y Question5",
 						.IsValueType = True,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "CODE_CODE",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public,
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 						.MinLength = 0,
 						.MaxLength = 24,
-						.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.UpperCase}
+						.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase}
 			objSchema.PropertyInfoList.Add(pi_DRATATIXQuestion5)
 			'#End Region
 
@@ -320,16 +320,16 @@ Namespace CommunityInfo
 						{.Name = "DRATATIXAnswer1",
 						.ColumnName = "USR_Y_ANSWER1",
 						.Type = GetType(System.String),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Cmt Y Answer1",
 						.IsValueType = True,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "CODE_CODE",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public,
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 						.MinLength = 0,
 						.MaxLength = 24,
-						.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.UpperCase}
+						.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase}
 			objSchema.PropertyInfoList.Add(pi_DRATATIXAnswer1)
 			'#End Region
 
@@ -338,16 +338,16 @@ Namespace CommunityInfo
 						{.Name = "DRATATIXAnswer2",
 						.ColumnName = "USR_Y_ANSWER2",
 						.Type = GetType(System.String),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Cmt Y Answer2",
 						.IsValueType = True,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "CODE_CODE",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public,
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 						.MinLength = 0,
 						.MaxLength = 24,
-						.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.UpperCase}
+						.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase}
 			objSchema.PropertyInfoList.Add(pi_DRATATIXAnswer2)
 			'#End Region
 
@@ -356,16 +356,16 @@ Namespace CommunityInfo
 						{.Name = "DRATATIXAnswer3",
 						.ColumnName = "USR_Y_ANSWER3",
 						.Type = GetType(System.String),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Cmt Y Answer3",
 						.IsValueType = True,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "CODE_CODE",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public,
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 						.MinLength = 0,
 						.MaxLength = 24,
-						.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.UpperCase}
+						.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase}
 			objSchema.PropertyInfoList.Add(pi_DRATATIXAnswer3)
 			'#End Region
 
@@ -374,13 +374,13 @@ Namespace CommunityInfo
 						{.Name = "DRATATIXAnswer4",
 						.ColumnName = "USR_Y_ANSWER4",
 						.Type = GetType(System.String),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Cmt Y Answer4",
 						.IsValueType = True,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "varchar",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public,
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 						.MinLength = 0,
 						.MaxLength = 250}
 			' Answers 4 and 5 are free text of up to 250 characters with no capitalization rule,
@@ -393,13 +393,13 @@ Namespace CommunityInfo
 						{.Name = "DRATATIXAnswer5",
 						.ColumnName = "USR_Y_ANSWER5",
 						.Type = GetType(System.String),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Cmt Y Answer5",
 						.IsValueType = True,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "varchar",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public,
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 						.MinLength = 0,
 						.MaxLength = 250}
 			objSchema.PropertyInfoList.Add(pi_DRATATIXAnswer5)
@@ -410,13 +410,13 @@ Namespace CommunityInfo
 						{.Name = "AddedOn",
 						.ColumnName = "ADDDATE",
 						.Type = GetType(System.DateTime),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Added On",
 						.IsValueType = True,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "datetime",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public,
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 						.DefaultValue = [Global].App.ServerDateTime.Date}
 			' The default is read once when this schema is built and is cut to the date part, so a
 			' new row gets midnight of that server date, not the current time.
@@ -428,16 +428,16 @@ Namespace CommunityInfo
 						{.Name = "AddedBy",
 						.ColumnName = "ADDOPER",
 						.Type = GetType(System.String),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Added By",
 						.IsValueType = True,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "USER_ID",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public,
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 						.MinLength = 0,
 						.MaxLength = 20,
-						.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.UpperCase}
+						.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase}
 			objSchema.PropertyInfoList.Add(pi_AddedBy)
 			'#End Region
 
@@ -446,13 +446,13 @@ Namespace CommunityInfo
 						{.Name = "ChangedOn",
 						.ColumnName = "MODDATE",
 						.Type = GetType(System.DateTime),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Changed On",
 						.IsValueType = True,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "datetime",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public}
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public}
 			' Unlike AddedOn, ChangedOn has no default and stays unset until a value is assigned.
 			objSchema.PropertyInfoList.Add(pi_ChangedOn)
 			'#End Region
@@ -462,16 +462,16 @@ Namespace CommunityInfo
 						{.Name = "ChangedBy",
 						.ColumnName = "MODOPER",
 						.Type = GetType(System.String),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Changed By",
 						.IsValueType = True,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "USER_ID",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public,
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 						.MinLength = 0,
 						.MaxLength = 20,
-						.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.UpperCase}
+						.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase}
 			objSchema.PropertyInfoList.Add(pi_ChangedBy)
 			'#End Region
 
@@ -480,13 +480,13 @@ Namespace CommunityInfo
 						{.Name = "ConcurrencyId",
 						.ColumnName = "CONCURRENCY_ID",
 						.Type = GetType(System.Int64),
-						.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Table,
+						.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Table,
 						.Caption = "Concurrency Id",
 						.IsValueType = True,
 						.IsNumberGeneratedUpfront = False,
 						.Unicode = False,
 						.TypeRef = "CONCURRENCY_ID",
-						.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public,
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 						.DefaultValue = 0,
 						.MinValue = 0,
 						.MaxValue = 999999999999}

@@ -40,7 +40,7 @@ Public Class CustomerAbstractStaffRoles
         ' The name is only defaulted when it is empty, so a name passed through the (Name,
         ' ParentObject) constructor is kept.
         If (Me.Name.Length = 0) Then Me.Name = "CustomerAbstractStaffRoles"
-        Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.CustomerInfo
+        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo
         _List = GetType(CustomerAbstractStaffRoles)
         ' The list and item types are resolved through GetAPITypeForInterface, so the runtime
         ' types may differ from the interface types recorded in _List and _Item.

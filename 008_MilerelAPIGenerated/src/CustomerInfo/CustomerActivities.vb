@@ -51,7 +51,7 @@ Namespace CustomerInfo
             _logger.Debug("Entering InitializeClass()")
             ' Only an empty name is replaced, so a name set earlier is kept.
             If Me.Name.Length = 0 Then Me.Name = "CustomerActivities"
-            Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.CustomerInfo
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo
             ' _List and _Item hold the requested types, and _ListType and _ItemType hold the types
             ' App resolves for them. InitializeSchema falls back to _List.FullName, so _List must
             ' be set before a schema is built without a name.

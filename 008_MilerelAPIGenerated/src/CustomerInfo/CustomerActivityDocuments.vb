@@ -65,7 +65,7 @@ Namespace CustomerInfo
                 Me.Name = "CustomerActivityDocuments"
             End If
 
-            MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.CustomerInfo
+            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo
             ' _List must be set before the schema is built, because InitializeSchema falls back to
             ' _List.FullName when no name is passed.
             _List = GetType(CustomerActivityDocuments)

@@ -46,7 +46,7 @@ Namespace CustomerInfo
 			If Me.Name.Length = 0 Then
 				Me.Name = "CustomerAddressDetailStructures"
 			End If
-			Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.CustomerInfo
+			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo
 			' _List and _Item hold the declared types. _ListType and _ItemType are resolved from
 			' them through Global.App, so the concrete types can differ from the declared ones.
 			_List = GetType(CustomerAddressDetailStructures)

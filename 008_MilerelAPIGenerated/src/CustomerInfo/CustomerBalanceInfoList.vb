@@ -47,7 +47,7 @@ Namespace CustomerInfo
 			' The default name applies only when none was given, so a name passed to a constructor
 			' is kept.
 			If Name.Length = 0 Then Name = "CustomerBalanceInfoList"
- 			MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.CustomerInfo
+ 			MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo
 			' The interface types are recorded first, and the API types are then resolved from
 			' them.
 			_List = GetType(CustomerBalanceInfoList)
@@ -193,7 +193,7 @@ Namespace CustomerInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
 				.Caption = "Master Customer Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -203,7 +203,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
 				.MinLength = 0
 				' The maximum length is read from the cached CUS parameter CUSTOMER_ID_LENGTH each
 				' time the schema is built. CInt throws if that value is not numeric.
@@ -216,7 +216,7 @@ Namespace CustomerInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
 				.Caption = "Sub Customer Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -224,7 +224,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
 				' The sub customer number is limited to -999 through 999.
 				.MinValue = -999
 				.MaxValue = 999
@@ -236,7 +236,7 @@ Namespace CustomerInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
 				.Caption = "Organization Id"
 				' Unlike the two customer key parts, the organization key parts are not marked
 				' required.
@@ -245,7 +245,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
 				.MinLength = 0
 				.MaxLength = 8
 			End With 
@@ -256,14 +256,14 @@ Namespace CustomerInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.KeyPosition = 4
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
 				.MinLength = 0
 				.MaxLength = 8
 			End With 
@@ -274,14 +274,14 @@ Namespace CustomerInfo
 				.Name = "TotalBalance"
 				.ColumnName = "Total_Balance"
 				.Type = GetType(Decimal)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
 				.Caption = "Total Balance"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
 				.DefaultValue = 0
 				' The amount range is plus or minus 9,999,999,999,999.99, which is 13 whole digits
 				' and 2 decimals. The same range is used for every amount field below.
@@ -295,14 +295,14 @@ Namespace CustomerInfo
 				.Name = "CurrentBalance"
 				.ColumnName = "Current_Balance"
 				.Type = GetType(Decimal)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
 				.Caption = "Current Balance"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
@@ -314,14 +314,14 @@ Namespace CustomerInfo
 				.Name = "TransactionsLifetime"
 				.ColumnName = "Transactions_Lifetime"
 				.Type = GetType(Decimal)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
 				.Caption = "Transactions Lifetime"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
@@ -334,14 +334,14 @@ Namespace CustomerInfo
 				' The column name is abbreviated and differs from the property name.
 				.ColumnName = "Transactions_FYTD"
 				.Type = GetType(Decimal)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
 				.Caption = "Transactions Fiscal Year To Date"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
@@ -354,14 +354,14 @@ Namespace CustomerInfo
 					.Name = "AddedOn"
 					.ColumnName = "ADDDATE"
 					.Type = GetType(Date)
-					.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.PropertyValue
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
 					.Caption = "Added On"
 					.IsValueType = True
 					.IsRequired = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = CALNENIX.Enumerations.AccessModifiers.PublicReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
 					' ServerDateTime is read once, when the schema is built. The default is
 					' therefore that moment, not the time a row is added.
 					.DefaultValue = [Global].App.ServerDateTime
@@ -373,14 +373,14 @@ Namespace CustomerInfo
 					.Name = "ChangedOn"
 					.ColumnName = "MODDATE"
 					.Type = GetType(Date)
-					.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.PropertyValue
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
 					.Caption = "Changed On"
 					.IsValueType = True
 					' ChangedOn is neither required nor given a default, so it may stay empty.
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = CALNENIX.Enumerations.AccessModifiers.PublicReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
 				End With 
 				schema.Add(prpChangedOn)
 				' Audit fields 
@@ -390,13 +390,13 @@ Namespace CustomerInfo
 				.Name = "ProformaBalance"
 				.ColumnName = "Proforma_Balance"
 				.Type = GetType(Decimal)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
 				.Caption = "Proforma Balance"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D

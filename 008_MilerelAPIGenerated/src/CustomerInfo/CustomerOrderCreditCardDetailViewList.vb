@@ -45,7 +45,7 @@ Public Class CustomerOrderCreditCardDetailViewList
         ' A name already set, for example through New(Name, ParentObject), is kept. Only an empty
         ' name gets the class name.
         If Me.Name.Length = 0 Then Me.Name = "CustomerOrderCreditCardDetailViewList"
-        Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.CustomerInfo
+        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo
         _List = GetType(CustomerOrderCreditCardDetailViewList)
         ' The list and item types are resolved through GetAPITypeForInterface. The casts in Item,
         ' Find and Expand rely on those concrete types deriving from the declared ones.
@@ -170,13 +170,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "DRATATIXReceiptTypeDescription"
             .ColumnName = "RECEIPT_TYPE_DESCR"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "DRATATIX Receipt Type Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinLength = 0
             .MaxLength = 50
         End With
@@ -188,7 +188,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Organization Id"
             .IsValueType = True
             .IsRequired = True
@@ -199,7 +199,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinLength = 0
             .MaxLength = 8
         End With
@@ -211,7 +211,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .IsRequired = True
@@ -219,7 +219,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinLength = 0
             .MaxLength = 8
         End With
@@ -231,7 +231,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "MasterCustomerId"
             .ColumnName = "MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Master Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -242,7 +242,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinLength = 0
             ' The maximum length is not fixed here. It comes from the cached application parameter
             ' CUS / CUSTOMER_ID_LENGTH each time the schema is built, using a new BusinessContext.
@@ -258,7 +258,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "SubCustomerId"
             .ColumnName = "SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Sub Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -267,7 +267,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
         End With
         schema.Add(SubCustomerIdProp)
         
@@ -277,14 +277,14 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CustomerCreditCardProfileId"
             .ColumnName = "CUS_CREDIT_CARD_PROFILE_ID"
             .Type = GetType(Long)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Customer Credit Card Profile Id"
             .IsValueType = True
             .KeyPosition = 5
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinValue = 0
             ' The limit 999999999999 has twelve digits, which exceeds Integer, so this property
             ' must stay Long.
@@ -298,14 +298,14 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "ProfileDate"
             .ColumnName = "PROFILE_DATE"
             .Type = GetType(Date)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Profile Date"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
             ' The default is read once, when the schema is built, not when each record is created.
             ' A record added later gets this build-time server time unless something else sets
             ' ProfileDate.
@@ -319,14 +319,14 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "MerchantId"
             .ColumnName = "MERCHANT_ID"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Merchant Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinLength = 0
             .MaxLength = 30
         End With
@@ -338,7 +338,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCReference"
             .ColumnName = "CC_REFERENCE"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Card Number"
             .IsValueType = True
             .IsRequired = True
@@ -346,7 +346,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CREDIT_CARD_NUMBER"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinLength = 0
             .MaxLength = 50
         End With
@@ -358,14 +358,14 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCExpirationDate"
             .ColumnName = "CC_EXPIRATION_DATE"
             .Type = GetType(Date)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Expiration"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
         End With
         schema.Add(CCExpirationDateProp)
         
@@ -375,14 +375,14 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "PartialCCAccountNumber"
             .ColumnName = "PARTIAL_CC_ACCT_NO"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Ends With"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinLength = 0
             .MaxLength = 19
         End With
@@ -394,14 +394,14 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCName"
             .ColumnName = "CC_NAME"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Name"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "FULL_NAME"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinLength = 0
             .MaxLength = 80
         End With
@@ -413,13 +413,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCAddress1"
             .ColumnName = "CC_ADDRESS_1"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Street"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ADDRESS_LINE"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinLength = 0
             .MaxLength = 80
         End With
@@ -431,13 +431,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCCity"
             .ColumnName = "CC_CITY"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "CC City"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ADDRESS_CITY"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinLength = 0
             .MaxLength = 40
         End With
@@ -449,13 +449,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCState"
             .ColumnName = "CC_STATE"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "CC State"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "STATE_CODE"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinLength = 0
             .MaxLength = 40
         End With
@@ -467,13 +467,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCPostalCode"
             .ColumnName = "CC_POSTAL_CODE"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Postal Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "POSTAL_CODE"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinLength = 0
             .MaxLength = 15
         End With
@@ -485,13 +485,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCCountryCode"
             .ColumnName = "CC_COUNTRY_CODE"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Country"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COUNTRY_CODE"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinLength = 0
             .MaxLength = 5
         End With
@@ -503,13 +503,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCStartDate"
             .ColumnName = "CC_START_DATE"
             .Type = GetType(Date)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Start Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
         End With
         schema.Add(CCStartDateProp)
         
@@ -519,13 +519,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCIssuerNumber"
             .ColumnName = "CC_ISSUER_NO"
             .Type = GetType(Integer)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Issuer Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 ' The issuer number range is symmetric, from -99999 to 99999.
 .MinValue = -99999
             .MaxValue = 99999
@@ -538,13 +538,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "AffluenceIndicator"
             .ColumnName = "AFFLUENCE_INDICATOR_CODE"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Affluence Indicator"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinLength = 0
             .MaxLength = 24
         End With
@@ -556,13 +556,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CardHolderType"
             .ColumnName = "CARDHOLDER_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "CardHolder Type"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinLength = 0
             .MaxLength = 24
         End With
@@ -574,13 +574,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "PrepaidCardFlag"
             .ColumnName = "PREPAID_CARD_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Prepaid Card"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
         End With
         schema.Add(PrepaidCardFlagProp)
         
@@ -590,13 +590,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "SourceCountry"
             .ColumnName = "SOURCE_COUNTRY_CODE"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Source Country"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
 .MinLength = 0
             .MaxLength = 24
         End With
@@ -608,13 +608,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "ExpDateString"
             .ColumnName = "EXP_DATE"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Exp. Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
         End With
         schema.Add(ExpDateStringProp)
         
@@ -624,13 +624,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "UsedInOrder"
             .ColumnName = "USED_IN_ORDER"
             .Type = GetType(Boolean)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Used In Order"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
         End With
         schema.Add(UsedInOrderProp)
         
@@ -640,13 +640,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "ValidFlag"
             .ColumnName = "VALID_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Valid"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
             ' New rows default to valid.
             .DefaultValue = True
         End With
@@ -659,13 +659,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "PaymentHandler"
             .ColumnName = "PAYMENT_HANDLER"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Code
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Payment Handler"
             .IsValueType = True
             .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
             ' The payment handler lookup is fixed to subsystem CCP and type PAYMENT_HANDLER
             ' through AppCodeLookup.
             .Parameters.Add(New Core.CodeParameter("Subsystem", "CCP", False))
@@ -680,7 +680,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "ReceiptTypeCode"
             .ColumnName = "RECEIPT_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Code
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Receipt Type"
             .IsValueType = True
             .IsRequired = True
@@ -690,7 +690,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .KeyPosition = 6
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
             ' These parameter values name properties of this schema, and the third argument is
             ' True. In PaymentHandler the values are literal codes and the argument is False. As a
             ' result, receipt types are listed per OrganizationId and OrganizationUnitId.
@@ -706,10 +706,10 @@ Public Class CustomerOrderCreditCardDetailViewList
         With AffluenceDescriptionProp
             .Name = "AffluenceDescription"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Level of Affluence"
             .IsValueType = True
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
         End With
         schema.Add(AffluenceDescriptionProp)
         
@@ -718,10 +718,10 @@ Public Class CustomerOrderCreditCardDetailViewList
         With AllowEditPropertiesProp
             .Name = "AllowEditProperties"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Allow Edit"
             .IsValueType = True
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
         End With
         schema.Add(AllowEditPropertiesProp)
         
@@ -730,10 +730,10 @@ Public Class CustomerOrderCreditCardDetailViewList
         With CardholderTypeDescriptionProp
             .Name = "CardholderTypeDescription"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Cardholder Type"
             .IsValueType = True
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
         End With
         schema.Add(CardholderTypeDescriptionProp)
         
@@ -743,10 +743,10 @@ Public Class CustomerOrderCreditCardDetailViewList
         With CustomerCreditCardProp
             .Name = "CustomerCreditCard"
             .Type = GetType(CustomerCreditCard)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Customer Credit Card"
             .IsValueType = True
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
         End With
         schema.Add(CustomerCreditCardProp)
         
@@ -755,10 +755,10 @@ Public Class CustomerOrderCreditCardDetailViewList
         With Cvv2NumberProp
             .Name = "Cvv2Number"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Security Number"
             .IsValueType = True
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
         End With
         schema.Add(Cvv2NumberProp)
         
@@ -767,10 +767,10 @@ Public Class CustomerOrderCreditCardDetailViewList
         With ReceiptTypeDescriptionProp
             .Name = "ReceiptTypeDescription"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Card Type"
             .IsValueType = True
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
         End With
         schema.Add(ReceiptTypeDescriptionProp)
         
@@ -779,10 +779,10 @@ Public Class CustomerOrderCreditCardDetailViewList
         With SourceCountryDescriptionProp
             .Name = "SourceCountryDescription"
             .Type = GetType(String)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
             .Caption = "Source Country"
             .IsValueType = True
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
         End With
         schema.Add(SourceCountryDescriptionProp)
         
@@ -791,21 +791,21 @@ Public Class CustomerOrderCreditCardDetailViewList
         With CustomerProp
             .Name = "Customer"
             .Type = GetType(Customer)
-            .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.List
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
             .Caption = "Customer"
             .IsValueType = False
-            .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
             ' The parent-child link allows zero or one Customer per row, looked up through the
             ' Customers collection.
             .Relationship.TargetCollectionInterface = GetType(Customers)
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 1
-            .Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.ParentChild
+            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ParentChild
             ' The Customer link matches on SubCustomerId and MasterCustomerId by property name
             ' string, so renaming either property on either side breaks the pair without a compile
             ' error.
-            .Relationship.Add(New Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, CALNENIX.Enumerations.ValuePropogationFlags.SynchChild))
-            .Relationship.Add(New Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, CALNENIX.Enumerations.ValuePropogationFlags.SynchChild))
+            .Relationship.Add(New Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.SynchChild))
+            .Relationship.Add(New Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.SynchChild))
         End With
 
         schema.Add(CustomerProp)

@@ -57,7 +57,7 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 
 	' Only an empty name is replaced, so a name passed to the constructor survives.
 	If Name.Length = 0 Then Name = "IndividualCustomers"
-        MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.CustomerInfo
+        MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo
 
         ' InitializeSchema reads _List.FullName, so _List must be set before the schema is built.
         ' Each interface type is paired with the concrete API type that App resolves for it.

@@ -413,7 +413,7 @@ Public Class FundRaisingExpenses
 			.Name = "ExpenseClassCode"
 			.ColumnName = "EXPENSE_CLASS_CODE"
 			.Type = GetType(System.String)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.LookUp
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.LookUp
 			.Caption = "Expense Class"
 			.IsValueType = True
 			.IsRequired = True

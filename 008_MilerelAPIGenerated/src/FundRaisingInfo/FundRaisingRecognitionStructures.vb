@@ -56,7 +56,7 @@ Public Class FundRaisingRecognitionStructures
             Me.Name = "FundRaisingRecognitionStructures"
         End If
 
-        Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.FND
+        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.FND
 
         ' _List and _Item hold the declared types. _ListType and _ItemType hold the API types that
         ' [Global].App resolves for them, and PropertyDescriptors resolves the item type the same
@@ -209,13 +209,13 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "ActiveFlag", _
                 .ColumnName = "ACTIVE_FLAG", _
                 .Type = GetType(Boolean), _
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
                 .Caption = "Active", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "YES_NO", _
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                }
 
         ' New structures default to active. The other two flags in this schema default to False.
@@ -232,14 +232,14 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "AddedBy", _
                 .ColumnName = "ADDOPER", _
                 .Type = GetType(String), _
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
                 .Caption = "Added by", _
                 .IsValueType = True, _
                 .IsRequired = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "USER_ID", _
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                }
 
         ' Both user columns are limited to 20 characters.
@@ -253,13 +253,13 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "AddedOn", _
                 .ColumnName = "ADDDATE", _
                 .Type = GetType(DateTime), _
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
                 .Caption = "Added on", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "datetime", _
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                }
 
         schema.Add(CType(pAddedOnInfo, PropertyInfo))
@@ -270,13 +270,13 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "AlwaysProcessFlag", _
                 .ColumnName = "ALWAYS_PROCESS_FLAG", _
                 .Type = GetType(Boolean), _
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
                 .Caption = "Always Process", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "YES_NO", _
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                }
 
         pAlwaysProcessFlagInfo.DefaultValue = False
@@ -290,13 +290,13 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "ChangedBy", _
                 .ColumnName = "MODOPER", _
                 .Type = GetType(String), _
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
                 .Caption = "Modified by", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "USER_ID", _
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                }
 
         pChangedByInfo.MaxLength = 20
@@ -309,13 +309,13 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "ChangedOn", _
                 .ColumnName = "MODDATE", _
                 .Type = GetType(DateTime), _
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
                 .Caption = "Modified on", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "datetime", _
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                }
 
         schema.Add(CType(pChangedOnInfo, PropertyInfo))
@@ -326,13 +326,13 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "ConcurrencyId", _
                 .ColumnName = "CONCURRENCY_ID", _
                 .Type = GetType(Long), _
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
                 .Caption = "Concurrency ID", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "CONCURRENCY_ID", _
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                }
 
         pConcurrencyIdInfo.MinValue = 0
@@ -348,14 +348,14 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "Description", _
                 .ColumnName = "DESCRIPTION", _
                 .Type = GetType(String), _
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
                 .Caption = "Description", _
                 .IsValueType = True, _
                 .IsRequired = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "MEDIUM_DESCRIPTION", _
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                }
 
         ' Description is required and limited to 50 characters.
@@ -369,13 +369,13 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "LifetimeFlag", _
                 .ColumnName = "LIFETIME_FLAG", _
                 .Type = GetType(Boolean), _
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
                 .Caption = "Lifetime", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "YES_NO", _
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                }
 
         pLifetimeFlagInfo.DefaultValue = False
@@ -388,7 +388,7 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "OrganizationId", _
                 .ColumnName = "ORG_ID", _
                 .Type = GetType(String), _
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
                 .Caption = "Organization", _
                 .IsValueType = True, _
                 .IsRequired = True, _
@@ -396,7 +396,7 @@ Public Class FundRaisingRecognitionStructures
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "ORG", _
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                }
 
         ' ORG_ID is key part 1. Once inserted it cannot be changed by an update.
@@ -411,7 +411,7 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "OrganizationUnitId", _
                 .ColumnName = "ORG_UNIT_ID", _
                 .Type = GetType(String), _
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
                 .Caption = "Org Unit", _
                 .IsValueType = True, _
                 .IsRequired = True, _
@@ -419,7 +419,7 @@ Public Class FundRaisingRecognitionStructures
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "ORG", _
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                }
 
         ' ORG_UNIT_ID is key part 2 and, like ORG_ID, is fixed after insert.
@@ -434,13 +434,13 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "QualifyingMonths", _
                 .ColumnName = "QUALIFYING_MONTHS", _
                 .Type = GetType(Integer), _
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
                 .Caption = "Qualifying Months", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "numeric", _
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                }
 
         ' A new record starts at 12 qualifying months. Accepted values are 0 to 99, so at most two
@@ -457,7 +457,7 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "RecognitionStructure", _
                 .ColumnName = "RECOGNITION_STRUCTURE", _
                 .Type = GetType(String), _
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
                 .Caption = "Recognition Structure", _
                 .IsValueType = True, _
                 .IsRequired = True, _
@@ -465,7 +465,7 @@ Public Class FundRaisingRecognitionStructures
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "CODE_CODE", _
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                }
 
         ' Key columns are read-only on update, so a changed key means removing the row and adding

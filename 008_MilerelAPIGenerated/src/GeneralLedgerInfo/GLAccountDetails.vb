@@ -57,7 +57,7 @@ Namespace GeneralLedgerInfo
             If (Me.Name.Length = 0) Then
                 Me.Name = "GLAccountDetails"
             End If
-            Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.FGL
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.FGL
             ' InitializeSchema falls back to _List.FullName when no name is passed, so _List must
             ' be set before the schema is built.
             _List = GetType(GLAccountDetails)

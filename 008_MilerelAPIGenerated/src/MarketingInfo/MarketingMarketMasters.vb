@@ -164,7 +164,7 @@ Public Class MarketingMarketMasters
         .Name = "OrganizationId"
         .ColumnName = "ORG_ID"
         .Type = GetType(String)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Organization Id"
         .IsValueType = True
         ' OrganizationId, OrganizationUnitId and MarketCode, at key positions 1, 2 and 3, form the
@@ -189,7 +189,7 @@ Public Class MarketingMarketMasters
         .Name = "OrganizationUnitId"
         .ColumnName = "ORG_UNIT_ID"
         .Type = GetType(String)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Organization Unit Id"
         .IsValueType = True
         .KeyPosition = 2
@@ -211,7 +211,7 @@ Public Class MarketingMarketMasters
         .Name = "MarketCode"
         .ColumnName = "MARKET_CODE"
         .Type = GetType(String)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Market Code"
         .IsValueType = True
         .KeyPosition = 3
@@ -233,7 +233,7 @@ Public Class MarketingMarketMasters
         .Name = "Description"
         .ColumnName = "DESCRIPTION"
         .Type = GetType(String)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Description"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -255,7 +255,7 @@ Public Class MarketingMarketMasters
         .Name = "MarketDate"
         .ColumnName = "MARKET_DATE"
         .Type = GetType(Date)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Market Date"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -271,7 +271,7 @@ Public Class MarketingMarketMasters
         .Name = "AgencyMasterCustomer"
         .ColumnName = "AGENCY_MAST_CUST"
         .Type = GetType(String)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Agency Master Customer"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -295,7 +295,7 @@ Public Class MarketingMarketMasters
         .Name = "AgencySubcustomer"
         .ColumnName = "AGENCY_SUB_CUST"
         .Type = GetType(Integer)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Agency Subcustomer"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -317,7 +317,7 @@ Public Class MarketingMarketMasters
         .Name = "MarketingCost"
         .ColumnName = "MARKETING_COST"
         .Type = GetType(Decimal)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Marketing Cost"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -339,7 +339,7 @@ Public Class MarketingMarketMasters
         .Name = "ActiveFlag"
         .ColumnName = "ACTIVE_FLAG"
         .Type = GetType(Boolean)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Active Flag"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -360,7 +360,7 @@ Public Class MarketingMarketMasters
         .Name = "ValidFrom"
         .ColumnName = "VALID_FROM"
         .Type = GetType(Date)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Valid From"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -376,7 +376,7 @@ Public Class MarketingMarketMasters
         .Name = "ValidTo"
         .ColumnName = "VALID_TO"
         .Type = GetType(Date)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Valid To"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -392,7 +392,7 @@ Public Class MarketingMarketMasters
         .Name = "AddedBy"
         .ColumnName = "ADDOPER"
         .Type = GetType(String)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Added By"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -413,7 +413,7 @@ Public Class MarketingMarketMasters
         .Name = "AddedOn"
         .ColumnName = "ADDDATE"
         .Type = GetType(Date)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Added On"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -436,7 +436,7 @@ Public Class MarketingMarketMasters
         .Name = "ChangedBy"
         .ColumnName = "MODOPER"
         .Type = GetType(String)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Changed By"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -457,7 +457,7 @@ Public Class MarketingMarketMasters
         .Name = "ChangedOn"
         .ColumnName = "MODDATE"
         .Type = GetType(Date)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Changed On"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -473,7 +473,7 @@ Public Class MarketingMarketMasters
         .Name = "ConcurrencyId"
         .ColumnName = "CONCURRENCY_ID"
         .Type = GetType(Long)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Concurrency Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -496,7 +496,7 @@ Public Class MarketingMarketMasters
         .Name = "QualifiesForFreeShippingFlag"
         .ColumnName = "QUALIFIES_FOR_FREE_SHIPPING_FLAG"
         .Type = GetType(Boolean)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Qualifies For Free Shipping Flag"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -517,7 +517,7 @@ Public Class MarketingMarketMasters
         .Name = "FreeShippingId"
         .ColumnName = "FREE_SHIPPING_ID"
         .Type = GetType(String)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
         .Caption = "Free Shipping Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -542,7 +542,7 @@ Public Class MarketingMarketMasters
         .ColumnName = "CAMPAIGN_CODE"
 
         .Type = GetType(String)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.CodeProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
         .Caption = "Campaign Code"
         .IsValueType = True
         .Unicode = False
@@ -565,7 +565,7 @@ Public Class MarketingMarketMasters
         .ColumnName = "DEPARTMENT_CODE"
 
         .Type = GetType(String)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.CodeProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
         .Caption = "Department Code"
         .IsValueType = True
         .Unicode = False
@@ -586,7 +586,7 @@ Public Class MarketingMarketMasters
         .ColumnName = "PROMOTION_CODE"
 
         .Type = GetType(String)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.CodeProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
         .Caption = "Promotion Code"
         .IsValueType = True
         .Unicode = False
@@ -604,7 +604,7 @@ Public Class MarketingMarketMasters
         .Name = "Details"
         ' Composition: the details belong to this master and take its key values.
         .Type = GetType(MarketingMarketDetails)
-        .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.ListProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ListProperty
         .Caption = "Details"
         .IsValueType = False
         .AccessModifier = AccessModifiers.ReadWrite

@@ -39,7 +39,7 @@ Namespace OrderInfo
             If Me.Name.Length = 0 Then
                 Name = "OrderBatchOrderDetailViewList"
             End If
-            Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.OrderInfo
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.OrderInfo
 		    ' _List must be set before InitializeSchema runs without a name, because the default
 		    ' schema name is read from _List.FullName.
 		    _List = GetType(OrderBatchOrderDetailViewList)

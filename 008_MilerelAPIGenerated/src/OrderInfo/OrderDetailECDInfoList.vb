@@ -34,7 +34,7 @@ Namespace OrderInfo
             ' A name passed to a constructor is kept, and the class name is only a default.
             If Me.Name.Length = 0 Then Me.Name = "OrderDetailECDInfoList"
 
-            Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.[Order]
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.[Order]
 
             ' _List must be set before InitializeSchema runs, because the schema name falls back
             ' to _List.FullName.

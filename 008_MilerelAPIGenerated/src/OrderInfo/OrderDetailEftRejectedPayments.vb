@@ -293,7 +293,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' Both user columns allow 0 to 20 characters. A length of 0 is within range even
                 ' though the column is required.
@@ -314,7 +314,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(oAddedOn)
 
@@ -331,7 +331,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -349,7 +349,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(oChangedOn)
 
@@ -366,7 +366,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' The concurrency value is a string of at most 9 characters and is required on
                 ' every row.
@@ -387,7 +387,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0.0
                 ' Limits are Doubles. 999999999999.0 is twelve nines, exactly representable as a
                 ' Double and well within Int64, so the range is 0 to 999,999,999,999.
@@ -411,7 +411,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 9
             End With
@@ -430,7 +430,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(oDueDate)
 
@@ -452,7 +452,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0.0
                 .MaxValue = 999999999999.0
             End With
@@ -471,7 +471,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' Line numbers are limited to 0 through 999.
                 .MaxValue = 999
@@ -491,7 +491,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORDER_NO"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 10
             End With
@@ -511,7 +511,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0.0
                 .MaxValue = 999999999999.0
             End With
@@ -530,7 +530,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SORT_ORDER"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' The schedule sequence is limited to 0 through 999.
                 .MaxValue = 999
@@ -550,7 +550,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' Collection attempts are limited to 0 through 99,999.
                 .MaxValue = 99999

@@ -47,7 +47,7 @@ Namespace OrderInfo
 			' A name already set through the Name/ParentObject constructor is kept; only an empty
 			' name gets the class name.
 			If (MyBase.Name.Length = 0) Then MyBase.Name = "OrderMasterAsyncBatchViewList"
-			MyBase.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.OrderInfo
+			MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.OrderInfo
 			' _List and _Item are the declared types. The matching _ListType and _ItemType are
 			' resolved through the App mapping, so the runtime types can differ from these.
 			_List = GetType(OrderMasterAsyncBatchViewList)
@@ -160,7 +160,7 @@ Namespace OrderInfo
 				.Name = "Batch"
 				.ColumnName = "BATCH"
 				.Type = GetType(System.String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
 				.Caption = "Batch"
 				.IsValueType = True
 				.IsRequired = True
@@ -170,7 +170,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False				
 				.Unicode = False				
 				.TypeRef = "BATCH_ID"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public					
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public					
 				
 				.MinLength = 0
 				' Length limits are in characters, from 0 to 10. With IsRequired set, the value
@@ -185,7 +185,7 @@ Namespace OrderInfo
 				.Name = "BatchDate"
 				.ColumnName = "BATCH_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
 				.Caption = "Batch Date"
 				.IsValueType = True
 				.IsRequired = True
@@ -193,7 +193,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False				
 				.Unicode = False				
 				.TypeRef = "datetime"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public					
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public					
 				
 			End With	
 			oSchema.PropertyInfoList.Add(BatchDate)
@@ -204,14 +204,14 @@ Namespace OrderInfo
 				.Name = "BatchStatusCode"
 				.ColumnName = "BATCH_STATUS_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
 				.Caption = "Batch Status"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False				
 				.Unicode = False				
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public					
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public					
 				
 				.MinLength = 0
 				.MaxLength = 24					
@@ -226,14 +226,14 @@ Namespace OrderInfo
 				.Name = "CCSettledFlag"
 				.ColumnName = "CC_SETTLED_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
 				.Caption = "CC Settled"
 				.IsValueType = True
 				
 				.IsNumberGeneratedUpfront = False				
 				.Unicode = False				
 				.TypeRef = "YES_NO"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public					
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public					
 				
 				.DefaultValue = False				
 			End With	
@@ -245,14 +245,14 @@ Namespace OrderInfo
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
 				.Type = GetType(System.String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
 				.Caption = "Comments"
 				.IsValueType = True
 				
 				.IsNumberGeneratedUpfront = False				
 				.Unicode = False				
 				.TypeRef = "COMMENTS_LONG"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public					
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public					
 				
 				.MinLength = 0
 				' COMMENTS_LONG allows up to 2000 characters, far more than the key columns do.
@@ -266,7 +266,7 @@ Namespace OrderInfo
 				.Name = "EditingOperator"
 				.ColumnName = "EDITING_OPERATOR"
 				.Type = GetType(System.String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
 				' The caption says "Authorized User" while the property is EditingOperator.
 				' Screens show the caption, and code uses the name.
 				.Caption = "Authorized User"
@@ -275,7 +275,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False				
 				.Unicode = False				
 				.TypeRef = "USER_ID"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public					
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public					
 				
 			End With	
 			oSchema.PropertyInfoList.Add(EditingOperator)
@@ -286,14 +286,14 @@ Namespace OrderInfo
 				.Name = "EditingUserGroup"
 				.ColumnName = "EDITING_USER_GROUP"
 				.Type = GetType(System.String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
 				.Caption = "Editing User Group"
 				.IsValueType = True
 				
 				.IsNumberGeneratedUpfront = False				
 				.Unicode = False				
 				.TypeRef = "varchar"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public					
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public					
 				
 			End With	
 			oSchema.PropertyInfoList.Add(EditingUserGroup)
@@ -304,7 +304,7 @@ Namespace OrderInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(System.String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
 				.Caption = "Organization Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -312,7 +312,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False				
 				.Unicode = False				
 				.TypeRef = "ORG"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public					
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public					
 				
 				.MinLength = 0
 				' OrganizationId and OrganizationUnitId share TypeRef "ORG" and the same limit of
@@ -327,7 +327,7 @@ Namespace OrderInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(System.String)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -335,7 +335,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False				
 				.Unicode = False				
 				.TypeRef = "ORG"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public					
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public					
 				
 				.MinLength = 0
 				.MaxLength = 8					
@@ -348,14 +348,14 @@ Namespace OrderInfo
 				.Name = "PostDate"
 				.ColumnName = "POST_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
 				.Caption = "Post Date"
 				.IsValueType = True
 				
 				.IsNumberGeneratedUpfront = False				
 				.Unicode = False				
 				.TypeRef = "datetime"
-				.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public					
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public					
 				
 			End With	
 			oSchema.PropertyInfoList.Add(PostDate)

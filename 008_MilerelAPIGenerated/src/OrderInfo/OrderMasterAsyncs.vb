@@ -44,7 +44,7 @@ Namespace OrderInfo
             ' The default name is used only when no name was given through a constructor. A name
             ' that was passed in is kept.
             If (Name.Length = 0) Then Name = "OrderMasterAsyncs"
-            MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.OrderInfo
+            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.OrderInfo
 
             ' When no full name is passed, InitializeSchema reads _List.FullName, so it depends on
             ' this assignment.
@@ -173,7 +173,7 @@ Namespace OrderInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Added By"
                 .IsValueType = True
                 ' A MinLength of 0 does not make the field optional. The required flag is enforced
@@ -183,7 +183,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -194,14 +194,14 @@ Namespace OrderInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 ' DateTime.Today is evaluated when this schema is built, not when each record is
                 ' created. A process that keeps this schema past midnight keeps offering the
                 ' earlier date as the default.
@@ -214,13 +214,13 @@ Namespace OrderInfo
                 .Name = "Batch"
                 .ColumnName = "BATCH"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Batch"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "BATCH_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 10
             End With
@@ -231,13 +231,13 @@ Namespace OrderInfo
                 .Name = "BillMasterCustomerId"
                 .ColumnName = "BILL_MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Bill Master Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 12
             End With
@@ -248,13 +248,13 @@ Namespace OrderInfo
                 .Name = "BillSubCustomerId"
                 .ColumnName = "BILL_SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Bill Sub Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 ' Sub customer ids range from 0 to 999. The same range is used for the payor and
                 ' ship sub customer ids.
                 .MinValue = 0
@@ -267,13 +267,13 @@ Namespace OrderInfo
                 .Name = "CCTransactionId"
                 .ColumnName = "CC_TXN_ID"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "CC Transaction Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 ' The same 8000-character limit is used for CheckReference.
                 .MaxLength = 8000
@@ -285,13 +285,13 @@ Namespace OrderInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -302,13 +302,13 @@ Namespace OrderInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
             End With
             obj.Add(oChangedOn)
 
@@ -317,13 +317,13 @@ Namespace OrderInfo
                 .Name = "CheckReference"
                 .ColumnName = "CHECK_REFERENCE"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Check Reference"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -334,14 +334,14 @@ Namespace OrderInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .DefaultValue = 0
                 ' The range is plus or minus 999999999999, which needs Int64. The default of 0 is
                 ' the starting value for a new record.
@@ -355,7 +355,7 @@ Namespace OrderInfo
                 .Name = "CurrencyCode"
                 .ColumnName = "CURRENCY_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Currency Code"
                 .IsValueType = True
                 ' The currency code can be set on insert but is read-only on update.
@@ -363,7 +363,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CURRENCY"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
             End With
             obj.Add(oCurrencyCode)
 
@@ -372,13 +372,13 @@ Namespace OrderInfo
                 .Name = "OrderDate"
                 .ColumnName = "ORDER_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Order Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
             End With
             obj.Add(oOrderDate)
 
@@ -387,7 +387,7 @@ Namespace OrderInfo
                 .Name = "OrderMasterAsyncId"
                 .ColumnName = "ORDER_MASTER_ASYNC_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Order Master Async Id"
                 ' The id is the only key column (position 1), is numbered automatically before the
                 ' insert, and cannot be changed by an update. Its range is 0 to 999999999999.
@@ -399,7 +399,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = True
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinValue = 0
                 .MaxValue = 999999999999
             End With
@@ -410,13 +410,13 @@ Namespace OrderInfo
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 10
             End With
@@ -427,13 +427,13 @@ Namespace OrderInfo
                 .Name = "OrderRejectReason"
                 .ColumnName = "ORDER_REJECT_REASON"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Order Reject Reason"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 80
             End With
@@ -444,14 +444,14 @@ Namespace OrderInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -462,14 +462,14 @@ Namespace OrderInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -480,14 +480,14 @@ Namespace OrderInfo
                 .Name = "PayorMasterCustomerId"
                 .ColumnName = "PAYOR_MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Payor Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 ' The maximum payor customer id length is read from the cached application
                 ' parameter CUS/CUSTOMER_ID_LENGTH once, when the schema is built, so a later
@@ -502,14 +502,14 @@ Namespace OrderInfo
                 .Name = "PayorSubCustomerId"
                 .ColumnName = "PAYOR_SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Payor Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinValue = 0
                 .MaxValue = 999
             End With
@@ -520,13 +520,13 @@ Namespace OrderInfo
                 .Name = "ProcessedToProductionDate"
                 .ColumnName = "PROCESSED_TO_PRODUCTION_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Processed To Production Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
             End With
             obj.Add(oProcessedToProductionDate)
 
@@ -535,13 +535,13 @@ Namespace OrderInfo
                 .Name = "ProcessedToProductionFlag"
                 .ColumnName = "PROCESSED_TO_PRODUCTION_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Processed To Production "
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .DefaultValue = False
             End With
             obj.Add(oProcessedToProductionFlag)
@@ -551,14 +551,14 @@ Namespace OrderInfo
                 .Name = "ProcessingStatusCode"
                 .ColumnName = "PROCESSING_STATUS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Processing Status"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 24
             End With
@@ -569,13 +569,13 @@ Namespace OrderInfo
                 .Name = "ReceiptNumber"
                 .ColumnName = "RECEIPT_NO"
                 .Type = GetType(System.Decimal)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Receipt Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
             End With
             obj.Add(oReceiptNumber)
 
@@ -584,14 +584,14 @@ Namespace OrderInfo
                 .Name = "ReceiptTypeCode"
                 .ColumnName = "RECEIPT_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Receipt Type"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 24
             End With
@@ -602,13 +602,13 @@ Namespace OrderInfo
                 .Name = "ShipMasterCustomerId"
                 .ColumnName = "SHIP_MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Ship Master Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 12
             End With
@@ -619,13 +619,13 @@ Namespace OrderInfo
                 .Name = "ShipSubCustomerId"
                 .ColumnName = "SHIP_SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
                 .Caption = "Ship Sub Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinValue = 0
                 .MaxValue = 999
             End With

@@ -44,7 +44,7 @@ Namespace PersonaSecurityInfo
 			' A name given through a constructor is kept; the class name is used only when the
 			' name is empty.
 			If Me.Name.Length = 0 Then Me.Name = "PersonaSecurityPersonaMenuBases"
-			Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.PersonaSecurityInfo
+			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.PersonaSecurityInfo
 			_List = GetType(PersonaSecurityPersonaMenuBases)
 			' The list and item interfaces are mapped to their API types through the application.
 			' The casts in Item, Find, Expand and Add rely on those types being this class and

@@ -48,7 +48,7 @@ Public Class PersonaSecurityPersonaMenus
 		_logger.Debug("Entering InitializeClass()")
 		' A name that is already set is kept; the default applies only when Name is empty.
 		If Name.Length = 0 Then Name = "PersonaSecurityPersonaMenus"
-		MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.Custom
+		MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Custom
 		_List = GetType(PersonaSecurityPersonaMenus)
 		' Each API type is resolved from the declared type assigned on the line before it, so that
 		' assignment must come first.

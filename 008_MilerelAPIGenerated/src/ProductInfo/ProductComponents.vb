@@ -46,7 +46,7 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 		' The name is set only when it is empty, so a name passed to the (Name, ParentObject)
 		' constructor is kept.
 		If Me.Name.Length = 0 Then Me.Name = "ProductComponents"
-		Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.ProductInfo
+		Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ProductInfo
 		' InitializeSchema reads _List.FullName when no name is supplied, so _List must be set
 		' before the schema is built.
 		_List = GetType(ProductComponents)
@@ -171,14 +171,14 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "ActiveFlag"
 			.ColumnName = "ACTIVE_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Active"
 			.IsValueType = True
 			.IsAvailableforAdvancedSearch = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 			' New components start active unless set otherwise.
 			.DefaultValue = True
 		End With
@@ -191,7 +191,7 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Added by"
 			.IsValueType = True
 			' AddedBy is required, while ChangedBy is not, so a row can exist with no modifier
@@ -200,7 +200,7 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 			.MaxLength = 20
 		End With
 		objSchema.Add(objStringValuePropertyInfo)
@@ -212,13 +212,13 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(DateTime)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Added on"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 		End With
 		objSchema.Add(objDateValuePropertyInfo)
 
@@ -229,13 +229,13 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Modified by"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 			.MaxLength = 20
 		End With
 		objSchema.Add(objStringValuePropertyInfo1)
@@ -247,13 +247,13 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(DateTime)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Modified on"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 		End With
 		objSchema.Add(objDateValuePropertyInfo1)
 
@@ -264,7 +264,7 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "ComponentProductId"
 			.ColumnName = "COMPONENT_PRODUCT_ID"
 			.Type = GetType(Long)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Component ID"
 			.IsValueType = True
 			.IsRequired = True
@@ -276,7 +276,7 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "NUMERIC_ID"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 			.MinValue = 0
 			' 999999999999 has twelve digits, so it needs Long. It exceeds the Integer maximum of
 			' 2147483647.
@@ -291,14 +291,14 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "ComponentQuantity"
 			.ColumnName = "COMPONENT_QTY"
 			.Type = GetType(Long)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Quantity"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "QUANTITY"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 			' The quantity defaults to 1 and may be 0. The upper bound is 9999999999, which is ten
 			' digits.
 			.DefaultValue = 1
@@ -314,13 +314,13 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Concurrency ID"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 			.MinValue = 0
 			.MaxValue = 999999999999
 		End With
@@ -333,13 +333,13 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "OrderLinesToBeCreated"
 			.ColumnName = "ORDER_LINES_TO_BE_CREATED"
 			.Type = GetType(Long)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "OrderLines to be Created"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "QUANTITY"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 			' This is the only numeric field here whose range goes below zero, from -9999999999 to
 			' 9999999999.
 			.MinValue = -9999999999
@@ -354,13 +354,13 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "PrioritySeq"
 			.ColumnName = "PRIORITY_SEQ"
 			.Type = GetType(Long)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Priority Sequence"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "numeric"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 			' The priority defaults to 0, which is also its minimum.
 			.DefaultValue = 0
 			.MinValue = 0
@@ -375,7 +375,7 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "ProductId"
 			.ColumnName = "PRODUCT_ID"
 			.Type = GetType(Long)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Product ID"
 			.IsValueType = True
 			.IsRequired = True
@@ -383,7 +383,7 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "NUMERIC_ID"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 			.MinValue = 0
 			.MaxValue = 999999999999
 		End With
@@ -396,7 +396,7 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "RelatedProductComponentId"
 			.ColumnName = "RELATED_COMPONENT_PRODUCT_ID"
 			.Type = GetType(Long)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Related Product Component ID"
 			.IsValueType = True
 			.IsRequired = True
@@ -406,7 +406,7 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "numeric"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 			.MinValue = 0
 			.MaxValue = 999999999999
 		End With
@@ -419,7 +419,7 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "StandingOrderShipDate"
 			.ColumnName = "STANDING_ORDER_SHIP_DATE"
 			.Type = GetType(DateTime)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Standing Order Ship Date"
 			.IsValueType = True
 			' This field is read-only on insert, so a new component cannot carry a ship date when
@@ -428,7 +428,7 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 		End With
 		objSchema.Add(objDateValuePropertyInfo2)
 
@@ -439,13 +439,13 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "WaiveShippingFlag"
 			.ColumnName = "WAIVE_SHIPPING_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Waive Shipping"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 		End With
 		objSchema.Add(objBooleanValuePropertyInfo1)
 
@@ -458,12 +458,12 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "RateCode"
 			.ColumnName = "RATE_CODE"
 			.Type = GetType(String)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Code
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 			.Caption = "Rate Code"
 			.IsValueType = True
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 			' ORDER_DATE is passed as a fixed value flagged False, while PRODUCT_ID and
 			' RATE_STRUCTURE are passed as the strings "ComponentProductId" and "RateStructure"
 			' flagged True, which match property names in this schema. Renaming either property
@@ -483,7 +483,7 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "RateMethodCode"
 			.ColumnName = "RATE_METHOD_CODE"
 			.Type = GetType(String)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Code
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 			.Caption = "Rate Method"
 			.IsValueType = True
 			' Rate method and standing order status are required codes, drawn from the ORD
@@ -491,7 +491,7 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.IsRequired = True
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 			.Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "ORD", False))
 			.Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "RATE_METHOD", False))
 		End With
@@ -506,12 +506,12 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "RateStructure"
 			.ColumnName = "RATE_STRUCTURE"
 			.Type = GetType(String)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Code
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 			.Caption = "Rate Structure"
 			.IsValueType = True
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 			' The rate structure lookup uses the same "ComponentProductId" name as the rate code
 			' lookup, so both lists follow the component product, not the parent ProductId.
 			.Parameters.Add(New Milerel.API.Core.CodeParameter("PRODUCT_ID", "ComponentProductId", True))
@@ -527,13 +527,13 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			.Name = "StandingOrderStatusCode"
 			.ColumnName = "STANDING_ORDER_STATUS_CODE"
 			.Type = GetType(String)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Code
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 			.Caption = "Standing Order Status"
 			.IsValueType = True
 			.IsRequired = True
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 			.Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "ORD", False))
 			.Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "STANDING_ORDER_STATUS", False))
 		End With
@@ -545,18 +545,18 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 		With objListPropertyInfo
 			.Name = "ComponentProduct"
 			.Type = GetType(Product)
-			.PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.List
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 			.Caption = "Component Product"
 			.IsValueType = False
-			.AccessModifier = CALNENIX.Enumerations.AccessModifiers.Private
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 			.Relationship.TargetCollectionInterface = GetType(Products)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
-			.Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.OneToMany
+			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
 			' This links ComponentProductId on the component to ProductId on Product. With
 			' MinOccurs 0 and MaxOccurs 1, a component resolves to one product at most, and
 			' possibly none.
-			.Relationship.Add(New Milerel.API.Core.RelationshipPair("ComponentProductId", "ProductId", True, CALNENIX.Enumerations.ValuePropogationFlags.E2B))
+			.Relationship.Add(New Milerel.API.Core.RelationshipPair("ComponentProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.E2B))
 		End With
 		objSchema.Add(objListPropertyInfo)
 

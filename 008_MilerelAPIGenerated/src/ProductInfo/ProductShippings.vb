@@ -42,7 +42,7 @@ Namespace ProductInfo
             If (Me.Name.Length = 0) Then
                 Me.Name = "ProductShippings"
             End If
-            Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.ProductInfo
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ProductInfo
             ' InitializeSchema falls back to _List.FullName for the schema name, so _List must be
             ' set before the schema is built.
             _List = GetType(ProductShippings)
@@ -174,7 +174,7 @@ Namespace ProductInfo
              .Name = "AddedBy",
              .ColumnName = "ADDOPER",
              .Type = Type.GetType("System.String"),
-             .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Added by",
              .IsValueType = True,
              .IsRequired = True,
@@ -182,7 +182,7 @@ Namespace ProductInfo
              .Unicode = False,
              .TypeRef = "USER_ID",
              .MaxLength = 20,
-             .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             schema.Add(By_Added_by)
 
@@ -191,13 +191,13 @@ Namespace ProductInfo
              .Name = "AddedOn",
              .ColumnName = "ADDDATE",
              .Type = Type.GetType("System.DateTime"),
-             .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Added on",
              .IsValueType = True,
              .IsNumberGeneratedUpfront = False,
              .Unicode = False,
              .TypeRef = "datetime",
-             .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             schema.Add(On_Added)
 
@@ -206,14 +206,14 @@ Namespace ProductInfo
              .Name = "ChangedBy",
              .ColumnName = "MODOPER",
              .Type = Type.GetType("System.String"),
-             .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Modified by",
              .IsValueType = True,
              .IsNumberGeneratedUpfront = False,
              .Unicode = False,
              .TypeRef = "USER_ID",
              .MaxLength = 20,
-             .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             schema.Add(By_Modified_by)
 
@@ -222,13 +222,13 @@ Namespace ProductInfo
              .Name = "ChangedOn",
              .ColumnName = "MODDATE",
              .Type = Type.GetType("System.DateTime"),
-             .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Modified on",
              .IsValueType = True,
              .IsNumberGeneratedUpfront = False,
              .Unicode = False,
              .TypeRef = "datetime",
-             .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             schema.Add(On_Modified)
 
@@ -238,7 +238,7 @@ Namespace ProductInfo
              .Name = "ConcurrencyId",
              .ColumnName = "CONCURRENCY_ID",
              .Type = Type.GetType("System.Int64"),
-             .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Concurrency ID",
              .IsValueType = True,
              .IsNumberGeneratedUpfront = False,
@@ -246,7 +246,7 @@ Namespace ProductInfo
              .TypeRef = "CONCURRENCY_ID",
              .MinValue = 0L,
              .MaxValue = 999999999999L,
-             .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             schema.Add(ConcurrencyId)
 
@@ -255,7 +255,7 @@ Namespace ProductInfo
              .Name = "EffectiveBeginDate",
              .ColumnName = "EFFECTIVE_BEGIN_DATE",
              .Type = Type.GetType("System.DateTime"),
-             .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Begin Date",
              .IsValueType = True,
              .IsRequired = True,
@@ -263,7 +263,7 @@ Namespace ProductInfo
              .IsNumberGeneratedUpfront = False,
              .Unicode = False,
              .TypeRef = "datetime",
-             .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             ' EffectiveBeginDate is key position 3, so it cannot change on update once the row
             ' exists. A different begin date means a different record.
@@ -275,13 +275,13 @@ Namespace ProductInfo
              .Name = "EffectiveEndDate",
              .ColumnName = "EFFECTIVE_END_DATE",
              .Type = Type.GetType("System.DateTime"),
-             .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "End Date",
              .IsValueType = True,
              .IsNumberGeneratedUpfront = False,
              .Unicode = False,
              .TypeRef = "datetime",
-             .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             schema.Add(End_Date)
 
@@ -292,7 +292,7 @@ Namespace ProductInfo
              .Name = "OverrideAmount",
              .ColumnName = "OVERRIDE_AMOUNT",
              .Type = Type.GetType("System.Decimal"),
-             .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Shipping Override",
              .IsValueType = True,
              .IsNumberGeneratedUpfront = False,
@@ -300,7 +300,7 @@ Namespace ProductInfo
              .TypeRef = "PRICE",
              .MinValue = -9999999999.99D,
              .MaxValue = 9999999999.99D,
-             .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             schema.Add(Override_Amount)
 
@@ -310,7 +310,7 @@ Namespace ProductInfo
              .Name = "ProductId",
              .ColumnName = "PRODUCT_ID",
              .Type = Type.GetType("System.Int64"),
-             .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Product ID",
              .IsValueType = True,
              .IsRequired = True,
@@ -320,7 +320,7 @@ Namespace ProductInfo
              .TypeRef = "NUMERIC_ID",
              .MinValue = 0L,
              .MaxValue = 999999999999L,
-             .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             schema.Add(ProductId)
 
@@ -329,7 +329,7 @@ Namespace ProductInfo
              .Name = "SurchargeAmount",
              .ColumnName = "SURCHARGE_AMOUNT",
              .Type = Type.GetType("System.Decimal"),
-             .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Shipping Surcharge",
              .IsValueType = True,
              .IsNumberGeneratedUpfront = False,
@@ -337,7 +337,7 @@ Namespace ProductInfo
              .TypeRef = "PRICE",
              .MinValue = -9999999999.99D,
              .MaxValue = 9999999999.99D,
-             .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             schema.Add(Surcharge_Amount)
 
@@ -348,13 +348,13 @@ Namespace ProductInfo
              .Name = "DomesticOrForeign",
              .ColumnName = "DOMESTIC_FOREIGN_FLAG",
              .Type = Type.GetType("System.Boolean"),
-             .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.SingleCodeWithLookup,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.SingleCodeWithLookup,
              .Caption = "Domestic or Foreign",
              .IsValueType = True,
              .KeyPosition = 4,
              .Unicode = False,
              .TypeRef = "YES_NO",
-             .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             Domestic_or_Foreign.Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
             Domestic_or_Foreign.Parameters.Add(New CodeParameter("Type", "SHIPPING_RATE", False))
@@ -371,13 +371,13 @@ Namespace ProductInfo
              .Name = "ShippingCalculationCode",
              .ColumnName = "SHIPPING_CALCULATION_CODE",
              .Type = Type.GetType("System.String"),
-             .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.SingleCodeWithLookup,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.SingleCodeWithLookup,
              .Caption = "Calculation Method",
              .IsValueType = True,
              .IsRequired = True,
              .Unicode = False,
              .TypeRef = "CODE_CODE",
-             .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             Shipping_Calculation_Method.Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
             Shipping_Calculation_Method.Parameters.Add(New CodeParameter("Type", "SHIPPING_CALCULATION", False))
@@ -391,14 +391,14 @@ Namespace ProductInfo
              .Name = "ShipViaCode",
              .ColumnName = "SHIP_VIA_CODE",
              .Type = Type.GetType("System.String"),
-             .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.SingleCodeWithLookup,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.SingleCodeWithLookup,
              .Caption = "Ship-Via",
              .IsValueType = True,
              .IsRequired = True,
              .KeyPosition = 2,
              .Unicode = False,
              .TypeRef = "CODE_CODE",
-             .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             Ship_Via.Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
             Ship_Via.Parameters.Add(New CodeParameter("Type", "SHIP_VIA", False))
@@ -409,18 +409,18 @@ Namespace ProductInfo
             {
              .Name = "ShippingScheduleInfo",
              .Type = GetType(Milerel.API.Generated.OrderInfo.OrderShippingSchedules),
-             .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.List,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List,
              .Caption = "ShippingScheduleInfo",
              .IsValueType = False,
-             .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             listProp_ShippingScheduleInfo.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.OrderInfo.OrderShippingSchedules)
             listProp_ShippingScheduleInfo.Relationship.MinOccurs = 0
             listProp_ShippingScheduleInfo.Relationship.MaxOccurs = 0
-            listProp_ShippingScheduleInfo.Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.OneToMany
+            listProp_ShippingScheduleInfo.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
 
             'Begin Code for adding RelationshipPair
-            listProp_ShippingScheduleInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("ShipViaCode", "ShipViaCode", True, CALNENIX.Enumerations.ValuePropogationFlags.Both))
+            listProp_ShippingScheduleInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("ShipViaCode", "ShipViaCode", True, TIMSS.Enumerations.ValuePropogationFlags.Both))
             'End Code
 
             schema.Add(listProp_ShippingScheduleInfo)
@@ -429,21 +429,21 @@ Namespace ProductInfo
             {
              .Name = "ShippingSimpleDetailsInfo",
              .Type = GetType(Milerel.API.Generated.OrderInfo.OrderShippingSimpleDetails),
-             .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.List,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List,
              .Caption = "ShippingSimpleDetailsInfo",
              .IsValueType = False,
-             .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             listProp_ShippingSimpleDetailsInfo.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.OrderInfo.OrderShippingSimpleDetails)
             listProp_ShippingSimpleDetailsInfo.Relationship.MinOccurs = 0
             listProp_ShippingSimpleDetailsInfo.Relationship.MaxOccurs = 0
-            listProp_ShippingSimpleDetailsInfo.Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.OneToMany
+            listProp_ShippingSimpleDetailsInfo.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
 
             'Begin Code for adding RelationshipPair
-            listProp_ShippingSimpleDetailsInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("ShippingCalculationCode", "ShippingCalculationCode", True, CALNENIX.Enumerations.ValuePropogationFlags.Both))
+            listProp_ShippingSimpleDetailsInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("ShippingCalculationCode", "ShippingCalculationCode", True, TIMSS.Enumerations.ValuePropogationFlags.Both))
             ' Detail rows must match on both ShippingCalculationCode and ShipViaCode. Dropping
             ' either pair widens the set of linked detail rows.
-            listProp_ShippingSimpleDetailsInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("ShipViaCode", "ShipViaCode", True, CALNENIX.Enumerations.ValuePropogationFlags.Both))
+            listProp_ShippingSimpleDetailsInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("ShipViaCode", "ShipViaCode", True, TIMSS.Enumerations.ValuePropogationFlags.Both))
             'End Code
 
             schema.Add(listProp_ShippingSimpleDetailsInfo)

@@ -58,7 +58,7 @@ Namespace ReportingInfo
 			_logger.Debug("Entering InitializeClass()")
 			
 			If Me.Name.Length = 0 Then Me.Name = "ReportingApplications"
-			MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.ReportingInfo
+			MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ReportingInfo
 			_List = GetType(ReportingApplications)
 			_ListType = [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(ReportingApplication)
@@ -245,12 +245,12 @@ Namespace ReportingInfo
 		        .Unicode = false
 		        
 		        .TypeRef ="APPLICATION_CODE_MEDIUM"
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 120
 				' Application codes are stored upper-cased and limited to 120 characters. Lookups
 				' and child links compare against that stored form.
-				.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
 		    End With
 		    schema.Add(sp)
 		    
@@ -268,7 +268,7 @@ Namespace ReportingInfo
 		        .Unicode = false
 		        
 		        .TypeRef ="FILE_PATH"
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 200
 		    End With
@@ -288,7 +288,7 @@ Namespace ReportingInfo
 		        .Unicode = false
 		        
 		        .TypeRef ="COMMENTS_LONG"
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 2000
 		    End With
@@ -308,7 +308,7 @@ Namespace ReportingInfo
 		        .Unicode = false
 		        
 		        .TypeRef ="numeric"
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The range allows up to 18 digits on either side of zero, from
 				' -999999999999999999 to 999999999999999999.
 				.MinValue = -999999999999999999D
@@ -330,7 +330,7 @@ Namespace ReportingInfo
 		        .Unicode = false
 		        
 		        .TypeRef ="YES_NO"
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        ' New applications may be killed by default, while concurrent runs and
 		        ' organization-level reporting default to False.
 		        .DefaultValue = True
@@ -352,10 +352,10 @@ Namespace ReportingInfo
 		        
 		        ' AddedBy and ChangedBy hold user IDs of up to 20 characters, stored upper-cased.
 		        .TypeRef ="USER_ID"
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
 		    End With
 		    schema.Add(sp3)
 		    
@@ -373,7 +373,7 @@ Namespace ReportingInfo
 		        .Unicode = false
 		        
 		        .TypeRef ="datetime"
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        ' This default is read once, when the schema is built. It holds only the server's
 		        ' date part, so it falls at midnight, e.g. a server time of 14:37 on a given day
 		        ' gives 00:00 of that day.
@@ -395,10 +395,10 @@ Namespace ReportingInfo
 		        .Unicode = false
 		        
 		        .TypeRef ="USER_ID"
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
 		    End With
 		    schema.Add(sp4)
 		    
@@ -416,7 +416,7 @@ Namespace ReportingInfo
 		        .Unicode = false
 		        
 		        .TypeRef ="datetime"
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		    End With
 		    schema.Add(dp2)
 		    
@@ -434,7 +434,7 @@ Namespace ReportingInfo
 		        .Unicode = false
 		        
 		        .TypeRef ="CONCURRENCY_ID"
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        ' ConcurrencyId starts at 0 and stays within 0 to 999999999999, which is 12
 		        ' digits.
 		        .DefaultValue = 0
@@ -457,7 +457,7 @@ Namespace ReportingInfo
 		        .Unicode = false
 		        
 		        .TypeRef ="YES_NO"
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .DefaultValue = False
 		    End With
 		    schema.Add(bp1)
@@ -476,7 +476,7 @@ Namespace ReportingInfo
 		        .Unicode = false
 		        
 		        .TypeRef ="YES_NO"
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .DefaultValue = False
 		    End With
 		    schema.Add(bp2)
@@ -495,7 +495,7 @@ Namespace ReportingInfo
 		        
 		        .Unicode = false
 		        .TypeRef ="CODE_CODE"
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        ' The Subsystem and Type parameters restrict the shared AppCodeLookup to
 		        ' application type codes. SubmitTypeCode uses the same lookup with Type
 		        ' SUBMIT_TYPE.
@@ -518,7 +518,7 @@ Namespace ReportingInfo
 		        
 		        .Unicode = false
 		        .TypeRef ="CODE_CODE"
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .Parameters.Add(new CodeParameter("Subsystem","TRS", False))
 			    .Parameters.Add(new CodeParameter("Type","SUBMIT_TYPE", False))
 		    End With
@@ -538,7 +538,7 @@ Namespace ReportingInfo
 		        .IsValueType = true
 		        
 		        
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        
 		    End With
 		    schema.Add(bp3)
@@ -554,7 +554,7 @@ Namespace ReportingInfo
 		        .IsValueType = true
 		        
 		        
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .DefaultValue = False
 		    End With
 		    schema.Add(bp4)
@@ -570,7 +570,7 @@ Namespace ReportingInfo
 		        .IsValueType = true
 		        
 		        
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .DefaultValue = False
 		    End With
 		    schema.Add(bp5)
@@ -584,7 +584,7 @@ Namespace ReportingInfo
 		        
 		        .IsValueType = true
 		        
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        
 		    End With
 		    schema.Add(op)
@@ -596,16 +596,16 @@ Namespace ReportingInfo
 		        .Type = GetType(ReportingApplicationFiles)
 		        .PropertyType = PropertyTypeEnum.CollectionList
 		        .IsValueType = False
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .Relationship.TargetCollectionInterface =GetType(ReportingApplicationFiles)
 		        ' Both MinOccurs and MaxOccurs are 0 here and on the other OneWay lists. This
 		        ' differs from the two PersonaSecurity links, which set MaxOccurs to 1.
 		        .Relationship.MinOccurs =0
 				.Relationship.MaxOccurs =0
-				.Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.OneWay
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneWay
 		        ' Each pair writes this Application value into the child, so children added
 		        ' through this list take the parent's code.
-		        .Relationship.Add(new RelationshipPair("Application","Application",true, CALNENIX.Enumerations.ValuePropogationFlags.Write))
+		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Write))
 
 		    End With
 		    schema.Add(lp1)
@@ -617,12 +617,12 @@ Namespace ReportingInfo
 		        .Type = GetType(ReportingApplicationParameters)
 		        .PropertyType = PropertyTypeEnum.CollectionList
 		        .IsValueType = False
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .Relationship.TargetCollectionInterface =GetType(ReportingApplicationParameters)
 		        .Relationship.MinOccurs =0
 				.Relationship.MaxOccurs =0
-				.Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.OneWay
-		        .Relationship.Add(new RelationshipPair("Application","Application",true, CALNENIX.Enumerations.ValuePropogationFlags.Write))
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneWay
+		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Write))
 
 		    End With
 		    schema.Add(lp2)
@@ -636,14 +636,14 @@ Namespace ReportingInfo
 				.Caption = "Online Report Information"
 		        
 		        .IsValueType = False
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .Relationship.TargetCollectionInterface =GetType(PersonaSecurityOnlineReports)
 		        .Relationship.MinOccurs =0
 				.Relationship.MaxOccurs =1
-				.Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.OneWay
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneWay
 		        ' The child's ReportId is matched to this Application value, not a column named
 		        ' Application. This link allows at most one related record (MaxOccurs 1).
-		        .Relationship.Add(new RelationshipPair("Application","ReportId",true, CALNENIX.Enumerations.ValuePropogationFlags.Write))
+		        .Relationship.Add(new RelationshipPair("Application","ReportId",true, TIMSS.Enumerations.ValuePropogationFlags.Write))
 
 		    End With
 		    schema.Add(lp3)
@@ -657,14 +657,14 @@ Namespace ReportingInfo
 				.Caption = "PSMApplication"
 		        
 		        .IsValueType = False
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .Relationship.TargetCollectionInterface =Gettype(PersonaSecurityApplications)
 		        .Relationship.MinOccurs =0
 				.Relationship.MaxOccurs =1
 				' This is the only link declared OneToOneInverse. The others are OneWay, so
 				' changing its type changes how this link is handled compared with its siblings.
-				.Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.OneToOneInverse
-		        .Relationship.Add(new RelationshipPair("Application","Application",true, CALNENIX.Enumerations.ValuePropogationFlags.Write))
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToOneInverse
+		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Write))
 
 		    End With
 		    schema.Add(lp4)
@@ -676,12 +676,12 @@ Namespace ReportingInfo
 		        .Type = GetType(ReportingRunDates)
 		        .PropertyType = PropertyTypeEnum.CollectionList
 		        .IsValueType = False
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .Relationship.TargetCollectionInterface =GetType(ReportingRunDates)
 		        .Relationship.MinOccurs =0
 				.Relationship.MaxOccurs =0
-				.Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.OneWay
-		        .Relationship.Add(new RelationshipPair("Application","Application",true, CALNENIX.Enumerations.ValuePropogationFlags.Write))
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneWay
+		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Write))
 
 		    End With
 		    schema.Add(lp5)
@@ -693,12 +693,12 @@ Namespace ReportingInfo
 		        .Type = GetType(ReportingUserSetupBases)
 		        .PropertyType = PropertyTypeEnum.CollectionList
 		        .IsValueType = False
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .Relationship.TargetCollectionInterface =GetType(ReportingUserSetupBases)
 		        .Relationship.MinOccurs =0
 				.Relationship.MaxOccurs =0
-				.Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.OneWay
-		        .Relationship.Add(new RelationshipPair("Application","Application",true, CALNENIX.Enumerations.ValuePropogationFlags.Write))
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneWay
+		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Write))
 
 		    End With
 		    schema.Add(lp6)
@@ -710,12 +710,12 @@ Namespace ReportingInfo
 		        .Type = GetType(ReportingUserSetupList)
 		        .PropertyType = PropertyTypeEnum.CollectionList
 		        .IsValueType = False
-		        .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .Relationship.TargetCollectionInterface =GetType(ReportingUserSetupList)
 		        .Relationship.MinOccurs =0
 				.Relationship.MaxOccurs =0
-				.Relationship.RelationshipType = CALNENIX.Enumerations.RelationshipTypeEnum.OneWay
-		        .Relationship.Add(new RelationshipPair("Application","Application",true, CALNENIX.Enumerations.ValuePropogationFlags.Write))
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneWay
+		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Write))
 
 		    End With
 		    schema.Add(lp7)

@@ -50,7 +50,7 @@ Namespace ReportingInfo
             ' The default name is applied only when no name was given, so a name passed to a
             ' constructor is kept.
             If Me.Name.Length = 0 Then Me.Name = "ReportingUserOnlineReportMasters"
-            MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.ReportingInfo
+            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ReportingInfo
             ' InitializeSchema falls back to _List.FullName when no name is passed, so _List must
             ' be assigned before the schema is built.
             _List = GetType(ReportingUserOnlineReportMasters)
@@ -172,11 +172,11 @@ Namespace ReportingInfo
             With propertyInfoOnlineReportMasterId
                 .Name = "OnlineReportMasterId"
                 .ColumnName = "ONLINE_REPORT_MASTER_ID"
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
                 .Type = GetType(Integer)
                 .Caption = "Online Report Master Id"
                 .TypeRef = "int"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
                 .IsValueType = True
                 ' Key position 1 marks this as the key column.
                 .KeyPosition = 1
@@ -194,10 +194,10 @@ Namespace ReportingInfo
                 .Name = "ReportId"
                 .ColumnName = "REPORT_ID"
                 .Type = GetType(String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
                 .Caption = "Report Id"
                 .TypeRef = "APPLICATION_CODE_MEDIUM"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 ' A minimum length of 0 allows empty strings.
@@ -214,10 +214,10 @@ Namespace ReportingInfo
                 .Name = "ReportHelptext"
                 .ColumnName = "REPORT_HELPTEXT"
                 .Type = GetType(String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
                 .Caption = "Report Helptext"
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .MinLength = 0
@@ -231,10 +231,10 @@ Namespace ReportingInfo
                 .Name = "ReportTitle"
                 .ColumnName = "REPORT_TITLE"
                 .Type = GetType(String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
                 .Caption = "Report Title"
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .MinLength = 0
@@ -248,10 +248,10 @@ Namespace ReportingInfo
                 .Name = "FavoriteFlag"
                 .ColumnName = "FAVORITE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
                 .Caption = "Favorite Flag"
                 .TypeRef = "YES_NO"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
@@ -264,10 +264,10 @@ Namespace ReportingInfo
                 .Name = "Userid"
                 .ColumnName = "USERID"
                 .Type = GetType(String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
                 .Caption = "Userid"
                 .TypeRef = "USER_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .MinLength = 0
@@ -281,11 +281,11 @@ Namespace ReportingInfo
             With propertyInfoDisplayOrder
                 .Name = "DisplayOrder"
                 .ColumnName = "DISPLAY_ORDER"
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
                 .Type = GetType(Integer)
                 .Caption = "Display Order"
                 .TypeRef = "int"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .MinValue = -999999999
@@ -299,10 +299,10 @@ Namespace ReportingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
                 .Caption = "Added By"
                 .TypeRef = "USER_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .MinLength = 0
@@ -317,10 +317,10 @@ Namespace ReportingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
                 .Caption = "Added On"
                 .TypeRef = "datetime"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
@@ -336,10 +336,10 @@ Namespace ReportingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
                 .Caption = "Concurrency Id"
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .MinValue = 0

@@ -52,7 +52,7 @@ Namespace WebInfo
             If Me.Name.Length = 0 Then
                 Me.Name = "WebPwfParameters"
             End If
-            Me.MilerelNamespace = CALNENIX.Enumerations.NamespaceEnum.WebInfo
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.WebInfo
 
             ' InitializeSchema falls back to _List.FullName for the schema name, so _List must be
             ' set here before the schema is built.
@@ -87,7 +87,7 @@ Namespace WebInfo
                 .Name = "ParameterId"
                 .ColumnName = "PARAMETER_ID"
                 .Type = GetType(Long)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Parameter Id"
                 .IsValueType = True
                 ' ParameterId is the only column given a key position, and Fill(ParameterId)
@@ -96,7 +96,7 @@ Namespace WebInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' The allowed range is 0 to 999,999,999,999, twelve digits, well within Long.
                 .MaxValue = 999999999999
@@ -108,13 +108,13 @@ Namespace WebInfo
                 .Name = "ParameterName"
                 .ColumnName = "PARAMETER_NAME"
                 .Type = GetType(String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Parameter Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' Names are limited to 24 characters. Value and description columns allow 250.
                 .MaxLength = 24
@@ -126,13 +126,13 @@ Namespace WebInfo
                 .Name = "ParameterValue"
                 .ColumnName = "PARAMETER_VALUE"
                 .Type = GetType(String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Parameter Value"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 250
             End With
@@ -143,13 +143,13 @@ Namespace WebInfo
                 .Name = "ParameterDescription"
                 .ColumnName = "PARAMETER_DESCR"
                 .Type = GetType(String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Parameter Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 250
             End With
@@ -160,13 +160,13 @@ Namespace WebInfo
                 .Name = "SystemFlag"
                 .ColumnName = "SYSTEM_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "System Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             oSchema.Add(oSystemFlag)
@@ -176,18 +176,18 @@ Namespace WebInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
                 ' Operator ids are stored in upper case, up to 20 characters. The same rule
                 ' applies to ChangedBy.
-                .Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.UpperCase
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             oSchema.Add(oAddedBy)
 
@@ -196,13 +196,13 @@ Namespace WebInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The default is computed once, when this schema is built, and .Date drops the
                 ' time part. Records created later get that schema-build date at midnight, not
                 ' their own creation time.
@@ -215,16 +215,16 @@ Namespace WebInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CALNENIX.Enumerations.CapitalizationRuleEnum.UpperCase
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             oSchema.Add(oChangedBy)
 
@@ -233,14 +233,14 @@ Namespace WebInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
                 ' Unlike AddedOn, ChangedOn has no default.
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(oChangedOn)
 
@@ -249,13 +249,13 @@ Namespace WebInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = CALNENIX.Enumerations.PropertyTypeEnum.Value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = CALNENIX.Enumerations.AccessModifiers.Public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' New records start with a concurrency id of 0, within the same twelve-digit range
                 ' as ParameterId.
                 .DefaultValue = 0

@@ -153,7 +153,7 @@ Namespace API.Core
 
         Public Property DependencyProperties As Dictionary(Of String, Object) Implements ILookupCustomConfig.DependencyProperties
 
-        Public Property QueryParams As CALNENIX.SqlObjects.ParameterItems Implements ILookupCustomConfig.QueryParams
+        Public Property QueryParams As TIMSS.SqlObjects.ParameterItems Implements ILookupCustomConfig.QueryParams
 
     End Class
 
@@ -175,7 +175,7 @@ Namespace API.Core
 
         Public Property DependencyProperties As Dictionary(Of String, Object) Implements ILookupQueryConfig.DependencyProperties
 
-        Public Property QueryParams As CALNENIX.SqlObjects.ParameterItems Implements ILookupQueryConfig.QueryParams
+        Public Property QueryParams As TIMSS.SqlObjects.ParameterItems Implements ILookupQueryConfig.QueryParams
 
         Public Property Query As String Implements ILookupQueryConfig.Query
     End Class
@@ -200,7 +200,7 @@ Namespace API.Core
 
         Public Property DataSource As String Implements ILookupCachedObjectConfig.DataSource
 
-        Public Property QueryParams As CALNENIX.SqlObjects.ParameterItems Implements ILookupCachedObjectConfig.QueryParams
+        Public Property QueryParams As TIMSS.SqlObjects.ParameterItems Implements ILookupCachedObjectConfig.QueryParams
 
         Public Property CodeProperty As String Implements ILookupCachedObjectConfig.CodeProperty
 
