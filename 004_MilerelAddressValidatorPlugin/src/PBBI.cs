@@ -85,7 +85,7 @@ namespace Milerel.AddressValidator.Plugin
         {
             Hashtable _tempHashTable = new Hashtable();
             SearchObject search = Global.GetSearchObject(new BusinessContext());
-            search.Target = Global.GetCollection(new BusinessContext(), NamespaceEnum.DataCloud, "ApplicationCountries");
+            search.Target = Global.GetCollection(new BusinessContext(), NamespaceEnum.ApplicationInfo, "ApplicationCountries");
             // Limits are lifted so every configured country is read; a capped result would
             // silently drop countries.
             search.EnforceLimits = false;

@@ -48,7 +48,7 @@ namespace Milerel.API.Base
                 {
                     // The LoadingFromDatabase flag sets values as loaded data rather than as user
                     // edits.
-                    boc[i].SetPropertyValue(pInfo, valueArray[i], TIMSS.Enumerations.ValuePropogationFlags.LoadingFromDatabase);
+                    boc[i].SetPropertyValue(pInfo, valueArray[i], TIMSS.Enumerations.ValuePropogationFlags.Copy);
                 }
             }
         }

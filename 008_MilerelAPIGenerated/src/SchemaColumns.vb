@@ -70,7 +70,7 @@ Friend Module SchemaColumns
             pi.Relationship.RelationshipType = RelationshipTypeEnum.Cascading
             For Each pair As String In parts(2).Split(","c)
                 Dim source As String = pair.Split(">"c)(0)
-                Dim rule As ValuePropogationFlags = ValuePropogationFlags.CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit
+                Dim rule As ValuePropogationFlags = ValuePropogationFlags.Copy
                 If Char.IsDigit(source(0)) Then
                     ' A constant is a property without a column whose default value is the number.
                     Dim constant As IntegerValuePropertyInfo = schema.AddNewIntegerValueProperty(pi.Name & pair.Split(">"c)(1), String.Empty, Integer.MinValue, Integer.MaxValue)

@@ -130,7 +130,7 @@ namespace Milerel.Owin.Security
         {
             string defaultPersona = string.Empty;
 
-            var cols = (PersonaSecurityPersonaMemberViewList)Global.GetCollection(new BusinessContext(userContext.UserId, userContext.DefaultOrgId, userContext.DefaultOrgUnitId), NamespaceEnum.BOLibrary, "PersonaSecurityPersonaMemberViewList");
+            var cols = (PersonaSecurityPersonaMemberViewList)Global.GetCollection(new BusinessContext(userContext.UserId, userContext.DefaultOrgId, userContext.DefaultOrgUnitId), NamespaceEnum.PersonaSecurityInfo, "PersonaSecurityPersonaMemberViewList");
 
             cols.Filter.Add("user_id", userContext.UserId);
             cols.Filter.Add("default_flag", "Y");
@@ -203,7 +203,7 @@ namespace Milerel.Owin.Security
 
             PersonaSecurityGroupMembers GroupMembers =
                     (PersonaSecurityGroupMembers) Global.GetCollection(new BusinessContext(user.UserName, user.DefaultOrgId, user.DefaultOrgUnitId),
-                        NamespaceEnum.BOLibrary,
+                        NamespaceEnum.PersonaSecurityInfo,
                             "PersonaSecurityGroupMembers");
 
             GroupMembers.Filter.Add("UserId", user.Id);
@@ -442,7 +442,7 @@ namespace Milerel.Owin.Security
 
             Dictionary<string, Dictionary<string, List<string>>> FillGroupItems = new Dictionary<string, Dictionary<string, List<string>>>();
             var colls = (PersonaSecurityGroups)Global.GetCollection(new BusinessContext(userId, orgId, orgUnitid),
-                                                                        NamespaceEnum.BOLibrary,
+                                                                        NamespaceEnum.PersonaSecurityInfo,
                                                                         "PersonaSecurityGroups");
             colls.Filter.Add("ActiveFlag", "Y");
             colls.Filter.Add("OrganizationId", orgId);

@@ -319,7 +319,7 @@ namespace Milerel.Web.Controllers.Core
             if (countryCode == null || (countryCode != null && countryCode.Trim().Length == 0))
                 countryCode = GetDefaultCountry(context.UserID, context.ORGID, context.ORGUNITID);
 
-            CustomerPhoneStructures customerPhoneStructures = (CustomerPhoneStructures)Global.GetCollection(new BusinessContext(context.UserID, context.ORGID, context.ORGUNITID), NamespaceEnum.Customer, "CustomerPhoneStructures");
+            CustomerPhoneStructures customerPhoneStructures = (CustomerPhoneStructures)Global.GetCollection(new BusinessContext(context.UserID, context.ORGID, context.ORGUNITID), NamespaceEnum.CustomerInfo, "CustomerPhoneStructures");
 
 
             customerPhoneStructures.Filter.Add("COUNTRY_CODE", countryCode);
@@ -339,7 +339,7 @@ namespace Milerel.Web.Controllers.Core
             else
             {
 
-                customerPhoneStructures = (CustomerPhoneStructures)Global.GetCollection(new BusinessContext(context.UserID, context.ORGID, context.ORGUNITID), NamespaceEnum.Customer, "CustomerPhoneStructures");
+                customerPhoneStructures = (CustomerPhoneStructures)Global.GetCollection(new BusinessContext(context.UserID, context.ORGID, context.ORGUNITID), NamespaceEnum.CustomerInfo, "CustomerPhoneStructures");
 
                 customerPhoneStructures.Filter.Add("COUNTRY_CODE", "[All]");
                 customerPhoneStructures.Fill();

@@ -200,7 +200,7 @@ namespace Milerel.Web.Repositories.Shared
                                         apiFinaValue = apiFinaValue.Where(s => !s.Equals(tobeDeletefilePath)).ToArray();
                                     }
 
-                                    setterSP02Object.SetPropertyValue(apiProperty, string.Join(",", apiFinaValue), ValuePropogationFlags.SkipValidation);
+                                    setterSP02Object.SetPropertyValue(apiProperty, string.Join(",", apiFinaValue), ValuePropogationFlags.Copy);
                                 }
                             }
 
@@ -285,7 +285,7 @@ namespace Milerel.Web.Repositories.Shared
                         if (!string.IsNullOrEmpty(propertyName))
                         {
                             Dictionary<string, string> attributeData = new Dictionary<string, string>();
-                            businessObjectCollection = this.FetchCollection<BusinessObjectCollection>(true, key + "_APIObj", new BusinessContext(Milerel.Web.Common.Utils.LoggedInUserId, Milerel.Web.Common.Utils.CurrentOrgId, Milerel.Web.Common.Utils.CurrentOrgUnitId), NamespaceEnum.SP02, attributeData);
+                            businessObjectCollection = this.FetchCollection<BusinessObjectCollection>(true, key + "_APIObj", new BusinessContext(Milerel.Web.Common.Utils.LoggedInUserId, Milerel.Web.Common.Utils.CurrentOrgId, Milerel.Web.Common.Utils.CurrentOrgUnitId), NamespaceEnum.ApplicationInfo, attributeData);
                             if (businessObjectCollection != null && businessObjectCollection.Count > 0)
                             {
                                 apiObj = GetNewOrEditedApiObj(businessObjectCollection);
@@ -305,9 +305,9 @@ namespace Milerel.Web.Repositories.Shared
                                         // Final value assign
                                         string apiFinalAssignedValue = setterSP02Object.GetPropertyValue(apiProperty.Name)?.ToString();
                                         if (!string.IsNullOrEmpty(apiFinalAssignedValue))
-                                            setterSP02Object.SetPropertyValue(apiProperty, string.Join(",", new[] { apiFinalAssignedValue, retVal.FilePath }), ValuePropogationFlags.SkipValidation);
+                                            setterSP02Object.SetPropertyValue(apiProperty, string.Join(",", new[] { apiFinalAssignedValue, retVal.FilePath }), ValuePropogationFlags.Copy);
                                         else
-                                            setterSP02Object.SetPropertyValue(apiProperty, retVal.FilePath, ValuePropogationFlags.SkipValidation);
+                                            setterSP02Object.SetPropertyValue(apiProperty, retVal.FilePath, ValuePropogationFlags.Copy);
                                     }
 
                                     this.State.Session.Set(key + "_APIObj", businessObjectCollection);
@@ -398,9 +398,9 @@ namespace Milerel.Web.Repositories.Shared
                 }
                 else if (apiObjColl.Count > 1)
                 {
-                    if (apiObjColl.Any(o => (o.ObjectState == BusinessObjectState.New || o.ObjectState == BusinessObjectState.Modified)))
+                    if (apiObjColl.Any(o => (o.ObjectState == BusinessObjectState.Added || o.ObjectState == BusinessObjectState.Modified)))
                     {
-                        return apiObjColl.First(o => (o.ObjectState == BusinessObjectState.New || o.ObjectState == BusinessObjectState.Modified));
+                        return apiObjColl.First(o => (o.ObjectState == BusinessObjectState.Added || o.ObjectState == BusinessObjectState.Modified));
                     }
                     else
                     {

@@ -48,7 +48,7 @@ namespace Milerel.Web.UI.Action.Test
 			TestViewModel testVM = new TestViewModel();
 			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsNull(testVM.ApiAttributes, "ApiAttributes should be nothing");
 			//Creating BOC object
-			Milerel.API.Core.BusinessObjectCollection individualCustomers = Milerel.Global.GetCollection(UnitTestContext.Context, TIMSS.Enumerations.NamespaceEnum.IndividualCustomers, "IndividualCustomers");
+			Milerel.API.Core.BusinessObjectCollection individualCustomers = Milerel.Global.GetCollection(UnitTestContext.Context, TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "IndividualCustomers");
 			// Both MasterCustomerId and SubCustomerId are filtered so the fill targets one
 			// customer; indexing [0] below throws if that customer is absent from the database.
 			individualCustomers.Filter.Add("MasterCustomerId", "000000000078");
@@ -78,7 +78,7 @@ namespace Milerel.Web.UI.Action.Test
 			// not exist, so the expected PropertyNotFoundException comes from a nested path.
 			TestViewModelException1 testVM = new TestViewModelException1();
 			//Creating BOC object
-			Milerel.API.Core.BusinessObjectCollection individualCustomers = Milerel.Global.GetCollection(UnitTestContext.Context, TIMSS.Enumerations.NamespaceEnum.IndividualCustomers, "IndividualCustomers");
+			Milerel.API.Core.BusinessObjectCollection individualCustomers = Milerel.Global.GetCollection(UnitTestContext.Context, TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "IndividualCustomers");
 			individualCustomers.Filter.Add("MasterCustomerId", "000000000078");
 			individualCustomers.Filter.Add("SubCustomerId", "0");
 			individualCustomers.Fill(); // Fill data
@@ -99,7 +99,7 @@ namespace Milerel.Web.UI.Action.Test
 			// where the first segment itself is unknown.
 			TestViewModelException2 testVM = new TestViewModelException2();
 			//Creating BOC object
-			Milerel.API.Core.BusinessObjectCollection individualCustomers = Milerel.Global.GetCollection(UnitTestContext.Context, TIMSS.Enumerations.NamespaceEnum.IndividualCustomers, "IndividualCustomers");
+			Milerel.API.Core.BusinessObjectCollection individualCustomers = Milerel.Global.GetCollection(UnitTestContext.Context, TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "IndividualCustomers");
 			individualCustomers.Filter.Add("MasterCustomerId", "000000000078");
 			individualCustomers.Filter.Add("SubCustomerId", "0");
 			individualCustomers.Fill(); // Fill data

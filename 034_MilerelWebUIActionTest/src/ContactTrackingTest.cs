@@ -48,7 +48,7 @@ namespace Milerel.Web.UI.Action.Test
 			string saveMessage = string.Empty;
 			//Create a new contact tracking activity
 			// Get a BOC for Contact Authorized Person 
-			var individualCustomersBOC = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(UnitTestContext.Context, NamespaceEnum.IndividualCustomers, "ContactTrackingActivities");
+			var individualCustomersBOC = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(UnitTestContext.Context, NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
 
 			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(individualCustomersBOC != null, "ContactTrackingActivities collection is empty");
 
@@ -93,7 +93,7 @@ namespace Milerel.Web.UI.Action.Test
 
 			//Create a new contact tracking activity
 			// Get a BOC for Contact Authorized Person 
-			var individualCustomersBOC = (Milerel.API.Generated.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(UnitTestContext.Context, NamespaceEnum.IndividualCustomers, "ContactTrackingActivities");
+			var individualCustomersBOC = (Milerel.API.Generated.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(UnitTestContext.Context, NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
 			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(individualCustomersBOC != null, "ContactTrackingActivities collection is empty");
 			// This test uses the generated collection type, while the session reads back the base
 			// type; the round trip must preserve the object across both.
@@ -130,7 +130,7 @@ namespace Milerel.Web.UI.Action.Test
 
 			// Reloading discards the session copy, proving the second document is added to a
 			// persisted activity rather than an in-memory one.
-			individualCustomersBOC = (Milerel.API.Generated.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(UnitTestContext.Context, NamespaceEnum.IndividualCustomers, "ContactTrackingActivities");
+			individualCustomersBOC = (Milerel.API.Generated.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(UnitTestContext.Context, NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
 			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(individualCustomersBOC != null, "ContactTrackingActivities collection is empty");
 			individualCustomersBOC.Filter.Add("CustomerActivityId", newActivityId.ToString(CultureInfo.InvariantCulture));
 			individualCustomersBOC.Fill();
@@ -148,7 +148,7 @@ namespace Milerel.Web.UI.Action.Test
 			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(individualCustomersBOC.Save(), "Could not save Contact Tracking Activity after deleting document record.");
 
 			//Reload the ontact tracking collection
-			individualCustomersBOC = (Milerel.API.Generated.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(UnitTestContext.Context, NamespaceEnum.IndividualCustomers, "ContactTrackingActivities");
+			individualCustomersBOC = (Milerel.API.Generated.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(UnitTestContext.Context, NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
 			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(individualCustomersBOC != null, "ContactTrackingActivities collection is empty");
 			individualCustomersBOC.Filter.Add("CustomerActivityId", newActivityId.ToString(CultureInfo.InvariantCulture));
 			individualCustomersBOC.Fill();

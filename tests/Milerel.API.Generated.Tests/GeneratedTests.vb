@@ -48,7 +48,7 @@ Public Class GeneratedTests
 
     <TestMethod>
     Public Sub CustomersAreFoundUnderAnyNameOfTheirNamespace()
-        Dim customers As BusinessObjectCollection = Milerel.Global.GetCollection(Context, NamespaceEnum.CustomerManagement, "Customers")
+        Dim customers As BusinessObjectCollection = Milerel.Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers")
         customers.Filter.Add("MasterCustomerId", "000000000078")
         customers.Fill()
 

@@ -292,7 +292,7 @@ namespace Milerel.API.Base.AccountingInfo
             BatchStatus batchStatus = this.GetBatchStatusEnum(batchStausCode);
 
             // Batch is in "AVAILABLE" status before being saved in database            
-            if (this.ObjectState == BusinessObjectState.New)
+            if (this.ObjectState == BusinessObjectState.Added)
             {
                 //ObjectState of the object can be new when data fill happens or object constructor is called.
                 this.BatchStatusCode = batchStausCode;
@@ -459,7 +459,7 @@ namespace Milerel.API.Base.AccountingInfo
                 bool ExistsinOrders = false;
                 if (this.BatchStatus == BatchStatus.Editing) { return false; }
 
-                BusinessObjectCollection oordermastercollection = GetCollection(TIMSS.Enumerations.NamespaceEnum.OrderManagement, "OrderMasters");
+                BusinessObjectCollection oordermastercollection = GetCollection(TIMSS.Enumerations.NamespaceEnum.OrderInfo, "OrderMasters");
                 BusinessObjectCollection oOrderMasterCollection = oordermastercollection;
                 oOrderMasterCollection.Filter.Add("BATCH", Batch);
                 oOrderMasterCollection.Fill();
@@ -562,11 +562,11 @@ namespace Milerel.API.Base.AccountingInfo
 
             // Type and date side effects run only for new objects or when those fields changed, to
             // avoid clearing details or refreshing rates on every save.
-            if (ObjectState == TIMSS.Enumerations.BusinessObjectState.Create || get_IsPropertyValueChanged("BatchTypeCode"))
+            if (ObjectState == TIMSS.Enumerations.BusinessObjectState.Added || get_IsPropertyValueChanged("BatchTypeCode"))
             {
                 ValidateBatchTypeCode();
             }
-            if (ObjectState == TIMSS.Enumerations.BusinessObjectState.Create || get_IsPropertyValueChanged("BatchDate"))
+            if (ObjectState == TIMSS.Enumerations.BusinessObjectState.Added || get_IsPropertyValueChanged("BatchDate"))
             {
                 ValidateBatchDate();
             }
@@ -1280,7 +1280,7 @@ namespace Milerel.API.Base.AccountingInfo
             oRequestSet = (RequestSet)base.GetCommands();
             // Posting commands are added only on the save where an existing batch changes its
             // status to POSTED. Later saves of a posted batch do not repeat them.
-            if (ObjectState == BusinessObjectState.Edit && (BatchStatus == BatchStatus.Posted && get_IsPropertyValueChanged("BatchStatusCode")))
+            if (ObjectState == BusinessObjectState.Modified && (BatchStatus == BatchStatus.Posted && get_IsPropertyValueChanged("BatchStatusCode")))
             {
                 AddBatchPostingRequest(ref oRequestSet);
             }

@@ -181,13 +181,13 @@ namespace Milerel.API.Base.AccountingInfo
         /// </summary>
         public override void Validate()
         {
-            if (this.ObjectState == BusinessObjectState.Insert || this.get_IsPropertyValueChanged("ReceiptTypeCode"))
+            if (this.ObjectState == BusinessObjectState.Added || this.get_IsPropertyValueChanged("ReceiptTypeCode"))
             {
                 // Only runs on insert or when the code changed, so an existing debit account is
                 // not replaced on every save.
                 this.ValidateReceiptTypeCode();
             }
-            if (this.ObjectState == BusinessObjectState.Insert || this.get_IsPropertyValueChanged("DebitAccount"))
+            if (this.ObjectState == BusinessObjectState.Added || this.get_IsPropertyValueChanged("DebitAccount"))
             {
                 this.ValidateDebitAccount();
             }
@@ -206,7 +206,7 @@ namespace Milerel.API.Base.AccountingInfo
         protected virtual void SetControlAmountZero()
         {
             //instead of overriding regular validate rule, AR likes to set control amount to zero
-            if (ObjectState == BusinessObjectState.Insert || ObjectState == BusinessObjectState.Edit)
+            if (ObjectState == BusinessObjectState.Added || ObjectState == BusinessObjectState.Modified)
             {
                 if (((ARBatch)BatchInfo).BatchStatus == BatchStatus.Open ||
                         ((ARBatch)BatchInfo).BatchStatus == BatchStatus.Entered)
@@ -352,7 +352,7 @@ namespace Milerel.API.Base.AccountingInfo
                 this.ValidationIssues.Remove(IssueBase.GetIssueKey("BATCH_DELETE_NOT_ALLOWED_ISSUE", this, null));
                 // New lines can always be deleted; saved lines only while the batch is open and
                 // nothing has been counted.
-                if (this.ObjectState != BusinessObjectState.Insert
+                if (this.ObjectState != BusinessObjectState.Added
                     && this.BatchInfo != null
                     && (((ARBatch)this.BatchInfo).BatchStatus != BatchStatus.Open
                     || this.CalculatedCount > 0)

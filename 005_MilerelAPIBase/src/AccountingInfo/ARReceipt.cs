@@ -214,7 +214,7 @@ namespace Milerel.API.Base.AccountingInfo
             this.ValidationIssues.Remove(IssueBase.GetIssueKey("PAYMENT_INVALID_BATCH_ISSUE", this, null));
             // When a saved receipt is being moved into status C (reversal), every other check is
             // skipped.
-            if ((this.ObjectState == BusinessObjectState.Updated) && Convert.ToString(this.get_GetOriginalPropertyValue("ReceiptStatusCode")) != "C" & this.ReceiptStatusCode == "C")
+            if ((this.ObjectState == BusinessObjectState.Modified) && Convert.ToString(this.get_GetOriginalPropertyValue("ReceiptStatusCode")) != "C" & this.ReceiptStatusCode == "C")
             {
                 //Allow Reversal
             }
@@ -582,7 +582,7 @@ namespace Milerel.API.Base.AccountingInfo
         public virtual void AddReceiptPostingRequest(Milerel.DataAccess.RequestSet requestSet)
         {
             bool postedFlag = false;
-            if (this.ObjectState == BusinessObjectState.Updated && Convert.ToString(this.get_GetOriginalPropertyValue("ReceiptStatusCode")) != "C" & this.ReceiptStatusCode == "C")
+            if (this.ObjectState == BusinessObjectState.Modified && Convert.ToString(this.get_GetOriginalPropertyValue("ReceiptStatusCode")) != "C" & this.ReceiptStatusCode == "C")
             {
                 if (ReversedReceiptCanBeDistributed(requestSet))
                 {
@@ -597,7 +597,7 @@ namespace Milerel.API.Base.AccountingInfo
                     _UpdateBatchDetail = false;
                 }
             }
-            else if ((this.ObjectState == BusinessObjectState.New || ObjectState == BusinessObjectState.Updated) || (!postedFlag && ((this.Transactions.Count > this.GetReceiptTransactionCount(this.BusinessContext)))))
+            else if ((this.ObjectState == BusinessObjectState.Added || ObjectState == BusinessObjectState.Modified) || (!postedFlag && ((this.Transactions.Count > this.GetReceiptTransactionCount(this.BusinessContext)))))
             {
                 // A new receipt is posted right away only when it is in status A and either comes
                 // from LCK001 or sits in a direct-posting or e-commerce batch. A posted receipt is

@@ -43,7 +43,7 @@ namespace Milerel.API.Base.AccountingInfo
 			foreach (BusinessObject txn in receiptCollection[0].Transactions.Expand())
 			{
 				ARTransaction transaction = txn as ARTransaction;
-				var orderBalanceCollection = Global.GetCollection(businessContext, NamespaceEnum.Order, "OrderBalanceViewList") as OrderBalanceViewList;
+				var orderBalanceCollection = Global.GetCollection(businessContext, NamespaceEnum.OrderInfo, "OrderBalanceViewList") as OrderBalanceViewList;
 				orderBalanceCollection.Filter.Add("OrderNumber", transaction.OrderNumber);
 				orderBalanceCollection.Filter.Add("OrderLineNumber", transaction.OrderLineNumber.ToString());
 				orderBalanceCollection.Fill();
@@ -203,7 +203,7 @@ namespace Milerel.API.Base.AccountingInfo
 		/// <returns>CustomerName</returns>
 		protected virtual String GetCustomerLastFirstName(String shipMasterCustomerId, Int32 shipSubCustomerId, BusinessContext businessContext)
 		{
-			var customerCollection = Global.GetCollection(businessContext, NamespaceEnum.Customer, "Customers") as Customers;
+			var customerCollection = Global.GetCollection(businessContext, NamespaceEnum.CustomerInfo, "Customers") as Customers;
 			customerCollection.Fill(shipMasterCustomerId, shipSubCustomerId);
 			// Returns an empty string when no customer matches the ids.
 			return (customerCollection != null && customerCollection.Count > 0) ? customerCollection[0].LastFirstName : String.Empty;

@@ -48,7 +48,7 @@ namespace Milerel.API.Base.AdvertisingInfo
         {
             // The product code is only derived for a new object and only when one of the four ad
             // codes it is built from has changed.
-            if (this.ObjectState == TIMSS.Enumerations.BusinessObjectState.New
+            if (this.ObjectState == TIMSS.Enumerations.BusinessObjectState.Added
                 && (this.get_IsPropertyValueChanged("AdTypeCode") || get_IsPropertyValueChanged("AdSizeCode") || this.get_IsPropertyValueChanged("AdColorWebmediaCode") || this.get_IsPropertyValueChanged("AdPremiumPositionCode")))
             {
                 this.SetProductCode();

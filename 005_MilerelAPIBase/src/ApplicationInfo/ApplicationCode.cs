@@ -153,7 +153,7 @@ namespace Milerel.API.Base.ApplicationInfo
 		{
 			if (ResourceInfo != null)
 			{
-				if (ObjectState == BusinessObjectState.Deleted || ObjectState == BusinessObjectState.NewAndDeleted)
+				if (ObjectState == BusinessObjectState.Deleted || ObjectState == BusinessObjectState.LostOrphan)
 				{
 					AddAppServerResourceToBeDeleted(UploadResourceType.PROFILE, ResourceInfo.Subfolder, ResourceInfo.FileName); 
 				}

@@ -46,7 +46,7 @@ namespace Milerel.API.Base.CommitteeInfo
 
             // A fresh filtered collection is filled from the data store, so the items already in
             // this collection are not searched.
-            l_Structures = (Milerel.API.Generated.CommitteeInfo.CommitteeStructureMasters)this.GetCollection(NamespaceEnum.Data, "CommitteeStructureMasters");
+            l_Structures = (Milerel.API.Generated.CommitteeInfo.CommitteeStructureMasters)this.GetCollection(NamespaceEnum.CommitteeInfo, "CommitteeStructureMasters");
             l_Structures.FillMode = CollectionFillModeEnum.Filter;
 
             l_Structures.Filter.Add("CommitteeMasterCustomer", CommitteeMasterCustomer);

@@ -124,7 +124,7 @@ namespace Milerel.API.Base.CustomerInfo
                   
 
 
-                    _ActiveCommitteeMembersCurrent = (CommitteeMembers)this.GetCollection(NamespaceEnum.CommitteeMemberInfo, "CommitteeMembers");
+                    _ActiveCommitteeMembersCurrent = (CommitteeMembers)this.GetCollection(NamespaceEnum.CommitteeInfo, "CommitteeMembers");
                     _ActiveCommitteeMembersCurrent.Filter.Add("CommitteeMasterCustomer", this.MasterCustomerId);
                     _ActiveCommitteeMembersCurrent.Filter.Add("CommitteeSubCustomer", this.SubCustomerId.ToString());
                     // BeginDate and the end-date test both use the server date, not the client
@@ -320,7 +320,7 @@ namespace Milerel.API.Base.CustomerInfo
             // On insert every address detail takes the new label name; on update only those whose
             // original label matched this customer's original label follow the rename, so custom
             // address labels survive.
-            if (this.ObjectState == BusinessObjectState.New)
+            if (this.ObjectState == BusinessObjectState.Added)
             {
                 if (this.Aliases.Expand().Count > 0)
                 {
@@ -589,7 +589,7 @@ namespace Milerel.API.Base.CustomerInfo
 
 			switch (this.ObjectState)
 			{
-				case BusinessObjectState.New:
+				case BusinessObjectState.Added:
 					requestSet.Add(this.GetInsertCommand());
 					break;
 				case BusinessObjectState.Modified:

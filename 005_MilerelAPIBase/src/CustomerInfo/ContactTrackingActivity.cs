@@ -93,7 +93,7 @@ namespace Milerel.API.Base.CustomerInfo
             // The extra follow-up update is added only for a saved, changed first contact (its own
             // parent) whose resolved flag actually changed and where the user answered Yes to
             // cascading.
-            if (ObjectState == BusinessObjectState.Dirty && CustomerActivityId == ParentActivityId && 
+            if (ObjectState == BusinessObjectState.Modified && CustomerActivityId == ParentActivityId && 
                 OriginalResolvedFlag!=ResolvedFlag  && _UpdateFollowUpRecordsAsResolved)
             {               
                 // Runs in the same request set as this record's own save.
@@ -316,7 +316,7 @@ namespace Milerel.API.Base.CustomerInfo
             if (oCustomerActivityDocument != null)
             {
                 //App server call only required if this object has been persisted
-                if (this.ObjectState == BusinessObjectState.Clean || this.ObjectState == BusinessObjectState.Dirty)
+                if (this.ObjectState == BusinessObjectState.NoChange || this.ObjectState == BusinessObjectState.Modified)
                 {
                     //Marks as scheduled to delete the specified UploadResource URI
                     this.ActivityDocs.AddAppServerResourceToBeDeleted(TIMSS.Server.BusinessMessages.FileUploadDownload.UploadResourceType.LinkedFile, CustomerActivityId.ToString(), oCustomerActivityDocument.DocumentDescription);

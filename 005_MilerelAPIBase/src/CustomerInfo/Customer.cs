@@ -155,7 +155,7 @@ namespace Milerel.API.Base.CustomerInfo
             {
                 // Only activities that already exist in storage record the removed file for
                 // server-side deletion; a document on a new activity is simply dropped.
-                if (ObjectState == BusinessObjectState.Loaded || ObjectState == BusinessObjectState.Modified)
+                if (ObjectState == BusinessObjectState.NoChange || ObjectState == BusinessObjectState.Modified)
                 {
                     int intArrayIndex = GetNextAvailableIndex();
                     _FileNameToDelete[intArrayIndex] = oCustomerActivityDocument.DocumentDescription;

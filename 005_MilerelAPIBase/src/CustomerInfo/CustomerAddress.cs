@@ -160,7 +160,7 @@ namespace Milerel.API.Base.CustomerInfo
 			IssueBase issue = null;
 			string key = "";
 
-			if (ObjectState == NEnums.BusinessObjectState.ToBeDeleted)
+			if (ObjectState == NEnums.BusinessObjectState.Deleted)
 				return;
 
 			// Runs first so CountryCode is filled before the country-based required, postal code
@@ -187,7 +187,7 @@ namespace Milerel.API.Base.CustomerInfo
 			{
 				if (addressDetail != null)
 				{
-					if (ObjectState == NEnums.BusinessObjectState.New || ObjectState == NEnums.BusinessObjectState.Updated)
+					if (ObjectState == NEnums.BusinessObjectState.Added || ObjectState == NEnums.BusinessObjectState.Modified)
 					{
 						// Validate Address and Format Address for Customer There is chance that we exposed here if config does not have value set
 						// to disable both ValidateAddess and GeoCoding  in that case we need to validate and geocode if geocode is enabled
@@ -1309,7 +1309,7 @@ namespace Milerel.API.Base.CustomerInfo
 		{
 			_logger.Debug("Start method: UpdateAddressStatus");
 
-			if (this.ObjectState == NEnums.BusinessObjectState.Updated)
+			if (this.ObjectState == NEnums.BusinessObjectState.Modified)
 			{
 				CustomerAddressDetail addressDetail = GetAddressDetail();
 

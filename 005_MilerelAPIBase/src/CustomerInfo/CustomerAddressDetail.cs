@@ -322,15 +322,15 @@ namespace Milerel.API.Base.CustomerInfo
 
             switch (this.ObjectState)
             {
-                case TIMSS.Enumerations.BusinessObjectState.Add:
-                case TIMSS.Enumerations.BusinessObjectState.Edit:
+                case TIMSS.Enumerations.BusinessObjectState.Added:
+                case TIMSS.Enumerations.BusinessObjectState.Modified:
 
                     //Bill To / Ship To: validate that the flags are set
                     if (IsBillToFlagNotExists() | IsShipToFlagNotExists())
                     { /*do nothing, just validate the following methods*/}
 
                     //Flags set, check for duplicates
-                    if (this.CustomerInformation != null && this.CustomerInformation.ObjectState != TIMSS.Enumerations.BusinessObjectState.Add)
+                    if (this.CustomerInformation != null && this.CustomerInformation.ObjectState != TIMSS.Enumerations.BusinessObjectState.Added)
                     {
                         // The single "|" makes both duplicate checks run and both prompts appear;
                         // either one still awaiting an answer ends validation here.
@@ -401,7 +401,7 @@ namespace Milerel.API.Base.CustomerInfo
 
             // Runs when this address has just become primary (PrioritySeq moved to 0 from another
             // value).
-            if (this.ObjectState == TIMSS.Enumerations.BusinessObjectState.Edit && this.PrioritySeq == 0 && Convert.ToInt32(this.get_GetOriginalPropertyValue("PrioritySeq")) != 0)
+            if (this.ObjectState == TIMSS.Enumerations.BusinessObjectState.Modified && this.PrioritySeq == 0 && Convert.ToInt32(this.get_GetOriginalPropertyValue("PrioritySeq")) != 0)
             {
                 //type change
                 if (TIMSS.Common.Utilities.StringsEqual(Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetParameterValue<string>("CUS", "PRIMARY_ADDR_PROPAGATION"), "SELECT", true))
@@ -418,7 +418,7 @@ namespace Milerel.API.Base.CustomerInfo
                 }
 
             }
-            if (this.ObjectState == TIMSS.Enumerations.BusinessObjectState.Edit & this.Container.IsValid() || (this.Address != null && this.Address.ObjectState == TIMSS.Enumerations.BusinessObjectState.Edit))
+            if (this.ObjectState == TIMSS.Enumerations.BusinessObjectState.Modified & this.Container.IsValid() || (this.Address != null && this.Address.ObjectState == TIMSS.Enumerations.BusinessObjectState.Modified))
             {
                 LogAddressChangeInformation();
             }
@@ -637,8 +637,8 @@ namespace Milerel.API.Base.CustomerInfo
             {
                 if (this.Address != null)
                 {
-                    if (Address.ObjectState == TIMSS.Enumerations.BusinessObjectState.Add ||
-                        Address.ObjectState == TIMSS.Enumerations.BusinessObjectState.Edit && HaveFieldsChanged(Address.SourceRow, "country_code") || this.ObjectState == TIMSS.Enumerations.BusinessObjectState.Edit && HaveFieldsChanged(this.SourceRow, "priority_seq"))
+                    if (Address.ObjectState == TIMSS.Enumerations.BusinessObjectState.Added ||
+                        Address.ObjectState == TIMSS.Enumerations.BusinessObjectState.Modified && HaveFieldsChanged(Address.SourceRow, "country_code") || this.ObjectState == TIMSS.Enumerations.BusinessObjectState.Modified && HaveFieldsChanged(this.SourceRow, "priority_seq"))
                     {
                         if (Address.CountryCode.Length > 0)
                         {
@@ -1044,7 +1044,7 @@ namespace Milerel.API.Base.CustomerInfo
 
             switch (this.ObjectState)
             {
-                case TIMSS.Enumerations.BusinessObjectState.Add:
+                case TIMSS.Enumerations.BusinessObjectState.Added:
 
                     // These flags are set during validation only when the user was asked about an
                     // existing primary; the clearing update is queued before the insert so this
@@ -1063,7 +1063,7 @@ namespace Milerel.API.Base.CustomerInfo
                     oRequestSet.Add(this.GetInsertCommand());
 
                     break;
-                case TIMSS.Enumerations.BusinessObjectState.Edit:
+                case TIMSS.Enumerations.BusinessObjectState.Modified:
                     //Use oUpdateRequestSet to reset flags to N if needed. Have to use UpdateRequest
                     //because the address BPM does a return value which prevents us from doing one
                     //request per statment.
@@ -1110,11 +1110,11 @@ namespace Milerel.API.Base.CustomerInfo
 
                     }
                     break;
-                case TIMSS.Enumerations.BusinessObjectState.Delete:
+                case TIMSS.Enumerations.BusinessObjectState.Deleted:
                     oRequestSet.Add(this.GetDeleteCommand());
                     break;
 
-                default: //handles BusinessObjectState.Clean
+                default: //handles BusinessObjectState.NoChange
                     break;
             }
 
@@ -1166,7 +1166,7 @@ namespace Milerel.API.Base.CustomerInfo
             bool blnAddressDetailChanged = false;
             bool blnCustomerAddressChanged = false;
 
-            if (this.ObjectState == TIMSS.Enumerations.BusinessObjectState.Edit)
+            if (this.ObjectState == TIMSS.Enumerations.BusinessObjectState.Modified)
             {
                 //NOTE: ATTENTION_CUSTOMER_ID and ATTENTION_SUB_CUST have been pulled from this...defect: 103530
                 if (this.HaveFieldsChanged(this.SourceRow, "label_name,company_name,attention_line,personal_line,job_title,mail_stop,address_status_code"))
@@ -1561,7 +1561,7 @@ namespace Milerel.API.Base.CustomerInfo
             // edit write one audit record.
             for (int i = 0; i <= this.Histories.Expand().Count - 1; i++)
             {
-                if (this.Histories[i].ObjectState == TIMSS.Enumerations.BusinessObjectState.Add)
+                if (this.Histories[i].ObjectState == TIMSS.Enumerations.BusinessObjectState.Added)
                 {
                     oAddressHistory = this.Histories[i];
                     break;

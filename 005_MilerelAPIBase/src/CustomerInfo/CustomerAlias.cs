@@ -101,7 +101,7 @@ namespace Milerel.API.Base.CustomerInfo
             // earlier validation.
             ValidationIssues.Remove(IssueBase.GetIssueKey("CANNOT_MODIFY_ALIAS_ISSUE", this, "ModifyAlias"));
             // Only new or modified rows are checked; an unchanged primary alias raises nothing.
-            if (ObjectState == BusinessObjectState.MODIFIED || ObjectState == BusinessObjectState.NEW)
+            if (ObjectState == BusinessObjectState.Modified || ObjectState == BusinessObjectState.Added)
             {
                 // Sequence 0 marks the primary alias, which may not be added or changed through
                 // this object.

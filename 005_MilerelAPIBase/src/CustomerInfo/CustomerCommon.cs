@@ -192,7 +192,7 @@ namespace Milerel.API.Base.CustomerInfo
         {
             // Only a customer being created is checked (a loaded committee or subgroup keeps no
             // original id, and an existing customer is not a new duplicate).
-            if (oCustomer.ObjectState != BusinessObjectState.New)
+            if (oCustomer.ObjectState != BusinessObjectState.Added)
             {
                 return;
             }

@@ -363,7 +363,7 @@ namespace Milerel.API.Base.CustomerInfo
             {
                 if (CurrentOpenBatchInfo !=  null)
                 {
-                    ARBatchDetails batchDetails = (ARBatchDetails)GetCollection(NamespaceEnum.Accounting, "ARBatchDetails");
+                    ARBatchDetails batchDetails = (ARBatchDetails)GetCollection(NamespaceEnum.AccountingInfo, "ARBatchDetails");
                     batchDetails.Filter.Add("OrganizationId", OrganizationId);
                     batchDetails.Filter.Add("OrganizationUnitId", OrganizationUnitId);
                     batchDetails.Filter.Add("Batch", CurrentOpenBatchInfo.BatchId);
@@ -577,7 +577,7 @@ namespace Milerel.API.Base.CustomerInfo
                 // and handler. With neither, it stays empty and unfilled.
                 if (_CustomerCreditCardProfiles == null)
                 {
-                    _CustomerCreditCardProfiles = (CustomerCreditCardProfiles)GetCollection(NamespaceEnum.Customer, "CustomerCreditCardProfiles");
+                    _CustomerCreditCardProfiles = (CustomerCreditCardProfiles)GetCollection(NamespaceEnum.CustomerInfo, "CustomerCreditCardProfiles");
                     if (CustomerCreditCardProfileId > 0)
                     {
                         _CustomerCreditCardProfiles.Filter.Add("CustomerCreditCardProfileId", CustomerCreditCardProfileId.ToString());

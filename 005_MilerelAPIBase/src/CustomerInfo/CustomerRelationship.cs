@@ -133,20 +133,20 @@ namespace Milerel.API.Base.CustomerInfo
             // delete.
             switch (ObjectState)
             {
-                case TIMSS.Enumerations.BusinessObjectState.Insert:
+                case TIMSS.Enumerations.BusinessObjectState.Added:
                     if (!string.IsNullOrEmpty(RelatedMasterCustomerId))
                     {
                         requestSet.Add(InsertReciprocalRelationship());
                     }
                     break;
 
-                case TIMSS.Enumerations.BusinessObjectState.Update:
+                case TIMSS.Enumerations.BusinessObjectState.Modified:
                     if (!string.IsNullOrEmpty(RelatedMasterCustomerId))
                     {
                         requestSet.Add(UpdateReciprocal());
                     }
                     break;
-                case TIMSS.Enumerations.BusinessObjectState.Delete:
+                case TIMSS.Enumerations.BusinessObjectState.Deleted:
                     if (!string.IsNullOrEmpty(RelatedMasterCustomerId))
                     {
                         requestSet.Add(DeleteReciprocal());

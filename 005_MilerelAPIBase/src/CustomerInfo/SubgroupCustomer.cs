@@ -126,7 +126,7 @@ namespace Milerel.API.Base.CustomerInfo
             }
 
             // Adding call to save the Searchname / Labelname from Sub Group if any changes are made to the root record. 
-            if (base.ObjectState == BusinessObjectState.Edit)
+            if (base.ObjectState == BusinessObjectState.Modified)
             {
                 // Only the first alias takes the new search name; any later aliases keep theirs.
                 if (this.Aliases.Expand().Count > 0)
@@ -144,7 +144,7 @@ namespace Milerel.API.Base.CustomerInfo
                     }
                 }
             }
-            else if (base.ObjectState == BusinessObjectState.Clean)
+            else if (base.ObjectState == BusinessObjectState.NoChange)
             {
                 if (this.AddressDetails.Expand().Count > 0)
                 {

@@ -219,7 +219,7 @@ namespace Milerel.API.Base.ExhibitionInfo
 
 			// Looks up active customers matching both IDs. When none are found, an issue is raised
 			// saying the customer does not exist or is inactive.
-			Milerel.API.Generated.CustomerInfo.Customers oCustomers = (Milerel.API.Generated.CustomerInfo.Customers) this.GetCollection(NamespaceEnum.Customers, "Customers");
+			Milerel.API.Generated.CustomerInfo.Customers oCustomers = (Milerel.API.Generated.CustomerInfo.Customers) this.GetCollection(NamespaceEnum.CustomerInfo, "Customers");
 
 			oCustomers.Filter.Add("MasterCustomerId", MasterCustomerId);
 			oCustomers.Filter.Add("SubCustomerId", SubCustomerId.ToString());

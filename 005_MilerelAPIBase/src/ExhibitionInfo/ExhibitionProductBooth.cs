@@ -258,7 +258,7 @@ namespace Milerel.API.Base.ExhibitionInfo
             // (no order, no customer) for the same booth product, product and location.
             if (ProductInfo.ExhibitionProduct.EnforceInventoryFlag == true)
             {
-                ExhibitionProductBooths lstBooths = (ExhibitionProductBooths)GetCollection(NamespaceEnum.API, "ExhibitionProductBooths");
+                ExhibitionProductBooths lstBooths = (ExhibitionProductBooths)GetCollection(NamespaceEnum.ApplicationInfo, "ExhibitionProductBooths");
                 StringBuilder sbFilter = new StringBuilder();
                 
                 sbFilter.Append(" BOOTH_NO = " + Functions.QuoteString(BoothNumber));                
@@ -419,12 +419,12 @@ namespace Milerel.API.Base.ExhibitionInfo
         {
             _logger.Debug("Start method: GetXBTProductBooths");
             ExhibitionProductBooths xpb1 = null;
-            ExhibitionProductBooths xpb = (ExhibitionProductBooths)GetCollection(NamespaceEnum.API, "ExhibitionProductBooths");
+            ExhibitionProductBooths xpb = (ExhibitionProductBooths)GetCollection(NamespaceEnum.ApplicationInfo, "ExhibitionProductBooths");
             bool _exists = false;
 
             foreach (CustomerRelationship cr in oCusRelationships)
             {
-                xpb1 = (ExhibitionProductBooths)GetCollection(NamespaceEnum.API, "ExhibitionProductBooths");
+                xpb1 = (ExhibitionProductBooths)GetCollection(NamespaceEnum.ApplicationInfo, "ExhibitionProductBooths");
                 xpb1.Filter.Add("MasterCustomerId", cr.RelatedMasterCustomerId);
                 xpb1.Filter.Add("SubCustomerId", cr.RelatedSubCustomerId.ToString());
                 xpb1.Filter.Add("BoothProductId", this.BoothProductId.ToString());

@@ -119,7 +119,7 @@ namespace Milerel.API.Base.ExhibitionInfo
                 // New and already-deleted locations are always deletable; for others, each issue
                 // is asserted with true or false so that a stale issue is cleared when the block
                 // no longer applies.
-                if (ObjectState != BusinessObjectState.Deleted && ObjectState != BusinessObjectState.New)
+                if (ObjectState != BusinessObjectState.Deleted && ObjectState != BusinessObjectState.Added)
                 {
                     if (this.Booths.Count > 0 || this.BoothRequests.Count > 0 || this.IsBoothHistoryExisting == true)
                     {
@@ -200,7 +200,7 @@ namespace Milerel.API.Base.ExhibitionInfo
             List<Milerel.API.Generated.ExhibitionInfo.ExhibitionProductBooth> lstBooths = null;
             foreach (ExhibitionProductBooth oExhibitionProductBooth in booths)
             {
-                if (oExhibitionProductBooth.ObjectState == BusinessObjectState.New)
+                if (oExhibitionProductBooth.ObjectState == BusinessObjectState.Added)
                 {
                     // Only new booths are compared, but against all booths, so a new booth that
                     // reuses a saved booth's number counts as a duplicate.

@@ -75,7 +75,7 @@ namespace Milerel.API.Base.MeetingInfo
 		{
 			// Deleted rows are not checked for conflicts. When the room is free, any earlier
 			// conflict issue is cleared. A conflict is raised inside IsRoomAssignmentValid.
-			if (ObjectState != TIMSS.Enumerations.BusinessObjectState.BO_Deleted)
+			if (ObjectState != TIMSS.Enumerations.BusinessObjectState.Deleted)
 			{
 				if (IsRoomAssignmentValid())
 				{
@@ -95,7 +95,7 @@ namespace Milerel.API.Base.MeetingInfo
 			MeetingRoomScheduleDetails oRoomScheduleDetails = (MeetingRoomScheduleDetails)Global.GetCollection(this.BusinessContext, NamespaceEnum.MeetingInfo, "MeetingRoomScheduleDetails");
 
 			//No need for validation, if object state is DELETED
-			if (ObjectState == TIMSS.Enumerations.BusinessObjectState.BO_Deleted)
+			if (ObjectState == TIMSS.Enumerations.BusinessObjectState.Deleted)
 			{
 				return true;
 			}

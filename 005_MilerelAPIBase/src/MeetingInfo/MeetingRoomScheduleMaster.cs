@@ -164,7 +164,7 @@ namespace Milerel.API.Base.MeetingInfo
 
 			// Unchanged bookings are not checked again, so existing data does not raise issues on
 			// every validate.
-			if (this.ObjectState == BusinessObjectState.Unchanged)
+			if (this.ObjectState == BusinessObjectState.NoChange)
 			{
 				return;
 			}
@@ -218,7 +218,7 @@ namespace Milerel.API.Base.MeetingInfo
 			{
 				// Only unchanged stored rows are compared here. Pending edits are already covered
 				// by the loop over the in-memory collection.
-				if (alreadyBlockedAlsoRoom.ObjectState == BusinessObjectState.Unchanged && alreadyBlockedAlsoRoom.FacilityRoomID == FacilityRoomID)
+				if (alreadyBlockedAlsoRoom.ObjectState == BusinessObjectState.NoChange && alreadyBlockedAlsoRoom.FacilityRoomID == FacilityRoomID)
 				{
 					if (this.ParentObject is Model.ProductMeeting && ((Model.ProductMeeting)this.ParentObject).RoomScheduleMasters != null ||
 						this.ParentObject is Model.MeetingProductLocation && ((Model.MeetingProductLocation)this.ParentObject).RoomScheduleMasters != null)

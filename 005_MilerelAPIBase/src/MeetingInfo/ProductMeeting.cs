@@ -130,7 +130,7 @@ namespace Milerel.API.Base.MeetingInfo {
             this.ProductTypeCode = "M";
 
             // A newly created meeting is its own parent.
-            if (ObjectState == BusinessObjectState.Create) {
+            if (ObjectState == BusinessObjectState.Added) {
                 this.ParentProductID = this.ProductId;
             }
 
@@ -308,7 +308,7 @@ namespace Milerel.API.Base.MeetingInfo {
                 if (this.FacilityMasterCustomer.Length > 0) {
                     // A primary location that is marked for delete is skipped, and the parent
                     // location row is looked up instead.
-                    if (this.MeetingProduct.PrimaryLocation != null && this.MeetingProduct.PrimaryLocation.ObjectState != BusinessObjectState.Delete) {
+                    if (this.MeetingProduct.PrimaryLocation != null && this.MeetingProduct.PrimaryLocation.ObjectState != BusinessObjectState.Deleted) {
                         this.MeetingProduct.PrimaryLocation.Location = value;
                     }
                     else if (Milerel.API.Base.ProductInfo.ProductCommon.HelperObject.IsParentProduct(this) || ParentProductInfo != null)  {
@@ -332,7 +332,7 @@ namespace Milerel.API.Base.MeetingInfo {
         public virtual Milerel.API.Generated.MeetingInfo.MeetingProductLocation GetExistingParentProductLocations() {
             Milerel.API.Generated.MeetingInfo.MeetingProductLocation _ExistingMeetingProductLocation = null;
             foreach (Milerel.API.Generated.MeetingInfo.MeetingProductLocation oItem in ParentProductLocations) {
-                if (oItem.ObjectState == BusinessObjectState.Modify || oItem.ObjectState == BusinessObjectState.Create) {
+                if (oItem.ObjectState == BusinessObjectState.Modified || oItem.ObjectState == BusinessObjectState.Added) {
                     return oItem;
                 }
             }
@@ -408,9 +408,9 @@ namespace Milerel.API.Base.MeetingInfo {
         public virtual bool FacilityExists() {
             bool _FacilityExists = false;
             foreach (Milerel.API.Generated.MeetingInfo.MeetingProductLocation oItem in ParentProductLocations) {
-                if ((oItem.ObjectState != BusinessObjectState.Delete && oItem.MasterCustomerId == this.FacilityMasterCustomer && oItem.SubCustomerId == this.FacilitySubCustomer) 
-                    || oItem.ObjectState == BusinessObjectState.Modify
-                    || oItem.ObjectState == BusinessObjectState.Create) {
+                if ((oItem.ObjectState != BusinessObjectState.Deleted && oItem.MasterCustomerId == this.FacilityMasterCustomer && oItem.SubCustomerId == this.FacilitySubCustomer) 
+                    || oItem.ObjectState == BusinessObjectState.Modified
+                    || oItem.ObjectState == BusinessObjectState.Added) {
                     _FacilityExists = true;
                     break;
                 }
@@ -864,7 +864,7 @@ namespace Milerel.API.Base.MeetingInfo {
                 && RoomScheduleMasters != null && RoomScheduleMasters.Expand().Count > 0) {
                 
                 foreach (MeetingRoomScheduleMaster result in RoomScheduleMasters) {
-                    if (result.ObjectState != BusinessObjectState.Delete) {
+                    if (result.ObjectState != BusinessObjectState.Deleted) {
                         if (Convert.ToDateTime(get_GetOriginalPropertyValue("StartDate")) == result.StartDate
                             && Convert.ToDateTime(get_GetOriginalPropertyValue("EndDate")) == result.EndDate
                         ) {

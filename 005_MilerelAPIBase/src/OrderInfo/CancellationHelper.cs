@@ -55,7 +55,7 @@ namespace Milerel.API.Base.OrderInfo
                 // Each id and org value has its quotes doubled before going into the filter text.
                 // Dropping that would let a quote inside a value break the IN clause.
                 var query = string.Format("PRODUCT_DISCOUNT_ID in ('{0}') and ORG_ID='{1}' and ORG_UNIT_ID='{2}'", string.Join("','", discountIds.Select(a => a.Replace("'", "''"))), (CancellationOrderMaster.OrganizationId ?? string.Empty).Replace("'", "''"), (CancellationOrderMaster.OrganizationUnitId ?? string.Empty).Replace("'", "''"));
-                var productDiscounts = this.CancellationOrderMaster.GetCollectionReadOnly(Enums.NamespaceEnum.ProductInformation, "ProductDiscounts") as ProductDiscounts;
+                var productDiscounts = this.CancellationOrderMaster.GetCollectionReadOnly(Enums.NamespaceEnum.ProductInfo, "ProductDiscounts") as ProductDiscounts;
                 productDiscounts.Filter.Add(new FilterItem(query));
                 productDiscounts.Fill();
                 if (productDiscounts.Expand().Where(a => ((ProductDiscount)a).OrderLevelFlag).ToList().Count > 0)
@@ -312,7 +312,7 @@ namespace Milerel.API.Base.OrderInfo
                     }
                 }
 
-                var cancelDetail = Global.GetHelperObject<CancellationDetailDTO>(Enums.NamespaceEnum.OrderInformation, "CancellationDetailDTO");
+                var cancelDetail = Global.GetHelperObject<CancellationDetailDTO>(Enums.NamespaceEnum.OrderInfo, "CancellationDetailDTO");
                 cancelDetail.OrderLineNumber = orderDetail.OrderLineNumber;
 
                 cancelDetail.CanCancel = !orderDetail.LineStatusCode.StringInArr("R", "C");
@@ -403,8 +403,8 @@ namespace Milerel.API.Base.OrderInfo
         /// </summary>
         public virtual CancellationProcessResult CreateCancellation(OrderMaster oOrderMaster, OrderMaster computableOrderMaster, int? orderLineNo, DateTime cancellationDate, bool IsReturnMode = false, bool TerminateStandingOrder = false, bool IncludeStandingOrderUnshippedLines = false)
         {
-            var oCancellation = Global.GetHelperObject<CancellationDTO>(Enums.NamespaceEnum.OrderInformation, "CancellationDTO");
-            var oResult = Global.GetHelperObject<CancellationProcessResult>(Enums.NamespaceEnum.OrderInformation, "CancellationProcessResult");
+            var oCancellation = Global.GetHelperObject<CancellationDTO>(Enums.NamespaceEnum.OrderInfo, "CancellationDTO");
+            var oResult = Global.GetHelperObject<CancellationProcessResult>(Enums.NamespaceEnum.OrderInfo, "CancellationProcessResult");
             this.CancellationOrderMaster = oOrderMaster;
             this.Cancellation = oCancellation;
 
@@ -604,7 +604,7 @@ namespace Milerel.API.Base.OrderInfo
                     var lstLineTax = OrderCommon.HelperObject.GetOrderLineTaxPct(orderDetail, CachedApplicationOrganizationUnit.GetCachedData(this.CancellationOrderMaster.BusinessContext, orderDetail.OrganizationId, orderDetail.OrganizationUnitId).TaxLevelCode, "0", 1);
                     foreach (var oTax in lstLineTax)
                     {
-                        var taxDetail = Global.GetHelperObject<TaxDetail>(Enums.NamespaceEnum.OrderInformation, "TaxDetail");
+                        var taxDetail = Global.GetHelperObject<TaxDetail>(Enums.NamespaceEnum.OrderInfo, "TaxDetail");
                         taxDetail.LiablityAccount = oTax.LiabilityAccount;
                         taxDetail.FunctionCode = oTax.IsTax ? "TAX" : "VAT";
                         taxDetail.ActualTaxAmount = Currency.Round(actualTaxableAmount * oTax.TaxPercent / 100, Cancellation.InvoiceCurrency);
@@ -638,7 +638,7 @@ namespace Milerel.API.Base.OrderInfo
                     cancelDetail.BaseLineShipTaxAmount = decimal.Zero;
                     foreach (var oTax in lstShippingTax)
                     {
-                        var taxDetail = Global.GetHelperObject<TaxDetail>(Enums.NamespaceEnum.OrderInformation, "TaxDetail");
+                        var taxDetail = Global.GetHelperObject<TaxDetail>(Enums.NamespaceEnum.OrderInfo, "TaxDetail");
                         taxDetail.LiablityAccount = oTax.LiabilityAccount;
                         taxDetail.FunctionCode = oTax.IsTax ? "TAX" : "VAT";
                         taxDetail.ActualTaxAmount = Currency.Round(actualShippingAmount * oTax.TaxPercent / 100, Cancellation.InvoiceCurrency);
@@ -668,7 +668,7 @@ namespace Milerel.API.Base.OrderInfo
             string strReturnValue = null;
             if (this.CancellationOrderMaster != null)
             {
-                var glAccountMasters = this.CancellationOrderMaster.GetCollection(Enums.NamespaceEnum.GeneralLedgerInformation, "GLAccountMasters") as GLAccountMasters;
+                var glAccountMasters = this.CancellationOrderMaster.GetCollection(Enums.NamespaceEnum.GeneralLedgerInfo, "GLAccountMasters") as GLAccountMasters;
                 glAccountMasters.Fill(this.CancellationOrderMaster.BusinessContext.OrgId, pstrAccount);
                 this.CancellationOrderMaster.ValidationIssues.Assert(glAccountMasters.Count == 0, new IssueBase("INVALID_GL_ACCOUNT_SETUP_ISSUE", this.CancellationOrderMaster, "pstrAccount"));
                 strReturnValue = glAccountMasters.Count > 0 ? glAccountMasters[0].CompanyNumber : null;
@@ -872,7 +872,7 @@ namespace Milerel.API.Base.OrderInfo
                 }
             }
 
-            CancellationProcessResult oResult = Global.GetHelperObject<CancellationProcessResult>(Enums.NamespaceEnum.OrderInformation, "CancellationProcessResult");
+            CancellationProcessResult oResult = Global.GetHelperObject<CancellationProcessResult>(Enums.NamespaceEnum.OrderInfo, "CancellationProcessResult");
             oResult.CancellationValue = Cancellation;
             oResult.ResultOrderMaster = oOrderMaster;
 
@@ -1079,7 +1079,7 @@ namespace Milerel.API.Base.OrderInfo
         /// </summary>
         public virtual CancellationProcessResult ProcessCancellation(CancellationDTO oCancellation, OrderMaster oOrderMaster, OrderMaster computableOrder)
         {
-            var oResult = Global.GetHelperObject<CancellationProcessResult>(Enums.NamespaceEnum.OrderInformation, "CancellationProcessResult");
+            var oResult = Global.GetHelperObject<CancellationProcessResult>(Enums.NamespaceEnum.OrderInfo, "CancellationProcessResult");
             decimal receiptTotalAmount = 0;
             oResult.Success = false;
 
@@ -1796,7 +1796,7 @@ namespace Milerel.API.Base.OrderInfo
             ARTransaction oFarTxn = null;
             ARTransaction theNewTxn = null;
             ARTransactionDetail oFarTxnDetail = null;
-            ARTransactionDetails oNewFarTxnDetails = this.CancellationOrderMaster.GetCollection(Enums.NamespaceEnum.AccountingInformation, "ARTransactionDetails") as ARTransactionDetails;
+            ARTransactionDetails oNewFarTxnDetails = this.CancellationOrderMaster.GetCollection(Enums.NamespaceEnum.AccountingInfo, "ARTransactionDetails") as ARTransactionDetails;
             ARTransactionDetail oNewFarTxnDetail = null;
             decimal dblLineRevenue = 0;
 
@@ -1880,7 +1880,7 @@ namespace Milerel.API.Base.OrderInfo
             {
                 strCompany = this.GetCompanyForAccount(orderDetail.ARAccount);
 
-                var glShippingAccounts = this.CancellationOrderMaster.GetCollectionReadOnly(Enums.NamespaceEnum.GeneralLedgerInformation, "GLShippingAccounts");
+                var glShippingAccounts = this.CancellationOrderMaster.GetCollectionReadOnly(Enums.NamespaceEnum.GeneralLedgerInfo, "GLShippingAccounts");
                 glShippingAccounts.Filter.Add("OrganizationId", this.CancellationOrderMaster.OrganizationId);
                 glShippingAccounts.Filter.Add("OrganizationUnitId", this.CancellationOrderMaster.OrganizationUnitId);
                 glShippingAccounts.Fill();
@@ -2286,7 +2286,7 @@ namespace Milerel.API.Base.OrderInfo
             if (this.Cancellation != null && this.CancellationOrderMaster != null)
             {
                 var intercompanyAccounts =
-                    this.CancellationOrderMaster.GetCollection(Enums.NamespaceEnum.GeneralLedgerInformation, "GLIntercompanyAccounts") as GLIntercompanyAccounts;
+                    this.CancellationOrderMaster.GetCollection(Enums.NamespaceEnum.GeneralLedgerInfo, "GLIntercompanyAccounts") as GLIntercompanyAccounts;
 
                 intercompanyAccounts.Filter.Add("OrganizationId", this.CancellationOrderMaster.OrganizationId);
                 intercompanyAccounts.Fill();
@@ -2796,7 +2796,7 @@ namespace Milerel.API.Base.OrderInfo
 
         protected virtual InventoryProduct GetInventoryProduct(long lngProductId)
         {
-            InventoryProducts oInventoryProducts = this.CancellationOrderMaster.GetCollection(Enums.NamespaceEnum.InventoriedProductInformation, "InventoryProducts") as InventoryProducts;
+            InventoryProducts oInventoryProducts = this.CancellationOrderMaster.GetCollection(Enums.NamespaceEnum.InventoriedProductInfo, "InventoryProducts") as InventoryProducts;
 
             InventoryProduct oRetVal = null;
 
@@ -2848,7 +2848,7 @@ namespace Milerel.API.Base.OrderInfo
             var foundAllTxn = this.CancellationOrderMaster.Transactions.Expand().Select(a => (ARTransaction)a).OrderBy(a => a.OrderLineNumber).ToList();
             long lngFarTxnNo = 0;
             string keepAcct = string.Empty;
-            ARTransactionDetails oNewFarTxnDetails = this.CancellationOrderMaster.GetCollection(Enums.NamespaceEnum.AccountingInformation, "ARTransactionDetails") as ARTransactionDetails;
+            ARTransactionDetails oNewFarTxnDetails = this.CancellationOrderMaster.GetCollection(Enums.NamespaceEnum.AccountingInfo, "ARTransactionDetails") as ARTransactionDetails;
 
             lngFarTxnNo = Global.App.NextNumber(orderDetail.BusinessContext, "FAR_TXN", "FAR_TXN_NO");
 
@@ -2890,7 +2890,7 @@ namespace Milerel.API.Base.OrderInfo
                                         {
                                             foreach (ARTransactionTax tax in oAllCurrentTxn.Taxes.Expand())
                                             {
-                                                var orderSalesTaxes = Global.GetCollectionReadOnly(this.CancellationOrderMaster.BusinessContext, Enums.NamespaceEnum.OrderInformation, "OrderSalesTaxes");
+                                                var orderSalesTaxes = Global.GetCollectionReadOnly(this.CancellationOrderMaster.BusinessContext, Enums.NamespaceEnum.OrderInfo, "OrderSalesTaxes");
                                                 orderSalesTaxes.Filter.Add("OrderSalesTaxId", tax.OrderSalesTaxId.ToString());
                                                 orderSalesTaxes.Fill();
                                                 OrderSalesTax orderTax = orderSalesTaxes[0] as OrderSalesTax;
@@ -3037,7 +3037,7 @@ namespace Milerel.API.Base.OrderInfo
         {
             string strAccountAndFunctionCode;
 
-            ARTransactionDetails aOutput = this.CancellationOrderMaster.GetCollection(Enums.NamespaceEnum.AccountingInformation, "ARTransactionDetails") as ARTransactionDetails;
+            ARTransactionDetails aOutput = this.CancellationOrderMaster.GetCollection(Enums.NamespaceEnum.AccountingInfo, "ARTransactionDetails") as ARTransactionDetails;
             foreach (var item in (oTxns as List<BusinessObject>))
             {
                 ARTransactionDetail oFarTxnDetail = (ARTransactionDetail)item;

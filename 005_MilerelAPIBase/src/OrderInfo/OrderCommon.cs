@@ -28,7 +28,7 @@ namespace Milerel.API.Base.OrderInfo
             get
             {
                 return Global.GetHelperSingleton<OrderCommon>(
-                    TIMSS.Enumerations.NamespaceEnum.ORDER_INFO, "OrderCommon");
+                    TIMSS.Enumerations.NamespaceEnum.OrderInfo, "OrderCommon");
             }
         }
         #region GetCustomerInfoForOrderMaster
@@ -270,7 +270,7 @@ namespace Milerel.API.Base.OrderInfo
         public FundRaisingCustomer GetFundRaisingCustomer(BusinessContext BusinessContext, string MasterCustomerId, int SubCustomerId)
         {
             FundRaisingCustomers fundRaisingCustomers = (FundRaisingCustomers)Global.GetCollection(BusinessContext, 
-                TIMSS.Enumerations.NamespaceEnum.FUNDRAISING_INFO, "FundRaisingCustomers");
+                TIMSS.Enumerations.NamespaceEnum.FundRaisingInfo, "FundRaisingCustomers");
             fundRaisingCustomers.Fill(BusinessContext.OrgId, BusinessContext.OrgUnitId, MasterCustomerId, SubCustomerId);
 
 
@@ -344,7 +344,7 @@ namespace Milerel.API.Base.OrderInfo
             string invoiceNumbers = "";
             string ackLetterPrintDate = "";
 
-            OrderMasters collection = Global.GetCollection(businessContext, TIMSS.Enumerations.NamespaceEnum.ORDER_INFO, "OrderMasters") as OrderMasters;
+            OrderMasters collection = Global.GetCollection(businessContext, TIMSS.Enumerations.NamespaceEnum.OrderInfo, "OrderMasters") as OrderMasters;
             OrderMaster orderMasters = null;
             collection.Filter.Add("OrderNumber", orderNumber);
             collection.Fill(orderNumber);
@@ -387,7 +387,7 @@ namespace Milerel.API.Base.OrderInfo
             string ackLetterPrintDate = "";
 
 
-            OrderMasters collection = Global.GetCollection(businessContext, TIMSS.Enumerations.NamespaceEnum.ORDER_INFO, "OrderMasters") as OrderMasters;
+            OrderMasters collection = Global.GetCollection(businessContext, TIMSS.Enumerations.NamespaceEnum.OrderInfo, "OrderMasters") as OrderMasters;
             OrderMaster orderMaster = null;
             collection.Filter.Add("OrderNumber", orderNumber);
             collection.Fill(orderNumber);
@@ -434,7 +434,7 @@ namespace Milerel.API.Base.OrderInfo
             string invoiceNumbers = "";
             string ackLetterPrintDate = "";
 
-            OrderMasters collection = Global.GetCollection(businessContext, TIMSS.Enumerations.NamespaceEnum.ORDER_INFO, "OrderMasters") as OrderMasters;
+            OrderMasters collection = Global.GetCollection(businessContext, TIMSS.Enumerations.NamespaceEnum.OrderInfo, "OrderMasters") as OrderMasters;
             OrderMaster orderMaster = null;
             collection.Filter.Add("OrderNumber", orderNumber);
             collection.Fill(orderNumber);

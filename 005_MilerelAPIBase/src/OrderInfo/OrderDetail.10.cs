@@ -474,7 +474,7 @@ namespace Milerel.API.Base.OrderInfo
 
                                     // The packing and commitment checks run only for lines that
                                     // are not yet persisted.
-                                    if ((this.ObjectState != BusinessObjectState.Persisted))
+                                    if ((this.ObjectState != BusinessObjectState.NoChange))
                                     {
                                         if (!this.Product.InventoryProduct.InventoriedFlag & this.Product.InventoryProduct.Details.Count == 0)
                                         {
@@ -681,7 +681,7 @@ namespace Milerel.API.Base.OrderInfo
                 {
                     // A persisted top-level line whose status differs from its department default
                     // counts as a change that need not be blocked.
-                    if (this.ObjectState == BusinessObjectState.Persisted && OrderLineNumber == RelatedLineNumber && !StringsEqual(GetDefaultLineStatus(Subsystem), LineStatusCode))
+                    if (this.ObjectState == BusinessObjectState.NoChange && OrderLineNumber == RelatedLineNumber && !StringsEqual(GetDefaultLineStatus(Subsystem), LineStatusCode))
                     {
                         _isInvalidStatusChange = false;
                     }

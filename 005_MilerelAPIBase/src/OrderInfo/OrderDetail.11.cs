@@ -82,7 +82,7 @@ namespace Milerel.API.Base.OrderInfo
 						// falls through and passes.
 						switch (this.ObjectState)
 						{
-							case BusinessObjectState.New:
+							case BusinessObjectState.Added:
 								#region validations on new objects (markup for new objects)
 								if (Subsystem == "INV" && TIMSS.Common.Utilities.StringsEqual(LineStatusCode, "P") && TIMSS.Common.Utilities.StringsEqual((this.FulfillStatusCode), "P"))
 								{
@@ -110,7 +110,7 @@ namespace Milerel.API.Base.OrderInfo
 								#endregion
 
 								break;
-							case BusinessObjectState.Retrieved:
+							case BusinessObjectState.NoChange:
 
 								#region validations on retrieved objects
 								switch (Subsystem)
@@ -549,7 +549,7 @@ namespace Milerel.API.Base.OrderInfo
 
                     // Any change of master customer removes a coupon from a saved line. A change
                     // of sub-customer alone removes it only when the coupon is customer-specific.
-                    if (ObjectState == BusinessObjectState.Retrieved && CouponCode.Length > 0 && (
+                    if (ObjectState == BusinessObjectState.NoChange && CouponCode.Length > 0 && (
                         !TIMSS.Common.Utilities.StringsEqual(ShipMasterCustomerId, Convert.ToString(GetOriginalValue("ShipMasterCustomerId"))) ||
                         (ShipSubCustomerId != Convert.ToInt32(GetOriginalValue("ShipSubCustomerId")) && TIMSS.Common.Utilities.StringsEqual(Coupon.CouponTypeCode, "CUSTOMER_SPECIFIC"))
                     ))
@@ -587,7 +587,7 @@ namespace Milerel.API.Base.OrderInfo
 
                     // Transactions are reloaded when the in-memory count differs from the stored
                     // count, so every AR transaction gets the new ship customer below.
-                    if (ObjectState == BusinessObjectState.Retrieved && OrderLineTransactions.Count != GetNumberOfTransactionsForOrderLine())
+                    if (ObjectState == BusinessObjectState.NoChange && OrderLineTransactions.Count != GetNumberOfTransactionsForOrderLine())
                     {
                         OrderLineTransactions.Fill(true, true, false);
                     }

@@ -32,7 +32,7 @@ namespace Milerel.API.Base.OrderInfo
             bool returnValue = true;
 
             // Lines in any state other than Updated may always reset shipping, with no prompt.
-            if (this.ObjectState == TIMSS.Enumerations.BusinessObjectState.Updated)
+            if (this.ObjectState == TIMSS.Enumerations.BusinessObjectState.Modified)
             {
                 string Response = "";
                 string issueKey = Milerel.API.Core.Validation.IssueBase.GetIssueKey("ORD_RESET_SHIPPING_AMOUNTS_CONFIRMATION_ISSUE", this, null);
@@ -561,7 +561,7 @@ namespace Milerel.API.Base.OrderInfo
             {
                 // The sum is recomputed only for loaded or updated lines. New lines return
                 // whatever value was last set.
-                if (this.ObjectState == BusinessObjectState.Updated || this.ObjectState == BusinessObjectState.Loaded)
+                if (this.ObjectState == BusinessObjectState.Modified || this.ObjectState == BusinessObjectState.NoChange)
                 {
                     // Types 1, 2 and 3 count, and type 9 counts only when it has a receipt. The
                     // sum is negated because these amounts are stored as negative values.
@@ -581,7 +581,7 @@ namespace Milerel.API.Base.OrderInfo
         {
             get
             {
-                if (this.ObjectState == BusinessObjectState.Updated || this.ObjectState == BusinessObjectState.Loaded)
+                if (this.ObjectState == BusinessObjectState.Modified || this.ObjectState == BusinessObjectState.NoChange)
                 {
                     _BasePaidAmount = this.OrderMaster.Transactions.Expand().Cast<Milerel.API.Generated.AccountingInfo.ARTransaction>().Where(
                         oTxn => oTxn.OrderLineNumber == OrderLineNumber && (TIMSS.Common.Utilities.StringInArr(oTxn.TransactionTypeCode, new string[] { "1", "2", "3" }) //payment, refund, chargeback transactions

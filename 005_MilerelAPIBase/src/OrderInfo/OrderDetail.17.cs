@@ -267,7 +267,7 @@ namespace Milerel.API.Base.OrderInfo
 		/// <returns></returns>
 		protected virtual bool FinalizeTransferFromOrder(bool IsProrateFlag,DateTime EffectiveDate)
 		{
-			CancellationHelper oCancel = Global.GetHelperObject<CancellationHelper>( NamespaceEnum.Core , "CancellationHelper" ) ;
+			CancellationHelper oCancel = Global.GetHelperObject<CancellationHelper>( NamespaceEnum.ApplicationInfo , "CancellationHelper" ) ;
 			// A cancellation is built for this one line only. The flag selects its mode: true
 			// means prorate by the effective date with no write-off, and false means a full cancel with
 			// write-off.
@@ -607,7 +607,7 @@ namespace Milerel.API.Base.OrderInfo
 			OrderPaymentSchedules OriginalPaymentSchedules = null;
 			// The schedules are copied before removal, because the counts and due dates of the
 			// original periods are needed after RemovePaymentSchedule.
-			OriginalPaymentSchedules= (OrderPaymentSchedules )GetCollectionReadOnlyClone(PaymentSchedules,NamespaceEnum.Core,"OrderPaymentSchedules");
+			OriginalPaymentSchedules= (OrderPaymentSchedules )GetCollectionReadOnlyClone(PaymentSchedules,NamespaceEnum.ApplicationInfo,"OrderPaymentSchedules");
 			
 			LineStartDate = PaymentSchedules[0].DueDate;
 			RateCode = PayFrequencyCode;

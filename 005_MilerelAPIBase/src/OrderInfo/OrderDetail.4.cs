@@ -161,7 +161,7 @@ namespace Milerel.API.Base.OrderInfo
         public virtual void ResetMembershipDate()
         {
             // check the dates and set the graceDate and Actualmember endDates
-            if (ObjectState == BusinessObjectState.New && CycleBeginDate == System.DateTime.MinValue)
+            if (ObjectState == BusinessObjectState.Added && CycleBeginDate == System.DateTime.MinValue)
             {
                 CycleBeginDate = ComputeMembershipStartDate();
                 CycleEndDate = ComputeMembershipEndDate();
@@ -172,7 +172,7 @@ namespace Milerel.API.Base.OrderInfo
 
                 SetGraceDateForMBR();
             }
-            else if (ObjectState == BusinessObjectState.Change || ObjectState == BusinessObjectState.New && CycleBeginDate > System.DateTime.MinValue)
+            else if (ObjectState == BusinessObjectState.Modified || ObjectState == BusinessObjectState.Added && CycleBeginDate > System.DateTime.MinValue)
             {
                 if (Product != null && Subsystem == BusinessCommon.Subsystem.Membership)
                 {

@@ -472,7 +472,7 @@ namespace Milerel.API.Base.OrderInfo
             else
             {
                 //--- reset the prorate flag if the line is dirty
-                if (ObjectState == TIMSS.Enumerations.BusinessObjectState.CreateState || ObjectState == TIMSS.Enumerations.BusinessObjectState.Clean)
+                if (ObjectState == TIMSS.Enumerations.BusinessObjectState.Added || ObjectState == TIMSS.Enumerations.BusinessObjectState.NoChange)
                     ProrateFlag = false;
 
                 decimal unitPrice, unitPriceTaxable;
@@ -698,7 +698,7 @@ namespace Milerel.API.Base.OrderInfo
             // querying.
             if (ProductId > 0 && (Issue > 0 || Supplement > 0))
             {
-                SubscriptionIssues issueCollection = this.GetCollection(NamespaceEnum.Subscriptions, "SubscriptionIssues") as SubscriptionIssues;
+                SubscriptionIssues issueCollection = this.GetCollection(NamespaceEnum.SubscriptionInfo, "SubscriptionIssues") as SubscriptionIssues;
                 issueCollection.Fill(ProductId, Issue, Supplement);
                 
                 if (issueCollection.Expand().Count > 0)

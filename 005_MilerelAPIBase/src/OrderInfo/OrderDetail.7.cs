@@ -589,7 +589,7 @@ namespace Milerel.API.Base.OrderInfo
                     }
                 }
             }
-            else if (ObjectState == BusinessObjectState.Updated && !IsPayFrequencyChanged && Utilities.StringInArr(Subsystem, new string[] { "MBR", "SUB" }))
+            else if (ObjectState == BusinessObjectState.Modified && !IsPayFrequencyChanged && Utilities.StringInArr(Subsystem, new string[] { "MBR", "SUB" }))
             {
                 if (Utilities.StringsEqual(RateStructure, Convert.ToString(GetOriginalValue("RateStructure"))) == false
                     || Utilities.StringsEqual(RateCode, Convert.ToString(GetOriginalValue("RateCode"))) == false)

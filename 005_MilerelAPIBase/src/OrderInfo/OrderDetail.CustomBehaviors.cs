@@ -550,7 +550,7 @@ namespace Milerel.API.Base.OrderInfo
             foreach(Milerel.API.Generated.OrderInfo.OrderDetailBadge item in this.Badges)
             {
                 if (item.ObjectState != BusinessObjectState.Deleted && 
-                    item.ObjectState != BusinessObjectState.New_Deleted)
+                    item.ObjectState != BusinessObjectState.LostOrphan)
                 {
                     if (PaidBadges == false)
                     {
@@ -646,7 +646,7 @@ namespace Milerel.API.Base.OrderInfo
             // Returns null when either code is empty or nothing is found.
             if ((!String.IsNullOrEmpty(ParentProduct)) && (!String.IsNullOrEmpty(ProductCode)))
             {
-                Generated.ProductInfo.Products oProducts = (Generated.ProductInfo.Products)GetCollectionReadOnly(NamespaceEnum.Products, "Products");
+                Generated.ProductInfo.Products oProducts = (Generated.ProductInfo.Products)GetCollectionReadOnly(NamespaceEnum.ProductInfo, "Products");
                 oProducts.Filter.Add("Subsystem", Subsystem);
                 oProducts.Filter.Add("ParentProduct", ParentProduct);
                 oProducts.Filter.Add("ProductCode", ProductCode);
@@ -720,7 +720,7 @@ namespace Milerel.API.Base.OrderInfo
         /// object in the Collection</returns>
         protected virtual MeetingProduct GetMeetingInfo(long ProductId)
         {
-            MeetingProducts oMeetingProductsCollection = (MeetingProducts)GetCollection(NamespaceEnum.MeetingProducts, "MeetingProducts");
+            MeetingProducts oMeetingProductsCollection = (MeetingProducts)GetCollection(NamespaceEnum.MeetingInfo, "MeetingProducts");
             oMeetingProductsCollection.Fill(ProductId);
             // Zero or several matches for the product return null.
             if (oMeetingProductsCollection.Count == 1)
@@ -779,7 +779,7 @@ namespace Milerel.API.Base.OrderInfo
                         {
                             waitListingRequired = true;
                         }
-                        else if (ObjectState == BusinessObjectState.Existing_Modified && Convert.ToInt64(this.get_GetOriginalPropertyValue("OrderQuantity")) < OrderQuantity)
+                        else if (ObjectState == BusinessObjectState.Modified && Convert.ToInt64(this.get_GetOriginalPropertyValue("OrderQuantity")) < OrderQuantity)
                         {
                             waitListingRequired = true;
                         }
@@ -828,7 +828,7 @@ namespace Milerel.API.Base.OrderInfo
 
             // For an existing line only the increase over the saved quantity is capacity-checked.
             // An unchanged quantity ends the method here.
-            if (ObjectState == BusinessObjectState.Existing_Modified)
+            if (ObjectState == BusinessObjectState.Modified)
             {
                 if (Convert.ToString(get_GetOriginalPropertyValue("LineStatusCode")) == "P" && LineStatusCode == "A")
                 {

@@ -654,7 +654,7 @@ namespace Milerel.API.Base.OrderInfo
 
             // The BaseToTransactional flag lets the base layer derive the matching transactional
             // value from this base amount.
-            base.SetPropertyValue(Schema.ValueProperties[PropertyName], Value, ValuePropogationFlags.BaseToTransactional);
+            base.SetPropertyValue(Schema.ValueProperties[PropertyName], Value, ValuePropogationFlags.Copy);
         }
 
         public virtual bool IsRateCodeAutoChanged
@@ -924,7 +924,7 @@ namespace Milerel.API.Base.OrderInfo
 
             // Only lines retrieved from storage can be renewed; new lines always return false
             // without raising issues.
-            if ((this.ObjectState == BusinessObjectState.RetrievedEditable) || (this.ObjectState == BusinessObjectState.RetrievedReadOnly))
+            if ((this.ObjectState == BusinessObjectState.NoChange) || (this.ObjectState == BusinessObjectState.NoChange))
             {
                 if (StringsEqual(this.ProductTypeCode, "P"))
                 {

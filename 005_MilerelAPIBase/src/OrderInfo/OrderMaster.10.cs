@@ -526,7 +526,7 @@ namespace Milerel.API.Base.OrderInfo {
                     && oOrderDetail.OrderLineNumber == oTxn.OrderLineNumber
                     && (
                         (oOrderDetail.ObjectState == BusinessObjectState.Modified)
-                        || (oOrderDetail.ObjectState == BusinessObjectState.Unchanged)
+                        || (oOrderDetail.ObjectState == BusinessObjectState.NoChange)
                        )
                     && (oTxn.TransactionTypeCode == "4" || oTxn.TransactionTypeCode == "6" || oTxn.TransactionTypeCode == "5")
                     && oTxn.Xrate != oOrderDetail.Xrate

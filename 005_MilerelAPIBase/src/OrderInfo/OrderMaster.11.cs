@@ -182,7 +182,7 @@ namespace Milerel.API.Base.OrderInfo
 				if (paramValue.Length > 0)
 				{ 
 					OrderMasters tempOrderMasters = null;
-					tempOrderMasters = (OrderMasters)GetCollection(NamespaceEnum.Base_OrderInfo, "OrderMasters");
+					tempOrderMasters = (OrderMasters)GetCollection(NamespaceEnum.OrderInfo, "OrderMasters");
 					tempOrderMasters.Fill(paramValue);
 
 					// return order should be one this should be fine... But in case if return multiple then exception should be handle
@@ -248,7 +248,7 @@ namespace Milerel.API.Base.OrderInfo
 		{
 			Milerel.API.Generated.OrderInfo.OrderMembershipAssociates assoc = null;
 
-			assoc = (Milerel.API.Generated.OrderInfo.OrderMembershipAssociates)this.GetCollection(NamespaceEnum.Base_OrderInfo, "OrderMembershipAssociates");
+			assoc = (Milerel.API.Generated.OrderInfo.OrderMembershipAssociates)this.GetCollection(NamespaceEnum.OrderInfo, "OrderMembershipAssociates");
 			assoc.Filter.Add("OrderNumber", this.OrderNumber);
 			assoc.Filter.Add("OrderLineNumber", Convert.ToString(OrderLineNumber));
 			assoc.Fill();

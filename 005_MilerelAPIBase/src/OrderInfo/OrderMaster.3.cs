@@ -338,7 +338,7 @@ namespace Milerel.API.Base.OrderInfo
             }
 
             //ARTransaction is already created for this order, so modifying bill to customer in transaction table as well
-            if (ObjectState == BusinessObjectState.Changed && Transactions.Expand().Count != GetNumberOfTransactionsForOrder())
+            if (ObjectState == BusinessObjectState.Modified && Transactions.Expand().Count != GetNumberOfTransactionsForOrder())
             {
                 Transactions.Fill(true, true, false);
             }
@@ -561,7 +561,7 @@ namespace Milerel.API.Base.OrderInfo
                 return true;
             }
             // An edited order with nothing outstanding in the base currency is not checked again.
-            if ((ObjectState == BusinessObjectState.Edited || ObjectState == BusinessObjectState.Changed) && BaseOrderBalance == 0)
+            if ((ObjectState == BusinessObjectState.Modified || ObjectState == BusinessObjectState.Modified) && BaseOrderBalance == 0)
             {
                 return true;
             }
@@ -593,7 +593,7 @@ namespace Milerel.API.Base.OrderInfo
                 // A PO number becomes required when the customer requires one and it is empty, on
                 // new orders or when a PO number is first entered on a changed order.
                 if (ObjectState == BusinessObjectState.Added ||
-                    (ObjectState == BusinessObjectState.Changed && SourceRow["PO_NUMBER", DataRowVersion.Original] == DBNull.Value && PONumber.Length > 0))
+                    (ObjectState == BusinessObjectState.Modified && SourceRow["PO_NUMBER", DataRowVersion.Original] == DBNull.Value && PONumber.Length > 0))
                 {
                     set_Required("PONumber", (CustomerInfoForOrder.PORequiredFlag && PONumber.Length == 0 ? true : false));
                 }
@@ -613,7 +613,7 @@ namespace Milerel.API.Base.OrderInfo
                         }
                     }
                 }
-                else if (ObjectState == BusinessObjectState.Changed)
+                else if (ObjectState == BusinessObjectState.Modified)
                 {
                     if (IsCustomerCreditValid(EffectiveTotalOrderAmountForCreditLimit))
                     {

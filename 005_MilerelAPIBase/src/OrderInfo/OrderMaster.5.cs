@@ -172,7 +172,7 @@ namespace Milerel.API.Base.OrderInfo
 					case "MBR":
 						// MemberExists limits the duplicate-membership issue to the first
 						// duplicate line found in one pass.
-						if (!MemberExists && Details[x].ObjectState == BusinessObjectState.NEW &&
+						if (!MemberExists && Details[x].ObjectState == BusinessObjectState.Added &&
 							(IsDuplicateMembershipExists(Details[x])))
 						{
 							MemberExists = true;
@@ -188,13 +188,13 @@ namespace Milerel.API.Base.OrderInfo
 						// moves from P to A, which is an activation. The reason text passed to the
 						// issue tells the two cases apart.
 						if (currentOrderDetail.IsMemberShipAlreadyPurchased() &&
-							(currentOrderDetail.ObjectState == BusinessObjectState.NEW ||
-							(currentOrderDetail.ObjectState == BusinessObjectState.EDITED
+							(currentOrderDetail.ObjectState == BusinessObjectState.Added ||
+							(currentOrderDetail.ObjectState == BusinessObjectState.Modified
 							&& Utilities.StringsEqual(currentOrderDetail.LineStatusCode, "A")
 							&& Convert.ToString(currentOrderDetail.get_GetOriginalPropertyValue("LineStatusCode")) == "P")))
 						{
 							string strReason =
-								(currentOrderDetail.ObjectState == BusinessObjectState.EDITED
+								(currentOrderDetail.ObjectState == BusinessObjectState.Modified
 								&& Utilities.StringsEqual(currentOrderDetail.LineStatusCode, "A")
 								&& Convert.ToString(currentOrderDetail.get_GetOriginalPropertyValue("LineStatusCode")) == "P") ?
 								"activate the membership" : "continue";
@@ -332,7 +332,7 @@ namespace Milerel.API.Base.OrderInfo
 				{
 
 					Milerel.API.Generated.OrderInfo.OrderDetail dup = Details[i];
-					if (dup.ObjectState != BusinessObjectState.DELETED && dup.Guid != ord.Guid &&
+					if (dup.ObjectState != BusinessObjectState.Deleted && dup.Guid != ord.Guid &&
 						ord.ProductId == dup.ProductId &&
 						ord.ShipMasterCustomerId == dup.ShipMasterCustomerId && ord.ShipSubCustomerId == dup.ShipSubCustomerId &&
 						!Utilities.StringsEqual(dup.LineStatusCode, "C") && !Utilities.StringsEqual(dup.RateCode.ToLower(), "guest"))
@@ -565,7 +565,7 @@ namespace Milerel.API.Base.OrderInfo
 
 					switch (od.ObjectState)
 					{
-						case BusinessObjectState.NEW:
+						case BusinessObjectState.Added:
 							if (calculateBaseAmount)
 							{
 								_balance = _balance + od.BaseTotalAmount;
@@ -575,7 +575,7 @@ namespace Milerel.API.Base.OrderInfo
 								_balance = _balance + od.ActualTotalAmount;
 							}
 							break;
-						case BusinessObjectState.EDITED:
+						case BusinessObjectState.Modified:
 							// An edited line adds only the change from its original total.
 							// Cancelled lines are skipped, and so are lines whose fulfil status
 							// moved from A to X. Example: 80 now and 100 originally gives -20.

@@ -573,8 +573,8 @@ namespace Milerel.API.Base.OrderInfo
             if (IsAdvertisingContractValid())
             {
                 // A COMPLETE object skips the bill-to, ship-to and media checks.
-                if (ObjectState == BusinessObjectState.COMPLETE ||
-                    (ObjectState != BusinessObjectState.COMPLETE
+                if (ObjectState == BusinessObjectState.NoChange ||
+                    (ObjectState != BusinessObjectState.NoChange
                     && IsAdvertisingContractCustomerValid("BILLCUSTOMER")
                     && IsAdvertisingContractCustomerValid("SHIPCUSTOMER")
                     && IsAdvertisingContractMediaValid()))

@@ -233,7 +233,7 @@ namespace Milerel.API.Base.OrderInfo
             // success.
             if (Details.Count > 0)
             {
-                DiscountHelper discHelper = Global.GetHelperObject<DiscountHelper>(NamespaceEnum.Order, "DiscountHelper");
+                DiscountHelper discHelper = Global.GetHelperObject<DiscountHelper>(NamespaceEnum.OrderInfo, "DiscountHelper");
                 // The helper gets its own context built from the user, organization and unit of
                 // this order rather than sharing the order's context object.
                 discHelper.BusinessContext = new BusinessContext(this.BusinessContext.UserId, this.BusinessContext.OrgId, this.BusinessContext.OrgUnitId);

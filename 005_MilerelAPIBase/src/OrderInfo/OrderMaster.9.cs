@@ -24,7 +24,7 @@ namespace Milerel.API.Base.OrderInfo
 		protected virtual string GetCompanyForAccount(string pstrAccount)
 		{
 			string strCompanyNumber = null;
-			GLAccountMasters oGLMasters = (GetCollection(TIMSS.Enumerations.NamespaceEnum.GeneralLedger, "GLAccountMasters") as GLAccountMasters);
+			GLAccountMasters oGLMasters = (GetCollection(TIMSS.Enumerations.NamespaceEnum.GeneralLedgerInfo, "GLAccountMasters") as GLAccountMasters);
 
 			// The validation issue is raised when no account master matches. In that case null is
 			// returned, and the caller stores that as the detail's company.
@@ -431,7 +431,7 @@ namespace Milerel.API.Base.OrderInfo
 		{
 			SimpleRequest transaction = null;
 			bool duringSave = false;		// need for following if block
-			if (this.ObjectState == TIMSS.Enumerations.BusinessObjectState.New)
+			if (this.ObjectState == TIMSS.Enumerations.BusinessObjectState.Added)
 			{
 				// Only the first detail line is checked to decide whether a new order is a
 				// transfer; that sets the "YES"/"NO" transfer argument for one order-wide call.
@@ -450,7 +450,7 @@ namespace Milerel.API.Base.OrderInfo
 				foreach (OrderDetail oOrderDetail in this.Details)
 				{
 					duringSave = false;
-					if ((oOrderDetail.ObjectState == TIMSS.Enumerations.BusinessObjectState.New
+					if ((oOrderDetail.ObjectState == TIMSS.Enumerations.BusinessObjectState.Added
 						|| oOrderDetail.ObjectState == TIMSS.Enumerations.BusinessObjectState.Modified)
 						|| (TIMSS.Common.Utilities.StringsEqual(oOrderDetail.LineStatusCode, "C")
 						|| TIMSS.Common.Utilities.StringsEqual(oOrderDetail.LineStatusCode, "R")
@@ -484,7 +484,7 @@ namespace Milerel.API.Base.OrderInfo
 						}
 						else
 						{
-							if (oOrderDetail.ObjectState == TIMSS.Enumerations.BusinessObjectState.New && oOrderDetail.TransferFromOrder.Length > 0)
+							if (oOrderDetail.ObjectState == TIMSS.Enumerations.BusinessObjectState.Added && oOrderDetail.TransferFromOrder.Length > 0)
 							{
 								transaction = new SimpleRequest("Create Sales Transaction", this.CommandForSalesTransaction(System.Convert.ToString(oOrderDetail.OrderLineNumber),
 											"", "YES"));
@@ -566,7 +566,7 @@ namespace Milerel.API.Base.OrderInfo
 							bool hasChngPaySch = false;
 							foreach (OrderPaymentSchedule ps in oOrderDetail.PaymentSchedules)
 							{
-								if (ps.ObjectState == TIMSS.Enumerations.BusinessObjectState.New || ps.ObjectState == TIMSS.Enumerations.BusinessObjectState.Modified)
+								if (ps.ObjectState == TIMSS.Enumerations.BusinessObjectState.Added || ps.ObjectState == TIMSS.Enumerations.BusinessObjectState.Modified)
 								{
 									//flag a change, then exit loop
 									hasChngPaySch = true;
@@ -584,12 +584,12 @@ namespace Milerel.API.Base.OrderInfo
 					{
 						// Unchanged lines that are not cancelled also get a sales transaction when
 						// any of their payment schedules changed.
-						if ((oOrderDetail.ObjectState == TIMSS.Enumerations.BusinessObjectState.Original && !TIMSS.Common.Utilities.StringsEqual(oOrderDetail.LineStatusCode, "C") && oOrderDetail.PaymentSchedules.Count > 0) & duringSave == false)
+						if ((oOrderDetail.ObjectState == TIMSS.Enumerations.BusinessObjectState.NoChange && !TIMSS.Common.Utilities.StringsEqual(oOrderDetail.LineStatusCode, "C") && oOrderDetail.PaymentSchedules.Count > 0) & duringSave == false)
 						{
 							bool hasChngPaySch = false;
 							foreach (OrderPaymentSchedule ps in oOrderDetail.PaymentSchedules)
 							{
-								if (ps.ObjectState == TIMSS.Enumerations.BusinessObjectState.New || ps.ObjectState == TIMSS.Enumerations.BusinessObjectState.Modified)
+								if (ps.ObjectState == TIMSS.Enumerations.BusinessObjectState.Added || ps.ObjectState == TIMSS.Enumerations.BusinessObjectState.Modified)
 								{
 									hasChngPaySch = true;
 									break;

@@ -70,7 +70,7 @@ namespace Milerel.API.Base.OrderInfo
                     // receipt are then created on the same ARReceipt instance.
                     if (arReceiptTable[receiptNo] == null)
                     {
-                        ARReceipts receipts = (ARReceipts)Global.GetCollection(BusinessContext, TIMSS.Enumerations.NamespaceEnum.Accounting, "ARReceipts");
+                        ARReceipts receipts = (ARReceipts)Global.GetCollection(BusinessContext, TIMSS.Enumerations.NamespaceEnum.AccountingInfo, "ARReceipts");
                         receipts.Fill(receiptNo);
                         arReceiptTable.Add(receiptNo, receipts[0]);
                     }
@@ -442,7 +442,7 @@ namespace Milerel.API.Base.OrderInfo
         public virtual Milerel.API.Generated.AccountingInfo.ARReceipts GetReceiptsForAutoAdjust(OrderDetail detailLine)
         {
 
-            Milerel.API.Generated.AccountingInfo.ARReceipts arReceipts = (Milerel.API.Generated.AccountingInfo.ARReceipts)Global.GetCollection(detailLine.BusinessContext, TIMSS.Enumerations.NamespaceEnum.Accounting, "ARReceipts");
+            Milerel.API.Generated.AccountingInfo.ARReceipts arReceipts = (Milerel.API.Generated.AccountingInfo.ARReceipts)Global.GetCollection(detailLine.BusinessContext, TIMSS.Enumerations.NamespaceEnum.AccountingInfo, "ARReceipts");
 
             foreach (Milerel.API.Generated.AccountingInfo.ARTransaction ARTxn in detailLine.OrderLineTransactions.Expand())
             {
@@ -576,7 +576,7 @@ namespace Milerel.API.Base.OrderInfo
             OrderMaster transferFromOrder = (OrderMaster)PostSaveCollection[0];
             OrderDetail recycledDetailLine = (OrderDetail)transferFromOrder.Details.Expand().Find(x => x.OrderLineNumber == orderLineNo);
 
-            CancellationHelper helper = Global.GetHelperObject <CancellationHelper>(TIMSS.Enumerations.NamespaceEnum.Fulfillment, "CancellationHelper");
+            CancellationHelper helper = Global.GetHelperObject <CancellationHelper>(TIMSS.Enumerations.NamespaceEnum.OrderInfo, "CancellationHelper");
             CancellationProcessResult cpr = helper.CreateCancellation(transferFromOrder, null, orderLineNo, recycledDetailLine.CycleBeginDate, false, false, false);
             CancellationDTO cDTO = cpr.CancellationValue;
             cDTO.DefaultWriteOffFlag = true;
@@ -619,7 +619,7 @@ namespace Milerel.API.Base.OrderInfo
         /// </summary>
         protected virtual OrderMaster PostSaveRenewOperations(string orderNo, int orderLineNo)
         {
-            OrderMasters tempOrderMasters = (OrderMasters)Global.GetCollection(BusinessContext, TIMSS.Enumerations.NamespaceEnum.Fulfillment, "OrderMasters");
+            OrderMasters tempOrderMasters = (OrderMasters)Global.GetCollection(BusinessContext, TIMSS.Enumerations.NamespaceEnum.OrderInfo, "OrderMasters");
             tempOrderMasters.Fill(orderNo);
             OrderMaster tranferToOrder = null;
 
@@ -669,7 +669,7 @@ namespace Milerel.API.Base.OrderInfo
         {
             if (PostSaveCollection == null)
             {
-                OrderMasters posSaveTranferFromOrders = (OrderMasters)Global.GetCollection(BusinessContext, TIMSS.Enumerations.NamespaceEnum.Fulfillment, "OrderMasters");
+                OrderMasters posSaveTranferFromOrders = (OrderMasters)Global.GetCollection(BusinessContext, TIMSS.Enumerations.NamespaceEnum.OrderInfo, "OrderMasters");
                 posSaveTranferFromOrders.Fill(orderNo);
 
                 if (posSaveTranferFromOrders.Expand().Count == 0)
@@ -773,7 +773,7 @@ namespace Milerel.API.Base.OrderInfo
         {
 
             Milerel.API.Generated.AccountingInfo.ARReceipts arReceipts = null;
-            arReceipts = (ARReceipts)this.GetCollection(TIMSS.Enumerations.NamespaceEnum.Accounting, "ARReceipts");
+            arReceipts = (ARReceipts)this.GetCollection(TIMSS.Enumerations.NamespaceEnum.AccountingInfo, "ARReceipts");
 
             foreach (ARTransaction ARTxn in oDetailLine.OrderLineTransactions)
             {

@@ -409,9 +409,9 @@ namespace Milerel.API.Base.OrderInfo
             }
 
             // New orders keep the New state, so they are still inserted rather than updated.
-            if (this.ObjectState != BusinessObjectState.New && this.ObjectState != BusinessObjectState.Updated)
+            if (this.ObjectState != BusinessObjectState.Added && this.ObjectState != BusinessObjectState.Modified)
             {
-                this.SetObjectState(BusinessObjectState.Updated);
+                this.SetObjectState(BusinessObjectState.Modified);
             }
 
             this.PreserveData();
@@ -441,7 +441,7 @@ namespace Milerel.API.Base.OrderInfo
                                                                     this, null, " You cannot delete a line item that already has a payment applied. You must instead cancel the line item via the Order Summary."));
                     return false;
                 }
-                if (((BusinessObject)oLine).ObjectState == BusinessObjectState.Updated || ((BusinessObject)oLine).ObjectState == BusinessObjectState.Unchanged)
+                if (((BusinessObject)oLine).ObjectState == BusinessObjectState.Modified || ((BusinessObject)oLine).ObjectState == BusinessObjectState.NoChange)
                 {
                     if (IsTransactionExists(oLine.OrderLineNumber))
                     {
@@ -454,7 +454,7 @@ namespace Milerel.API.Base.OrderInfo
                 if (Utilities.StringsEqual(oLine.Subsystem, "INV"))
                 {
                     if (Utilities.StringsEqual(oLine.FulfillStatusCode, "S") &&
-                        ((BusinessObject)oLine).ObjectState != BusinessObjectState.New)
+                        ((BusinessObject)oLine).ObjectState != BusinessObjectState.Added)
                     {
                         base.ValidationIssues.Assert(true,
                                                      new IssueBase("ORD_INVALID_ORDER_DETAIL_DELETE_ISSUE", this, null,
@@ -463,7 +463,7 @@ namespace Milerel.API.Base.OrderInfo
                         return false;
                     }
                 }
-                if (oLine.InvoiceNumber.Length != 0 && ((BusinessObject)oLine).ObjectState != BusinessObjectState.New)
+                if (oLine.InvoiceNumber.Length != 0 && ((BusinessObject)oLine).ObjectState != BusinessObjectState.Added)
                 {
                     base.ValidationIssues.Assert(true,
                                                  new IssueBase("ORD_INVALID_ORDER_DETAIL_DELETE_ISSUE", this, null,

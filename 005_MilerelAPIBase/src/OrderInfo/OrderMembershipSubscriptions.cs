@@ -58,8 +58,8 @@ namespace Milerel.API.Base.OrderInfo
                 this.ValidationIssues.Remove(IssueBase.GetIssueKey("ORD_TRANSFER_OF_SUBSCRIPTION_FAILED", orderMembershipSubscription, null));
                 // Only new lines or lines marked for delete are checked; marked lines are removed
                 // just before, so in practice only new ones are left.
-                if (orderMembershipSubscription.Product.SubscriptionProduct.DigitalEditionFlag && ((orderMembershipSubscription.ObjectState == TIMSS.Enumerations.BusinessObjectState.New)
-                    ||(orderMembershipSubscription.ObjectState == TIMSS.Enumerations.BusinessObjectState.MarkedForDelete)))
+                if (orderMembershipSubscription.Product.SubscriptionProduct.DigitalEditionFlag && ((orderMembershipSubscription.ObjectState == TIMSS.Enumerations.BusinessObjectState.Added)
+                    ||(orderMembershipSubscription.ObjectState == TIMSS.Enumerations.BusinessObjectState.Deleted)))
                 {
                     // Throws if the address is null; the loop stops at the first missing address,
                     // so only one issue is raised even when several lines lack one.

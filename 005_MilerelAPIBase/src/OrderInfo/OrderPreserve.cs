@@ -299,7 +299,7 @@ namespace Milerel.API.Base.OrderInfo
                                 // Input values are set without change tracking; they were stored
                                 // as text, so the Y/N reading has no effect unless the type was
                                 // recorded as Boolean.
-                                _PropertyInfo.SetValue(this.GetValue(_PropertyInfo.Name, OrderLineNumber), TIMSS.Enumerations.ValuePropogationFlags.IgnoreChangeInfo);
+                                _PropertyInfo.SetValue(this.GetValue(_PropertyInfo.Name, OrderLineNumber), TIMSS.Enumerations.ValuePropogationFlags.Copy);
 							}
 							else
 							{

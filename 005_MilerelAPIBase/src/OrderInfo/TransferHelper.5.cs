@@ -46,7 +46,7 @@ namespace Milerel.API.Base.OrderInfo
                     // recalculate them.
                     if (orderLines.OrderLineNumber != TransferredNewOrderDetail.OrderLineNumber
                         && orderLines.RelatedLineNumber == TransferredNewOrderDetail.OrderLineNumber
-                        && orderLines.ObjectState == BusinessObjectState.Inserted)
+                        && orderLines.ObjectState == BusinessObjectState.Added)
                     {
                         //case 58876 Prorate should only calculate the prices of the products that are newly added.
                         // We should not be re-calculating the existing subproducts.
@@ -77,7 +77,7 @@ namespace Milerel.API.Base.OrderInfo
                         orderLines.RenewalCreatedFlag = false;
                         orderLines.Description = orderLines.ParentProduct + " - " + orderLines.Product.ShortName + " " + orderLines.CycleBeginDate.ToString("dd-MMM-yyyy", DateTimeFormatInfo.InvariantInfo) + " To " + orderLines.CycleEndDate.ToString("dd-MMM-yyyy", DateTimeFormatInfo.InvariantInfo);
                     }
-                    else if (orderLines.ObjectState == BusinessObjectState.Inserted && (orderLines.Subsystem == "MBR" || orderLines.Subsystem == "SUB"))
+                    else if (orderLines.ObjectState == BusinessObjectState.Added && (orderLines.Subsystem == "MBR" || orderLines.Subsystem == "SUB"))
                     {
                         orderLines.Description = orderLines.ParentProduct + " - " + orderLines.Product.ShortName + " " + orderLines.CycleBeginDate.ToString("dd-MMM-yyyy", DateTimeFormatInfo.InvariantInfo) + " To " + orderLines.CycleEndDate.ToString("dd-MMM-yyyy", DateTimeFormatInfo.InvariantInfo);
                     }
@@ -162,7 +162,7 @@ namespace Milerel.API.Base.OrderInfo
         {
             // A single collection holds both the source order and any new order, so they are saved
             // together.
-            TransferredMasterCollectionToSave = (OrderMasters)Global.GetCollection(Context, NamespaceEnum.Order, "OrderMasters");
+            TransferredMasterCollectionToSave = (OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
 
             try
             {

@@ -273,7 +273,7 @@ namespace Milerel.API.Base.OrderInfo
                     if (!string.IsNullOrEmpty(TransferInput.NewShipCustomerId) && TIMSS.Common.Utilities.StringInArr(oSchema.ValueProperties[i].Name, "ShipMasterCustomerId", "ShipSubCustomerId", "BillMasterCustomerId", "BillSubCustomerId"))
                     { }
                     else if (!TIMSS.Common.Utilities.StringsEqual(oSchema.ValueProperties[i].Name, "OrderNumber"))
-                        oTargetObject.SetPropertyValue(oSchema.ValueProperties[i], oSourceObject.GetPropertyValue(oSchema.ValueProperties[i].Name), TIMSS.Enumerations.ValuePropogationFlags.Internal);
+                        oTargetObject.SetPropertyValue(oSchema.ValueProperties[i], oSourceObject.GetPropertyValue(oSchema.ValueProperties[i].Name), TIMSS.Enumerations.ValuePropogationFlags.Copy);
                 }
 
                 // Detail fields are copied except the order number, AddedBy, BinLocation and
@@ -293,7 +293,7 @@ namespace Milerel.API.Base.OrderInfo
                         // property, so every remaining field of the source is carried over one by
                         // one.
                         if (!TIMSS.Common.Utilities.StringInArr(oSchema.ValueProperties[i].Name, "AddedBy", "BinLocation", "ChangedBy"))
-                            oTargetObject.SetPropertyValue(oSchema.ValueProperties[i], oSourceObject.GetPropertyValue(oSchema.ValueProperties[i].Name), TIMSS.Enumerations.ValuePropogationFlags.Internal);
+                            oTargetObject.SetPropertyValue(oSchema.ValueProperties[i], oSourceObject.GetPropertyValue(oSchema.ValueProperties[i].Name), TIMSS.Enumerations.ValuePropogationFlags.Copy);
                     }
                 }
             }
@@ -321,7 +321,7 @@ namespace Milerel.API.Base.OrderInfo
                 // is excluded even though it relates to itself.
                 if (oOrderMaster.Details[ctr].RelatedLineNumber == TransferredNewOrderDetail.OrderLineNumber
                     && oOrderMaster.Details[ctr].OrderLineNumber != TransferredNewOrderDetail.OrderLineNumber
-                    && oOrderMaster.Details[ctr].ObjectState == TIMSS.Enumerations.BusinessObjectState.New)
+                    && oOrderMaster.Details[ctr].ObjectState == TIMSS.Enumerations.BusinessObjectState.Added)
                 {
 
                     for (z = 0; z <= OriginalOrderMaster.Details.Count - 1; z++)

@@ -666,7 +666,7 @@ namespace Milerel.API.Base.OrderInfo{
 
             for (int i = 0; i <= TransferredNewOrderDetails.Count - 1; i++)
             {
-                if (TransferredNewOrderDetails[i].ObjectState == TIMSS.Enumerations.BusinessObjectState.NewObject)
+                if (TransferredNewOrderDetails[i].ObjectState == TIMSS.Enumerations.BusinessObjectState.Added)
                 {
                     // The line recorded as moved from the requested line is checked first.
                     // Otherwise, any top-level new line from the same source order is checked.
@@ -896,7 +896,7 @@ namespace Milerel.API.Base.OrderInfo{
         {
             ARReceipts bReceipts = null;
 
-            bReceipts = (ARReceipts)Milerel.Global.GetCollection(Context, TIMSS.Enumerations.NamespaceEnum.OrderInfo_TransferDs051h, "ARReceipts");
+            bReceipts = (ARReceipts)Milerel.Global.GetCollection(Context, TIMSS.Enumerations.NamespaceEnum.AccountingInfo, "ARReceipts");
             foreach (ARTransaction bARTxn in detailLine.OrderLineTransactions.Expand())
             {
                 // Only payment transactions tied to a receipt (receipt number above 0) are
@@ -1028,7 +1028,7 @@ namespace Milerel.API.Base.OrderInfo{
             {
                 prevDiscountId = TransferRequestedDetail.ProductDiscountId;
 
-                var helper = Global.GetHelperObject<CancellationHelper>(TIMSS.Enumerations.NamespaceEnum.OrderInfo_CancellationHelper, "CancellationHelper");
+                var helper = Global.GetHelperObject<CancellationHelper>(TIMSS.Enumerations.NamespaceEnum.OrderInfo, "CancellationHelper");
                 CancellationProcessResult retCancellationProcess = helper.CreateCancellation((OrderMaster)TransferredMasterCollectionToSave[0], null, false, false, false);
                 CancellationDTO transferCancellationDto = retCancellationProcess.CancellationValue;
 
@@ -1223,17 +1223,17 @@ namespace Milerel.API.Base.OrderInfo{
                     case "CHANGEDON":
                         break;
                     case "ADDEDBY":
-                        oBusinessObjectNew.SetPropertyValue(Property, SourceObject.AddModOperatorAlias, TIMSS.Enumerations.ValuePropogationFlags.LoadingObject);
+                        oBusinessObjectNew.SetPropertyValue(Property, SourceObject.AddModOperatorAlias, TIMSS.Enumerations.ValuePropogationFlags.Copy);
                         break;
                     case "ADDEDON":
-                        oBusinessObjectNew.SetPropertyValue(Property, Global.App.ServerDateTime.Date, TIMSS.Enumerations.ValuePropogationFlags.LoadingObject);
+                        oBusinessObjectNew.SetPropertyValue(Property, Global.App.ServerDateTime.Date, TIMSS.Enumerations.ValuePropogationFlags.Copy);
                         break;
                     case "CONCURRENCYID":
                         // The concurrency id starts at 0 because the copy is a new row.
-                        oBusinessObjectNew.SetPropertyValue(Property, 0, TIMSS.Enumerations.ValuePropogationFlags.LoadingObject);
+                        oBusinessObjectNew.SetPropertyValue(Property, 0, TIMSS.Enumerations.ValuePropogationFlags.Copy);
                         break;
                     default:
-                        oBusinessObjectNew.SetPropertyValue(Property, SourceObject.GetPropertyValue(Name), TIMSS.Enumerations.ValuePropogationFlags.LoadingObject);
+                        oBusinessObjectNew.SetPropertyValue(Property, SourceObject.GetPropertyValue(Name), TIMSS.Enumerations.ValuePropogationFlags.Copy);
                         break;
                 }
             }

@@ -289,7 +289,7 @@ namespace Milerel.API.Base.ProductInfo
 
                 GLARAccountPairs oGlArAccountPairs = null;
                 oGlArAccountPairs =
-                    (GLARAccountPairs)this.GetCollection(NamespaceEnum.GeneralLedger, "GLARAccountPairs");
+                    (GLARAccountPairs)this.GetCollection(NamespaceEnum.GeneralLedgerInfo, "GLARAccountPairs");
                 // The pair is looked up within the product's organization, organization unit and
                 // subsystem. The same AR account can pair with a different PPL account elsewhere.
                 oGlArAccountPairs.Filter.Add("OrganizationId", this.ProductInfo.OrganizationId);
@@ -1125,10 +1125,10 @@ namespace Milerel.API.Base.ProductInfo
                     }
 
                     //MaintainARAccountCompanyNumber
-                    if (ObjectState == BusinessObjectState.Add ||
-                        ObjectState == BusinessObjectState.Update)
+                    if (ObjectState == BusinessObjectState.Added ||
+                        ObjectState == BusinessObjectState.Modified)
                     {
-                        var oARAccounts = (GLAccountMasters) this.GetCollection(NamespaceEnum.GeneralLedger,
+                        var oARAccounts = (GLAccountMasters) this.GetCollection(NamespaceEnum.GeneralLedgerInfo,
                                                                                 "GLAccountMasters");
                         oARAccounts.Fill(BusinessContext.OrgId, ARAccount);
 

@@ -119,7 +119,7 @@ namespace Milerel.API.Base.ProductInfo
             
             // Rate and currency checks run only for new rows; each failure stops validation at
             // once, so date checks and base validation are skipped until it is resolved.
-            if (ObjectState == TIMSS.Enumerations.BusinessObjectState.Create)
+            if (ObjectState == TIMSS.Enumerations.BusinessObjectState.Added)
             {
                 if (!ValidateRateStructureAndCode())
                 {
@@ -138,7 +138,7 @@ namespace Milerel.API.Base.ProductInfo
             ValidationIssues.Remove(IssueBase.GetIssueKey("PRODUCT_INVALID_CURRENCY_CODE",
                                                                                     this, null));
 
-            if (ObjectState == TIMSS.Enumerations.BusinessObjectState.Create)
+            if (ObjectState == TIMSS.Enumerations.BusinessObjectState.Added)
             {
                 if (!ValidateCurrency())
                 {

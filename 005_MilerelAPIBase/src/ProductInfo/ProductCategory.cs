@@ -57,7 +57,7 @@ namespace Milerel.API.Base.ProductInfo
                     // Only resources typed IMAGE yield an address; the type check ignores case.
                     if (acollection.Count > 0 && acollection[0].ResourceTypeCode.ToUpper() == "IMAGE")
                     {
-                        WebPwfParameters collectPar = (WebPwfParameters)Global.GetCollection(BusinessContext, TIMSS.Enumerations.NamespaceEnum.TableWeb, "WebPwfParameters");
+                        WebPwfParameters collectPar = (WebPwfParameters)Global.GetCollection(BusinessContext, TIMSS.Enumerations.NamespaceEnum.WebInfo, "WebPwfParameters");
                         collectPar.Filter.Add("ParameterName", "SYSTEMFILES");
                         collectPar.Fill();
                         if (collectPar.Count > 0)

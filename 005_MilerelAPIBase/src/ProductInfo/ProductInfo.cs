@@ -181,7 +181,7 @@ namespace Milerel.API.Base.ProductInfo
                 // A new open-ended price that begins before a later record in the same currency
                 // cannot be closed consistently. Processing stops at the first such case and
                 // leaves the remaining records unchanged.
-                if (item.PriceEndDate == DateTime.MinValue && item.PriceBeginDate < currentBeginDate && item.ObjectState == BusinessObjectState.New)
+                if (item.PriceEndDate == DateTime.MinValue && item.PriceBeginDate < currentBeginDate && item.ObjectState == BusinessObjectState.Added)
                 {
                     ValidationIssues.Assert(true, new IssueBase("PRODUCT_INVALID_DATES_ISSUE", null, null, new string[] { "Date definitions are incorrectly set up, there could be conflicting/overlapping dates. Please correct the dates and save." }));
                     return;
@@ -269,7 +269,7 @@ namespace Milerel.API.Base.ProductInfo
                                                                 // dates are invalid when current set is open but the previous one's begin date is ahead.
                     previousCurrencyCode = "";
                 }
-                if (item.EffectiveEndDate == DateTime.MinValue && item.EffectiveBeginDate < currentBeginDate && item.ObjectState == BusinessObjectState.New)
+                if (item.EffectiveEndDate == DateTime.MinValue && item.EffectiveBeginDate < currentBeginDate && item.ObjectState == BusinessObjectState.Added)
                 {
                     ValidationIssues.Assert(true, new IssueBase("PRODUCT_INVALID_DATES_ISSUE", null, null, new string[] { "Date definitions are incorrectly set up, there could be conflicting/overlapping dates. Please correct the dates and save." }));
                     return;

@@ -78,7 +78,7 @@ namespace Milerel.API.Base.ProductInfo
 				this.ProductRate.PricingList.Append(AppendFilterForRelatedObjects(), true, true);
 				// One item that is New in the expanded list means this is the first price line of
 				// the rate. Its begin date then starts at the product's available date.
-				if (this.ProductRate.PricingList.Expand().Count == 1 && this.ProductRate.PricingList[0].ObjectState == BusinessObjectState.New)
+				if (this.ProductRate.PricingList.Expand().Count == 1 && this.ProductRate.PricingList[0].ObjectState == BusinessObjectState.Added)
 				{
 					PriceBeginDate = ProductRate.ProductInfo.AvailableDate;
 				}
@@ -534,7 +534,7 @@ namespace Milerel.API.Base.ProductInfo
 				return false;
 			}
 			// when Existing/New Object Payment Begin Date is less than Product Available Date
-			if ((ObjectState == BusinessObjectState.Existing || ObjectState == BusinessObjectState.New) && PriceBeginDate < ProductRate.ProductInfo.AvailableDate)
+			if ((ObjectState == BusinessObjectState.NoChange || ObjectState == BusinessObjectState.Added) && PriceBeginDate < ProductRate.ProductInfo.AvailableDate)
 			{
 				ValidationIssues.Assert(true, new IssueBase("PRODUCT_INVALID_DATES_ISSUE", this, null, new string[] { "Price begin date cannot be less than product available date" }));
 				return false;
@@ -567,7 +567,7 @@ namespace Milerel.API.Base.ProductInfo
 		protected void ValidatePriceEndDate()
 		{
 			// when Orders Exists for the Pricing Rate We can't allow user to edit the record
-			if (PriceEndDate != DateTime.MinValue && ObjectState == BusinessObjectState.Existing)
+			if (PriceEndDate != DateTime.MinValue && ObjectState == BusinessObjectState.NoChange)
 			{
 				// The original value is read before the order count, so it is ready for the
 				// rollback below.
@@ -592,7 +592,7 @@ namespace Milerel.API.Base.ProductInfo
 		{
 			// Only Existing or Dirty rows query the database. New rows, and any row whose query
 			// fails or returns no rows, return -1, which callers read as "no orders".
-			if ((ObjectState == BusinessObjectState.Existing || ObjectState == BusinessObjectState.Dirty) && _OrdersAfterEndDate == -1)
+			if ((ObjectState == BusinessObjectState.NoChange || ObjectState == BusinessObjectState.Modified) && _OrdersAfterEndDate == -1)
 			{
 				RowCountRequest oOrdersCount = null;
 				IQueryResult oResult = null;

@@ -78,7 +78,7 @@ namespace Milerel.API.Base.ProductInfo
 
                 // Subsystem default rate info is used only when this new row is the product's only
                 // rate code. A product that already has rates keeps what the user entered.
-                if (ProductInfo.RateCodes.Expand().Count == 1 && ProductInfo.RateCodes[0].ObjectState == BusinessObjectState.New )
+                if (ProductInfo.RateCodes.Expand().Count == 1 && ProductInfo.RateCodes[0].ObjectState == BusinessObjectState.Added )
                 {
                     SetDefaultRateInfo();
                 }
@@ -245,7 +245,7 @@ namespace Milerel.API.Base.ProductInfo
 
             // True for a new row, or when RateCode or RateStructure changed. In those cases the
             // sort order and default flags are recomputed.
-            if (!(ObjectState != BusinessObjectState.New && !get_IsPropertyValueChanged("RateCode")) || get_IsPropertyValueChanged("RateStructure"))
+            if (!(ObjectState != BusinessObjectState.Added && !get_IsPropertyValueChanged("RateCode")) || get_IsPropertyValueChanged("RateStructure"))
             {
                 SortOrder = GetSortOrder(RateStructure);
                 SetDefaultRateFlag();
@@ -746,7 +746,7 @@ namespace Milerel.API.Base.ProductInfo
             // then 3 give 1, then 3; saved rows are ignored.
             foreach (ProductRateCode objRateCodes in ProductInfo.RateCodes.Expand())
             {
-                if (objRateCodes.ObjectState == BusinessObjectState.New && TIMSS.Common.Utilities.StringsEqual(objRateCodes.RateStructure, RateStructure))
+                if (objRateCodes.ObjectState == BusinessObjectState.Added && TIMSS.Common.Utilities.StringsEqual(objRateCodes.RateStructure, RateStructure))
                 {
                     nSortOrder++;
                     if (objRateCodes.SortOrder > 1)
@@ -938,7 +938,7 @@ namespace Milerel.API.Base.ProductInfo
         private bool GetDefaultFulfillFrequency()
         {
             bool bdefaultfulfillfrequency = false;
-            ApplicationOrganizationUnitAdvertisingProdDefaults appdefaultadvertising = (ApplicationOrganizationUnitAdvertisingProdDefaults)GetCollectionReadOnly(NamespaceEnum.Implementation, "ApplicationOrganizationUnitAdvertisingProdDefaults");
+            ApplicationOrganizationUnitAdvertisingProdDefaults appdefaultadvertising = (ApplicationOrganizationUnitAdvertisingProdDefaults)GetCollectionReadOnly(NamespaceEnum.ApplicationInfo, "ApplicationOrganizationUnitAdvertisingProdDefaults");
             appdefaultadvertising.Fill(BusinessContext.OrgId, BusinessContext.OrgUnitId, ProductInfo.ProductTypeCode);
             // The defaults apply only when exactly one defaults row exists for the organization,
             // unit and product type. Otherwise the flag stays false.
@@ -952,7 +952,7 @@ namespace Milerel.API.Base.ProductInfo
         private decimal GetSalesCommissionPct(string subSystem)
         {
             decimal defPct = 0;
-            ApplicationOrganizationUnitSalesCommissions appSalesComm = (ApplicationOrganizationUnitSalesCommissions)GetCollectionReadOnly(NamespaceEnum.Implementation, "ApplicationOrganizationUnitSalesCommissions");
+            ApplicationOrganizationUnitSalesCommissions appSalesComm = (ApplicationOrganizationUnitSalesCommissions)GetCollectionReadOnly(NamespaceEnum.ApplicationInfo, "ApplicationOrganizationUnitSalesCommissions");
             appSalesComm.Fill(BusinessContext.OrgId, BusinessContext.OrgUnitId, subSystem);
             // Only exactly one commission row is used; none or several give 0 percent.
             if (appSalesComm.Count == 1)
@@ -1182,7 +1182,7 @@ namespace Milerel.API.Base.ProductInfo
         {
             // Only new rows are filled. The code and description come from the subsystem's default
             // structure.
-            if (ProductInfo != null && this.ObjectState == BusinessObjectState.New)
+            if (ProductInfo != null && this.ObjectState == BusinessObjectState.Added)
             {       
                 RateStructureDefaultRate oSystemDefault = GetDefaultRateStructure();      
                 ProductRateCode oRateCode = null;

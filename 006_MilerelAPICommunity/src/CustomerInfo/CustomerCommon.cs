@@ -87,17 +87,17 @@ namespace Milerel.API.Community.CustomerInfo
         public virtual void SetAddressLabelNames(Customer oCustomer)
         {
             object originalLabelName = oCustomer.get_GetOriginalPropertyValue("LabelName");
-            if (oCustomer.ObjectState != BusinessObjectState.New && (originalLabelName == null || Equals(originalLabelName, oCustomer.LabelName)))
+            if (oCustomer.ObjectState != BusinessObjectState.Added && (originalLabelName == null || Equals(originalLabelName, oCustomer.LabelName)))
             {
                 return;
             }
-            if (oCustomer.ObjectState != BusinessObjectState.New)
+            if (oCustomer.ObjectState != BusinessObjectState.Added)
             {
                 oCustomer.AddressDetails.Expand();
             }
             foreach (CustomerAddressDetail addressDetail in oCustomer.AddressDetails)
             {
-                if (oCustomer.ObjectState == BusinessObjectState.New ? string.IsNullOrEmpty(addressDetail.LabelName) : Equals(originalLabelName, addressDetail.get_GetOriginalPropertyValue("LabelName")))
+                if (oCustomer.ObjectState == BusinessObjectState.Added ? string.IsNullOrEmpty(addressDetail.LabelName) : Equals(originalLabelName, addressDetail.get_GetOriginalPropertyValue("LabelName")))
                 {
                     addressDetail.LabelName = oCustomer.LabelName;
                 }

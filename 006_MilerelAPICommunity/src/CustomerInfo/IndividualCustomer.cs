@@ -291,7 +291,7 @@ namespace Milerel.API.Community.CustomerInfo
             bool IsDuplicate = false;
             // The query matches every CARD alias with this number, including ones belonging to
             // this customer.
-            CustomerAliases objCustomerAliases = (CustomerAliases)Global.GetCollection(new Milerel.API.Core.BusinessContext(), TIMSS.Enumerations.NamespaceEnum.Core, "CustomerAliases");
+            CustomerAliases objCustomerAliases = (CustomerAliases)Global.GetCollection(new Milerel.API.Core.BusinessContext(), TIMSS.Enumerations.NamespaceEnum.ApplicationInfo, "CustomerAliases");
             if (objCustomerAliases != null)
             {
                 objCustomerAliases.Filter.Add("AliasCode", "CARD");

@@ -291,7 +291,7 @@ namespace Milerel.API.Community.OrderInfo
         /// <returns></returns>
         public static bool IsPOSBatch(string UserID, string OrgID, string OrgUnitID, string BatchID)
         {
-            Milerel.API.Base.AccountingInfo.ARBatches _arBatches = (Milerel.API.Base.AccountingInfo.ARBatches)Global.GetCollectionReadOnly(new BusinessContext(UserID, OrgID, OrgUnitID), NamespaceEnum.Accounting, typeof(Milerel.API.Base.AccountingInfo.ARBatches).Name);
+            Milerel.API.Base.AccountingInfo.ARBatches _arBatches = (Milerel.API.Base.AccountingInfo.ARBatches)Global.GetCollectionReadOnly(new BusinessContext(UserID, OrgID, OrgUnitID), NamespaceEnum.AccountingInfo, typeof(Milerel.API.Base.AccountingInfo.ARBatches).Name);
             bool IsPos = false;
             _arBatches.Fill(OrgID, OrgUnitID, BatchID);
             if (_arBatches.Count == 1)
@@ -316,7 +316,7 @@ namespace Milerel.API.Community.OrderInfo
             if (!string.IsNullOrEmpty(BatchID))
             {
 
-                Milerel.API.Base.AccountingInfo.ARBatches _arBatches = (Milerel.API.Base.AccountingInfo.ARBatches)Global.GetCollection(new BusinessContext(UserID, OrgID, OrgUnitID), NamespaceEnum.Accounting, typeof(Milerel.API.Base.AccountingInfo.ARBatches).Name);
+                Milerel.API.Base.AccountingInfo.ARBatches _arBatches = (Milerel.API.Base.AccountingInfo.ARBatches)Global.GetCollection(new BusinessContext(UserID, OrgID, OrgUnitID), NamespaceEnum.AccountingInfo, typeof(Milerel.API.Base.AccountingInfo.ARBatches).Name);
 
                 _arBatches.Fill(OrgID, OrgUnitID, BatchID);
                 if (_arBatches.Count == 1)

@@ -625,12 +625,12 @@ namespace Milerel.API.Community.OrderInfo
             string strDateFormat = RateCodeItem.DRATATIXLengthCode;
             if (Utilities.StringsEqual(Subsystem, "MBR"))
             {
-                if (this.ObjectState == BusinessObjectState.Updated)
+                if (this.ObjectState == BusinessObjectState.Modified)
                 {
                     sFulfillStatusCode = Convert.ToString(SourceRow["Fulfill_status_code", DataRowVersion.Original]);
                 }
                 if ((IsProrationRequired && IsUnitPriceManuallyChanged == false)
-                    && !(ObjectState == BusinessObjectState.New && TransferFromOrder.Length > 0)
+                    && !(ObjectState == BusinessObjectState.Added && TransferFromOrder.Length > 0)
                     && !(TransferToOrder.Length > 0 && sFulfillStatusCode != "X"))
                 {
 
@@ -727,7 +727,7 @@ namespace Milerel.API.Community.OrderInfo
                     // already-prorated price again.
                     IsProrationRequired = false;
 
-                    if (ObjectState == BusinessObjectState.New && _CanChangeUnitPrice)
+                    if (ObjectState == BusinessObjectState.Added && _CanChangeUnitPrice)
                     {
                         _CanChangeUnitPrice = false;
                     }

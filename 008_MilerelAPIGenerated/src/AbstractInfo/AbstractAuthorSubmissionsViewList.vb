@@ -52,7 +52,7 @@ Public Class AbstractAuthorSubmissionsViewList
         If Me.Name.Length = 0 Then
 			Me.Name = "AbstractAuthorSubmissionsViewList"
 		End If
-		Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ABS
+		Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.AbstractInfo
         _List = GetType(AbstractAuthorSubmissionsViewList)
 		' _List and _Item hold the declared types. _ListType and _ItemType hold the API types
 		' registered for them, which may be different classes.
@@ -206,7 +206,7 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "AbstractSubmissionAuthorId"
             .ColumnName = "ABS_SUBMISSION_AUTHOR_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Abstract Submission Author Id"
                 .IsValueType = True
             ' This is the only column given a KeyPosition, so AbstractSubmissionAuthorId alone is
@@ -215,7 +215,7 @@ Public Class AbstractAuthorSubmissionsViewList
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinValue = 0
             ' 999999999999 is 12 digits, too large for Integer, which is why this column is a
@@ -229,13 +229,13 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "MasterCustomerId"
             .ColumnName = "MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinLength = 0
             ' The limit is read from the CUS application parameter CUSTOMER_ID_LENGTH each time
@@ -243,7 +243,7 @@ Public Class AbstractAuthorSubmissionsViewList
             ' a code change. CInt throws if the stored value is not numeric, and then the whole
             ' schema build fails.
             .MaxLength = CInt(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Upper
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         objSchema.Add(propMasterCustomerId)
                 
@@ -252,14 +252,14 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "SubCustomerId"
             .ColumnName = "SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinValue = 0
             ' Sub customer ids are limited to 0 through 999.
@@ -272,13 +272,13 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "FirstName"
             .ColumnName = "FIRST_NAME"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "First Name"
                 .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinLength = 0
             .MaxLength = 40
@@ -290,19 +290,19 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "LastName"
             .ColumnName = "LAST_NAME"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Last Name"
                 .IsValueType = True
                 .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "LAST_NAME"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinLength = 0
             .MaxLength = 60
             ' Last names use Proper capitalization, while ids and org codes below use Upper.
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Proper
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ProperCase
         End With
         objSchema.Add(propLastName)
                 
@@ -311,14 +311,14 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "LabelName"
             .ColumnName = "LABEL_NAME"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Label Name"
                 .IsValueType = True
                 .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "FULL_NAME"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinLength = 0
             .MaxLength = 80
@@ -330,13 +330,13 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "EmailAddress"
             .ColumnName = "EMAIL_ADDRESS"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Email Address"
                 .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "EMAIL_ADDRESS"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinLength = 0
             .MaxLength = 100
@@ -349,13 +349,13 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "Phone"
             .ColumnName = "PHONE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Phone"
                 .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "EMAIL_ADDRESS"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinLength = 0
             .MaxLength = 100
@@ -368,13 +368,13 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "Fax"
             .ColumnName = "FAX"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Fax"
                 .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "EMAIL_ADDRESS"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinLength = 0
             .MaxLength = 100
@@ -387,13 +387,13 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "PrimaryAuthorFlag"
             .ColumnName = "PRIMARY_AUTHOR_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Author Flag"
                 .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             ' New entries start with PrimaryAuthorFlag False unless set explicitly.
             .DefaultValue = False
@@ -405,14 +405,14 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "AbstractSubmissionId"
             .ColumnName = "ABS_SUBMISSION_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Abstract Submission Id"
                 .IsValueType = True
                 .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinValue = 0
             ' Same 12-digit Long range as the author id, 0 to 999999999999.
@@ -425,19 +425,19 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinLength = 0
             .MaxLength = 8
             ' Organization and unit ids are upper-cased and limited to 8 characters.
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Upper
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         objSchema.Add(propOrganizationId)
                 
@@ -446,18 +446,18 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinLength = 0
             .MaxLength = 8
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Upper
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         objSchema.Add(propOrganizationUnitId)
                 
@@ -466,14 +466,14 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "AbstractCallCode"
             .ColumnName = "ABS_CALL_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Abstract Call Code"
                 .IsValueType = True
                 .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinLength = 0
             .MaxLength = 24
@@ -485,14 +485,14 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "SubmissionTypeCode"
             .ColumnName = "SUBMISSION_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Submission Type Code"
                 .IsValueType = True
                 .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinLength = 0
             .MaxLength = 24
@@ -504,13 +504,13 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "SubmissionDate"
             .ColumnName = "SUBMISSION_DATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Submission Date"
                 .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(propSubmissionDate)
                 
@@ -519,14 +519,14 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "ExternalStatusDate"
             .ColumnName = "EXTERNAL_STATUS_DATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "External Status Date"
                 .IsValueType = True
                 .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(propExternalStatusDate)
                 
@@ -535,13 +535,13 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "InternalStatusDate"
             .ColumnName = "INTERNAL_STATUS_DATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Internal Status Date"
                 .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(propInternalStatusDate)
                 
@@ -550,13 +550,13 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "AlternateSubmissionNumber"
             .ColumnName = "ALTERNATE_SUBMISSION_NUMBER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Alternate Submission Number"
                 .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinLength = 0
             .MaxLength = 12
@@ -568,14 +568,14 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "LengthInMinutes"
             .ColumnName = "LENGTH_IN_MINUTES"
             .Type = GetType(Integer)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Length In Minutes"
                 .IsValueType = True
                 .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COUNT_SMALL"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinValue = 0
             ' Lengths are limited to 0 through 99999 minutes.
@@ -588,14 +588,14 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "Title"
             .ColumnName = "TITLE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Title"
                 .IsValueType = True
                 .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinLength = 0
             .MaxLength = 500
@@ -607,13 +607,13 @@ Public Class AbstractAuthorSubmissionsViewList
                 .Name = "SubmissionAverageScore"
             .ColumnName = "SUBMISSION_AVERAGE_SCORE"
             .Type = GetType(Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Submission Average Score"
                 .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PERCENTAGE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             ' The range allows three decimal places on either side of zero, e.g. -999.999 up to
             ' 999.999.
@@ -634,7 +634,7 @@ Public Class AbstractAuthorSubmissionsViewList
                 .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             ' Each code column is checked against the AppCodeLookup list chosen by the pair
             ' Subsystem ABS and a per-column Type. Changing the Type string points the column at a
@@ -657,7 +657,7 @@ Public Class AbstractAuthorSubmissionsViewList
                 .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "ABS", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "AUTHOR_ROLE", False))
@@ -677,7 +677,7 @@ Public Class AbstractAuthorSubmissionsViewList
                 .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "ABS", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "EXTERNAL_STATUS", False))
@@ -696,7 +696,7 @@ Public Class AbstractAuthorSubmissionsViewList
                 .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "ABS", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "INTERNAL_STATUS", False))
@@ -716,7 +716,7 @@ Public Class AbstractAuthorSubmissionsViewList
                 .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "ABS", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "PRIMARY_TOPIC", False))
@@ -735,7 +735,7 @@ Public Class AbstractAuthorSubmissionsViewList
                 .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "ABS", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "CATEGORY", False))

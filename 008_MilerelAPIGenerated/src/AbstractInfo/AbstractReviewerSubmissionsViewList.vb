@@ -48,7 +48,7 @@ Namespace AbstractInfo
 				Me.Name = "AbstractReviewerSubmissionsViewList" ' BusinessObject name is used to form SQL object (for stored procedure generation for example)
 			End If
 
-			Me.MilerelNamespace = NamespaceEnum.SiteGenerated	' This property is the entry point for obtaining Milerel table record definitions from TIMSS
+			Me.MilerelNamespace = NamespaceEnum.AbstractInfo	' This property is the entry point for obtaining Milerel table record definitions from TIMSS
 
 			'Determine what type of BO we are dealing with. Procedural is one where we use the business logic at this level and manipulate the Presentation Layer (this)
 			'and Data Abstraction Layer seperately
@@ -216,7 +216,7 @@ Namespace AbstractInfo
 				.Name = "AbstractSubmissionReviewerId"
 				.ColumnName = "ABS_SUBMISSION_REVIEWER_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Abstract Submission Reviewer Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -237,7 +237,7 @@ Namespace AbstractInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Master Customer Id"
 				.IsValueType = True
 				CType(member1, ValuePropertyInfo).IsNumberGeneratedUpfront = False
@@ -249,7 +249,7 @@ Namespace AbstractInfo
 				' when the schema is built, not fixed like ORG_ID's 8. If the stored value is not
 				' numeric, CInt throws and the schema is never registered.
 				.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-				.Capitalization = CapitalizationRuleEnum.eUpperCase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			List.Add(member1)
 
@@ -258,7 +258,7 @@ Namespace AbstractInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Sub Customer Id"
 				.IsValueType = True
 				CType(member2, ValuePropertyInfo).IsNumberGeneratedUpfront = False
@@ -279,7 +279,7 @@ Namespace AbstractInfo
 				.Name = "AssignmentDate"
 				.ColumnName = "ASSIGNMENT_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Assignment Date"
 				.IsValueType = True
 				.IsRequired = True
@@ -295,7 +295,7 @@ Namespace AbstractInfo
 				.Name = "AssignmentStatusDate"
 				.ColumnName = "ASSIGNMENT_STATUS_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Assignment Status Date"
 				.IsValueType = True
 				.IsRequired = True
@@ -311,7 +311,7 @@ Namespace AbstractInfo
 				.Name = "ReviewDueDate"
 				.ColumnName = "REVIEW_DUE_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Review Due Date"
 				.IsValueType = True
 				.IsRequired = True
@@ -327,7 +327,7 @@ Namespace AbstractInfo
 				.Name = "ReviewReceivedDate"
 				.ColumnName = "REVIEW_RECEIVED_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Review Received Date"
 				.IsValueType = True
 				CType(member6, ValuePropertyInfo).IsNumberGeneratedUpfront = False
@@ -342,7 +342,7 @@ Namespace AbstractInfo
 				.Name = "ReviewerAverageScore"
 				.ColumnName = "REVIEWER_AVERAGE_SCORE"
 				.Type = GetType(Decimal)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Reviewer Average Score"
 				.IsValueType = True
 				CType(member7, ValuePropertyInfo).IsNumberGeneratedUpfront = False
@@ -363,7 +363,7 @@ Namespace AbstractInfo
 				.Name = "AbstractSubmissionId"
 				.ColumnName = "ABS_SUBMISSION_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Abstract Submission Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -381,7 +381,7 @@ Namespace AbstractInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -393,7 +393,7 @@ Namespace AbstractInfo
 				' Organization ids are at most 8 characters and stored upper case, the same as
 				' ORG_UNIT_ID below.
 				.MaxLength = 8
-				.Capitalization = CapitalizationRuleEnum.eUpperCase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			List.Add(member9)
 
@@ -402,7 +402,7 @@ Namespace AbstractInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -412,7 +412,7 @@ Namespace AbstractInfo
 				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
-				.Capitalization = CapitalizationRuleEnum.eUpperCase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			List.Add(member10)
 
@@ -421,7 +421,7 @@ Namespace AbstractInfo
 				.Name = "AbstractCallCode"
 				.ColumnName = "ABS_CALL_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Abstract Call Code"
 				.IsValueType = True
 				.IsRequired = True
@@ -441,7 +441,7 @@ Namespace AbstractInfo
 				.Name = "SubmissionTypeCode"
 				.ColumnName = "SUBMISSION_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Submission Type Code"
 				.IsValueType = True
 				.IsRequired = True
@@ -459,7 +459,7 @@ Namespace AbstractInfo
 				.Name = "SubmissionDate"
 				.ColumnName = "SUBMISSION_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Submission Date"
 				.IsValueType = True
 				CType(member13, ValuePropertyInfo).IsNumberGeneratedUpfront = False
@@ -474,7 +474,7 @@ Namespace AbstractInfo
 				.Name = "ExternalStatusDate"
 				.ColumnName = "EXTERNAL_STATUS_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "External Status Date"
 				.IsValueType = True
 				.IsRequired = True
@@ -490,7 +490,7 @@ Namespace AbstractInfo
 				.Name = "InternalStatusDate"
 				.ColumnName = "INTERNAL_STATUS_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Internal Status Date"
 				.IsValueType = True
 				CType(member15, ValuePropertyInfo).IsNumberGeneratedUpfront = False
@@ -505,7 +505,7 @@ Namespace AbstractInfo
 				.Name = "AlternateSubmissionNumber"
 				.ColumnName = "ALTERNATE_SUBMISSION_NUMBER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Alternate Submission Number"
 				.IsValueType = True
 				CType(member16, ValuePropertyInfo).IsNumberGeneratedUpfront = False
@@ -523,7 +523,7 @@ Namespace AbstractInfo
 				.Name = "LengthInMinutes"
 				.ColumnName = "LENGTH_IN_MINUTES"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Length In Minutes"
 				.IsValueType = True
 				.IsRequired = True
@@ -543,7 +543,7 @@ Namespace AbstractInfo
 				.Name = "Title"
 				.ColumnName = "TITLE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Title"
 				.IsValueType = True
 				.IsRequired = True
@@ -562,7 +562,7 @@ Namespace AbstractInfo
 				.Name = "SubmissionAverageScore"
 				.ColumnName = "SUBMISSION_AVERAGE_SCORE"
 				.Type = GetType(Decimal)
-				.PropertyType = PropertyTypeEnum.DataBound
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Submission Average Score"
 				.IsValueType = True
 				CType(member19, ValuePropertyInfo).IsNumberGeneratedUpfront = False

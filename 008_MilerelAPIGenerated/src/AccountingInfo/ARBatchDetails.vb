@@ -299,7 +299,7 @@ Namespace AccountingInfo
 				.Name = "ActualCalculatedAmount"
 				.ColumnName = "ACTUAL_CALCULATED_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Actual Calculated"
 				.IsValueType = True
 				.IsRequired = True
@@ -311,7 +311,7 @@ Namespace AccountingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				' Amounts allow 13 digits before the decimal point and 2 after, from
 				' -9999999999999.99 to 9999999999999.99.
@@ -326,14 +326,14 @@ Namespace AccountingInfo
 				.Name = "ActualControlAmount"
 				.ColumnName = "ACTUAL_CONTROL_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Actual Control Amount"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
@@ -346,7 +346,7 @@ Namespace AccountingInfo
 				.Name = "ActualDeferredAmount"
 				.ColumnName = "ACTUAL_DEFERRED_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Actual Deferred"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -354,7 +354,7 @@ Namespace AccountingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
 			End With
@@ -366,14 +366,14 @@ Namespace AccountingInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			Schema.Add(AddedBy)
@@ -384,13 +384,13 @@ Namespace AccountingInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			Schema.Add(AddedOn)
 
@@ -400,7 +400,7 @@ Namespace AccountingInfo
 				.Name = "BaseCalculatedAmount"
 				.ColumnName = "BASE_CALCULATED_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Base Calculated"
 				.IsValueType = True
 				.IsRequired = True
@@ -409,7 +409,7 @@ Namespace AccountingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
@@ -422,14 +422,14 @@ Namespace AccountingInfo
 				.Name = "BaseControlAmount"
 				.ColumnName = "BASE_CONTROL_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Base Control Amount"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				' Unlike ActualControlAmount, the base control amount has a minimum of 0, so
 				' negative values are outside its range.
@@ -444,7 +444,7 @@ Namespace AccountingInfo
 				.Name = "BaseCurrencyAdjustmentAmount"
 				.ColumnName = "BASE_CURRENCY_ADJUSTMENT_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Currency Correction Write-off"
 				.IsValueType = True
 				.IsRequired = True
@@ -453,7 +453,7 @@ Namespace AccountingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
@@ -466,7 +466,7 @@ Namespace AccountingInfo
 				.Name = "BaseDeferredAmount"
 				.ColumnName = "BASE_DEFERRED_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Base Deferred"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -474,7 +474,7 @@ Namespace AccountingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
@@ -487,7 +487,7 @@ Namespace AccountingInfo
 				.Name = "Batch"
 				.ColumnName = "BATCH"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Batch"
 				.IsValueType = True
 				.IsRequired = True
@@ -498,7 +498,7 @@ Namespace AccountingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "BATCH_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 10
 			End With
 			Schema.Add(Batch)
@@ -509,7 +509,7 @@ Namespace AccountingInfo
 				.Name = "CalculatedCount"
 				.ColumnName = "CALCULATED_COUNT"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Calculated Count"
 				.IsValueType = True
 				.IsRequired = True
@@ -518,7 +518,7 @@ Namespace AccountingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "numeric"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = 0
 				' Counts run from 0 to 9999999999, ten digits. That exceeds Int32's 2147483647,
@@ -533,13 +533,13 @@ Namespace AccountingInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			Schema.Add(ChangedBy)
@@ -550,13 +550,13 @@ Namespace AccountingInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			Schema.Add(ChangedOn)
 
@@ -566,13 +566,13 @@ Namespace AccountingInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' ConcurrencyId is bounded to twelve digits, 0 to 999999999999.
 				.MaxValue = 999999999999 '(Upper Bound 999999999999)
@@ -585,14 +585,14 @@ Namespace AccountingInfo
 				.Name = "ControlCount"
 				.ColumnName = "CONTROL_COUNT"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Control Count"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "numeric"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = 0
 				.MaxValue = 9999999999 '(Upper Bound 9999999999)
@@ -605,14 +605,14 @@ Namespace AccountingInfo
 				.Name = "DebitAccount"
 				.ColumnName = "DEBIT_ACCOUNT"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Cash Account"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ACCOUNT_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 32
 			End With
 			Schema.Add(DebitAccount)
@@ -623,14 +623,14 @@ Namespace AccountingInfo
 				.Name = "MerchantId"
 				.ColumnName = "MERCHANT_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Merchant Id"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 30
 			End With
 			Schema.Add(MerchantId)
@@ -641,7 +641,7 @@ Namespace AccountingInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization"
 				.IsValueType = True
 				.IsRequired = True
@@ -653,7 +653,7 @@ Namespace AccountingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 8
 			End With
 			Schema.Add(OrganizationId)
@@ -664,7 +664,7 @@ Namespace AccountingInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Org Unit"
 				.IsValueType = True
 				.IsRequired = True
@@ -674,7 +674,7 @@ Namespace AccountingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 8
 			End With
 			Schema.Add(OrganizationUnitId)
@@ -685,14 +685,14 @@ Namespace AccountingInfo
 				.Name = "Xrate"
 				.ColumnName = "XRATE"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Exchange Rate"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "EXCHANGE_RATE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' Exchange rate is required and defaults to 1. Its range runs from -1000000000 to
 				' 1000000000.
 				.DefaultValue = 1
@@ -707,7 +707,7 @@ Namespace AccountingInfo
 				.Name = "XrateDate"
 				.ColumnName = "XRATE_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Exchange Date"
 				.IsValueType = True
 				.IsRequired = True
@@ -716,7 +716,7 @@ Namespace AccountingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			Schema.Add(XrateDate)
 
@@ -728,7 +728,7 @@ Namespace AccountingInfo
 				.Name = "CurrencyCode"
 				.ColumnName = "CURRENCY_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Currency"
 				.IsValueType = True
 				.IsRequired = True
@@ -740,7 +740,7 @@ Namespace AccountingInfo
 				.IsAvailableforAdvancedSearch = True
 				.Unicode = False
 				.TypeRef = "CURRENCY"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			Schema.Add(CurrencyCode)
 
@@ -752,13 +752,13 @@ Namespace AccountingInfo
 				.Name = "PaymentHandler"
 				.ColumnName = "PAYMENT_HANDLER_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Payment Handler"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 				'Setting parameters to retrieve the lookup collection for property PaymentHandler
 				.Parameters.Add(New CodeParameter("Subsystem", "CCP", False))
@@ -774,7 +774,7 @@ Namespace AccountingInfo
 				.Name = "ReceiptTypeCode"
 				.ColumnName = "RECEIPT_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Receipt Type"
 				.IsValueType = True
 				.IsRequired = True
@@ -784,7 +784,7 @@ Namespace AccountingInfo
 				.IsAvailableforAdvancedSearch = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 				'Setting parameters to retrieve the lookup collection for property ReceiptTypeCode
 				.Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
@@ -797,10 +797,10 @@ Namespace AccountingInfo
 			With ActualDifferenceAmount
 				.Name = "ActualDifferenceAmount"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Actual Difference Amount"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			Schema.Add(ActualDifferenceAmount)
 
@@ -809,10 +809,10 @@ Namespace AccountingInfo
 			With BaseDifferenceAmount
 				.Name = "BaseDifferenceAmount"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Difference"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			Schema.Add(BaseDifferenceAmount)
 
@@ -821,10 +821,10 @@ Namespace AccountingInfo
 			With DifferenceCount
 				.Name = "DifferenceCount"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Difference"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			Schema.Add(DifferenceCount)
 
@@ -833,10 +833,10 @@ Namespace AccountingInfo
 			With IsCreditCardReceipt
 				.Name = "IsCreditCardReceipt"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Is Credit Card Receipt"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			Schema.Add(IsCreditCardReceipt)
 
@@ -845,10 +845,10 @@ Namespace AccountingInfo
 			With IsEcheckReceipt
 				.Name = "IsEcheckReceipt"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Is Echeck Receipt"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			Schema.Add(IsEcheckReceipt)
 
@@ -857,10 +857,10 @@ Namespace AccountingInfo
 			With ReceiptTypeActualAmountDifference
 				.Name = "ReceiptTypeActualAmountDifference"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "ReceiptTypeActualAmountDifference"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			Schema.Add(ReceiptTypeActualAmountDifference)
 
@@ -869,10 +869,10 @@ Namespace AccountingInfo
 			With ReceiptTypeBaseAmountDifference
 				.Name = "ReceiptTypeBaseAmountDifference"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "ReceiptTypeBaseAmountDifference"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			Schema.Add(ReceiptTypeBaseAmountDifference)
 
@@ -881,10 +881,10 @@ Namespace AccountingInfo
 			With ReceiptTypeCountDifference
 				.Name = "ReceiptTypeCountDifference"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "ReceiptTypeCountDifference"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			Schema.Add(ReceiptTypeCountDifference)
 
@@ -893,10 +893,10 @@ Namespace AccountingInfo
 			With ReceiptTypeDepositAmount
 				.Name = "ReceiptTypeDepositAmount"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "ReceiptTypeDepositAmount"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			Schema.Add(ReceiptTypeDepositAmount)
 
@@ -905,10 +905,10 @@ Namespace AccountingInfo
 			With ReceiptTypeDescription
 				.Name = "ReceiptTypeDescription"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Receipt Type Description"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			Schema.Add(ReceiptTypeDescription)
 
@@ -917,10 +917,10 @@ Namespace AccountingInfo
 			With Vendor
 				.Name = "Vendor"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Vendor"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			Schema.Add(Vendor)
 
@@ -929,17 +929,17 @@ Namespace AccountingInfo
 			With BatchInfo
 				.Name = "BatchInfo"
 				.Type = GetType(AccountingInfo.ARBatch)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ListType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "BatchInfo"
 				.IsValueType = False
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(AccountingInfo.ARBatches)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Weak
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' The batch is matched on Batch alone, without the organization or unit keys. At
 				' most one batch is expected (MaxOccurs 1).
-				.Relationship.Add(New RelationshipPair("Batch", "Batch", True, TIMSS.Enumerations.ValuePropogationFlags.Always))
+				.Relationship.Add(New RelationshipPair("Batch", "Batch", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			Schema.Add(BatchInfo)
 
@@ -948,20 +948,20 @@ Namespace AccountingInfo
 			With Receipts
 				.Name = "Receipts"
 				.Type = GetType(AccountingInfo.ARReceipts)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ListType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.IsValueType = False
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(AccountingInfo.ARReceipts)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 0
 				' Receipts are a composite relationship matched on all five key parts, the same
 				' fields Fill filters by. Renaming any key property breaks these pairs.
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Composite
-				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.Always))
-				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.Always))
-				.Relationship.Add(New RelationshipPair("Batch", "Batch", True, TIMSS.Enumerations.ValuePropogationFlags.Always))
-				.Relationship.Add(New RelationshipPair("ReceiptTypeCode", "ReceiptTypeCode", True, TIMSS.Enumerations.ValuePropogationFlags.Always))
-				.Relationship.Add(New RelationshipPair("CurrencyCode", "CurrencyCode", True, TIMSS.Enumerations.ValuePropogationFlags.Always))
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
+				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("Batch", "Batch", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("ReceiptTypeCode", "ReceiptTypeCode", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("CurrencyCode", "CurrencyCode", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			Schema.Add(Receipts)
 
@@ -970,20 +970,20 @@ Namespace AccountingInfo
 			With ReceiptTypeInfo
 				.Name = "ReceiptTypeInfo"
 				.Type = GetType(AccountingInfo.ARReceiptType)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ListType
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Receipt Type Info"
 				.IsValueType = False
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(AccountingInfo.ARReceiptTypes)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Weak
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' Receipt type info is matched on organization, unit and receipt type but not
 				' currency. Details that differ only by currency therefore point to the same
 				' receipt type.
-				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.Always))
-				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.Always))
-				.Relationship.Add(New RelationshipPair("ReceiptTypeCode", "ReceiptTypeCode", True, TIMSS.Enumerations.ValuePropogationFlags.Always))
+				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("ReceiptTypeCode", "ReceiptTypeCode", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			Schema.Add(ReceiptTypeInfo)
 

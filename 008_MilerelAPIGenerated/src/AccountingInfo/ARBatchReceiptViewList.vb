@@ -183,7 +183,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piBatch, PropertyInfo)
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Batch"
 			.IsValueType = True
 		End With
@@ -195,7 +195,7 @@ Public Class ARBatchReceiptViewList
 			' TypeRef names the column's domain type. Batch uses BATCH_ID, and OrganizationId and
 			' OrganizationUnitId share ORG.
 			.TypeRef = "BATCH_ID"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		With DirectCast(piBatch, StringValuePropertyInfo)
@@ -203,7 +203,7 @@ Public Class ARBatchReceiptViewList
 			.MaxLength = 10
 			' Batch values are held in upper case. OrganizationId, OrganizationUnitId and
 			' MasterCustomerId follow the same rule.
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		  End With
 		oSchema.Add(piBatch)
@@ -218,7 +218,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piReceiptNumber, PropertyInfo)
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Receipt Number"
 			.IsValueType = True
 		End With
@@ -231,7 +231,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piReceiptNumber, PropertyInfo)
 			.TypeRef = "NUMERIC_ID"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		With DirectCast(piReceiptNumber, LongValuePropertyInfo)
@@ -252,7 +252,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piReceiptDate, PropertyInfo)
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Receipt Date"
 			.IsValueType = True
 		End With
@@ -263,7 +263,7 @@ Public Class ARBatchReceiptViewList
 		With DirectCast(piReceiptDate, PropertyInfo)
 			' ReceiptDate has no minimum or maximum set, unlike the numeric columns.
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		  End With
@@ -279,7 +279,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piBaseAmount, PropertyInfo)
 			.Type = GetType(Decimal)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Base Amount"
 			.IsValueType = True
 		End With
@@ -289,7 +289,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piBaseAmount, PropertyInfo)
 			.TypeRef = "AMOUNT"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		With DirectCast(piBaseAmount, DecimalValuePropertyInfo)
@@ -311,7 +311,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piMasterCustomerId, PropertyInfo)
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Master Customer Id"
 			.IsValueType = True
 		End With
@@ -321,7 +321,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piMasterCustomerId, PropertyInfo)
 			.TypeRef = "CUSTOMER_ID"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		With DirectCast(piMasterCustomerId, StringValuePropertyInfo)
@@ -330,7 +330,7 @@ Public Class ARBatchReceiptViewList
 			' parameter each time the schema is built. CInt throws if ParameterValue is not
 			' numeric text.
 			.MaxLength = CInt(Global.Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		  End With
 		oSchema.Add(piMasterCustomerId)
@@ -345,7 +345,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piSubCustomerId, PropertyInfo)
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Sub Customer Id"
 			.IsValueType = True
 		End With
@@ -355,7 +355,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piSubCustomerId, PropertyInfo)
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		With DirectCast(piSubCustomerId, IntegerValuePropertyInfo)
@@ -377,7 +377,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piPayorName, PropertyInfo)
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Payor Name"
 			.IsValueType = True
 		End With
@@ -387,7 +387,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piPayorName, PropertyInfo)
 			.TypeRef = "varchar"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		With DirectCast(piPayorName, StringValuePropertyInfo)
@@ -407,7 +407,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piCurrencyCode, PropertyInfo)
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Currency Code"
 			.IsValueType = True
 		End With
@@ -417,7 +417,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piCurrencyCode, PropertyInfo)
 			.TypeRef = "CURRENCY"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		With DirectCast(piCurrencyCode, StringValuePropertyInfo)
@@ -438,7 +438,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piExchangeRate, PropertyInfo)
 			.Type = GetType(Decimal)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Exchange Rate"
 			.IsValueType = True
 		End With
@@ -448,7 +448,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piExchangeRate, PropertyInfo)
 			.TypeRef = "EXCHANGE_RATE"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		With DirectCast(piExchangeRate, DecimalValuePropertyInfo)
@@ -469,7 +469,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piActualAmount, PropertyInfo)
 			.Type = GetType(Decimal)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Actual Amount"
 			.IsValueType = True
 		End With
@@ -479,7 +479,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piActualAmount, PropertyInfo)
 			.TypeRef = "AMOUNT"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		With DirectCast(piActualAmount, DecimalValuePropertyInfo)
@@ -499,7 +499,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piCheckReference, PropertyInfo)
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Check Reference"
 			.IsValueType = True
 		End With
@@ -509,7 +509,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piCheckReference, PropertyInfo)
 			.TypeRef = "varchar"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		With DirectCast(piCheckReference, StringValuePropertyInfo)
@@ -529,7 +529,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piCCReference, PropertyInfo)
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "CC Reference"
 			.IsValueType = True
 		End With
@@ -539,7 +539,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piCCReference, PropertyInfo)
 			.TypeRef = "CREDIT_CARD_NUMBER"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		With DirectCast(piCCReference, StringValuePropertyInfo)
@@ -559,7 +559,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piOrganizationId, PropertyInfo)
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Id"
 			.IsValueType = True
 		End With
@@ -569,13 +569,13 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piOrganizationId, PropertyInfo)
 			.TypeRef = "ORG"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		With DirectCast(piOrganizationId, StringValuePropertyInfo)
 			.MinLength = 0
 			.MaxLength = 8
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		  End With
 		oSchema.Add(piOrganizationId)
@@ -590,7 +590,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piOrganizationUnitId, PropertyInfo)
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Unit Id"
 			.IsValueType = True
 		End With
@@ -600,13 +600,13 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piOrganizationUnitId, PropertyInfo)
 			.TypeRef = "ORG"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		With DirectCast(piOrganizationUnitId, StringValuePropertyInfo)
 			.MinLength = 0
 			.MaxLength = 8
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		  End With
 		oSchema.Add(piOrganizationUnitId)
@@ -627,7 +627,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piReceiptTypeCode, PropertyInfo)
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.CodeValue
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Receipt Type Code"
 			.IsValueType = True
 		End With
@@ -636,7 +636,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piReceiptTypeCode, PropertyInfo)
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		With DirectCast(piReceiptTypeCode, CodePropertyInfo)
@@ -664,7 +664,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piReceiptStatusCode, PropertyInfo)
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.CodeValue
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Receipt Status Code"
 			.IsValueType = True
 		End With
@@ -673,7 +673,7 @@ Public Class ARBatchReceiptViewList
 		End With
 		With DirectCast(piReceiptStatusCode, PropertyInfo)
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		With DirectCast(piReceiptStatusCode, CodePropertyInfo)
@@ -693,9 +693,9 @@ Public Class ARBatchReceiptViewList
 		With DirectCast(piActualAmountString, PropertyInfo)
 			.Name = "ActualAmountString"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.IsValueType = True
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 		End With
 
 		  End With
@@ -707,9 +707,9 @@ Public Class ARBatchReceiptViewList
 		With DirectCast(piBaseAmountString, PropertyInfo)
 			.Name = "BaseAmountString"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.IsValueType = True
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 		End With
 
 		  End With

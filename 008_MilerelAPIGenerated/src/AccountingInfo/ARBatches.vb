@@ -245,7 +245,7 @@ Namespace AccountingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' Required even though it records who added the row. MaxLength 20 matches
@@ -254,7 +254,7 @@ Namespace AccountingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             myschema.Add(o)
@@ -266,13 +266,13 @@ Namespace AccountingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(dt)
 
@@ -282,7 +282,7 @@ Namespace AccountingInfo
                 .Name = "Batch"
                 .ColumnName = "BATCH"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Batch ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -295,7 +295,7 @@ Namespace AccountingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "BATCH_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 10
             End With
             myschema.Add(o)
@@ -306,7 +306,7 @@ Namespace AccountingInfo
                 .Name = "BatchDate"
                 .ColumnName = "BATCH_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Batch Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -314,7 +314,7 @@ Namespace AccountingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The default is computed once, when this schema is built, not each time a batch
                 ' is added. Date drops the time part, so a server time of 14:35 on a given day
                 ' gives 00:00 of that same day.
@@ -329,13 +329,13 @@ Namespace AccountingInfo
                 .Name = "CCSettledFlag"
                 .ColumnName = "CC_SETTLED_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Settled Credit Cards"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Defaults to False, so a new batch starts with card settlement off. PosFlag below
                 ' defaults the same way.
                 .DefaultValue = False
@@ -348,13 +348,13 @@ Namespace AccountingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             myschema.Add(o)
@@ -365,13 +365,13 @@ Namespace AccountingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(dt)
 
@@ -381,14 +381,14 @@ Namespace AccountingInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 2000
             End With
             myschema.Add(o)
@@ -400,13 +400,13 @@ Namespace AccountingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' The range 0 to 999999999999 is twelve digits and fits within Int64.
                 .MaxValue = 999999999999
@@ -419,7 +419,7 @@ Namespace AccountingInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -435,7 +435,7 @@ Namespace AccountingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 8
             End With
             myschema.Add(o)
@@ -446,7 +446,7 @@ Namespace AccountingInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -456,7 +456,7 @@ Namespace AccountingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 8
             End With
             myschema.Add(o)
@@ -467,14 +467,14 @@ Namespace AccountingInfo
                 .Name = "PosFlag"
                 .ColumnName = "POS_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "POS"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             myschema.Add(bln)
@@ -485,13 +485,13 @@ Namespace AccountingInfo
                 .Name = "PosPostalCode"
                 .ColumnName = "POS_POSTAL_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "POS Zip Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "POSTAL_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 15
             End With
             myschema.Add(o)
@@ -502,7 +502,7 @@ Namespace AccountingInfo
                 .Name = "PostDate"
                 .ColumnName = "POST_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Post Date"
                 .IsValueType = True
                 ' Unlike the key fields, the post date is read-only on insert only, so it can be
@@ -511,7 +511,7 @@ Namespace AccountingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(dt)
 
@@ -521,13 +521,13 @@ Namespace AccountingInfo
                 .Name = "PosCounty"
                 .ColumnName = "POS_COUNTY"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "POS County"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_CITY"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' MinLength 0 lets the county be left empty. Proper-case capitalization applies to
                 ' both PosCounty and PosCity.
                 .MinLength = 0
@@ -542,13 +542,13 @@ Namespace AccountingInfo
                 .Name = "PosCity"
                 .ColumnName = "POS_CITY"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "POS City"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_CITY"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 40
                 .Capitalization = CapitalizationRuleEnum.ProperCase
@@ -564,7 +564,7 @@ Namespace AccountingInfo
                 .Name = "BatchStatusCode"
                 .ColumnName = "BATCH_STATUS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Batch Status"
                 .IsValueType = True
                 ' Required code, looked up among subsystem FAR codes of type BATCH_STATUS.
@@ -573,7 +573,7 @@ Namespace AccountingInfo
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "FAR", False))
                 .Parameters.Add(New CodeParameter("Type", "BATCH_STATUS", False))
             End With
@@ -587,14 +587,14 @@ Namespace AccountingInfo
                 .Name = "BatchTypeCode"
                 .ColumnName = "BATCH_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Batch Type"
                 .IsValueType = True
                 .IsRequired = True
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "FAR", False))
                 .Parameters.Add(New CodeParameter("Type", "BATCH_TYPE", False))
             End With
@@ -608,7 +608,7 @@ Namespace AccountingInfo
                 .Name = "CurrentEditingOperator"
                 .ColumnName = "CURRENT_EDITING_OPERATOR"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Current Operator"
                 .IsValueType = True
                 ' Read-only on insert and update alike. Its user list, like EditingOperator's, is
@@ -617,7 +617,7 @@ Namespace AccountingInfo
                 .IsReadOnly.OnUpdate = True
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
                 .Parameters.Add(New CodeParameter("ORG_UNIT_ID", "OrganizationUnitId", True))
             End With
@@ -631,13 +631,13 @@ Namespace AccountingInfo
                 .Name = "EditingOperator"
                 .ColumnName = "EDITING_OPERATOR"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Operator"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
                 .Parameters.Add(New CodeParameter("ORG_UNIT_ID", "OrganizationUnitId", True))
             End With
@@ -651,13 +651,13 @@ Namespace AccountingInfo
                 .Name = "EditingUserGroup"
                 .ColumnName = "EDITING_USER_GROUP"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "User Group"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "GROUP_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
                 .Parameters.Add(New CodeParameter("ORG_UNIT_ID", "OrganizationUnitId", True))
             End With
@@ -671,12 +671,12 @@ Namespace AccountingInfo
                 .Name = "PosState"
                 .ColumnName = "POS_STATE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "POS State"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "STATE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' With the flag True, the second argument names a property of this batch, so the
                 ' state list follows PosCountryCode. The status and type lookups instead pass
                 ' fixed text with the flag False.
@@ -692,12 +692,12 @@ Namespace AccountingInfo
                 .Name = "PosCountryCode"
                 .ColumnName = "POS_COUNTRY_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "POS Country"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "COUNTRY_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(c)
 
@@ -709,12 +709,12 @@ Namespace AccountingInfo
                 .Name = "PosWarehouseId"
                 .ColumnName = "POS_WAREHOUSE_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "POS Warehouse"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The warehouse list is filtered by this batch's organization and unit, like the
                 ' user and group lookups above.
                 .Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
@@ -729,10 +729,10 @@ Namespace AccountingInfo
             With bln
                 .Name = "HasPermissionToOpenAndCloseBatch"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Has Permission to Open and Close Batch"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(bln)
 
@@ -741,10 +741,10 @@ Namespace AccountingInfo
             With bln
                 .Name = "HasPermissionToPostBatch"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Has Permission To PostBatch"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(bln)
 
@@ -753,10 +753,10 @@ Namespace AccountingInfo
             With bln
                 .Name = "IsDirectPostingBatch"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Is direct posting batch"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(bln)
 
@@ -766,10 +766,10 @@ Namespace AccountingInfo
             With d
                 .Name = "TotalActualAmountDifference"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total Actual Amount Difference"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(d)
 
@@ -778,10 +778,10 @@ Namespace AccountingInfo
             With d
                 .Name = "TotalActualCalculatedAmount"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total Actual Calculated Amount"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(d)
 
@@ -790,10 +790,10 @@ Namespace AccountingInfo
             With d
                 .Name = "TotalActualControlAmount"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total Actual Control Amount"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(d)
 
@@ -802,10 +802,10 @@ Namespace AccountingInfo
             With d
                 .Name = "TotalActualDeferredAmount"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total Actual Deferred Amount"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(d)
 
@@ -814,10 +814,10 @@ Namespace AccountingInfo
             With d
                 .Name = "TotalBaseCalculatedAmount"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Actual amount entered"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(d)
 
@@ -826,10 +826,10 @@ Namespace AccountingInfo
             With d
                 .Name = "TotalBaseControlAmount"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Amount to be entered"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(d)
 
@@ -838,10 +838,10 @@ Namespace AccountingInfo
             With d
                 .Name = "TotalBaseDeferredAmount"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Deferred Credit Cards"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(d)
 
@@ -850,10 +850,10 @@ Namespace AccountingInfo
             With d
                 .Name = "TotalBaseDifferenceAmount"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Difference"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(d)
 
@@ -863,10 +863,10 @@ Namespace AccountingInfo
             With n2
                 .Name = "TotalCalculatedCount"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Actual number entered"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(n2)
 
@@ -875,10 +875,10 @@ Namespace AccountingInfo
             With n2
                 .Name = "TotalControlCount"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Number to be entered"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(n2)
 
@@ -887,10 +887,10 @@ Namespace AccountingInfo
             With d
                 .Name = "TotalDepositAmount"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Deposit Amount"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(d)
 
@@ -899,10 +899,10 @@ Namespace AccountingInfo
             With n2
                 .Name = "TotalDifferenceCount"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Difference"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(n2)
 
@@ -911,10 +911,10 @@ Namespace AccountingInfo
             With n2
                 .Name = "TotalPendingReceipts"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Pending Receipts"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             myschema.Add(n2)
 
@@ -924,20 +924,20 @@ Namespace AccountingInfo
             With l
                 .Name = "BatchReceipts"
                 .Type = GetType(API.Generated.AccountingInfo.ARReceipts)
-                .PropertyType = PropertyTypeEnum.ChildListDefinition
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Batch Receipts"
                 .IsValueType = False
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 With .Relationship
                     .TargetCollectionInterface = GetType(API.Generated.AccountingInfo.ARReceipts)
                     .MinOccurs = 0
                     .MaxOccurs = 0
                     ' Reference relationship: receipts are joined on the three key fields, and
                     ' those values are copied from the batch to each receipt.
-                    .RelationshipType = RelationshipTypeEnum.Reference
-                    .Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.ParentToChild))
-                    .Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.ParentToChild))
-                    .Add(New RelationshipPair("Batch", "Batch", True, ValuePropogationFlags.ParentToChild))
+                    .RelationshipType = RelationshipTypeEnum.Prerequisite
+                    .Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Copy))
+                    .Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Copy))
+                    .Add(New RelationshipPair("Batch", "Batch", True, ValuePropogationFlags.Copy))
                 End With
             End With
             myschema.Add(l)
@@ -948,19 +948,19 @@ Namespace AccountingInfo
             With obj
                 .Name = "Details"
                 .Type = GetType(API.Generated.AccountingInfo.ARBatchDetails)
-                .PropertyType = PropertyTypeEnum.ChildListDefinition
+                .PropertyType = PropertyTypeEnum.List
                 .IsValueType = False
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Exposed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 With .Relationship
                     .TargetCollectionInterface = GetType(API.Generated.AccountingInfo.ARBatchDetails)
                     .MinOccurs = 0
                     .MaxOccurs = 0
                     ' Composite, unlike the Reference link to BatchReceipts above. It uses the
                     ' same three key fields, copied from the batch to each detail.
-                    .RelationshipType = RelationshipTypeEnum.Composite
-                    .Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.ParentToChild))
-                    .Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.ParentToChild))
-                    .Add(New RelationshipPair("Batch", "Batch", True, ValuePropogationFlags.ParentToChild))
+                    .RelationshipType = RelationshipTypeEnum.Cascading
+                    .Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Copy))
+                    .Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Copy))
+                    .Add(New RelationshipPair("Batch", "Batch", True, ValuePropogationFlags.Copy))
                 End With
             End With
             myschema.Add(obj)

@@ -36,7 +36,7 @@ Public Class AREcheckReqAnswers
         _logger.Debug("Entering InitializeClass()")
         ' A name that is already set is kept. Only an empty name is replaced with the class name.
         If Name.Length = 0 Then Name = "AREcheckReqAnswers"
-        MilerelNamespace = NamespaceEnum.Generated
+        MilerelNamespace = NamespaceEnum.CustomerInfo
         ' _List must be assigned before _ListType, because the mapped type is looked up from it.
         ' The same ordering applies to _Item and _ItemType below.
         _List = GetType(AREcheckReqAnswers)
@@ -148,14 +148,14 @@ Public Class AREcheckReqAnswers
                 .Name = "ActualAmount",
                 .ColumnName = "ACTUAL_AMOUNT",
                 .Type = GetType(Decimal),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Actual Amount",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "AMOUNT",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinValue = 0D,
                 .MaxValue = 9999999999999.99D
         }
@@ -166,14 +166,14 @@ Public Class AREcheckReqAnswers
                 .Name = "AddedBy",
                 .ColumnName = "ADDOPER",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Added By",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "USER_ID",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 20
         }
@@ -182,14 +182,14 @@ Public Class AREcheckReqAnswers
                 .Name = "AddedOn",
                 .ColumnName = "ADDDATE",
                 .Type = GetType(Date),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Added On",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = AccessModifiers.PublicRead
+                .AccessModifier = AccessModifiers.Public
         }
         ' The default is taken once, when the schema is built. A schema object still in use after
         ' midnight keeps giving the earlier day's date.
@@ -201,7 +201,7 @@ Public Class AREcheckReqAnswers
                 .Name = "Address1",
                 .ColumnName = "ADDRESS_1",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Address 1",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -209,7 +209,7 @@ Public Class AREcheckReqAnswers
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "ADDRESS_LINE",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 80
         }
@@ -218,27 +218,27 @@ Public Class AREcheckReqAnswers
                 .Name = "AnswerTimestamp",
                 .ColumnName = "ANS_TIMESTAMP",
                 .Type = GetType(Date),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Answer Timestamp",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = AccessModifiers.PublicRead
+                .AccessModifier = AccessModifiers.Public
         }
         _Schema.Add(AnswerTimestamp)
         Dim Application As New StringValuePropertyInfo With {
                 .Name = "Application",
                 .ColumnName = "APPLICATION",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Application",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "APPLICATION_CODE_MEDIUM",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 120
         }
@@ -247,26 +247,26 @@ Public Class AREcheckReqAnswers
                 .Name = "ApprovedFlag",
                 .ColumnName = "APPROVED_FLAG",
                 .Type = GetType(Boolean),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Approved Flag",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "YES_NO",
-                .AccessModifier = AccessModifiers.PublicRead
+                .AccessModifier = AccessModifiers.Public
         }
         _Schema.Add(ApprovedFlag)
         Dim AuthReference As New StringValuePropertyInfo With {
                 .Name = "AuthReference",
                 .ColumnName = "AUTH_REFERENCE",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Auth Reference",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "RECEIPT_REFERENCE",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 30
         }
@@ -275,14 +275,14 @@ Public Class AREcheckReqAnswers
                 .Name = "BankAccountNumber",
                 .ColumnName = "BANK_ACCOUNT_NUMBER",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Account Number",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 19
         }
@@ -291,13 +291,13 @@ Public Class AREcheckReqAnswers
                 .Name = "BankAccountTypeCode",
                 .ColumnName = "BANK_ACCOUNT_TYPE_CODE",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Account Type",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "CODE_CODE",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 1
         }
@@ -306,14 +306,14 @@ Public Class AREcheckReqAnswers
                 .Name = "BankRoutingNumber",
                 .ColumnName = "BANK_ROUTING_NUMBER",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Routing Number",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 9
         }
@@ -324,14 +324,14 @@ Public Class AREcheckReqAnswers
                 .Name = "BaseAmount",
                 .ColumnName = "BASE_AMOUNT",
                 .Type = GetType(Decimal),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Base Amount",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "AMOUNT",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinValue = 0D,
                 .MaxValue = 9999999999999.99D
         }
@@ -340,14 +340,14 @@ Public Class AREcheckReqAnswers
                 .Name = "Batch",
                 .ColumnName = "BATCH",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Batch",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "BATCH_ID",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 10
         }
@@ -356,26 +356,26 @@ Public Class AREcheckReqAnswers
                 .Name = "BirthDate",
                 .ColumnName = "BIRTH_DATE",
                 .Type = GetType(Date),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Date of Birth",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = AccessModifiers.PublicRead
+                .AccessModifier = AccessModifiers.Public
         }
         _Schema.Add(BirthDate)
         Dim ChangedBy As New StringValuePropertyInfo With {
                 .Name = "ChangedBy",
                 .ColumnName = "MODOPER",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Changed By",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "USER_ID",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 20
         }
@@ -384,26 +384,26 @@ Public Class AREcheckReqAnswers
                 .Name = "ChangedOn",
                 .ColumnName = "MODDATE",
                 .Type = GetType(Date),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Changed On",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = AccessModifiers.PublicRead
+                .AccessModifier = AccessModifiers.Public
         }
         _Schema.Add(ChangedOn)
         Dim CheckNumber As New StringValuePropertyInfo With {
                 .Name = "CheckNumber",
                 .ColumnName = "CHECK_NUMBER",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Check Number",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 7
         }
@@ -412,13 +412,13 @@ Public Class AREcheckReqAnswers
                 .Name = "CheckTypeCode",
                 .ColumnName = "CHECK_TYPE_CODE",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Check Type",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "CODE_CODE",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 24
         }
@@ -427,7 +427,7 @@ Public Class AREcheckReqAnswers
                 .Name = "City",
                 .ColumnName = "CITY",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "City",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -435,7 +435,7 @@ Public Class AREcheckReqAnswers
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "ADDRESS_CITY",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 40
         }
@@ -444,13 +444,13 @@ Public Class AREcheckReqAnswers
                 .Name = "Comments",
                 .ColumnName = "COMMENTS",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Comments",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 21
         }
@@ -461,14 +461,14 @@ Public Class AREcheckReqAnswers
                 .Name = "ConcurrencyId",
                 .ColumnName = "CONCURRENCY_ID",
                 .Type = GetType(Long),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Concurrency Id",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "CONCURRENCY_ID",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .DefaultValue = 0,
                 .MinValue = -999999999999,
                 .MaxValue = 999999999999
@@ -478,13 +478,13 @@ Public Class AREcheckReqAnswers
                 .Name = "CountryCode",
                 .ColumnName = "COUNTRY_CODE",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Country Code",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "COUNTRY_CODE",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 5
         }
@@ -493,14 +493,14 @@ Public Class AREcheckReqAnswers
                 .Name = "CurrencyCode",
                 .ColumnName = "CURRENCY_CODE",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Currency Code",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "CURRENCY",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 6
         }
@@ -509,13 +509,13 @@ Public Class AREcheckReqAnswers
                 .Name = "DriversLicenseNumber",
                 .ColumnName = "DRIVERS_LICENSE_NO",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Drivers License Number",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 20
         }
@@ -524,13 +524,13 @@ Public Class AREcheckReqAnswers
                 .Name = "DriversLicenseStateCode",
                 .ColumnName = "DRIVERS_LICENSE_STATE_CODE",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "State Issued",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 2
         }
@@ -543,7 +543,7 @@ Public Class AREcheckReqAnswers
             .Name = "EcheckReqAnswerId"
             .ColumnName = "ECHECK_REQ_ANS_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.PersistentProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Echeck Req Answer Id"
             .IsAutoNumbered = True
             .IsValueType = True
@@ -556,7 +556,7 @@ Public Class AREcheckReqAnswers
             .IsNumberGeneratedUpfront = True
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.PublicRead
+            .AccessModifier = AccessModifiers.Public
             ' Ids run from 0 to 999999999999. Negative values are outside the declared range,
             ' unlike ReceiptNumber and SettlementNumber, which allow them.
             .MinValue = 0
@@ -567,13 +567,13 @@ Public Class AREcheckReqAnswers
                 .Name = "EmailAddress",
                 .ColumnName = "EMAIL_ADDRESS",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Email Address",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "EMAIL_ADDRESS",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 100
         }
@@ -582,13 +582,13 @@ Public Class AREcheckReqAnswers
                 .Name = "ErrorCode",
                 .ColumnName = "ERROR_CODE",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Error Code",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 10
         }
@@ -597,13 +597,13 @@ Public Class AREcheckReqAnswers
                 .Name = "FederalTaxId",
                 .ColumnName = "FEDERAL_TAX_ID",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Federal Tax Id",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 11
         }
@@ -612,13 +612,13 @@ Public Class AREcheckReqAnswers
                 .Name = "LogMessage",
                 .ColumnName = "LOG_MESSAGE",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Log Message",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 2000
         }
@@ -631,14 +631,14 @@ Public Class AREcheckReqAnswers
                 .Name = "MasterCustomerId",
                 .ColumnName = "MASTER_CUSTOMER_ID",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Master Customer Id",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "CUSTOMER_ID",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
         }
@@ -647,14 +647,14 @@ Public Class AREcheckReqAnswers
                 .Name = "MerchantId",
                 .ColumnName = "MERCHANT_ID",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Merchant Id",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 30
         }
@@ -663,14 +663,14 @@ Public Class AREcheckReqAnswers
                 .Name = "Name",
                 .ColumnName = "NAME",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Name",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "FULL_NAME",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 80
         }
@@ -679,14 +679,14 @@ Public Class AREcheckReqAnswers
                 .Name = "OrganizationId",
                 .ColumnName = "ORG_ID",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Organization Id",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "ORG",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 8
         }
@@ -695,14 +695,14 @@ Public Class AREcheckReqAnswers
                 .Name = "OrganizationUnitId",
                 .ColumnName = "ORG_UNIT_ID",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Organization Unit Id",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "ORG",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 8
         }
@@ -714,27 +714,27 @@ Public Class AREcheckReqAnswers
                 .Name = "PaymentHandler",
                 .ColumnName = "PAYMENT_HANDLER",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Payment Handler",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "CODE_CODE",
-                .AccessModifier = AccessModifiers.PublicRead
+                .AccessModifier = AccessModifiers.Public
         }
         _Schema.Add(PaymentHandler)
         Dim PhoneNumber As New StringValuePropertyInfo With {
                 .Name = "PhoneNumber",
                 .ColumnName = "PHONE_NUMBER",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Phone Number",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 100
         }
@@ -743,7 +743,7 @@ Public Class AREcheckReqAnswers
                 .Name = "PostalCode",
                 .ColumnName = "POSTAL_CODE",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Postal Code",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -751,7 +751,7 @@ Public Class AREcheckReqAnswers
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "POSTAL_CODE",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 15
         }
@@ -761,14 +761,14 @@ Public Class AREcheckReqAnswers
                 .Name = "ReceiptNumber",
                 .ColumnName = "RECEIPT_NO",
                 .Type = GetType(Long),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Receipt Number",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "NUMERIC_ID",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinValue = -999999999999,
                 .MaxValue = 999999999999
         }
@@ -777,13 +777,13 @@ Public Class AREcheckReqAnswers
                 .Name = "RejectReason",
                 .ColumnName = "REJECT_REASON",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Reject Reason",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 650
         }
@@ -792,27 +792,27 @@ Public Class AREcheckReqAnswers
                 .Name = "ReqStatusCode",
                 .ColumnName = "REQ_STATUS_CODE",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "CODE_CODE",
-                .AccessModifier = AccessModifiers.PublicRead
+                .AccessModifier = AccessModifiers.Public
         }
         _Schema.Add(ReqStatusCode)
         Dim ReqTimestamp As New DateValuePropertyInfo With {
                 .Name = "ReqTimestamp",
                 .ColumnName = "REQ_TIMESTAMP",
                 .Type = GetType(Date),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Req Timestamp",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = AccessModifiers.PublicRead
+                .AccessModifier = AccessModifiers.Public
         }
         ' Same as AddedOn: the default date is fixed when InitializeSchema runs, not when a row is
         ' created.
@@ -822,28 +822,28 @@ Public Class AREcheckReqAnswers
                 .Name = "ReqTypeCode",
                 .ColumnName = "REQ_TYPE_CODE",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Req Type Code",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "CODE_CODE",
-                .AccessModifier = AccessModifiers.PublicRead
+                .AccessModifier = AccessModifiers.Public
         }
         _Schema.Add(ReqTypeCode)
         Dim Requester As New StringValuePropertyInfo With {
                 .Name = "Requester",
                 .ColumnName = "REQUESTER",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Requester",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "USER_ID",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 20
         }
@@ -852,13 +852,13 @@ Public Class AREcheckReqAnswers
                 .Name = "RequesterIpAddress",
                 .ColumnName = "REQUESTER_IP_ADDRESS",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Requester Ip Address",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 30
         }
@@ -867,13 +867,13 @@ Public Class AREcheckReqAnswers
                 .Name = "ResponseCode",
                 .ColumnName = "RESPONSE_CODE",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Response Code",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 20
         }
@@ -882,13 +882,13 @@ Public Class AREcheckReqAnswers
                 .Name = "ResponseMessage",
                 .ColumnName = "RESPONSE_MESSAGE",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Response Message",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 650
         }
@@ -897,14 +897,14 @@ Public Class AREcheckReqAnswers
                 .Name = "SettlementNumber",
                 .ColumnName = "SETTLEMENT_NO",
                 .Type = GetType(Long),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Settlement Number",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "NUMERIC_ID",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinValue = -999999999999,
                 .MaxValue = 999999999999
         }
@@ -913,7 +913,7 @@ Public Class AREcheckReqAnswers
                 .Name = "State",
                 .ColumnName = "STATE",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "State",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -921,7 +921,7 @@ Public Class AREcheckReqAnswers
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "STATE_CODE",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 40
         }
@@ -931,14 +931,14 @@ Public Class AREcheckReqAnswers
                 .Name = "SubCustomerId",
                 .ColumnName = "SUB_CUSTOMER_ID",
                 .Type = GetType(Integer),
-                .PropertyType = PropertyTypeEnum.PersistentProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Sub Customer Id",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "SUB_SEQUENCE",
-                .AccessModifier = AccessModifiers.PublicRead,
+                .AccessModifier = AccessModifiers.Public,
                 .MinValue = -999,
                 .MaxValue = 999
         }

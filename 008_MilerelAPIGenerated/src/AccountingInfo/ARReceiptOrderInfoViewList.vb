@@ -314,7 +314,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "ReceiptNumber"
 			.ColumnName="RECEIPT_NO"
 			.Type = GetType(System.Int64)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Receipt Number"
 			.IsValueType = True
 			' Key part 1 of 3; Fill supplies receipt, order and line in this same key order.
@@ -336,7 +336,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "OrganizationId"
 			.ColumnName="ORG_ID"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -349,7 +349,7 @@ Public Class ARReceiptOrderInfoViewList
 			.MaxLength = 8
 			' Upper capitalization applies to the ID and code columns; the name and reference
 			' columns set no rule.
-			.Capitalization = CapitalizationRuleEnum.Upper
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(propOrganizationId)
 
@@ -359,7 +359,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "OrganizationUnitId"
 			.ColumnName="ORG_UNIT_ID"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Unit Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -368,7 +368,7 @@ Public Class ARReceiptOrderInfoViewList
 			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 8
-			.Capitalization = CapitalizationRuleEnum.Upper
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(propOrganizationUnitId)
 
@@ -378,7 +378,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "Batch"
 			.ColumnName="BATCH"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Batch"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -387,7 +387,7 @@ Public Class ARReceiptOrderInfoViewList
 			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 10
-			.Capitalization = CapitalizationRuleEnum.Upper
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(propBatch)
 
@@ -397,7 +397,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "ReceiptBaseAmount"
 			.ColumnName="RECEIPT_BASE_AMOUNT"
 			.Type = GetType(System.Decimal)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Receipt Base Amount"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -417,7 +417,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "CurrencyCode"
 			.ColumnName="CURRENCY_CODE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Currency Code"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -435,7 +435,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "ReceiptActualAmount"
 			.ColumnName="RECEIPT_ACTUAL_AMOUNT"
 			.Type = GetType(System.Decimal)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Receipt Actual Amount"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -453,7 +453,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "PayorMasterCustomer"
 			.ColumnName="PAYOR_MAST_CUST"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Payor Master Customer"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -465,7 +465,7 @@ Public Class ARReceiptOrderInfoViewList
 			' rather than a fixed number, and CInt throws if the stored value is not numeric,
 			' which stops schema setup.
 			.MaxLength =  CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-			.Capitalization = CapitalizationRuleEnum.Upper
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(propPayorMasterCustomer)
 
@@ -475,7 +475,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "PayorSubCustomer"
 			.ColumnName="PAYOR_SUB_CUST"
 			.Type = GetType(System.Int32)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Payor Sub Customer"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -495,7 +495,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "PayorLabelName"
 			.ColumnName="PAYOR_LABEL_NAME"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Payor Label Name"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -513,7 +513,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "PayorLastFirstName"
 			.ColumnName="PAYOR_LAST_FIRST_NAME"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Payor Last First Name"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -531,7 +531,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "PayorSearchName"
 			.ColumnName="PAYOR_SEARCH_NAME"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Payor Search Name"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -549,7 +549,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "BillMasterCustomerId"
 			.ColumnName="BILL_MASTER_CUSTOMER_ID"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Bill Master Customer Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -560,7 +560,7 @@ Public Class ARReceiptOrderInfoViewList
 			' Same CUSTOMER_ID_LENGTH rule as the payor ID; all four master customer ID columns
 			' must stay in step.
 			.MaxLength =  CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-			.Capitalization = CapitalizationRuleEnum.Upper
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(propBillMasterCustomerId)
 
@@ -570,7 +570,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "BillSubCustomerId"
 			.ColumnName="BILL_SUB_CUSTOMER_ID"
 			.Type = GetType(System.Int32)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Bill Sub Customer Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -588,7 +588,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "OrderNumber"
 			.ColumnName="ORDER_NO"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Number"
 			.IsValueType = True
 			' Key part 2 of 3, passed to the filter as text without conversion.
@@ -608,7 +608,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "OrderLineNumber"
 			.ColumnName="ORDER_LINE_NO"
 			.Type = GetType(System.Decimal)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Line Number"
 			.IsValueType = True
 			' Key part 3 of 3; a Decimal key, so a line number may carry a fraction.
@@ -629,7 +629,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "ProductId"
 			.ColumnName="PRODUCT_ID"
 			.Type = GetType(System.Int64)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Product Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -647,7 +647,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "ParentProduct"
 			.ColumnName="PARENT_PRODUCT"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Parent Product"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -665,7 +665,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "ProductCode"
 			.ColumnName="PRODUCT_CODE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Product Code"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -683,7 +683,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "OrderLineDescription"
 			.ColumnName="ORDER_LINE_DESCRIPTION"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Line Description"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -701,7 +701,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "OrderBaseAmount"
 			.ColumnName="ORDER_BASE_AMOUNT"
 			.Type = GetType(System.Decimal)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Base Amount"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -719,7 +719,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "OrderBillMasterCustomer"
 			.ColumnName="ORDER_BILL_MAST_CUST"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Bill Master Customer"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -729,7 +729,7 @@ Public Class ARReceiptOrderInfoViewList
 			.MinLength = 0
 			' Same CUSTOMER_ID_LENGTH rule as the other master customer ID columns.
 			.MaxLength =  CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-			.Capitalization = CapitalizationRuleEnum.Upper
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(propOrderBillMasterCustomer)
 
@@ -739,7 +739,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "OrderBillSubCustomer"
 			.ColumnName="ORDER_BILL_SUB_CUST"
 			.Type = GetType(System.Int32)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Bill Sub Customer"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -757,7 +757,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "OrderBillLabelName"
 			.ColumnName="ORDER_BILL_LABEL_NAME"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Bill Label Name"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -775,7 +775,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "OrderBillLastFirstName"
 			.ColumnName="ORDER_BILL_LAST_FIRST_NAME"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Bill Last First Name"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -793,7 +793,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "OrderBillSearchName"
 			.ColumnName="ORDER_BILL_SEARCH_NAME"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Bill Search Name"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -811,7 +811,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "OrderShipMasterCustomer"
 			.ColumnName="ORDER_SHIP_MAST_CUST"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Ship Master Customer"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -821,7 +821,7 @@ Public Class ARReceiptOrderInfoViewList
 			.MinLength = 0
 			' Same CUSTOMER_ID_LENGTH rule as the other master customer ID columns.
 			.MaxLength =  CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-			.Capitalization = CapitalizationRuleEnum.Upper
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(propOrderShipMasterCustomer)
 
@@ -831,7 +831,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "OrderShipSubCustomer"
 			.ColumnName="ORDER_SHIP_SUB_CUST"
 			.Type = GetType(System.Int32)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Ship Sub Customer"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -849,7 +849,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "OrderShipLabelName"
 			.ColumnName="ORDER_SHIP_LABEL_NAME"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Ship Label Name"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -867,7 +867,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "OrderShipLastFirstName"
 			.ColumnName="ORDER_SHIP_LAST_FIRST_NAME"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Ship Last First Name"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -885,7 +885,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "ReceiptStatusDate"
 			.ColumnName="RECEIPT_STATUS_DATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Receipt Status Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -901,7 +901,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "Application"
 			.ColumnName="APPLICATION"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Application"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -910,7 +910,7 @@ Public Class ARReceiptOrderInfoViewList
 			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 120
-			.Capitalization = CapitalizationRuleEnum.Upper
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(propApplication)
 
@@ -920,7 +920,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "PostedFlag"
 			.ColumnName="POSTED_FLAG"
 			.Type = GetType(System.Boolean)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Posted Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -938,7 +938,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "ReceiptReference"
 			.ColumnName="RECEIPT_REFERENCE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Receipt Reference"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -956,7 +956,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "POReference"
 			.ColumnName="PO_REFERENCE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "PO Reference"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -974,7 +974,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "CheckReference"
 			.ColumnName="CHECK_REFERENCE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Check Reference"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -992,7 +992,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "CCReference"
 			.ColumnName="CC_REFERENCE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "CC Reference"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -1010,7 +1010,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "CCExpirationDate"
 			.ColumnName="CC_EXPIRATION_DATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "CC Expiration Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -1026,7 +1026,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "CCName"
 			.ColumnName="CC_NAME"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "CC Name"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -1044,7 +1044,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "CCCity"
 			.ColumnName="CC_CITY"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "CC City"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -1054,7 +1054,7 @@ Public Class ARReceiptOrderInfoViewList
 			.MinLength = 0
 			.MaxLength = 40
 			' Proper capitalization, unlike the upper-cased state and country codes beside it.
-			.Capitalization = CapitalizationRuleEnum.Proper
+			.Capitalization = CapitalizationRuleEnum.ProperCase
 		End With
 		oSchema.Add(propCCCity)
 
@@ -1064,7 +1064,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "CCState"
 			.ColumnName="CC_STATE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "CC State"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -1073,7 +1073,7 @@ Public Class ARReceiptOrderInfoViewList
 			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 40
-			.Capitalization = CapitalizationRuleEnum.Upper
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(propCCState)
 
@@ -1083,7 +1083,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "CCPostalCode"
 			.ColumnName="CC_POSTAL_CODE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "CC Postal Code"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -1101,7 +1101,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "CCCountryCode"
 			.ColumnName="CC_COUNTRY_CODE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "CC Country Code"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -1110,7 +1110,7 @@ Public Class ARReceiptOrderInfoViewList
 			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 5
-			.Capitalization = CapitalizationRuleEnum.Upper
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(propCCCountryCode)
 
@@ -1120,7 +1120,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "CCAuthorization"
 			.ColumnName="CC_AUTHORIZATION"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "CC Authorization"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -1138,7 +1138,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "CCManualAuthFlag"
 			.ColumnName="CC_MANUAL_AUTH_FLAG"
 			.Type = GetType(System.Boolean)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "CC Manual Auth Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -1154,7 +1154,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "CCIssuerNumber"
 			.ColumnName="CC_ISSUER_NO"
 			.Type = GetType(System.Decimal)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "CC Issuer Number"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -1172,7 +1172,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "CCStartDate"
 			.ColumnName="CC_START_DATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "CC Start Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -1189,7 +1189,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "CCSettlementNumber"
 			.ColumnName="CC_SETTLEMENT_NO"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "CC Settlement Number"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -1209,7 +1209,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Type = GetType(System.String)
 			' A LookupValue rather than a DataValue, so no length bounds are set and the valid
 			' values come from the named lookup.
-			.PropertyType = PropertyTypeEnum.LookupValue
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Receipt Type Code"
 			.IsValueType = True
 			.Unicode = false
@@ -1231,7 +1231,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "ProductTypeCode"
 			.ColumnName="PRODUCT_TYPE_CODE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.LookupValue
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Product Type Code"
 			.IsValueType = True
 			.Unicode = false
@@ -1251,7 +1251,7 @@ Public Class ARReceiptOrderInfoViewList
 			.Name = "ReceiptStatusCode"
 			.ColumnName="RECEIPT_STATUS_CODE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.LookupValue
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Receipt Status Code"
 			.IsValueType = True
 			.Unicode = false

@@ -105,7 +105,7 @@ Namespace AccountingInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "Active_Flag"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -124,7 +124,7 @@ Namespace AccountingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 ' AddedBy is required and allows at most 20 characters, the same limit as
@@ -145,7 +145,7 @@ Namespace AccountingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 ' AddedOn is required, while ChangedOn below is optional.
@@ -163,7 +163,7 @@ Namespace AccountingInfo
                 .Name = "CCLength"
                 .ColumnName = "CC_LENGTH"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Credit Card Length"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -179,7 +179,7 @@ Namespace AccountingInfo
                 .Name = "CCStartDigits"
                 .ColumnName = "CC_START_DIGITS"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Start Digits"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -195,7 +195,7 @@ Namespace AccountingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 ' ChangedBy is optional, unlike AddedBy.
@@ -214,7 +214,7 @@ Namespace AccountingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 ' ChangedOn is optional, unlike AddedOn.
@@ -231,7 +231,7 @@ Namespace AccountingInfo
                 .Name = "DRATATIXAoReceipt"
                 .ColumnName = "USR_Y_AO_RECEIPT"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Y Ao Receipt"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -248,7 +248,7 @@ Namespace AccountingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -268,7 +268,7 @@ Namespace AccountingInfo
                 .Name = "CreditCardReceiptFlag"
                 .ColumnName = "CREDIT_CARD_RECEIPT_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Credit Card Receipt"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -285,7 +285,7 @@ Namespace AccountingInfo
                 .Name = "DefaultForNewBatchFlag"
                 .ColumnName = "DEFAULT_FOR_NEW_BATCH_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Default for New Batch"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -302,7 +302,7 @@ Namespace AccountingInfo
                 .Name = "Description"
                 .ColumnName = "DESCR"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 ' Description is required. WebDescription below is required as well and uses the
@@ -321,7 +321,7 @@ Namespace AccountingInfo
                 .Name = "DisplayOrder"
                 .ColumnName = "DISPLAY_ORDER"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Display Order"
                 .IsValueType = True
                 .IsRequired = True
@@ -342,7 +342,7 @@ Namespace AccountingInfo
                 .Name = "eCheckReceiptFlag"
                 .ColumnName = "ECHECK_RECEIPT_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "eCheck Receipt"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -358,7 +358,7 @@ Namespace AccountingInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -380,7 +380,7 @@ Namespace AccountingInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -401,7 +401,7 @@ Namespace AccountingInfo
                 .Name = "ReceiptTypeCode"
                 .ColumnName = "RECEIPT_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Receipt Type"
                 .IsValueType = True
                 .IsRequired = True
@@ -422,7 +422,7 @@ Namespace AccountingInfo
                 .Name = "ValidateCheckDigitFlag"
                 .ColumnName = "VALIDATE_CHECK_DIGIT_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Validate Check Digit"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -439,7 +439,7 @@ Namespace AccountingInfo
                 .Name = "WebDescription"
                 .ColumnName = "WEB_DESCR"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Web Description"
                 .IsValueType = True
                 .IsRequired = True
@@ -456,7 +456,7 @@ Namespace AccountingInfo
                 .Name = "WebUsage"
                 .ColumnName = "WEB_USAGE"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Web Usage"
                 .IsValueType = True
                 .IsRequired = True
@@ -480,7 +480,7 @@ Namespace AccountingInfo
                 .Name = "Availability"
                 .ColumnName = "AVAILABILITY_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Availability"
                 .IsValueType = True
                 .IsRequired = True
@@ -502,7 +502,7 @@ Namespace AccountingInfo
                 .Name = "CreditCardTypeCode"
                 .ColumnName = "CREDIT_CARD_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Credit Card Type"
                 .IsValueType = True
                 .Unicode = False
@@ -523,7 +523,7 @@ Namespace AccountingInfo
                 .Name = "PaymentHandler"
                 .ColumnName = "PAYMENT_HANDLER_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Payment Handler"
                 .IsValueType = True
                 .Unicode = False
@@ -541,7 +541,7 @@ Namespace AccountingInfo
             With oSwitchOrSoloCardFlag
                 .Name = "SwitchOrSoloCardFlag"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Switch Or Solo Card"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -556,7 +556,7 @@ Namespace AccountingInfo
                 ' This list holds GLCashAccounts reached through the key pairs below, not a column
                 ' of FAR_RECEIPT_TYPE.
                 .Type = GetType(GLCashAccounts)
-                .PropertyType = PropertyTypeEnum.ListProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "GL Cash Account Info"
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
@@ -566,9 +566,9 @@ Namespace AccountingInfo
                 .Relationship.RelationshipType = RelationshipTypeEnum.OneToOne
                 ' Each pair maps a parent key property to the child property of the same name.
                 ' Together the three pairs cover the whole key, at positions 1 to 3.
-                .Relationship.Add( New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Create_GetByKey_Update) )
-                .Relationship.Add( New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Create_GetByKey_Update) )
-                .Relationship.Add( New RelationshipPair("ReceiptTypeCode", "ReceiptTypeCode", True, ValuePropogationFlags.Create_GetByKey_Update) )
+                .Relationship.Add( New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Copy) )
+                .Relationship.Add( New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Copy) )
+                .Relationship.Add( New RelationshipPair("ReceiptTypeCode", "ReceiptTypeCode", True, ValuePropogationFlags.Copy) )
             End With
             objSchema.Add(oGLCashAccounts)
             #End Region 'GLCashAccounts

@@ -247,7 +247,7 @@ Public Class ARReceipts
 				.Name = "ActualAmount"
 				.ColumnName = "ACTUAL_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Receipt Amount"
 				.IsValueType = True
 				' ActualAmount is required and has no default, so a new receipt fails validation
@@ -256,7 +256,7 @@ Public Class ARReceipts
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The receipt amount must be zero or more. The other amount fields allow negatives
 				' down to -9999999999999.99.
 				.MinValue = 0.0
@@ -271,13 +271,13 @@ Public Class ARReceipts
 				.Name = "ActualDeferredAmount"
 				.ColumnName = "ACTUAL_DEFERRED_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Receipt Deferred"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' Defaults to 0, so a receipt without deferred activity still passes range
 				' validation.
 				.DefaultValue = 0
@@ -291,13 +291,13 @@ Public Class ARReceipts
 				.Name = "ActualDepositAmount"
 				.ColumnName = "ACTUAL_DEPOSIT_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Receipt Deposit"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
@@ -311,14 +311,14 @@ Public Class ARReceipts
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' AddedBy is required, while ChangedBy below is not. A new receipt must carry its
 				' creator.
 				.MaxLength = 20
@@ -332,13 +332,13 @@ Public Class ARReceipts
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objDateProperty)
 
@@ -347,14 +347,14 @@ Public Class ARReceipts
 				.Name = "Application"
 				.ColumnName = "APPLICATION"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Application"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "APPLICATION_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The Application code is required and limited to 12 characters.
 				.MaxLength = 12
 			End With
@@ -365,13 +365,13 @@ Public Class ARReceipts
 				.Name = "AuthorizationRecyclingEndDate"
 				.ColumnName = "AUTHORIZATION_RECYCLING_END_DATE"
 				.Type = GetType(Date)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Authorization Recycling End Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objDateProperty)
 
@@ -380,13 +380,13 @@ Public Class ARReceipts
 				.Name = "BankAccountNumber"
 				.ColumnName = "BANK_ACCOUNT_NUMBER"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Account Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				' MinLength 0 accepts an empty account number, since non-bank receipts have none.
 				' Longer values than 17 are rejected.
@@ -399,13 +399,13 @@ Public Class ARReceipts
 				.Name = "BankRoutingNumber"
 				.ColumnName = "BANK_ROUTING_NUMBER"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Routing Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				' Routing numbers may be up to 19 characters. Empty is allowed.
 				.MaxLength = 19
@@ -417,7 +417,7 @@ Public Class ARReceipts
 				.Name = "BaseAmount"
 				.ColumnName = "BASE_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Base Amount"
 				.IsValueType = True
 				.IsRequired = True
@@ -426,7 +426,7 @@ Public Class ARReceipts
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
 			End With
@@ -437,13 +437,13 @@ Public Class ARReceipts
 				.Name = "BaseDeferredAmount"
 				.ColumnName = "BASE_DEFERRED_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Base Deferred"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
@@ -455,13 +455,13 @@ Public Class ARReceipts
 				.Name = "BaseDepositAmount"
 				.ColumnName = "BASE_DEPOSIT_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Base Deposit"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
@@ -473,14 +473,14 @@ Public Class ARReceipts
 				.Name = "Batch"
 				.ColumnName = "BATCH"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Batch"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "BATCH_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The Batch limit of 10 matches CCBatch, which shares the BATCH_ID type.
 				.MaxLength = 10
 			End With
@@ -491,7 +491,7 @@ Public Class ARReceipts
 				.Name = "BillMasterCustomerId"
 				.ColumnName = "BILL_MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Bill-To ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -499,7 +499,7 @@ Public Class ARReceipts
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The maximum length is read from the cached CUS application parameter
 				' CUSTOMER_ID_LENGTH each time the schema is built. Changing that parameter
 				' changes the accepted length without touching this code. The value is converted
@@ -515,7 +515,7 @@ Public Class ARReceipts
 				.Name = "BillSubCustomerId"
 				.ColumnName = "BILL_SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -523,7 +523,7 @@ Public Class ARReceipts
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = 0
 				' Sub IDs are limited to 0 through 999 and default to 0.
@@ -536,7 +536,7 @@ Public Class ARReceipts
 				.Name = "CCAddress1"
 				.ColumnName = "CC_ADDRESS_1"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Card Billing Address"
 				.IsValueType = True
 				' This and the other card fields marked OnUpdate can be given on insert but cannot
@@ -545,7 +545,7 @@ Public Class ARReceipts
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ADDRESS_LINE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 80
 			End With
 			.Add(objStringProperty)
@@ -555,14 +555,14 @@ Public Class ARReceipts
 				.Name = "CCAuthorization"
 				.ColumnName = "CC_AUTHORIZATION"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Authorization"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			.Add(objStringProperty)
@@ -572,14 +572,14 @@ Public Class ARReceipts
 				.Name = "CCBatch"
 				.ColumnName = "CC_BATCH"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Batch"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "BATCH_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 10
 			End With
 			.Add(objStringProperty)
@@ -589,13 +589,13 @@ Public Class ARReceipts
 				.Name = "CCBillingDescription"
 				.ColumnName = "CREDIT_CARD_BILLING_DESCR"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Billing Description"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 25
 			End With
@@ -606,14 +606,14 @@ Public Class ARReceipts
 				.Name = "CCCity"
 				.ColumnName = "CC_CITY"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Card Billing Address City"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ADDRESS_CITY"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 40
 			End With
 			.Add(objStringProperty)
@@ -623,13 +623,13 @@ Public Class ARReceipts
 				.Name = "CCCityBillingDescription"
 				.ColumnName = "CREDIT_CARD_CITY_BILLING_DESCR"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "City"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 35
 			End With
@@ -640,14 +640,14 @@ Public Class ARReceipts
 				.Name = "CCCountryCode"
 				.ColumnName = "CC_COUNTRY_CODE"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Card Country"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COUNTRY_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 5
 			End With
 			.Add(objStringProperty)
@@ -659,14 +659,14 @@ Public Class ARReceipts
 				.Name = "CCExpirationDate"
 				.ColumnName = "CC_EXPIRATION_DATE"
 				.Type = GetType(Date)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Expiration"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objDateValuePropertyInfo)
 
@@ -675,14 +675,14 @@ Public Class ARReceipts
 				.Name = "CCIssuerNumber"
 				.ColumnName = "CC_ISSUER_NO"
 				.Type = GetType(Integer)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Issuer Number"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "numeric"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' The issuer number is limited to 0 through 99.
 				.MaxValue = 99
@@ -696,7 +696,7 @@ Public Class ARReceipts
 				.Name = "CCManualAuthFlag"
 				.ColumnName = "CC_MANUAL_AUTH_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Manual Auth"
 				.IsValueType = True
 				' CCManualAuthFlag is read-only on both insert and update, so it cannot be set
@@ -707,7 +707,7 @@ Public Class ARReceipts
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			.Add(objBooleanProperty)
@@ -717,14 +717,14 @@ Public Class ARReceipts
 				.Name = "CCName"
 				.ColumnName = "CC_NAME"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Name on Card"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "FULL_NAME"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 80
 			End With
 			.Add(objStringProperty)
@@ -734,13 +734,13 @@ Public Class ARReceipts
 				.Name = "CCPhoneBillingDescription"
 				.ColumnName = "CREDIT_CARD_PHONE_BILLING_DESCR"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Phone"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 13
 			End With
@@ -751,14 +751,14 @@ Public Class ARReceipts
 				.Name = "CCPostalCode"
 				.ColumnName = "CC_POSTAL_CODE"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Card Billing Address ZIP"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "POSTAL_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 15
 			End With
 			.Add(objStringProperty)
@@ -768,7 +768,7 @@ Public Class ARReceipts
 				.Name = "CCReference"
 				.ColumnName = "CC_REFERENCE"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Card Number"
 				.IsValueType = True
 				' The card number field has no MaxLength here. It is one of the few fields open to
@@ -777,7 +777,7 @@ Public Class ARReceipts
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CREDIT_CARD_NUMBER"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -786,14 +786,14 @@ Public Class ARReceipts
 				.Name = "CCRejectReason"
 				.ColumnName = "CC_REJECT_REASON"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Reject Reason"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 40
 			End With
 			.Add(objStringProperty)
@@ -803,14 +803,14 @@ Public Class ARReceipts
 				.Name = "CCSettlementNumber"
 				.ColumnName = "CC_SETTLEMENT_NO"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Settlement Number"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 12
 			End With
 			.Add(objStringProperty)
@@ -820,14 +820,14 @@ Public Class ARReceipts
 				.Name = "CCStartDate"
 				.ColumnName = "CC_START_DATE"
 				.Type = GetType(Date)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Begin Date"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objDateValuePropertyInfo)
 
@@ -836,14 +836,14 @@ Public Class ARReceipts
 				.Name = "CCState"
 				.ColumnName = "CC_STATE"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Card Billing Address State"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "STATE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 6
 			End With
 			.Add(objStringProperty)
@@ -853,14 +853,14 @@ Public Class ARReceipts
 				.Name = "CCTransactionId"
 				.ColumnName = "CC_TXN_ID"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Txn Number"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 12
 			End With
 			.Add(objStringProperty)
@@ -870,13 +870,13 @@ Public Class ARReceipts
 				.Name = "CCURLBillingDescription"
 				.ColumnName = "CREDIT_CARD_URL_BILLING_DESCR"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "URL"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 13
 			End With
@@ -887,13 +887,13 @@ Public Class ARReceipts
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			.Add(objStringProperty)
@@ -903,13 +903,13 @@ Public Class ARReceipts
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objDateValuePropertyInfo)
 
@@ -918,14 +918,14 @@ Public Class ARReceipts
 				.Name = "CheckReference"
 				.ColumnName = "CHECK_REFERENCE"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Check Number"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			.Add(objStringProperty)
@@ -935,13 +935,13 @@ Public Class ARReceipts
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Comments"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COMMENTS_LONG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' Comments allow up to 2000 characters, the longest text limit in this schema.
 				.MaxLength = 2000
 			End With
@@ -954,13 +954,13 @@ Public Class ARReceipts
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' ConcurrencyId uses the same 12-digit upper bound as ReceiptNumber.
 				.MaxValue = 999999999999
@@ -972,13 +972,13 @@ Public Class ARReceipts
 				.Name = "CreditCardFlag"
 				.ColumnName = "CREDIT_CARD_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Credit Card"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			.Add(objBooleanProperty)
@@ -988,13 +988,13 @@ Public Class ARReceipts
 				.Name = "DeferredCCAuthExpDate"
 				.ColumnName = "DEFERRED_CC_AUTH_EXP_DATE"
 				.Type = GetType(Date)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Deferred Auth Exp"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objDateValuePropertyInfo)
 
@@ -1003,7 +1003,7 @@ Public Class ARReceipts
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Payor ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -1011,7 +1011,7 @@ Public Class ARReceipts
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' This uses the same cached CUSTOMER_ID_LENGTH parameter as BillMasterCustomerId,
 				' so payer and bill-to IDs share one length limit.
 				.MaxLength = GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue
@@ -1023,14 +1023,14 @@ Public Class ARReceipts
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' OrganizationId and OrganizationUnitId are both required and at most 8
 				' characters. Every relationship except Transactions and PayorCustomer matches on
 				' them.
@@ -1043,14 +1043,14 @@ Public Class ARReceipts
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Org Unit"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 8
 			End With
 			.Add(objStringProperty)
@@ -1060,13 +1060,13 @@ Public Class ARReceipts
 				.Name = "OriginalReceiptNumber"
 				.ColumnName = "ORIGINAL_RECEIPT_NO"
 				.Type = GetType(Long)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Original Receipt Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			' Unlike ReceiptNumber, the original receipt number has no range limits and is not
 			' required.
@@ -1077,7 +1077,7 @@ Public Class ARReceipts
 				.Name = "PartialCCAccountNumber"
 				.ColumnName = "PARTIAL_CC_ACCT_NO"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Partial CC Account Number"
 				.IsValueType = True
 				' Read-only after insert like the other card fields. It shares the
@@ -1086,7 +1086,7 @@ Public Class ARReceipts
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CREDIT_CARD_NUMBER"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1095,19 +1095,19 @@ Public Class ARReceipts
 				.Name = "PaypalTransactionId"
 				.ColumnName = "PAYPAL_TRANSACTION_ID"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Paypal Transaction Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "RECEIPT_REFERENCE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' MinLength 0 accepts an empty ID. MaxLength 30 matches ReceiptReference.
 				.MinLength = 0
 				.MaxLength = 30
 				' PayPal transaction IDs are stored in capitals, whatever case the caller
 				' supplies.
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			.Add(objStringProperty)
 
@@ -1116,13 +1116,13 @@ Public Class ARReceipts
 				.Name = "POReference"
 				.ColumnName = "PO_REFERENCE"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "PO Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			.Add(objStringProperty)
@@ -1132,13 +1132,13 @@ Public Class ARReceipts
 				.Name = "PostedFlag"
 				.ColumnName = "POSTED_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Receipt Posted"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			.Add(objBooleanProperty)
@@ -1148,7 +1148,7 @@ Public Class ARReceipts
 				.Name = "ReceiptDate"
 				.ColumnName = "RECEIPT_DATE"
 				.Type = GetType(Date)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Receipt Date"
 				.IsValueType = True
 				.IsRequired = True
@@ -1156,7 +1156,7 @@ Public Class ARReceipts
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objDateValuePropertyInfo)
 
@@ -1165,7 +1165,7 @@ Public Class ARReceipts
 				.Name = "ReceiptNumber"
 				.ColumnName = "RECEIPT_NO"
 				.Type = GetType(Long)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Receipt Number"
 				.IsAutoNumbered = True
 				.IsValueType = True
@@ -1183,7 +1183,7 @@ Public Class ARReceipts
 				.IsNumberGeneratedUpfront = True
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The range 0 to 999999999999 allows at most 12 digits. The same limits are used
 				' for ConcurrencyId.
 				.MinValue = 0
@@ -1196,13 +1196,13 @@ Public Class ARReceipts
 				.Name = "ReceiptReference"
 				.ColumnName = "RECEIPT_REFERENCE"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Reference Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 30
 			End With
 			.Add(objStringProperty)
@@ -1212,14 +1212,14 @@ Public Class ARReceipts
 				.Name = "ReceiptStatusDate"
 				.ColumnName = "RECEIPT_STATUS_DATE"
 				.Type = GetType(Date)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Status Date"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The default is evaluated once, when the schema is built, and only the date part
 				' of the server time is kept. A schema built late in the day gives every later
 				' receipt that day's midnight, until the schema is built again.
@@ -1232,7 +1232,7 @@ Public Class ARReceipts
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -1240,7 +1240,7 @@ Public Class ARReceipts
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = 0
 				.MaxValue = 999
@@ -1252,13 +1252,13 @@ Public Class ARReceipts
 				.Name = "TotalDeferredTax"
 				.ColumnName = "TOTAL_DEFERRED_TAX"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Total Deferred Tax"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
@@ -1270,13 +1270,13 @@ Public Class ARReceipts
 				.Name = "TotalDepositTax"
 				.ColumnName = "TOTAL_DEPOSIT_TAX"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Total Deposit Tax"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
@@ -1288,7 +1288,7 @@ Public Class ARReceipts
 				.Name = "Xrate"
 				.ColumnName = "XRATE"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "X-Rate"
 				.IsValueType = True
 				' Xrate and XrateDate are both required. A receipt cannot pass validation with a
@@ -1297,7 +1297,7 @@ Public Class ARReceipts
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "EXCHANGE_RATE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' An exchange rate of zero or a negative rate is rejected. The smallest accepted
 				' value is 0.0000001 and the largest is 1000000000. No default is set, so a caller
 				' must supply the rate.
@@ -1311,14 +1311,14 @@ Public Class ARReceipts
 				.Name = "XrateDate"
 				.ColumnName = "XRATE_DATE"
 				.Type = GetType(Date)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "X-Rate Date"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objDateValuePropertyInfo)
 
@@ -1336,7 +1336,7 @@ Public Class ARReceipts
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The literal values pick the FAR subsystem CHECK_TYPE code table. The False flag
 				' marks these as fixed values rather than receipt property names.
 				.Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "FAR", False))
@@ -1357,7 +1357,7 @@ Public Class ARReceipts
 				.IsRequired = True
 				.Unicode = False
 				.TypeRef = "CURRENCY"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' For this BatchDetailLookup the parameter values are receipt property names
 				' (Batch, OrganizationId, OrganizationUnitId, ReceiptTypeCode). The AppCodeLookup
 				' parameters pass fixed strings with False instead. The currency list therefore
@@ -1383,7 +1383,7 @@ Public Class ARReceipts
 				.IsAvailableforAdvancedSearch = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' Same fixed-value pattern as CheckTypeCode, with the FAR RECEIPT_STATUS table.
 				.Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "FAR", False))
 				.Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "RECEIPT_STATUS", False))
@@ -1403,7 +1403,7 @@ Public Class ARReceipts
 				.IsRequired = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The receipt type lookup is keyed on batch, organization and org unit only, not
 				' on currency. This lets the receipt type be chosen before the currency, whose
 				' lookup takes ReceiptTypeCode as an input.
@@ -1419,10 +1419,10 @@ Public Class ARReceipts
 				' FAR_RECEIPT column and have no length or range limits in this schema.
 				.Name = "Autorenew"
 				.Type = GetType(Boolean)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Autorenew"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objBooleanProperty)
 
@@ -1430,10 +1430,10 @@ Public Class ARReceipts
 			With objDateValuePropertyInfo
 				.Name = "BirthDate"
 				.Type = GetType(Date)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Date of Birth"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objDateValuePropertyInfo)
 
@@ -1441,10 +1441,10 @@ Public Class ARReceipts
 			With objBooleanProperty
 				.Name = "CanCreateUARAutomatically"
 				.Type = GetType(Boolean)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Create UAR Automatically"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objBooleanProperty)
 
@@ -1452,10 +1452,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "CCManualAuthorizationCode"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Manual Authorization Code"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1463,10 +1463,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "CCReferenceDecrypted"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "CC Reference Decrypted"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1474,9 +1474,9 @@ Public Class ARReceipts
 			With objBooleanProperty
 				.Name = "CreateAutoAdjustment"
 				.Type = GetType(Boolean)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			' CreateAutoAdjustment has no Caption. Any place that shows captions gets none for it.
 			.Add(objBooleanProperty)
@@ -1485,10 +1485,10 @@ Public Class ARReceipts
 			With objLongProperty
 				.Name = "CustomerCreditCardProfileId"
 				.Type = GetType(Long)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Customer Credit Card Profile Id"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objLongProperty)
 
@@ -1496,10 +1496,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "Cvv2Number"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Security Number"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1507,10 +1507,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "DriversLicenseNumber"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Drivers License No"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1518,10 +1518,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "DriversLicenseStateCode"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "State Issued"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1529,10 +1529,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "EmailAddress"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Email"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1540,10 +1540,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "FederalTaxId"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "SSN"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1551,10 +1551,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "IPAddress"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "IP Address"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1562,10 +1562,10 @@ Public Class ARReceipts
 			With objBooleanProperty
 				.Name = "IsEcheckReceipt"
 				.Type = GetType(Boolean)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Echeck Receipt"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objBooleanProperty)
 
@@ -1573,10 +1573,10 @@ Public Class ARReceipts
 			With objBooleanProperty
 				.Name = "IsPreSettled"
 				.Type = GetType(Boolean)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Is Pre-Settled"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' IsPreSettled is the only unmapped flag with a default (False). The other
 				' unmapped Booleans have none set here.
 				.DefaultValue = False
@@ -1587,10 +1587,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "MerchantId"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Merchant Id"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1598,10 +1598,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "OrderNumber"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Number"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1609,10 +1609,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "PaymentHandler"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Payment Handler"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1620,9 +1620,9 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "PayorName"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			' PayorName has no Caption, like CreateAutoAdjustment.
 			.Add(objStringProperty)
@@ -1631,10 +1631,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "PersonalIdentifier"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Personal Identifier"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1642,10 +1642,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "PhoneNumber"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Phone No"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1653,10 +1653,10 @@ Public Class ARReceipts
 			With objBooleanProperty
 				.Name = "SaveCreditCard"
 				.Type = GetType(Boolean)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Save Credit Card"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objBooleanProperty)
 
@@ -1664,10 +1664,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "SessionID"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Session ID"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1675,10 +1675,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferAmountInReceiptCurrency"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Transfer Amount in Receipt Currency"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			' The transfer amounts carry no Min or Max, so this schema applies no range check to
 			' them.
@@ -1688,10 +1688,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferFromAvailForTransferAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Collected Receipt Amount Available for Transfer"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -1699,10 +1699,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferFromBalanceAfterXferAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Balance After Transfer"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -1710,10 +1710,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "XferFromBillToName"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Bill Name"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1721,10 +1721,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferFromDeferredCCAmount"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "This Receipt - Deferred CC Amount"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -1732,10 +1732,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferFromDeferredCCAvailForTransferAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Deferred CC Receipt Amount Available for  Transfer"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -1743,10 +1743,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferFromDeferredCCTransferAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Deferred CC Receipt Transfer Amount"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -1754,10 +1754,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferFromOrderBalanceAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Balance"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			' The order balance and currency fields for the transfer source mirror the XferTo
 			' fields further down. The two sides are kept separate.
@@ -1767,10 +1767,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "XferFromOrderCurrencyCode"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Xfer From Order Currency Code"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1778,10 +1778,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferFromOrderXrate"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Xfer From Order Xrate"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -1789,10 +1789,10 @@ Public Class ARReceipts
 			With objDateProperty
 				.Name = "XferFromOrderXrateDate"
 				.Type = GetType(Date)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Xfer FromOrderXrate Date"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objDateProperty)
 
@@ -1800,10 +1800,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferFromOtherReceiptsAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Other Receipts - Collected Amount"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -1811,10 +1811,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferFromOtherReceiptsDeferredCCAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Other Receipts - Deferred CC Amount"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -1822,10 +1822,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "XferFromProductDesc"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "From Product Description"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1833,10 +1833,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferFromSalesAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sales Amount"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -1844,10 +1844,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "XferFromShipToName"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Ship Name"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1855,10 +1855,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferFromThisReceiptAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "This Receipt - Collected Amount"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -1866,10 +1866,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferFromTransferAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Collected Receipt Transfer Amount"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -1877,10 +1877,10 @@ Public Class ARReceipts
 			With objIntegerProperty
 				.Name = "XferOrderLineNumberFrom"
 				.Type = GetType(Integer)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Line Number"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			' From and To order line numbers are separate properties, one for each side of a
 			' transfer.
@@ -1890,10 +1890,10 @@ Public Class ARReceipts
 			With objIntegerProperty
 				.Name = "XferOrderLineNumberTo"
 				.Type = GetType(Integer)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Line Number "
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objIntegerProperty)
 
@@ -1901,10 +1901,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "XferOrderNumberFrom"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Number"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1912,10 +1912,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "XferOrderNumberTo"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Number To"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1923,10 +1923,10 @@ Public Class ARReceipts
 			With objBooleanProperty
 				.Name = "XferPopulateFromOrder"
 				.Type = GetType(Boolean)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Populate From Order"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objBooleanProperty)
 
@@ -1934,10 +1934,10 @@ Public Class ARReceipts
 			With objBooleanProperty
 				.Name = "XferPopulateToOrder"
 				.Type = GetType(Boolean)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Populate To Order"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objBooleanProperty)
 
@@ -1945,10 +1945,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferToBalanceAfterTransferAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Balance After Transfer"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -1956,10 +1956,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "XferToBillMasterCustomerId"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Bill Master Customer Id"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1967,10 +1967,10 @@ Public Class ARReceipts
 			With objIntegerProperty
 				.Name = "XferToBillSubCustomerId"
 				.Type = GetType(Integer)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Bill Sub Customer Id "
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objIntegerProperty)
 
@@ -1978,10 +1978,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "XferToBillToName"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Bill Name"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -1989,10 +1989,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferToDeferredCCReceiptAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Deferred CC Receipt Amount"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -2000,10 +2000,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferToDeferredCCTransferAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Deferred CC Receipt Transfer Amount"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -2011,10 +2011,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferToOrderBalanceAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Balance"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -2022,10 +2022,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "XferToOrderCurrencyCode"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Xfer to Order Currency Code"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -2033,10 +2033,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferToOrderXrate"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Xfer to Order Xrate"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -2044,10 +2044,10 @@ Public Class ARReceipts
 			With objDateProperty
 				.Name = "XferToOrderXrateDate"
 				.Type = GetType(Date)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Xfer to Order Xrate Date"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objDateProperty)
 
@@ -2055,10 +2055,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "XferToProductDesc"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "To Product Description"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -2066,10 +2066,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferToReceiptAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Collected Receipt Amount"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -2077,10 +2077,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferToSalesAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sales Amount"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -2088,10 +2088,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "XferToShipMasterCustomerId"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Ship Master Customer Id "
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -2099,10 +2099,10 @@ Public Class ARReceipts
 			With objIntegerProperty
 				.Name = "XferToShipSubCustomerId"
 				.Type = GetType(Integer)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Ship Sub Customer Id "
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objIntegerProperty)
 
@@ -2110,10 +2110,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "XferToShipToName"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Ship Name"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objStringProperty)
 
@@ -2121,10 +2121,10 @@ Public Class ARReceipts
 			With objProperty
 				.Name = "XferToTransferAmt"
 				.Type = GetType(Decimal)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Collected Receipt Transfer Amount"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			.Add(objProperty)
 
@@ -2132,10 +2132,10 @@ Public Class ARReceipts
 			With objStringProperty
 				.Name = "XferTransferMode"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Transfer Mode"
 				.IsValueType = True
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			' The transfer mode is free text here, with no lookup attached.
 			.Add(objStringProperty)
@@ -2148,21 +2148,21 @@ Public Class ARReceipts
 				.PropertyType = Enumerations.PropertyTypeEnum.List
 				.Caption = "Batch Detail Info"
 				.IsValueType = False
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(ARBatchDetails)
 				.Relationship.MinOccurs = 0
 				' MinOccurs 0 and MaxOccurs 1 allow a receipt with no matching batch detail, and
 				' at most one.
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Association
+				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Prerequisite
 				' The batch detail is matched on five fields: organization, org unit, batch,
 				' receipt type and currency. Changing any one of them on the receipt points it at
 				' a different batch detail row, or at none.
-				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.FromChildToParent))
-				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.FromChildToParent))
-				.Relationship.Add(New RelationshipPair("Batch", "Batch", True, TIMSS.Enumerations.ValuePropogationFlags.FromChildToParent))
-				.Relationship.Add(New RelationshipPair("ReceiptTypeCode", "ReceiptTypeCode", True, TIMSS.Enumerations.ValuePropogationFlags.FromChildToParent))
-				.Relationship.Add(New RelationshipPair("CurrencyCode", "CurrencyCode", True, TIMSS.Enumerations.ValuePropogationFlags.FromChildToParent))
+				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("Batch", "Batch", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("ReceiptTypeCode", "ReceiptTypeCode", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("CurrencyCode", "CurrencyCode", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			.Add(objListProperty)
 
@@ -2173,16 +2173,16 @@ Public Class ARReceipts
 				.PropertyType = Enumerations.PropertyTypeEnum.List
 				.Caption = "Credit Card Req Answers"
 				.IsValueType = False
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CreditCardInfo.CreditCardReqAnswers)
 				.Relationship.MinOccurs = 0
 				' MaxOccurs is 0 here while the single-object links use 1. The target type is a
 				' collection linked by organization, org unit and receipt number.
 				.Relationship.MaxOccurs = 0
-				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Association
-				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.FromChildToParent))
-				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.FromChildToParent))
-				.Relationship.Add(New RelationshipPair("ReceiptNumber", "ReceiptNumber", True, TIMSS.Enumerations.ValuePropogationFlags.FromChildToParent))
+				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Prerequisite
+				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("ReceiptNumber", "ReceiptNumber", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			.Add(objListProperty)
 
@@ -2193,16 +2193,16 @@ Public Class ARReceipts
 				.PropertyType = Enumerations.PropertyTypeEnum.List
 				.Caption = "PayorCustomer"
 				.IsValueType = False
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Association
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' The payer customer is matched on MasterCustomerId and SubCustomerId, the Payor
 				' ID pair. The Bill-To pair (BillMasterCustomerId, BillSubCustomerId) is not used
 				' for this link.
-				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.FromChildToParent))
-				.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.FromChildToParent))
+				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			.Add(objListProperty)
 
@@ -2213,16 +2213,16 @@ Public Class ARReceipts
 				.PropertyType = Enumerations.PropertyTypeEnum.List
 				.Caption = "Receipt Type Info"
 				.IsValueType = False
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(ARReceiptTypes)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Association
-				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.FromChildToParent))
-				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.FromChildToParent))
+				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Prerequisite
+				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 				' The receipt type row is matched on organization, org unit and ReceiptTypeCode.
 				' MinOccurs 0 lets a receipt load when no receipt type row matches.
-				.Relationship.Add(New RelationshipPair("ReceiptTypeCode", "ReceiptTypeCode", True, TIMSS.Enumerations.ValuePropogationFlags.FromChildToParent))
+				.Relationship.Add(New RelationshipPair("ReceiptTypeCode", "ReceiptTypeCode", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			.Add(objListProperty)
 
@@ -2232,16 +2232,16 @@ Public Class ARReceipts
 				.Type = GetType(ARTransactions)
 				.PropertyType = Enumerations.PropertyTypeEnum.List
 				.IsValueType = False
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(ARTransactions)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 0
 				' Transactions is the only Child relationship in this schema. The others are
 				' Association, so only the transactions are treated as owned by the receipt.
-				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Child
+				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
 				' Transactions are linked by ReceiptNumber alone, without organization or org
 				' unit. This differs from CreditCardReqAnswers, which uses all three.
-				.Relationship.Add(New RelationshipPair("ReceiptNumber", "ReceiptNumber", True, TIMSS.Enumerations.ValuePropogationFlags.FromChildToParent))
+				.Relationship.Add(New RelationshipPair("ReceiptNumber", "ReceiptNumber", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			.Add(objListProperty)
 

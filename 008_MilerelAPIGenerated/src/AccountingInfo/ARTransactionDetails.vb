@@ -77,7 +77,7 @@ Namespace AccountingInfo
 			' The default name is applied only when none was given. A name passed to the
 			' Name/ParentObject constructor is kept.
 			If Me.Name.Length = 0 Then Me.Name = "ARTransactionDetails"
-			Me.MilerelNamespace = NamespaceEnum.ContractNamespace
+			Me.MilerelNamespace = NamespaceEnum.AccountingInfo
 			' The list and item types are recorded here. The API types resolved from them are used
 			' wherever the concrete implementation is needed.
 			Me._List = GetType(ARTransactionDetails)
@@ -114,7 +114,7 @@ Namespace AccountingInfo
 			propertyInfo1.Name = "Account"
 			propertyInfo1.ColumnName = "ACCOUNT"
 			propertyInfo1.Type = GetType(String)
-			propertyInfo1.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.StandardProperty
+			propertyInfo1.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			propertyInfo1.Caption = "GL Account"
 			propertyInfo1.IsValueType = True
 			propertyInfo1.IsRequired = True
@@ -132,7 +132,7 @@ Namespace AccountingInfo
 			propertyInfo2.Name = "AddedBy"
 			propertyInfo2.ColumnName = "ADDOPER"
 			propertyInfo2.Type = GetType(String)
-			propertyInfo2.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.StandardProperty
+			propertyInfo2.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			propertyInfo2.Caption = "Added by"
 			propertyInfo2.IsValueType = True
 			propertyInfo2.IsNumberGeneratedUpfront = False
@@ -146,7 +146,7 @@ Namespace AccountingInfo
 			propertyInfo3.Name = "AddedOn"
 			propertyInfo3.ColumnName = "ADDDATE"
 			propertyInfo3.Type = GetType(DateTime)
-			propertyInfo3.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.StandardProperty
+			propertyInfo3.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			propertyInfo3.Caption = "Added on"
 			propertyInfo3.IsValueType = True
 			propertyInfo3.IsNumberGeneratedUpfront = False
@@ -159,7 +159,7 @@ Namespace AccountingInfo
 			propertyInfo4.Name = "ARTransactionNumber"
 			propertyInfo4.ColumnName = "FAR_TXN_NO"
 			propertyInfo4.Type = GetType(Long)
-			propertyInfo4.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.StandardProperty
+			propertyInfo4.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			propertyInfo4.Caption = "Txn Number"
 			propertyInfo4.IsValueType = True
 			propertyInfo4.IsRequired = True
@@ -179,7 +179,7 @@ Namespace AccountingInfo
 			propertyInfo5.Name = "BaseAmount"
 			propertyInfo5.ColumnName = "BASE_AMOUNT"
 			propertyInfo5.Type = GetType(Decimal)
-			propertyInfo5.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.StandardProperty
+			propertyInfo5.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			propertyInfo5.Caption = "Base Amount"
 			propertyInfo5.IsValueType = True
 			propertyInfo5.IsRequired = True
@@ -197,7 +197,7 @@ Namespace AccountingInfo
 			propertyInfo6.Name = "CompanyNumber"
 			propertyInfo6.ColumnName = "COMPANY_NUMBER"
 			propertyInfo6.Type = GetType(String)
-			propertyInfo6.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.StandardProperty
+			propertyInfo6.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			propertyInfo6.Caption = "Company"
 			propertyInfo6.IsValueType = True
 			propertyInfo6.IsRequired = True
@@ -212,7 +212,7 @@ Namespace AccountingInfo
 			propertyInfo7.Name = "ConsolidatedGLTransactionNumber"
 			propertyInfo7.ColumnName = "CONSOLIDATED_GL_TXN_NO"
 			propertyInfo7.Type = GetType(Long)
-			propertyInfo7.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.StandardProperty
+			propertyInfo7.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			propertyInfo7.Caption = "Consolidated GL Txn Number"
 			propertyInfo7.IsValueType = True
 			propertyInfo7.IsNumberGeneratedUpfront = False
@@ -227,7 +227,7 @@ Namespace AccountingInfo
 			propertyInfo8.Name = "ConsolidatedGLXrate"
 			propertyInfo8.ColumnName = "CONSOLIDATED_GL_XRATE"
 			propertyInfo8.Type = GetType(Decimal)
-			propertyInfo8.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.StandardProperty
+			propertyInfo8.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			propertyInfo8.Caption = "Consolidated GL Exchange Rate"
 			propertyInfo8.IsValueType = True
 			propertyInfo8.IsNumberGeneratedUpfront = False
@@ -244,7 +244,7 @@ Namespace AccountingInfo
 			propertyInfo9.Name = "IntercompanyGLTransactionNumber"
 			propertyInfo9.ColumnName = "INTERCOMPANY_GL_TXN_NO"
 			propertyInfo9.Type = GetType(Long)
-			propertyInfo9.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.StandardProperty
+			propertyInfo9.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			propertyInfo9.Caption = "Intercompany GL Txn Number"
 			propertyInfo9.IsValueType = True
 			propertyInfo9.IsNumberGeneratedUpfront = False
@@ -259,7 +259,7 @@ Namespace AccountingInfo
 			propertyInfo10.Name = "IntercompanyGLXrate"
 			propertyInfo10.ColumnName = "INTERCOMPANY_GL_XRATE"
 			propertyInfo10.Type = GetType(Decimal)
-			propertyInfo10.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.StandardProperty
+			propertyInfo10.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			propertyInfo10.Caption = "Intercompany GL Exchange Rate"
 			propertyInfo10.IsValueType = True
 			propertyInfo10.IsNumberGeneratedUpfront = False
@@ -274,7 +274,7 @@ Namespace AccountingInfo
 			propertyInfo11.Name = "OrderLineNumber"
 			propertyInfo11.ColumnName = "ORDER_LINE_NO"
 			propertyInfo11.Type = GetType(Integer)
-			propertyInfo11.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.StandardProperty
+			propertyInfo11.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			propertyInfo11.Caption = "Line"
 			propertyInfo11.IsValueType = True
 			propertyInfo11.IsRequired = True
@@ -293,7 +293,7 @@ Namespace AccountingInfo
 			propertyInfo12.Name = "OrderNumber"
 			propertyInfo12.ColumnName = "ORDER_NO"
 			propertyInfo12.Type = GetType(String)
-			propertyInfo12.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.StandardProperty
+			propertyInfo12.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			propertyInfo12.Caption = "Order Number"
 			propertyInfo12.IsValueType = True
 			propertyInfo12.IsRequired = True
@@ -308,7 +308,7 @@ Namespace AccountingInfo
 			propertyInfo13.Name = "OrganizationId"
 			propertyInfo13.ColumnName = "ORG_ID"
 			propertyInfo13.Type = GetType(String)
-			propertyInfo13.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.StandardProperty
+			propertyInfo13.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			propertyInfo13.Caption = "Organization"
 			propertyInfo13.IsValueType = True
 			propertyInfo13.IsRequired = True
@@ -325,7 +325,7 @@ Namespace AccountingInfo
 			propertyInfo14.Name = "TransactionFunctionCode"
 			propertyInfo14.ColumnName = "TXN_FUNCTION_CODE"
 			propertyInfo14.Type = GetType(String)
-			propertyInfo14.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.StandardProperty
+			propertyInfo14.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			propertyInfo14.Caption = "Txn Function"
 			propertyInfo14.IsValueType = True
 			propertyInfo14.IsRequired = True
@@ -346,7 +346,7 @@ Namespace AccountingInfo
 			propertyInfo15.Name = "ConsolidatedGLCurrency"
 			propertyInfo15.ColumnName = "CONSOLIDATED_GL_CURRENCY"
 			propertyInfo15.Type = GetType(String)
-			propertyInfo15.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+			propertyInfo15.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 			propertyInfo15.Caption = "Consolidated GL Currency"
 			propertyInfo15.IsValueType = True
 			propertyInfo15.Unicode = False
@@ -366,7 +366,7 @@ Namespace AccountingInfo
 			propertyInfo16.Name = "IntercompanyGLCurrency"
 			propertyInfo16.ColumnName = "INTERCOMPANY_GL_CURRENCY"
 			propertyInfo16.Type = GetType(String)
-			propertyInfo16.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+			propertyInfo16.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 			propertyInfo16.Caption = "Intercompany GL Currency"
 			propertyInfo16.IsValueType = True
 			propertyInfo16.Unicode = False

@@ -157,7 +157,7 @@ Namespace AccountingInfo
                 .Name = "ARTransactionNumber"
                 .ColumnName = "FAR_TXN_NO"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "AR Transaction Number"
                 .IsValueType = True
                 ' KeyPosition 1 and 2 make transaction number plus sales tax id the composite key.
@@ -166,7 +166,7 @@ Namespace AccountingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.SimpleValue
+                .AccessModifier = AccessModifiers.Public
                 ' This bound allows 18 digits either way, which still fits well inside Long.
                 .MinValue = -999999999999999999L
                 .MaxValue = 999999999999999999L
@@ -177,14 +177,14 @@ Namespace AccountingInfo
                 .Name = "OrderSalesTaxId"
                 .ColumnName = "ORD_SALES_TAX_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Sales Tax Id"
                 .IsValueType = True
                 .KeyPosition = 2
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.SimpleValue
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -999999999999999999L
                 .MaxValue = 999999999999999999L
             End With
@@ -194,13 +194,13 @@ Namespace AccountingInfo
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORDER_NO"
-                .AccessModifier = AccessModifiers.SimpleValue
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' Values are limited to 10 characters and stored upper case. An empty value is
                 ' allowed by MinLength 0.
@@ -213,13 +213,13 @@ Namespace AccountingInfo
                 .Name = "OrderLineNumber"
                 .ColumnName = "ORDER_LINE_NO"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Line Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.SimpleValue
+                .AccessModifier = AccessModifiers.Public
                 ' Only the 18-digit bound is set here. No decimal-place limit is set in this
                 ' schema.
                 .MinValue = -999999999999999999D
@@ -231,13 +231,13 @@ Namespace AccountingInfo
                 .Name = "TransactionDate"
                 .ColumnName = "TXN_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Transaction Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.SimpleValue
+                .AccessModifier = AccessModifiers.Public
             End With
             oCol.Add(dtProp)
             dProp = New DecimalValuePropertyInfo
@@ -245,13 +245,13 @@ Namespace AccountingInfo
                 .Name = "BaseTaxAmount"
                 .ColumnName = "BASE_TAX_AMOUNT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Base Tax Amount"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.SimpleValue
+                .AccessModifier = AccessModifiers.Public
                 ' The AMOUNT range allows 13 integer digits and 2 decimals, for example
                 ' 9,999,999,999,999.99.
                 .MinValue = -9999999999999.99D
@@ -263,13 +263,13 @@ Namespace AccountingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.SimpleValue
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
                 .Capitalization = CapitalizationRuleEnum.UpperCase
@@ -280,13 +280,13 @@ Namespace AccountingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.SimpleValue
+                .AccessModifier = AccessModifiers.Public
                 ' This keeps only the date part of the server clock and reads it when the schema
                 ' is built, not when each row is added.
                 .DefaultValue = App.ServerDateTime.Date
@@ -297,13 +297,13 @@ Namespace AccountingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.SimpleValue
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
                 .Capitalization = CapitalizationRuleEnum.UpperCase
@@ -314,13 +314,13 @@ Namespace AccountingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.SimpleValue
+                .AccessModifier = AccessModifiers.Public
             End With
             oCol.Add(dtProp)
             oProp = New LongValuePropertyInfo
@@ -328,13 +328,13 @@ Namespace AccountingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.SimpleValue
+                .AccessModifier = AccessModifiers.Public
                 ' The counter starts at 0 and must stay within 0 to 999999999999, a 12-digit
                 ' bound.
                 .DefaultValue = 0

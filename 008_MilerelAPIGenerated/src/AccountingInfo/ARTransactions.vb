@@ -764,13 +764,13 @@ Namespace AccountingInfo
 				.Relationship.TargetCollectionInterface = GetType(ARTransactionDetails)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 0
-				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Extension
+				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
 				' Details are linked on transaction number, order number and order-line number,
 				' and every pair is marked Cascade. A change to any of these three fields on a
 				' transaction is therefore meant to carry through to its detail rows.
-				.Relationship.Add(New RelationshipPair("ARTransactionNumber", "ARTransactionNumber", True, Enumerations.ValuePropogationFlags.Cascade ))
-				.Relationship.Add(New RelationshipPair("OrderNumber", "OrderNumber", False, Enumerations.ValuePropogationFlags.Cascade ))
-				.Relationship.Add(New RelationshipPair("OrderLineNumber", "OrderLineNumber", False, Enumerations.ValuePropogationFlags.Cascade ))
+				.Relationship.Add(New RelationshipPair("ARTransactionNumber", "ARTransactionNumber", True, Enumerations.ValuePropogationFlags.Copy ))
+				.Relationship.Add(New RelationshipPair("OrderNumber", "OrderNumber", False, Enumerations.ValuePropogationFlags.Copy ))
+				.Relationship.Add(New RelationshipPair("OrderLineNumber", "OrderLineNumber", False, Enumerations.ValuePropogationFlags.Copy ))
 			End With
 			oSchema.Add(oProperty)
 			oProperty = New ListPropertyInfo
@@ -784,10 +784,10 @@ Namespace AccountingInfo
 				.Relationship.TargetCollectionInterface = GetType(ARReceipts)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs =1
-				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.ChildReference
+				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Prerequisite
 				' Receipt info is linked only through ReceiptNumber and allows at most one receipt
 				' per transaction (MinOccurs 0, MaxOccurs 1).
-				.Relationship.Add(New RelationshipPair("ReceiptNumber", "ReceiptNumber", True, Enumerations.ValuePropogationFlags.Cascade ))
+				.Relationship.Add(New RelationshipPair("ReceiptNumber", "ReceiptNumber", True, Enumerations.ValuePropogationFlags.Copy ))
 			End With
 			oSchema.Add(oProperty)
 			oProperty = New ListPropertyInfo
@@ -801,10 +801,10 @@ Namespace AccountingInfo
 				.Relationship.TargetCollectionInterface = GetType(ARTransactionTaxes)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 0
-				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Extension
+				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
 				' Taxes are linked by the transaction number alone, so a transaction's taxes
 				' follow it through that key without reference to order or line.
-				.Relationship.Add(New RelationshipPair("ARTransactionNumber", "ARTransactionNumber", True, Enumerations.ValuePropogationFlags.Cascade ))
+				.Relationship.Add(New RelationshipPair("ARTransactionNumber", "ARTransactionNumber", True, Enumerations.ValuePropogationFlags.Copy ))
 			End With
 			oSchema.Add(oProperty)
 

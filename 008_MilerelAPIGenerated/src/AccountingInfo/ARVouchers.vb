@@ -235,7 +235,7 @@ Namespace AccountingInfo
       .Name = "ActualRefundAmount"
       .ColumnName = "ACTUAL_REFUND_AMOUNT"
       .Type = GetType(System.Decimal)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Refund Amount"
       .IsValueType = True
       .IsRequired = True
@@ -244,7 +244,7 @@ Namespace AccountingInfo
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "AMOUNT"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       ' Negative amounts fall outside the range, which runs from 0 up to 13 integer digits with
       ' two decimals.
       .MinValue = 0
@@ -258,14 +258,14 @@ Namespace AccountingInfo
       .Name = "AddedBy"
       .ColumnName = "ADDOPER"
       .Type = GetType(System.String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "AddedBy"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "USER_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       ' The user id of whoever added the voucher is required and holds at most 20 characters.
       .MaxLength = 20
     End With
@@ -277,13 +277,13 @@ Namespace AccountingInfo
       .Name = "AddedOn"
       .ColumnName = "ADDDATE"
       .Type = GetType(System.DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "AddedOn"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     oSchema.Add(oAuditPropertyInfo1)
     '
@@ -293,13 +293,13 @@ Namespace AccountingInfo
       .Name = "APTransactionNumber"
       .ColumnName = "AP_TXN_NO"
       .Type = GetType(System.Int64)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "AP Transaction Number"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "NUMERIC_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       ' A default of 0 lies inside the 0 to 999999999999 range, 12 digits, so a voucher with no
       ' linked AP transaction still validates.
       .DefaultValue = 0
@@ -314,13 +314,13 @@ Namespace AccountingInfo
       .Name = "CCAuthorization"
       .ColumnName = "CC_AUTHORIZATION"
       .Type = GetType(System.String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "CC Authorization"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "varchar"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MaxLength = 20
     End With
     oSchema.Add(oValuePropertyInfo6)
@@ -331,13 +331,13 @@ Namespace AccountingInfo
       .Name = "CCSettlementNumber"
       .ColumnName = "CC_SETTLEMENT_NO"
       .Type = GetType(System.String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Settlement Number"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "varchar"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       ' A settlement number holds at most 12 characters.
       .MaxLength = 12
     End With
@@ -349,13 +349,13 @@ Namespace AccountingInfo
       .Name = "ChangedBy"
       .ColumnName = "MODOPER"
       .Type = GetType(System.String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "ChangedBy"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "USER_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MaxLength = 20
     End With
     oSchema.Add(oAuditPropertyInfo2)
@@ -366,13 +366,13 @@ Namespace AccountingInfo
       .Name = "ChangedOn"
       .ColumnName = "MODDATE"
       .Type = GetType(System.DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "ChangedOn"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     oSchema.Add(oAuditPropertyInfo3)
     '
@@ -382,14 +382,14 @@ Namespace AccountingInfo
       .Name = "CheckDate"
       .ColumnName = "CHECK_DATE"
       .Type = GetType(System.DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Check Date"
       .IsValueType = True
       .IsAvailableforAdvancedSearch = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     oSchema.Add(oValuePropertyInfo8)
     '
@@ -399,14 +399,14 @@ Namespace AccountingInfo
       .Name = "CheckNumber"
       .ColumnName = "CHECK_NO"
       .Type = GetType(System.String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Check Number"
       .IsValueType = True
       .IsAvailableforAdvancedSearch = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "varchar"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MaxLength = 20
     End With
     oSchema.Add(oValuePropertyInfo9)
@@ -417,13 +417,13 @@ Namespace AccountingInfo
       .Name = "Comments"
       .ColumnName = "COMMENTS"
       .Type = GetType(System.String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Comments"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "COMMENTS_LONG"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       ' Comments hold at most 2000 characters.
       .MaxLength = 2000
     End With
@@ -435,13 +435,13 @@ Namespace AccountingInfo
       .Name = "ConcurrencyId"
       .ColumnName = "CONCURRENCY_ID"
       .Type = GetType(System.Int64)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Concurrency Id"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "CONCURRENCY_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       ' The concurrency id uses the same 0 to 999999999999 range as the other numeric ids.
       .MinValue = 0
       .MaxValue = 999999999999
@@ -454,13 +454,13 @@ Namespace AccountingInfo
       .Name = "CreditCardFlag"
       .ColumnName = "CREDIT_CARD_FLAG"
       .Type = GetType(System.Boolean)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Paid by Credit Card"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "YES_NO"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       ' The flag defaults to False when it is not set.
       .DefaultValue = False
     End With
@@ -472,13 +472,13 @@ Namespace AccountingInfo
       .Name = "CurrencyCode"
       .ColumnName = "CURRENCY_CODE"
       .Type = GetType(System.String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Currency"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "AMOUNT"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     oSchema.Add(oValuePropertyInfo12)
     '
@@ -488,14 +488,14 @@ Namespace AccountingInfo
       .Name = "CustomerAddressId"
       .ColumnName = "CUS_ADDRESS_ID"
       .Type = GetType(System.Int64)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Customer Address Id"
       .IsValueType = True
       .PropertySequenceNumber = 1
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "NUMERIC_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MinValue = 0
       .MaxValue = 999999999999
     End With
@@ -507,7 +507,7 @@ Namespace AccountingInfo
       .Name = "ExchangeRate"
       .ColumnName = "XRATE"
       .Type = GetType(System.Decimal)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "X-Rate"
       .IsValueType = True
       ' A rate is always required, which the default of 1 satisfies.
@@ -515,7 +515,7 @@ Namespace AccountingInfo
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "AMOUNT"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       ' With a default rate of 1, multiplying an amount by the rate leaves it unchanged until a
       ' real rate is set.
       .DefaultValue = 1
@@ -528,13 +528,13 @@ Namespace AccountingInfo
       .Name = "ExchangeRateDate"
       .ColumnName = "XRATE_DATE"
       .Type = GetType(System.DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "X-Rate Date"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "AMOUNT"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     oSchema.Add(oValuePropertyInfo15)
     '
@@ -544,14 +544,14 @@ Namespace AccountingInfo
       .Name = "MasterCustomerId"
       .ColumnName = "MASTER_CUSTOMER_ID"
       .Type = GetType(System.String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Master Customer Id"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "CUSTOMER_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MinLength = 0
       ' MaxLength comes from the CUS application parameter CUSTOMER_ID_LENGTH at the time the
       ' schema is built, so the limit follows configuration rather than a fixed width. CType turns
@@ -567,14 +567,14 @@ Namespace AccountingInfo
       .Name = "OrganizationId"
       .ColumnName = "ORG_ID"
       .Type = GetType(System.String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Organization Id"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "ORG"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       ' Organization and unit ids are limited to 8 characters.
       .MaxLength = 8
     End With
@@ -586,14 +586,14 @@ Namespace AccountingInfo
       .Name = "OrganizationUnitId"
       .ColumnName = "ORG_UNIT_ID"
       .Type = GetType(System.String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Organization Unit Id"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "ORG"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MaxLength = 8
     End With
     oSchema.Add(oValuePropertyInfo18)
@@ -604,14 +604,14 @@ Namespace AccountingInfo
       .Name = "PrintDate"
       .ColumnName = "PRINT_DATE"
       .Type = GetType(System.DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Print Date"
       .IsValueType = True
       .IsAvailableforAdvancedSearch = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     oSchema.Add(oValuePropertyInfo19)
     '
@@ -621,7 +621,7 @@ Namespace AccountingInfo
       .Name = "RefundAmount"
       .ColumnName = "REFUND_AMOUNT"
       .Type = GetType(System.Decimal)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Refund Amount"
       .IsValueType = True
       .IsRequired = True
@@ -631,7 +631,7 @@ Namespace AccountingInfo
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "AMOUNT"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       ' The range matches ActualRefundAmount, 0 through 9999999999999.99.
       .MinValue = 0
       .MaxValue = 9999999999999.99D
@@ -644,14 +644,14 @@ Namespace AccountingInfo
       .Name = "SubCustomerId"
       .ColumnName = "SUB_CUSTOMER_ID"
       .Type = GetType(System.Int32)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Sub Customer Id"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "SUB_SEQUENCE"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       ' The default of 0 is within the allowed 0 to 999 range.
       .DefaultValue = 0
       .MinValue = 0
@@ -665,7 +665,7 @@ Namespace AccountingInfo
       .Name = "TransactionDate"
       .ColumnName = "TXN_DATE"
       .Type = GetType(System.DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Transaction Date"
       .IsValueType = True
       .IsRequired = True
@@ -674,7 +674,7 @@ Namespace AccountingInfo
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     oSchema.Add(oValuePropertyInfo22)
     '
@@ -684,7 +684,7 @@ Namespace AccountingInfo
       .Name = "VoucherNumber"
       .ColumnName = "VOUCHER_NO"
       .Type = GetType(System.Int64)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Voucher Number"
       .IsAutoNumbered = True
       .IsValueType = True
@@ -699,7 +699,7 @@ Namespace AccountingInfo
       .IsNumberGeneratedUpfront = True
       .Unicode = False
       .TypeRef = "NUMERIC_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MinValue = 0
       .MaxValue = 999999999999
     End With
@@ -714,12 +714,12 @@ Namespace AccountingInfo
       .Name = "AddressTypeCode"
       .ColumnName = "ADDRESS_TYPE_CODE"
       .Type = GetType(System.String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
       .Caption = "Address Type Code"
       .IsValueType = True
       .Unicode = False
       .TypeRef = "CODE_CODE"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       ' Address type codes are looked up in AppCodeLookup under subsystem CUS and type
       ' ADDRESS_TYPE.
       .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
@@ -736,14 +736,14 @@ Namespace AccountingInfo
       .Name = "VoucherStatusCode"
       .ColumnName = "VOUCHER_STATUS_CODE"
       .Type = GetType(System.String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
       .Caption = "Voucher Status Code"
       .IsValueType = True
       .IsRequired = True
       .IsAvailableforAdvancedSearch = True
       .Unicode = False
       .TypeRef = "CODE_CODE"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       ' Status codes are looked up under subsystem FAR and type VOUCHER_STATUS, and a status is
       ' required.
       .Parameters.Add(New CodeParameter("Subsystem", "FAR", False))
@@ -759,10 +759,10 @@ Namespace AccountingInfo
       ' mapped to a FAR_VOUCHER column.
       .Name = "PayByCheck"
       .Type = GetType(System.Boolean)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Is Refund by Check"
       .IsValueType = True
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     oSchema.Add(oValuePropertyInfo23)
     '
@@ -773,10 +773,10 @@ Namespace AccountingInfo
       ' Like PayByCheck, this has no ColumnName, so it does not map to a column of FAR_VOUCHER.
       .Name = "PreSettled"
       .Type = GetType(System.Boolean)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Is Credit Card refund pre settled"
       .IsValueType = True
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     oSchema.Add(oValuePropertyInfo24)
     '
@@ -786,20 +786,20 @@ Namespace AccountingInfo
     With oRelationshipPropertyInfo
       .Name = "Transactions"
       .Type = GetType(ARTransactions)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Relationship
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
       .Caption = "Transactions"
       .IsValueType = False
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers._Private
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       With .Relationship
         .TargetCollectionInterface = GetType(ARTransactions)
         .MinOccurs = 0
         .MaxOccurs = 0
         ' Composition ties the ARTransactions to this voucher rather than merely referencing them.
-        .RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Composition
+        .RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
         ' Child ARTransactions are matched on VoucherNumber on both sides. PropogateOnSave copies
         ' the parent's number into the children when saving, so new child rows need no number of
         ' their own.
-        .Add(New RelationshipPair("VoucherNumber", "VoucherNumber", True, TIMSS.Enumerations.ValuePropogationFlags.PropogateOnSave))
+        .Add(New RelationshipPair("VoucherNumber", "VoucherNumber", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
       End With
     End With
     oSchema.Add(oRelationshipPropertyInfo)

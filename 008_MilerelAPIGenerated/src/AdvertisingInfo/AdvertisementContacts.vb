@@ -213,14 +213,14 @@ Namespace AdvertisingInfo
                .Name = "AdvertisingAdvertisementContactId", _
                .ColumnName = "ADV_ADVERTISEMENT_CONTACT_ID", _
                .Type = GetType(Long), _
-               .PropertyType = PropertyTypeEnum.Persistent, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Advertising Advertisement Contact Id", _
                .IsValueType = True, _
                .KeyPosition = 1, _
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "NUMERIC_ID", _
-               .AccessModifier = AccessModifiers.ReadOnly _
+               .AccessModifier = AccessModifiers.Public _
             }
             ' The allowed range is 18 digits each way, for example -999999999999999999 to
             ' 999999999999999999. That fits inside Long, whose limit is about 9.22 × 10^18.
@@ -232,13 +232,13 @@ Namespace AdvertisingInfo
                .Name = "AdvertisementId", _
                .ColumnName = "ADVERTISEMENT_ID", _
                .Type = GetType(Long), _
-               .PropertyType = PropertyTypeEnum.Persistent, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Advertisement Id", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "NUMERIC_ID", _
-               .AccessModifier = AccessModifiers.ReadOnly _
+               .AccessModifier = AccessModifiers.Public _
             }
             DirectCast(objProperty, LongValuePropertyInfo).MinValue = -999999999999999999
             DirectCast(objProperty, LongValuePropertyInfo).MaxValue = 999999999999999999
@@ -248,117 +248,117 @@ Namespace AdvertisingInfo
                .Name = "ContactName", _
                .ColumnName = "CONTACT_NAME", _
                .Type = GetType(String), _
-               .PropertyType = PropertyTypeEnum.Persistent, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Contact Name", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "FULL_NAME", _
-               .AccessModifier = AccessModifiers.ReadOnly _
+               .AccessModifier = AccessModifiers.Public _
             }
             ' A minimum length of 0 allows an empty string. Values longer than 80 characters are
             ' outside the declared range.
             DirectCast(objProperty, StringValuePropertyInfo).MinLength = 0
             DirectCast(objProperty, StringValuePropertyInfo).MaxLength = 80
-            DirectCast(objProperty, StringValuePropertyInfo).Capitalization = CapitalizationRuleEnum.Titlecase
+            DirectCast(objProperty, StringValuePropertyInfo).Capitalization = CapitalizationRuleEnum.ProperCase
             objSchema.Add(objProperty)
             objProperty = New StringValuePropertyInfo With _
             { _
                .Name = "ContactPhone", _
                .ColumnName = "CONTACT_PHONE", _
                .Type = GetType(String), _
-               .PropertyType = PropertyTypeEnum.Persistent, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Contact Phone", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "EMAIL_ADDRESS", _
-               .AccessModifier = AccessModifiers.ReadOnly _
+               .AccessModifier = AccessModifiers.Public _
             }
             DirectCast(objProperty, StringValuePropertyInfo).MinLength = 0
             DirectCast(objProperty, StringValuePropertyInfo).MaxLength = 100
-            DirectCast(objProperty, StringValuePropertyInfo).Capitalization = CapitalizationRuleEnum.Titlecase
+            DirectCast(objProperty, StringValuePropertyInfo).Capitalization = CapitalizationRuleEnum.ProperCase
             objSchema.Add(objProperty)
             objProperty = New StringValuePropertyInfo With _
             { _
                .Name = "ContactFax", _
                .ColumnName = "CONTACT_FAX", _
                .Type = GetType(String), _
-               .PropertyType = PropertyTypeEnum.Persistent, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Contact Fax", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "EMAIL_ADDRESS", _
-               .AccessModifier = AccessModifiers.ReadOnly _
+               .AccessModifier = AccessModifiers.Public _
             }
             DirectCast(objProperty, StringValuePropertyInfo).MinLength = 0
             DirectCast(objProperty, StringValuePropertyInfo).MaxLength = 100
-            DirectCast(objProperty, StringValuePropertyInfo).Capitalization = CapitalizationRuleEnum.Titlecase
+            DirectCast(objProperty, StringValuePropertyInfo).Capitalization = CapitalizationRuleEnum.ProperCase
             objSchema.Add(objProperty)
             objProperty = New StringValuePropertyInfo With _
             { _
                .Name = "ContactEmailAddress", _
                .ColumnName = "CONTACT_EMAIL_ADDRESS", _
                .Type = GetType(String), _
-               .PropertyType = PropertyTypeEnum.Persistent, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Contact Email Address", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "EMAIL_ADDRESS", _
-               .AccessModifier = AccessModifiers.ReadOnly _
+               .AccessModifier = AccessModifiers.Public _
             }
             DirectCast(objProperty, StringValuePropertyInfo).MinLength = 0
             DirectCast(objProperty, StringValuePropertyInfo).MaxLength = 100
-            DirectCast(objProperty, StringValuePropertyInfo).Capitalization = CapitalizationRuleEnum.Titlecase
+            DirectCast(objProperty, StringValuePropertyInfo).Capitalization = CapitalizationRuleEnum.ProperCase
             objSchema.Add(objProperty)
             objProperty = New StringValuePropertyInfo With _
             { _
                .Name = "ContactComments", _
                .ColumnName = "CONTACT_COMMENTS", _
                .Type = GetType(String), _
-               .PropertyType = PropertyTypeEnum.Persistent, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Contact Comments", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "COMMENTS_SHORT", _
-               .AccessModifier = AccessModifiers.ReadOnly _
+               .AccessModifier = AccessModifiers.Public _
             }
             DirectCast(objProperty, StringValuePropertyInfo).MinLength = 0
             DirectCast(objProperty, StringValuePropertyInfo).MaxLength = 100
-            DirectCast(objProperty, StringValuePropertyInfo).Capitalization = CapitalizationRuleEnum.Titlecase
+            DirectCast(objProperty, StringValuePropertyInfo).Capitalization = CapitalizationRuleEnum.ProperCase
             objSchema.Add(objProperty)
             objProperty = New StringValuePropertyInfo With _
             { _
                .Name = "AddedBy", _
                .ColumnName = "ADDOPER", _
                .Type = GetType(String), _
-               .PropertyType = PropertyTypeEnum.Persistent, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Added By", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "USER_ID", _
-               .AccessModifier = AccessModifiers.ReadOnly _
+               .AccessModifier = AccessModifiers.Public _
             }
             DirectCast(objProperty, StringValuePropertyInfo).MinLength = 0
             DirectCast(objProperty, StringValuePropertyInfo).MaxLength = 20
-            DirectCast(objProperty, StringValuePropertyInfo).Capitalization = CapitalizationRuleEnum.Titlecase
+            DirectCast(objProperty, StringValuePropertyInfo).Capitalization = CapitalizationRuleEnum.ProperCase
             objSchema.Add(objProperty)
             objProperty = New DateValuePropertyInfo With _
             { _
                .Name = "AddedOn", _
                .ColumnName = "ADDDATE", _
                .Type = GetType(DateTime), _
-               .PropertyType = PropertyTypeEnum.Persistent, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Added On", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "datetime", _
-               .AccessModifier = AccessModifiers.ReadOnly _
+               .AccessModifier = AccessModifiers.Public _
             }
             ' The default is read once, when the schema is built, not when a record is added. Only
             ' the date part of the server time is kept, so the time is midnight.
@@ -369,30 +369,30 @@ Namespace AdvertisingInfo
                .Name = "ChangedBy", _
                .ColumnName = "MODOPER", _
                .Type = GetType(String), _
-               .PropertyType = PropertyTypeEnum.Persistent, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Changed By", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "USER_ID", _
-               .AccessModifier = AccessModifiers.ReadOnly _
+               .AccessModifier = AccessModifiers.Public _
             }
             DirectCast(objProperty, StringValuePropertyInfo).MinLength = 0
             DirectCast(objProperty, StringValuePropertyInfo).MaxLength = 20
-            DirectCast(objProperty, StringValuePropertyInfo).Capitalization = CapitalizationRuleEnum.Titlecase
+            DirectCast(objProperty, StringValuePropertyInfo).Capitalization = CapitalizationRuleEnum.ProperCase
             objSchema.Add(objProperty)
             objProperty = New DateValuePropertyInfo With _
             { _
                .Name = "ChangedOn", _
                .ColumnName = "MODDATE", _
                .Type = GetType(DateTime), _
-               .PropertyType = PropertyTypeEnum.Persistent, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Changed On", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "datetime", _
-               .AccessModifier = AccessModifiers.ReadOnly _
+               .AccessModifier = AccessModifiers.Public _
             }
             ' Unlike AddedOn, this date has no default value.
             objSchema.Add(objProperty)
@@ -401,13 +401,13 @@ Namespace AdvertisingInfo
                .Name = "ConcurrencyId", _
                .ColumnName = "CONCURRENCY_ID", _
                .Type = GetType(Long), _
-               .PropertyType = PropertyTypeEnum.Persistent, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Concurrency Id", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
                .Unicode = False, _
                .TypeRef = "CONCURRENCY_ID", _
-               .AccessModifier = AccessModifiers.ReadOnly _
+               .AccessModifier = AccessModifiers.Public _
             }
             ' A new record starts at 0. Allowed values are 0 to 999999999999 (12 digits), so the
             ' value is never negative.
@@ -429,7 +429,7 @@ Namespace AdvertisingInfo
                .IsValueType = True, _
                .Unicode = False, _
                .TypeRef = "CODE_CODE", _
-               .AccessModifier = AccessModifiers.ReadOnly _
+               .AccessModifier = AccessModifiers.Public _
             }
             ' These two parameters limit the codes offered by AppCodeLookup to the ADV subsystem
             ' and the CONTACT_TYPE type.

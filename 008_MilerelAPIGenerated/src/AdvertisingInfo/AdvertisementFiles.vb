@@ -246,7 +246,7 @@ Public Class AdvertisementFiles
 			' String limits are 200 for file name, 255 for description and 20 for user fields.
 			' Longer values exceed the schema.
 			.MaxLength = 200
-			.Capitalization = CapitalizationRuleEnum.None
+			.Capitalization = CapitalizationRuleEnum.NoChange
 		End With
 		objSchema.Add(propFileName)
 		
@@ -264,7 +264,7 @@ Public Class AdvertisementFiles
 			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 255
-			.Capitalization = CapitalizationRuleEnum.None
+			.Capitalization = CapitalizationRuleEnum.NoChange
 		End With
 		objSchema.Add(propFileDescription)
 		
@@ -282,7 +282,7 @@ Public Class AdvertisementFiles
 			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
-			.Capitalization = CapitalizationRuleEnum.None
+			.Capitalization = CapitalizationRuleEnum.NoChange
 		End With
 		objSchema.Add(propAddedBy)
 		
@@ -318,7 +318,7 @@ Public Class AdvertisementFiles
 			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
-			.Capitalization = CapitalizationRuleEnum.None
+			.Capitalization = CapitalizationRuleEnum.NoChange
 		End With
 		objSchema.Add(propChangedBy)
 		

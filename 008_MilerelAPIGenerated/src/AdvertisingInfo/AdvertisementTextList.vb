@@ -201,7 +201,7 @@ Namespace AdvertisingInfo
                 .Name = "AdvertisementId"
                 .ColumnName = "ADVERTISEMENT_ID"
                 .Type = GetType(long)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Advertisement Id"
                 .IsValueType = True
                 ' AdvertisementId is the first and only key column in this schema.
@@ -209,7 +209,7 @@ Namespace AdvertisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' The range is 18 nines either side of zero, which fits in a Long (maximum about
                 ' 9.22 x 10^18).
                 .MinValue = -999999999999999999
@@ -223,18 +223,18 @@ Namespace AdvertisingInfo
                 .Name = "AdvertisementText"
                 .ColumnName = "ADVERTISEMENT_TEXT"
                 .Type = GetType(string)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Advertisement Text"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' AdvertisementText and SpecialInstructions both allow up to 2000 characters.
                 ' Comments allows 255 and the user id columns allow 20.
                 .MaxLength = 2000
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With 
             schema.Add(_p1)
             dim _p2 as StringValuePropertyInfo
@@ -244,16 +244,16 @@ Namespace AdvertisingInfo
                 .Name = "SpecialInstructions"
                 .ColumnName = "SPECIAL_INSTRUCTIONS"
                 .Type = GetType(string)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Special Instructions"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 2000
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With 
             schema.Add(_p2)
             dim _p3 as StringValuePropertyInfo
@@ -263,16 +263,16 @@ Namespace AdvertisingInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(string)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_MEDIUM"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 255
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With 
             schema.Add(_p3)
             dim _p4 as StringValuePropertyInfo
@@ -282,16 +282,16 @@ Namespace AdvertisingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(string)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With 
             schema.Add(_p4)
             dim _p5 as DateValuePropertyInfo
@@ -301,13 +301,13 @@ Namespace AdvertisingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(datetime)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' The date is read once, when the schema is built, and its time part is dropped. A
                 ' schema built at 14:30 therefore gives 00:00 of that day as the default.
                 .DefaultValue = [Global].App.ServerDateTime.Date
@@ -320,16 +320,16 @@ Namespace AdvertisingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(string)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With 
             schema.Add(_p6)
             dim _p7 as DateValuePropertyInfo
@@ -339,13 +339,13 @@ Namespace AdvertisingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(datetime)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With 
             schema.Add(_p7)
             dim _p8 as LongValuePropertyInfo
@@ -355,13 +355,13 @@ Namespace AdvertisingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(long)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' ConcurrencyId starts at 0 and may reach 999,999,999,999, which is twelve digits.
                 .DefaultValue = 0
                 .MinValue = 0

@@ -226,7 +226,7 @@ Public Class Advertisements
             .ColumnName = "ADVERTISEMENT_ID"
             .Type = GetType(Long)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Advertisement Id"
             .IsAutoNumbered = True
             .IsValueType = True
@@ -253,7 +253,7 @@ Public Class Advertisements
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -263,7 +263,7 @@ Public Class Advertisements
             .MinLength = 0
             ' Organization ids hold at most 8 characters and are kept in capitals.
             .MaxLength = 8
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -273,7 +273,7 @@ Public Class Advertisements
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -282,7 +282,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -292,7 +292,7 @@ Public Class Advertisements
             .ColumnName = "CUSTOMER_AD_KEY_ID"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Customer Ad Key Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -302,7 +302,7 @@ Public Class Advertisements
             .MinLength = 0
             ' varchar properties allow up to 8000 characters.
             .MaxLength = 8000
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -312,7 +312,7 @@ Public Class Advertisements
             .ColumnName = "ACTIVE_FLAG"
             .Type = GetType(Boolean)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Active Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -331,7 +331,7 @@ Public Class Advertisements
             .ColumnName = "HOUSE_AD_FLAG"
             .Type = GetType(Boolean)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "House Ad Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -348,7 +348,7 @@ Public Class Advertisements
             .ColumnName = "PSA_AD_FLAG"
             .Type = GetType(Boolean)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Psa Ad Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -365,7 +365,7 @@ Public Class Advertisements
             .ColumnName = "ADVERTISER_MAST_CUST_ID"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Advertiser Master Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -381,7 +381,7 @@ Public Class Advertisements
             ' when the schema is built, and then held as a plain number. CInt throws if the
             ' parameter value is not numeric, which stops the whole schema from building.
             .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -391,7 +391,7 @@ Public Class Advertisements
             .ColumnName = "ADVERTISER_SUB_CUST_ID"
             .Type = GetType(Integer)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Advertiser Sub Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -412,7 +412,7 @@ Public Class Advertisements
             .ColumnName = "AGENCY_MAST_CUST_ID"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Agency Master Customer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -421,7 +421,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -431,7 +431,7 @@ Public Class Advertisements
             .ColumnName = "AGENCY_SUB_CUST_ID"
             .Type = GetType(Integer)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Agency Sub Customer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -449,7 +449,7 @@ Public Class Advertisements
             .ColumnName = "RECEIVED_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Received Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -465,7 +465,7 @@ Public Class Advertisements
             .ColumnName = "FIRST_USED_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "First Used Date"
             .IsValueType = True
             ' First and last used dates are read-only on update.
@@ -483,7 +483,7 @@ Public Class Advertisements
             .ColumnName = "LAST_USED_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Last Used Date"
             .IsValueType = True
             .IsReadOnly.OnUpdate = True
@@ -500,7 +500,7 @@ Public Class Advertisements
             .ColumnName = "DO_NOT_DISPOSE_REQUEST_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Do Not Dispose Request Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -516,7 +516,7 @@ Public Class Advertisements
             .ColumnName = "MATERIAL_DISPOSAL_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Material Disposal Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -532,7 +532,7 @@ Public Class Advertisements
             .ColumnName = "AD_SEARCH_KEYWORD"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Ad Search Keyword"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -541,7 +541,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -551,7 +551,7 @@ Public Class Advertisements
             .ColumnName = "AD_SUBJECT"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Ad Subject"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -560,7 +560,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -570,7 +570,7 @@ Public Class Advertisements
             .ColumnName = "AD_CAPTION"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Ad Caption"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -579,7 +579,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -589,7 +589,7 @@ Public Class Advertisements
             .ColumnName = "AD_TAG_LINE"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Ad Tag Line"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -598,7 +598,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -608,7 +608,7 @@ Public Class Advertisements
             .ColumnName = "CAMERA_READY_FLAG"
             .Type = GetType(Boolean)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Camera Ready Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -625,7 +625,7 @@ Public Class Advertisements
             .ColumnName = "FILE_SIZE"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "File Size"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -635,7 +635,7 @@ Public Class Advertisements
             .MinLength = 0
             ' MEDIUM_DESCRIPTION text properties allow up to 50 characters.
             .MaxLength = 50
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -645,7 +645,7 @@ Public Class Advertisements
             .ColumnName = "IMAGE_SIZE"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Image Size"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -654,7 +654,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -664,7 +664,7 @@ Public Class Advertisements
             .ColumnName = "DIMENSIONS_DESCR"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Dimensions Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -673,7 +673,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -683,7 +683,7 @@ Public Class Advertisements
             .ColumnName = "FONTS"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Fonts"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -692,7 +692,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -702,7 +702,7 @@ Public Class Advertisements
             .ColumnName = "BLEED_INSTRUCTIONS"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Bleed Instructions"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -711,7 +711,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -721,7 +721,7 @@ Public Class Advertisements
             .ColumnName = "ADV_URL"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Advertising Url"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -730,7 +730,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 150
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -740,7 +740,7 @@ Public Class Advertisements
             .ColumnName = "UNIT_QTY"
             .Type = GetType(Long)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Unit Quantity"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -760,7 +760,7 @@ Public Class Advertisements
             .ColumnName = "REQUIRES_BLIND_BOX_FLAG"
             .Type = GetType(Boolean)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Requires Blind Box Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -777,7 +777,7 @@ Public Class Advertisements
             .ColumnName = "REQUIRES_VOICE_MAIL_FLAG"
             .Type = GetType(Boolean)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Requires Voice Mail Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -794,7 +794,7 @@ Public Class Advertisements
             .ColumnName = "WEB_RICH_MEDIA_DESCR"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Web Rich Media Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -803,7 +803,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -813,7 +813,7 @@ Public Class Advertisements
             .ColumnName = "WEB_ANIMATION_CYCLES"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Web Animation Cycles"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -822,7 +822,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -832,7 +832,7 @@ Public Class Advertisements
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -841,7 +841,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -851,7 +851,7 @@ Public Class Advertisements
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -870,7 +870,7 @@ Public Class Advertisements
             .ColumnName = "MODOPER"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -879,7 +879,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -889,7 +889,7 @@ Public Class Advertisements
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -905,7 +905,7 @@ Public Class Advertisements
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -925,7 +925,7 @@ Public Class Advertisements
             .ColumnName = "AD_CAMPAIGN"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Ad Campaign"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -934,7 +934,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -944,7 +944,7 @@ Public Class Advertisements
             .ColumnName = "COLOR_KEY_COMMENTS"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Color Key Comments"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -953,7 +953,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 100
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -963,7 +963,7 @@ Public Class Advertisements
             .ColumnName = "DESCR"
             .Type = GetType(String)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -972,7 +972,7 @@ Public Class Advertisements
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.AllCaps
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         CType(newSchema, PropertyInfoList).Add(pi)
 
@@ -982,7 +982,7 @@ Public Class Advertisements
             .ColumnName = "DIGITAL_FILE_RECEIVED_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Digital File Received Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -998,7 +998,7 @@ Public Class Advertisements
             .ColumnName = "ART_RECEIVED_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Art Received Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1014,7 +1014,7 @@ Public Class Advertisements
             .ColumnName = "COPY_RECEIVED_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Copy Received Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1030,7 +1030,7 @@ Public Class Advertisements
             .ColumnName = "CAMERA_READY_RECEIVED_DATE"
             .Type = GetType(DateTime)
             .PropertyType =  _
-                Global.TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Camera Ready Received Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False

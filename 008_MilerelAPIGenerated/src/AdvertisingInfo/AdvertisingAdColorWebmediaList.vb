@@ -263,7 +263,7 @@ Public Class AdvertisingAdColorWebmediaList
             .Name = "AdColorWebmediaCode"
             .ColumnName = "AD_COLOR_WEBMEDIA_CODE"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Ad Color Webmedia Code"
             .IsValueType = True
             .IsRequired = True
@@ -279,7 +279,7 @@ Public Class AdvertisingAdColorWebmediaList
 
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = CapitalizationRuleEnum.MixedCase
+            .Capitalization = CapitalizationRuleEnum.NoChange
             ' Accepts 1 to 6 letters, digits, underscores or slashes. For example, "RED_1" and
             ' "A/B" match, while "" and "RED-1" do not.
             .ValidationExpression = "^[a-zA-Z0-9_/]{1,6}$"
@@ -291,7 +291,7 @@ Public Class AdvertisingAdColorWebmediaList
             .Name = "Description"
             .ColumnName = "DESCR"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -301,7 +301,7 @@ Public Class AdvertisingAdColorWebmediaList
 
             .MinLength = 0
             .MaxLength = 50
-            .Capitalization = CapitalizationRuleEnum.MixedCase
+            .Capitalization = CapitalizationRuleEnum.NoChange
         End With
         objSchema.Add(prop)
 
@@ -310,7 +310,7 @@ Public Class AdvertisingAdColorWebmediaList
             .Name = "EnableForPrintProductFlag"
             .ColumnName = "ENABLE_FOR_PRINT_PRODUCT_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Enable For Print Product Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -329,7 +329,7 @@ Public Class AdvertisingAdColorWebmediaList
             .Name = "EnableForWebProductFlag"
             .ColumnName = "ENABLE_FOR_WEB_PRODUCT_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Enable For Web Product Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -346,7 +346,7 @@ Public Class AdvertisingAdColorWebmediaList
             .Name = "EnableForAllProductsFlag"
             .ColumnName = "ENABLE_FOR_ALL_PRODUCTS_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Enable For All Products Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -363,7 +363,7 @@ Public Class AdvertisingAdColorWebmediaList
             .Name = "ActiveFlag"
             .ColumnName = "ACTIVE_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Active Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -380,7 +380,7 @@ Public Class AdvertisingAdColorWebmediaList
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -390,7 +390,7 @@ Public Class AdvertisingAdColorWebmediaList
 
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = CapitalizationRuleEnum.MixedCase
+            .Capitalization = CapitalizationRuleEnum.NoChange
         End With
         objSchema.Add(prop)
 
@@ -399,7 +399,7 @@ Public Class AdvertisingAdColorWebmediaList
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -419,7 +419,7 @@ Public Class AdvertisingAdColorWebmediaList
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -429,7 +429,7 @@ Public Class AdvertisingAdColorWebmediaList
 
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = CapitalizationRuleEnum.MixedCase
+            .Capitalization = CapitalizationRuleEnum.NoChange
         End With
         objSchema.Add(prop)
 
@@ -438,7 +438,7 @@ Public Class AdvertisingAdColorWebmediaList
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -455,7 +455,7 @@ Public Class AdvertisingAdColorWebmediaList
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False

@@ -51,7 +51,7 @@ Public Class AdvertisingAdSizes
         If Me.Name.Length = 0 Then
             Me.Name = "AdvertisingAdSizes"
         End If
-        Me.MilerelNamespace = Namespace_AdvertisingInfo
+        Me.MilerelNamespace = NamespaceEnum.AdvertisingInfo
         Me._List = GetType(AdvertisingAdSizes)
         ' _List and _Item hold the declared types. The types actually used come from
         ' App.GetAPITypeForInterface.
@@ -174,7 +174,7 @@ Public Class AdvertisingAdSizes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.[ReadOnly]
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000 
             .Capitalization = Uppercase
@@ -195,7 +195,7 @@ Public Class AdvertisingAdSizes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = AccessModifiers.[ReadOnly]
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50 
             .Capitalization = Uppercase
@@ -213,7 +213,7 @@ Public Class AdvertisingAdSizes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PERCENTAGE_LONG"
-            .AccessModifier = AccessModifiers.[ReadOnly]
+            .AccessModifier = AccessModifiers.Public
             ' The allowed range is symmetric, from -999.999 to 999.999, with three decimal places.
             .MinValue = -999.999D
             .MaxValue = 999.999D
@@ -231,7 +231,7 @@ Public Class AdvertisingAdSizes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.[ReadOnly]
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         newSchema.Add(newProperty5)
@@ -247,7 +247,7 @@ Public Class AdvertisingAdSizes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.[ReadOnly]
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         newSchema.Add(newProperty6)
@@ -263,7 +263,7 @@ Public Class AdvertisingAdSizes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.[ReadOnly]
+            .AccessModifier = AccessModifiers.Public
             ' A new size applies to all products by default, while the print and web flags default
             ' to False.
             .DefaultValue = True
@@ -281,7 +281,7 @@ Public Class AdvertisingAdSizes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.[ReadOnly]
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = True
         End With
         newSchema.Add(newProperty8)
@@ -297,7 +297,7 @@ Public Class AdvertisingAdSizes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.[ReadOnly]
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20 
             .Capitalization = Uppercase
@@ -315,7 +315,7 @@ Public Class AdvertisingAdSizes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.[ReadOnly]
+            .AccessModifier = AccessModifiers.Public
             ' The default is evaluated once, when the schema is built. It keeps only the server
             ' date without the time of day, not the date at insert time.
             .DefaultValue = [Global].App.ServerDateTime.Date
@@ -333,7 +333,7 @@ Public Class AdvertisingAdSizes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.[ReadOnly]
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20 
             .Capitalization = Uppercase
@@ -351,7 +351,7 @@ Public Class AdvertisingAdSizes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.[ReadOnly]
+            .AccessModifier = AccessModifiers.Public
         End With
         newSchema.Add(newProperty12)
 
@@ -366,7 +366,7 @@ Public Class AdvertisingAdSizes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.[ReadOnly]
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             .MinValue = CLng(0)
             ' The maximum is twelve nines, which is beyond the Integer range, so it is held as
@@ -388,7 +388,7 @@ Public Class AdvertisingAdSizes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "QUANTITY"
-            .AccessModifier = AccessModifiers.[ReadOnly]
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = CLng(0)
             ' The maximum of 9999999999 exceeds Integer.MaxValue (2147483647), so the Long

@@ -184,17 +184,17 @@ Namespace AdvertisingInfo
             .Name = "AdTypeCode"
             .ColumnName = "AD_TYPE_CODE"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.Primitive
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Ad Type Code"
             .IsValueType = True
             .KeyPosition = 1
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Exposed
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = CapitalizationRuleEnum.ToUpperCase
+            .Capitalization = CapitalizationRuleEnum.UpperCase
             .ValidationExpression = "^[a-zA-Z0-9_/]{1,6}$"
          End With
          oSchema.Add(oAdTypeCode)
@@ -203,17 +203,17 @@ Namespace AdvertisingInfo
             .Name = "Description"
             .ColumnName = "DESCR"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.Primitive
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = AccessModifiers.Exposed
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
             ' Descriptions are stored in upper case, like the codes and the user ids.
-            .Capitalization = CapitalizationRuleEnum.ToUpperCase
+            .Capitalization = CapitalizationRuleEnum.UpperCase
          End With
          oSchema.Add(oDescription)
          Dim oEnableForPrintProductFlag As New BooleanValuePropertyInfo
@@ -221,13 +221,13 @@ Namespace AdvertisingInfo
             .Name = "EnableForPrintProductFlag"
             .ColumnName = "ENABLE_FOR_PRINT_PRODUCT_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = PropertyTypeEnum.Primitive
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Enable For Print Product Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.Exposed
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
          End With
          oSchema.Add(oEnableForPrintProductFlag)
@@ -236,13 +236,13 @@ Namespace AdvertisingInfo
             .Name = "EnableForWebProductFlag"
             .ColumnName = "ENABLE_FOR_WEB_PRODUCT_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = PropertyTypeEnum.Primitive
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Enable For Web Product Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.Exposed
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
          End With
          oSchema.Add(oEnableForWebProductFlag)
@@ -251,13 +251,13 @@ Namespace AdvertisingInfo
             .Name = "EnableForAllProductsFlag"
             .ColumnName = "ENABLE_FOR_ALL_PRODUCTS_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = PropertyTypeEnum.Primitive
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Enable For All Products Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.Exposed
+            .AccessModifier = AccessModifiers.Public
             ' The all-products flag defaults to True, while the print and web flags default to
             ' False. A new row is therefore enabled for all products unless a caller changes it.
             .DefaultValue = True
@@ -268,13 +268,13 @@ Namespace AdvertisingInfo
             .Name = "ActiveFlag"
             .ColumnName = "ACTIVE_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = PropertyTypeEnum.Primitive
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Active Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.Exposed
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = True
          End With
          oSchema.Add(oActiveFlag)
@@ -283,16 +283,16 @@ Namespace AdvertisingInfo
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.Primitive
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Exposed
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = CapitalizationRuleEnum.ToUpperCase
+            .Capitalization = CapitalizationRuleEnum.UpperCase
          End With
          oSchema.Add(oAddedBy)
          Dim oAddedOn As New DateValuePropertyInfo
@@ -300,13 +300,13 @@ Namespace AdvertisingInfo
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.Primitive
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Exposed
+            .AccessModifier = AccessModifiers.Public
             ' This default is worked out once, when the schema is built, not each time a row is
             ' added. The .Date call drops the time of day, so a schema built late on one day keeps
             ' stamping that date on rows added afterwards.
@@ -318,16 +318,16 @@ Namespace AdvertisingInfo
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.Primitive
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Exposed
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = CapitalizationRuleEnum.ToUpperCase
+            .Capitalization = CapitalizationRuleEnum.UpperCase
          End With
          oSchema.Add(oChangedBy)
          Dim oChangedOn As New DateValuePropertyInfo
@@ -335,13 +335,13 @@ Namespace AdvertisingInfo
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.Primitive
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Exposed
+            .AccessModifier = AccessModifiers.Public
          End With
          oSchema.Add(oChangedOn)
          Dim oConcurrencyId As New LongValuePropertyInfo
@@ -349,13 +349,13 @@ Namespace AdvertisingInfo
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = PropertyTypeEnum.Primitive
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.Exposed
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             .MinValue = 0
             ' The upper bound is twelve nines. CType makes the literal a Long so it matches the
@@ -368,13 +368,13 @@ Namespace AdvertisingInfo
             .Name = "IncludeInDisplayAdPageCountFlag"
             .ColumnName = "INCLUDE_IN_DISPLAY_AD_PAGE_COUNT_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = PropertyTypeEnum.Primitive
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Include In Display Ad Page Count Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.Exposed
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
          End With
          oSchema.Add(oIncludeInDisplayAdPageCountFlag)

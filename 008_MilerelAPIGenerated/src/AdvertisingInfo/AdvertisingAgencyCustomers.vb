@@ -182,7 +182,7 @@ Namespace AdvertisingInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 ' KeyPosition 1 and 2 form the composite key: MasterCustomerId, then
@@ -191,7 +191,7 @@ Namespace AdvertisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' The maximum length comes from the CUS application parameter CUSTOMER_ID_LENGTH,
                 ' read once while the schema is built. CInt throws if the stored value is not a
@@ -207,14 +207,14 @@ Namespace AdvertisingInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .KeyPosition = 2
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' The sub customer id must be between 0 and 999.
                 .MaxValue = 999
@@ -227,13 +227,13 @@ Namespace AdvertisingInfo
                 .Name = "AgencyStatusDate"
                 .ColumnName = "AGENCY_STATUS_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Agency Status Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 
             End With
 
@@ -243,13 +243,13 @@ Namespace AdvertisingInfo
                 .Name = "OverrideAgencyDiscountPercent"
                 .ColumnName = "OVERRIDE_AGENCY_DISCOUNT_PCT"
                 .Type = GetType(decimal)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Override Agency Discount Percent"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PERCENTAGE_MEDIUM"
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 ' The discount override allows three decimal places and stays within ±999.999. It
                 ' defaults to 0, unlike the commission override, which has no default.
@@ -264,13 +264,13 @@ Namespace AdvertisingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
                 .Capitalization = CapitalizationRuleEnum.UpperCase
@@ -283,13 +283,13 @@ Namespace AdvertisingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 ' The default is the server date with the time dropped, taken once when the schema
                 ' is built. A server time of 14:30 gives midnight of the same day. A schema kept
                 ' past midnight keeps the earlier day.
@@ -303,13 +303,13 @@ Namespace AdvertisingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
                 .Capitalization = CapitalizationRuleEnum.UpperCase
@@ -322,13 +322,13 @@ Namespace AdvertisingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 
             End With
 
@@ -338,13 +338,13 @@ Namespace AdvertisingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 ' The concurrency id is limited to 12 digits, from 0 to 999999999999, and starts
@@ -359,13 +359,13 @@ Namespace AdvertisingInfo
                 .Name = "CustomerAddressId"
                 .ColumnName = "CUS_ADDRESS_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer Address Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 ' The range is 18 digits either way, which fits in an Int64.
                 .MinValue = -999999999999999999
                 .MaxValue = 999999999999999999
@@ -378,13 +378,13 @@ Namespace AdvertisingInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_SHORT"
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
                 ' Comments are stored upper case and are limited to 100 characters.
@@ -398,13 +398,13 @@ Namespace AdvertisingInfo
                 .Name = "OverrideAgencyCommissionPercent"
                 .ColumnName = "OVERRIDE_AGENCY_COMMISSION_PCT"
                 .Type = GetType(decimal)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Override Agency Commission Percent"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PERCENTAGE_MEDIUM"
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -999.999D
                 .MaxValue = 999.999D
                 
@@ -420,12 +420,12 @@ Namespace AdvertisingInfo
                 .Name = "AgencyClassCode"
                 .ColumnName = "AGENCY_CLASS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Lookup
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Agency Class Code"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "ADV", False))
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "AGENCY_CLASS", False))
             End With
@@ -438,12 +438,12 @@ Namespace AdvertisingInfo
                 .Name = "AgencyStatusCode"
                 .ColumnName = "AGENCY_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Lookup
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Agency Status Code"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "ADV", False))
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "AGENCY_STATUS", False))
             End With
@@ -456,12 +456,12 @@ Namespace AdvertisingInfo
                 .Name = "AddressTypeCode"
                 .ColumnName = "ADDRESS_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Lookup
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Address Type Code"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 ' The address type codes come from the CUS subsystem, not ADV like the two agency
                 ' codes above.
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "CUS", False))
@@ -473,10 +473,10 @@ Namespace AdvertisingInfo
             With lpi
                 .Name = "Advertisements"
                 .Type = GetType(Milerel.API.Generated.AdvertisingInfo.Advertisements)
-                .PropertyType = PropertyTypeEnum.DataBusinessObjectCollection
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Advertisements"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 ' The agency's advertisements. The agency key is copied into the child's
                 ' AgencyMasterCustomerId and AgencySubCustomerId, not into the child's own
                 ' customer key columns.
@@ -484,11 +484,11 @@ Namespace AdvertisingInfo
                 .Relationship.MinOccurs = 0
                 ' Advertisements and contracts use 0 here, while CustomerInfo below uses 1.
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Child
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
                 ' With CopyFirstTimeOnly, the agency key is propagated to the child only on the
                 ' first copy.
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "AgencyMasterCustomerId", True, ValuePropogationFlags.CopyFirstTimeOnly))
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "AgencySubCustomerId", True, ValuePropogationFlags.CopyFirstTimeOnly))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "AgencyMasterCustomerId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "AgencySubCustomerId", True, ValuePropogationFlags.Copy))
             End With
 
             s.Add(lpi)
@@ -496,17 +496,17 @@ Namespace AdvertisingInfo
             With lpi
                 .Name = "Contracts"
                 .Type = GetType(Milerel.API.Generated.AdvertisingInfo.AdvertisingContracts)
-                .PropertyType = PropertyTypeEnum.DataBusinessObjectCollection
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Contracts"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 ' Contracts link through the same agency key columns as advertisements.
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.AdvertisingInfo.AdvertisingContracts)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Child
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "AgencyMasterCustomerId", True, ValuePropogationFlags.CopyFirstTimeOnly))
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "AgencySubCustomerId", True, ValuePropogationFlags.CopyFirstTimeOnly))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "AgencyMasterCustomerId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "AgencySubCustomerId", True, ValuePropogationFlags.Copy))
             End With
 
             s.Add(lpi)
@@ -516,17 +516,17 @@ Namespace AdvertisingInfo
                 ' The property type is the single Customer, but the relationship targets the
                 ' Customers collection, with at most one occurrence.
                 .Type = GetType(Milerel.API.Generated.CustomerInfo.Customer)
-                .PropertyType = PropertyTypeEnum.DataBusinessObjectCollection
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Customer Info"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.ReadProtected
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.Child
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
                 ' The customer record shares the agency's own key, column for column.
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.CopyFirstTimeOnly))
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.CopyFirstTimeOnly))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
             End With
 
             s.Add(lpi)

@@ -48,7 +48,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
         If Me.Name.Length = 0 Then
             Me.Name = "AdvertisingCompetitorJournals"
         End If
-        Me.MilerelNamespace = NamespaceEnum.Advertising
+        Me.MilerelNamespace = NamespaceEnum.AdvertisingInfo
         ' The list and item types are stored as written, and the concrete API type for each is
         ' looked up through GetAPITypeForInterface.
         _List = GetType(Milerel.API.Generated.AdvertisingInfo.AdvertisingCompetitorJournals)
@@ -174,7 +174,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             .Name = "CompetitorJournalCode"
             .ColumnName = "COMPETITOR_JOURNAL_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Competitor Journal Code"
             .IsValueType = True
             ' CompetitorJournalCode is the only property given a KeyPosition. Fill(code) filters
@@ -183,11 +183,11 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' Codes hold up to 24 characters. MinLength 0 sets no lower bound.
             .MaxLength = 24
-            .Capitalization = CapitalizationRuleEnum.None
+            .Capitalization = CapitalizationRuleEnum.NoChange
 
         End With
         sch.Add(p0)
@@ -198,16 +198,16 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             .Name = "Description"
             .ColumnName = "DESCRIPTION"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
-            .Capitalization = CapitalizationRuleEnum.None
+            .Capitalization = CapitalizationRuleEnum.NoChange
 
         End With
         sch.Add(p2)
@@ -218,13 +218,13 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             .Name = "ActiveFlag"
             .ColumnName = "ACTIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Active Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             ' New journals default to active.
             .DefaultValue = True
 
@@ -237,16 +237,16 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             .Name = "Comments"
             .ColumnName = "COMMENTS"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Comments"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COMMENTS_MEDIUM"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 255
-            .Capitalization = CapitalizationRuleEnum.None
+            .Capitalization = CapitalizationRuleEnum.NoChange
 
         End With
         sch.Add(p7)
@@ -257,16 +257,16 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = CapitalizationRuleEnum.None
+            .Capitalization = CapitalizationRuleEnum.NoChange
 
         End With
         sch.Add(p9)
@@ -277,13 +277,13 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             ' The default is the server date with the time part dropped. For example, 14:30 on a
             ' given day becomes midnight of that day. It is read once, when the schema is built,
             ' not each time an item is added.
@@ -298,16 +298,16 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = CapitalizationRuleEnum.None
+            .Capitalization = CapitalizationRuleEnum.NoChange
 
         End With
         sch.Add(p13)
@@ -318,14 +318,14 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             ' Unlike AddedOn, ChangedOn has no default value.
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
 
         End With
         sch.Add(p14)
@@ -336,13 +336,13 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             .MinValue = 0
             ' The allowed range is 0 to 999,999,999,999, which is twelve nines.
@@ -358,10 +358,10 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             ' This list property has no ColumnName; it is filled through the relationship below
             ' rather than from a column of this table.
             .Type = GetType(AdvertisingCustomerCompetitorAds)
-            .PropertyType = PropertyTypeEnum.ListProperty
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Competitor Ads"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
 
             With .Relationship
                 .TargetCollectionInterface = GetType(AdvertisingCustomerCompetitorAds)
@@ -370,7 +370,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
                 .RelationshipType = RelationshipTypeEnum.OneToMany
                 ' Each ad's CompetitorJournalCode is paired with the journal's
                 ' CompetitorJournalCode. The value is propagated on add and immediately.
-                .Add(New RelationshipPair("CompetitorJournalCode", "CompetitorJournalCode", True, ValuePropogationFlags.OnAdd Or ValuePropogationFlags.Immediate))
+                .Add(New RelationshipPair("CompetitorJournalCode", "CompetitorJournalCode", True, ValuePropogationFlags.Copy Or ValuePropogationFlags.ObjectToObject))
             End With
         End With
         sch.Add(p18)

@@ -43,7 +43,7 @@ Namespace AdvertisingInfo
             ' Only an empty name is replaced, so a name given to the (Name, ParentObject)
             ' constructor is kept.
             If Me.Name.Length = 0 Then Me.Name = "AdvertisingContractMediaList"
-            MilerelNamespace = Enumerations.NamespaceEnum.Advertising
+            MilerelNamespace = Enumerations.NamespaceEnum.AdvertisingInfo
             _List = GetType(AdvertisingContractMediaList)
             ' _ListType and _ItemType come from App.GetAPITypeForInterface, so they may differ
             ' from the declared _List and _Item types.
@@ -193,7 +193,7 @@ Namespace AdvertisingInfo
                 .Name = "ContractMediaId"
                 .ColumnName = "CONTRACT_MEDIA_ID"
                 .Type = GetType(Long)
-                .PropertyType = Enumerations.PropertyTypeEnum.Data
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Contract Media Id"
                 ' ContractMediaId is the only property here with a KeyPosition, so it alone
                 ' identifies a row. Fill(ContractMediaId) filters on it. It is auto-numbered and
@@ -219,7 +219,7 @@ Namespace AdvertisingInfo
                 .Name = "ContractId"
                 .ColumnName = "CONTRACT_ID"
                 .Type = GetType(Long)
-                .PropertyType = Enumerations.PropertyTypeEnum.Data
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Contract Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -239,7 +239,7 @@ Namespace AdvertisingInfo
                 .Name = "MediaCode"
                 .ColumnName = "MEDIA_CODE"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Data
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Media Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -250,7 +250,7 @@ Namespace AdvertisingInfo
                 .MinLength = 0
                 ' 8000 is the largest length a non-MAX varchar column accepts.
                 .MaxLength = 8000
-                .Capitalization = Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Enumerations.CapitalizationRuleEnum.NoChange
             End With
             ts.Add(svVicMediaCode)
 
@@ -261,7 +261,7 @@ Namespace AdvertisingInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Data
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -271,7 +271,7 @@ Namespace AdvertisingInfo
                 ' Length:
                 .MinLength = 0
                 .MaxLength = 8
-                .Capitalization = Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Enumerations.CapitalizationRuleEnum.NoChange
             End With
             ts.Add(svOrganizationId)
 
@@ -282,7 +282,7 @@ Namespace AdvertisingInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Data
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -292,7 +292,7 @@ Namespace AdvertisingInfo
                 ' Length:
                 .MinLength = 0
                 .MaxLength = 8
-                .Capitalization = Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Enumerations.CapitalizationRuleEnum.NoChange
             End With
             ts.Add(svOrganizationUnitId)
 
@@ -303,7 +303,7 @@ Namespace AdvertisingInfo
                 .Name = "MediaDescription"
                 .ColumnName = "MEDIA_DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Data
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Media Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -313,7 +313,7 @@ Namespace AdvertisingInfo
                 ' Length:
                 .MinLength = 0
                 .MaxLength = 255
-                .Capitalization = Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Enumerations.CapitalizationRuleEnum.NoChange
             End With
             ts.Add(svMediaDescription)
 
@@ -324,7 +324,7 @@ Namespace AdvertisingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Data
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -334,7 +334,7 @@ Namespace AdvertisingInfo
                 ' Length:
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Enumerations.CapitalizationRuleEnum.NoChange
             End With
             ts.Add(svAddedBy)
 
@@ -345,7 +345,7 @@ Namespace AdvertisingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = Enumerations.PropertyTypeEnum.Data
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -364,7 +364,7 @@ Namespace AdvertisingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Data
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -374,7 +374,7 @@ Namespace AdvertisingInfo
                 ' Length:
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Enumerations.CapitalizationRuleEnum.NoChange
             End With
             ts.Add(svChangedBy)
 
@@ -385,7 +385,7 @@ Namespace AdvertisingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = Enumerations.PropertyTypeEnum.Data
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 ' Unlike AddedOn, ChangedOn has no default value.
                 .IsValueType = True
@@ -403,7 +403,7 @@ Namespace AdvertisingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = Enumerations.PropertyTypeEnum.Data
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False

@@ -35,7 +35,7 @@ Namespace AdvertisingInfo
             ' The name is set only when empty, so a name passed through the Name / ParentObject
             ' constructor is kept.
             If Me.Name.Length = 0 Then Me.Name = "AdvertisingContractSalesReps"
-            Me.MilerelNamespace = NamespaceEnum.Advertising
+            Me.MilerelNamespace = NamespaceEnum.AdvertisingInfo
             Me._List = GetType(AdvertisingContractSalesReps)
             ' The concrete list type is looked up through the application rather than taken from
             ' GetType, so a replacement implementation registered for this interface is what gets
@@ -170,7 +170,7 @@ Namespace AdvertisingInfo
                 .Name = "AdvertisingContractSalesRepId"
                 .ColumnName = "ADV_CONTRACT_SALES_REP_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Advertising Contract Sales Rep Id"
                 ' The id is auto-numbered and generated up front, so the 0 default only holds
                 ' until a number is assigned. Being read-only on update and key position 1, it can
@@ -197,7 +197,7 @@ Namespace AdvertisingInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -208,7 +208,7 @@ Namespace AdvertisingInfo
                 ' Organization ids are at most 8 characters and set to uppercase.
                 ' OrganizationUnitId below follows the same rule.
                 .MaxLength = 8
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             oSchema.Add(oAlternateKeyPropertyInfo)
 
@@ -217,7 +217,7 @@ Namespace AdvertisingInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -226,7 +226,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 8
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             oSchema.Add(oskipPropertyInfo)
 
@@ -235,7 +235,7 @@ Namespace AdvertisingInfo
                 .Name = "ContractId"
                 .ColumnName = "CONTRACT_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Contract Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -254,7 +254,7 @@ Namespace AdvertisingInfo
                 .Name = "OrderSalesRepCustomerId"
                 .ColumnName = "ORD_SALES_REP_CUSTOMER_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Sales Rep Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -273,7 +273,7 @@ Namespace AdvertisingInfo
                 .Name = "SalesRepMasterCustomerId"
                 .ColumnName = "SALES_REP_MAST_CUST_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sales Rep Master Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -286,7 +286,7 @@ Namespace AdvertisingInfo
                 ' per schema build and passed through CInt, so the stored value must be a whole
                 ' number.
                 .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Core.BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             oSchema.Add(objectTypePropertyInfo)
 
@@ -295,7 +295,7 @@ Namespace AdvertisingInfo
                 .Name = "SalesRepSubCustomerId"
                 .ColumnName = "SALES_REP_SUB_CUST_ID"
                 .Type = GetType(Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sales Rep Sub Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -314,7 +314,7 @@ Namespace AdvertisingInfo
                 .Name = "BeginDate"
                 .ColumnName = "BEGIN_DATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -333,7 +333,7 @@ Namespace AdvertisingInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -348,7 +348,7 @@ Namespace AdvertisingInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -359,7 +359,7 @@ Namespace AdvertisingInfo
                 .MaxLength = 255
                 ' Comments are set to uppercase like the code fields, and they are capped at 255
                 ' characters.
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             oSchema.Add(endDatePropertyInfo)
 
@@ -368,7 +368,7 @@ Namespace AdvertisingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -377,7 +377,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             oSchema.Add(httpLinkPropertyInfo)
 
@@ -386,7 +386,7 @@ Namespace AdvertisingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -404,7 +404,7 @@ Namespace AdvertisingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -413,7 +413,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             oSchema.Add(objEntityTypePropertyInfo)
 
@@ -422,7 +422,7 @@ Namespace AdvertisingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -437,7 +437,7 @@ Namespace AdvertisingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -461,7 +461,7 @@ Namespace AdvertisingInfo
             With oRelatedAdvertisingContractPropertyInfo
                 .Name = "AdvertisingContract"
                 .Type = GetType(AdvertisingInfo.AdvertisingContract)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NavigationProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Advertising Contract"
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -469,11 +469,11 @@ Namespace AdvertisingInfo
                 .Relationship.TargetCollectionInterface = GetType(AdvertisingInfo.AdvertisingContracts)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Composition
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
 
                 ' When an AdvertisingContractSalesRep instantiates a AdvertisingContract, the ContractId value should be supplied to the 
                 '  corresponding ContractId key property in the AdvertisingContract object.
-                nRelationshipPair = New Core.RelationshipPair("ContractId", "ContractId", True, TIMSS.Enumerations.ValuePropogationFlags.None)
+                nRelationshipPair = New Core.RelationshipPair("ContractId", "ContractId", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy)
                 .Relationship.Add(nRelationshipPair)
 
             End With
@@ -484,7 +484,7 @@ Namespace AdvertisingInfo
             With oRelatedOrderSalesRepCustomersPropertyInfo
                 .Name = "OrderSalesRepCustomers"
                 .Type = GetType(OrderInfo.OrderSalesRepCustomers)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NavigationProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Order Sales Rep Customers"
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -494,26 +494,26 @@ Namespace AdvertisingInfo
                 ' Unlike the contract link, which allows at most one object, this link is declared
                 ' with MaxOccurs 0 and points at a collection type.
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Composition
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
 
                 ' When an AdvertisingContractSalesRep instantiates a OrderSalesRepCustomers, the OrganizationId value should be supplied to the 
                 '  corresponding OrganizationId key property in the OrderSalesRepCustomers object.
-                nRelationshipPair = New Core.RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.ReferenceOnly)
+                nRelationshipPair = New Core.RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy)
                 .Relationship.Add(nRelationshipPair)
 
                 ' When an AdvertisingContractSalesRep instantiates a OrderSalesRepCustomers, the OrganizationUnitId value should be supplied to the 
                 '  corresponding OrganizationUnitId key property in the OrderSalesRepCustomers object.
-                nRelationshipPair = New Core.RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.ReferenceOnly)
+                nRelationshipPair = New Core.RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy)
                 .Relationship.Add(nRelationshipPair)
 
                 ' When an AdvertisingContractSalesRep instantiates a OrderSalesRepCustomers, the SalesRepMasterCustomerId value should be supplied to the 
                 '  corresponding MasterCustomerId key property in the OrderSalesRepCustomers object.
-                nRelationshipPair = New Core.RelationshipPair("SalesRepMasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ReferenceOnly)
+                nRelationshipPair = New Core.RelationshipPair("SalesRepMasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy)
                 .Relationship.Add(nRelationshipPair)
 
                 ' When an AdvertisingContractSalesRep instantiates a OrderSalesRepCustomers, the SalesRepSubCustomerId value should be supplied to the 
                 '  corresponding SubCustomerId key property in the OrderSalesRepCustomers object.
-                nRelationshipPair = New Core.RelationshipPair("SalesRepSubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ReferenceOnly)
+                nRelationshipPair = New Core.RelationshipPair("SalesRepSubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy)
                 .Relationship.Add(nRelationshipPair)
 
             End With

@@ -67,7 +67,7 @@ Global.System.ComponentModel.ListBindable(True)> _
                 Me.Name = "AdvertisingContracts"
             End If
 
-            Me.MilerelNamespace = NamespaceEnum.Advertising
+            Me.MilerelNamespace = NamespaceEnum.AdvertisingInfo
             Me._List = GetType(AdvertisingContracts)
             ' The list and item types are resolved from the interface types through the
             ' application rather than being hard-coded, so whatever implementation the application
@@ -337,7 +337,7 @@ Global.System.ComponentModel.ListBindable(True)> _
 				' Organization and organization unit ids are limited to 8 characters and
 				' configured for uppercase.
 				.MaxLength = 8 
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 		    End With
 			objSchema.Add(objOrganizationId)
 
@@ -355,7 +355,7 @@ Global.System.ComponentModel.ListBindable(True)> _
 				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8 
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 		    End With
 			objSchema.Add(objOrganizationUnitId)
 
@@ -375,7 +375,7 @@ Global.System.ComponentModel.ListBindable(True)> _
 				' A purchase order number may be up to 8000 characters and is configured for
 				' uppercase.
 				.MaxLength = 8000 
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 		    End With
 			objSchema.Add(objPONumber)
 
@@ -398,7 +398,7 @@ Global.System.ComponentModel.ListBindable(True)> _
 				' initialization fails. The same lookup is repeated for the bill and agency ids,
 				' so all three customer id columns must share this length.
 				.MaxLength = CInt(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue) 
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 		    End With
 			objSchema.Add(objAdvertiserMasterCustomerId)
 
@@ -434,7 +434,7 @@ Global.System.ComponentModel.ListBindable(True)> _
 				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = CInt(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue) 
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 		    End With
 			objSchema.Add(objBillMasterCustomerId)
 
@@ -470,7 +470,7 @@ Global.System.ComponentModel.ListBindable(True)> _
 				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = CInt(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue) 
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 		    End With
 			objSchema.Add(objAgencyMasterCustomerId)
 
@@ -582,7 +582,7 @@ Global.System.ComponentModel.ListBindable(True)> _
 				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24 
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 		    End With
 			objSchema.Add(objRateStructure)
 
@@ -654,7 +654,7 @@ Global.System.ComponentModel.ListBindable(True)> _
 				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20 
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 		    End With
 			objSchema.Add(objAddedBy)
 
@@ -690,7 +690,7 @@ Global.System.ComponentModel.ListBindable(True)> _
 				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20 
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 		    End With
 			objSchema.Add(objChangedBy)
 
@@ -778,7 +778,7 @@ Global.System.ComponentModel.ListBindable(True)> _
 				.MaxLength = 2000 
 				' Free-text comments are configured for uppercase like the id columns, and the
 				' length limit is 2000.
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 		    End With
 			objSchema.Add(objComments)
 
@@ -1107,12 +1107,12 @@ Global.System.ComponentModel.ListBindable(True)> _
 				' The link yields at most one customer and may yield none. The customer is matched
 				' on both the master id and the sub id, so both pair entries below are needed.
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = RelationshipTypeEnum.Reference
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 			
 				' The advertiser master and sub ids map onto the customer's MasterCustomerId and
 				' SubCustomerId. Renaming either property on either side breaks the link.
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("AdvertiserMasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Sibling))
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("AdvertiserSubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Sibling))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("AdvertiserMasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("AdvertiserSubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
 		    End With
 			objSchema.Add(objAdvertiserCustomerInfo)
 
@@ -1127,10 +1127,10 @@ Global.System.ComponentModel.ListBindable(True)> _
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = RelationshipTypeEnum.Reference
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 			
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("AgencyMasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Sibling))
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("AgencySubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Sibling))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("AgencyMasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("AgencySubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
 		    End With
 			objSchema.Add(objAgencyCustomerInfo)
 
@@ -1145,12 +1145,12 @@ Global.System.ComponentModel.ListBindable(True)> _
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = RelationshipTypeEnum.Reference
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 			
 				' The bill-to customer is found by the bill master and sub ids, not by the
 				' advertiser ids.
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("BillMasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Sibling))
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("BillSubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Sibling))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("BillMasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("BillSubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
 		    End With
 			objSchema.Add(objBillToCustomerInfo)
 
@@ -1167,9 +1167,9 @@ Global.System.ComponentModel.ListBindable(True)> _
 				.Relationship.MaxOccurs = 0
 				' Media lines are an owned child of the contract, while the customer and order
 				' links are references. They are joined on ContractId.
-				.Relationship.RelationshipType = RelationshipTypeEnum.OwnedChild
+				.Relationship.RelationshipType = RelationshipTypeEnum.Cascading
 			
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ContractId", "ContractId", True, ValuePropogationFlags.Sibling))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ContractId", "ContractId", True, ValuePropogationFlags.Copy))
 		    End With
 			objSchema.Add(objMediaList)
 
@@ -1184,11 +1184,11 @@ Global.System.ComponentModel.ListBindable(True)> _
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.OrderInfo.OrderMasters)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 0
-				.Relationship.RelationshipType = RelationshipTypeEnum.Reference
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 			
 				' Orders are linked through their AdvertisingContractId, not a column named
 				' ContractId.
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ContractId", "AdvertisingContractId", True, ValuePropogationFlags.Sibling))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ContractId", "AdvertisingContractId", True, ValuePropogationFlags.Copy))
 		    End With
 			objSchema.Add(objOrderMasters)
 
@@ -1204,9 +1204,9 @@ Global.System.ComponentModel.ListBindable(True)> _
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 0
 				' Sales reps are an owned child like the media list and are joined on ContractId.
-				.Relationship.RelationshipType = RelationshipTypeEnum.OwnedChild
+				.Relationship.RelationshipType = RelationshipTypeEnum.Cascading
 			
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ContractId", "ContractId", True, ValuePropogationFlags.Sibling))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ContractId", "ContractId", True, ValuePropogationFlags.Copy))
 		    End With
 			objSchema.Add(objSalesReps)
 			' The schema is registered only after every property and relationship has been added

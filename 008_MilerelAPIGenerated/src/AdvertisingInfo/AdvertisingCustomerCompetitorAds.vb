@@ -146,7 +146,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .Name = "AdvertisingCustomerCompetitorAdId"
             .ColumnName = "ADV_CUSTOMER_COMPETITOR_AD_ID"
             .Type = GetType (Long)
-            .PropertyType = Enumerations.PropertyTypeEnum.DatabaseProperty
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Advertising Customer Competitor Ad Id"
             ' The database assigns the id on insert rather than the client beforehand, and the id
             ' cannot change after insert. It is the only key column in this schema, at position 1.
@@ -173,7 +173,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .Name = "MasterCustomerId"
             .ColumnName = "MASTER_CUSTOMER_ID"
             .Type = GetType (String)
-            .PropertyType = Enumerations.PropertyTypeEnum.DatabaseProperty
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Master Customer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -185,7 +185,7 @@ Public Class AdvertisingCustomerCompetitorAds
             ' time the schema is built. CInt throws if that value is not numeric, so schema setup
             ' fails rather than falling back to a length.
             .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-            .Capitalization = Enumerations.CapitalizationRuleEnum.NoRule 
+            .Capitalization = Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         oSchema.Add(MasterCustomerId)
         
@@ -196,7 +196,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .Name = "SubCustomerId"
             .ColumnName = "SUB_CUSTOMER_ID"
             .Type = GetType (Integer)
-            .PropertyType = Enumerations.PropertyTypeEnum.DatabaseProperty
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Sub Customer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -216,7 +216,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .Name = "CompetitorJournalCode"
             .ColumnName = "COMPETETOR_JOURNAL_CODE"
             .Type = GetType (String)
-            .PropertyType = Enumerations.PropertyTypeEnum.DatabaseProperty
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Competitor Journal Code"
             .IsValueType = True
             ' The journal code is required and fixed once saved, at most 24 characters long, and
@@ -230,7 +230,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .AccessModifier = Enumerations.AccessModifiers.Public 
             .MinLength = 0
             .MaxLength = 24
-            .Capitalization = Enumerations.CapitalizationRuleEnum.NoRule 
+            .Capitalization = Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         oSchema.Add(CompetitorJournalCode)
         
@@ -241,7 +241,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .Name = "JournalIssueDate"
             .ColumnName = "JOURNAL_ISSUE_DATE"
             .Type = GetType (DateTime)
-            .PropertyType = Enumerations.PropertyTypeEnum.DatabaseProperty
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Journal Issue Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -258,7 +258,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .Name = "AdTypeSizeDescription"
             .ColumnName = "AD_TYPE_SIZE_DESCR"
             .Type = GetType (String)
-            .PropertyType = Enumerations.PropertyTypeEnum.DatabaseProperty
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Ad Type Size Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -267,7 +267,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .AccessModifier = Enumerations.AccessModifiers.Public 
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Enumerations.CapitalizationRuleEnum.NoRule 
+            .Capitalization = Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         oSchema.Add(AdTypeSizeDescription)
         
@@ -278,7 +278,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .Name = "PremiumPositionDescription"
             .ColumnName = "PREMIUM_POSITION_DESCR"
             .Type = GetType (String)
-            .PropertyType = Enumerations.PropertyTypeEnum.DatabaseProperty
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Premium Position Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -287,7 +287,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .AccessModifier = Enumerations.AccessModifiers.Public 
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Enumerations.CapitalizationRuleEnum.NoRule 
+            .Capitalization = Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         oSchema.Add(PremiumPositionDescription)
         
@@ -298,7 +298,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .Name = "AdPage"
             .ColumnName = "AD_PAGE"
             .Type = GetType (String)
-            .PropertyType = Enumerations.PropertyTypeEnum.DatabaseProperty
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Ad Page"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -307,7 +307,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .AccessModifier = Enumerations.AccessModifiers.Public 
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = Enumerations.CapitalizationRuleEnum.NoRule 
+            .Capitalization = Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         oSchema.Add(AdPage)
         
@@ -318,7 +318,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .Name = "Comments"
             .ColumnName = "COMMENTS"
             .Type = GetType (String)
-            .PropertyType = Enumerations.PropertyTypeEnum.DatabaseProperty
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Comments"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -327,7 +327,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .AccessModifier = Enumerations.AccessModifiers.Public 
             .MinLength = 0
             .MaxLength = 100
-            .Capitalization = Enumerations.CapitalizationRuleEnum.NoRule 
+            .Capitalization = Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         oSchema.Add(Comments)
         
@@ -338,7 +338,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType (String)
-            .PropertyType = Enumerations.PropertyTypeEnum.DatabaseProperty
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -347,7 +347,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .AccessModifier = Enumerations.AccessModifiers.Public 
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = Enumerations.CapitalizationRuleEnum.NoRule 
+            .Capitalization = Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         oSchema.Add(AddedBy)
         
@@ -358,7 +358,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType (DateTime)
-            .PropertyType = Enumerations.PropertyTypeEnum.DatabaseProperty
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -379,7 +379,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType (String)
-            .PropertyType = Enumerations.PropertyTypeEnum.DatabaseProperty
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -388,7 +388,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .AccessModifier = Enumerations.AccessModifiers.Public 
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = Enumerations.CapitalizationRuleEnum.NoRule 
+            .Capitalization = Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         oSchema.Add(ChangedBy)
         
@@ -399,7 +399,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType (DateTime)
-            .PropertyType = Enumerations.PropertyTypeEnum.DatabaseProperty
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -416,7 +416,7 @@ Public Class AdvertisingCustomerCompetitorAds
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType (Long)
-            .PropertyType = Enumerations.PropertyTypeEnum.DatabaseProperty
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False

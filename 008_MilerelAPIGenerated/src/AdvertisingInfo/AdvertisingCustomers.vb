@@ -193,7 +193,7 @@ Public Class AdvertisingCustomers
 			.Name = "MasterCustomerId"
 			.ColumnName = "MASTER_CUSTOMER_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Master Customer Id"
 			' The string and numeric columns are all flagged as value types. The list
 			' relationships below set IsValueType False.
@@ -204,7 +204,7 @@ Public Class AdvertisingCustomers
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CUSTOMER_ID"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			' The length comes from the cached CUS parameter CUSTOMER_ID_LENGTH each time the
 			' schema is built. CInt throws if that value is not numeric. All four customer id
@@ -220,14 +220,14 @@ Public Class AdvertisingCustomers
 			.Name = "SubCustomerId"
 			.ColumnName = "SUB_CUSTOMER_ID"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Sub Customer Id"
 			.IsValueType = True
 			.KeyPosition = 2
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			' The default sub id of 0 matches the lower bound of its range.
 			.DefaultValue = CType(0, Integer)
 			.MinValue = CType(0, Integer)
@@ -241,14 +241,14 @@ Public Class AdvertisingCustomers
 			.Name = "AdvertiserStatusDate"
 			.ColumnName = "ADVERTISER_STATUS_DATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Advertiser Status Date"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			' ServerDateTime.Date drops the time part. The value is taken once, when the schema is
 			' built, not per new item.
 			.DefaultValue = [Global].App.ServerDateTime.Date
@@ -259,14 +259,14 @@ Public Class AdvertisingCustomers
 			.Name = "DirectoryName"
 			.ColumnName = "DIRECTORY_NAME"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Directory Name"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "varchar"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 8000
 			.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -277,13 +277,13 @@ Public Class AdvertisingCustomers
 			.Name = "DirectoryDescription"
 			.ColumnName = "DIRECTORY_DESCRIPTION"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Directory Description"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "COMMENTS_LONG"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 2000
 			.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -294,13 +294,13 @@ Public Class AdvertisingCustomers
 			.Name = "PrimaryAgencyMasterCustomerId"
 			.ColumnName = "PRIMARY_AGENCY_MAST_CUST_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Primary Agency Master Customer Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CUSTOMER_ID"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(new Milerel.API.Core.BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
 			.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -311,13 +311,13 @@ Public Class AdvertisingCustomers
 			.Name = "PrimaryAgencySubCustomerId"
 			.ColumnName = "PRIMARY_AGENCY_SUB_CUST_ID"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Primary Agency Sub Customer Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			' Unlike the other sub id columns, this one sets no DefaultValue.
 			.MinValue = CType(0, Integer)
 			.MaxValue = CType(999, Integer)
@@ -328,13 +328,13 @@ Public Class AdvertisingCustomers
 			.Name = "GiveAgencyDiscountFlag"
 			.ColumnName = "GIVE_AGENCY_DISCOUNT_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Give Agency Discount Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = CType(0, Boolean)
 		End With
 		oSchema.Add(piGiveAgencyDiscountFlag)
@@ -343,13 +343,13 @@ Public Class AdvertisingCustomers
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
 			.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -360,13 +360,13 @@ Public Class AdvertisingCustomers
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = [Global].App.ServerDateTime.Date
 		End With
 		oSchema.Add(piAddedOn)
@@ -375,13 +375,13 @@ Public Class AdvertisingCustomers
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
 			.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -392,13 +392,13 @@ Public Class AdvertisingCustomers
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 		End With
 		oSchema.Add(piChangedOn)
 		Dim piConcurrencyId As New LongValuePropertyInfo
@@ -406,13 +406,13 @@ Public Class AdvertisingCustomers
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = 0
 			.MinValue = CType(0, Long)
 			' The concurrency id is limited to 0 through 999999999999 (twelve nines).
@@ -424,13 +424,13 @@ Public Class AdvertisingCustomers
 			.Name = "CustomerAddressId"
 			.ColumnName = "CUS_ADDRESS_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Customer Address Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "NUMERIC_ID"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			' The range of eighteen nines either way fits inside Long, whose maximum is about 9.22
 			' × 10^18.
 			.MinValue = CType(-999999999999999999, Long)
@@ -442,13 +442,13 @@ Public Class AdvertisingCustomers
 			.Name = "Comments"
 			.ColumnName = "COMMENTS"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Comments"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "COMMENTS_MEDIUM"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 255
 			.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -459,13 +459,13 @@ Public Class AdvertisingCustomers
 			.Name = "PrimaryAdvertisingContactMasterCustomerId"
 			.ColumnName = "PRIMARY_ADV_CONTACT_MAST_CUST_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Primary Advertising Contact Master Customer Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CUSTOMER_ID"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(new Milerel.API.Core.BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
 			.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -476,13 +476,13 @@ Public Class AdvertisingCustomers
 			.Name = "PrimaryAdvertisingContactSubCustomerId"
 			.ColumnName = "PRIMARY_ADV_CONTACT_SUB_CUST_ID"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Primary Advertising Contact Sub Customer Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = CType(0, Integer)
 			.MinValue = CType(0, Integer)
 			.MaxValue = CType(999, Integer)
@@ -493,13 +493,13 @@ Public Class AdvertisingCustomers
 			.Name = "PrimaryAgencyContactMasterCustomerId"
 			.ColumnName = "PRIMARY_AGENCY_CONTACT_MAST_CUST_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Primary Agency Contact Master Customer Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CUSTOMER_ID"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(new Milerel.API.Core.BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
 			.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -510,13 +510,13 @@ Public Class AdvertisingCustomers
 			.Name = "PrimaryAgencyContactSubCustomerId"
 			.ColumnName = "PRIMARY_AGENCY_CONTACT_SUB_CUST_ID"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Primary Agency Contact Sub Customer Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = CType(0, Integer)
 			.MinValue = CType(0, Integer)
 			.MaxValue = CType(999, Integer)
@@ -529,12 +529,12 @@ Public Class AdvertisingCustomers
 			.Name = "AdvertiserClassCode"
 			.ColumnName = "ADVERTISER_CLASS_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.CodeProperty
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Advertiser Class Code"
 			.IsValueType = True
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			' The Subsystem and Type parameters select which code list the AppCodeLookup checks
 			' values against.
 			.Parameters.Add(New CodeParameter("Subsystem", "ADV", False))
@@ -548,12 +548,12 @@ Public Class AdvertisingCustomers
 			.Name = "AdvertiserStatusCode"
 			.ColumnName = "ADVERTISER_STATUS_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.CodeProperty
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Advertiser Status Code"
 			.IsValueType = True
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.Parameters.Add(New CodeParameter("Subsystem", "ADV", False))
 			.Parameters.Add(New CodeParameter("Type", "ADVERTISER_STATUS", False))
 		End With
@@ -565,12 +565,12 @@ Public Class AdvertisingCustomers
 			.Name = "AddressTypeCode"
 			.ColumnName = "ADDRESS_TYPE_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.CodeProperty
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Address Type Code"
 			.IsValueType = True
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			' Address type codes come from the CUS subsystem, not ADV like the two advertiser
 			' codes above.
 			.Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
@@ -585,15 +585,15 @@ Public Class AdvertisingCustomers
 			.PropertyType = PropertyTypeEnum.List
 			.Caption = "Advertisements"
 			.IsValueType = False
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.Relationship.TargetCollectionInterface = GetType(AdvertisingInfo.Advertisements)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 0
 			' Advertisements is a composition keyed on the advertiser's two id columns. Its pairs
 			' carry the Read propagation flag.
-			.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Composition
-            .Relationship.Add(New RelationshipPair("MasterCustomerId", "AdvertiserMasterCustomerId", True, Enumerations.ValuePropogationFlags.Read))
-			.Relationship.Add(New RelationshipPair("SubCustomerId", "AdvertiserSubCustomerId", True, Enumerations.ValuePropogationFlags.Read))
+			.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
+            .Relationship.Add(New RelationshipPair("MasterCustomerId", "AdvertiserMasterCustomerId", True, Enumerations.ValuePropogationFlags.Copy))
+			.Relationship.Add(New RelationshipPair("SubCustomerId", "AdvertiserSubCustomerId", True, Enumerations.ValuePropogationFlags.Copy))
 		End With
 		oSchema.Add(pAdvertisements)
 		Dim pContracts As New ListPropertyInfo
@@ -603,11 +603,11 @@ Public Class AdvertisingCustomers
 			.PropertyType = PropertyTypeEnum.List
 			.Caption = "Advertising Contracts"
 			.IsValueType = False
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
             .Relationship.TargetCollectionInterface = GetType(AdvertisingInfo.AdvertisingContracts)
             .Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 0
-			.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Association
+			.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Prerequisite
 			' These pairs use the two-argument RelationshipPair, so they pass no propagation flag,
 			' unlike the Advertisements pairs. Contracts is an association, not a composition.
 			.Relationship.Add(New RelationshipPair("MasterCustomerId", "AdvertiserMasterCustomerId"))
@@ -621,15 +621,15 @@ Public Class AdvertisingCustomers
 			.PropertyType = PropertyTypeEnum.List
 			.Caption = "Customer"
 			.IsValueType = False
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			' Type names the single Customer, but the relationship targets the Customers list.
 			' MaxOccurs is 1 here, against 0 on the two list relationships above.
 			.Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
-			.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Association
-            .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, Enumerations.ValuePropogationFlags.Read))
-            .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, Enumerations.ValuePropogationFlags.Read))
+			.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Prerequisite
+            .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, Enumerations.ValuePropogationFlags.Copy))
+            .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, Enumerations.ValuePropogationFlags.Copy))
 		End With
 		oSchema.Add(pCustomer)
 		Dim pPrimaryAgencyCustomer As New ListPropertyInfo
@@ -639,15 +639,15 @@ Public Class AdvertisingCustomers
 			.PropertyType = PropertyTypeEnum.List
 			.Caption = "Primary Agency Customer"
 			.IsValueType = False
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
-			.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Association
+			.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Prerequisite
 			' The agency id columns are mapped onto the customer key columns. This lets the same
 			' Customers target serve both the advertiser and its primary agency.
-			.Relationship.Add(New RelationshipPair("PrimaryAgencyMasterCustomerId", "MasterCustomerId", True, Enumerations.ValuePropogationFlags.Read))
-			.Relationship.Add(New RelationshipPair("PrimaryAgencySubCustomerId", "SubCustomerId", True, Enumerations.ValuePropogationFlags.Read))
+			.Relationship.Add(New RelationshipPair("PrimaryAgencyMasterCustomerId", "MasterCustomerId", True, Enumerations.ValuePropogationFlags.Copy))
+			.Relationship.Add(New RelationshipPair("PrimaryAgencySubCustomerId", "SubCustomerId", True, Enumerations.ValuePropogationFlags.Copy))
 		End With
 		oSchema.Add(pPrimaryAgencyCustomer)
 

@@ -66,7 +66,7 @@ Namespace AdvertisingInfo
             If (Name.Length=0) Then
 				Name = "AdvertisingMediaContacts"
 			End If
-            MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.Advertising
+            MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.AdvertisingInfo
             ' _List and _list are the same field because names are not case sensitive in VB. The
             ' schema name set in InitializeSchema reads it, so this must run before the schema is
             ' built.
@@ -221,7 +221,7 @@ Namespace AdvertisingInfo
             .Name = "MediaContactId",
             .ColumnName = "MEDIA_CONTACT_ID",
             .Type = GetType(Long),
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Header,
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
             .Caption = "Media Contact Id",
             .IsAutoNumbered = True,
             .IsValueType = True,
@@ -240,7 +240,7 @@ Namespace AdvertisingInfo
             .Name = "OrganizationId",
             .ColumnName = "ORG_ID",
             .Type = GetType(String),
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Header,
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
             .Caption = "Organization Id",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
@@ -249,7 +249,7 @@ Namespace AdvertisingInfo
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 8,
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             }
             objSchema.Add(OrganizationId)
 
@@ -257,7 +257,7 @@ Namespace AdvertisingInfo
             .Name = "OrganizationUnitId",
             .ColumnName = "ORG_UNIT_ID",
             .Type = GetType(String),
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Header,
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
             .Caption = "Organization Unit Id",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
@@ -266,7 +266,7 @@ Namespace AdvertisingInfo
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 8,
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             }
             objSchema.Add(OrganizationUnitId)
 
@@ -275,7 +275,7 @@ Namespace AdvertisingInfo
             .Name = "MediaCode",
             .ColumnName = "MEDIA_CODE",
             .Type = GetType(String),
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Header,
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
             .Caption = "Media Code",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
@@ -284,7 +284,7 @@ Namespace AdvertisingInfo
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 24,
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             }
             objSchema.Add(MediaCode)
 
@@ -293,7 +293,7 @@ Namespace AdvertisingInfo
             .Name = "ContactName",
             .ColumnName = "CONTACT_NAME",
             .Type = GetType(String),
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Header,
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
             .Caption = "Contact Name",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
@@ -302,7 +302,7 @@ Namespace AdvertisingInfo
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 80,
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             }
             objSchema.Add(ContactName)
 
@@ -310,7 +310,7 @@ Namespace AdvertisingInfo
             .Name = "ContactTitle",
             .ColumnName = "CONTACT_TITLE",
             .Type = GetType(String),
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Header,
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
             .Caption = "Contact Title",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
@@ -319,7 +319,7 @@ Namespace AdvertisingInfo
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 80,
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             }
             objSchema.Add(ContactTitle)
 
@@ -327,7 +327,7 @@ Namespace AdvertisingInfo
             .Name = "ContactCompany",
             .ColumnName = "CONTACT_COMPANY",
             .Type = GetType(String),
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Header,
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
             .Caption = "Contact Company",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
@@ -336,7 +336,7 @@ Namespace AdvertisingInfo
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 80,
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             }
             objSchema.Add(ContactCompany)
 
@@ -345,7 +345,7 @@ Namespace AdvertisingInfo
             .Name = "ContactPhone",
             .ColumnName = "CONTACT_PHONE",
             .Type = GetType(String),
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Header,
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
             .Caption = "Contact Phone",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
@@ -354,7 +354,7 @@ Namespace AdvertisingInfo
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 100,
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             }
             objSchema.Add(ContactPhone)
 
@@ -362,7 +362,7 @@ Namespace AdvertisingInfo
             .Name = "ContactFax",
             .ColumnName = "CONTACT_FAX",
             .Type = GetType(String),
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Header,
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
             .Caption = "Contact Fax",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
@@ -371,7 +371,7 @@ Namespace AdvertisingInfo
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 100,
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             }
             objSchema.Add(ContactFax)
 
@@ -379,7 +379,7 @@ Namespace AdvertisingInfo
             .Name = "ContactEmailAddress",
             .ColumnName = "CONTACT_EMAIL_ADDRESS",
             .Type = GetType(String),
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Header,
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
             .Caption = "Contact Email Address",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
@@ -388,7 +388,7 @@ Namespace AdvertisingInfo
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 100,
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             }
             objSchema.Add(ContactEmailAddress)
 
@@ -396,7 +396,7 @@ Namespace AdvertisingInfo
             .Name = "AddedBy",
             .ColumnName = "ADDOPER",
             .Type = GetType(String),
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Header,
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
             .Caption = "Added By",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
@@ -405,7 +405,7 @@ Namespace AdvertisingInfo
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 20,
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             }
             objSchema.Add(AddedBy)
 
@@ -416,7 +416,7 @@ Namespace AdvertisingInfo
             .Name = "AddedOn",
             .ColumnName = "ADDDATE",
             .Type = GetType(Date),
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Header,
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
             .Caption = "Added On",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
@@ -431,7 +431,7 @@ Namespace AdvertisingInfo
             .Name = "ChangedBy",
             .ColumnName = "MODOPER",
             .Type = GetType(String),
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Header,
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
             .Caption = "Changed By",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
@@ -440,7 +440,7 @@ Namespace AdvertisingInfo
             .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 20,
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             }
             objSchema.Add(ChangedBy)
 
@@ -449,7 +449,7 @@ Namespace AdvertisingInfo
             .Name = "ChangedOn",
             .ColumnName = "MODDATE",
             .Type = GetType(Date),
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Header,
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
             .Caption = "Changed On",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
@@ -465,7 +465,7 @@ Namespace AdvertisingInfo
             .Name = "ConcurrencyId",
             .ColumnName = "CONCURRENCY_ID",
             .Type = GetType(Long),
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Header,
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
             .Caption = "Concurrency Id",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
@@ -486,7 +486,7 @@ Namespace AdvertisingInfo
             .Name = "ContactTypeCode",
             .ColumnName = "CONTACT_TYPE_CODE",
             .Type = GetType(String),
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserData,
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Code,
             .Caption = "Contact Type Code",
             .IsValueType = True,
             .Unicode = False,

@@ -209,7 +209,7 @@ Namespace AdvertisingInfo
                 .Name = "OrganizationId" ' Do NOT localize text.
                 .ColumnName = "ORG_ID" ' Do NOT localize text.
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id" ' Do NOT localize text.
                 .IsValueType = True
                 ' Key positions 1 to 3 (OrganizationId, OrganizationUnitId, MediaCode) make up the
@@ -224,7 +224,7 @@ Namespace AdvertisingInfo
                 .MaxLength = 8
                 ' Upper capitalization applies to this and the other string columns that set it,
                 ' so stored values are upper case.
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
 
             newSchema.Add(pi)
@@ -235,7 +235,7 @@ Namespace AdvertisingInfo
                 .Name = "OrganizationUnitId" ' Do NOT localize text.
                 .ColumnName = "ORG_UNIT_ID" ' Do NOT localize text.
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id" ' Do NOT localize text.
                 .IsValueType = True
                 .KeyPosition = 2
@@ -245,7 +245,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 8
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
 
             newSchema.Add(pi)
@@ -256,7 +256,7 @@ Namespace AdvertisingInfo
                 .Name = "MediaCode" ' Do NOT localize text.
                 .ColumnName = "MEDIA_CODE" ' Do NOT localize text.
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Media Code" ' Do NOT localize text.
                 .IsValueType = True
                 .IsRequired = True
@@ -270,7 +270,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 24
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
 
             newSchema.Add(pi)
@@ -283,7 +283,7 @@ Namespace AdvertisingInfo
                 .Name = "ActiveFlag" ' Do NOT localize text.
                 .ColumnName = "ACTIVE_FLAG" ' Do NOT localize text.
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Active Flag" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -301,7 +301,7 @@ Namespace AdvertisingInfo
                 .Name = "Description" ' Do NOT localize text.
                 .ColumnName = "DESCR" ' Do NOT localize text.
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -310,7 +310,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 50
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
 
             newSchema.Add(pi)
@@ -323,7 +323,7 @@ Namespace AdvertisingInfo
                 .Name = "LinkedProductId" ' Do NOT localize text.
                 .ColumnName = "LINKED_PRODUCT_ID" ' Do NOT localize text.
                 .Type = GetType(Int64)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Linked Product Id" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -344,7 +344,7 @@ Namespace AdvertisingInfo
                 .Name = "LinkedParentProduct" ' Do NOT localize text.
                 .ColumnName = "LINKED_PARENT_PRODUCT" ' Do NOT localize text.
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Linked Parent Product" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -353,7 +353,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 24
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
 
             newSchema.Add(pi)
@@ -364,7 +364,7 @@ Namespace AdvertisingInfo
                 .Name = "LinkedProductCode" ' Do NOT localize text.
                 .ColumnName = "LINKED_PRODUCT_CODE" ' Do NOT localize text.
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Linked Product Code" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -373,7 +373,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 24
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
 
             newSchema.Add(pi)
@@ -384,7 +384,7 @@ Namespace AdvertisingInfo
                 .Name = "LinkedProductSubsystem" ' Do NOT localize text.
                 .ColumnName = "LINKED_PRODUCT_SUBSYSTEM" ' Do NOT localize text.
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Linked Product Subsystem" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -394,7 +394,7 @@ Namespace AdvertisingInfo
                 .MinLength = 0
                 ' The subsystem code is at most 4 characters.
                 .MaxLength = 4
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
 
             newSchema.Add(pi)
@@ -407,7 +407,7 @@ Namespace AdvertisingInfo
                 .Name = "AvailableToInvoiceDate" ' Do NOT localize text.
                 .ColumnName = "AVAILABLE_TO_INVOICE_DATE" ' Do NOT localize text.
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Available To Invoice Date" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -424,7 +424,7 @@ Namespace AdvertisingInfo
                 .Name = "PublisherMasterCustomerId" ' Do NOT localize text.
                 .ColumnName = "PUBLISHER_MAST_CUST_ID" ' Do NOT localize text.
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Publisher Master Customer Id" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -438,7 +438,7 @@ Namespace AdvertisingInfo
                 ' whole schema fails to build. Changing the parameter affects only schemas built
                 ' afterwards.
                 .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue) ' Do NOT localize text.
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
 
             newSchema.Add(pi)
@@ -451,7 +451,7 @@ Namespace AdvertisingInfo
                 .Name = "PublisherSubCustomerId" ' Do NOT localize text.
                 .ColumnName = "PUBLISHER_SUB_CUST_ID" ' Do NOT localize text.
                 .Type = GetType(Int32)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Publisher Sub Customer Id" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -471,7 +471,7 @@ Namespace AdvertisingInfo
                 .Name = "AddedBy" ' Do NOT localize text.
                 .ColumnName = "ADDOPER" ' Do NOT localize text.
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -480,7 +480,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
 
             newSchema.Add(pi)
@@ -491,7 +491,7 @@ Namespace AdvertisingInfo
                 .Name = "AddedOn" ' Do NOT localize text.
                 .ColumnName = "ADDDATE" ' Do NOT localize text.
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -512,7 +512,7 @@ Namespace AdvertisingInfo
                 .Name = "ChangedBy" ' Do NOT localize text.
                 .ColumnName = "MODOPER" ' Do NOT localize text.
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -521,7 +521,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
 
             newSchema.Add(pi)
@@ -532,7 +532,7 @@ Namespace AdvertisingInfo
                 .Name = "ChangedOn" ' Do NOT localize text.
                 .ColumnName = "MODDATE" ' Do NOT localize text.
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -549,7 +549,7 @@ Namespace AdvertisingInfo
                 .Name = "ConcurrencyId" ' Do NOT localize text.
                 .ColumnName = "CONCURRENCY_ID" ' Do NOT localize text.
                 .Type = GetType(Int64)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -570,7 +570,7 @@ Namespace AdvertisingInfo
                 .Name = "LinkedProductShortName" ' Do NOT localize text.
                 .ColumnName = "LINKED_PRODUCT_SHORT_NAME" ' Do NOT localize text.
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Linked Product Short Name" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -579,7 +579,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 50
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
 
             newSchema.Add(pi)
@@ -590,7 +590,7 @@ Namespace AdvertisingInfo
                 .Name = "RequiresContractFlag" ' Do NOT localize text.
                 .ColumnName = "REQUIRES_CONTRACT_FLAG" ' Do NOT localize text.
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Requires Contract Flag" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -608,7 +608,7 @@ Namespace AdvertisingInfo
                 .Name = "AutoAddToNewContractFlag" ' Do NOT localize text.
                 .ColumnName = "AUTO_ADD_TO_NEW_CONTRACT_FLAG" ' Do NOT localize text.
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Auto Add To New Contract Flag" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -626,7 +626,7 @@ Namespace AdvertisingInfo
                 .Name = "AdSpaceCloseDate" ' Do NOT localize text.
                 .ColumnName = "AD_SPACE_CLOSE_DATE" ' Do NOT localize text.
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Ad Space Close Date" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -643,7 +643,7 @@ Namespace AdvertisingInfo
                 .Name = "DigitalFileDueDate" ' Do NOT localize text.
                 .ColumnName = "DIGITAL_FILE_DUE_DATE" ' Do NOT localize text.
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Digital File Due Date" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -660,7 +660,7 @@ Namespace AdvertisingInfo
                 .Name = "ArtDueDate" ' Do NOT localize text.
                 .ColumnName = "ART_DUE_DATE" ' Do NOT localize text.
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Art Due Date" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -677,7 +677,7 @@ Namespace AdvertisingInfo
                 .Name = "CopyDueDate" ' Do NOT localize text.
                 .ColumnName = "COPY_DUE_DATE" ' Do NOT localize text.
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Copy Due Date" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -694,7 +694,7 @@ Namespace AdvertisingInfo
                 .Name = "CameraReadyDueDate" ' Do NOT localize text.
                 .ColumnName = "CAMERA_READY_DUE_DATE" ' Do NOT localize text.
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Camera Ready Due Date" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -713,7 +713,7 @@ Namespace AdvertisingInfo
                 .Name = "Pages" ' Do NOT localize text.
                 .ColumnName = "PAGES" ' Do NOT localize text.
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Pages" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -734,7 +734,7 @@ Namespace AdvertisingInfo
                 .Name = "StartPage" ' Do NOT localize text.
                 .ColumnName = "START_PAGE" ' Do NOT localize text.
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Start Page" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -753,7 +753,7 @@ Namespace AdvertisingInfo
                 .Name = "AdvertisingPages" ' Do NOT localize text.
                 .ColumnName = "ADV_PAGES" ' Do NOT localize text.
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Advertising Pages" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -772,7 +772,7 @@ Namespace AdvertisingInfo
                 .Name = "DaysBeforeStartWebAdMaterialDue" ' Do NOT localize text.
                 .ColumnName = "DAYS_BEFORE_START_WEB_AD_MATERIAL_DUE" ' Do NOT localize text.
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Days Before Start Web Ad Material Due" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -793,7 +793,7 @@ Namespace AdvertisingInfo
                 .Name = "AdvertisingDisplayAdPages" ' Do NOT localize text.
                 .ColumnName = "ADV_DISPLAY_AD_PAGES" ' Do NOT localize text.
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Advertising Display Ad Pages" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -812,7 +812,7 @@ Namespace AdvertisingInfo
                 .Name = "AdvertisingClassifiedAdPages" ' Do NOT localize text.
                 .ColumnName = "ADV_CLASSIFIED_AD_PAGES" ' Do NOT localize text.
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Advertising Classified Ad Pages" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -831,7 +831,7 @@ Namespace AdvertisingInfo
                 .Name = "InternetMediaFlag" ' Do NOT localize text.
                 .ColumnName = "INTERNET_MEDIA_FLAG" ' Do NOT localize text.
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Internet Media Flag" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -849,7 +849,7 @@ Namespace AdvertisingInfo
                 .Name = "ClassifiedAdUnitsPerPage" ' Do NOT localize text.
                 .ColumnName = "CLASSIFIED_AD_UNITS_PER_PAGE" ' Do NOT localize text.
                 .Type = GetType(Int64)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Classified Ad Units Per Page" ' Do NOT localize text.
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -968,10 +968,10 @@ Namespace AdvertisingInfo
                 ' At most one linked product is held.
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.OwnedByReference
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' This pair joins LinkedProductId to ProductId, with zero or one target as set
                 ' above. A record with no linked product id simply has no linked product.
-                .Relationship.Add(New RelationshipPair("LinkedProductId", "ProductId", True, Enumerations.ValuePropogationFlags.MustMatch))
+                .Relationship.Add(New RelationshipPair("LinkedProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
             End With
 
             newSchema.Add(spi)
@@ -988,14 +988,14 @@ Namespace AdvertisingInfo
                 .Relationship.TargetCollectionInterface = GetType(ProductInfo.Products)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.OwnedByReference
-                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, Enumerations.ValuePropogationFlags.MustMatch))
-                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, Enumerations.ValuePropogationFlags.MustMatch))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
+                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, Enumerations.ValuePropogationFlags.Copy))
                 ' This pair joins MediaCode to ParentProduct, so this relationship holds the
                 ' products whose parent product code equals this media's code within the same
                 ' organization and unit. All three pairs must match, so a product in another
                 ' organization unit is not included.
-                .Relationship.Add(New RelationshipPair("MediaCode", "ParentProduct", True, Enumerations.ValuePropogationFlags.MustMatch))
+                .Relationship.Add(New RelationshipPair("MediaCode", "ParentProduct", True, Enumerations.ValuePropogationFlags.Copy))
             End With
 
             newSchema.Add(spi)

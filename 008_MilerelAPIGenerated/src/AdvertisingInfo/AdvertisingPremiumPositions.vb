@@ -114,7 +114,7 @@ Namespace AdvertisingInfo
 		' The default name is applied only when none was set, so a name passed to New(Name,
 		' ParentObject) is kept.
 		If Name.Length = 0 Then Name = "AdvertisingPremiumPositions"
-		MilerelNamespace = NamespaceEnum.Advertising
+		MilerelNamespace = NamespaceEnum.AdvertisingInfo
 		' The list and item types are resolved through GetAPITypeForInterface, so a registered
 		' implementation type is used in place of the declared class wherever _ListType or
 		' _ItemType drive object creation.
@@ -145,7 +145,7 @@ Namespace AdvertisingInfo
 			.Name = "PremiumPositionCode"
 			.ColumnName = "PREMIUM_POSITION_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Premium Position Code"
 			.IsValueType = True
 			' This is the only key column, and Fill(PremiumPositionCode) filters on the same
@@ -154,10 +154,10 @@ Namespace AdvertisingInfo
 			.IsNumberGeneratedUpfront = false
             .Unicode = False
 			.TypeRef = "varchar"
-			.AccessModifier = AccessModifiers.ReadWrite
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 8000
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 
 			' The pattern allows only 1 to 6 letters, digits, underscores or slashes, so an empty
 			' code fails validation and anything longer than 6 characters is rejected even though
@@ -174,17 +174,17 @@ Namespace AdvertisingInfo
 			.Name = "Description"
 			.ColumnName = "DESCR"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Description"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
             .Unicode = False
 			.TypeRef = "MEDIUM_DESCRIPTION"
-			.AccessModifier = AccessModifiers.ReadWrite
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 50
 			' Descriptions are uppercased like the code, and they are limited to 50 characters.
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 
 		End With
 		objSchema.Add(objDescription)
@@ -196,13 +196,13 @@ Namespace AdvertisingInfo
             .Name = "EnableForPrintProductFlag"
             .ColumnName = "ENABLE_FOR_PRINT_PRODUCT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Enable For Print Product Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         objSchema.Add(objEnableForPrintProductFlag)
@@ -214,13 +214,13 @@ Namespace AdvertisingInfo
             .Name = "EnableForWebProductFlag"
             .ColumnName = "ENABLE_FOR_WEB_PRODUCT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Enable For Web Product Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         objSchema.Add(objEnableForWebProductFlag)
@@ -232,13 +232,13 @@ Namespace AdvertisingInfo
             .Name = "EnableForAllProductsFlag"
             .ColumnName = "ENABLE_FOR_ALL_PRODUCTS_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Enable For All Products Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' Unlike the print and web flags, which default to False, a new position is enabled
             ' for all products by default.
             .DefaultValue = True
@@ -252,13 +252,13 @@ Namespace AdvertisingInfo
             .Name = "ActiveFlag"
             .ColumnName = "ACTIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Active Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' New positions start active.
             .DefaultValue = True
         End With
@@ -271,13 +271,13 @@ Namespace AdvertisingInfo
             .Name = "MaxAvailablePagePercent"
             .ColumnName = "MAX_AVAILABLE_PAGE_PCT"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Max Available Page Percent"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PERCENTAGE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' A new row starts at 1, not 0.
             .DefaultValue = 1
             ' The range allows up to three decimal places on either side of zero, for example
@@ -294,18 +294,18 @@ Namespace AdvertisingInfo
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
             .Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.ReadWrite
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			' This audit user field is limited to 20 characters and uppercased; ChangedBy follows
 			' the same rules.
 			.MaxLength = 20
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 
 		End With
 		objSchema.Add(objAddedBy)
@@ -317,13 +317,13 @@ Namespace AdvertisingInfo
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(DateTime)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
             .Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.ReadWrite
+			.AccessModifier = AccessModifiers.Public
 			' The default is evaluated once, when the schema is built, and uses only the date part
 			' of the server time. A row added later in the same session gets that stored date, not
 			' the current time.
@@ -339,16 +339,16 @@ Namespace AdvertisingInfo
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
             .Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.ReadWrite
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 
 		End With
 		objSchema.Add(objChangedBy)
@@ -360,7 +360,7 @@ Namespace AdvertisingInfo
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(DateTime)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
@@ -368,7 +368,7 @@ Namespace AdvertisingInfo
 			.TypeRef = "datetime"
 			' There is no default here, unlike AddedOn, so a new row has no change date until one
 			' is set.
-			.AccessModifier = AccessModifiers.ReadWrite
+			.AccessModifier = AccessModifiers.Public
 
 		End With
 		objSchema.Add(objChangedOn)
@@ -380,13 +380,13 @@ Namespace AdvertisingInfo
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
             .Unicode = False
 			.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = AccessModifiers.ReadWrite
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = 0
 			.MinValue = 0L
 			' The largest allowed value has 12 digits; the value starts at 0 and can never be

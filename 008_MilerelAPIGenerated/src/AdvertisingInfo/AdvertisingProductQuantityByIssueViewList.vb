@@ -224,7 +224,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 50
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(mediaDescriptionInfo)
             Dim productCodeInfo As New Milerel.API.Core.StringValuePropertyInfo
@@ -241,7 +241,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(productCodeInfo)
             ' Code columns typed only as varchar get the generic 8000-character limit. Their
@@ -260,7 +260,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(adTypeCodeInfo)
             ' Description columns with the MEDIUM_DESCRIPTION TypeRef are limited to 50
@@ -279,7 +279,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 50
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(adTypeDescriptionInfo)
             Dim adSizeCodeInfo As New Milerel.API.Core.StringValuePropertyInfo
@@ -296,7 +296,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(adSizeCodeInfo)
             Dim adSizeDescriptionInfo As New Milerel.API.Core.StringValuePropertyInfo
@@ -313,7 +313,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 50
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(adSizeDescriptionInfo)
             Dim adColorWebmediaCodeInfo As New Milerel.API.Core.StringValuePropertyInfo
@@ -330,7 +330,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(adColorWebmediaCodeInfo)
             Dim adColorWebmediaDescriptionInfo As New Milerel.API.Core.StringValuePropertyInfo
@@ -347,7 +347,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 50
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(adColorWebmediaDescriptionInfo)
             Dim adPremiumPositionCodeInfo As New Milerel.API.Core.StringValuePropertyInfo
@@ -364,7 +364,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(adPremiumPositionCodeInfo)
             Dim adPremiumPositionDescriptionInfo As New Milerel.API.Core.StringValuePropertyInfo
@@ -381,7 +381,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 50
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(adPremiumPositionDescriptionInfo)
             ' This flag is typed String, not Boolean as ValidFlag and MasterProductFlag are.
@@ -400,7 +400,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(isAPremiumPositionProductFlagInfo)
             Dim isARestrictedSaleProductFlagInfo As New Milerel.API.Core.StringValuePropertyInfo
@@ -417,7 +417,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(isARestrictedSaleProductFlagInfo)
             Dim isASurchargeProductFlagInfo As New Milerel.API.Core.StringValuePropertyInfo
@@ -434,7 +434,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(isASurchargeProductFlagInfo)
             Dim shortNameInfo As New Milerel.API.Core.StringValuePropertyInfo
@@ -451,7 +451,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 50
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(shortNameInfo)
             ' LongName allows up to 255 characters, unlike the 50-character ShortName.
@@ -469,7 +469,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 255
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(longNameInfo)
             ' Date columns set no MinValue or MaxValue, so this schema applies no range check to
@@ -516,7 +516,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 50
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(productStatusDescriptionInfo)
             ' Boolean with TypeRef YES_NO, unlike the String flags above. Changing this to String
@@ -563,7 +563,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 50
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(productTypeDescriptionInfo)
             Dim productClassDescriptionInfo As New Milerel.API.Core.StringValuePropertyInfo
@@ -580,7 +580,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 50
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(productClassDescriptionInfo)
             Dim subscriptionProductIdInfo As New Milerel.API.Core.LongValuePropertyInfo
@@ -659,7 +659,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 50
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(descriptionInfo)
             Dim volumeInfo As New Milerel.API.Core.DecimalValuePropertyInfo
@@ -708,7 +708,7 @@ Namespace AdvertisingInfo
                 .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             schema.Add(isFulfilledFlagInfo)
             ' The only column with a non-negative range: 0 up to 9,999,999,999 (ten digits). That

@@ -46,7 +46,7 @@ Namespace AdvertisingInfo
             If MyBase.Name.Length = 0 Then MyBase.Name = "AdvertisingProducts"
             ' _List must be set before _ListType, and _Item before _ItemType, because each type
             ' lookup reads the value assigned just before it.
-            MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Advertising
+            MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.AdvertisingInfo
             'The List property is the interface type
             MyBase._List = GetType(AdvertisingProducts)
             'The ListType property is the actual type, which is either a type in the core namespace, or a _List_WithOverride type in the generated namespace
@@ -193,7 +193,7 @@ Namespace AdvertisingInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product Id"
                 .IsValueType = True
                 ' ProductId is the only key column in this schema. Fill(ProductId) filters on this
@@ -202,7 +202,7 @@ Namespace AdvertisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The range is ±999,999,999,999,999,999, which is 18 digits and fits in Long,
                 ' whose maximum is about 9.22 × 10^18.
                 .MinValue = -999999999999999999
@@ -214,18 +214,18 @@ Namespace AdvertisingInfo
                 .Name = "AdTypeCode"
                 .ColumnName = "AD_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Ad Type Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' The three varchar code columns share the same limits. MinLength 0 means an empty
                 ' string passes the length check.
                 .MaxLength = 8000
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.DoNotChange
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             objSchema.Add(objPropertyInfoAdTypeCode)
             objPropertyInfoAdSizeCode = New Milerel.API.Core.StringValuePropertyInfo
@@ -233,16 +233,16 @@ Namespace AdvertisingInfo
                 .Name = "AdSizeCode"
                 .ColumnName = "AD_SIZE_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Ad Size Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.DoNotChange
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             objSchema.Add(objPropertyInfoAdSizeCode)
             objPropertyInfoAdColorWebmediaCode = New Milerel.API.Core.StringValuePropertyInfo
@@ -250,16 +250,16 @@ Namespace AdvertisingInfo
                 .Name = "AdColorWebmediaCode"
                 .ColumnName = "AD_COLOR_WEBMEDIA_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Ad Color Webmedia Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.DoNotChange
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             objSchema.Add(objPropertyInfoAdColorWebmediaCode)
             objPropertyInfoRequiresContractFlag = New Milerel.API.Core.BooleanValuePropertyInfo
@@ -267,13 +267,13 @@ Namespace AdvertisingInfo
                 .Name = "RequiresContractFlag"
                 .ColumnName = "REQUIRES_CONTRACT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Requires Contract Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             objSchema.Add(objPropertyInfoRequiresContractFlag)
@@ -282,13 +282,13 @@ Namespace AdvertisingInfo
                 .Name = "IncludeInPgPlanFlag"
                 .ColumnName = "INCLUDE_IN_PG_PLAN_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Include In Pg Plan Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             objSchema.Add(objPropertyInfoIncludeInPgPlanFlag)
@@ -297,13 +297,13 @@ Namespace AdvertisingInfo
                 .Name = "IncludeInPercentFeeFlag"
                 .ColumnName = "INCLUDE_IN_PCT_FEE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Include In Percent Fee Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             objSchema.Add(objPropertyInfoIncludeInPercentFeeFlag)
@@ -312,17 +312,17 @@ Namespace AdvertisingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' User ids for AddedBy and ChangedBy are limited to 20 characters.
                 .MaxLength = 20
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.DoNotChange
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             objSchema.Add(objPropertyInfoAddedBy)
             objPropertyInfoAddedOn = New Milerel.API.Core.DateValuePropertyInfo
@@ -330,13 +330,13 @@ Namespace AdvertisingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The default is read once, when the schema is built, and keeps only the date part
                 ' of the server time. Rows added later get that date at midnight, not the time
                 ' they were added. For example, a schema built at 23:50 still gives the earlier
@@ -349,16 +349,16 @@ Namespace AdvertisingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.DoNotChange
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             objSchema.Add(objPropertyInfoChangedBy)
             objPropertyInfoChangedOn = New Milerel.API.Core.DateValuePropertyInfo
@@ -366,14 +366,14 @@ Namespace AdvertisingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
                 ' Unlike AddedOn, ChangedOn has no default value.
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objPropertyInfoChangedOn)
             objPropertyInfoConcurrencyId = New Milerel.API.Core.LongValuePropertyInfo
@@ -381,13 +381,13 @@ Namespace AdvertisingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The concurrency id starts at 0 and may not go below it. Its maximum is
                 ' 999,999,999,999, which is 12 digits.
                 .DefaultValue = 0
@@ -400,13 +400,13 @@ Namespace AdvertisingInfo
                 .Name = "RestrictedSaleQuantity"
                 .ColumnName = "RESTRICTED_SALE_QTY"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Restricted Sale Quantity"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "QUANTITY"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 ' 9,999,999,999 is larger than the Integer maximum of 2,147,483,647. That is why
@@ -419,13 +419,13 @@ Namespace AdvertisingInfo
                 .Name = "RestrictedSoldQuantity"
                 .ColumnName = "RESTRICTED_SOLD_QTY"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Restricted Sold Quantity"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "QUANTITY"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 .MaxValue = 9999999999
@@ -439,13 +439,13 @@ Namespace AdvertisingInfo
                 ' step by code outside this class.
                 .ColumnName = "RESTRICTED_REMAINING_FOR_SALE_QTY"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Restricted Remaining For Sale Quantity"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "QUANTITY"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 .MaxValue = 9999999999
@@ -456,13 +456,13 @@ Namespace AdvertisingInfo
                 .Name = "UseAdvertisingRateCardPricingFlag"
                 .ColumnName = "USE_ADV_RATE_CARD_PRICING_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Use Advertising Rate Card Pricing Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             objSchema.Add(objPropertyInfoUseAdvertisingRateCardPricingFlag)
@@ -471,13 +471,13 @@ Namespace AdvertisingInfo
                 .Name = "ReportSortOrder"
                 .ColumnName = "REPORT_SORT_ORDER"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Report Sort Order"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SORT_ORDER"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 ' The sort order is an Integer from 0 to 999 and defaults to 0, so rows left at
@@ -490,13 +490,13 @@ Namespace AdvertisingInfo
                 .Name = "PercentFeeFlag"
                 .ColumnName = "PCT_FEE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Percent Fee Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             objSchema.Add(objPropertyInfoPercentFeeFlag)
@@ -514,7 +514,7 @@ Namespace AdvertisingInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objPropertyInfoAdPremiumPositionCode)
             objPropertyInfoAssociatedProductTypeCode = New Milerel.API.Core.CodePropertyInfo
@@ -529,7 +529,7 @@ Namespace AdvertisingInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Both AppCodeLookup properties pass Subsystem ADV. Only the Type parameter keeps
                 ' product type codes apart from invoice rule codes.
                 .Parameters.Add(New CodeParameter("Subsystem", "ADV", False))
@@ -548,7 +548,7 @@ Namespace AdvertisingInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "ADV", False))
                 .Parameters.Add(New CodeParameter("Type", "INVOICE_RULE", False))
             End With
@@ -560,13 +560,13 @@ Namespace AdvertisingInfo
                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Advertisement Size"
                 .IsValueType = False
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(AdvertisingAdSizes)
                 .Relationship.MinOccurs = 0
                 ' A product has zero or one ad size, matched on AdSizeCode.
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Reference
-                .Relationship.Add(New RelationshipPair("AdSizeCode", "AdSizeCode", True, TIMSS.Enumerations.ValuePropogationFlags.All))
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+                .Relationship.Add(New RelationshipPair("AdSizeCode", "AdSizeCode", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             objSchema.Add(objPropertyInfoAdSize)
             objPropertyInfoAdvertisingProductQuantityByIssueViewList = New Milerel.API.Core.ListPropertyInfo
@@ -576,16 +576,16 @@ Namespace AdvertisingInfo
                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Advertising Product Quantity By Issue View List"
                 .IsValueType = False
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(AdvertisingProductQuantityByIssueViewList)
                 .Relationship.MinOccurs = 0
                 ' This list sets MaxOccurs to 0, while the other two relationships use 1. Change
                 ' it only together with whatever reads this setting.
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Reference
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
                 ' The join pairs this product's ProductId with AdvertisingProductId on the view.
                 ' The key is named differently on each side.
-                .Relationship.Add(New RelationshipPair("ProductId", "AdvertisingProductId", True, TIMSS.Enumerations.ValuePropogationFlags.All))
+                .Relationship.Add(New RelationshipPair("ProductId", "AdvertisingProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             objSchema.Add(objPropertyInfoAdvertisingProductQuantityByIssueViewList)
             objPropertyInfoAssociatedProductInfo = New Milerel.API.Core.ListPropertyInfo
@@ -595,14 +595,14 @@ Namespace AdvertisingInfo
                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Associated Product Info"
                 .IsValueType = False
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Privat
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.Products)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Reference
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
                 ' The associated product is matched on the same ProductId, zero or one row, in the
                 ' general product collection.
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.All))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             objSchema.Add(objPropertyInfoAssociatedProductInfo)
             ' The schema is registered only after every property has been added to it.

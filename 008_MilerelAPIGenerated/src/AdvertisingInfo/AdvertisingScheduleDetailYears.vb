@@ -187,7 +187,7 @@ Public Class AdvertisingScheduleDetailYears
 			.Name = "AdvertisingScheduleId"
 			.ColumnName = "ADV_SCHEDULE_ID"
 			.Type = GetType(System.String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Advertising Schedule Id"
 			.IsValueType = True
 			.KeyPosition = 1
@@ -198,7 +198,7 @@ Public Class AdvertisingScheduleDetailYears
 			.MinLength = 0
 			' MaxLength 8000 matches the varchar TypeRef, unlike the short code columns below.
 			.MaxLength = 8000
-			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 		End With
 		objSchema.Add(propInfo)
 
@@ -207,7 +207,7 @@ Public Class AdvertisingScheduleDetailYears
 			.Name = "CurrencyCode"
 			.ColumnName = "CURRENCY_CODE"
 			.Type = GetType(System.String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Currency Code"
 			.IsValueType = True
 			.KeyPosition = 5
@@ -217,7 +217,7 @@ Public Class AdvertisingScheduleDetailYears
 			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 6
-			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 		End With
 		objSchema.Add(propInfoCurrencyCode)
 
@@ -226,7 +226,7 @@ Public Class AdvertisingScheduleDetailYears
 			.Name = "OrganizationId"
 			.ColumnName = "ORG_ID"
 			.Type = GetType(System.String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Organization Id"
 			.IsValueType = True
 			.KeyPosition = 6
@@ -236,7 +236,7 @@ Public Class AdvertisingScheduleDetailYears
 			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 8
-			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 		End With
 		objSchema.Add(propInfoOrganizationId)
 
@@ -245,7 +245,7 @@ Public Class AdvertisingScheduleDetailYears
 			.Name = "OrganizationUnitId"
 			.ColumnName = "ORG_UNIT_ID"
 			.Type = GetType(System.String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Organization Unit Id"
 			.IsValueType = True
 			.KeyPosition = 7
@@ -255,7 +255,7 @@ Public Class AdvertisingScheduleDetailYears
 			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 8
-			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 		End With
 		objSchema.Add(propInfoOrganizationUnitId)
 
@@ -264,7 +264,7 @@ Public Class AdvertisingScheduleDetailYears
 			.Name = "Price"
 			.ColumnName = "PRICE"
 			.Type = GetType(System.Decimal)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Price"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -284,7 +284,7 @@ Public Class AdvertisingScheduleDetailYears
 			.Name = "TaxableAmount"
 			.ColumnName = "TAXABLE_AMOUNT"
 			.Type = GetType(System.Decimal)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Taxable Amount"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -303,7 +303,7 @@ Public Class AdvertisingScheduleDetailYears
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(System.String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Added By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -312,7 +312,7 @@ Public Class AdvertisingScheduleDetailYears
 			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
-			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 		End With
 		objSchema.Add(propInfoAddedBy)
 
@@ -321,7 +321,7 @@ Public Class AdvertisingScheduleDetailYears
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Added On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -339,7 +339,7 @@ Public Class AdvertisingScheduleDetailYears
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(System.String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Changed By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -348,7 +348,7 @@ Public Class AdvertisingScheduleDetailYears
 			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
-			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 		End With
 		objSchema.Add(propInfoChangedBy)
 
@@ -358,7 +358,7 @@ Public Class AdvertisingScheduleDetailYears
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Changed On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -373,7 +373,7 @@ Public Class AdvertisingScheduleDetailYears
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(System.Int64)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Concurrency Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -393,7 +393,7 @@ Public Class AdvertisingScheduleDetailYears
 			.Name = "RateStructure"
 			.ColumnName = "RATE_STRUCTURE"
 			.Type = GetType(System.String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Rate Structure"
 			.IsValueType = True
 			.KeyPosition = 3
@@ -403,7 +403,7 @@ Public Class AdvertisingScheduleDetailYears
 			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 24
-			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 		End With
 		objSchema.Add(propInfoRateStructure)
 
@@ -416,7 +416,7 @@ Public Class AdvertisingScheduleDetailYears
 			.Name = "RateCardYearCode"
 			.ColumnName = "RATE_CARD_YEAR_CODE"
 			.Type = GetType(System.String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.LookupValue
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 			.Caption = "Rate Card Year Code"
 			.IsValueType = True
 			.KeyPosition = 2
@@ -437,7 +437,7 @@ Public Class AdvertisingScheduleDetailYears
 			.Name = "RateCode"
 			.ColumnName = "RATE_CODE"
 			.Type = GetType(System.String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.LookupValue
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 			.Caption = "Rate Code"
 			.IsValueType = True
 			.KeyPosition = 4

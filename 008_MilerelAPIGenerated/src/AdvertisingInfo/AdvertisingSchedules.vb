@@ -165,7 +165,7 @@ Namespace AdvertisingInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Lowercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.LowerCase
 			End With
 			objSchema.Add(propertyInfo0)
 			Dim propertyInfo1 As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -183,7 +183,7 @@ Namespace AdvertisingInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Lowercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.LowerCase
 			End With
 			objSchema.Add(propertyInfo1)
 			Dim propertyInfo2 As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -204,7 +204,7 @@ Namespace AdvertisingInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Lowercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.LowerCase
 			End With
 			objSchema.Add(propertyInfo2)
 			Dim propertyInfo3 As BooleanValuePropertyInfo = New BooleanValuePropertyInfo
@@ -236,7 +236,7 @@ Namespace AdvertisingInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 50
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Lowercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.LowerCase
 			End With
 			objSchema.Add(propertyInfo4)
 			Dim propertyInfo5 As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -253,7 +253,7 @@ Namespace AdvertisingInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Lowercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.LowerCase
 			End With
 			objSchema.Add(propertyInfo5)
 			Dim propertyInfo6 As DateValuePropertyInfo = New DateValuePropertyInfo
@@ -288,7 +288,7 @@ Namespace AdvertisingInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Lowercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.LowerCase
 			End With
 			objSchema.Add(propertyInfo7)
 			Dim propertyInfo8 As DateValuePropertyInfo = New DateValuePropertyInfo

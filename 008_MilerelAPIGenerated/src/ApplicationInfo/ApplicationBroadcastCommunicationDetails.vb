@@ -76,7 +76,7 @@ Namespace ApplicationInfo
             If (Me.Name.Length = 0) Then
                 Me.Name = "ApplicationBroadcastCommunicationDetails"
             End If
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.APPLICATIONINFO
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ApplicationInfo
             _List = GetType(ApplicationBroadcastCommunicationDetails)
             ' _List must be set before this call, which resolves the concrete type registered for
             ' it. The same order holds for _Item and _ItemType.
@@ -240,14 +240,14 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -257,14 +257,14 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(propInfoAddedOn)
             Dim propInfoApplicationBroadcastCommunicationDetailSeq As New LongValuePropertyInfo
@@ -272,7 +272,7 @@ Namespace ApplicationInfo
                 .Name = "ApplicationBroadcastCommunicationDetailSeq"
                 .ColumnName = "APP_BROADCAST_COMM_DETAIL_SEQ"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Application Broadcast Communication Detail Order"
                 .IsValueType = True
                 .IsRequired = True
@@ -282,7 +282,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The range allows twelve digits on either side of zero, well inside the Int64
                 ' range.
                 .MinValue = -999999999999
@@ -294,7 +294,7 @@ Namespace ApplicationInfo
                 .Name = "ApplicationBroadcastCommunicationId"
                 .ColumnName = "APP_BROADCAST_COMM_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Broadcast Communication ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -302,7 +302,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
             End With
@@ -312,7 +312,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 ' Unlike AddedBy and AddedOn, the modified fields are not marked required, so they
                 ' may be empty.
                 .Caption = "Modified by"
@@ -320,7 +320,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -330,13 +330,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(propInfoChangedOn)
             Dim propInfoConcurrencyId As New LongValuePropertyInfo
@@ -344,14 +344,14 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' A new row starts with a concurrency ID of 0.
                 .DefaultValue = 0
                 .MinValue = -999999999999
@@ -363,14 +363,14 @@ Namespace ApplicationInfo
                 .Name = "DestinationAddress"
                 .ColumnName = "DESTINATION_ADDRESS"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Destination"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
             End With
@@ -380,13 +380,13 @@ Namespace ApplicationInfo
                 .Name = "Duration"
                 .ColumnName = "DURATION"
                 .Type = GetType(System.Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Duration"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The range allows up to eight integer digits and two decimals, for example
                 ' 99999999.99.
                 .MinValue = -99999999.99D
@@ -398,13 +398,13 @@ Namespace ApplicationInfo
                 .Name = "MarketingMailDetailId"
                 .ColumnName = "MKT_MAIL_DETAIL_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Mail Detail ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
             End With
@@ -414,13 +414,13 @@ Namespace ApplicationInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Customer ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(propInfoMasterCustomerId)
             Dim propInfoNumberOfAttempts As New DecimalValuePropertyInfo
@@ -428,13 +428,13 @@ Namespace ApplicationInfo
                 .Name = "NumberOfAttempts"
                 .ColumnName = "NUMBER_OF_ATTEMPTS"
                 .Type = GetType(System.Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Times Attempted"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Attempts are stored as Decimal but limited to two digits, from -99 to 99.
                 .MinValue = -99
                 .MaxValue = 99
@@ -445,13 +445,13 @@ Namespace ApplicationInfo
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORDER_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 10
             End With
@@ -461,13 +461,13 @@ Namespace ApplicationInfo
                 .Name = "ProspectId"
                 .ColumnName = "PROSPECT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Prospect ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' The prospect ID length limit is not fixed here. It is read from the cached
                 ' application parameter CUSTOMER_ID_LENGTH under CUS each time the schema is
@@ -480,13 +480,13 @@ Namespace ApplicationInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Sub IDs are limited to three digits, from -999 to 999.
                 .MinValue = -999
                 .MaxValue = 999
@@ -505,7 +505,7 @@ Namespace ApplicationInfo
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The Type parameter limits AppCodeLookup to codes of type COMMUNICATION_TYPE.
                 .Parameters.Add(New CodeParameter("Type", "COMMUNICATION_TYPE", False))
             End With
@@ -523,7 +523,7 @@ Namespace ApplicationInfo
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The Type parameter limits AppCodeLookup to codes of type DELIVERY_STATUS.
                 .Parameters.Add(New CodeParameter("Type", "DELIVERY_STATUS", False))
             End With
@@ -542,7 +542,7 @@ Namespace ApplicationInfo
                 .TypeRef = "CODE_CODE"
                 ' ErrorCode is the only code field not marked required. Its lookup is limited to
                 ' codes of type ERROR.
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Type", "ERROR", False))
             End With
             objSchema.Add(propInfoErrorCode)

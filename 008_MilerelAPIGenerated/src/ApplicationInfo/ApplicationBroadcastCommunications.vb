@@ -40,7 +40,7 @@ Namespace ApplicationInfo
             ' A name already given, for example through the Name and ParentObject constructor, is
             ' kept; only an empty name gets the class default.
             If Me.Name.Length = 0 Then Me.Name = "ApplicationBroadcastCommunications"
-            MyBase.MilerelNamespace = NamespaceEnum.[Default]
+            MyBase.MilerelNamespace = NamespaceEnum.ApplicationInfo
             ' The list and item types are each paired with their API type from
             ' App.GetAPITypeForInterface.
             _List = GetType(ApplicationBroadcastCommunications)
@@ -156,7 +156,7 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.NotSet
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
@@ -173,7 +173,7 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.NotSet
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsRequired = True
@@ -188,7 +188,7 @@ Namespace ApplicationInfo
                 .Name = "ApplicationBroadcastCommunicationId"
                 .ColumnName = "APP_BROADCAST_COMM_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.NotSet
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Application Broadcast Communication ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -211,7 +211,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.NotSet
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -227,7 +227,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.NotSet
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -241,7 +241,7 @@ Namespace ApplicationInfo
                 .Name = "Comment"
                 .ColumnName = "COMMENT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.NotSet
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -257,7 +257,7 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.NotSet
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -276,7 +276,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.NotSet
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -295,7 +295,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.NotSet
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -312,7 +312,7 @@ Namespace ApplicationInfo
                 .Name = "SourceApplication"
                 .ColumnName = "SOURCE_APPL"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.NotSet
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Source Application"
                 .IsValueType = True
                 .IsRequired = True
@@ -329,7 +329,7 @@ Namespace ApplicationInfo
                 .Name = "TotalRecords"
                 .ColumnName = "TOTAL_RECORDS"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.NotSet
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total Records"
                 .IsValueType = True
                 .IsRequired = True

@@ -41,7 +41,7 @@ Namespace ApplicationInfo
             _logger.Debug("Entering InitializeClass()")
             ' A name passed to the constructor is kept, and only an empty name is replaced.
             If Name.Length = 0 Then Name = "ApplicationBusinessCardSetupList"
-            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Subsystem
+            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ApplicationInfo
             _List = GetType(ApplicationBusinessCardSetupList)
             ' The runtime list and item types are resolved from the interface types, so they can
             ' differ from _List and _Item.
@@ -165,7 +165,7 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required, while ChangedBy is not. Both are limited to 20 characters
@@ -174,7 +174,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             oBusObjSchema.Add(oPropertyInfo1)
@@ -183,13 +183,13 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oBusObjSchema.Add(oPropertyInfo2)
             ' Address, message and phone each have the same five settings: bold, font, font color,
@@ -200,13 +200,13 @@ Namespace ApplicationInfo
                 .Name = "AddressBoldFlag"
                 .ColumnName = "ADDRESS_BOLD_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Bold"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oBusObjSchema.Add(oPropertyInfo3)
             Dim oPropertyInfo4 As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -214,13 +214,13 @@ Namespace ApplicationInfo
                 .Name = "AddressFont"
                 .ColumnName = "ADDRESS_FONT"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Font"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FONT_NAME"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' All three font-name properties allow up to 30 characters.
                 .MaxLength = 30
             End With
@@ -230,13 +230,13 @@ Namespace ApplicationInfo
                 .Name = "AddressFontColor"
                 .ColumnName = "ADDRESS_FONT_COLOR"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Font Color"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FONT_COLOR"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The limits of plus or minus 9,999,999,999 are beyond Int32's 2,147,483,647,
                 ' which is why font color is held as Long rather than Integer.
                 .MinValue = -9999999999
@@ -248,13 +248,13 @@ Namespace ApplicationInfo
                 .Name = "AddressFontSize"
                 .ColumnName = "ADDRESS_FONT_SIZE"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Font Size"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FONT_SIZE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Font size allows three digits either way, -999 to 999, so negative sizes pass
                 ' this schema check.
                 .MinValue = -999
@@ -266,13 +266,13 @@ Namespace ApplicationInfo
                 .Name = "AddressItalicFlag"
                 .ColumnName = "ADDRESS_ITALIC_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Italic"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oBusObjSchema.Add(oPropertyInfo7)
             Dim oPropertyInfo8 As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -280,13 +280,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             oBusObjSchema.Add(oPropertyInfo8)
@@ -295,13 +295,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oBusObjSchema.Add(oPropertyInfo9)
             Dim oPropertyInfo10 As LongValuePropertyInfo = New LongValuePropertyInfo
@@ -309,13 +309,13 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' Ten to the twelfth power minus one, 999,999,999,999, needs Long. Negative values
                 ' are excluded, unlike the color limits.
@@ -327,13 +327,13 @@ Namespace ApplicationInfo
                 .Name = "ExpiredMemberFlag"
                 .ColumnName = "EXPIRED_MEMBER_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Expired Member"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Only the expired-member, include-associates and include-subsidiaries flags get a
                 ' default of False. The bold and italic flags are given no default here.
                 .DefaultValue = False
@@ -344,13 +344,13 @@ Namespace ApplicationInfo
                 .Name = "IncludeAssociatesFlag"
                 .ColumnName = "INCLUDE_ASSOCIATES_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Include Associates"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             oBusObjSchema.Add(oPropertyInfo12)
@@ -359,13 +359,13 @@ Namespace ApplicationInfo
                 .Name = "IncludeSubsidiariesFlag"
                 .ColumnName = "INCLUDE_SUBSIDIARIES_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Include Subsidiaries"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             oBusObjSchema.Add(oPropertyInfo13)
@@ -374,13 +374,13 @@ Namespace ApplicationInfo
                 .Name = "MessageBoldFlag"
                 .ColumnName = "MESSAGE_BOLD_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Bold"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oBusObjSchema.Add(oPropertyInfo14)
             Dim oPropertyInfo15 As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -388,13 +388,13 @@ Namespace ApplicationInfo
                 .Name = "MessageFont"
                 .ColumnName = "MESSAGE_FONT"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Font"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FONT_NAME"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 30
             End With
@@ -404,13 +404,13 @@ Namespace ApplicationInfo
                 .Name = "MessageFontColor"
                 .ColumnName = "MESSAGE_FONT_COLOR"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Font Color"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FONT_COLOR"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -9999999999
                 .MaxValue = 9999999999
             End With
@@ -420,13 +420,13 @@ Namespace ApplicationInfo
                 .Name = "MessageFontSize"
                 .ColumnName = "MESSAGE_FONT_SIZE"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Font Size"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FONT_SIZE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -999
                 .MaxValue = 999
             End With
@@ -436,13 +436,13 @@ Namespace ApplicationInfo
                 .Name = "MessageItalicFlag"
                 .ColumnName = "MESSAGE_ITALIC_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Italic"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oBusObjSchema.Add(oPropertyInfo18)
             Dim oPropertyInfo19 As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -450,7 +450,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 ' The organization and org unit codes are limited to 8 characters, and both can be
@@ -460,7 +460,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -470,7 +470,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -481,7 +481,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -491,13 +491,13 @@ Namespace ApplicationInfo
                 .Name = "PhoneBoldFlag"
                 .ColumnName = "PHONE_BOLD_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Bold"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oBusObjSchema.Add(oPropertyInfo21)
             Dim oPropertyInfo22 As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -505,13 +505,13 @@ Namespace ApplicationInfo
                 .Name = "PhoneFont"
                 .ColumnName = "PHONE_FONT"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Font"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FONT_NAME"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 30
             End With
             oBusObjSchema.Add(oPropertyInfo22)
@@ -520,13 +520,13 @@ Namespace ApplicationInfo
                 .Name = "PhoneFontColor"
                 .ColumnName = "PHONE_FONT_COLOR"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Font Color"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FONT_COLOR"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -9999999999
                 .MaxValue = 9999999999
             End With
@@ -536,13 +536,13 @@ Namespace ApplicationInfo
                 .Name = "PhoneFontSize"
                 .ColumnName = "PHONE_FONT_SIZE"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Font Size"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FONT_SIZE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -999
                 .MaxValue = 999
             End With
@@ -552,13 +552,13 @@ Namespace ApplicationInfo
                 .Name = "PhoneItalicFlag"
                 .ColumnName = "PHONE_ITALIC_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Italic"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oBusObjSchema.Add(oPropertyInfo25)
             ' The schema is registered only after all 25 properties have been added to it.

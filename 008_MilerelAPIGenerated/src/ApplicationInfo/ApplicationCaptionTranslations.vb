@@ -166,14 +166,14 @@ Public Class ApplicationCaptionTranslations
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = Enumerations.AccessModifiers.Internal
+            .AccessModifier = Enumerations.AccessModifiers.Public
             ' AddedBy and ChangedBy hold at most 20 characters and are non-Unicode.
             .MaxLength = 20
         End With
@@ -183,13 +183,13 @@ Public Class ApplicationCaptionTranslations
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Enumerations.AccessModifiers.Internal
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         sch.Add(prop1)
         Dim prop2 As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -197,13 +197,13 @@ Public Class ApplicationCaptionTranslations
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = Enumerations.AccessModifiers.Internal
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MaxLength = 20
         End With
         sch.Add(prop2)
@@ -212,13 +212,13 @@ Public Class ApplicationCaptionTranslations
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Enumerations.AccessModifiers.Internal
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         sch.Add(prop3)
         Dim prop4 As LongValuePropertyInfo = New LongValuePropertyInfo
@@ -226,13 +226,13 @@ Public Class ApplicationCaptionTranslations
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = Enumerations.AccessModifiers.Internal
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinValue = 0
             ' Caps ConcurrencyId at twelve digits, the largest being 999,999,999,999.
             .MaxValue = 999999999999
@@ -243,7 +243,7 @@ Public Class ApplicationCaptionTranslations
             .Name = "EnglishCaption"
             .ColumnName = "ENGLISH_CAPTION"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "English Caption"
             .IsValueType = True
             ' Unlike TranslatedCaption, this value cannot change after insert.
@@ -256,7 +256,7 @@ Public Class ApplicationCaptionTranslations
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = Enumerations.AccessModifiers.Internal
+            .AccessModifier = Enumerations.AccessModifiers.Public
             ' EnglishCaption and TranslatedCaption each hold at most 50 non-Unicode characters.
             .MaxLength = 50
         End With
@@ -266,14 +266,14 @@ Public Class ApplicationCaptionTranslations
             .Name = "TranslatedCaption"
             .ColumnName = "TRANSLATED_CAPTION"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Translated Caption"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = Enumerations.AccessModifiers.Internal
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MaxLength = 50
         End With
         sch.Add(prop6)
@@ -294,7 +294,7 @@ Public Class ApplicationCaptionTranslations
             .IsAvailableforAdvancedSearch = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = Enumerations.AccessModifiers.Internal
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         sch.Add(prop7)
         Schemas.Add(sch)

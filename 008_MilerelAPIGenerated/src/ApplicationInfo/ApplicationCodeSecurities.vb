@@ -41,7 +41,7 @@ Namespace ApplicationInfo
             End If
 
 
-            MilerelNamespace = NamespaceEnum.General
+            MilerelNamespace = NamespaceEnum.ApplicationInfo
 
             ' Set list and item types
             _List = GetType(ApplicationCodeSecurities)
@@ -233,7 +233,7 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Single
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 
                 .Caption = "Added by"
                 .IsValueType = True
@@ -243,7 +243,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 ' MinLength 0 together with IsRequired means the length check allows an empty
                 ' string. Whether a value is present is governed by IsRequired.
@@ -258,7 +258,7 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Single
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 
                 .Caption = "Added on"
                 .IsValueType = True
@@ -266,7 +266,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             objSchema.Add(oAddedOn)
@@ -276,7 +276,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Single
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 
                 .Caption = "Modified by"
                 .IsValueType = True
@@ -284,7 +284,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 20
@@ -297,7 +297,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Single
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 
                 .Caption = "Modified on"
                 .IsValueType = True
@@ -305,7 +305,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             objSchema.Add(oChangedOn)
@@ -315,7 +315,7 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Single
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 
                 .Caption = "Concurrency ID"
                 .IsValueType = True
@@ -323,7 +323,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 ' A new row starts at 0. The allowed range is ±999,999,999,999, which is twelve
                 ' digits on each side of zero.
@@ -339,7 +339,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Single
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 
                 .Caption = "Organization"
                 .IsValueType = True
@@ -351,7 +351,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 8
@@ -364,7 +364,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Single
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 
                 .Caption = "Org Unit"
                 .IsValueType = True
@@ -375,7 +375,7 @@ Namespace ApplicationInfo
                 ' The org unit uses the same ORG type reference as the organization, with the same
                 ' 8-character limit.
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 8
@@ -388,7 +388,7 @@ Namespace ApplicationInfo
                 .Name = "Subsystem"
                 .ColumnName = "SUBSYSTEM"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Single
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 
                 .Caption = "Subsystem"
                 .IsValueType = True
@@ -397,7 +397,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUBSYSTEM_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 ' The length limits are Subsystem 4, Type 24, organization and org unit 8, user
@@ -413,7 +413,7 @@ Namespace ApplicationInfo
                 .Name = "Type"
                 .ColumnName = "TYPE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Single
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 
                 .Caption = "Type"
                 .IsValueType = True
@@ -422,7 +422,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_TYPE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 24
@@ -435,7 +435,7 @@ Namespace ApplicationInfo
                 .Name = "UserGroup"
                 .ColumnName = "USER_GROUP"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Single
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 
                 .Caption = "User Group"
                 .IsValueType = True
@@ -444,7 +444,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "GROUP_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 30
@@ -471,7 +471,7 @@ Namespace ApplicationInfo
 
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 ' The lookup takes its Type argument from this row's Type property, so valid codes
                 ' depend on Type. Type should therefore be set before Code.

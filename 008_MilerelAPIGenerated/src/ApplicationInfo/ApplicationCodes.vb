@@ -50,7 +50,7 @@ Public Class ApplicationCodes
         _logger.Debug("Entering InitializeClass()")
         ' A name that is already set is kept. Only an empty name is replaced with the class name.
         If Me.Name.Length = 0 Then Me.Name = "ApplicationCodes"
-        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Application
+        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ApplicationInfo
         ' InitializeSchema falls back to _List.FullName for the schema name, so _List must be set
         ' before the schema is built.
         _List = GetType(ApplicationCodes)
@@ -254,13 +254,13 @@ Public Class ApplicationCodes
             .Name = "AccessPointCode"
             .ColumnName = "ACCESSPOINT_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Access Point Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' AccessPointCode has the same 24-character limit as Code and shares its CODE_CODE
             ' type reference.
@@ -274,14 +274,14 @@ Public Class ApplicationCodes
             .Name = "ActiveFlag"
             .ColumnName = "ACTIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Active"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' New codes start active unless set otherwise.
             .DefaultValue = True
 
@@ -293,7 +293,7 @@ Public Class ApplicationCodes
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
             ' AddedBy is required; ChangedBy is not. Both hold at most 20 characters.
@@ -301,7 +301,7 @@ Public Class ApplicationCodes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 20
 
         End With
@@ -312,13 +312,13 @@ Public Class ApplicationCodes
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
 
         End With
         objSchema.Add(objAddedOn)
@@ -328,13 +328,13 @@ Public Class ApplicationCodes
             .Name = "AutoPopulateFlag"
             .ColumnName = "AUTO_POPULATE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Auto Populate"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' AutoPopulateFlag defaults to True, unlike the other flags apart from ActiveFlag.
             .DefaultValue = True
 
@@ -346,13 +346,13 @@ Public Class ApplicationCodes
             .Name = "AvailableToWebFlag"
             .ColumnName = "AVAILABLE_TO_WEB_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Available to Web"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' AvailableToWebFlag defaults to False, so new codes are not marked for the web until
             ' the flag is set.
             .DefaultValue = False
@@ -365,13 +365,13 @@ Public Class ApplicationCodes
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 20
 
         End With
@@ -382,13 +382,13 @@ Public Class ApplicationCodes
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
 
         End With
         objSchema.Add(objChangedOn)
@@ -398,14 +398,14 @@ Public Class ApplicationCodes
             .Name = "DRATATIXClOption1"
             .ColumnName = "USR_Y_CL_OPTION_1"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "DRATATIX Cl Option 1"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
 
@@ -417,14 +417,14 @@ Public Class ApplicationCodes
             .Name = "DRATATIXClOption4"
             .ColumnName = "USR_Y_CL_OPTION_4"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "DRATATIX Cl Option 4"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 30
             ' Values of DRATATIXClOption4 are held in upper case.
@@ -438,7 +438,7 @@ Public Class ApplicationCodes
             .Name = "Code"
             .ColumnName = "CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Code"
             .IsValueType = True
             .IsRequired = True
@@ -452,7 +452,7 @@ Public Class ApplicationCodes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' Code holds at most 24 characters.
             .MaxLength = 24
 
@@ -464,13 +464,13 @@ Public Class ApplicationCodes
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' Zero is the lowest value allowed for the concurrency column.
             .MinValue = 0
             ' The upper bound of 999,999,999,999 is well above Int32.MaxValue (2,147,483,647), so
@@ -485,7 +485,7 @@ Public Class ApplicationCodes
             .Name = "Description"
             .ColumnName = "DESCR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             ' Description is required and holds at most 50 characters.
@@ -494,7 +494,7 @@ Public Class ApplicationCodes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 50
 
         End With
@@ -505,14 +505,14 @@ Public Class ApplicationCodes
             .Name = "DisplayOrder"
             .ColumnName = "DISPLAY_ORDER"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Display Order"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SORT_ORDER"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' A default of 0 lies inside the 0 to 999 range set just below, so a new code passes
             ' validation without a display order.
             .DefaultValue = 0
@@ -528,13 +528,13 @@ Public Class ApplicationCodes
             .Name = "HelpText"
             .ColumnName = "HELP_TEXT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Help Text"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COMMENTS_LONG"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' HelpText and UserInstruction both allow up to 2000 characters.
             .MaxLength = 2000
 
@@ -546,14 +546,14 @@ Public Class ApplicationCodes
             .Name = "Option1"
             .ColumnName = "OPTION_1"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Option 1"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 30
 
         End With
@@ -564,13 +564,13 @@ Public Class ApplicationCodes
             .Name = "Option2"
             .ColumnName = "OPTION_2"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Option 2"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 30
 
         End With
@@ -581,13 +581,13 @@ Public Class ApplicationCodes
             .Name = "Option3"
             .ColumnName = "OPTION_3"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Option 3"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 30
 
         End With
@@ -598,13 +598,13 @@ Public Class ApplicationCodes
             .Name = "Option5"
             .ColumnName = "OPTION_5"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Option 5"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 30
 
@@ -616,13 +616,13 @@ Public Class ApplicationCodes
             .Name = "Option6"
             .ColumnName = "OPTION_6"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Option 6"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 30
 
@@ -634,13 +634,13 @@ Public Class ApplicationCodes
             .Name = "PrimarySubcode"
             .ColumnName = "PRIMARY_SUBCODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub-Primary"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 24
 
         End With
@@ -651,13 +651,13 @@ Public Class ApplicationCodes
             .Name = "ResourceId"
             .ColumnName = "RESOURCE_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Resource Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
 
         End With
         objSchema.Add(objResourceId)
@@ -667,13 +667,13 @@ Public Class ApplicationCodes
             .Name = "ScreenRestriction"
             .ColumnName = "SCREEN_RESTRICTION"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Screen Security"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SCREEN_RESTRICTION"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' ScreenRestriction holds at most 12 characters.
             .MaxLength = 12
 
@@ -685,13 +685,13 @@ Public Class ApplicationCodes
             .Name = "StatusChangeDate"
             .ColumnName = "STATUS_CHANGE_DATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Status Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
 
         End With
         objSchema.Add(objStatusChangeDate)
@@ -701,13 +701,13 @@ Public Class ApplicationCodes
             .Name = "SubcodeOption1Caption"
             .ColumnName = "SUBCODE_OPTION_1_CAPTION"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub-Option 1 Caption"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COLUMN_CAPTION"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 30
 
         End With
@@ -718,13 +718,13 @@ Public Class ApplicationCodes
             .Name = "SubcodeOption1RequiredFlag"
             .ColumnName = "SUBCODE_OPTION_1_REQD_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub-Option 1 Required"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' Each of the three sub-option required flags defaults to False.
             .DefaultValue = False
 
@@ -736,13 +736,13 @@ Public Class ApplicationCodes
             .Name = "SubcodeOption2Caption"
             .ColumnName = "SUBCODE_OPTION_2_CAPTION"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub-Option 2 Caption"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COLUMN_CAPTION"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 30
 
         End With
@@ -753,13 +753,13 @@ Public Class ApplicationCodes
             .Name = "SubcodeOption2RequiredFlag"
             .ColumnName = "SUBCODE_OPTION_2_REQD_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub-Option 2 Required"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
 
         End With
@@ -770,13 +770,13 @@ Public Class ApplicationCodes
             .Name = "SubcodeOption3Caption"
             .ColumnName = "SUBCODE_OPTION_3_CAPTION"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub-Option 3 Caption"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COLUMN_CAPTION"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 30
 
         End With
@@ -787,13 +787,13 @@ Public Class ApplicationCodes
             .Name = "SubcodeOption3RequiredFlag"
             .ColumnName = "SUBCODE_OPTION_3_REQD_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub-Option 3 Required"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
 
         End With
@@ -804,14 +804,14 @@ Public Class ApplicationCodes
             .Name = "SystemFlag"
             .ColumnName = "SYSTEM_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "System Level"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' New codes are not system level by default.
             .DefaultValue = False
 
@@ -823,7 +823,7 @@ Public Class ApplicationCodes
             .Name = "Type"
             .ColumnName = "TYPE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Type"
             .IsValueType = True
             .IsRequired = True
@@ -834,7 +834,7 @@ Public Class ApplicationCodes
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_TYPE"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' Type holds at most 24 characters, the same as Code.
             .MaxLength = 24
 
@@ -846,13 +846,13 @@ Public Class ApplicationCodes
             .Name = "UserInstruction"
             .ColumnName = "USER_INSTRUCTION"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "User Instruction"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COMMENTS_LONG"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 2000
 
         End With
@@ -867,7 +867,7 @@ Public Class ApplicationCodes
             .Name = "Subsystem"
             .ColumnName = "SUBSYSTEM"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataLookup
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Subsystem"
             .IsValueType = True
             .IsRequired = True
@@ -877,7 +877,7 @@ Public Class ApplicationCodes
             .IsAvailableforAdvancedSearch = True
             .Unicode = False
             .TypeRef = "SUBSYSTEM_CODE"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
 
         End With
         objSchema.Add(objSubsystem)
@@ -886,21 +886,21 @@ Public Class ApplicationCodes
         With objApplicationType
             .Name = "ApplicationType"
             .Type = GetType(ApplicationType)
-            .PropertyType = PropertyTypeEnum.Object
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Application Type"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             'Populate Relationship
             .Relationship.TargetCollectionInterface = GetType(ApplicationTypes)
             ' MinOccurs 0 and MaxOccurs 1 allow a code whose Subsystem and Type match no
             ' ApplicationType; in that case the link is empty, not an error.
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 1
-            .Relationship.RelationshipType = RelationshipTypeEnum.ReferenceLookup
+            .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
             ' ApplicationType is joined on the first two key parts, Subsystem and Type. Changing
             ' either name or its key position here breaks the lookup.
-            .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.None))
-            .Relationship.Add(New RelationshipPair("Type", "Type", True, ValuePropogationFlags.None))
+            .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.DoNotCopy))
+            .Relationship.Add(New RelationshipPair("Type", "Type", True, ValuePropogationFlags.DoNotCopy))
 
         End With
         objSchema.Add(objApplicationType)
@@ -909,18 +909,18 @@ Public Class ApplicationCodes
         With objResourceInfo
             .Name = "ResourceInfo"
             .Type = GetType(ApplicationResource)
-            .PropertyType = PropertyTypeEnum.Object
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Resource"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             'Populate Relationship
             .Relationship.TargetCollectionInterface = GetType(ApplicationResources)
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 1
-            .Relationship.RelationshipType = RelationshipTypeEnum.ForeignReference
+            .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
             ' ResourceInfo links through ResourceId alone. MinOccurs 0 allows a code with no
             ' matching resource.
-            .Relationship.Add(New RelationshipPair("ResourceId", "ResourceId", True, ValuePropogationFlags.None))
+            .Relationship.Add(New RelationshipPair("ResourceId", "ResourceId", True, ValuePropogationFlags.DoNotCopy))
 
         End With
         objSchema.Add(objResourceInfo)

@@ -57,7 +57,7 @@ Namespace ApplicationInfo
             ' A name that is already set, such as one passed to the (Name, ParentObject)
             ' constructor, is kept. Only an empty name gets the default.
             If Name.Length = 0 Then Name = "ApplicationCountries" ' Applies plural notation to future derived collection class
-            MilerelNamespace = NamespaceEnum.Application
+            MilerelNamespace = NamespaceEnum.ApplicationInfo
             ' The declared types are stored here. The types actually built come from
             ' Global.App.GetAPITypeForInterface, so the concrete list and item types may be
             ' whatever is registered for these declarations. InitializeSchema reads
@@ -260,7 +260,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' New countries default to active.
                 .DefaultValue = True
             End With
@@ -280,7 +280,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             oSchema.Add(oAddedBy)
@@ -296,7 +296,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             oSchema.Add(oAddedOn)
 
@@ -311,7 +311,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             oSchema.Add(oChangedBy)
@@ -327,7 +327,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             oSchema.Add(oChangedOn)
 
@@ -342,7 +342,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' 999,999,999,999 is larger than Int32's maximum of 2,147,483,647, so Visual Basic
                 ' types this literal as Long, which matches the Int64 declared for ConcurrencyId.
@@ -362,7 +362,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COUNTRY_CODE"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 5
             End With
             oSchema.Add(oContinentCode)
@@ -378,7 +378,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 40
             End With
             oSchema.Add(oContinentDescription)
@@ -403,7 +403,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COUNTRY_CODE"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 5
             End With
             oSchema.Add(oCountryCode)
@@ -421,7 +421,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 40
             End With
             oSchema.Add(oCountryDescription)
@@ -438,7 +438,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CURRENCY"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' The currency code allows up to 6 characters.
                 .MaxLength = 6
             End With
@@ -455,7 +455,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SORT_ORDER"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' New rows start with a display order of 0, and values must stay between 0 and
                 ' 999.
                 .DefaultValue = 0
@@ -475,7 +475,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' New countries default to not being EU countries.
                 .DefaultValue = False
             End With
@@ -492,7 +492,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             oSchema.Add(oISO2CountryCode)
 
@@ -507,7 +507,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 5
             End With
             oSchema.Add(oPhoneCountryCode)
@@ -523,7 +523,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' The phone format allows up to 60 characters, and the phone country code up to 5.
                 .MaxLength = 60
             End With
@@ -540,7 +540,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' Postal code validation is off by default for new countries.
                 .DefaultValue = False
             End With
@@ -557,7 +557,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' State validation is off by default for new countries.
                 .DefaultValue = False
             End With
@@ -574,7 +574,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' The VAT prefix allows up to 6 characters.
                 .MaxLength = 6
             End With
@@ -595,7 +595,7 @@ Namespace ApplicationInfo
 
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "ADR", False))
                 .Parameters.Add(New CodeParameter("Type", "ADDRESS_INTERFACE", False))
             End With
@@ -616,7 +616,7 @@ Namespace ApplicationInfo
 
                 .Unicode = False
                 .TypeRef = "COUNTRY_CODE"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("SUBSYSTEM", "SUB", False))
                 .Parameters.Add(New CodeParameter("TYPE", "AUDIT_CONTINENT", False))
             End With
@@ -636,7 +636,7 @@ Namespace ApplicationInfo
 
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
 
             End With
             oSchema.Add(oPrimaryLanguage)

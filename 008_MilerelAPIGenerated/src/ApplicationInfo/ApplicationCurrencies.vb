@@ -41,7 +41,7 @@ Namespace ApplicationInfo
             ' The default name applies only when none was set, so a name passed to the (Name,
             ' ParentObject) constructor is kept.
             If Me.Name.Length = 0 Then Me.Name = "ApplicationCurrencies"
-            MilerelNameSpace = TIMSS.Enumerations.NamespaceEnum.Generated
+            MilerelNameSpace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo
             _List = GetType(ApplicationCurrencies)
             ' The list and item types are resolved through GetAPITypeForInterface, so the concrete
             ' types used at runtime can differ from the declared ones.
@@ -211,14 +211,14 @@ Namespace ApplicationInfo
                 .Name = "AddedBy", _
                 .ColumnName = "ADDOPER", _
                 .Type = GetType(String), _
-                .PropertyType = PropertyTypeEnum.Normal, _
+                .PropertyType = PropertyTypeEnum.Value, _
                 .Caption = "Added by", _
                 .IsValueType = True, _
                 .IsRequired = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "USER_ID", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_R, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .MaxLength = 20 _
             }
             Schema.Add(AddedBy)
@@ -227,13 +227,13 @@ Namespace ApplicationInfo
                 .Name = "AddedOn", _
                 .ColumnName = "ADDDATE", _
                 .Type = GetType(DateTime), _
-                .PropertyType = PropertyTypeEnum.Normal, _
+                .PropertyType = PropertyTypeEnum.Value, _
                 .Caption = "Added on", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "datetime", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_R _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
             }
             Schema.Add(AddedOn)
 
@@ -243,13 +243,13 @@ Namespace ApplicationInfo
                 .Name = "CCPCurrencyCode", _
                 .ColumnName = "CCP_CURRENCY_CODE", _
                 .Type = GetType(String), _
-                .PropertyType = PropertyTypeEnum.Normal, _
+                .PropertyType = PropertyTypeEnum.Value, _
                 .Caption = "CCP Currency Code", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "CURRENCY", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_R, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .MinLength = 0, _
                 .MaxLength = 6 _
             }
@@ -259,13 +259,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy", _
                 .ColumnName = "MODOPER", _
                 .Type = GetType(String), _
-                .PropertyType = PropertyTypeEnum.Normal, _
+                .PropertyType = PropertyTypeEnum.Value, _
                 .Caption = "Modified by", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "USER_ID", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_R, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .MaxLength = 20 _
             }
             Schema.Add(ChangedBy)
@@ -274,13 +274,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn", _
                 .ColumnName = "MODDATE", _
                 .Type = GetType(DateTime), _
-                .PropertyType = PropertyTypeEnum.Normal, _
+                .PropertyType = PropertyTypeEnum.Value, _
                 .Caption = "Modified on", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "datetime", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_R _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
             }
             Schema.Add(ChangedOn)
 
@@ -290,13 +290,13 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId", _
                 .ColumnName = "CONCURRENCY_ID", _
                 .Type = GetType(Long), _
-                .PropertyType = PropertyTypeEnum.Normal, _
+                .PropertyType = PropertyTypeEnum.Value, _
                 .Caption = "Concurrency ID", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "CONCURRENCY_ID", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_R, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .MinValue = 0, _
                 .MaxValue = 999999999999 _
             }
@@ -307,7 +307,7 @@ Namespace ApplicationInfo
                 .Name = "CurrencyCode"
                 .ColumnName = "CURRENCY_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Currency"
                 .IsValueType = True
                 .IsRequired = True
@@ -318,7 +318,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CURRENCY"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_R
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 6
             End With
@@ -330,13 +330,13 @@ Namespace ApplicationInfo
                 .Name = "CurrencyNumber", _
                 .ColumnName = "CURRENCY_NUMBER", _
                 .Type = GetType(String), _
-                .PropertyType = PropertyTypeEnum.Normal, _
+                .PropertyType = PropertyTypeEnum.Value, _
                 .Caption = "Currency Number", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "varchar", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_R, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .MaxLength = 6 _
             }
             Schema.Add(CurrencyNumber)
@@ -347,13 +347,13 @@ Namespace ApplicationInfo
                 .Name = "CurrencyPrecision", _
                 .ColumnName = "CURRENCY_PRECISION", _
                 .Type = GetType(Decimal), _
-                .PropertyType = PropertyTypeEnum.Normal, _
+                .PropertyType = PropertyTypeEnum.Value, _
                 .Caption = "Precision", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "numeric", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_R, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .DefaultValue = 2, _
                 .MinValue = 0, _
                 .MaxValue = 2 _
@@ -364,13 +364,13 @@ Namespace ApplicationInfo
                 .Name = "CurrencySymbol", _
                 .ColumnName = "CURRENCY_SYMBOL", _
                 .Type = GetType(String), _
-                .PropertyType = PropertyTypeEnum.Normal, _
+                .PropertyType = PropertyTypeEnum.Value, _
                 .Caption = "Currency Symbol", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "varchar", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_R, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .MaxLength = 6 _
             }
             Schema.Add(CurrencySymbol)
@@ -379,13 +379,13 @@ Namespace ApplicationInfo
                 .Name = "Description", _
                 .ColumnName = "DESCR", _
                 .Type = GetType(String), _
-                .PropertyType = PropertyTypeEnum.Normal, _
+                .PropertyType = PropertyTypeEnum.Value, _
                 .Caption = "Description", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "varchar", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_R, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .MaxLength = 50 _
             }
             Schema.Add(Description)

@@ -48,7 +48,7 @@ Namespace ApplicationInfo
             ' Keeps a name given through the Name/ParentObject constructor and only falls back to
             ' the class name when none was set.
             If Name.Length = 0 Then Name = "ApplicationDocuments"
-            MilerelNamespace = NamespaceEnum.Application
+            MilerelNamespace = NamespaceEnum.ApplicationInfo
             _List = GetType(ApplicationDocuments)
             ' Maps the declared list type to the API type registered for it; the same is done for
             ' the item type below.
@@ -181,7 +181,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(Property_ActiveFlag)
             Dim Property_AddedBy As New StringValuePropertyInfo()
@@ -198,7 +198,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 ' Stored as non-Unicode text of at most 20 characters.
                 .MaxLength = 20
             End With
@@ -214,7 +214,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(Property_AddedOn)
             Dim Property_ChangedBy As New StringValuePropertyInfo()
@@ -228,7 +228,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             objSchema.Add(Property_ChangedBy)
@@ -243,7 +243,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(Property_ChangedOn)
             Dim Property_CompanyNumber As New StringValuePropertyInfo()
@@ -258,7 +258,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMPANY_NUMBER"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 ' At most 5 characters.
                 .MaxLength = 5
             End With
@@ -274,7 +274,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' Twelve nines; this fits easily in a Long, and 0 is the lowest allowed value.
                 .MaxValue = 999999999999
@@ -292,7 +292,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 ' At most 50 characters.
                 .MaxLength = 50
             End With
@@ -311,7 +311,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FILE_NAME"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 40
             End With
             objSchema.Add(Property_DocumentFileName)
@@ -326,7 +326,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(Property_PersonalizationFlag)
             Dim Property_DocumentTypeCode As New CodePropertyInfo()
@@ -344,7 +344,7 @@ Namespace ApplicationInfo
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "APP", False))
                 .Parameters.Add(New CodeParameter("Type", "DOCUMENT_TYPE", False))
             End With

@@ -51,7 +51,7 @@ Public Class ApplicationEftInfoList
             Name = "ApplicationEftInfoList"
         End If
         ' The list is exposed under the full-object namespace setting.
-        MilerelNamespace = NamespaceEnum.FullObject
+        MilerelNamespace = NamespaceEnum.ApplicationInfo
         'List must be overridden for Get List Property
         _List = GetType(ApplicationEftInfoList)
         ' The concrete API type for this list is resolved at runtime from the interface type. The
@@ -216,7 +216,7 @@ Public Class ApplicationEftInfoList
         AddedBy.Name = "AddedBy"
         AddedBy.ColumnName = "ADDOPER"
         AddedBy.Type = GetType(String)
-        AddedBy.PropertyType = PropertyTypeEnum.GeneralProperty
+        AddedBy.PropertyType = PropertyTypeEnum.Value
         AddedBy.Caption = "Added by"
         AddedBy.IsValueType = True
         ' IsRequired and MinLength 0 are set independently on many fields here. The length range
@@ -225,7 +225,7 @@ Public Class ApplicationEftInfoList
         AddedBy.IsNumberGeneratedUpfront = False
         AddedBy.Unicode = False
         AddedBy.TypeRef = "USER_ID"
-        AddedBy.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        AddedBy.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ' String lengths are bounded between MinLength and MaxLength. For example, AddedBy accepts
         ' up to 20 characters, matching the size given for USER_ID here.
         AddedBy.MinLength = 0
@@ -235,27 +235,27 @@ Public Class ApplicationEftInfoList
         AddedOn.Name = "AddedOn"
         AddedOn.ColumnName = "ADDDATE"
         AddedOn.Type = GetType(DateTime)
-        AddedOn.PropertyType = PropertyTypeEnum.GeneralProperty
+        AddedOn.PropertyType = PropertyTypeEnum.Value
         AddedOn.Caption = "Added on"
         AddedOn.IsValueType = True
         AddedOn.IsRequired = True
         AddedOn.IsNumberGeneratedUpfront = False
         AddedOn.Unicode = False
         AddedOn.TypeRef = "datetime"
-        AddedOn.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        AddedOn.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         listSchema.Add(AddedOn)
         Dim BankAccountNumber As New StringValuePropertyInfo()
         BankAccountNumber.Name = "BankAccountNumber"
         BankAccountNumber.ColumnName = "BANK_ACCOUNT_NUMBER"
         BankAccountNumber.Type = GetType(String)
-        BankAccountNumber.PropertyType = PropertyTypeEnum.GeneralProperty
+        BankAccountNumber.PropertyType = PropertyTypeEnum.Value
         BankAccountNumber.Caption = "Bank Account Number"
         BankAccountNumber.IsValueType = True
         BankAccountNumber.IsRequired = True
         BankAccountNumber.IsNumberGeneratedUpfront = False
         BankAccountNumber.Unicode = False
         BankAccountNumber.TypeRef = "varchar"
-        BankAccountNumber.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        BankAccountNumber.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         BankAccountNumber.MinLength = 0
         BankAccountNumber.MaxLength = 30
         listSchema.Add(BankAccountNumber)
@@ -263,14 +263,14 @@ Public Class ApplicationEftInfoList
         BankName.Name = "BankName"
         BankName.ColumnName = "BANK_NAME"
         BankName.Type = GetType(String)
-        BankName.PropertyType = PropertyTypeEnum.GeneralProperty
+        BankName.PropertyType = PropertyTypeEnum.Value
         BankName.Caption = "Bank"
         BankName.IsValueType = True
         BankName.IsRequired = True
         BankName.IsNumberGeneratedUpfront = False
         BankName.Unicode = False
         BankName.TypeRef = "varchar"
-        BankName.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        BankName.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         BankName.MinLength = 0
         BankName.MaxLength = 23
         listSchema.Add(BankName)
@@ -278,13 +278,13 @@ Public Class ApplicationEftInfoList
         BankRejPaymentCollectionAttempts.Name = "BankRejPaymentCollectionAttempts"
         BankRejPaymentCollectionAttempts.ColumnName = "BANK_REJECTED_PYMT_COLLECTION_ATTEMPTS"
         BankRejPaymentCollectionAttempts.Type = GetType(Integer)
-        BankRejPaymentCollectionAttempts.PropertyType = PropertyTypeEnum.GeneralProperty
+        BankRejPaymentCollectionAttempts.PropertyType = PropertyTypeEnum.Value
         BankRejPaymentCollectionAttempts.Caption = "Bank Rej. Pymt.Collection Attempts:"
         BankRejPaymentCollectionAttempts.IsValueType = True
         BankRejPaymentCollectionAttempts.IsNumberGeneratedUpfront = False
         BankRejPaymentCollectionAttempts.Unicode = False
         BankRejPaymentCollectionAttempts.TypeRef = "numeric"
-        BankRejPaymentCollectionAttempts.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        BankRejPaymentCollectionAttempts.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         BankRejPaymentCollectionAttempts.MinValue = 0
         ' A single digit: 0 to 9 attempts. MaxRejectPaymentCollectionAttempts uses the same range.
         BankRejPaymentCollectionAttempts.MaxValue = 9
@@ -293,26 +293,26 @@ Public Class ApplicationEftInfoList
         BeginDate.Name = "BeginDate"
         BeginDate.ColumnName = "BEGIN_DATE"
         BeginDate.Type = GetType(DateTime)
-        BeginDate.PropertyType = PropertyTypeEnum.GeneralProperty
+        BeginDate.PropertyType = PropertyTypeEnum.Value
         BeginDate.Caption = "Begin Date"
         BeginDate.IsValueType = True
         BeginDate.IsRequired = True
         BeginDate.IsNumberGeneratedUpfront = False
         BeginDate.Unicode = False
         BeginDate.TypeRef = "datetime"
-        BeginDate.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        BeginDate.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         listSchema.Add(BeginDate)
         Dim ChangedBy As New StringValuePropertyInfo()
         ChangedBy.Name = "ChangedBy"
         ChangedBy.ColumnName = "MODOPER"
         ChangedBy.Type = GetType(String)
-        ChangedBy.PropertyType = PropertyTypeEnum.GeneralProperty
+        ChangedBy.PropertyType = PropertyTypeEnum.Value
         ChangedBy.Caption = "Modified by"
         ChangedBy.IsValueType = True
         ChangedBy.IsNumberGeneratedUpfront = False
         ChangedBy.Unicode = False
         ChangedBy.TypeRef = "USER_ID"
-        ChangedBy.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ChangedBy.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ChangedBy.MinLength = 0
         ChangedBy.MaxLength = 20
         listSchema.Add(ChangedBy)
@@ -320,26 +320,26 @@ Public Class ApplicationEftInfoList
         ChangedOn.Name = "ChangedOn"
         ChangedOn.ColumnName = "MODDATE"
         ChangedOn.Type = GetType(DateTime)
-        ChangedOn.PropertyType = PropertyTypeEnum.GeneralProperty
+        ChangedOn.PropertyType = PropertyTypeEnum.Value
         ChangedOn.Caption = "Modified on"
         ChangedOn.IsValueType = True
         ChangedOn.IsNumberGeneratedUpfront = False
         ChangedOn.Unicode = False
         ChangedOn.TypeRef = "datetime"
-        ChangedOn.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ChangedOn.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         listSchema.Add(ChangedOn)
         Dim CompanyIdentification As New StringValuePropertyInfo()
         CompanyIdentification.Name = "CompanyIdentification"
         CompanyIdentification.ColumnName = "COMPANY_IDENTIFICATION"
         CompanyIdentification.Type = GetType(String)
-        CompanyIdentification.PropertyType = PropertyTypeEnum.GeneralProperty
+        CompanyIdentification.PropertyType = PropertyTypeEnum.Value
         CompanyIdentification.Caption = "Company ID"
         CompanyIdentification.IsValueType = True
         CompanyIdentification.IsRequired = True
         CompanyIdentification.IsNumberGeneratedUpfront = False
         CompanyIdentification.Unicode = False
         CompanyIdentification.TypeRef = "char"
-        CompanyIdentification.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        CompanyIdentification.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         CompanyIdentification.MinLength = 0
         CompanyIdentification.MaxLength = 10
         listSchema.Add(CompanyIdentification)
@@ -347,14 +347,14 @@ Public Class ApplicationEftInfoList
         ConcurrencyId.Name = "ConcurrencyId"
         ConcurrencyId.ColumnName = "CONCURRENCY_ID"
         ConcurrencyId.Type = GetType(Long)
-        ConcurrencyId.PropertyType = PropertyTypeEnum.GeneralProperty
+        ConcurrencyId.PropertyType = PropertyTypeEnum.Value
         ConcurrencyId.Caption = "Concurrency ID"
         ConcurrencyId.IsValueType = True
         ConcurrencyId.IsRequired = True
         ConcurrencyId.IsNumberGeneratedUpfront = False
         ConcurrencyId.Unicode = False
         ConcurrencyId.TypeRef = "CONCURRENCY_ID"
-        ConcurrencyId.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ConcurrencyId.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ' A new row starts with a concurrency value of 0, the lowest allowed.
         ConcurrencyId.DefaultValue = 0
         ConcurrencyId.MinValue = 0
@@ -367,13 +367,13 @@ Public Class ApplicationEftInfoList
         ContactEmail.Name = "ContactEmail"
         ContactEmail.ColumnName = "CONTACT_EMAIL"
         ContactEmail.Type = GetType(String)
-        ContactEmail.PropertyType = PropertyTypeEnum.GeneralProperty
+        ContactEmail.PropertyType = PropertyTypeEnum.Value
         ContactEmail.Caption = "Email"
         ContactEmail.IsValueType = True
         ContactEmail.IsNumberGeneratedUpfront = False
         ContactEmail.Unicode = False
         ContactEmail.TypeRef = "EMAIL_ADDRESS"
-        ContactEmail.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ContactEmail.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ContactEmail.MinLength = 0
         ContactEmail.MaxLength = 100
         listSchema.Add(ContactEmail)
@@ -381,13 +381,13 @@ Public Class ApplicationEftInfoList
         ContactFormattedPhone.Name = "ContactFormattedPhone"
         ContactFormattedPhone.ColumnName = "CONTACT_FORMATTED_PHONE"
         ContactFormattedPhone.Type = GetType(String)
-        ContactFormattedPhone.PropertyType = PropertyTypeEnum.GeneralProperty
+        ContactFormattedPhone.PropertyType = PropertyTypeEnum.Value
         ContactFormattedPhone.Caption = "Phone"
         ContactFormattedPhone.IsValueType = True
         ContactFormattedPhone.IsNumberGeneratedUpfront = False
         ContactFormattedPhone.Unicode = False
         ContactFormattedPhone.TypeRef = "PHONE_NUMBER"
-        ContactFormattedPhone.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ContactFormattedPhone.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ContactFormattedPhone.MinLength = 0
         ContactFormattedPhone.MaxLength = 100
         listSchema.Add(ContactFormattedPhone)
@@ -395,13 +395,13 @@ Public Class ApplicationEftInfoList
         ContactLabelName.Name = "ContactLabelName"
         ContactLabelName.ColumnName = "CONTACT_LABEL_NAME"
         ContactLabelName.Type = GetType(String)
-        ContactLabelName.PropertyType = PropertyTypeEnum.GeneralProperty
+        ContactLabelName.PropertyType = PropertyTypeEnum.Value
         ContactLabelName.Caption = "Contact"
         ContactLabelName.IsValueType = True
         ContactLabelName.IsNumberGeneratedUpfront = False
         ContactLabelName.Unicode = False
         ContactLabelName.TypeRef = "FULL_NAME"
-        ContactLabelName.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ContactLabelName.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ContactLabelName.MinLength = 0
         ContactLabelName.MaxLength = 80
         listSchema.Add(ContactLabelName)
@@ -409,14 +409,14 @@ Public Class ApplicationEftInfoList
         CorporateName.Name = "CorporateName"
         CorporateName.ColumnName = "CORPORATE_NAME"
         CorporateName.Type = GetType(String)
-        CorporateName.PropertyType = PropertyTypeEnum.GeneralProperty
+        CorporateName.PropertyType = PropertyTypeEnum.Value
         CorporateName.Caption = "Corporate Name"
         CorporateName.IsValueType = True
         CorporateName.IsRequired = True
         CorporateName.IsNumberGeneratedUpfront = False
         CorporateName.Unicode = False
         CorporateName.TypeRef = "varchar"
-        CorporateName.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        CorporateName.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         CorporateName.MinLength = 0
         CorporateName.MaxLength = 23
         listSchema.Add(CorporateName)
@@ -425,26 +425,26 @@ Public Class ApplicationEftInfoList
         DebitAccount.Name = "DebitAccount"
         DebitAccount.ColumnName = "DEBIT_ACCOUNT"
         DebitAccount.Type = GetType(String)
-        DebitAccount.PropertyType = PropertyTypeEnum.GeneralProperty
+        DebitAccount.PropertyType = PropertyTypeEnum.Value
         DebitAccount.Caption = "Debit Account"
         DebitAccount.IsValueType = True
         DebitAccount.IsRequired = True
         DebitAccount.IsNumberGeneratedUpfront = False
         DebitAccount.Unicode = False
         DebitAccount.TypeRef = "ACCOUNT_NO"
-        DebitAccount.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        DebitAccount.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         listSchema.Add(DebitAccount)
         Dim EndDate As New DateValuePropertyInfo()
         EndDate.Name = "EndDate"
         EndDate.ColumnName = "END_DATE"
         EndDate.Type = GetType(DateTime)
-        EndDate.PropertyType = PropertyTypeEnum.GeneralProperty
+        EndDate.PropertyType = PropertyTypeEnum.Value
         EndDate.Caption = "End Date"
         EndDate.IsValueType = True
         EndDate.IsNumberGeneratedUpfront = False
         EndDate.Unicode = False
         EndDate.TypeRef = "datetime"
-        EndDate.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        EndDate.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         listSchema.Add(EndDate)
         ' The same property name is used as the first filter key in Fill, so renaming it here
         ' breaks that filter.
@@ -452,7 +452,7 @@ Public Class ApplicationEftInfoList
         MaxRejectPaymentCollectionAttempts.Name = "MaxRejectPaymentCollectionAttempts"
         MaxRejectPaymentCollectionAttempts.ColumnName = "MAX_REJECTED_PYMT_COLLECTION_ATTEMPTS"
         MaxRejectPaymentCollectionAttempts.Type = GetType(Integer)
-        MaxRejectPaymentCollectionAttempts.PropertyType = PropertyTypeEnum.GeneralProperty
+        MaxRejectPaymentCollectionAttempts.PropertyType = PropertyTypeEnum.Value
         MaxRejectPaymentCollectionAttempts.Caption = "Max. Rej. Pymt. Collection Attempts:"
         MaxRejectPaymentCollectionAttempts.IsValueType = True
         ' This field is part of the key and is the first value Fill filters on. It is not marked
@@ -461,7 +461,7 @@ Public Class ApplicationEftInfoList
         MaxRejectPaymentCollectionAttempts.IsNumberGeneratedUpfront = False
         MaxRejectPaymentCollectionAttempts.Unicode = False
         MaxRejectPaymentCollectionAttempts.TypeRef = "numeric"
-        MaxRejectPaymentCollectionAttempts.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        MaxRejectPaymentCollectionAttempts.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         MaxRejectPaymentCollectionAttempts.MinValue = 0
         MaxRejectPaymentCollectionAttempts.MaxValue = 9
         listSchema.Add(MaxRejectPaymentCollectionAttempts)
@@ -469,13 +469,13 @@ Public Class ApplicationEftInfoList
         ModemNumber.Name = "ModemNumber"
         ModemNumber.ColumnName = "MODEM_NUMBER"
         ModemNumber.Type = GetType(String)
-        ModemNumber.PropertyType = PropertyTypeEnum.GeneralProperty
+        ModemNumber.PropertyType = PropertyTypeEnum.Value
         ModemNumber.Caption = "Modem Number"
         ModemNumber.IsValueType = True
         ModemNumber.IsNumberGeneratedUpfront = False
         ModemNumber.Unicode = False
         ModemNumber.TypeRef = "varchar"
-        ModemNumber.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ModemNumber.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ModemNumber.MinLength = 0
         ModemNumber.MaxLength = 100
         listSchema.Add(ModemNumber)
@@ -483,7 +483,7 @@ Public Class ApplicationEftInfoList
         OrganizationId.Name = "OrganizationId"
         OrganizationId.ColumnName = "ORG_ID"
         OrganizationId.Type = GetType(String)
-        OrganizationId.PropertyType = PropertyTypeEnum.GeneralProperty
+        OrganizationId.PropertyType = PropertyTypeEnum.Value
         OrganizationId.Caption = "Organization"
         OrganizationId.IsValueType = True
         OrganizationId.IsRequired = True
@@ -495,7 +495,7 @@ Public Class ApplicationEftInfoList
         OrganizationId.IsNumberGeneratedUpfront = False
         OrganizationId.Unicode = False
         OrganizationId.TypeRef = "ORG"
-        OrganizationId.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        OrganizationId.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         OrganizationId.MinLength = 0
         OrganizationId.MaxLength = 8
         listSchema.Add(OrganizationId)
@@ -503,7 +503,7 @@ Public Class ApplicationEftInfoList
         OrganizationUnitId.Name = "OrganizationUnitId"
         OrganizationUnitId.ColumnName = "ORG_UNIT_ID"
         OrganizationUnitId.Type = GetType(String)
-        OrganizationUnitId.PropertyType = PropertyTypeEnum.GeneralProperty
+        OrganizationUnitId.PropertyType = PropertyTypeEnum.Value
         OrganizationUnitId.Caption = "Org Unit"
         OrganizationUnitId.IsValueType = True
         OrganizationUnitId.IsRequired = True
@@ -512,7 +512,7 @@ Public Class ApplicationEftInfoList
         OrganizationUnitId.IsNumberGeneratedUpfront = False
         OrganizationUnitId.Unicode = False
         OrganizationUnitId.TypeRef = "ORG"
-        OrganizationUnitId.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        OrganizationUnitId.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         OrganizationUnitId.MinLength = 0
         OrganizationUnitId.MaxLength = 8
         listSchema.Add(OrganizationUnitId)
@@ -520,7 +520,7 @@ Public Class ApplicationEftInfoList
         ProfileCode.Name = "ProfileCode"
         ProfileCode.ColumnName = "PROFILE_CODE"
         ProfileCode.Type = GetType(String)
-        ProfileCode.PropertyType = PropertyTypeEnum.GeneralProperty
+        ProfileCode.PropertyType = PropertyTypeEnum.Value
         ProfileCode.Caption = "Profile"
         ProfileCode.IsValueType = True
         ProfileCode.IsRequired = True
@@ -529,7 +529,7 @@ Public Class ApplicationEftInfoList
         ProfileCode.IsNumberGeneratedUpfront = False
         ProfileCode.Unicode = False
         ProfileCode.TypeRef = "varchar"
-        ProfileCode.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ProfileCode.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ProfileCode.MinLength = 0
         ProfileCode.MaxLength = 24
         listSchema.Add(ProfileCode)
@@ -537,14 +537,14 @@ Public Class ApplicationEftInfoList
         RoutingNumber.Name = "RoutingNumber"
         RoutingNumber.ColumnName = "ROUTING_NUMBER"
         RoutingNumber.Type = GetType(String)
-        RoutingNumber.PropertyType = PropertyTypeEnum.GeneralProperty
+        RoutingNumber.PropertyType = PropertyTypeEnum.Value
         RoutingNumber.Caption = "Routing Number"
         RoutingNumber.IsValueType = True
         RoutingNumber.IsRequired = True
         RoutingNumber.IsNumberGeneratedUpfront = False
         RoutingNumber.Unicode = False
         RoutingNumber.TypeRef = "varchar"
-        RoutingNumber.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        RoutingNumber.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         RoutingNumber.MinLength = 0
         ' Routing numbers are limited to 9 characters and stored as varchar, so the value is kept
         ' as text, not a number.
@@ -554,14 +554,14 @@ Public Class ApplicationEftInfoList
         ShipAddress1.Name = "ShipAddress1"
         ShipAddress1.ColumnName = "SHIP_ADDRESS_1"
         ShipAddress1.Type = GetType(String)
-        ShipAddress1.PropertyType = PropertyTypeEnum.GeneralProperty
+        ShipAddress1.PropertyType = PropertyTypeEnum.Value
         ShipAddress1.Caption = "Address 1"
         ShipAddress1.IsValueType = True
         ShipAddress1.IsRequired = True
         ShipAddress1.IsNumberGeneratedUpfront = False
         ShipAddress1.Unicode = False
         ShipAddress1.TypeRef = "ADDRESS_LINE"
-        ShipAddress1.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ShipAddress1.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ShipAddress1.MinLength = 0
         ShipAddress1.MaxLength = 80
         listSchema.Add(ShipAddress1)
@@ -569,13 +569,13 @@ Public Class ApplicationEftInfoList
         ShipAddress2.Name = "ShipAddress2"
         ShipAddress2.ColumnName = "SHIP_ADDRESS_2"
         ShipAddress2.Type = GetType(String)
-        ShipAddress2.PropertyType = PropertyTypeEnum.GeneralProperty
+        ShipAddress2.PropertyType = PropertyTypeEnum.Value
         ShipAddress2.Caption = "Address 2"
         ShipAddress2.IsValueType = True
         ShipAddress2.IsNumberGeneratedUpfront = False
         ShipAddress2.Unicode = False
         ShipAddress2.TypeRef = "ADDRESS_LINE"
-        ShipAddress2.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ShipAddress2.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ShipAddress2.MinLength = 0
         ShipAddress2.MaxLength = 80
         listSchema.Add(ShipAddress2)
@@ -583,13 +583,13 @@ Public Class ApplicationEftInfoList
         ShipAddress3.Name = "ShipAddress3"
         ShipAddress3.ColumnName = "SHIP_ADDRESS_3"
         ShipAddress3.Type = GetType(String)
-        ShipAddress3.PropertyType = PropertyTypeEnum.GeneralProperty
+        ShipAddress3.PropertyType = PropertyTypeEnum.Value
         ShipAddress3.Caption = "Address 3"
         ShipAddress3.IsValueType = True
         ShipAddress3.IsNumberGeneratedUpfront = False
         ShipAddress3.Unicode = False
         ShipAddress3.TypeRef = "ADDRESS_LINE"
-        ShipAddress3.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ShipAddress3.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ShipAddress3.MinLength = 0
         ShipAddress3.MaxLength = 80
         listSchema.Add(ShipAddress3)
@@ -597,13 +597,13 @@ Public Class ApplicationEftInfoList
         ShipAddress4.Name = "ShipAddress4"
         ShipAddress4.ColumnName = "SHIP_ADDRESS_4"
         ShipAddress4.Type = GetType(String)
-        ShipAddress4.PropertyType = PropertyTypeEnum.GeneralProperty
+        ShipAddress4.PropertyType = PropertyTypeEnum.Value
         ShipAddress4.Caption = "Address 4"
         ShipAddress4.IsValueType = True
         ShipAddress4.IsNumberGeneratedUpfront = False
         ShipAddress4.Unicode = False
         ShipAddress4.TypeRef = "ADDRESS_LINE"
-        ShipAddress4.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ShipAddress4.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ShipAddress4.MinLength = 0
         ShipAddress4.MaxLength = 80
         listSchema.Add(ShipAddress4)
@@ -611,14 +611,14 @@ Public Class ApplicationEftInfoList
         ShipCity.Name = "ShipCity"
         ShipCity.ColumnName = "SHIP_CITY"
         ShipCity.Type = GetType(String)
-        ShipCity.PropertyType = PropertyTypeEnum.GeneralProperty
+        ShipCity.PropertyType = PropertyTypeEnum.Value
         ShipCity.Caption = "City"
         ShipCity.IsValueType = True
         ShipCity.IsRequired = True
         ShipCity.IsNumberGeneratedUpfront = False
         ShipCity.Unicode = False
         ShipCity.TypeRef = "ADDRESS_CITY"
-        ShipCity.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ShipCity.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ShipCity.MinLength = 0
         ShipCity.MaxLength = 40
         listSchema.Add(ShipCity)
@@ -626,13 +626,13 @@ Public Class ApplicationEftInfoList
         ShipEmail.Name = "ShipEmail"
         ShipEmail.ColumnName = "SHIP_EMAIL"
         ShipEmail.Type = GetType(String)
-        ShipEmail.PropertyType = PropertyTypeEnum.GeneralProperty
+        ShipEmail.PropertyType = PropertyTypeEnum.Value
         ShipEmail.Caption = "Email"
         ShipEmail.IsValueType = True
         ShipEmail.IsNumberGeneratedUpfront = False
         ShipEmail.Unicode = False
         ShipEmail.TypeRef = "EMAIL_ADDRESS"
-        ShipEmail.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ShipEmail.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ShipEmail.MinLength = 0
         ShipEmail.MaxLength = 100
         listSchema.Add(ShipEmail)
@@ -640,14 +640,14 @@ Public Class ApplicationEftInfoList
         ShipLabelName.Name = "ShipLabelName"
         ShipLabelName.ColumnName = "SHIP_LABEL_NAME"
         ShipLabelName.Type = GetType(String)
-        ShipLabelName.PropertyType = PropertyTypeEnum.GeneralProperty
+        ShipLabelName.PropertyType = PropertyTypeEnum.Value
         ShipLabelName.Caption = "Ship-To Name"
         ShipLabelName.IsValueType = True
         ShipLabelName.IsRequired = True
         ShipLabelName.IsNumberGeneratedUpfront = False
         ShipLabelName.Unicode = False
         ShipLabelName.TypeRef = "FULL_NAME"
-        ShipLabelName.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ShipLabelName.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ShipLabelName.MinLength = 0
         ShipLabelName.MaxLength = 80
         listSchema.Add(ShipLabelName)
@@ -655,13 +655,13 @@ Public Class ApplicationEftInfoList
         ShipPhone.Name = "ShipPhone"
         ShipPhone.ColumnName = "SHIP_PHONE"
         ShipPhone.Type = GetType(String)
-        ShipPhone.PropertyType = PropertyTypeEnum.GeneralProperty
+        ShipPhone.PropertyType = PropertyTypeEnum.Value
         ShipPhone.Caption = "Phone"
         ShipPhone.IsValueType = True
         ShipPhone.IsNumberGeneratedUpfront = False
         ShipPhone.Unicode = False
         ShipPhone.TypeRef = "PHONE_NUMBER"
-        ShipPhone.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ShipPhone.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ShipPhone.MinLength = 0
         ShipPhone.MaxLength = 100
         listSchema.Add(ShipPhone)
@@ -669,14 +669,14 @@ Public Class ApplicationEftInfoList
         ShipPostalCode.Name = "ShipPostalCode"
         ShipPostalCode.ColumnName = "SHIP_POSTAL_CODE"
         ShipPostalCode.Type = GetType(String)
-        ShipPostalCode.PropertyType = PropertyTypeEnum.GeneralProperty
+        ShipPostalCode.PropertyType = PropertyTypeEnum.Value
         ShipPostalCode.Caption = "Postal Code"
         ShipPostalCode.IsValueType = True
         ShipPostalCode.IsRequired = True
         ShipPostalCode.IsNumberGeneratedUpfront = False
         ShipPostalCode.Unicode = False
         ShipPostalCode.TypeRef = "POSTAL_CODE"
-        ShipPostalCode.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ShipPostalCode.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ShipPostalCode.MinLength = 0
         ShipPostalCode.MaxLength = 15
         listSchema.Add(ShipPostalCode)
@@ -684,14 +684,14 @@ Public Class ApplicationEftInfoList
         ShipStateCode.Name = "ShipStateCode"
         ShipStateCode.ColumnName = "SHIP_STATE_CODE"
         ShipStateCode.Type = GetType(String)
-        ShipStateCode.PropertyType = PropertyTypeEnum.GeneralProperty
+        ShipStateCode.PropertyType = PropertyTypeEnum.Value
         ShipStateCode.Caption = "State"
         ShipStateCode.IsValueType = True
         ShipStateCode.IsRequired = True
         ShipStateCode.IsNumberGeneratedUpfront = False
         ShipStateCode.Unicode = False
         ShipStateCode.TypeRef = "STATE_CODE"
-        ShipStateCode.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ShipStateCode.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ShipStateCode.MinLength = 0
         ShipStateCode.MaxLength = 6
         listSchema.Add(ShipStateCode)
@@ -699,14 +699,14 @@ Public Class ApplicationEftInfoList
         TaxId.Name = "TaxId"
         TaxId.ColumnName = "TAX_ID"
         TaxId.Type = GetType(String)
-        TaxId.PropertyType = PropertyTypeEnum.GeneralProperty
+        TaxId.PropertyType = PropertyTypeEnum.Value
         TaxId.Caption = "Sales Tax ID"
         TaxId.IsValueType = True
         TaxId.IsRequired = True
         TaxId.IsNumberGeneratedUpfront = False
         TaxId.Unicode = False
         TaxId.TypeRef = "varchar"
-        TaxId.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        TaxId.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         TaxId.MinLength = 0
         TaxId.MaxLength = 11
         listSchema.Add(TaxId)
@@ -720,7 +720,7 @@ Public Class ApplicationEftInfoList
         CompanyNumber.Name = "CompanyNumber"
         CompanyNumber.ColumnName = "COMPANY_NUMBER"
         CompanyNumber.Type = GetType(String)
-        CompanyNumber.PropertyType = PropertyTypeEnum.CodeProperty
+        CompanyNumber.PropertyType = PropertyTypeEnum.Code
         CompanyNumber.Caption = "Company"
         CompanyNumber.IsValueType = True
         CompanyNumber.IsRequired = True
@@ -728,7 +728,7 @@ Public Class ApplicationEftInfoList
         CompanyNumber.KeyPosition = 3
         CompanyNumber.Unicode = False
         CompanyNumber.TypeRef = "COMPANY_NUMBER"
-        CompanyNumber.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        CompanyNumber.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ' Each parameter pairs a database column with a property name in this schema. The property
         ' names must match the Name values above, or the lookup cannot take its values from the
         ' row.
@@ -743,13 +743,13 @@ Public Class ApplicationEftInfoList
         ReceiptTypeCode.Name = "ReceiptTypeCode"
         ReceiptTypeCode.ColumnName = "RECEIPT_TYPE_CODE"
         ReceiptTypeCode.Type = GetType(String)
-        ReceiptTypeCode.PropertyType = PropertyTypeEnum.CodeProperty
+        ReceiptTypeCode.PropertyType = PropertyTypeEnum.Code
         ReceiptTypeCode.Caption = "Receipt Type"
         ReceiptTypeCode.IsValueType = True
         ReceiptTypeCode.IsRequired = True
         ReceiptTypeCode.Unicode = False
         ReceiptTypeCode.TypeRef = "CODE_CODE"
-        ReceiptTypeCode.AccessModifier = TIMSS.Enumerations.AccessModifiers.PROTECTED
+        ReceiptTypeCode.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         ReceiptTypeCode.Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
         ReceiptTypeCode.Parameters.Add(New CodeParameter("ORG_UNIT_ID", "OrganizationUnitId", True))
         listSchema.Add(ReceiptTypeCode)

@@ -230,14 +230,14 @@ Namespace ApplicationInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "USER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			objSchema.Add(objAddedBy)
@@ -247,13 +247,13 @@ Namespace ApplicationInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objAddedOn)
 
@@ -262,7 +262,7 @@ Namespace ApplicationInfo
 				.Name = "ApplicationEmailDataId"
 				.ColumnName = "APP_EMAIL_DATA_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Email Identification ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -270,7 +270,7 @@ Namespace ApplicationInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' A 12-digit ceiling: 999999999999 is far below Long.MaxValue (about 9.22 ×
 				' 10^18), so the range check cannot overflow.
@@ -283,13 +283,13 @@ Namespace ApplicationInfo
 				.Name = "EmailBccAddress"
 				.ColumnName = "EMAIL_BCC_ADDRESS"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Bcc"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The To, Cc and Bcc fields each allow 400 characters for the whole field, not per
 				' address.
 				.MaxLength = 400
@@ -302,13 +302,13 @@ Namespace ApplicationInfo
 				.Name = "EmailBody"
 				.ColumnName = "EMAIL_BODY"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Body"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "COMMENTS_LONG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 2000
 
 			End With
@@ -319,13 +319,13 @@ Namespace ApplicationInfo
 				.Name = "EmailCCAddress"
 				.ColumnName = "EMAIL_CC_ADDRESS"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cc"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 400
 
 			End With
@@ -336,13 +336,13 @@ Namespace ApplicationInfo
 				.Name = "EmailFromAddress"
 				.ColumnName = "EMAIL_FROM_ADDRESS"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "From"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "EMAIL_ADDRESS"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 100
 			End With
 			objSchema.Add(objEmailFromAddress)
@@ -353,13 +353,13 @@ Namespace ApplicationInfo
 				.Name = "EmailSentDate"
 				.ColumnName = "EMAIL_SENT_DATE"
 				.Type = GetType(DateTime)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Sent Data"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objEmailSentDate)
 
@@ -368,13 +368,13 @@ Namespace ApplicationInfo
 				.Name = "EmailSubject"
 				.ColumnName = "EMAIL_SUBJECT"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Subject"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "EMAIL_SUBJECT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 200
 			End With
 			objSchema.Add(objEmailSubject)
@@ -384,13 +384,13 @@ Namespace ApplicationInfo
 				.Name = "EmailToAddress"
 				.ColumnName = "EMAIL_TO_ADDRESS"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "To"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 400
 			End With
 			objSchema.Add(objEmailToAddress)
@@ -400,14 +400,14 @@ Namespace ApplicationInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = gettype(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 8
 			End With
 			objSchema.Add(objOrganizationId)
@@ -418,14 +418,14 @@ Namespace ApplicationInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = gettype(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Org Unit"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 8
 			End With
 			objSchema.Add(objOrganizationUnitId)
@@ -435,14 +435,14 @@ Namespace ApplicationInfo
 				.Name = "Subsystem"
 				.ColumnName = "SUBSYSTEM"
 				.Type = gettype(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Subsystem"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "SUBSYSTEM_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 4
 			End With
 			objSchema.Add(objSubSystem)
@@ -460,7 +460,7 @@ Namespace ApplicationInfo
 				.IsRequired = True
 				.Unicode = false
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 				' The two parameters restrict EventCode to AppCodeLookup codes whose Subsystem is
 				' APP and whose Type is EVENT.

@@ -37,7 +37,7 @@ Protected Overrides Sub InitializeClass()
     ' The default name is applied only when no name was supplied, so a name passed to the
     ' constructor is kept.
     If Not Me.Name.Length > 0 Then Name = "ApplicationEventColumns"
-    Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.Generated
+    Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.CustomerInfo
     _List = GetType(ApplicationEventColumns)
     _ListType = [Global].App.GetAPITypeForInterface(_List)
     _Item = GetType(ApplicationEventColumn)
@@ -148,14 +148,14 @@ Protected Overrides Sub InitializeSchema(Optional strFullName As  String = "" , 
       .Name = "AddedBy"
       .ColumnName = "ADDOPER"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Added by"
       .IsValueType = True
       .IsRequired =  True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "USER_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MaxLength = 20
    End With
    schema.Add(objAddedBy)
@@ -166,13 +166,13 @@ Protected Overrides Sub InitializeSchema(Optional strFullName As  String = "" , 
       .Name = "AddedOn"
       .ColumnName = "ADDDATE"
       .Type = GetType(Date)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Added on"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
    End With
    schema.Add(objAddedOn)
    
@@ -181,7 +181,7 @@ Protected Overrides Sub InitializeSchema(Optional strFullName As  String = "" , 
       .Name = "ColumnKey"
       .ColumnName = "COLUMN_KEY"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Column Key"
       .IsValueType = True
       .IsRequired =  True
@@ -190,7 +190,7 @@ Protected Overrides Sub InitializeSchema(Optional strFullName As  String = "" , 
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "varchar"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MaxLength = 40
    End With
    schema.Add(objColumnKey)
@@ -200,14 +200,14 @@ Protected Overrides Sub InitializeSchema(Optional strFullName As  String = "" , 
       .Name = "ColumnName"
       .ColumnName = "COLUMN_NAME"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Column Name"
       .IsValueType = True
       .IsRequired =  True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "TABLE_VIEW_NAME"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MaxLength = 30
    End With
    schema.Add(objColumnName)
@@ -217,14 +217,14 @@ Protected Overrides Sub InitializeSchema(Optional strFullName As  String = "" , 
       .Name = "TableName"
       .ColumnName = "TABLE_NAME"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Table Name"
       .IsValueType = True
       .IsRequired =  True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "TABLE_VIEW_NAME"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MaxLength = 30
    End With
    schema.Add(objTableName)
@@ -234,13 +234,13 @@ Protected Overrides Sub InitializeSchema(Optional strFullName As  String = "" , 
       .Name = "TestData"
       .ColumnName = "TEST_DATA"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Test Data"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "COLUMN_TEST_DATA"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MaxLength = 50
    End With
    schema.Add(objTestData)
@@ -261,7 +261,7 @@ Protected Overrides Sub InitializeSchema(Optional strFullName As  String = "" , 
       .KeyPosition = 2
       .Unicode = False
       .TypeRef = "CODE_CODE"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
        .Parameters.Add(New CodeParameter("Subsystem", "APP", False))
        .Parameters.Add(New CodeParameter("Type", "EVENT", False))
    End With
@@ -282,7 +282,7 @@ Protected Overrides Sub InitializeSchema(Optional strFullName As  String = "" , 
       .KeyPosition = 1
       .Unicode = False
       .TypeRef = "SUBSYSTEM_CODE"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
    End With
    schema.Add(objSubsystem)
    

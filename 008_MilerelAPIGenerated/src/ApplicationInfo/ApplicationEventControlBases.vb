@@ -46,7 +46,7 @@ Public Class ApplicationEventControlBases
         ' A name passed to the constructor is kept. The default name is used only when Name is
         ' empty.
         If Name.Length = 0 Then Name = "ApplicationEventControlBases"
-        MilerelNamespace = NamespaceEnum.APPINFO
+        MilerelNamespace = NamespaceEnum.ApplicationInfo
         ' InitializeSchema reads _List.FullName when no name is passed, so _List must be set here
         ' first.
         _List = GetType(ApplicationEventControlBases)
@@ -166,7 +166,7 @@ Public Class ApplicationEventControlBases
                     .Type = GetType(String)
         ' Every column is ServerAssigned except the two code properties at the end, which are
         ' DataBound.
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Activity Text"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -182,7 +182,7 @@ Public Class ApplicationEventControlBases
                     .Name = "AddedBy"
                     .ColumnName = "ADDOPER"
                     .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Added by"
         .IsValueType = True
         .IsRequired = True
@@ -199,7 +199,7 @@ Public Class ApplicationEventControlBases
                     .Name = "AddedOn"
                     .ColumnName = "ADDDATE"
                     .Type = GetType(Date)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Added on"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -214,7 +214,7 @@ Public Class ApplicationEventControlBases
                     .Name = "ChangedBy"
                     .ColumnName = "MODOPER"
                     .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Modified by"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -230,7 +230,7 @@ Public Class ApplicationEventControlBases
                     .Name = "ChangedOn"
                     .ColumnName = "MODDATE"
                     .Type = GetType(Date)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Modified on"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -245,7 +245,7 @@ Public Class ApplicationEventControlBases
                     .Name = "ConcurrencyId"
                     .ColumnName = "CONCURRENCY_ID"
                     .Type = GetType(Long)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Concurrency ID"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -264,7 +264,7 @@ Public Class ApplicationEventControlBases
                     .Name = "CreateActivityFlag"
                     .ColumnName = "CREATE_ACTIVITY_FLAG"
                     .Type = GetType(Boolean)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Create Activity"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -279,7 +279,7 @@ Public Class ApplicationEventControlBases
                     .Name = "CreateContactTrackingFlag"
                     .ColumnName = "CREATE_CONTACT_TRACKING_FLAG"
                     .Type = GetType(Boolean)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Create Contact Tracking"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -294,7 +294,7 @@ Public Class ApplicationEventControlBases
                     .Name = "Description"
                     .ColumnName = "DESCRIPTION"
                     .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Description"
         .IsValueType = True
         .IsRequired = True
@@ -311,7 +311,7 @@ Public Class ApplicationEventControlBases
                     .Name = "DetailDisplayFlag"
                     .ColumnName = "DETAIL_DISPLAY_FLAG"
                     .Type = GetType(Boolean)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Display Detail"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -326,7 +326,7 @@ Public Class ApplicationEventControlBases
                     .Name = "EmailBody"
                     .ColumnName = "EMAIL_BODY"
                     .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Body"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -342,7 +342,7 @@ Public Class ApplicationEventControlBases
                     .Name = "EmailFromAddress"
                     .ColumnName = "EMAIL_FROM_ADDRESS"
                     .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "From"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -358,7 +358,7 @@ Public Class ApplicationEventControlBases
                     .Name = "EmailSubject"
                     .ColumnName = "EMAIL_SUBJECT"
                     .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Subject"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -374,7 +374,7 @@ Public Class ApplicationEventControlBases
                     .Name = "FollowupDays"
                     .ColumnName = "FOLLOWUP_DAYS"
                     .Type = GetType(Integer)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Follow-up Days"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -393,7 +393,7 @@ Public Class ApplicationEventControlBases
                     .Name = "InternalEmailBody"
                     .ColumnName = "INTERNAL_EMAIL_BODY"
                     .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         ' Same caption as EmailBody. The two properties are told apart only by Name and
         ' ColumnName.
         .Caption = "Body"
@@ -411,7 +411,7 @@ Public Class ApplicationEventControlBases
                     .Name = "InternalEmailSubject"
                     .ColumnName = "INTERNAL_EMAIL_SUBJECT"
                     .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         ' Same caption as EmailSubject. The two properties are told apart only by Name and
         ' ColumnName.
         .Caption = "Subject"
@@ -429,7 +429,7 @@ Public Class ApplicationEventControlBases
                     .Name = "InternalOnlyFlag"
                     .ColumnName = "INTERNAL_ONLY_FLAG"
                     .Type = GetType(Boolean)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Internal Only"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -444,7 +444,7 @@ Public Class ApplicationEventControlBases
                     .Name = "SendEmailFlag"
                     .ColumnName = "SEND_EMAIL_FLAG"
                     .Type = GetType(Boolean)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Send Email"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -459,7 +459,7 @@ Public Class ApplicationEventControlBases
                     .Name = "StaffUserId"
                     .ColumnName = "STAFF_USER_ID"
                     .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Staff Assigned"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -475,7 +475,7 @@ Public Class ApplicationEventControlBases
                     .Name = "Subsystem"
                     .ColumnName = "SUBSYSTEM"
                     .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.ServerAssigned
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Subsystem"
         .IsValueType = True
         .IsRequired = True

@@ -252,7 +252,7 @@ Namespace ApplicationInfo
                 .Name = "ActivityText"
                 .ColumnName = "ACTIVITY_TEXT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Activity Text"
                 .IsValueType = True
                 ' Activity text is required even when CreateActivityFlag is off.
@@ -260,7 +260,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 2000
             End With
             objInfoList.Add(objActivityText)
@@ -270,7 +270,7 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required, while ChangedBy below is not, so a row that was never
@@ -279,7 +279,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             objInfoList.Add(objAddedBy)
@@ -289,13 +289,13 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             objInfoList.Add(objAddedOn)
 
@@ -304,13 +304,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             objInfoList.Add(objChangedBy)
@@ -320,13 +320,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             objInfoList.Add(objChangedOn)
 
@@ -335,13 +335,13 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' This 12-digit ceiling (999,999,999,999) is above the Integer maximum of
                 ' 2,147,483,647, which is why the value is held as a Long.
@@ -354,13 +354,13 @@ Namespace ApplicationInfo
                 .Name = "CreateActivityFlag"
                 .ColumnName = "CREATE_ACTIVITY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Create Activity"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             objInfoList.Add(objCreateActivityFlag)
 
@@ -369,13 +369,13 @@ Namespace ApplicationInfo
                 .Name = "CreateContactTrackingFlag"
                 .ColumnName = "CREATE_CONTACT_TRACKING_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Create Contact Tracking"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             objInfoList.Add(objCreateContactTrackingFlag)
 
@@ -384,7 +384,7 @@ Namespace ApplicationInfo
                 .Name = "Description"
                 .ColumnName = "DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 ' Description is required and limited to 50 characters.
@@ -392,7 +392,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 50
             End With
             objInfoList.Add(objDescription)
@@ -402,13 +402,13 @@ Namespace ApplicationInfo
                 .Name = "DetailDisplayFlag"
                 .ColumnName = "DETAIL_DISPLAY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Display Detail"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             objInfoList.Add(objDetailDisplayFlag)
 
@@ -417,13 +417,13 @@ Namespace ApplicationInfo
                 .Name = "EmailBody"
                 .ColumnName = "EMAIL_BODY"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Body"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' EmailBody and InternalEmailBody share the TypeRef COMMENTS_LONG but have
                 ' different MaxLength values (5000 and 2000), so the TypeRef does not fix the
                 ' length here.
@@ -436,7 +436,7 @@ Namespace ApplicationInfo
                 .Name = "EmailFromAddress"
                 .ColumnName = "EMAIL_FROM_ADDRESS"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "From"
                 .IsValueType = True
                 ' From is required at schema level whether or not SendEmailFlag is set. Rows
@@ -445,7 +445,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 100
             End With
             objInfoList.Add(objEmailFromAddress)
@@ -455,13 +455,13 @@ Namespace ApplicationInfo
                 .Name = "EmailJobSubmitter"
                 .ColumnName = "EMAIL_JOB_SUBMITTER_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Send Email to Job Submitter"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             objInfoList.Add(objEmailJobSubmitter)
 
@@ -470,13 +470,13 @@ Namespace ApplicationInfo
                 .Name = "EmailSubject"
                 .ColumnName = "EMAIL_SUBJECT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Subject"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "EMAIL_SUBJECT"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 200
             End With
             objInfoList.Add(objEmailSubject)
@@ -486,13 +486,13 @@ Namespace ApplicationInfo
                 .Name = "FollowupDays"
                 .ColumnName = "FOLLOWUP_DAYS"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Follow-up Days"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' Negative follow-up days are allowed. The valid range is symmetric, from -99 to
                 ' 99.
                 .MinValue = -99
@@ -505,7 +505,7 @@ Namespace ApplicationInfo
                 .Name = "InternalEmailBody"
                 .ColumnName = "INTERNAL_EMAIL_BODY"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 ' This caption repeats the caption of EmailBody, so the two properties can only be
                 ' told apart by Name, not by Caption.
                 .Caption = "Body"
@@ -513,7 +513,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 2000
             End With
             objInfoList.Add(objInternalEmailBody)
@@ -523,7 +523,7 @@ Namespace ApplicationInfo
                 .Name = "InternalEmailSubject"
                 .ColumnName = "INTERNAL_EMAIL_SUBJECT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 ' This caption repeats the caption of EmailSubject; use Name to distinguish the
                 ' internal and customer subjects.
                 .Caption = "Subject"
@@ -531,7 +531,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "EMAIL_SUBJECT"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 200
             End With
             objInfoList.Add(objInternalEmailSubject)
@@ -541,13 +541,13 @@ Namespace ApplicationInfo
                 .Name = "InternalOnlyFlag"
                 .ColumnName = "INTERNAL_ONLY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Internal Only"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             objInfoList.Add(objInternalOnlyFlag)
 
@@ -556,7 +556,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -566,7 +566,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' The organization code is limited to 8 characters and is the first key part.
                 .MaxLength = 8
             End With
@@ -577,7 +577,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -587,7 +587,7 @@ Namespace ApplicationInfo
                 ' The org unit uses the same TypeRef and MaxLength as OrganizationId. Both are
                 ' limited to 8 characters.
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 8
             End With
             objInfoList.Add(objOrganizationUnitId)
@@ -597,13 +597,13 @@ Namespace ApplicationInfo
                 .Name = "SendEmailFlag"
                 .ColumnName = "SEND_EMAIL_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Send Email"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             objInfoList.Add(objSendEmailFlag)
 
@@ -615,12 +615,12 @@ Namespace ApplicationInfo
                 .Name = "CallTopicCode"
                 .ColumnName = "CALL_TOPIC_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Call Topic"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' The call-topic codes come from subsystem MRM, not APP as for EventCode. The
                 ' property is not marked required, so it may stay empty.
                 .Parameters.Add(New CodeParameter("Subsystem", "MRM", False))
@@ -635,7 +635,7 @@ Namespace ApplicationInfo
                 .Name = "EventCode"
                 .ColumnName = "EVENT_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Event"
                 .IsValueType = True
                 .IsRequired = True
@@ -644,7 +644,7 @@ Namespace ApplicationInfo
                 .KeyPosition = 4
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' The event codes are read from the APP subsystem under type EVENT. This is a
                 ' different code table from the one used by CallTopicCode.
                 .Parameters.Add(New CodeParameter("Subsystem", "APP", False))
@@ -661,12 +661,12 @@ Namespace ApplicationInfo
                 .Name = "StaffUserId"
                 .ColumnName = "STAFF_USER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Staff Assigned"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' Here the third argument is True and the values are property names, unlike the
                 ' literal values passed with False on the code-table lookups. The staff list
                 ' therefore follows this row's organization and org unit.
@@ -683,7 +683,7 @@ Namespace ApplicationInfo
                 .Name = "Subsystem"
                 .ColumnName = "SUBSYSTEM"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Subsystem"
                 .IsValueType = True
                 .IsRequired = True
@@ -692,7 +692,7 @@ Namespace ApplicationInfo
                 .KeyPosition = 3
                 .Unicode = False
                 .TypeRef = "SUBSYSTEM_CODE"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             objInfoList.Add(objSubsystem)
 

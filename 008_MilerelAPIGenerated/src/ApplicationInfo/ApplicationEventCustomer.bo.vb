@@ -203,14 +203,14 @@ Public Class ApplicationEventCustomers
 		    .Name = "AddedBy"
 		    .ColumnName = "ADDOPER"
 		    .Type = GetType(String)
-		    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+		    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 		    .Caption = "Added by"
 		    .IsValueType = True
 		    .IsRequired = True
 		    .IsNumberGeneratedUpfront = False
 		    .Unicode = False
 		    .TypeRef = "USER_ID"
-		    .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+		    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		    .MaxLength = 20
         End With
 		sc.Add(addedBy)
@@ -221,13 +221,13 @@ Public Class ApplicationEventCustomers
 		    .Name = "AddedOn"
 		    .ColumnName = "ADDDATE"
 		    .Type = GetType(System.DateTime)
-		    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+		    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 		    .Caption = "Added on"
 		    .IsValueType = True
 		    .IsNumberGeneratedUpfront = False
 		    .Unicode = False
 		    .TypeRef = "datetime"
-		    .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+		    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
 		sc.Add(addedOn)
 
@@ -237,7 +237,7 @@ Public Class ApplicationEventCustomers
 		    .Name = "MasterCustomerId"
 		    .ColumnName = "MASTER_CUSTOMER_ID"
 		    .Type = GetType(String)
-		    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+		    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 		    .Caption = "Customer ID"
 		    .IsValueType = True
 		    .IsRequired = True
@@ -248,7 +248,7 @@ Public Class ApplicationEventCustomers
 		    .IsNumberGeneratedUpfront = False
 		    .Unicode = False
 		    .TypeRef = "CUSTOMER_ID"
-		    .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+		    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		    ' The customer ID length is read from the cached application parameter
 		    ' CUS/CUSTOMER_ID_LENGTH each time the schema is built, so it follows that setting
 		    ' rather than a fixed number. The cast to Integer throws if the parameter value is not
@@ -263,7 +263,7 @@ Public Class ApplicationEventCustomers
 		    .Name = "OrganizationId"
 		    .ColumnName = "ORG_ID"
 		    .Type = GetType(String)
-		    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+		    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 		    .Caption = "Organization"
 		    .IsValueType = True
 		    .IsRequired = True
@@ -271,7 +271,7 @@ Public Class ApplicationEventCustomers
 		    .IsNumberGeneratedUpfront = False
 		    .Unicode = False
 		    .TypeRef = "ORG"
-		    .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+		    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		    .MaxLength = 8
         End With
 		sc.Add(organizationId)
@@ -282,7 +282,7 @@ Public Class ApplicationEventCustomers
 		    .Name = "OrganizationUnitId"
 		    .ColumnName = "ORG_UNIT_ID"
 		    .Type = GetType(String)
-		    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+		    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 		    .Caption = "Org Unit"
 		    .IsValueType = True
 		    .IsRequired = True
@@ -290,7 +290,7 @@ Public Class ApplicationEventCustomers
 		    .IsNumberGeneratedUpfront = False
 		    .Unicode = False
 		    .TypeRef = "ORG"
-		    .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+		    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		    .MaxLength = 8
         End With
 		sc.Add(organizationUnitId)
@@ -301,7 +301,7 @@ Public Class ApplicationEventCustomers
 		    .Name = "SubCustomerId"
 		    .ColumnName = "SUB_CUSTOMER_ID"
 		    .Type = GetType(Integer)
-		    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+		    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 		    .Caption = "Sub ID"
 		    .IsValueType = True
 		    .IsRequired = True
@@ -309,7 +309,7 @@ Public Class ApplicationEventCustomers
 		    .IsNumberGeneratedUpfront = False
 		    .Unicode = False
 		    .TypeRef = "SUB_SEQUENCE"
-		    .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+		    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		    ' The sub customer ID is limited to 0 through 999.
 		    .MinValue = 0
 		    .MaxValue = 999
@@ -322,7 +322,7 @@ Public Class ApplicationEventCustomers
 		    .Name = "Subsystem"
 		    .ColumnName = "SUBSYSTEM"
 		    .Type = GetType(String)
-		    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+		    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 		    .Caption = "Subsystem"
 		    .IsValueType = True
 		    .IsRequired = True
@@ -330,7 +330,7 @@ Public Class ApplicationEventCustomers
 		    .IsNumberGeneratedUpfront = False
 		    .Unicode = False
 		    .TypeRef = "SUBSYSTEM_CODE"
-		    .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+		    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		    .MaxLength = 4
         End With
 		sc.Add(subsystem)
@@ -344,14 +344,14 @@ Public Class ApplicationEventCustomers
 		    .Name = "EventCode"
 		    .ColumnName = "EVENT_CODE"
 		    .Type = GetType(String)
-		    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.LookupType
+		    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 		    .Caption = "Event"
 		    .IsValueType = True
 		    .IsRequired = True
 		    .KeyPosition = 6
 		    .Unicode = False
 		    .TypeRef = "CODE_CODE"
-		    .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+		    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
 		sc.Add(eventCode)
 

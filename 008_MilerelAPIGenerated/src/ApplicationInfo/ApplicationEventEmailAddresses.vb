@@ -42,7 +42,7 @@ Namespace ApplicationInfo
             If Me.Name.Length = 0 Then
                 Me.Name = "ApplicationEventEmailAddresses"
             End If
-            Me.MilerelNamespace = NamespaceEnum.APP
+            Me.MilerelNamespace = NamespaceEnum.ApplicationInfo
             ' _List must be set before _ListType is resolved from it. InitializeSchema also reads
             ' _List.FullName when no name is passed.
             Me._List = GetType(ApplicationEventEmailAddresses)
@@ -177,7 +177,7 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required, but ChangedBy, ChangedOn and AddedOn are not, so a new row
@@ -186,7 +186,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' MaxLength limits the user id to 20 characters, the same limit ChangedBy uses.
                 .MaxLength = 20
             End With
@@ -196,13 +196,13 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             s.Add(addedOnInfo)
             addressIdInfo = New LongValuePropertyInfo
@@ -210,7 +210,7 @@ Namespace ApplicationInfo
                 .Name = "ApplicationEventEmailAddressId"
                 .ColumnName = "APP_EVENT_EMAIL_ADDRESS_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Application Event Email Address Id"
                 ' The id is the only key column and is auto-numbered. IsNumberGeneratedUpfront is
                 ' False, so a new item has no id until it is saved.
@@ -221,7 +221,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' The range allows up to twelve digits, from 0 to 999999999999. The concurrency id
                 ' uses the same range.
@@ -233,13 +233,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             s.Add(changedByInfo)
@@ -248,13 +248,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             s.Add(changedOnInfo)
             ' The concurrency id is part of the schema so that every row carries it along with its
@@ -264,13 +264,13 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999999999999
             End With
@@ -280,14 +280,14 @@ Namespace ApplicationInfo
                 .Name = "EmailAddress"
                 .ColumnName = "EMAIL_ADDRESS"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Email"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Email addresses longer than 100 characters exceed the declared length.
                 .MaxLength = 100
             End With
@@ -297,14 +297,14 @@ Namespace ApplicationInfo
                 .Name = "InternalFlag"
                 .ColumnName = "INTERNAL_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Internal"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 ' The flag uses the YES_NO type reference, but it is exposed as a Boolean.
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             s.Add(internalFlagInfo)
             organizationIdInfo = New StringValuePropertyInfo
@@ -312,7 +312,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -321,7 +321,7 @@ Namespace ApplicationInfo
                 ' OrganizationId and OrganizationUnitId share the ORG type reference and the
                 ' 8-character limit, and both are required.
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 8
             End With
             s.Add(organizationIdInfo)
@@ -330,14 +330,14 @@ Namespace ApplicationInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 8
             End With
             s.Add(organizationUnitIdInfo)
@@ -346,14 +346,14 @@ Namespace ApplicationInfo
                 .Name = "Subsystem"
                 .ColumnName = "SUBSYSTEM"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Subsystem"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUBSYSTEM_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The subsystem code is limited to 4 characters and is required.
                 .MaxLength = 4
             End With
@@ -365,13 +365,13 @@ Namespace ApplicationInfo
                 .Name = "EventCode"
                 .ColumnName = "EVENT_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Event"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Event codes are looked up in the APP subsystem under type EVENT. Only codes in
                 ' that category are valid values.
                 .Parameters.Add(New CodeParameter("Subsystem", "APP", False))
@@ -385,13 +385,13 @@ Namespace ApplicationInfo
                 .Name = "RecipientTypeCode"
                 .ColumnName = "RECIPIENT_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Recipient Type"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "APP", False))
                 ' This lookup differs from the event code only in its type parameter,
                 ' RECIPIENTS_TYPE.

@@ -178,7 +178,7 @@ Public Class ApplicationEventProducts
             .IsNumberGeneratedUpFront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' The user ID is limited to 20 characters.
             .MaxLength = 20
@@ -197,7 +197,7 @@ Public Class ApplicationEventProducts
             .IsNumberGeneratedUpFront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(AddedOn)
   
@@ -216,7 +216,7 @@ Public Class ApplicationEventProducts
             .IsNumberGeneratedUpFront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The bounds allow at most 12 digits, from -999999999999 to 999999999999.
             .MinValue = -999999999999L
             .MaxValue = 999999999999L
@@ -235,7 +235,7 @@ Public Class ApplicationEventProducts
             .IsNumberGeneratedUpFront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -252,7 +252,7 @@ Public Class ApplicationEventProducts
             .IsNumberGeneratedUpFront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(ChangedOn)
   
@@ -268,7 +268,7 @@ Public Class ApplicationEventProducts
             .IsNumberGeneratedUpFront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' New records start with a concurrency value of 0.
             .DefaultValue = 0
             .MinValue = -999999999999L
@@ -289,7 +289,7 @@ Public Class ApplicationEventProducts
             .IsNumberGeneratedUpFront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinValue = -999999999999L
             .MaxValue = 999999999999L
         End With

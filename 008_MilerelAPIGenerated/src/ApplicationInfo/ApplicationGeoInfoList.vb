@@ -39,7 +39,7 @@ Public Class ApplicationGeoInfoList
         ' A name that was already given, for example through the (Name, ParentObject) constructor,
         ' is kept. Only an empty name gets the default.
         If Me.Name.Length = 0 Then Me.Name = "ApplicationGeoInfoList"
-        Me.MilerelNamespace = Enumerations.NamespaceEnum.API
+        Me.MilerelNamespace = Enumerations.NamespaceEnum.ApplicationInfo
         ' The list and item interfaces are mapped to their concrete API types. InitializeSchema
         ' and PropertyDescriptors depend on these mappings.
         _List = GetType(ApplicationGeoInfoList)
@@ -169,7 +169,7 @@ Public Class ApplicationGeoInfoList
             .Name = "City"
             .ColumnName = "CITY"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "City"
             .IsValueType = True
             .IsRequired = True
@@ -178,7 +178,7 @@ Public Class ApplicationGeoInfoList
             .IsNumberGeneratedUpfront = False
             .Unicode = True
             .TypeRef = "nvarchar"
-            .AccessModifier = Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -190,13 +190,13 @@ Public Class ApplicationGeoInfoList
             .Name = "CosineLatitude"
             .ColumnName = "COSINE_LATITUDE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cosine Latitude"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "float"
-            .AccessModifier = Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
         End With
@@ -208,13 +208,13 @@ Public Class ApplicationGeoInfoList
             .Name = "Lat691"
             .ColumnName = "LAT_691"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Lat 691"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "float"
-            .AccessModifier = Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
         End With
@@ -226,13 +226,13 @@ Public Class ApplicationGeoInfoList
             .Name = "Latitude"
             .ColumnName = "LATITUDE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Latitude"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "float"
-            .AccessModifier = Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
         End With
@@ -244,13 +244,13 @@ Public Class ApplicationGeoInfoList
             .Name = "LatRad"
             .ColumnName = "LAT_RAD"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Lat Rad"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "float"
-            .AccessModifier = Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
         End With
@@ -262,13 +262,13 @@ Public Class ApplicationGeoInfoList
             .Name = "Long691DIV2"
             .ColumnName = "LONG_691DIV2"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Long 691DIV2"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "float"
-            .AccessModifier = Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
         End With
@@ -280,13 +280,13 @@ Public Class ApplicationGeoInfoList
             .Name = "Longitude"
             .ColumnName = "LONGITUDE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Longitude"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "float"
-            .AccessModifier = Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
         End With
@@ -298,13 +298,13 @@ Public Class ApplicationGeoInfoList
             .Name = "LongRad"
             .ColumnName = "LONG_RAD"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Long Rad"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "float"
-            .AccessModifier = Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
         End With
@@ -316,13 +316,13 @@ Public Class ApplicationGeoInfoList
             .Name = "State"
             .ColumnName = "STATE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "State"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = True
             .TypeRef = "nvarchar"
-            .AccessModifier = Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -334,7 +334,7 @@ Public Class ApplicationGeoInfoList
             .Name = "Zipcode"
             .ColumnName = "ZIPCODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Zipcode"
             .IsValueType = True
             .IsRequired = True
@@ -343,7 +343,7 @@ Public Class ApplicationGeoInfoList
             .IsNumberGeneratedUpfront = False
             .Unicode = True
             .TypeRef = "nvarchar"
-            .AccessModifier = Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With

@@ -197,13 +197,13 @@ Public Class ApplicationIMSRoles
             .Name = "ActiveFlag"
             .ColumnName = "ACTIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Active"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue =  True 
         End With
         ' Each property must be added before its variable is reassigned to the next new instance.
@@ -214,14 +214,14 @@ Public Class ApplicationIMSRoles
             ' Code and filters use the property Name AddedBy, while the table column is ADDOPER.
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -231,14 +231,14 @@ Public Class ApplicationIMSRoles
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The default is the date on the day InitializeSchema runs, not the day a row is
             ' added.
             .DefaultValue =  DateTime.Today.Date 
@@ -249,13 +249,13 @@ Public Class ApplicationIMSRoles
             .Name = "AlternateText"
             .ColumnName = "ALTERNATE_TEXT"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Text"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PARAGRAPH"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 5
         End With
@@ -266,13 +266,13 @@ Public Class ApplicationIMSRoles
             ' Code and filters use ChangedBy, while the table column is MODOPER.
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -282,13 +282,13 @@ Public Class ApplicationIMSRoles
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         s.Add(piDate)
         piString = New StringValuePropertyInfo()
@@ -296,13 +296,13 @@ Public Class ApplicationIMSRoles
             .Name = "Command"
             .ColumnName = "COMMAND"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Command"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SQLSTATEMENT"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 2000
         End With
@@ -312,14 +312,14 @@ Public Class ApplicationIMSRoles
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
             ' The bounds are twelve-digit values, well inside the range of Long. The default of 0
             ' lies within them.
@@ -332,14 +332,14 @@ Public Class ApplicationIMSRoles
             .Name = "Description"
             .ColumnName = "DESCRIPTION"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "IMS Role Description"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COMMENTS_SHORT"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 100
         End With
@@ -349,14 +349,14 @@ Public Class ApplicationIMSRoles
             .Name = "DisplayOrder"
             .ColumnName = "DISPLAY_ORDER"
             .Type = GetType(Integer)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Display Order"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
             ' Display order is limited to 0 through 999 and defaults to 0.
             .MinValue = 0
@@ -368,13 +368,13 @@ Public Class ApplicationIMSRoles
             .Name = "ImageFileName"
             .ColumnName = "IMAGE_FILE_NAME"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Icon"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "FILE_NAME"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 40
         End With
@@ -384,7 +384,7 @@ Public Class ApplicationIMSRoles
             .Name = "IMSRole"
             .ColumnName = "IMS_ROLE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "IMS Role ID"
             .IsValueType = True
             .IsRequired = True
@@ -395,7 +395,7 @@ Public Class ApplicationIMSRoles
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
         End With
@@ -406,13 +406,13 @@ Public Class ApplicationIMSRoles
             .Name = "TooltipText"
             .ColumnName = "TOOLTIP_TEXT"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Tool Tip"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 255
         End With

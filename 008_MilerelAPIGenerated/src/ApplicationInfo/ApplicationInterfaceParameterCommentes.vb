@@ -168,7 +168,7 @@ Public Class ApplicationInterfaceParameterCommentes
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsRequired = True
@@ -188,7 +188,7 @@ Public Class ApplicationInterfaceParameterCommentes
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True
@@ -209,7 +209,7 @@ Public Class ApplicationInterfaceParameterCommentes
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -228,7 +228,7 @@ Public Class ApplicationInterfaceParameterCommentes
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -245,7 +245,7 @@ Public Class ApplicationInterfaceParameterCommentes
             .Name = "Comments"
             .ColumnName = "COMMENTS"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Comments"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -265,7 +265,7 @@ Public Class ApplicationInterfaceParameterCommentes
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsRequired = True
@@ -290,7 +290,7 @@ Public Class ApplicationInterfaceParameterCommentes
             .Name = "InterfaceName"
             .ColumnName = "INTERFACE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Interface"
             .IsValueType = True
             .IsRequired = True
@@ -313,7 +313,7 @@ Public Class ApplicationInterfaceParameterCommentes
             .Name = "ParameterName"
             .ColumnName = "PARAMETER_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Parameter Name"
             .IsValueType = True
             .IsRequired = True
@@ -334,7 +334,7 @@ Public Class ApplicationInterfaceParameterCommentes
             .Name = "Subsystem"
             .ColumnName = "SUBSYSTEM"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subsystem"
             .IsValueType = True
             .IsRequired = True

@@ -203,7 +203,7 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadWrite
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
@@ -221,7 +221,7 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadWrite
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
@@ -243,7 +243,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadWrite
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -260,7 +260,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadWrite
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -275,7 +275,7 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadWrite
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -296,7 +296,7 @@ Namespace ApplicationInfo
                 .Name = "DisplaySequence"
                 .ColumnName = "DISPLAY_SEQUENCE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadWrite
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Display Sequence"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -314,7 +314,7 @@ Namespace ApplicationInfo
                 .Name = "EncryptedFlag"
                 .ColumnName = "ENCRYPTED_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadWrite
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Encrypted"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -331,7 +331,7 @@ Namespace ApplicationInfo
                 .Name = "InterfaceExt"
                 .ColumnName = "INTERFACE_EXT"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadWrite
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Interface Detail"
                 .IsValueType = True
                 .IsRequired = True
@@ -357,7 +357,7 @@ Namespace ApplicationInfo
                 .Name = "InterfaceName"
                 .ColumnName = "INTERFACE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadWrite
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Interface Name"
                 .IsValueType = True
                 .IsRequired = True
@@ -375,7 +375,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadWrite
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -394,7 +394,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadWrite
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -413,7 +413,7 @@ Namespace ApplicationInfo
                 .Name = "ParameterName"
                 .ColumnName = "PARAMETER_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadWrite
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Parameter Name"
                 .IsValueType = True
                 .IsRequired = True
@@ -434,7 +434,7 @@ Namespace ApplicationInfo
                 .Name = "ParameterValue"
                 .ColumnName = "PARAMETER_VALUE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadWrite
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Parameter Value"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -451,7 +451,7 @@ Namespace ApplicationInfo
                 .Name = "RecordType"
                 .ColumnName = "RECORD_TYPE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadWrite
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Record Type"
                 .IsValueType = True
                 .IsReadOnly.OnUpdate = True
@@ -468,7 +468,7 @@ Namespace ApplicationInfo
                 .Name = "RequiredFlag"
                 .ColumnName = "REQUIRED_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadWrite
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Required Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False

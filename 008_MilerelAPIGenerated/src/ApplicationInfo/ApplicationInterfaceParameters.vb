@@ -144,14 +144,14 @@ Public Class ApplicationInterfaceParameters
          .Name = "AddedBy"
          .ColumnName = "ADDOPER"
          .Type = GetType(String)
-         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
          .Caption = "Added by"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "USER_ID"
-         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_only
+         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
          .MinLength = 0
          .MaxLength = 20
       End With
@@ -162,14 +162,14 @@ Public Class ApplicationInterfaceParameters
          .Name = "AddedOn"
          .ColumnName = "ADDDATE"
          .Type = GetType(Date)
-         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
          .Caption = "Added on"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "datetime"
-         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_only
+         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
          ' Defaults to the server's date with the time removed. For example, a server time of
          ' 14:30 gives midnight of that day. The value is taken when the schema is built, not when
          ' a row is added.
@@ -182,13 +182,13 @@ Public Class ApplicationInterfaceParameters
          .Name = "ChangedBy"
          .ColumnName = "MODOPER"
          .Type = GetType(String)
-         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
          .Caption = "Modified by"
          .IsValueType = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "USER_ID"
-         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_only
+         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
          .MinLength = 0
          .MaxLength = 20
       End With
@@ -199,13 +199,13 @@ Public Class ApplicationInterfaceParameters
          .Name = "ChangedOn"
          .ColumnName = "MODDATE"
          .Type = GetType(Date)
-         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
          .Caption = "Modified on"
          .IsValueType = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "datetime"
-         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_only
+         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       s.Add(pi_ChangedOn)
 
@@ -214,14 +214,14 @@ Public Class ApplicationInterfaceParameters
          .Name = "ConcurrencyId"
          .ColumnName = "CONCURRENCY_ID"
          .Type = GetType(Long)
-         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
          .Caption = "Concurrency ID"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "CONCURRENCY_ID"
-         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_only
+         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
          ' New rows start at concurrency 0.
          .DefaultValue = 0
          ' The range is 12 nines either way, which fits easily in a Long.
@@ -235,13 +235,13 @@ Public Class ApplicationInterfaceParameters
          .Name = "EncryptedFlag"
          .ColumnName = "ENCRYPTED_FLAG"
          .Type = GetType(Boolean)
-         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
          .Caption = "Encrypted"
          .IsValueType = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "YES_NO"
-         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_only
+         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
          .DefaultValue = False
       End With
       s.Add(pi_EncryptedFlag)
@@ -251,7 +251,7 @@ Public Class ApplicationInterfaceParameters
          .Name = "InterfaceName"
          .ColumnName = "INTERFACE"
          .Type = GetType(String)
-         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
          .Caption = "Interface"
          .IsValueType = True
          .IsRequired = True
@@ -263,7 +263,7 @@ Public Class ApplicationInterfaceParameters
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "CODE_CODE"
-         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_only
+         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
          .MinLength = 0
          .MaxLength = 24
       End With
@@ -274,7 +274,7 @@ Public Class ApplicationInterfaceParameters
          .Name = "OrganizationId"
          .ColumnName = "ORG_ID"
          .Type = GetType(String)
-         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
          .Caption = "Organization"
          .IsValueType = True
          .IsRequired = True
@@ -285,7 +285,7 @@ Public Class ApplicationInterfaceParameters
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "ORG"
-         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_only
+         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
          .MinLength = 0
          .MaxLength = 8
       End With
@@ -296,7 +296,7 @@ Public Class ApplicationInterfaceParameters
          .Name = "OrganizationUnitId"
          .ColumnName = "ORG_UNIT_ID"
          .Type = GetType(String)
-         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
          .Caption = "Org Unit"
          .IsValueType = True
          .IsRequired = True
@@ -305,7 +305,7 @@ Public Class ApplicationInterfaceParameters
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "ORG"
-         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_only
+         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
          .MinLength = 0
          .MaxLength = 8
       End With
@@ -316,7 +316,7 @@ Public Class ApplicationInterfaceParameters
          .Name = "ParameterName"
          .ColumnName = "PARAMETER_NAME"
          .Type = GetType(String)
-         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
          .Caption = "Parameter Name"
          .IsValueType = True
          .IsRequired = True
@@ -325,7 +325,7 @@ Public Class ApplicationInterfaceParameters
          .Unicode = False
          ' Values longer than 80 characters exceed MaxLength.
          .TypeRef = "FULL_NAME"
-         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_only
+         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
          .MinLength = 0
          .MaxLength = 80
       End With
@@ -336,13 +336,13 @@ Public Class ApplicationInterfaceParameters
          .Name = "ParameterValue"
          .ColumnName = "PARAMETER_VALUE"
          .Type = GetType(String)
-         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+         .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
          .Caption = "Parameter Value"
          .IsValueType = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "FULL_NAME"
-         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_only
+         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
          .MinLength = 0
          ' Parameter values allow up to 500 characters, much more than the 80 allowed for the
          ' name.

@@ -49,7 +49,7 @@ Namespace ApplicationInfo
 			' constructor is kept.
 			If Me.Name.Length = 0 Then Me.Name = "ApplicationLetterColumns"
 			
-			Me.MilerelNamespace = NamespaceEnum.MEMBERSHIP
+			Me.MilerelNamespace = NamespaceEnum.MembershipInfo
 			_List = GetType(ApplicationLetterColumns)
 			' _List and _Item hold the interface types. The matching concrete API types are
 			' resolved separately into _ListType and _ItemType.
@@ -169,14 +169,14 @@ Namespace ApplicationInfo
 					.Name = "AddedBy",
 					.ColumnName = "ADDOPER",
 					.Type = GetType(String),
-					.PropertyType = PropertyTypeEnum.Column,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Added by",
 					.IsValueType = True,
 					.IsRequired = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "USER_ID",
-					.AccessModifier = AccessModifiers.Read Or AccessModifiers.Execute,
+					.AccessModifier = AccessModifiers.Public Or AccessModifiers.Public,
 					.MaxLength = 20
 					}
 
@@ -187,13 +187,13 @@ Namespace ApplicationInfo
 					.Name = "AddedOn",
 					.ColumnName = "ADDDATE",
 					.Type = GetType(DateTime),
-					.PropertyType = PropertyTypeEnum.Column,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Added on",
 					.IsValueType = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "datetime",
-					.AccessModifier = AccessModifiers.Read Or AccessModifiers.Execute
+					.AccessModifier = AccessModifiers.Public Or AccessModifiers.Public
 					}
 
 					objSchema.Add(AddedOn)
@@ -203,13 +203,13 @@ Namespace ApplicationInfo
 					.Name = "ChangedBy",
 					.ColumnName = "MODOPER",
 					.Type = GetType(String),
-					.PropertyType = PropertyTypeEnum.Column,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Modified by",
 					.IsValueType = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "USER_ID",
-					.AccessModifier = AccessModifiers.Read Or AccessModifiers.Execute,
+					.AccessModifier = AccessModifiers.Public Or AccessModifiers.Public,
 					.MaxLength = 20
 					}
 
@@ -220,13 +220,13 @@ Namespace ApplicationInfo
 					.Name = "ChangedOn",
 					.ColumnName = "MODDATE",
 					.Type = GetType(DateTime),
-					.PropertyType = PropertyTypeEnum.Column,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Modified on",
 					.IsValueType = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "datetime",
-					.AccessModifier = AccessModifiers.Read Or AccessModifiers.Execute
+					.AccessModifier = AccessModifiers.Public Or AccessModifiers.Public
 					}
 
 					objSchema.Add(ChangedOn)
@@ -236,7 +236,7 @@ Namespace ApplicationInfo
 					.Name = "ColumnKey",
 					.ColumnName = "COLUMN_KEY",
 					.Type = GetType(String),
-					.PropertyType = PropertyTypeEnum.Column,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Column Key",
 					.IsValueType = True,
 					.IsRequired = True,
@@ -244,7 +244,7 @@ Namespace ApplicationInfo
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "varchar",
-					.AccessModifier = AccessModifiers.Read Or AccessModifiers.Execute,
+					.AccessModifier = AccessModifiers.Public Or AccessModifiers.Public,
 					.MaxLength = 40
 					}
 
@@ -255,14 +255,14 @@ Namespace ApplicationInfo
 					.Name = "ColumnName",
 					.ColumnName = "COLUMN_NAME",
 					.Type = GetType(String),
-					.PropertyType = PropertyTypeEnum.Column,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Column Name",
 					.IsValueType = True,
 					.IsRequired = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "TABLE_VIEW_NAME",
-					.AccessModifier = AccessModifiers.Read Or AccessModifiers.Execute,
+					.AccessModifier = AccessModifiers.Public Or AccessModifiers.Public,
 					.MaxLength = 30
 					}
 
@@ -273,13 +273,13 @@ Namespace ApplicationInfo
 					.Name = "ConcurrencyId",
 					.ColumnName = "CONCURRENCY_ID",
 					.Type = GetType(Long),
-					.PropertyType = PropertyTypeEnum.Column,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Concurrency ID",
 					.IsValueType = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "CONCURRENCY_ID",
-					.AccessModifier = AccessModifiers.Read Or AccessModifiers.Execute,
+					.AccessModifier = AccessModifiers.Public Or AccessModifiers.Public,
 					.MinValue = 0,
 					.MaxValue = 999999999999
 					}
@@ -291,13 +291,13 @@ Namespace ApplicationInfo
 					.Name = "TestData",
 					.ColumnName = "TEST_DATA",
 					.Type = GetType(String),
-					.PropertyType = PropertyTypeEnum.Column,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Test Data",
 					.IsValueType = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "COLUMN_TEST_DATA",
-					.AccessModifier = AccessModifiers.Read Or AccessModifiers.Execute,
+					.AccessModifier = AccessModifiers.Public Or AccessModifiers.Public,
 					.MaxLength = 50
 					}
 
@@ -308,7 +308,7 @@ Namespace ApplicationInfo
 					.Name = "ViewName",
 					.ColumnName = "VIEW_NAME",
 					.Type = GetType(String),
-					.PropertyType = PropertyTypeEnum.Column,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "View Name",
 					.IsValueType = True,
 					.IsRequired = True,
@@ -316,7 +316,7 @@ Namespace ApplicationInfo
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "META_TABLE_NAME",
-					.AccessModifier = AccessModifiers.Read Or AccessModifiers.Execute,
+					.AccessModifier = AccessModifiers.Public Or AccessModifiers.Public,
 					.MaxLength = 60
 					}
 

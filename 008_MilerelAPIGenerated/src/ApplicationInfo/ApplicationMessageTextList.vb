@@ -40,7 +40,7 @@ Namespace ApplicationInfo
         Protected Overrides Sub InitializeClass()
             _logger.Debug("Entering InitializeClass()")
             If Me.Name.Length = 0 Then Me.Name = "ApplicationMessageTextList"
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Public
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ApplicationInfo
             _List = GetType(ApplicationMessageTextList)
             _ListType = App.GetAPITypeForInterface(_List)
             _Item = GetType(ApplicationMessageText)
@@ -172,7 +172,7 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
@@ -189,7 +189,7 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -203,7 +203,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -218,7 +218,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -232,7 +232,7 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -250,7 +250,7 @@ Namespace ApplicationInfo
                 .Name = "Language"
                 .ColumnName = "LANGUAGE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Language"
                 .IsValueType = True
                 .IsRequired = True
@@ -270,7 +270,7 @@ Namespace ApplicationInfo
                 .Name = "MessageId"
                 .ColumnName = "MESSAGE_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Message ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -288,7 +288,7 @@ Namespace ApplicationInfo
                 .Name = "MessageText"
                 .ColumnName = "MESSAGE_TEXT"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Message Text"
                 .IsValueType = True
                 .IsRequired = True
@@ -305,7 +305,7 @@ Namespace ApplicationInfo
                 .Name = "Subsystem"
                 .ColumnName = "SUBSYSTEM"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Subsystem"
                 .IsValueType = True
                 .IsRequired = True

@@ -255,7 +255,7 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
@@ -272,7 +272,7 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -287,7 +287,7 @@ Namespace ApplicationInfo
                 .Name = "APIPropertyName"
                 .ColumnName = "API_PROPERTY_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "API Property Name"
                 .IsValueType = True
                 .IsRequired = True
@@ -303,7 +303,7 @@ Namespace ApplicationInfo
                 .Name = "Application"
                 .ColumnName = "APPLICATION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Application"
                 .IsValueType = True
                 .IsRequired = True
@@ -324,7 +324,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -340,7 +340,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -355,7 +355,7 @@ Namespace ApplicationInfo
                 .Name = "ColumnKey"
                 .ColumnName = "COLUMN_KEY"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Column Key"
                 .IsValueType = True
                 .IsRequired = True
@@ -373,7 +373,7 @@ Namespace ApplicationInfo
                 .Name = "ColumnName"
                 .ColumnName = "COLUMN_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Column Name"
                 .IsValueType = True
                 .IsRequired = True
@@ -390,7 +390,7 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -409,7 +409,7 @@ Namespace ApplicationInfo
                 .Name = "CustomerAPIPropertyName"
                 .ColumnName = "CUSTOMER_API_PROPERTY_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer API Property Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -425,7 +425,7 @@ Namespace ApplicationInfo
                 .Name = "CustomerColumnKey"
                 .ColumnName = "CUSTOMER_COLUMN_KEY"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Column Key"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -443,7 +443,7 @@ Namespace ApplicationInfo
                 .Name = "CustomerColumnName"
                 .ColumnName = "CUSTOMER_COLUMN_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Column Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -461,7 +461,7 @@ Namespace ApplicationInfo
                 .Name = "DisplayOrder"
                 .ColumnName = "DISPLAY_ORDER"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Display Order"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -479,7 +479,7 @@ Namespace ApplicationInfo
                 .Name = "TestData"
                 .ColumnName = "TEST_DATA"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Test Data"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -495,7 +495,7 @@ Namespace ApplicationInfo
                 .Name = "ViewName"
                 .ColumnName = "VIEW_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "View Name"
                 .IsValueType = True
                 .IsRequired = True

@@ -55,7 +55,7 @@ Public Class ApplicationMetadatasView
         ' The default name is applied only when no name was given, so a name passed to the
         ' constructor is kept.
         If Me.Name.Length = 0 Then Me.Name = "ApplicationMetadatasView"
-        Me.MilerelNamespace = Enumerations.NamespaceEnum.Application
+        Me.MilerelNamespace = Enumerations.NamespaceEnum.ApplicationInfo
         ' The list and item types are set before the API types are resolved from them, because
         ' GetAPITypeForInterface is called with _List and _Item.
         Me._List = GetType(ApplicationMetadatasView)
@@ -235,7 +235,7 @@ Public Class ApplicationMetadatasView
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Column
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
             ' AddedBy is required but ChangedBy is not, so a record that has never been changed
@@ -245,7 +245,7 @@ Public Class ApplicationMetadatasView
             ' Unicode is False for every column in this schema.
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = Enumerations.AccessModifiers.PublicReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MaxLength = 20
         End With
         Schema.Add(piAddeBy)
@@ -255,13 +255,13 @@ Public Class ApplicationMetadatasView
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = Enumerations.PropertyTypeEnum.Column
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Enumerations.AccessModifiers.PublicReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         Schema.Add(piAddedOn)
 
@@ -270,7 +270,7 @@ Public Class ApplicationMetadatasView
             .Name = "Application"
             .ColumnName = "APPLICATION"
             .Type = GetType(String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Column
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Application"
             .IsValueType = True
             .IsRequired = True
@@ -283,7 +283,7 @@ Public Class ApplicationMetadatasView
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "APPLICATION_CODE"
-            .AccessModifier = Enumerations.AccessModifiers.PublicReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MaxLength = 12
         End With
         Schema.Add(piApplication)
@@ -293,13 +293,13 @@ Public Class ApplicationMetadatasView
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Column
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = Enumerations.AccessModifiers.PublicReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MaxLength = 20
         End With
         Schema.Add(piChangeBy)
@@ -309,13 +309,13 @@ Public Class ApplicationMetadatasView
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = Enumerations.PropertyTypeEnum.Column
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Enumerations.AccessModifiers.PublicReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         Schema.Add(piChangedOn)
 
@@ -324,13 +324,13 @@ Public Class ApplicationMetadatasView
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = Enumerations.PropertyTypeEnum.Column
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = Enumerations.AccessModifiers.PublicReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinValue = 0
             ' This permits ConcurrencyId values from 0 to 999999999999, which is twelve nines.
             .MaxValue = 999999999999
@@ -342,14 +342,14 @@ Public Class ApplicationMetadatasView
             .Name = "Description"
             .ColumnName = "DESCR"
             .Type = GetType(String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Column
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = Enumerations.AccessModifiers.PublicReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MaxLength = 50
         End With
         Schema.Add(piDescription)
@@ -359,13 +359,13 @@ Public Class ApplicationMetadatasView
             .Name = "ReportingFilter1Flag"
             .ColumnName = "TRS_FILTER_1_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = Enumerations.PropertyTypeEnum.Column
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Reporting Filter 1"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = Enumerations.AccessModifiers.PublicReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         Schema.Add(piReportingFilter1Flag)
 
@@ -374,13 +374,13 @@ Public Class ApplicationMetadatasView
             .Name = "ReportingFilter2Flag"
             .ColumnName = "TRS_FILTER_2_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = Enumerations.PropertyTypeEnum.Column
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Reporting Filter 2"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = Enumerations.AccessModifiers.PublicReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         Schema.Add(piReportingFilter2Flag)
 
@@ -389,7 +389,7 @@ Public Class ApplicationMetadatasView
             .Name = "ViewName"
             .ColumnName = "VIEW_NAME"
             .Type = GetType(String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Column
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "View Name"
             .IsValueType = True
             .IsRequired = True
@@ -399,7 +399,7 @@ Public Class ApplicationMetadatasView
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "META_TABLE_NAME"
-            .AccessModifier = Enumerations.AccessModifiers.PublicReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MaxLength = 60
         End With
         Schema.Add(piViewName)

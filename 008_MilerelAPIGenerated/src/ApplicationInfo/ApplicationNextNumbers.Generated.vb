@@ -63,7 +63,7 @@ Protected Overrides Sub InitializeClass()
     If Me.Name.Length = 0 Then Me.Name = "ApplicationNextNumbers"
     
     ' Set namespace to Application
-    MilerelNamespace = Eng.NamespaceEnum.Application
+    MilerelNamespace = Eng.NamespaceEnum.ApplicationInfo
     
     ' The concrete list and item types are recorded first, because the API types are resolved from
     ' them on the next lines.
@@ -208,7 +208,7 @@ Protected Overrides Overloads Sub InitializeSchema(Optional ByVal strFullName As
         .Name = "AddedBy"
         .ColumnName = "ADDOPER"
         .Type = GetType(String)
-        .PropertyType = Eng.PropertyTypeEnum.DataValue
+        .PropertyType = Eng.PropertyTypeEnum.Value
         .Caption = "Added by"
         .IsValueType = True
         .IsRequired = True
@@ -227,7 +227,7 @@ Protected Overrides Overloads Sub InitializeSchema(Optional ByVal strFullName As
         .Name = "AddedOn"
         .ColumnName = "ADDDATE"
         .Type = GetType(System.DateTime)
-        .PropertyType = Eng.PropertyTypeEnum.DataValue
+        .PropertyType = Eng.PropertyTypeEnum.Value
         .Caption = "Added on"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -242,7 +242,7 @@ Protected Overrides Overloads Sub InitializeSchema(Optional ByVal strFullName As
         .Name = "ChangedBy"
         .ColumnName = "MODOPER"
         .Type = GetType(String)
-        .PropertyType = Eng.PropertyTypeEnum.DataValue
+        .PropertyType = Eng.PropertyTypeEnum.Value
         .Caption = "Modified by"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -258,7 +258,7 @@ Protected Overrides Overloads Sub InitializeSchema(Optional ByVal strFullName As
         .Name = "ChangedOn"
         .ColumnName = "MODDATE"
         .Type = GetType(System.DateTime)
-        .PropertyType = Eng.PropertyTypeEnum.DataValue
+        .PropertyType = Eng.PropertyTypeEnum.Value
         .Caption = "Modified on"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -273,7 +273,7 @@ Protected Overrides Overloads Sub InitializeSchema(Optional ByVal strFullName As
         .Name = "ColumnName"
         .ColumnName = "COLUMN_NAME"
         .Type = GetType(String)
-        .PropertyType = Eng.PropertyTypeEnum.DataValue
+        .PropertyType = Eng.PropertyTypeEnum.Value
         .Caption = "Column Name"
         .IsValueType = True
         .IsRequired = True
@@ -291,7 +291,7 @@ Protected Overrides Overloads Sub InitializeSchema(Optional ByVal strFullName As
         .Name = "ConcurrencyId"
         .ColumnName = "CONCURRENCY_ID"
         .Type = GetType(Long)
-        .PropertyType = Eng.PropertyTypeEnum.DataValue
+        .PropertyType = Eng.PropertyTypeEnum.Value
         .Caption = "Concurrency ID"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -309,7 +309,7 @@ Protected Overrides Overloads Sub InitializeSchema(Optional ByVal strFullName As
         .Name = "NextId"
         .ColumnName = "NEXT_ID"
         .Type = GetType(Long)
-        .PropertyType = Eng.PropertyTypeEnum.DataValue
+        .PropertyType = Eng.PropertyTypeEnum.Value
         .Caption = "Next ID"
         .IsValueType = True
         .IsRequired = True
@@ -328,7 +328,7 @@ Protected Overrides Overloads Sub InitializeSchema(Optional ByVal strFullName As
         .Name = "TableName"
         .ColumnName = "TABLE_NAME"
         .Type = GetType(String)
-        .PropertyType = Eng.PropertyTypeEnum.DataValue
+        .PropertyType = Eng.PropertyTypeEnum.Value
         .Caption = "Table Name"
         .IsValueType = True
         .IsRequired = True

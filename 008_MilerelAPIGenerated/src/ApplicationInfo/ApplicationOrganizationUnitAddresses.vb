@@ -84,7 +84,7 @@ Namespace ApplicationInfo
 
             ' Only an empty Name is replaced, so a name passed to the constructor is kept.
             If Name.Length = 0 Then Name = "ApplicationOrganizationUnitAddresses"
-            MilerelNamespace = NamespaceEnum.FrameWork
+            MilerelNamespace = NamespaceEnum.ApplicationInfo
 
             ' _List and _Item hold the declared types. _ListType and _ItemType hold whatever
             ' App.GetAPITypeForInterface maps them to.
@@ -131,14 +131,14 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
 
             End With
@@ -151,13 +151,13 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
 
             End With
 
@@ -168,13 +168,13 @@ Namespace ApplicationInfo
                 .Name = "Address1"
                 .ColumnName = "ADDRESS_1"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Address 1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
 
             End With
@@ -186,13 +186,13 @@ Namespace ApplicationInfo
                 .Name = "Address2"
                 .ColumnName = "ADDRESS_2"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Address 2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
 
             End With
@@ -204,13 +204,13 @@ Namespace ApplicationInfo
                 .Name = "Address3"
                 .ColumnName = "ADDRESS_3"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Address 3"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
 
             End With
@@ -222,13 +222,13 @@ Namespace ApplicationInfo
                 .Name = "Address4"
                 .ColumnName = "ADDRESS_4"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Address 4"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
 
             End With
@@ -240,13 +240,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
 
             End With
@@ -258,13 +258,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
 
             End With
 
@@ -277,14 +277,14 @@ Namespace ApplicationInfo
                 .Name = "City"
                 .ColumnName = "CITY"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "City"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_CITY"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 40
 
             End With
@@ -298,13 +298,13 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999999999999
 
@@ -319,13 +319,13 @@ Namespace ApplicationInfo
                 .Name = "Email1"
                 .ColumnName = "EMAIL_1"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Email 1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 100
 
             End With
@@ -337,13 +337,13 @@ Namespace ApplicationInfo
                 .Name = "Email2"
                 .ColumnName = "EMAIL_2"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Email 2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 100
 
             End With
@@ -355,13 +355,13 @@ Namespace ApplicationInfo
                 .Name = "Fax1"
                 .ColumnName = "FAX_1"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fax 1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PHONE_NUMBER"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 25
 
             End With
@@ -373,13 +373,13 @@ Namespace ApplicationInfo
                 .Name = "Fax2"
                 .ColumnName = "FAX_2"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fax 2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PHONE_NUMBER"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 25
 
             End With
@@ -391,13 +391,13 @@ Namespace ApplicationInfo
                 .Name = "LabelName"
                 .ColumnName = "LABEL_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
 
             End With
@@ -411,7 +411,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -422,7 +422,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 8
 
             End With
@@ -435,7 +435,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -444,7 +444,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 8
 
             End With
@@ -458,13 +458,13 @@ Namespace ApplicationInfo
                 .Name = "PayAddress1"
                 .ColumnName = "PAY_ADDRESS_1"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Address 1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
 
             End With
@@ -476,13 +476,13 @@ Namespace ApplicationInfo
                 .Name = "PayAddress2"
                 .ColumnName = "PAY_ADDRESS_2"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Address 2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
 
             End With
@@ -494,13 +494,13 @@ Namespace ApplicationInfo
                 .Name = "PayAddress3"
                 .ColumnName = "PAY_ADDRESS_3"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Address 3"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
 
             End With
@@ -512,13 +512,13 @@ Namespace ApplicationInfo
                 .Name = "PayAddress4"
                 .ColumnName = "PAY_ADDRESS_4"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Address 4"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
 
             End With
@@ -530,13 +530,13 @@ Namespace ApplicationInfo
                 .Name = "PayCity"
                 .ColumnName = "PAY_CITY"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "City"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_CITY"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 40
 
             End With
@@ -550,13 +550,13 @@ Namespace ApplicationInfo
                 .Name = "PayEmail1"
                 .ColumnName = "PAY_EMAIL_1"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Pay Email 1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
 
@@ -569,13 +569,13 @@ Namespace ApplicationInfo
                 .Name = "PayEmail2"
                 .ColumnName = "PAY_EMAIL_2"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Pay Email 2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
 
@@ -588,13 +588,13 @@ Namespace ApplicationInfo
                 .Name = "PayFax1"
                 .ColumnName = "PAY_FAX_1"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fax 1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PHONE_NUMBER"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 25
 
             End With
@@ -606,13 +606,13 @@ Namespace ApplicationInfo
                 .Name = "PayFax2"
                 .ColumnName = "PAY_FAX_2"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fax 2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PHONE_NUMBER"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 25
 
             End With
@@ -624,13 +624,13 @@ Namespace ApplicationInfo
                 .Name = "PayLabelName"
                 .ColumnName = "PAY_LABEL_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Payor"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
 
             End With
@@ -642,13 +642,13 @@ Namespace ApplicationInfo
                 .Name = "PayPhone1"
                 .ColumnName = "PAY_PHONE_1"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Phone 1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PHONE_NUMBER"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 25
 
             End With
@@ -660,13 +660,13 @@ Namespace ApplicationInfo
                 .Name = "PayPhone2"
                 .ColumnName = "PAY_PHONE_2"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Phone 2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PHONE_NUMBER"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 25
 
             End With
@@ -678,13 +678,13 @@ Namespace ApplicationInfo
                 .Name = "PayPostalCode"
                 .ColumnName = "PAY_POSTAL_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Postal Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "POSTAL_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 15
 
             End With
@@ -698,13 +698,13 @@ Namespace ApplicationInfo
                 .Name = "PayState"
                 .ColumnName = "PAY_STATE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "State"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "STATE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 6
 
             End With
@@ -716,13 +716,13 @@ Namespace ApplicationInfo
                 .Name = "Phone1"
                 .ColumnName = "PHONE_1"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Phone 1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PHONE_NUMBER"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 25
 
             End With
@@ -734,13 +734,13 @@ Namespace ApplicationInfo
                 .Name = "Phone2"
                 .ColumnName = "PHONE_2"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Phone 2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PHONE_NUMBER"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 25
 
             End With
@@ -752,14 +752,14 @@ Namespace ApplicationInfo
                 .Name = "PostalCode"
                 .ColumnName = "POSTAL_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Postal Code"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "POSTAL_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 15
 
             End With
@@ -771,13 +771,13 @@ Namespace ApplicationInfo
                 .Name = "State"
                 .ColumnName = "STATE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "State"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_CITY"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 40
 
             End With
@@ -797,7 +797,7 @@ Namespace ApplicationInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "COUNTRY_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
 
             End With
 
@@ -816,7 +816,7 @@ Namespace ApplicationInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "COUNTRY_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
 
             End With
 

@@ -48,7 +48,7 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
         If Name.Length = 0 Then
             Name = "ApplicationOrganizationUnitAdvertisingProdDefaults"
         End If
-		MilerelNamespace = NamespaceEnum.App
+		MilerelNamespace = NamespaceEnum.ApplicationInfo
 		
 		' InitializeSchema builds the default schema name from _List.FullName, so _List must be
 		' set here before the schema is built.
@@ -212,7 +212,7 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added by"
 			.IsValueType = True
 			' AddedBy and AddedOn are required, while ChangedBy and ChangedOn are not, so a row
@@ -221,7 +221,7 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' User ids are limited to 20 characters, the same limit used for ChangedBy.
             .MaxLength = 20
@@ -233,14 +233,14 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added on"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 		End With
 		schApplicationOrganizationUnitAdvertisingProdDefaults.PropertyInfoList.Add(prpAddedOn)
 
@@ -249,13 +249,13 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Modified by"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
 		End With
@@ -266,13 +266,13 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Modified on"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 		End With
 		schApplicationOrganizationUnitAdvertisingProdDefaults.PropertyInfoList.Add(prpChangedOn)
 
@@ -281,14 +281,14 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(System.Int64)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency ID"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 			' Starts at 0 and is limited to 0 through 999999999999, a twelve-digit ceiling that
 			' fits well inside Int64.
 			.DefaultValue = 0
@@ -302,13 +302,13 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "DefaultEligForCommissionFlag"
 			.ColumnName = "DEFAULT_ELIG_FOR_COMM_FLAG"
 			.Type = GetType(System.Boolean)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Eligible for Sales Commission"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = False
 		End With
 		schApplicationOrganizationUnitAdvertisingProdDefaults.PropertyInfoList.Add(prpDefaultEligForCommissionFlag)
@@ -318,13 +318,13 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "DefaultEligibleForAgencyCommissionFlag"
 			.ColumnName = "DEFAULT_ELIG_FOR_AGY_COMM_FLAG"
 			.Type = GetType(System.Boolean)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Eligible For Agency Commission"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = False
 		End With
 		schApplicationOrganizationUnitAdvertisingProdDefaults.PropertyInfoList.Add(prpDefaultEligibleForAgencyCommissionFlag)
@@ -334,13 +334,13 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "DefaultFulfillsFreqFlag"
 			.ColumnName = "DEFAULT_FULFILLS_FREQ_FLAG"
 			.Type = GetType(System.Boolean)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Default Fulfill Frequency"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = False
 		End With
 		schApplicationOrganizationUnitAdvertisingProdDefaults.PropertyInfoList.Add(prpDefaultFulfillsFreqFlag)
@@ -350,13 +350,13 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "DefaultInclInPercentFeeFlag"
 			.ColumnName = "DEFAULT_INCL_IN_PCT_FEE_FLAG"
 			.Type = GetType(System.Boolean)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Include in Percentage Surcharge Fee Calculation"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = False
 		End With
 		schApplicationOrganizationUnitAdvertisingProdDefaults.PropertyInfoList.Add(prpDefaultInclInPercentFeeFlag)
@@ -366,13 +366,13 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "DefaultInclInPgPlanFlag"
 			.ColumnName = "DEFAULT_INCL_IN_PG_PLAN_FLAG"
 			.Type = GetType(System.Boolean)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Include in Page Plan"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = False
 		End With
 		schApplicationOrganizationUnitAdvertisingProdDefaults.PropertyInfoList.Add(prpDefaultInclInPgPlanFlag)
@@ -382,13 +382,13 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "DefaultRenewableFlag"
 			.ColumnName = "DEFAULT_RENEWABLE_FLAG"
 			.Type = GetType(System.Boolean)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Renewable"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 			' This is the only flag here that defaults to True. New entries are renewable unless
 			' set otherwise.
 			.DefaultValue = True
@@ -400,13 +400,13 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "DefaultRequiresContractFlag"
 			.ColumnName = "DEFAULT_REQUIRES_CONTRACT_FLAG"
 			.Type = GetType(System.Boolean)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Default Require Contract"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = False
 		End With
 		schApplicationOrganizationUnitAdvertisingProdDefaults.PropertyInfoList.Add(prpDefaultRequiresContractFlag)
@@ -416,13 +416,13 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "DefaultUseAdvertisingRateCardPricingFlag"
 			.ColumnName = "DEFAULT_USE_ADV_RATE_CARD_PRICING_FLAG"
 			.Type = GetType(System.Boolean)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Use Rate Card Schedule"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = False
 		End With
 		schApplicationOrganizationUnitAdvertisingProdDefaults.PropertyInfoList.Add(prpDefaultUseAdvertisingRateCardPricingFlag)
@@ -432,13 +432,13 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "IncludeInDisplayAdPageCountFlag"
 			.ColumnName = "INCLUDE_IN_DISPLAY_AD_PAGE_COUNT_FLAG"
 			.Type = GetType(System.Boolean)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Include In Display Ad Page Count"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = False
 		End With
 		schApplicationOrganizationUnitAdvertisingProdDefaults.PropertyInfoList.Add(prpIncludeInDisplayAdPageCountFlag)
@@ -448,7 +448,7 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "OrganizationId"
 			.ColumnName = "ORG_ID"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization"
 			.IsValueType = True
 			.IsRequired = True
@@ -460,7 +460,7 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "ORG"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			' Organization and unit ids are limited to 8 characters, and both use the ORG type
 			' reference.
@@ -473,7 +473,7 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "OrganizationUnitId"
 			.ColumnName = "ORG_UNIT_ID"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Org Unit"
 			.IsValueType = True
 			.IsRequired = True
@@ -482,7 +482,7 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "ORG"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 8
 		End With
@@ -493,13 +493,13 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "PrintAdFlag"
 			.ColumnName = "PRINT_AD_FLAG"
 			.Type = GetType(System.Boolean)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Print Ad"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = False
 		End With
 		schApplicationOrganizationUnitAdvertisingProdDefaults.PropertyInfoList.Add(prpPrintAdFlag)
@@ -509,13 +509,13 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Name = "WebAdFlag"
 			.ColumnName = "WEB_AD_FLAG"
 			.Type = GetType(System.Boolean)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Web Ad"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = False
 		End With
 		schApplicationOrganizationUnitAdvertisingProdDefaults.PropertyInfoList.Add(prpWebAdFlag)
@@ -529,7 +529,7 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.Type = GetType(System.String)
 			' This is a code value rather than a plain column, and it is resolved through the
 			' AppCodeLookup lookup.
-			.PropertyType = PropertyTypeEnum.CodeValue
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Product Type"
 			.IsValueType = True
 			.IsRequired = True
@@ -537,7 +537,7 @@ Public Class ApplicationOrganizationUnitAdvertisingProdDefaults
 			.KeyPosition = 3
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = AccessModifiers.InternalOnly
+			.AccessModifier = AccessModifiers.Public
 			' The Subsystem and Type parameters narrow the code lookup, so only codes of type
 			' PRODUCT_TYPE in the ADV subsystem apply to this column.
 			.Parameters.Add (New CodeParameter ("Subsystem", "ADV", False))

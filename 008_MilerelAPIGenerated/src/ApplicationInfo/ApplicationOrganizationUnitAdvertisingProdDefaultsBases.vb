@@ -184,7 +184,7 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 ' AddedBy, AddedOn and ConcurrencyId are required. ChangedBy and ChangedOn are
@@ -205,7 +205,7 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
@@ -221,7 +221,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -238,7 +238,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -253,7 +253,7 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -273,7 +273,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultEligForCommissionFlag"
                 .ColumnName = "DEFAULT_ELIG_FOR_COMM_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Default Elig For Commission Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -288,7 +288,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultFulfillsFreqFlag"
                 .ColumnName = "DEFAULT_FULFILLS_FREQ_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Default Fulfills Freq Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -303,7 +303,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultInclInPercentFeeFlag"
                 .ColumnName = "DEFAULT_INCL_IN_PCT_FEE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Default Incl In Percent Fee Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -318,7 +318,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultInclInPgPlanFlag"
                 .ColumnName = "DEFAULT_INCL_IN_PG_PLAN_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Default Incl In Pg Plan Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -333,7 +333,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultRenewableFlag"
                 .ColumnName = "DEFAULT_RENEWABLE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Default Renewable Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -348,7 +348,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultRequiresContractFlag"
                 .ColumnName = "DEFAULT_REQUIRES_CONTRACT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Default Requires Contract Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -366,7 +366,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultUseAdvertisingRateCardPricingFlag"
                 .ColumnName = "DEFAULT_USE_ADV_RATE_CARD_PRICING_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Use Rate Card Price"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -381,7 +381,7 @@ Namespace ApplicationInfo
                 .Name = "PrintAdFlag"
                 .ColumnName = "PRINT_AD_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Print Ad Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -396,7 +396,7 @@ Namespace ApplicationInfo
                 .Name = "ProductTypeCode"
                 .ColumnName = "PRODUCT_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product Type"
                 .IsValueType = True
                 .IsRequired = True
@@ -418,7 +418,7 @@ Namespace ApplicationInfo
                 .Name = "WebAdFlag"
                 .ColumnName = "WEB_AD_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Web Ad Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False

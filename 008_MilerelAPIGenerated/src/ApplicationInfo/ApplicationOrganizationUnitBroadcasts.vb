@@ -77,7 +77,7 @@ Namespace ApplicationInfo
                 Me.Name = "ApplicationOrganizationUnitBroadcasts"
             End If
 
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.API
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ApplicationInfo
 
             _List = GetType(ApplicationOrganizationUnitBroadcasts)
             ' The runtime type is resolved through [Global].App from the type named here. Code
@@ -295,7 +295,7 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedOn and AddedBy are both required, while the matching modified fields are
@@ -304,7 +304,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -315,14 +315,14 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             mySchema.Add(pAddedOn)
 
@@ -331,13 +331,13 @@ Namespace ApplicationInfo
                 .Name = "BroadcastBillingCode"
                 .ColumnName = "BROADCAST_BILLING_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Broadcast Billing"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' The varchar text fields allow up to 8000 characters each and may be empty.
                 .MaxLength = 8000
@@ -349,13 +349,13 @@ Namespace ApplicationInfo
                 .Name = "BroadcastEmailFlag"
                 .ColumnName = "BROADCAST_EMAIL_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Broadcast Email"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' YES_NO flags map to Boolean and default to False, so a new item has every
                 ' broadcast channel off until it is set.
                 .DefaultValue = False
@@ -367,13 +367,13 @@ Namespace ApplicationInfo
                 .Name = "BroadcastFaxFlag"
                 .ColumnName = "BROADCAST_FAX_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Broadcast Fax"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             mySchema.Add(pBroadcastFaxFlag)
@@ -383,13 +383,13 @@ Namespace ApplicationInfo
                 .Name = "BroadcastForNotifyFlag"
                 .ColumnName = "BROADCAST_FOR_NOTIFY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Broadcast for Notify"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             mySchema.Add(pBroadcastForNotifyFlag)
@@ -399,13 +399,13 @@ Namespace ApplicationInfo
                 .Name = "BroadcastForOnlineFlag"
                 .ColumnName = "BROADCAST_FOR_ONLINE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Broadcast for Online"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             mySchema.Add(pBroadcastForOnlineFlag)
@@ -415,13 +415,13 @@ Namespace ApplicationInfo
                 .Name = "BroadcastForProcessFlag"
                 .ColumnName = "BROADCAST_FOR_PROCESS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Broadcast for Process"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             mySchema.Add(pBroadcastForProcessFlag)
@@ -431,13 +431,13 @@ Namespace ApplicationInfo
                 .Name = "BroadcastPassword"
                 .ColumnName = "BROADCAST_PASSWORD"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Broadcast Password"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -448,13 +448,13 @@ Namespace ApplicationInfo
                 .Name = "BroadcastUserId"
                 .ColumnName = "BROADCAST_USER_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Broadcast User ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -465,13 +465,13 @@ Namespace ApplicationInfo
                 .Name = "BroadcastVoiceFlag"
                 .ColumnName = "BROADCAST_VOICE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Broadcast Voice"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             mySchema.Add(pBroadcastVoiceFlag)
@@ -481,13 +481,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -498,13 +498,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             mySchema.Add(pChangedOn)
 
@@ -515,14 +515,14 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 ' The accepted range is 0 to twelve nines, so the value fits in at most 12 digits.
@@ -536,13 +536,13 @@ Namespace ApplicationInfo
                 .Name = "FaxCoverSheet"
                 .ColumnName = "FAX_COVER_SHEET"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Fax Cover Sheet"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -553,7 +553,7 @@ Namespace ApplicationInfo
                 .Name = "FaxCoverSheetFields"
                 .ColumnName = "FAX_COVER_SHEET_FIELDS"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Fax Cover Sheet Fields"
                 .IsValueType = True
                 ' This field can be written when a row is inserted, but it is read-only on update,
@@ -562,7 +562,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -573,13 +573,13 @@ Namespace ApplicationInfo
                 .Name = "FaxCoverSheetFlag"
                 .ColumnName = "FAX_COVER_SHEET_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Fax Cover Sheet"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             mySchema.Add(pFaxCoverSheetFlag)
@@ -589,13 +589,13 @@ Namespace ApplicationInfo
                 .Name = "FaxGlobalHeader"
                 .ColumnName = "FAX_GLOBAL_HEADER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Fax Global Header"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -606,7 +606,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -621,7 +621,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' Organization and organization unit ids share the ORG type reference and hold at
                 ' most 8 characters.
@@ -634,7 +634,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -643,7 +643,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -658,12 +658,12 @@ Namespace ApplicationInfo
                 .Name = "FaxCoverSheetCode"
                 .ColumnName = "FAX_COVER_SHEET_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeSingle
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Fax Cover Sheet Code"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "MKT", False))
                 .Parameters.Add(New CodeParameter("Type", "FAX_COVER_SHEET_CODE", False))
             End With

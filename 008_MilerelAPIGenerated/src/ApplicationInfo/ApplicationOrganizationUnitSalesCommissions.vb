@@ -56,7 +56,7 @@ Public Class ApplicationOrganizationUnitSalesCommissions
         If Name.Length = 0 Then
             Name = "ApplicationOrganizationUnitSalesCommissions"
         End If
-		Me.MilerelNamespace = NamespaceEnum.APP_ORG
+		Me.MilerelNamespace = NamespaceEnum.ApplicationInfo
         ' _List and _Item hold the declared types, while _ListType and _ItemType hold the types
         ' that App.GetAPITypeForInterface resolves for them.
         _List = GetType(ApplicationOrganizationUnitSalesCommissions)
@@ -194,14 +194,14 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "AddedBy",
 				.ColumnName = "ADDOPER",
 				.Type = GetType(String),
-				.PropertyType = PropertyTypeEnum.DataProperty,
+				.PropertyType = PropertyTypeEnum.Value,
 				.Caption = "Added by",
 				.IsValueType = True,
 				.IsRequired = True,
 				.IsNumberGeneratedUpfront = False,
 				.Unicode = False,
 				.TypeRef = "USER_ID",
-				.AccessModifier = AccessModifiers.ReadOnly,
+				.AccessModifier = AccessModifiers.Public,
 				.MinLength = 0,
 				.MaxLength = 20
 			}
@@ -212,14 +212,14 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "AddedOn",
 				.ColumnName = "ADDDATE",
 				.Type = GetType(DateTime),
-				.PropertyType = PropertyTypeEnum.DataProperty,
+				.PropertyType = PropertyTypeEnum.Value,
 				.Caption = "Added on",
 				.IsValueType = True,
 				.IsRequired = True,
 				.IsNumberGeneratedUpfront = False,
 				.Unicode = False,
 				.TypeRef = "datetime",
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 			}
 		objSchema.PropertyInfos.Add(objAppOrgUnitSalesCommissionAddedOnPropertyInfo)
 
@@ -228,13 +228,13 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "AddOrderCreatorAsOrderSalesRepFlag",
 				.ColumnName = "ADD_ORDER_CREATOR_AS_ORDER_SALES_REP_FLAG",
 				.Type = GetType(Boolean),
-				.PropertyType = PropertyTypeEnum.DataProperty,
+				.PropertyType = PropertyTypeEnum.Value,
 				.Caption = "Assign Order Creator as Sales Rep",
 				.IsValueType = True,
 				.IsNumberGeneratedUpfront = False,
 				.Unicode = False,
 				.TypeRef = "YES_NO",
-				.AccessModifier = AccessModifiers.ReadOnly,
+				.AccessModifier = AccessModifiers.Public,
 				.DefaultValue = False
 			}
 		objSchema.PropertyInfos.Add(objAppOrgUnitSalesCommissionAddOrderCreatorAsOrderSalesRepFlagPropertyInfo)
@@ -244,13 +244,13 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "AutoAssignSalesRepFlag",
 				.ColumnName = "AUTO_ASSIGN_SALES_REP_TO_CUSTOMER_FLAG",
 				.Type = GetType(Boolean),
-				.PropertyType = PropertyTypeEnum.DataProperty,
+				.PropertyType = PropertyTypeEnum.Value,
 				.Caption = "Automatically Assign Sales Territory",
 				.IsValueType = True,
 				.IsNumberGeneratedUpfront = False,
 				.Unicode = False,
 				.TypeRef = "YES_NO",
-				.AccessModifier = AccessModifiers.ReadOnly,
+				.AccessModifier = AccessModifiers.Public,
 				.DefaultValue = False
 			}
 		objSchema.PropertyInfos.Add(objAppOrgUnitSalesCommissionAutoAssignSalesRepFlagPropertyInfo)
@@ -260,13 +260,13 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "ChangedBy",
 				.ColumnName = "MODOPER",
 				.Type = GetType(String),
-				.PropertyType = PropertyTypeEnum.DataProperty,
+				.PropertyType = PropertyTypeEnum.Value,
 				.Caption = "Modified by",
 				.IsValueType = True,
 				.IsNumberGeneratedUpfront = False,
 				.Unicode = False,
 				.TypeRef = "USER_ID",
-				.AccessModifier = AccessModifiers.ReadOnly,
+				.AccessModifier = AccessModifiers.Public,
 				.MinLength = 0,
 				.MaxLength = 20
 			}
@@ -277,13 +277,13 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "ChangedOn",
 				.ColumnName = "MODDATE",
 				.Type = GetType(DateTime),
-				.PropertyType = PropertyTypeEnum.DataProperty,
+				.PropertyType = PropertyTypeEnum.Value,
 				.Caption = "Modified on",
 				.IsValueType = True,
 				.IsNumberGeneratedUpfront = False,
 				.Unicode = False,
 				.TypeRef = "datetime",
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 			}
 		objSchema.PropertyInfos.Add(objAppOrgUnitSalesCommissionChangedOnPropertyInfo)
 
@@ -293,14 +293,14 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "ConcurrencyId",
 				.ColumnName = "CONCURRENCY_ID",
 				.Type = GetType(Long),
-				.PropertyType = PropertyTypeEnum.DataProperty,
+				.PropertyType = PropertyTypeEnum.Value,
 				.Caption = "Concurrency ID",
 				.IsValueType = True,
 				.IsRequired = True,
 				.IsNumberGeneratedUpfront = False,
 				.Unicode = False,
 				.TypeRef = "CONCURRENCY_ID",
-				.AccessModifier = AccessModifiers.ReadOnly,
+				.AccessModifier = AccessModifiers.Public,
 				.DefaultValue = 0,
 				.MinValue = 0,
 				.MaxValue = 999999999999
@@ -312,13 +312,13 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "CreateZeroPercentCommissionFlag",
 				.ColumnName = "CREATE_ZERO_PCT_COMMISSION_FLAG",
 				.Type = GetType(Boolean),
-				.PropertyType = PropertyTypeEnum.DataProperty,
+				.PropertyType = PropertyTypeEnum.Value,
 				.Caption = "Create Commission Record for Zero Pct Commission",
 				.IsValueType = True,
 				.IsNumberGeneratedUpfront = False,
 				.Unicode = False,
 				.TypeRef = "YES_NO",
-				.AccessModifier = AccessModifiers.ReadOnly,
+				.AccessModifier = AccessModifiers.Public,
 				.DefaultValue = False
 			}
 		objSchema.PropertyInfos.Add(objAppOrgUnitSalesCommissionCreateZeroPercentCommissionFlagPropertyInfo)
@@ -329,14 +329,14 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "DefaultAgencyCommissionPercent",
 				.ColumnName = "DEFAULT_AGENCY_COMMISSION_PCT",
 				.Type = GetType(Decimal),
-				.PropertyType = PropertyTypeEnum.DataProperty,
+				.PropertyType = PropertyTypeEnum.Value,
 				.Caption = "Agency Commission Percent",
 				.IsValueType = True,
 				.IsRequired = True,
 				.IsNumberGeneratedUpfront = False,
 				.Unicode = False,
 				.TypeRef = "PERCENTAGE",
-				.AccessModifier = AccessModifiers.ReadOnly,
+				.AccessModifier = AccessModifiers.Public,
 				.DefaultValue = 0,
 				.MinValue = 0,
 				.MaxValue = 100
@@ -350,14 +350,14 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "DefaultCommissionPercent",
 				.ColumnName = "DEFAULT_COMMISSION_PCT",
 				.Type = GetType(Decimal),
-				.PropertyType = PropertyTypeEnum.DataProperty,
+				.PropertyType = PropertyTypeEnum.Value,
 				.Caption = "Commission Percent",
 				.IsValueType = True,
 				.IsRequired = True,
 				.IsNumberGeneratedUpfront = False,
 				.Unicode = False,
 				.TypeRef = "PERCENTAGE",
-				.AccessModifier = AccessModifiers.ReadOnly,
+				.AccessModifier = AccessModifiers.Public,
 				.DefaultValue = 0,
 				.MinValue = 0,
 				.MaxValue = 100
@@ -369,13 +369,13 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "NetPriceSubtractsCouponAmountFlag",
 				.ColumnName = "NET_PRICE_SUBTRACTS_COUPON_AMOUNT_FLAG",
 				.Type = GetType(Boolean),
-				.PropertyType = PropertyTypeEnum.DataProperty,
+				.PropertyType = PropertyTypeEnum.Value,
 				.Caption = "Subtract Coupon Amount from Net Price",
 				.IsValueType = True,
 				.IsNumberGeneratedUpfront = False,
 				.Unicode = False,
 				.TypeRef = "YES_NO",
-				.AccessModifier = AccessModifiers.ReadOnly,
+				.AccessModifier = AccessModifiers.Public,
 				.DefaultValue = False
 			}
 		objSchema.PropertyInfos.Add(objAppOrgUnitSalesCommissionNetPriceSubtractsCouponAmountFlagPropertyInfo)
@@ -388,7 +388,7 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization"
 				.IsValueType = True
 				.IsRequired = True
@@ -399,7 +399,7 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				' Organization and unit IDs are limited to 8 characters.
 				.MaxLength = 8
@@ -411,7 +411,7 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Org Unit"
 				.IsValueType = True
 				.IsRequired = True
@@ -420,7 +420,7 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 		End With
@@ -435,13 +435,13 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "AgencyCommissionPaymentRuleCode",
 				.ColumnName = "AGENCY_COMMISSION_PYMT_RULE_CODE",
 				.Type = GetType(String),
-				.PropertyType = PropertyTypeEnum.LookupProperty,
+				.PropertyType = PropertyTypeEnum.Code,
 				.Caption = "Agency Commission Payment Rule",
 				.IsValueType = True,
 				.IsRequired = True,
 				.Unicode = False,
 				.TypeRef = "CODE_CODE",
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 			}
 		' The agency and sales payment rule codes both use lookup type PYMT_RULE, so they draw
 		' from the same code list.
@@ -456,13 +456,13 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "CommissionMethodCode",
 				.ColumnName = "COMMISSION_METHOD_CODE",
 				.Type = GetType(String),
-				.PropertyType = PropertyTypeEnum.LookupProperty,
+				.PropertyType = PropertyTypeEnum.Code,
 				.Caption = "Commission Method",
 				.IsValueType = True,
 				.IsRequired = True,
 				.Unicode = False,
 				.TypeRef = "CODE_CODE",
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 			}
 		objAppOrgUnitSalesCommissionCommissionMethodCodePropertyInfo.Parameters.Add(New CodeParameter("Subsystem", "SFA", False))
 		objAppOrgUnitSalesCommissionCommissionMethodCodePropertyInfo.Parameters.Add(New CodeParameter("Type", "COMMISSION_METHOD", False))
@@ -475,13 +475,13 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "DefaultCommissionPercentRuleCode",
 				.ColumnName = "DEFAULT_COMMISSION_PCT_RULE_CODE",
 				.Type = GetType(String),
-				.PropertyType = PropertyTypeEnum.LookupProperty,
+				.PropertyType = PropertyTypeEnum.Code,
 				.Caption = "Default Commission Percent Rule",
 				.IsValueType = True,
 				.IsRequired = True,
 				.Unicode = False,
 				.TypeRef = "CODE_CODE",
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 			}
 		objAppOrgUnitSalesCommissionDefaultCommissionPercentRuleCodePropertyInfo.Parameters.Add(New CodeParameter("Subsystem", "SFA", False))
 		objAppOrgUnitSalesCommissionDefaultCommissionPercentRuleCodePropertyInfo.Parameters.Add(New CodeParameter("Type", "COMMISSION_PCT_RULE", False))
@@ -494,13 +494,13 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "OrderSalesRepAssignCode",
 				.ColumnName = "ORDER_SALES_REP_ASSIGN_CODE",
 				.Type = GetType(String),
-				.PropertyType = PropertyTypeEnum.LookupProperty,
+				.PropertyType = PropertyTypeEnum.Code,
 				.Caption = "Assign Order Sales Rep Based On",
 				.IsValueType = True,
 				.IsRequired = True,
 				.Unicode = False,
 				.TypeRef = "CODE_CODE",
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 			}
 		objAppOrgUnitSalesCommissionOrderSalesRepAssignCodePropertyInfo.Parameters.Add(New CodeParameter("Subsystem", "SFA", False))
 		objAppOrgUnitSalesCommissionOrderSalesRepAssignCodePropertyInfo.Parameters.Add(New CodeParameter("Type", "ORDER_SALES_REP_ASSIGN", False))
@@ -513,13 +513,13 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "SalesCommissionPaymentRuleCode",
 				.ColumnName = "SALES_COMMISSION_PYMT_RULE_CODE",
 				.Type = GetType(String),
-				.PropertyType = PropertyTypeEnum.LookupProperty,
+				.PropertyType = PropertyTypeEnum.Code,
 				.Caption = "Sales Commission Payment Rule",
 				.IsValueType = True,
 				.IsRequired = True,
 				.Unicode = False,
 				.TypeRef = "CODE_CODE",
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 			}
 		objAppOrgUnitSalesCommissionSalesCommissionPaymentRuleCodePropertyInfo.Parameters.Add(New CodeParameter("Subsystem", "SFA", False))
 		objAppOrgUnitSalesCommissionSalesCommissionPaymentRuleCodePropertyInfo.Parameters.Add(New CodeParameter("Type", "PYMT_RULE", False))
@@ -534,7 +534,7 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.Name = "Subsystem"
 				.ColumnName = "SUBSYSTEM"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.LookupProperty
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Subsystem"
 				.IsValueType = True
 				.IsRequired = True
@@ -542,7 +542,7 @@ Public Class ApplicationOrganizationUnitSalesCommissions
 				.KeyPosition = 3
 				.Unicode = False
 				.TypeRef = "SUBSYSTEM_CODE"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 		End With
 		objSchema.PropertyInfos.Add(objAppOrgUnitSalesCommissionSubsystemPropertyInfo)
 

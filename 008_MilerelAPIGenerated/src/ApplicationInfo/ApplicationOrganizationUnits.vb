@@ -198,7 +198,7 @@ Namespace ApplicationInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -213,7 +213,7 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required and limited to 20 characters. ChangedBy has the same
@@ -232,7 +232,7 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -246,7 +246,7 @@ Namespace ApplicationInfo
                 .Name = "AutoAssignSalesTerritoryFlag"
                 .ColumnName = "AUTO_ASSIGN_SALES_TERRITORY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Automatically Assign Sales Territory"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -261,7 +261,7 @@ Namespace ApplicationInfo
                 .Name = "AutoCreateMatchingGiftPledgeFlag"
                 .ColumnName = "AUTO_CREATE_FND_MATCHING_GIFT_PLEDGE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Auto Create Matching Gift Pledge"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -277,7 +277,7 @@ Namespace ApplicationInfo
                 .Name = "BillMePurchaseOrderRequiredFlag"
                 .ColumnName = "BILLME_PO_REQUIRED_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Purchase Order Required"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -294,7 +294,7 @@ Namespace ApplicationInfo
                 .Name = "CalculateDiscountForADV"
                 .ColumnName = "ADV_CALCULATE_DISCOUNT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "ADV Advertising Subsystem May Have Discounts"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -309,7 +309,7 @@ Namespace ApplicationInfo
                 .Name = "CalculateDiscountForCRT"
                 .ColumnName = "CRT_CALCULATE_DISCOUNT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "CRT Certification Subsystem May Have Discounts"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -324,7 +324,7 @@ Namespace ApplicationInfo
                 .Name = "CalculateDiscountForECD"
                 .ColumnName = "ECD_CALCULATE_DISCOUNT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "ECD Digital Electronic Content Subsystem May Have Discounts"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -339,7 +339,7 @@ Namespace ApplicationInfo
                 .Name = "CalculateDiscountForFAC"
                 .ColumnName = "FAC_CALCULATE_DISCOUNT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "FAC Facility Subsystem May Have Discounts"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -354,7 +354,7 @@ Namespace ApplicationInfo
                 .Name = "CalculateDiscountForINV"
                 .ColumnName = "INV_CALCULATE_DISCOUNT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "INV Inventory Subsystem May Have Discounts"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -369,7 +369,7 @@ Namespace ApplicationInfo
                 .Name = "CalculateDiscountForMBR"
                 .ColumnName = "MBR_CALCULATE_DISCOUNT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "MBR Membership Subsystem May Have Discounts"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -387,7 +387,7 @@ Namespace ApplicationInfo
                 .Name = "CalculateDiscountForMISC"
                 .ColumnName = "MISC_CALCULATE_DISCOUNT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "MISC Miscellaneous Subsystem May Have Discounts"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -402,7 +402,7 @@ Namespace ApplicationInfo
                 .Name = "CalculateDiscountForMTG"
                 .ColumnName = "MTG_CALCULATE_DISCOUNT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "MTG Meeting Subsystem May Have Discounts"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -417,7 +417,7 @@ Namespace ApplicationInfo
                 .Name = "CalculateDiscountForPCK"
                 .ColumnName = "PCK_CALCULATE_DISCOUNT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "PCK Packaged Orders May Have Discounts"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -432,7 +432,7 @@ Namespace ApplicationInfo
                 .Name = "CalculateDiscountForSUB"
                 .ColumnName = "SUB_CALCULATE_DISCOUNT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "SUB Subscription Subsystem May Have Discounts"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -447,7 +447,7 @@ Namespace ApplicationInfo
                 .Name = "CalculateDiscountForTRN"
                 .ColumnName = "TRN_CALCULATE_DISCOUNT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "TRN Transcript Subsystem May Have Discounts"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -462,7 +462,7 @@ Namespace ApplicationInfo
                 .Name = "CalculateDiscountForXBT"
                 .ColumnName = "XBT_CALCULATE_DISCOUNT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "XBT Exhibition Subsystem May Have Discounts"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -477,7 +477,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -492,7 +492,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -506,7 +506,7 @@ Namespace ApplicationInfo
                 .Name = "ClosestWarehouseFlag"
                 .ColumnName = "CLOSEST_WAREHOUSE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Use Closest Warehouse"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -523,7 +523,7 @@ Namespace ApplicationInfo
                 .Name = "DRATATIXDefaultPledgePaymentSchedule"
                 .ColumnName = "USR_Y_DEFAULT_PLEDGE_PAYMENT_SCHEDULE"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Default Pledge Payment Schedule"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -538,7 +538,7 @@ Namespace ApplicationInfo
                 .Name = "DRATATIXFundRaisingPmtScheduleFlag"
                 .ColumnName = "USR_Y_FND_PMT_SCHEDULE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Y Fund Raising Pmt Schedule Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -554,7 +554,7 @@ Namespace ApplicationInfo
                 .Name = "DRATATIXGiftCertificateReceipt"
                 .ColumnName = "USR_Y_GIFT_CERTIFICATE_RECEIPT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Y Gift Certificate Receipt"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -570,7 +570,7 @@ Namespace ApplicationInfo
                 .Name = "DRATATIXMeetingPmtScheduleFlag"
                 .ColumnName = "USR_Y_MTG_PMT_SCHEDULE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Y Meeting Pmt Schedule Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -587,7 +587,7 @@ Namespace ApplicationInfo
                 .Name = "DRATATIXNumberDraftDates"
                 .ColumnName = "USR_Y_NO_DRAFT_DATES"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Y Number Draft Dates"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -604,7 +604,7 @@ Namespace ApplicationInfo
                 .Name = "CommitInventoryFlag"
                 .ColumnName = "COMMIT_INV_INVENTORY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Commit Inventory"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -619,7 +619,7 @@ Namespace ApplicationInfo
                 .Name = "CommitMeetingInventoryFlag"
                 .ColumnName = "COMMIT_MTG_INVENTORY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Commit Meeting Inventory for Proforma Orders"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -635,7 +635,7 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -651,7 +651,7 @@ Namespace ApplicationInfo
                 .Name = "CurrencyCorrelationAccount"
                 .ColumnName = "CURRENCY_CORR_ACCOUNT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Currency Correlation Account"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -668,7 +668,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultAdvertisingAgencyDiscPercent"
                 .ColumnName = "DEFAULT_ADV_AGENCY_DISC_PCT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Default Agency Discount"
                 .IsValueType = True
                 .IsRequired = True
@@ -688,7 +688,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultCompCreditLimit"
                 .ColumnName = "DEFAULT_COMP_CREDIT_LIMIT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Company Credit Limit"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -706,7 +706,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultFinancialAnalysis"
                 .ColumnName = "DEFAULT_FINANCIAL_ANALYSIS"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Financial Analysis"
                 .IsValueType = True
                 .IsRequired = True
@@ -726,7 +726,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultIndivCreditLimit"
                 .ColumnName = "DEFAULT_INDIV_CREDIT_LIMIT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Individual Credit Limit"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -745,7 +745,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultInventoryLimitedQuantityThreshold"
                 .ColumnName = "DEFAULT_INV_LIMITED_QTY_THRESHOLD"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Default Inventory Limited Quantity Threshold"
                 .IsValueType = True
                 .IsRequired = True
@@ -761,7 +761,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultInventoryWebDisplayOutOfStockFlag"
                 .ColumnName = "DEFAULT_INV_WEB_DISPLAY_OUT_OF_STOCK_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Default Display Out-of-Stock Items"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -778,7 +778,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultMeetingLimitedSeatsThreshold"
                 .ColumnName = "DEFAULT_MTG_LIMITED_SEATS_THRESHOLD"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Default Meeting Limited Seats Threshold"
                 .IsValueType = True
                 .IsRequired = True
@@ -794,7 +794,7 @@ Namespace ApplicationInfo
                 .Name = "DirectInventoryUpdateFlag"
                 .ColumnName = "DIRECT_INVENTORY_UPDATE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Allow Direct Inventory Update"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -810,7 +810,7 @@ Namespace ApplicationInfo
                 .Name = "EFT681ResultWaitDays"
                 .ColumnName = "EFT681_RESULT_WAIT_DAYS"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "EFT681 Result Wait Days"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -828,7 +828,7 @@ Namespace ApplicationInfo
                 .Name = "EmailFooter"
                 .ColumnName = "EMAIL_FOOTER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Email Footer"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -845,7 +845,7 @@ Namespace ApplicationInfo
                 .Name = "FreeShippingDomesticOnly"
                 .ColumnName = "FREE_SHIPPING_DOMESTIC_ONLY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Limit to Domestic Shipping"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -860,7 +860,7 @@ Namespace ApplicationInfo
                 .Name = "FreeShippingDomesticShipViaDescription"
                 .ColumnName = "FREE_SHIPPING_DOMESTIC_SHIP_VIA_DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Free-Shipping Domestic Ship-Via Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -876,7 +876,7 @@ Namespace ApplicationInfo
                 .Name = "FreeShippingInternationalShipViaDescription"
                 .ColumnName = "FREE_SHIPPING_FOREIGN_SHIP_VIA_DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Free-Shipping International Ship-Via Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -892,7 +892,7 @@ Namespace ApplicationInfo
                 .Name = "FreeShippingOnlineOnly"
                 .ColumnName = "FREE_SHIPPING_ONLINE_ONLY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Use Free Shipping Only for Online/Mobile Orders"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -908,7 +908,7 @@ Namespace ApplicationInfo
                 .Name = "GSTNumber"
                 .ColumnName = "GST_NUMBER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "GST Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -924,7 +924,7 @@ Namespace ApplicationInfo
                 .Name = "ImageId"
                 .ColumnName = "IMAGE_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Image ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -940,7 +940,7 @@ Namespace ApplicationInfo
                 .Name = "IncludeFooterFlag"
                 .ColumnName = "INCLUDE_FOOTER_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Include Footers"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -955,7 +955,7 @@ Namespace ApplicationInfo
                 .Name = "IncludePlannedGivingInDonorGivingClassFlag"
                 .ColumnName = "INCLUDE_PLANNED_GIVING_IN_DONOR_CLASS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Include Planned Giving in Donor Class Calculation"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -970,7 +970,7 @@ Namespace ApplicationInfo
                 .Name = "IncludePledgesInDonorGivingClassFlag"
                 .ColumnName = "INCLUDE_PLEDGES_IN_DONOR_CLASS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Include Pledges in Donor Class Calculation"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -985,7 +985,7 @@ Namespace ApplicationInfo
                 .Name = "IncludeSoftCreditsInDonorClassFlag"
                 .ColumnName = "INCLUDE_SOFT_CREDITS_IN_DONOR_CLASS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Include Soft Credits in Donor Class Calculation"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1002,7 +1002,7 @@ Namespace ApplicationInfo
                 .Name = "MajorDonorThresholdAmount"
                 .ColumnName = "MAJOR_DONOR_THRESHOLD_AMOUNT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Major Donor Threshold Amount"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1018,7 +1018,7 @@ Namespace ApplicationInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1041,7 +1041,7 @@ Namespace ApplicationInfo
                 .Name = "MaxYearsOutToCreateRepeatingMeetings"
                 .ColumnName = "MAX_YRS_OUT_REPEATING_MEETINGS"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Maximum Years Out to Create Repeating Meetings"
                 .IsValueType = True
                 .IsRequired = True
@@ -1062,7 +1062,7 @@ Namespace ApplicationInfo
                 .Name = "MeetingGenericCalenderImageResourceId"
                 .ColumnName = "MTG_GENERIC_CALENDAR_IMAGE_RESOURCE_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
@@ -1076,7 +1076,7 @@ Namespace ApplicationInfo
                 .Name = "NetSalesSubtractsCouponAmountFlag"
                 .ColumnName = "NET_SALES_SUBTRACTS_COUPON_AMOUNT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Subtract Coupon Amount from Net Sales"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1093,7 +1093,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -1113,7 +1113,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -1131,7 +1131,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationUnitName"
                 .ColumnName = "ORG_UNIT_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit Name"
                 .IsValueType = True
                 ' This is the only property in this schema marked as available for advanced
@@ -1149,7 +1149,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationWebsiteURL"
                 .ColumnName = "ORG_WEBSITE_URL"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Website URL"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1164,7 +1164,7 @@ Namespace ApplicationInfo
                 .Name = "PayableAccount"
                 .ColumnName = "PAYABLE_ACCOUNT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Payable Account"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1181,7 +1181,7 @@ Namespace ApplicationInfo
                 .Name = "PublisherStatementEndMonth"
                 .ColumnName = "PUBLISHER_STATEMENT_END_MONTH"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Publisher Statement End Month"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1196,7 +1196,7 @@ Namespace ApplicationInfo
                 .Name = "RecalculateCostFlag"
                 .ColumnName = "RECALCULATE_COST_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Recalculate Cost on Inventory Adjustment"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1211,7 +1211,7 @@ Namespace ApplicationInfo
                 .Name = "ReceiptTransferAccount"
                 .ColumnName = "RCPT_TRANSFER_ACCOUNT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Transfer Account"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1226,7 +1226,7 @@ Namespace ApplicationInfo
                 .Name = "SegmentControlFlag"
                 .ColumnName = "SEGMENT_CONTROL_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Segment Control"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1241,7 +1241,7 @@ Namespace ApplicationInfo
                 .Name = "SoftCreditToHouseholdFlag"
                 .ColumnName = "FND_SOFT_CREDIT_TO_HOUSEHOLD_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Create Soft-Credit for Household"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1256,7 +1256,7 @@ Namespace ApplicationInfo
                 .Name = "SoftCreditToSolicitorFlag"
                 .ColumnName = "SOFT_CREDIT_TO_SOLICITOR_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Soft Credit to Solicitor"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1272,7 +1272,7 @@ Namespace ApplicationInfo
                 .Name = "SubAuditPersonalQuestion"
                 .ColumnName = "SUB_AUDIT_PERSONAL_QUESTION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Personal Audit Question"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1289,7 +1289,7 @@ Namespace ApplicationInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1305,7 +1305,7 @@ Namespace ApplicationInfo
                 .Name = "TaxShippingFlag"
                 .ColumnName = "TAX_SHIPPING_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Tax Shipping"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1320,7 +1320,7 @@ Namespace ApplicationInfo
                 .Name = "UnappliedReceiptAccount"
                 .ColumnName = "UNAPPLIED_RECEIPT_ACCOUNT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Unapplied Receipt Account"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1335,7 +1335,7 @@ Namespace ApplicationInfo
                 .Name = "UnearnedIncomeAccount"
                 .ColumnName = "UNEARNED_INCOME_ACCOUNT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Unearned Income Account"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1350,7 +1350,7 @@ Namespace ApplicationInfo
                 .Name = "UseActivityFlag"
                 .ColumnName = "USE_ACTIVITY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Use Activity"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1365,7 +1365,7 @@ Namespace ApplicationInfo
                 .Name = "UseFreeShippingFlag"
                 .ColumnName = "USE_FREE_SHIPPING_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Use Free Shipping"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1380,7 +1380,7 @@ Namespace ApplicationInfo
                 .Name = "UseNotificationFlag"
                 .ColumnName = "USE_NOTIFICATION_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Use Notification"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1395,7 +1395,7 @@ Namespace ApplicationInfo
                 .Name = "WebSegmentControlFlag"
                 .ColumnName = "WEB_SEGMENT_CONTROL_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Web Segment Control"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1410,7 +1410,7 @@ Namespace ApplicationInfo
                 .Name = "DRATATIXSplitBillCalcFlag"
                 .ColumnName = "USR_Y_SPLIT_BILL_CALC_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Y Split Bill Calc Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1430,7 +1430,7 @@ Namespace ApplicationInfo
                 .Name = "AddressTerritorySourceCode"
                 .ColumnName = "ADDRESS_TERRITORY_SOURCE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Address Territory Source"
                 .IsValueType = True
                 .Unicode = False
@@ -1449,7 +1449,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultAdvertisingStatusCode"
                 .ColumnName = "DEFAULT_ADV_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Default Advertising Status"
                 .IsValueType = True
                 .IsRequired = True
@@ -1469,7 +1469,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultBillMeStatusCode"
                 .ColumnName = "DEFAULT_BILLME_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Order Line Status for Bill-Me Orders"
                 .IsValueType = True
                 .IsRequired = True
@@ -1487,7 +1487,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultCertificationStatusCode"
                 .ColumnName = "DEFAULT_CRT_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Default Certification Status"
                 .IsValueType = True
                 .IsRequired = True
@@ -1505,7 +1505,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultECDStatusCode"
                 .ColumnName = "DEFAULT_ECD_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Electronic Content Delivery"
                 .IsValueType = True
                 .IsRequired = True
@@ -1523,7 +1523,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultExhibitionStatusCode"
                 .ColumnName = "DEFAULT_XBT_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Default Exhibition Status"
                 .IsValueType = True
                 .IsRequired = True
@@ -1541,7 +1541,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultFacilityStatusCode"
                 .ColumnName = "DEFAULT_FAC_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Default Facility Status"
                 .IsValueType = True
                 .IsRequired = True
@@ -1559,7 +1559,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultFundRaisingStatusCode"
                 .ColumnName = "DEFAULT_FND_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Default Fundraising Status"
                 .IsValueType = True
                 .IsRequired = True
@@ -1577,7 +1577,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultInventoryStatusCode"
                 .ColumnName = "DEFAULT_INV_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Default Inventory Status"
                 .IsValueType = True
                 .IsRequired = True
@@ -1595,7 +1595,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultMeetingStatusCode"
                 .ColumnName = "DEFAULT_MTG_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Default Meeting Status"
                 .IsValueType = True
                 .IsRequired = True
@@ -1613,7 +1613,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultMembershipStatusCode"
                 .ColumnName = "DEFAULT_MBR_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Default Membership Status"
                 .IsValueType = True
                 .IsRequired = True
@@ -1632,7 +1632,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultMscStatusCode"
                 .ColumnName = "DEFAULT_MSC_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Default Misc Status"
                 .IsValueType = True
                 .IsRequired = True
@@ -1650,7 +1650,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultPackageStatusCode"
                 .ColumnName = "DEFAULT_PCK_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Default Package Status"
                 .IsValueType = True
                 .IsRequired = True
@@ -1669,7 +1669,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultPurchasingGroupBillShipCode"
                 .ColumnName = "DEFAULT_PURCHASING_GROUP_BILL_SHIP_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Give Purchasing Group Discount Based On"
                 .IsValueType = True
                 .Unicode = False
@@ -1686,7 +1686,7 @@ Namespace ApplicationInfo
                 .Name = "DefaultSubStatusCode"
                 .ColumnName = "DEFAULT_SUB_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Default Subscription Status"
                 .IsValueType = True
                 .IsRequired = True
@@ -1705,7 +1705,7 @@ Namespace ApplicationInfo
                 .Name = "DonorTimeFrameCode"
                 .ColumnName = "DONOR_TIMEFRAME_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Donor Time Frame"
                 .IsValueType = True
                 .Unicode = False
@@ -1724,7 +1724,7 @@ Namespace ApplicationInfo
                 .Name = "GrantHardCreditCode"
                 .ColumnName = "GRANT_HARD_CREDIT_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Grant Hard Credit"
                 .IsValueType = True
                 .IsRequired = True
@@ -1742,7 +1742,7 @@ Namespace ApplicationInfo
                 .Name = "GrantSoftCreditCode"
                 .ColumnName = "GRANT_SOFT_CREDIT_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Grant Soft Credit"
                 .IsValueType = True
                 .IsRequired = True
@@ -1762,7 +1762,7 @@ Namespace ApplicationInfo
                 .Name = "InternalDomesticShipVia"
                 .ColumnName = "INTERNAL_DOMESTIC_SHIP_VIA"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Domestic Ship-Via"
                 .IsValueType = True
                 .Unicode = False
@@ -1779,7 +1779,7 @@ Namespace ApplicationInfo
                 .Name = "InternalForeignShipVia"
                 .ColumnName = "INTERNAL_FOREIGN_SHIP_VIA"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Foreign Ship-Via"
                 .IsValueType = True
                 .Unicode = False
@@ -1796,7 +1796,7 @@ Namespace ApplicationInfo
                 .Name = "MatchingGiftCreationCode"
                 .ColumnName = "FND_MATCHING_GIFT_CREATION_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Matching Gift Creation"
                 .IsValueType = True
                 .Unicode = False
@@ -1814,7 +1814,7 @@ Namespace ApplicationInfo
                 .Name = "MemberDonationHardCreditCode"
                 .ColumnName = "MBR_DONATION_HARD_CREDIT_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Member Donation Hard Credit"
                 .IsValueType = True
                 .Unicode = False
@@ -1831,7 +1831,7 @@ Namespace ApplicationInfo
                 .Name = "MemberDonationSoftCreditCode"
                 .ColumnName = "MBR_DONATION_SOFT_CREDIT_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Member Donation Soft Credit"
                 .IsValueType = True
                 .Unicode = False
@@ -1848,7 +1848,7 @@ Namespace ApplicationInfo
                 .Name = "NonPledgeCreditCode"
                 .ColumnName = "NON_PLEDGE_CREDIT_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Non-Pledge Credit"
                 .IsValueType = True
                 .IsRequired = True
@@ -1866,7 +1866,7 @@ Namespace ApplicationInfo
                 .Name = "PledgeCreditCode"
                 .ColumnName = "PLEDGE_CREDIT_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Pledge Credit"
                 .IsValueType = True
                 .IsRequired = True
@@ -1884,7 +1884,7 @@ Namespace ApplicationInfo
                 .Name = "SalesCalculationMethodCode"
                 .ColumnName = "SALES_CALCULATION_METHOD_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Sales Calculation Method"
                 .IsValueType = True
                 .IsRequired = True
@@ -1902,7 +1902,7 @@ Namespace ApplicationInfo
                 .Name = "SalesTerritoryCustomerTypeCode"
                 .ColumnName = "SALES_TERRITORY_CUSTOMER_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Sales Territory Customer Type"
                 .IsValueType = True
                 .IsRequired = True
@@ -1921,7 +1921,7 @@ Namespace ApplicationInfo
                 .Name = "ShippingCalculationCode"
                 .ColumnName = "SHIPPING_CALCULATION_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Shipping Calculation Code"
                 .IsValueType = True
                 .Unicode = False
@@ -1940,7 +1940,7 @@ Namespace ApplicationInfo
                 .Name = "TaxControl"
                 .ColumnName = "VAT_FLAG"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Tax/VAT Control"
                 .IsValueType = True
                 .IsRequired = True
@@ -1958,7 +1958,7 @@ Namespace ApplicationInfo
                 .Name = "TaxLevelCode"
                 .ColumnName = "TAX_LEVEL_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Tax Level"
                 .IsValueType = True
                 .IsRequired = True
@@ -1976,7 +1976,7 @@ Namespace ApplicationInfo
                 .Name = "WebDomesticShipVia"
                 .ColumnName = "WEB_DOMESTIC_SHIP_VIA"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Web Domestic Ship-Via"
                 .IsValueType = True
                 .Unicode = False
@@ -1993,7 +1993,7 @@ Namespace ApplicationInfo
                 .Name = "WebForeignShipVia"
                 .ColumnName = "WEB_FOREIGN_SHIP_VIA"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Web Foreign Ship-Via"
                 .IsValueType = True
                 .Unicode = False

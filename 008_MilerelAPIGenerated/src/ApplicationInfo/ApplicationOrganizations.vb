@@ -57,7 +57,7 @@ Namespace ApplicationInfo
 			' A name passed through New(Name, ParentObject) is kept; the default applies only when
 			' the name is empty.
 			If Me.Name.Length = 0 Then Me.Name = "ApplicationOrganizations"
-			MilerelNamespace = NamespaceEnum.Application
+			MilerelNamespace = NamespaceEnum.ApplicationInfo
 
 
 			' _List must be set here because InitializeSchema falls back to _List.FullName for the
@@ -206,7 +206,7 @@ Namespace ApplicationInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				' AddedBy is required, while ChangedBy below is not, so a new row needs only the
@@ -215,7 +215,7 @@ Namespace ApplicationInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			sch.Add(prpAddedBy)
@@ -225,13 +225,13 @@ Namespace ApplicationInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 			End With
 			sch.Add(prpAddedOn)
 
@@ -240,13 +240,13 @@ Namespace ApplicationInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			sch.Add(prpChangedBy)
@@ -256,13 +256,13 @@ Namespace ApplicationInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 			End With
 			sch.Add(prpChangedOn)
 
@@ -271,13 +271,13 @@ Namespace ApplicationInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = 0
 				' 999,999,999,999 exceeds Integer.MaxValue (2,147,483,647), which is why this
 				' property is declared as Long.
@@ -290,14 +290,14 @@ Namespace ApplicationInfo
 				.Name = "FiscalYearEnd"
 				.ColumnName = "FISCAL_YEAR_END"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Fiscal Year End"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "numeric"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				' Values outside 1 through 12, such as 0 or 13, fall outside the declared range.
 				.MinValue = 1
 				.MaxValue = 12
@@ -309,7 +309,7 @@ Namespace ApplicationInfo
 				.Name = "FixedGLAcctLengthFlag"
 				.ColumnName = "GL_FIXED_ACCOUNT_LENGTH"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Fixed GL Account Length"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -317,7 +317,7 @@ Namespace ApplicationInfo
 				' A Boolean property mapped to a "numeric" TypeRef, unlike ValidateGLSegmentFlag,
 				' which uses YES_NO. Changing one does not change the other.
 				.TypeRef = "numeric"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = True
 			End With
 			sch.Add(prpFixedGLAcctLengthFlag)
@@ -327,13 +327,13 @@ Namespace ApplicationInfo
 				.Name = "GLAccountLength"
 				.ColumnName = "GL_ACCOUNT_LENGTH"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "GL Account Length"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "numeric"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = 0
 				' The upper bound of 32 matches GLAccountMask.MaxLength, so a full-length account
 				' and its mask have the same maximum length.
@@ -346,13 +346,13 @@ Namespace ApplicationInfo
 				.Name = "GLAccountMask"
 				.ColumnName = "GL_ACCOUNT_MASK"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "GL Account Mask"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ACCOUNT_NO"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 32
 			End With
@@ -363,13 +363,13 @@ Namespace ApplicationInfo
 				.Name = "GLAccountSeparator"
 				.ColumnName = "GL_ACCOUNT_SEPARATOR"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "GL Account Separator"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				' MinLength 0 allows an empty separator; MaxLength 1 allows at most a single
 				' character.
 				.MinLength = 0
@@ -382,13 +382,13 @@ Namespace ApplicationInfo
 				.Name = "GLCloseDate"
 				.ColumnName = "GL_CLOSE_DATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "GL Close Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 			End With
 			sch.Add(prpGLCloseDate)
 
@@ -397,7 +397,7 @@ Namespace ApplicationInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization"
 				.IsValueType = True
 				.IsRequired = True
@@ -408,7 +408,7 @@ Namespace ApplicationInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				' Eight characters at most; other tables that refer to this key through the ORG
 				' TypeRef share that limit.
 				.MaxLength = 8
@@ -420,7 +420,7 @@ Namespace ApplicationInfo
 				.Name = "OrganizationName"
 				.ColumnName = "ORG_NAME"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization Name"
 				.IsValueType = True
 				.IsRequired = True
@@ -428,7 +428,7 @@ Namespace ApplicationInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG_NAME"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				.MaxLength = 50
 			End With
 			sch.Add(prpOrganizationName)
@@ -438,13 +438,13 @@ Namespace ApplicationInfo
 				.Name = "ReportBaseUrl"
 				.ColumnName = "REPORT_BASE_URL"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Report Base URL"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "URL"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				.MaxLength = 150
 			End With
 			sch.Add(prpReportBaseUrl)
@@ -454,14 +454,14 @@ Namespace ApplicationInfo
 				.Name = "ValidateGLSegmentFlag"
 				.ColumnName = "VALIDATE_GL_SEGMENT_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Validate GL Segment"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			sch.Add(prpValidateGLSegmentFlag)
@@ -479,7 +479,7 @@ Namespace ApplicationInfo
 				.IsRequired = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				' The Subsystem and Type parameters choose which code list AppCodeLookup validates
 				' against. Here that is APP / ACCOUNTING_METHOD.
 				.Parameters.Add(New CodeParameter("Subsystem", "APP", False))
@@ -500,7 +500,7 @@ Namespace ApplicationInfo
 				.IsRequired = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				' This uses the ORD subsystem, like the packing slip and tax level codes below.
 				.Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
 				.Parameters.Add(New CodeParameter("Type", "ACK_INVOICE_METHOD", False))
@@ -522,7 +522,7 @@ Namespace ApplicationInfo
 				.IsRequired = True
 				.Unicode = False
 				.TypeRef = "CURRENCY"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 			End With
 			sch.Add(prpCurrencyCode)
 
@@ -540,7 +540,7 @@ Namespace ApplicationInfo
 				.IsRequired = True
 				.Unicode = False
 				.TypeRef = "COUNTRY_CODE"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 			End With
 			sch.Add(prpDefaultCountryCode)
 
@@ -557,7 +557,7 @@ Namespace ApplicationInfo
 				.IsRequired = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				' Credit terms come from the CUS subsystem, not ORD or APP.
 				.Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
 				.Parameters.Add(New CodeParameter("Type", "CREDIT_TERMS", False))
@@ -578,7 +578,7 @@ Namespace ApplicationInfo
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
 				.Parameters.Add(New CodeParameter("Type", "PACKING_SLIP_METHOD", False))
 			End With
@@ -596,7 +596,7 @@ Namespace ApplicationInfo
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.ProtectedInternal
+				.AccessModifier = AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
 				.Parameters.Add(New CodeParameter("Type", "TAX_CALC_LEVEL", False))
 			End With

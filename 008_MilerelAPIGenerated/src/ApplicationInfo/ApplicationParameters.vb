@@ -64,7 +64,7 @@ Namespace ApplicationInfo
             If (Me.Name.Length = 0) Then
                 Me.Name = "ApplicationParameters"
             End If
-			Me.MilerelNamespace = NamespaceEnum.Financial
+			Me.MilerelNamespace = NamespaceEnum.ApplicationInfo
             ' The list and item interface types are mapped to their concrete API types. The schema
             ' name and PropertyDescriptors both rely on these fields.
             _List = GetType(ApplicationParameters)
@@ -236,7 +236,7 @@ Namespace ApplicationInfo
     .Name="AddedBy"
     .ColumnName="ADDOPER"
     .Type=GetType(string)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption="Added by"
     .IsValueType = True
     ' Required, and limited to 20 characters, the same limit used for ChangedBy.
@@ -244,7 +244,7 @@ Namespace ApplicationInfo
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef = "USER_ID"
-    .AccessModifier=AccessModifiers.[Public]
+    .AccessModifier=AccessModifiers.Public
     .MaxLength = 20
    End With
    mySchema.Add(prop1)
@@ -254,13 +254,13 @@ Namespace ApplicationInfo
     .Name="AddedOn"
     .ColumnName="ADDDATE"
     .Type=GetType(DateTime)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption="Added on"
     .IsValueType = True
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef = "datetime"
-    .AccessModifier=AccessModifiers.[Public]
+    .AccessModifier=AccessModifiers.Public
    End With
    mySchema.Add(prop2)
 
@@ -269,13 +269,13 @@ Namespace ApplicationInfo
     .Name="ChangedBy"
     .ColumnName="MODOPER"
     .Type=GetType(string)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption="Modified by"
     .IsValueType = True
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef = "USER_ID"
-    .AccessModifier=AccessModifiers.[Public]
+    .AccessModifier=AccessModifiers.Public
     .MaxLength = 20
    End With
    mySchema.Add(prop3)
@@ -285,13 +285,13 @@ Namespace ApplicationInfo
     .Name="ChangedOn"
     .ColumnName="MODDATE"
     .Type=GetType(DateTime)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption="Modified on"
     .IsValueType = True
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef = "datetime"
-    .AccessModifier=AccessModifiers.[Public]
+    .AccessModifier=AccessModifiers.Public
    End With
    mySchema.Add(prop4)
 
@@ -300,14 +300,14 @@ Namespace ApplicationInfo
     .Name="Comments"
     .ColumnName="COMMENTS"
     .Type=GetType(string)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption="Comments"
     .IsValueType = True
     .IsAvailableforAdvancedSearch=True
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef = "COMMENTS_LONG"
-    .AccessModifier=AccessModifiers.[Public]
+    .AccessModifier=AccessModifiers.Public
     ' Comments allow up to 2000 characters and can be used in advanced search.
     .MaxLength = 2000
    End With
@@ -318,13 +318,13 @@ Namespace ApplicationInfo
     .Name="ConcurrencyId"
     .ColumnName="CONCURRENCY_ID"
     .Type=GetType(long)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption="Concurrency ID"
     .IsValueType = True
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef = "CONCURRENCY_ID"
-    .AccessModifier=AccessModifiers.[Public]
+    .AccessModifier=AccessModifiers.Public
     .MinValue = 0
     ' Twelve nines. The literal is typed Long because it exceeds the Integer range.
     .MaxValue = 999999999999
@@ -336,7 +336,7 @@ Namespace ApplicationInfo
     .Name="Description"
     .ColumnName="DESCRIPTION"
     .Type=GetType(string)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption="Description"
     .IsValueType = True
     ' Description is required and limited to 255 characters.
@@ -344,7 +344,7 @@ Namespace ApplicationInfo
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef = "LONG_DESCRIPTION"
-    .AccessModifier=AccessModifiers.[Public]
+    .AccessModifier=AccessModifiers.Public
     .MaxLength = 255
    End With
    mySchema.Add(prop7)
@@ -354,7 +354,7 @@ Namespace ApplicationInfo
     .Name="ParameterName"
     .ColumnName="PARAMETER_NAME"
     .Type=GetType(string)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption="Parameter Name"
     .IsValueType = True
     .IsRequired = True
@@ -365,7 +365,7 @@ Namespace ApplicationInfo
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef = "varchar"
-    .AccessModifier=AccessModifiers.[Public]
+    .AccessModifier=AccessModifiers.Public
     .MaxLength = 40
    End With
    mySchema.Add(prop8)
@@ -375,7 +375,7 @@ Namespace ApplicationInfo
     .Name="ParameterValue"
     .ColumnName="PARAMETER_VALUE"
     .Type=GetType(string)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption="Parameter Value"
     .IsValueType = True
     ' Required, and searchable in advanced search together with ParameterName and Comments.
@@ -384,7 +384,7 @@ Namespace ApplicationInfo
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef = "varchar"
-    .AccessModifier=AccessModifiers.[Public]
+    .AccessModifier=AccessModifiers.Public
    End With
    mySchema.Add(prop9)
 
@@ -395,7 +395,7 @@ Namespace ApplicationInfo
     .Name="Subsystem"
     .ColumnName="Subsystem"
     .Type=GetType(string)
-    .PropertyType = PropertyTypeEnum.CodeProperty
+    .PropertyType = PropertyTypeEnum.Code
     .Caption="Subsystem"
     .IsValueType = True
     .IsRequired = True
@@ -404,7 +404,7 @@ Namespace ApplicationInfo
     .KeyPosition = 1
     .Unicode = False
     .TypeRef = "SUBSYSTEM_CODE"
-    .AccessModifier=AccessModifiers.[Public]
+    .AccessModifier=AccessModifiers.Public
    End With
    mySchema.Add(prop10)
 

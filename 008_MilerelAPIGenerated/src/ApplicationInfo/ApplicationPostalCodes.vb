@@ -44,7 +44,7 @@ Namespace ApplicationInfo
 		' A name given through a constructor is kept; the default applies only when the name is
 		' empty.
 		If Me.Name.Length = 0 Then Me.Name = "ApplicationPostalCodes"
-		Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.App
+		Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ApplicationInfo
 
     _List = GetType(ApplicationPostalCodes)
     ' The concrete list and item types come from the interface types, so the collection and its
@@ -169,7 +169,7 @@ Namespace ApplicationInfo
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added by"
 			.IsValueType = True
 			' Every record must carry the user who added it, at most 20 characters.
@@ -190,7 +190,7 @@ Namespace ApplicationInfo
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added on"
 			.IsValueType = True
          
@@ -208,7 +208,7 @@ Namespace ApplicationInfo
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Modified by"
 			.IsValueType = True
          
@@ -227,7 +227,7 @@ Namespace ApplicationInfo
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Modified on"
 			.IsValueType = True
          
@@ -245,7 +245,7 @@ Namespace ApplicationInfo
 			.Name = "City"
 			.ColumnName = "CITY"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "City"
 			.IsValueType = True
 			.IsRequired = true
@@ -266,7 +266,7 @@ Namespace ApplicationInfo
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency ID"
 			.IsValueType = True
          
@@ -286,7 +286,7 @@ Namespace ApplicationInfo
 			.Name = "MainCity"
 			.ColumnName = "MAIN_CITY"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "City"
 			.IsValueType = True
          
@@ -305,7 +305,7 @@ Namespace ApplicationInfo
 			.Name = "PostalCode"
 			.ColumnName = "POSTAL_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Postal Code"
 			.IsValueType = True
 			.IsRequired = true
@@ -331,7 +331,7 @@ Namespace ApplicationInfo
 			.Name = "StateCode"
 			.ColumnName = "STATE_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "State"
 			.IsValueType = True
 			.IsRequired = true

@@ -183,13 +183,13 @@ Namespace ApplicationInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "YES_NO"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             objSchema.PropertyInfos.Add(ActiveFlagPropertyInfo)
             Dim AddedByPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -197,7 +197,7 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = true
                 ' The creating user is required and limited to 20 characters. ChangedBy has the
@@ -206,7 +206,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "USER_ID"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -216,7 +216,7 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = true
                 ' The creation date is required, while ChangedOn has neither a requirement nor a
@@ -225,7 +225,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "datetime"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' Today.Date is evaluated while the schema is being built. The default is
                 ' therefore the date on which InitializeSchema ran, with the time part at
                 ' midnight, not the moment a record is saved.
@@ -237,13 +237,13 @@ Namespace ApplicationInfo
                 .Name = "AllowMultipleAnswersFlag"
                 .ColumnName = "ALLOW_MULTIPLE_ANSWERS_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Allow Multiple Answers"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "YES_NO"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' New questions allow a single answer unless this is set.
                 .DefaultValue = false
             End With
@@ -253,13 +253,13 @@ Namespace ApplicationInfo
                 .Name = "AnswerRequiredFlag"
                 .ColumnName = "ANSWER_REQUIRED_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Answer Required"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "YES_NO"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' New questions require an answer by default, the opposite of the multiple-answers
                 ' flag.
                 .DefaultValue = true
@@ -270,7 +270,7 @@ Namespace ApplicationInfo
                 .Name = "ApplicationProductQuestionId"
                 .ColumnName = "APP_PRODUCT_QUESTION_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Application Product Question Id"
                 ' This is the single key column (KeyPosition 1). Its number is generated upfront
                 ' rather than on insert, and it becomes read-only once the record exists, so it
@@ -283,7 +283,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = true
                 .Unicode = false
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' The range allows up to twelve digits, 0 to 999999999999, which fits comfortably
                 ' in Int64.
                 .MinValue = 0
@@ -295,14 +295,14 @@ Namespace ApplicationInfo
                 .Name = "ApplicationQuestionCode"
                 .ColumnName = "APP_QUESTION_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Application Queston"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             objSchema.PropertyInfos.Add(ApplicationQuestionCodePropertyInfo)
             Dim ApplicationQuestionIdPropertyInfo As LongValuePropertyInfo = New LongValuePropertyInfo
@@ -310,14 +310,14 @@ Namespace ApplicationInfo
                 .Name = "ApplicationQuestionId"
                 .ColumnName = "APP_QUESTION_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Application Question Id"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             objSchema.PropertyInfos.Add(ApplicationQuestionIdPropertyInfo)
             Dim ChangedByPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -325,13 +325,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "USER_ID"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -341,13 +341,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "datetime"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             objSchema.PropertyInfos.Add(ChangedOnPropertyInfo)
             Dim DRATATIXAnswerRequiredMILEREL360FlagPropertyInfo As BooleanValuePropertyInfo = New BooleanValuePropertyInfo
@@ -355,13 +355,13 @@ Namespace ApplicationInfo
                 .Name = "DRATATIXAnswerRequiredMILEREL360Flag"
                 .ColumnName = "USR_Y_ANSWER_REQUIRED_MILEREL360_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Cmt Y Answer Required MILEREL360 Flag"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "YES_NO"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' This flag defaults to false, independently of AnswerRequiredFlag, which defaults
                 ' to true.
                 .DefaultValue = false
@@ -372,13 +372,13 @@ Namespace ApplicationInfo
                 .Name = "DRATATIXMaxTextLength"
                 .ColumnName = "USR_Y_MAX_TEXT_LENGTH"
                 .Type = GetType(System.Int32)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Cmt Y Max Text Length"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "int"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' The range allows up to nine digits either way, for example -999999999 to
                 ' 999999999, which stays inside Int32.
                 .MinValue = -999999999
@@ -390,13 +390,13 @@ Namespace ApplicationInfo
                 .Name = "DRATATIXProductClassQuestionId"
                 .ColumnName = "USR_Y_PRODUCT_CLASS_QUESTION_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Cmt Y Product Class Question Id"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' A default of 0 also sits at the lower bound MinValue, so an unset value still
                 ' passes the range.
                 .DefaultValue = 0
@@ -409,14 +409,14 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' The concurrency id is stored as a string of at most nine characters and starts
                 ' as "0" for new records.
                 .DefaultValue = "0"
@@ -429,13 +429,13 @@ Namespace ApplicationInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "datetime"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             objSchema.PropertyInfos.Add(EndDatePropertyInfo)
             Dim ProductIdPropertyInfo As LongValuePropertyInfo = New LongValuePropertyInfo
@@ -443,7 +443,7 @@ Namespace ApplicationInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product Id"
                 .IsValueType = true
                 ' Every question is tied to a product. The same ProductId also drives the
@@ -452,7 +452,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             objSchema.PropertyInfos.Add(ProductIdPropertyInfo)
             Dim QuestionTextPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo
@@ -460,14 +460,14 @@ Namespace ApplicationInfo
                 .Name = "QuestionText"
                 .ColumnName = "QUESTION_TEXT"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Question Text"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "LONG_DESCRIPTION"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' Question text is limited to 255 characters.
                 .MaxLength = 255
@@ -478,14 +478,14 @@ Namespace ApplicationInfo
                 .Name = "SortOrder"
                 .ColumnName = "SORT_ORDER"
                 .Type = GetType(System.Int64)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sort Order"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "SORT_ORDER"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' SortOrder is required but defaults to 0, so new records all start at the same
                 ' position until it is set.
                 .DefaultValue = 0
@@ -496,7 +496,7 @@ Namespace ApplicationInfo
                 .Name = "StartDate"
                 .ColumnName = "START_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Start Date"
                 .IsValueType = true
                 ' The start date is required, but EndDate is optional and has no default.
@@ -504,7 +504,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "datetime"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             objSchema.PropertyInfos.Add(StartDatePropertyInfo)
             Dim AnswerTypeCodePropertyInfo As CodePropertyInfo = new CodePropertyInfo
@@ -514,7 +514,7 @@ Namespace ApplicationInfo
                 .Name = "AnswerTypeCode"
                 .ColumnName = "ANSWER_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Answer Type"
                 .IsValueType = true
                 ' The answer type is required, while the validation code and default subcode are
@@ -522,7 +522,7 @@ Namespace ApplicationInfo
                 .IsRequired = true
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' Answer types always come from the fixed "APP" subsystem, unlike validation and
                 ' category codes, which use the record's own Subsystem value.
                 .Parameters.Add(New CodeParameter("Subsystem","APP",false))
@@ -536,12 +536,12 @@ Namespace ApplicationInfo
                 .Name = "AnswerValidationCode"
                 .ColumnName = "ANSWER_VALIDATION_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Answer Validation"
                 .IsValueType = true
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' Parameters flagged true name another property of this record (here Subsystem).
                 ' Those flagged false carry fixed literal values such as "QUESTION_ANSWER".
                 .Parameters.Add(New CodeParameter("Subsystem","Subsystem",true))
@@ -555,12 +555,12 @@ Namespace ApplicationInfo
                 .Name = "DefaultAnswerSubcode"
                 .ColumnName = "DEFAULT_ANSWER_SUBCODE"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Default Answer Subcode"
                 .IsValueType = true
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' The subcode lookup depends on both AnswerValidationCode and Subsystem of the
                 ' same record. These names are plain strings, so renaming either property must be
                 ' mirrored here.
@@ -576,13 +576,13 @@ Namespace ApplicationInfo
                 .Name = "PresentationCode"
                 .ColumnName = "PRESENTATION_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "When to Present"
                 .IsValueType = true
                 .IsRequired = true
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' Presentation codes are also pinned to the literal "APP" subsystem and do not
                 ' follow the record's Subsystem.
                 .Parameters.Add(New CodeParameter("Subsystem","APP",false))
@@ -596,12 +596,12 @@ Namespace ApplicationInfo
                 .Name = "QuestionCategoryCode"
                 .ColumnName = "QUESTION_CATEGORY_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Question Category"
                 .IsValueType = true
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' Categories are looked up per the record's Subsystem, so the available codes
                 ' change with that value.
                 .Parameters.Add(New CodeParameter("Subsystem","Subsystem",true))
@@ -615,12 +615,12 @@ Namespace ApplicationInfo
                 .Name = "RateStructure"
                 .ColumnName = "RATE_STRUCTURE"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Rate Structure"
                 .IsValueType = true
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' The rate structure list is keyed by this record's ProductId, passed under the
                 ' name "PRODUCT_ID". The string must match the ProductId property defined above.
                 .Parameters.Add(New CodeParameter("PRODUCT_ID","ProductId",true))
@@ -633,12 +633,12 @@ Namespace ApplicationInfo
                 .Name = "Subsystem"
                 .ColumnName = "Subsystem"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Subsystem"
                 .IsValueType = true
                 .Unicode = false
                 .TypeRef = "SUBSYSTEM_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.[Public]
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             objSchema.PropertyInfos.Add(SubsystemPropertyInfo)
             ' The schema is registered only after every property info has been attached. Property

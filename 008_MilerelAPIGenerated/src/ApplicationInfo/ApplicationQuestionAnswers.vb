@@ -65,7 +65,7 @@ Public Class ApplicationQuestionAnswers
             Me.Name = "ApplicationQuestionAnswers"
         End If
 
-        Me.MilerelNamespace = Enumerations.NamespaceEnum.Application
+        Me.MilerelNamespace = Enumerations.NamespaceEnum.ApplicationInfo
         ' _List and _Item hold the declared collection and item types. _ListType and _ItemType
         ' hold the API types resolved for them at run time, which may differ from the declared
         ' ones.
@@ -228,7 +228,7 @@ Public Class ApplicationQuestionAnswers
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             ' A required entry with no DefaultValue must be supplied on every record.
@@ -236,7 +236,7 @@ Public Class ApplicationQuestionAnswers
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -248,14 +248,14 @@ Public Class ApplicationQuestionAnswers
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True 'In Schema
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             ' Date.Today is read when the schema is built, not when a record is created. A schema
             ' built one day and reused the next still defaults to the earlier date.
             .DefaultValue = Date.Today.Date
@@ -268,13 +268,13 @@ Public Class ApplicationQuestionAnswers
             .Name = "AnswerDate"
             .ColumnName = "ANSWER_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Answer Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objAnswerDatePropInfo)
 
@@ -284,13 +284,13 @@ Public Class ApplicationQuestionAnswers
             .Name = "AnswerSubcode"
             .ColumnName = "ANSWER_SUBCODE"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Answer Subcode"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objAnswerSubcodePropInfo)
 
@@ -300,13 +300,13 @@ Public Class ApplicationQuestionAnswers
             .Name = "AnswerText"
             .ColumnName = "ANSWER_TEXT"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Answer Text"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "COMMENTS_LONG"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 2000
         End With
@@ -320,7 +320,7 @@ Public Class ApplicationQuestionAnswers
             .Name = "ApplicationQuestionAnswerId"
             .ColumnName = "APP_QUESTION_ANSWER_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Application Question Answer Id"
             .IsAutoNumbered = True
             .IsValueType = True
@@ -330,7 +330,7 @@ Public Class ApplicationQuestionAnswers
             .IsNumberGeneratedUpfront = True
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinValue = 0
             ' The 12-digit upper bound exceeds Integer, so the literal is a Long and fits the
             ' Int64 property.
@@ -344,14 +344,14 @@ Public Class ApplicationQuestionAnswers
             .Name = "ApplicationQuestionId"
             .ColumnName = "APP_QUESTION_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Application Question Id"
             .IsValueType = True
             .IsRequired = True 'In Schema
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objApplicationQuestionIdPropInfo)
 
@@ -361,13 +361,13 @@ Public Class ApplicationQuestionAnswers
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -379,13 +379,13 @@ Public Class ApplicationQuestionAnswers
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objChangedOnPropInfo)
 
@@ -395,13 +395,13 @@ Public Class ApplicationQuestionAnswers
             .Name = "DRATATIXAnswerMcid"
             .ColumnName = "USR_Y_ANS_MCID"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Cmt Y Answer Mcid"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' The maximum length is read from the cached application parameter CUS /
             ' CUSTOMER_ID_LENGTH each time the schema is built. CInt throws if that parameter is
@@ -409,7 +409,7 @@ Public Class ApplicationQuestionAnswers
             .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Core.BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
             ' Only this customer id is forced to upper case. MasterCustomerId shares its length
             ' rule but has no capitalization rule.
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ToUpper
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         objSchema.Add(objDratatixAnswerMcidPropInfo)
 
@@ -419,13 +419,13 @@ Public Class ApplicationQuestionAnswers
             .Name = "DRATATIXAnswerScid"
             .ColumnName = "USR_Y_ANS_SCID"
             .Type = GetType(System.Int32)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Cmt Y Answer Scid"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             ' Defaults to 0, and 0 is also the lowest allowed value. The range is 0 to 999.
             .DefaultValue = 0
             .MinValue = 0
@@ -439,14 +439,14 @@ Public Class ApplicationQuestionAnswers
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsRequired = True 'In Schema
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             ' Required, but the default "0" satisfies it. The value is stored as text of up to 9
             ' characters.
             .DefaultValue = "0"
@@ -461,13 +461,13 @@ Public Class ApplicationQuestionAnswers
             .Name = "CustomerResponseDate"
             .ColumnName = "CUSTOMER_RESPONSE_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Customer Response Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objCustomerResponseDatePropInfo)
 
@@ -477,13 +477,13 @@ Public Class ApplicationQuestionAnswers
             .Name = "MasterCustomerId"
             .ColumnName = "MASTER_CUSTOMER_ID"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Master Customer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' Uses the same parameter lookup as DRATATIXAnswerMcid, so both customer id fields keep
             ' the same maximum length.
@@ -497,13 +497,13 @@ Public Class ApplicationQuestionAnswers
             .Name = "OrderLineNumber"
             .ColumnName = "ORDER_LINE_NO"
             .Type = GetType(System.Decimal)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Order Line Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             ' A signed range, so negative line numbers down to -999 are accepted.
             .MinValue = CDec(-999)
             .MaxValue = CDec(999)
@@ -516,13 +516,13 @@ Public Class ApplicationQuestionAnswers
             .Name = "OrderNumber"
             .ColumnName = "ORDER_NO"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Order Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "ORDER_NO"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 10
         End With
@@ -534,13 +534,13 @@ Public Class ApplicationQuestionAnswers
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Product Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
         End With
@@ -552,13 +552,13 @@ Public Class ApplicationQuestionAnswers
             .Name = "ProductUniqueId"
             .ColumnName = "UNIQUE_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Product Unique Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objProductUniqueIdPropInfo)
 
@@ -568,7 +568,7 @@ Public Class ApplicationQuestionAnswers
             .Name = "QuestionResponseSeq"
             .ColumnName = "QUESTION_RESPONSE_SEQ"
             .Type = GetType(System.Int64)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Question Response Seq"
             .IsValueType = True
             ' Required, with a default of 1, so a new answer starts at sequence 1 unless set
@@ -577,7 +577,7 @@ Public Class ApplicationQuestionAnswers
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "SORT_ORDER"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .DefaultValue = 1
         End With
         objSchema.Add(objQuestionResponseSeqPropInfo)
@@ -588,7 +588,7 @@ Public Class ApplicationQuestionAnswers
             .Name = "QuestionText"
             .ColumnName = "QUESTION_TEXT"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Question Text"
             .IsValueType = True
             ' Required text of up to 255 characters. Unlike AnswerText, this entry has a minimum
@@ -597,7 +597,7 @@ Public Class ApplicationQuestionAnswers
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 255
         End With
@@ -609,13 +609,13 @@ Public Class ApplicationQuestionAnswers
             .Name = "SubCustomerId"
             .ColumnName = "SUB_CUSTOMER_ID"
             .Type = GetType(System.Int32)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Sub Customer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'In Schema
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objSubCustomerIdPropInfo)
 
@@ -625,14 +625,14 @@ Public Class ApplicationQuestionAnswers
             .Name = "WorkflowId"
             .ColumnName = "WORKFLOW_ID"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .Caption = "Workflow Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             ' The only Unicode column in this schema. All other string columns are non-Unicode.
             .Unicode = True
             .TypeRef = "nvarchar"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
         End With
@@ -652,7 +652,7 @@ Public Class ApplicationQuestionAnswers
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
 
             ' The lookup takes PRODUCT_ID from this item's ProductId property. The valid rate
             ' structures therefore depend on the product set on the same answer.
@@ -668,9 +668,9 @@ Public Class ApplicationQuestionAnswers
         With objDratatixAllowMultipleAnswersFlagPropInfo
             .Name = "DRATATIXAllowMultipleAnswersFlag"
             .Type = GetType(System.Boolean)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDratatixAllowMultipleAnswersFlagPropInfo)
 
@@ -679,9 +679,9 @@ Public Class ApplicationQuestionAnswers
         With objDratatixAnswerRequiredFlagPropInfo
             .Name = "DRATATIXAnswerRequiredFlag"
             .Type = GetType(System.Boolean)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDratatixAnswerRequiredFlagPropInfo)
 
@@ -690,9 +690,9 @@ Public Class ApplicationQuestionAnswers
         With objDratatixAnswerRequiredMilerel360FlagPropInfo
             .Name = "DRATATIXAnswerRequiredMilerel360Flag"
             .Type = GetType(System.Boolean)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDratatixAnswerRequiredMilerel360FlagPropInfo)
 
@@ -701,9 +701,9 @@ Public Class ApplicationQuestionAnswers
         With objDratatixAnswerStringPropInfo
             .Name = "DRATATIXAnswerString"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDratatixAnswerStringPropInfo)
 
@@ -712,9 +712,9 @@ Public Class ApplicationQuestionAnswers
         With objDratatixAnswerTextNumericPropInfo
             .Name = "DRATATIXAnswerTextNumeric"
             .Type = GetType(System.Decimal)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDratatixAnswerTextNumericPropInfo)
 
@@ -723,9 +723,9 @@ Public Class ApplicationQuestionAnswers
         With objDratatixAnswerTypeCodeStringPropInfo
             .Name = "DRATATIXAnswerTypeCodeString"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDratatixAnswerTypeCodeStringPropInfo)
 
@@ -734,9 +734,9 @@ Public Class ApplicationQuestionAnswers
         With objDratatixAnswerValidationCodePropInfo
             .Name = "DRATATIXAnswerValidationCode"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDratatixAnswerValidationCodePropInfo)
 
@@ -745,9 +745,9 @@ Public Class ApplicationQuestionAnswers
         With objDratatixDefaultAnswerSubcodePropInfo
             .Name = "DRATATIXDefaultAnswerSubcode"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDratatixDefaultAnswerSubcodePropInfo)
 
@@ -758,9 +758,9 @@ Public Class ApplicationQuestionAnswers
         With objDratatixMaxTextLengthPropInfo
             .Name = "DRATATIXMaxTextLength"
             .Type = GetType(System.Int32)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDratatixMaxTextLengthPropInfo)
 
@@ -769,9 +769,9 @@ Public Class ApplicationQuestionAnswers
         With objDratatixQuestionCategoryCodePropInfo
             .Name = "DRATATIXQuestionCategoryCode"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDratatixQuestionCategoryCodePropInfo)
 
@@ -780,9 +780,9 @@ Public Class ApplicationQuestionAnswers
         With objDratatixQuestionCategoryDescPropInfo
             .Name = "DRATATIXQuestionCategoryDesc"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDratatixQuestionCategoryDescPropInfo)
 
@@ -791,9 +791,9 @@ Public Class ApplicationQuestionAnswers
         With objDratatixSubsystemPropInfo
             .Name = "DRATATIXSubsystem"
             .Type = GetType(System.String)
-            .PropertyType = Enumerations.PropertyTypeEnum.Data
+            .PropertyType = Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDratatixSubsystemPropInfo)
 

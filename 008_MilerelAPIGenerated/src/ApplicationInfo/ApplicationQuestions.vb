@@ -56,7 +56,7 @@ Public Class ApplicationQuestions
         ' An explicit name given through a constructor is kept; the default applies only when the
         ' name is empty.
         If Name.Length = 0 Then Name = "ApplicationQuestions"
-		MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Application
+		MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ApplicationInfo
 		' _List must be assigned before its API type is resolved, because the lookup takes _List
 		' as input.
 		_List = GetType(ApplicationQuestions)
@@ -203,7 +203,7 @@ Public Class ApplicationQuestions
 			.Name = "ActiveFlag"
 			.ColumnName = "ACTIVE_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Active"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -218,7 +218,7 @@ Public Class ApplicationQuestions
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added By"
 			.IsValueType = True
 			.IsRequired = True
@@ -236,7 +236,7 @@ Public Class ApplicationQuestions
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(DateTime)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added On"
 			.IsValueType = True
 			.IsRequired = True
@@ -255,7 +255,7 @@ Public Class ApplicationQuestions
 			.Name = "AllowMultipleAnswersFlag"
 			.ColumnName = "ALLOW_MULTIPLE_ANSWERS_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Allow Multiple Answers"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -272,7 +272,7 @@ Public Class ApplicationQuestions
 			.Name = "AnswerRequiredFlag"
 			.ColumnName = "ANSWER_REQUIRED_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Answer Required"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -289,7 +289,7 @@ Public Class ApplicationQuestions
 			.Name = "ApplicationQuestionCode"
 			.ColumnName = "APP_QUESTION_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Application Question"
 			.IsValueType = True
 			.IsRequired = True
@@ -307,7 +307,7 @@ Public Class ApplicationQuestions
 			.Name = "ApplicationQuestionId"
 			.ColumnName = "APP_QUESTION_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Application Question Id"
 			.IsAutoNumbered = True
 			.IsValueType = True
@@ -330,7 +330,7 @@ Public Class ApplicationQuestions
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -347,7 +347,7 @@ Public Class ApplicationQuestions
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(DateTime)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -362,7 +362,7 @@ Public Class ApplicationQuestions
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency Id"
 			.IsValueType = True
 			.IsRequired = True
@@ -382,7 +382,7 @@ Public Class ApplicationQuestions
 			.Name = "EndDate"
 			.ColumnName = "END_DATE"
 			.Type = GetType(DateTime)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "End Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -397,7 +397,7 @@ Public Class ApplicationQuestions
 			.Name = "OrganizationId"
 			.ColumnName = "ORG_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Id"
 			.IsValueType = True
 			.IsRequired = True
@@ -415,7 +415,7 @@ Public Class ApplicationQuestions
 			.Name = "OrganizationUnitId"
 			.ColumnName = "ORG_UNIT_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Unit Id"
 			.IsValueType = True
 			.IsRequired = True
@@ -433,7 +433,7 @@ Public Class ApplicationQuestions
 			.Name = "QuestionText"
 			.ColumnName = "QUESTION_TEXT"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Question Text"
 			.IsValueType = True
 			.IsRequired = True
@@ -451,7 +451,7 @@ Public Class ApplicationQuestions
 			.Name = "SortOrder"
 			.ColumnName = "SORT_ORDER"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Sort Order"
 			.IsValueType = True
 			.IsRequired = True
@@ -469,7 +469,7 @@ Public Class ApplicationQuestions
 			.Name = "StartDate"
 			.ColumnName = "START_DATE"
 			.Type = GetType(DateTime)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Start Date"
 			.IsValueType = True
 			.IsRequired = True
@@ -485,7 +485,7 @@ Public Class ApplicationQuestions
 			.Name = "Subsystem"
 			.ColumnName = "SUBSYSTEM"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Column
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Subsystem"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -495,7 +495,7 @@ Public Class ApplicationQuestions
 			.MinLength = 0
 			.MaxLength = 4
 			' Subsystem values are upper-cased and limited to 4 characters.
-			.Capitalization = CapitalizationRuleEnum.ToUpper
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		ns.Add(prop15)
 
@@ -506,7 +506,7 @@ Public Class ApplicationQuestions
 			.Name = "AnswerTypeCode"
 			.ColumnName = "ANSWER_TYPE_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.CodeDescription
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Answer Type"
 			.IsValueType = True
 			.IsRequired = True
@@ -525,7 +525,7 @@ Public Class ApplicationQuestions
 			.Name = "AnswerValidationCode"
 			.ColumnName = "ANSWER_VALIDATION_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.CodeDescription
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Answer Validation"
 			.IsValueType = True
 			.Unicode = False
@@ -545,7 +545,7 @@ Public Class ApplicationQuestions
 			.Name = "DefaultAnswerSubcode"
 			.ColumnName = "DEFAULT_ANSWER_SUBCODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.CodeDescription
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Default Answer Subcode"
 			.IsValueType = True
 			.Unicode = False
@@ -566,7 +566,7 @@ Public Class ApplicationQuestions
 			.Name = "PresentationCode"
 			.ColumnName = "PRESENTATION_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.CodeDescription
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "When to Present"
 			.IsValueType = True
 			.IsRequired = True
@@ -585,7 +585,7 @@ Public Class ApplicationQuestions
 			.Name = "QuestionCategoryCode"
 			.ColumnName = "QUESTION_CATEGORY_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.CodeDescription
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Question Category"
 			.IsValueType = True
 			.Unicode = False

@@ -70,7 +70,7 @@ Namespace ApplicationInfo
 			If Name.Length = 0 Then
 				Name = "ApplicationQuickHelpList"
 			End If
-			MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.Core
+			MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.ApplicationInfo
 			_List = GetType(ApplicationQuickHelpList)
 			' The interface types above are mapped to their concrete API types.
 			' PropertyDescriptors does the same mapping for the item type.
@@ -284,7 +284,7 @@ Namespace ApplicationInfo
 				AddedBy.Name = "AddedBy"
 				AddedBy.ColumnName = "ADDOPER"
 				AddedBy.Type = GetType(System.String)
-				AddedBy.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Column
+				AddedBy.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				AddedBy.Caption = "Added by"
 				AddedBy.IsValueType = True
 				' AddedBy is required, but AddedOn is not. Only the user columns carry IsRequired
@@ -295,27 +295,27 @@ Namespace ApplicationInfo
 				' strings.
 				AddedBy.Unicode = False
 				AddedBy.TypeRef = "USER_ID"
-				' Every property in this schema is given AccessModifiers.ReadOnly.
-				AddedBy.AccessModifier = AccessModifiers.ReadOnly
+				' Every property in this schema is given AccessModifiers.Public.
+				AddedBy.AccessModifier = AccessModifiers.Public
 				AddedBy.MaxLength = 20
 			sch.Add(AddedBy)
 			Dim AddedOn As DateValuePropertyInfo = New DateValuePropertyInfo()
 				AddedOn.Name = "AddedOn"
 				AddedOn.ColumnName = "ADDDATE"
 				AddedOn.Type = GetType(System.DateTime)
-				AddedOn.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Column
+				AddedOn.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				AddedOn.Caption = "Added on"
 				AddedOn.IsValueType = True
 				AddedOn.IsNumberGeneratedUpfront = False
 				AddedOn.Unicode = False
 				AddedOn.TypeRef = "datetime"
-				AddedOn.AccessModifier = AccessModifiers.ReadOnly
+				AddedOn.AccessModifier = AccessModifiers.Public
 			sch.Add(AddedOn)
 			Dim Application As StringValuePropertyInfo = New StringValuePropertyInfo()
 				Application.Name = "Application"
 				Application.ColumnName = "APPLICATION"
 				Application.Type = GetType(System.String)
-				Application.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Column
+				Application.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				Application.Caption = "Application"
 				Application.IsValueType = True
 				Application.IsRequired = True
@@ -325,45 +325,45 @@ Namespace ApplicationInfo
 				Application.IsNumberGeneratedUpfront = False
 				Application.Unicode = False
 				Application.TypeRef = "APPLICATION_CODE"
-				Application.AccessModifier = AccessModifiers.ReadOnly
+				Application.AccessModifier = AccessModifiers.Public
 				Application.MaxLength = 12
 			sch.Add(Application)
 			Dim ChangedBy As StringValuePropertyInfo = New StringValuePropertyInfo()
 				ChangedBy.Name = "ChangedBy"
 				ChangedBy.ColumnName = "MODOPER"
 				ChangedBy.Type = GetType(System.String)
-				ChangedBy.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Column
+				ChangedBy.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				ChangedBy.Caption = "Modified by"
 				ChangedBy.IsValueType = True
 				ChangedBy.IsNumberGeneratedUpfront = False
 				ChangedBy.Unicode = False
 				ChangedBy.TypeRef = "USER_ID"
-				ChangedBy.AccessModifier = AccessModifiers.ReadOnly
+				ChangedBy.AccessModifier = AccessModifiers.Public
 				ChangedBy.MaxLength = 20
 			sch.Add(ChangedBy)
 			Dim ChangedOn As DateValuePropertyInfo = New DateValuePropertyInfo()
 				ChangedOn.Name = "ChangedOn"
 				ChangedOn.ColumnName = "MODDATE"
 				ChangedOn.Type = GetType(System.DateTime)
-				ChangedOn.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Column
+				ChangedOn.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				ChangedOn.Caption = "Modified on"
 				ChangedOn.IsValueType = True
 				ChangedOn.IsNumberGeneratedUpfront = False
 				ChangedOn.Unicode = False
 				ChangedOn.TypeRef = "datetime"
-				ChangedOn.AccessModifier = AccessModifiers.ReadOnly
+				ChangedOn.AccessModifier = AccessModifiers.Public
 			sch.Add(ChangedOn)
 			Dim ConcurrencyId As LongValuePropertyInfo = New LongValuePropertyInfo()
 				ConcurrencyId.Name = "ConcurrencyId"
 				ConcurrencyId.ColumnName = "CONCURRENCY_ID"
 				ConcurrencyId.Type = GetType(System.Int64)
-				ConcurrencyId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Column
+				ConcurrencyId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				ConcurrencyId.Caption = "Concurrency ID"
 				ConcurrencyId.IsValueType = True
 				ConcurrencyId.IsNumberGeneratedUpfront = False
 				ConcurrencyId.Unicode = False
 				ConcurrencyId.TypeRef = "CONCURRENCY_ID"
-				ConcurrencyId.AccessModifier = AccessModifiers.ReadOnly
+				ConcurrencyId.AccessModifier = AccessModifiers.Public
 				' The range is 0 to 999999999999 (twelve nines). That is far below the Int64
 				' maximum, so the declared Type does not limit it.
 				ConcurrencyId.MinValue = 0
@@ -373,13 +373,13 @@ Namespace ApplicationInfo
 				HelpText.Name = "HelpText"
 				HelpText.ColumnName = "HELP_TEXT"
 				HelpText.Type = GetType(System.String)
-				HelpText.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Column
+				HelpText.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				HelpText.Caption = "Help Text"
 				HelpText.IsValueType = True
 				HelpText.IsNumberGeneratedUpfront = False
 				HelpText.Unicode = False
 				HelpText.TypeRef = "COMMENTS_LONG"
-				HelpText.AccessModifier = AccessModifiers.ReadOnly
+				HelpText.AccessModifier = AccessModifiers.Public
 				' HELP_TEXT allows up to 2000 characters, much longer than the 50-character region
 				' description.
 				HelpText.MaxLength = 2000
@@ -388,7 +388,7 @@ Namespace ApplicationInfo
 				Language.Name = "Language"
 				Language.ColumnName = "LANGUAGE"
 				Language.Type = GetType(System.String)
-				Language.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Column
+				Language.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				Language.Caption = "Language"
 				Language.IsValueType = True
 				Language.IsRequired = True
@@ -398,28 +398,28 @@ Namespace ApplicationInfo
 				Language.IsNumberGeneratedUpfront = False
 				Language.Unicode = False
 				Language.TypeRef = "LANGUAGE_CODE"
-				Language.AccessModifier = AccessModifiers.ReadOnly
+				Language.AccessModifier = AccessModifiers.Public
 				Language.MaxLength = 6
 			sch.Add(Language)
 			Dim RegionDescription As StringValuePropertyInfo = New StringValuePropertyInfo()
 				RegionDescription.Name = "RegionDescription"
 				RegionDescription.ColumnName = "REGION_DESCRIPTION"
 				RegionDescription.Type = GetType(System.String)
-				RegionDescription.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Column
+				RegionDescription.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				RegionDescription.Caption = "Description"
 				RegionDescription.IsValueType = True
 				RegionDescription.IsRequired = True
 				RegionDescription.IsNumberGeneratedUpfront = False
 				RegionDescription.Unicode = False
 				RegionDescription.TypeRef = "MEDIUM_DESCRIPTION"
-				RegionDescription.AccessModifier = AccessModifiers.ReadOnly
+				RegionDescription.AccessModifier = AccessModifiers.Public
 				RegionDescription.MaxLength = 50
 			sch.Add(RegionDescription)
 			Dim RegionName As StringValuePropertyInfo = New StringValuePropertyInfo()
 				RegionName.Name = "RegionName"
 				RegionName.ColumnName = "REGION_NAME"
 				RegionName.Type = GetType(System.String)
-				RegionName.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Column
+				RegionName.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				RegionName.Caption = "Region"
 				RegionName.IsValueType = True
 				RegionName.IsRequired = True
@@ -428,7 +428,7 @@ Namespace ApplicationInfo
 				RegionName.IsNumberGeneratedUpfront = False
 				RegionName.Unicode = False
 				RegionName.TypeRef = "FORM_NAME"
-				RegionName.AccessModifier = AccessModifiers.ReadOnly
+				RegionName.AccessModifier = AccessModifiers.Public
 				RegionName.MaxLength = 40
 			sch.Add(RegionName)
 			' The schema is registered only after all nine properties have been added, so it is

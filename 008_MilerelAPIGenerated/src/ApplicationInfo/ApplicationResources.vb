@@ -192,7 +192,7 @@ Public Class ApplicationResources
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsRequired = True
@@ -210,7 +210,7 @@ Public Class ApplicationResources
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True
@@ -229,7 +229,7 @@ Public Class ApplicationResources
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -246,7 +246,7 @@ Public Class ApplicationResources
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -261,7 +261,7 @@ Public Class ApplicationResources
             .Name = "Command"
             .ColumnName = "COMMAND"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Command"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -278,7 +278,7 @@ Public Class ApplicationResources
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsRequired = True
@@ -298,7 +298,7 @@ Public Class ApplicationResources
             .Name = "Description"
             .ColumnName = "DESCRIPTION"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -315,7 +315,7 @@ Public Class ApplicationResources
             .Name = "FileName"
             .ColumnName = "FILE_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "File Name"
             .IsValueType = True
             .IsRequired = True
@@ -335,7 +335,7 @@ Public Class ApplicationResources
             .Name = "FixedNameFlag"
             .ColumnName = "FIXED_NAME_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Fixed Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -351,7 +351,7 @@ Public Class ApplicationResources
             .Name = "OverridableFlag"
             .ColumnName = "OVERRIDABLE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Overridable"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -367,7 +367,7 @@ Public Class ApplicationResources
             .Name = "ResourceId"
             .ColumnName = "RESOURCE_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Resource Id"
             ' ResourceId is the only key column, so it is the value Fill filters on. It is the
             ' only property numbered upfront and cannot change on update.
@@ -391,7 +391,7 @@ Public Class ApplicationResources
             .Name = "Subfolder"
             .ColumnName = "SUBFOLDER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subfolder"
             .IsValueType = True
             .IsReadOnly.OnUpdate = True
@@ -410,7 +410,7 @@ Public Class ApplicationResources
             .Name = "SystemFlag"
             .ColumnName = "SYSTEM_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "System"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -426,7 +426,7 @@ Public Class ApplicationResources
             .Name = "TooltipText"
             .ColumnName = "TOOLTIP_TEXT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Tooltip Text"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -443,7 +443,7 @@ Public Class ApplicationResources
             .Name = "UploadRoot"
             .ColumnName = "UPLOAD_ROOT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Upload Resource Type"
             .IsValueType = True
             .IsRequired = True
@@ -468,7 +468,7 @@ Public Class ApplicationResources
             .Name = "UserFriendlyName"
             .ColumnName = "USER_FRIENDLY_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "User Friendly Name"
             .IsValueType = True
             .PropertySequenceNumber = 4
@@ -488,7 +488,7 @@ Public Class ApplicationResources
             .Name = "ImageResizeCode"
             .ColumnName = "IMAGE_RESIZE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Image Resize"
             .IsValueType = True
             .PropertySequenceNumber = 6
@@ -509,7 +509,7 @@ Public Class ApplicationResources
             .Name = "ResourceTypeCode"
             .ColumnName = "RESOURCE_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Resource Type"
             .IsValueType = True
             ' A resource type code is required, but an image resize code is not.
@@ -528,7 +528,7 @@ Public Class ApplicationResources
         With FullLocalPathProp
             .Name = "FullLocalPath"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Full Local Path"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Protected
@@ -541,7 +541,7 @@ Public Class ApplicationResources
         With IsFileUploadRequiredProp
             .Name = "IsFileUploadRequired"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Is File Upload Required"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Protected

@@ -36,7 +36,7 @@ Public Class ApplicationSchemaDefinitions
         If Name.Length = 0 Then
             Name = "ApplicationSchemaDefinitions"
         End If
-        MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Application
+        MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ApplicationInfo
         ' _List and _Item must be set before their API types are resolved from them on the next
         ' lines.
         _List = GetType(ApplicationSchemaDefinitions)
@@ -163,7 +163,7 @@ Public Class ApplicationSchemaDefinitions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 20
         End With
         oSchema.Add(oAddedBy)
@@ -180,7 +180,7 @@ Public Class ApplicationSchemaDefinitions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         oSchema.Add(oAddedOn)
 
@@ -195,7 +195,7 @@ Public Class ApplicationSchemaDefinitions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 20
         End With
         oSchema.Add(oChangedBy)
@@ -211,7 +211,7 @@ Public Class ApplicationSchemaDefinitions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         oSchema.Add(oChangedOn)
 
@@ -226,7 +226,7 @@ Public Class ApplicationSchemaDefinitions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The upper bound 999999999999 is above Int32.MaxValue (2147483647), which is why this
             ' property is Int64.
             .MinValue = 0
@@ -245,7 +245,7 @@ Public Class ApplicationSchemaDefinitions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         oSchema.Add(oCustomFlag)
 
@@ -261,7 +261,7 @@ Public Class ApplicationSchemaDefinitions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 255
         End With
         oSchema.Add(oObjectDescription)
@@ -281,7 +281,7 @@ Public Class ApplicationSchemaDefinitions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "TABLE_VIEW_NAME"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 30
         End With
         oSchema.Add(oObjectName)
@@ -298,7 +298,7 @@ Public Class ApplicationSchemaDefinitions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_TYPE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 24
         End With
         oSchema.Add(oObjectType)
@@ -315,7 +315,7 @@ Public Class ApplicationSchemaDefinitions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "text"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 16
         End With
         oSchema.Add(oPurpose)
@@ -332,7 +332,7 @@ Public Class ApplicationSchemaDefinitions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 254
         End With
         oSchema.Add(oUsedByModules)

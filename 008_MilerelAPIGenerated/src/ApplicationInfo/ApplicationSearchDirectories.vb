@@ -249,14 +249,14 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' The column is non-Unicode varchar, so the 8000 limit counts single-byte
                 ' characters. The other text columns use the same limit.
@@ -268,14 +268,14 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 ' Date.Today is read once, when the schema is built, so every new row defaults to
                 ' the date of that moment; a process still running after midnight keeps the
                 ' earlier date until the schema is built again.
@@ -287,7 +287,7 @@ Namespace ApplicationInfo
                 .Name = "ApplicationSearchDirectoryId"
                 .ColumnName = "APP_SEARCH_DIRECTORY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Application Search Directory Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -297,7 +297,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef =  "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 ' The id is range-checked to at most twelve digits either way: -999999999999 to
                 ' 999999999999.
                 .MinValue = -999999999999
@@ -309,14 +309,14 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 ' Unlike AddedBy and AddedOn, the change stamps are not marked required.
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -326,13 +326,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
             End With
             newSchema.Add(ChangedOn)
             Dim Description As New StringValuePropertyInfo
@@ -340,7 +340,7 @@ Namespace ApplicationInfo
                 .Name = "Description"
                 .ColumnName = "DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 ' Description is required, but MinLength 0 still admits an empty string.
@@ -348,7 +348,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -358,13 +358,13 @@ Namespace ApplicationInfo
                 .Name = "SearchResultReturnType"
                 .ColumnName = "SEARCH_RESULT_RETURN_TYPE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Search Result Return Type"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -374,7 +374,7 @@ Namespace ApplicationInfo
                 .Name = "SearchTerm1"
                 .ColumnName = "SEARCH_TERM1"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Search Term1"
                 .IsValueType = True
                 ' SearchTerm1 is required, while terms 2 and 3 and all three object types may stay
@@ -383,7 +383,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -393,13 +393,13 @@ Namespace ApplicationInfo
                 .Name = "SearchTerm1ObjectType"
                 .ColumnName = "SEARCH_TERM1_OBJECT_TYPE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Search Term1 Object Type"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -409,13 +409,13 @@ Namespace ApplicationInfo
                 .Name = "SearchTerm2"
                 .ColumnName = "SEARCH_TERM2"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Search Term2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -425,13 +425,13 @@ Namespace ApplicationInfo
                 .Name = "SearchTerm2ObjectType"
                 .ColumnName = "SEARCH_TERM2_OBJECT_TYPE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Search Term2 Object Type"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -441,13 +441,13 @@ Namespace ApplicationInfo
                 .Name = "SearchTerm3"
                 .ColumnName = "SEARCH_TERM3"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Search Term3"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -457,13 +457,13 @@ Namespace ApplicationInfo
                 .Name = "SearchTerm3ObjectType"
                 .ColumnName = "SEARCH_TERM3_OBJECT_TYPE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Search Term3 Object Type"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -477,13 +477,13 @@ Namespace ApplicationInfo
                 .Name = "SearchTerm1TypeCode"
                 .ColumnName = "SEARCH_TERM1_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Search Term1 Type"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Type", "SEARCH_TERM1_TYPE", False))
             End With
             newSchema.Add(SearchTerm1TypeCode)
@@ -496,12 +496,12 @@ Namespace ApplicationInfo
                 .Name = "SearchTerm2TypeCode"
                 .ColumnName = "SEARCH_TERM2_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Search Term2 Type"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Type", "SEARCH_TERM2_TYPE", False))
             End With
             newSchema.Add(SearchTerm2TypeCode)
@@ -513,12 +513,12 @@ Namespace ApplicationInfo
                 .Name = "SearchTerm3TypeCode"
                 .ColumnName = "SEARCH_TERM3_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Search Term3 Type"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
             End With
             newSchema.Add(SearchTerm3TypeCode)
 

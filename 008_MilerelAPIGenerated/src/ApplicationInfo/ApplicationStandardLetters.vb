@@ -314,13 +314,13 @@ Namespace ApplicationInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Property
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Is Active?"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' New letters start inactive until ActiveFlag is set to True.
                 .DefaultValue = False
             End With
@@ -332,7 +332,7 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Property
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required and limited to 20 characters, the same limit as ChangedBy;
@@ -341,7 +341,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             s.Add(AddedBy)
@@ -352,13 +352,13 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Property
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             s.Add(AddedOn)
 
@@ -368,13 +368,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Property
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             s.Add(ChangedBy)
@@ -385,13 +385,13 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Property
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             s.Add(ChangedOn)
 
@@ -401,13 +401,13 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Int64)
-                .PropertyType = PropertyTypeEnum.Property
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID No"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' The range runs from 0 to 999,999,999,999, which is 12 digits. That exceeds
                 ' Int32's maximum of 2,147,483,647, which is why the type is Int64.
                 .MinValue = 0
@@ -421,7 +421,7 @@ Namespace ApplicationInfo
                 .Name = "FileName"
                 .ColumnName = "FILE_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Property
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "File Name"
                 .IsValueType = True
                 ' FileName is required and capped at 40 characters.
@@ -429,7 +429,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FILE_NAME"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 40
             End With
             s.Add(FileName)
@@ -440,7 +440,7 @@ Namespace ApplicationInfo
                 .Name = "LetterDescription"
                 .ColumnName = "LETTER_DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Property
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsRequired = True
@@ -450,7 +450,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "LONG_DESCRIPTION"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' LetterDescription allows up to 255 characters, the longest of the string columns
                 ' here.
                 .MaxLength = 255
@@ -463,7 +463,7 @@ Namespace ApplicationInfo
                 .Name = "LetterId"
                 .ColumnName = "LETTER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Property
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Letter ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -479,7 +479,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' MinLength 0 places no lower bound on the length of the value; the upper bound is
                 ' 24 characters.
                 .MinLength = 0
@@ -493,7 +493,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Property
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 ' OrganizationId is key part 2. It shares TypeRef "ORG" and the 8-character limit
@@ -504,7 +504,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -516,7 +516,7 @@ Namespace ApplicationInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Property
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsReadOnly.OnUpdate = True
@@ -525,7 +525,7 @@ Namespace ApplicationInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -537,14 +537,14 @@ Namespace ApplicationInfo
                 .Name = "PersonalizedFlag"
                 .ColumnName = "PERSONALIZED_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Property
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Is Personalized?"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             s.Add(PersonalizedFlag)
@@ -555,13 +555,13 @@ Namespace ApplicationInfo
                 .Name = "UpdateLastUsedAcsFlag"
                 .ColumnName = "UPDATE_LAST_USED_ACS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Property
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "UpdateLastUsedAcsFlag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             s.Add(UpdateLastUsedAcsFlag)
@@ -576,7 +576,7 @@ Namespace ApplicationInfo
                 .Name = "LetterTypeCode"
                 .ColumnName = "LETTER_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Reference
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Letter Type"
                 .IsValueType = True
                 .IsRequired = True
@@ -586,7 +586,7 @@ Namespace ApplicationInfo
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "Subsystem", True))
                 .Parameters.Add(New CodeParameter("Type", "LETTER_TYPE", False))
             End With
@@ -600,14 +600,14 @@ Namespace ApplicationInfo
                 .Name = "Subsystem"
                 .ColumnName = "SUBSYSTEM"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Reference
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Subsystem"
                 .IsValueType = True
                 .IsRequired = True
                 .IsReadOnly.OnUpdate = True
                 .Unicode = False
                 .TypeRef = "SUBSYSTEM_CODE"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' A new letter starts in subsystem "APP" unless another value is set.
                 .DefaultValue = "APP"
             End With
@@ -621,13 +621,13 @@ Namespace ApplicationInfo
                 .Name = "ViewName"
                 .ColumnName = "VIEW_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Reference
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "View Name"
                 .IsValueType = True
                 .IsReadOnly.OnUpdate = True
                 .Unicode = False
                 .TypeRef = "TABLE_VIEW_NAME"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("APPLICATION", "MRM004", False))
             End With
             s.Add(ViewName)

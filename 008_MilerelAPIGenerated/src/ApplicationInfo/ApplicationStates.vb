@@ -39,7 +39,7 @@ Namespace ApplicationInfo
 			If (Me.Name.Length = 0) Then Me.Name = "ApplicationStates"
 
 
-			MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Contacts
+			MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ApplicationInfo
 			_List = GetType(ApplicationStates)
 			' The concrete list and item types are looked up through [Global].App from these types
 			' rather than used directly.
@@ -244,7 +244,7 @@ Namespace ApplicationInfo
 				.Name = "ActiveFlag"
 				.ColumnName = "ACTIVE_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Active"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -264,7 +264,7 @@ Namespace ApplicationInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				' AddedBy is required, while ChangedBy is not. A new record needs an adding user
@@ -284,7 +284,7 @@ Namespace ApplicationInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -300,7 +300,7 @@ Namespace ApplicationInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -317,7 +317,7 @@ Namespace ApplicationInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -334,7 +334,7 @@ Namespace ApplicationInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -355,7 +355,7 @@ Namespace ApplicationInfo
 				.Name = "StateCode"
 				.ColumnName = "STATE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "State"
 				.IsValueType = True
 				.IsRequired = True
@@ -379,7 +379,7 @@ Namespace ApplicationInfo
 				.Name = "StateDescription"
 				.ColumnName = "STATE_DESCR"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Description"
 				.IsValueType = True
 				.IsRequired = True
@@ -406,7 +406,7 @@ Namespace ApplicationInfo
 				.Type = GetType(String)
 				' Census division is a code property resolved through AppCodeLookup. The two
 				' parameters below restrict the lookup to subsystem ADR and type CENSUS_DIVISION.
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Fabricated
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Census Division"
 				.IsValueType = True
 				.Unicode = False
@@ -426,7 +426,7 @@ Namespace ApplicationInfo
 				.Type = GetType(String)
 				' Same lookup as census division, but the Type parameter selects CENSUS_REGION
 				' codes.
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Fabricated
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Census Region"
 				.IsValueType = True
 				.Unicode = False
@@ -447,7 +447,7 @@ Namespace ApplicationInfo
 				.Name = "CountryCode"
 				.ColumnName = "COUNTRY_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Fabricated
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Country"
 				.IsValueType = True
 				.IsRequired = True

@@ -178,7 +178,7 @@ Namespace ApplicationInfo
 			.Name = "AccessPointCode"
 			.ColumnName = "ACCESSPOINT_CODE"
 			.Type = GetType(String)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Access Point Code"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -199,7 +199,7 @@ Namespace ApplicationInfo
 			.Name = "ActiveFlag"
 			.ColumnName = "ACTIVE_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Active"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -217,7 +217,7 @@ Namespace ApplicationInfo
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Added by"
 			.IsValueType = True
 			' Required on every entry. The matching ChangedBy column is optional.
@@ -235,7 +235,7 @@ Namespace ApplicationInfo
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(DateTime)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Added on"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -250,7 +250,7 @@ Namespace ApplicationInfo
 			.Name = "AutoPopulateFlag"
 			.ColumnName = "AUTO_POPULATE_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Auto Populate Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -266,7 +266,7 @@ Namespace ApplicationInfo
 			.Name = "AvailableToWebFlag"
 			.ColumnName = "AVAILABLE_TO_WEB_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Available To Web"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -282,7 +282,7 @@ Namespace ApplicationInfo
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Modified by"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -298,7 +298,7 @@ Namespace ApplicationInfo
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(DateTime)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Modified on"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -313,7 +313,7 @@ Namespace ApplicationInfo
 			.Name = "Code"
 			.ColumnName = "CODE"
 			.Type = GetType(String)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Code"
 			.IsValueType = True
 			.IsRequired = True
@@ -331,7 +331,7 @@ Namespace ApplicationInfo
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Concurrency ID"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -349,7 +349,7 @@ Namespace ApplicationInfo
 			.Name = "Description"
 			.ColumnName = "DESCR"
 			.Type = GetType(String)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Description"
 			.IsValueType = True
 			.IsRequired = True
@@ -366,7 +366,7 @@ Namespace ApplicationInfo
 			.Name = "DisplayOrder"
 			.ColumnName = "DISPLAY_ORDER"
 			.Type = GetType(Integer)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Display Order"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -381,7 +381,7 @@ Namespace ApplicationInfo
 			.Name = "Option1"
 			.ColumnName = "OPTION_1"
 			.Type = GetType(String)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Option 1"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -397,7 +397,7 @@ Namespace ApplicationInfo
 			.Name = "Option2"
 			.ColumnName = "OPTION_2"
 			.Type = GetType(String)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Option 2"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -413,7 +413,7 @@ Namespace ApplicationInfo
 			.Name = "Option3"
 			.ColumnName = "OPTION_3"
 			.Type = GetType(String)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Option 3"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -429,7 +429,7 @@ Namespace ApplicationInfo
 			.Name = "ScreenRestriction"
 			.ColumnName = "SCREEN_RESTRICTION"
 			.Type = GetType(String)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Screen Security"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -445,7 +445,7 @@ Namespace ApplicationInfo
 			.Name = "StatusChangeDate"
 			.ColumnName = "STATUS_CHANGE_DATE"
 			.Type = GetType(DateTime)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Status Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -460,7 +460,7 @@ Namespace ApplicationInfo
 			.Name = "Subcode"
 			.ColumnName = "SUBCODE"
 			.Type = GetType(String)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Sub-Code"
 			.IsValueType = True
 			.IsRequired = True
@@ -479,7 +479,7 @@ Namespace ApplicationInfo
 			.Name = "Subsystem"
 			.ColumnName = "SUBSYSTEM"
 			.Type = GetType(String)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Subsystem"
 			.IsValueType = True
 			.IsRequired = True
@@ -503,7 +503,7 @@ Namespace ApplicationInfo
 			.Name = "Type"
 			.ColumnName = "TYPE"
 			.Type = GetType(String)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "Type"
 			.IsValueType = True
 			.IsRequired = True
@@ -522,7 +522,7 @@ Namespace ApplicationInfo
 			.Name = "UserInstruction"
 			.ColumnName = "USER_INSTRUCTION"
 			.Type = GetType(String)
-			.PropertyType = Enumerations.PropertyTypeEnum.ValueType
+			.PropertyType = Enumerations.PropertyTypeEnum.Value
 			.Caption = "User Instruction"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False

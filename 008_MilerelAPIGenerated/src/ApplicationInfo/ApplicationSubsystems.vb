@@ -240,13 +240,13 @@ Public Class ApplicationSubsystems
             .Name = "ActiveFlag"
             .ColumnName = "ACTIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Active"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         oSchema.Add(oActiveFlag)
 
@@ -255,7 +255,7 @@ Public Class ApplicationSubsystems
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
             ' AddedBy is required but ChangedBy is not, so a row can exist before it is ever
@@ -264,7 +264,7 @@ Public Class ApplicationSubsystems
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 20
         End With
         oSchema.Add(oAddedBy)
@@ -274,13 +274,13 @@ Public Class ApplicationSubsystems
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         oSchema.Add(oAddedOn)
 
@@ -289,13 +289,13 @@ Public Class ApplicationSubsystems
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 20
         End With
         oSchema.Add(oChangedBy)
@@ -305,13 +305,13 @@ Public Class ApplicationSubsystems
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         oSchema.Add(oChangedOn)
 
@@ -320,13 +320,13 @@ Public Class ApplicationSubsystems
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Int64)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The range 0 to 999999999999 (twelve nines) needs Int64, since it exceeds
             ' Int32.MaxValue of 2147483647.
             .MinValue = 0
@@ -339,13 +339,13 @@ Public Class ApplicationSubsystems
             .Name = "FinancialFlag"
             .ColumnName = "FINANCIAL_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Financial"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         oSchema.Add(oFinancialFlag)
 
@@ -354,13 +354,13 @@ Public Class ApplicationSubsystems
             .Name = "LicenseKey"
             .ColumnName = "LICENSE_KEY"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "License Key"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 60
         End With
         oSchema.Add(oLicenseKey)
@@ -370,13 +370,13 @@ Public Class ApplicationSubsystems
             .Name = "PayPriority"
             .ColumnName = "PAY_PRIORITY"
             .Type = GetType(Int32)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Pay Priority"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' PayPriority accepts -9 through 99, so negative priorities are valid values.
             .MinValue = -9
             .MaxValue = 99
@@ -388,13 +388,13 @@ Public Class ApplicationSubsystems
             .Name = "ProductFlag"
             .ColumnName = "PRODUCT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         oSchema.Add(oProductFlag)
 
@@ -403,13 +403,13 @@ Public Class ApplicationSubsystems
             .Name = "SalesCommunicationEnabledFlag"
             .ColumnName = "SALES_COMM_ENABLED_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Enable Sales Communication"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Only this flag declares a default. The other YES_NO flags rely on whatever the base
             ' supplies.
             .DefaultValue = False
@@ -421,7 +421,7 @@ Public Class ApplicationSubsystems
             .Name = "Subsystem"
             .ColumnName = "SUBSYSTEM"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subsystem"
             .IsValueType = True
             .IsRequired = True
@@ -431,7 +431,7 @@ Public Class ApplicationSubsystems
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUBSYSTEM_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Values longer than four characters exceed the key column limit defined here.
             .MaxLength = 4
         End With
@@ -442,14 +442,14 @@ Public Class ApplicationSubsystems
             .Name = "SubsystemName"
             .ColumnName = "SUBSYSTEM_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 40
         End With
         oSchema.Add(oSubsystemName)

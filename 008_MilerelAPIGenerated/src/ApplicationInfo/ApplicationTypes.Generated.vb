@@ -59,7 +59,7 @@ Namespace ApplicationInfo
                 Me.Name = "ApplicationTypes"
             End If
 
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.APIBusinessObjects
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ApplicationInfo
             _List = GetType(ApplicationInfo.ApplicationTypes)
             ' _List and _Item hold the interface types. _ListType and _ItemType are the concrete
             ' types App maps them to, and PropertyDescriptors resolves the item type the same way.
@@ -237,7 +237,7 @@ Namespace ApplicationInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -247,7 +247,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "YES_NO"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' New entries are active unless the caller clears the flag.
                 .DefaultValue = True
             End With
@@ -260,7 +260,7 @@ Namespace ApplicationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required and limited to 20 characters. ChangedBy has the same length
@@ -272,7 +272,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "USER_ID"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             Schema.Add(propAddedBy)
@@ -284,7 +284,7 @@ Namespace ApplicationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 ' value property business rules
@@ -293,7 +293,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "datetime"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             Schema.Add(propAddedOn)
 
@@ -304,7 +304,7 @@ Namespace ApplicationInfo
                 .Name = "AllowImageFlag"
                 .ColumnName = "ALLOW_IMAGE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Allow Image"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -314,7 +314,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "YES_NO"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             Schema.Add(propAllowImageFlag)
@@ -326,7 +326,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 ' value property business rules
@@ -335,7 +335,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "USER_ID"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             Schema.Add(propChangedBy)
@@ -347,7 +347,7 @@ Namespace ApplicationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 ' value property business rules
@@ -356,7 +356,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "datetime"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             Schema.Add(propChangedOn)
 
@@ -367,7 +367,7 @@ Namespace ApplicationInfo
                 .Name = "CodeLength"
                 .ColumnName = "CODE_LENGTH"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Code Length"
                 .IsValueType = True
                 .IsRequired = True
@@ -377,7 +377,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "numeric"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The default of 24 equals MaxValue, so a new entry starts at the upper bound. The
                 ' allowed range is 0 to 24 inclusive.
                 .DefaultValue = 24
@@ -393,7 +393,7 @@ Namespace ApplicationInfo
                 .Name = "CodeOption1Caption"
                 .ColumnName = "CODE_OPTION_1_CAPTION"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Code Option 1"
                 .IsValueType = True
                 ' value property business rules
@@ -402,7 +402,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "COLUMN_CAPTION"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 30
             End With
             Schema.Add(propCodeOption1Caption)
@@ -414,7 +414,7 @@ Namespace ApplicationInfo
                 .Name = "CodeOption1RequiredFlag"
                 .ColumnName = "CODE_OPTION_1_REQD_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Code Option 1 Required"
                 .IsValueType = True
                 ' value property business rules
@@ -423,7 +423,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "YES_NO"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             Schema.Add(propCodeOption1RequiredFlag)
@@ -435,7 +435,7 @@ Namespace ApplicationInfo
                 .Name = "CodeOption2Caption"
                 .ColumnName = "CODE_OPTION_2_CAPTION"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Code Option 2"
                 .IsValueType = True
                 ' value property business rules
@@ -444,7 +444,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "COLUMN_CAPTION"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 30
             End With
             Schema.Add(propCodeOption2Caption)
@@ -456,7 +456,7 @@ Namespace ApplicationInfo
                 .Name = "CodeOption2RequiredFlag"
                 .ColumnName = "CODE_OPTION_2_REQD_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Code Option 2 Required"
                 .IsValueType = True
                 ' value property business rules
@@ -465,7 +465,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "YES_NO"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             Schema.Add(propCodeOption2RequiredFlag)
@@ -477,7 +477,7 @@ Namespace ApplicationInfo
                 .Name = "CodeOption3Caption"
                 .ColumnName = "CODE_OPTION_3_CAPTION"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Code Option 3"
                 .IsValueType = True
                 ' value property business rules
@@ -486,7 +486,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "COLUMN_CAPTION"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 30
             End With
             Schema.Add(propCodeOption3Caption)
@@ -498,7 +498,7 @@ Namespace ApplicationInfo
                 .Name = "CodeOption3RequiredFlag"
                 .ColumnName = "CODE_OPTION_3_REQD_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Code Option 3 Required"
                 .IsValueType = True
                 ' value property business rules
@@ -507,7 +507,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "YES_NO"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             Schema.Add(propCodeOption3RequiredFlag)
@@ -519,7 +519,7 @@ Namespace ApplicationInfo
                 .Name = "CodeOption4Caption"
                 .ColumnName = "CODE_OPTION_4_CAPTION"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Code Option 4"
                 .IsValueType = True
                 ' value property business rules
@@ -528,7 +528,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "COLUMN_CAPTION"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' MinLength 0 permits an empty caption for options 4 to 6. Captions 1 to 3 set no
                 ' MinLength at all.
                 .MinLength = 0
@@ -543,7 +543,7 @@ Namespace ApplicationInfo
                 .Name = "CodeOption4RequiredFlag"
                 .ColumnName = "CODE_OPTION_4_REQD_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Code Option 4 Required"
                 .IsValueType = True
                 ' value property business rules
@@ -552,7 +552,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "YES_NO"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             Schema.Add(propCodeOption4RequiredFlag)
@@ -564,7 +564,7 @@ Namespace ApplicationInfo
                 .Name = "CodeOption5Caption"
                 .ColumnName = "CODE_OPTION_5_CAPTION"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Code Option 5"
                 .IsValueType = True
                 ' value property business rules
@@ -573,7 +573,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "COLUMN_CAPTION"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 30
             End With
@@ -586,7 +586,7 @@ Namespace ApplicationInfo
                 .Name = "CodeOption5RequiredFlag"
                 .ColumnName = "CODE_OPTION_5_REQD_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Code Option 5 Required"
                 .IsValueType = True
                 ' value property business rules
@@ -595,7 +595,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "YES_NO"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             Schema.Add(propCodeOption5RequiredFlag)
@@ -607,7 +607,7 @@ Namespace ApplicationInfo
                 .Name = "CodeOption6Caption"
                 .ColumnName = "CODE_OPTION_6_CAPTION"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Code Option 6"
                 .IsValueType = True
                 ' value property business rules
@@ -616,7 +616,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "COLUMN_CAPTION"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 30
             End With
@@ -629,7 +629,7 @@ Namespace ApplicationInfo
                 .Name = "CodeOption6RequiredFlag"
                 .ColumnName = "CODE_OPTION_6_REQD_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Code Option 6 Required"
                 .IsValueType = True
                 ' value property business rules
@@ -638,7 +638,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "YES_NO"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             Schema.Add(propCodeOption6RequiredFlag)
@@ -650,7 +650,7 @@ Namespace ApplicationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 ' value property business rules
@@ -659,7 +659,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "CONCURRENCY_ID"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0L
                 ' The upper bound is twelve nines, well within Long. The L suffix keeps both
                 ' literals typed as Long.
@@ -674,7 +674,7 @@ Namespace ApplicationInfo
                 .Name = "Description"
                 .ColumnName = "DESCR"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 ' Description is required, limited to 50 characters and offered in advanced
@@ -687,7 +687,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "MEDIUM_DESCRIPTION"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 50
             End With
             Schema.Add(propDescription)
@@ -699,7 +699,7 @@ Namespace ApplicationInfo
                 .Name = "FixedCodesFlag"
                 .ColumnName = "FIXED_CODES_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Fixed Codes"
                 .IsValueType = True
                 ' Read-only on both insert and update, so FixedCodesFlag cannot be set through
@@ -713,7 +713,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "YES_NO"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             Schema.Add(propFixedCodesFlag)
@@ -725,7 +725,7 @@ Namespace ApplicationInfo
                 .Name = "Option1"
                 .ColumnName = "OPTION_1"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Option 1"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -735,7 +735,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "varchar"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 30
             End With
             Schema.Add(propOption1)
@@ -747,7 +747,7 @@ Namespace ApplicationInfo
                 .Name = "Option2"
                 .ColumnName = "OPTION_2"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Option 2"
                 .IsValueType = True
                 ' value property business rules
@@ -756,7 +756,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "varchar"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 30
             End With
             Schema.Add(propOption2)
@@ -768,7 +768,7 @@ Namespace ApplicationInfo
                 .Name = "Option3"
                 .ColumnName = "OPTION_3"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Option 3"
                 .IsValueType = True
                 ' value property business rules
@@ -777,7 +777,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "varchar"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 30
             End With
             Schema.Add(propOption3)
@@ -789,7 +789,7 @@ Namespace ApplicationInfo
                 .Name = "Option4"
                 .ColumnName = "OPTION_4"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Option 4"
                 .IsValueType = True
                 ' value property business rules
@@ -798,7 +798,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "varchar"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' Option4 to Option6 allow up to 8000 characters, while Option1 to Option3 allow
                 ' 30. Lowering these limits would reject values that are accepted now.
@@ -813,7 +813,7 @@ Namespace ApplicationInfo
                 .Name = "Option5"
                 .ColumnName = "OPTION_5"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Option 5"
                 .IsValueType = True
                 ' value property business rules
@@ -822,7 +822,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "varchar"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -835,7 +835,7 @@ Namespace ApplicationInfo
                 .Name = "Option6"
                 .ColumnName = "OPTION_6"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Option 6"
                 .IsValueType = True
                 ' value property business rules
@@ -844,7 +844,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "varchar"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -857,7 +857,7 @@ Namespace ApplicationInfo
                 .Name = "PrimaryCode"
                 .ColumnName = "PRIMARY_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Code"
                 .IsValueType = True
                 ' value property business rules
@@ -866,7 +866,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "CODE_CODE"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             Schema.Add(propPrimaryCode)
 
@@ -877,7 +877,7 @@ Namespace ApplicationInfo
                 .Name = "ScreenRestriction"
                 .ColumnName = "SCREEN_RESTRICTION"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Screen Security"
                 .IsValueType = True
                 ' value property business rules
@@ -886,7 +886,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "SCREEN_RESTRICTION"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 12
             End With
             Schema.Add(propScreenRestriction)
@@ -898,7 +898,7 @@ Namespace ApplicationInfo
                 .Name = "StatusChangeDate"
                 .ColumnName = "STATUS_CHANGE_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Status Date"
                 .IsValueType = True
                 ' Read-only on both insert and update, and no DefaultValue is given.
@@ -911,7 +911,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "datetime"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             Schema.Add(propStatusChangeDate)
 
@@ -922,7 +922,7 @@ Namespace ApplicationInfo
                 .Name = "SystemFlag"
                 .ColumnName = "SYSTEM_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "System"
                 .IsValueType = True
                 ' SystemFlag is read-only on both insert and update like FixedCodesFlag, so new
@@ -936,7 +936,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "YES_NO"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             Schema.Add(propSystemFlag)
@@ -948,7 +948,7 @@ Namespace ApplicationInfo
                 .Name = "Type"
                 .ColumnName = "TYPE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Type"
                 .IsValueType = True
                 .IsRequired = True
@@ -961,7 +961,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "CODE_TYPE"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 24
             End With
             Schema.Add(propType)
@@ -977,14 +977,14 @@ Namespace ApplicationInfo
                 .Type = GetType(String)
                 ' CodeProperty rather than GeneralProperty, so the value is checked against the
                 ' lookup named above.
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Image Resize"
                 .IsValueType = True
                 ' string value property buisness rules
                 .Unicode = False ' default value
                 .TypeRef = "CODE_CODE"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' These two parameters fix the lookup to Subsystem APP and Type IMAGE_RESIZE. The
                 ' allowed resize codes come from that one list whatever the entry's own Subsystem
                 ' is.
@@ -1004,7 +1004,7 @@ Namespace ApplicationInfo
                 .Name = "Subsystem"
                 .ColumnName = "SUBSYSTEM"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Subsystem"
                 .IsValueType = True
                 .IsRequired = True
@@ -1018,7 +1018,7 @@ Namespace ApplicationInfo
                 .Unicode = False ' default value
                 .TypeRef = "SUBSYSTEM_CODE"
                 ' value property object model business rules
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             Schema.Add(propSubsystem)
 

@@ -223,17 +223,17 @@ Public Class CertificationCustomerActivities
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization Id"
             .IsValueType = True
             .KeyPosition = 1
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = AccessModifiers.Read_Only
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
-            .Capitalization = CapitalizationRuleEnum.None
+            .Capitalization = CapitalizationRuleEnum.NoChange
         End With
 
         objSchema.Add(objPropInfoOrganizationId)
@@ -243,17 +243,17 @@ Public Class CertificationCustomerActivities
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .KeyPosition = 2
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = AccessModifiers.Read_Only
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
-            .Capitalization = CapitalizationRuleEnum.None
+            .Capitalization = CapitalizationRuleEnum.NoChange
         End With
 
         objSchema.Add(objPropInfoOrganizationUnitId)
@@ -263,21 +263,21 @@ Public Class CertificationCustomerActivities
             .Name = "MasterCustomerId"
             .ColumnName = "MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Master Customer Id"
             .IsValueType = True
             .KeyPosition = 4
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = AccessModifiers.Read_Only
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' The maximum length comes from the cached "CUS"/"CUSTOMER_ID_LENGTH" application
             ' parameter rather than a fixed number. Changing that setting changes this limit
             ' without a code change. The value is read with a fresh BusinessContext each time the
             ' schema is built.
             .MaxLength = GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue
-            .Capitalization = CapitalizationRuleEnum.None
+            .Capitalization = CapitalizationRuleEnum.NoChange
         End With
 
         objSchema.Add(objPropInfoMasterCustomerId)
@@ -287,14 +287,14 @@ Public Class CertificationCustomerActivities
             .Name = "SubcustomerId"
             .ColumnName = "SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subcustomer Id"
             .IsValueType = True
             .KeyPosition = 5
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = AccessModifiers.Read_Only
+            .AccessModifier = AccessModifiers.Public
             ' SubcustomerId is limited to 0 through 999.
             .MinValue = 0
             .MaxValue = 999
@@ -307,13 +307,13 @@ Public Class CertificationCustomerActivities
             .Name = "RegistrationDate"
             .ColumnName = "REGISTRATION_DATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Registration Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Read_Only
+            .AccessModifier = AccessModifiers.Public
         End With
 
         objSchema.Add(objPropInfoRegistrationDate)
@@ -323,13 +323,13 @@ Public Class CertificationCustomerActivities
             .Name = "CertificationActivityDate"
             .ColumnName = "CRT_ACTIVITY_DATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Certification Activity Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Read_Only
+            .AccessModifier = AccessModifiers.Public
         End With
 
         objSchema.Add(objPropInfoCertificationActivityDate)
@@ -339,16 +339,16 @@ Public Class CertificationCustomerActivities
             .Name = "Comments"
             .ColumnName = "COMMENTS"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Comments"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = AccessModifiers.Read_Only
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
-            .Capitalization = CapitalizationRuleEnum.None
+            .Capitalization = CapitalizationRuleEnum.NoChange
         End With
 
         objSchema.Add(objPropInfoComments)
@@ -358,16 +358,16 @@ Public Class CertificationCustomerActivities
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Read_Only
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = CapitalizationRuleEnum.None
+            .Capitalization = CapitalizationRuleEnum.NoChange
         End With
 
         objSchema.Add(objPropInfoAddedBy)
@@ -377,13 +377,13 @@ Public Class CertificationCustomerActivities
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Read_Only
+            .AccessModifier = AccessModifiers.Public
             ' The default is taken once, when the schema is built, so it is the server date at
             ' that moment, not when a record is added. .Date drops the time of day, so a server
             ' time of 14:35 gives midnight of the same day.
@@ -397,16 +397,16 @@ Public Class CertificationCustomerActivities
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Read_Only
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = CapitalizationRuleEnum.None
+            .Capitalization = CapitalizationRuleEnum.NoChange
         End With
 
         objSchema.Add(objPropInfoChangedBy)
@@ -416,13 +416,13 @@ Public Class CertificationCustomerActivities
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Read_Only
+            .AccessModifier = AccessModifiers.Public
         End With
 
         objSchema.Add(objPropInfoChangedOn)
@@ -432,13 +432,13 @@ Public Class CertificationCustomerActivities
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.Read_Only
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             .MinValue = 0
             ' The maximum is twelve nines, which is beyond the Integer range, so this property is
@@ -453,14 +453,14 @@ Public Class CertificationCustomerActivities
             .Name = "ApplicationDate"
             .ColumnName = "APPLICATION_DATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Application Date"
             .IsValueType = True
             .KeyPosition = 6
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Read_Only
+            .AccessModifier = AccessModifiers.Public
         End With
 
         objSchema.Add(objPropInfoApplicationDate)
@@ -478,7 +478,7 @@ Public Class CertificationCustomerActivities
             .KeyPosition = 3
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Read_Only
+            .AccessModifier = AccessModifiers.Public
             ' The certification code list depends on the record's OrganizationId and
             ' OrganizationUnitId, so those two must be set before a code can be looked up.
             .Parameters.Add(New CodeParameter("OrganizationId", "OrganizationId", True))
@@ -500,7 +500,7 @@ Public Class CertificationCustomerActivities
             .KeyPosition = 7
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Read_Only
+            .AccessModifier = AccessModifiers.Public
             ' The activity code list uses the fixed Subsystem "CRT" and Type "ACTIVITY", not
             ' values taken from the record.
             .Parameters.Add(New CodeParameter("Subsystem", "CRT", False))

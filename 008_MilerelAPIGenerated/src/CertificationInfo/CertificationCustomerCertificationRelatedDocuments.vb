@@ -193,14 +193,14 @@ Namespace CertificationInfo
 				.Name = "CertificationCustomerRelatedDocumentId"
 				.ColumnName = "CRT_CUS_RELATED_DOC_ID"
 				.Type = GetType(System.DateTime)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Certification Customer Related Document Id"
 				.IsValueType = True
 				.KeyPosition = 1
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 			End With
 			s.Add(p)
 
@@ -209,17 +209,17 @@ Namespace CertificationInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(System.String)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				.IsValueType = True
 				.KeyPosition = 2
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
-				.Capitalization = CODE.CapitalizationRuleEnum.Leave
+				.Capitalization = CODE.CapitalizationRuleEnum.NoChange
 			End With
 			s.Add(p1)
 
@@ -228,17 +228,17 @@ Namespace CertificationInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(System.String)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.KeyPosition = 3
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
-				.Capitalization = CODE.CapitalizationRuleEnum.Leave
+				.Capitalization = CODE.CapitalizationRuleEnum.NoChange
 			End With
 			s.Add(p2)
 
@@ -247,20 +247,20 @@ Namespace CertificationInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(System.String)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Master Customer Id"
 				.IsValueType = True
 				.KeyPosition = 5
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 				.MinLength = 0
 				' The maximum length is read from the cached CUS/CUSTOMER_ID_LENGTH application
 				' parameter each time the schema is built. CInt throws if the stored value is not
 				' numeric.
 				.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-				.Capitalization = CODE.CapitalizationRuleEnum.Leave
+				.Capitalization = CODE.CapitalizationRuleEnum.NoChange
 			End With
 			s.Add(p3)
 
@@ -269,14 +269,14 @@ Namespace CertificationInfo
 				.Name = "SubcustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(System.Int32)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Subcustomer Id"
 				.IsValueType = True
 				.KeyPosition = 6
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 				' Sub-customer numbers are limited to 0 through 999.
 				.MinValue = 0
 				.MaxValue = 999
@@ -288,14 +288,14 @@ Namespace CertificationInfo
 				.Name = "ApplicationDate"
 				.ColumnName = "APPLICATION_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Application Date"
 				.IsValueType = True
 				.KeyPosition = 7
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 			End With
 			s.Add(p5)
 
@@ -304,16 +304,16 @@ Namespace CertificationInfo
 				.Name = "DocumentFileName"
 				.ColumnName = "DOCUMENT_FILE_NAME"
 				.Type = GetType(System.String)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Document File Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "FILE_NAME"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 40
-				.Capitalization = CODE.CapitalizationRuleEnum.Leave
+				.Capitalization = CODE.CapitalizationRuleEnum.NoChange
 			End With
 			s.Add(p6)
 
@@ -322,16 +322,16 @@ Namespace CertificationInfo
 				.Name = "Description"
 				.ColumnName = "DESCRIPTION"
 				.Type = GetType(System.String)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Description"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "MEDIUM_DESCRIPTION"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 50
-				.Capitalization = CODE.CapitalizationRuleEnum.Leave
+				.Capitalization = CODE.CapitalizationRuleEnum.NoChange
 			End With
 			s.Add(p7)
 
@@ -340,13 +340,13 @@ Namespace CertificationInfo
 				.Name = "DocumentationUploadDate"
 				.ColumnName = "DOCUMENTATION_UPLOAD_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Documentation Upload Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 			End With
 			s.Add(p8)
 
@@ -355,13 +355,13 @@ Namespace CertificationInfo
 				.Name = "ActiveFlag"
 				.ColumnName = "ACTIVE_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Active Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 				' New records start as active.
 				.DefaultValue = True
 			End With
@@ -372,16 +372,16 @@ Namespace CertificationInfo
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
 				.Type = GetType(System.String)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Comments"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COMMENTS_MEDIUM"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 255
-				.Capitalization = CODE.CapitalizationRuleEnum.Leave
+				.Capitalization = CODE.CapitalizationRuleEnum.NoChange
 			End With
 			s.Add(p10)
 
@@ -390,18 +390,18 @@ Namespace CertificationInfo
 				.Name = "RelatedDocumentFilepath"
 				.ColumnName = "RELATED_DOC_FILEPATH"
 				.Type = GetType(System.String)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Related Document Filepath"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 				.MinLength = 0
 				' The file path may hold up to 8000 characters, while the file name above is
 				' capped at 40.
 				.MaxLength = 8000
-				.Capitalization = CODE.CapitalizationRuleEnum.Leave
+				.Capitalization = CODE.CapitalizationRuleEnum.NoChange
 			End With
 			s.Add(p11)
 
@@ -410,16 +410,16 @@ Namespace CertificationInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = CODE.CapitalizationRuleEnum.Leave
+				.Capitalization = CODE.CapitalizationRuleEnum.NoChange
 			End With
 			s.Add(p12)
 
@@ -428,13 +428,13 @@ Namespace CertificationInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 				' Takes only the date part, and only once, when the schema is built. A server time
 				' of 14:35 gives midnight of that day. Later records reuse that same value until
 				' the schema is rebuilt.
@@ -447,16 +447,16 @@ Namespace CertificationInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = CODE.CapitalizationRuleEnum.Leave
+				.Capitalization = CODE.CapitalizationRuleEnum.NoChange
 			End With
 			s.Add(p14)
 
@@ -465,13 +465,13 @@ Namespace CertificationInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 			End With
 			s.Add(p15)
 
@@ -480,13 +480,13 @@ Namespace CertificationInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = CODE.PropertyTypeEnum.Normal
+				.PropertyType = CODE.PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = 0
 				' Twelve nines is the upper bound. New records start at 0.
@@ -501,7 +501,7 @@ Namespace CertificationInfo
 				.Name = "CertificationCode"
 				.ColumnName = "CERTIFICATION_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = CODE.PropertyTypeEnum.Lookup
+				.PropertyType = CODE.PropertyTypeEnum.Code
 				.Caption = "Certification Code"
 				.IsValueType = True
 				' Key position 4 sits here among the lookups. Together with positions 1 to 3 and 5
@@ -509,7 +509,7 @@ Namespace CertificationInfo
 				.KeyPosition = 4
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 				.Parameters.Add(New Core.CodeParameter("CertificationTypeCode", "CERTIFICATION", False))
 				' Unlike the fixed CERTIFICATION value above, these two parameters pass True and
 				' name this record's own OrganizationId and OrganizationUnitId properties.
@@ -525,12 +525,12 @@ Namespace CertificationInfo
 				.Name = "DocumentTypeCode"
 				.ColumnName = "DOCUMENT_TYPE_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = CODE.PropertyTypeEnum.Lookup
+				.PropertyType = CODE.PropertyTypeEnum.Code
 				.Caption = "Document Type Code"
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 				' Document types are looked up under subsystem CRT, while file types below use
 				' APP. Keep the two apart when copying.
 				.Parameters.Add(New Core.CodeParameter("Subsystem", "CRT", False))
@@ -545,12 +545,12 @@ Namespace CertificationInfo
 				.Name = "FileTypeCode"
 				.ColumnName = "FILE_TYPE_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = CODE.PropertyTypeEnum.Lookup
+				.PropertyType = CODE.PropertyTypeEnum.Code
 				.Caption = "File Type Code"
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = CODE.AccessModifiers.PublicReadWrite
+				.AccessModifier = CODE.AccessModifiers.Public
 				.Parameters.Add(New Core.CodeParameter("Subsystem", "APP", False))
 				.Parameters.Add(New Core.CodeParameter("Type", "FILE_TYPE", False))
 			End With

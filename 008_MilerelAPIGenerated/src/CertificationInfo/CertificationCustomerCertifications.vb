@@ -56,7 +56,7 @@ Namespace CertificationInfo
 				Name = "CertificationCustomerCertifications"
 			End If
 
-			MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CRT
+			MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CertificationInfo
 
 			'Set collection item characteristics
 			_List = GetType(CertificationCustomerCertifications)
@@ -216,7 +216,7 @@ Namespace CertificationInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				.IsValueType = True
 				' Key positions 1 to 6 are spread across the definitions below: 3 is
@@ -227,10 +227,10 @@ Namespace CertificationInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.Add(objStringInfo)
 			objStringInfo = New StringValuePropertyInfo
@@ -238,17 +238,17 @@ Namespace CertificationInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.KeyPosition = 2
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.Add(objStringInfo)
 			objStringInfo = New StringValuePropertyInfo
@@ -256,21 +256,21 @@ Namespace CertificationInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Master Customer Id"
 				.IsValueType = True
 				.KeyPosition = 4
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				' The maximum length comes from the cached CUS/CUSTOMER_ID_LENGTH parameter each
 				' time the schema is built. CInt throws if the stored value is not numeric. The
 				' same lookup sizes CommitteeMasterCustomer and EmployerMasterCustomerId, so all
 				' three customer id columns share one limit.
 				.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(),"CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.Add(objStringInfo)
 			objIntegerInfo = New IntegerValuePropertyInfo
@@ -278,14 +278,14 @@ Namespace CertificationInfo
 				.Name = "SubcustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Subcustomer Id"
 				.IsValueType = True
 				.KeyPosition = 5
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				' The subcustomer range 0 to 999 also applies to CommitteeSubcustomer and
 				' EmployerSubcustomerId.
 				.MinValue = 0
@@ -297,13 +297,13 @@ Namespace CertificationInfo
 				.Name = "RegistrationDate"
 				.ColumnName = "REGISTRATION_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Registration Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(objDateInfo)
 			objLongInfo = New LongValuePropertyInfo
@@ -311,13 +311,13 @@ Namespace CertificationInfo
 				.Name = "ProductId"
 				.ColumnName = "PRODUCT_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Product Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				' The bounds are eighteen nines each way, which fits inside the Long range of
 				' about 9.22 × 10^18.
 				.MinValue = -999999999999999999
@@ -329,16 +329,16 @@ Namespace CertificationInfo
 				.Name = "ParentProduct"
 				.ColumnName = "PARENT_PRODUCT"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Parent Product"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "PRODUCT_CODE"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.Add(objStringInfo)
 			objStringInfo = New StringValuePropertyInfo
@@ -346,16 +346,16 @@ Namespace CertificationInfo
 				.Name = "ProductCode"
 				.ColumnName = "PRODUCT_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Product Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "PRODUCT_CODE"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.Add(objStringInfo)
 			objStringInfo = New StringValuePropertyInfo
@@ -363,16 +363,16 @@ Namespace CertificationInfo
 				.Name = "Subsystem"
 				.ColumnName = "SUBSYSTEM"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Subsystem"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUBSYSTEM_CODE"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 4
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.Add(objStringInfo)
 			objDateInfo = New DateValuePropertyInfo
@@ -380,13 +380,13 @@ Namespace CertificationInfo
 				.Name = "CertificationStatusDate"
 				.ColumnName = "CERTIFICATION_STATUS_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Certification Status Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(objDateInfo)
 			objDateInfo = New DateValuePropertyInfo
@@ -394,13 +394,13 @@ Namespace CertificationInfo
 				.Name = "CertificationCompletionDate"
 				.ColumnName = "CERTIFICATION_COMPLETION_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Certification Completion Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(objDateInfo)
 			objDateInfo = New DateValuePropertyInfo
@@ -408,13 +408,13 @@ Namespace CertificationInfo
 				.Name = "CertificationExpirationDate"
 				.ColumnName = "CERTIFICATION_EXPIRATION_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Certification Expiration Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(objDateInfo)
 			objDateInfo = New DateValuePropertyInfo
@@ -422,13 +422,13 @@ Namespace CertificationInfo
 				.Name = "RecertRequiredByDate"
 				.ColumnName = "RECERT_REQUIRED_BY_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Recert Required By Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(objDateInfo)
 			objStringInfo = New StringValuePropertyInfo
@@ -436,16 +436,16 @@ Namespace CertificationInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.Add(objStringInfo)
 			objDateInfo = New DateValuePropertyInfo
@@ -453,13 +453,13 @@ Namespace CertificationInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				' The default is evaluated once, when this schema is built, and keeps only the
 				' date part. For example, a server time of 14:35 becomes midnight of that day.
 				' Rows added after midnight on a schema built the previous day still get the
@@ -472,16 +472,16 @@ Namespace CertificationInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.Add(objStringInfo)
 			objDateInfo = New DateValuePropertyInfo
@@ -489,13 +489,13 @@ Namespace CertificationInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(objDateInfo)
 			objLongInfo = New LongValuePropertyInfo
@@ -503,13 +503,13 @@ Namespace CertificationInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				' ConcurrencyId starts at 0 and stays within 0 to 999999999999, so it cannot go
 				' negative.
 				.DefaultValue = 0
@@ -522,13 +522,13 @@ Namespace CertificationInfo
 				.Name = "AdhocCommitteeFlag"
 				.ColumnName = "ADHOC_COMMITTEE_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Adhoc Committee Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			objSchema.Add(objBooleanInfo)
@@ -537,16 +537,16 @@ Namespace CertificationInfo
 				.Name = "CommitteeMasterCustomer"
 				.ColumnName = "COMMITTEE_MASTER_CUST"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Committee Master Customer"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(),"CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.Add(objStringInfo)
 			objIntegerInfo = New IntegerValuePropertyInfo
@@ -554,13 +554,13 @@ Namespace CertificationInfo
 				.Name = "CommitteeSubcustomer"
 				.ColumnName = "COMMITTEE_SUB_CUST"
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Committee Subcustomer"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 999
 			End With
@@ -570,16 +570,16 @@ Namespace CertificationInfo
 				.Name = "OrderNumber"
 				.ColumnName = "ORDER_NO"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORDER_NO"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 10
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.Add(objStringInfo)
 			objDecimalInfo = New DecimalValuePropertyInfo
@@ -587,13 +587,13 @@ Namespace CertificationInfo
 				.Name = "OrderLineNumber"
 				.ColumnName = "ORDER_LINE_NO"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Line Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "numeric"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				' The D suffix makes these bounds Decimal literals, matching the Decimal column
 				' type.
 				.MinValue = -999999999999999999D
@@ -605,16 +605,16 @@ Namespace CertificationInfo
 				.Name = "ApprovedBy"
 				.ColumnName = "APPROVED_BY"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Approved By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "FULL_NAME"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 80
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.Add(objStringInfo)
 			objDateInfo = New DateValuePropertyInfo
@@ -622,7 +622,7 @@ Namespace CertificationInfo
 				.Name = "ApplicationDate"
 				.ColumnName = "APPLICATION_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Application Date"
 				.IsValueType = True
 				' ApplicationDate is the last key column. Records for the same customer and
@@ -631,7 +631,7 @@ Namespace CertificationInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(objDateInfo)
 			objIntegerInfo = New IntegerValuePropertyInfo
@@ -639,13 +639,13 @@ Namespace CertificationInfo
 				.Name = "CertificationId"
 				.ColumnName = "CERTIFICATION_ID"
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Certification Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "int"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = -999999999
 				.MaxValue = 999999999
 			End With
@@ -655,13 +655,13 @@ Namespace CertificationInfo
 				.Name = "OriginalCertificationId"
 				.ColumnName = "ORIG_CERTIFICATION_ID"
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Original Certification Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "int"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = -999999999
 				.MaxValue = 999999999
 			End With
@@ -671,16 +671,16 @@ Namespace CertificationInfo
 				.Name = "CertificationNumber"
 				.ColumnName = "CERTIFICATION_NUMBER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Certification Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.Add(objStringInfo)
 			objDateInfo = New DateValuePropertyInfo
@@ -688,13 +688,13 @@ Namespace CertificationInfo
 				.Name = "ProcessExpDate"
 				.ColumnName = "PROCESS_EXP_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Process Exp Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(objDateInfo)
 			objLongInfo = New LongValuePropertyInfo
@@ -702,13 +702,13 @@ Namespace CertificationInfo
 				.Name = "TranscriptCustomerTranscriptId"
 				.ColumnName = "TRN_CUS_TRANSCRIPT_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Transcript Customer Transcript Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = -999999999999999999
 				.MaxValue = 999999999999999999
 			End With
@@ -718,13 +718,13 @@ Namespace CertificationInfo
 				.Name = "ProcessGraceDate"
 				.ColumnName = "PROCESS_GRACE_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Process Grace Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(objDateInfo)
 			objStringInfo = New StringValuePropertyInfo
@@ -732,16 +732,16 @@ Namespace CertificationInfo
 				.Name = "EmployerMasterCustomerId"
 				.ColumnName = "EMPLOYER_MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Employer Master Customer Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(),"CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.Add(objStringInfo)
 			objIntegerInfo = New IntegerValuePropertyInfo
@@ -749,13 +749,13 @@ Namespace CertificationInfo
 				.Name = "EmployerSubcustomerId"
 				.ColumnName = "EMPLOYER_SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Employer Subcustomer Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 999
 			End With
@@ -775,7 +775,7 @@ Namespace CertificationInfo
 				.KeyPosition = 3
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("CertificationCode", "CertificationCode", True))
 				.Parameters.Add(New CodeParameter("OrganizationId", "OrganizationId", True))
 				.Parameters.Add(New CodeParameter("OrganizationUnitId", "OrganizationUnitId", True))
@@ -793,7 +793,7 @@ Namespace CertificationInfo
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				' The type and status codes use the same lookup with fixed parameter values:
 				' subsystem CRT and the code type name.
 				.Parameters.Add(New CodeParameter("Subsystem", "CRT", False))
@@ -812,7 +812,7 @@ Namespace CertificationInfo
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Subsystem", "CRT", False))
 				.Parameters.Add(New CodeParameter("Type", "CERTIFICATION_STATUS", False))
 			End With
@@ -824,16 +824,16 @@ Namespace CertificationInfo
 			With objListInfo
 				.Name = "RenewalInfo"
 				.Type = GetType(CertificationCustomerCertification)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Object
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Certification Renewal"
 				.IsValueType = False
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(CertificationCustomerCertifications)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Peer
-				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Updatable))
-				.Relationship.Add(New RelationshipPair("SubcustomerId", "SubcustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Updatable))
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("SubcustomerId", "SubcustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			objSchema.Add(objListInfo)
 			' Child collection of requirements, matched on all six key columns in key order. With
@@ -844,21 +844,21 @@ Namespace CertificationInfo
 			With objListInfo
 				.Name = "Requirements"
 				.Type = GetType(CertificationCustomerRequirements)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Object
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Requirements"
 				.IsValueType = False
-				.AccessModifier = AccessModifiers.Internal
+				.AccessModifier = AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(CertificationCustomerRequirements)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 0
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Child
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
 				.Relationship.AutoDelete = True
-				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.Updatable))
-				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.Updatable))
-				.Relationship.Add(New RelationshipPair("CertificationCode", "CertificationCode", True, TIMSS.Enumerations.ValuePropogationFlags.Updatable))
-				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Updatable))
-				.Relationship.Add(New RelationshipPair("SubcustomerId", "SubcustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Updatable))
-				.Relationship.Add(New RelationshipPair("ApplicationDate", "ApplicationDate", True, TIMSS.Enumerations.ValuePropogationFlags.Updatable))
+				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("CertificationCode", "CertificationCode", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("SubcustomerId", "SubcustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("ApplicationDate", "ApplicationDate", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			objSchema.Add(objListInfo)
 			' The schema is registered only after every property and relationship has been added

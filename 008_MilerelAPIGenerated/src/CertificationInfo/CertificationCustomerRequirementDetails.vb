@@ -52,7 +52,7 @@ Namespace CertificationInfo
 				Name = "CertificationCustomerRequirementDetails"
 			End If
 
-			MilerelNamespace = NamespaceEnum.Certification
+			MilerelNamespace = NamespaceEnum.CertificationInfo
 			_List = GetType(CertificationCustomerRequirementDetails)
 			' _List must be set before this call and before InitializeSchema, which falls back to
 			' _List.FullName for the schema name.
@@ -181,7 +181,7 @@ Namespace CertificationInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				.IsValueType = True
 				' The key has eight parts, given by KeyPosition 1 to 8. The declaration order
@@ -196,7 +196,7 @@ Namespace CertificationInfo
 				.MinLength = 0
 				' At most 8 characters, stored in upper case.
 				.MaxLength = 8
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(OrganizationIdPropertyInfo)
 
@@ -206,7 +206,7 @@ Namespace CertificationInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.KeyPosition = 2
@@ -216,7 +216,7 @@ Namespace CertificationInfo
 				.AccessModifier = AccessModifiers.Private
 				.MinLength = 0
 				.MaxLength = 8
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(OrganizationUnitIdPropertyInfo)
 
@@ -226,7 +226,7 @@ Namespace CertificationInfo
 				.Name = "OptionNumber"
 				.ColumnName = "OPTION_NUMBER"
 				.Type = GetType(Decimal)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Option Number"
 				.IsValueType = True
 				.KeyPosition = 5
@@ -246,7 +246,7 @@ Namespace CertificationInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Master Customer Id"
 				.IsValueType = True
 				.KeyPosition = 6
@@ -260,7 +260,7 @@ Namespace CertificationInfo
 				' not reach a schema already built. CInt throws if the parameter value is not
 				' numeric.
 				.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(MasterCustomerIdPropertyInfo)
 
@@ -270,7 +270,7 @@ Namespace CertificationInfo
 				.Name = "SubcustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(Int32)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Subcustomer Id"
 				.IsValueType = True
 				.KeyPosition = 7
@@ -290,7 +290,7 @@ Namespace CertificationInfo
 				.Name = "RegistrationDate"
 				.ColumnName = "REGISTRATION_DATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Registration Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -306,7 +306,7 @@ Namespace CertificationInfo
 				.Name = "CourseCode"
 				.ColumnName = "COURSE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Course Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -315,7 +315,7 @@ Namespace CertificationInfo
 				.AccessModifier = AccessModifiers.Private
 				.MinLength = 0
 				.MaxLength = 24
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(CourseCodePropertyInfo)
 
@@ -325,7 +325,7 @@ Namespace CertificationInfo
 				.Name = "ExamCode"
 				.ColumnName = "EXAM_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Exam Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -334,7 +334,7 @@ Namespace CertificationInfo
 				.AccessModifier = AccessModifiers.Private
 				.MinLength = 0
 				.MaxLength = 24
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(ExamCodePropertyInfo)
 
@@ -344,7 +344,7 @@ Namespace CertificationInfo
 				.Name = "ProgramId"
 				.ColumnName = "PROGRAM_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Program Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -353,7 +353,7 @@ Namespace CertificationInfo
 				.AccessModifier = AccessModifiers.Private
 				.MinLength = 0
 				.MaxLength = 24
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(ProgramIdPropertyInfo)
 
@@ -363,7 +363,7 @@ Namespace CertificationInfo
 				.Name = "ProductId"
 				.ColumnName = "PRODUCT_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Product Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -381,7 +381,7 @@ Namespace CertificationInfo
 				.Name = "ParentProduct"
 				.ColumnName = "PARENT_PRODUCT"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Parent Product"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -390,7 +390,7 @@ Namespace CertificationInfo
 				.AccessModifier = AccessModifiers.Private
 				.MinLength = 0
 				.MaxLength = 24
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(ParentProductPropertyInfo)
 
@@ -400,7 +400,7 @@ Namespace CertificationInfo
 				.Name = "ProductCode"
 				.ColumnName = "PRODUCT_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Product Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -409,7 +409,7 @@ Namespace CertificationInfo
 				.AccessModifier = AccessModifiers.Private
 				.MinLength = 0
 				.MaxLength = 24
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(ProductCodePropertyInfo)
 
@@ -419,7 +419,7 @@ Namespace CertificationInfo
 				.Name = "Subsystem"
 				.ColumnName = "SUBSYSTEM"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Subsystem"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -428,7 +428,7 @@ Namespace CertificationInfo
 				.AccessModifier = AccessModifiers.Private
 				.MinLength = 0
 				.MaxLength = 4
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(SubsystemPropertyInfo)
 
@@ -438,7 +438,7 @@ Namespace CertificationInfo
 				.Name = "Description"
 				.ColumnName = "DESCRIPTION"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Description"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -448,7 +448,7 @@ Namespace CertificationInfo
 				.MinLength = 0
 				.MaxLength = 50
 				' Descriptions are stored in upper case, at most 50 characters.
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(DescriptionPropertyInfo)
 
@@ -458,7 +458,7 @@ Namespace CertificationInfo
 				.Name = "CECredits"
 				.ColumnName = "CE_CREDITS"
 				.Type = GetType(Decimal)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "CE Credits"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -478,7 +478,7 @@ Namespace CertificationInfo
 				.Name = "CECreditDate"
 				.ColumnName = "CE_CREDIT_DATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "CE Credit Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -494,7 +494,7 @@ Namespace CertificationInfo
 				.Name = "OrderNumber"
 				.ColumnName = "ORDER_NO"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Order Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -503,7 +503,7 @@ Namespace CertificationInfo
 				.AccessModifier = AccessModifiers.Private
 				.MinLength = 0
 				.MaxLength = 10
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(OrderNumberPropertyInfo)
 
@@ -513,7 +513,7 @@ Namespace CertificationInfo
 				.Name = "OrderLineNumber"
 				.ColumnName = "ORDER_LINE_NO"
 				.Type = GetType(Decimal)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Order Line Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -531,7 +531,7 @@ Namespace CertificationInfo
 				.Name = "OrderDate"
 				.ColumnName = "ORDER_DATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Order Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -547,7 +547,7 @@ Namespace CertificationInfo
 				.Name = "CompletedFlag"
 				.ColumnName = "COMPLETED_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Completed Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -564,7 +564,7 @@ Namespace CertificationInfo
 				.Name = "CompletedDate"
 				.ColumnName = "COMPLETED_DATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Completed Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -580,7 +580,7 @@ Namespace CertificationInfo
 				.Name = "AcceptedFlag"
 				.ColumnName = "ACCEPTED_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Accepted Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -597,7 +597,7 @@ Namespace CertificationInfo
 				.Name = "TranscriptCustomerTranscriptId"
 				.ColumnName = "TRN_CUS_TRANSCRIPT_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Transcript Customer Transcript Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -615,7 +615,7 @@ Namespace CertificationInfo
 				.Name = "UploadBatchId"
 				.ColumnName = "UPLOAD_BATCH_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Upload Batch Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -624,7 +624,7 @@ Namespace CertificationInfo
 				.AccessModifier = AccessModifiers.Private
 				.MinLength = 0
 				.MaxLength = 10
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(UploadBatchIdPropertyInfo)
 
@@ -634,7 +634,7 @@ Namespace CertificationInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -643,7 +643,7 @@ Namespace CertificationInfo
 				.AccessModifier = AccessModifiers.Private
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(AddedByPropertyInfo)
 
@@ -653,7 +653,7 @@ Namespace CertificationInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -673,7 +673,7 @@ Namespace CertificationInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -682,7 +682,7 @@ Namespace CertificationInfo
 				.AccessModifier = AccessModifiers.Private
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(ChangedByPropertyInfo)
 
@@ -692,7 +692,7 @@ Namespace CertificationInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -708,7 +708,7 @@ Namespace CertificationInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -728,7 +728,7 @@ Namespace CertificationInfo
 				.Name = "CEEarned"
 				.ColumnName = "CE_EARNED"
 				.Type = GetType(Decimal)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "CE Earned"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -747,7 +747,7 @@ Namespace CertificationInfo
 				.Name = "ApplicationDate"
 				.ColumnName = "APPLICATION_DATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Application Date"
 				.IsValueType = True
 				' ApplicationDate is the only date in the key. Fill must be given the stored value
@@ -766,7 +766,7 @@ Namespace CertificationInfo
 				.Name = "AddToTranscriptFlag"
 				.ColumnName = "ADD_TO_TRANSCRIPT_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.DatabaseValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Add To Transcript Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -785,7 +785,7 @@ Namespace CertificationInfo
 				.Name = "CertificationCode"
 				.ColumnName = "CERTIFICATION_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.CodeTableValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Certification Code"
 				.IsValueType = True
 				.KeyPosition = 3
@@ -809,7 +809,7 @@ Namespace CertificationInfo
 				.Name = "RequirementId"
 				.ColumnName = "REQUIREMENT_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.CodeTableValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Requirement Id"
 				.IsValueType = True
 				.KeyPosition = 4
@@ -836,7 +836,7 @@ Namespace CertificationInfo
 				.Name = "RequirementTypeCode"
 				.ColumnName = "REQUIREMENT_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.CodeTableValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Requirement Type Code"
 				.IsValueType = True
 				.Unicode = False
@@ -859,7 +859,7 @@ Namespace CertificationInfo
 				.Name = "GradeCode"
 				.ColumnName = "GRADE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.CodeTableValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Grade Code"
 				.IsValueType = True
 				.Unicode = False
@@ -882,7 +882,7 @@ Namespace CertificationInfo
 				.Name = "CECreditTypeCode"
 				.ColumnName = "CE_CREDIT_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.CodeTableValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "CE Credit Type Code"
 				.IsValueType = True
 				.Unicode = False
@@ -903,7 +903,7 @@ Namespace CertificationInfo
 				.Name = "CourseTypeCode"
 				.ColumnName = "COURSE_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.CodeTableValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Course Type Code"
 				.IsValueType = True
 				.Unicode = False
@@ -924,7 +924,7 @@ Namespace CertificationInfo
 				.Name = "PreviousCertification"
 				.ColumnName = "PREVIOUS_CERTIFICATION"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.CodeTableValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Previous Certification"
 				.IsValueType = True
 				.Unicode = False
@@ -950,17 +950,17 @@ Namespace CertificationInfo
 			With CRTRequirementDetailInfoPropertyInfo
 				.Name = "CRTRequirementDetailInfo"
 				.Type = GetType(CertificationRequirementDetail)
-				.PropertyType = PropertyTypeEnum.DependentObjects
+				.PropertyType = PropertyTypeEnum.List
 				.Caption = "CRTRequirementDetailInfo"
 				.IsValueType = False
 				.AccessModifier = AccessModifiers.Private
 				.Relationship.TargetCollectionInterface = GetType(CertificationRequirementDetails)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = RelationshipTypeEnum.OneToZeroOrOne
-				.Relationship.Add(New RelationshipPair("CertificationCode", "CertificationCode", True, ValuePropogationFlags.FromPrimary))
-				.Relationship.Add(New RelationshipPair("RequirementId", "RequirementId", True, ValuePropogationFlags.FromPrimary))
-				.Relationship.Add(New RelationshipPair("OptionNumber", "OptionNumber", True, ValuePropogationFlags.FromPrimary))
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
+				.Relationship.Add(New RelationshipPair("CertificationCode", "CertificationCode", True, ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("RequirementId", "RequirementId", True, ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("OptionNumber", "OptionNumber", True, ValuePropogationFlags.Copy))
 			End With
 			newSchema.Add(CRTRequirementDetailInfoPropertyInfo)
 

@@ -169,7 +169,7 @@ Namespace CertificationInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -186,7 +186,7 @@ Namespace CertificationInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			sch.Add(pi)
 
@@ -195,7 +195,7 @@ Namespace CertificationInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -207,7 +207,7 @@ Namespace CertificationInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			sch.Add(pi)
 
@@ -216,7 +216,7 @@ Namespace CertificationInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Master Customer Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -230,7 +230,7 @@ Namespace CertificationInfo
 				' read each time the schema is built. Its value must convert to Integer or schema
 				' building fails.
 				.MaxLength = CType(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			sch.Add(pi)
 
@@ -239,7 +239,7 @@ Namespace CertificationInfo
 				.Name = "SubcustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(System.Int32)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Subcustomer Id"
 				.IsValueType = True
 				' SubcustomerId is part of the key but is not marked required. Its range is 0 to
@@ -259,7 +259,7 @@ Namespace CertificationInfo
 				.Name = "RegistrationDate"
 				.ColumnName = "REGISTRATION_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Registration Date"
 				.IsValueType = True
 				.IsRequired = True
@@ -275,7 +275,7 @@ Namespace CertificationInfo
 				.Name = "RequirementSatisfiedDate"
 				.ColumnName = "REQUIREMENT_SATISFIED_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Requirement Satisfied"
 				.IsValueType = True
 				' Read-only on insert, so the satisfied date can be set only on a record that
@@ -293,7 +293,7 @@ Namespace CertificationInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -302,7 +302,7 @@ Namespace CertificationInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			sch.Add(pi)
 
@@ -311,7 +311,7 @@ Namespace CertificationInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -329,7 +329,7 @@ Namespace CertificationInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -338,7 +338,7 @@ Namespace CertificationInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			sch.Add(pi)
 
@@ -347,7 +347,7 @@ Namespace CertificationInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -362,7 +362,7 @@ Namespace CertificationInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -381,7 +381,7 @@ Namespace CertificationInfo
 				.Name = "SortOrder"
 				.ColumnName = "SORT_ORDER"
 				.Type = GetType(System.Int32)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sort Order"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -398,7 +398,7 @@ Namespace CertificationInfo
 				.Name = "NthWithinOption"
 				.ColumnName = "NTH_WITHIN_OPTION"
 				.Type = GetType(System.Int64)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Nth Within Option"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -416,7 +416,7 @@ Namespace CertificationInfo
 				.Name = "ApplicationDate"
 				.ColumnName = "APPLICATION_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Application Date"
 				.IsValueType = True
 				.IsRequired = True
@@ -499,24 +499,24 @@ Namespace CertificationInfo
 			With pi3
 				.Name = "Details"
 				.Type = GetType(CertificationCustomerRequirementDetails)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CollectionInterface
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Details"
 				.IsValueType = False
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(CertificationCustomerRequirementDetails)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 0
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Default
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
 				.Relationship.AutoDelete = True
 				' Detail records are linked by all seven key fields with key-only propagation. If
 				' the key list changes, these pairs must change with it.
-				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.KeysOnly))
-				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.KeysOnly))
-				.Relationship.Add(New RelationshipPair("CertificationCode", "CertificationCode", True, TIMSS.Enumerations.ValuePropogationFlags.KeysOnly))
-				.Relationship.Add(New RelationshipPair("RequirementId", "RequirementId", True, TIMSS.Enumerations.ValuePropogationFlags.KeysOnly))
-				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.KeysOnly))
-				.Relationship.Add(New RelationshipPair("SubcustomerId", "SubcustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.KeysOnly))
-				.Relationship.Add(New RelationshipPair("ApplicationDate", "ApplicationDate", True, TIMSS.Enumerations.ValuePropogationFlags.KeysOnly))
+				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("CertificationCode", "CertificationCode", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("RequirementId", "RequirementId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("SubcustomerId", "SubcustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("ApplicationDate", "ApplicationDate", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			sch.Add(pi3)
 

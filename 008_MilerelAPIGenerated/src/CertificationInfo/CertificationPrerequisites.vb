@@ -191,19 +191,19 @@ Namespace CertificationInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .KeyPosition = 1
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' 8000 is the varchar column limit. Unicode is False, so characters are counted as
                 ' single bytes.
                 .MaxLength = 8000
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Unspecified
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             sch.Add(pi23)
 
@@ -212,17 +212,17 @@ Namespace CertificationInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .KeyPosition = 2
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Unspecified
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             sch.Add(pi24)
 
@@ -231,19 +231,19 @@ Namespace CertificationInfo
                 .Name = "PrerequisiteRequirementId"
                 .ColumnName = "PREREQUISITE_REQUIREMENT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Prerequisite Requirement Id"
                 .IsValueType = True
                 .KeyPosition = 5
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' Prerequisite requirement ids are limited to 24 characters, unlike the 8000
                 ' allowed for the organization keys.
                 .MaxLength = 24
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Unspecified
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             sch.Add(pi4)
 
@@ -252,13 +252,13 @@ Namespace CertificationInfo
                 .Name = "MonthsBetwnLastPrerequisite"
                 .ColumnName = "MNTHS_BETWN_LAST_PREREQUISITE"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Months Betwn Last Prerequisite"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COUNT_SMALL"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Months are whole numbers between 0 and 99999 inclusive. The same range applies
                 ' to MonthsFromLastPrerequisite.
                 .MinValue = 0
@@ -271,13 +271,13 @@ Namespace CertificationInfo
                 .Name = "MonthsFromLastPrerequisite"
                 .ColumnName = "MNTHS_FROM_LAST_PREREQUISITE"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Months From Last Prerequisite"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COUNT_SMALL"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 99999
             End With
@@ -288,16 +288,16 @@ Namespace CertificationInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Unspecified
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             sch.Add(pi7)
 
@@ -306,13 +306,13 @@ Namespace CertificationInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The default is evaluated once, when the schema is built, and the time part is
                 ' dropped. A server time of 14:30 gives midnight of the same day.
                 .DefaultValue = APP.ServerDateTime().Date
@@ -324,16 +324,16 @@ Namespace CertificationInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Unspecified
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             sch.Add(pi9)
 
@@ -342,14 +342,14 @@ Namespace CertificationInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
                 ' ChangedOn has no default, unlike AddedOn, so it stays unset until assigned.
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             sch.Add(pi10)
 
@@ -358,13 +358,13 @@ Namespace CertificationInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Starts at 0. The maximum of 999999999999 is above the Int32 limit, which is why
                 ' this property is a Long.
                 .DefaultValue = 0
@@ -382,13 +382,13 @@ Namespace CertificationInfo
                 .Type = GetType(System.String)
                 ' ReadOnly rather than Persistent, although it is key position 3 and is used in
                 ' Fill.
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadOnly
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Certification Code"
                 .IsValueType = True
                 .KeyPosition = 3
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' These parameters restrict the lookup to codes of type CERTIFICATION in subsystem
                 ' CRT.
                 .Parameters.Add(New CodeParameter("Subsystem", "CRT", False))
@@ -403,7 +403,7 @@ Namespace CertificationInfo
                 .Name = "RequirementId"
                 .ColumnName = "REQUIREMENT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReadOnly
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Requirement Id"
                 .IsValueType = True
                 ' Unlike CertificationCode, this lookup has no parameters, so it is not narrowed
@@ -411,7 +411,7 @@ Namespace CertificationInfo
                 .KeyPosition = 4
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             sch.Add(pi2)
             ' The schema is registered only once it is complete.

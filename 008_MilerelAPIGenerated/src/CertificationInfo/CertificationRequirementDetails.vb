@@ -307,7 +307,7 @@ Namespace CertificationInfo
 				OrganizationId.Name = "OrganizationId"
 				OrganizationId.ColumnName = "ORG_ID"
 				OrganizationId.Type = GetType(String)
-				OrganizationId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				OrganizationId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				OrganizationId.Caption = "Organization Id"
 				OrganizationId.IsValueType = True
 				' OrganizationId, OrganizationUnitId, CertificationCode, RequirementId and
@@ -318,12 +318,12 @@ Namespace CertificationInfo
 				OrganizationId.IsNumberGeneratedUpfront = False
 				OrganizationId.Unicode = False
 				OrganizationId.TypeRef = "varchar"
-				OrganizationId.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				OrganizationId.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				OrganizationId.MinLength = 0
 				' Both organization columns allow up to 8000 characters. The CODE_CODE columns
 				' that follow allow only 24.
 				OrganizationId.MaxLength = 8000
-				OrganizationId.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+				OrganizationId.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 			
 			tmpSchema.Add(OrganizationId)
 			
@@ -333,17 +333,17 @@ Namespace CertificationInfo
 				OrganizationUnitId.Name = "OrganizationUnitId"
 				OrganizationUnitId.ColumnName = "ORG_UNIT_ID"
 				OrganizationUnitId.Type = GetType(String)
-				OrganizationUnitId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				OrganizationUnitId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				OrganizationUnitId.Caption = "Organization Unit Id"
 				OrganizationUnitId.IsValueType = True
 				OrganizationUnitId.KeyPosition = 2
 				OrganizationUnitId.IsNumberGeneratedUpfront = False
 				OrganizationUnitId.Unicode = False
 				OrganizationUnitId.TypeRef = "varchar"
-				OrganizationUnitId.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				OrganizationUnitId.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				OrganizationUnitId.MinLength = 0
 				OrganizationUnitId.MaxLength = 8000
-				OrganizationUnitId.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+				OrganizationUnitId.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 			
 			tmpSchema.Add(OrganizationUnitId)
 			
@@ -353,19 +353,19 @@ Namespace CertificationInfo
 				CertificationCode.Name = "CertificationCode"
 				CertificationCode.ColumnName = "CERTIFICATION_CODE"
 				CertificationCode.Type = GetType(String)
-				CertificationCode.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				CertificationCode.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				CertificationCode.Caption = "Certification Code"
 				CertificationCode.IsValueType = True
 				CertificationCode.KeyPosition = 3
 				CertificationCode.IsNumberGeneratedUpfront = False
 				CertificationCode.Unicode = False
 				CertificationCode.TypeRef = "CODE_CODE"
-				CertificationCode.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				CertificationCode.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				CertificationCode.MinLength = 0
 				' Every column typed CODE_CODE or PRODUCT_CODE in this schema has the same 0 to 24
 				' length range.
 				CertificationCode.MaxLength = 24
-				CertificationCode.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+				CertificationCode.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 			
 			tmpSchema.Add(CertificationCode)
 			
@@ -375,17 +375,17 @@ Namespace CertificationInfo
 				RequirementId.Name = "RequirementId"
 				RequirementId.ColumnName = "REQUIREMENT_ID"
 				RequirementId.Type = GetType(String)
-				RequirementId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				RequirementId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				RequirementId.Caption = "Requirement Id"
 				RequirementId.IsValueType = True
 				RequirementId.KeyPosition = 4
 				RequirementId.IsNumberGeneratedUpfront = False
 				RequirementId.Unicode = False
 				RequirementId.TypeRef = "CODE_CODE"
-				RequirementId.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				RequirementId.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				RequirementId.MinLength = 0
 				RequirementId.MaxLength = 24
-				RequirementId.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+				RequirementId.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 			
 			tmpSchema.Add(RequirementId)
 			
@@ -395,14 +395,14 @@ Namespace CertificationInfo
 				OptionNumber.Name = "OptionNumber"
 				OptionNumber.ColumnName = "OPTION_NUMBER"
 				OptionNumber.Type = GetType(Decimal)
-				OptionNumber.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				OptionNumber.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				OptionNumber.Caption = "Option Number"
 				OptionNumber.IsValueType = True
 				OptionNumber.KeyPosition = 5
 				OptionNumber.IsNumberGeneratedUpfront = False
 				OptionNumber.Unicode = False
 				OptionNumber.TypeRef = "numeric"
-				OptionNumber.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				OptionNumber.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The bounds allow 18 integer digits: 999,999,999,999,999,999 is in range and
 				' 1,000,000,000,000,000,000 is not.
 				OptionNumber.MinValue = -999999999999999999D
@@ -416,16 +416,16 @@ Namespace CertificationInfo
 				CourseCode.Name = "CourseCode"
 				CourseCode.ColumnName = "COURSE_CODE"
 				CourseCode.Type = GetType(String)
-				CourseCode.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				CourseCode.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				CourseCode.Caption = "Course Code"
 				CourseCode.IsValueType = True
 				CourseCode.IsNumberGeneratedUpfront = False
 				CourseCode.Unicode = False
 				CourseCode.TypeRef = "CODE_CODE"
-				CourseCode.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				CourseCode.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				CourseCode.MinLength = 0
 				CourseCode.MaxLength = 24
-				CourseCode.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+				CourseCode.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 			
 			tmpSchema.Add(CourseCode)
 			
@@ -435,16 +435,16 @@ Namespace CertificationInfo
 				ExamCode.Name = "ExamCode"
 				ExamCode.ColumnName = "EXAM_CODE"
 				ExamCode.Type = GetType(String)
-				ExamCode.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				ExamCode.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				ExamCode.Caption = "Exam Code"
 				ExamCode.IsValueType = True
 				ExamCode.IsNumberGeneratedUpfront = False
 				ExamCode.Unicode = False
 				ExamCode.TypeRef = "CODE_CODE"
-				ExamCode.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				ExamCode.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				ExamCode.MinLength = 0
 				ExamCode.MaxLength = 24
-				ExamCode.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+				ExamCode.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 			
 			tmpSchema.Add(ExamCode)
 			
@@ -454,16 +454,16 @@ Namespace CertificationInfo
 				ProgramId.Name = "ProgramId"
 				ProgramId.ColumnName = "PROGRAM_ID"
 				ProgramId.Type = GetType(String)
-				ProgramId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				ProgramId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				ProgramId.Caption = "Program Id"
 				ProgramId.IsValueType = True
 				ProgramId.IsNumberGeneratedUpfront = False
 				ProgramId.Unicode = False
 				ProgramId.TypeRef = "CODE_CODE"
-				ProgramId.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				ProgramId.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				ProgramId.MinLength = 0
 				ProgramId.MaxLength = 24
-				ProgramId.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+				ProgramId.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 			
 			tmpSchema.Add(ProgramId)
 			
@@ -473,13 +473,13 @@ Namespace CertificationInfo
 				ProductId.Name = "ProductId"
 				ProductId.ColumnName = "PRODUCT_ID"
 				ProductId.Type = GetType(Long)
-				ProductId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				ProductId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				ProductId.Caption = "Product Id"
 				ProductId.IsValueType = True
 				ProductId.IsNumberGeneratedUpfront = False
 				ProductId.Unicode = False
 				ProductId.TypeRef = "NUMERIC_ID"
-				ProductId.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				ProductId.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' These are the same 18-digit bounds as OptionNumber. They fit inside Long, whose
 				' maximum is about 9.22 × 10^18, so the literals do not overflow.
 				ProductId.MinValue = -999999999999999999
@@ -493,16 +493,16 @@ Namespace CertificationInfo
 				ParentProduct.Name = "ParentProduct"
 				ParentProduct.ColumnName = "PARENT_PRODUCT"
 				ParentProduct.Type = GetType(String)
-				ParentProduct.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				ParentProduct.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				ParentProduct.Caption = "Parent Product"
 				ParentProduct.IsValueType = True
 				ParentProduct.IsNumberGeneratedUpfront = False
 				ParentProduct.Unicode = False
 				ParentProduct.TypeRef = "PRODUCT_CODE"
-				ParentProduct.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				ParentProduct.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				ParentProduct.MinLength = 0
 				ParentProduct.MaxLength = 24
-				ParentProduct.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+				ParentProduct.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 			
 			tmpSchema.Add(ParentProduct)
 			
@@ -512,16 +512,16 @@ Namespace CertificationInfo
 				ProductCode.Name = "ProductCode"
 				ProductCode.ColumnName = "PRODUCT_CODE"
 				ProductCode.Type = GetType(String)
-				ProductCode.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				ProductCode.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				ProductCode.Caption = "Product Code"
 				ProductCode.IsValueType = True
 				ProductCode.IsNumberGeneratedUpfront = False
 				ProductCode.Unicode = False
 				ProductCode.TypeRef = "PRODUCT_CODE"
-				ProductCode.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				ProductCode.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				ProductCode.MinLength = 0
 				ProductCode.MaxLength = 24
-				ProductCode.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+				ProductCode.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 			
 			tmpSchema.Add(ProductCode)
 			
@@ -531,17 +531,17 @@ Namespace CertificationInfo
 				Subsystem.Name = "Subsystem"
 				Subsystem.ColumnName = "SUBSYSTEM"
 				Subsystem.Type = GetType(String)
-				Subsystem.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				Subsystem.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				Subsystem.Caption = "Subsystem"
 				Subsystem.IsValueType = True
 				Subsystem.IsNumberGeneratedUpfront = False
 				Subsystem.Unicode = False
 				Subsystem.TypeRef = "SUBSYSTEM_CODE"
-				Subsystem.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				Subsystem.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				Subsystem.MinLength = 0
 				' Subsystem codes are limited to 4 characters.
 				Subsystem.MaxLength = 4
-				Subsystem.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+				Subsystem.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 			
 			tmpSchema.Add(Subsystem)
 			
@@ -551,13 +551,13 @@ Namespace CertificationInfo
 				CECredits.Name = "CECredits"
 				CECredits.ColumnName = "CE_CREDITS"
 				CECredits.Type = GetType(Decimal)
-				CECredits.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				CECredits.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				CECredits.Caption = "CE Credits"
 				CECredits.IsValueType = True
 				CECredits.IsNumberGeneratedUpfront = False
 				CECredits.Unicode = False
 				CECredits.TypeRef = "CE_CREDIT"
-				CECredits.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				CECredits.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' A new value defaults to 0, which lies inside the range below.
 				CECredits.DefaultValue = 0
 				' The range allows 8 integer digits and 2 decimal places, so 99,999,999.99 is the
@@ -573,16 +573,16 @@ Namespace CertificationInfo
 				Description.Name = "Description"
 				Description.ColumnName = "DESCRIPTION"
 				Description.Type = GetType(String)
-				Description.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				Description.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				Description.Caption = "Description"
 				Description.IsValueType = True
 				Description.IsNumberGeneratedUpfront = False
 				Description.Unicode = False
 				Description.TypeRef = "MEDIUM_DESCRIPTION"
-				Description.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				Description.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				Description.MinLength = 0
 				Description.MaxLength = 50
-				Description.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+				Description.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 			
 			tmpSchema.Add(Description)
 			
@@ -592,16 +592,16 @@ Namespace CertificationInfo
 				AddedBy.Name = "AddedBy"
 				AddedBy.ColumnName = "ADDOPER"
 				AddedBy.Type = GetType(String)
-				AddedBy.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				AddedBy.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				AddedBy.Caption = "Added By"
 				AddedBy.IsValueType = True
 				AddedBy.IsNumberGeneratedUpfront = False
 				AddedBy.Unicode = False
 				AddedBy.TypeRef = "USER_ID"
-				AddedBy.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				AddedBy.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				AddedBy.MinLength = 0
 				AddedBy.MaxLength = 20
-				AddedBy.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+				AddedBy.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 			
 			tmpSchema.Add(AddedBy)
 			
@@ -611,13 +611,13 @@ Namespace CertificationInfo
 				AddedOn.Name = "AddedOn"
 				AddedOn.ColumnName = "ADDDATE"
 				AddedOn.Type = GetType(Date)
-				AddedOn.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				AddedOn.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				AddedOn.Caption = "Added On"
 				AddedOn.IsValueType = True
 				AddedOn.IsNumberGeneratedUpfront = False
 				AddedOn.Unicode = False
 				AddedOn.TypeRef = "datetime"
-				AddedOn.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				AddedOn.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The default is read once, when this schema is built, and keeps only the date
 				' part of the server time. Rows that take their default from this schema therefore
 				' get that day at midnight, not the moment they were added. A schema built at
@@ -632,16 +632,16 @@ Namespace CertificationInfo
 				ChangedBy.Name = "ChangedBy"
 				ChangedBy.ColumnName = "MODOPER"
 				ChangedBy.Type = GetType(String)
-				ChangedBy.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				ChangedBy.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				ChangedBy.Caption = "Changed By"
 				ChangedBy.IsValueType = True
 				ChangedBy.IsNumberGeneratedUpfront = False
 				ChangedBy.Unicode = False
 				ChangedBy.TypeRef = "USER_ID"
-				ChangedBy.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				ChangedBy.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				ChangedBy.MinLength = 0
 				ChangedBy.MaxLength = 20
-				ChangedBy.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+				ChangedBy.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 			
 			tmpSchema.Add(ChangedBy)
 			
@@ -651,13 +651,13 @@ Namespace CertificationInfo
 				ChangedOn.Name = "ChangedOn"
 				ChangedOn.ColumnName = "MODDATE"
 				ChangedOn.Type = GetType(Date)
-				ChangedOn.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				ChangedOn.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				ChangedOn.Caption = "Changed On"
 				ChangedOn.IsValueType = True
 				ChangedOn.IsNumberGeneratedUpfront = False
 				ChangedOn.Unicode = False
 				ChangedOn.TypeRef = "datetime"
-				ChangedOn.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				ChangedOn.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			
 			tmpSchema.Add(ChangedOn)
 			
@@ -667,13 +667,13 @@ Namespace CertificationInfo
 				ConcurrencyId.Name = "ConcurrencyId"
 				ConcurrencyId.ColumnName = "CONCURRENCY_ID"
 				ConcurrencyId.Type = GetType(Long)
-				ConcurrencyId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				ConcurrencyId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				ConcurrencyId.Caption = "Concurrency Id"
 				ConcurrencyId.IsValueType = True
 				ConcurrencyId.IsNumberGeneratedUpfront = False
 				ConcurrencyId.Unicode = False
 				ConcurrencyId.TypeRef = "CONCURRENCY_ID"
-				ConcurrencyId.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				ConcurrencyId.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The range is 0 to 999,999,999,999, that is, 12 digits with no negatives, and a
 				' new value starts at 0.
 				ConcurrencyId.DefaultValue = 0
@@ -688,17 +688,17 @@ Namespace CertificationInfo
 				Comments.Name = "Comments"
 				Comments.ColumnName = "COMMENTS"
 				Comments.Type = GetType(String)
-				Comments.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				Comments.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				Comments.Caption = "Comments"
 				Comments.IsValueType = True
 				Comments.IsNumberGeneratedUpfront = False
 				Comments.Unicode = False
 				Comments.TypeRef = "COMMENTS_MEDIUM"
-				Comments.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				Comments.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				Comments.MinLength = 0
 				' Comments are capped at 255 characters, against 50 for Description.
 				Comments.MaxLength = 255
-				Comments.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+				Comments.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 			
 			tmpSchema.Add(Comments)
 			
@@ -714,13 +714,13 @@ Namespace CertificationInfo
                 .Name = "RequirementTypeCode"
 				.ColumnName = "REQUIREMENT_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Codes
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Requirement Type Code"
 				.IsValueType = True
 				
 				.Unicode = False
                 .TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 			    ' The third argument is False for these fixed subsystem and type values, unlike
 			    ' the PreviousCertification parameters.
@@ -738,13 +738,13 @@ Namespace CertificationInfo
                 .Name = "CourseTypeCode"
 				.ColumnName = "COURSE_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Codes
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Course Type Code"
 				.IsValueType = True
 				
 				.Unicode = False
                 .TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 			    .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem","TRN", False))
 			    .Parameters.Add(New Milerel.API.Core.CodeParameter("Type","COURSE_TYPE", False))
@@ -760,13 +760,13 @@ Namespace CertificationInfo
                 .Name = "CECreditTypeCode"
 				.ColumnName = "CE_CREDIT_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Codes
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "CE Credit Type Code"
 				.IsValueType = True
 				
 				.Unicode = False
                 .TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 			    .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem","TRN", False))
 			    .Parameters.Add(New Milerel.API.Core.CodeParameter("Type","CE_CREDIT_TYPE", False))
@@ -782,13 +782,13 @@ Namespace CertificationInfo
                 .Name = "RequirementMetCode"
 				.ColumnName = "REQUIREMENT_MET_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Codes
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Requirement Met Code"
 				.IsValueType = True
 				
 				.Unicode = False
                 .TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 			    .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem","CRT", False))
 			    .Parameters.Add(New Milerel.API.Core.CodeParameter("Type","REQUIREMENT_MET", False))
@@ -808,13 +808,13 @@ Namespace CertificationInfo
                 .Name = "PreviousCertification"
 				.ColumnName = "PREVIOUS_CERTIFICATION"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Codes
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Previous Certification"
 				.IsValueType = True
 				
 				.Unicode = False
                 .TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 			    ' These parameters pass True as the third argument, where the system-table lookups
 			    ' pass False.
@@ -833,13 +833,13 @@ Namespace CertificationInfo
                 .Name = "PassGradeCode"
 				.ColumnName = "PASS_GRADE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Codes
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Pass Grade Code"
 				.IsValueType = True
 				
 				.Unicode = False
                 .TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.BusinessObject
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 			    .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem","TRN", False))
 			    .Parameters.Add(New Milerel.API.Core.CodeParameter("Type","GRADE", False))

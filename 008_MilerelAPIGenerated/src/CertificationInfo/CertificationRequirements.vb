@@ -191,7 +191,7 @@ Namespace CertificationInfo
 			.Name = "OrganizationId"
 			.ColumnName = "ORG_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Normal
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Id"
 			.IsValueType = true
 			' KeyPosition fixes this column's place in the composite key. It must stay consistent
@@ -203,7 +203,7 @@ Namespace CertificationInfo
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 8000
-			.Capitalization = CapitalizationRuleEnum.Preserve
+			.Capitalization = CapitalizationRuleEnum.NoChange
 		End With
 		s.PropertyInfos.Add(OrganizationIdPropertyInfo)
 		
@@ -213,7 +213,7 @@ Namespace CertificationInfo
 			.Name = "OrganizationUnitId"
 			.ColumnName = "ORG_UNIT_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Normal
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Unit Id"
 			.IsValueType = true
 			.KeyPosition = 2
@@ -223,7 +223,7 @@ Namespace CertificationInfo
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 8000
-			.Capitalization = CapitalizationRuleEnum.Preserve
+			.Capitalization = CapitalizationRuleEnum.NoChange
 		End With
 		s.PropertyInfos.Add(OrganizationUnitIdPropertyInfo)
 		
@@ -233,7 +233,7 @@ Namespace CertificationInfo
 			.Name = "RequirementId"
 			.ColumnName = "REQUIREMENT_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Normal
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Requirement Id"
 			.IsValueType = true
 			' RequirementId is position 4, the last key part, even though it is declared before
@@ -245,7 +245,7 @@ Namespace CertificationInfo
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 24
-			.Capitalization = CapitalizationRuleEnum.Preserve
+			.Capitalization = CapitalizationRuleEnum.NoChange
 		End With
 		s.PropertyInfos.Add(RequirementIdPropertyInfo)
 		
@@ -255,7 +255,7 @@ Namespace CertificationInfo
 			.Name = "NthWithinOption"
 			.ColumnName = "NTH_WITHIN_OPTION"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.Normal
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Nth Within Option"
 			.IsValueType = true
 			.IsNumberGeneratedUpfront = false
@@ -275,7 +275,7 @@ Namespace CertificationInfo
 			.Name = "Description"
 			.ColumnName = "DESCRIPTION"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Normal
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Description"
 			.IsValueType = true
 			.IsNumberGeneratedUpfront = false
@@ -284,7 +284,7 @@ Namespace CertificationInfo
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 255
-			.Capitalization = CapitalizationRuleEnum.Preserve
+			.Capitalization = CapitalizationRuleEnum.NoChange
 		End With
 		s.PropertyInfos.Add(DescriptionPropertyInfo)
 		
@@ -294,7 +294,7 @@ Namespace CertificationInfo
 			.Name = "SortOrder"
 			.ColumnName = "SORT_ORDER"
 			.Type = GetType(Decimal)
-			.PropertyType = PropertyTypeEnum.Normal
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Sort Order"
 			.IsValueType = true
 			.IsNumberGeneratedUpfront = false
@@ -313,7 +313,7 @@ Namespace CertificationInfo
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Normal
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added By"
 			.IsValueType = true
 			.IsNumberGeneratedUpfront = false
@@ -322,7 +322,7 @@ Namespace CertificationInfo
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 20
-			.Capitalization = CapitalizationRuleEnum.Preserve
+			.Capitalization = CapitalizationRuleEnum.NoChange
 		End With
 		s.PropertyInfos.Add(AddedByPropertyInfo)
 		
@@ -332,7 +332,7 @@ Namespace CertificationInfo
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.Normal
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added On"
 			.IsValueType = true
 			.IsNumberGeneratedUpfront = false
@@ -352,7 +352,7 @@ Namespace CertificationInfo
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Normal
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed By"
 			.IsValueType = true
 			.IsNumberGeneratedUpfront = false
@@ -361,7 +361,7 @@ Namespace CertificationInfo
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 20
-			.Capitalization = CapitalizationRuleEnum.Preserve
+			.Capitalization = CapitalizationRuleEnum.NoChange
 		End With
 		s.PropertyInfos.Add(ChangedByPropertyInfo)
 		
@@ -371,7 +371,7 @@ Namespace CertificationInfo
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.Normal
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed On"
 			.IsValueType = true
 			.IsNumberGeneratedUpfront = false
@@ -387,7 +387,7 @@ Namespace CertificationInfo
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.Normal
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency Id"
 			.IsValueType = true
 			.IsNumberGeneratedUpfront = false
@@ -407,7 +407,7 @@ Namespace CertificationInfo
 			.Name = "LongDescription"
 			.ColumnName = "LONG_DESCRIPTION"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Normal
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Long Description"
 			.IsValueType = true
 			.IsNumberGeneratedUpfront = false
@@ -416,7 +416,7 @@ Namespace CertificationInfo
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 255
-			.Capitalization = CapitalizationRuleEnum.Preserve
+			.Capitalization = CapitalizationRuleEnum.NoChange
 		End With
 		s.PropertyInfos.Add(LongDescriptionPropertyInfo)
 		
@@ -426,7 +426,7 @@ Namespace CertificationInfo
 			.Name = "ValidFromDate"
 			.ColumnName = "VALID_FROM_DATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.Normal
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Valid From Date"
 			.IsValueType = true
 			.IsNumberGeneratedUpfront = false
@@ -442,7 +442,7 @@ Namespace CertificationInfo
 			.Name = "ValidToDate"
 			.ColumnName = "VALID_TO_DATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.Normal
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Valid To Date"
 			.IsValueType = true
 			.IsNumberGeneratedUpfront = false
@@ -462,7 +462,7 @@ Namespace CertificationInfo
 			.Type = GetType(String)
 			' Unlike the other three key columns, which are typed Normal with a KeyPosition,
 			' CertificationCode is typed PrimaryKey.
-			.PropertyType = PropertyTypeEnum.PrimaryKey
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Certification Code"
 			.IsValueType = true
 			.KeyPosition = 3

@@ -168,7 +168,7 @@ Public Class Certifications
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Id"
             .IsValueType = True
             ' Part 1 of the composite key.
@@ -177,10 +177,10 @@ Public Class Certifications
             ' None of the string columns is Unicode. Every property sets Unicode to False.
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = CapitalizationRuleEnum.Uppercase
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         schemaDef.Add(propOrganizationId)
         Dim propOrganizationUnitId As New Milerel.API.Core.StringValuePropertyInfo()
@@ -188,7 +188,7 @@ Public Class Certifications
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
             .IsValueType = True
             ' Part 2 of the composite key.
@@ -196,10 +196,10 @@ Public Class Certifications
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = CapitalizationRuleEnum.Uppercase
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         schemaDef.Add(propOrganizationUnitId)
         Dim propCertificationCode As New Milerel.API.Core.StringValuePropertyInfo()
@@ -207,7 +207,7 @@ Public Class Certifications
             .Name = "CertificationCode"
             .ColumnName = "CERTIFICATION_CODE"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Certification Code"
             .IsValueType = True
             ' Of the three key columns, only CertificationCode is marked required here.
@@ -224,11 +224,11 @@ Public Class Certifications
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' CODE_CODE values here are limited to 24 characters.
             .MaxLength = 24
-            .Capitalization = CapitalizationRuleEnum.Uppercase
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         schemaDef.Add(propCertificationCode)
         Dim propDescription As New Milerel.API.Core.StringValuePropertyInfo()
@@ -236,17 +236,17 @@ Public Class Certifications
             .Name = "Description"
             .ColumnName = "DESCRIPTION"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' MEDIUM_DESCRIPTION values here are limited to 50 characters.
             .MaxLength = 50
-            .Capitalization = CapitalizationRuleEnum.Uppercase
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         schemaDef.Add(propDescription)
         Dim propEffectiveDate As New Milerel.API.Core.DateValuePropertyInfo()
@@ -254,13 +254,13 @@ Public Class Certifications
             .Name = "EffectiveDate"
             .ColumnName = "EFFECTIVE_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Effective Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schemaDef.Add(propEffectiveDate)
         Dim propMinimumGpa As New Milerel.API.Core.DecimalValuePropertyInfo()
@@ -268,13 +268,13 @@ Public Class Certifications
             .Name = "MinimumGpa"
             .ColumnName = "MINIMUM_GPA"
             .Type = GetType(System.Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Minimum Gpa"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The bounds are 18 nines on each side, -999999999999999999 to 999999999999999999. The
             ' D suffix keeps them Decimal literals.
             .MinValue = -999999999999999999D
@@ -286,17 +286,17 @@ Public Class Certifications
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' USER_ID values here are limited to 20 characters.
             .MaxLength = 20
-            .Capitalization = CapitalizationRuleEnum.Uppercase
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         schemaDef.Add(propAddedBy)
         Dim propAddedOn As New Milerel.API.Core.DateValuePropertyInfo()
@@ -304,13 +304,13 @@ Public Class Certifications
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The server date is read once, when this schema is built, and its time of day is
             ' dropped. The default therefore holds that one date, not the moment each row is
             ' added.
@@ -323,16 +323,16 @@ Public Class Certifications
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = CapitalizationRuleEnum.Uppercase
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         schemaDef.Add(propChangedBy)
         Dim propChangedOn As New Milerel.API.Core.DateValuePropertyInfo()
@@ -340,13 +340,13 @@ Public Class Certifications
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schemaDef.Add(propChangedOn)
         Dim propConcurrencyId As New Milerel.API.Core.LongValuePropertyInfo()
@@ -354,13 +354,13 @@ Public Class Certifications
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' A new row starts at 0. The allowed range runs from 0 to 999999999999, which is 12
             ' digits, so the value never goes negative.
             .DefaultValue = 0
@@ -373,13 +373,13 @@ Public Class Certifications
             .Name = "CompletionOptionMonths"
             .ColumnName = "COMPLETION_OPTION_MONTHS"
             .Type = GetType(System.Int32)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Completion Option Months"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "int"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The bounds are 9 digits on each side, ±999999999. That is narrower than the Int32
             ' limit of ±2147483647.
             .MinValue = -999999999
@@ -391,13 +391,13 @@ Public Class Certifications
             .Name = "ExpirationOptionMonths"
             .ColumnName = "EXPIRATION_OPTION_MONTHS"
             .Type = GetType(System.Int32)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Expiration Option Months"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "int"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Same 9-digit bounds as CompletionOptionMonths.
             .MinValue = -999999999
             .MaxValue = 999999999
@@ -408,16 +408,16 @@ Public Class Certifications
             .Name = "ExpirationCutoffMonthDay"
             .ColumnName = "EXPIRATION_CUTOFF_MONTH_DAY"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Expiration Cutoff Month Day"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = CapitalizationRuleEnum.Uppercase
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         schemaDef.Add(propExpirationCutoffMonthDay)
         Dim propExpirationOptionDate As New Milerel.API.Core.DateValuePropertyInfo()
@@ -425,13 +425,13 @@ Public Class Certifications
             .Name = "ExpirationOptionDate"
             .ColumnName = "EXPIRATION_OPTION_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Expiration Option Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schemaDef.Add(propExpirationOptionDate)
 
@@ -440,13 +440,13 @@ Public Class Certifications
             .Name = "CreateRecertProgramFlag"
             .ColumnName = "CREATE_RECERT_PROGRAM_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Create Recert Program Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         End With
         schemaDef.Add(propCreateRecertProgramFlag)
@@ -455,13 +455,13 @@ Public Class Certifications
             .Name = "MarkCompletionManuallyFlag"
             .ColumnName = "MARK_COMPLETION_MANUALLY_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Mark Completion Manually Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         End With
         schemaDef.Add(propMarkCompletionManuallyFlag)
@@ -470,13 +470,13 @@ Public Class Certifications
             .Name = "ProductRequiredFlag"
             .ColumnName = "PRODUCT_REQUIRED_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Product Required Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         End With
         schemaDef.Add(propProductRequiredFlag)
@@ -485,13 +485,13 @@ Public Class Certifications
             .Name = "ApplicationProcessFlag"
             .ColumnName = "APPLICATION_PROCESS_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Application Process Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         End With
         schemaDef.Add(propApplicationProcessFlag)
@@ -500,17 +500,17 @@ Public Class Certifications
             .Name = "RequiredParentProduct"
             .ColumnName = "REQUIRED_PARENT_PRODUCT"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Required Parent Product"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' PRODUCT_CODE values here are limited to 24 characters.
             .MaxLength = 24
-            .Capitalization = CapitalizationRuleEnum.Uppercase
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         schemaDef.Add(propRequiredParentProduct)
         Dim propRequiredProductCode As New Milerel.API.Core.StringValuePropertyInfo()
@@ -518,16 +518,16 @@ Public Class Certifications
             .Name = "RequiredProductCode"
             .ColumnName = "REQUIRED_PRODUCT_CODE"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Required Product Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
-            .Capitalization = CapitalizationRuleEnum.Uppercase
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         schemaDef.Add(propRequiredProductCode)
         Dim propGraceMonths As New Milerel.API.Core.IntegerValuePropertyInfo()
@@ -535,13 +535,13 @@ Public Class Certifications
             .Name = "GraceMonths"
             .ColumnName = "GRACE_MONTHS"
             .Type = GetType(System.Int32)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Grace Months"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "int"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Same 9-digit bounds as the other month counts.
             .MinValue = -999999999
             .MaxValue = 999999999
@@ -552,13 +552,13 @@ Public Class Certifications
             .Name = "EnrollmentExpirationDate"
             .ColumnName = "ENROLLMENT_EXPIRATION_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Enrollment Expiration Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schemaDef.Add(propEnrollmentExpirationDate)
         Dim propUpdateCredentialsFlag As New Milerel.API.Core.BooleanValuePropertyInfo()
@@ -566,13 +566,13 @@ Public Class Certifications
             .Name = "UpdateCredentialsFlag"
             .ColumnName = "UPDATE_CREDENTIALS_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Update Credentials Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         End With
         schemaDef.Add(propUpdateCredentialsFlag)
@@ -581,13 +581,13 @@ Public Class Certifications
             .Name = "AllowWebRegistrationFlag"
             .ColumnName = "ALLOW_WEB_REGISTRATION_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Allow Web Registration Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' AllowWebRegistrationFlag and MembersOnlyFlag are the only YES_NO flags given a
             ' default of False here. The other flags get no default from this schema.
             .DefaultValue = False
@@ -598,13 +598,13 @@ Public Class Certifications
             .Name = "MembersOnlyFlag"
             .ColumnName = "MEMBERS_ONLY_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Members Only Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Defaults to False, like AllowWebRegistrationFlag.
             .DefaultValue = False
         End With
@@ -614,13 +614,13 @@ Public Class Certifications
             .Name = "WebStartDate"
             .ColumnName = "WEB_START_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Web Start Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schemaDef.Add(propWebStartDate)
         Dim propWebEndDate As New Milerel.API.Core.DateValuePropertyInfo()
@@ -628,13 +628,13 @@ Public Class Certifications
             .Name = "WebEndDate"
             .ColumnName = "WEB_END_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Web End Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schemaDef.Add(propWebEndDate)
         Dim propSmallImageFile As New Milerel.API.Core.StringValuePropertyInfo()
@@ -642,17 +642,17 @@ Public Class Certifications
             .Name = "SmallImageFile"
             .ColumnName = "SMALL_IMAGE_FILE"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Small Image File"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "FILE_NAME"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' FILE_NAME values here are limited to 40 characters.
             .MaxLength = 40
-            .Capitalization = CapitalizationRuleEnum.Uppercase
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         schemaDef.Add(propSmallImageFile)
         Dim propLargeImageFile As New Milerel.API.Core.StringValuePropertyInfo()
@@ -660,16 +660,16 @@ Public Class Certifications
             .Name = "LargeImageFile"
             .ColumnName = "LARGE_IMAGE_FILE"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Large Image File"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "FILE_NAME"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 40
-            .Capitalization = CapitalizationRuleEnum.Uppercase
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         schemaDef.Add(propLargeImageFile)
         Dim propWebText As New Milerel.API.Core.StringValuePropertyInfo()
@@ -677,16 +677,16 @@ Public Class Certifications
             .Name = "WebText"
             .ColumnName = "WEB_TEXT"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Web Text"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = CapitalizationRuleEnum.Uppercase
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         schemaDef.Add(propWebText)
         Dim propCertificationTypeCode As New Milerel.API.Core.CodePropertyInfo()
@@ -703,7 +703,7 @@ Public Class Certifications
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' A fixed lookup on subsystem CRT, type CERTIFICATION_TYPE. The False marks each value
             ' as a literal rather than a property name.
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "CRT", False))
@@ -722,7 +722,7 @@ Public Class Certifications
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' CustomerTypeCode is looked up under subsystem CUS, not CRT.
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "CUS", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "CUSTOMER_TYPE", False))
@@ -740,7 +740,7 @@ Public Class Certifications
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Credential is looked up with subsystem CUS and type CREDENTIALS.
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "CUS", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "CREDENTIALS", False))
@@ -758,7 +758,7 @@ Public Class Certifications
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "CRT", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "PROG_CATEGORY", False))
         End With
@@ -775,7 +775,7 @@ Public Class Certifications
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "CRT", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "COMP_OPTIONS", False))
         End With
@@ -792,7 +792,7 @@ Public Class Certifications
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "CRT", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "EXPR_OPTIONS", False))
         End With
@@ -811,7 +811,7 @@ Public Class Certifications
             ' This code property has a varchar TypeRef, while the other code properties use
             ' CODE_CODE.
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "CRT", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "CRT_END_MASK", False))
 
@@ -831,7 +831,7 @@ Public Class Certifications
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Unlike the app-code lookups, which pass fixed subsystem and type values with False,
             ' these parameters pass True and name this row's own key properties. If
             ' CertificationCode, OrganizationId or OrganizationUnitId is renamed, these names must
@@ -854,7 +854,7 @@ Public Class Certifications
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' ReplacesCredential uses type CREDENTIALS with subsystem CRT.
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "CRT", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "CREDENTIALS", False))

@@ -210,14 +210,14 @@ Namespace CommitteeInfo
 				.Name = "BeginDate"
 				.ColumnName = "BEGIN_DATE"
 				.Type = GetType(DateTime)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Begin Date"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 			End With
 			sch.Add(beginDateInfo)
 
@@ -226,13 +226,13 @@ Namespace CommitteeInfo
 				.Name = "City"
 				.ColumnName = "CITY"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "City"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ADDRESS_CITY"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 40
 			End With
@@ -243,13 +243,13 @@ Namespace CommitteeInfo
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Comments"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COMMENTS_LONG"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 2000
 			End With
@@ -260,14 +260,14 @@ Namespace CommitteeInfo
 				.Name = "CommitteeCustomerId"
 				.ColumnName = "Committee_Customer_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Committee ID"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				' The customer ID length comes from the cached CUS / CUSTOMER_ID_LENGTH
 				' application parameter when the schema is built, not from a literal.
@@ -283,13 +283,13 @@ Namespace CommitteeInfo
 				.Name = "CommitteeLastFirstName"
 				.ColumnName = "COM_LAST_FIRST_NAME"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "LAST_NAME"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 80
 			End With
@@ -300,7 +300,7 @@ Namespace CommitteeInfo
 				.Name = "CommitteeMemberId"
 				.ColumnName = "COM_COMMITTEE_MEMBER_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Committee Member Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -310,7 +310,7 @@ Namespace CommitteeInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 			End With
 			sch.Add(committeeMemberIdInfo)
 
@@ -319,14 +319,14 @@ Namespace CommitteeInfo
 				.Name = "CommitteeName"
 				.ColumnName = "Committee_Name"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Committee Name"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -337,14 +337,14 @@ Namespace CommitteeInfo
 				.Name = "CommitteeSubId"
 				.ColumnName = "Committee_Sub_ID"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 			End With
 			sch.Add(committeeSubIdInfo)
 
@@ -353,14 +353,14 @@ Namespace CommitteeInfo
 				.Name = "CustomerHouseholdId"
 				.ColumnName = "CUS_HOUSEHOLD_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Customer Household Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue
 			End With
@@ -371,14 +371,14 @@ Namespace CommitteeInfo
 				.Name = "CustomerHouseholdMemberId"
 				.ColumnName = "CUS_HH_MEMBER_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Customer Household Member Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				' This allows an ID of up to twelve digits, 999999999999, which still fits in a
 				' Long.
 				.MaxValue = 999999999999
@@ -390,13 +390,13 @@ Namespace CommitteeInfo
 				.Name = "EndDate"
 				.ColumnName = "END_DATE"
 				.Type = GetType(DateTime)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "End Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 			End With
 			sch.Add(endDateInfo)
 
@@ -405,13 +405,13 @@ Namespace CommitteeInfo
 				.Name = "FormattedAddress"
 				.ColumnName = "FORMATTED_ADDRESS"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Formatted Address"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -422,13 +422,13 @@ Namespace CommitteeInfo
 				.Name = "LastFirstName"
 				.ColumnName = "LAST_FIRST_NAME"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "FULL_NAME"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 80
 			End With
@@ -440,14 +440,14 @@ Namespace CommitteeInfo
 				.Name = "MemberMasterCustomerId"
 				.ColumnName = "Member_Master_Customer_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Member ID"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue
 			End With
@@ -459,14 +459,14 @@ Namespace CommitteeInfo
 				.Name = "MemberName"
 				.ColumnName = "Member_Name"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Member Name"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -477,14 +477,14 @@ Namespace CommitteeInfo
 				.Name = "MemberSubCustomerId"
 				.ColumnName = "Member_Sub_Customer_ID"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 			End With
 			sch.Add(memberSubCustomerIdInfo)
 
@@ -493,13 +493,13 @@ Namespace CommitteeInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 			End With
@@ -510,13 +510,13 @@ Namespace CommitteeInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 			End With
@@ -527,13 +527,13 @@ Namespace CommitteeInfo
 				.Name = "ParticipationStatusDesc"
 				.ColumnName = "Participation_Status"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Status"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "MEDIUM_DESCRIPTION"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 50
 			End With
@@ -544,13 +544,13 @@ Namespace CommitteeInfo
 				.Name = "PositionDesc"
 				.ColumnName = "Position_Desc"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Position"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "MEDIUM_DESCRIPTION"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 50
 			End With
@@ -561,13 +561,13 @@ Namespace CommitteeInfo
 				.Name = "PostalCode"
 				.ColumnName = "POSTAL_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Postal"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "POSTAL_CODE"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 15
 			End With
@@ -578,13 +578,13 @@ Namespace CommitteeInfo
 				.Name = "PrimaryEmailAddress"
 				.ColumnName = "PRIMARY_EMAIL_ADDRESS"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Primary Email"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "EMAIL_ADDRESS"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 100
 			End With
@@ -596,13 +596,13 @@ Namespace CommitteeInfo
 				.Name = "RepresentingMasterCustomer"
 				.ColumnName = "REPRESENTING_MAST_CUST"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Representing"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue
 			End With
@@ -613,13 +613,13 @@ Namespace CommitteeInfo
 				.Name = "RepresentingSubCustomer"
 				.ColumnName = "REPRESENTING_SUB_CUST"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Representing Sub Customer"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 			End With
 			sch.Add(representingSubCustomerInfo)
 			Dim representNameInfo As New StringValuePropertyInfo
@@ -627,13 +627,13 @@ Namespace CommitteeInfo
 				.Name = "RepresentName"
 				.ColumnName = "Represent_Name"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Represent Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 80
 			End With
@@ -644,13 +644,13 @@ Namespace CommitteeInfo
 				.Name = "State"
 				.ColumnName = "STATE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "State"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "STATE_CODE"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 40
 			End With
@@ -660,13 +660,13 @@ Namespace CommitteeInfo
 				.Name = "VipCommitteePriority"
 				.ColumnName = "VIP_COMMITTEE_PRIORITY"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Committee Priority"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				' The priority is capped at 999, so at most three digits, even though the column
 				' shares the NUMERIC_ID type reference.
 				.MaxValue = 999
@@ -684,13 +684,13 @@ Namespace CommitteeInfo
 				.Name = "ParticipationStatusCode"
 				.ColumnName = "PARTICIPATION_STATUS_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.CodeProperty
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Participation Status"
 				.IsValueType = True
 				.IsRequired = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Subsystem", "COM"))
 				.Parameters.Add(New CodeParameter("Type", "PARTICIPATION_STATUS"))
 			End With
@@ -704,13 +704,13 @@ Namespace CommitteeInfo
 				.Name = "PositionCode"
 				.ColumnName = "POSITION_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.CodeProperty
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Position"
 				.IsValueType = True
 				.IsRequired = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Subsystem", "COM"))
 				.Parameters.Add(New CodeParameter("Type", "POSITION"))
 			End With
@@ -723,12 +723,12 @@ Namespace CommitteeInfo
 				.Name = "PositionSubcode"
 				.ColumnName = "POSITION_SUBCODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.CodeProperty
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Position Subcode"
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				' The subcode lookup is keyed by the row's PositionCode property, so renaming
 				' PositionCode or its lookup breaks this one too. It also carries the same
 				' Subsystem and Type as the PositionCode lookup, so both resolve within the same
@@ -747,13 +747,13 @@ Namespace CommitteeInfo
 				.Name = "VotingStatusCode"
 				.ColumnName = "VOTING_STATUS_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.CodeProperty
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Voting Status"
 				.IsValueType = True
 				.IsRequired = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Subsystem", "COM"))
 				.Parameters.Add(New CodeParameter("Type", "VOTING_STATUS"))
 			End With
@@ -768,13 +768,13 @@ Namespace CommitteeInfo
 				.PropertyType = PropertyTypeEnum.List
 				.Caption = "CommitteeInfo"
 				.IsValueType = False
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(API.Generated.CustomerInfo.Customers)
 				' MinOccurs 0 and MaxOccurs 1 mean a row links to at most one customer, and a row
 				' with no matching customer is allowed.
 				.Relationship.MinOccurs = "0"
 				.Relationship.MaxOccurs = "1"
-				.Relationship.RelationshipType = RelationshipTypeEnum.Association
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 				' Each customer link is a composite match: the sub ID and the master ID must both
 				' equal the Customer's SubCustomerId and MasterCustomerId. The left-hand names
 				' must match property Names declared above, exactly as spelled.
@@ -789,11 +789,11 @@ Namespace CommitteeInfo
 				.PropertyType = PropertyTypeEnum.List
 				.Caption = "Member Customer Info"
 				.IsValueType = False
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(API.Generated.CustomerInfo.Customers)
 				.Relationship.MinOccurs = "0"
 				.Relationship.MaxOccurs = "1"
-				.Relationship.RelationshipType = RelationshipTypeEnum.Association
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 				' The member link uses the same two-part key as the committee link, but with the
 				' Member sub and master ID properties.
 				.Relationship.Add(New RelationshipPair("MemberSubCustomerId", "SubCustomerId", True))
@@ -806,11 +806,11 @@ Namespace CommitteeInfo
 				.Type = GetType(API.Generated.CustomerInfo.Customer)
 				.PropertyType = PropertyTypeEnum.List
 				.IsValueType = False
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(API.Generated.CustomerInfo.Customers)
 				.Relationship.MinOccurs = "0"
 				.Relationship.MaxOccurs = "1"
-				.Relationship.RelationshipType = RelationshipTypeEnum.Association
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 				' The representing link uses RepresentingSubCustomer and
 				' RepresentingMasterCustomer, which are not required columns. Rows may therefore
 				' have no value to join on.

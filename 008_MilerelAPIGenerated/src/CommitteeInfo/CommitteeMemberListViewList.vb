@@ -272,7 +272,7 @@ Namespace CommitteeInfo
                 .Name = "BeginDate"
                 .ColumnName = "BEGIN_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 ' BeginDate is required; EndDate below is not marked required.
@@ -280,7 +280,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             sch.Add(pInfo)
 
@@ -290,13 +290,13 @@ Namespace CommitteeInfo
                 .Name = "City"
                 .ColumnName = "CITY"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "City"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -308,7 +308,7 @@ Namespace CommitteeInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -316,7 +316,7 @@ Namespace CommitteeInfo
                 ' Comments are capped at 2000 characters, below the 8000 allowed for the plain
                 ' varchar columns.
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 2000
             End With
@@ -328,7 +328,7 @@ Namespace CommitteeInfo
                 .Name = "CommitteeCustomerId"
                 .ColumnName = "Committee_Customer_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Committee ID"
                 .IsValueType = True
                 ' The key columns take positions 1 to 5: CommitteeMemberId, CommitteeCustomerId,
@@ -338,7 +338,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' The maximum length is not fixed here. It is read from the cached application
                 ' parameter CUSTOMER_ID_LENGTH in the CUS subsystem each time the schema is built.
@@ -354,13 +354,13 @@ Namespace CommitteeInfo
                 .Name = "CommitteeLastFirstName"
                 .ColumnName = "COM_LAST_FIRST_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "LAST_NAME"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             sch.Add(pInfo4)
 
@@ -370,14 +370,14 @@ Namespace CommitteeInfo
                 .Name = "CommitteeMemberId"
                 .ColumnName = "COM_COMMITTEE_MEMBER_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Committee Member Id"
                 .IsValueType = True
                 .KeyPosition = 1
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' The allowed range is 0 to 999,999,999,999, twelve digits, which fits in an
                 ' Int64.
@@ -391,13 +391,13 @@ Namespace CommitteeInfo
                 .Name = "CommitteeName"
                 .ColumnName = "Committee_Name"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Committee"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -409,14 +409,14 @@ Namespace CommitteeInfo
                 .Name = "CommitteeSubId"
                 .ColumnName = "Committee_Sub_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .KeyPosition = 3
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             sch.Add(pInfo7)
 
@@ -426,13 +426,13 @@ Namespace CommitteeInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             sch.Add(pInfo8)
 
@@ -442,13 +442,13 @@ Namespace CommitteeInfo
                 .Name = "FormattedAddress"
                 .ColumnName = "FORMATTED_ADDRESS"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Formatted Address"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -460,13 +460,13 @@ Namespace CommitteeInfo
                 .Name = "LastFirstName"
                 .ColumnName = "LAST_FIRST_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "LAST_NAME"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             sch.Add(pInfo10)
 
@@ -476,14 +476,14 @@ Namespace CommitteeInfo
                 .Name = "MemberMasterCustomerId"
                 .ColumnName = "Member_Master_Customer_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Member ID"
                 .IsValueType = True
                 .KeyPosition = 4
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' Member customer ids take the same configured length as committee ids, so both
                 ' key columns follow one setting.
@@ -497,13 +497,13 @@ Namespace CommitteeInfo
                 .Name = "MemberName"
                 .ColumnName = "Member_Name"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Member"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -515,14 +515,14 @@ Namespace CommitteeInfo
                 .Name = "MemberSubCustomerId"
                 .ColumnName = "Member_Sub_Customer_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .KeyPosition = 5
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             sch.Add(pInfo13)
 
@@ -532,13 +532,13 @@ Namespace CommitteeInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             sch.Add(pInfo14)
 
@@ -548,13 +548,13 @@ Namespace CommitteeInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             sch.Add(pInfo15)
 
@@ -564,13 +564,13 @@ Namespace CommitteeInfo
                 .Name = "ParticipationStatusDesc"
                 .ColumnName = "Participation_Status"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Status"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             sch.Add(pInfo16)
 
@@ -580,13 +580,13 @@ Namespace CommitteeInfo
                 .Name = "PositionDesc"
                 .ColumnName = "Position_Desc"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Position"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             sch.Add(pInfo17)
 
@@ -596,13 +596,13 @@ Namespace CommitteeInfo
                 .Name = "PostalCode"
                 .ColumnName = "POSTAL_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Postal Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -614,13 +614,13 @@ Namespace CommitteeInfo
                 .Name = "PrimaryEmailAddress"
                 .ColumnName = "PRIMARY_EMAIL_ADDRESS"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Email"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -632,13 +632,13 @@ Namespace CommitteeInfo
                 .Name = "RepresentingMasterCustomer"
                 .ColumnName = "REPRESENTING_MAST_CUST"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Representing"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The representing customer id follows the same configured customer id length as
                 ' the key columns.
                 .MaxLength = CType(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
@@ -651,13 +651,13 @@ Namespace CommitteeInfo
                 .Name = "RepresentingSubCustomer"
                 .ColumnName = "REPRESENTING_SUB_CUST"
                 .Type = GetType(System.Int32)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Representing Sub Customer"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             sch.Add(pInfo21)
 
@@ -667,13 +667,13 @@ Namespace CommitteeInfo
                 .Name = "RepresentName"
                 .ColumnName = "Represent_Name"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Represent Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             sch.Add(pInfo22)
 
@@ -683,13 +683,13 @@ Namespace CommitteeInfo
                 .Name = "State"
                 .ColumnName = "STATE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "State"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -701,13 +701,13 @@ Namespace CommitteeInfo
                 .Name = "VipCommitteePriority"
                 .ColumnName = "VIP_COMMITTEE_PRIORITY"
                 .Type = GetType(System.Int32)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Committee Priority"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' Priority is kept in 0 to 999, at most three digits.
                 .MaxValue = 999
@@ -724,12 +724,12 @@ Namespace CommitteeInfo
                 .Name = "ParticipationStatusCode"
                 .ColumnName = "PARTICIPATION_STATUS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Status"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             sch.Add(pInfo25)
 
@@ -741,14 +741,14 @@ Namespace CommitteeInfo
                 .Name = "PositionCode"
                 .ColumnName = "POSITION_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Position"
                 .IsValueType = True
                 ' Position is one of two required properties, together with BeginDate.
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' These two parameters narrow the position lookup to subsystem COM and type
                 ' POSITION.
                 .Parameters.Add(New CodeParameter("Subsystem", "COM", False))
@@ -766,12 +766,12 @@ Namespace CommitteeInfo
                 .Name = "PositionSubCode"
                 .ColumnName = "POSITION_SUBCODE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Sub-Position"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             sch.Add(pInfo27)
 
@@ -783,12 +783,12 @@ Namespace CommitteeInfo
                 .Name = "VotingStatusCode"
                 .ColumnName = "VOTING_STATUS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Voting Status"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "COM", False))
                 ' Voting status uses the same code lookup, narrowed to subsystem COM and type
                 ' VOTING_STATUS.
@@ -808,10 +808,10 @@ Namespace CommitteeInfo
                 .Name = "CommitteeInfo"
                 ' The linked property is typed as a single Customer, matching MaxOccurs 1 below.
                 .Type = GetType(CustomerInfo.Customer)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ComplexProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "CommitteeInfo"
                 .IsValueType = False
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
@@ -829,10 +829,10 @@ Namespace CommitteeInfo
             With pInfo30
                 .Name = "MemberCustomerInfo"
                 .Type = GetType(CustomerInfo.Customer)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ComplexProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Member Customer Info"
                 .IsValueType = False
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
@@ -849,9 +849,9 @@ Namespace CommitteeInfo
             With pInfo31
                 .Name = "RepresentingCustomerInfo"
                 .Type = GetType(CustomerInfo.Customer)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ComplexProperty
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.List
                 .IsValueType = False
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1

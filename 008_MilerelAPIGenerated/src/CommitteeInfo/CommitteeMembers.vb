@@ -206,7 +206,7 @@ Namespace CommitteeInfo
                       .Name = "AddedBy"
                       .ColumnName = "ADDOPER"
                       .Type = GetType(System.String)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Added by"
                       .IsValueType = true 
                       ' This is required, while ChangedBy, ChangedOn and AddedOn are not.
@@ -214,7 +214,7 @@ Namespace CommitteeInfo
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "USER_ID"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                        .MaxLength = 20
                                  End With
                 _schema.Add(pi_AddedBy)
@@ -225,13 +225,13 @@ Namespace CommitteeInfo
                       .Name = "AddedOn"
                       .ColumnName = "ADDDATE"
                       .Type = GetType(System.DateTime)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Added on"
                       .IsValueType = true 
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "datetime"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                  End With
                 _schema.Add(pi_AddedOn)
 
@@ -241,7 +241,7 @@ Namespace CommitteeInfo
                       .Name = "BeginDate"
                       .ColumnName = "BEGIN_DATE"
                       .Type = GetType(System.DateTime)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Begin Date"
                       .IsValueType = true 
                       .IsRequired = True
@@ -249,7 +249,7 @@ Namespace CommitteeInfo
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "datetime"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                  End With
                 _schema.Add(pi_BeginDate)
 
@@ -259,13 +259,13 @@ Namespace CommitteeInfo
                       .Name = "ChangedBy"
                       .ColumnName = "MODOPER"
                       .Type = GetType(System.String)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Modified by"
                       .IsValueType = true 
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "USER_ID"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                        .MaxLength = 20
                                  End With
                 _schema.Add(pi_ChangedBy)
@@ -276,13 +276,13 @@ Namespace CommitteeInfo
                       .Name = "ChangedOn"
                       .ColumnName = "MODDATE"
                       .Type = GetType(System.DateTime)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Modified on"
                       .IsValueType = true 
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "datetime"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                  End With
                 _schema.Add(pi_ChangedOn)
 
@@ -292,14 +292,14 @@ Namespace CommitteeInfo
                       .Name = "Comments"
                       .ColumnName = "COMMENTS"
                       .Type = GetType(System.String)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Comments"
                       .IsValueType = true 
                       .PropertySequenceNumber = 17
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "COMMENTS_LONG"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                        ' The 2000-character limit comes with the COMMENTS_LONG
                                        ' TypeRef.
                                        .MaxLength = 2000
@@ -312,7 +312,7 @@ Namespace CommitteeInfo
                       .Name = "CommitteeMasterCustomer"
                       .ColumnName = "COMMITTEE_MAST_CUST"
                       .Type = GetType(System.String)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Committee"
                       .IsValueType = true 
                       .IsRequired = True
@@ -324,7 +324,7 @@ Namespace CommitteeInfo
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "CUSTOMER_ID"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                        .MinLength = 0
                                        ' The maximum length is read from the CUS application
                                        ' parameter CUSTOMER_ID_LENGTH through a new
@@ -343,7 +343,7 @@ Namespace CommitteeInfo
                       .Name = "CommitteeMemberId"
                       .ColumnName = "COM_COMMITTEE_MEMBER_ID"
                       .Type = GetType(System.Int64)                      
-                    .PropertyType = PropertyTypeEnum.DataValue
+                    .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Com Member"
                       ' The value is auto-numbered and read-only on both insert and update, so
                       ' callers never set it. It is key position 1 of COM_COMMITTEE_MEMBER, and
@@ -358,7 +358,7 @@ Namespace CommitteeInfo
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "NUMERIC_ID"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                        .MinValue = 0
                                        ' This 12-digit range matches CommitteeMemberId and
                                        ' ConcurrencyId.
@@ -372,7 +372,7 @@ Namespace CommitteeInfo
                       .Name = "CommitteeSubCustomer"
                       .ColumnName = "COMMITTEE_SUB_CUST"
                       .Type = GetType(System.Int32)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Sub ID"
                       .IsValueType = true 
                       .IsRequired = True
@@ -381,7 +381,7 @@ Namespace CommitteeInfo
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "SUB_SEQUENCE"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                        .MinValue = 0
                                        ' SUB_SEQUENCE values range from 0 to 999, the same range
                                        ' as the member and representing sub IDs.
@@ -397,13 +397,13 @@ Namespace CommitteeInfo
                       .Name = "ConcurrencyId"
                       .ColumnName = "CONCURRENCY_ID"
                       .Type = GetType(System.Int64)                      
-                    .PropertyType = PropertyTypeEnum.DataValue
+                    .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Concurrency ID"
                       .IsValueType = true 
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "CONCURRENCY_ID"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                        .MinValue = 0
                                        .MaxValue = 999999999999
                                  End With
@@ -415,13 +415,13 @@ Namespace CommitteeInfo
                       .Name = "EmployerMasterCustomerId"
                       .ColumnName = "EMPLOYER_MASTER_CUSTOMER_ID"
                       .Type = GetType(System.String)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Employer Master Customer Id"
                       .IsValueType = true 
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "CUSTOMER_ID"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                        .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
                                  End With
                 _schema.Add(pi_EmployerMasterCustomerId)
@@ -432,13 +432,13 @@ Namespace CommitteeInfo
                       .Name = "EmployerSubCustomerId"
                       .ColumnName = "EMPLOYER_SUB_CUSTOMER_ID"
                       .Type = GetType(System.Int32)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Employer Sub Customer Id"
                       .IsValueType = true 
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "SUB_SEQUENCE"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                        ' This sets a MaxValue of 999 but no MinValue, unlike the
                                        ' other SUB_SEQUENCE properties.
                                        .MaxValue = 999
@@ -451,14 +451,14 @@ Namespace CommitteeInfo
                       .Name = "EndDate"
                       .ColumnName = "END_DATE"
                       .Type = GetType(System.DateTime)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "End Date"
                       .IsValueType = true 
                       .PropertySequenceNumber = 7
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "datetime"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                  End With
                 _schema.Add(pi_EndDate)
 
@@ -468,14 +468,14 @@ Namespace CommitteeInfo
                       .Name = "MemberAddressId"
                       .ColumnName = "MEMBER_ADDRESS_ID"
                       .Type = GetType(System.Int64)                      
-                    .PropertyType = PropertyTypeEnum.DataValue
+                    .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Member Address ID"
                       .IsValueType = true 
                       .PropertySequenceNumber = 4
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "NUMERIC_ID"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                        .MinValue = 0
                                        .MaxValue = 999999999999
                                  End With
@@ -487,7 +487,7 @@ Namespace CommitteeInfo
                       .Name = "MemberMasterCustomer"
                       .ColumnName = "MEMBER_MAST_CUST"
                       .Type = GetType(System.String)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Member"
                       .IsValueType = true 
                       .IsRequired = True
@@ -497,7 +497,7 @@ Namespace CommitteeInfo
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "CUSTOMER_ID"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                        .MinLength = 0
                                        .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
                                  End With
@@ -509,7 +509,7 @@ Namespace CommitteeInfo
                       .Name = "MemberSubCustomer"
                       .ColumnName = "MEMBER_SUB_CUST"
                       .Type = GetType(System.Int32)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Sub ID"
                       .IsValueType = true 
                       .IsRequired = True
@@ -519,7 +519,7 @@ Namespace CommitteeInfo
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "SUB_SEQUENCE"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                        ' When no value is given, the member's sub ID defaults to
                                        ' 0.
                                        .DefaultValue = 0
@@ -534,14 +534,14 @@ Namespace CommitteeInfo
                       .Name = "RepresentingMasterCustomer"
                       .ColumnName = "REPRESENTING_MAST_CUST"
                       .Type = GetType(System.String)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Representing"
                       .IsValueType = true 
                       .PropertySequenceNumber = 10
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "CUSTOMER_ID"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                        .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
                                  End With
                 _schema.Add(pi_RepresentingMasterCustomer)
@@ -552,14 +552,14 @@ Namespace CommitteeInfo
                       .Name = "RepresentingSubCustomer"
                       .ColumnName = "REPRESENTING_SUB_CUST"
                       .Type = GetType(System.Int32)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Sub ID"
                       .IsValueType = true 
                       .PropertySequenceNumber = 11
                       .IsNumberGeneratedUpfront = false
                       .Unicode = False
                       .TypeRef = "SUB_SEQUENCE"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                                        .MinValue = 0
                                        .MaxValue = 999
                                  End With
@@ -579,7 +579,7 @@ Namespace CommitteeInfo
                       .PropertySequenceNumber = 16
                       .Unicode = False
                       .TypeRef = "CODE_CODE"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
 'Create the parameters
                  .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem","CUS",False))
                  .Parameters.Add(New Milerel.API.Core.CodeParameter("Type","ADDRESS_TYPE",False))
@@ -601,7 +601,7 @@ Namespace CommitteeInfo
                       .PropertySequenceNumber = 14
                       .Unicode = False
                       .TypeRef = "CODE_CODE"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
 'Create the parameters
                  .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem","COM",False))
                  .Parameters.Add(New Milerel.API.Core.CodeParameter("Type","PARTICIPATION_STATUS",False))
@@ -623,7 +623,7 @@ Namespace CommitteeInfo
                       .PropertySequenceNumber = 6
                       .Unicode = False
                       .TypeRef = "CODE_CODE"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
 'Create the parameters
                  .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem","COM",False))
                  .Parameters.Add(New Milerel.API.Core.CodeParameter("Type","POSITION",False))
@@ -644,7 +644,7 @@ Namespace CommitteeInfo
                       .PropertySequenceNumber = 9
                       .Unicode = False
                       .TypeRef = "CODE_CODE"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
 'Create the parameters
                  .Parameters.Add(New Milerel.API.Core.CodeParameter("Code", "PositionCode", True))
                  .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem","COM",False))
@@ -667,7 +667,7 @@ Namespace CommitteeInfo
                       .PropertySequenceNumber = 4
                       .Unicode = False
                       .TypeRef = "CODE_CODE"
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
 'Create the parameters
                  .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem","COM",False))
                  .Parameters.Add(New Milerel.API.Core.CodeParameter("Type","VOTING_STATUS",False))
@@ -681,10 +681,10 @@ Namespace CommitteeInfo
                      With pi_CommitteeMemberLabelName
                       .Name = "CommitteeMemberLabelName"
                       .Type = GetType(System.String)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Member Customer Name"
                       .IsValueType = true 
-                      .AccessModifier = AccessModifiers.ReadWrite
+                      .AccessModifier = AccessModifiers.Public
                                  End With
                 _schema.Add(pi_CommitteeMemberLabelName)
 
@@ -693,10 +693,10 @@ Namespace CommitteeInfo
                      With pi_CommitteeMemberLastFirstName
                       .Name = "CommitteeMemberLastFirstName"
                       .Type = GetType(System.String)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Last First Name"
                       .IsValueType = true 
-                      .AccessModifier = AccessModifiers.ReadWrite
+                      .AccessModifier = AccessModifiers.Public
                                  End With
                 _schema.Add(pi_CommitteeMemberLastFirstName)
 
@@ -705,10 +705,10 @@ Namespace CommitteeInfo
                      With pi_CommitteeMemberPrimaryEmailAddress
                       .Name = "CommitteeMemberPrimaryEmailAddress"
                       .Type = GetType(System.String)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Committee Member Primary Email"
                       .IsValueType = true 
-                      .AccessModifier = AccessModifiers.ReadWrite
+                      .AccessModifier = AccessModifiers.Public
                                  End With
                 _schema.Add(pi_CommitteeMemberPrimaryEmailAddress)
 
@@ -717,10 +717,10 @@ Namespace CommitteeInfo
                      With pi_CommitteeMemberPrimaryFormattedAddress
                       .Name = "CommitteeMemberPrimaryFormattedAddress"
                       .Type = GetType(System.String)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Committee Member Primary Formatted Address"
                       .IsValueType = true 
-                      .AccessModifier = AccessModifiers.ReadWrite
+                      .AccessModifier = AccessModifiers.Public
                                  End With
                 _schema.Add(pi_CommitteeMemberPrimaryFormattedAddress)
 
@@ -729,10 +729,10 @@ Namespace CommitteeInfo
                      With pi_CommitteeMemberPrimaryMobilePhone
                       .Name = "CommitteeMemberPrimaryMobilePhone"
                       .Type = GetType(System.String)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Committee Member Primary Mobile Phone"
                       .IsValueType = true 
-                      .AccessModifier = AccessModifiers.ReadWrite
+                      .AccessModifier = AccessModifiers.Public
                                  End With
                 _schema.Add(pi_CommitteeMemberPrimaryMobilePhone)
 
@@ -741,10 +741,10 @@ Namespace CommitteeInfo
                      With pi_CommitteeMemberPrimaryPhone
                       .Name = "CommitteeMemberPrimaryPhone"
                       .Type = GetType(System.String)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Committee Member Primary Phone"
                       .IsValueType = true 
-                      .AccessModifier = AccessModifiers.ReadWrite
+                      .AccessModifier = AccessModifiers.Public
                                  End With
                 _schema.Add(pi_CommitteeMemberPrimaryPhone)
 
@@ -753,10 +753,10 @@ Namespace CommitteeInfo
                      With pi_RepresentingCustomerLabelName
                       .Name = "RepresentingCustomerLabelName"
                       .Type = GetType(System.String)                      
-                      .PropertyType = PropertyTypeEnum.DataValue
+                      .PropertyType = PropertyTypeEnum.Value
                       .Caption = "Representing Customer Label Name"
                       .IsValueType = true 
-                      .AccessModifier = AccessModifiers.ReadWrite
+                      .AccessModifier = AccessModifiers.Public
                                  End With
                 _schema.Add(pi_RepresentingCustomerLabelName)
 
@@ -768,17 +768,17 @@ Namespace CommitteeInfo
                       .PropertyType = PropertyTypeEnum.List
                       .Caption = "Committee Customer"
                       .IsValueType = False 
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                        .Relationship.TargetCollectionInterface = GetType(CustomerInfo.CommitteeCustomers)
                             .Relationship.MinOccurs = 0
                             .Relationship.MaxOccurs = 1
-                            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Join
+                            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
                             ' This joins on both the master and the sub customer ID. Both pairs
                             ' are needed because a customer is identified by the two values
                             ' together, and with only one pair the join could match other
                             ' sub-customers of the same master.
-                            .Relationship.Add(New RelationshipPair("CommitteeMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
-                            .Relationship.Add(New RelationshipPair("CommitteeSubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
+                            .Relationship.Add(New RelationshipPair("CommitteeMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy + TIMSS.Enumerations.ValuePropogationFlags.ObjectToObject))
+                            .Relationship.Add(New RelationshipPair("CommitteeSubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy + TIMSS.Enumerations.ValuePropogationFlags.ObjectToObject))
                                  End With
                 _schema.Add(pi_CommitteeCustomer)
 
@@ -790,15 +790,15 @@ Namespace CommitteeInfo
                       .PropertyType = PropertyTypeEnum.List
                       .Caption = "Member Address"
                       .IsValueType = False 
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                        .Relationship.TargetCollectionInterface = GetType(CustomerInfo.CustomerAddresses)
                             .Relationship.MinOccurs = 0
                             .Relationship.MaxOccurs = 1
-                            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Join
+                            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
                             ' The address joins on the single MemberAddressId value.
                             ' MemberAddressTypeCode is a separate column and is not part of this
                             ' join.
-                            .Relationship.Add(New RelationshipPair("MemberAddressId", "CustomerAddressId", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
+                            .Relationship.Add(New RelationshipPair("MemberAddressId", "CustomerAddressId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy + TIMSS.Enumerations.ValuePropogationFlags.ObjectToObject))
                                  End With
                 _schema.Add(pi_MemberAddress)
 
@@ -810,16 +810,16 @@ Namespace CommitteeInfo
                       .PropertyType = PropertyTypeEnum.List
                       .Caption = "Member Customer"
                       .IsValueType = False 
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                        .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
                             .Relationship.MinOccurs = 0
                             .Relationship.MaxOccurs = 1
-                            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Join
+                            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
                             ' The member is joined by the MemberMasterCustomer and
                             ' MemberSubCustomer pair, the same two-part key that CommitteeCustomer
                             ' uses.
-                            .Relationship.Add(New RelationshipPair("MemberMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
-                            .Relationship.Add(New RelationshipPair("MemberSubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
+                            .Relationship.Add(New RelationshipPair("MemberMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy + TIMSS.Enumerations.ValuePropogationFlags.ObjectToObject))
+                            .Relationship.Add(New RelationshipPair("MemberSubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy + TIMSS.Enumerations.ValuePropogationFlags.ObjectToObject))
                                  End With
                 _schema.Add(pi_MemberCustomer)
 
@@ -831,15 +831,15 @@ Namespace CommitteeInfo
                       .PropertyType = PropertyTypeEnum.List
                       .Caption = "Represented Customer"
                       .IsValueType = False 
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                        .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
                             .Relationship.MinOccurs = 0
                             .Relationship.MaxOccurs = 1
-                            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Join
+                            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
                             ' RepresentingMasterCustomer and RepresentingSubCustomer are optional,
                             ' so this join can have no partner for members who represent no one.
-                            .Relationship.Add(New RelationshipPair("RepresentingMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
-                            .Relationship.Add(New RelationshipPair("RepresentingSubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
+                            .Relationship.Add(New RelationshipPair("RepresentingMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy + TIMSS.Enumerations.ValuePropogationFlags.ObjectToObject))
+                            .Relationship.Add(New RelationshipPair("RepresentingSubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy + TIMSS.Enumerations.ValuePropogationFlags.ObjectToObject))
                                  End With
                 _schema.Add(pi_RepresentedCustomer)
 
@@ -851,15 +851,15 @@ Namespace CommitteeInfo
                       .PropertyType = PropertyTypeEnum.List
                       .Caption = "Structure Master"
                       .IsValueType = False 
-                      .AccessModifier = AccessModifiers.ReadWrite 
+                      .AccessModifier = AccessModifiers.Public 
                        .Relationship.TargetCollectionInterface = GetType(CommitteeStructureMasters)
                             .Relationship.MinOccurs = 0
                             .Relationship.MaxOccurs = 0
-                            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Join
+                            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
                             ' The property names are the same on both sides, so structure masters
                             ' are matched on the committee's own master and sub customer pair.
-                            .Relationship.Add(New RelationshipPair("CommitteeMasterCustomer", "CommitteeMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
-                            .Relationship.Add(New RelationshipPair("CommitteeSubCustomer", "CommitteeSubCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.ValueFromParent + TIMSS.Enumerations.ValuePropogationFlags.Flow))
+                            .Relationship.Add(New RelationshipPair("CommitteeMasterCustomer", "CommitteeMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.Copy + TIMSS.Enumerations.ValuePropogationFlags.ObjectToObject))
+                            .Relationship.Add(New RelationshipPair("CommitteeSubCustomer", "CommitteeSubCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.Copy + TIMSS.Enumerations.ValuePropogationFlags.ObjectToObject))
                                  End With
                 _schema.Add(pi_StructureMasters)
 

@@ -220,7 +220,7 @@ Public Class CommitteeNominationViewList
             .Name = "AppointedDate"
             .ColumnName = "APPOINTED_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Appointed on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -235,7 +235,7 @@ Public Class CommitteeNominationViewList
             .Name = "Comments"
             .ColumnName = "COMMENTS"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Comments"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -251,7 +251,7 @@ Public Class CommitteeNominationViewList
             .Name = "CommitteeLabelName"
             .ColumnName = "COMMITTEE_LABEL_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Committee Label Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -268,7 +268,7 @@ Public Class CommitteeNominationViewList
             .Name = "CommitteeLastFirstName"
             .ColumnName = "COMMITTEE_LAST_FIRST_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Committee Last First Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -285,7 +285,7 @@ Public Class CommitteeNominationViewList
             .Name = "CommitteeMasterCustomer"
             .ColumnName = "COMMITTEE_MAST_CUST"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Committee"
             .IsValueType = True
             .IsRequired = True
@@ -308,7 +308,7 @@ Public Class CommitteeNominationViewList
             .Name = "CommitteeNominationId"
             .ColumnName = "COM_NOMINATION_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Nomination ID"
             ' The key is numbered by the database and is read-only on insert and update. Callers
             ' never set it, and it has no value until the record is saved.
@@ -335,7 +335,7 @@ Public Class CommitteeNominationViewList
             .Name = "CommitteeSubCustomer"
             .ColumnName = "COMMITTEE_SUB_CUST"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub ID"
             .IsValueType = True
             .IsRequired = True
@@ -358,7 +358,7 @@ Public Class CommitteeNominationViewList
             ' applied to them here.
             .ColumnName = "FIELD1"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Field1"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -373,7 +373,7 @@ Public Class CommitteeNominationViewList
             .Name = "Field2"
             .ColumnName = "FIELD2"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Field2"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -388,7 +388,7 @@ Public Class CommitteeNominationViewList
             .Name = "Field3"
             .ColumnName = "FIELD3"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Field3"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -403,7 +403,7 @@ Public Class CommitteeNominationViewList
             .Name = "FilterDate"
             .ColumnName = "FILTER_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Filter Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -418,7 +418,7 @@ Public Class CommitteeNominationViewList
             .Name = "MemberLabelName"
             .ColumnName = "MEMBER_LABEL_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Member Label Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -435,7 +435,7 @@ Public Class CommitteeNominationViewList
             .Name = "MemberLastFirstName"
             .ColumnName = "MEMBER_LAST_FIRST_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Member Last First Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -452,7 +452,7 @@ Public Class CommitteeNominationViewList
             .Name = "MemberMasterCustomer"
             .ColumnName = "MEMBER_MAST_CUST"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Member ID"
             .IsValueType = True
             .IsRequired = True
@@ -469,7 +469,7 @@ Public Class CommitteeNominationViewList
             .Name = "MemberSearchName"
             .ColumnName = "MEMBER_SEARCH_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Member Search Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -484,7 +484,7 @@ Public Class CommitteeNominationViewList
             .Name = "MemberSubCustomer"
             .ColumnName = "MEMBER_SUB_CUST"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub ID"
             .IsValueType = True
             ' The member's master and sub IDs are both required, just as the committee's are. The
@@ -504,7 +504,7 @@ Public Class CommitteeNominationViewList
             .Name = "NominatedByLabelName"
             .ColumnName = "NOMINATED_BY_LABEL_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Nominated By Label Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -521,7 +521,7 @@ Public Class CommitteeNominationViewList
             .Name = "NominatedByLastFirstName"
             .ColumnName = "NOMINATED_BY_LAST_FIRST_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Nominated By Last First Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -538,7 +538,7 @@ Public Class CommitteeNominationViewList
             .Name = "NominatedByMasterCustomer"
             .ColumnName = "NOMINATED_BY_MAST_CUST"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Nominated by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -554,7 +554,7 @@ Public Class CommitteeNominationViewList
             .Name = "NominatedBySubCustomer"
             .ColumnName = "NOMINATED_BY_SUB_CUST"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -571,7 +571,7 @@ Public Class CommitteeNominationViewList
             .Name = "NominatedDate"
             .ColumnName = "NOMINATED_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Nominated on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -586,7 +586,7 @@ Public Class CommitteeNominationViewList
             .Name = "NominationCodeDescription"
             .ColumnName = "NOMINATION_DESCR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Nomination"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -601,7 +601,7 @@ Public Class CommitteeNominationViewList
             .Name = "PositionCodeDescription"
             .ColumnName = "POSITION_DESCR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Position"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -616,7 +616,7 @@ Public Class CommitteeNominationViewList
             .Name = "RepresentingLabelName"
             .ColumnName = "REPRESENTING_LABEL_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Representing Label Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -633,7 +633,7 @@ Public Class CommitteeNominationViewList
             .Name = "RepresentingLastFirstName"
             .ColumnName = "REPRESENTING_LAST_FIRST_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Representing Last First Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -650,7 +650,7 @@ Public Class CommitteeNominationViewList
             .Name = "RepresentingMasterCustomer"
             .ColumnName = "REPRESENTING_MAST_CUST"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Representing"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -666,7 +666,7 @@ Public Class CommitteeNominationViewList
             .Name = "RepresentingSubCustomer"
             .ColumnName = "REPRESENTING_SUB_CUST"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -683,7 +683,7 @@ Public Class CommitteeNominationViewList
             .Name = "SuggestedByLabelName"
             .ColumnName = "SUGGESTED_BY_LABEL_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Suggested By Label Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -700,7 +700,7 @@ Public Class CommitteeNominationViewList
             .Name = "SuggestedByLastFirstName"
             .ColumnName = "SUGGESTED_BY_LAST_FIRST_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Suggested By Last First Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -717,7 +717,7 @@ Public Class CommitteeNominationViewList
             .Name = "SuggestedByMasterCustomer"
             .ColumnName = "SUGGESTED_BY_MAST_CUST"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Suggested by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -733,7 +733,7 @@ Public Class CommitteeNominationViewList
             .Name = "SuggestedBySubCustomer"
             .ColumnName = "SUGGESTED_BY_SUB_CUST"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -750,7 +750,7 @@ Public Class CommitteeNominationViewList
             .Name = "SuggestedDate"
             .ColumnName = "SUGGESTED_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Suggested on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -765,7 +765,7 @@ Public Class CommitteeNominationViewList
             .Name = "TermBeginDate"
             .ColumnName = "TERM_BEGIN_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Term Begin"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -780,7 +780,7 @@ Public Class CommitteeNominationViewList
             .Name = "TermEndDate"
             .ColumnName = "TERM_END_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Term End"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -799,7 +799,7 @@ Public Class CommitteeNominationViewList
             .Name = "NominationCode"
             .ColumnName = "NOMINATION_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Nomination"
             .IsValueType = True
             .IsRequired = True
@@ -816,7 +816,7 @@ Public Class CommitteeNominationViewList
             .Name = "PositionCode"
             .ColumnName = "POSITION_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Position"
             .IsValueType = True
             .IsRequired = True
@@ -839,7 +839,7 @@ Public Class CommitteeNominationViewList
             .Name = "PositionSubCode"
             .ColumnName = "POSITION_SUBCODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Sub-Position"
             .IsValueType = True
             .Unicode = False

@@ -99,7 +99,7 @@ Namespace CommitteeInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added by"
 	
 				.IsValueType = True
@@ -121,7 +121,7 @@ Namespace CommitteeInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added on"
 	
 				.IsValueType = True
@@ -139,7 +139,7 @@ Namespace CommitteeInfo
 				.Name = "AppointedDate"
 				.ColumnName = "APPOINTED_DATE"
 				.Type = GetType(Date)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Appointed on"
 	
 				.IsValueType = True
@@ -157,7 +157,7 @@ Namespace CommitteeInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Modified by"
 	
 				.IsValueType = True
@@ -176,7 +176,7 @@ Namespace CommitteeInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Modified on"
 	
 				.IsValueType = True
@@ -194,7 +194,7 @@ Namespace CommitteeInfo
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
 				.Type = GetType(String)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Comments"
 	
 				.IsValueType = True
@@ -214,7 +214,7 @@ Namespace CommitteeInfo
 				.Name = "CommitteeMasterCustomer"
 				.ColumnName = "COMMITTEE_MAST_CUST"
 				.Type = GetType(String)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Committee"
 	
 				.IsValueType = True
@@ -242,7 +242,7 @@ Namespace CommitteeInfo
 				.Name = "CommitteeNominationId"
 				.ColumnName = "COM_NOMINATION_ID"
 				.Type = GetType(Long)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Nomination ID"
 	
 				' The database assigns this number. It is read-only on insert and update, so
@@ -272,7 +272,7 @@ Namespace CommitteeInfo
 				.Name = "CommitteeSubCustomer"
 				.ColumnName = "COMMITTEE_SUB_CUST"
 				.Type = GetType(Integer)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 	
 				.IsValueType = True
@@ -296,7 +296,7 @@ Namespace CommitteeInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 	
 				.IsValueType = True
@@ -316,7 +316,7 @@ Namespace CommitteeInfo
 				.Name = "MemberMasterCustomer"
 				.ColumnName = "MEMBER_MAST_CUST"
 				.Type = GetType(String)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				' The committee, nominated-by, representing and suggested-by master customers are
 				' captioned by role, but this one reads "Member ID".
 				.Caption = "Member ID"
@@ -338,7 +338,7 @@ Namespace CommitteeInfo
 				.Name = "MemberSubCustomer"
 				.ColumnName = "MEMBER_SUB_CUST"
 				.Type = GetType(Integer)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				' Four properties share the caption "Sub ID", so a caption cannot pick out a
 				' column; use Name or ColumnName.
 				.Caption = "Sub ID"
@@ -361,7 +361,7 @@ Namespace CommitteeInfo
 				.Name = "NominatedByMasterCustomer"
 				.ColumnName = "NOMINATED_BY_MAST_CUST"
 				.Type = GetType(String)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Nominated by"
 	
 				.IsValueType = True
@@ -382,7 +382,7 @@ Namespace CommitteeInfo
 				.Name = "NominatedBySubCustomer"
 				.ColumnName = "NOMINATED_BY_SUB_CUST"
 				.Type = GetType(Integer)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 	
 				.IsValueType = True
@@ -402,7 +402,7 @@ Namespace CommitteeInfo
 				.Name = "NominatedDate"
 				.ColumnName = "NOMINATED_DATE"
 				.Type = GetType(Date)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Nominated on"
 	
 				.IsValueType = True
@@ -420,7 +420,7 @@ Namespace CommitteeInfo
 				.Name = "RepresentingMasterCustomer"
 				.ColumnName = "REPRESENTING_MAST_CUST"
 				.Type = GetType(String)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Representing"
 	
 				.IsValueType = True
@@ -439,7 +439,7 @@ Namespace CommitteeInfo
 				.Name = "RepresentingSubCustomer"
 				.ColumnName = "REPRESENTING_SUB_CUST"
 				.Type = GetType(Integer)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 	
 				.IsValueType = True
@@ -459,7 +459,7 @@ Namespace CommitteeInfo
 				.Name = "SuggestedByMasterCustomer"
 				.ColumnName = "SUGGESTED_BY_MAST_CUST"
 				.Type = GetType(String)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Suggested by"
 	
 				.IsValueType = True
@@ -478,7 +478,7 @@ Namespace CommitteeInfo
 				.Name = "SuggestedBySubCustomer"
 				.ColumnName = "SUGGESTED_BY_SUB_CUST"
 				.Type = GetType(Integer)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 	
 				.IsValueType = True
@@ -498,7 +498,7 @@ Namespace CommitteeInfo
 				.Name = "SuggestedDate"
 				.ColumnName = "SUGGESTED_DATE"
 				.Type = GetType(Date)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Suggested on"
 	
 				.IsValueType = True
@@ -516,7 +516,7 @@ Namespace CommitteeInfo
 				.Name = "TermBeginDate"
 				.ColumnName = "TERM_BEGIN_DATE"
 				.Type = GetType(Date)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Term Begin"
 	
 				.IsValueType = True
@@ -534,7 +534,7 @@ Namespace CommitteeInfo
 				.Name = "TermEndDate"
 				.ColumnName = "TERM_END_DATE"
 				.Type = GetType(Date)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.SimpleValue
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Term End"
 	
 				.IsValueType = True
@@ -619,7 +619,7 @@ Namespace CommitteeInfo
 				' The target item type is CommitteeCustomer; the other customer links below use
 				' Customer.
 				.Type = GetType(Milerel.API.Generated.CustomerInfo.CommitteeCustomer)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Associated
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Committee Customer"
 	
 				.IsValueType = False
@@ -630,11 +630,11 @@ Namespace CommitteeInfo
 				' allows at most one.
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Association
+				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' Both pairs are needed: the master ID maps to MasterCustomerId and the sub ID to
 				' SubCustomerId, and together they name one customer.
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("CommitteeMasterCustomer", "MasterCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.None)) 
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("CommitteeSubCustomer", "SubCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.None)) 
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("CommitteeMasterCustomer", "MasterCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy)) 
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("CommitteeSubCustomer", "SubCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy)) 
 			End With
 			objSchema.Add(objCommitteeCustomerNewPropertyInfo)
 			objCommitteeCustomerNewPropertyInfo = Nothing
@@ -643,7 +643,7 @@ Namespace CommitteeInfo
 			With objCommitteeMembersNewPropertyInfo
 				.Name = "CommitteeMembers"
 				.Type = GetType(CommitteeMembers)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Associated
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Committee Members"
 	
 				.IsValueType = False
@@ -653,11 +653,11 @@ Namespace CommitteeInfo
 				.Relationship.MinOccurs = 0
 				' MaxOccurs is 0 here, where the single-customer links use 1.
 				.Relationship.MaxOccurs = 0
-				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Association
+				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' Only this link uses FromCollectionToChild. The committee keys here are flagged
 				' to flow into the CommitteeMembers children, while every other link uses None.
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("CommitteeMasterCustomer","CommitteeMasterCustomer", True, Global.TIMSS.Enumerations.ValuePropogationFlags.FromCollectionToChild)) 
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("CommitteeSubCustomer","CommitteeSubCustomer", True, Global.TIMSS.Enumerations.ValuePropogationFlags.FromCollectionToChild)) 
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("CommitteeMasterCustomer","CommitteeMasterCustomer", True, Global.TIMSS.Enumerations.ValuePropogationFlags.Copy)) 
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("CommitteeSubCustomer","CommitteeSubCustomer", True, Global.TIMSS.Enumerations.ValuePropogationFlags.Copy)) 
 			End With
 			objSchema.Add(objCommitteeMembersNewPropertyInfo)
 			objCommitteeMembersNewPropertyInfo = Nothing
@@ -666,7 +666,7 @@ Namespace CommitteeInfo
 			With objCommitteeStructureMastersNewPropertyInfo
 				.Name = "CommitteeStructureMasters"
 				.Type = GetType(CommitteeStructureMasters)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Associated
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Committee Structure Masters"
 	
 				.IsValueType = False
@@ -675,11 +675,11 @@ Namespace CommitteeInfo
 				.Relationship.TargetCollectionInterface = GetType(CommitteeStructureMasters)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 0
-				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Association
+				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' The pairs list the sub customer before the master customer; the links match on
 				' both columns either way.
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("CommitteeSubCustomer","CommitteeSubCustomer", True, Global.TIMSS.Enumerations.ValuePropogationFlags.None)) 
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("CommitteeMasterCustomer","CommitteeMasterCustomer", True, Global.TIMSS.Enumerations.ValuePropogationFlags.None)) 
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("CommitteeSubCustomer","CommitteeSubCustomer", True, Global.TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy)) 
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("CommitteeMasterCustomer","CommitteeMasterCustomer", True, Global.TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy)) 
 			End With
 			objSchema.Add(objCommitteeStructureMastersNewPropertyInfo)
 			objCommitteeStructureMastersNewPropertyInfo = Nothing
@@ -688,7 +688,7 @@ Namespace CommitteeInfo
 			With objMemberCustomerNewPropertyInfo
 				.Name = "MemberCustomer"
 				.Type = GetType(Milerel.API.Generated.CustomerInfo.Customer)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Associated
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Member Customer"
 	
 				.IsValueType = False
@@ -697,9 +697,9 @@ Namespace CommitteeInfo
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Association
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("MemberSubCustomer", "SubCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.None)) 
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("MemberMasterCustomer", "MasterCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.None)) 
+				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("MemberSubCustomer", "SubCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy)) 
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("MemberMasterCustomer", "MasterCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy)) 
 			End With
 			objSchema.Add(objMemberCustomerNewPropertyInfo)
 			objMemberCustomerNewPropertyInfo = Nothing
@@ -708,7 +708,7 @@ Namespace CommitteeInfo
 			With objNominatedByCustomerNewPropertyInfo
 				.Name = "NominatedByCustomer"
 				.Type = GetType(Milerel.API.Generated.CustomerInfo.Customer)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Associated
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Nominated By Customer"
 	
 				.IsValueType = False
@@ -717,9 +717,9 @@ Namespace CommitteeInfo
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Association
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("NominatedBySubCustomer", "SubCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.None)) 
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("NominatedByMasterCustomer", "MasterCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.None)) 
+				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("NominatedBySubCustomer", "SubCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy)) 
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("NominatedByMasterCustomer", "MasterCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy)) 
 			End With
 			objSchema.Add(objNominatedByCustomerNewPropertyInfo)
 			objNominatedByCustomerNewPropertyInfo = Nothing
@@ -728,7 +728,7 @@ Namespace CommitteeInfo
 			With objRepresentingCustomerNewPropertyInfo
 				.Name = "RepresentingCustomer"
 				.Type = GetType(Milerel.API.Generated.CustomerInfo.Customer)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Associated
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Representing Customer"
 	
 				.IsValueType = False
@@ -737,9 +737,9 @@ Namespace CommitteeInfo
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Association
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("RepresentingSubCustomer", "SubCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.None)) 
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("RepresentingMasterCustomer", "MasterCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.None)) 
+				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("RepresentingSubCustomer", "SubCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy)) 
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("RepresentingMasterCustomer", "MasterCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy)) 
 			End With
 			objSchema.Add(objRepresentingCustomerNewPropertyInfo)
 			objRepresentingCustomerNewPropertyInfo = Nothing
@@ -748,7 +748,7 @@ Namespace CommitteeInfo
 			With objSuggestedByCustomerNewPropertyInfo
 				.Name = "SuggestedByCustomer"
 				.Type = GetType(Milerel.API.Generated.CustomerInfo.Customer)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Associated
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Suggested By Customer"
 	
 				.IsValueType = False
@@ -757,9 +757,9 @@ Namespace CommitteeInfo
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Association
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("SuggestedBySubCustomer", "SubCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.None)) 
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("SuggestedByMasterCustomer", "MasterCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.None)) 
+				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("SuggestedBySubCustomer", "SubCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy)) 
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("SuggestedByMasterCustomer", "MasterCustomerId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy)) 
 			End With
 			objSchema.Add(objSuggestedByCustomerNewPropertyInfo)
 			objSuggestedByCustomerNewPropertyInfo = Nothing

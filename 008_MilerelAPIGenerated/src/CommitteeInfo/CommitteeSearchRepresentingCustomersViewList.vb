@@ -46,7 +46,7 @@ Namespace CommitteeInfo
 			If Me.Name.Length = 0 Then
 				Me.Name = "CommitteeSearchRepresentingCustomersViewList"
 			End If
-			MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.BusinessLogic
+			MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CommitteeInfo
 			_List = GetType(CommitteeSearchRepresentingCustomersViewList)
 			' The declared list and item types are mapped through App.GetAPITypeForInterface. Code
 			' that needs the runtime types should use _ListType and _ItemType.
@@ -177,7 +177,7 @@ Namespace CommitteeInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ADDRESS_CITY"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 				
 				
@@ -198,7 +198,7 @@ Namespace CommitteeInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 				
 				
@@ -220,7 +220,7 @@ Namespace CommitteeInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 				
 				
@@ -241,7 +241,7 @@ Namespace CommitteeInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "FULL_NAME"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 				
 				
@@ -266,7 +266,7 @@ Namespace CommitteeInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 				
 				
@@ -291,7 +291,7 @@ Namespace CommitteeInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "EMAIL_ADDRESS"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 				
 				
@@ -313,7 +313,7 @@ Namespace CommitteeInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "char"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 				
 				
@@ -336,7 +336,7 @@ Namespace CommitteeInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 				
 				
@@ -357,7 +357,7 @@ Namespace CommitteeInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "STATE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 				
 				
@@ -380,7 +380,7 @@ Namespace CommitteeInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 				
 				
@@ -403,7 +403,7 @@ Namespace CommitteeInfo
 				.IsRequired = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				
 				
 				

@@ -62,7 +62,7 @@ Namespace CommitteeInfo
             ' The default name applies only when the parent has not already assigned one.
             If Me.Name.Length = 0 Then Me.Name = "CommitteeStructureDetails"
 
-            Me.MilerelNamespace = Enumerations.NamespaceEnum.APP
+            Me.MilerelNamespace = Enumerations.NamespaceEnum.ApplicationInfo
             Me._List = GetType(Generated.CommitteeInfo.CommitteeStructureDetails)
             ' _ListType and _ItemType come from the mapping in [Global].App rather than from
             ' GetType directly. The casts in Expand and Add() only succeed if the mapped types
@@ -220,7 +220,7 @@ Namespace CommitteeInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required, while ChangedBy is not. Both are limited to 20 characters.
@@ -228,7 +228,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             so.Add(pi)
@@ -238,13 +238,13 @@ Namespace CommitteeInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             so.Add(pi1)
 
@@ -253,7 +253,7 @@ Namespace CommitteeInfo
                 .Name = "BeginDate"
                 .ColumnName = "BEGIN_DATE"
                 .Type = GetType(Date)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -264,7 +264,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             so.Add(pi2)
 
@@ -273,13 +273,13 @@ Namespace CommitteeInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             so.Add(pi3)
@@ -289,13 +289,13 @@ Namespace CommitteeInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             so.Add(pi4)
 
@@ -304,13 +304,13 @@ Namespace CommitteeInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' Comments are capped at 2000 characters.
                 .MaxLength = 2000
             End With
@@ -321,7 +321,7 @@ Namespace CommitteeInfo
                 .Name = "CommitteeMasterCustomer"
                 .ColumnName = "COMMITTEE_MAST_CUST"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Committee"
                 .IsValueType = True
                 .IsRequired = True
@@ -329,7 +329,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' The length limit is read from the cached CUS application parameter
                 ' CUSTOMER_ID_LENGTH, not fixed. A non-numeric ParameterValue fails the conversion
                 ' when the schema is built.
@@ -342,7 +342,7 @@ Namespace CommitteeInfo
                 .Name = "CommitteeStructureDetailId"
                 .ColumnName = "COM_COMMITTEE_STRUCT_DTL_ID"
                 .Type = GetType(Long)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Committee Structure Detail Id"
                 .IsAutoNumbered = True
                 .IsValueType = True
@@ -355,7 +355,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = True
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' 999999999999 has twelve digits, which is beyond Integer range but well inside
                 ' Long range.
@@ -368,7 +368,7 @@ Namespace CommitteeInfo
                 .Name = "CommitteeSubCustomer"
                 .ColumnName = "COMMITTEE_SUB_CUST"
                 .Type = GetType(Integer)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -376,7 +376,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' The sub id is limited to 0 through 999, which is three digits. The representing
                 ' and source sub ids use the same limit.
@@ -389,13 +389,13 @@ Namespace CommitteeInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999999999999
             End With
@@ -406,7 +406,7 @@ Namespace CommitteeInfo
                 .Name = "NumberOfMembers"
                 .ColumnName = "NO_OF_MEMBERS"
                 .Type = GetType(Long)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 ' The caption "Max Allowed" differs from the property name. The column holds a
                 ' Long with TypeRef "int", limited to 0 through 9999.
                 .Caption = "Max Allowed"
@@ -415,7 +415,7 @@ Namespace CommitteeInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "int"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 9999
             End With
@@ -426,13 +426,13 @@ Namespace CommitteeInfo
                 .Name = "RepresentingMasterCustomer"
                 .ColumnName = "REPRESENTING_MAST_CUST"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Representing"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' This uses the same cached CUSTOMER_ID_LENGTH limit as CommitteeMasterCustomer,
                 ' so all customer id columns share one length.
                 .MaxLength = Global.Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue
@@ -444,13 +444,13 @@ Namespace CommitteeInfo
                 .Name = "RepresentingSubCustomer"
                 .ColumnName = "REPRESENTING_SUB_CUST"
                 .Type = GetType(Integer)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999
             End With
@@ -461,13 +461,13 @@ Namespace CommitteeInfo
                 .Name = "SourceCommitteeMasterCustomer"
                 .ColumnName = "SOURCE_COMMITTEE_MAST_CUST"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Source Committee"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' This uses the same customer id length parameter as the other master customer
                 ' columns.
                 .MaxLength = Global.Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue
@@ -479,13 +479,13 @@ Namespace CommitteeInfo
                 .Name = "SourceCommitteeSubCustomer"
                 .ColumnName = "SOURCE_COMMITTEE_SUB_CUST"
                 .Type = GetType(Integer)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999
             End With
@@ -498,14 +498,14 @@ Namespace CommitteeInfo
                 .Name = "PositionCode"
                 .ColumnName = "POSITION_CODE"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeData
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Position"
                 .IsValueType = True
                 .IsRequired = True
                 .IsReadOnly.OnUpdate = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' These parameters restrict the lookup to subsystem COM and type POSITION.
                 ' TermCode and VotingStatusCode follow the same pattern with TERM and
                 ' VOTING_STATUS.
@@ -523,12 +523,12 @@ Namespace CommitteeInfo
                 .Name = "PositionSubCode"
                 .ColumnName = "POSITION_SUBCODE"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeData
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Position Type"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             so.Add(cpi1)
 
@@ -539,12 +539,12 @@ Namespace CommitteeInfo
                 .Name = "SourcePositionCode"
                 .ColumnName = "SOURCE_POSITION_CODE"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeData
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Source Position"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             so.Add(cpi2)
 
@@ -555,12 +555,12 @@ Namespace CommitteeInfo
                 .Name = "SourcePositionSubCode"
                 .ColumnName = "SOURCE_POSITION_SUBCODE"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeData
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Committee Position Type"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             so.Add(cpi3)
 
@@ -571,13 +571,13 @@ Namespace CommitteeInfo
                 .Name = "TermCode"
                 .ColumnName = "TERM_CODE"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeData
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Term"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "COM", False))
                 .Parameters.Add(New CodeParameter("Type", "TERM", False))
             End With
@@ -590,13 +590,13 @@ Namespace CommitteeInfo
                 .Name = "VotingStatusCode"
                 .ColumnName = "VOTING_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeData
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Voting Status"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "COM", False))
                 .Parameters.Add(New CodeParameter("Type", "VOTING_STATUS", False))
             End With
@@ -607,10 +607,10 @@ Namespace CommitteeInfo
                 ' No ColumnName is set here, unlike the table-backed properties above.
                 .Name = "CurrentCommitteeMemberCountForPosition"
                 .Type = GetType(Integer)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Current Member Count"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             so.Add(pi15)
 
@@ -620,10 +620,10 @@ Namespace CommitteeInfo
                 ' This property holds an ICodeItemList object rather than a scalar, and it has no
                 ' ColumnName.
                 .Type = GetType(ICodeItemList)
-                .PropertyType = Enumerations.PropertyTypeEnum.DatabaseValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "SourcePositionList"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             so.Add(pi16)
 
@@ -631,10 +631,10 @@ Namespace CommitteeInfo
             With pi17
                 .Name = "CommitteeCustomer"
                 .Type = GetType(Customer)
-                .PropertyType = Enumerations.PropertyTypeEnum.DependentList
+                .PropertyType = Enumerations.PropertyTypeEnum.List
                 .Caption = "Committee Customer"
                 .IsValueType = False
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Customers)
                 ' MinOccurs 0 means the linked customer may be absent, and MaxOccurs 1 allows at
                 ' most one.
@@ -643,8 +643,8 @@ Namespace CommitteeInfo
                 .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.OneToOne
                 ' The detail's sub and master committee ids are matched to Customer SubCustomerId
                 ' and MasterCustomerId. None means no value is propagated across the link.
-                .Relationship.Add(New RelationshipPair("CommitteeSubCustomer", "SubCustomerId", True, Enumerations.ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("CommitteeMasterCustomer", "MasterCustomerId", True, Enumerations.ValuePropogationFlags.None))
+                .Relationship.Add(New RelationshipPair("CommitteeSubCustomer", "SubCustomerId", True, Enumerations.ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("CommitteeMasterCustomer", "MasterCustomerId", True, Enumerations.ValuePropogationFlags.DoNotCopy))
             End With
             so.Add(pi17)
 
@@ -652,10 +652,10 @@ Namespace CommitteeInfo
             With pi18
                 .Name = "CommitteeStructureMaster"
                 .Type = GetType(Generated.CommitteeInfo.CommitteeStructureMaster)
-                .PropertyType = Enumerations.PropertyTypeEnum.DependentList
+                .PropertyType = Enumerations.PropertyTypeEnum.List
                 .Caption = "Committee Structure Master"
                 .IsValueType = False
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Generated.CommitteeInfo.CommitteeStructureMasters)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
@@ -663,10 +663,10 @@ Namespace CommitteeInfo
                 ' ForceToValue is set on all three pairs, unlike the customer links, which use
                 ' None. The master link is keyed on begin date, committee master id and committee
                 ' sub id together.
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("BeginDate", "BeginDate", True, Enumerations.ValuePropogationFlags.ForceToValue))
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("CommitteeMasterCustomer", "CommitteeMasterCustomer", True, Enumerations.ValuePropogationFlags.ForceToValue))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("BeginDate", "BeginDate", True, Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("CommitteeMasterCustomer", "CommitteeMasterCustomer", True, Enumerations.ValuePropogationFlags.Copy))
                 ' The sub id is matched by the same property name on the master side.
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("CommitteeSubCustomer", "CommitteeSubCustomer", True, Enumerations.ValuePropogationFlags.ForceToValue))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("CommitteeSubCustomer", "CommitteeSubCustomer", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             so.Add(pi18)
 
@@ -674,18 +674,18 @@ Namespace CommitteeInfo
             With pi19
                 .Name = "RepresentingCustomer"
                 .Type = GetType(Customer)
-                .PropertyType = Enumerations.PropertyTypeEnum.DependentList
+                .PropertyType = Enumerations.PropertyTypeEnum.List
                 .Caption = "Representing Customer"
                 .IsValueType = False
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
                 .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.OneToOne
                 ' The representing ids are not required, so this link often resolves to no
                 ' customer.
-                .Relationship.Add(New RelationshipPair("RepresentingSubCustomer", "SubCustomerId", True, Enumerations.ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("RepresentingMasterCustomer", "MasterCustomerId", True, Enumerations.ValuePropogationFlags.None))
+                .Relationship.Add(New RelationshipPair("RepresentingSubCustomer", "SubCustomerId", True, Enumerations.ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("RepresentingMasterCustomer", "MasterCustomerId", True, Enumerations.ValuePropogationFlags.DoNotCopy))
             End With
             so.Add(pi19)
 
@@ -693,18 +693,18 @@ Namespace CommitteeInfo
             With pi20
                 .Name = "SourceCommitteeCustomer"
                 .Type = GetType(Customer)
-                .PropertyType = Enumerations.PropertyTypeEnum.DependentList
+                .PropertyType = Enumerations.PropertyTypeEnum.List
                 .Caption = "Source Committee Customer"
                 .IsValueType = False
-                .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
                 .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.OneToOne
                 ' The source committee ids are optional as well, so this link may resolve to no
                 ' customer.
-                .Relationship.Add(New RelationshipPair("SourceCommitteeSubCustomer", "SubCustomerId", True, Enumerations.ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("SourceCommitteeMasterCustomer", "MasterCustomerId", True, Enumerations.ValuePropogationFlags.None))
+                .Relationship.Add(New RelationshipPair("SourceCommitteeSubCustomer", "SubCustomerId", True, Enumerations.ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("SourceCommitteeMasterCustomer", "MasterCustomerId", True, Enumerations.ValuePropogationFlags.DoNotCopy))
             End With
             so.Add(pi20)
 

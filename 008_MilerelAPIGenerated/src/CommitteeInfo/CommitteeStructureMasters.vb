@@ -379,8 +379,8 @@ Namespace CommitteeInfo
                 .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
                 ' The committee's master and sub IDs link to the customer's MasterCustomerId and
                 ' SubCustomerId; MinOccurs 0 and MaxOccurs 1 allow at most one customer.
-                .Relationship.Add(new Milerel.API.Core.RelationshipPair("CommitteeSubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Both ))
-                .Relationship.Add(new Milerel.API.Core.RelationshipPair("CommitteeMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Both ))
+                .Relationship.Add(new Milerel.API.Core.RelationshipPair("CommitteeSubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy ))
+                .Relationship.Add(new Milerel.API.Core.RelationshipPair("CommitteeMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy ))
             End With
             pSchema.Add(pListPropertyInfo)
 
@@ -398,9 +398,9 @@ Namespace CommitteeInfo
                 .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
                 ' Details match on all three key fields, including BeginDate, so each structure
                 ' record gets only the detail rows for its own begin date.
-                .Relationship.Add(new Milerel.API.Core.RelationshipPair("BeginDate", "BeginDate", True, TIMSS.Enumerations.ValuePropogationFlags.Both ))
-                .Relationship.Add(new Milerel.API.Core.RelationshipPair("CommitteeMasterCustomer", "CommitteeMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.Both ))
-                .Relationship.Add(new Milerel.API.Core.RelationshipPair("CommitteeSubCustomer", "CommitteeSubCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.Both ))
+                .Relationship.Add(new Milerel.API.Core.RelationshipPair("BeginDate", "BeginDate", True, TIMSS.Enumerations.ValuePropogationFlags.Copy ))
+                .Relationship.Add(new Milerel.API.Core.RelationshipPair("CommitteeMasterCustomer", "CommitteeMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.Copy ))
+                .Relationship.Add(new Milerel.API.Core.RelationshipPair("CommitteeSubCustomer", "CommitteeSubCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.Copy ))
             End With
             pSchema.Add(pListPropertyInfo1)
 
@@ -419,8 +419,8 @@ Namespace CommitteeInfo
                 ' Members match only on the two customer keys and not on BeginDate, so every
                 ' structure record of the same committee sees the same member set regardless of
                 ' its begin date.
-                .Relationship.Add(new Milerel.API.Core.RelationshipPair("CommitteeSubCustomer", "CommitteeSubCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.Both ))
-                .Relationship.Add(new Milerel.API.Core.RelationshipPair("CommitteeMasterCustomer", "CommitteeMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.Both ))
+                .Relationship.Add(new Milerel.API.Core.RelationshipPair("CommitteeSubCustomer", "CommitteeSubCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.Copy ))
+                .Relationship.Add(new Milerel.API.Core.RelationshipPair("CommitteeMasterCustomer", "CommitteeMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.Copy ))
             End With
             pSchema.Add(pListPropertyInfo2)
 

@@ -63,7 +63,7 @@ Namespace CommunityInfo
             If Name.Length = 0 Then Name = "DRATATIXCccOrderCpartDetails"
 
             'set the namespace
-            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Community
+            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CommunityInfo
 
             'determine the type indicator for the collection and its items
             _List = GetType(DRATATIXCccOrderCpartDetails)
@@ -263,7 +263,7 @@ Namespace CommunityInfo
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 ' Key positions 1 to 4 make order number, line number, participant and session
@@ -272,7 +272,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORDER_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' The order number is at most 10 characters.
                 .MaxLength = 10
@@ -283,14 +283,14 @@ Namespace CommunityInfo
                 .Name = "OrderLineNumber"
                 .ColumnName = "ORDER_LINE_NO"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Line Number"
                 .IsValueType = True
                 .KeyPosition = 2
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The range is eighteen nines either way, from -999999999999999999 to
                 ' 999999999999999999.
                 .MinValue = -999999999999999999D
@@ -302,14 +302,14 @@ Namespace CommunityInfo
                 .Name = "CmtParticipantId"
                 .ColumnName = "USR_PARTICIPANT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Participant Id"
                 .IsValueType = True
                 .KeyPosition = 3
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Participant ids run from 0 to 999999999999, twelve digits, so negative ids fall
                 ' outside the range.
                 .MinValue = 0
@@ -321,13 +321,13 @@ Namespace CommunityInfo
                 .Name = "CmtMon"
                 .ColumnName = "USR_MON"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Mon"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' All seven weekday flags default to False, so a new row selects no day until one
                 ' is set.
                 .DefaultValue = False
@@ -338,13 +338,13 @@ Namespace CommunityInfo
                 .Name = "CmtTue"
                 .ColumnName = "USR_TUE"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Tue"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             oSchema.Add(p4)
@@ -353,13 +353,13 @@ Namespace CommunityInfo
                 .Name = "CmtWed"
                 .ColumnName = "USR_WED"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Wed"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             oSchema.Add(p5)
@@ -368,13 +368,13 @@ Namespace CommunityInfo
                 .Name = "CmtThurs"
                 .ColumnName = "USR_THURS"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Thurs"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             oSchema.Add(p6)
@@ -383,13 +383,13 @@ Namespace CommunityInfo
                 .Name = "CmtFri"
                 .ColumnName = "USR_FRI"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Fri"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             oSchema.Add(p7)
@@ -398,13 +398,13 @@ Namespace CommunityInfo
                 .Name = "CmtSat"
                 .ColumnName = "USR_SAT"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Sat"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             oSchema.Add(p8)
@@ -413,13 +413,13 @@ Namespace CommunityInfo
                 .Name = "CmtSun"
                 .ColumnName = "USR_SUN"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Sun"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             oSchema.Add(p9)
@@ -428,17 +428,17 @@ Namespace CommunityInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
                 ' User ids are held uppercase and limited to 20 characters, as is ChangedBy below.
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             oSchema.Add(p10)
             p11 = New DateValuePropertyInfo
@@ -446,13 +446,13 @@ Namespace CommunityInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The default is taken once, when this schema is built, from the server clock with
                 ' the time stripped. A row added after midnight to a collection built the day
                 ' before still defaults to the earlier date.
@@ -464,16 +464,16 @@ Namespace CommunityInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             oSchema.Add(p12)
             p13 = New DateValuePropertyInfo
@@ -481,14 +481,14 @@ Namespace CommunityInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
                 ' Unlike AddedOn, ChangedOn has no default value.
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             oSchema.Add(p13)
             p14 = New LongValuePropertyInfo
@@ -496,13 +496,13 @@ Namespace CommunityInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The concurrency id starts at 0 and stays within 0 to 999999999999.
                 .DefaultValue = 0
                 .MinValue = 0
@@ -516,7 +516,7 @@ Namespace CommunityInfo
                 .Name = "CmtSessionType"
                 .ColumnName = "USR_SESSION_TYPE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.LookupProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Cmt Session Type"
                 .IsValueType = True
                 ' The session type is both a lookup code through ChildCareSessionTypeLookup and
@@ -524,7 +524,7 @@ Namespace CommunityInfo
                 .KeyPosition = 4
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             oSchema.Add(p15)
 

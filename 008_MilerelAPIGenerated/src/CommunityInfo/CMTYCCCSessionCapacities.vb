@@ -56,7 +56,7 @@ Namespace CommunityInfo
             If Me.Name.Length = 0 Then
                 Me.Name = "CMTYCCCSessionCapacities"
             End If
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CMT
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CommunityInfo
             ' _List and _Item are the types handed to App.GetAPITypeForInterface. InitializeSchema
             ' also falls back to _List.FullName when no name is passed.
             _List = GetType(CMTYCCCSessionCapacities)
@@ -246,7 +246,7 @@ Namespace CommunityInfo
                     .Name = "ProductId"
                     .ColumnName = "PRODUCT_ID"
                     .Type = GetType(Long)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Product Id"
                     .IsValueType = True
                     ' ProductId, DRATATIXDate (KeyPosition 2) and DRATATIXSessionCode (KeyPosition 3)
@@ -256,7 +256,7 @@ Namespace CommunityInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "NUMERIC_ID"
-                    .AccessModifier = AccessModifiers.None
+                    .AccessModifier = AccessModifiers.Public
                     .MinValue = 0
                     ' Twelve nines exceed the Integer range (2,147,483,647), which is why
                     ' ProductId is a Long. The same bound applies to ConcurrencyId.
@@ -268,14 +268,14 @@ Namespace CommunityInfo
                     .Name = "DRATATIXDate"
                     .ColumnName = "USR_DATE"
                     .Type = GetType(Date)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Date"
                     .IsValueType = True
                     .KeyPosition = 2
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "datetime"
-                    .AccessModifier = AccessModifiers.None
+                    .AccessModifier = AccessModifiers.Public
                 End With
                 .Add(member1)
                 Dim member2 As New BooleanValuePropertyInfo
@@ -283,13 +283,13 @@ Namespace CommunityInfo
                     .Name = "DRATATIXActiveFlag"
                     .ColumnName = "USR_ACTIVE_FLAG"
                     .Type = GetType(Boolean)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Cmt Active Flag"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "YES_NO"
-                    .AccessModifier = AccessModifiers.None
+                    .AccessModifier = AccessModifiers.Public
                     ' A new record starts with DRATATIXActiveFlag False.
                     .DefaultValue = False
                 End With
@@ -299,13 +299,13 @@ Namespace CommunityInfo
                     .Name = "DRATATIXCapacity"
                     .ColumnName = "USR_CAPACITY"
                     .Type = GetType(Integer)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Capacity"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "int"
-                    .AccessModifier = AccessModifiers.None
+                    .AccessModifier = AccessModifiers.Public
                     ' Capacity, Registered and Waitlisted each start at 0 on a new record.
                     .DefaultValue = 0
                     ' Nine digits in either direction stay inside the Integer range. Negative
@@ -319,13 +319,13 @@ Namespace CommunityInfo
                     .Name = "DRATATIXRegistered"
                     .ColumnName = "USR_REGISTERED"
                     .Type = GetType(Integer)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Registered"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "int"
-                    .AccessModifier = AccessModifiers.None
+                    .AccessModifier = AccessModifiers.Public
                     .DefaultValue = 0
                     .MinValue = -999999999
                     .MaxValue = 999999999
@@ -336,13 +336,13 @@ Namespace CommunityInfo
                     .Name = "DRATATIXWaitlisted"
                     .ColumnName = "USR_WAITLISTED"
                     .Type = GetType(Integer)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Waitlisted"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "int"
-                    .AccessModifier = AccessModifiers.None
+                    .AccessModifier = AccessModifiers.Public
                     .DefaultValue = 0
                     .MinValue = -999999999
                     .MaxValue = 999999999
@@ -353,18 +353,18 @@ Namespace CommunityInfo
                     .Name = "AddedBy"
                     .ColumnName = "ADDOPER"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Added By"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "USER_ID"
-                    .AccessModifier = AccessModifiers.None
+                    .AccessModifier = AccessModifiers.Public
                     .MinLength = 0
                     ' Twenty characters at most, stored in upper case. For example, a value given
                     ' as "jsmith" is kept as "JSMITH".
                     .MaxLength = 20
-                    .Capitalization = CapitalizationRuleEnum.Uppercase
+                    .Capitalization = CapitalizationRuleEnum.UpperCase
                 End With
                 .Add(member6)
                 Dim member7 As New DateValuePropertyInfo
@@ -372,13 +372,13 @@ Namespace CommunityInfo
                     .Name = "AddedOn"
                     .ColumnName = "ADDDATE"
                     .Type = GetType(Date)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Added On"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "datetime"
-                    .AccessModifier = AccessModifiers.None
+                    .AccessModifier = AccessModifiers.Public
                     ' This default is read from App.ServerDateTime once, when the schema is built,
                     ' not each time a record is added. The .Date part drops the time of day, so
                     ' every record added under this schema starts with the same midnight value
@@ -391,16 +391,16 @@ Namespace CommunityInfo
                     .Name = "ChangedBy"
                     .ColumnName = "MODOPER"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Changed By"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "USER_ID"
-                    .AccessModifier = AccessModifiers.None
+                    .AccessModifier = AccessModifiers.Public
                     .MinLength = 0
                     .MaxLength = 20
-                    .Capitalization = CapitalizationRuleEnum.Uppercase
+                    .Capitalization = CapitalizationRuleEnum.UpperCase
                 End With
                 .Add(member8)
                 Dim member9 As New DateValuePropertyInfo
@@ -408,13 +408,13 @@ Namespace CommunityInfo
                     .Name = "ChangedOn"
                     .ColumnName = "MODDATE"
                     .Type = GetType(Date)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Changed On"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "datetime"
-                    .AccessModifier = AccessModifiers.None
+                    .AccessModifier = AccessModifiers.Public
                 End With
                 .Add(member9)
                 Dim member10 As New LongValuePropertyInfo
@@ -422,13 +422,13 @@ Namespace CommunityInfo
                     .Name = "ConcurrencyId"
                     .ColumnName = "CONCURRENCY_ID"
                     .Type = GetType(Long)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Concurrency Id"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "CONCURRENCY_ID"
-                    .AccessModifier = AccessModifiers.None
+                    .AccessModifier = AccessModifiers.Public
                     .DefaultValue = 0
                     .MinValue = 0
                     .MaxValue = 999999999999
@@ -447,7 +447,7 @@ Namespace CommunityInfo
                     .KeyPosition = 3
                     .Unicode = False
                     .TypeRef = "CODE_CODE"
-                    .AccessModifier = AccessModifiers.None
+                    .AccessModifier = AccessModifiers.Public
                     ' The session code lookup is narrowed by these two parameters. A code stored
                     ' in USR_SESSION_CODE is looked up under subsystem "USR" and type
                     ' "USR_SESSION_TYPE" through AppCodeLookup.
@@ -462,9 +462,9 @@ Namespace CommunityInfo
                     ' from or written to this table through this mapping.
                     .Name = "DRATATIXAvailable"
                     .Type = GetType(Integer)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Val
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .IsValueType = True
-                    .AccessModifier = AccessModifiers.None
+                    .AccessModifier = AccessModifiers.Public
                 End With
                 .Add(member12)
                 Dim member13 As New ListPropertyInfo
@@ -474,15 +474,15 @@ Namespace CommunityInfo
                     .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                     .Caption = "ProductInfo"
                     .IsValueType = False
-                    .AccessModifier = AccessModifiers.None
+                    .AccessModifier = AccessModifiers.Public
                     .Relationship.TargetCollectionInterface = GetType(ProductInfo.Products)
                     .Relationship.MinOccurs = 0
                     .Relationship.MaxOccurs = 1
-                    .Relationship.RelationshipType = RelationshipTypeEnum.Parent
+                    .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
                     ' ProductId on the product is paired with ProductId here, and values flow from
                     ' parent to child. MaxOccurs 1 means a record relates to at most one product,
                     ' and MinOccurs 0 allows none.
-                    .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.ParentToChild))
+                    .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
                 End With
                 .Add(member13)
                 ' The schema is registered only after all fourteen members have been added to it.

@@ -200,7 +200,7 @@ Public Class CmtViewYCampStudents
             .Name = "UniqueId"
             .ColumnName = "UNIQUE_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Unique Id"
             ' UniqueId is auto-numbered but not generated upfront, so a new item has no usable
             ' value until the number is assigned.
@@ -221,7 +221,7 @@ Public Class CmtViewYCampStudents
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Product Id"
             .IsValueType = True
             ' ProductId and CmtSeqNumber are key positions 1 and 2, the same pair that Fill
@@ -242,7 +242,7 @@ Public Class CmtViewYCampStudents
             .Name = "CmtSeqNumber"
             .ColumnName = "USR_SEQ_NO"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Cmt Seq Number"
             .IsValueType = True
             .KeyPosition = 2
@@ -259,7 +259,7 @@ Public Class CmtViewYCampStudents
             .Name = "CmtGroupcode"
             .ColumnName = "USR_GROUPCODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Cmt Groupcode"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -275,7 +275,7 @@ Public Class CmtViewYCampStudents
             .Name = "CmtGroupValue"
             .ColumnName = "USR_GROUP_VALUE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Cmt Group Value"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -286,7 +286,7 @@ Public Class CmtViewYCampStudents
             .MaxLength = 24
             ' Code values are marked uppercase. The same rule is set on Gender, LineStatusCode,
             ' CmtGrade and the user id columns.
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         objSchema1.Add(objPropertyInfo28)
         Dim objPropertyInfo29 As New Milerel.API.Core.StringValuePropertyInfo
@@ -294,7 +294,7 @@ Public Class CmtViewYCampStudents
             .Name = "CmtGroupName"
             .ColumnName = "USR_GROUP_NAME"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Cmt Group Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -310,7 +310,7 @@ Public Class CmtViewYCampStudents
             .Name = "CmtMasterCustomerId"
             .ColumnName = "USR_MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Cmt Master Customer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -323,7 +323,7 @@ Public Class CmtViewYCampStudents
             ' rather than a fixed number. A value that is not numeric makes CInt throw
             ' InvalidCastException.
             .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         objSchema1.Add(objPropertyInfo30)
         Dim objPropertyInfo31 As New Milerel.API.Core.IntegerValuePropertyInfo
@@ -331,7 +331,7 @@ Public Class CmtViewYCampStudents
             .Name = "CmtSubCustomerId"
             .ColumnName = "USR_SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Cmt Sub Customer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -348,7 +348,7 @@ Public Class CmtViewYCampStudents
             .Name = "Name"
             .ColumnName = "NAME"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -364,7 +364,7 @@ Public Class CmtViewYCampStudents
             .Name = "Gender"
             .ColumnName = "GENDER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Gender"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -373,7 +373,7 @@ Public Class CmtViewYCampStudents
             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         objSchema1.Add(objPropertyInfo33)
         Dim objPropertyInfo34 As New Milerel.API.Core.IntegerValuePropertyInfo
@@ -381,7 +381,7 @@ Public Class CmtViewYCampStudents
             .Name = "Age"
             .ColumnName = "AGE"
             .Type = GetType(Integer)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Age"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -398,7 +398,7 @@ Public Class CmtViewYCampStudents
             .Name = "OrderNumber"
             .ColumnName = "ORDER_NO"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Order Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -414,7 +414,7 @@ Public Class CmtViewYCampStudents
             .Name = "OrderLineNumber"
             .ColumnName = "ORDER_LINE_NO"
             .Type = GetType(Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Order Line Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -431,7 +431,7 @@ Public Class CmtViewYCampStudents
             .Name = "LineStatusCode"
             .ColumnName = "LINE_STATUS_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Line Status Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -440,7 +440,7 @@ Public Class CmtViewYCampStudents
             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         objSchema1.Add(objPropertyInfo37)
         Dim objPropertyInfo38 As New Milerel.API.Core.StringValuePropertyInfo
@@ -448,7 +448,7 @@ Public Class CmtViewYCampStudents
             .Name = "CmtGrade"
             .ColumnName = "USR_GRADE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Cmt Grade"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -457,7 +457,7 @@ Public Class CmtViewYCampStudents
             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         objSchema1.Add(objPropertyInfo38)
         Dim objPropertyInfo39 As New Milerel.API.Core.StringValuePropertyInfo
@@ -465,7 +465,7 @@ Public Class CmtViewYCampStudents
             .Name = "CmtBuddyRequest"
             .ColumnName = "USR_BUDDY_REQUEST"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Cmt Buddy Request"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -482,7 +482,7 @@ Public Class CmtViewYCampStudents
             .Name = "CmtCoach"
             .ColumnName = "USR_COACH"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Cmt Coach"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -498,7 +498,7 @@ Public Class CmtViewYCampStudents
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -507,7 +507,7 @@ Public Class CmtViewYCampStudents
             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         objSchema1.Add(objPropertyInfo41)
         ' Date columns set no minimum or maximum value.
@@ -516,7 +516,7 @@ Public Class CmtViewYCampStudents
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -530,7 +530,7 @@ Public Class CmtViewYCampStudents
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -539,7 +539,7 @@ Public Class CmtViewYCampStudents
             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         objSchema1.Add(objPropertyInfo43)
         Dim objPropertyInfo44 As New Milerel.API.Core.DateValuePropertyInfo
@@ -547,7 +547,7 @@ Public Class CmtViewYCampStudents
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -562,7 +562,7 @@ Public Class CmtViewYCampStudents
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.details
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False

@@ -208,7 +208,7 @@ Namespace CommunityInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 ' KeyPosition 1 to 4 make up the composite key in this order: customer id, sub id,
@@ -223,7 +223,7 @@ Namespace CommunityInfo
                 ' the schema is built. CInt throws if that parameter is not numeric.
                 .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
                 ' Capitalization All applies to the whole customer id.
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.All
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             oSchema.Add(oproperty)
 
@@ -232,7 +232,7 @@ Namespace CommunityInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .KeyPosition = 2
@@ -251,7 +251,7 @@ Namespace CommunityInfo
                 .Name = "ConstituentId"
                 .ColumnName = "CONSTITUENT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Customer Id"
                 .IsValueType = True
                 .KeyPosition = 3
@@ -263,7 +263,7 @@ Namespace CommunityInfo
                 ' Uses the same CUSTOMER_ID_LENGTH parameter as MasterCustomerId, so both id
                 ' columns share one length limit.
                 .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.All
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             oSchema.Add(oproperty2)
 
@@ -272,7 +272,7 @@ Namespace CommunityInfo
                 .Name = "ConstituentSubCustomerId"
                 .ColumnName = "CONSTITUENT_SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .KeyPosition = 4
@@ -291,7 +291,7 @@ Namespace CommunityInfo
                 .Name = "ConstituentName"
                 .ColumnName = "CONSTITUENT_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Customer Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -310,7 +310,7 @@ Namespace CommunityInfo
                 .Name = "Classcode"
                 .ColumnName = "CLASSCODE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Classcode"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -327,7 +327,7 @@ Namespace CommunityInfo
                 .Name = "Relationshiptype"
                 .ColumnName = "RELATIONSHIPTYPE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Relationshiptype"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -344,7 +344,7 @@ Namespace CommunityInfo
                 .Name = "Relationshipcode"
                 .ColumnName = "RELATIONSHIPCODE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Relationshipcode"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -361,7 +361,7 @@ Namespace CommunityInfo
                 .Name = "Reciprocalcode"
                 .ColumnName = "RECIPROCALCODE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Reciprocalcode"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False

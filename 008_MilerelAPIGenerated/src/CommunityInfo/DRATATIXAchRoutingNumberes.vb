@@ -162,7 +162,7 @@ Namespace CommunityInfo
 				.Name = "CmtRoutingNumber"
 				.ColumnName = "USR_ROUTING_NUMBER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Custom
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cmt Routing Number"
 				.IsValueType = True
 				' The routing number is the only key column, so it alone identifies an entry.
@@ -183,7 +183,7 @@ Namespace CommunityInfo
 				.Name = "CmtBankName"
 				.ColumnName = "USR_BANK_NAME"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Custom
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cmt Bank Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -200,7 +200,7 @@ Namespace CommunityInfo
 				.Name = "CmtDummyForeginKey"
 				.ColumnName = "USR_DUMMY_FOREGIN_KEY"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Custom
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cmt Dummy Foregin Key"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -220,7 +220,7 @@ Namespace CommunityInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Custom
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -229,7 +229,7 @@ Namespace CommunityInfo
 				.AccessModifier = AccessModifiers.Private
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = CapitalizationRuleEnum.CapitalizeAsTyped
+				.Capitalization = CapitalizationRuleEnum.NoChange
 			End With
 			Schema.Add(addedbyinfo)
 
@@ -238,7 +238,7 @@ Namespace CommunityInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.Custom
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -257,7 +257,7 @@ Namespace CommunityInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Custom
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -266,7 +266,7 @@ Namespace CommunityInfo
 				.AccessModifier = AccessModifiers.Private
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = CapitalizationRuleEnum.CapitalizeAsTyped
+				.Capitalization = CapitalizationRuleEnum.NoChange
 			End With
 			Schema.Add(changedbyinfo)
 
@@ -275,7 +275,7 @@ Namespace CommunityInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.Custom
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -290,7 +290,7 @@ Namespace CommunityInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.Custom
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False

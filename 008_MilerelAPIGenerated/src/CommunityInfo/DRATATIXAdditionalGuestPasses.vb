@@ -230,7 +230,7 @@ Public Class DRATATIXAdditionalGuestPasses
             ' The customer id length is read from the cached CUS application parameter each time
             ' the schema is built; CInt throws if that value is not numeric.
             .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoCapitalization
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
         End With
         schema.Add(pi_DRATATIXAdditionalGuestPasses_MasterCustomerId)
         Dim pi_DRATATIXAdditionalGuestPasses_SubCustomerId As New IntegerValuePropertyInfo
@@ -287,7 +287,7 @@ Public Class DRATATIXAdditionalGuestPasses
             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoCapitalization
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
         End With
         schema.Add(pi_DRATATIXAdditionalGuestPasses_AddedBy)
         Dim pi_DRATATIXAdditionalGuestPasses_AddedOn As New DateValuePropertyInfo
@@ -323,7 +323,7 @@ Public Class DRATATIXAdditionalGuestPasses
             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoCapitalization
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
         End With
         schema.Add(pi_DRATATIXAdditionalGuestPasses_ChangedBy)
         Dim pi_DRATATIXAdditionalGuestPasses_ChangedOn As New DateValuePropertyInfo
@@ -455,7 +455,7 @@ Public Class DRATATIXAdditionalGuestPasses
         With pi_DRATATIXAdditionalGuestPasses_CustomerInfo
             .Name = "CustomerInfo"
             .Type = GetType(CustomerInfo.Customer)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Link
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
             .Caption = "CustomerInfo"
             .IsValueType = False
             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
@@ -463,11 +463,11 @@ Public Class DRATATIXAdditionalGuestPasses
             .Relationship.MinOccurs = 0
             ' A record links to at most one customer and may have none.
             .Relationship.MaxOccurs = 1
-            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ParentChild
+            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
             ' Customer key values flow from the parent customer into this record, keeping both key
             ' parts in step.
-            .Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
-            .Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
+            .Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+            .Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
         End With
         schema.Add(pi_DRATATIXAdditionalGuestPasses_CustomerInfo)
         Me.Schemas.Add(schema)

@@ -235,7 +235,7 @@ Namespace CommunityInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 ' The five key fields take positions 1 to 5: OrganizationId, OrganizationUnitId,
@@ -250,7 +250,7 @@ Namespace CommunityInfo
                 .MaxLength = 8
                 ' Key values are uppercased, so callers should not expect stored casing to match
                 ' what they passed in.
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
                 .AccessModifier = AccessModifiers.Public
             End With
             oSchema.Add(prop)
@@ -260,7 +260,7 @@ Namespace CommunityInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .KeyPosition = 2
@@ -269,7 +269,7 @@ Namespace CommunityInfo
                 .TypeRef = "ORG"
                 .MinLength = 0
                 .MaxLength = 8
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(prop3)
@@ -279,7 +279,7 @@ Namespace CommunityInfo
                 .Name = "Subsystem"
                 .ColumnName = "SUBSYSTEM"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Subsystem"
                 .IsValueType = True
                 .KeyPosition = 3
@@ -298,7 +298,7 @@ Namespace CommunityInfo
                 .Name = "Type"
                 .ColumnName = "TYPE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Type"
                 .IsValueType = True
                 .KeyPosition = 4
@@ -307,7 +307,7 @@ Namespace CommunityInfo
                 .TypeRef = "CODE_TYPE"
                 .MinLength = 0
                 .MaxLength = 24
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(prop5)
@@ -317,7 +317,7 @@ Namespace CommunityInfo
                 .Name = "Code"
                 .ColumnName = "CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Code"
                 .IsValueType = True
                 .KeyPosition = 5
@@ -326,7 +326,7 @@ Namespace CommunityInfo
                 .TypeRef = "CODE_CODE"
                 .MinLength = 0
                 .MaxLength = 24
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(prop6)
@@ -336,7 +336,7 @@ Namespace CommunityInfo
                 .Name = "Description"
                 .ColumnName = "DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -353,7 +353,7 @@ Namespace CommunityInfo
                 .Name = "DisplayOrder"
                 .ColumnName = "DISPLAY_ORDER"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Display Order"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -372,7 +372,7 @@ Namespace CommunityInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Active Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -389,7 +389,7 @@ Namespace CommunityInfo
                 .Name = "AvailableToWebFlag"
                 .ColumnName = "AVAILABLE_TO_WEB_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Available To Web Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -406,7 +406,7 @@ Namespace CommunityInfo
                 .Name = "Option1"
                 .ColumnName = "OPTION_1"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Option 1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -425,7 +425,7 @@ Namespace CommunityInfo
                 .Name = "Option2"
                 .ColumnName = "OPTION_2"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Option 2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -442,7 +442,7 @@ Namespace CommunityInfo
                 .Name = "Option3"
                 .ColumnName = "OPTION_3"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Option 3"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -459,7 +459,7 @@ Namespace CommunityInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -469,7 +469,7 @@ Namespace CommunityInfo
                 ' AddedBy and ChangedBy share the "USER_ID" TypeRef, a 20-character limit and
                 ' uppercase casing.
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(prop14)
@@ -479,7 +479,7 @@ Namespace CommunityInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -498,7 +498,7 @@ Namespace CommunityInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -506,7 +506,7 @@ Namespace CommunityInfo
                 .TypeRef = "USER_ID"
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(prop16)
@@ -516,7 +516,7 @@ Namespace CommunityInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -532,7 +532,7 @@ Namespace CommunityInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -553,7 +553,7 @@ Namespace CommunityInfo
                 .Name = "Option4"
                 .ColumnName = "OPTION_4"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Option 4"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -570,7 +570,7 @@ Namespace CommunityInfo
                 .Name = "Option5"
                 .ColumnName = "OPTION_5"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Option 5"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -587,7 +587,7 @@ Namespace CommunityInfo
                 .Name = "Option6"
                 .ColumnName = "OPTION_6"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Option 6"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -604,7 +604,7 @@ Namespace CommunityInfo
                 .Name = "HelpText"
                 .ColumnName = "HELP_TEXT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Help Text"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -623,7 +623,7 @@ Namespace CommunityInfo
                 .Name = "ClOption1"
                 .ColumnName = "CL_OPTION_1"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cl Option 1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -640,7 +640,7 @@ Namespace CommunityInfo
                 .Name = "ClOption2"
                 .ColumnName = "CL_OPTION_2"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cl Option 2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -657,7 +657,7 @@ Namespace CommunityInfo
                 .Name = "ClOption3"
                 .ColumnName = "CL_OPTION_3"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cl Option 3"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -674,7 +674,7 @@ Namespace CommunityInfo
                 .Name = "ClOption4"
                 .ColumnName = "CL_OPTION_4"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cl Option 4"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False

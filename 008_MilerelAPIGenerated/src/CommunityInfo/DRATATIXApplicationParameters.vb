@@ -154,7 +154,7 @@ Namespace CommunityInfo
 			iPropInfo.Name = "OrganizationId"
 			iPropInfo.ColumnName = "ORG_ID"
 			iPropInfo.Type = GetType(System.String)
-			iPropInfo.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+			iPropInfo.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			iPropInfo.Caption = "Organization Id"
 			iPropInfo.IsValueType = True
 			' KeyPosition 1 to 4 on OrganizationId, OrganizationUnitId, Subsystem and
@@ -164,43 +164,43 @@ Namespace CommunityInfo
 			iPropInfo.IsNumberGeneratedUpfront = False
 			iPropInfo.Unicode = False
 			iPropInfo.TypeRef = "ORG"
-			iPropInfo.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			iPropInfo.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			iPropInfo.MinLength = 0
 			iPropInfo.MaxLength = 8
 			' Organization and user id columns are upper-cased. Subsystem and ParameterName are
 			' not, so their case is stored as given.
-			iPropInfo.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ConvertToUppercase
+			iPropInfo.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			iSchema.Add(iPropInfo)
 			Dim iPropInfo3 As Milerel.API.Core.StringValuePropertyInfo
 			iPropInfo3 = New Milerel.API.Core.StringValuePropertyInfo
 			iPropInfo3.Name = "OrganizationUnitId"
 			iPropInfo3.ColumnName = "ORG_UNIT_ID"
 			iPropInfo3.Type = GetType(System.String)
-			iPropInfo3.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+			iPropInfo3.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			iPropInfo3.Caption = "Organization Unit Id"
 			iPropInfo3.IsValueType = True
 			iPropInfo3.KeyPosition = 2
 			iPropInfo3.IsNumberGeneratedUpfront = False
 			iPropInfo3.Unicode = False
 			iPropInfo3.TypeRef = "ORG"
-			iPropInfo3.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			iPropInfo3.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			iPropInfo3.MinLength = 0
 			iPropInfo3.MaxLength = 8
-			iPropInfo3.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ConvertToUppercase
+			iPropInfo3.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			iSchema.Add(iPropInfo3)
 			Dim iPropInfo4 As Milerel.API.Core.StringValuePropertyInfo
 			iPropInfo4 = New Milerel.API.Core.StringValuePropertyInfo
 			iPropInfo4.Name = "Subsystem"
 			iPropInfo4.ColumnName = "SUBSYSTEM"
 			iPropInfo4.Type = GetType(System.String)
-			iPropInfo4.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+			iPropInfo4.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			iPropInfo4.Caption = "Subsystem"
 			iPropInfo4.IsValueType = True
 			iPropInfo4.KeyPosition = 3
 			iPropInfo4.IsNumberGeneratedUpfront = False
 			iPropInfo4.Unicode = False
 			iPropInfo4.TypeRef = "SUBSYSTEM_CODE"
-			iPropInfo4.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			iPropInfo4.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			iPropInfo4.MinLength = 0
 			iPropInfo4.MaxLength = 4
 			iSchema.Add(iPropInfo4)
@@ -209,14 +209,14 @@ Namespace CommunityInfo
 			iPropInfo2.Name = "ParameterName"
 			iPropInfo2.ColumnName = "PARAMETER_NAME"
 			iPropInfo2.Type = GetType(System.String)
-			iPropInfo2.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+			iPropInfo2.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			iPropInfo2.Caption = "Parameter Name"
 			iPropInfo2.IsValueType = True
 			iPropInfo2.KeyPosition = 4
 			iPropInfo2.IsNumberGeneratedUpfront = False
 			iPropInfo2.Unicode = False
 			iPropInfo2.TypeRef = "varchar"
-			iPropInfo2.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			iPropInfo2.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			iPropInfo2.MinLength = 0
 			iPropInfo2.MaxLength = 40
 			iSchema.Add(iPropInfo2)
@@ -227,26 +227,26 @@ Namespace CommunityInfo
 			iPropInfo5.Name = "ParameterValue"
 			iPropInfo5.ColumnName = "PARAMETER_VALUE"
 			iPropInfo5.Type = GetType(System.String)
-			iPropInfo5.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+			iPropInfo5.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			iPropInfo5.Caption = "Parameter Value"
 			iPropInfo5.IsValueType = True
 			iPropInfo5.IsNumberGeneratedUpfront = False
 			iPropInfo5.Unicode = False
 			iPropInfo5.TypeRef = "varchar"
-			iPropInfo5.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			iPropInfo5.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			iSchema.Add(iPropInfo5)
 			Dim iPropInfo6 As Milerel.API.Core.StringValuePropertyInfo
 			iPropInfo6 = New Milerel.API.Core.StringValuePropertyInfo
 			iPropInfo6.Name = "Description"
 			iPropInfo6.ColumnName = "DESCRIPTION"
 			iPropInfo6.Type = GetType(System.String)
-			iPropInfo6.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+			iPropInfo6.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			iPropInfo6.Caption = "Description"
 			iPropInfo6.IsValueType = True
 			iPropInfo6.IsNumberGeneratedUpfront = False
 			iPropInfo6.Unicode = False
 			iPropInfo6.TypeRef = "LONG_DESCRIPTION"
-			iPropInfo6.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			iPropInfo6.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			iPropInfo6.MinLength = 0
 			iPropInfo6.MaxLength = 255
 			iSchema.Add(iPropInfo6)
@@ -255,13 +255,13 @@ Namespace CommunityInfo
 			iPropInfo7.Name = "Comments"
 			iPropInfo7.ColumnName = "COMMENTS"
 			iPropInfo7.Type = GetType(System.String)
-			iPropInfo7.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+			iPropInfo7.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			iPropInfo7.Caption = "Comments"
 			iPropInfo7.IsValueType = True
 			iPropInfo7.IsNumberGeneratedUpfront = False
 			iPropInfo7.Unicode = False
 			iPropInfo7.TypeRef = "COMMENTS_LONG"
-			iPropInfo7.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			iPropInfo7.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			iPropInfo7.MinLength = 0
 			iPropInfo7.MaxLength = 2000
 			iSchema.Add(iPropInfo7)
@@ -270,29 +270,29 @@ Namespace CommunityInfo
 			iPropInfo8.Name = "AddedBy"
 			iPropInfo8.ColumnName = "ADDOPER"
 			iPropInfo8.Type = GetType(System.String)
-			iPropInfo8.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+			iPropInfo8.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			iPropInfo8.Caption = "Added By"
 			iPropInfo8.IsValueType = True
 			iPropInfo8.IsNumberGeneratedUpfront = False
 			iPropInfo8.Unicode = False
 			iPropInfo8.TypeRef = "USER_ID"
-			iPropInfo8.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			iPropInfo8.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			iPropInfo8.MinLength = 0
 			iPropInfo8.MaxLength = 20
-			iPropInfo8.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ConvertToUppercase
+			iPropInfo8.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			iSchema.Add(iPropInfo8)
 			Dim iPropInfo9 As Milerel.API.Core.DateValuePropertyInfo
 			iPropInfo9 = New Milerel.API.Core.DateValuePropertyInfo
 			iPropInfo9.Name = "AddedOn"
 			iPropInfo9.ColumnName = "ADDDATE"
 			iPropInfo9.Type = GetType(System.DateTime)
-			iPropInfo9.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+			iPropInfo9.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			iPropInfo9.Caption = "Added On"
 			iPropInfo9.IsValueType = True
 			iPropInfo9.IsNumberGeneratedUpfront = False
 			iPropInfo9.Unicode = False
 			iPropInfo9.TypeRef = "datetime"
-			iPropInfo9.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			iPropInfo9.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' This default is computed once, when the schema is built. It holds only the server
 			' date, with the time at midnight, and is not recalculated for each new item.
 			iPropInfo9.DefaultValue = App.ServerDateTime.Date
@@ -302,42 +302,42 @@ Namespace CommunityInfo
 			iPropInfo10.Name = "ChangedBy"
 			iPropInfo10.ColumnName = "MODOPER"
 			iPropInfo10.Type = GetType(System.String)
-			iPropInfo10.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+			iPropInfo10.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			iPropInfo10.Caption = "Changed By"
 			iPropInfo10.IsValueType = True
 			iPropInfo10.IsNumberGeneratedUpfront = False
 			iPropInfo10.Unicode = False
 			iPropInfo10.TypeRef = "USER_ID"
-			iPropInfo10.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			iPropInfo10.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			iPropInfo10.MinLength = 0
 			iPropInfo10.MaxLength = 20
-			iPropInfo10.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ConvertToUppercase
+			iPropInfo10.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			iSchema.Add(iPropInfo10)
 			Dim iPropInfo11 As Milerel.API.Core.DateValuePropertyInfo
 			iPropInfo11 = New Milerel.API.Core.DateValuePropertyInfo
 			iPropInfo11.Name = "ChangedOn"
 			iPropInfo11.ColumnName = "MODDATE"
 			iPropInfo11.Type = GetType(System.DateTime)
-			iPropInfo11.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+			iPropInfo11.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			iPropInfo11.Caption = "Changed On"
 			iPropInfo11.IsValueType = True
 			iPropInfo11.IsNumberGeneratedUpfront = False
 			iPropInfo11.Unicode = False
 			iPropInfo11.TypeRef = "datetime"
-			iPropInfo11.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			iPropInfo11.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			iSchema.Add(iPropInfo11)
 			Dim iPropInfo12 As Milerel.API.Core.LongValuePropertyInfo
 			iPropInfo12 = New Milerel.API.Core.LongValuePropertyInfo
 			iPropInfo12.Name = "ConcurrencyId"
 			iPropInfo12.ColumnName = "CONCURRENCY_ID"
 			iPropInfo12.Type = GetType(System.Int64)
-			iPropInfo12.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+			iPropInfo12.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			iPropInfo12.Caption = "Concurrency Id"
 			iPropInfo12.IsValueType = True
 			iPropInfo12.IsNumberGeneratedUpfront = False
 			iPropInfo12.Unicode = False
 			iPropInfo12.TypeRef = "CONCURRENCY_ID"
-			iPropInfo12.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			iPropInfo12.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			iPropInfo12.DefaultValue = 0
 			iPropInfo12.MinValue = 0
 			' The range 0 to 999999999999 (twelve nines) fits well inside Int64, and new rows

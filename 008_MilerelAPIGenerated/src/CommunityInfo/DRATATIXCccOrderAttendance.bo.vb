@@ -190,7 +190,7 @@ Namespace CommunityInfo
                 .Name = "CmtOrderNumber"
                 .ColumnName = "USR_ORDER_NO"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Order Number"
                 .IsValueType = True
                 ' Order number is limited to 10 characters. The invoiced and split invoiced order
@@ -200,7 +200,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORDER_NO"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 10
             End With
@@ -212,14 +212,14 @@ Namespace CommunityInfo
                 .Name = "CmtOrderLineNumber"
                 .ColumnName = "USR_ORDER_LINE_NO"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Order Line Number"
                 .IsValueType = True
                 .KeyPosition = 2
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 ' The bounds of 18 nines allow up to 18 integer digits. Every "numeric" decimal
                 ' column here (line numbers and commitment level) uses the same range.
                 .MinValue = -999999999999999999D
@@ -233,7 +233,7 @@ Namespace CommunityInfo
                 .Name = "CmtAttendanceId"
                 .ColumnName = "USR_ATTENDANCE_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Attendance Id"
                 ' The attendance id is auto-numbered yet is also key position 3. A new record does
                 ' not have its final key until the number is assigned.
@@ -243,7 +243,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 ' The range 0 to 999999999999 allows at most 12 digits. The same limit applies to
                 ' participant id and concurrency id.
                 .MinValue = 0
@@ -257,13 +257,13 @@ Namespace CommunityInfo
                 .Name = "CmtParticipantId"
                 .ColumnName = "USR_PARTICIPANT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Participant Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999999999999
             End With
@@ -275,13 +275,13 @@ Namespace CommunityInfo
                 .Name = "CmtCommitmentLevel"
                 .ColumnName = "USR_COMMITMENT_LEVEL"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Commitment Level"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -999999999999999999D
                 .MaxValue = 999999999999999999D
             End With
@@ -293,7 +293,7 @@ Namespace CommunityInfo
                 .Name = "CmtDate"
                 .ColumnName = "USR_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Date"
                 .IsValueType = True
                 ' This is a full date and time. Fill matches it with whatever time part the caller
@@ -302,7 +302,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpCmtDate)
 
@@ -312,13 +312,13 @@ Namespace CommunityInfo
                 .Name = "CmtDay"
                 .ColumnName = "USR_DAY"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Day"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 50
             End With
@@ -330,13 +330,13 @@ Namespace CommunityInfo
                 .Name = "CmtScheduledFlag"
                 .ColumnName = "USR_SCHEDULED_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Scheduled Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpCmtScheduledFlag)
 
@@ -346,13 +346,13 @@ Namespace CommunityInfo
                 .Name = "CmtAttendedFlag"
                 .ColumnName = "USR_ATTENDED_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Attended Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpCmtAttendedFlag)
 
@@ -362,13 +362,13 @@ Namespace CommunityInfo
                 .Name = "CmtPrgClosedFlag"
                 .ColumnName = "USR_PRG_CLOSED_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Prg Closed Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpCmtPrgClosedFlag)
 
@@ -378,13 +378,13 @@ Namespace CommunityInfo
                 .Name = "CmtInvoicedFlag"
                 .ColumnName = "USR_INVOICED_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Invoiced Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpCmtInvoicedFlag)
 
@@ -394,13 +394,13 @@ Namespace CommunityInfo
                 .Name = "CmtScheduleChangeFlag"
                 .ColumnName = "USR_SCHEDULE_CHANGE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Schedule Change Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpCmtScheduleChangeFlag)
 
@@ -410,13 +410,13 @@ Namespace CommunityInfo
                 .Name = "CmtWaitlistFlag"
                 .ColumnName = "USR_WAITLIST_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Waitlist Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpCmtWaitlistFlag)
 
@@ -426,18 +426,18 @@ Namespace CommunityInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
                 ' User ids are stored fully capitalized, for both the added-by and the changed-by
                 ' column.
-                .Capitalization = CapitalizationRuleEnum.All
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.Add(prpAddedBy)
 
@@ -448,13 +448,13 @@ Namespace CommunityInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 ' The default is taken from the server clock with the time removed. It is computed
                 ' once, when this schema is built, not when each record is created.
                 .DefaultValue = App.ServerDateTime.Date
@@ -467,16 +467,16 @@ Namespace CommunityInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.All
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.Add(prpChangedBy)
 
@@ -486,13 +486,13 @@ Namespace CommunityInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpChangedOn)
 
@@ -502,13 +502,13 @@ Namespace CommunityInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 ' New records start at concurrency id 0. The range is the same 12-digit limit as
                 ' the other ids.
                 .DefaultValue = 0
@@ -523,13 +523,13 @@ Namespace CommunityInfo
                 .Name = "CmtInvoicedOrderNumber"
                 .ColumnName = "USR_INVOICED_ORDER_NO"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Invoiced Order Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORDER_NO"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 10
             End With
@@ -541,13 +541,13 @@ Namespace CommunityInfo
                 .Name = "CmtInvoicedOrderLineNumber"
                 .ColumnName = "USR_INVOICED_ORDER_LINE_NO"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Invoiced Order Line Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -999999999999999999D
                 .MaxValue = 999999999999999999D
             End With
@@ -559,13 +559,13 @@ Namespace CommunityInfo
                 .Name = "CmtAdjInvoicedOrderLineNumber"
                 .ColumnName = "USR_ADJ_INVOICED_ORDER_LINE_NO"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Adj Invoiced Order Line Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -999999999999999999D
                 .MaxValue = 999999999999999999D
             End With
@@ -577,13 +577,13 @@ Namespace CommunityInfo
                 .Name = "CmtSplitInvoicedOrderNumber"
                 .ColumnName = "USR_SPLIT_INVOICED_ORDER_NO"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Split Invoiced Order Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORDER_NO"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 10
             End With
@@ -595,13 +595,13 @@ Namespace CommunityInfo
                 .Name = "CmtSplitInvoicedOrderLineNumber"
                 .ColumnName = "USR_SPLIT_INVOICED_ORDER_LINE_NO"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Split Invoiced Order Line Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -999999999999999999D
                 .MaxValue = 999999999999999999D
             End With
@@ -613,13 +613,13 @@ Namespace CommunityInfo
                 .Name = "CmtSplitAdjInvoicedOrderLineNumber"
                 .ColumnName = "USR_SPLIT_ADJ_INVOICED_ORDER_LINE_NO"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Split Adj Invoiced Order Line Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -999999999999999999D
                 .MaxValue = 999999999999999999D
             End With
@@ -631,13 +631,13 @@ Namespace CommunityInfo
                 .Name = "CmtPrice"
                 .ColumnName = "USR_PRICE"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Price"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRICE"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 ' The bounds of 9999999999.99 allow 10 integer digits and 2 decimal places. For
                 ' example, 125.50 fits, while 12345678901.00 is out of range.
                 .MinValue = -9999999999.99D
@@ -651,13 +651,13 @@ Namespace CommunityInfo
                 .Name = "CmtRevenueRecognizedFlag"
                 .ColumnName = "USR_REVENUE_RECOGNIZED_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Revenue Recognized Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 ' Revenue recognized and drop flags default to False. The other YES_NO flags have
                 ' no default in this schema.
                 .DefaultValue = False
@@ -670,13 +670,13 @@ Namespace CommunityInfo
                 .Name = "CmtDropFlag"
                 .ColumnName = "USR_DROP_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Drop Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             objSchema.Add(prpCmtDropFlag)
@@ -690,13 +690,13 @@ Namespace CommunityInfo
                 .Name = "CmtSessionType"
                 .ColumnName = "USR_SESSION_TYPE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Lookup
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Cmt Session Type"
                 .IsValueType = True
                 .KeyPosition = 5
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpCmtSessionType)
 
@@ -707,12 +707,12 @@ Namespace CommunityInfo
                 .Name = "CmtRateStructure"
                 .ColumnName = "USR_RATE_STRUCTURE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Lookup
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Cmt Rate Structure"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
                 ' The rate structure lookup gets the record's order line number and order number
                 ' as parameters. The choices offered depend on those two key values, so they
                 ' should be set before the rate structure.
@@ -731,12 +731,12 @@ Namespace CommunityInfo
                 .Name = "CmtRateCode"
                 .ColumnName = "USR_RATE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Lookup
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Cmt Rate Code"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Instance
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpCmtRateCode)
 

@@ -179,7 +179,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXOrderNumber"
 				.ColumnName = "USR_ORDER_NO"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Order Number"
 				.IsValueType = true
 				' First key column. It holds at most 10 characters, matching the first argument of
@@ -199,7 +199,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXOrderLineNumber"
 				.ColumnName = "USR_ORDER_LINE_NO"
 				.Type = GetType(Int32)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Order Line Number"
 				.IsValueType = true
 				' Second key column. The range 0 to 999 allows up to three digits.
@@ -218,7 +218,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXLabelName"
 				.ColumnName = "USR_LABEL_NAME"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Label Name"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -235,7 +235,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXPercentageDue"
 				.ColumnName = "USR_PERCENTAGE_DUE"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Percentage Due"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -254,7 +254,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXDueAmount"
 				.ColumnName = "USR_DUE_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Due Amount"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -274,7 +274,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXCustomerCreditCardProfileId"
 				.ColumnName = "USR_CUS_CREDIT_CARD_PROFILE_ID"
 				.Type = GetType(Int64)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Customer Credit Card Profile Id"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -292,7 +292,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXRoutingNumber"
 				.ColumnName = "USR_ROUTING_NUMBER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Routing Number"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -309,7 +309,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXBankName"
 				.ColumnName = "USR_BANK_NAME"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Bank Name"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -326,7 +326,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXBankAccountNumber"
 				.ColumnName = "USR_BANK_ACCOUNT_NUMBER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Bank Account Number"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -343,7 +343,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXBeginDate"
 				.ColumnName = "USR_BEGIN_DATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Begin Date"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -358,7 +358,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXEndDate"
 				.ColumnName = "USR_END_DATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX End Date"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -373,7 +373,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXPrenoteRequiredFlag"
 				.ColumnName = "USR_PRENOTE_REQUIRED_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Prenote Required Flag"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -390,7 +390,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXPrenoteDate"
 				.ColumnName = "USR_PRENOTE_DATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Prenote Date"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -405,7 +405,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXLastInstallmentDate"
 				.ColumnName = "USR_LAST_INSTALLMENT_DATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Last Installment Date"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -420,7 +420,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXBaseLastInstallmentAmount"
 				.ColumnName = "USR_BASE_LAST_INSTALLMENT_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Base Last Installment Amount"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -437,7 +437,7 @@ Namespace CommunityInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -455,7 +455,7 @@ Namespace CommunityInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -473,7 +473,7 @@ Namespace CommunityInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -491,7 +491,7 @@ Namespace CommunityInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -506,7 +506,7 @@ Namespace CommunityInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Int64)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -525,7 +525,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXEffectiveBeginDate"
 				.ColumnName = "USR_EFFECTIVE_BEGIN_DATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Effective Begin Date"
 				.IsValueType = true
 				' Third key column, even though it is added late in the schema. Key order comes
@@ -543,7 +543,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXEffectiveEndDate"
 				.ColumnName = "USR_EFFECTIVE_END_DATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Effective End Date"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -558,7 +558,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXSplitBillMax"
 				.ColumnName = "USR_SPLIT_BILL_MAX"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Split Bill Max"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -575,7 +575,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXPrimaryCopayAmount"
 				.ColumnName = "USR_PRIMARY_COPAY_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Primary Copay Amount"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -592,7 +592,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXMasterCustomerId"
 				.ColumnName = "USR_MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Master Customer Id"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False
@@ -613,7 +613,7 @@ Namespace CommunityInfo
 				.Name = "DRATATIXSubCustomerId"
 				.ColumnName = "USR_SUB_CUSTOMER_ID"
 				.Type = GetType(Int32)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DRATATIX Sub Customer Id"
 				.IsValueType = true
 				.IsNumberGeneratedUpfront = False

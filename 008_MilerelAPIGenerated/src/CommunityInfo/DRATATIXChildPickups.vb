@@ -267,7 +267,7 @@ Public Class DRATATIXChildPickups
             .Name = "DRATATIXMasterCustomerId"
             .ColumnName = "USR_MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cmt Master Customer Id"
             .IsValueType = True
             ' KeyPosition 1 to 3 form the composite key: master customer id, sub customer id, then
@@ -277,14 +277,14 @@ Public Class DRATATIXChildPickups
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' The maximum length is read from the CUS/CUSTOMER_ID_LENGTH application parameter
             ' when the schema is built, not on each validation. A later change to that parameter
             ' is seen only when InitializeSchema runs again. CInt throws if the stored value is
             ' not numeric text.
             .MaxLength = CInt(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-            .Capitalization = CapitalizationRuleEnum.All_Upper_Case
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         s.Add(pDRATATIXMasterCustomerId)
 
@@ -297,14 +297,14 @@ Public Class DRATATIXChildPickups
             .Name = "DRATATIXSubCustomerId"
             .ColumnName = "USR_SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cmt Subcustomer Id"
             .IsValueType = True
             .KeyPosition = 2
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' Sub customer ids are limited to 0 through 999.
             .MinValue = 0
             .MaxValue = 999
@@ -320,7 +320,7 @@ Public Class DRATATIXChildPickups
             .Name = "DRATATIXName"
             .ColumnName = "USR_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Name"
             .IsValueType = True
             ' Name is one of only two required properties; the other is the relationship code.
@@ -328,7 +328,7 @@ Public Class DRATATIXChildPickups
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 80
         End With
@@ -343,13 +343,13 @@ Public Class DRATATIXChildPickups
             .Name = "DRATATIXLicense"
             .ColumnName = "USR_LICENSE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cmt License"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
         End With
@@ -364,13 +364,13 @@ Public Class DRATATIXChildPickups
             .Name = "DRATATIXHomePhone"
             .ColumnName = "USR_HOME_PHONE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cmt Home Phone"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
         End With
@@ -385,13 +385,13 @@ Public Class DRATATIXChildPickups
             .Name = "DRATATIXWorkPhone"
             .ColumnName = "USR_WORK_PHONE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cmt Work Phone"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
         End With
@@ -406,13 +406,13 @@ Public Class DRATATIXChildPickups
             .Name = "DRATATIXOtherPhone"
             .ColumnName = "USR_OTHER_PHONE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cmt Other Phone"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
         End With
@@ -427,7 +427,7 @@ Public Class DRATATIXChildPickups
             .Name = "DRATATIXSeqNumber"
             .ColumnName = "USR_SEQ_NO"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cmt Seq Number"
             ' The sequence number is the only auto-numbered property, and the only one generated
             ' upfront. The other two key parts come from the customer, so the full key can be
@@ -438,7 +438,7 @@ Public Class DRATATIXChildPickups
             .IsNumberGeneratedUpfront = True
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             ' Twelve nines is the largest sequence number allowed; it fits easily in a Long.
             .MaxValue = 999999999999
@@ -454,16 +454,16 @@ Public Class DRATATIXChildPickups
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = CapitalizationRuleEnum.All_Upper_Case
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         s.Add(pAddedBy)
 
@@ -476,13 +476,13 @@ Public Class DRATATIXChildPickups
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' The default is a DateTime value taken once, when the schema is built, not each time
             ' a row is added. .Date drops the time, so a server time of 14:35 gives midnight of
             ' that day. A schema kept past midnight still supplies the earlier date.
@@ -499,16 +499,16 @@ Public Class DRATATIXChildPickups
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = CapitalizationRuleEnum.All_Upper_Case
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         s.Add(pChangedBy)
 
@@ -521,13 +521,13 @@ Public Class DRATATIXChildPickups
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
         End With
         s.Add(pChangedOn)
 
@@ -540,13 +540,13 @@ Public Class DRATATIXChildPickups
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' New rows start with concurrency id 0; negative values fall outside the allowed
             ' range.
             .DefaultValue = 0
@@ -564,13 +564,13 @@ Public Class DRATATIXChildPickups
             .Name = "DRATATIXPinCode"
             .ColumnName = "USR_PIN_CODE"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cmt Pin Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' The D suffix makes these Decimal literals to match the Decimal property type. The
             ' range is plus or minus eighteen nines.
             .MinValue = -999999999999999999D
@@ -587,13 +587,13 @@ Public Class DRATATIXChildPickups
             .Name = "DRATATIXPager"
             .ColumnName = "USR_PAGER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cmt Pager"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
         End With
@@ -608,13 +608,13 @@ Public Class DRATATIXChildPickups
             .Name = "DRATATIXChildPickupComments"
             .ColumnName = "USR_CHILD_PICKUP_COMMENTS"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Child Pickup Comments"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COMMENTS_MEDIUM"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 255
         End With
@@ -629,13 +629,13 @@ Public Class DRATATIXChildPickups
             .Name = "DRATATIXCustomerCommunicationEmergencyContactId"
             .ColumnName = "USR_CUS_COMMUNICATION_EMERGENCY_CONTACT_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cmt Customer Communication Emergency Contact Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
         End With
@@ -650,13 +650,13 @@ Public Class DRATATIXChildPickups
             .Name = "DRATATIXAuthorizeToPickupFlag"
             .ColumnName = "USR_AUTHORIZE_TO_PICKUP_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Authorize To Pickup"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
         End With
         s.Add(pDRATATIXAuthorizeToPickupFlag)
 
@@ -669,13 +669,13 @@ Public Class DRATATIXChildPickups
             .Name = "DRATATIXCustodyOrderOnFileFlag"
             .ColumnName = "USR_CUSTODY_ORDER_ON_FILE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.NormalValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cmt Custody Order On File Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
         End With
         s.Add(pDRATATIXCustodyOrderOnFileFlag)
 
@@ -698,7 +698,7 @@ Public Class DRATATIXChildPickups
             .IsRequired = True
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New Milerel.API.Core.CodeParameter("ActiveFlag", "Y", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "USR", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "CHILD_PICKUP_RELATION", False))
@@ -723,7 +723,7 @@ Public Class DRATATIXChildPickups
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New Milerel.API.Core.CodeParameter("ActiveFlag", "Y", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "CUS", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "PHONE_TYPE", False))
@@ -746,7 +746,7 @@ Public Class DRATATIXChildPickups
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New Milerel.API.Core.CodeParameter("ActiveFlag", "Y", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "CUS", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "PHONE_TYPE", False))
@@ -769,7 +769,7 @@ Public Class DRATATIXChildPickups
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New Milerel.API.Core.CodeParameter("ActiveFlag", "Y", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "CUS", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "PHONE_TYPE", False))
@@ -785,7 +785,7 @@ Public Class DRATATIXChildPickups
             .Type = GetType(Milerel.API.Generated.CustomerInfo.CustomerCommunicationEmergencyContacts)
             .PropertyType = PropertyTypeEnum.List
             .IsValueType = False
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
 
             'EmergencyContacts
             .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.CustomerCommunicationEmergencyContacts)
@@ -798,8 +798,8 @@ Public Class DRATATIXChildPickups
             ' DRATATIXSeqNumber or DRATATIXCustomerCommunicationEmergencyContactId. Every pickup row for
             ' the same customer therefore sees the same set of contacts. SetOnFill pushes this
             ' row's two ids into those fields when the child list is filled.
-            .Relationship.Add(New RelationshipPair("DRATATIXMasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.SetOnFill))
-            .Relationship.Add(New RelationshipPair("DRATATIXSubCustomerId", "SubCustomerId", True, ValuePropogationFlags.SetOnFill))
+            .Relationship.Add(New RelationshipPair("DRATATIXMasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+            .Relationship.Add(New RelationshipPair("DRATATIXSubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
 
         End With
         s.Add(pEmergencyContacts)

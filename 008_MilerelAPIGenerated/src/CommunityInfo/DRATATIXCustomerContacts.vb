@@ -72,7 +72,7 @@ Namespace CommunityInfo
       If Name.Length = 0 Then
         Name = "DRATATIXCustomerContacts"
       End If
-      MilerelNamespace = Enumerations.NamespaceEnum.Community
+      MilerelNamespace = Enumerations.NamespaceEnum.CommunityInfo
       ' _ListType and _ItemType are resolved from _List and _Item, so those must be assigned
       ' first.
       _List = GetType(DRATATIXCustomerContacts)
@@ -288,7 +288,7 @@ Namespace CommunityInfo
         .Name = "MasterCustomerId"
         .ColumnName = "MASTER_CUSTOMER_ID"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.NormalValue
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Master Customer Id"
         .IsValueType = True
         .IsRequired = True
@@ -296,14 +296,14 @@ Namespace CommunityInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CUSTOMER_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         ' The maximum length comes from the cached CUS application parameter CUSTOMER_ID_LENGTH
         ' when the schema is built. CInt throws if that value is not numeric text.
         .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
 
         ' Customer ids are held in upper case.
-        .Capitalization = Enumerations.CapitalizationRuleEnum.Upper_Case
+        .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
       End With
       config.Add(MasterCustomerId)
       ' end definition of MasterCustomerId property
@@ -315,7 +315,7 @@ Namespace CommunityInfo
         .Name = "SubCustomerId"
         .ColumnName = "SUB_CUSTOMER_ID"
         .Type = GetType(Integer)
-        .PropertyType = Enumerations.PropertyTypeEnum.NormalValue
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Sub Customer Id"
         .IsValueType = True
         .IsRequired = True
@@ -323,7 +323,7 @@ Namespace CommunityInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SUB_SEQUENCE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinValue = 0
         ' Sub customer ids are bounded to 0 through 999.
         .MaxValue = 999
@@ -338,7 +338,7 @@ Namespace CommunityInfo
         .Name = "DRATATIXContactDate"
         .ColumnName = "USR_CONTACT_DATE"
         .Type = GetType(System.DateTime)
-        .PropertyType = Enumerations.PropertyTypeEnum.NormalValue
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Contact Date"
         .IsValueType = True
         .IsRequired = True
@@ -346,7 +346,7 @@ Namespace CommunityInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       config.Add(DRATATIXContactDate)
       ' end definition of DRATATIXContactDate property
@@ -358,13 +358,13 @@ Namespace CommunityInfo
         .Name = "DRATATIXContactComment"
         .ColumnName = "USR_CONTACT_COMMENT"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.NormalValue
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Contact Comment"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "COMMENTS_LONG"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         ' The comment is optional and limited to 2000 characters.
         .MaxLength = 2000
@@ -379,7 +379,7 @@ Namespace CommunityInfo
         .Name = "AddedBy"
         .ColumnName = "ADDOPER"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.NormalValue
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Added By"
         .IsValueType = True
         ' AddedBy is required but has no default, unlike AddedOn, so it must be set before a row
@@ -388,10 +388,10 @@ Namespace CommunityInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "USER_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 20
-        .Capitalization = Enumerations.CapitalizationRuleEnum.Upper_Case
+        .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
       End With
       config.Add(AddedBy)
       ' end definition of AddedBy property
@@ -403,14 +403,14 @@ Namespace CommunityInfo
         .Name = "AddedOn"
         .ColumnName = "ADDDATE"
         .Type = GetType(System.DateTime)
-        .PropertyType = Enumerations.PropertyTypeEnum.NormalValue
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Added On"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         ' The default is the server date with the time cut off, captured once when this schema is
         ' built rather than when each row is created. For example, a server time of 14:30 gives
         ' that day at 00:00.
@@ -428,16 +428,16 @@ Namespace CommunityInfo
         ' them empty.
         .ColumnName = "MODOPER"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.NormalValue
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Changed By"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "USER_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 20
-        .Capitalization = Enumerations.CapitalizationRuleEnum.Upper_Case
+        .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
       End With
       config.Add(ChangedBy)
       ' end definition of ChangedBy property
@@ -449,13 +449,13 @@ Namespace CommunityInfo
         .Name = "ChangedOn"
         .ColumnName = "MODDATE"
         .Type = GetType(System.DateTime)
-        .PropertyType = Enumerations.PropertyTypeEnum.NormalValue
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Changed On"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       config.Add(ChangedOn)
       ' end definition of ChangedOn property
@@ -467,14 +467,14 @@ Namespace CommunityInfo
         .Name = "ConcurrencyId"
         .ColumnName = "CONCURRENCY_ID"
         .Type = GetType(Long)
-        .PropertyType = Enumerations.PropertyTypeEnum.NormalValue
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Concurrency Id"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CONCURRENCY_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         ' New rows start at 0, the bottom of the allowed range.
         .DefaultValue = 0
         .MinValue = 0
@@ -494,7 +494,7 @@ Namespace CommunityInfo
         .Name = "DRATATIXContactTypeCode"
         .ColumnName = "USR_CONTACT_TYPE_CODE"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Lookup
+        .PropertyType = Enumerations.PropertyTypeEnum.Code
         .Caption = "Contact Type Code"
         .IsValueType = True
         .IsRequired = True
@@ -504,7 +504,7 @@ Namespace CommunityInfo
         .KeyPosition = 4
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         ' Valid codes are limited to the CUS subsystem and the USR_1ST_CONTACT_TYPE code type.
         .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
         .Parameters.Add(New CodeParameter("Type", "USR_1ST_CONTACT_TYPE", False))
@@ -522,13 +522,13 @@ Namespace CommunityInfo
         .Name = "DRATATIXContactBy"
         .ColumnName = "USR_CONTACT_BY"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Lookup
+        .PropertyType = Enumerations.PropertyTypeEnum.Code
         .Caption = "Contact By"
         .IsValueType = True
         .IsRequired = True
         .Unicode = False
         .TypeRef = "USER_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       config.Add(DRATATIXContactBy)
       ' end definition of DRATATIXContactBy property

@@ -245,7 +245,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .KeyPosition = 1
@@ -261,7 +261,7 @@ Public Class DRATATIXCustomerDemographics
                 .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
 
                 ' Populate capitalization rules
-                .Capitalization = CapitalizationRuleEnum.Upper
+                .Capitalization = CapitalizationRuleEnum.UpperCase
 
             End With
             .Add(pi0)
@@ -273,7 +273,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .KeyPosition = 2
@@ -298,7 +298,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXChildPickupCodeLastUpdated"
                 .ColumnName = "USR_Y_CHILD_PICKUP_CODE_LAST_UPDATED"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Child Pickup Code Last Updated"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -315,7 +315,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXChildPickupCodeLastUpdatedBy"
                 .ColumnName = "USR_Y_CHILD_PICKUP_CODE_LAST_UPDATED_BY"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Child Pickup Code Last Updated By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -330,7 +330,7 @@ Public Class DRATATIXCustomerDemographics
                 .MaxLength = 20
 
                 ' Populate capitalization rules
-                .Capitalization = CapitalizationRuleEnum.Upper
+                .Capitalization = CapitalizationRuleEnum.UpperCase
 
             End With
             .Add(pi3)
@@ -342,7 +342,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXChildPickupCodeWord"
                 .ColumnName = "USR_Y_CHILD_PICKUP_CODE_WORD"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Child Pickup Code Word"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -363,7 +363,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXDrlicenseExp"
                 .ColumnName = "USR_Y_DRLICENSE_EXP"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Drlicense Exp"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -378,7 +378,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXDrlicenseNumber"
                 .ColumnName = "USR_Y_DRLICENSE_NUMBER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Drlicense Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -399,7 +399,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXEmployeeNumber"
                 .ColumnName = "USR_Y_EMPLOYEE_NO"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Employee Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -420,7 +420,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXEmployeeTermdate"
                 .ColumnName = "USR_Y_EMPLOYEE_TERMDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Employee Termdate"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -435,7 +435,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXExitInterviewDate"
                 .ColumnName = "USR_Y_EXIT_INTERVIEW_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Exit Interview Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -453,7 +453,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXFitnessEval"
                 .ColumnName = "USR_Y_FITNESS_EVAL"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fitness Eval"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -471,7 +471,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXGraduation"
                 .ColumnName = "USR_Y_GRADUATION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Graduation"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -493,7 +493,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXInterviewComments"
                 .ColumnName = "USR_Y_INTERVIEW_COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Interview Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -514,7 +514,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXInterviewDate"
                 .ColumnName = "USR_Y_INTERVIEW_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Interview Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -529,7 +529,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXInterviewGiven"
                 .ColumnName = "USR_Y_INTERVIEW_GIVEN"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Interview Given"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -544,7 +544,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXJoinClassMonth"
                 .ColumnName = "USR_Y_JOIN_CLASS_MONTH"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Join Class Month"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -568,7 +568,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXJoinClassYear"
                 .ColumnName = "USR_Y_JOIN_CLASS_YEAR"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Join Class Year"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -592,7 +592,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXJoinDate"
                 .ColumnName = "USR_Y_JOIN_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Join Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -609,7 +609,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXJoinMonth"
                 .ColumnName = "USR_Y_JOIN_MONTH"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Join Month"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -630,7 +630,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXJoinYear"
                 .ColumnName = "USR_Y_JOIN_YEAR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Join Year"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -651,7 +651,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXLastDraftDate"
                 .ColumnName = "USR_Y_LAST_DRAFT_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Last Draft Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -666,7 +666,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXMbrCancelComments"
                 .ColumnName = "USR_Y_MBR_CANCEL_COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Membership Cancel Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -687,7 +687,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXMbrCancelDate"
                 .ColumnName = "USR_Y_MBR_CANCEL_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Membership Cancel Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -702,7 +702,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXOverrideAgeingOutFlag"
                 .ColumnName = "USR_Y_OVERRIDE_AGEING_OUT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Override Ageing Out Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -720,7 +720,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXStudentId"
                 .ColumnName = "USR_Y_STUDENT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Student Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -741,7 +741,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXTouredDate"
                 .ColumnName = "USR_Y_TOURED_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Toured Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -756,7 +756,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXAssignedTo"
                 .ColumnName = "USR_Y_ASSIGNED_TO"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Assigned To"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -777,7 +777,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXBecauseHelping"
                 .ColumnName = "USR_Y_BECAUSE_HELPING"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Because Helping"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -792,7 +792,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXBecauseResearch"
                 .ColumnName = "USR_Y_BECAUSE_RESEARCH"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Because Research"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -809,7 +809,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXAccountMemProductId"
                 .ColumnName = "USR_Y_ACT_MEM_PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Account Mem Product Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -833,7 +833,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXCollege"
                 .ColumnName = "USR_Y_COLLEGE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "College"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -854,7 +854,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXAcademicMajor"
                 .ColumnName = "USR_Y_ACADEMIC_MAJOR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Academic Major"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -878,7 +878,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "CmtLastVisit"
                 .ColumnName = "USR_LAST_VISIT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Last Visit"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -899,7 +899,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "CmtGivenBy"
                 .ColumnName = "USR_GIVEN_BY"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Given By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -920,7 +920,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "DRATATIXBecauseMarketing"
                 .ColumnName = "USR_Y_BECAUSE_MARKETING"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Because Marketing"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -935,7 +935,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -956,7 +956,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -971,7 +971,7 @@ Public Class DRATATIXCustomerDemographics
                 .MaxLength = 20
 
                 ' Populate capitalization rules
-                .Capitalization = CapitalizationRuleEnum.Upper
+                .Capitalization = CapitalizationRuleEnum.UpperCase
 
             End With
             .Add(pi36)
@@ -981,7 +981,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -996,7 +996,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1011,7 +1011,7 @@ Public Class DRATATIXCustomerDemographics
                 .MaxLength = 20
 
                 ' Populate capitalization rules
-                .Capitalization = CapitalizationRuleEnum.Upper
+                .Capitalization = CapitalizationRuleEnum.UpperCase
 
             End With
             .Add(pi38)
@@ -1022,7 +1022,7 @@ Public Class DRATATIXCustomerDemographics
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1493,7 +1493,7 @@ Public Class DRATATIXCustomerDemographics
             With pi58
                 .Name = "DRATATIXDefaultBranch"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
 
@@ -1504,7 +1504,7 @@ Public Class DRATATIXCustomerDemographics
             With pi59
                 .Name = "DRATATIXIssuingBranch"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
 
@@ -1515,7 +1515,7 @@ Public Class DRATATIXCustomerDemographics
             With pi60
                 .Name = "DRATATIXOrgId"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
 
@@ -1526,7 +1526,7 @@ Public Class DRATATIXCustomerDemographics
             With pi61
                 .Name = "DRATATIXOrgUnitId"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
 

@@ -158,7 +158,7 @@ Namespace CommunityInfo
         .Name = "LastFirstName"
         .ColumnName = "LAST_FIRST_NAME"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Last First Name"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -175,7 +175,7 @@ Namespace CommunityInfo
         .Name = "MasterCustomerId"
         .ColumnName = "MASTER_CUSTOMER_ID"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Master Customer Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -188,7 +188,7 @@ Namespace CommunityInfo
         ' collection's. A value that does not convert to Integer makes the conversion throw, and
         ' the whole schema build fails with it.
         .MaxLength = CType(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
-        .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.LeadingDigitsLeaveAlphaAsIs
+        .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
       End With
       objSchema.Add(MasterCustomerId)
 
@@ -197,7 +197,7 @@ Namespace CommunityInfo
         .Name = "SubCustomerId"
         .ColumnName = "SUB_CUSTOMER_ID"
         .Type = GetType(Integer)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Sub Customer Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -216,7 +216,7 @@ Namespace CommunityInfo
         .Name = "BirthDate"
         .ColumnName = "BIRTH_DATE"
         .Type = GetType(Date)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Birth Date"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -231,7 +231,7 @@ Namespace CommunityInfo
         .Name = "AgeInYearMonth"
         .ColumnName = "AGE_IN_YEAR_MONTH"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Age In Year Month"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -248,7 +248,7 @@ Namespace CommunityInfo
         .Name = "SearchPhoneAddress"
         .ColumnName = "SEARCH_PHONE_ADDRESS"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Search Phone Address"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -266,7 +266,7 @@ Namespace CommunityInfo
         .Name = "City"
         .ColumnName = "CITY"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "City"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -275,7 +275,7 @@ Namespace CommunityInfo
         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 40
-        .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.MixedCase
+        .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
       End With
       objSchema.Add(City)
 
@@ -284,7 +284,7 @@ Namespace CommunityInfo
         .Name = "State"
         .ColumnName = "STATE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "State"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -293,7 +293,7 @@ Namespace CommunityInfo
         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 40
-        .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.LeadingDigitsLeaveAlphaAsIs
+        .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
       End With
       objSchema.Add(State)
 
@@ -302,7 +302,7 @@ Namespace CommunityInfo
         .Name = "PostalCode"
         .ColumnName = "POSTAL_CODE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Postal Code"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -319,7 +319,7 @@ Namespace CommunityInfo
         .Name = "CountryCode"
         .ColumnName = "COUNTRY_CODE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Country Code"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -328,7 +328,7 @@ Namespace CommunityInfo
         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 5
-        .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.LeadingDigitsLeaveAlphaAsIs
+        .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
       End With
       objSchema.Add(CountryCode)
 
@@ -337,7 +337,7 @@ Namespace CommunityInfo
         .Name = "CustomerAddressId"
         .ColumnName = "CUS_ADDRESS_ID"
         .Type = GetType(Long)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Customer Address Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -356,7 +356,7 @@ Namespace CommunityInfo
         .Name = "RecordType"
         .ColumnName = "RECORD_TYPE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Record Type"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -373,7 +373,7 @@ Namespace CommunityInfo
         .Name = "PrioritySeq"
         .ColumnName = "PRIORITY_SEQ"
         .Type = GetType(Decimal)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Priority Seq"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -392,7 +392,7 @@ Namespace CommunityInfo
         .Name = "SearchName"
         .ColumnName = "SEARCH_NAME"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Search Name"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -409,7 +409,7 @@ Namespace CommunityInfo
         .Name = "FormattedAddress"
         .ColumnName = "FORMATTED_ADDRESS"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Formatted Address"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -426,7 +426,7 @@ Namespace CommunityInfo
         .Name = "PrimaryFax"
         .ColumnName = "PRIMARY_FAX"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Primary Fax"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -444,7 +444,7 @@ Namespace CommunityInfo
         .Name = "PrimaryMobilePhone"
         .ColumnName = "PRIMARY_MOBILE_PHONE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Primary Mobile Phone"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -462,7 +462,7 @@ Namespace CommunityInfo
         .Name = "LabelName"
         .ColumnName = "LABEL_NAME"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Label Name"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -479,7 +479,7 @@ Namespace CommunityInfo
         .Name = "MiddleName"
         .ColumnName = "MIDDLE_NAME"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Middle Name"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -496,7 +496,7 @@ Namespace CommunityInfo
         .Name = "RelatedMasterCustomerId"
         .ColumnName = "RELATED_MASTER_CUSTOMER_ID"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Related Master Customer Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -507,7 +507,7 @@ Namespace CommunityInfo
         ' This reads the same CUS/CUSTOMER_ID_LENGTH parameter as MasterCustomerId, so a related
         ' id always has the same limit as the customer id it refers to.
         .MaxLength = CType(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
-        .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.LeadingDigitsLeaveAlphaAsIs
+        .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
       End With
       objSchema.Add(RelatedMasterCustomerId)
 
@@ -516,7 +516,7 @@ Namespace CommunityInfo
         .Name = "RelatedSubCustomerId"
         .ColumnName = "RELATED_SUB_CUSTOMER_ID"
         .Type = GetType(Integer)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Related Sub Customer Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -535,7 +535,7 @@ Namespace CommunityInfo
         .Name = "RelationshipType"
         .ColumnName = "RELATIONSHIP_TYPE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Relationship Type"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -544,7 +544,7 @@ Namespace CommunityInfo
         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
-        .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.LeadingDigitsLeaveAlphaAsIs
+        .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
       End With
       objSchema.Add(RelationshipType)
 
@@ -555,7 +555,7 @@ Namespace CommunityInfo
         .Name = "GenderCode"
         .ColumnName = "GENDER_CODE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeControl
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
         .Caption = "Gender Code"
         .IsValueType = True
         .Unicode = False
@@ -575,7 +575,7 @@ Namespace CommunityInfo
         .Name = "CustomerClassCode"
         .ColumnName = "CUSTOMER_CLASS_CODE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeControl
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
         .Caption = "Customer Class Code"
         .IsValueType = True
         .Unicode = False
@@ -595,7 +595,7 @@ Namespace CommunityInfo
         .Name = "CustomerStatusCode"
         .ColumnName = "CUSTOMER_STATUS_CODE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeControl
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
         .Caption = "Customer Status Code"
         .IsValueType = True
         .Unicode = False

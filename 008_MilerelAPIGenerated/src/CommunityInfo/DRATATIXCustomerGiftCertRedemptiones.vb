@@ -160,67 +160,67 @@ Public Class DRATATIXCustomerGiftCertRedemptiones
 
 		' The maximum of 999999999999 is beyond Int32, so this id is held as Int64.
 		Dim DRATATIXGiftCertId = New LongValuePropertyInfo() With{.Name = "DRATATIXGiftCertId", .ColumnName _
- = "USR_GIFT_CERT_ID", .Type = GetType(System.Int64), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Gift Cert Id", .IsValueType = true, .KeyPosition = 1, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "NUMERIC_ID", .AccessModifier = AccessModifiers.WorldRead, .MinValue = 0, .MaxValue = 999999999999 }
+ = "USR_GIFT_CERT_ID", .Type = GetType(System.Int64), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Gift Cert Id", .IsValueType = true, .KeyPosition = 1, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "NUMERIC_ID", .AccessModifier = AccessModifiers.Public, .MinValue = 0, .MaxValue = 999999999999 }
 		Schema.Add(DRATATIXGiftCertId)
 		' The maximum length comes from the CUSTOMER_ID_LENGTH application parameter, read when
 		' the schema is built. The redeeming customer id below reads the same parameter.
 		Dim DRATATIXMasterCustomerId = New StringValuePropertyInfo() With{.Name = "DRATATIXMasterCustomerId", .ColumnName _
- = "USR_MASTER_CUSTOMER_ID", .Type = GetType(System.String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Master Customer Id", .IsValueType = true, .KeyPosition = 2, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CUSTOMER_ID", .AccessModifier = AccessModifiers.WorldRead, .MinLength = 0, .MaxLength = CType(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue,Integer), .Capitalization = CapitalizationRuleEnum.None }
+ = "USR_MASTER_CUSTOMER_ID", .Type = GetType(System.String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Master Customer Id", .IsValueType = true, .KeyPosition = 2, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CUSTOMER_ID", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = CType(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue,Integer), .Capitalization = CapitalizationRuleEnum.NoChange }
 		Schema.Add(DRATATIXMasterCustomerId)
 		Dim DRATATIXSubCustomerId = New IntegerValuePropertyInfo() With{.Name = "DRATATIXSubCustomerId", .ColumnName _
- = "USR_SUB_CUSTOMER_ID", .Type = GetType(System.Int32), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Sub Customer Id", .IsValueType = true, .KeyPosition = 3, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "SUB_SEQUENCE", .AccessModifier = AccessModifiers.WorldRead, .MinValue = 0, .MaxValue = 999 }
+ = "USR_SUB_CUSTOMER_ID", .Type = GetType(System.Int32), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Sub Customer Id", .IsValueType = true, .KeyPosition = 3, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "SUB_SEQUENCE", .AccessModifier = AccessModifiers.Public, .MinValue = 0, .MaxValue = 999 }
 		Schema.Add(DRATATIXSubCustomerId)
 		' This id is auto numbered. Its range of plus or minus 999999999 fits in Int32.
 		Dim DRATATIXGiftRedemptionId = New IntegerValuePropertyInfo() With{.Name = "DRATATIXGiftRedemptionId", .ColumnName _
- = "USR_GIFT_REDEMPTION_ID", .Type = GetType(System.Int32), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Gift Redemption Id", .IsAutoNumbered = true, .IsValueType = true, .KeyPosition = 4, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "int", .AccessModifier = AccessModifiers.WorldRead, .MinValue = -999999999, .MaxValue = 999999999 }
+ = "USR_GIFT_REDEMPTION_ID", .Type = GetType(System.Int32), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Gift Redemption Id", .IsAutoNumbered = true, .IsValueType = true, .KeyPosition = 4, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "int", .AccessModifier = AccessModifiers.Public, .MinValue = -999999999, .MaxValue = 999999999 }
 		Schema.Add(DRATATIXGiftRedemptionId)
 		Dim DRATATIXOrderNumber = New StringValuePropertyInfo() With{.Name = "DRATATIXOrderNumber", .ColumnName _
- = "USR_ORDER_NO", .Type = GetType(System.String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Order Number", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "ORDER_NO", .AccessModifier = AccessModifiers.WorldRead, .MinLength = 0, .MaxLength = 10 }
+ = "USR_ORDER_NO", .Type = GetType(System.String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Order Number", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "ORDER_NO", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = 10 }
 		Schema.Add(DRATATIXOrderNumber)
 		Dim DRATATIXOrderLineNumber = New DecimalValuePropertyInfo() With{.Name = "DRATATIXOrderLineNumber", .ColumnName _
- = "USR_ORDER_LINE_NO", .Type = GetType(System.Decimal), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Order Line Number", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "numeric", .AccessModifier = AccessModifiers.WorldRead, .MinValue = -999999999999999999D, .MaxValue = 999999999999999999D }
+ = "USR_ORDER_LINE_NO", .Type = GetType(System.Decimal), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Order Line Number", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "numeric", .AccessModifier = AccessModifiers.Public, .MinValue = -999999999999999999D, .MaxValue = 999999999999999999D }
 		Schema.Add(DRATATIXOrderLineNumber)
 		Dim DRATATIXBatchNumber = New StringValuePropertyInfo() With{.Name = "DRATATIXBatchNumber", .ColumnName _
- = "USR_BATCH_NO", .Type = GetType(System.String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Batch Number", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "BATCH_ID", .AccessModifier = AccessModifiers.WorldRead, .MinLength = 0, .MaxLength = 10, .Capitalization = CapitalizationRuleEnum.None }
+ = "USR_BATCH_NO", .Type = GetType(System.String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Batch Number", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "BATCH_ID", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = 10, .Capitalization = CapitalizationRuleEnum.NoChange }
 		Schema.Add(DRATATIXBatchNumber)
 		' The amount may be negative and keeps two decimal places, from -9999999999999.99 to
 		' 9999999999999.99.
 		Dim DRATATIXRedeemAmount = New DecimalValuePropertyInfo() With{.Name = "DRATATIXRedeemAmount", .ColumnName _
- = "USR_REDEEM_AMOUNT", .Type = GetType(System.Decimal), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Redeem Amount", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "AMOUNT", .AccessModifier = AccessModifiers.WorldRead, .MinValue = -9999999999999.99D, .MaxValue = 9999999999999.99D }
+ = "USR_REDEEM_AMOUNT", .Type = GetType(System.Decimal), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Redeem Amount", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "AMOUNT", .AccessModifier = AccessModifiers.Public, .MinValue = -9999999999999.99D, .MaxValue = 9999999999999.99D }
 		Schema.Add(DRATATIXRedeemAmount)
 		' The default is read from the server date when the schema is built, not when a row is
 		' added. The time part is dropped by .Date.
 		Dim DRATATIXRedeemDate = New DateValuePropertyInfo() With{.Name = "DRATATIXRedeemDate", .ColumnName _
- = "USR_REDEEM_DATE", .Type = GetType(System.DateTime), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Redeem Date", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = AccessModifiers.WorldRead, .DefaultValue = CType([Global].App.ServerDateTime.Date,DateTime) }
+ = "USR_REDEEM_DATE", .Type = GetType(System.DateTime), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Redeem Date", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = AccessModifiers.Public, .DefaultValue = CType([Global].App.ServerDateTime.Date,DateTime) }
 		 'has default value
 		Schema.Add(DRATATIXRedeemDate)
 		Dim DRATATIXReceiptNumber = New LongValuePropertyInfo() With{.Name = "DRATATIXReceiptNumber", .ColumnName _
- = "USR_RECEIPT_NO", .Type = GetType(System.Int64), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Receipt Number", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "NUMERIC_ID", .AccessModifier = AccessModifiers.WorldRead, .MinValue = 0, .MaxValue = 999999999999 }
+ = "USR_RECEIPT_NO", .Type = GetType(System.Int64), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Receipt Number", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "NUMERIC_ID", .AccessModifier = AccessModifiers.Public, .MinValue = 0, .MaxValue = 999999999999 }
 		Schema.Add(DRATATIXReceiptNumber)
 		Dim AddedBy = New StringValuePropertyInfo() With{.Name = "AddedBy", .ColumnName _
- = "ADDOPER", .Type = GetType(System.String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Added By", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = AccessModifiers.WorldRead, .MinLength = 0, .MaxLength = 20, .Capitalization = CapitalizationRuleEnum.None }
+ = "ADDOPER", .Type = GetType(System.String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Added By", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = 20, .Capitalization = CapitalizationRuleEnum.NoChange }
 		Schema.Add(AddedBy)
 		Dim AddedOn = New DateValuePropertyInfo() With{.Name = "AddedOn", .ColumnName _
- = "ADDDATE", .Type = GetType(System.DateTime), .PropertyType = PropertyTypeEnum.Value, .Caption = "Added On", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = AccessModifiers.WorldRead, .DefaultValue = CType([Global].App.ServerDateTime.Date,DateTime) }
+ = "ADDDATE", .Type = GetType(System.DateTime), .PropertyType = PropertyTypeEnum.Value, .Caption = "Added On", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = AccessModifiers.Public, .DefaultValue = CType([Global].App.ServerDateTime.Date,DateTime) }
 		 'has default value
 		Schema.Add(AddedOn)
 		Dim ChangedBy = New StringValuePropertyInfo() With{.Name = "ChangedBy", .ColumnName _
- = "MODOPER", .Type = GetType(System.String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Changed By", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = AccessModifiers.WorldRead, .MinLength = 0, .MaxLength = 20, .Capitalization = CapitalizationRuleEnum.None }
+ = "MODOPER", .Type = GetType(System.String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Changed By", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = 20, .Capitalization = CapitalizationRuleEnum.NoChange }
 		Schema.Add(ChangedBy)
 		' Unlike AddedOn, this date has no default and stays empty until set.
 		Dim ChangedOn = New DateValuePropertyInfo() With{.Name = "ChangedOn", .ColumnName _
- = "MODDATE", .Type = GetType(System.DateTime), .PropertyType = PropertyTypeEnum.Value, .Caption = "Changed On", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = AccessModifiers.WorldRead }
+ = "MODDATE", .Type = GetType(System.DateTime), .PropertyType = PropertyTypeEnum.Value, .Caption = "Changed On", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = AccessModifiers.Public }
 		Schema.Add(ChangedOn)
 		' The concurrency id starts at 0 and is limited to 0 to 999999999999.
 		Dim ConcurrencyId = New LongValuePropertyInfo() With{.Name = "ConcurrencyId", .ColumnName _
- = "CONCURRENCY_ID", .Type = GetType(System.Int64), .PropertyType = PropertyTypeEnum.Value, .Caption = "Concurrency Id", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CONCURRENCY_ID", .AccessModifier = AccessModifiers.WorldRead, .DefaultValue = 0, .MinValue = 0, .MaxValue = 999999999999 }
+ = "CONCURRENCY_ID", .Type = GetType(System.Int64), .PropertyType = PropertyTypeEnum.Value, .Caption = "Concurrency Id", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CONCURRENCY_ID", .AccessModifier = AccessModifiers.Public, .DefaultValue = 0, .MinValue = 0, .MaxValue = 999999999999 }
 		 'has default value
 		Schema.Add(ConcurrencyId)
 		Dim DRATATIXRedeemMasterCustomerId = New StringValuePropertyInfo() With{.Name = "DRATATIXRedeemMasterCustomerId", .ColumnName _
- = "USR_REDEEM_MASTER_CUSTOMER_ID", .Type = GetType(System.String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Redeem Master Customer Id", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CUSTOMER_ID", .AccessModifier = AccessModifiers.WorldRead, .MinLength = 0, .MaxLength = CType(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue,Integer), .Capitalization = CapitalizationRuleEnum.None }
+ = "USR_REDEEM_MASTER_CUSTOMER_ID", .Type = GetType(System.String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Redeem Master Customer Id", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CUSTOMER_ID", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = CType(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue,Integer), .Capitalization = CapitalizationRuleEnum.NoChange }
 		Schema.Add(DRATATIXRedeemMasterCustomerId)
 		Dim DRATATIXRedeemSubCustomerId = New IntegerValuePropertyInfo() With{.Name = "DRATATIXRedeemSubCustomerId", .ColumnName _
- = "USR_REDEEM_SUB_CUSTOMER_ID", .Type = GetType(System.Int32), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Redeem Sub Customer Id", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "SUB_SEQUENCE", .AccessModifier = AccessModifiers.WorldRead, .MinValue = 0, .MaxValue = 999 }
+ = "USR_REDEEM_SUB_CUSTOMER_ID", .Type = GetType(System.Int32), .PropertyType = PropertyTypeEnum.Value, .Caption = "Cmt Redeem Sub Customer Id", .IsValueType = true, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "SUB_SEQUENCE", .AccessModifier = AccessModifiers.Public, .MinValue = 0, .MaxValue = 999 }
 		Schema.Add(DRATATIXRedeemSubCustomerId)
 		' The schema is registered only after every property has been added to it.
 		Me.Schemas.Add(Schema)

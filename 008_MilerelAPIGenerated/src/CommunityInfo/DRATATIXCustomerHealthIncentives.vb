@@ -184,7 +184,7 @@ Namespace CommunityInfo
                     .IsNumberGeneratedUpfront = True
                     .Unicode = False
                     .TypeRef = "NUMERIC_ID"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .DefaultValue = 0
                     .MinValue = 0
                     .MaxValue = 999999999999
@@ -204,13 +204,13 @@ Namespace CommunityInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "CUSTOMER_ID"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MinLength = 0
                     ' The length limit comes from the cached CUS / CUSTOMER_ID_LENGTH application
                     ' parameter each time the schema is built. CInt throws if that parameter value
                     ' is not numeric.
                     .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-                    .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperOnly
+                    .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
                 End With
                 .Add(vpiMasterCustomerId)
 
@@ -226,7 +226,7 @@ Namespace CommunityInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "SUB_SEQUENCE"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     ' SubCustomerId is the second part of the key and is limited to 0 through 999.
                     .MinValue = 0
                     .MaxValue = 999
@@ -244,7 +244,7 @@ Namespace CommunityInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "varchar"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MinLength = 0
                     ' Group number, insurance ID and membership ID each allow up to 50 characters
                     ' and may be empty, since MinLength is 0.
@@ -263,7 +263,7 @@ Namespace CommunityInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "varchar"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MinLength = 0
                     .MaxLength = 50
                 End With
@@ -280,7 +280,7 @@ Namespace CommunityInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "varchar"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MinLength = 0
                     .MaxLength = 50
                 End With
@@ -297,7 +297,7 @@ Namespace CommunityInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "date"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 End With
                 .Add(vpiDRATATIXHlthincentSignupDate)
 
@@ -312,7 +312,7 @@ Namespace CommunityInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "datetime"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     ' This default is computed once, when InitializeSchema runs, and keeps only
                     ' the date part of the server time. A schema that stays alive past midnight
                     ' keeps handing out the earlier date.
@@ -331,11 +331,11 @@ Namespace CommunityInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "USER_ID"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MinLength = 0
                     .MaxLength = 20
                     ' Operator ids are limited to 20 characters and are stored upper-case only.
-                    .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperOnly
+                    .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
                 End With
                 .Add(vpiAddedBy)
 
@@ -350,7 +350,7 @@ Namespace CommunityInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "datetime"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 End With
                 .Add(vpiChangedOn)
 
@@ -365,10 +365,10 @@ Namespace CommunityInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "USER_ID"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MinLength = 0
                     .MaxLength = 20
-                    .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperOnly
+                    .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
                 End With
                 .Add(vpiChangedBy)
 
@@ -383,7 +383,7 @@ Namespace CommunityInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "CONCURRENCY_ID"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     ' The concurrency value starts at 0 and uses the same twelve-digit ceiling as
                     ' the record id.
                     .DefaultValue = 0
@@ -404,7 +404,7 @@ Namespace CommunityInfo
                     .IsValueType = True
                     .Unicode = False
                     .TypeRef = "CODE_CODE"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .Parameters.Add(New CodeParameter("Subsystem", "USR", False))
                     ' Insurance carrier values are checked against the USR subsystem's
                     ' Y_INSURANCE_CARRIER code list.
@@ -426,7 +426,7 @@ Namespace CommunityInfo
                     .IsValueType = True
                     .Unicode = False
                     .TypeRef = "CODE_CODE"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     ' These values are the names of the DRATATIXOrgId and DRATATIXOrgUnitId properties
                     ' added below, so renaming either property means changing the matching string
                     ' here.
@@ -443,7 +443,7 @@ Namespace CommunityInfo
                     .Type = GetType(String)
                     .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .IsValueType = True
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 End With
                 .Add(vpiDRATATIXOrgId)
 
@@ -453,7 +453,7 @@ Namespace CommunityInfo
                     .Type = GetType(String)
                     .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .IsValueType = True
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 End With
                 .Add(vpiDRATATIXOrgUnitId)
 

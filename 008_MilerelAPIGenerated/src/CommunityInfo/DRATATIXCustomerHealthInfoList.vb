@@ -203,7 +203,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXInsuredName"
                 .ColumnName = "USR_Y_INSURED_NAME"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Name of Insured"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -219,7 +219,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXRelParticiant"
                 .ColumnName = "USR_Y_REL_PARTICIANT"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Relationship to Participant"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -236,7 +236,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXAuthDate"
                 .ColumnName = "USR_Y_AUTH_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Authorization for Treatment"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -250,7 +250,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXClinicAddress"
                 .ColumnName = "USR_Y_CLINIC_ADDRESS"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Physician Address"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -266,7 +266,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXClinicAddress1"
                 .ColumnName = "USR_Y_CLINIC_ADDRESS1"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Physician Address1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -282,7 +282,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXClinicPhone"
                 .ColumnName = "USR_Y_CLINIC_PHONE"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Dentist Phone Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -298,7 +298,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXConditionsRequiredSpecialCare"
                 .ColumnName = "USR_Y_CONDITIONS_REQUIRED_SPECIAL_CARE"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 ' Several text fields share the caption "Comments". Caption does not identify the
                 ' field, so use Name to find it.
                 .Caption = "Comments"
@@ -316,7 +316,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXConditionsSpecialCare"
                 .ColumnName = "USR_Y_CONDITIONS_SPECIAL_CARE"
                 .Type = GetType(Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Any condition requiring special care? (e.g. Diabetes, Gastrointestinal Motor Disorder, Seizure Disorder, ADHD, Autism, Cognitive Disorder, Asthma etc.)"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -334,7 +334,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXDentistCity"
                 .ColumnName = "USR_Y_DENTIST_CITY"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 ' Dentist and physician cities both use the caption "City", and the same is true
                 ' for State and Zip Code. Use Name or ColumnName, not Caption, to tell them apart.
                 .Caption = "City"
@@ -347,7 +347,7 @@ Namespace CommunityInfo
                 .MaxLength = 40
                 ' Cities are stored in title case, while states, customer IDs and user IDs use
                 ' upper case.
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Title
+                .Capitalization = Enumerations.CapitalizationRuleEnum.ProperCase
             End With
             s.Add(dentistCityInfo)
             Dim dentistNameInfo As New StringValuePropertyInfo
@@ -355,7 +355,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXDentistName"
                 .ColumnName = "USR_Y_DENTIST_NAME"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Dentist Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -371,7 +371,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXDentistState"
                 .ColumnName = "USR_Y_DENTIST_STATE"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "State"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -380,7 +380,7 @@ Namespace CommunityInfo
                 .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 6
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             s.Add(dentistStateInfo)
             Dim dentistZipInfo As New StringValuePropertyInfo
@@ -388,7 +388,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXDentistZip"
                 .ColumnName = "USR_Y_DENTIST_ZIP"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Zip Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -404,7 +404,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXDescriptionAca"
                 .ColumnName = "USR_Y_DESCRIPTION_ACA"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Cmt Y Description Aca"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -420,7 +420,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXDescriptionYes"
                 .ColumnName = "USR_Y_DESCRIPTION_YES"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Additional Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -436,7 +436,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXDietaryRestrictions"
                 .ColumnName = "USR_Y_DIETARY_RESTRICTIONS"
                 .Type = GetType(Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Any dietary restrictions?"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -451,7 +451,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXDietaryRestrictionsDescription"
                 .ColumnName = "USR_Y_DIETARY_RESTRICTIONS_DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Explain Dietary Restrictions"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -467,7 +467,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXDntClinicAddress"
                 .ColumnName = "USR_Y_DNT_CLINIC_ADDRESS"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Dentist Address"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -483,7 +483,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXDntClinicAddress1"
                 .ColumnName = "USR_Y_DNT_CLINIC_ADDRESS1"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Dentist Address1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -499,7 +499,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXDntClinicPhone"
                 .ColumnName = "USR_Y_DNT_CLINIC_PHONE"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Cmt Y Dnt Clinic Phone"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -515,7 +515,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXDrsCare"
                 .ColumnName = "USR_Y_DRS_CARE"
                 .Type = GetType(Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Currently under doctor's care"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -530,7 +530,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXDrsCareDescription"
                 .ColumnName = "USR_Y_DRS_CARE_DESC"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -546,7 +546,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXDtp"
                 .ColumnName = "USR_Y_DTP"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Date of last DTP"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -560,7 +560,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXHealthHistoryDate"
                 .ColumnName = "USR_Y_HEALTH_HISTORY_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Health History"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -574,7 +574,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXHealthInsurance"
                 .ColumnName = "USR_Y_HEALTH_INSURANCE"
                 .Type = GetType(Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Carries Health Insurance"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -589,7 +589,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXMedicalAllergies"
                 .ColumnName = "USR_Y_MEDICAL_ALLERGIES"
                 .Type = GetType(Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Any known allergies?"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -604,7 +604,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXMedicalAllergiesDescription"
                 .ColumnName = "USR_Y_MEDICAL_ALLERGIES_DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Describe allergies in detail"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -620,7 +620,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXMmr"
                 .ColumnName = "USR_Y_MMR"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Date of last MMR"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -634,7 +634,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXOcinfoAcknowledgement"
                 .ColumnName = "USR_Y_OCINFO_ACKNOWLEDGEMENT"
                 .Type = GetType(Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Cmt Y Ocinfo Acknowledgement"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -649,7 +649,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXPcv"
                 .ColumnName = "USR_Y_PCV"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Date of last PCV (Pneumonia)"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -663,7 +663,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXPhysicianCity"
                 .ColumnName = "USR_Y_PHYSICIAN_CITY"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "City"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -672,7 +672,7 @@ Namespace CommunityInfo
                 .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 40
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Title
+                .Capitalization = Enumerations.CapitalizationRuleEnum.ProperCase
             End With
             s.Add(physicianCityInfo)
             Dim physicianNameInfo As New StringValuePropertyInfo
@@ -680,7 +680,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXPhysicianName"
                 .ColumnName = "USR_Y_PHYSICIAN_NAME"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Physician Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -696,7 +696,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXPhysicianPhone"
                 .ColumnName = "USR_Y_PHYSICIAN_PHONE"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Physician Phone Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -712,7 +712,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXPhysicianState"
                 .ColumnName = "USR_Y_PHYSICIAN_STATE"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "State"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -721,7 +721,7 @@ Namespace CommunityInfo
                 .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 6
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             s.Add(physicianStateInfo)
             Dim physicianZipInfo As New StringValuePropertyInfo
@@ -729,7 +729,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXPhysicianZip"
                 .ColumnName = "USR_Y_PHYSICIAN_ZIP"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Zip Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -745,7 +745,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXPolio"
                 .ColumnName = "USR_Y_POLIO"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Date of last Polio"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -759,7 +759,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXQualImmunizationWaiver"
                 .ColumnName = "USR_Y_QUAL_IMMUNIZATION_WAIVER"
                 .Type = GetType(Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Qualified for Immunization Waiver?"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -774,7 +774,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXSurgeriesIllness"
                 .ColumnName = "USR_Y_SURGERIES_ILLNESS"
                 .Type = GetType(Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Any Surgeries, Illness, or Severe Injuries?"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -789,7 +789,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXSurgeriesInjuriesIllness"
                 .ColumnName = "USR_Y_SURGERIES_INJURIES_ILLNESS"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -805,7 +805,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXTakingPrescriptions"
                 .ColumnName = "USR_Y_TAKING_PRESCRIPTIONS"
                 .Type = GetType(Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Currently taking prescription/OTC medications?"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -820,7 +820,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXTetanus"
                 .ColumnName = "USR_Y_TETANUS"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Date of last Tetanus"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -834,7 +834,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXTravel12"
                 .ColumnName = "USR_Y_TRAVEL_12"
                 .Type = GetType(Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Traveled outside of the United States in the last 12 months?"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -849,7 +849,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXTravelOutside12"
                 .ColumnName = "USR_Y_TRAVEL_OUTSIDE_12"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -865,7 +865,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXVaricella"
                 .ColumnName = "USR_Y_VARICELLA"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Date of last Varicella (Chickenpox)"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -879,7 +879,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXWaiverDate"
                 .ColumnName = "USR_Y_WAIVER_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Signed Participant Waiver"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -893,7 +893,7 @@ Namespace CommunityInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 ' MasterCustomerId at KeyPosition 1, together with SubCustomerId at KeyPosition 2,
@@ -911,7 +911,7 @@ Namespace CommunityInfo
                 .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
                 ' Key values are held in upper case, so mixed-case input of the same ID maps to
                 ' the same key text.
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             s.Add(masterCustomerIdInfo)
             Dim healthUd1DescriptionInfo As New StringValuePropertyInfo
@@ -919,7 +919,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXHealthUd1Description"
                 .ColumnName = "USR_Y_HEALTH_UD1_DESC"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Cmt Y Health Ud1 Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -935,7 +935,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXHepa"
                 .ColumnName = "USR_Y_HEPA"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Date of last Hep A"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -949,7 +949,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXHepb"
                 .ColumnName = "USR_Y_HEPB"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Date of last Hep B"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -963,7 +963,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXHib"
                 .ColumnName = "USR_Y_HIB"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Date of last HIB (Flu Shot)"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -977,7 +977,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXInsCarrier"
                 .ColumnName = "USR_Y_INS_CARRIER"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Health Insurance Carrier"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -993,7 +993,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXInsCarrierPhone"
                 .ColumnName = "USR_Y_INS_CARRIER_PHONE"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Health Insurance  Carrier Phone"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1009,7 +1009,7 @@ Namespace CommunityInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Subcustomer Id"
                 .IsValueType = True
                 ' Second key part, allowed from 0 to 999, which fits in three digits.
@@ -1027,7 +1027,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXInsPolicyId"
                 .ColumnName = "USR_Y_INS_POLICY_ID"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Policy Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1043,7 +1043,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXLastPhysicalDate"
                 .ColumnName = "USR_Y_LAST_PHYSICAL_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Date of last  Physical Exam"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1057,7 +1057,7 @@ Namespace CommunityInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1076,7 +1076,7 @@ Namespace CommunityInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1085,7 +1085,7 @@ Namespace CommunityInfo
                 .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             s.Add(addedByInfo)
             Dim changedOnInfo As New DateValuePropertyInfo
@@ -1093,7 +1093,7 @@ Namespace CommunityInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1107,7 +1107,7 @@ Namespace CommunityInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1116,7 +1116,7 @@ Namespace CommunityInfo
                 .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             s.Add(changedByInfo)
             Dim concurrencyIdInfo As New LongValuePropertyInfo
@@ -1124,7 +1124,7 @@ Namespace CommunityInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1144,7 +1144,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXInsGrpNumber"
                 .ColumnName = "USR_Y_INS_GRP_NUMBER"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Group Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1160,7 +1160,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXMedDosagePurpose"
                 .ColumnName = "USR_Y_MED_DOSAGE_PURPOSE"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "List Medication/Dosage/Purpose:"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1176,7 +1176,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXAuthActivityDate"
                 .ColumnName = "USR_Y_AUTH_ACTIVITY_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Activity Form"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1190,7 +1190,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXHealthUd1"
                 .ColumnName = "USR_Y_HEALTH_UD1"
                 .Type = GetType(Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Cmt Y Health Ud1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1283,7 +1283,7 @@ Namespace CommunityInfo
             With orgIdInfo
                 .Name = "DRATATIXOrgId"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .IsValueType = True
                 .AccessModifier = Enumerations.AccessModifiers.Public
             End With
@@ -1294,7 +1294,7 @@ Namespace CommunityInfo
             With orgUnitIdInfo
                 .Name = "DRATATIXOrgUnitId"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .IsValueType = True
                 .AccessModifier = Enumerations.AccessModifiers.Public
             End With

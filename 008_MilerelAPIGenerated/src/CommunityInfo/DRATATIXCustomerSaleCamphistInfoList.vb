@@ -245,7 +245,7 @@ Namespace CommunityInfo
 				.Name = "MasterCustomerId", _
 				.ColumnName = "MASTER_CUSTOMER_ID", _
 				.Type = GetType(System.String), _
-				.PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+				.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 				.Caption = "Master Customer Id", _
 				.IsValueType = True, _
 				.KeyPosition = 1, _
@@ -255,7 +255,7 @@ Namespace CommunityInfo
 				.AccessModifier = Enumerations.AccessModifiers.Public, _
 				.MinLength = 0, _
 				.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue), _
-				.Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase _
+				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase _
 			}
 
 			' MaxLength comes from the cached CUS / CUSTOMER_ID_LENGTH application parameter each
@@ -273,7 +273,7 @@ Namespace CommunityInfo
                  .Name = "SubCustomerId", _
                  .ColumnName = "SUB_CUSTOMER_ID", _
                  .Type = GetType(System.Int32), _
-                 .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                 .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                  .Caption = "Sub Customer Id", _
                  .IsValueType = True, _
                  .KeyPosition = 2, _
@@ -297,7 +297,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistTripType", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_TRIP_TYPE", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Trip Type", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -320,7 +320,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistTripTypePartner", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_TRIP_TYPE_PARTNER", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Trip Type Partner", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -340,7 +340,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistVolunteerYear", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_VOL_YEAR", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Volunteer Year", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -362,7 +362,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistVolunteer", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_VOLUNTEER", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Volunteer", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -383,7 +383,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistYear", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_YEAR", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Year", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -404,7 +404,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistYphistory", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_YPHISTORY", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Yphistory", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -425,7 +425,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistAlumini", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_ALUMINI", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Alumini", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -446,7 +446,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistBoard", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_BOARD", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Board", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -467,7 +467,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistBoardYear", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_BOARD_YEAR", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Board Year", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -488,7 +488,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistCallvol", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_CALLVOL", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Callvol", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -509,7 +509,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistCamperYr", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_CAMPER_YR", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Camper Yr", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -529,7 +529,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistCamperYrPartner", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_CAMPER_YR_PARTNER", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Camper Yr Partner", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -549,7 +549,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistCaphistory", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_CAPHISTORY", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Caphistory", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -570,7 +570,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistDivision", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_DIVISION", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Division", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -591,7 +591,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistFwsStaff", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_FWS_STAFF", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Fws Staff", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -612,7 +612,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistFwsStaffYear", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_FWS_STAFF_YEAR", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Fws Staff Year", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -633,7 +633,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistFwsStaffYearPartner", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_FWS_STAFF_YEAR_PARTNER", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Fws Staff Year Partner", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -654,7 +654,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistName", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_NAME", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Name", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -675,7 +675,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistParent", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_PARENT", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Parent", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -696,7 +696,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistParentYear", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_PARENT_YEAR", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Parent Year", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -717,7 +717,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistParentYearPartner", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_PARENT_YEAR_PARTNER", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Parent Year Partner", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -738,7 +738,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistStaffYear", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_STAFF_YEAR", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Staff Year", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -759,7 +759,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistStaffYearPartner", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_STAFF_YEAR_PARTNER", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Staff Year Partner", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -780,7 +780,7 @@ Namespace CommunityInfo
                     .Name = "DRATATIXSaleCamphistSummerStaffAlumini", _
                     .ColumnName = "USR_Y_SALE_CAMPHIST_SUMMER_STAFF_ALUMINI", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Cmt Y Sale Camphist Summer Staff Alumini", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -801,7 +801,7 @@ Namespace CommunityInfo
                     .Name = "AddedOn", _
                     .ColumnName = "ADDDATE", _
                     .Type = GetType(System.DateTime), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Added On", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -824,7 +824,7 @@ Namespace CommunityInfo
                 .Name = "AddedBy", _
                 .ColumnName = "ADDOPER", _
                 .Type = GetType(System.String), _
-                .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Added By", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
@@ -833,7 +833,7 @@ Namespace CommunityInfo
                 .AccessModifier = Enumerations.AccessModifiers.Public, _
                 .MinLength = 0, _
                 .MaxLength = 20, _
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase _
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase _
             }
 			
 			' AddedBy and ChangedBy take at most 20 characters and are forced to upper case, so a
@@ -848,7 +848,7 @@ Namespace CommunityInfo
                 .Name = "ChangedOn", _
                 .ColumnName = "MODDATE", _
                 .Type = GetType(System.DateTime), _
-                .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Changed On", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
@@ -869,7 +869,7 @@ Namespace CommunityInfo
                     .Name = "ChangedBy", _
                     .ColumnName = "MODOPER", _
                     .Type = GetType(System.String), _
-                    .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Changed By", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
@@ -878,7 +878,7 @@ Namespace CommunityInfo
                     .AccessModifier = Enumerations.AccessModifiers.Public, _
                     .MinLength = 0, _
                     .MaxLength = 20, _
-                    .Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase _
+                    .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase _
             }
 			objSchema.Add(objChangedBy)
 
@@ -892,7 +892,7 @@ Namespace CommunityInfo
                 .Name = "ConcurrencyId", _
                 .ColumnName = "CONCURRENCY_ID", _
                 .Type = GetType(System.Int64), _
-                .PropertyType = Enumerations.PropertyTypeEnum.Persistent, _
+                .PropertyType = Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Concurrency Id", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _

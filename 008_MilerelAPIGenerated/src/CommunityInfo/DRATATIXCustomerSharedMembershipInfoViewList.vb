@@ -42,7 +42,7 @@ Namespace CommunityInfo
             ' A name already supplied through a constructor is kept; the default applies only when
             ' it is empty.
             If Name.Length = 0 Then Name = "DRATATIXCustomerSharedMembershipInfoViewList"
-            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Community_Info
+            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CommunityInfo
             _List = GetType(DRATATIXCustomerSharedMembershipInfoViewList)
             ' The list and item types are mapped through GetAPITypeForInterface to the concrete
             ' API types used at run time.
@@ -164,7 +164,7 @@ Namespace CommunityInfo
 					.Name = "OrderNumber"
 					.ColumnName = "ORDER_NO"
 					.Type = GetType(String)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Order Number"
 					.IsValueType = True
 					' Key positions 1 to 4 set the order of the composite key: order number, order
@@ -173,7 +173,7 @@ Namespace CommunityInfo
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "ORDER_NO"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					
 					.MinLength = 0
 					.MaxLength = 10
@@ -186,14 +186,14 @@ Namespace CommunityInfo
 					.Name = "OrderLineNumber"
 					.ColumnName = "ORDER_LINE_NO"
 					.Type = GetType(Decimal)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Order Line Number"
 					.IsValueType = True
 					.KeyPosition = 2
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "numeric"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					
 					' Allows up to 18 integer digits either side of zero, for example
 					' 999999999999999999 but not 1000000000000000000.
@@ -208,14 +208,14 @@ Namespace CommunityInfo
 					.Name = "MasterCustomerId"
 					.ColumnName = "MASTER_CUSTOMER_ID"
 					.Type = GetType(String)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Master Customer Id"
 					.IsValueType = True
 					.KeyPosition = 3
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "CUSTOMER_ID"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					
 					.MinLength = 0
 					' Unlike the fixed lengths on the other columns, this limit is read from the
@@ -223,7 +223,7 @@ Namespace CommunityInfo
 					' is built.
 					.MaxLength = Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(),"CUS","CUSTOMER_ID_LENGTH").ParameterValue
 					' Values in this column are held in upper case.
-					.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.CapitalizeAll
+					.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 					
 				End With
 	oSchema.Add(MasterCustomerId)
@@ -233,14 +233,14 @@ Namespace CommunityInfo
 					.Name = "SubCustomerId"
 					.ColumnName = "SUB_CUSTOMER_ID"
 					.Type = GetType(Integer)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Sub Customer Id"
 					.IsValueType = True
 					.KeyPosition = 4
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "SUB_SEQUENCE"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					
 					' Sub customer ids are limited to 0 through 999.
 					.MinValue = 0
@@ -256,14 +256,14 @@ Namespace CommunityInfo
 					.Name = "AssociateStatusDate"
 					.ColumnName = "ASSOCIATE_STATUS_DATE"
 					.Type = GetType(Date)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Associate Status Date"
 					.IsValueType = True
 					
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					
 					
 				End With
@@ -274,14 +274,14 @@ Namespace CommunityInfo
 					.Name = "DRATATIXCycleEndDate"
 					.ColumnName = "USR_CYCLE_END_DATE"
 					.Type = GetType(Date)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Cmt Cycle End Date"
 					.IsValueType = True
 					
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					
 					
 				End With
@@ -292,14 +292,14 @@ Namespace CommunityInfo
 					.Name = "LastFirstName"
 					.ColumnName = "LAST_FIRST_NAME"
 					.Type = GetType(String)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Last First Name"
 					.IsValueType = True
 					
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "FULL_NAME"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					
 					.MinLength = 0
 					.MaxLength = 80
@@ -312,14 +312,14 @@ Namespace CommunityInfo
 					.Name = "RecordType"
 					.ColumnName = "RECORD_TYPE"
 					.Type = GetType(String)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Record Type"
 					.IsValueType = True
 					
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "char"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					
 					.MinLength = 0
 					' Record type holds a single character at most.
@@ -333,14 +333,14 @@ Namespace CommunityInfo
 					.Name = "AssociateClassDescription"
 					.ColumnName = "ASSOCIATE_CLASS_DESCR"
 					.Type = GetType(String)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Associate Class Description"
 					.IsValueType = True
 					
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "MEDIUM_DESCRIPTION"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					
 					.MinLength = 0
 					.MaxLength = 50
@@ -353,14 +353,14 @@ Namespace CommunityInfo
 					.Name = "AssociateStatusDescription"
 					.ColumnName = "ASSOCIATE_STATUS_DESCR"
 					.Type = GetType(String)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Associate Status Description"
 					.IsValueType = True
 					
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "MEDIUM_DESCRIPTION"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					
 					.MinLength = 0
 					.MaxLength = 50

@@ -47,7 +47,7 @@ Namespace CommunityInfo
                 Name = "DRATATIXCustomerSkills"
             End If
 
-            MilerelNamespace = NamespaceEnum.Communities
+            MilerelNamespace = NamespaceEnum.CommunityInfo
 
             _List = GetType(DRATATIXCustomerSkills)
             ' The concrete API types are resolved through the application, so _List and _Item are
@@ -191,7 +191,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXCustomerSkillId"
                 .ColumnName = "USR_CUS_SKILL_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "DRATATIX Customer Skill Id"
                 ' Key column numbered automatically. Because IsNumberGeneratedUpfront is False, no
                 ' id is assigned before the record is saved.
@@ -214,7 +214,7 @@ Namespace CommunityInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "USR_MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -227,7 +227,7 @@ Namespace CommunityInfo
                 ' characters. CInt throws if the parameter is not numeric.
                 .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
                 ' Stored upper-case, as are AddedBy and ChangedBy.
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             schema.Add(prop_MasterCustomerId)
 
@@ -237,7 +237,7 @@ Namespace CommunityInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "USR_SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -256,7 +256,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXRecordedDate"
                 .ColumnName = "USR_RECORDED_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Recorded Date"
                 .IsValueType = True
                 ' Required, along with the skill code and the skill level code.
@@ -275,7 +275,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXProductId"
                 .ColumnName = "USR_PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "DRATATIX Product Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -294,7 +294,7 @@ Namespace CommunityInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -313,7 +313,7 @@ Namespace CommunityInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -322,7 +322,7 @@ Namespace CommunityInfo
                 .AccessModifier = AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             schema.Add(prop_AddedBy)
 
@@ -332,7 +332,7 @@ Namespace CommunityInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -341,7 +341,7 @@ Namespace CommunityInfo
                 .AccessModifier = AccessModifiers.Private
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             schema.Add(prop_ChangedBy)
 
@@ -351,7 +351,7 @@ Namespace CommunityInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -367,7 +367,7 @@ Namespace CommunityInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False

@@ -160,7 +160,7 @@ Namespace CommunityInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 ' MasterCustomerId, SubCustomerId and SeqNumber, at key positions 1 to 3, form the
@@ -175,7 +175,7 @@ Namespace CommunityInfo
                 ' parameter each time the schema is built. CInt throws if that value is not
                 ' numeric.
                 .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NO_CHANGE
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             newSchema.Add(propMasterCustomerId)
             Dim propSubCustomerId As IntegerValuePropertyInfo = New IntegerValuePropertyInfo
@@ -183,7 +183,7 @@ Namespace CommunityInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Subcustomer Id"
                 .IsValueType = True
                 .KeyPosition = 2
@@ -201,7 +201,7 @@ Namespace CommunityInfo
                 .Name = "SeqNumber"
                 .ColumnName = "SEQ_NO"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Seq Number"
                 ' SeqNumber is auto-numbered, not generated up front, so a new item has no final
                 ' value until it is saved.
@@ -222,7 +222,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXDate"
                 .ColumnName = "USR_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "User Defined Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -236,7 +236,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXTime"
                 .ColumnName = "USR_TIME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "User Defined Time"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -252,7 +252,7 @@ Namespace CommunityInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -261,7 +261,7 @@ Namespace CommunityInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NO_CHANGE
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             newSchema.Add(propAddedBy)
             Dim propAddedOn As DateValuePropertyInfo = New DateValuePropertyInfo
@@ -269,7 +269,7 @@ Namespace CommunityInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -286,7 +286,7 @@ Namespace CommunityInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -295,7 +295,7 @@ Namespace CommunityInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NO_CHANGE
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             newSchema.Add(propChangedBy)
             Dim propChangedOn As DateValuePropertyInfo = New DateValuePropertyInfo
@@ -303,7 +303,7 @@ Namespace CommunityInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -317,7 +317,7 @@ Namespace CommunityInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -336,7 +336,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXAccessAllowed"
                 .ColumnName = "USR_ACCESS_ALLOWED"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "User Defined Access Allowed"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -352,7 +352,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXLastFirstName"
                 .ColumnName = "USR_LAST_FIRST_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "User Defined Last First Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -368,7 +368,7 @@ Namespace CommunityInfo
                 .Name = "DRATATIXCardId"
                 .ColumnName = "USR_CARD_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "User Defined Card Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -406,7 +406,7 @@ Namespace CommunityInfo
                 ' branch lookup parameters.
                 .Name = "DRATATIXOrgId"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
@@ -415,7 +415,7 @@ Namespace CommunityInfo
             With propOrgUnitId
                 .Name = "DRATATIXOrgUnitId"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With

@@ -48,7 +48,7 @@ Namespace CommunityInfo
 			' A name given to a constructor is kept; the class name is only a default for an empty
 			' name.
 			If Me.Name.Length = 0 Then Me.Name = "DRATATIXFamilyMembersPurchasingGroups"
-			MilerelNamespace = NamespaceEnum.Generated
+			MilerelNamespace = NamespaceEnum.CustomerInfo
 
 			' The interface types are mapped to their concrete API types here, so the casts in
 			' this class succeed against whatever type App registers.
@@ -191,7 +191,7 @@ Namespace CommunityInfo
 				.MaxLength = 8
 	        	.IsNumberGeneratedUpfront = False
 	        	.Unicode = False
-	        	.Capitalization = CapitalizationRuleEnum.Uppercase
+	        	.Capitalization = CapitalizationRuleEnum.UpperCase
 	        	.TypeRef = "ORG"
 	        	.AccessModifier = AccessModifiers.Public
 
@@ -210,7 +210,7 @@ Namespace CommunityInfo
 				.MaxLength = 8
 	        	.IsNumberGeneratedUpfront = False
 	        	.Unicode = False
-	        	.Capitalization = CapitalizationRuleEnum.Uppercase
+	        	.Capitalization = CapitalizationRuleEnum.UpperCase
 	        	.TypeRef = "ORG"
 	        	.AccessModifier = AccessModifiers.Public
 
@@ -236,7 +236,7 @@ Namespace CommunityInfo
 				.MaxLength = CachedApplicationParameter.GetCachedData(new BusinessContext(),"CUS", "CUSTOMER_ID_LENGTH").ParameterValue
 	        	.IsNumberGeneratedUpfront = False
 	        	.Unicode = False
-	        	.Capitalization = CapitalizationRuleEnum.Uppercase
+	        	.Capitalization = CapitalizationRuleEnum.UpperCase
 	        	.TypeRef = "CUSTOMER_ID"
 	        	.AccessModifier = AccessModifiers.Public
 
@@ -277,7 +277,7 @@ Namespace CommunityInfo
 				.MaxLength = CachedApplicationParameter.GetCachedData(new BusinessContext(),"CUS", "CUSTOMER_ID_LENGTH").ParameterValue
 	        	.IsNumberGeneratedUpfront = False
 	        	.Unicode = False
-	        	.Capitalization = CapitalizationRuleEnum.Uppercase
+	        	.Capitalization = CapitalizationRuleEnum.UpperCase
 	        	.TypeRef = "CUSTOMER_ID"
 	        	.AccessModifier = AccessModifiers.Public
 
@@ -405,7 +405,7 @@ Namespace CommunityInfo
 				.Name = "ReciprocalCode"
 				.ColumnName = "RECIPROCAL_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.CodeConstant
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Reciprocal Code"
 	        	.IsValueType = True
 	        	.Unicode = False
@@ -425,7 +425,7 @@ Namespace CommunityInfo
 				.Name = "PurchasingGroup"
 				.ColumnName = "PURCHASING_GROUP"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.CodeConstant
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Purchasing Group"
 	        	.IsValueType = True
 				.KeyPosition = 3

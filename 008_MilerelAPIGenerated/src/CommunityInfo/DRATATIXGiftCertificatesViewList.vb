@@ -176,14 +176,14 @@ Public Class DRATATIXGiftCertificatesViewList
                 .Name = "DRATATIXGiftCertId",
                 .ColumnName = "USR_GIFT_CERT_ID",
                 .Type = GetType(Decimal),
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Custom,
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Cmt Gift Cert Id",
                 .IsValueType = True,
                 .KeyPosition = 1,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "numeric",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly,
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
                 .MinValue = -999999999999999999D,
                 .MaxValue = 999999999999999999D
             }
@@ -195,13 +195,13 @@ Public Class DRATATIXGiftCertificatesViewList
                 .Name = "DRATATIXGiftCertNumber",
                 .ColumnName = "USR_GIFT_CERT_NUMBER",
                 .Type = GetType(String),
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Custom,
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Cmt Gift Cert Number",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly,
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 50
             }
@@ -211,17 +211,17 @@ Public Class DRATATIXGiftCertificatesViewList
                 .Name = "DRATATIXMasterCustomerId",
                 .ColumnName = "USR_MASTER_CUSTOMER_ID",
                 .Type = GetType(String),
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Custom,
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Cmt Master Customer Id",
                 .IsValueType = True,
                 .KeyPosition = 2,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "CUSTOMER_ID",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly,
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue),
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.CapitalizeFirstLetterOfEachWord
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ProperCase
             }
         ' The MaxLength above is read from the CUS application parameter CUSTOMER_ID_LENGTH when
         ' the schema is built. CInt throws if that value is not an integer string.
@@ -231,14 +231,14 @@ Public Class DRATATIXGiftCertificatesViewList
                 .Name = "DRATATIXSubCustomerId",
                 .ColumnName = "USR_SUB_CUSTOMER_ID",
                 .Type = GetType(Decimal),
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Custom,
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Cmt Sub Customer Id",
                 .IsValueType = True,
                 .KeyPosition = 3,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "numeric",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly,
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
                 .MinValue = -999999999999999999D,
                 .MaxValue = 999999999999999999D
             }
@@ -248,13 +248,13 @@ Public Class DRATATIXGiftCertificatesViewList
                 .Name = "DRATATIXSaleOrderNumber",
                 .ColumnName = "USR_SALE_ORDER_NO",
                 .Type = GetType(String),
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Custom,
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Cmt Sale Order Number",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "ORDER_NO",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly,
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 10
             }
@@ -264,13 +264,13 @@ Public Class DRATATIXGiftCertificatesViewList
                 .Name = "DRATATIXSaleOrderLineNumber",
                 .ColumnName = "USR_SALE_ORDER_LINE_NO",
                 .Type = GetType(Decimal),
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Custom,
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Cmt Sale Order Line Number",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "numeric",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly,
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
                 .MinValue = -999999999999999999D,
                 .MaxValue = 999999999999999999D
             }
@@ -280,13 +280,13 @@ Public Class DRATATIXGiftCertificatesViewList
                 .Name = "DRATATIXGiftCertIssueDate",
                 .ColumnName = "USR_GIFT_CERT_ISSUE_DATE",
                 .Type = GetType(DateTime),
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Custom,
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Cmt Gift Cert Issue Date",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
         objSchema.Add(tmpPropertyInfoDate)
         'DRATATIXGiftCertExpiryDate 8
@@ -294,13 +294,13 @@ Public Class DRATATIXGiftCertificatesViewList
                 .Name = "DRATATIXGiftCertExpiryDate",
                 .ColumnName = "USR_GIFT_CERT_EXPIRY_DATE",
                 .Type = GetType(DateTime),
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Custom,
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Cmt Gift Cert Expiry Date",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
         objSchema.Add(tmpPropertyInfoDate)
         'DRATATIXGiftCertAmount 9
@@ -308,13 +308,13 @@ Public Class DRATATIXGiftCertificatesViewList
                 .Name = "DRATATIXGiftCertAmount",
                 .ColumnName = "USR_GIFT_CERT_AMOUNT",
                 .Type = GetType(Decimal),
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Custom,
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Cmt Gift Cert Amount",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "numeric",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly,
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
                 .MinValue = -999999999999999999D,
                 .MaxValue = 999999999999999999D
             }
@@ -324,13 +324,13 @@ Public Class DRATATIXGiftCertificatesViewList
                 .Name = "DRATATIXPrintedFlag",
                 .ColumnName = "USR_PRINTED_FLAG",
                 .Type = GetType(Boolean),
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Custom,
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Cmt Printed Flag",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "YES_NO",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
         ' YES_NO columns map to Boolean properties.
         objSchema.Add(tmpPropertyInfoBoolean)
@@ -339,13 +339,13 @@ Public Class DRATATIXGiftCertificatesViewList
                 .Name = "DRATATIXActiveFlag",
                 .ColumnName = "USR_ACTIVE_FLAG",
                 .Type = GetType(Boolean),
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Custom,
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Cmt Active Flag",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "YES_NO",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
         objSchema.Add(tmpPropertyInfoBoolean)
         'DRATATIXRedeemMasterCustomerId 12
@@ -353,13 +353,13 @@ Public Class DRATATIXGiftCertificatesViewList
                 .Name = "DRATATIXRedeemMasterCustomerId",
                 .ColumnName = "USR_REDEEM_MASTER_CUSTOMER_ID",
                 .Type = GetType(String),
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Custom,
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Cmt Redeem Master Customer Id",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly,
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 12
             }
@@ -371,13 +371,13 @@ Public Class DRATATIXGiftCertificatesViewList
                 .Name = "DRATATIXRedeemSubCustomerId",
                 .ColumnName = "USR_REDEEM_SUB_CUSTOMER_ID",
                 .Type = GetType(Decimal),
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Custom,
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Cmt Redeem Sub Customer Id",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "numeric",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly,
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
                 .MinValue = -999999999999999999D,
                 .MaxValue = 999999999999999999D
             }
@@ -387,13 +387,13 @@ Public Class DRATATIXGiftCertificatesViewList
                 .Name = "DRATATIXGiftRemainingValue",
                 .ColumnName = "USR_GIFT_REMAINING_VALUE",
                 .Type = GetType(Decimal),
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Custom,
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Cmt Gift Remaining Value",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "numeric",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly,
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
                 .MinValue = -999999999999999999D,
                 .MaxValue = 999999999999999999D
             }

@@ -167,7 +167,7 @@ Public Class DRATATIXGuestInfoList
 			.Name = "MasterCustomerId"
 			.ColumnName = "MASTER_CUSTOMER_ID"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Master Customer Id"
 			.IsValueType = True
 			' Key positions 1 to 3 (MasterCustomerId, SubCustomerId, DRATATIXSequenceId) form the
@@ -176,7 +176,7 @@ Public Class DRATATIXGuestInfoList
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CUSTOMER_ID"
-			.AccessModifier = AccessModifiers.Default
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			' The maximum length comes from the CUS/CUSTOMER_ID_LENGTH application parameter, read
 			' each time the schema is built. CInt throws if that parameter is not numeric, so
@@ -191,14 +191,14 @@ Public Class DRATATIXGuestInfoList
 			.Name = "SubCustomerId"
 			.ColumnName = "SUB_CUSTOMER_ID"
 			.Type = GetType(System.Int32)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Subcustomer Id"
 			.IsValueType = True
 			.KeyPosition = 2
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = AccessModifiers.Default
+			.AccessModifier = AccessModifiers.Public
 			.MinValue = 0
 			.MaxValue = 999
 		End With
@@ -209,7 +209,7 @@ Public Class DRATATIXGuestInfoList
 			.Name = "DRATATIXSequenceId"
 			.ColumnName = "USR_SEQUENCE_ID"
 			.Type = GetType(System.Int64)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Cmt Sequence Id"
 			' The sequence is auto-numbered and generated upfront, so each new record has its key
 			' value before it is saved.
@@ -219,7 +219,7 @@ Public Class DRATATIXGuestInfoList
 			.IsNumberGeneratedUpfront = True
 			.Unicode = False
 			.TypeRef = "NUMERIC_ID"
-			.AccessModifier = AccessModifiers.Default
+			.AccessModifier = AccessModifiers.Public
 			.MinValue = 0
 			.MaxValue = 999999999999
 		End With
@@ -230,14 +230,14 @@ Public Class DRATATIXGuestInfoList
 			.Name = "DRATATIXGuestName"
 			.ColumnName = "USR_GUEST_NAME"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Guest Name"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "varchar"
-			.AccessModifier = AccessModifiers.Default
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 100
 		End With
@@ -248,14 +248,14 @@ Public Class DRATATIXGuestInfoList
 			.Name = "DRATATIXDateUsed"
 			.ColumnName = "USR_DATE_USED"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Date Used"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.Default
+			.AccessModifier = AccessModifiers.Public
 		End With
 		pSchema.Add(pDateValuePropertyInfo)
 
@@ -264,14 +264,14 @@ Public Class DRATATIXGuestInfoList
 			.Name = "DRATATIXGuestPassedUsed"
 			.ColumnName = "USR_GUEST_PASSED_USED"
 			.Type = GetType(System.Int32)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Guest Passed Used"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "int"
-			.AccessModifier = AccessModifiers.Default
+			.AccessModifier = AccessModifiers.Public
 			' A guest record counts at least one pass. New items start at 1, and 0 is outside the
 			' allowed range.
 			.DefaultValue = 1
@@ -285,13 +285,13 @@ Public Class DRATATIXGuestInfoList
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.Default
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
 			.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -303,13 +303,13 @@ Public Class DRATATIXGuestInfoList
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.Default
+			.AccessModifier = AccessModifiers.Public
 			' This default is taken once, when the schema is built, and keeps only the date part.
 			' A schema built the evening before still gives that earlier date to records added
 			' after midnight.
@@ -322,13 +322,13 @@ Public Class DRATATIXGuestInfoList
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.Default
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
 			.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -340,13 +340,13 @@ Public Class DRATATIXGuestInfoList
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.Default
+			.AccessModifier = AccessModifiers.Public
 		End With
 		pSchema.Add(pDateValuePropertyInfo3)
 
@@ -355,13 +355,13 @@ Public Class DRATATIXGuestInfoList
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(System.Int64)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = AccessModifiers.Default
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = 0
 			.MinValue = 0
 			.MaxValue = 999999999999
@@ -377,13 +377,13 @@ Public Class DRATATIXGuestInfoList
 			.PropertyType = PropertyTypeEnum.List
 			.Caption = "Customer Info"
 			.IsValueType = False
-			.AccessModifier = AccessModifiers.Default
+			.AccessModifier = AccessModifiers.Public
 			.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
-			.Relationship.RelationshipType = RelationshipTypeEnum.MasterDetail
-			.Relationship.Add(new RelationshipPair("MasterCustomerId","MasterCustomerId", True, ValuePropogationFlags.ParentToChild))
-			.Relationship.Add(new RelationshipPair("SubCustomerId","SubCustomerId", True, ValuePropogationFlags.ParentToChild))
+			.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
+			.Relationship.Add(new RelationshipPair("MasterCustomerId","MasterCustomerId", True, ValuePropogationFlags.Copy))
+			.Relationship.Add(new RelationshipPair("SubCustomerId","SubCustomerId", True, ValuePropogationFlags.Copy))
 		End With
 		pSchema.Add(pListPropertyInfo)
 

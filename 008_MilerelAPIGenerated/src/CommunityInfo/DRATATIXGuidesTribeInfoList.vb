@@ -34,7 +34,7 @@ Public Class DRATATIXGuidesTribeInfoList
         If Me.Name.Length = 0 Then
             Me.Name = "DRATATIXGuidesTribeInfoList"
         End If
-        Me.MilerelNamespace = NamespaceEnum.CommunityManagement
+        Me.MilerelNamespace = NamespaceEnum.CommunityInfo
         ' _List must be set here, because InitializeSchema falls back to _List.FullName when no
         ' schema name is given.
         _List = GetType(DRATATIXGuidesTribeInfoList)
@@ -147,7 +147,7 @@ Public Class DRATATIXGuidesTribeInfoList
             .Name = "MasterCustomerId"
             .ColumnName = "MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Reserved
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Master Customer Id"
             .IsValueType = true
             ' KeyPositions 1 to 4 follow the same order as the four Fill parameters:
@@ -156,13 +156,13 @@ Public Class DRATATIXGuidesTribeInfoList
             .IsNumberGeneratedUpfront = false
             .Unicode = false
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = AccessModifiers.Managed
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' The limit is read from the cached application parameter CUS/CUSTOMER_ID_LENGTH each
             ' time the schema is built. CType throws if that parameter value cannot be converted
             ' to an Integer.
             .MaxLength = CType(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
-            .Capitalization = CapitalizationRuleEnum.Default
+            .Capitalization = CapitalizationRuleEnum.NoChange
         End With
         colSchema.Add(pi_MasterCustomerId)
         Dim pi_SubCustomerId As IntegerValuePropertyInfo = New IntegerValuePropertyInfo()
@@ -170,14 +170,14 @@ Public Class DRATATIXGuidesTribeInfoList
             .Name = "SubCustomerId"
             .ColumnName = "SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.Reserved
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub Customer Id"
             .IsValueType = true
             .KeyPosition = 2
             .IsNumberGeneratedUpfront = false
             .Unicode = false
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = AccessModifiers.Managed
+            .AccessModifier = AccessModifiers.Public
             ' Sub ids are limited to the range 0 to 999.
             .MinValue = 0
             .MaxValue = 999
@@ -188,19 +188,19 @@ Public Class DRATATIXGuidesTribeInfoList
             .Name = "ChildId"
             .ColumnName = "CHILD_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Reserved
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Child Id"
             .IsValueType = true
             .KeyPosition = 3
             .IsNumberGeneratedUpfront = false
             .Unicode = false
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = AccessModifiers.Managed
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' ChildId reads the same CUSTOMER_ID_LENGTH parameter as MasterCustomerId, so both
             ' customer ids share one length limit.
             .MaxLength = CType(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
-            .Capitalization = CapitalizationRuleEnum.Default
+            .Capitalization = CapitalizationRuleEnum.NoChange
         End With
         colSchema.Add(pi_ChildId)
         Dim pi_ChildSubId As IntegerValuePropertyInfo = New IntegerValuePropertyInfo()
@@ -208,14 +208,14 @@ Public Class DRATATIXGuidesTribeInfoList
             .Name = "ChildSubId"
             .ColumnName = "CHILD_SUB_ID"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.Reserved
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Child Sub Id"
             .IsValueType = true
             .KeyPosition = 4
             .IsNumberGeneratedUpfront = false
             .Unicode = false
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = AccessModifiers.Managed
+            .AccessModifier = AccessModifiers.Public
             ' ChildSubId has the same 0 to 999 range as SubCustomerId.
             .MinValue = 0
             .MaxValue = 999
@@ -226,13 +226,13 @@ Public Class DRATATIXGuidesTribeInfoList
             .Name = "Child"
             .ColumnName = "CHILD"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Reserved
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Child"
             .IsValueType = true
             .IsNumberGeneratedUpfront = false
             .Unicode = false
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Managed
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 80
         End With
@@ -242,13 +242,13 @@ Public Class DRATATIXGuidesTribeInfoList
             .Name = "Tribe"
             .ColumnName = "TRIBE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Reserved
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Tribe"
             .IsValueType = true
             .IsNumberGeneratedUpfront = false
             .Unicode = false
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Managed
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 80
         End With
@@ -258,13 +258,13 @@ Public Class DRATATIXGuidesTribeInfoList
             .Name = "Dad"
             .ColumnName = "DAD"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Reserved
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Dad"
             .IsValueType = true
             .IsNumberGeneratedUpfront = false
             .Unicode = false
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Managed
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 80
         End With
@@ -274,13 +274,13 @@ Public Class DRATATIXGuidesTribeInfoList
             .Name = "Dadsposition"
             .ColumnName = "DADSPOSITION"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Reserved
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Dadsposition"
             .IsValueType = true
             .IsNumberGeneratedUpfront = false
             .Unicode = false
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = AccessModifiers.Managed
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
         End With

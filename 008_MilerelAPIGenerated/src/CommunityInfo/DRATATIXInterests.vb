@@ -187,20 +187,20 @@ Public Class DRATATIXInterests
             .Name = "DRATATIXMasterCustomerId"
             .ColumnName = "USR_MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Master Customer Id"
             .IsValueType = True
             .KeyPosition = 1
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = AccessModifiers.[Friend]
+            .AccessModifier = AccessModifiers.Public
 
             .MinLength = 0
             ' The customer id length comes from the cached CUS/CUSTOMER_ID_LENGTH parameter when
             ' the schema is built. CInt throws if that value is not numeric.
             .MaxLength = CInt(CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-            .Capitalization = CapitalizationRuleEnum.DefaultCase
+            .Capitalization = CapitalizationRuleEnum.NoChange
 
         End With
 
@@ -213,14 +213,14 @@ Public Class DRATATIXInterests
             .Name = "DRATATIXSubCustomerId"
             .ColumnName = "USR_SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub Customer Id"
             .IsValueType = True
             .KeyPosition = 2
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = AccessModifiers.[Friend]
+            .AccessModifier = AccessModifiers.Public
 
             .MinValue = 0
             ' The sub customer id is limited to 0 through 999.
@@ -236,7 +236,7 @@ Public Class DRATATIXInterests
             .Name = "DRATATIXInterestId"
             .ColumnName = "USR_INTEREST_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Interest Id"
             ' The interest id is numbered automatically and not generated upfront, so a new item
             ' has no final id until it is saved.
@@ -247,7 +247,7 @@ Public Class DRATATIXInterests
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.[Friend]
+            .AccessModifier = AccessModifiers.Public
 
             .MinValue = 0
             ' 999,999,999,999 is larger than Integer.MaxValue (2,147,483,647), which is why this
@@ -264,13 +264,13 @@ Public Class DRATATIXInterests
             .Name = "DRATATIXGuest"
             .ColumnName = "USR_GUEST"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Customer"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.[Friend]
+            .AccessModifier = AccessModifiers.Public
 
         End With
 
@@ -283,13 +283,13 @@ Public Class DRATATIXInterests
             .Name = "DRATATIXOther"
             .ColumnName = "USR_OTHER"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Guest"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.[Friend]
+            .AccessModifier = AccessModifiers.Public
 
         End With
 
@@ -302,13 +302,13 @@ Public Class DRATATIXInterests
             .Name = "DRATATIXComments"
             .ColumnName = "USR_COMMENTS"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Comments"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.[Friend]
+            .AccessModifier = AccessModifiers.Public
 
             .MinLength = 0
             ' Comments longer than 250 characters exceed this limit.
@@ -324,17 +324,17 @@ Public Class DRATATIXInterests
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.[Friend]
+            .AccessModifier = AccessModifiers.Public
 
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = CapitalizationRuleEnum.DefaultCase
+            .Capitalization = CapitalizationRuleEnum.NoChange
         End With
 
         newSchema.Add(addedByPi)
@@ -345,13 +345,13 @@ Public Class DRATATIXInterests
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.[Friend]
+            .AccessModifier = AccessModifiers.Public
 
             ' Only the date part of the server time is kept. For example, 14:35 becomes 00:00 of
             ' the same day. The value is taken once, when the schema is built.
@@ -368,17 +368,17 @@ Public Class DRATATIXInterests
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.[Friend]
+            .AccessModifier = AccessModifiers.Public
 
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = CapitalizationRuleEnum.DefaultCase
+            .Capitalization = CapitalizationRuleEnum.NoChange
         End With
 
         newSchema.Add(changedByPi)
@@ -389,13 +389,13 @@ Public Class DRATATIXInterests
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.[Friend]
+            .AccessModifier = AccessModifiers.Public
 
         End With
 
@@ -408,13 +408,13 @@ Public Class DRATATIXInterests
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.[Friend]
+            .AccessModifier = AccessModifiers.Public
 
             ' New rows start with a concurrency id of 0.
             .DefaultValue = 0
@@ -436,12 +436,12 @@ Public Class DRATATIXInterests
             .Name = "DRATATIXInterestType"
             .ColumnName = "USR_INTEREST_TYPE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Interest"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.[Friend]
+            .AccessModifier = AccessModifiers.Public
 
             ' Subsystem USR and type INTEREST_TYPE together select the code list for this
             ' property.

@@ -137,7 +137,7 @@ Namespace CommunityInfo
         .Name = "OrganizationId"
         .ColumnName = "ORG_ID"
         .Type = GetType(System.String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization Id"
         .IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -147,7 +147,7 @@ Namespace CommunityInfo
 			.MinLength = 0
 			' Organization codes allow up to 8 characters and are held in uppercase.
 			.MaxLength = 8
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		schema.Add(pi)
 	
@@ -157,7 +157,7 @@ Namespace CommunityInfo
         .Name = "OrganizationUnitId"
         .ColumnName = "ORG_UNIT_ID"
         .Type = GetType(System.String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
         .IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -166,7 +166,7 @@ Namespace CommunityInfo
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 8
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		schema.Add(pi1)
 	
@@ -176,7 +176,7 @@ Namespace CommunityInfo
         .Name = "ProductClassQuestionId"
         .ColumnName = "PRODUCT_CLASS_QUESTION_ID"
         .Type = GetType(System.Int64)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Class Question Id"
 		.IsAutoNumbered = True
         .IsValueType = True
@@ -198,7 +198,7 @@ Namespace CommunityInfo
         .Name = "FormDescription"
         .ColumnName = "FORM_DESCRIPTION"
         .Type = GetType(System.String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
             .Caption = "Form Description"
         .IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -216,7 +216,7 @@ Namespace CommunityInfo
         .Name = "ProductSubclassCode"
         .ColumnName = "PRODUCT_SUBCLASS_CODE"
         .Type = GetType(System.String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Subclass Code"
         .IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -226,7 +226,7 @@ Namespace CommunityInfo
 			.MinLength = 0
 			' Class and subclass codes share the CODE_CODE type, 24 characters in uppercase.
 			.MaxLength = 24
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		schema.Add(pi4)
 	
@@ -236,7 +236,7 @@ Namespace CommunityInfo
         .Name = "IsActive"
         .ColumnName = "IS_ACTIVE"
         .Type = GetType(System.Boolean)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
             .Caption = "Is Active"
         .IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -254,7 +254,7 @@ Namespace CommunityInfo
         .Name = "AddedBy"
         .ColumnName = "ADDOPER"
         .Type = GetType(System.String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
         .IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -264,7 +264,7 @@ Namespace CommunityInfo
 			.MinLength = 0
 			' Both user columns hold up to 20 uppercase characters.
 			.MaxLength = 20
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		schema.Add(pi6)
 	
@@ -274,7 +274,7 @@ Namespace CommunityInfo
         .Name = "AddedOn"
         .ColumnName = "ADDDATE"
         .Type = GetType(System.DateTime)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
         .IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -293,7 +293,7 @@ Namespace CommunityInfo
         .Name = "ChangedBy"
         .ColumnName = "MODOPER"
         .Type = GetType(System.String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
         .IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -302,7 +302,7 @@ Namespace CommunityInfo
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 20
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		schema.Add(pi8)
 	
@@ -312,7 +312,7 @@ Namespace CommunityInfo
         .Name = "ChangedOn"
         .ColumnName = "MODDATE"
         .Type = GetType(System.DateTime)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
         .IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -328,7 +328,7 @@ Namespace CommunityInfo
         .Name = "ConcurrencyId"
         .ColumnName = "CONCURRENCY_ID"
         .Type = GetType(System.Int64)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
         .IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -349,7 +349,7 @@ Namespace CommunityInfo
         .Name = "ProductClassCode"
         .ColumnName = "PRODUCT_CLASS_CODE"
         .Type = GetType(System.String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Class Code"
         .IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -358,7 +358,7 @@ Namespace CommunityInfo
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 24
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		schema.Add(pi11)
 	
@@ -372,7 +372,7 @@ Namespace CommunityInfo
         .Type = GetType(System.String)
         ' Unlike the other columns, this is a lookup property whose values come from the
         ' AppSubsystemLookup code list.
-        .PropertyType = PropertyTypeEnum.LookupProperty
+        .PropertyType = PropertyTypeEnum.Code
             .Caption = "Subsystem"
         .IsValueType = True
 			.Unicode = False

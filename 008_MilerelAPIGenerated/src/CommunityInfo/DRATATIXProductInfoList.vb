@@ -222,7 +222,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' Twelve nines is larger than the Integer maximum of 2,147,483,647, which is why
                 ' this field is a Long.
@@ -243,7 +243,7 @@ Namespace CommunityInfo
                 ' The weekday and enforce flags all use the YES_NO type and map to their own
                 ' USR_Y_ column each.
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(DRATATIXMonPropertyInfo)
             Dim DRATATIXTuePropertyInfo As New BooleanValuePropertyInfo
@@ -257,7 +257,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(DRATATIXTuePropertyInfo)
             Dim DRATATIXWedPropertyInfo As New BooleanValuePropertyInfo
@@ -271,7 +271,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(DRATATIXWedPropertyInfo)
             Dim DRATATIXThuPropertyInfo As New BooleanValuePropertyInfo
@@ -285,7 +285,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(DRATATIXThuPropertyInfo)
             Dim DRATATIXFriPropertyInfo As New BooleanValuePropertyInfo
@@ -299,7 +299,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(DRATATIXFriPropertyInfo)
             Dim DRATATIXSatPropertyInfo As New BooleanValuePropertyInfo
@@ -313,7 +313,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(DRATATIXSatPropertyInfo)
             Dim DRATATIXSunPropertyInfo As New BooleanValuePropertyInfo
@@ -327,7 +327,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(DRATATIXSunPropertyInfo)
             Dim DRATATIXEnforceAgePropertyInfo As New BooleanValuePropertyInfo
@@ -341,7 +341,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(DRATATIXEnforceAgePropertyInfo)
             Dim DRATATIXEnforceGenderPropertyInfo As New BooleanValuePropertyInfo
@@ -355,7 +355,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(DRATATIXEnforceGenderPropertyInfo)
             Dim DRATATIXEnforceGradePropertyInfo As New BooleanValuePropertyInfo
@@ -369,7 +369,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(DRATATIXEnforceGradePropertyInfo)
             Dim DRATATIXMinMonPropertyInfo As New IntegerValuePropertyInfo
@@ -383,7 +383,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "int"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' Nine nines in each direction fits inside the Integer range. Each bound is
                 ' checked only against its own range, and the schema holds no rule relating a
                 ' minimum to its maximum.
@@ -402,7 +402,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "int"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -999999999
                 .MaxValue = 999999999
             End With
@@ -418,7 +418,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "int"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -999999999
                 .MaxValue = 999999999
             End With
@@ -434,7 +434,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "int"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -999999999
                 .MaxValue = 999999999
             End With
@@ -450,7 +450,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(DRATATIXRemoveMembershipOnlyDatePropertyInfo)
             Dim DRATATIXInitialPaymentDueDatePropertyInfo As New DateValuePropertyInfo
@@ -464,7 +464,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(DRATATIXInitialPaymentDueDatePropertyInfo)
             Dim DRATATIXLastPaymentDueDatePropertyInfo As New DateValuePropertyInfo
@@ -478,7 +478,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(DRATATIXLastPaymentDueDatePropertyInfo)
             Dim AddedOnPropertyInfo As New DateValuePropertyInfo
@@ -492,7 +492,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' This expression is evaluated once, when the schema is built, and the time part
                 ' is dropped. Every new row gets that build date, not the date the row is created.
                 .DefaultValue = [Global].App.ServerDateTime.Date
@@ -509,12 +509,12 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' User ids stored in ADDOPER are limited to 20 characters, and their case is kept
                 ' as entered.
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.Unchanged
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             objSchema.Add(AddedByPropertyInfo)
             Dim ChangedOnPropertyInfo As New DateValuePropertyInfo
@@ -528,7 +528,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(ChangedOnPropertyInfo)
             Dim ChangedByPropertyInfo As New StringValuePropertyInfo
@@ -542,11 +542,11 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' The same 20-character limit applies to MODOPER as to ADDOPER.
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.Unchanged
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             objSchema.Add(ChangedByPropertyInfo)
             Dim ConcurrencyIdPropertyInfo As New LongValuePropertyInfo
@@ -560,7 +560,7 @@ Namespace CommunityInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' A new row starts with concurrency id 0.
                 .DefaultValue = 0
                 .MinValue = 0
@@ -581,7 +581,7 @@ Namespace CommunityInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
                 .Parameters.Add(New CodeParameter("Type", "GENDER", False))
             End With
@@ -598,7 +598,7 @@ Namespace CommunityInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' The minimum and maximum grade use the same subsystem and type, so both bounds
                 ' are drawn from one code list.
                 .Parameters.Add(New CodeParameter("Subsystem", "MTG", False))
@@ -617,7 +617,7 @@ Namespace CommunityInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "MTG", False))
                 .Parameters.Add(New CodeParameter("Type", "USR_SCHOOLGRADE", False))
             End With
@@ -634,7 +634,7 @@ Namespace CommunityInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "MTG", False))
                 .Parameters.Add(New CodeParameter("Type", "WEB_SCHEDULE", False))
             End With

@@ -231,7 +231,7 @@ Namespace CommunityInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Data
+                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Value
                 .Caption = "Product Id"
                 .IsValueType = True
                 ' KeyPosition 1 and 2 make ProductId and RelatedProductId the composite key, in
@@ -254,7 +254,7 @@ Namespace CommunityInfo
                 .Name = "RelatedProductId"
                 .ColumnName = "RELATED_PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Data
+                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Value
                 .Caption = "Related Product Id"
                 .IsValueType = True
                 .KeyPosition = 2
@@ -273,7 +273,7 @@ Namespace CommunityInfo
                 .Name = "ShortName"
                 .ColumnName = "SHORT_NAME"
                 .Type = GetType(String)
-                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Data
+                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Value
                 .Caption = "Short Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -294,7 +294,7 @@ Namespace CommunityInfo
                 ' not change which column is read.
                 .ColumnName = "USR_BRANCH"
                 .Type = GetType(String)
-                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Data
+                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Value
                 .Caption = "Cmt Branch"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -315,7 +315,7 @@ Namespace CommunityInfo
                 .Name = "ProductCode"
                 .ColumnName = "PRODUCT_CODE"
                 .Type = GetType(String)
-                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Data
+                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Value
                 .Caption = "Product Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -333,7 +333,7 @@ Namespace CommunityInfo
                 .Name = "ParentProduct"
                 .ColumnName = "PARENT_PRODUCT"
                 .Type = GetType(String)
-                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Data
+                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Value
                 .Caption = "Parent Product"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -351,7 +351,7 @@ Namespace CommunityInfo
                 .Name = "RelationTypeCode"
                 .ColumnName = "RELATION_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Data
+                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Value
                 .Caption = "Relation Type Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -370,7 +370,7 @@ Namespace CommunityInfo
                 .Name = "ProductTypeCode"
                 .ColumnName = "PRODUCT_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Data
+                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Value
                 .Caption = "Product Type Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -389,7 +389,7 @@ Namespace CommunityInfo
                 .Name = "Text"
                 .ColumnName = "TEXT"
                 .Type = GetType(String)
-                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Data
+                .PropertyType = MilerelEnumerations.PropertyTypeEnum.Value
                 .Caption = "Text"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False

@@ -42,7 +42,7 @@ Namespace CommunityInfo
 				Name = "DRATATIXUserBranches"
 			End If
 
-			MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.DRATATIX
+			MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CommunityInfo
 			_List = GetType(DRATATIXUserBranches)
 			' _ListType and _ItemType are the concrete types that App maps to these interfaces,
 			' and they can differ from _List and _Item.
@@ -175,7 +175,7 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "UserId"
 				.ColumnName = "USER_ID"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "User Id"
 				.IsValueType = True
 				' KeyPosition orders the composite key: UserId first, then GroupId. No other
@@ -184,12 +184,12 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 				' Key and operator ids are upper-cased, so values that differ only by case are
 				' treated as the same id.
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			s.Add(userId)
 
@@ -198,17 +198,17 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "GroupId"
 				.ColumnName = "GROUP_ID"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Group Id"
 				.IsValueType = True
 				.KeyPosition = 2
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "GROUP_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 30
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			s.Add(groupId)
 
@@ -217,13 +217,13 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "GroupName"
 				.ColumnName = "GROUP_NAME"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Group Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "FULL_NAME"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 80
 			End With
@@ -234,13 +234,13 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "GroupDescription"
 				.ColumnName = "GROUP_DESCRIPTION"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Group Description"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "LONG_DESCRIPTION"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 255
 			End With
@@ -251,13 +251,13 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "ActiveFlag"
 				.ColumnName = "ACTIVE_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Active Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			s.Add(activeFlag)
 
@@ -266,13 +266,13 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "UseApplicationDesignerFlag"
 				.ColumnName = "USE_APP_DESIGNER_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Use Application Designer Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			s.Add(useApplicationDesignerFlag)
 
@@ -281,13 +281,13 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "UseDbDesignerFlag"
 				.ColumnName = "USE_DB_DESIGNER_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Use Db Designer Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			s.Add(useDbDesignerFlag)
 
@@ -296,13 +296,13 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "UseToolbarDesignerFlag"
 				.ColumnName = "USE_TOOLBAR_DESIGNER_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Use Toolbar Designer Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			s.Add(useToolbarDesignerFlag)
 
@@ -311,13 +311,13 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "PublishScreensFlag"
 				.ColumnName = "PUBLISH_SCREENS_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Publish Screens Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			s.Add(publishScreensFlag)
 
@@ -326,16 +326,16 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			s.Add(addedBy)
 
@@ -344,13 +344,13 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			s.Add(addedOn)
 
@@ -359,16 +359,16 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			s.Add(changedBy)
 
@@ -377,13 +377,13 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			s.Add(changedOn)
 
@@ -392,13 +392,13 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' The upper bound is twelve nines, 999999999999, which is far above Int32.MaxValue
 				' (2147483647). That is why this is a LongValuePropertyInfo typed Int64.
@@ -411,18 +411,18 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				' OrganizationId and OrganizationUnitId share the ORG type reference and the
 				' 8-character limit.
 				.MaxLength = 8
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			s.Add(organizationId)
 
@@ -431,16 +431,16 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			s.Add(organizationUnitId)
 
@@ -449,13 +449,13 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "UseDebugToolsFlag"
 				.ColumnName = "USE_DEBUG_TOOLS_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Use Debug Tools Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			s.Add(useDebugToolsFlag)
 
@@ -464,13 +464,13 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "UseStyleDesignerFlag"
 				.ColumnName = "USE_STYLE_DESIGNER_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Use Style Designer Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			s.Add(useStyleDesignerFlag)
 
@@ -479,13 +479,13 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "UseWebDesignerFlag"
 				.ColumnName = "USE_WEB_DESIGNER_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Use Web Designer Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			s.Add(useWebDesignerFlag)
 
@@ -494,16 +494,16 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "DRATATIXBranch"
 				.ColumnName = "USR_BRANCH"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Cmt Branch"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			s.Add(drataTixBranch)
 
@@ -512,13 +512,13 @@ Public Overridable Overloads Sub Fill(ByVal UserId As String,ByVal GroupId As St
 				.Name = "DRATATIXAutoCreateBatch"
 				.ColumnName = "USR_AUTO_CREATE_BATCH"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Cmt Auto Create Batch"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			s.Add(drataTixAutoCreateBatch)
 

@@ -239,7 +239,7 @@ Namespace CommunityInfo
 				.Name = "ProductId"
 				.ColumnName = "PRODUCT_ID"
 				.Type = GetType(Int64)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Product Id"
 				.IsValueType = True
 				.KeyPosition = 1
@@ -262,7 +262,7 @@ Namespace CommunityInfo
 				.Name = "CmtSeqNumber"
 				.ColumnName = "USR_SEQ_NO"
 				.Type = GetType(Int64)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cmt Seq Number"
 				' Only the sequence number is auto-numbered. ProductId has no generator, so it
 				' must be set before a new record is saved.
@@ -288,7 +288,7 @@ Namespace CommunityInfo
 				.Name = "CmtMasterCustomerId"
 				.ColumnName = "USR_MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cmt Master Customer Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -303,7 +303,7 @@ Namespace CommunityInfo
 				.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
 				' Values are stored in upper case, so searches on this column should compare
 				' upper-case text.
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			schema.Add(CmtMasterCustomerId)
 
@@ -315,7 +315,7 @@ Namespace CommunityInfo
 				.Name = "CmtSubCustomerId"
 				.ColumnName = "USR_SUB_CUSTOMER_ID"
 				.Type = GetType(Int32)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cmt Sub Customer Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -336,7 +336,7 @@ Namespace CommunityInfo
 				.Name = "CmtName"
 				.ColumnName = "USR_NAME"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cmt Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -358,7 +358,7 @@ Namespace CommunityInfo
 				.Name = "CmtGroupcode"
 				.ColumnName = "USR_GROUPCODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cmt Groupcode"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -378,7 +378,7 @@ Namespace CommunityInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -387,7 +387,7 @@ Namespace CommunityInfo
 				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			schema.Add(AddedBy)
 
@@ -399,7 +399,7 @@ Namespace CommunityInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -422,7 +422,7 @@ Namespace CommunityInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -431,7 +431,7 @@ Namespace CommunityInfo
 				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			schema.Add(ChangedBy)
 
@@ -443,7 +443,7 @@ Namespace CommunityInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -461,7 +461,7 @@ Namespace CommunityInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Int64)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -483,7 +483,7 @@ Namespace CommunityInfo
 				.Name = "CmtGender"
 				.ColumnName = "USR_GENDER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cmt Gender"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -492,7 +492,7 @@ Namespace CommunityInfo
 				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			schema.Add(CmtGender)
 
@@ -504,7 +504,7 @@ Namespace CommunityInfo
 				.Name = "CmtAge"
 				.ColumnName = "USR_AGE"
 				.Type = GetType(Decimal)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cmt Age"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -526,7 +526,7 @@ Namespace CommunityInfo
 				.Name = "CmtGroupValue"
 				.ColumnName = "USR_GROUP_VALUE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cmt Group Value"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -535,7 +535,7 @@ Namespace CommunityInfo
 				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			schema.Add(CmtGroupValue)
 
@@ -547,7 +547,7 @@ Namespace CommunityInfo
 				.Name = "CmtGroupName"
 				.ColumnName = "USR_GROUP_NAME"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cmt Group Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -567,7 +567,7 @@ Namespace CommunityInfo
 				.Name = "CmtOrderNumber"
 				.ColumnName = "USR_ORDER_NO"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cmt Order Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -587,7 +587,7 @@ Namespace CommunityInfo
 				.Name = "CmtOrderLineNumber"
 				.ColumnName = "USR_ORDER_LINE_NO"
 				.Type = GetType(Int32)
-				.PropertyType = PropertyTypeEnum.DataMember
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cmt Order Line Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False

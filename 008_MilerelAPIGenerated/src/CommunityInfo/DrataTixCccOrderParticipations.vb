@@ -184,7 +184,7 @@ Namespace CommunityInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORDER_NO"
-				.AccessModifier = Enumerations.AccessModifiers.Published
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 10
 			End With
@@ -203,7 +203,7 @@ Namespace CommunityInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "numeric"
-				.AccessModifier = Enumerations.AccessModifiers.Published
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' Allows up to 18 digits either side of zero.
 				.MinValue = -999999999999999999D
 				.MaxValue = 999999999999999999D
@@ -226,7 +226,7 @@ Namespace CommunityInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = Enumerations.AccessModifiers.Published
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 999999999999
 			End With
@@ -245,7 +245,7 @@ Namespace CommunityInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = Enumerations.AccessModifiers.Published
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 			End With
@@ -263,11 +263,11 @@ Namespace CommunityInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = Enumerations.AccessModifiers.Published
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 				' User ids are stored in upper case.
-				.Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.Add(_AddedByPropertyInfo)
 
@@ -283,7 +283,7 @@ Namespace CommunityInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = Enumerations.AccessModifiers.Published
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' The default is fixed when the schema is built, not when each row is added, and
 				' the time of day is dropped: 14:30 on the server becomes midnight of that date.
 				.DefaultValue = ([Global].App.ServerDateTime).Date
@@ -302,10 +302,10 @@ Namespace CommunityInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = Enumerations.AccessModifiers.Published
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.Add(_ChangedByPropertyInfo)
 
@@ -321,7 +321,7 @@ Namespace CommunityInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = Enumerations.AccessModifiers.Published
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(_ChangedOnPropertyInfo)
 
@@ -337,7 +337,7 @@ Namespace CommunityInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = Enumerations.AccessModifiers.Published
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' New rows start at 0.
 				.DefaultValue = 0
 				.MinValue = 0
@@ -357,7 +357,7 @@ Namespace CommunityInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = Enumerations.AccessModifiers.Published
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(_CmtDraftDisplayDatePropertyInfo)
 
@@ -373,7 +373,7 @@ Namespace CommunityInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = Enumerations.AccessModifiers.Published
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' Allows 0 to 999 payments.
 				.MinValue = 0
 				.MaxValue = 999
@@ -394,7 +394,7 @@ Namespace CommunityInfo
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = Enumerations.AccessModifiers.Published
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(_CmtGradePropertyInfo)
 
@@ -412,7 +412,7 @@ Namespace CommunityInfo
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = Enumerations.AccessModifiers.Published
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(_CmtBillingCyclePropertyInfo)
 			Dim _DRATATIXMinSessionPropertyInfo As IntegerValuePropertyInfo
@@ -423,7 +423,7 @@ Namespace CommunityInfo
 				.Type = GetType(Integer)
 				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.IsValueType = True
-				.AccessModifier = Enumerations.AccessModifiers.Published
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(_DRATATIXMinSessionPropertyInfo)
 
@@ -434,16 +434,16 @@ Namespace CommunityInfo
 				.Type = GetType(DRATATIXCccOrderCpartDetails)
 				.PropertyType = Enumerations.PropertyTypeEnum.List
 				.IsValueType = False
-				.AccessModifier = Enumerations.AccessModifiers.Published
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' Detail records are linked on the same three key fields, and these values carry
 				' over to existing detail records.
 				.Relationship.TargetCollectionInterface = GetType(DRATATIXCccOrderCpartDetails)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 0
-				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Default
-				.Relationship.Add(New RelationshipPair("OrderNumber", "OrderNumber", True, Enumerations.ValuePropogationFlags.ToExisting))
-				.Relationship.Add(New RelationshipPair("OrderLineNumber", "OrderLineNumber", True, Enumerations.ValuePropogationFlags.ToExisting))
-				.Relationship.Add(New RelationshipPair("CmtParticipantId", "CmtParticipantId", True, Enumerations.ValuePropogationFlags.ToExisting))
+				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
+				.Relationship.Add(New RelationshipPair("OrderNumber", "OrderNumber", True, Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("OrderLineNumber", "OrderLineNumber", True, Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("CmtParticipantId", "CmtParticipantId", True, Enumerations.ValuePropogationFlags.Copy))
 			End With
 			objSchema.Add(_CmtYccOrdParticipantDetailsPropertyInfo)
 

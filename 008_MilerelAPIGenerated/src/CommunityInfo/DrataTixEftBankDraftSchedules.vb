@@ -54,7 +54,7 @@ Public Class DrataTixEftBankDraftSchedules
         ' A name already given through the (Name, ParentObject) constructor is kept. Only an empty
         ' name gets the class name.
         If Me.Name.Length = 0 Then Me.Name = "DrataTixEftBankDraftSchedules"
-        Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.CMT
+        Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.CommunityInfo
         ' InitializeSchema falls back to _List.FullName when no full name is passed, so _List must
         ' be set before the schema is built.
         _List = GetType(DrataTixEftBankDraftSchedules)
@@ -201,7 +201,7 @@ Public Class DrataTixEftBankDraftSchedules
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Normal
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Id"
             .IsValueType = True
             ' The KeyPosition values set the column order within the composite key. Renumbering
@@ -210,10 +210,10 @@ Public Class DrataTixEftBankDraftSchedules
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.ReadAndSet, AccessModifiers)
+            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
             .MinLength = 0
             .MaxLength = 8
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 
         End With
         objSchema.Add(pi)
@@ -222,17 +222,17 @@ Public Class DrataTixEftBankDraftSchedules
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Normal
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .KeyPosition = 2
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.ReadAndSet, AccessModifiers)
+            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
             .MinLength = 0
             .MaxLength = 8
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 
         End With
         objSchema.Add(pi1)
@@ -241,14 +241,14 @@ Public Class DrataTixEftBankDraftSchedules
             .Name = "CmtDraftDate"
             .ColumnName = "USR_DRAFT_DATE"
             .Type = GetType(Date)
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Normal
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Cmt Draft Date"
             .IsValueType = True
             .KeyPosition = 3
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "date"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.ReadAndSet, AccessModifiers)
+            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
 
         End With
         objSchema.Add(pi2)
@@ -259,13 +259,13 @@ Public Class DrataTixEftBankDraftSchedules
             .Name = "CmtCutOffDate"
             .ColumnName = "USR_CUT_OFF_DATE"
             .Type = GetType(Date)
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Normal
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Cmt Cut Off Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "date"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.ReadAndSet, AccessModifiers)
+            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
 
         End With
         objSchema.Add(pi3)
@@ -274,16 +274,16 @@ Public Class DrataTixEftBankDraftSchedules
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Normal
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.ReadAndSet, AccessModifiers)
+            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 
         End With
         objSchema.Add(pi4)
@@ -292,13 +292,13 @@ Public Class DrataTixEftBankDraftSchedules
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(Date)
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Normal
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.ReadAndSet, AccessModifiers)
+            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
             ' The default is read once, when the schema is built, and the time is removed. Every
             ' later default therefore carries the server date from that moment, even though the
             ' column is typed datetime.
@@ -310,16 +310,16 @@ Public Class DrataTixEftBankDraftSchedules
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Normal
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.ReadAndSet, AccessModifiers)
+            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.None
+            .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
 
         End With
         objSchema.Add(pi6)
@@ -328,13 +328,13 @@ Public Class DrataTixEftBankDraftSchedules
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(Date)
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Normal
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.ReadAndSet, AccessModifiers)
+            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
 
         End With
         objSchema.Add(pi7)
@@ -343,13 +343,13 @@ Public Class DrataTixEftBankDraftSchedules
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Normal
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.ReadAndSet, AccessModifiers)
+            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
             .DefaultValue = 0
             .MinValue = 0
             ' The allowed range is 0 to 999,999,999,999, which is twelve digits and fits in a
@@ -362,13 +362,13 @@ Public Class DrataTixEftBankDraftSchedules
             .Name = "CmtUseWithPmtCalcFlag"
             .ColumnName = "USR_USE_WITH_PMT_CALC_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Normal
+            .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Cmt Use With Pmt Calc Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.ReadAndSet, AccessModifiers)
+            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
             ' A new row defaults to not being used with payment calculation.
             .DefaultValue = False
 

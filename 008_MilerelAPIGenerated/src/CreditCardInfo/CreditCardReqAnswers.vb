@@ -258,7 +258,7 @@ Namespace CreditCardInfo
 				.Name = "ActualAmount"
 				.ColumnName = "ACTUAL_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Actual Amount"
 				.IsValueType = True
 				' Required fields in this schema are ActualAmount, AddedBy, Application,
@@ -286,7 +286,7 @@ Namespace CreditCardInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				.IsRequired = True
@@ -302,7 +302,7 @@ Namespace CreditCardInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -316,7 +316,7 @@ Namespace CreditCardInfo
 				.Name = "Address1"
 				.ColumnName = "ADDRESS_1"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Address"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -331,7 +331,7 @@ Namespace CreditCardInfo
 				.Name = "AffluenceIndicator"
 				.ColumnName = "AFFLUENCE_INDICATOR_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Affluence Indicator"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -349,7 +349,7 @@ Namespace CreditCardInfo
 				.Name = "AnswerTimestamp"
 				.ColumnName = "ANS_TIMESTAMP"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Answer Timestamp"
 				.IsValueType = True
 				' Read-only on insert: the value cannot be supplied with a new row and can only be
@@ -369,7 +369,7 @@ Namespace CreditCardInfo
 				.Name = "Application"
 				.ColumnName = "APPLICATION"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Application"
 				.IsValueType = True
 				.IsRequired = True
@@ -386,7 +386,7 @@ Namespace CreditCardInfo
 				.Name = "ApprovedFlag"
 				.ColumnName = "APPROVED_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Approved"
 				.IsValueType = True
 				' Advanced search is enabled only for ApprovedFlag, AuthReference, Batch, the key,
@@ -405,7 +405,7 @@ Namespace CreditCardInfo
 				.Name = "AuthReference"
 				.ColumnName = "AUTH_REFERENCE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Auth Number"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -421,7 +421,7 @@ Namespace CreditCardInfo
 				.Name = "AVSResult"
 				.ColumnName = "AVS_RESULT"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "AVS Result"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -438,7 +438,7 @@ Namespace CreditCardInfo
 				.Name = "BaseAmount"
 				.ColumnName = "BASE_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Base Amount"
 				.IsValueType = True
 				.IsRequired = True
@@ -456,7 +456,7 @@ Namespace CreditCardInfo
 				.Name = "Batch"
 				.ColumnName = "BATCH"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Batch"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -472,7 +472,7 @@ Namespace CreditCardInfo
 				.Name = "CardholderType"
 				.ColumnName = "CARDHOLDER_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cardholder Type"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -488,7 +488,7 @@ Namespace CreditCardInfo
 				.Name = "CardType"
 				.ColumnName = "CARD_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Card Type"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -504,7 +504,7 @@ Namespace CreditCardInfo
 				.Name = "CCAcctNumber"
 				.ColumnName = "CC_ACCT_NO"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Credit Card Number"
 				.IsValueType = True
 				.IsRequired = True
@@ -519,7 +519,7 @@ Namespace CreditCardInfo
 				.Name = "CCAuthorization"
 				.ColumnName = "CC_AUTHORIZATION"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Authorization"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -534,7 +534,7 @@ Namespace CreditCardInfo
 				.Name = "CCBillingDescription"
 				.ColumnName = "CREDIT_CARD_BILLING_DESCR"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Billing Description"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -550,7 +550,7 @@ Namespace CreditCardInfo
 				.Name = "CCCityBillingDescription"
 				.ColumnName = "CREDIT_CARD_CITY_BILLING_DESCR"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "City"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -566,7 +566,7 @@ Namespace CreditCardInfo
 				.Name = "CCExpirationDate"
 				.ColumnName = "CC_EXP_DATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Expiration"
 				.IsValueType = True
 				.IsRequired = True
@@ -581,7 +581,7 @@ Namespace CreditCardInfo
 				.Name = "CCIssuerNumber"
 				.ColumnName = "CC_ISSUER_NO"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Issuer Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -598,7 +598,7 @@ Namespace CreditCardInfo
 				.Name = "CCName"
 				.ColumnName = "CC_NAME"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -613,7 +613,7 @@ Namespace CreditCardInfo
 				.Name = "CCPhoneBillingDescription"
 				.ColumnName = "CREDIT_CARD_PHONE_BILLING_DESCR"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Phone"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -629,7 +629,7 @@ Namespace CreditCardInfo
 				.Name = "CCStartDate"
 				.ColumnName = "CC_START_DATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Begin Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -643,7 +643,7 @@ Namespace CreditCardInfo
 				.Name = "CCURLBillingDescription"
 				.ColumnName = "CREDIT_CARD_URL_BILLING_DESCR"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "URL"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -659,7 +659,7 @@ Namespace CreditCardInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -674,7 +674,7 @@ Namespace CreditCardInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -688,7 +688,7 @@ Namespace CreditCardInfo
 				.Name = "City"
 				.ColumnName = "CITY"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "City"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -702,7 +702,7 @@ Namespace CreditCardInfo
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Comments"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -719,7 +719,7 @@ Namespace CreditCardInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -737,7 +737,7 @@ Namespace CreditCardInfo
 				.Name = "ConfirmationNumber"
 				.ColumnName = "CONFIRMATION_NO"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Confirmation Number"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -753,7 +753,7 @@ Namespace CreditCardInfo
 				.Name = "CountryCode"
 				.ColumnName = "COUNTRY_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Country"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -767,7 +767,7 @@ Namespace CreditCardInfo
 				.Name = "CountryDescription"
 				.ColumnName = "COUNTRY_DESCR"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Country Description"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -783,7 +783,7 @@ Namespace CreditCardInfo
 				.Name = "CreditCardReqAnswerId"
 				.ColumnName = "CCP_REQ_ANS_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Credit Card Req Answer ID"
 				' The key is numbered automatically. It is the only field in this schema with
 				' IsNumberGeneratedUpfront set to True.
@@ -809,7 +809,7 @@ Namespace CreditCardInfo
 				.Name = "CurrencyCode"
 				.ColumnName = "CURRENCY_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Currency"
 				.IsValueType = True
 				.IsRequired = True
@@ -825,7 +825,7 @@ Namespace CreditCardInfo
 				.Name = "CustomerCreditCardProfileId"
 				.ColumnName = "CUS_CREDIT_CARD_PROFILE_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Customer Credit Card Profile Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -839,7 +839,7 @@ Namespace CreditCardInfo
 				.Name = "CustomerIpAddress"
 				.ColumnName = "CUSTOMER_IP_ADDRESS"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Customer Ip Address"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -855,7 +855,7 @@ Namespace CreditCardInfo
 				.Name = "CvvResult"
 				.ColumnName = "CVV_RESULT"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cvv Result"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -872,7 +872,7 @@ Namespace CreditCardInfo
 				.Name = "DeferredCCAuthExpDate"
 				.ColumnName = "DEFERRED_CC_AUTH_EXP_DATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Deferred Auth Exp Date"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -887,7 +887,7 @@ Namespace CreditCardInfo
 				.Name = "EmailAddress"
 				.ColumnName = "EMAIL_ADDRESS"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Email Address"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -901,7 +901,7 @@ Namespace CreditCardInfo
 				.Name = "ErrorCode"
 				.ColumnName = "ERROR_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Error Code"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -918,7 +918,7 @@ Namespace CreditCardInfo
 				.Name = "FirstName"
 				.ColumnName = "FIRST_NAME"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "First Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -934,7 +934,7 @@ Namespace CreditCardInfo
 				.Name = "HomePhone"
 				.ColumnName = "HOME_PHONE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Home Phone"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -948,7 +948,7 @@ Namespace CreditCardInfo
 				.Name = "IcvFileMovedFlag"
 				.ColumnName = "ICV_FILE_MOVED_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "ICV File Moved"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -963,7 +963,7 @@ Namespace CreditCardInfo
 				.Name = "ItemNumber"
 				.ColumnName = "ITEM_NUMBER"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Item Number"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -980,7 +980,7 @@ Namespace CreditCardInfo
 				.Name = "LastName"
 				.ColumnName = "LAST_NAME"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Last Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -996,7 +996,7 @@ Namespace CreditCardInfo
 				.Name = "LogMessage"
 				.ColumnName = "LOG_MESSAGE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Log Message"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1011,7 +1011,7 @@ Namespace CreditCardInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Payor ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1030,7 +1030,7 @@ Namespace CreditCardInfo
 				.Name = "MerchantId"
 				.ColumnName = "MERCHANT_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Merchant ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -1046,7 +1046,7 @@ Namespace CreditCardInfo
 				.Name = "NewCardType"
 				.ColumnName = "NEW_CARD_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "New Card Type"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1062,7 +1062,7 @@ Namespace CreditCardInfo
 				.Name = "NewCCAcctNumber"
 				.ColumnName = "NEW_CC_ACCT_NO"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "New Credit Card Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1079,7 +1079,7 @@ Namespace CreditCardInfo
 				.Name = "NewCCExpirationDate"
 				.ColumnName = "NEW_CC_EXP_DATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "New Expiration"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1093,7 +1093,7 @@ Namespace CreditCardInfo
 				.Name = "NewRequestToken"
 				.ColumnName = "NEW_REQUEST_TOKEN"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "New Request Token"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1109,7 +1109,7 @@ Namespace CreditCardInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization"
 				.IsValueType = True
 				.IsRequired = True
@@ -1126,7 +1126,7 @@ Namespace CreditCardInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Org Unit"
 				.IsValueType = True
 				.IsRequired = True
@@ -1142,7 +1142,7 @@ Namespace CreditCardInfo
 				.Name = "OriginalAcutalAmount"
 				.ColumnName = "ORIGINAL_ACTUAL_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Original Acutal Amount"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1158,7 +1158,7 @@ Namespace CreditCardInfo
 				.Name = "OriginalAuthReference"
 				.ColumnName = "ORIGINAL_AUTH_REFERENCE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Original Auth"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1172,7 +1172,7 @@ Namespace CreditCardInfo
 				.Name = "OriginalReceiptNumber"
 				.ColumnName = "ORIGINAL_RECEIPT_NO"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Original Receipt Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1186,7 +1186,7 @@ Namespace CreditCardInfo
 				.Name = "OriginalReqType"
 				.ColumnName = "ORIGINAL_REQ_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Original Request Type"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1200,7 +1200,7 @@ Namespace CreditCardInfo
 				.Name = "OriginalRequestToken"
 				.ColumnName = "ORIGINAL_REQUEST_TOKEN"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Original Request Token"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1214,7 +1214,7 @@ Namespace CreditCardInfo
 				.Name = "PartialCCAccountNumber"
 				.ColumnName = "PARTIAL_CC_ACCT_NO"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Partial CC Account Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1228,7 +1228,7 @@ Namespace CreditCardInfo
 				.Name = "PaymentHandler"
 				.ColumnName = "PAYMENT_HANDLER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Payment Handler"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1244,7 +1244,7 @@ Namespace CreditCardInfo
 				.Name = "PccTransactionId"
 				.ColumnName = "PCC_TXN_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "PCC Txn Number"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -1260,7 +1260,7 @@ Namespace CreditCardInfo
 				.Name = "PostalCode"
 				.ColumnName = "POSTAL_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Postal Code"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -1276,7 +1276,7 @@ Namespace CreditCardInfo
 				.Name = "PrepaidCardFlag"
 				.ColumnName = "PREPAID_CARD_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Prepaid Card"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1290,7 +1290,7 @@ Namespace CreditCardInfo
 				.Name = "ProcessorResponseCode"
 				.ColumnName = "PROCESSOR_RESPONSE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Processor Response Code"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -1307,7 +1307,7 @@ Namespace CreditCardInfo
 				.Name = "ProcessorResponseMessage"
 				.ColumnName = "PROCESSOR_RESPONSE_MESSAGE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Processor Response Message"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -1324,7 +1324,7 @@ Namespace CreditCardInfo
 				.Name = "ReceiptNumber"
 				.ColumnName = "RECEIPT_NO"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Receipt Number"
 				.IsValueType = True
 				.IsRequired = True
@@ -1341,7 +1341,7 @@ Namespace CreditCardInfo
 				.Name = "RejectReason"
 				.ColumnName = "REJECT_REASON"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Reject Reason"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -1357,7 +1357,7 @@ Namespace CreditCardInfo
 				.Name = "ReqStatusCode"
 				.ColumnName = "REQ_STATUS_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Request Status"
 				.IsValueType = True
 				.IsRequired = True
@@ -1372,7 +1372,7 @@ Namespace CreditCardInfo
 				.Name = "ReqStatusDate"
 				.ColumnName = "REQ_STATUS_DATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Status Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1386,7 +1386,7 @@ Namespace CreditCardInfo
 				.Name = "ReqTimestamp"
 				.ColumnName = "REQ_TIMESTAMP"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Requirement Timestamp"
 				.IsValueType = True
 				.IsRequired = True
@@ -1402,7 +1402,7 @@ Namespace CreditCardInfo
 				.Name = "ReqTypeCode"
 				.ColumnName = "REQ_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Request Type"
 				.IsValueType = True
 				.IsRequired = True
@@ -1418,7 +1418,7 @@ Namespace CreditCardInfo
 				.Name = "Requester"
 				.ColumnName = "REQUESTER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Requester"
 				.IsValueType = True
 				.IsRequired = True
@@ -1434,7 +1434,7 @@ Namespace CreditCardInfo
 				.Name = "RequestToken"
 				.ColumnName = "REQUEST_TOKEN"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Request Token"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -1449,7 +1449,7 @@ Namespace CreditCardInfo
 				.Name = "ResponseCode"
 				.ColumnName = "RESPONSE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Response Code"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -1466,7 +1466,7 @@ Namespace CreditCardInfo
 				.Name = "ResponseMessage"
 				.ColumnName = "RESPONSE_MESSAGE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Response Message"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -1483,7 +1483,7 @@ Namespace CreditCardInfo
 				.Name = "SessionID"
 				.ColumnName = "SESSION_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Session ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1499,7 +1499,7 @@ Namespace CreditCardInfo
 				.Name = "SettlementNumber"
 				.ColumnName = "SETTLEMENT_NO"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Settlement Number"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -1518,7 +1518,7 @@ Namespace CreditCardInfo
 				.Name = "SourceCountry"
 				.ColumnName = "SOURCE_COUNTRY_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Source Country"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1534,7 +1534,7 @@ Namespace CreditCardInfo
 				.Name = "State"
 				.ColumnName = "STATE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "State"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1548,7 +1548,7 @@ Namespace CreditCardInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1565,7 +1565,7 @@ Namespace CreditCardInfo
 				.Name = "VoucherNumber"
 				.ColumnName = "VOUCHER_NO"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Voucher Number"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -1582,7 +1582,7 @@ Namespace CreditCardInfo
 				.Name = "ZipResult"
 				.ColumnName = "ZIP_RESULT"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Zip Result"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False

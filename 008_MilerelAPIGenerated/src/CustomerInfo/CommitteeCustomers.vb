@@ -42,7 +42,7 @@ Namespace CustomerInfo
             ' A name already given through the child-collection constructor is kept. The default
             ' applies only when the name is empty.
             If Me.Name.Length = 0 Then Me.Name = "CommitteeCustomers"
-            Me.MilerelNamespace = NamespaceEnum.CustomerMaintenance
+            Me.MilerelNamespace = NamespaceEnum.CustomerInfo
             ' InitializeSchema reads _List.FullName, so _List must be set before the schema is
             ' built.
             _List = GetType(CommitteeCustomers)
@@ -182,14 +182,14 @@ Namespace CustomerInfo
                 .Name = "EnforceCommitteeStructureFlag"
                 .ColumnName = "ENFORCE_COM_STRUCT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Enforce Committee Structure"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
                 ' Every property added in this method is read-only.
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             Me.Schema.Add(enforceStructureInfo)
 
@@ -199,13 +199,13 @@ Namespace CustomerInfo
                 .Name = "VipCommitteePriority"
                 .ColumnName = "VIP_COMMITTEE_PRIORITY"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "VIP Committee Priority"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Allows up to eight digits of either sign, from -99999999 to 99999999.
                 .MinValue = -99999999
                 .MaxValue = 99999999
@@ -218,13 +218,13 @@ Namespace CustomerInfo
                 .Name = "ShortNameCode"
                 .ColumnName = "SHORT_NAME_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Name Type"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' The name type code is limited to 0 to 24 characters.
                 .MaxLength = 24
@@ -237,13 +237,13 @@ Namespace CustomerInfo
                 .Name = "OfficialCommitteeFlag"
                 .ColumnName = "OFFICIAL_COMMITTEE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Official Committee"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Reads as False when no value is present.
                 .DefaultValue = False
             End With
@@ -255,13 +255,13 @@ Namespace CustomerInfo
                 .Name = "COMSubgroupMasterID"
                 .ColumnName = "COM_SUBGROUP_MAST_CUST_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Linked Subgroup"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The length limit comes from the cached CUS / CUSTOMER_ID_LENGTH application
                 ' parameter each time the schema is built. CInt throws if that value is not
                 ' numeric. A fresh BusinessContext is used rather than this collection's.
@@ -275,7 +275,7 @@ Namespace CustomerInfo
                 .Name = "COMSubgroupSubID"
                 .ColumnName = "COM_SUBGROUP_SUB_CUST_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 ' Shares the "Linked Subgroup" caption with the master id, so the two are shown as
                 ' one linked customer.
                 .Caption = "Linked Subgroup"
@@ -283,7 +283,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             Me.Schema.Add(subgroupSubInfo)
 
@@ -294,10 +294,10 @@ Namespace CustomerInfo
             With currentMembersInfo
                 .Name = "CommitteeMembersCurrent"
                 .Type = GetType(CommitteeMembers)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "List of Current Committee Members"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             Me.Schema.Add(currentMembersInfo)
 
@@ -307,10 +307,10 @@ Namespace CustomerInfo
             With displayVipPriorityInfo
                 .Name = "DisplayVIPCommitteePriority"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "VIP Committee Priority"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             Me.Schema.Add(displayVipPriorityInfo)
 
@@ -320,10 +320,10 @@ Namespace CustomerInfo
             With segmentationInfo
                 .Name = "IsSegmentationExistsForCOMSubgroupCommittee"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "IsSegmentationExistsForCOMSubgroupCommittee"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             Me.Schema.Add(segmentationInfo)
 
@@ -332,19 +332,19 @@ Namespace CustomerInfo
             With subgroupInfo
                 .Name = "COMSubgroupInfo"
                 .Type = GetType(Customer)
-                .PropertyType = PropertyTypeEnum.AlternateSet
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "COMSubgroupInfo"
                 .IsValueType = False 'This is a special property like junction table property so we set it to False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Customers)
                 .Relationship.MinOccurs = 0
                 ' At most one linked subgroup Customer per item, and none is allowed.
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.DataReference
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' The source names must equal the Name values of the two subgroup id properties
                 ' above. Renaming either property breaks this link.
-                .Relationship.Add(New RelationshipPair("COMSubgroupSubID", "SubCustomerId", True, ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("COMSubgroupMasterID", "MasterCustomerId", True, ValuePropogationFlags.None))
+                .Relationship.Add(New RelationshipPair("COMSubgroupSubID", "SubCustomerId", True, ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("COMSubgroupMasterID", "MasterCustomerId", True, ValuePropogationFlags.DoNotCopy))
             End With
             Me.Schema.Add(subgroupInfo)
 

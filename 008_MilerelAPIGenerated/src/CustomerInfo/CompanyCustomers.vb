@@ -43,7 +43,7 @@ Namespace CustomerInfo
 		If Me.Name.Length = 0 Then
 			Me.Name = "CompanyCustomers"
 		End If
-		Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ClientAPI	
+		Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo	
 		
 		_List = GetType(CompanyCustomers)
 		' _ListType and _ItemType hold the types that App maps to the declared list and item
@@ -190,7 +190,7 @@ Namespace CustomerInfo
 			.[Name] = "AdvertisingAgencyFlag"
 			.ColumnName = "ADVERTISING_AGENCY_FLAG"
 			.Type = GetType(System.Boolean)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Is an Agency"
 			.IsValueType = True
 			.IsAvailableforAdvancedSearch = True
@@ -255,11 +255,11 @@ Namespace CustomerInfo
 			' none is required.
 			DirectCast(newProperty, ListPropertyInfo).Relationship.MinOccurs = 0
 			DirectCast(newProperty, ListPropertyInfo).Relationship.MaxOccurs = 1 
-			DirectCast(newProperty, ListPropertyInfo).Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneAndOnly 
+			DirectCast(newProperty, ListPropertyInfo).Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading 
 			' The link needs both key pairs. Matching on MasterCustomerId alone could tie in
 			' records that belong to other sub customers of the same master.
-			DirectCast(newProperty, ListPropertyInfo).Relationship.Add(new RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Matched))
-			DirectCast(newProperty, ListPropertyInfo).Relationship.Add(new RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Matched))
+			DirectCast(newProperty, ListPropertyInfo).Relationship.Add(new RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+			DirectCast(newProperty, ListPropertyInfo).Relationship.Add(new RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 		End With
 		Me.Schema.Add(newProperty)		
 

@@ -168,13 +168,13 @@ Namespace CustomerInfo
                 .Name = "PlanId"
                 .ColumnName = "PLAN_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.NotSet
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Plan Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = Enumerations.AccessModifiers.Internal
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' The schema allows 0 to 24 characters of non-Unicode varchar for PlanId.
                 ' FundRaisingProspectMovesPlanTaskName uses the same limit.
@@ -186,13 +186,13 @@ Namespace CustomerInfo
                 .Name = "FundRaisingProspectMovesPlanId"
                 .ColumnName = "FND_PROSPECT_MOVES_PLAN_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = Enumerations.PropertyTypeEnum.NotSet
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Fund Raising Prospect Moves Plan Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = Enumerations.AccessModifiers.Internal
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' The range is 0 to 999999999999, which allows ids of up to twelve digits and fits
                 ' easily in Int64.
@@ -204,13 +204,13 @@ Namespace CustomerInfo
                 .Name = "FundRaisingProspectMovesPlanTaskName"
                 .ColumnName = "FND_PROSPECT_MOVES_PLAN_TASK_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.NotSet
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Task Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = Enumerations.AccessModifiers.Internal
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
             End With
@@ -220,13 +220,13 @@ Namespace CustomerInfo
                 .Name = "FundRaisingAppealActivityId"
                 .ColumnName = "FND_APPEAL_ACTIVITY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = Enumerations.PropertyTypeEnum.NotSet
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Appeal Activity ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = Enumerations.AccessModifiers.Internal
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999999999999L
             End With
@@ -238,7 +238,7 @@ Namespace CustomerInfo
                 .Name = "CallTypeCode"
                 .ColumnName = "CALL_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Call Type"
                 .IsValueType = True
                 ' Only the three call fields carry a sequence number (5, 6, 7) and are offered for
@@ -247,7 +247,7 @@ Namespace CustomerInfo
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.Internal
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "MRM", False))
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "CALL_TYPE", False))
             End With
@@ -259,14 +259,14 @@ Namespace CustomerInfo
                 .Name = "CallTopicCode"
                 .ColumnName = "CALL_TOPIC_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Topic"
                 .IsValueType = True
                 .PropertySequenceNumber = 6
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.Internal
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "MRM", False))
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "CALL_TOPIC", False))
             End With
@@ -278,14 +278,14 @@ Namespace CustomerInfo
                 .Name = "CallTopicSubcode"
                 .ColumnName = "CALL_TOPIC_SUBCODE"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Subject"
                 .IsValueType = True
                 .PropertySequenceNumber = 7
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.Internal
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' Unlike the fixed "MRM" and "CALL_TOPIC" parameters, this one is flagged True and
                 ' refers to the CallTopicCode property by name. Renaming that property means
                 ' changing this string.
@@ -303,12 +303,12 @@ Namespace CustomerInfo
                 .Name = "Fund"
                 .ColumnName = "FUND"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Fund"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "FUND_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.Internal
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' OrganizationId and OrganizationUnitId are property names held as strings,
                 ' flagged True. The same pair is repeated for Campaign and Appeal, so a rename
                 ' must touch all three.
@@ -323,12 +323,12 @@ Namespace CustomerInfo
                 .Name = "Campaign"
                 .ColumnName = "CAMPAIGN"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Campaign"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CAMPAIGN_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.Internal
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("ORG_ID", "OrganizationId", True))
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("ORG_UNIT_ID", "OrganizationUnitId", True))
             End With
@@ -340,12 +340,12 @@ Namespace CustomerInfo
                 .Name = "Appeal"
                 .ColumnName = "APPEAL"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Appeal"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "APPEAL_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.Internal
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("ORG_ID", "OrganizationId", True))
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("ORG_UNIT_ID", "OrganizationUnitId", True))
             End With
@@ -357,12 +357,12 @@ Namespace CustomerInfo
                 .Name = "AppealActivityCode"
                 .ColumnName = "APPEAL_ACTIVITY_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeValue
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "Appeal Activity"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = Enumerations.AccessModifiers.Internal
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' This code list uses subsystem "FND", while the call codes use "MRM".
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "FND", False))
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "APPEAL_ACTIVITY", False))
@@ -374,9 +374,9 @@ Namespace CustomerInfo
                 ' length limits.
                 .Name = "ActivityDocsTempUploadSharedFilePath"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.NotSet
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Internal
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             Schema.Add(oPropertyInfo12)
             _logger.Debug("Exiting InitializeSchema")

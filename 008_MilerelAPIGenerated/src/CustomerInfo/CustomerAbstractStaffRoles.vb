@@ -170,7 +170,7 @@ Public Class CustomerAbstractStaffRoles
             .Name = "CustomerAbstractRoleId"
             .ColumnName = "CUS_ABS_ROLE_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Customer Abstract Role Id"
             ' This is the only key column (KeyPosition 1). Its number is generated before insert,
             ' and it cannot change on update. The range runs 0 to 999999999999, twelve digits,
@@ -183,7 +183,7 @@ Public Class CustomerAbstractStaffRoles
             .IsNumberGeneratedUpfront = True
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
         End With
@@ -197,7 +197,7 @@ Public Class CustomerAbstractStaffRoles
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization Id"
             .IsValueType = True
             .IsRequired = True
@@ -205,7 +205,7 @@ Public Class CustomerAbstractStaffRoles
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' Organization and organization unit ids are limited to 8 characters and cannot change
             ' after insert.
@@ -221,7 +221,7 @@ Public Class CustomerAbstractStaffRoles
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .IsRequired = True
@@ -229,7 +229,7 @@ Public Class CustomerAbstractStaffRoles
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
         End With
@@ -243,7 +243,7 @@ Public Class CustomerAbstractStaffRoles
             .Name = "MasterCustomerId"
             .ColumnName = "MASTER_CUSTOMER_ID"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Master Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -251,7 +251,7 @@ Public Class CustomerAbstractStaffRoles
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' The length limit is read from the cached application parameter
             ' CUS/CUSTOMER_ID_LENGTH each time the schema is built, not fixed here. CInt throws if
@@ -268,7 +268,7 @@ Public Class CustomerAbstractStaffRoles
             .Name = "SubCustomerId"
             .ColumnName = "SUB_CUSTOMER_ID"
             .Type = GetType(System.Int32)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -276,7 +276,7 @@ Public Class CustomerAbstractStaffRoles
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             ' The sub-customer number defaults to 0 and must stay within 0..999.
             .DefaultValue = 0
             .MinValue = 0
@@ -292,13 +292,13 @@ Public Class CustomerAbstractStaffRoles
             .Name = "AdministratorFlag"
             .ColumnName = "ADMINISTRATOR_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Administrator Privileges"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             ' New roles default to having administrator privileges unless a caller sets this to
             ' False.
             .DefaultValue = True
@@ -313,7 +313,7 @@ Public Class CustomerAbstractStaffRoles
             .Name = "BeginDate"
             .ColumnName = "BEGIN_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Begin Date"
             .IsValueType = True
             ' BeginDate is required and EndDate is not, so a role may be open-ended.
@@ -321,7 +321,7 @@ Public Class CustomerAbstractStaffRoles
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
         End With
         S.Add(prop_BeginDate)
 
@@ -333,13 +333,13 @@ Public Class CustomerAbstractStaffRoles
             .Name = "EndDate"
             .ColumnName = "END_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "End Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
         End With
         S.Add(prop_EndDate)
 
@@ -351,13 +351,13 @@ Public Class CustomerAbstractStaffRoles
             .Name = "ActiveFlag"
             .ColumnName = "ACTIVE_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Active"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
         End With
         S.Add(prop_ActiveFlag)
 
@@ -369,7 +369,7 @@ Public Class CustomerAbstractStaffRoles
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             ' AddedOn and AddedBy are required, while ChangedOn and ChangedBy may be empty on a
@@ -378,7 +378,7 @@ Public Class CustomerAbstractStaffRoles
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
         End With
         S.Add(prop_AddedOn)
 
@@ -390,14 +390,14 @@ Public Class CustomerAbstractStaffRoles
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -411,13 +411,13 @@ Public Class CustomerAbstractStaffRoles
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
         End With
         S.Add(prop_ChangedOn)
 
@@ -429,13 +429,13 @@ Public Class CustomerAbstractStaffRoles
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -449,14 +449,14 @@ Public Class CustomerAbstractStaffRoles
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             ' Unlike the role number, the concurrency value may be negative. It is limited to
             ' twelve digits either way and starts at 0.
@@ -473,13 +473,13 @@ Public Class CustomerAbstractStaffRoles
             .Name = "DefaultCallCode"
             .ColumnName = "DEFAULT_ABS_CALL_CODE"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Default Call Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
         End With
         S.Add(prop_DefaultCallCode)
 
@@ -491,13 +491,13 @@ Public Class CustomerAbstractStaffRoles
             .Name = "DefaultAbstractSubmissionTypeCode"
             .ColumnName = "DEFAULT_ABS_SUBMISSION_TYPE_CODE"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Default Abstract Submission Type Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_CODE"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
         End With
         S.Add(prop_DefaultAbstractSubmissionTypeCode)
 
@@ -511,13 +511,13 @@ Public Class CustomerAbstractStaffRoles
             .Name = "StaffRoleCode"
             .ColumnName = "STAFF_ROLE_CODE"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Staff Role Code"
             .IsValueType = True
             .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             ' The role code must be one of the codes listed under subsystem ABS, type STAFF_ROLE.
             .Parameters.Add(New CodeParameter("Subsystem", "ABS", False))
             .Parameters.Add(New CodeParameter("Type", "STAFF_ROLE", False))
@@ -537,12 +537,12 @@ Public Class CustomerAbstractStaffRoles
             .Name = "DefaultSubmissionTypeCode"
             .ColumnName = "DEFAULT_SUBMISSION_TYPE_CODE"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Default Submission Type Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "ABS", False))
             .Parameters.Add(New CodeParameter("Type", "SUBMISSION_TYPE", False))
         End With
@@ -557,7 +557,7 @@ Public Class CustomerAbstractStaffRoles
             .Type = GetType(Milerel.API.Generated.CustomerInfo.Customer)
             .PropertyType = PropertyTypeEnum.List
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             ' The related list is typed as the Customers collection and holds at most one
             ' Customer.
             .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
@@ -567,8 +567,8 @@ Public Class CustomerAbstractStaffRoles
             ' The customer link matches on both SubCustomerId and MasterCustomerId. Removing
             ' either pair would let one role match every sub-customer, or every master, that
             ' shares the other value. MinOccurs 0 allows a role with no matching customer record.
-            .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.None))
-            .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.None))
+            .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.DoNotCopy))
+            .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.DoNotCopy))
         End With
         S.Add(rel_CustomerInfo)
 

@@ -186,7 +186,7 @@ Namespace CustomerInfo
                 .Name = "CustomerActivityId"
                 .ColumnName = "CUS_ACTIVITY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Activity ID"
                 .IsValueType = True
                 ' The required fields in this schema are this id, OrganizationId,
@@ -216,7 +216,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -235,7 +235,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -252,7 +252,7 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer ID"
                 .IsValueType = True
                 .PropertySequenceNumber = 1
@@ -275,7 +275,7 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .PropertySequenceNumber = 2
@@ -295,7 +295,7 @@ Namespace CustomerInfo
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -312,7 +312,7 @@ Namespace CustomerInfo
                 .Name = "OrderLineNumber"
                 .ColumnName = "ORDER_LINE_NO"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Line"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -331,7 +331,7 @@ Namespace CustomerInfo
                 .Name = "LetterId"
                 .ColumnName = "LETTER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Standard Letter ID"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -350,7 +350,7 @@ Namespace CustomerInfo
                 .Name = "ActivityDate"
                 .ColumnName = "ACTIVITY_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -367,7 +367,7 @@ Namespace CustomerInfo
                 .Name = "ActivityText"
                 .ColumnName = "ACTIVITY_TEXT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Activity Text"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -384,7 +384,7 @@ Namespace CustomerInfo
                 .Name = "AddressLabel"
                 .ColumnName = "ADDRESS_LABEL"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Address Label"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -400,7 +400,7 @@ Namespace CustomerInfo
                 .Name = "PersonContacted"
                 .ColumnName = "PERSON_CONTACTED"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Person Contacted"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -417,7 +417,7 @@ Namespace CustomerInfo
                 .Name = "ResolvedFlag"
                 .ColumnName = "RESOLVED_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Resolved"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -437,7 +437,7 @@ Namespace CustomerInfo
                 .Name = "ReferenceMasterCustomer"
                 .ColumnName = "REFERENCE_MAST_CUST"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Referenced Customer ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -453,7 +453,7 @@ Namespace CustomerInfo
                 .Name = "ReferenceSubCustomer"
                 .ColumnName = "REFERENCE_SUB_CUST"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -472,7 +472,7 @@ Namespace CustomerInfo
                 .Name = "FollowupDate"
                 .ColumnName = "FOLLOWUP_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Follow-up"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -488,7 +488,7 @@ Namespace CustomerInfo
                 .Name = "FollowupActionDate"
                 .ColumnName = "FOLLOWUP_ACTION_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Follow-up Action"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -504,7 +504,7 @@ Namespace CustomerInfo
                 .Name = "ParentActivityId"
                 .ColumnName = "PARENT_ACTIVITY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Parent Activity ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -521,7 +521,7 @@ Namespace CustomerInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -539,7 +539,7 @@ Namespace CustomerInfo
                 .Name = "KeyCode"
                 .ColumnName = "KEY_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Key Code"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -557,7 +557,7 @@ Namespace CustomerInfo
                 .Name = "MarketCode"
                 .ColumnName = "MARKET_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Market Code"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -574,7 +574,7 @@ Namespace CustomerInfo
                 .Name = "ListCode"
                 .ColumnName = "LIST_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "List Code"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -591,7 +591,7 @@ Namespace CustomerInfo
                 .Name = "ProspectId"
                 .ColumnName = "PROSPECT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Prospect ID"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -608,7 +608,7 @@ Namespace CustomerInfo
                 .Name = "DetailDisplayFlag"
                 .ColumnName = "DETAIL_DISPLAY_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Display Detail"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -623,7 +623,7 @@ Namespace CustomerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
@@ -640,7 +640,7 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -655,7 +655,7 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -671,7 +671,7 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -686,7 +686,7 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -704,7 +704,7 @@ Namespace CustomerInfo
                 .Name = "BillMasterCustomerId"
                 .ColumnName = "BILL_MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Bill-To ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -720,7 +720,7 @@ Namespace CustomerInfo
                 .Name = "BillSubCustomerId"
                 .ColumnName = "BILL_SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -738,7 +738,7 @@ Namespace CustomerInfo
                 .Name = "EmployerMasterCustomer"
                 .ColumnName = "EMPLOYER_MAST_CUST"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Employer ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -754,7 +754,7 @@ Namespace CustomerInfo
                 .Name = "EmployerSubCustomer"
                 .ColumnName = "EMPLOYER_SUB_CUST"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -771,7 +771,7 @@ Namespace CustomerInfo
                 .Name = "PrivateContactFlag"
                 .ColumnName = "PRIVATE_CONTACT_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Mark Private"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -788,7 +788,7 @@ Namespace CustomerInfo
                 .Name = "ResolvedDate"
                 .ColumnName = "RESOLVED_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Resolved Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -803,7 +803,7 @@ Namespace CustomerInfo
                 .Name = "ActivityMessageId"
                 .ColumnName = "CUS_ACTIVITY_MSG_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Activity Message Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -820,7 +820,7 @@ Namespace CustomerInfo
                 .Name = "AbstractSubmissionId"
                 .ColumnName = "ABS_SUBMISSION_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Abstract Submission Id"
                 .IsValueType = True
                 ' Read-only on insert and on update. AuthorRoleCode is marked the same way below.
@@ -840,7 +840,7 @@ Namespace CustomerInfo
                 .Name = "NTSSentMessageUniqueID"
                 .ColumnName = "NTS_SENT_MESSAGE_UNIQUE_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Notification Sent Message Unique ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -855,7 +855,7 @@ Namespace CustomerInfo
                 .Name = "OutlookConversationId"
                 .ColumnName = "OUTLOOK_CONVERSATION_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Outlook Conversation Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -870,7 +870,7 @@ Namespace CustomerInfo
                 .Name = "OutlookActivityId"
                 .ColumnName = "OUTLOOK_ACTIVITY_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Outlook Activity Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -885,7 +885,7 @@ Namespace CustomerInfo
                 .Name = "EmailHeader"
                 .ColumnName = "EMAIL_HEADER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Email Header"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -903,7 +903,7 @@ Namespace CustomerInfo
                 .Name = "EmailFileName"
                 .ColumnName = "EMAIL_FILE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Email File"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -921,7 +921,7 @@ Namespace CustomerInfo
                 .Name = "Resolution"
                 .ColumnName = "RESOLUTION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Resolution"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -936,7 +936,7 @@ Namespace CustomerInfo
                 .Name = "OnBehalfMasterCustomer"
                 .ColumnName = "ON_BEHALF_MAST_CUST"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "On Behalf Master Customer"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -952,7 +952,7 @@ Namespace CustomerInfo
                 .Name = "OnBehalfSubCustomer"
                 .ColumnName = "ON_BEHALF_SUB_CUST"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "On Behalf Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -971,7 +971,7 @@ Namespace CustomerInfo
                 .Name = "MKT800EmailMessageCode"
                 .ColumnName = "MKT800_EMAIL_MESSAGE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "MKT800 Email Message Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -988,7 +988,7 @@ Namespace CustomerInfo
                 .Name = "MKT800STDLetterFileName"
                 .ColumnName = "MKT800_STD_LETTER_FILE_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "MKT800 STD Letter File Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1003,7 +1003,7 @@ Namespace CustomerInfo
                 .Name = "ListSegment"
                 .ColumnName = "LIST_SEGMENT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "List Segment"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -1022,7 +1022,7 @@ Namespace CustomerInfo
                 .Name = "ActivityCode"
                 .ColumnName = "activity_code"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Activity"
                 .IsValueType = True
                 .IsRequired = True
@@ -1043,7 +1043,7 @@ Namespace CustomerInfo
                 .Name = "ActivitySubcode"
                 .ColumnName = "activity_subcode"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Sub-Activity"
                 .IsValueType = True
                 .PropertySequenceNumber = 9
@@ -1067,7 +1067,7 @@ Namespace CustomerInfo
                 .Name = "DRATATIXOperatorBranchCode"
                 .ColumnName = "USR_Y_OPERATOR_BRANCH_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Operator Branch"
                 .IsValueType = True
                 .Unicode = False
@@ -1088,7 +1088,7 @@ Namespace CustomerInfo
                 .Name = "DRATATIXStaffBranchCode"
                 .ColumnName = "USR_Y_STAFF_BRANCH_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Assigned Staff Branch"
                 .IsValueType = True
                 ' The assigned staff branch is required, while the operator branch above is not.
@@ -1109,7 +1109,7 @@ Namespace CustomerInfo
                 .Name = "Subsystem"
                 .ColumnName = "SUBSYSTEM"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Subsystem"
                 .IsValueType = True
                 .IsRequired = True
@@ -1128,7 +1128,7 @@ Namespace CustomerInfo
                 .Name = "StaffUserId"
                 .ColumnName = "STAFF_USER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Staff Assigned"
                 .IsValueType = True
                 .IsRequired = True
@@ -1150,7 +1150,7 @@ Namespace CustomerInfo
                 .Name = "CustomerClassCode"
                 .ColumnName = "CUSTOMER_CLASS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Customer Class"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -1169,7 +1169,7 @@ Namespace CustomerInfo
                 .Name = "CustomerStatusCode"
                 .ColumnName = "CUSTOMER_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Customer Status"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -1188,7 +1188,7 @@ Namespace CustomerInfo
                 .Name = "AuthorRoleCode"
                 .ColumnName = "AUTHOR_ROLE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Author Role Code"
                 .IsValueType = True
                 .IsReadOnly.OnInsert = True
@@ -1210,7 +1210,7 @@ Namespace CustomerInfo
                 ' of CUS_ACTIVITY.
                 .Name = "ActivityCodeList"
                 .Type = GetType(Milerel.API.Core.ICodeItemList)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Activity Code List"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -1221,7 +1221,7 @@ Namespace CustomerInfo
             With appealActivityDescriptionInfo
                 .Name = "AppealActivityDescription"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Appeal Activity Description"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -1232,7 +1232,7 @@ Namespace CustomerInfo
             With attachmentsCountInfo
                 .Name = "AttachmentsCount"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Attachments Count"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -1243,7 +1243,7 @@ Namespace CustomerInfo
             With callTopicSubCodeDescriptionInfo
                 .Name = "CallTopicSubCodeDescription"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "CallTopicSubCodeDescription"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -1254,7 +1254,7 @@ Namespace CustomerInfo
             With employerLabelNameInfo
                 .Name = "EmployerLabelName"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -1265,7 +1265,7 @@ Namespace CustomerInfo
             With isActivityDocumentDeleteRequiredInfo
                 .Name = "IsActivityDocumentDeleteRequired"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Is Activity Document Delete Required"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -1276,7 +1276,7 @@ Namespace CustomerInfo
             With lastFirstNameInfo
                 .Name = "LastFirstName"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Constituent Name"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -1287,7 +1287,7 @@ Namespace CustomerInfo
             With moreSubjectsCountInfo
                 .Name = "MoreSubjectsCount"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "More Subjects Count"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -1298,7 +1298,7 @@ Namespace CustomerInfo
             With referenceProductsCountInfo
                 .Name = "ReferenceProductsCount"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Reference Products Count"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -1309,7 +1309,7 @@ Namespace CustomerInfo
             With staffUserIdActiveListInfo
                 .Name = "StaffUserIdActiveList"
                 .Type = GetType(Milerel.API.Core.ICodeItemList)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "StaffUserIdActiveList"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -1320,7 +1320,7 @@ Namespace CustomerInfo
             With subsystemListInfo
                 .Name = "SubsystemList"
                 .Type = GetType(Milerel.API.Core.ICodeItemList)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Subsystem List"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -1331,17 +1331,17 @@ Namespace CustomerInfo
             With activityDocsInfo
                 .Name = "ActivityDocs"
                 .Type = GetType(CustomerInfo.CustomerActivityDocuments)
-                .PropertyType = PropertyTypeEnum.ListProperty
+                .PropertyType = PropertyTypeEnum.List
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
                 With .Relationship
                     .TargetCollectionInterface = GetType(CustomerInfo.CustomerActivityDocuments)
                     .MinOccurs = 0
                     .MaxOccurs = 0
-                    .RelationshipType = RelationshipTypeEnum.ChildCollection
+                    .RelationshipType = RelationshipTypeEnum.Cascading
                     ' Documents are many-row children keyed by this activity's CustomerActivityId,
                     ' declared the same way as ReferenceProducts.
-                    .Add(New RelationshipPair("CustomerActivityId", "CustomerActivityId", True, ValuePropogationFlags.Always))
+                    .Add(New RelationshipPair("CustomerActivityId", "CustomerActivityId", True, ValuePropogationFlags.Copy))
                 End With
             End With
             Schema.Add(activityDocsInfo)
@@ -1350,7 +1350,7 @@ Namespace CustomerInfo
             With customerRecordInfo
                 .Name = "Customer"
                 .Type = GetType(CustomerInfo.Customer)
-                .PropertyType = PropertyTypeEnum.ListProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Customer Record"
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
@@ -1358,12 +1358,12 @@ Namespace CustomerInfo
                     .TargetCollectionInterface = GetType(CustomerInfo.Customers)
                     .MinOccurs = 0
                     .MaxOccurs = 1
-                    .RelationshipType = RelationshipTypeEnum.ParentCollection
+                    .RelationshipType = RelationshipTypeEnum.Prerequisite
                     ' Both id pairs are listed, so a customer is matched on the combination of
                     ' SubCustomerId and MasterCustomerId, not on either alone. MinOccurs 0 and
                     ' MaxOccurs 1 allow at most one customer record and also none.
-                    .Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Always))
-                    .Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Always))
+                    .Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
+                    .Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
                 End With
             End With
             Schema.Add(customerRecordInfo)
@@ -1372,7 +1372,7 @@ Namespace CustomerInfo
             With employerInfo
                 .Name = "Employer"
                 .Type = GetType(CustomerInfo.Customer)
-                .PropertyType = PropertyTypeEnum.ListProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Employer"
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
@@ -1380,12 +1380,12 @@ Namespace CustomerInfo
                     .TargetCollectionInterface = GetType(CustomerInfo.Customers)
                     .MinOccurs = 0
                     .MaxOccurs = 1
-                    .RelationshipType = RelationshipTypeEnum.ParentCollection
+                    .RelationshipType = RelationshipTypeEnum.Prerequisite
                     ' This is the same customer match as Customer above, but the source values
                     ' come from the employer fields. The target names stay SubCustomerId and
                     ' MasterCustomerId.
-                    .Add(New RelationshipPair("EmployerSubCustomer", "SubCustomerId", True, ValuePropogationFlags.Always))
-                    .Add(New RelationshipPair("EmployerMasterCustomer", "MasterCustomerId", True, ValuePropogationFlags.Always))
+                    .Add(New RelationshipPair("EmployerSubCustomer", "SubCustomerId", True, ValuePropogationFlags.Copy))
+                    .Add(New RelationshipPair("EmployerMasterCustomer", "MasterCustomerId", True, ValuePropogationFlags.Copy))
                 End With
             End With
             Schema.Add(employerInfo)
@@ -1394,7 +1394,7 @@ Namespace CustomerInfo
             With followUpActivitiesInfo
                 .Name = "FollowUpActivities"
                 .Type = GetType(CustomerInfo.CustomerActivities)
-                .PropertyType = PropertyTypeEnum.ListProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Follow Up Activities"
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
@@ -1402,12 +1402,12 @@ Namespace CustomerInfo
                     .TargetCollectionInterface = GetType(CustomerInfo.CustomerActivities)
                     .MinOccurs = 0
                     .MaxOccurs = 0
-                    .RelationshipType = RelationshipTypeEnum.ParentCollection
+                    .RelationshipType = RelationshipTypeEnum.Prerequisite
                     ' Links this activity's CustomerActivityId to ParentActivityId on other rows
                     ' of the same list, the reverse of ParentActivityRecord below. MaxOccurs is 0
                     ' here, as on ActivityDocs and ReferenceProducts, while the single-record
                     ' links use 1.
-                    .Add(New RelationshipPair("CustomerActivityId", "ParentActivityId", True, ValuePropogationFlags.Always))
+                    .Add(New RelationshipPair("CustomerActivityId", "ParentActivityId", True, ValuePropogationFlags.Copy))
                 End With
             End With
             Schema.Add(followUpActivitiesInfo)
@@ -1416,7 +1416,7 @@ Namespace CustomerInfo
             With letterInformationInfo
                 .Name = "LetterInfo"
                 .Type = GetType(Milerel.API.Generated.ApplicationInfo.ApplicationStandardLetter)
-                .PropertyType = PropertyTypeEnum.ListProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Letter Information"
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
@@ -1424,12 +1424,12 @@ Namespace CustomerInfo
                     .TargetCollectionInterface = GetType(Milerel.API.Generated.ApplicationInfo.ApplicationStandardLetters)
                     .MinOccurs = 0
                     .MaxOccurs = 1
-                    .RelationshipType = RelationshipTypeEnum.ParentCollection
+                    .RelationshipType = RelationshipTypeEnum.Prerequisite
                     ' The letter is matched on LetterId, OrganizationId and OrganizationUnitId.
                     ' Only the unit pair passes False as its third argument.
-                    .Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", False, ValuePropogationFlags.Always))
-                    .Add(New RelationshipPair("LetterId", "LetterId", True, ValuePropogationFlags.Always))
-                    .Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Always))
+                    .Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", False, ValuePropogationFlags.Copy))
+                    .Add(New RelationshipPair("LetterId", "LetterId", True, ValuePropogationFlags.Copy))
+                    .Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Copy))
                 End With
             End With
             Schema.Add(letterInformationInfo)
@@ -1438,7 +1438,7 @@ Namespace CustomerInfo
             With onBehalfCustomerInfo
                 .Name = "OnBehalfCustomer"
                 .Type = GetType(CustomerInfo.Customer)
-                .PropertyType = PropertyTypeEnum.ListProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "On Behalf Customer"
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
@@ -1446,11 +1446,11 @@ Namespace CustomerInfo
                     .TargetCollectionInterface = GetType(CustomerInfo.Customers)
                     .MinOccurs = 0
                     .MaxOccurs = 1
-                    .RelationshipType = RelationshipTypeEnum.ParentCollection
+                    .RelationshipType = RelationshipTypeEnum.Prerequisite
                     ' Matched through the on-behalf fields. OnBehalfSubCustomer accepts 0 to 9999,
                     ' while the target SubCustomerId accepts 0 to 999 in this schema.
-                    .Add(New RelationshipPair("OnBehalfSubCustomer", "SubCustomerId", True, ValuePropogationFlags.Always))
-                    .Add(New RelationshipPair("OnBehalfMasterCustomer", "MasterCustomerId", True, ValuePropogationFlags.Always))
+                    .Add(New RelationshipPair("OnBehalfSubCustomer", "SubCustomerId", True, ValuePropogationFlags.Copy))
+                    .Add(New RelationshipPair("OnBehalfMasterCustomer", "MasterCustomerId", True, ValuePropogationFlags.Copy))
                 End With
             End With
             Schema.Add(onBehalfCustomerInfo)
@@ -1459,7 +1459,7 @@ Namespace CustomerInfo
             With parentActivityRecordInfo
                 .Name = "ParentActivityRecord"
                 .Type = GetType(CustomerInfo.CustomerActivity)
-                .PropertyType = PropertyTypeEnum.ListProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Parent Activity Record"
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
@@ -1467,11 +1467,11 @@ Namespace CustomerInfo
                     .TargetCollectionInterface = GetType(CustomerInfo.CustomerActivities)
                     .MinOccurs = 0
                     .MaxOccurs = 1
-                    .RelationshipType = RelationshipTypeEnum.ParentCollection
+                    .RelationshipType = RelationshipTypeEnum.Prerequisite
                     ' Follows ParentActivityId back to the activity whose CustomerActivityId
                     ' matches. MinOccurs 0 makes a parent optional, and MaxOccurs 1 allows at most
                     ' one.
-                    .Add(New RelationshipPair("ParentActivityId", "CustomerActivityId", True, ValuePropogationFlags.Always))
+                    .Add(New RelationshipPair("ParentActivityId", "CustomerActivityId", True, ValuePropogationFlags.Copy))
                 End With
             End With
             Schema.Add(parentActivityRecordInfo)
@@ -1480,7 +1480,7 @@ Namespace CustomerInfo
             With referenceCustomerInfo
                 .Name = "ReferenceCustomer"
                 .Type = GetType(CustomerInfo.Customer)
-                .PropertyType = PropertyTypeEnum.ListProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Reference Customer"
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
@@ -1488,11 +1488,11 @@ Namespace CustomerInfo
                     .TargetCollectionInterface = GetType(CustomerInfo.Customers)
                     .MinOccurs = 0
                     .MaxOccurs = 1
-                    .RelationshipType = RelationshipTypeEnum.ParentCollection
+                    .RelationshipType = RelationshipTypeEnum.Prerequisite
                     ' Matched through the reference fields. ReferenceSubCustomer may be negative,
                     ' while SubCustomerId in this schema starts at 0.
-                    .Add(New RelationshipPair("ReferenceSubCustomer", "SubCustomerId", True, ValuePropogationFlags.Always))
-                    .Add(New RelationshipPair("ReferenceMasterCustomer", "MasterCustomerId", True, ValuePropogationFlags.Always))
+                    .Add(New RelationshipPair("ReferenceSubCustomer", "SubCustomerId", True, ValuePropogationFlags.Copy))
+                    .Add(New RelationshipPair("ReferenceMasterCustomer", "MasterCustomerId", True, ValuePropogationFlags.Copy))
                 End With
             End With
             Schema.Add(referenceCustomerInfo)
@@ -1501,15 +1501,15 @@ Namespace CustomerInfo
             With referenceProductsInfo
                 .Name = "ReferenceProducts"
                 .Type = GetType(CustomerInfo.CustomerActivityProducts)
-                .PropertyType = PropertyTypeEnum.ListProperty
+                .PropertyType = PropertyTypeEnum.List
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
                 With .Relationship
                     .TargetCollectionInterface = GetType(CustomerInfo.CustomerActivityProducts)
                     .MinOccurs = 0
                     .MaxOccurs = 0
-                    .RelationshipType = RelationshipTypeEnum.ChildCollection
-                    .Add(New RelationshipPair("CustomerActivityId", "CustomerActivityId", True, ValuePropogationFlags.Always))
+                    .RelationshipType = RelationshipTypeEnum.Cascading
+                    .Add(New RelationshipPair("CustomerActivityId", "CustomerActivityId", True, ValuePropogationFlags.Copy))
                 End With
             End With
             Schema.Add(referenceProductsInfo)
@@ -1518,7 +1518,7 @@ Namespace CustomerInfo
             With staffUserListInfo
                 .Name = "StaffUserInfo"
                 .Type = GetType(Milerel.API.Generated.PersonaSecurityInfo.PersonaSecurityUser)
-                .PropertyType = PropertyTypeEnum.ListProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Staff User"
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
@@ -1526,10 +1526,10 @@ Namespace CustomerInfo
                     .TargetCollectionInterface = GetType(Milerel.API.Generated.PersonaSecurityInfo.PersonaSecurityUsers)
                     .MinOccurs = 0
                     .MaxOccurs = 1
-                    .RelationshipType = RelationshipTypeEnum.ParentCollection
+                    .RelationshipType = RelationshipTypeEnum.Prerequisite
                     ' StaffUserId is matched against UserId of the security user list. It shares
                     ' the USER_ID type with AddedBy and ChangedBy.
-                    .Add(New RelationshipPair("StaffUserId", "UserId", True, ValuePropogationFlags.Always))
+                    .Add(New RelationshipPair("StaffUserId", "UserId", True, ValuePropogationFlags.Copy))
                 End With
             End With
             Schema.Add(staffUserListInfo)

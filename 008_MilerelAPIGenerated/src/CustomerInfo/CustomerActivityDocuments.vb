@@ -247,7 +247,7 @@ Namespace CustomerInfo
                 .Name = "CustomerActivityDocumentId"
                 .ColumnName = "CUS_ACTIVITY_DOC_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Stored
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer Activity Document Id"
                 ' The database numbers this key, and it is read-only on update. It is not
                 ' generated ahead of the insert (IsNumberGeneratedUpfront is False), so a new item
@@ -262,7 +262,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.PublicGetSet
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' 999999999999 is twelve nines, which is beyond the Integer range, so the literal
                 ' is a Long. The same bound is used for every id column here.
@@ -275,14 +275,14 @@ Namespace CustomerInfo
                 .Name = "CustomerActivityId"
                 .ColumnName = "CUS_ACTIVITY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Stored
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer Activity Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.PublicGetSet
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999999999999
             End With
@@ -293,14 +293,14 @@ Namespace CustomerInfo
                 .Name = "DocumentDescription"
                 .ColumnName = "DOC_DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Stored
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Document Description"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "LONG_DESCRIPTION"
-                .AccessModifier = AccessModifiers.PublicGetSet
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 255
             End With
@@ -311,14 +311,14 @@ Namespace CustomerInfo
                 .Name = "DocumentUploadPath"
                 .ColumnName = "DOC_UPLOAD_PATH"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Stored
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Document Upload Path"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "LONG_DESCRIPTION"
-                .AccessModifier = AccessModifiers.PublicGetSet
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 255
             End With
@@ -329,13 +329,13 @@ Namespace CustomerInfo
                 .Name = "DocumentUploadDate"
                 .ColumnName = "DOC_UPLOAD_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Stored
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Document Upload Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.PublicGetSet
+                .AccessModifier = AccessModifiers.Public
             End With
             s.Add(iDocumentUploadDate)
 
@@ -344,13 +344,13 @@ Namespace CustomerInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Stored
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "LONG_DESCRIPTION"
-                .AccessModifier = AccessModifiers.PublicGetSet
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 255
             End With
@@ -361,14 +361,14 @@ Namespace CustomerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Stored
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.PublicGetSet
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -379,14 +379,14 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Stored
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.PublicGetSet
+                .AccessModifier = AccessModifiers.Public
                 ' App.ServerDateTime is read once, when this schema is built, so every record
                 ' using this default gets that same moment rather than its own insert time.
                 .DefaultValue = App.ServerDateTime
@@ -398,13 +398,13 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Stored
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.PublicGetSet
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -415,13 +415,13 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Stored
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.PublicGetSet
+                .AccessModifier = AccessModifiers.Public
             End With
             s.Add(iChangedOn)
 
@@ -431,14 +431,14 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Stored
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.PublicGetSet
+                .AccessModifier = AccessModifiers.Public
                 ' A new record starts at 0, the lowest value the range allows.
                 .DefaultValue = 0
                 .MinValue = 0
@@ -453,10 +453,10 @@ Namespace CustomerInfo
             With iIsFileUploadRequired
                 .Name = "IsFileUploadRequired"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Stored
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Is File Upload Required"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.PublicGetSet
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             s.Add(iIsFileUploadRequired)

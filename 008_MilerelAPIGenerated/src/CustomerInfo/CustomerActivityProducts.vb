@@ -174,7 +174,7 @@ Namespace CustomerInfo
 				.Name = "CustomerActivityId"
 				.ColumnName = "CUS_ACTIVITY_ID"
 				.Type = GetType (Long)
-				.PropertyType = PropertyTypeEnum.Custom
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Customer Activity Id"
 				.IsAutoNumbered = True
 				.IsValueType = True
@@ -186,7 +186,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = True
 				.Unicode = False
    				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = 1	
 				.MaxValue = 999999999999	
 				
@@ -198,7 +198,7 @@ Namespace CustomerInfo
 				.Name = "ProductId"
 				.ColumnName = "PRODUCT_ID"
 				.Type = GetType (Long)
-				.PropertyType = PropertyTypeEnum.Custom
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Product Id"
 				.IsAutoNumbered = True
 				.IsValueType = True
@@ -208,7 +208,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = True
 				.Unicode = False
    				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = 1	
 				.MaxValue = 999999999999	
 				
@@ -220,14 +220,14 @@ Namespace CustomerInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType (String)
-				.PropertyType = PropertyTypeEnum.Custom
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
    				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				' Both user stamps allow from 0 to 20 characters.
 				.MinLength = 0	
 				.MaxLength = 20	
@@ -240,14 +240,14 @@ Namespace CustomerInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType (DateTime)
-				.PropertyType = PropertyTypeEnum.Custom
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
    				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
    				' The default is read from the server clock when this schema is built.
    				.DefaultValue = [Global].App.ServerDateTime
 				
@@ -259,13 +259,13 @@ Namespace CustomerInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType (String)
-				.PropertyType = PropertyTypeEnum.Custom
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
    				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0	
 				.MaxLength = 20	
 				
@@ -277,13 +277,13 @@ Namespace CustomerInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType (DateTime)
-				.PropertyType = PropertyTypeEnum.Custom
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
    				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				
 			End With
 			schema.Add(_ChangedOn)
@@ -293,14 +293,14 @@ Namespace CustomerInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType (Long)
-				.PropertyType = PropertyTypeEnum.Custom
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
    				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
    				' The concurrency stamp starts at 0 and has the same upper bound as the key
    				' columns.
    				.DefaultValue = 0
@@ -315,10 +315,10 @@ Namespace CustomerInfo
 			With _ProductName
 				.Name = "ProductName"
 				.Type = GetType (String)
-				.PropertyType = PropertyTypeEnum.Custom
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Product"
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				
 			End With
 			schema.Add(_ProductName)

@@ -220,7 +220,7 @@ Namespace CustomerInfo
 	.Name = "RecordType", _
 	.ColumnName = "RECORD_TYPE", _
 	.Type = GetType(String), _
-	.PropertyType = Enumerations.PropertyTypeEnum.Persisted, _
+	.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 	.Caption = "Record Type",  _
 	.IsValueType = True, _
 	.IsRequired = True, _
@@ -229,7 +229,7 @@ Namespace CustomerInfo
 	.IsNumberGeneratedUpfront = False, _
 	.Unicode = False, _
 	.TypeRef = "char", _
-	.AccessModifier = Enumerations.AccessModifiers.Global, _
+	.AccessModifier = Enumerations.AccessModifiers.Public, _
 	.MaxLength = 1 _
 }
 
@@ -242,7 +242,7 @@ Namespace CustomerInfo
 	.Name = "FieldName", _
 	.ColumnName = "FIELD_NAME", _
 	.Type = GetType(String), _
-	.PropertyType = Enumerations.PropertyTypeEnum.Persisted, _
+	.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 	.Caption = "Field Name",  _
 	.IsValueType = True, _
 	.IsRequired = True, _
@@ -250,7 +250,7 @@ Namespace CustomerInfo
 	.IsNumberGeneratedUpfront = False, _
 	.Unicode = False, _
 	.TypeRef = "varchar", _
-	.AccessModifier = Enumerations.AccessModifiers.Global, _
+	.AccessModifier = Enumerations.AccessModifiers.Public, _
 	.MaxLength = 30 _
 }
 
@@ -262,14 +262,14 @@ Namespace CustomerInfo
 	.Name = "Caption", _
 	.ColumnName = "CAPTION", _
 	.Type = GetType(String), _
-	.PropertyType = Enumerations.PropertyTypeEnum.Persisted, _
+	.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 	.Caption = "Caption",  _
 	.IsValueType = True, _
 	.IsRequired = True, _
 	.IsNumberGeneratedUpfront = False, _
 	.Unicode = False, _
 	.TypeRef = "varchar", _
-	.AccessModifier = Enumerations.AccessModifiers.Global, _
+	.AccessModifier = Enumerations.AccessModifiers.Public, _
 	.MaxLength = 30 _
 }
 
@@ -283,13 +283,13 @@ Namespace CustomerInfo
 	.Name = "LineNumber", _
 	.ColumnName = "LINE_NO", _
 	.Type = GetType(Integer), _
-	.PropertyType = Enumerations.PropertyTypeEnum.Persisted, _
+	.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 	.Caption = "Line",  _
 	.IsValueType = True, _
 	.IsNumberGeneratedUpfront = False, _
 	.Unicode = False, _
 	.TypeRef = "numeric", _
-	.AccessModifier = Enumerations.AccessModifiers.Global, _
+	.AccessModifier = Enumerations.AccessModifiers.Public, _
 	.MinValue = -99, _
 	.MaxValue = 99 _
 }
@@ -302,13 +302,13 @@ Namespace CustomerInfo
 	.Name = "Position", _
 	.ColumnName = "POSITION", _
 	.Type = GetType(Integer), _
-	.PropertyType = Enumerations.PropertyTypeEnum.Persisted, _
+	.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 	.Caption = "Position",  _
 	.IsValueType = True, _
 	.IsNumberGeneratedUpfront = False, _
 	.Unicode = False, _
 	.TypeRef = "numeric", _
-	.AccessModifier = Enumerations.AccessModifiers.Global, _
+	.AccessModifier = Enumerations.AccessModifiers.Public, _
 	.MinValue = -99, _
 	.MaxValue = 99 _
 }
@@ -323,13 +323,13 @@ Namespace CustomerInfo
 	.Name = "Delimiter", _
 	.ColumnName = "DELIMITER", _
 	.Type = GetType(String), _
-	.PropertyType = Enumerations.PropertyTypeEnum.Persisted, _
+	.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 	.Caption = "Delimiter",  _
 	.IsValueType = True, _
 	.IsNumberGeneratedUpfront = False, _
 	.Unicode = False, _
 	.TypeRef = "varchar", _
-	.AccessModifier = Enumerations.AccessModifiers.Global, _
+	.AccessModifier = Enumerations.AccessModifiers.Public, _
 	.MaxLength = 3 _
 }
 
@@ -341,13 +341,13 @@ Namespace CustomerInfo
 	.Name = "Prefix", _
 	.ColumnName = "PREFIX", _
 	.Type = GetType(String), _
-	.PropertyType = Enumerations.PropertyTypeEnum.Persisted, _
+	.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 	.Caption = "Prefix",  _
 	.IsValueType = True, _
 	.IsNumberGeneratedUpfront = False, _
 	.Unicode = False, _
 	.TypeRef = "varchar", _
-	.AccessModifier = Enumerations.AccessModifiers.Global, _
+	.AccessModifier = Enumerations.AccessModifiers.Public, _
 	.MaxLength = 15 _
 }
 
@@ -360,13 +360,13 @@ Namespace CustomerInfo
 	.Name = "ScreenFlag", _
 	.ColumnName = "SCREEN_FLAG", _
 	.Type = GetType(Boolean), _
-	.PropertyType = Enumerations.PropertyTypeEnum.Persisted, _
+	.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 	.Caption = "Screen",  _
 	.IsValueType = True, _
 	.IsNumberGeneratedUpfront = False, _
 	.Unicode = False, _
 	.TypeRef = "YES_NO", _
-	.AccessModifier = Enumerations.AccessModifiers.Global _
+	.AccessModifier = Enumerations.AccessModifiers.Public _
 }
 
 			objSchema.Add(objScreenFlag)
@@ -377,13 +377,13 @@ Namespace CustomerInfo
 	.Name = "LabelFlag", _
 	.ColumnName = "LABEL_FLAG", _
 	.Type = GetType(Boolean), _
-	.PropertyType = Enumerations.PropertyTypeEnum.Persisted, _
+	.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 	.Caption = "Label",  _
 	.IsValueType = True, _
 	.IsNumberGeneratedUpfront = False, _
 	.Unicode = False, _
 	.TypeRef = "YES_NO", _
-	.AccessModifier = Enumerations.AccessModifiers.Global _
+	.AccessModifier = Enumerations.AccessModifiers.Public _
 }
 
 			objSchema.Add(objLabelFlag)
@@ -394,13 +394,13 @@ Namespace CustomerInfo
 	.Name = "RequiredFlag", _
 	.ColumnName = "REQUIRED_FLAG", _
 	.Type = GetType(Boolean), _
-	.PropertyType = Enumerations.PropertyTypeEnum.Persisted, _
+	.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 	.Caption = "Required",  _
 	.IsValueType = True, _
 	.IsNumberGeneratedUpfront = False, _
 	.Unicode = False, _
 	.TypeRef = "YES_NO", _
-	.AccessModifier = Enumerations.AccessModifiers.Global _
+	.AccessModifier = Enumerations.AccessModifiers.Public _
 }
 
 			objSchema.Add(objRequiredFlag)
@@ -412,13 +412,13 @@ Namespace CustomerInfo
 	.Name = "MaxLength", _
 	.ColumnName = "MAX_LENGTH", _
 	.Type = GetType(Integer), _
-	.PropertyType = Enumerations.PropertyTypeEnum.Persisted, _
+	.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 	.Caption = "Max Length",  _
 	.IsValueType = True, _
 	.IsNumberGeneratedUpfront = False, _
 	.Unicode = False, _
 	.TypeRef = "numeric", _
-	.AccessModifier = Enumerations.AccessModifiers.Global, _
+	.AccessModifier = Enumerations.AccessModifiers.Public, _
 	.MinValue = -999, _
 	.MaxValue = 999 _
 }
@@ -433,14 +433,14 @@ Namespace CustomerInfo
 	.Name = "AddedBy", _
 	.ColumnName = "ADDOPER", _
 	.Type = GetType(String), _
-	.PropertyType = Enumerations.PropertyTypeEnum.Persisted, _
+	.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 	.Caption = "Added by",  _
 	.IsValueType = True, _
 	.IsRequired = True, _
 	.IsNumberGeneratedUpfront = False, _
 	.Unicode = False, _
 	.TypeRef = "USER_ID", _
-	.AccessModifier = Enumerations.AccessModifiers.Global, _
+	.AccessModifier = Enumerations.AccessModifiers.Public, _
 	.MaxLength = 20 _
 }
 
@@ -452,13 +452,13 @@ Namespace CustomerInfo
 	.Name = "AddedOn", _
 	.ColumnName = "ADDDATE", _
 	.Type = GetType(Date), _
-	.PropertyType = Enumerations.PropertyTypeEnum.Persisted, _
+	.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 	.Caption = "Added on",  _
 	.IsValueType = True, _
 	.IsNumberGeneratedUpfront = False, _
 	.Unicode = False, _
 	.TypeRef = "datetime", _
-	.AccessModifier = Enumerations.AccessModifiers.Global _
+	.AccessModifier = Enumerations.AccessModifiers.Public _
 }
 
 			objSchema.Add(objAddedOn)
@@ -469,13 +469,13 @@ Namespace CustomerInfo
 	.Name = "ChangedBy", _
 	.ColumnName = "MODOPER", _
 	.Type = GetType(String), _
-	.PropertyType = Enumerations.PropertyTypeEnum.Persisted, _
+	.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 	.Caption = "Modified by",  _
 	.IsValueType = True, _
 	.IsNumberGeneratedUpfront = False, _
 	.Unicode = False, _
 	.TypeRef = "USER_ID", _
-	.AccessModifier = Enumerations.AccessModifiers.Global, _
+	.AccessModifier = Enumerations.AccessModifiers.Public, _
 	.MaxLength = 20 _
 }
 
@@ -487,13 +487,13 @@ Namespace CustomerInfo
 	.Name = "ChangedOn", _
 	.ColumnName = "MODDATE", _
 	.Type = GetType(Date), _
-	.PropertyType = Enumerations.PropertyTypeEnum.Persisted, _
+	.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 	.Caption = "Modified on",  _
 	.IsValueType = True, _
 	.IsNumberGeneratedUpfront = False, _
 	.Unicode = False, _
 	.TypeRef = "datetime", _
-	.AccessModifier = Enumerations.AccessModifiers.Global _
+	.AccessModifier = Enumerations.AccessModifiers.Public _
 }
 
 			objSchema.Add(objChangedOn)
@@ -506,13 +506,13 @@ Namespace CustomerInfo
 	.Name = "ConcurrencyId", _
 	.ColumnName = "CONCURRENCY_ID", _
 	.Type = GetType(Long), _
-	.PropertyType = Enumerations.PropertyTypeEnum.Persisted, _
+	.PropertyType = Enumerations.PropertyTypeEnum.Value, _
 	.Caption = "Concurrency ID",  _
 	.IsValueType = True, _
 	.IsNumberGeneratedUpfront = False, _
 	.Unicode = False, _
 	.TypeRef = "CONCURRENCY_ID", _
-	.AccessModifier = Enumerations.AccessModifiers.Global, _
+	.AccessModifier = Enumerations.AccessModifiers.Public, _
 	.MinValue = 0, _
 	.MaxValue = 999999999999 _
 }

@@ -42,7 +42,7 @@ Namespace CustomerInfo
             If (MyBase.Name.Length = 0) Then
                 MyBase.Name = "CustomerAddressDetails"
             End If
-            MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerNameSpace
+            MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo
             ' _List and _Item hold the declared types, while _ListType and _ItemType hold what
             ' App.GetAPITypeForInterface returns for them. InitializeSchema and
             ' PropertyDescriptors depend on these values.
@@ -205,7 +205,7 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Customer ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -233,7 +233,7 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -256,7 +256,7 @@ Namespace CustomerInfo
                 .Name = "CustomerAddressId"
                 .ColumnName = "CUS_ADDRESS_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Address ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -279,7 +279,7 @@ Namespace CustomerInfo
                 .Name = "PrioritySeq"
                 .ColumnName = "PRIORITY_SEQ"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Address Priority"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -298,7 +298,7 @@ Namespace CustomerInfo
                 .Name = "LabelName"
                 .ColumnName = "LABEL_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Name"
                 .IsValueType = True
                 .IsRequired = True
@@ -318,7 +318,7 @@ Namespace CustomerInfo
                 .Name = "CompanyName"
                 .ColumnName = "COMPANY_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Company"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -337,7 +337,7 @@ Namespace CustomerInfo
                 .Name = "AttentionLine"
                 .ColumnName = "ATTENTION_LINE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Attention Line"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -354,7 +354,7 @@ Namespace CustomerInfo
                 .Name = "PersonalLine"
                 .ColumnName = "PERSONAL_LINE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Personal Line"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -371,7 +371,7 @@ Namespace CustomerInfo
                 .Name = "JobTitle"
                 .ColumnName = "JOB_TITLE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Job Title"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -387,7 +387,7 @@ Namespace CustomerInfo
                 .Name = "MailStop"
                 .ColumnName = "MAIL_STOP"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Mail Stop"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -403,7 +403,7 @@ Namespace CustomerInfo
                 .Name = "FormattedDetail"
                 .ColumnName = "FORMATTED_DETAIL"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Formatted Detail"
                 .IsValueType = True
                 .IsRequired = True
@@ -424,7 +424,7 @@ Namespace CustomerInfo
                 .Name = "APFlag"
                 .ColumnName = "AP_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Accounts Payable"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -442,7 +442,7 @@ Namespace CustomerInfo
                 .Name = "ShipToFlag"
                 .ColumnName = "SHIP_TO_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Ship-To Address"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -459,7 +459,7 @@ Namespace CustomerInfo
                 .Name = "BillToFlag"
                 .ColumnName = "BILL_TO_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Bill-To Address"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -476,7 +476,7 @@ Namespace CustomerInfo
                 .Name = "DirectoryFlag"
                 .ColumnName = "DIRECTORY_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Add to Directory"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -493,7 +493,7 @@ Namespace CustomerInfo
                 .Name = "ConfidentialFlag"
                 .ColumnName = "CONFIDENTIAL_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Confidential"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -510,7 +510,7 @@ Namespace CustomerInfo
                 .Name = "DirectoryPriority"
                 .ColumnName = "DIRECTORY_PRIORITY"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Directory Priority"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -530,7 +530,7 @@ Namespace CustomerInfo
                 .Name = "AddressStatusChangeDate"
                 .ColumnName = "ADDRESS_STATUS_CHANGE_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Status Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -545,7 +545,7 @@ Namespace CustomerInfo
                 .Name = "RecurFlag"
                 .ColumnName = "RECUR_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Recurring Address"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -561,7 +561,7 @@ Namespace CustomerInfo
                 .Name = "SeasonalStartDate"
                 .ColumnName = "SEASONAL_START_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Seasonal Begin"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -577,7 +577,7 @@ Namespace CustomerInfo
                 .Name = "SeasonalEndDate"
                 .ColumnName = "SEASONAL_END_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Seasonal End"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -593,7 +593,7 @@ Namespace CustomerInfo
                 .Name = "OneTimeUseFlag"
                 .ColumnName = "ONE_TIME_USE_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "One Time Use"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -608,7 +608,7 @@ Namespace CustomerInfo
                 .Name = "OneTimeUseOrderNumber"
                 .ColumnName = "ONE_TIME_USE_ORDER_NO"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "One Time Order Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -627,7 +627,7 @@ Namespace CustomerInfo
                 ' property names, so the mapping relies on ColumnName, not on the property Name.
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required, while ChangedBy, AddedOn and ChangedOn are not.
@@ -645,7 +645,7 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -660,7 +660,7 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -676,7 +676,7 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -691,7 +691,7 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -710,7 +710,7 @@ Namespace CustomerInfo
                 .Name = "AttentionMasterCustomer"
                 .ColumnName = "ATTENTION_MAST_CUST"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Attention Customer ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -727,7 +727,7 @@ Namespace CustomerInfo
                 .Name = "AttentionSubCustomer"
                 .ColumnName = "ATTENTION_SUB_CUST"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -745,7 +745,7 @@ Namespace CustomerInfo
                 .Name = "CompanyMasterCustomer"
                 .ColumnName = "COMPANY_MAST_CUST"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Company ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -762,7 +762,7 @@ Namespace CustomerInfo
                 .Name = "CompanySubCustomer"
                 .ColumnName = "COMPANY_SUB_CUST"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -779,7 +779,7 @@ Namespace CustomerInfo
                 .Name = "ManualBadStatusFlag"
                 .ColumnName = "MANUAL_BAD_STATUS_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "One Time Use"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -795,7 +795,7 @@ Namespace CustomerInfo
                 .Name = "WebMobileDirectory"
                 .ColumnName = "WEB_MOBILE_DIRECTORY_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Web Mobile Directory"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -817,7 +817,7 @@ Namespace CustomerInfo
                 .Name = "AddressTypeCode"
                 .ColumnName = "ADDRESS_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Address Type"
                 .IsValueType = True
                 .IsRequired = True
@@ -841,7 +841,7 @@ Namespace CustomerInfo
                 .Name = "AddressStatusCode"
                 .ColumnName = "ADDRESS_STATUS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Address Status"
                 .IsValueType = True
                 .IsRequired = True
@@ -860,7 +860,7 @@ Namespace CustomerInfo
             With prop_AddressLabel
                 .Name = "AddressLabel"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Address Label"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -871,7 +871,7 @@ Namespace CustomerInfo
             With prop_AddressLabelWithAddressID
                 .Name = "AddressLabelWithAddressID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Address Label With Address ID"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -882,7 +882,7 @@ Namespace CustomerInfo
             With prop_AddressLabelWithHTMLLineBrakes
                 .Name = "AddressLabelWithHTMLLineBrakes"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Address Label"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -893,7 +893,7 @@ Namespace CustomerInfo
             With prop_AddressLabelWithoutAddressTypeCode
                 .Name = "AddressLabelWithoutAddressTypeCode"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Address Label"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -904,7 +904,7 @@ Namespace CustomerInfo
             With prop_AddressLabelWithoutAddressTypeCodeAndStreet
                 .Name = "AddressLabelWithoutAddressTypeCodeAndStreet"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "AddressLabelWithoutAddressTypeCodeAndStreet"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -916,7 +916,7 @@ Namespace CustomerInfo
             With prop_AddressTypeCodeList
                 .Name = "AddressTypeCodeList"
                 .Type = GetType(Milerel.API.Core.ICodeItemList)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
             End With
@@ -926,7 +926,7 @@ Namespace CustomerInfo
             With prop_CreateRelationshipFlag
                 .Name = "CreateRelationshipFlag"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Create Employee/Employer Relationship"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -938,7 +938,7 @@ Namespace CustomerInfo
             With prop_IsAddressLinked
                 .Name = "IsAddressLinked"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Is Address Linked"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -949,7 +949,7 @@ Namespace CustomerInfo
             With prop_OldPrimaryAddressId
                 .Name = "OldPrimaryAddressId"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
             End With
@@ -959,7 +959,7 @@ Namespace CustomerInfo
             With prop_OldPrimaryAddressTypeCode
                 .Name = "OldPrimaryAddressTypeCode"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
             End With
@@ -969,7 +969,7 @@ Namespace CustomerInfo
             With prop_ShowOrdesToPropagateAddress
                 .Name = "ShowOrdesToPropagateAddress"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
             End With
@@ -982,7 +982,7 @@ Namespace CustomerInfo
             With prop_Address
                 .Name = "Address"
                 .Type = GetType(Milerel.API.Generated.CustomerInfo.CustomerAddress)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Relationship
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Address"
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
@@ -992,7 +992,7 @@ Namespace CustomerInfo
                 .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
                 ' ParentToChild means the value flows from this detail into the related record:
                 ' CustomerAddressId here fills CustomerAddressId there.
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("CustomerAddressId", "CustomerAddressId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("CustomerAddressId", "CustomerAddressId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             oSchema.Add(prop_Address)
 
@@ -1000,14 +1000,14 @@ Namespace CustomerInfo
             With prop_Addresses
                 .Name = "Addresses"
                 .Type = GetType(Milerel.API.Generated.CustomerInfo.CustomerAddresses)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Relationship
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.CustomerAddresses)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
                 .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("CustomerAddressId", "CustomerAddressId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("CustomerAddressId", "CustomerAddressId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             oSchema.Add(prop_Addresses)
 
@@ -1015,7 +1015,7 @@ Namespace CustomerInfo
             With prop_AttentionCustomer
                 .Name = "AttentionCustomer"
                 .Type = GetType(Milerel.API.Generated.CustomerInfo.Customer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Relationship
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Attention Customer"
                 .IsValueType = False
                 ' AttentionCustomer is Protected, while CompanyCustomer and CustomerInformation,
@@ -1028,8 +1028,8 @@ Namespace CustomerInfo
                 ' The field names differ on the two sides of the join: AttentionSubCustomer maps
                 ' to SubCustomerId and AttentionMasterCustomer maps to MasterCustomerId on
                 ' Customer. Both pairs are needed to identify a single customer.
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("AttentionSubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("AttentionMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("AttentionSubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("AttentionMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             oSchema.Add(prop_AttentionCustomer)
 
@@ -1037,7 +1037,7 @@ Namespace CustomerInfo
             With prop_CompanyCustomer
                 .Name = "CompanyCustomer"
                 .Type = GetType(Milerel.API.Generated.CustomerInfo.Customer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Relationship
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Company Customer"
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
@@ -1047,8 +1047,8 @@ Namespace CustomerInfo
                 .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToOne
                 ' Same two-part customer join as AttentionCustomer, but it uses the
                 ' CompanySubCustomer and CompanyMasterCustomer fields.
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("CompanySubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("CompanyMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("CompanySubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("CompanyMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             oSchema.Add(prop_CompanyCustomer)
 
@@ -1056,7 +1056,7 @@ Namespace CustomerInfo
             With prop_CustomerInformation
                 .Name = "CustomerInformation"
                 .Type = GetType(Milerel.API.Generated.CustomerInfo.Customer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Relationship
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Customer Information"
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
@@ -1066,8 +1066,8 @@ Namespace CustomerInfo
                 .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToOne
                 ' Joins on this record's own MasterCustomerId and SubCustomerId, so it reaches the
                 ' owning customer, not the attention or company customer.
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             oSchema.Add(prop_CustomerInformation)
 
@@ -1077,17 +1077,17 @@ Namespace CustomerInfo
             With prop_Histories
                 .Name = "Histories"
                 .Type = GetType(Milerel.API.Generated.CustomerInfo.CustomerAddressHistories)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Relationship
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.CustomerAddressHistories)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
                 .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("AddressTypeCode", "AddressTypeCode", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("CustomerAddressId", "CustomerAddressId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("AddressTypeCode", "AddressTypeCode", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("CustomerAddressId", "CustomerAddressId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             oSchema.Add(prop_Histories)
 

@@ -264,7 +264,7 @@ Namespace CustomerInfo
                 .Name = "CustomerAddressHistoryId"
                 .ColumnName = "CUS_ADDRESS_HISTORY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Address History ID"
                 ' The id is auto-numbered and not generated upfront, so a new record does not
                 ' carry its final id until the numbering assigns it. It is the only key part
@@ -276,7 +276,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' 999999999999 is twelve nines, so the declared range is 0 to 999,999,999,999.
                 ' That is far inside the Int64 range, so the limit comes from this schema rather
@@ -290,14 +290,14 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer ID"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 ' The maximum length is read from the cached application parameter
                 ' CUSTOMER_ID_LENGTH in subsystem CUS each time the schema is built. Changing that
                 ' parameter changes the limit without a code change. Under Option Strict Off the
@@ -312,14 +312,14 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' Sub IDs are limited to 0 through 999, that is, at most three digits.
                 .MaxValue = 999
@@ -331,14 +331,14 @@ Namespace CustomerInfo
                 .Name = "CustomerAddressId"
                 .ColumnName = "CUS_ADDRESS_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Address ID"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999999999999
             End With
@@ -349,13 +349,13 @@ Namespace CustomerInfo
                 .Name = "NewAddress1"
                 .ColumnName = "NEW_ADDRESS_1"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New Address 1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 ' The New and Old address fields come in matching pairs with equal maximum
                 ' lengths: 80 for address lines, mail stop, name, company, attention, personal
                 ' line and job title; 40 for city, state, country description and county; 15 for
@@ -370,13 +370,13 @@ Namespace CustomerInfo
                 .Name = "NewAddress2"
                 .ColumnName = "NEW_ADDRESS_2"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New Address 2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objNewAddress2)
@@ -386,13 +386,13 @@ Namespace CustomerInfo
                 .Name = "NewAddress3"
                 .ColumnName = "NEW_ADDRESS_3"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New Address 3"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objNewAddress3)
@@ -402,13 +402,13 @@ Namespace CustomerInfo
                 .Name = "NewAddress4"
                 .ColumnName = "NEW_ADDRESS_4"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New Address 4"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objNewAddress4)
@@ -418,13 +418,13 @@ Namespace CustomerInfo
                 .Name = "NewCity"
                 .ColumnName = "NEW_CITY"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New City"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_CITY"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 40
             End With
             m_Schema.Add(objNewCity)
@@ -434,13 +434,13 @@ Namespace CustomerInfo
                 .Name = "NewState"
                 .ColumnName = "NEW_STATE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New State"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 40
             End With
             m_Schema.Add(objNewState)
@@ -450,13 +450,13 @@ Namespace CustomerInfo
                 .Name = "NewPostalCode"
                 .ColumnName = "NEW_POSTAL_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New Postal Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 15
             End With
             m_Schema.Add(objNewPostalCode)
@@ -466,13 +466,13 @@ Namespace CustomerInfo
                 .Name = "NewMailStop"
                 .ColumnName = "NEW_MAIL_STOP"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New Mail Stop"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objNewMailStop)
@@ -482,13 +482,13 @@ Namespace CustomerInfo
                 .Name = "NewCountryCode"
                 .ColumnName = "NEW_COUNTRY_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New Country"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COUNTRY_CODE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 5
             End With
             m_Schema.Add(objNewCountryCode)
@@ -498,13 +498,13 @@ Namespace CustomerInfo
                 .Name = "NewCountryDescription"
                 .ColumnName = "NEW_COUNTRY_DESCR"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 40
             End With
             m_Schema.Add(objNewCountryDescription)
@@ -514,13 +514,13 @@ Namespace CustomerInfo
                 .Name = "NewCounty"
                 .ColumnName = "NEW_COUNTY"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New County"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 40
             End With
             m_Schema.Add(objNewCounty)
@@ -530,13 +530,13 @@ Namespace CustomerInfo
                 .Name = "NewAddressLabel"
                 .ColumnName = "NEW_ADDRESS_LABEL"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New Address Label"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 600
             End With
             m_Schema.Add(objNewAddressLabel)
@@ -546,13 +546,13 @@ Namespace CustomerInfo
                 .Name = "NewLabelName"
                 .ColumnName = "NEW_LABEL_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objNewLabelName)
@@ -562,13 +562,13 @@ Namespace CustomerInfo
                 .Name = "NewCompanyName"
                 .ColumnName = "NEW_COMPANY_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New Company"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objNewCompanyName)
@@ -578,13 +578,13 @@ Namespace CustomerInfo
                 .Name = "NewAttentionLine"
                 .ColumnName = "NEW_ATTENTION_LINE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New Attention Line"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objNewAttentionLine)
@@ -594,13 +594,13 @@ Namespace CustomerInfo
                 .Name = "NewPersonalLine"
                 .ColumnName = "NEW_PERSONAL_LINE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New Personal Line"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objNewPersonalLine)
@@ -610,13 +610,13 @@ Namespace CustomerInfo
                 .Name = "NewJobTitle"
                 .ColumnName = "NEW_JOB_TITLE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New Job Title"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objNewJobTitle)
@@ -626,13 +626,13 @@ Namespace CustomerInfo
                 .Name = "OldAddress1"
                 .ColumnName = "OLD_ADDRESS_1"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old Address 1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objOldAddress1)
@@ -642,13 +642,13 @@ Namespace CustomerInfo
                 .Name = "OldAddress2"
                 .ColumnName = "OLD_ADDRESS_2"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old Address 2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objOldAddress2)
@@ -658,13 +658,13 @@ Namespace CustomerInfo
                 .Name = "OldAddress3"
                 .ColumnName = "OLD_ADDRESS_3"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old Address 3"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objOldAddress3)
@@ -674,13 +674,13 @@ Namespace CustomerInfo
                 .Name = "OldAddress4"
                 .ColumnName = "OLD_ADDRESS_4"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old Address 4"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objOldAddress4)
@@ -690,13 +690,13 @@ Namespace CustomerInfo
                 .Name = "OldCity"
                 .ColumnName = "OLD_CITY"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old City"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_CITY"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 40
             End With
             m_Schema.Add(objOldCity)
@@ -706,13 +706,13 @@ Namespace CustomerInfo
                 .Name = "OldState"
                 .ColumnName = "OLD_STATE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old State"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 40
             End With
             m_Schema.Add(objOldState)
@@ -722,13 +722,13 @@ Namespace CustomerInfo
                 .Name = "OldPostalCode"
                 .ColumnName = "OLD_POSTAL_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old Postal Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "POSTAL_CODE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 15
             End With
             m_Schema.Add(objOldPostalCode)
@@ -738,13 +738,13 @@ Namespace CustomerInfo
                 .Name = "OldMailStop"
                 .ColumnName = "OLD_MAIL_STOP"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old Mail Stop"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objOldMailStop)
@@ -754,13 +754,13 @@ Namespace CustomerInfo
                 .Name = "OldCountryCode"
                 .ColumnName = "OLD_COUNTRY_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old Country"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COUNTRY_CODE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 5
             End With
             m_Schema.Add(objOldCountryCode)
@@ -770,13 +770,13 @@ Namespace CustomerInfo
                 .Name = "OldCountryDescription"
                 .ColumnName = "OLD_COUNTRY_DESCR"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 40
             End With
             m_Schema.Add(objOldCountryDescription)
@@ -786,13 +786,13 @@ Namespace CustomerInfo
                 .Name = "OldCounty"
                 .ColumnName = "OLD_COUNTY"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old County"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 40
             End With
             m_Schema.Add(objOldCounty)
@@ -802,13 +802,13 @@ Namespace CustomerInfo
                 .Name = "OldAddressLabel"
                 .ColumnName = "OLD_ADDRESS_LABEL"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old Address Label"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 600
             End With
             m_Schema.Add(objOldAddressLabel)
@@ -818,13 +818,13 @@ Namespace CustomerInfo
                 .Name = "OldLabelName"
                 .ColumnName = "OLD_LABEL_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objOldLabelName)
@@ -834,13 +834,13 @@ Namespace CustomerInfo
                 .Name = "OldCompanyName"
                 .ColumnName = "OLD_COMPANY_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old Company"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objOldCompanyName)
@@ -850,13 +850,13 @@ Namespace CustomerInfo
                 .Name = "OldAttentionLine"
                 .ColumnName = "OLD_ATTENTION_LINE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old Attention Line"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objOldAttentionLine)
@@ -869,13 +869,13 @@ Namespace CustomerInfo
                 .Name = "OldPesonalLine"
                 .ColumnName = "OLD_PESONAL_LINE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old Personal Line"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objOldPesonalLine)
@@ -885,13 +885,13 @@ Namespace CustomerInfo
                 .Name = "OldJobTitle"
                 .ColumnName = "OLD_JOB_TITLE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old Job Title"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             m_Schema.Add(objOldJobTitle)
@@ -901,7 +901,7 @@ Namespace CustomerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' Among the audit fields only AddedBy is marked required. AddedOn, ChangedBy and
@@ -910,7 +910,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             m_Schema.Add(objAddedBy)
@@ -920,13 +920,13 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
             End With
             m_Schema.Add(objAddedOn)
 
@@ -935,13 +935,13 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             m_Schema.Add(objChangedBy)
@@ -951,13 +951,13 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
             End With
             m_Schema.Add(objChangedOn)
 
@@ -966,13 +966,13 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' The concurrency id uses the same 0 to 999,999,999,999 range as the other numeric
                 ' ids. It is not marked required and is not part of the key.
@@ -990,7 +990,7 @@ Namespace CustomerInfo
                 .Name = "AddressTypeCode"
                 .ColumnName = "ADDRESS_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Address Type"
                 .IsValueType = True
                 ' Only this address type code is marked required. The New and Old type and status
@@ -998,7 +998,7 @@ Namespace CustomerInfo
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
                 .Parameters.Add(New CodeParameter("Type", "ADDRESS_TYPE", False))
             End With
@@ -1011,12 +1011,12 @@ Namespace CustomerInfo
                 .Name = "NewAddressTypeCode"
                 .ColumnName = "NEW_ADDRESS_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "New Address Type"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
                 .Parameters.Add(New CodeParameter("Type", "ADDRESS_TYPE", False))
             End With
@@ -1029,12 +1029,12 @@ Namespace CustomerInfo
                 .Name = "NewAddressStatusCode"
                 .ColumnName = "NEW_ADDRESS_STATUS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "New Address Status"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
                 .Parameters.Add(New CodeParameter("Type", "ADDRESS_STATUS", False))
             End With
@@ -1047,12 +1047,12 @@ Namespace CustomerInfo
                 .Name = "OldAddressTypeCode"
                 .ColumnName = "OLD_ADDRESS_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Old Address Type"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
                 .Parameters.Add(New CodeParameter("Type", "ADDRESS_TYPE", False))
             End With
@@ -1065,12 +1065,12 @@ Namespace CustomerInfo
                 .Name = "OldAddressStatusCode"
                 .ColumnName = "OLD_ADDRESS_STATUS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Old Address Status"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
                 .Parameters.Add(New CodeParameter("Type", "ADDRESS_STATUS", False))
             End With
@@ -1083,10 +1083,10 @@ Namespace CustomerInfo
                 ' length limit.
                 .Name = "NewFormattedAddress"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "New Formatted Address"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
             End With
             m_Schema.Add(objNewFormattedAddress)
 
@@ -1095,10 +1095,10 @@ Namespace CustomerInfo
                 ' Same as NewFormattedAddress: there is no column mapping and no length limit.
                 .Name = "OldFormattedAddress"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.NormalProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Old Formatted Address"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
             End With
             m_Schema.Add(objOldFormattedAddress)
 
@@ -1106,9 +1106,9 @@ Namespace CustomerInfo
             With objApplicationEventDetails
                 .Name = "ApplicationEventDetails"
                 .Type = GetType(ApplicationInfo.ApplicationEventDetails)
-                .PropertyType = PropertyTypeEnum.ListProperty
+                .PropertyType = PropertyTypeEnum.List
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.EditableFromWithinAssembly
+                .AccessModifier = AccessModifiers.Public
                 ' Add relationship
                 With .Relationship
                     .TargetCollectionInterface = GetType(ApplicationInfo.ApplicationEventDetails)
@@ -1117,12 +1117,12 @@ Namespace CustomerInfo
                     .MaxOccurs = 0
                     ' This record is the parent of its event details, which are held in the
                     ' ApplicationEventDetails collection type named above.
-                    .RelationshipType = RelationshipTypeEnum.ParentOf
+                    .RelationshipType = RelationshipTypeEnum.Cascading
                     ' The pair links CustomerAddressHistoryId on this record to the property of
                     ' the same name on each event detail. Going by its name, the flag keeps the
                     ' value in step on both the collection side and the target side. Renaming the
                     ' id property on either side means updating the matching string here.
-                    .Add(New RelationshipPair("CustomerAddressHistoryId", "CustomerAddressHistoryId", True, ValuePropogationFlags.UpdateCollectionAndTarget))
+                    .Add(New RelationshipPair("CustomerAddressHistoryId", "CustomerAddressHistoryId", True, ValuePropogationFlags.Copy))
                 End With
             End With
             m_Schema.Add(objApplicationEventDetails)

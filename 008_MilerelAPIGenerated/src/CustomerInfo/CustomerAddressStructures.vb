@@ -240,7 +240,7 @@ Namespace CustomerInfo
                 .Name = "CountryCode"
                 .ColumnName = "COUNTRY_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.ValueType
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Country Code"
                 .IsValueType = True
                 ' CountryCode is the first part of the two-part key and FieldName is the second.
@@ -249,7 +249,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COUNTRY_CODE"
-                .AccessModifier = AccessModifiers.READONLY
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' CountryCode is limited to 5 characters, while FieldName, Caption and Delimiter
                 ' allow up to 8000.
@@ -264,14 +264,14 @@ Namespace CustomerInfo
                 .Name = "FieldName"
                 .ColumnName = "FIELD_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.ValueType
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Field Name"
                 .IsValueType = True
                 .KeyPosition = 2
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.READONLY
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -284,14 +284,14 @@ Namespace CustomerInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.ValueType
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Active Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.READONLY
+                .AccessModifier = AccessModifiers.Public
 
                 ' The YES_NO flags ActiveFlag, ScreenFlag, LabelFlag and RequiredFlag all default
                 ' to True.
@@ -307,13 +307,13 @@ Namespace CustomerInfo
                 .Name = "Caption"
                 .ColumnName = "CAPTION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.ValueType
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Caption"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.READONLY
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -326,14 +326,14 @@ Namespace CustomerInfo
                 .Name = "LineNumber"
                 .ColumnName = "LINE_NO"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.ValueType
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Line Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.READONLY
+                .AccessModifier = AccessModifiers.Public
 
                 .DefaultValue = 0
 
@@ -352,14 +352,14 @@ Namespace CustomerInfo
                 .Name = "Position"
                 .ColumnName = "POSITION"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.ValueType
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Position"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.READONLY
+                .AccessModifier = AccessModifiers.Public
 
                 .DefaultValue = 0
 
@@ -376,13 +376,13 @@ Namespace CustomerInfo
                 .Name = "Delimiter"
                 .ColumnName = "DELIMITER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.ValueType
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Delimiter"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.READONLY
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -395,14 +395,14 @@ Namespace CustomerInfo
                 .Name = "ScreenFlag"
                 .ColumnName = "SCREEN_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.ValueType
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Screen Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.READONLY
+                .AccessModifier = AccessModifiers.Public
 
                 .DefaultValue = True
 
@@ -416,14 +416,14 @@ Namespace CustomerInfo
                 .Name = "LabelFlag"
                 .ColumnName = "LABEL_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.ValueType
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Label Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.READONLY
+                .AccessModifier = AccessModifiers.Public
 
                 .DefaultValue = True
 
@@ -437,14 +437,14 @@ Namespace CustomerInfo
                 .Name = "RequiredFlag"
                 .ColumnName = "REQUIRED_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.ValueType
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Required Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.READONLY
+                .AccessModifier = AccessModifiers.Public
 
                 .DefaultValue = True
 
@@ -458,14 +458,14 @@ Namespace CustomerInfo
                 .Name = "MaxLength"
                 .ColumnName = "MAX_LENGTH"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.ValueType
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Max Length"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.READONLY
+                .AccessModifier = AccessModifiers.Public
 
                 .DefaultValue = 0
 
@@ -482,13 +482,13 @@ Namespace CustomerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.ValueType
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.READONLY
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' AddedBy and ChangedBy use the USER_ID type and hold up to 20 characters.
                 .MaxLength = 20
@@ -502,14 +502,14 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.ValueType
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.READONLY
+                .AccessModifier = AccessModifiers.Public
                 ' ServerDateTime is read once, when this schema is built, not each time a row is
                 ' added.
                 .DefaultValue = [Global].App.ServerDateTime
@@ -523,13 +523,13 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.ValueType
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.READONLY
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -542,7 +542,7 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.ValueType
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -550,7 +550,7 @@ Namespace CustomerInfo
 
                 ' Unlike AddedOn, ChangedOn has no default value.
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.READONLY
+                .AccessModifier = AccessModifiers.Public
             End With
             objTimssSchema.Add(objChangedOnProperty)
 
@@ -561,14 +561,14 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.ValueType
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.READONLY
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 ' 999999999999 has 12 digits and fits easily in a Long. The lower bound of 0 rules

@@ -58,7 +58,7 @@ Namespace CustomerInfo
             If (Me.Name.Length = 0) Then
                 Me.Name = "CustomerAddressViewList"
             End If
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.API
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ApplicationInfo
             ' The list and item types are set together here and read later by the schema and by
             ' the typed item lookups.
             _List = GetType(CustomerAddressViewList)
@@ -247,7 +247,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				' The maximum customer ID length is read from the cached CUS / CUSTOMER_ID_LENGTH
 				' application parameter each time the schema is built. CInt throws if that
@@ -269,7 +269,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				' SubCustomerId accepts -999 to 999, so negative values pass schema validation.
 				.MinValue = -999
 				.MaxValue = 999
@@ -289,7 +289,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				' The range is plus or minus 999,999,999,999, which is larger than Integer can
 				' hold, so this property and the Fill parameter are Long.
 				.MinValue = -999999999999L
@@ -311,7 +311,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "numeric"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = 0
 				.MaxValue = 99999
@@ -332,7 +332,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -349,7 +349,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "FULL_NAME"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 80
 			End With
@@ -366,7 +366,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ADDRESS_LINE"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 80
 			End With
@@ -383,7 +383,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ADDRESS_LINE"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 80
 			End With
@@ -400,7 +400,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ADDRESS_LINE"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 80
 			End With
@@ -417,7 +417,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ADDRESS_LINE"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 80
 			End With
@@ -434,7 +434,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -454,7 +454,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -471,7 +471,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -488,7 +488,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MaxLength = 8000
 			End With
 			schema.Add(FormattedCityStatePostalProp)
@@ -504,7 +504,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				' AP, Ship-To, Bill-To and Directory default to True. Confidential, Recur, One
 				' Time Use and Web Mobile Directory default to False.
 				.DefaultValue = True
@@ -522,7 +522,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = True
 			End With
 			schema.Add(ShipToFlagProp)
@@ -538,7 +538,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = True
 			End With
 			schema.Add(BillToFlagProp)
@@ -554,7 +554,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = True
 			End With
 			schema.Add(DirectoryFlagProp)
@@ -570,7 +570,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			schema.Add(ConfidentialFlagProp)
@@ -587,7 +587,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "numeric"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = 0
 				' DirectoryPriority is a required Decimal that defaults to 0 and accepts plus or
 				' minus 9,999,999,999.
@@ -607,7 +607,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 			End With
 			schema.Add(AddressStatusChangeDateProp)
 
@@ -622,7 +622,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			schema.Add(RecurFlagProp)
@@ -638,7 +638,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 			End With
 			schema.Add(SeasonalStartDateProp)
 
@@ -653,7 +653,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 			End With
 			schema.Add(SeasonalEndDateProp)
 
@@ -668,7 +668,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			schema.Add(OneTimeUseFlagProp)
@@ -684,7 +684,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORDER_NO"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				' One-time order numbers are limited to 10 characters.
 				.MaxLength = 10
@@ -702,7 +702,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ADDRESS_LINE"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 80
 			End With
@@ -719,7 +719,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ADDRESS_LINE"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 80
 			End With
@@ -736,7 +736,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ADDRESS_LINE"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 80
 			End With
@@ -753,7 +753,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ADDRESS_LINE"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 80
 			End With
@@ -770,7 +770,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ADDRESS_CITY"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 40
 			End With
@@ -787,7 +787,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ADDRESS_CITY"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 40
 			End With
@@ -804,7 +804,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "POSTAL_CODE"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 15
 			End With
@@ -823,7 +823,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COUNTRY_CODE"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 5
 			End With
@@ -840,7 +840,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -857,7 +857,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ADDRESS_CITY"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 40
 			End With
@@ -874,7 +874,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -891,7 +891,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -908,7 +908,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -925,7 +925,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -942,7 +942,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -959,7 +959,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -976,7 +976,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -993,7 +993,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -1010,7 +1010,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -1027,7 +1027,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			schema.Add(WebMobileDirectoryProp)
@@ -1048,7 +1048,7 @@ Namespace CustomerInfo
 				.KeyPosition = 4
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Type", "ADDRESS_TYPE", False))
 			End With
 			schema.Add(AddressTypeCodeProp)
@@ -1067,7 +1067,7 @@ Namespace CustomerInfo
 				.IsRequired = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Type", "ADDRESS_STATUS", False))
 			End With
 			schema.Add(AddressStatusCodeProp)
@@ -1086,7 +1086,7 @@ Namespace CustomerInfo
 				.IsValueType = true
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Type", "POSTAL_OVERRIDE", False))
 			End With
 			schema.Add(PostalOverrideCodeProp)
@@ -1103,7 +1103,7 @@ Namespace CustomerInfo
 				.IsValueType = true
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Type", "POSTAL_ERROR", False))
 			End With
 			schema.Add(PostalErrorCodeProp)
@@ -1115,18 +1115,18 @@ Namespace CustomerInfo
 				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Customer"
 				.IsValueType = False
-				.AccessModifier = AccessModifiers.HiddenByDefault
+				.AccessModifier = AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(Customers)
 				.Relationship.MinOccurs = 0
 				' MinOccurs 0 and MaxOccurs 1 mean an address has at most one related customer and
 				' may have none.
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Foreign
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' The link to Customer needs both SubCustomerId and MasterCustomerId because the
 				' pair together identifies a customer. Dropping either pair would match addresses
 				' to every sub customer under the same master ID.
-				.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Default))
-				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Default))
+				.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
 			End With
 			schema.Add(CustomerProp)
 			' The schema is registered only after every property has been added to it.

@@ -47,7 +47,7 @@ Namespace CustomerInfo
 			' A name passed to the constructor is kept; only an empty name is replaced with the
 			' default.
 			If Name.Length = 0 Then Name = "CustomerAddresses"
-			MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Customer
+			MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo
 			' Set _List before InitializeSchema runs, because the schema name falls back to
 			' _List.FullName there.
 			_List = GetType(CustomerAddresses)
@@ -238,7 +238,7 @@ Namespace CustomerInfo
 				.Name = "CustomerAddressId"
 				.ColumnName = "CUS_ADDRESS_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Address ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -263,7 +263,7 @@ Namespace CustomerInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Customer ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -287,7 +287,7 @@ Namespace CustomerInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -308,7 +308,7 @@ Namespace CustomerInfo
 				.Name = "Address1"
 				.ColumnName = "ADDRESS_1"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Address 1"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -329,7 +329,7 @@ Namespace CustomerInfo
 				.Name = "Address2"
 				.ColumnName = "ADDRESS_2"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Address 2"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -347,7 +347,7 @@ Namespace CustomerInfo
 				.Name = "Address3"
 				.ColumnName = "ADDRESS_3"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Address 3"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -365,7 +365,7 @@ Namespace CustomerInfo
 				.Name = "Address4"
 				.ColumnName = "ADDRESS_4"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Address 4"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -383,7 +383,7 @@ Namespace CustomerInfo
 				.Name = "City"
 				.ColumnName = "CITY"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "City"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -401,7 +401,7 @@ Namespace CustomerInfo
 				.Name = "State"
 				.ColumnName = "STATE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "State"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -419,7 +419,7 @@ Namespace CustomerInfo
 				.Name = "PostalCode"
 				.ColumnName = "POSTAL_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Postal Code"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -437,7 +437,7 @@ Namespace CustomerInfo
 				.Name = "CountryDescription"
 				.ColumnName = "COUNTRY_DESCR"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Description"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -455,7 +455,7 @@ Namespace CustomerInfo
 				.Name = "County"
 				.ColumnName = "COUNTY"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "County"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -473,7 +473,7 @@ Namespace CustomerInfo
 				.Name = "FormattedAddress"
 				.ColumnName = "FORMATTED_ADDRESS"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Formatted Address"
 				.IsValueType = True
 				' Flagged read-only on insert, so code creating a new address should not fill it.
@@ -496,7 +496,7 @@ Namespace CustomerInfo
 				.Name = "OneTimeUseFlag"
 				.ColumnName = "ONE_TIME_USE_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "One Time Use"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -512,7 +512,7 @@ Namespace CustomerInfo
 				.Name = "PostalCarrierRoute"
 				.ColumnName = "POSTAL_CARRIER_ROUTE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Postal Carrier Route"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -529,7 +529,7 @@ Namespace CustomerInfo
 				.Name = "PostalDeliveryPoint"
 				.ColumnName = "POSTAL_DELIVERY_POINT"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Delivery Point"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -546,7 +546,7 @@ Namespace CustomerInfo
 				.Name = "CongressionalDistrict"
 				.ColumnName = "CONGRESSIONAL_DISTRICT"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Congressional District"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -564,7 +564,7 @@ Namespace CustomerInfo
 				.Name = "SchoolDistrict"
 				.ColumnName = "SCHOOL_DISTRICT"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "School District"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -582,7 +582,7 @@ Namespace CustomerInfo
 				.Name = "CommissionDistrict"
 				.ColumnName = "COMMISSION_DISTRICT"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Commission District"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -599,7 +599,7 @@ Namespace CustomerInfo
 				.Name = "WardDistrict"
 				.ColumnName = "WARD_DISTRICT"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Ward District"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -617,7 +617,7 @@ Namespace CustomerInfo
 				.Name = "AssemblyDistrict"
 				.ColumnName = "ASSEMBLY_DISTRICT"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Assembly District"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
@@ -635,7 +635,7 @@ Namespace CustomerInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				.IsRequired = True
@@ -653,7 +653,7 @@ Namespace CustomerInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -669,7 +669,7 @@ Namespace CustomerInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -686,7 +686,7 @@ Namespace CustomerInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -702,7 +702,7 @@ Namespace CustomerInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -720,7 +720,7 @@ Namespace CustomerInfo
 				.Name = "ValidatedBy"
 				.ColumnName = "VALIDATED_BY"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Validated By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -737,7 +737,7 @@ Namespace CustomerInfo
 				.Name = "ValidatedOn"
 				.ColumnName = "VALIDATED_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Validated On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -753,7 +753,7 @@ Namespace CustomerInfo
 				.Name = "FIPSCountyNumber"
 				.ColumnName = "FIPS_COUNTY_NUMBER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "FIPS County Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -770,7 +770,7 @@ Namespace CustomerInfo
 				.Name = "USLotCode"
 				.ColumnName = "US_LOT_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "US Lot Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -787,7 +787,7 @@ Namespace CustomerInfo
 				.Name = "USLotSequence"
 				.ColumnName = "US_LOT_SEQUENCE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "US Lot Sequence"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -804,7 +804,7 @@ Namespace CustomerInfo
 				.Name = "USLotHex"
 				.ColumnName = "US_LOT_HEX"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "US Lot Hex"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -821,7 +821,7 @@ Namespace CustomerInfo
 				.Name = "DPVFootnoteCode"
 				.ColumnName = "DPV_FOOTNOTE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "DPV Footnote"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -838,7 +838,7 @@ Namespace CustomerInfo
 				.Name = "IsDefaultCountryCode"
 				.ColumnName = "IS_DEFAULT_COUNTRY_CODE_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Is Default Country Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -854,7 +854,7 @@ Namespace CustomerInfo
 				.Name = "Latitude"
 				.ColumnName = "LATITUDE"
 				.Type = GetType(Decimal)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Latitude"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -872,7 +872,7 @@ Namespace CustomerInfo
 				.Name = "Longitude"
 				.ColumnName = "LONGITUDE"
 				.Type = GetType(Decimal)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Longitude"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -893,7 +893,7 @@ Namespace CustomerInfo
 				' is Boolean. Callers compare the stored text, not a Boolean. DPVVacantFlag below
 				' is the same.
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "DPV Mail Can Be Delivered"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -909,7 +909,7 @@ Namespace CustomerInfo
 				.Name = "DPVVacantFlag"
 				.ColumnName = "DPV_VACANT_FLAG"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "DPV Vacant"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -925,7 +925,7 @@ Namespace CustomerInfo
 				.Name = "FormattedCityStatePostal"
 				.ColumnName = "FORMATTED_CITY_STATE_POSTAL"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Formatted City State Postal"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -1086,7 +1086,7 @@ Namespace CustomerInfo
 				' IsAddressValidationAutoRespond.
 				.Name = "AddressChangeDate"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Address Change Date"
 				.IsValueType = True
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
@@ -1098,7 +1098,7 @@ Namespace CustomerInfo
 			With objCanAddressFieldsBeMarkedRequiredPropertyInfo
 				.Name = "CanAddressFieldsBeMarkedRequired"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Can Address Fields Be Marked Required"
 				.IsValueType = True
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
@@ -1110,7 +1110,7 @@ Namespace CustomerInfo
 			With objCanEditPropertyInfo
 				.Name = "CanEdit"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Can Address Fields be modified"
 				.IsValueType = True
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
@@ -1124,7 +1124,7 @@ Namespace CustomerInfo
 			With objDPVFootnotePropertyInfo
 				.Name = "DPVFootnote"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "DPV Footnote"
 				.IsValueType = True
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
@@ -1136,7 +1136,7 @@ Namespace CustomerInfo
 			With objIsAddressValidatedPropertyInfo
 				.Name = "IsAddressValidated"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Is Address Validated"
 				.IsValueType = True
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
@@ -1149,7 +1149,7 @@ Namespace CustomerInfo
 			With objIsAddressValidationAutoRespondPropertyInfo
 				.Name = "IsAddressValidationAutoRespond"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Is Address Validation Auto Respond Set"
 				.IsValueType = True
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
@@ -1169,10 +1169,10 @@ Namespace CustomerInfo
 				.Relationship.TargetCollectionInterface = GetType(CustomerAddressStructures)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 0
-				.Relationship.RelationshipType = RelationshipTypeEnum.Any
+				.Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
 				' Structures are matched to the address by CountryCode alone, so changing the
 				' country changes which structures apply.
-				.Relationship.Add(New RelationshipPair("CountryCode", "CountryCode", True, ValuePropogationFlags.SkipEmptyValues))
+				.Relationship.Add(New RelationshipPair("CountryCode", "CountryCode", True, ValuePropogationFlags.Copy))
 			End With
 			objSchema.Add(objCustomerAddressStructuresPropertyInfo)
 
@@ -1190,7 +1190,7 @@ Namespace CustomerInfo
 				.Relationship.MaxOccurs = 0
 				' No relationship pair is added here, unlike CustomerAddressStructures, so no
 				' field of the address ties these structures to it.
-				.Relationship.RelationshipType = RelationshipTypeEnum.Any
+				.Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
 			End With
 			objSchema.Add(objCustomerAddressStructuresAllPropertyInfo)
 
@@ -1206,12 +1206,12 @@ Namespace CustomerInfo
 				.Relationship.TargetCollectionInterface = GetType(Customers)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = RelationshipTypeEnum.Any
+				.Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
 				' The customer is identified by MasterCustomerId and SubCustomerId together.
 				' MaxOccurs 1 limits this link to a single customer, while the other list links
 				' use 0.
-				.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.SkipEmptyValues))
-				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.SkipEmptyValues))
+				.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
 			End With
 			objSchema.Add(objCustomerInformationPropertyInfo)
 
@@ -1227,13 +1227,13 @@ Namespace CustomerInfo
 				.Relationship.TargetCollectionInterface = GetType(CustomerAddressDetails)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 0
-				.Relationship.RelationshipType = RelationshipTypeEnum.Any
-				.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", False, ValuePropogationFlags.SourceOnly))
+				.Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
+				.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", False, ValuePropogationFlags.Copy))
 				' Details are keyed by CustomerAddressId, the only pair in this link marked True
 				' with SkipEmptyValues. The customer id pairs on either side use False with
 				' SourceOnly instead.
-				.Relationship.Add(New RelationshipPair("CustomerAddressId", "CustomerAddressId", True, ValuePropogationFlags.SkipEmptyValues))
-				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", False, ValuePropogationFlags.SourceOnly))
+				.Relationship.Add(New RelationshipPair("CustomerAddressId", "CustomerAddressId", True, ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", False, ValuePropogationFlags.Copy))
 			End With
 			objSchema.Add(objDetailsPropertyInfo)
 

@@ -197,7 +197,7 @@ Public Class CustomerAlerts
 		pi = New Milerel.API.Core.IntegerValuePropertyInfo With {.Name = "SubCustomerId", _
 				   .ColumnName = "SUB_CUSTOMER_ID", _
 				   .Type = GetType(Integer), _
-				   .PropertyType = PropertyTypeEnum.RegularProperty, _
+				   .PropertyType = PropertyTypeEnum.Value, _
 				   .Caption = "Sub Customer Id", _
 				   .IsValueType = True, _
 				   .IsRequired = True, _
@@ -205,7 +205,7 @@ Public Class CustomerAlerts
 				   .IsNumberGeneratedUpfront = True, _
 				   .Unicode = False, _
 				   .TypeRef = "SUB_SEQUENCE", _
-				   .AccessModifier = AccessModifiers.[Public], _
+				   .AccessModifier = AccessModifiers.Public, _
 				   .MinValue = -999, _
 				   .MaxValue = 999 _
 				   }
@@ -218,7 +218,7 @@ Public Class CustomerAlerts
 		pi = New Milerel.API.Core.StringValuePropertyInfo With {.Name = "OrganizationId", _
 				   .ColumnName = "ORG_ID", _
 				   .Type = GetType(String), _
-				   .PropertyType = PropertyTypeEnum.RegularProperty, _
+				   .PropertyType = PropertyTypeEnum.Value, _
 				   .Caption = "Organization Id", _
 				   .IsValueType = True, _
 				   .IsRequired = True, _
@@ -226,7 +226,7 @@ Public Class CustomerAlerts
 				   .IsNumberGeneratedUpfront = False, _
 				   .Unicode = False, _
 				   .TypeRef = "ORG", _
-				   .AccessModifier = AccessModifiers.[Public], _
+				   .AccessModifier = AccessModifiers.Public, _
 				   .MinLength = 0, _
 				   .MaxLength = 8 _
 				   }
@@ -236,7 +236,7 @@ Public Class CustomerAlerts
 		pi = New Milerel.API.Core.StringValuePropertyInfo With {.Name = "OrganizationUnitId", _
 				   .ColumnName = "ORG_UNIT_ID", _
 				   .Type = GetType(String), _
-				   .PropertyType = PropertyTypeEnum.RegularProperty, _
+				   .PropertyType = PropertyTypeEnum.Value, _
 				   .Caption = "Organization Unit Id", _
 				   .IsValueType = True, _
 				   .IsRequired = True, _
@@ -244,7 +244,7 @@ Public Class CustomerAlerts
 				   .IsNumberGeneratedUpfront = False, _
 				   .Unicode = False, _
 				   .TypeRef = "ORG", _
-				   .AccessModifier = AccessModifiers.[Public], _
+				   .AccessModifier = AccessModifiers.Public, _
 				   .MinLength = 0, _
 				   .MaxLength = 8 _
 				   }
@@ -257,7 +257,7 @@ Public Class CustomerAlerts
 		pi = New Milerel.API.Core.StringValuePropertyInfo With {.Name = "MasterCustomerId", _
 				   .ColumnName = "MASTER_CUSTOMER_ID", _
 				   .Type = GetType(String), _
-				   .PropertyType = PropertyTypeEnum.RegularProperty, _
+				   .PropertyType = PropertyTypeEnum.Value, _
 				   .Caption = "Master Customer Id", _
 				   .IsValueType = True, _
 				   .IsRequired = True, _
@@ -265,7 +265,7 @@ Public Class CustomerAlerts
 				   .IsNumberGeneratedUpfront = False, _
 				   .Unicode = False, _
 				   .TypeRef = "CUSTOMER_ID", _
-				   .AccessModifier = AccessModifiers.[Public], _
+				   .AccessModifier = AccessModifiers.Public, _
 				   .MinLength = 0, _
 				   .MaxLength = Global.Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue	_
 				   }
@@ -276,13 +276,13 @@ Public Class CustomerAlerts
 		pi = New Milerel.API.Core.BooleanValuePropertyInfo With {.Name = "ActiveFlag", _
 				   .ColumnName = "ACTIVE_FLAG", _
 				   .Type = GetType(Boolean), _
-				   .PropertyType = PropertyTypeEnum.RegularProperty, _
+				   .PropertyType = PropertyTypeEnum.Value, _
 				   .Caption = "Active", _
 				   .IsValueType = True, _
 				   .IsNumberGeneratedUpfront = False, _
 				   .Unicode = False, _
 				   .TypeRef = "YES_NO", _
-				   .AccessModifier = AccessModifiers.[Public] _
+				   .AccessModifier = AccessModifiers.Public _
 				   }
 		schema.Add(pi)
 		pi = Nothing
@@ -290,14 +290,14 @@ Public Class CustomerAlerts
 		pi = New Milerel.API.Core.StringValuePropertyInfo With {.Name = "AlertMessage", _
 				   .ColumnName = "ALERT_MESSAGE", _
 				   .Type = GetType(String), _
-				   .PropertyType = PropertyTypeEnum.RegularProperty, _
+				   .PropertyType = PropertyTypeEnum.Value, _
 				   .Caption = "Alert Message", _
 				   .IsValueType = True, _
 				   .IsRequired = True, _
 				   .IsNumberGeneratedUpfront = False, _
 				   .Unicode = False, _
 				   .TypeRef = "COMMENTS_SHORT", _
-				   .AccessModifier = AccessModifiers.[Public], _
+				   .AccessModifier = AccessModifiers.Public, _
 				   .MinLength = 0, _
 				   .MaxLength = 100 _
 				   }
@@ -307,14 +307,14 @@ Public Class CustomerAlerts
 		pi = New Milerel.API.Core.StringValuePropertyInfo With {.Name = "AddedBy", _
 				   .ColumnName = "ADDOPER", _
 				   .Type = GetType(String), _
-				   .PropertyType = PropertyTypeEnum.RegularProperty, _
+				   .PropertyType = PropertyTypeEnum.Value, _
 				   .Caption = "Added By", _
 				   .IsValueType = True, _
 				   .IsRequired = True, _
 				   .IsNumberGeneratedUpfront = False, _
 				   .Unicode = False, _
 				   .TypeRef = "USER_ID", _
-				   .AccessModifier = AccessModifiers.[Public], _
+				   .AccessModifier = AccessModifiers.Public, _
 				   .MinLength = 0, _
 				   .MaxLength = 20 _
 				   }
@@ -324,14 +324,14 @@ Public Class CustomerAlerts
 		pi = New Milerel.API.Core.DateValuePropertyInfo With {.Name = "AddedOn", _
 				   .ColumnName = "ADDDATE", _
 				   .Type = GetType(Date), _
-				   .PropertyType = PropertyTypeEnum.RegularProperty, _
+				   .PropertyType = PropertyTypeEnum.Value, _
 				   .Caption = "Added On", _
 				   .IsValueType = True, _
 				   .IsRequired = True, _
 				   .IsNumberGeneratedUpfront = False, _
 				   .Unicode = False, _
 				   .TypeRef = "datetime", _
-				   .AccessModifier = AccessModifiers.[Public], _
+				   .AccessModifier = AccessModifiers.Public, _
 				   .DefaultValue = [Global].App.ServerDateTime _
 				   }
 		schema.Add(pi)
@@ -340,13 +340,13 @@ Public Class CustomerAlerts
 		pi = New Milerel.API.Core.StringValuePropertyInfo With {.Name = "ChangedBy", _
 				   .ColumnName = "MODOPER", _
 				   .Type = GetType(String), _
-				   .PropertyType = PropertyTypeEnum.RegularProperty, _
+				   .PropertyType = PropertyTypeEnum.Value, _
 				   .Caption = "Changed By", _
 				   .IsValueType = True, _
 				   .IsNumberGeneratedUpfront = False, _
 				   .Unicode = False, _
 				   .TypeRef = "USER_ID", _
-				   .AccessModifier = AccessModifiers.[Public], _
+				   .AccessModifier = AccessModifiers.Public, _
 				   .MinLength = 0, _
 				   .MaxLength = 20 _
 				   }
@@ -356,13 +356,13 @@ Public Class CustomerAlerts
 		pi = New Milerel.API.Core.DateValuePropertyInfo With {.Name = "ChangedOn", _
 				   .ColumnName = "MODDATE", _
 				   .Type = GetType(Date), _
-				   .PropertyType = PropertyTypeEnum.RegularProperty, _
+				   .PropertyType = PropertyTypeEnum.Value, _
 				   .Caption = "Changed On", _
 				   .IsValueType = True, _
 				   .IsNumberGeneratedUpfront = False, _
 				   .Unicode = False, _
 				   .TypeRef = "datetime", _
-				   .AccessModifier = AccessModifiers.[Public] _
+				   .AccessModifier = AccessModifiers.Public _
 				   }
 		schema.Add(pi)
 		pi = Nothing
@@ -372,14 +372,14 @@ Public Class CustomerAlerts
 		pi = New Milerel.API.Core.LongValuePropertyInfo With {.Name = "ConcurrencyId", _
 				   .ColumnName = "CONCURRENCY_ID", _
 				   .Type = GetType(Long), _
-				   .PropertyType = PropertyTypeEnum.RegularProperty, _
+				   .PropertyType = PropertyTypeEnum.Value, _
 				   .Caption = "Concurrency Id", _
 				   .IsValueType = True, _
 				   .IsRequired = True, _
 				   .IsNumberGeneratedUpfront = False, _
 				   .Unicode = False, _
 				   .TypeRef = "CONCURRENCY_ID", _
-				   .AccessModifier = AccessModifiers.[Public], _
+				   .AccessModifier = AccessModifiers.Public, _
 				   .DefaultValue = 0, _
 				   .MinValue = -999999999999, _
 				   .MaxValue = 999999999999 _

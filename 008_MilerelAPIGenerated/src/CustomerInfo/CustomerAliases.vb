@@ -143,7 +143,7 @@ Public Class CustomerAliases
       .Name = "MasterCustomerId"
       .ColumnName = "MASTER_CUSTOMER_ID"
       .Type = GetType(String)
-      .PropertyType = PropertyTypeEnum.Normal
+      .PropertyType = PropertyTypeEnum.Value
       .Caption = "Customer ID"
     .IsValueType = True
     .IsRequired = true
@@ -166,7 +166,7 @@ Public Class CustomerAliases
       .Name = "SubCustomerId"
       .ColumnName = "SUB_CUSTOMER_ID"
       .Type = GetType(Integer)
-      .PropertyType = PropertyTypeEnum.Normal
+      .PropertyType = PropertyTypeEnum.Value
       .Caption = "Sub ID"
     .IsValueType = True
     .IsRequired = true
@@ -187,7 +187,7 @@ Public Class CustomerAliases
       .Name = "CustomerAliasSeq"
       .ColumnName = "CUS_ALIAS_SEQ"
       .Type = GetType(Integer)
-      .PropertyType = PropertyTypeEnum.Normal
+      .PropertyType = PropertyTypeEnum.Value
       .Caption = "Alias Sequence"
     .IsValueType = True
     .IsRequired = true
@@ -208,7 +208,7 @@ Public Class CustomerAliases
       .Name = "SearchName"
       .ColumnName = "SEARCH_NAME"
       .Type = GetType(String)
-      .PropertyType = PropertyTypeEnum.Normal
+      .PropertyType = PropertyTypeEnum.Value
       .Caption = "Search Name"
     .IsValueType = True
     .IsRequired = true
@@ -227,7 +227,7 @@ Public Class CustomerAliases
       .Name = "AddedBy"
       .ColumnName = "ADDOPER"
       .Type = GetType(String)
-      .PropertyType = PropertyTypeEnum.Normal
+      .PropertyType = PropertyTypeEnum.Value
       .Caption = "Added by"
     .IsValueType = True
     .IsRequired = true
@@ -245,7 +245,7 @@ Public Class CustomerAliases
       .Name = "AddedOn"
       .ColumnName = "ADDDATE"
       .Type = GetType(DateTime)
-      .PropertyType = PropertyTypeEnum.Normal
+      .PropertyType = PropertyTypeEnum.Value
       .Caption = "Added on"
     .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -261,7 +261,7 @@ Public Class CustomerAliases
       .Name = "ChangedBy"
       .ColumnName = "MODOPER"
       .Type = GetType(String)
-      .PropertyType = PropertyTypeEnum.Normal
+      .PropertyType = PropertyTypeEnum.Value
       .Caption = "Modified by"
     .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -278,7 +278,7 @@ Public Class CustomerAliases
       .Name = "ChangedOn"
       .ColumnName = "MODDATE"
       .Type = GetType(DateTime)
-      .PropertyType = PropertyTypeEnum.Normal
+      .PropertyType = PropertyTypeEnum.Value
       .Caption = "Modified on"
     .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -294,7 +294,7 @@ Public Class CustomerAliases
       .Name = "ConcurrencyId"
       .ColumnName = "CONCURRENCY_ID"
       .Type = GetType(Long)
-      .PropertyType = PropertyTypeEnum.Normal
+      .PropertyType = PropertyTypeEnum.Value
       .Caption = "Concurrency ID"
     .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -317,7 +317,7 @@ Public Class CustomerAliases
       .Name = "AliasCode"
       .ColumnName = "ALIAS_CODE"
       .Type = GetType(String)
-      .PropertyType = PropertyTypeEnum.CodeMaster
+      .PropertyType = PropertyTypeEnum.Code
       .Caption = "Alias"
     .IsValueType = True
       .IsAvailableforAdvancedSearch = True

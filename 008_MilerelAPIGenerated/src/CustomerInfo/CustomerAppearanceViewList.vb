@@ -352,7 +352,7 @@ Namespace CustomerInfo
             .Name = "TableName"
             .ColumnName = "TABLE_NAME"
             .Type = GetType(String)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType
+            .PropertyType = Enums.PropertyTypeEnum.Value
             .Caption = "Table Name"
             .IsValueType = True
             ' Key positions follow key order, not declaration order. TableName is declared first
@@ -375,7 +375,7 @@ Namespace CustomerInfo
             .Name = "MasterCustomerId"
             .ColumnName = "MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType
+            .PropertyType = Enums.PropertyTypeEnum.Value
             .Caption = "Master Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -390,7 +390,7 @@ Namespace CustomerInfo
             ' throws if that value is not numeric.
             .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
             ' Customer ids are stored upper case, so mixed-case input is converted.
-            .Capitalization = Enums.CapitalizationRuleEnum.ToUpperCase
+            .Capitalization = Enums.CapitalizationRuleEnum.UpperCase
         End With
         oSchema.Add(oTmpStringVal)
 
@@ -401,7 +401,7 @@ Namespace CustomerInfo
             .Name = "SubCustomerId"
             .ColumnName = "SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType
+            .PropertyType = Enums.PropertyTypeEnum.Value
             .Caption = "Sub Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -421,7 +421,7 @@ Namespace CustomerInfo
             .Name = "Evaluation"
             .ColumnName = "EVALUATION"
             .Type = GetType(String)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType
+            .PropertyType = Enums.PropertyTypeEnum.Value
             .Caption = "Evaluation"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -439,7 +439,7 @@ Namespace CustomerInfo
             .Name = "StartTimeOffset"
             .ColumnName = "START_TIME_OFFSET"
             .Type = GetType(Integer)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType
+            .PropertyType = Enums.PropertyTypeEnum.Value
             .Caption = "Start Time Offset"
             .IsValueType = True
             ' StartTimeOffset and Duration share the -999 to 999 range, so negative offsets and
@@ -459,7 +459,7 @@ Namespace CustomerInfo
             .Name = "Duration"
             .ColumnName = "DURATION"
             .Type = GetType(Integer)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType
+            .PropertyType = Enums.PropertyTypeEnum.Value
             .Caption = "Duration"
             .IsValueType = True
             .IsRequired = True
@@ -479,7 +479,7 @@ Namespace CustomerInfo
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(Long)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType
+            .PropertyType = Enums.PropertyTypeEnum.Value
             .Caption = "Product Id"
             .IsValueType = True
             .IsRequired = True
@@ -501,7 +501,7 @@ Namespace CustomerInfo
             .Name = "ParentProduct"
             .ColumnName = "PARENT_PRODUCT"
             .Type = GetType(String)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType
+            .PropertyType = Enums.PropertyTypeEnum.Value
             .Caption = "Parent Product"
             .IsValueType = True
             .IsRequired = True
@@ -521,7 +521,7 @@ Namespace CustomerInfo
             .Name = "ProductCode"
             .ColumnName = "PRODUCT_CODE"
             .Type = GetType(String)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType
+            .PropertyType = Enums.PropertyTypeEnum.Value
             .Caption = "Product Code"
             .IsValueType = True
             .IsRequired = True
@@ -539,7 +539,7 @@ Namespace CustomerInfo
             .Name = "LongName"
             .ColumnName = "LONG_NAME"
             .Type = GetType(String)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType
+            .PropertyType = Enums.PropertyTypeEnum.Value
             .Caption = "Long Name"
             .IsValueType = True
             .IsRequired = True
@@ -560,7 +560,7 @@ Namespace CustomerInfo
             .Name = "StartDate"
             .ColumnName = "START_DATE"
             .Type = GetType(Date)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType
+            .PropertyType = Enums.PropertyTypeEnum.Value
             .Caption = "Start Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -576,7 +576,7 @@ Namespace CustomerInfo
             .Name = "StartTime"
             .ColumnName = "START_TIME"
             .Type = GetType(Date)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType
+            .PropertyType = Enums.PropertyTypeEnum.Value
             .Caption = "Start Time"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -592,7 +592,7 @@ Namespace CustomerInfo
             .Name = "AbstractId"
             .ColumnName = "ABSTRACT_ID"
             .Type = GetType(Long)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType
+            .PropertyType = Enums.PropertyTypeEnum.Value
             .Caption = "Abstract Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -610,7 +610,7 @@ Namespace CustomerInfo
             .Name = "Title"
             .ColumnName = "TITLE"
             .Type = GetType(String)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType
+            .PropertyType = Enums.PropertyTypeEnum.Value
             .Caption = "Title"
             .IsValueType = True
             .IsRequired = True
@@ -637,7 +637,7 @@ Namespace CustomerInfo
             .Name = "CusrelationCode"
             .ColumnName = "CUSRELATION_CODE"
             .Type = GetType(String)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType_Code_Or_Sysname
+            .PropertyType = Enums.PropertyTypeEnum.Code
             .Caption = "Cusrelation Code"
             .IsValueType = True
             .IsRequired = True
@@ -660,7 +660,7 @@ Namespace CustomerInfo
             .Name = "RelationStatusCode"
             .ColumnName = "RELATION_STATUS_CODE"
             .Type = GetType(String)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType_Code_Or_Sysname
+            .PropertyType = Enums.PropertyTypeEnum.Code
             .Caption = "Relation Status Code"
             .IsValueType = True
             .IsRequired = True
@@ -680,7 +680,7 @@ Namespace CustomerInfo
             .Name = "GradeCode"
             .ColumnName = "GRADE_CODE"
             .Type = GetType(String)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType_Code_Or_Sysname
+            .PropertyType = Enums.PropertyTypeEnum.Code
             .Caption = "Grade Code"
             .IsValueType = True
             .IsRequired = True
@@ -700,7 +700,7 @@ Namespace CustomerInfo
             .Name = "AbstractVersionCode"
             .ColumnName = "ABSTRACT_VERSION_CODE"
             .Type = GetType(String)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType_Code_Or_Sysname
+            .PropertyType = Enums.PropertyTypeEnum.Code
             .Caption = "Abstract Version Code"
             .IsValueType = True
             .IsRequired = True
@@ -723,7 +723,7 @@ Namespace CustomerInfo
             .Name = "ProductClassCode"
             .ColumnName = "PRODUCT_CLASS_CODE"
             .Type = GetType(String)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType_Code_Or_Sysname
+            .PropertyType = Enums.PropertyTypeEnum.Code
             .Caption = "Product Class Code"
             .IsValueType = True
             .IsRequired = True
@@ -742,7 +742,7 @@ Namespace CustomerInfo
         With oTmpUnBoundVal
             .Name = "MeetingName"
             .Type = GetType(String)
-            .PropertyType = Enums.PropertyTypeEnum.ValueType
+            .PropertyType = Enums.PropertyTypeEnum.Value
             .Caption = "Meeting Name"
             .IsValueType = True
             .AccessModifier = Enums.AccessModifiers.Public
@@ -754,7 +754,7 @@ Namespace CustomerInfo
         With oTmpListVal
             .Name = "Product"
             .Type = GetType(Milerel.API.Generated.ProductInfo.Product)
-            .PropertyType = Enums.PropertyTypeEnum.ObjectType
+            .PropertyType = Enums.PropertyTypeEnum.List
             .Caption = "Product"
             .IsValueType = False
             .AccessModifier = Enums.AccessModifiers.Public
@@ -766,8 +766,8 @@ Namespace CustomerInfo
             .Relationship.RelationshipType = Enums.RelationshipTypeEnum.OneToOne
             ' Both pairs take ParentProduct first, matching it once to ParentProduct and once to
             ' ProductCode. Removing either pair changes which product is linked.
-            .Relationship.Add(New RelationshipPair("ParentProduct", "ParentProduct", True, Enums.ValuePropogationFlags.Default))
-            .Relationship.Add(New RelationshipPair("ParentProduct", "ProductCode", True, Enums.ValuePropogationFlags.Default))
+            .Relationship.Add(New RelationshipPair("ParentProduct", "ParentProduct", True, Enums.ValuePropogationFlags.Copy))
+            .Relationship.Add(New RelationshipPair("ParentProduct", "ProductCode", True, Enums.ValuePropogationFlags.Copy))
         End With
         oSchema.Add(oTmpListVal)
 

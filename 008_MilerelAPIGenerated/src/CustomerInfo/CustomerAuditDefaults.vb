@@ -193,7 +193,7 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -201,7 +201,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' The customer id length comes from the cached application parameter CUS /
                 ' CUSTOMER_ID_LENGTH, not a fixed number. CInt throws if that parameter value is
@@ -216,7 +216,7 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -224,7 +224,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' SubCustomerId may be negative; the accepted range is -999 to 999.
                 .MinValue = -999
                 .MaxValue = 999
@@ -236,7 +236,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -244,7 +244,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' OrganizationId and OrganizationUnitId share TypeRef ORG and the same limit of 8
                 ' characters.
@@ -257,7 +257,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -265,7 +265,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -276,7 +276,7 @@ Namespace CustomerInfo
                 .Name = "QualificationDate"
                 .ColumnName = "QUALIFICATION_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Qualification Date"
                 .IsValueType = True
                 ' All six date columns are read-only on both insert and update. The matching code
@@ -287,7 +287,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             Schema.Add(qualificationDateInfo)
 
@@ -296,13 +296,13 @@ Namespace CustomerInfo
                 .Name = "QualificationBatch"
                 .ColumnName = "QUALIFICATION_BATCH"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Qualification Batch"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 10
             End With
@@ -313,13 +313,13 @@ Namespace CustomerInfo
                 .Name = "ResponderName"
                 .ColumnName = "RESPONDER_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Responder Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 80
             End With
@@ -330,13 +330,13 @@ Namespace CustomerInfo
                 .Name = "PersonalInfo"
                 .ColumnName = "PERSONAL_INFO"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Personal Info"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' PersonalInfo is non-Unicode varchar of up to 8000 characters.
                 .MaxLength = 8000
@@ -348,7 +348,7 @@ Namespace CustomerInfo
                 .Name = "IndustryDate"
                 .ColumnName = "INDUSTRY_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Industry Date"
                 .IsValueType = True
                 .IsReadOnly.OnInsert = True
@@ -356,7 +356,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             Schema.Add(industryDateInfo)
 
@@ -365,7 +365,7 @@ Namespace CustomerInfo
                 .Name = "CompanySizeDate"
                 .ColumnName = "COMPANY_SIZE_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Company Size Date"
                 .IsValueType = True
                 .IsReadOnly.OnInsert = True
@@ -373,7 +373,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             Schema.Add(companySizeDateInfo)
 
@@ -382,7 +382,7 @@ Namespace CustomerInfo
                 .Name = "JobTitleDate"
                 .ColumnName = "JOB_TITLE_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Job Title Date"
                 .IsValueType = True
                 .IsReadOnly.OnInsert = True
@@ -390,7 +390,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             Schema.Add(jobTitleDateInfo)
 
@@ -399,7 +399,7 @@ Namespace CustomerInfo
                 .Name = "JobFunctionDate"
                 .ColumnName = "JOB_FUNCTION_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Job Function Date"
                 .IsValueType = True
                 .IsReadOnly.OnInsert = True
@@ -407,7 +407,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             Schema.Add(jobFunctionDateInfo)
 
@@ -416,7 +416,7 @@ Namespace CustomerInfo
                 .Name = "SicCodeDate"
                 .ColumnName = "SIC_CODE_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sic Code Date"
                 .IsValueType = True
                 .IsReadOnly.OnInsert = True
@@ -424,7 +424,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             Schema.Add(sicCodeDateInfo)
 
@@ -433,7 +433,7 @@ Namespace CustomerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 ' AddedBy and AddedOn are required and have defaults. ChangedBy and ChangedOn have
@@ -442,7 +442,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = "user_name"
                 .MinLength = 0
                 .MaxLength = 20
@@ -454,14 +454,14 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' ServerDateTime is read on this line, while the schema is being built. The
                 ' default therefore holds the server time from schema set-up, not the time each
                 ' row is added.
@@ -474,13 +474,13 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -491,13 +491,13 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             Schema.Add(changedOnInfo)
 
@@ -506,7 +506,7 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 ' ConcurrencyId is required and starts at 0. Its range of plus or minus
@@ -515,7 +515,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
@@ -537,7 +537,7 @@ Namespace CustomerInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "SUB", False))
                 .Parameters.Add(New CodeParameter("Type", "QUALIFICATION_METHOD", False))
             End With
@@ -555,7 +555,7 @@ Namespace CustomerInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "SUB", False))
                 .Parameters.Add(New CodeParameter("Type", "QUALIFICATION_SOURCE", False))
             End With
@@ -573,7 +573,7 @@ Namespace CustomerInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "SUB", False))
                 .Parameters.Add(New CodeParameter("Type", "INDUSTRY", False))
             End With
@@ -591,7 +591,7 @@ Namespace CustomerInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "SUB", False))
                 .Parameters.Add(New CodeParameter("Type", "COMPANY_SIZE", False))
             End With
@@ -609,7 +609,7 @@ Namespace CustomerInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "SUB", False))
                 .Parameters.Add(New CodeParameter("Type", "JOB_TITLE", False))
             End With
@@ -627,7 +627,7 @@ Namespace CustomerInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "SUB", False))
                 .Parameters.Add(New CodeParameter("Type", "JOB_FUNCTION", False))
             End With
@@ -645,7 +645,7 @@ Namespace CustomerInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.None
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "SUB", False))
                 .Parameters.Add(New CodeParameter("Type", "SIC", False))
             End With

@@ -193,7 +193,7 @@ Namespace CustomerInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Master Customer Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -203,7 +203,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				' The maximum length is read from the cached CUS parameter CUSTOMER_ID_LENGTH each
 				' time the schema is built. CInt throws if that value is not numeric.
@@ -216,7 +216,7 @@ Namespace CustomerInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub Customer Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -224,7 +224,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The sub customer number is limited to -999 through 999.
 				.MinValue = -999
 				.MaxValue = 999
@@ -236,7 +236,7 @@ Namespace CustomerInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				' Unlike the two customer key parts, the organization key parts are not marked
 				' required.
@@ -245,7 +245,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 			End With 
@@ -256,14 +256,14 @@ Namespace CustomerInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.KeyPosition = 4
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 			End With 
@@ -274,14 +274,14 @@ Namespace CustomerInfo
 				.Name = "TotalBalance"
 				.ColumnName = "Total_Balance"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Total Balance"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				' The amount range is plus or minus 9,999,999,999,999.99, which is 13 whole digits
 				' and 2 decimals. The same range is used for every amount field below.
@@ -295,14 +295,14 @@ Namespace CustomerInfo
 				.Name = "CurrentBalance"
 				.ColumnName = "Current_Balance"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Current Balance"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
@@ -314,14 +314,14 @@ Namespace CustomerInfo
 				.Name = "TransactionsLifetime"
 				.ColumnName = "Transactions_Lifetime"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Transactions Lifetime"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
@@ -334,14 +334,14 @@ Namespace CustomerInfo
 				' The column name is abbreviated and differs from the property name.
 				.ColumnName = "Transactions_FYTD"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Transactions Fiscal Year To Date"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D
@@ -354,14 +354,14 @@ Namespace CustomerInfo
 					.Name = "AddedOn"
 					.ColumnName = "ADDDATE"
 					.Type = GetType(Date)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Added On"
 					.IsValueType = True
 					.IsRequired = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					' ServerDateTime is read once, when the schema is built. The default is
 					' therefore that moment, not the time a row is added.
 					.DefaultValue = [Global].App.ServerDateTime
@@ -373,14 +373,14 @@ Namespace CustomerInfo
 					.Name = "ChangedOn"
 					.ColumnName = "MODDATE"
 					.Type = GetType(Date)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Changed On"
 					.IsValueType = True
 					' ChangedOn is neither required nor given a default, so it may stay empty.
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				End With 
 				schema.Add(prpChangedOn)
 				' Audit fields 
@@ -390,13 +390,13 @@ Namespace CustomerInfo
 				.Name = "ProformaBalance"
 				.ColumnName = "Proforma_Balance"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Proforma Balance"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = -9999999999999.99D
 				.MaxValue = 9999999999999.99D

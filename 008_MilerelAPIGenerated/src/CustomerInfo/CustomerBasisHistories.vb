@@ -305,7 +305,7 @@ Inherits BusinessObjectCollection
             .Name = "MasterCustomerId"
             .ColumnName = "MASTER_CUSTOMER_ID"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Customer ID"
 
             .IsValueType = True
@@ -318,7 +318,7 @@ Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ScriptDefault
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             ' The length limit is read from the CUS / CUSTOMER_ID_LENGTH application parameter
             ' each time the schema is built; CInt throws if that value is not numeric.
@@ -334,7 +334,7 @@ Inherits BusinessObjectCollection
             .Name = "SubCustomerId"
             .ColumnName = "SUB_CUSTOMER_ID"
             .Type = GetType(System.Int32)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Sub ID"
 
             .IsValueType = True
@@ -344,7 +344,7 @@ Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ScriptDefault
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinValue = 0
             ' SubCustomerId is limited to three digits, 0 to 999.
@@ -360,7 +360,7 @@ Inherits BusinessObjectCollection
             .Name = "StartDate"
             .ColumnName = "START_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Start Date"
 
 
@@ -372,7 +372,7 @@ Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ScriptDefault
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             ' The server date is read once, when the schema is built, not when each record is
             ' created.
@@ -386,7 +386,7 @@ Inherits BusinessObjectCollection
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization"
 
 
@@ -396,7 +396,7 @@ Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ScriptDefault
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             ' Organization ids are limited to 8 characters.
             .MaxLength = 8
@@ -411,7 +411,7 @@ Inherits BusinessObjectCollection
             .Name = "EndDate"
             .ColumnName = "END_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "End Date"
 
 
@@ -419,7 +419,7 @@ Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ScriptDefault
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         End With
         boSchema.Add(datProp)
@@ -429,7 +429,7 @@ Inherits BusinessObjectCollection
             .Name = "BasisDate"
             .ColumnName = "BASIS_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Basis Date"
 
 
@@ -437,7 +437,7 @@ Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ScriptDefault
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             ' Like StartDate, this default is the server date captured at schema build time.
             .DefaultValue = App.ServerDateTime.Date
@@ -451,14 +451,14 @@ Inherits BusinessObjectCollection
             .Name = "BasisValue"
             .ColumnName = "BASIS_VALUE"
             .Type = GetType(System.Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Basis Value"
 
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "AMOUNT"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ScriptDefault
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             ' Allows 13 digits before the decimal point and 2 after, so the largest value is
             ' 9,999,999,999,999.99 in either sign.
@@ -473,7 +473,7 @@ Inherits BusinessObjectCollection
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added by"
 
 
@@ -483,7 +483,7 @@ Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ScriptDefault
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MaxLength = 20
 
@@ -495,7 +495,7 @@ Inherits BusinessObjectCollection
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added on"
 
 
@@ -503,7 +503,7 @@ Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ScriptDefault
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         End With
         boSchema.Add(datProp)
@@ -513,7 +513,7 @@ Inherits BusinessObjectCollection
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Modified by"
 
 
@@ -521,7 +521,7 @@ Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ScriptDefault
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MaxLength = 20
 
@@ -534,7 +534,7 @@ Inherits BusinessObjectCollection
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Modified on"
 
 
@@ -542,7 +542,7 @@ Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ScriptDefault
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         End With
         boSchema.Add(datProp)
@@ -555,14 +555,14 @@ Inherits BusinessObjectCollection
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
 
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ScriptDefault
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             .MinValue = 0
             ' Up to 12 digits; the literal is too large for Integer, so it is a Long.
@@ -592,7 +592,7 @@ Inherits BusinessObjectCollection
             .IsAvailableforAdvancedSearch = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ScriptDefault
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Valid codes come from the application code lookup for subsystem MBR and type
             ' BASIS_CATEGORY.
             .Parameters.Add(New CodeParameter("Subsystem", "MBR", False))
@@ -618,7 +618,7 @@ Inherits BusinessObjectCollection
             .IsAvailableforAdvancedSearch = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ScriptDefault
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Same lookup as the category code, but with type BASIS_TYPE. This code is required
             ' yet is not part of the key.
             .Parameters.Add(New CodeParameter("Subsystem", "MBR", False))

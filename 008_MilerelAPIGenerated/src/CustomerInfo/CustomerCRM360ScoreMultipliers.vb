@@ -311,7 +311,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "CustomerCRM360ScoreMultiplierId"
             .ColumnName = "CUS_CRM360_Score_Multiplier_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Customer CRM360 Score Multiplier Id"
             .IsValueType = True
             .IsRequired = True
@@ -320,7 +320,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 9
         End With
@@ -337,7 +337,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "MeetingTransaction"
             .ColumnName = "Meeting_TXN"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Meeting Transaction"
             .IsValueType = True
             .IsRequired = True
@@ -345,7 +345,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -361,7 +361,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "InventoryProductTransaction"
             .ColumnName = "INV_Product_TXN"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Inventory Product Transaction"
             .IsValueType = True
             .IsRequired = True
@@ -369,7 +369,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -382,7 +382,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "GiftTransaction"
             .ColumnName = "Gift_TXN"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Gift Transaction"
             .IsValueType = True
             .IsRequired = True
@@ -390,7 +390,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -403,7 +403,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "PledgeTransaction"
             .ColumnName = "Pledge_TXN"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Pledge Transaction"
             .IsValueType = True
             .IsRequired = True
@@ -411,7 +411,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -424,7 +424,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "SubscriptionTransaction"
             .ColumnName = "Subscription_TXN"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subscription Transaction"
             .IsValueType = True
             .IsRequired = True
@@ -432,7 +432,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -445,7 +445,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "ExhibitTransaction"
             .ColumnName = "Exhibit_TXN"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Exhibit Transaction"
             .IsValueType = True
             .IsRequired = True
@@ -453,7 +453,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -466,7 +466,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "AdvertisingTransaction"
             .ColumnName = "Advertising_TXN"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Advertising Transaction"
             .IsValueType = True
             .IsRequired = True
@@ -474,7 +474,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -487,7 +487,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "OtherTransaction"
             .ColumnName = "Other_TXN"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Other Transaction"
             .IsValueType = True
             .IsRequired = True
@@ -495,7 +495,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -508,7 +508,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "SponsorshipTransaction"
             .ColumnName = "Sponsorship_TXN"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sponsorship Transaction"
             .IsValueType = True
             .IsRequired = True
@@ -516,7 +516,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -531,7 +531,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "Committee"
             .ColumnName = "Committee"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Committee"
             .IsValueType = True
             .IsRequired = True
@@ -539,7 +539,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -553,7 +553,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "Membership"
             .ColumnName = "Membership"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Membership"
             .IsValueType = True
             .IsRequired = True
@@ -561,7 +561,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -574,7 +574,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "AbstractAuthored"
             .ColumnName = "ABS_Authored"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Abstract Authored"
             .IsValueType = True
             .IsRequired = True
@@ -582,7 +582,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -595,7 +595,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "AbstractReviewed"
             .ColumnName = "ABS_Reviewed"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Abstract Reviewed"
             .IsValueType = True
             .IsRequired = True
@@ -603,7 +603,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -616,7 +616,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "VolunteerJobAssignment"
             .ColumnName = "VOL_Job_Assignment"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Volunteer Job Assignment"
             .IsValueType = True
             .IsRequired = True
@@ -624,7 +624,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -637,7 +637,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "AwardNominee"
             .ColumnName = "AWD_Nominee"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Award Nominee"
             .IsValueType = True
             .IsRequired = True
@@ -645,7 +645,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -658,7 +658,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "AwardNominationSubmitted"
             .ColumnName = "AWD_Nomination_Submitted"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Award Nomination Submitted"
             .IsValueType = True
             .IsRequired = True
@@ -666,7 +666,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -679,7 +679,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "AwardReviewed"
             .ColumnName = "AWD_Reviewed"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Award Reviewed"
             .IsValueType = True
             .IsRequired = True
@@ -687,7 +687,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -701,7 +701,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "MembershipDues"
             .ColumnName = "Membership_Dues"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Membership Dues"
             .IsValueType = True
             .IsRequired = True
@@ -709,7 +709,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -722,7 +722,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "SocialCommunity"
             .ColumnName = "Social_Community"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Social Community"
             .IsValueType = True
             .IsRequired = True
@@ -730,7 +730,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -743,7 +743,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "SocialCommunityContributor"
             .ColumnName = "Social_Community_Contributor"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Social Community Contributor"
             .IsValueType = True
             .IsRequired = True
@@ -751,7 +751,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -764,7 +764,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "SocialInfluencer"
             .ColumnName = "Social_Influencer"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Social Influencer"
             .IsValueType = True
             .IsRequired = True
@@ -772,7 +772,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -785,7 +785,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "Certification"
             .ColumnName = "Certification"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Certification"
             .IsValueType = True
             .IsRequired = True
@@ -793,7 +793,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "decimal"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 1
             .MinValue = Convert.ToDecimal(-99.99)
             .MaxValue = Convert.ToDecimal(99.99)
@@ -810,7 +810,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "MeetingTransactionDescription"
             .ColumnName = "Meeting_TXN_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Meeting Transaction Description"
             .IsValueType = True
             .IsRequired = True
@@ -818,7 +818,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -831,7 +831,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "InventoryProductTransactionDescription"
             .ColumnName = "INV_Product_TXN_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Inventory Product Transaction Description"
             .IsValueType = True
             .IsRequired = True
@@ -839,7 +839,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -852,7 +852,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "GiftTransactionDescription"
             .ColumnName = "Gift_TXN_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Gift Transaction Description"
             .IsValueType = True
             .IsRequired = True
@@ -860,7 +860,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -873,7 +873,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "PledgeTransactionDescription"
             .ColumnName = "Pledge_TXN_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Pledge Transaction Description"
             .IsValueType = True
             .IsRequired = True
@@ -881,7 +881,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -894,7 +894,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "SubscriptionTransactionDescription"
             .ColumnName = "Subscription_TXN_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subscription Transaction Description"
             .IsValueType = True
             .IsRequired = True
@@ -902,7 +902,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -915,7 +915,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "ExhibitTransactionDescription"
             .ColumnName = "Exhibit_TXN_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Exhibit Transaction Description"
             .IsValueType = True
             .IsRequired = True
@@ -923,7 +923,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -936,7 +936,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "AdvertisingTransactionDescription"
             .ColumnName = "Advertising_TXN_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Advertising Transaction Description"
             .IsValueType = True
             .IsRequired = True
@@ -944,7 +944,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -957,7 +957,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "OtherTransactionDescription"
             .ColumnName = "Other_TXN_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Other Transaction Description"
             .IsValueType = True
             .IsRequired = True
@@ -965,7 +965,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -978,7 +978,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "SponsorshipTransactionDescription"
             .ColumnName = "Sponsorship_TXN_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sponsorship Transaction Description"
             .IsValueType = True
             .IsRequired = True
@@ -986,7 +986,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -999,7 +999,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "CommitteeDescription"
             .ColumnName = "Committee_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Committee Description"
             .IsValueType = True
             .IsRequired = True
@@ -1007,7 +1007,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -1020,7 +1020,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "MembershipDescription"
             .ColumnName = "Membership_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Membership Description"
             .IsValueType = True
             .IsRequired = True
@@ -1028,7 +1028,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -1041,7 +1041,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "AbstractAuthoredDescription"
             .ColumnName = "ABS_Authored_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Abstract Authored Description"
             .IsValueType = True
             .IsRequired = True
@@ -1049,7 +1049,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -1062,7 +1062,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "AbstractReviewedDescription"
             .ColumnName = "ABS_Reviewed_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Abstract Reviewed Description"
             .IsValueType = True
             .IsRequired = True
@@ -1070,7 +1070,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -1083,7 +1083,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "VolunteerJobAssignmentDescription"
             .ColumnName = "VOL_Job_Assignment_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Volunteer Job Assignment Description"
             .IsValueType = True
             .IsRequired = True
@@ -1091,7 +1091,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -1104,7 +1104,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "AwardNomineeDescription"
             .ColumnName = "AWD_Nominee_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Award Nominee Description"
             .IsValueType = True
             .IsRequired = True
@@ -1112,7 +1112,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -1125,7 +1125,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "AwardNominationSubmittedDescription"
             .ColumnName = "AWD_Nomination_Submitted_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Award Nomination Submitted Description"
             .IsValueType = True
             .IsRequired = True
@@ -1133,7 +1133,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -1146,7 +1146,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "AwardReviewedDescription"
             .ColumnName = "AWD_Reviewed_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Award Reviewed Description"
             .IsValueType = True
             .IsRequired = True
@@ -1154,7 +1154,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -1167,7 +1167,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "MembershipDuesDescription"
             .ColumnName = "Membership_Dues_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Membership Dues Description"
             .IsValueType = True
             .IsRequired = True
@@ -1175,7 +1175,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -1188,7 +1188,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "SocialCommunityDescription"
             .ColumnName = "Social_Community_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Social Community Description"
             .IsValueType = True
             .IsRequired = True
@@ -1196,7 +1196,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -1209,7 +1209,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "SocialCommunityContributorDescription"
             .ColumnName = "Social_Community_Contributor_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Social Community Contributor Description"
             .IsValueType = True
             .IsRequired = True
@@ -1217,7 +1217,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -1230,7 +1230,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "SocialInfluencerDescription"
             .ColumnName = "Social_Influencer_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Social Influencer Description"
             .IsValueType = True
             .IsRequired = True
@@ -1238,7 +1238,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -1251,7 +1251,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "CertificationDescription"
             .ColumnName = "Certification_Descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Certification Description"
             .IsValueType = True
             .IsRequired = True
@@ -1259,7 +1259,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "Pending Description"
             .MinLength = 0
             .MaxLength = 2000
@@ -1274,7 +1274,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "AddedBy"
             .ColumnName = "AddOper"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsRequired = True
@@ -1282,7 +1282,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "USER_ID"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -1295,7 +1295,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "AddedOn"
             .ColumnName = "AddDate"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True
@@ -1303,7 +1303,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "datetime"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' This default is the value of [Global].App.ServerDateTime read once, while this
             ' schema is being built, and stored in the property info. Nothing in this method reads
             ' the clock again for each new row. If the schema is used after that moment, the
@@ -1319,14 +1319,14 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "ChangedBy"
             .ColumnName = "ModOper"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -1339,14 +1339,14 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "ChangedOn"
             .ColumnName = "ModDate"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         objSchema.PropertyInfos.Add(objChangedOn)
 
@@ -1357,7 +1357,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Name = "ConcurrencyId"
             .ColumnName = "Concurrency_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsRequired = True
@@ -1365,7 +1365,7 @@ Public Class CustomerCRM360ScoreMultipliers
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
 
-            .AccessModifier = AccessModifiers.PublicReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "0"
             .MinLength = 0
             .MaxLength = 9

@@ -236,7 +236,7 @@ Namespace CustomerInfo
 				.Name = "CustomerCommentId"
 				.ColumnName = "CUS_COMMENT_ID"
 				.Type = GetType(Long)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Customer Comment Id"
 				.IsAutoNumbered = True
 				.IsValueType = True
@@ -262,7 +262,7 @@ Namespace CustomerInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -280,7 +280,7 @@ Namespace CustomerInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -298,7 +298,7 @@ Namespace CustomerInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Master Customer Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -319,7 +319,7 @@ Namespace CustomerInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub Customer Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -338,7 +338,7 @@ Namespace CustomerInfo
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
 				.Type = GetType(String)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Comment"
 
 				.IsValueType = True
@@ -358,7 +358,7 @@ Namespace CustomerInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				.IsRequired = True
@@ -375,7 +375,7 @@ Namespace CustomerInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Date"
 				.IsValueType = True
 				.IsRequired = True
@@ -396,7 +396,7 @@ Namespace CustomerInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -413,7 +413,7 @@ Namespace CustomerInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -428,7 +428,7 @@ Namespace CustomerInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -472,7 +472,7 @@ Namespace CustomerInfo
 			With propAddedByUserList
 				.Name = "AddedByUserList"
 				.Type = GetType(ICodeItemList)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "AddedByList"
 				.IsValueType = True
 				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
@@ -483,7 +483,7 @@ Namespace CustomerInfo
 			With propUserName
 				.Name = "UserName"
 				.Type = GetType(String)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "User"
 				.IsValueType = True
 				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel
@@ -494,7 +494,7 @@ Namespace CustomerInfo
 			With propUserNameWithId
 				.Name = "UserNameWithId"
 				.Type = GetType(String)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.UserDefinedForBO
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "User"
 				.IsValueType = True
 				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Milerel

@@ -189,7 +189,7 @@ Namespace CustomerInfo
 				.Name = "DRATATIXAuthorizeToPickupFlag"
 				.ColumnName = "USR_Y_AUTHORIZE_TO_PICKUP_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Authorize To Pickup"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -207,7 +207,7 @@ Namespace CustomerInfo
 				.Name = "DRATATIXDriverLicense"
 				.ColumnName = "USR_Y_DRIVER_LICENSE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Driver License"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -225,7 +225,7 @@ Namespace CustomerInfo
 				.Name = "DRATATIXPhoneNumber1"
 				.ColumnName = "USR_PHONE_NUMBER_1"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Phone Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -243,7 +243,7 @@ Namespace CustomerInfo
 				.Name = "DRATATIXPhoneNumber2"
 				.ColumnName = "USR_PHONE_NUMBER_2"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Phone Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -261,7 +261,7 @@ Namespace CustomerInfo
 				.Name = "DRATATIXSeqNumber"
 				.ColumnName = "USR_Y_SEQ_NO"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Cmt Y Seq Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -282,7 +282,7 @@ Namespace CustomerInfo
 				.Name = "CustomerCommunicationEmergencyContactId"
 				.ColumnName = "CUS_COMMUNICATION_EMERGENCY_CONTACT_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Customer Communication Emergency Contact Id"
 				' This is the only key column (KeyPosition 1). It is numbered up front, before the
 				' row is saved, and cannot change on update.
@@ -309,7 +309,7 @@ Namespace CustomerInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Master Customer Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -335,7 +335,7 @@ Namespace CustomerInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub Customer Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -356,7 +356,7 @@ Namespace CustomerInfo
 				.Name = "Priority"
 				.ColumnName = "PRIORITY"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Priority"
 				.IsValueType = True
 				.IsRequired = True
@@ -375,7 +375,7 @@ Namespace CustomerInfo
 				.Name = "PhoneNumber"
 				.ColumnName = "PHONE_NUMBER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Contact Number"
 				.IsValueType = True
 				.IsRequired = True
@@ -394,7 +394,7 @@ Namespace CustomerInfo
 				.Name = "EmergencyContactName"
 				.ColumnName = "EMERGENCY_CONTACT_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Contact Name"
 				.IsValueType = True
 				.IsRequired = True
@@ -413,7 +413,7 @@ Namespace CustomerInfo
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Comments"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -431,7 +431,7 @@ Namespace CustomerInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsRequired = True
@@ -450,7 +450,7 @@ Namespace CustomerInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsRequired = True
@@ -470,7 +470,7 @@ Namespace CustomerInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -488,7 +488,7 @@ Namespace CustomerInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -504,7 +504,7 @@ Namespace CustomerInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseAndNonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -528,7 +528,7 @@ Namespace CustomerInfo
 				.Name = "DRATATIXPhoneTypeCode1"
 				.ColumnName = "USR_PHONE_TYPE_CODE_1"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Phone Type"
 				.IsValueType = True
 				.Unicode = False
@@ -551,7 +551,7 @@ Namespace CustomerInfo
 				.Name = "DRATATIXPhoneTypeCode2"
 				.ColumnName = "USR_PHONE_TYPE_CODE_2"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Phone Type"
 				.IsValueType = True
 				.Unicode = False
@@ -573,7 +573,7 @@ Namespace CustomerInfo
 				.Name = "PhoneTypeCode"
 				.ColumnName = "PHONE_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Phone Type"
 				.IsValueType = True
 				.Unicode = False
@@ -594,7 +594,7 @@ Namespace CustomerInfo
 				.Name = "EmergencyContactRelationship"
 				.ColumnName = "EMERGENCY_CONTACT_RELATIONSHIP"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NonDatabase
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Relationship"
 				.IsValueType = True
 				.IsRequired = True
@@ -613,7 +613,7 @@ Namespace CustomerInfo
 			With ListPropertyInfoDRATATIXChildPickup
 				.Name = "DRATATIXChildPickup"
 				.Type = GetType(Milerel.API.Generated.CommunityInfo.DRATATIXChildPickup)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Relationship
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.IsValueType = false
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CommunityInfo.DRATATIXChildPickups)
@@ -622,7 +622,7 @@ Namespace CustomerInfo
                 .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
 				' True marks the pair as a join key. Values flow only from this contact to the
 				' pickup rows, never back.
-				.Relationship.Add(New RelationshipPair("CustomerCommunicationEmergencyContactId", "DRATATIXCustomerCommunicationEmergencyContactId", True, TIMSS.Enumerations.ValuePropogationFlags.FromSourceToTarget))
+				.Relationship.Add(New RelationshipPair("CustomerCommunicationEmergencyContactId", "DRATATIXCustomerCommunicationEmergencyContactId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 				
 			End With
 			Schema.Add(ListPropertyInfoDRATATIXChildPickup)
@@ -631,7 +631,7 @@ Namespace CustomerInfo
 			With ListPropertyInfoCustomerInfo
 				.Name = "CustomerInfo"
 				.Type = GetType(Milerel.API.Generated.CustomerInfo.Customer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Relationship
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "CustomerInfo"
 				.IsValueType = false
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -640,9 +640,9 @@ Namespace CustomerInfo
 				.Relationship.MaxOccurs = 1
                 ' Many contacts map to one customer. The join uses both MasterCustomerId and
                 ' SubCustomerId, and values flow from the contact to the customer side.
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ManyToOne
-				.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.FromSourceToTarget))
-				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.FromSourceToTarget))
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+				.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 				
 			End With
 			Schema.Add(ListPropertyInfoCustomerInfo)

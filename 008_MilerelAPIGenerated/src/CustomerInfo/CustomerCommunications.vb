@@ -165,7 +165,7 @@ Namespace CustomerInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Customer ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -174,7 +174,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				' The maximum length comes from the cached application parameter CUS /
 				' CUSTOMER_ID_LENGTH each time the schema is built, using a new BusinessContext.
 				' CInt throws if that parameter value is not numeric.
@@ -187,7 +187,7 @@ Namespace CustomerInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(System.Int32)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -196,7 +196,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				' SubCustomerId is limited to 0 through 999.
 				.MinValue = 0
 				.MaxValue = 999
@@ -208,14 +208,14 @@ Namespace CustomerInfo
 				.Name = "PrimaryFlag"
 				.ColumnName = "PRIMARY_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Primary"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				' New rows default to primary, active and published, while the do-not-call,
 				' digital-subscription and web-mobile-directory flags default to False.
 				.DefaultValue = True
@@ -227,14 +227,14 @@ Namespace CustomerInfo
 				.Name = "ActiveFlag"
 				.ColumnName = "ACTIVE_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Active"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = True
 			End With
 			objSchema.Add(pi_ActiveFlag)
@@ -244,7 +244,7 @@ Namespace CustomerInfo
 				.Name = "FormattedPhoneAddress"
 				.ColumnName = "FORMATTED_PHONE_ADDRESS"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Formatted Phone"
 				.IsValueType = True
 				' The sequence numbers run 1 to 10 with gaps. The key fields take 1 to 4, and
@@ -253,7 +253,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 100
 			End With
@@ -264,7 +264,7 @@ Namespace CustomerInfo
 				.Name = "PhoneCountryCode"
 				.ColumnName = "PHONE_COUNTRY_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Phone Country"
 				.IsValueType = True
 				.PropertySequenceNumber = 7
@@ -272,7 +272,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AREA_CODE"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.MaxLength = 5
 			End With
 			objSchema.Add(pi_PhoneCountryCode)
@@ -282,7 +282,7 @@ Namespace CustomerInfo
 				.Name = "PhoneAreaCode"
 				.ColumnName = "PHONE_AREA_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Area Code"
 				.IsValueType = True
 				.PropertySequenceNumber = 8
@@ -290,7 +290,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AREA_CODE"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.MaxLength = 5
 			End With
 			objSchema.Add(pi_PhoneAreaCode)
@@ -300,7 +300,7 @@ Namespace CustomerInfo
 				.Name = "PhoneNumber"
 				.ColumnName = "PHONE_NUMBER"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Phone Number"
 				.IsValueType = True
 				.PropertySequenceNumber = 9
@@ -308,7 +308,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			objSchema.Add(pi_PhoneNumber)
@@ -318,7 +318,7 @@ Namespace CustomerInfo
 				.Name = "PhoneExtension"
 				.ColumnName = "PHONE_EXTENSION"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Phone Extension"
 				.IsValueType = True
 				.PropertySequenceNumber = 10
@@ -326,7 +326,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			objSchema.Add(pi_PhoneExtension)
@@ -336,13 +336,13 @@ Namespace CustomerInfo
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Comments"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.MaxLength = 80
 			End With
 			objSchema.Add(pi_Comments)
@@ -352,7 +352,7 @@ Namespace CustomerInfo
 				.Name = "SearchPhoneAddress"
 				.ColumnName = "SEARCH_PHONE_ADDRESS"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Phone, Email or URL"
 				.IsValueType = True
 				.IsRequired = True
@@ -360,7 +360,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 100
 			End With
@@ -371,14 +371,14 @@ Namespace CustomerInfo
 				.Name = "PublishFlag"
 				.ColumnName = "PUBLISH_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Publish"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = True
 			End With
 			objSchema.Add(pi_PublishFlag)
@@ -388,14 +388,14 @@ Namespace CustomerInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			objSchema.Add(pi_AddedBy)
@@ -405,13 +405,13 @@ Namespace CustomerInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(pi_AddedOn)
 
@@ -420,13 +420,13 @@ Namespace CustomerInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			objSchema.Add(pi_ChangedBy)
@@ -436,13 +436,13 @@ Namespace CustomerInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(pi_ChangedOn)
 
@@ -451,13 +451,13 @@ Namespace CustomerInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = 0
 				' This 12-digit limit is larger than Int32 allows, which is why the field is
 				' declared as Int64.
@@ -470,14 +470,14 @@ Namespace CustomerInfo
 				.Name = "DoNotCallFlag"
 				.ColumnName = "DO_NOT_CALL_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Do Not Call Flag"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			objSchema.Add(pi_DoNotCallFlag)
@@ -487,13 +487,13 @@ Namespace CustomerInfo
 				.Name = "DoNotCallDate"
 				.ColumnName = "DO_NOT_CALL_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Do Not Call Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(pi_DoNotCallDate)
 
@@ -502,13 +502,13 @@ Namespace CustomerInfo
 				.Name = "UseForDigitalSubscriptionFlag"
 				.ColumnName = "USE_FOR_DIGITAL_SUBSCRIPTION_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Use For Digital Subscription"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			objSchema.Add(pi_UseForDigitalSubscriptionFlag)
@@ -518,13 +518,13 @@ Namespace CustomerInfo
 				.Name = "WebMobileDirectory"
 				.ColumnName = "WEB_MOBILE_DIRECTORY_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Web Mobile Directory"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			objSchema.Add(pi_WebMobileDirectory)
@@ -549,7 +549,7 @@ Namespace CustomerInfo
 				.IsAvailableforAdvancedSearch = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
 				.Parameters.Add(New CodeParameter("Type", "COMM_TYPE", False))
 			End With
@@ -572,7 +572,7 @@ Namespace CustomerInfo
 				.IsAvailableforAdvancedSearch = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				' The location lookup passes CommTypeCode with True as its last argument, while
 				' the type lookup uses fixed values with False. This keeps the location list tied
 				' to the record's communication type.
@@ -594,7 +594,7 @@ Namespace CustomerInfo
 				.IsAvailableforAdvancedSearch = True
 				.Unicode = False
 				.TypeRef = "COUNTRY_CODE"
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(pi_CountryCode)
 
@@ -604,10 +604,10 @@ Namespace CustomerInfo
 			With pi_CommTypeCodeInfo
 				.Name = "CommTypeCodeInfo"
 				.Type = GetType(GlobalDataCacheInfo.CachedApplicationCode)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Comm Type Code Info"
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(pi_CommTypeCodeInfo)
 
@@ -615,10 +615,10 @@ Namespace CustomerInfo
 			With pi_DoNotCallDateString
 				.Name = "DoNotCallDateString"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "DoNotCallDateString"
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(pi_DoNotCallDateString)
 
@@ -626,10 +626,10 @@ Namespace CustomerInfo
 			With pi_InputPhoneNumber
 				.Name = "InputPhoneNumber"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Phone Number"
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(pi_InputPhoneNumber)
 
@@ -637,9 +637,9 @@ Namespace CustomerInfo
 			With pi_IsCommunicationValidated
 				.Name = "IsCommunicationValidated"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(pi_IsCommunicationValidated)
 
@@ -647,10 +647,10 @@ Namespace CustomerInfo
 			With pi_IsPhoneRecord
 				.Name = "IsPhoneRecord"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "IsPhoneRecord"
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(pi_IsPhoneRecord)
 
@@ -658,10 +658,10 @@ Namespace CustomerInfo
 			With pi_IsWebRecord
 				.Name = "IsWebRecord"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "IsWebRecord"
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(pi_IsWebRecord)
 
@@ -669,10 +669,10 @@ Namespace CustomerInfo
 			With pi_OutlookCode
 				.Name = "OutlookCode"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Outlook Code"
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(pi_OutlookCode)
 
@@ -680,10 +680,10 @@ Namespace CustomerInfo
 			With pi_SkipSave
 				.Name = "SkipSave"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Skip Save"
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			objSchema.Add(pi_SkipSave)
@@ -692,10 +692,10 @@ Namespace CustomerInfo
 			With pi_WebPassword
 				.Name = "WebPassword"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Password"
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(pi_WebPassword)
 
@@ -703,10 +703,10 @@ Namespace CustomerInfo
 			With pi_WebUserID
 				.Name = "WebUserID"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "User ID"
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(pi_WebUserID)
 
@@ -714,10 +714,10 @@ Namespace CustomerInfo
 			With pi_WebUserIdChanged
 				.Name = "WebUserIdChanged"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Web user id changed"
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(pi_WebUserIdChanged)
 
@@ -727,17 +727,17 @@ Namespace CustomerInfo
 				.Type = GetType(CustomerInfo.CustomerCommunicationHistories)
 				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.IsValueType = False
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(CustomerInfo.CustomerCommunicationHistories)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 0
 				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToOne
 				' Histories are matched on all four key fields, each with Search propagation.
 				' Dropping a pair would widen the match to rows of other types or locations.
-				.Relationship.Add(New RelationshipPair("SubCustomerId","SubCustomerId",True,TIMSS.Enumerations.ValuePropogationFlags.Search))
-				.Relationship.Add(New RelationshipPair("CommLocationCode","CommLocationCode",True,TIMSS.Enumerations.ValuePropogationFlags.Search))
-				.Relationship.Add(New RelationshipPair("CommTypeCode","CommTypeCode",True,TIMSS.Enumerations.ValuePropogationFlags.Search))
-				.Relationship.Add(New RelationshipPair("MasterCustomerId","MasterCustomerId",True,TIMSS.Enumerations.ValuePropogationFlags.Search))
+				.Relationship.Add(New RelationshipPair("SubCustomerId","SubCustomerId",True,TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("CommLocationCode","CommLocationCode",True,TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("CommTypeCode","CommTypeCode",True,TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("MasterCustomerId","MasterCustomerId",True,TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			objSchema.Add(pi_CommHistories)
 
@@ -748,14 +748,14 @@ Namespace CustomerInfo
 				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Country information"
 				.IsValueType = False
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(Generated.ApplicationInfo.ApplicationCountries)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ZeroOrOneToExactlyOne
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' The country link uses one field with no value propagation, unlike the history
 				' and customer links, which use Search.
-				.Relationship.Add(New RelationshipPair("CountryCode","CountryCode",True,TIMSS.Enumerations.ValuePropogationFlags.None))
+				.Relationship.Add(New RelationshipPair("CountryCode","CountryCode",True,TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
 			End With
 			objSchema.Add(pi_CountryInfo)
 
@@ -766,15 +766,15 @@ Namespace CustomerInfo
 				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "CustomerInfo"
 				.IsValueType = False
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(Customers)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ZeroOrOneToExactlyOne
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' The customer is matched on the two id fields only, so every communication row of
 				' that customer resolves to the same Customer.
-				.Relationship.Add(New RelationshipPair("SubCustomerId","SubCustomerId",True,TIMSS.Enumerations.ValuePropogationFlags.Search))
-				.Relationship.Add(New RelationshipPair("MasterCustomerId","MasterCustomerId",True,TIMSS.Enumerations.ValuePropogationFlags.Search))
+				.Relationship.Add(New RelationshipPair("SubCustomerId","SubCustomerId",True,TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("MasterCustomerId","MasterCustomerId",True,TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			objSchema.Add(pi_CustomerInfo)
 

@@ -59,7 +59,7 @@ Namespace CustomerInfo
                 Name = "CustomerConstituentRoles"
             End If
 
-            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CUS
+            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo
             ' The declared list and item types are stored next to the types that
             ' App.GetAPITypeForInterface maps them to, so later code can use either.
             _List = GetType(Global.Milerel.API.Generated.CustomerInfo.CustomerConstituentRoles)
@@ -199,7 +199,7 @@ Namespace CustomerInfo
                 .Name = "CustomerConstituentRoleId"
                 .ColumnName = "CUS_CONSTITUENT_ROLE_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Customer Constituent Role Id"
                 ' The id is auto-numbered, generated before the insert and read-only on update. It
                 ' is the first key column and must fall between 1 and 999999999999 (twelve nines,
@@ -224,7 +224,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -243,7 +243,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -262,7 +262,7 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -284,7 +284,7 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -304,7 +304,7 @@ Namespace CustomerInfo
                 .Name = "DisplayOrder"
                 .ColumnName = "DISPLAY_ORDER"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Display Order"
                 .IsValueType = True
                 .IsRequired = True
@@ -321,7 +321,7 @@ Namespace CustomerInfo
                 .Name = "PrimaryFlag"
                 .ColumnName = "PRIMARY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -338,7 +338,7 @@ Namespace CustomerInfo
                 .Name = "BeginDate"
                 .ColumnName = "BEGIN_DATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -355,7 +355,7 @@ Namespace CustomerInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -371,7 +371,7 @@ Namespace CustomerInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -387,7 +387,7 @@ Namespace CustomerInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -405,7 +405,7 @@ Namespace CustomerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
@@ -424,7 +424,7 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
@@ -444,7 +444,7 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -462,7 +462,7 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -478,7 +478,7 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -501,7 +501,7 @@ Namespace CustomerInfo
                 .Name = "ConstituentRoleCode"
                 .ColumnName = "CONSTITUENT_ROLE_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Lookup
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Constituent Role"
                 .IsValueType = True
                 .IsRequired = True
@@ -523,7 +523,7 @@ Namespace CustomerInfo
             With RecordType
                 .Name = "RecordType"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
@@ -534,7 +534,7 @@ Namespace CustomerInfo
             With CustomerInfo
                 .Name = "CustomerInfo"
                 .Type = GetType(Customer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.BusinessObject
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Links to at most one Customer, matched on both MasterCustomerId and
@@ -543,7 +543,7 @@ Namespace CustomerInfo
                 .Relationship.TargetCollectionInterface = GetType(Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Child
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
                 .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId"))
                 .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId"))
 

@@ -41,7 +41,7 @@ Namespace CustomerInfo
             ' A name passed through the (Name, ParentObject) constructor is kept. The default
             ' applies only when the name is empty.
             If Me.Name.Length = 0 Then Me.Name = "CustomerCoupons"
-            Me.MilerelNamespace = Enumerations.NamespaceEnum.CUSTOMER_INFO
+            Me.MilerelNamespace = Enumerations.NamespaceEnum.CustomerInfo
             ' _List/_ListType and _Item/_ItemType pair each declared type with the type resolved
             ' for it.
             _List = GetType(CustomerCoupons)
@@ -187,13 +187,13 @@ Namespace CustomerInfo
                     .Name = "DRATATIXCouponNumber",
                     .ColumnName = "USR_Y_COUPON_NUMBER",
                     .Type = GetType(Decimal),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Coupon Number",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "numeric",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .DefaultValue = 0,
                     .MinValue = -999999999999999999.0D,
                     .MaxValue = 999999999999999999.0D
@@ -208,13 +208,13 @@ Namespace CustomerInfo
                     .Name = "DRATATIXOriginalCouponId",
                     .ColumnName = "USR_Y_ORIGINAL_COUPON_ID",
                     .Type = GetType(Int64),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Cmt Y Original Coupon Id",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "NUMERIC_ID",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .DefaultValue = 0,
                     .MinValue = 0L,
                     .MaxValue = 999999999999L
@@ -227,13 +227,13 @@ Namespace CustomerInfo
                     .Name = "DRATATIXOriginalOrderDate",
                     .ColumnName = "USR_Y_ORIGINAL_ORDER_DATE",
                     .Type = GetType(Date),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Original Order Date",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "datetime",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden
+                    .AccessModifier = Enumerations.AccessModifiers.Public
                     }
             newSchema.Add(DRATATIXOriginalOrderDateProperty)
 
@@ -244,16 +244,16 @@ Namespace CustomerInfo
                     .Name = "OrganizationId",
                     .ColumnName = "ORG_ID",
                     .Type = GetType(String),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Organization Id",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "ORG",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .MinLength = 0,
                     .MaxLength = 8,
-                    .Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase
+                    .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
                     }
             newSchema.Add(OrganizationIdProperty)
 
@@ -263,16 +263,16 @@ Namespace CustomerInfo
                     .Name = "OrganizationUnitId",
                     .ColumnName = "ORG_UNIT_ID",
                     .Type = GetType(String),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Organization Unit Id",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "ORG",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .MinLength = 0,
                     .MaxLength = 8,
-                    .Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase
+                    .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
                     }
             newSchema.Add(OrganizationUnitIdProperty)
 
@@ -284,7 +284,7 @@ Namespace CustomerInfo
                     .Name = "CouponId",
                     .ColumnName = "COUPON_ID",
                     .Type = GetType(Int64),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Coupon Id",
                     .IsAutoNumbered = True,
                     .IsValueType = True,
@@ -292,7 +292,7 @@ Namespace CustomerInfo
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "NUMERIC_ID",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .MinValue = -999999999999999999L,
                     .MaxValue = 999999999999999999L
                     }
@@ -306,16 +306,16 @@ Namespace CustomerInfo
                     .Name = "CouponCode",
                     .ColumnName = "COUPON_CODE",
                     .Type = GetType(String),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Coupon Code",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "varchar",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .MinLength = 0,
                     .MaxLength = 8000,
-                    .Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase
+                    .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
                     }
             newSchema.Add(CouponCodeProperty)
 
@@ -328,16 +328,16 @@ Namespace CustomerInfo
                     .Name = "MasterCustomerId",
                     .ColumnName = "MASTER_CUSTOMER_ID",
                     .Type = GetType(String),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Master Customer Id",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "CUSTOMER_ID",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .MinLength = 0,
                     .MaxLength = CType(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer),
-                    .Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase
+                    .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
                     }
             newSchema.Add(MasterCustomerIdProperty)
 
@@ -348,13 +348,13 @@ Namespace CustomerInfo
                     .Name = "SubcustomerId",
                     .ColumnName = "SUB_CUSTOMER_ID",
                     .Type = GetType(Int32),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Subcustomer Id",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "SUB_SEQUENCE",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .MinValue = 0,
                     .MaxValue = 999
                     }
@@ -368,16 +368,16 @@ Namespace CustomerInfo
                     .Name = "OriginalOrderNumber",
                     .ColumnName = "ORIGINAL_ORDER_NO",
                     .Type = GetType(String),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Original Order Number",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "ORDER_NO",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .MinLength = 0,
                     .MaxLength = 10,
-                    .Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase
+                    .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
                     }
             newSchema.Add(OriginalOrderNumberProperty)
 
@@ -386,13 +386,13 @@ Namespace CustomerInfo
                     .Name = "OriginalOrderLineNumber",
                     .ColumnName = "ORIGINAL_ORDER_LINE_NO",
                     .Type = GetType(Decimal),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Original Order Line Number",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "numeric",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .MinValue = -999999999999999999.0D,
                     .MaxValue = 999999999999999999.0D
                     }
@@ -404,16 +404,16 @@ Namespace CustomerInfo
                     .Name = "TargetOrderNumber",
                     .ColumnName = "TARGET_ORDER_NO",
                     .Type = GetType(String),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Target Order Number",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "ORDER_NO",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .MinLength = 0,
                     .MaxLength = 10,
-                    .Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase
+                    .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
                     }
             newSchema.Add(TargetOrderNumberProperty)
 
@@ -422,13 +422,13 @@ Namespace CustomerInfo
                     .Name = "TargetOrderLineNumber",
                     .ColumnName = "TARGET_ORDER_LINE_NO",
                     .Type = GetType(Decimal),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Target Order Line Number",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "numeric",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .MinValue = -999999999999999999.0D,
                     .MaxValue = 999999999999999999.0D
                     }
@@ -440,13 +440,13 @@ Namespace CustomerInfo
                     .Name = "StatusDate",
                     .ColumnName = "STATUS_DATE",
                     .Type = GetType(Date),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Status Date",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "datetime",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden
+                    .AccessModifier = Enumerations.AccessModifiers.Public
                     }
             newSchema.Add(StatusDateProperty)
 
@@ -456,13 +456,13 @@ Namespace CustomerInfo
                     .Name = "ExpirationDate",
                     .ColumnName = "EXPIRATION_DATE",
                     .Type = GetType(Date),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Expiration Date",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "datetime",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden
+                    .AccessModifier = Enumerations.AccessModifiers.Public
                     }
             newSchema.Add(ExpirationDateProperty)
 
@@ -473,16 +473,16 @@ Namespace CustomerInfo
                     .Name = "AddedBy",
                     .ColumnName = "ADDOPER",
                     .Type = GetType(String),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Added By",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "USER_ID",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .MinLength = 0,
                     .MaxLength = 20,
-                    .Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase
+                    .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
                     }
             newSchema.Add(AddedByProperty)
 
@@ -493,13 +493,13 @@ Namespace CustomerInfo
                     .Name = "AddedOn",
                     .ColumnName = "ADDDATE",
                     .Type = GetType(Date),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Added On",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "datetime",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .DefaultValue = App.ServerDateTime.Date
                     }
             newSchema.Add(AddedOnProperty)
@@ -509,16 +509,16 @@ Namespace CustomerInfo
                     .Name = "ChangedBy",
                     .ColumnName = "MODOPER",
                     .Type = GetType(String),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Changed By",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "USER_ID",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .MinLength = 0,
                     .MaxLength = 20,
-                    .Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase
+                    .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
                     }
             newSchema.Add(ChangedByProperty)
 
@@ -527,13 +527,13 @@ Namespace CustomerInfo
                     .Name = "ChangedOn",
                     .ColumnName = "MODDATE",
                     .Type = GetType(Date),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Changed On",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "datetime",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden
+                    .AccessModifier = Enumerations.AccessModifiers.Public
                     }
             newSchema.Add(ChangedOnProperty)
 
@@ -544,13 +544,13 @@ Namespace CustomerInfo
                     .Name = "ConcurrencyId",
                     .ColumnName = "CONCURRENCY_ID",
                     .Type = GetType(Int64),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Concurrency Id",
                     .IsValueType = True,
                     .IsNumberGeneratedUpfront = False,
                     .Unicode = False,
                     .TypeRef = "CONCURRENCY_ID",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .DefaultValue = 0,
                     .MinValue = 0L,
                     .MaxValue = 999999999999L
@@ -567,12 +567,12 @@ Namespace CustomerInfo
                     .Name = "StatusCode",
                     .ColumnName = "STATUS_CODE",
                     .Type = GetType(String),
-                    .PropertyType = Enumerations.PropertyTypeEnum.RegularField,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Code,
                     .Caption = "Status Code",
                     .IsValueType = True,
                     .Unicode = False,
                     .TypeRef = "CODE_CODE",
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden
+                    .AccessModifier = Enumerations.AccessModifiers.Public
                     }
             ' Subsystem and Type together select the code list, CPN / COUPON_STATUS.
             StatusCodeProperty.Parameters.Add(New CodeParameter("Subsystem", "CPN", False))
@@ -588,10 +588,10 @@ Namespace CustomerInfo
                     {
                     .Name = "AvailableQuantity",
                     .Type = GetType(Int64),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Available Quantity",
                     .IsValueType = True,
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .DefaultValue = 0
                     }
             newSchema.Add(AvailableQuantityProperty)
@@ -603,10 +603,10 @@ Namespace CustomerInfo
                     {
                     .Name = "UsedQuantity",
                     .Type = GetType(Int64),
-                    .PropertyType = Enumerations.PropertyTypeEnum.Profile,
+                    .PropertyType = Enumerations.PropertyTypeEnum.Value,
                     .Caption = "Used Quantity",
                     .IsValueType = True,
-                    .AccessModifier = Enumerations.AccessModifiers.Hidden,
+                    .AccessModifier = Enumerations.AccessModifiers.Public,
                     .DefaultValue = 0
                     }
             newSchema.Add(UsedQuantityProperty)

@@ -180,7 +180,7 @@ Public Class CustomerCreditCardProfiles
    .Name = "CustomerCreditCardProfileId" 
      .ColumnName = "CUS_CREDIT_CARD_PROFILE_ID"
      	.Type = GetType(Long)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Customer Credit Card Profile Id"
  	 .IsAutoNumbered = True
 	.IsValueType = True
@@ -190,7 +190,7 @@ Public Class CustomerCreditCardProfiles
 	.IsNumberGeneratedUpfront = True
 	.Unicode = False
 	.TypeRef = "NUMERIC_ID"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinValue = 0
 		 .MaxValue = 999999999999
 				End With
@@ -201,7 +201,7 @@ Public Class CustomerCreditCardProfiles
    .Name = "ProfileReference" 
      .ColumnName = "PROFILE_REFERENCE"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Profile Reference"
  
 	.IsValueType = True
@@ -209,7 +209,7 @@ Public Class CustomerCreditCardProfiles
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "RECEIPT_REFERENCE"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinLength = 0
 		 .MaxLength = 30
 				End With
@@ -219,7 +219,7 @@ Public Class CustomerCreditCardProfiles
    .Name = "ProfileDate" 
      .ColumnName = "PROFILE_DATE"
      	.Type = GetType(Date)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Profile Date"
  
 	.IsValueType = True
@@ -227,7 +227,7 @@ Public Class CustomerCreditCardProfiles
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "datetime"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 						End With
 			oSchema.Add(oProfileDatePropertyInfo)
             ' Part of the customer reference, together with SubCustomerId. Both are required and
@@ -237,7 +237,7 @@ Public Class CustomerCreditCardProfiles
    .Name = "MasterCustomerId" 
      .ColumnName = "MASTER_CUSTOMER_ID"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Master Customer Id"
  
 	.IsValueType = True
@@ -246,7 +246,7 @@ Public Class CustomerCreditCardProfiles
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "CUSTOMER_ID"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinLength = 0
 		  ' The maximum length comes from the cached CUS/CUSTOMER_ID_LENGTH parameter, read each
 		  ' time this schema is built. A value of "10" gives a limit of 10. A value that cannot
@@ -259,7 +259,7 @@ Public Class CustomerCreditCardProfiles
    .Name = "SubCustomerId" 
      .ColumnName = "SUB_CUSTOMER_ID"
      	.Type = GetType(Integer)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Sub Customer Id"
  
 	.IsValueType = True
@@ -268,7 +268,7 @@ Public Class CustomerCreditCardProfiles
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "SUB_SEQUENCE"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 ' Accepted range is -999..999.
 		 .MinValue = -999
 		 .MaxValue = 999
@@ -279,7 +279,7 @@ Public Class CustomerCreditCardProfiles
    .Name = "MerchantId" 
      .ColumnName = "MERCHANT_ID"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Merchant Id"
  
 	.IsValueType = True
@@ -289,7 +289,7 @@ Public Class CustomerCreditCardProfiles
 	.Unicode = False
 	' MerchantId allows up to 8000 characters and cannot change after insert.
 	.TypeRef = "varchar"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinLength = 0
 		 .MaxLength = 8000
 				End With
@@ -301,7 +301,7 @@ Public Class CustomerCreditCardProfiles
    .Name = "CCReference" 
      .ColumnName = "CC_REFERENCE"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "CC Reference"
  
 	.IsValueType = True
@@ -309,7 +309,7 @@ Public Class CustomerCreditCardProfiles
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "CREDIT_CARD_NUMBER"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinLength = 0
 		 .MaxLength = 50
 				End With
@@ -319,7 +319,7 @@ Public Class CustomerCreditCardProfiles
    .Name = "CCExpirationDate" 
      .ColumnName = "CC_EXPIRATION_DATE"
      	.Type = GetType(Date)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "CC Expiration Date"
  
 	.IsValueType = True
@@ -327,7 +327,7 @@ Public Class CustomerCreditCardProfiles
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "datetime"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 						End With
 			oSchema.Add(oCCExpirationDatePropertyInfo)
             Dim oPartialCCAccountNumberPropertyInfo = New Milerel.API.Core.StringValuePropertyInfo()
@@ -335,7 +335,7 @@ Public Class CustomerCreditCardProfiles
    .Name = "PartialCCAccountNumber" 
      .ColumnName = "PARTIAL_CC_ACCT_NO"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Partial CC Account Number"
  
 	.IsValueType = True
@@ -343,7 +343,7 @@ Public Class CustomerCreditCardProfiles
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "varchar"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinLength = 0
 		 .MaxLength = 19
 				End With
@@ -353,7 +353,7 @@ Public Class CustomerCreditCardProfiles
    .Name = "CCName" 
      .ColumnName = "CC_NAME"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "CC Name"
  
 	.IsValueType = True
@@ -361,7 +361,7 @@ Public Class CustomerCreditCardProfiles
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "FULL_NAME"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinLength = 0
 		 .MaxLength = 80
 				End With
@@ -373,14 +373,14 @@ Public Class CustomerCreditCardProfiles
    .Name = "CCAddress1" 
      .ColumnName = "CC_ADDRESS_1"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "CC Address 1"
  
 	.IsValueType = True
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "ADDRESS_LINE"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinLength = 0
 		 .MaxLength = 80
 				End With
@@ -390,14 +390,14 @@ Public Class CustomerCreditCardProfiles
    .Name = "CCCity" 
      .ColumnName = "CC_CITY"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "CC City"
  
 	.IsValueType = True
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "ADDRESS_CITY"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinLength = 0
 		 .MaxLength = 40
 				End With
@@ -407,14 +407,14 @@ Public Class CustomerCreditCardProfiles
    .Name = "CCState" 
      .ColumnName = "CC_STATE"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "CC State"
  
 	.IsValueType = True
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "STATE_CODE"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinLength = 0
 		 .MaxLength = 40
 				End With
@@ -424,14 +424,14 @@ Public Class CustomerCreditCardProfiles
    .Name = "CCPostalCode" 
      .ColumnName = "CC_POSTAL_CODE"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "CC Postal Code"
  
 	.IsValueType = True
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "POSTAL_CODE"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinLength = 0
 		 .MaxLength = 15
 				End With
@@ -441,14 +441,14 @@ Public Class CustomerCreditCardProfiles
    .Name = "ProfileReferenceType" 
      .ColumnName = "PROFILE_REFERENCE_TYPE"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Profile Reference Type"
  
 	.IsValueType = True
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "CODE_CODE"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 					End With
 			oSchema.Add(oProfileReferenceTypePropertyInfo)
             Dim oCCStartDatePropertyInfo = New Milerel.API.Core.DateValuePropertyInfo()
@@ -456,14 +456,14 @@ Public Class CustomerCreditCardProfiles
    .Name = "CCStartDate" 
      .ColumnName = "CC_START_DATE"
      	.Type = GetType(Date)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "CC Start Date"
  
 	.IsValueType = True
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "datetime"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 						End With
 			oSchema.Add(oCCStartDatePropertyInfo)
             ' Decimal restricted to 0..99.
@@ -472,14 +472,14 @@ Public Class CustomerCreditCardProfiles
    .Name = "CCIssuerNumber" 
      .ColumnName = "CC_ISSUER_NO"
      	.Type = GetType(Decimal)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "CC Issuer Number"
  
 	.IsValueType = True
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "numeric"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinValue = 0
 		 .MaxValue = 99
 				End With
@@ -490,7 +490,7 @@ Public Class CustomerCreditCardProfiles
    .Name = "AddedBy" 
      .ColumnName = "ADDOPER"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Added By"
  
 	.IsValueType = True
@@ -498,7 +498,7 @@ Public Class CustomerCreditCardProfiles
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "USER_ID"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinLength = 0
 		 .MaxLength = 20
 				End With
@@ -508,7 +508,7 @@ Public Class CustomerCreditCardProfiles
    .Name = "AddedOn" 
      .ColumnName = "ADDDATE"
      	.Type = GetType(Date)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Added On"
  
 	.IsValueType = True
@@ -516,7 +516,7 @@ Public Class CustomerCreditCardProfiles
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "datetime"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
  ' ServerDateTime is read once, when this schema is built. Every record that uses this default
  ' gets that moment, not its own insert time.
  .DefaultValue = [Global].App.ServerDateTime
@@ -527,14 +527,14 @@ End With
    .Name = "ChangedBy" 
      .ColumnName = "MODOPER"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Changed By"
  
 	.IsValueType = True
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "USER_ID"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinLength = 0
 		 .MaxLength = 20
 				End With
@@ -544,14 +544,14 @@ End With
    .Name = "ChangedOn" 
      .ColumnName = "MODDATE"
      	.Type = GetType(Date)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Changed On"
  
 	.IsValueType = True
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "datetime"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 						End With
 			oSchema.Add(oChangedOnPropertyInfo)
             ' Required, defaults to 0 and is limited to -999999999999..999999999999.
@@ -560,7 +560,7 @@ End With
    .Name = "ConcurrencyId" 
      .ColumnName = "CONCURRENCY_ID"
      	.Type = GetType(Long)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Concurrency Id"
  
 	.IsValueType = True
@@ -568,7 +568,7 @@ End With
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "CONCURRENCY_ID"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
  .DefaultValue = 0
 	.MinValue = -999999999999
 	.MaxValue = 999999999999
@@ -580,14 +580,14 @@ End With
    .Name = "CardType" 
      .ColumnName = "CARD_TYPE_CODE"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Card Type"
  
 	.IsValueType = True
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "CODE_CODE"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinLength = 0
 		 .MaxLength = 24
 				End With
@@ -597,14 +597,14 @@ End With
    .Name = "PrepaidCardFlag" 
      .ColumnName = "PREPAID_CARD_FLAG"
      	.Type = GetType(Boolean)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Prepaid Card"
  
 	.IsValueType = True
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "YES_NO"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 End With
 			oSchema.Add(oPrepaidCardFlagPropertyInfo)
             Dim oAffluenceIndicatorPropertyInfo = New Milerel.API.Core.StringValuePropertyInfo()
@@ -612,14 +612,14 @@ End With
    .Name = "AffluenceIndicator" 
      .ColumnName = "AFFLUENCE_INDICATOR_CODE"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Affluence Indicator"
  
 	.IsValueType = True
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "CODE_CODE"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinLength = 0
 		 .MaxLength = 24
 				End With
@@ -629,14 +629,14 @@ End With
    .Name = "CardholderType" 
      .ColumnName = "CARDHOLDER_TYPE_CODE"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Cardholder Type"
  
 	.IsValueType = True
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "CODE_CODE"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinLength = 0
 		 .MaxLength = 24
 				End With
@@ -646,14 +646,14 @@ End With
    .Name = "SourceCountry" 
      .ColumnName = "SOURCE_COUNTRY_CODE"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Source Country"
  
 	.IsValueType = True
 	.IsNumberGeneratedUpfront = False
 	.Unicode = False
 	.TypeRef = "CODE_CODE"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		 .MinLength = 0
 		 .MaxLength = 24
 				End With
@@ -667,7 +667,7 @@ End With
   .Name = "PaymentHandler" 
      .ColumnName = "PAYMENT_HANDLER"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.Lookup 
+	.PropertyType = PropertyTypeEnum.Code 
 	.Caption = "Payment Handler"
  
 	.IsValueType = True
@@ -675,7 +675,7 @@ End With
 	.IsReadOnly.OnUpdate = True
 	.Unicode = False
 	.TypeRef = "CODE_CODE"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 			.Parameters.Add(New CodeParameter("Subsystem", "CCP", False))
 						.Parameters.Add(New CodeParameter("Type", "PAYMENT_HANDLER", False))
 			 End With
@@ -688,13 +688,13 @@ End With
   .Name = "CCCountryCode" 
      .ColumnName = "CC_COUNTRY_CODE"
      	.Type = GetType(String)
-	.PropertyType = PropertyTypeEnum.Lookup 
+	.PropertyType = PropertyTypeEnum.Code 
 	.Caption = "Country"
  
 	.IsValueType = True
 	.Unicode = False
 	.TypeRef = "COUNTRY_CODE"
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 						End With
 			oSchema.Add(oCCCountryCodePropertyInfo)
             ' This flag and the next two set no ColumnName, TypeRef or length, unlike every
@@ -703,33 +703,33 @@ End With
      With oIsCardExpiredPropertyInfo
     .Name = "IsCardExpired" 
      	.Type = GetType(Boolean)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Is Card Expired"
  
 	.IsValueType = True
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 End With
 			oSchema.Add(oIsCardExpiredPropertyInfo)
             Dim oIsExpirationDateChangeAllowedPropertyInfo = New Milerel.API.Core.BooleanValuePropertyInfo()
      With oIsExpirationDateChangeAllowedPropertyInfo
     .Name = "IsExpirationDateChangeAllowed" 
      	.Type = GetType(Boolean)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Is Expiration Date Change Allowed"
  
 	.IsValueType = True
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 End With
 			oSchema.Add(oIsExpirationDateChangeAllowedPropertyInfo)
             Dim oIsProfileExpiredPropertyInfo = New Milerel.API.Core.BooleanValuePropertyInfo()
      With oIsProfileExpiredPropertyInfo
     .Name = "IsProfileExpired" 
      	.Type = GetType(Boolean)
-	.PropertyType = PropertyTypeEnum.DataBound 
+	.PropertyType = PropertyTypeEnum.Value 
 	.Caption = "Is Profile Expired"
  
 	.IsValueType = True
-	.AccessModifier = AccessModifiers.ReadOnly
+	.AccessModifier = AccessModifiers.Public
 		End With
 			oSchema.Add(oIsProfileExpiredPropertyInfo)
 

@@ -164,7 +164,7 @@ Namespace CustomerInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Payor ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -172,7 +172,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' The maximum length comes from the cached CUS / CUSTOMER_ID_LENGTH application
 				' parameter when the schema is built. It uses a new BusinessContext, not this
 				' collection's. ParameterValue is converted implicitly, so a non-numeric value
@@ -186,7 +186,7 @@ Namespace CustomerInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(System.Int32)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -194,7 +194,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' Sub customer ids are limited to 0 through 999.
 				.MinValue = 0
 				.MaxValue = 999
@@ -206,7 +206,7 @@ Namespace CustomerInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization"
 				.IsValueType = True
 				.IsRequired = True
@@ -214,7 +214,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MaxLength = 8
 			End With
 			objInfo.Add(piOrganizationId)
@@ -224,7 +224,7 @@ Namespace CustomerInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Org Unit"
 				.IsValueType = True
 				.IsRequired = True
@@ -232,7 +232,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MaxLength = 8
 			End With
 			objInfo.Add(piOrganizationUnitId)
@@ -242,14 +242,14 @@ Namespace CustomerInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			objInfo.Add(piAddedBy)
@@ -259,13 +259,13 @@ Namespace CustomerInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piAddedOn)
 
@@ -274,13 +274,13 @@ Namespace CustomerInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			objInfo.Add(piChangedBy)
@@ -290,13 +290,13 @@ Namespace CustomerInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piChangedOn)
 
@@ -305,13 +305,13 @@ Namespace CustomerInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' The upper bound 999999999999 has twelve digits and fits within Int64.
 				.MaxValue = 999999999999
@@ -323,13 +323,13 @@ Namespace CustomerInfo
 				.Name = "CustomerCreditCardProfileId"
 				.ColumnName = "CUS_CREDIT_CARD_PROFILE_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Customer Credit Card Profile Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piCustomerCreditCardProfileId)
 
@@ -340,7 +340,7 @@ Namespace CustomerInfo
 				.Name = "CustomerCreditCardId"
 				.ColumnName = "CUS_CREDIT_CARD_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Customer Credit Card Id"
 				' The id is auto-numbered and its number is generated before insert. It is
 				' read-only on update, so it cannot change once assigned.
@@ -352,7 +352,7 @@ Namespace CustomerInfo
 				.IsNumberGeneratedUpfront = True
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piCustomerCreditCardId)
 
@@ -365,14 +365,14 @@ Namespace CustomerInfo
 				.Name = "ReceiptTypeCode"
 				.ColumnName = "RECEIPT_TYPE_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.LookupField
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Card Type"
 				.IsValueType = True
 				.IsRequired = True
 				.IsReadOnly.OnUpdate = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' The lookup takes its parameters from this record's OrganizationId and
 				' OrganizationUnitId. Both must be set for the card type list to resolve for the
 				' right organization unit.
@@ -387,10 +387,10 @@ Namespace CustomerInfo
 			With piCanUpdateAddress
 				.Name = "CanUpdateAddress"
 				.Type = GetType(System.Boolean)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Can Update Address"
 				.IsValueType = True
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piCanUpdateAddress)
 
@@ -398,10 +398,10 @@ Namespace CustomerInfo
 			With piCanUpdateExpirationDate
 				.Name = "CanUpdateExpirationDate"
 				.Type = GetType(System.Boolean)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Can Update Expiration Date"
 				.IsValueType = True
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piCanUpdateExpirationDate)
 
@@ -409,10 +409,10 @@ Namespace CustomerInfo
 			With piCCAddress1
 				.Name = "CCAddress1"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Address"
 				.IsValueType = True
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piCCAddress1)
 
@@ -420,10 +420,10 @@ Namespace CustomerInfo
 			With piCCCity
 				.Name = "CCCity"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "City"
 				.IsValueType = True
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piCCCity)
 
@@ -431,10 +431,10 @@ Namespace CustomerInfo
 			With piCCCountryCode
 				.Name = "CCCountryCode"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Country Code"
 				.IsValueType = True
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piCCCountryCode)
 
@@ -442,13 +442,13 @@ Namespace CustomerInfo
 			With piCCExpirationDate
 				.Name = "CCExpirationDate"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Expiration  Date"
 				.IsValueType = True
 				' The expiration date, name on card and card number are the only required
 				' properties in this group.
 				.IsRequired = True
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piCCExpirationDate)
 
@@ -456,10 +456,10 @@ Namespace CustomerInfo
 			With piCCIssuerNumber
 				.Name = "CCIssuerNumber"
 				.Type = GetType(System.Int32)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Issuer Number"
 				.IsValueType = True
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piCCIssuerNumber)
 
@@ -467,11 +467,11 @@ Namespace CustomerInfo
 			With piCCName
 				.Name = "CCName"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Name on Credit Card"
 				.IsValueType = True
 				.IsRequired = True
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piCCName)
 
@@ -479,10 +479,10 @@ Namespace CustomerInfo
 			With piCCPostalCode
 				.Name = "CCPostalCode"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Postal Code"
 				.IsValueType = True
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piCCPostalCode)
 
@@ -490,11 +490,11 @@ Namespace CustomerInfo
 			With piCCReference
 				.Name = "CCReference"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Credit Card Number"
 				.IsValueType = True
 				.IsRequired = True
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piCCReference)
 
@@ -502,10 +502,10 @@ Namespace CustomerInfo
 			With piCCStartDate
 				.Name = "CCStartDate"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "CC Start Date"
 				.IsValueType = True
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piCCStartDate)
 
@@ -513,10 +513,10 @@ Namespace CustomerInfo
 			With piCCState
 				.Name = "CCState"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "State"
 				.IsValueType = True
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piCCState)
 
@@ -524,10 +524,10 @@ Namespace CustomerInfo
 			With piCvv2Number
 				.Name = "Cvv2Number"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Security Number"
 				.IsValueType = True
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piCvv2Number)
 
@@ -535,10 +535,10 @@ Namespace CustomerInfo
 			With piPartialCCAccountNumber
 				.Name = "PartialCCAccountNumber"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Partial CC Account Number"
 				.IsValueType = True
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			objInfo.Add(piPartialCCAccountNumber)
 
@@ -549,17 +549,17 @@ Namespace CustomerInfo
 			With piCustomer
 				.Name = "Customer"
 				.Type = GetType(Customer)
-				.PropertyType = PropertyTypeEnum.InnerListField
+				.PropertyType = PropertyTypeEnum.List
 				.Caption = "Customer Information"
 				.IsValueType = False
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(Customers)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
- 				.Relationship.RelationshipType = RelationshipTypeEnum.Master
-				' Both key pairs use ValuePropogationFlags.Up.
-				.Relationship.Add(New RelationshipPair("SubCustomerId","SubCustomerId", True, Enumerations.ValuePropogationFlags.Up))
-				.Relationship.Add(New RelationshipPair("MasterCustomerId","MasterCustomerId", True, Enumerations.ValuePropogationFlags.Up))
+ 				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
+				' Both key pairs use ValuePropogationFlags.Copy.
+				.Relationship.Add(New RelationshipPair("SubCustomerId","SubCustomerId", True, Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("MasterCustomerId","MasterCustomerId", True, Enumerations.ValuePropogationFlags.Copy))
 			End With
 			objInfo.Add(piCustomer)
 
@@ -569,15 +569,15 @@ Namespace CustomerInfo
 			With piCustomerCreditCardProfile
 				.Name = "CustomerCreditCardProfile"
 				.Type = GetType(CustomerCreditCardProfile)
-				.PropertyType = PropertyTypeEnum.InnerListField
+				.PropertyType = PropertyTypeEnum.List
 				.Caption = "Customer Credit Card Profile"
 				.IsValueType = False
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(CustomerCreditCardProfiles)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
- 				.Relationship.RelationshipType = RelationshipTypeEnum.Master
-				.Relationship.Add(New RelationshipPair("CustomerCreditCardProfileId","CustomerCreditCardProfileId", True, Enumerations.ValuePropogationFlags.Up))
+ 				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
+				.Relationship.Add(New RelationshipPair("CustomerCreditCardProfileId","CustomerCreditCardProfileId", True, Enumerations.ValuePropogationFlags.Copy))
 			End With
 			objInfo.Add(piCustomerCreditCardProfile)
 
@@ -587,17 +587,17 @@ Namespace CustomerInfo
 			With piReceiptTypeInfo
 				.Name = "ReceiptTypeInfo"
 				.Type = GetType(Milerel.API.Generated.AccountingInfo.ARReceiptType)
-				.PropertyType = PropertyTypeEnum.InnerListField
+				.PropertyType = PropertyTypeEnum.List
 				.Caption = "Receipt Type Info"
 				.IsValueType = False
-				.AccessModifier = Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.AccountingInfo.ARReceiptTypes)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
- 				.Relationship.RelationshipType = RelationshipTypeEnum.Master
-				.Relationship.Add(New RelationshipPair("OrganizationId","OrganizationId", True, Enumerations.ValuePropogationFlags.Up))
-				.Relationship.Add(New RelationshipPair("OrganizationUnitId","OrganizationUnitId", True, Enumerations.ValuePropogationFlags.Up))
-				.Relationship.Add(New RelationshipPair("ReceiptTypeCode","ReceiptTypeCode", True, Enumerations.ValuePropogationFlags.Up))
+ 				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
+				.Relationship.Add(New RelationshipPair("OrganizationId","OrganizationId", True, Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("OrganizationUnitId","OrganizationUnitId", True, Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("ReceiptTypeCode","ReceiptTypeCode", True, Enumerations.ValuePropogationFlags.Copy))
 			End With
 			objInfo.Add(piReceiptTypeInfo)
 

@@ -43,7 +43,7 @@ Namespace CustomerInfo
             If Name.Length = 0 Then
                 Name = "CustomerCreditInfoList"
             End If
-            MilerelNamespace = NamespaceEnum.CustomerInfoObjects
+            MilerelNamespace = NamespaceEnum.CustomerInfo
             ' Both the declared list and item types and the types App resolves for them are
             ' stored. The casts in Item, Find and Add rely on the item type being
             ' CustomerCreditInfo.
@@ -169,7 +169,7 @@ Namespace CustomerInfo
                     .Name = "MasterCustomerId"
                     .ColumnName = "MASTER_CUSTOMER_ID"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Payor ID"
                     .IsValueType = True
                     .IsRequired = True
@@ -180,7 +180,7 @@ Namespace CustomerInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "CUSTOMER_ID"
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                     ' The maximum length is read from the cached CUS / CUSTOMER_ID_LENGTH
                     ' application parameter each time the schema is built, not fixed in code.
                     ' Changing that parameter changes the length the schema enforces.
@@ -193,7 +193,7 @@ Namespace CustomerInfo
                     .Name = "SubCustomerId"
                     .ColumnName = "SUB_CUSTOMER_ID"
                     .Type = GetType(Integer)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Sub ID"
                     .IsValueType = True
                     .IsRequired = True
@@ -201,7 +201,7 @@ Namespace CustomerInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "SUB_SEQUENCE"
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                     ' The range 0 to 999 limits the sub ID to at most three digits.
                     .MinValue = 0
                     .MaxValue = 999
@@ -213,7 +213,7 @@ Namespace CustomerInfo
                     .Name = "OrganizationId"
                     .ColumnName = "ORG_ID"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Organization"
                     .IsValueType = True
                     .IsRequired = True
@@ -221,7 +221,7 @@ Namespace CustomerInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "ORG"
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                     .MaxLength = 8
                 End With
                 Call .Add(oORGID)
@@ -231,7 +231,7 @@ Namespace CustomerInfo
                     .Name = "OrganizationUnitId"
                     .ColumnName = "ORG_UNIT_ID"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Org Unit"
                     .IsValueType = True
                     .IsRequired = True
@@ -239,7 +239,7 @@ Namespace CustomerInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "ORG"
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                     .MaxLength = 8
                 End With
                 Call .Add(oORGUNITID)
@@ -249,14 +249,14 @@ Namespace CustomerInfo
                     .Name = "CreditLimit"
                     .ColumnName = "CREDIT_LIMIT"
                     .Type = GetType(Decimal)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Credit Limit"
                     .IsValueType = True
                     .IsRequired = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "AMOUNT"
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                     ' A negative credit limit is outside the range. The maximum, 9999999999999.99,
                     ' allows 13 digits before the point and 2 after.
                     .MinValue = 0D
@@ -269,13 +269,13 @@ Namespace CustomerInfo
                     .Name = "CreditComments"
                     .ColumnName = "CREDIT_COMMENTS"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Comments"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "varchar"
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                     ' Comments are limited to 120 characters.
                     .MaxLength = 120
                 End With
@@ -286,14 +286,14 @@ Namespace CustomerInfo
                     .Name = "PORequiredFlag"
                     .ColumnName = "PO_REQUIRED_FLAG"
                     .Type = GetType(Boolean)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "PO Required"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     ' The YES_NO type reference is exposed as a Boolean.
                     .TypeRef = "YES_NO"
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                 End With
                 Call .Add(oPORequired)
 
@@ -302,7 +302,7 @@ Namespace CustomerInfo
                     .Name = "AddedBy"
                     .ColumnName = "ADDOPER"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Added by"
                     .IsValueType = True
                     ' AddedBy is required, while ChangedBy below is not.
@@ -310,7 +310,7 @@ Namespace CustomerInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "USER_ID"
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                     .MaxLength = 20
                 End With
                 Call .Add(oAddedBy)
@@ -320,13 +320,13 @@ Namespace CustomerInfo
                     .Name = "AddedOn"
                     .ColumnName = "ADDDATE"
                     .Type = GetType(Date)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Added on"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "datetime"
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                 End With
                 Call .Add(oAddedOn)
 
@@ -335,13 +335,13 @@ Namespace CustomerInfo
                     .Name = "ChangedBy"
                     .ColumnName = "MODOPER"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Modified by"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "USER_ID"
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                     .MaxLength = 20
                 End With
                 Call .Add(oChangedBy)
@@ -351,13 +351,13 @@ Namespace CustomerInfo
                     .Name = "ChangedOn"
                     .ColumnName = "MODDATE"
                     .Type = GetType(Date)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Modified on"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "datetime"
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                 End With
                 Call .Add(oChangedOn)
 
@@ -366,13 +366,13 @@ Namespace CustomerInfo
                     .Name = "ConcurrencyId"
                     .ColumnName = "CONCURRENCY_ID"
                     .Type = GetType(Long)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Concurrency ID"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "CONCURRENCY_ID"
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                     .MinValue = 0L
                     ' The range allows at most 12 digits, 0 to 999999999999.
                     .MaxValue = 999999999999L
@@ -386,13 +386,13 @@ Namespace CustomerInfo
                     .Name = "CreditTermsCode"
                     .ColumnName = "CREDIT_TERMS_CODE"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.CodeProperty
+                    .PropertyType = PropertyTypeEnum.Code
                     .Caption = "Credit Terms"
                     .IsValueType = True
                     .IsRequired = True
                     .Unicode = False
                     .TypeRef = "CODE_CODE"
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                     ' Valid terms codes are those in the application code lookup for subsystem
                     ' CUS, type CREDIT_TERMS. The status codes below use type CREDIT_STATUS.
                     .Parameters.Add(New CodeParameter("Subsystem", "CUS"))
@@ -407,13 +407,13 @@ Namespace CustomerInfo
                     .Name = "CreditStatusCode"
                     .ColumnName = "CREDIT_STATUS_CODE"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.CodeProperty
+                    .PropertyType = PropertyTypeEnum.Code
                     .Caption = "Credit Status"
                     .IsValueType = True
                     .IsRequired = True
                     .Unicode = False
                     .TypeRef = "CODE_CODE"
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                     .Parameters.Add(New CodeParameter("Subsystem", "CUS"))
                     .Parameters.Add(New CodeParameter("Type", "CREDIT_STATUS"))
                     ' Credit status is the only field here with a default. A new record starts at
@@ -429,9 +429,9 @@ Namespace CustomerInfo
                 With oDRATATIXAllActiveOrderBalance
                     .Name = "DRATATIXAllActiveOrderBalance"
                     .Type = GetType(Decimal)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .IsValueType = True
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                 End With
                 Call .Add(oDRATATIXAllActiveOrderBalance)
 
@@ -441,9 +441,9 @@ Namespace CustomerInfo
                 With oAllActiveOrderBalanceInCurrencyFormat
                     .Name = "DRATATIXAllActiveOrderBalanceInCurrencyFormat"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .IsValueType = True
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                 End With
                 Call .Add(oAllActiveOrderBalanceInCurrencyFormat)
 
@@ -451,18 +451,18 @@ Namespace CustomerInfo
                 With oDRATATIXMasterAccountActiveOrderBalance
                     .Name = "DRATATIXMasterAccountActiveOrderBalance"
                     .Type = GetType(Decimal)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .IsValueType = True
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                 End With
                 Call .Add(oDRATATIXMasterAccountActiveOrderBalance)
                 Dim oDRATATIXMasterAccountActiveOrderBalanceInCurrencyFormat As New StringValuePropertyInfo
                 With oDRATATIXMasterAccountActiveOrderBalanceInCurrencyFormat
                     .Name = "DRATATIXMasterAccountActiveOrderBalanceInCurrencyFormat"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .IsValueType = True
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                 End With
                 Call .Add(oDRATATIXMasterAccountActiveOrderBalanceInCurrencyFormat)
 
@@ -470,18 +470,18 @@ Namespace CustomerInfo
                 With oDRATATIXSubAccountActiveOrderBalance
                     .Name = "DRATATIXSubAccountActiveOrderBalance"
                     .Type = GetType(Decimal)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .IsValueType = True
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                 End With
                 Call .Add(oDRATATIXSubAccountActiveOrderBalance)
                 Dim oDRATATIXSubAccountActiveOrderBalanceInCurrencyFormat As New StringValuePropertyInfo
                 With oDRATATIXSubAccountActiveOrderBalanceInCurrencyFormat
                     .Name = "DRATATIXSubAccountActiveOrderBalanceInCurrencyFormat"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .IsValueType = True
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                 End With
                 Call .Add(oDRATATIXSubAccountActiveOrderBalanceInCurrencyFormat)
 
@@ -489,9 +489,9 @@ Namespace CustomerInfo
                 With oCreditLimitInCurrencyFormat
                     .Name = "CreditLimitInCurrencyFormat"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.DataProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .IsValueType = True
-                    .AccessModifier = AccessModifiers.ReadOnly
+                    .AccessModifier = AccessModifiers.Public
                 End With
                 Call .Add(oCreditLimitInCurrencyFormat)
 

@@ -192,7 +192,7 @@ Namespace CustomerInfo
                 .Name = "CustomerDisclosureId"
                 .ColumnName = "CUS_DISCLOSURE_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer Disclosure Id"
                 ' The key is auto-numbered and generated before insert, is the first key column,
                 ' and is read-only on update. Its range is 0 to 999999999999, twelve digits, which
@@ -205,7 +205,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = True
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999999999999
             End With
@@ -216,7 +216,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -226,7 +226,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -237,7 +237,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -245,7 +245,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -256,7 +256,7 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -264,7 +264,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' MaxLength comes from the cached CUS/CUSTOMER_ID_LENGTH application parameter,
                 ' fetched under a new BusinessContext. CInt throws if the stored value is not
@@ -278,7 +278,7 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -286,7 +286,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 ' A new record starts with sub-customer 0. The allowed range is 0 to 999, so at
                 ' most three digits.
                 .DefaultValue = 0
@@ -303,13 +303,13 @@ Namespace CustomerInfo
                 .Name = "RelatedMasterCustomerId"
                 .ColumnName = "RELATED_MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Related Master Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' This must read the same parameter as MasterCustomerId. RelatedMasterCustomerId
                 ' is matched against a customer's MasterCustomerId, so a shorter limit here would
@@ -323,13 +323,13 @@ Namespace CustomerInfo
                 .Name = "RelatedSubCustomerId"
                 .ColumnName = "RELATED_SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Related Sub Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 ' Same default and 0 to 999 range as SubCustomerId. The two values are compared
                 ' when resolving the related customer.
                 .DefaultValue = 0
@@ -343,7 +343,7 @@ Namespace CustomerInfo
                 .Name = "RelatedCustomerName"
                 .ColumnName = "RELATED_CUSTOMER_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Related Customer Name"
                 .IsValueType = True
                 ' The name is required even though the related ids are optional. A disclosure
@@ -352,7 +352,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 80
             End With
@@ -363,14 +363,14 @@ Namespace CustomerInfo
                 .Name = "BeginDate"
                 .ColumnName = "BEGIN_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objBeginDate)
 
@@ -381,13 +381,13 @@ Namespace CustomerInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objEndDate)
 
@@ -396,13 +396,13 @@ Namespace CustomerInfo
                 .Name = "DisclosureProductDescription"
                 .ColumnName = "DISCLOSURE_PRODUCT_DESCR"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Disclosure Product Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 2000
             End With
@@ -413,13 +413,13 @@ Namespace CustomerInfo
                 .Name = "IncludeEndedDisclosureFlag"
                 .ColumnName = "INCLUDE_ENDED_DISCLOSURE_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Include Ended Disclosure Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             objSchema.Add(objIncludeEndedDisclosureFlag)
@@ -429,7 +429,7 @@ Namespace CustomerInfo
                 .Name = "OriginalDisclosureDate"
                 .ColumnName = "ORIGINAL_DISCLOSURE_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Original Disclosure Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -439,7 +439,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 ' The default is taken from App.ServerDateTime when InitializeSchema runs, not
                 ' when a record is created. .Date drops the time, so a run at 14:35 gives midnight
                 ' of that day.
@@ -452,14 +452,14 @@ Namespace CustomerInfo
                 .Name = "LastDisclosureVerificationDate"
                 .ColumnName = "LAST_DISCLOSURE_VERIFICATION_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Last Disclosure Verification Date"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 ' This uses the same build-time server date as OriginalDisclosureDate. Unlike that
                 ' field, this date is not read-only on update, so it can be moved forward when a
                 ' disclosure is verified again.
@@ -472,13 +472,13 @@ Namespace CustomerInfo
                 .Name = "RespondentUserId"
                 .ColumnName = "RESPONDENT_USER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Respondent User Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -489,13 +489,13 @@ Namespace CustomerInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 2000
             End With
@@ -506,14 +506,14 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objAddedOn)
 
@@ -522,14 +522,14 @@ Namespace CustomerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -540,13 +540,13 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objChangedOn)
 
@@ -555,13 +555,13 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -572,14 +572,14 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 ' Unlike the id, the concurrency value may be negative, from -999999999999 to
                 ' 999999999999, and it starts at 0.
@@ -595,13 +595,13 @@ Namespace CustomerInfo
                 .Name = "DisclosureRelationshipCode"
                 .ColumnName = "DISCLOSURE_RELATIONSHIP_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Disclosure Relationship Code"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 ' The allowed relationship codes come from AppCodeLookup filtered by these two
                 ' parameters. Both Subsystem and Type must be set for the lookup to return the
                 ' right list.
@@ -616,11 +616,11 @@ Namespace CustomerInfo
                 .Type = GetType(CustomerInfo.Customer)
                 .PropertyType = PropertyTypeEnum.List
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.Association
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' Both key parts must match to find the owning customer. MaxOccurs 1 means at most
                 ' one customer is linked, and MinOccurs 0 means the link may be empty.
                 .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True))
@@ -634,11 +634,11 @@ Namespace CustomerInfo
                 .Type = GetType(CustomerInfo.Customer)
                 .PropertyType = PropertyTypeEnum.List
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Friend
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.Association
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' The local Related* fields map onto the target customer's own SubCustomerId and
                 ' MasterCustomerId. Reversing the pair order would look for Related* properties on
                 ' Customer.

@@ -184,7 +184,7 @@ Namespace CustomerInfo
                 .Name = "DuplicateCustomerGroupId"
                 .ColumnName = "DUP_CUST_GROUP_ID"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Duplicate Customer Group Id"
                 .IsValueType = True
                 ' KeyPositions 1 to 3 give the composite key order: group, master customer,
@@ -193,7 +193,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Hidden
+                .AccessModifier = AccessModifiers.Public
                 ' The allowed range is 18 digits either side of zero.
                 .MinValue = -999999999999999999D
                 .MaxValue = 999999999999999999D
@@ -207,14 +207,14 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .KeyPosition = 2
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Hidden
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' The length limit comes from the cached CUS/CUSTOMER_ID_LENGTH parameter each
                 ' time the schema is built. CInt throws if that value is not numeric.
@@ -228,14 +228,14 @@ Namespace CustomerInfo
                 .Name = "SubcustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Subcustomer Id"
                 .IsValueType = True
                 .KeyPosition = 3
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Hidden
+                .AccessModifier = AccessModifiers.Public
                 ' Sub-customer numbers are limited to 0 through 999.
                 .MinValue = 0
                 .MaxValue = 999
@@ -249,13 +249,13 @@ Namespace CustomerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Hidden
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -267,13 +267,13 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Hidden
+                .AccessModifier = AccessModifiers.Public
                 ' The server time is read once, when the schema is built, so every record gets
                 ' that moment as its default rather than the time it is created.
                 .DefaultValue = [Global].App.ServerDateTime
@@ -286,13 +286,13 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Hidden
+                .AccessModifier = AccessModifiers.Public
                 ' A new record starts at concurrency 0. Values are limited to 12 digits.
                 .DefaultValue = 0
                 .MinValue = 0

@@ -207,7 +207,7 @@ Namespace CustomerInfo
 					.Name = "DuplicateCustomerGroupId"
 					.ColumnName = "DUP_CUST_GROUP_ID"
 					.Type = GetType(Global.System.Int64)
-					.PropertyType = PropertyTypeEnum.DataValue
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Group Number"
 					.IsValueType = true
 					
@@ -222,7 +222,7 @@ Namespace CustomerInfo
 					
 					CType(p, ValuePropertyInfo).Unicode = False
 					.TypeRef = "NUMERIC_ID"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					.MinValue = CType(0,Long)
 					' Twelve nines, so the range is 0 to 999,999,999,999. That exceeds Int32,
 					' which is why the value is Int64.
@@ -234,7 +234,7 @@ Namespace CustomerInfo
 					.Name = "CustomerCount"
 					.ColumnName = "CUSTOMER_COUNT"
 					.Type = GetType(Global.System.Int32)
-					.PropertyType = PropertyTypeEnum.DataValue
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Potential Duplicate Count"
 					.IsValueType = true
 					
@@ -245,7 +245,7 @@ Namespace CustomerInfo
 					
 					CType(p, ValuePropertyInfo).Unicode = False
 					.TypeRef = "COUNT_SMALL"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					' Allows -99,999 to 99,999, even though it is a count.
 					.MinValue = CType(-99999,Integer)
 					.MaxValue = CType(99999,Integer)
@@ -256,7 +256,7 @@ Namespace CustomerInfo
 					.Name = "RetainedMasterCustomer"
 					.ColumnName = "RETAINED_MAST_CUST"
 					.Type = GetType(Global.System.String)
-					.PropertyType = PropertyTypeEnum.DataValue
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Retained Customer ID"
 					.IsValueType = true
 					
@@ -266,7 +266,7 @@ Namespace CustomerInfo
 					
 					CType(p, ValuePropertyInfo).Unicode = False
 					.TypeRef = "CUSTOMER_ID"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					' The length is read from the CUS application parameter CUSTOMER_ID_LENGTH
 					' each time the schema is built. CType throws if the stored value is not
 					' numeric.
@@ -278,7 +278,7 @@ Namespace CustomerInfo
 					.Name = "RetainedSubCustomer"
 					.ColumnName = "RETAINED_SUB_CUST"
 					.Type = GetType(Global.System.Int32)
-					.PropertyType = PropertyTypeEnum.DataValue
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Sub ID"
 					.IsValueType = true
 					
@@ -288,7 +288,7 @@ Namespace CustomerInfo
 					
 					CType(p, ValuePropertyInfo).Unicode = False
 					.TypeRef = "SUB_SEQUENCE"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					' Limited to -999 to 999.
 					.MinValue = CType(-999,Integer)
 					.MaxValue = CType(999,Integer)
@@ -299,7 +299,7 @@ Namespace CustomerInfo
 					.Name = "MergeCompletedFlag"
 					.ColumnName = "MERGE_COMPLETED_FLAG"
 					.Type = GetType(Global.System.Boolean)
-					.PropertyType = PropertyTypeEnum.DataValue
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Merge Completed"
 					.IsValueType = true
 					
@@ -310,7 +310,7 @@ Namespace CustomerInfo
 					
 					CType(p, ValuePropertyInfo).Unicode = False
 					.TypeRef = "YES_NO"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					
 				End With
 				s.Add(p)
@@ -319,7 +319,7 @@ Namespace CustomerInfo
 					.Name = "MergeDate"
 					.ColumnName = "MERGE_DATE"
 					.Type = GetType(Global.System.DateTime)
-					.PropertyType = PropertyTypeEnum.DataValue
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Merge Date"
 					.IsValueType = true
 					
@@ -329,7 +329,7 @@ Namespace CustomerInfo
 					
 					CType(p, ValuePropertyInfo).Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					
 				End With
 				s.Add(p)
@@ -338,7 +338,7 @@ Namespace CustomerInfo
 					.Name = "AddedBy"
 					.ColumnName = "ADDOPER"
 					.Type = GetType(Global.System.String)
-					.PropertyType = PropertyTypeEnum.DataValue
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Added by"
 					.IsValueType = true
 					
@@ -350,7 +350,7 @@ Namespace CustomerInfo
 					
 					CType(p, ValuePropertyInfo).Unicode = False
 					.TypeRef = "USER_ID"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					' User stamps are capped at 20 characters, the same as ChangedBy.
 					.MaxLength = 20
 				End With
@@ -360,7 +360,7 @@ Namespace CustomerInfo
 					.Name = "AddedOn"
 					.ColumnName = "ADDDATE"
 					.Type = GetType(Global.System.DateTime)
-					.PropertyType = PropertyTypeEnum.DataValue
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Added on"
 					.IsValueType = true
 					
@@ -370,7 +370,7 @@ Namespace CustomerInfo
 					
 					CType(p, ValuePropertyInfo).Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					
 				End With
 				s.Add(p)
@@ -379,7 +379,7 @@ Namespace CustomerInfo
 					.Name = "ChangedBy"
 					.ColumnName = "MODOPER"
 					.Type = GetType(Global.System.String)
-					.PropertyType = PropertyTypeEnum.DataValue
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Modified by"
 					.IsValueType = true
 					
@@ -389,7 +389,7 @@ Namespace CustomerInfo
 					
 					CType(p, ValuePropertyInfo).Unicode = False
 					.TypeRef = "USER_ID"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					.MaxLength = 20
 				End With
 				s.Add(p)
@@ -398,7 +398,7 @@ Namespace CustomerInfo
 					.Name = "ChangedOn"
 					.ColumnName = "MODDATE"
 					.Type = GetType(Global.System.DateTime)
-					.PropertyType = PropertyTypeEnum.DataValue
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Modified on"
 					.IsValueType = true
 					
@@ -408,7 +408,7 @@ Namespace CustomerInfo
 					
 					CType(p, ValuePropertyInfo).Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					
 				End With
 				s.Add(p)
@@ -417,7 +417,7 @@ Namespace CustomerInfo
 					.Name = "ConcurrencyId"
 					.ColumnName = "CONCURRENCY_ID"
 					.Type = GetType(Global.System.Int64)
-					.PropertyType = PropertyTypeEnum.DataValue
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Concurrency ID"
 					.IsValueType = true
 					
@@ -427,7 +427,7 @@ Namespace CustomerInfo
 					
 					CType(p, ValuePropertyInfo).Unicode = False
 					.TypeRef = "CONCURRENCY_ID"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					.MinValue = CType(0,Long)
 					.MaxValue = CType(999999999999,Long)
 				End With
@@ -441,7 +441,7 @@ Namespace CustomerInfo
 					.Name = "MatchFunction"
 					.ColumnName = "MATCH_FUNCTION"
 					.Type = GetType(Global.System.String)
-					.PropertyType = PropertyTypeEnum.Lookup
+					.PropertyType = PropertyTypeEnum.Code
 					.Caption = "Matching Function"
 					.IsValueType = true
 					
@@ -450,7 +450,7 @@ Namespace CustomerInfo
 					.IsAvailableforAdvancedSearch = True
 					CType(p, ValuePropertyInfo).Unicode = False
 					.TypeRef = "CODE_CODE"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					
 					
 				End With
@@ -462,7 +462,7 @@ Namespace CustomerInfo
 					.PropertyType = PropertyTypeEnum.List
 					
 					.IsValueType = False
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					 
 					.Relationship.TargetCollectionInterface = GetType(Global.Milerel.API.Generated.CustomerInfo.CustomerDuplicateCustomerGroupDetails)
 					.Relationship.MinOccurs = 0
@@ -470,7 +470,7 @@ Namespace CustomerInfo
 		   			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
 		   			' Links each group to its detail rows by DuplicateCustomerGroupId. The Key
 		   			' flag carries the group's key value into the details.
-		   			.Relationship.Add(New RelationshipPair("DuplicateCustomerGroupId", "DuplicateCustomerGroupId", True,TIMSS.Enumerations.ValuePropogationFlags.Key))
+		   			.Relationship.Add(New RelationshipPair("DuplicateCustomerGroupId", "DuplicateCustomerGroupId", True,TIMSS.Enumerations.ValuePropogationFlags.Copy))
 				End With
 				s.Add(p)
 

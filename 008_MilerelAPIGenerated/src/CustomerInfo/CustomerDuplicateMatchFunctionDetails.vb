@@ -168,7 +168,7 @@ Public Class CustomerDuplicateMatchFunctionDetails
             .Name = "MatchSeq"
             .ColumnName = "MATCH_SEQ"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.Persistent
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Matching Order"
             .IsValueType = True
             .IsRequired = True
@@ -189,7 +189,7 @@ Public Class CustomerDuplicateMatchFunctionDetails
             .Name = "TableName"
             .ColumnName = "TABLE_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Persistent
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Table Name"
             .IsValueType = True
             .IsRequired = True
@@ -205,7 +205,7 @@ Public Class CustomerDuplicateMatchFunctionDetails
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Persistent
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
             .IsRequired = True
@@ -221,7 +221,7 @@ Public Class CustomerDuplicateMatchFunctionDetails
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.Persistent
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -235,7 +235,7 @@ Public Class CustomerDuplicateMatchFunctionDetails
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Persistent
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -250,7 +250,7 @@ Public Class CustomerDuplicateMatchFunctionDetails
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.Persistent
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -264,7 +264,7 @@ Public Class CustomerDuplicateMatchFunctionDetails
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.Persistent
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -282,7 +282,7 @@ Public Class CustomerDuplicateMatchFunctionDetails
             .Name = "MatchLength"
             .ColumnName = "MATCH_LENGTH"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.Persistent
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Matching Length"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -304,7 +304,7 @@ Public Class CustomerDuplicateMatchFunctionDetails
             .Type = GetType(String)
             ' MatchFunction and ColumnName are Lookup properties checked against their named code
             ' lookups, unlike the Persistent ones.
-            .PropertyType = PropertyTypeEnum.Lookup
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Match Function"
             .IsValueType = True
             .IsRequired = True
@@ -322,7 +322,7 @@ Public Class CustomerDuplicateMatchFunctionDetails
             .Name = "ColumnName"
             .ColumnName = "COLUMN_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Lookup
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Column Name"
             .IsValueType = True
             .IsRequired = True
@@ -337,7 +337,7 @@ Public Class CustomerDuplicateMatchFunctionDetails
         With _propApplication
             .Name = "Application"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Persistent
+            .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
             .AccessModifier = AccessModifiers.Public
         End With

@@ -245,7 +245,7 @@ Namespace CustomerInfo
                 .Name = "MatchFunction"
                 .ColumnName = "MATCH_FUNCTION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Match Function"
                 .IsValueType = True
                 .IsRequired = True
@@ -273,7 +273,7 @@ Namespace CustomerInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -292,7 +292,7 @@ Namespace CustomerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required and limited to 20 characters. ChangedBy has the same limit
@@ -315,7 +315,7 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -332,7 +332,7 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -350,7 +350,7 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -369,7 +369,7 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -393,7 +393,7 @@ Namespace CustomerInfo
                 .Name = "Application"
                 .ColumnName = "APPLICATION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DbLookup
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Application"
                 .IsValueType = True
                 .IsRequired = True
@@ -410,7 +410,7 @@ Namespace CustomerInfo
             With plist
                 .Name = "CustomerGroups"
                 .Type = GetType(CustomerDuplicateCustomerGroups)
-                .PropertyType = PropertyTypeEnum.LinkedCollection
+                .PropertyType = PropertyTypeEnum.List
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(CustomerDuplicateCustomerGroups)
@@ -420,7 +420,7 @@ Namespace CustomerInfo
                 ' The parent's MatchFunction is paired with the child's MatchFunction and flagged
                 ' as the primary key to propagate. Renaming the key property therefore means
                 ' changing both names here and at the Details relationship.
-                .Relationship.Add(New RelationshipPair("MatchFunction", "MatchFunction", True, TIMSS.Enumerations.ValuePropogationFlags.PrimaryKey))
+                .Relationship.Add(New RelationshipPair("MatchFunction", "MatchFunction", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             sch.Add(plist)
 
@@ -430,7 +430,7 @@ Namespace CustomerInfo
             With plist
                 .Name = "Details"
                 .Type = GetType(CustomerDuplicateMatchFunctionDetails)
-                .PropertyType = PropertyTypeEnum.LinkedCollection
+                .PropertyType = PropertyTypeEnum.List
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(CustomerDuplicateMatchFunctionDetails)
@@ -438,7 +438,7 @@ Namespace CustomerInfo
                 .Relationship.MaxOccurs = 0
                 .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
                 ' Details is tied to the rule by the same key pairing as CustomerGroups.
-                .Relationship.Add(New RelationshipPair("MatchFunction", "MatchFunction", True, TIMSS.Enumerations.ValuePropogationFlags.PrimaryKey))
+                .Relationship.Add(New RelationshipPair("MatchFunction", "MatchFunction", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             sch.Add(plist)
 

@@ -167,7 +167,7 @@ Namespace CustomerInfo
 				.Name = "TableName"
 				.ColumnName = "TABLE_NAME"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Table Name"
 				.IsValueType = True
 				.IsRequired = True
@@ -187,7 +187,7 @@ Namespace CustomerInfo
 				.Name = "MergeOrder"
 				.ColumnName = "MERGE_ORDER"
 				.Type = GetType(System.Int32)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Merge Order"
 				.IsValueType = True
 				.IsRequired = True
@@ -207,7 +207,7 @@ Namespace CustomerInfo
 				.Name = "ActiveFlag"
 				.ColumnName = "ACTIVE_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Active"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -222,7 +222,7 @@ Namespace CustomerInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				.IsRequired = True
@@ -240,7 +240,7 @@ Namespace CustomerInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -255,7 +255,7 @@ Namespace CustomerInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -271,7 +271,7 @@ Namespace CustomerInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -286,7 +286,7 @@ Namespace CustomerInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False

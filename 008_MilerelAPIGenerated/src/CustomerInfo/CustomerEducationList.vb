@@ -252,7 +252,7 @@ Namespace CustomerInfo
                 .Name = "CustomerEducationId"
                 .ColumnName = "CUS_EDUCATION_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Education ID"
                 ' The id is auto-numbered rather than generated up front, and it is read-only
                 ' through this schema.
@@ -265,7 +265,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
 				.MinValue = CType(0, Long)
 				' The allowed range is 0 to 999,999,999,999 (twelve nines), which is larger than
 				' Integer can hold. This is why the value is a Long.
@@ -278,14 +278,14 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType (String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer ID"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                ' The maximum length is read from the CUS application parameter CUSTOMER_ID_LENGTH
                ' each time the schema is built. A value such as "12" gives 12, and a value that is
                ' not a whole number makes CInt throw and stops the schema from being built.
@@ -298,14 +298,14 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = CType(0, Integer)
                 ' Sub customer ids are limited to the range 0 to 999.
                 .MaxValue = CType(999, Integer)
@@ -317,14 +317,14 @@ Namespace CustomerInfo
                 .Name = "Institution"
                 .ColumnName = "INSTITUTION"
                 .Type = GetType (String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Institution ID"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                ' The same parameter as MasterCustomerId sizes this field, because both use the
                ' CUSTOMER_ID type reference.
                .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
@@ -336,7 +336,7 @@ Namespace CustomerInfo
                 .Name = "InstitutionName"
                 .ColumnName = "INSTITUTION_NAME"
                 .Type = GetType (String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Institution"
                 .IsValueType = True
                 .IsRequired = True
@@ -344,7 +344,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Institution names are limited to 80 characters.
                 .MaxLength = 80
             End With
@@ -355,13 +355,13 @@ Namespace CustomerInfo
                 .Name = "BeginDate"
                 .ColumnName = "BEGIN_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.PropertyInfoList.Add(piBeginDate)
 
@@ -370,13 +370,13 @@ Namespace CustomerInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.PropertyInfoList.Add(piEndDate)
 
@@ -385,13 +385,13 @@ Namespace CustomerInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType (String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Comments are limited to 2000 characters.
                 .MaxLength = 2000
             End With
@@ -402,14 +402,14 @@ Namespace CustomerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType (String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The user id that added the record is limited to 20 characters and is required.
                 .MaxLength = 20
             End With
@@ -420,13 +420,13 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.PropertyInfoList.Add(piAddedOn)
 
@@ -435,13 +435,13 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType (String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The user id that last changed the record is limited to 20 characters but is not
                 ' required.
                 .MaxLength = 20
@@ -453,13 +453,13 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.PropertyInfoList.Add(piChangedOn)
 
@@ -468,13 +468,13 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = CType(0, long)
                 ' The concurrency id has the same 0 to 999,999,999,999 range as the record id.
                 .MaxValue = CType(999999999999, long)
@@ -495,7 +495,7 @@ Namespace CustomerInfo
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The valid codes come from the application code table with subsystem CUS and type
                 ' PROG_DEGREE.
                 .Parameters.Add(New Core.CodeParameter("Subsystem", "CUS", False))
@@ -516,7 +516,7 @@ Namespace CustomerInfo
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The valid codes come from the application code table with subsystem CUS and type
                 ' PROG_TYPE. Unlike the degree code, this code is not required.
                 .Parameters.Add(New Core.CodeParameter("Subsystem", "CUS", False))
@@ -532,18 +532,18 @@ Namespace CustomerInfo
 				.PropertyType = PropertyTypeEnum.List
 				.Caption = "Customer"
 				.IsValueType = False
-				.AccessModifier = AccessModifiers.Read
+				.AccessModifier = AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(Customers)
 				' MinOccurs 0 and MaxOccurs 1 mean that each education record links to at most one
 				' customer and may link to none.
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = RelationshipTypeEnum.Aggregation
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 				' The customer is matched on both SubCustomerId and MasterCustomerId, so both
 				' pairs are needed. With only one pair, every sub id under a master id would
 				' match. The values flow forward from this record to the related customer.
-				.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Forward))
-				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Forward))
+				.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
 			End With
 			objSchema.PropertyInfoList.Add(piCustomer)
 

@@ -197,7 +197,7 @@ Namespace CustomerInfo
 				.Name = "CustomerEftInfoId"
 				.ColumnName = "CUS_EFT_INFO_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Customer Eft Info Id"
 				' The id is auto-numbered and not generated upfront, so a new row has no id until
 				' it is saved. The range allows up to 12 digits.
@@ -220,7 +220,7 @@ Namespace CustomerInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Master Customer Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -243,7 +243,7 @@ Namespace CustomerInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub Customer Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -263,7 +263,7 @@ Namespace CustomerInfo
 				.Name = "AccountDescription"
 				.ColumnName = "ACCOUNT_DESCR"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Account Description"
 				.IsValueType = True
 				.IsRequired = True
@@ -282,7 +282,7 @@ Namespace CustomerInfo
 				.Name = "RoutingNumber"
 				.ColumnName = "ROUTING_NUMBER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Routing Number"
 				.IsValueType = True
 				.IsRequired = True
@@ -303,7 +303,7 @@ Namespace CustomerInfo
 				.Name = "BankName"
 				.ColumnName = "BANK_NAME"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Bank Name"
 				.IsValueType = True
 				.IsRequired = True
@@ -322,7 +322,7 @@ Namespace CustomerInfo
 				.Name = "BankAccountNumber"
 				.ColumnName = "BANK_ACCOUNT_NUMBER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Bank Account Number"
 				.IsValueType = True
 				.IsRequired = True
@@ -341,7 +341,7 @@ Namespace CustomerInfo
 				.Name = "BeginDate"
 				.ColumnName = "BEGIN_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Begin Date"
 				.IsValueType = True
 				.IsRequired = True
@@ -361,7 +361,7 @@ Namespace CustomerInfo
 				.Name = "EndDate"
 				.ColumnName = "END_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "End Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -376,7 +376,7 @@ Namespace CustomerInfo
 				.Name = "PrenoteDate"
 				.ColumnName = "PRENOTE_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Prenote Date"
 				.IsValueType = True
 				' Prenote Date is read-only on both insert and update, so it cannot be set through
@@ -395,7 +395,7 @@ Namespace CustomerInfo
 				.Name = "ActiveFlag"
 				.ColumnName = "ACTIVE_FLAG"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Active"
 				.IsValueType = True
 				.IsRequired = True
@@ -414,7 +414,7 @@ Namespace CustomerInfo
 				.Name = "BankAccountStatusDate"
 				.ColumnName = "BANK_ACCOUNT_STATUS_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Bank Account Status Date"
 				.IsValueType = True
 				.IsRequired = True
@@ -434,7 +434,7 @@ Namespace CustomerInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsRequired = True
@@ -453,7 +453,7 @@ Namespace CustomerInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsRequired = True
@@ -471,7 +471,7 @@ Namespace CustomerInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -489,7 +489,7 @@ Namespace CustomerInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -505,7 +505,7 @@ Namespace CustomerInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -591,7 +591,7 @@ Namespace CustomerInfo
 				' shares the caption of BankAccountNumber.
 				.Name = "BankAccountNumberEncrypted"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Bank Account Number"
 				.IsValueType = True
 				.AccessModifier = AccessModifiers.Public
@@ -602,7 +602,7 @@ Namespace CustomerInfo
 			With oProperty22
 				.Name = "CustomerInfo"
 				.Type = GetType(Customer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ExpandableObject
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "CustomerInfo"
 				.IsValueType = False
 				.AccessModifier = AccessModifiers.Public
@@ -613,9 +613,9 @@ Namespace CustomerInfo
 				.Relationship.TargetCollectionInterface = GetType(Customers)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ExpandOnNavigate
-                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
-                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
 			oSch.Add(oProperty22)
 

@@ -235,7 +235,7 @@ End Property
             .Name = "FacilityMasterCustomer"
             .ColumnName = "FACILITY_MAST_CUST"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Facility ID"
             .IsValueType = True
             .IsRequired = True
@@ -261,7 +261,7 @@ End Property
             .Name = "FacilitySubCustomer"
             .ColumnName = "FACILITY_SUB_CUST"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub ID"
             .IsValueType = True
             .IsRequired = True
@@ -283,7 +283,7 @@ End Property
             .Name = "ContactMasterCustomer"
             .ColumnName = "CONTACT_MAST_CUST"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Contact ID"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
@@ -300,7 +300,7 @@ End Property
             .Name = "ContactSubCustomer"
             .ColumnName = "CONTACT_SUB_CUST"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -317,7 +317,7 @@ End Property
             .Name = "ConferenceRooms"
             .ColumnName = "CONFERENCE_ROOMS"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Conference Rooms"
             .IsValueType = True
             .IsRequired = True
@@ -336,7 +336,7 @@ End Property
             .Name = "HotelRooms"
             .ColumnName = "HOTEL_ROOMS"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Hotel Rooms"
             .IsValueType = True
             .IsRequired = True
@@ -354,7 +354,7 @@ End Property
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
             .IsRequired = True
@@ -371,7 +371,7 @@ End Property
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -386,7 +386,7 @@ End Property
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -402,7 +402,7 @@ End Property
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -417,7 +417,7 @@ End Property
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(long)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -436,7 +436,7 @@ End Property
             .Name = "InternalSchedulingFlag"
             .ColumnName = "INTERNAL_SCHEDULING_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Internal Scheduling"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
@@ -455,7 +455,7 @@ End Property
             .Name = "EffectiveBeginDate"
             .ColumnName = "EFFECTIVE_BEGIN_DATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Available From"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -470,7 +470,7 @@ End Property
             .Name = "EffectiveEndDate"
             .ColumnName = "EFFECTIVE_END_DATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Available To"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -485,7 +485,7 @@ End Property
             .Name = "RentalFacilityFlag"
             .ColumnName = "RENTAL_FACILITY_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Rental Facility"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
@@ -502,7 +502,7 @@ End Property
             .Name = "ActiveFlag"
             .ColumnName = "ACTIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Status"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -519,7 +519,7 @@ End Property
             .Name = "FacilityTypeCode"
             .ColumnName = "FACILITY_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Facility Type"
             .IsValueType = True
             .IsRequired = True
@@ -540,7 +540,7 @@ End Property
             ' This and the following schedule properties have no ColumnName. They are held on the
             ' object and are not read from or written to CUS_FACILITY.
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Data Fetched From"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Public
@@ -551,7 +551,7 @@ End Property
         With propScheduleDataFetchedTillDate
             .Name = "ScheduleDataFetchedTillDate"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Data Fetched Till"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Public
@@ -562,7 +562,7 @@ End Property
         With propScheduleRoomsList
             .Name = "ScheduleRoomsList"
             .Type = GetType(List(Of String))
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
             .AccessModifier = AccessModifiers.Public
         End With
@@ -572,7 +572,7 @@ End Property
         With propScheduleStartDateFilter
             .Name = "ScheduleStartDateFilter"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.NormalProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "ScheduleStartDateFilter"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Public
@@ -583,19 +583,19 @@ End Property
         With DirectCast(propContactInfo, ListPropertyInfo)
             .Name = "ContactInfo"
             .Type = GetType(Milerel.API.Generated.CustomerInfo.Customer)
-            .PropertyType = PropertyTypeEnum.ListProperty
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "ContactInfo"
             .IsValueType = False
             .AccessModifier = AccessModifiers.Public
             .Relationship.TargetCollectionInterface =GetType(Milerel.API.Generated.CustomerInfo.Customers)
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 1
-            .Relationship.RelationshipType =RelationshipTypeEnum.Embedded
+            .Relationship.RelationshipType =RelationshipTypeEnum.Prerequisite
             ' The contact is embedded with at most one occurrence. Its key is filled from
             ' ContactSubCustomer and ContactMasterCustomer on get and on lookup. The flags are
             ' combined with +, which matches a bitwise Or only while the two flags stay distinct.
-            .Relationship.Add(New RelationshipPair("ContactSubCustomer","SubCustomerId",true, ValuePropogationFlags.OnGet + ValuePropogationFlags.OnLookup))
-            .Relationship.Add(New RelationshipPair("ContactMasterCustomer","MasterCustomerId",true, ValuePropogationFlags.OnGet + ValuePropogationFlags.OnLookup))
+            .Relationship.Add(New RelationshipPair("ContactSubCustomer","SubCustomerId",true, ValuePropogationFlags.Copy + ValuePropogationFlags.ObjectToObject))
+            .Relationship.Add(New RelationshipPair("ContactMasterCustomer","MasterCustomerId",true, ValuePropogationFlags.Copy + ValuePropogationFlags.ObjectToObject))
         End With
         objSchema.Add(propContactInfo)
 
@@ -603,18 +603,18 @@ End Property
         With DirectCast(propFacilityAddressDetail, ListPropertyInfo)
             .Name = "FacilityAddressDetail"
             .Type = GetType(Milerel.API.Generated.CustomerInfo.CustomerAddressDetails)
-            .PropertyType = PropertyTypeEnum.ListProperty
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Facility Address Detail"
             .IsValueType = False
             .AccessModifier = AccessModifiers.Public
             .Relationship.TargetCollectionInterface =GetType(Milerel.API.Generated.CustomerInfo.CustomerAddressDetails)
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 0
-            .Relationship.RelationshipType =RelationshipTypeEnum.Optional
+            .Relationship.RelationshipType =RelationshipTypeEnum.Prerequisite
             ' Address details are linked through the facility's own key, not the contact's key.
             ' MinOccurs 0 allows a facility with no address.
-            .Relationship.Add(New RelationshipPair("FacilitySubCustomer","SubCustomerId",true, ValuePropogationFlags.OnGet + ValuePropogationFlags.OnLookup))
-            .Relationship.Add(New RelationshipPair("FacilityMasterCustomer","MasterCustomerId",true, ValuePropogationFlags.OnGet + ValuePropogationFlags.OnLookup))
+            .Relationship.Add(New RelationshipPair("FacilitySubCustomer","SubCustomerId",true, ValuePropogationFlags.Copy + ValuePropogationFlags.ObjectToObject))
+            .Relationship.Add(New RelationshipPair("FacilityMasterCustomer","MasterCustomerId",true, ValuePropogationFlags.Copy + ValuePropogationFlags.ObjectToObject))
         End With
         objSchema.Add(propFacilityAddressDetail)
 

@@ -217,7 +217,7 @@ Namespace CustomerInfo
                 .Name = "CustomerFundRaisingMatchingGiftPlanId"
                 .ColumnName = "CUS_FND_MATCHING_GIFT_PLAN_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer Fundraising Matching Gift Plan Id"
                 ' Auto-numbered key with IsNumberGeneratedUpfront set to False. KeyPosition 1
                 ' makes it the first key column, and read-only on update means a saved plan's id
@@ -247,7 +247,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -275,7 +275,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -299,7 +299,7 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -327,7 +327,7 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -354,7 +354,7 @@ Namespace CustomerInfo
                 .Name = "BeginDate"
                 .ColumnName = "BEGIN_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -381,7 +381,7 @@ Namespace CustomerInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -401,7 +401,7 @@ Namespace CustomerInfo
                 .Name = "PerGiftMatchUpToAmount"
                 .ColumnName = "PER_GIFT_MATCH_UP_TO_AMOUNT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 ' The caption differs from the property name. Screens show this text, not
                 ' PerGiftMatchUpToAmount.
                 .Caption = "Employee Gift(s) Will be Matched Up to"
@@ -429,7 +429,7 @@ Namespace CustomerInfo
                 .Name = "PerGiftMatchingPct"
                 .ColumnName = "PER_GIFT_MATCHING_PCT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Per-Gift Matching Percent"
                 .IsValueType = True
                 .IsRequired = True
@@ -455,7 +455,7 @@ Namespace CustomerInfo
                 .Name = "PlanLimitAmount"
                 .ColumnName = "PLAN_LIMIT_AMOUNT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Plan Limit Amount"
                 .IsValueType = True
                 .IsRequired = True
@@ -481,7 +481,7 @@ Namespace CustomerInfo
                 .Name = "Fund"
                 .ColumnName = "FUND"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fund"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -504,7 +504,7 @@ Namespace CustomerInfo
                 .Name = "Appeal"
                 .ColumnName = "APPEAL"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Appeal"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -526,7 +526,7 @@ Namespace CustomerInfo
                 .Name = "Campaign"
                 .ColumnName = "CAMPAIGN"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Campaign"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -548,7 +548,7 @@ Namespace CustomerInfo
                 .Name = "AcknowledgementName"
                 .ColumnName = "ACKNOWLEDGEMENT_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Acknowledgement Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -570,7 +570,7 @@ Namespace CustomerInfo
                 .Name = "InTributeToDescription"
                 .ColumnName = "IN_TRIBUTE_TO_DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "In Tribute To Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -592,7 +592,7 @@ Namespace CustomerInfo
                 .Name = "InTributeToMasterCustomer"
                 .ColumnName = "IN_TRIBUTE_TO_MAST_CUST"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "In Tribute To Master Customer"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -616,7 +616,7 @@ Namespace CustomerInfo
                 .Name = "InTributeToSubCustomer"
                 .ColumnName = "IN_TRIBUTE_TO_SUB_CUST"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "In Tribute To Sub Customer"
                 .IsValueType = True
                 ' Required, yet it has no default, unlike SubCustomerId, which defaults to 0.
@@ -640,7 +640,7 @@ Namespace CustomerInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -662,7 +662,7 @@ Namespace CustomerInfo
                 .Name = "TotalMatchedDonationsQuantity"
                 .ColumnName = "TOTAL_MATCHED_DONATIONS_QTY"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total Matched Donations Quantity"
                 .IsValueType = True
                 .IsRequired = True
@@ -687,7 +687,7 @@ Namespace CustomerInfo
                 .Name = "TotalGiftMatchedAmount"
                 .ColumnName = "TOTAL_GIFT_MATCHED_AMOUNT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total Gift Matched Amount"
                 .IsValueType = True
                 .IsRequired = True
@@ -711,7 +711,7 @@ Namespace CustomerInfo
                 .Name = "TotalDonationAmount"
                 .ColumnName = "TOTAL_DONATION_AMOUNT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total Donation Amount"
                 .IsValueType = True
                 .IsRequired = True
@@ -735,7 +735,7 @@ Namespace CustomerInfo
                 .Name = "FND720LastUpdateDate"
                 .ColumnName = "FND720_LAST_UPDATE_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "FND720 Last Update Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -755,7 +755,7 @@ Namespace CustomerInfo
                 .Name = "PlanLimitReachedDate"
                 .ColumnName = "PLAN_LIMIT_REACHED_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Plan Limit Reached Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -775,7 +775,7 @@ Namespace CustomerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
@@ -798,7 +798,7 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
@@ -822,7 +822,7 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -844,7 +844,7 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -864,7 +864,7 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -895,7 +895,7 @@ Namespace CustomerInfo
                 .Name = "MatchingGiftPlanTypeCode"
                 .ColumnName = "MATCHING_GIFT_PLAN_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.NonDatabaseProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Matching Gift Plan Type"
                 .IsValueType = True
                 .IsRequired = True
@@ -920,7 +920,7 @@ Namespace CustomerInfo
                 .Name = "TributeTypeCode"
                 .ColumnName = "TRIBUTE_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.NonDatabaseProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Tribute Type"
                 .IsValueType = True
                 .Unicode = False
@@ -942,7 +942,7 @@ Namespace CustomerInfo
             With availableProperty
                 .Name = "Available"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Available"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -958,7 +958,7 @@ Namespace CustomerInfo
             With donationsmatchedProperty
                 .Name = "DonationsMatched"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Donations Matched"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -974,7 +974,7 @@ Namespace CustomerInfo
             With donorsmatchedProperty
                 .Name = "DonorsMatched"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Donors Matched"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -990,7 +990,7 @@ Namespace CustomerInfo
             With matchinggiftpaymentsProperty
                 .Name = "MatchingGiftPayments"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Matching Gift Payments"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -1006,7 +1006,7 @@ Namespace CustomerInfo
             With matchinggiftpledgesProperty
                 .Name = "MatchingGiftPledges"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Matching Gift Pledges"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -1022,7 +1022,7 @@ Namespace CustomerInfo
             With maximumemployeematchedgiftamountProperty
                 .Name = "MaximumEmployeeMatchedGiftAmount"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Maximum Matching Gift Amount per Employee"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -1039,7 +1039,7 @@ Namespace CustomerInfo
             With pergiftlimitdescriptionProperty
                 .Name = "PerGiftLimitDescription"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Per Gift Limit Description"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -1055,7 +1055,7 @@ Namespace CustomerInfo
             With plandescriptionmessageProperty
                 .Name = "PlanDescriptionMessage"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Plan Description Message"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -1077,10 +1077,10 @@ Namespace CustomerInfo
                 .Relationship.MaxOccurs = 1
                 .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
                 ' Links the plan to its owning customer through the same two columns on each side.
-                ' MaxOccurs 1 allows at most one match, and ValuePropogationFlags.None means no
+                ' MaxOccurs 1 allows at most one match, and ValuePropogationFlags.DoNotCopy means no
                 ' values are pushed across the link.
-                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.None))
+                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
             End With
             ' The owner link is added before the honoured-customer link. Both target the Customers
             ' collection.
@@ -1103,8 +1103,8 @@ Namespace CustomerInfo
                 ' Joins this plan's honoured-customer columns to the customer's own key columns.
                 ' Both pairs are needed because a customer is matched on master and sub id
                 ' together. Dropping either pair would let every row sharing the other part match.
-                .Relationship.Add(New RelationshipPair("InTributeToSubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("InTributeToMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.None))
+                .Relationship.Add(New RelationshipPair("InTributeToSubCustomer", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("InTributeToMasterCustomer", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
             End With
             objSchema.Add(InTributeToCustomerInfoProperty)
 #End Region

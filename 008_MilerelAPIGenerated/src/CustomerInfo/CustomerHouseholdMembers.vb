@@ -156,7 +156,7 @@ Public Class CustomerHouseholdMembers
 			  .Name = "CustomerHouseholdMemberId",
 			  .ColumnName = "CUS_HH_Member_ID",
 			  .Type = GetType(Long),
-			  .PropertyType = Enumerations.PropertyTypeEnum.System,
+			  .PropertyType = Enumerations.PropertyTypeEnum.Value,
 			  .Caption = "Household Member Id",
 			  .IsAutoNumbered = True,
 			  .IsValueType = True,
@@ -165,7 +165,7 @@ Public Class CustomerHouseholdMembers
 			  .IsNumberGeneratedUpfront = False,
 			  .Unicode = False,
 			  .TypeRef = "bigint",
-			  .AccessModifier = Enumerations.AccessModifiers.[ReadOnly],
+			  .AccessModifier = Enumerations.AccessModifiers.Public,
 			  .MinValue = 0,
 			  .MaxValue = 999999999999
 			  }
@@ -180,14 +180,14 @@ Public Class CustomerHouseholdMembers
 			  .Name = "CustomerHouseholdId",
 			  .ColumnName = "CUS_Household_ID",
 			  .Type = GetType(String),
-			  .PropertyType = Enumerations.PropertyTypeEnum.System,
+			  .PropertyType = Enumerations.PropertyTypeEnum.Value,
 			  .Caption = "Household Id",
 			  .IsValueType = True,
 			  .IsRequired = True,
 			  .IsNumberGeneratedUpfront = False,
 			  .Unicode = False,
 			  .TypeRef = "CUSTOMER_ID",
-			  .AccessModifier = Enumerations.AccessModifiers.[ReadOnly],
+			  .AccessModifier = Enumerations.AccessModifiers.Public,
 			  .MinLength = 0,
 			  .MaxLength = GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue
 			  }
@@ -198,14 +198,14 @@ Public Class CustomerHouseholdMembers
 			  .Name = "MasterCustomerId",
 			  .ColumnName = "Master_Customer_ID",
 			  .Type = GetType(String),
-			  .PropertyType = Enumerations.PropertyTypeEnum.System,
+			  .PropertyType = Enumerations.PropertyTypeEnum.Value,
 			  .Caption = "Master Customer Id",
 			  .IsValueType = True,
 			  .IsRequired = True,
 			  .IsNumberGeneratedUpfront = False,
 			  .Unicode = False,
 			  .TypeRef = "CUSTOMER_ID",
-			  .AccessModifier = Enumerations.AccessModifiers.[ReadOnly],
+			  .AccessModifier = Enumerations.AccessModifiers.Public,
 			  .MinLength = 0,
 			  .MaxLength = GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue
 			  }
@@ -217,14 +217,14 @@ Public Class CustomerHouseholdMembers
 			  .Name = "SubCustomerId",
 			  .ColumnName = "Sub_Customer_ID",
 			  .Type = GetType(Integer),
-			  .PropertyType = Enumerations.PropertyTypeEnum.System,
+			  .PropertyType = Enumerations.PropertyTypeEnum.Value,
 			  .Caption = "Sub Customer Id",
 			  .IsValueType = True,
 			  .IsRequired = True,
 			  .IsNumberGeneratedUpfront = False,
 			  .Unicode = False,
 			  .TypeRef = "SUB_SEQUENCE",
-			  .AccessModifier = Enumerations.AccessModifiers.[ReadOnly],
+			  .AccessModifier = Enumerations.AccessModifiers.Public,
 			  .MinValue = 0,
 			  .MaxValue = 999
 			  }
@@ -235,14 +235,14 @@ Public Class CustomerHouseholdMembers
 			  .Name = "BeginDate",
 			  .ColumnName = "Begin_Date",
 			  .Type = GetType(DateTime),
-			  .PropertyType = Enumerations.PropertyTypeEnum.System,
+			  .PropertyType = Enumerations.PropertyTypeEnum.Value,
 			  .Caption = "Begin Date",
 			  .IsValueType = True,
 			  .IsRequired = True,
 			  .IsNumberGeneratedUpfront = False,
 			  .Unicode = False,
 			  .TypeRef = "datetime",
-			  .AccessModifier = Enumerations.AccessModifiers.[ReadOnly],
+			  .AccessModifier = Enumerations.AccessModifiers.Public,
 			  .DefaultValue = [Global].App.ServerDateTime.Date
 			  }
 		objSchema.Add(objBeginDate)
@@ -252,13 +252,13 @@ Public Class CustomerHouseholdMembers
 			  .Name = "EndDate",
 			  .ColumnName = "End_Date",
 			  .Type = GetType(DateTime),
-			  .PropertyType = Enumerations.PropertyTypeEnum.System,
+			  .PropertyType = Enumerations.PropertyTypeEnum.Value,
 			  .Caption = "End Date",
 			  .IsValueType = True,
 			  .IsNumberGeneratedUpfront = False,
 			  .Unicode = False,
 			  .TypeRef = "datetime",
-			  .AccessModifier = Enumerations.AccessModifiers.[ReadOnly]
+			  .AccessModifier = Enumerations.AccessModifiers.Public
 			  }
 		objSchema.Add(objEndDate)
 
@@ -268,13 +268,13 @@ Public Class CustomerHouseholdMembers
 			  .Name = "ActiveFlag",
 			  .ColumnName = "Active_Flag",
 			  .Type = GetType(Boolean),
-			  .PropertyType = Enumerations.PropertyTypeEnum.System,
+			  .PropertyType = Enumerations.PropertyTypeEnum.Value,
 			  .Caption = "Active",
 			  .IsValueType = True,
 			  .IsNumberGeneratedUpfront = False,
 			  .Unicode = False,
 			  .TypeRef = "YES_NO",
-			  .AccessModifier = Enumerations.AccessModifiers.[ReadOnly]
+			  .AccessModifier = Enumerations.AccessModifiers.Public
 			  }
 		objSchema.Add(objActiveFlag)
 
@@ -283,14 +283,14 @@ Public Class CustomerHouseholdMembers
 			  .Name = "AddedBy",
 			  .ColumnName = "AddOper",
 			  .Type = GetType(String),
-			  .PropertyType = Enumerations.PropertyTypeEnum.System,
+			  .PropertyType = Enumerations.PropertyTypeEnum.Value,
 			  .Caption = "Added By",
 			  .IsValueType = True,
 			  .IsRequired = True,
 			  .IsNumberGeneratedUpfront = False,
 			  .Unicode = False,
 			  .TypeRef = "USER_ID",
-			  .AccessModifier = Enumerations.AccessModifiers.[ReadOnly],
+			  .AccessModifier = Enumerations.AccessModifiers.Public,
 			  .MinLength = 0,
 			  .MaxLength = 20
 			  }
@@ -301,14 +301,14 @@ Public Class CustomerHouseholdMembers
 			  .Name = "AddedOn",
 			  .ColumnName = "AddDate",
 			  .Type = GetType(DateTime),
-			  .PropertyType = Enumerations.PropertyTypeEnum.System,
+			  .PropertyType = Enumerations.PropertyTypeEnum.Value,
 			  .Caption = "Added On",
 			  .IsValueType = True,
 			  .IsRequired = True,
 			  .IsNumberGeneratedUpfront = False,
 			  .Unicode = False,
 			  .TypeRef = "datetime",
-			  .AccessModifier = Enumerations.AccessModifiers.[ReadOnly],
+			  .AccessModifier = Enumerations.AccessModifiers.Public,
 			  .DefaultValue = [Global].App.ServerDateTime
 			  }
 		objSchema.Add(objAddedOn)
@@ -318,13 +318,13 @@ Public Class CustomerHouseholdMembers
 			  .Name = "ChangedBy",
 			  .ColumnName = "ModOper",
 			  .Type = GetType(String),
-			  .PropertyType = Enumerations.PropertyTypeEnum.System,
+			  .PropertyType = Enumerations.PropertyTypeEnum.Value,
 			  .Caption = "Changed By",
 			  .IsValueType = True,
 			  .IsNumberGeneratedUpfront = False,
 			  .Unicode = False,
 			  .TypeRef = "USER_ID",
-			  .AccessModifier = Enumerations.AccessModifiers.[ReadOnly],
+			  .AccessModifier = Enumerations.AccessModifiers.Public,
 			  .MinLength = 0,
 			  .MaxLength = 20
 			  }
@@ -335,13 +335,13 @@ Public Class CustomerHouseholdMembers
 			  .Name = "ChangedOn",
 			  .ColumnName = "ModDate",
 			  .Type = GetType(DateTime),
-			  .PropertyType = Enumerations.PropertyTypeEnum.System,
+			  .PropertyType = Enumerations.PropertyTypeEnum.Value,
 			  .Caption = "Changed On",
 			  .IsValueType = True,
 			  .IsNumberGeneratedUpfront = False,
 			  .Unicode = False,
 			  .TypeRef = "datetime",
-			  .AccessModifier = Enumerations.AccessModifiers.[ReadOnly]
+			  .AccessModifier = Enumerations.AccessModifiers.Public
 			  }
 		objSchema.Add(objChangedOn)
 
@@ -350,14 +350,14 @@ Public Class CustomerHouseholdMembers
 			  .Name = "ConcurrencyId",
 			  .ColumnName = "Concurrency_ID",
 			  .Type = GetType(Long),
-			  .PropertyType = Enumerations.PropertyTypeEnum.System,
+			  .PropertyType = Enumerations.PropertyTypeEnum.Value,
 			  .Caption = "Concurrency Id",
 			  .IsValueType = True,
 			  .IsRequired = True,
 			  .IsNumberGeneratedUpfront = False,
 			  .Unicode = False,
 			  .TypeRef = "CONCURRENCY_ID",
-			  .AccessModifier = Enumerations.AccessModifiers.[ReadOnly],
+			  .AccessModifier = Enumerations.AccessModifiers.Public,
 			  .DefaultValue = 0,
 			  .MinValue = 0,
 			  .MaxValue = 999999999999
@@ -377,7 +377,7 @@ Public Class CustomerHouseholdMembers
 			.IsRequired = True,
 			.Unicode = False,
 			.TypeRef = "CODE_CODE",
-			.AccessModifier = Enumerations.AccessModifiers.[ReadOnly]
+			.AccessModifier = Enumerations.AccessModifiers.Public
 		}
 		' Role codes are checked against the code list for subsystem CUS and type
 		' HOUSEHOLD_MEMBER_ROLE. Both parameters must stay, or the lookup is not narrowed to
@@ -392,10 +392,10 @@ Public Class CustomerHouseholdMembers
 		   {
 			   .Name = "Age",
 			   .Type = GetType(String),
-			   .PropertyType = Enumerations.PropertyTypeEnum.System,
+			   .PropertyType = Enumerations.PropertyTypeEnum.Value,
 			   .Caption = "Age",
 			   .IsValueType = True,
-			   .AccessModifier = Enumerations.AccessModifiers.[ReadOnly]
+			   .AccessModifier = Enumerations.AccessModifiers.Public
 		   }
 		objSchema.Add(objAge)
 
@@ -405,9 +405,9 @@ Public Class CustomerHouseholdMembers
 		   {
 			   .Name = "AgeYear",
 			   .Type = GetType(Integer),
-			   .PropertyType = Enumerations.PropertyTypeEnum.System,
+			   .PropertyType = Enumerations.PropertyTypeEnum.Value,
 			   .IsValueType = True,
-			   .AccessModifier = Enumerations.AccessModifiers.[ReadOnly],
+			   .AccessModifier = Enumerations.AccessModifiers.Public,
 			   .DefaultValue = 0
 		   }
 		objSchema.Add(objAgeYear)
@@ -416,10 +416,10 @@ Public Class CustomerHouseholdMembers
 		   {
 			   .Name = "CustomerInactiveStatusCodeDesc",
 			   .Type = GetType(String),
-			   .PropertyType = Enumerations.PropertyTypeEnum.System,
+			   .PropertyType = Enumerations.PropertyTypeEnum.Value,
 			   .Caption = "CustomerInactiveStatusCodeDesc",
 			   .IsValueType = True,
-			   .AccessModifier = Enumerations.AccessModifiers.[ReadOnly]
+			   .AccessModifier = Enumerations.AccessModifiers.Public
 		   }
 		objSchema.Add(objCustomerInactiveStatusCodeDesc)
 
@@ -429,10 +429,10 @@ Public Class CustomerHouseholdMembers
 			{
 				.Name = "MemberName",
 				.Type = GetType(String),
-				.PropertyType = Enumerations.PropertyTypeEnum.System,
+				.PropertyType = Enumerations.PropertyTypeEnum.Value,
 				.Caption = "Member Name",
 				.IsValueType = True,
-				.AccessModifier = Enumerations.AccessModifiers.[ReadOnly]
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			}
 		objSchema.Add(objMemberName)
 
@@ -440,10 +440,10 @@ Public Class CustomerHouseholdMembers
 			{
 				.Name = "MemberRoleDisplayOrder",
 				.Type = GetType(Integer),
-				.PropertyType = Enumerations.PropertyTypeEnum.System,
+				.PropertyType = Enumerations.PropertyTypeEnum.Value,
 				.Caption = "MemberRoleDisplayOrder",
 				.IsValueType = True,
-				.AccessModifier = Enumerations.AccessModifiers.[ReadOnly],
+				.AccessModifier = Enumerations.AccessModifiers.Public,
 				.DefaultValue = 0
 			}
 		objSchema.Add(objMemberRoleDisplayOrder)
@@ -452,10 +452,10 @@ Public Class CustomerHouseholdMembers
 			{
 				.Name = "ReciprocalCode",
 				.Type = GetType(String),
-				.PropertyType = Enumerations.PropertyTypeEnum.System,
+				.PropertyType = Enumerations.PropertyTypeEnum.Value,
 				.Caption = "Family Reciprocal Code for Head of Household",
 				.IsValueType = True,
-				.AccessModifier = Enumerations.AccessModifiers.[ReadOnly]
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			}
 		objSchema.Add(objReciprocalCode)
 
@@ -463,10 +463,10 @@ Public Class CustomerHouseholdMembers
 			{
 				.Name = "RelationshipToHOHCode",
 				.Type = GetType(String),
-				.PropertyType = Enumerations.PropertyTypeEnum.System,
+				.PropertyType = Enumerations.PropertyTypeEnum.Value,
 				.Caption = "Family Relationship to Head of Household",
 				.IsValueType = True,
-				.AccessModifier = Enumerations.AccessModifiers.[ReadOnly]
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			}
 		objSchema.Add(objRelationshipToHOHCode)
 
@@ -474,10 +474,10 @@ Public Class CustomerHouseholdMembers
 		{
 			.Name = "CustomerInfo",
 			.Type = GetType(Customer),
-			.PropertyType = Enumerations.PropertyTypeEnum.Persistent,
+			.PropertyType = Enumerations.PropertyTypeEnum.Value,
 			.Caption = "Customer Info",
 			.IsValueType = False,
-			.AccessModifier = Enumerations.AccessModifiers.[ReadOnly]
+			.AccessModifier = Enumerations.AccessModifiers.Public
 			}
 		objCustomerInfo.Relationship.TargetCollectionInterface = GetType(Customers)
 		' MinOccurs 0 lets a member exist without a matching customer. MaxOccurs 1 allows at most
@@ -487,8 +487,8 @@ Public Class CustomerHouseholdMembers
 		objCustomerInfo.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.OneToOne
 		' The customer is matched on both SubCustomerId and MasterCustomerId. Dropping either pair
 		' could match several sub customers of one master.
-		objCustomerInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, Enumerations.ValuePropogationFlags.All))
-		objCustomerInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, Enumerations.ValuePropogationFlags.All))
+		objCustomerInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, Enumerations.ValuePropogationFlags.Copy))
+		objCustomerInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, Enumerations.ValuePropogationFlags.Copy))
 		objSchema.Add(objCustomerInfo)
 
 		' The schema is registered only after every property and relationship has been added to

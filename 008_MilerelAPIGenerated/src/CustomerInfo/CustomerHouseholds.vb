@@ -208,13 +208,13 @@ Namespace CustomerInfo
             .Name = "AddressId"
             .ColumnName = "Address_Id"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Address Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinValue = CType(0, Long)
             ' The maximum is 999,999,999,999, far above Integer.MaxValue (2,147,483,647), which is
             ' why the column is a Long.
@@ -229,7 +229,7 @@ Namespace CustomerInfo
             .Name = "CustomerHouseholdId"
             .ColumnName = "CUS_Household_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Household Id"
             ' The household id is the only key (position 1). It is auto-numbered, generated
             ' upfront and read-only on update, so it cannot change after the row is inserted.
@@ -242,7 +242,7 @@ Namespace CustomerInfo
             .IsNumberGeneratedUpfront = True
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' The key length comes from the CUS/CUSTOMER_ID_LENGTH application parameter, read
             ' each time the schema is built. The parameter value must convert to Integer,
@@ -259,7 +259,7 @@ Namespace CustomerInfo
             .Name = "HouseholdName"
             .ColumnName = "Household_Name"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Household Name"
             .IsValueType = True
             ' Household name is required and limited to 80 characters.
@@ -267,7 +267,7 @@ Namespace CustomerInfo
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 80
             End With
@@ -280,14 +280,14 @@ Namespace CustomerInfo
             .Name = "HouseholdStatusDate"
             .ColumnName = "Household_Status_Date"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Status Date"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' The default is evaluated once, when the schema is built, and keeps only the date
             ' part. A server time of 14:30 gives midnight of that day. Records created later get
             ' this stored value, not the current date.
@@ -302,13 +302,13 @@ Namespace CustomerInfo
             .Name = "MasterCustomerId"
             .ColumnName = "Master_Customer_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Household Constituent Master Customer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = CType(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext() , "CUS" , "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
             End With
@@ -321,13 +321,13 @@ Namespace CustomerInfo
             .Name = "SubCustomerId"
             .ColumnName = "Sub_Customer_ID"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Household Constituent Sub Customer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinValue = CType(0, Integer)
             ' The range 0 to 999 allows at most three digits for the sub customer id.
             .MaxValue = CType(999, Integer)
@@ -341,14 +341,14 @@ Namespace CustomerInfo
             .Name = "AddedBy"
             .ColumnName = "AddOper"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' AddedBy and ChangedBy both hold at most 20 characters. Only AddedBy is required.
             .MaxLength = 20
@@ -362,14 +362,14 @@ Namespace CustomerInfo
             .Name = "AddedOn"
             .ColumnName = "AddDate"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' Unlike the status date, this default keeps the time of day. It is also taken when
             ' the schema is built, not when the record is created.
             .DefaultValue = CType(App.ServerDateTime, Date)
@@ -383,13 +383,13 @@ Namespace CustomerInfo
             .Name = "ChangedBy"
             .ColumnName = "ModOper"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
             End With
@@ -402,7 +402,7 @@ Namespace CustomerInfo
             .Name = "ChangedOn"
             .ColumnName = "ModDate"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -410,7 +410,7 @@ Namespace CustomerInfo
             .TypeRef = "datetime"
             ' ChangedOn has no default and is not required, so it stays empty until something sets
             ' it.
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
          oSchema.PropertyInfos.Add(oChangedOnPropertyInfo)
@@ -421,14 +421,14 @@ Namespace CustomerInfo
             .Name = "ConcurrencyId"
             .ColumnName = "Concurrency_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' Required, starting at 0 for a new record, within the same 0 to 999,999,999,999 range
             ' as AddressId.
             .DefaultValue = 0
@@ -446,12 +446,12 @@ Namespace CustomerInfo
             .Name = "HouseholdClassCode"
             .ColumnName = "Household_Class_Code"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Lookup
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Household Class"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' The Subsystem and Type parameters restrict valid codes to the CUS HOUSEHOLD_CLASS
             ' list. The class code is optional, while the status code below is required.
             .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
@@ -468,13 +468,13 @@ Namespace CustomerInfo
             .Name = "HouseholdStatusCode"
             .ColumnName = "Household_Status_Code"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Lookup
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Household Status"
             .IsValueType = True
             .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
             ' Status codes come from the CUS HOUSEHOLD_STATUS list.
             .Parameters.Add(New CodeParameter("Type", "HOUSEHOLD_STATUS" , False))
@@ -490,10 +490,10 @@ Namespace CustomerInfo
             With oActiveMembersPropertyInfo
             .Name = "ActiveMembers"
             .Type = GetType(CustomerHouseholdMembers)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "ActiveMembers"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
             oSchema.PropertyInfos.Add(oActiveMembersPropertyInfo)
@@ -503,10 +503,10 @@ Namespace CustomerInfo
             With oActiveMembersCountPropertyInfo
             .Name = "ActiveMembersCount"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Active Member Count"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
             oSchema.PropertyInfos.Add(oActiveMembersCountPropertyInfo)
@@ -516,9 +516,9 @@ Namespace CustomerInfo
             With oAddressDetailPropertyInfo
             .Name = "AddressDetail"
             .Type = GetType(CustomerAddressDetail)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
             oSchema.PropertyInfos.Add(oAddressDetailPropertyInfo)
@@ -528,10 +528,10 @@ Namespace CustomerInfo
             With oAddressLabelWithHTMLLineBrakesPropertyInfo
             .Name = "AddressLabelWithHTMLLineBrakes"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Address Label with HTML Line Brakes"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
             oSchema.PropertyInfos.Add(oAddressLabelWithHTMLLineBrakesPropertyInfo)
@@ -541,10 +541,10 @@ Namespace CustomerInfo
             With oAddressLinkingRequiredPropertyInfo
             .Name = "AddressLinkingRequired"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Address Linking Required"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = CType(False, Boolean)
             End With
          
@@ -555,9 +555,9 @@ Namespace CustomerInfo
             With oAddressOwnerCustomerPropertyInfo
             .Name = "AddressOwnerCustomer"
             .Type = GetType(Customer)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
             oSchema.PropertyInfos.Add(oAddressOwnerCustomerPropertyInfo)
@@ -567,9 +567,9 @@ Namespace CustomerInfo
             With oAddressOwnerMemberPropertyInfo
             .Name = "AddressOwnerMember"
             .Type = GetType(CustomerHouseholdMember)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
             oSchema.PropertyInfos.Add(oAddressOwnerMemberPropertyInfo)
@@ -579,10 +579,10 @@ Namespace CustomerInfo
             With oConstantCommTypeEmailPropertyInfo
             .Name = "ConstantCommTypeEmail"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Primary Email Record"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             ' The comm-type constants default to the fixed values EMAIL, FAX and PHONE.
             ' ConstantPrimaryFlag defaults to True.
             .DefaultValue = "EMAIL"
@@ -595,9 +595,9 @@ Namespace CustomerInfo
             With oConstantCommTypeFaxPropertyInfo
             .Name = "ConstantCommTypeFax"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "FAX"
             End With
          
@@ -608,9 +608,9 @@ Namespace CustomerInfo
             With oConstantCommTypePhonePropertyInfo
             .Name = "ConstantCommTypePhone"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = "PHONE"
             End With
          
@@ -621,9 +621,9 @@ Namespace CustomerInfo
             With oConstantPrimaryFlagPropertyInfo
             .Name = "ConstantPrimaryFlag"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = CType(True, Boolean)
             End With
          
@@ -634,10 +634,10 @@ Namespace CustomerInfo
             With oDonorGivingClassPropertyInfo
             .Name = "DonorGivingClass"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Donor Giving Class"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
             oSchema.PropertyInfos.Add(oDonorGivingClassPropertyInfo)
@@ -647,10 +647,10 @@ Namespace CustomerInfo
             With oEmailAddressRecordPropertyInfo
             .Name = "EmailAddressRecord"
             .Type = GetType(CustomerCommunication)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Email Address"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
             oSchema.PropertyInfos.Add(oEmailAddressRecordPropertyInfo)
@@ -660,9 +660,9 @@ Namespace CustomerInfo
             With oHasAnActiveCommitteeMemberPropertyInfo
             .Name = "HasAnActiveCommitteeMember"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
             oSchema.PropertyInfos.Add(oHasAnActiveCommitteeMemberPropertyInfo)
@@ -672,10 +672,10 @@ Namespace CustomerInfo
             With oHasAnActiveVolunteerPropertyInfo
             .Name = "HasAnActiveVolunteer"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Has an Active Volunteer"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
             oSchema.PropertyInfos.Add(oHasAnActiveVolunteerPropertyInfo)
@@ -685,10 +685,10 @@ Namespace CustomerInfo
             With oHeaderResourcesPathPropertyInfo
             .Name = "HeaderResourcesPath"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Header Resources Path"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
             oSchema.PropertyInfos.Add(oHeaderResourcesPathPropertyInfo)
@@ -698,10 +698,10 @@ Namespace CustomerInfo
             With oHeadOfHouseholdPropertyInfo
             .Name = "HeadOfHousehold"
             .Type = GetType(CustomerHouseholdMember)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Head of Household"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
             oSchema.PropertyInfos.Add(oHeadOfHouseholdPropertyInfo)
@@ -711,10 +711,10 @@ Namespace CustomerInfo
             With oHomePhoneRecordPropertyInfo
             .Name = "HomePhoneRecord"
             .Type = GetType(CustomerCommunication)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Home Phone"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
             oSchema.PropertyInfos.Add(oHomePhoneRecordPropertyInfo)
@@ -724,10 +724,10 @@ Namespace CustomerInfo
             With oIsAddressValidPropertyInfo
             .Name = "IsAddressValid"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Is Address Valid?"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
             oSchema.PropertyInfos.Add(oIsAddressValidPropertyInfo)
@@ -737,10 +737,10 @@ Namespace CustomerInfo
             With oIsValidHomeAddressPropertyInfo
             .Name = "IsValidHomeAddress"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Valid Home Address"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
             oSchema.PropertyInfos.Add(oIsValidHomeAddressPropertyInfo)
@@ -750,10 +750,10 @@ Namespace CustomerInfo
             With oQualifiesForMemberBenefitPropertyInfo
             .Name = "QualifiesForMemberBenefit"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Qualifies For Member Benefit"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             End With
          
             oSchema.PropertyInfos.Add(oQualifiesForMemberBenefitPropertyInfo)
@@ -763,10 +763,10 @@ Namespace CustomerInfo
             With oRelationshipCountPropertyInfo
             .Name = "RelationshipCount"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Relationship Count"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = CType(0, Integer)
             End With
          
@@ -777,10 +777,10 @@ Namespace CustomerInfo
             With oTotalAmountForOrderHistoryRecordsPropertyInfo
             .Name = "TotalAmountForOrderHistoryRecords"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Amount Total for Listed Orders"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             End With
          
@@ -791,10 +791,10 @@ Namespace CustomerInfo
             With oTotalBalanceForOrderHistoryRecordsPropertyInfo
             .Name = "TotalBalanceForOrderHistoryRecords"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Balance Total for Listed Orders"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             End With
          
@@ -805,10 +805,10 @@ Namespace CustomerInfo
             With oTotalBalancePlusTotalDeferredForOrderHistoryRecordsPropertyInfo
             .Name = "TotalBalancePlusTotalDeferredForOrderHistoryRecords"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Total Balance For Listed Gifts"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             End With
          
@@ -819,10 +819,10 @@ Namespace CustomerInfo
             With oTotalDeferredPledgeAmountForOrderHistoryRecordsPropertyInfo
             .Name = "TotalDeferredPledgeAmountForOrderHistoryRecords"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "TotalDeferredPledgeAmountForOrderHistoryRecords"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             End With
          
@@ -833,10 +833,10 @@ Namespace CustomerInfo
             With oTotalNonPledgeAmountForOrderHistoryRecordsPropertyInfo
             .Name = "TotalNonPledgeAmountForOrderHistoryRecords"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Total Non Pledge Amount For OrderHistoryRecords"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             End With
          
@@ -847,10 +847,10 @@ Namespace CustomerInfo
             With oTotalPledgeAmountForOrderHistoryRecordsPropertyInfo
             .Name = "TotalPledgeAmountForOrderHistoryRecords"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "TotalPledgeAmountForOrderHistoryRecords"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             End With
          
@@ -861,9 +861,9 @@ Namespace CustomerInfo
             With oTransferringMemberPropertyInfo
             .Name = "TransferringMember"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = CType(False, Boolean)
             End With
          
@@ -874,17 +874,17 @@ Namespace CustomerInfo
             With oAddressPropertyInfo
             .Name = "Address"
             .Type = GetType(CustomerInfo.CustomerAddress)
-            .PropertyType = PropertyTypeEnum.ObjectCollection
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Address"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .Relationship.TargetCollectionInterface = GetType(CustomerInfo.CustomerAddresses)
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 1
-            .Relationship.RelationshipType = RelationshipTypeEnum.ManyToOne
+            .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
             ' This household's AddressId is matched to the address's CustomerAddressId. MaxOccurs
             ' 1 allows at most one linked address.
-            .Relationship.Add(New RelationshipPair("AddressId", "CustomerAddressId", True, ValuePropogationFlags.IsCollectionKey))
+            .Relationship.Add(New RelationshipPair("AddressId", "CustomerAddressId", True, ValuePropogationFlags.Copy))
            End With
          
            oSchema.PropertyInfos.Add(oAddressPropertyInfo)
@@ -894,17 +894,17 @@ Namespace CustomerInfo
             With oCommitteeParticipationPropertyInfo
             .Name = "CommitteeParticipation"
             .Type = GetType(CommitteeInfo.CommitteeMemberListHouseholdMemberViewList)
-            .PropertyType = PropertyTypeEnum.ObjectCollection
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Committee Participation"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .Relationship.TargetCollectionInterface = GetType(CommitteeInfo.CommitteeMemberListHouseholdMemberViewList)
             .Relationship.MinOccurs = 0
             ' MaxOccurs is 0 here and on Members, unlike the single-valued Address and
             ' HouseholdConstituent links.
             .Relationship.MaxOccurs = 0
-            .Relationship.RelationshipType = RelationshipTypeEnum.ManyToOne
-            .Relationship.Add(New RelationshipPair("CustomerHouseholdId", "CustomerHouseholdId", True, ValuePropogationFlags.IsCollectionKey))
+            .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
+            .Relationship.Add(New RelationshipPair("CustomerHouseholdId", "CustomerHouseholdId", True, ValuePropogationFlags.Copy))
            End With
          
            oSchema.PropertyInfos.Add(oCommitteeParticipationPropertyInfo)
@@ -914,18 +914,18 @@ Namespace CustomerInfo
             With oHouseholdConstituentPropertyInfo
             .Name = "HouseholdConstituent"
             .Type = GetType(CustomerInfo.Customer)
-            .PropertyType = PropertyTypeEnum.ObjectCollection
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Household Constituent"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 1
-            .Relationship.RelationshipType = RelationshipTypeEnum.Parent
+            .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
             ' The constituent is identified by the pair SubCustomerId and MasterCustomerId
             ' together. Neither key alone selects the customer.
-            .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.IsCollectionKey))
-            .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.IsCollectionKey))
+            .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
+            .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
            End With
          
            oSchema.PropertyInfos.Add(oHouseholdConstituentPropertyInfo)
@@ -935,17 +935,17 @@ Namespace CustomerInfo
             With oMembersPropertyInfo
             .Name = "Members"
             .Type = GetType(CustomerInfo.CustomerHouseholdMembers)
-            .PropertyType = PropertyTypeEnum.ObjectCollection
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Household Members"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.Hidden
+            .AccessModifier = AccessModifiers.Public
             .Relationship.TargetCollectionInterface = GetType(CustomerInfo.CustomerHouseholdMembers)
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 0
-            .Relationship.RelationshipType = RelationshipTypeEnum.Parent
+            .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
             ' Members are found by this household's CustomerHouseholdId, so they can only be
             ' loaded once that key has a value.
-            .Relationship.Add(New RelationshipPair("CustomerHouseholdId", "CustomerHouseholdId", True, ValuePropogationFlags.IsCollectionKey))
+            .Relationship.Add(New RelationshipPair("CustomerHouseholdId", "CustomerHouseholdId", True, ValuePropogationFlags.Copy))
            End With
          
            oSchema.PropertyInfos.Add(oMembersPropertyInfo)

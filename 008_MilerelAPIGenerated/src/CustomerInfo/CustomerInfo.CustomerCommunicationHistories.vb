@@ -235,7 +235,7 @@ Namespace CustomerInfo
                 CustomerCommHistoryIdProperty.Name = "CustomerCommHistoryId"
                 CustomerCommHistoryIdProperty.ColumnName = "CUS_COMM_HISTORY_ID"
                 CustomerCommHistoryIdProperty.Type=GetType(Long)
-                CustomerCommHistoryIdProperty.PropertyType = PropertyTypeEnum.Unique
+                CustomerCommHistoryIdProperty.PropertyType = PropertyTypeEnum.Value
                 CustomerCommHistoryIdProperty.Caption = "Communication History ID"
                 ' The ID is marked auto-numbered with IsNumberGeneratedUpfront False, unlike a
                 ' value the item supplies itself. It is the only column flagged this way.
@@ -250,7 +250,7 @@ Namespace CustomerInfo
                 CustomerCommHistoryIdProperty.TypeRef = "NUMERIC_ID"
                 ' Friend access is used for every property here, matching the existing note about
                 ' direct variable access.
-                CustomerCommHistoryIdProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                CustomerCommHistoryIdProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     
                     
                     CustomerCommHistoryIdProperty.MinValue = 0
@@ -266,7 +266,7 @@ Namespace CustomerInfo
                 MasterCustomerIdProperty.Name = "MasterCustomerId"
                 MasterCustomerIdProperty.ColumnName = "MASTER_CUSTOMER_ID"
                 MasterCustomerIdProperty.Type=GetType(String)
-                MasterCustomerIdProperty.PropertyType = PropertyTypeEnum.Unique
+                MasterCustomerIdProperty.PropertyType = PropertyTypeEnum.Value
                 MasterCustomerIdProperty.Caption = "Customer ID"
                 MasterCustomerIdProperty.IsValueType = True
                 ' Master customer, sub-customer and the history ID are the only identity columns
@@ -275,7 +275,7 @@ Namespace CustomerInfo
                 MasterCustomerIdProperty.IsNumberGeneratedUpfront = False
                 MasterCustomerIdProperty.Unicode = False
                 MasterCustomerIdProperty.TypeRef = "CUSTOMER_ID"
-                MasterCustomerIdProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                MasterCustomerIdProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     ' The maximum length is read from the cached CUS application parameter
                     ' CUSTOMER_ID_LENGTH each time the schema is built, so the limit follows
                     ' configuration instead of a fixed number. The lookup uses a fresh
@@ -291,14 +291,14 @@ Namespace CustomerInfo
                 SubCustomerIdProperty.Name = "SubCustomerId"
                 SubCustomerIdProperty.ColumnName = "SUB_CUSTOMER_ID"
                 SubCustomerIdProperty.Type=GetType(Integer)
-                SubCustomerIdProperty.PropertyType = PropertyTypeEnum.Unique
+                SubCustomerIdProperty.PropertyType = PropertyTypeEnum.Value
                 SubCustomerIdProperty.Caption = "Sub ID"
                 SubCustomerIdProperty.IsValueType = True
                 SubCustomerIdProperty.IsRequired = True
                 SubCustomerIdProperty.IsNumberGeneratedUpfront = False
                 SubCustomerIdProperty.Unicode = False
                 SubCustomerIdProperty.TypeRef = "SUB_SEQUENCE"
-                SubCustomerIdProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                SubCustomerIdProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     
                     
                     SubCustomerIdProperty.MinValue = 0
@@ -313,13 +313,13 @@ Namespace CustomerInfo
                 NewPhoneCountryCodeProperty.Name = "NewPhoneCountryCode"
                 NewPhoneCountryCodeProperty.ColumnName = "NEW_PHONE_COUNTRY_CODE"
                 NewPhoneCountryCodeProperty.Type=GetType(String)
-                NewPhoneCountryCodeProperty.PropertyType = PropertyTypeEnum.Unique
+                NewPhoneCountryCodeProperty.PropertyType = PropertyTypeEnum.Value
                 NewPhoneCountryCodeProperty.Caption = "New Phone Country"
                 NewPhoneCountryCodeProperty.IsValueType = True
                 NewPhoneCountryCodeProperty.IsNumberGeneratedUpfront = False
                 NewPhoneCountryCodeProperty.Unicode = False
                 NewPhoneCountryCodeProperty.TypeRef = "AREA_CODE"
-                NewPhoneCountryCodeProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                NewPhoneCountryCodeProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     ' Country and area code columns are capped at 5 characters. Number, extension
                     ' and AddedBy are capped at 20, comments at 80, and formatted phone at 100.
                     NewPhoneCountryCodeProperty.MaxLength = 5 
@@ -331,13 +331,13 @@ Namespace CustomerInfo
                 NewPhoneAreaCodeProperty.Name = "NewPhoneAreaCode"
                 NewPhoneAreaCodeProperty.ColumnName = "NEW_PHONE_AREA_CODE"
                 NewPhoneAreaCodeProperty.Type=GetType(String)
-                NewPhoneAreaCodeProperty.PropertyType = PropertyTypeEnum.Unique
+                NewPhoneAreaCodeProperty.PropertyType = PropertyTypeEnum.Value
                 NewPhoneAreaCodeProperty.Caption = "New Phone Area Code"
                 NewPhoneAreaCodeProperty.IsValueType = True
                 NewPhoneAreaCodeProperty.IsNumberGeneratedUpfront = False
                 NewPhoneAreaCodeProperty.Unicode = False
                 NewPhoneAreaCodeProperty.TypeRef = "AREA_CODE"
-                NewPhoneAreaCodeProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                NewPhoneAreaCodeProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     NewPhoneAreaCodeProperty.MaxLength = 5 
                 _schema.Add (NewPhoneAreaCodeProperty    )
             '        '-------------------------------------------------------
@@ -347,13 +347,13 @@ Namespace CustomerInfo
                 NewPhoneNumberProperty.Name = "NewPhoneNumber"
                 NewPhoneNumberProperty.ColumnName = "NEW_PHONE_NUMBER"
                 NewPhoneNumberProperty.Type=GetType(String)
-                NewPhoneNumberProperty.PropertyType = PropertyTypeEnum.Unique
+                NewPhoneNumberProperty.PropertyType = PropertyTypeEnum.Value
                 NewPhoneNumberProperty.Caption = "New Phone Number"
                 NewPhoneNumberProperty.IsValueType = True
                 NewPhoneNumberProperty.IsNumberGeneratedUpfront = False
                 NewPhoneNumberProperty.Unicode = False
                 NewPhoneNumberProperty.TypeRef = "varchar"
-                NewPhoneNumberProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                NewPhoneNumberProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     NewPhoneNumberProperty.MaxLength = 20 
                 _schema.Add (NewPhoneNumberProperty    )
             '        '-------------------------------------------------------
@@ -363,13 +363,13 @@ Namespace CustomerInfo
                 NewPhoneExtensionProperty.Name = "NewPhoneExtension"
                 NewPhoneExtensionProperty.ColumnName = "NEW_PHONE_EXTENSION"
                 NewPhoneExtensionProperty.Type=GetType(String)
-                NewPhoneExtensionProperty.PropertyType = PropertyTypeEnum.Unique
+                NewPhoneExtensionProperty.PropertyType = PropertyTypeEnum.Value
                 NewPhoneExtensionProperty.Caption = "New Phone Extension"
                 NewPhoneExtensionProperty.IsValueType = True
                 NewPhoneExtensionProperty.IsNumberGeneratedUpfront = False
                 NewPhoneExtensionProperty.Unicode = False
                 NewPhoneExtensionProperty.TypeRef = "varchar"
-                NewPhoneExtensionProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                NewPhoneExtensionProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     NewPhoneExtensionProperty.MaxLength = 20 
                 _schema.Add (NewPhoneExtensionProperty    )
             '        '-------------------------------------------------------
@@ -379,13 +379,13 @@ Namespace CustomerInfo
                 NewFormattedPhoneAddressProperty.Name = "NewFormattedPhoneAddress"
                 NewFormattedPhoneAddressProperty.ColumnName = "NEW_FORMATTED_PHONE_ADDRESS"
                 NewFormattedPhoneAddressProperty.Type=GetType(String)
-                NewFormattedPhoneAddressProperty.PropertyType = PropertyTypeEnum.Unique
+                NewFormattedPhoneAddressProperty.PropertyType = PropertyTypeEnum.Value
                 NewFormattedPhoneAddressProperty.Caption = "New Formatted Phone"
                 NewFormattedPhoneAddressProperty.IsValueType = True
                 NewFormattedPhoneAddressProperty.IsNumberGeneratedUpfront = False
                 NewFormattedPhoneAddressProperty.Unicode = False
                 NewFormattedPhoneAddressProperty.TypeRef = "EMAIL_ADDRESS"
-                NewFormattedPhoneAddressProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                NewFormattedPhoneAddressProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     ' The formatted phone column is capped at 100 characters, several times the 20
                     ' allowed for the number.
                     NewFormattedPhoneAddressProperty.MaxLength = 100 
@@ -397,7 +397,7 @@ Namespace CustomerInfo
                 NewPrimaryFlagProperty.Name = "NewPrimaryFlag"
                 NewPrimaryFlagProperty.ColumnName = "NEW_PRIMARY_FLAG"
                 NewPrimaryFlagProperty.Type=GetType(Boolean)
-                NewPrimaryFlagProperty.PropertyType = PropertyTypeEnum.Unique
+                NewPrimaryFlagProperty.PropertyType = PropertyTypeEnum.Value
                 NewPrimaryFlagProperty.Caption = "New Primary"
                 NewPrimaryFlagProperty.IsValueType = True
                 NewPrimaryFlagProperty.IsNumberGeneratedUpfront = False
@@ -405,7 +405,7 @@ Namespace CustomerInfo
                 NewPrimaryFlagProperty.TypeRef = "YES_NO"
                 ' Boolean flags use TypeRef YES_NO. New and old values are kept as separate
                 ' columns so a row holds the state before and after the change.
-                NewPrimaryFlagProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                NewPrimaryFlagProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     
                 _schema.Add (NewPrimaryFlagProperty    )
             '        '-------------------------------------------------------
@@ -415,13 +415,13 @@ Namespace CustomerInfo
                 NewActiveFlagProperty.Name = "NewActiveFlag"
                 NewActiveFlagProperty.ColumnName = "NEW_ACTIVE_FLAG"
                 NewActiveFlagProperty.Type=GetType(Boolean)
-                NewActiveFlagProperty.PropertyType = PropertyTypeEnum.Unique
+                NewActiveFlagProperty.PropertyType = PropertyTypeEnum.Value
                 NewActiveFlagProperty.Caption = "New Active"
                 NewActiveFlagProperty.IsValueType = True
                 NewActiveFlagProperty.IsNumberGeneratedUpfront = False
                 NewActiveFlagProperty.Unicode = False
                 NewActiveFlagProperty.TypeRef = "YES_NO"
-                NewActiveFlagProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                NewActiveFlagProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     
                 _schema.Add (NewActiveFlagProperty    )
             '        '-------------------------------------------------------
@@ -431,13 +431,13 @@ Namespace CustomerInfo
                 NewCommentsProperty.Name = "NewComments"
                 NewCommentsProperty.ColumnName = "NEW_COMMENTS"
                 NewCommentsProperty.Type=GetType(String)
-                NewCommentsProperty.PropertyType = PropertyTypeEnum.Unique
+                NewCommentsProperty.PropertyType = PropertyTypeEnum.Value
                 NewCommentsProperty.Caption = "New Comments"
                 NewCommentsProperty.IsValueType = True
                 NewCommentsProperty.IsNumberGeneratedUpfront = False
                 NewCommentsProperty.Unicode = False
                 NewCommentsProperty.TypeRef = "varchar"
-                NewCommentsProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                NewCommentsProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     ' Comments are capped at 80 characters on both the new and old side.
                     NewCommentsProperty.MaxLength = 80 
                 _schema.Add (NewCommentsProperty    )
@@ -448,13 +448,13 @@ Namespace CustomerInfo
                 NewPublishFlagProperty.Name = "NewPublishFlag"
                 NewPublishFlagProperty.ColumnName = "NEW_PUBLISH_FLAG"
                 NewPublishFlagProperty.Type=GetType(Boolean)
-                NewPublishFlagProperty.PropertyType = PropertyTypeEnum.Unique
+                NewPublishFlagProperty.PropertyType = PropertyTypeEnum.Value
                 NewPublishFlagProperty.Caption = "New Publish"
                 NewPublishFlagProperty.IsValueType = True
                 NewPublishFlagProperty.IsNumberGeneratedUpfront = False
                 NewPublishFlagProperty.Unicode = False
                 NewPublishFlagProperty.TypeRef = "YES_NO"
-                NewPublishFlagProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                NewPublishFlagProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     
                 _schema.Add (NewPublishFlagProperty    )
             '        '-------------------------------------------------------
@@ -464,13 +464,13 @@ Namespace CustomerInfo
                 NewCountryCodeProperty.Name = "NewCountryCode"
                 NewCountryCodeProperty.ColumnName = "NEW_COUNTRY_CODE"
                 NewCountryCodeProperty.Type=GetType(String)
-                NewCountryCodeProperty.PropertyType = PropertyTypeEnum.Unique
+                NewCountryCodeProperty.PropertyType = PropertyTypeEnum.Value
                 NewCountryCodeProperty.Caption = "New Country"
                 NewCountryCodeProperty.IsValueType = True
                 NewCountryCodeProperty.IsNumberGeneratedUpfront = False
                 NewCountryCodeProperty.Unicode = False
                 NewCountryCodeProperty.TypeRef = "COUNTRY_CODE"
-                NewCountryCodeProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                NewCountryCodeProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     NewCountryCodeProperty.MaxLength = 5 
                 _schema.Add (NewCountryCodeProperty    )
             '        '-------------------------------------------------------
@@ -482,13 +482,13 @@ Namespace CustomerInfo
                 OldPhoneCountryCodeProperty.Name = "OldPhoneCountryCode"
                 OldPhoneCountryCodeProperty.ColumnName = "OLD_PHONE_COUNTRY_CODE"
                 OldPhoneCountryCodeProperty.Type=GetType(String)
-                OldPhoneCountryCodeProperty.PropertyType = PropertyTypeEnum.Unique
+                OldPhoneCountryCodeProperty.PropertyType = PropertyTypeEnum.Value
                 OldPhoneCountryCodeProperty.Caption = "Old Phone Country"
                 OldPhoneCountryCodeProperty.IsValueType = True
                 OldPhoneCountryCodeProperty.IsNumberGeneratedUpfront = False
                 OldPhoneCountryCodeProperty.Unicode = False
                 OldPhoneCountryCodeProperty.TypeRef = "AREA_CODE"
-                OldPhoneCountryCodeProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                OldPhoneCountryCodeProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     OldPhoneCountryCodeProperty.MaxLength = 5 
                 _schema.Add (OldPhoneCountryCodeProperty    )
             '        '-------------------------------------------------------
@@ -498,13 +498,13 @@ Namespace CustomerInfo
                 OldPhoneAreaCodeProperty.Name = "OldPhoneAreaCode"
                 OldPhoneAreaCodeProperty.ColumnName = "OLD_PHONE_AREA_CODE"
                 OldPhoneAreaCodeProperty.Type=GetType(String)
-                OldPhoneAreaCodeProperty.PropertyType = PropertyTypeEnum.Unique
+                OldPhoneAreaCodeProperty.PropertyType = PropertyTypeEnum.Value
                 OldPhoneAreaCodeProperty.Caption = "Old Phone Area Code"
                 OldPhoneAreaCodeProperty.IsValueType = True
                 OldPhoneAreaCodeProperty.IsNumberGeneratedUpfront = False
                 OldPhoneAreaCodeProperty.Unicode = False
                 OldPhoneAreaCodeProperty.TypeRef = "AREA_CODE"
-                OldPhoneAreaCodeProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                OldPhoneAreaCodeProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     OldPhoneAreaCodeProperty.MaxLength = 5 
                 _schema.Add (OldPhoneAreaCodeProperty    )
             '        '-------------------------------------------------------
@@ -514,13 +514,13 @@ Namespace CustomerInfo
                 OldPhoneNumberProperty.Name = "OldPhoneNumber"
                 OldPhoneNumberProperty.ColumnName = "OLD_PHONE_NUMBER"
                 OldPhoneNumberProperty.Type=GetType(String)
-                OldPhoneNumberProperty.PropertyType = PropertyTypeEnum.Unique
+                OldPhoneNumberProperty.PropertyType = PropertyTypeEnum.Value
                 OldPhoneNumberProperty.Caption = "Old Phone Number"
                 OldPhoneNumberProperty.IsValueType = True
                 OldPhoneNumberProperty.IsNumberGeneratedUpfront = False
                 OldPhoneNumberProperty.Unicode = False
                 OldPhoneNumberProperty.TypeRef = "varchar"
-                OldPhoneNumberProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                OldPhoneNumberProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     OldPhoneNumberProperty.MaxLength = 20 
                 _schema.Add (OldPhoneNumberProperty    )
             '        '-------------------------------------------------------
@@ -530,13 +530,13 @@ Namespace CustomerInfo
                 OldPhoneExtensionProperty.Name = "OldPhoneExtension"
                 OldPhoneExtensionProperty.ColumnName = "OLD_PHONE_EXTENSION"
                 OldPhoneExtensionProperty.Type=GetType(String)
-                OldPhoneExtensionProperty.PropertyType = PropertyTypeEnum.Unique
+                OldPhoneExtensionProperty.PropertyType = PropertyTypeEnum.Value
                 OldPhoneExtensionProperty.Caption = "Old Phone Extension"
                 OldPhoneExtensionProperty.IsValueType = True
                 OldPhoneExtensionProperty.IsNumberGeneratedUpfront = False
                 OldPhoneExtensionProperty.Unicode = False
                 OldPhoneExtensionProperty.TypeRef = "varchar"
-                OldPhoneExtensionProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                OldPhoneExtensionProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     OldPhoneExtensionProperty.MaxLength = 20 
                 _schema.Add (OldPhoneExtensionProperty    )
             '        '-------------------------------------------------------
@@ -546,13 +546,13 @@ Namespace CustomerInfo
                 OldFormattedPhoneAddressProperty.Name = "OldFormattedPhoneAddress"
                 OldFormattedPhoneAddressProperty.ColumnName = "OLD_FORMATTED_PHONE_ADDRESS"
                 OldFormattedPhoneAddressProperty.Type=GetType(String)
-                OldFormattedPhoneAddressProperty.PropertyType = PropertyTypeEnum.Unique
+                OldFormattedPhoneAddressProperty.PropertyType = PropertyTypeEnum.Value
                 OldFormattedPhoneAddressProperty.Caption = "Old Formatted Phone"
                 OldFormattedPhoneAddressProperty.IsValueType = True
                 OldFormattedPhoneAddressProperty.IsNumberGeneratedUpfront = False
                 OldFormattedPhoneAddressProperty.Unicode = False
                 OldFormattedPhoneAddressProperty.TypeRef = "EMAIL_ADDRESS"
-                OldFormattedPhoneAddressProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                OldFormattedPhoneAddressProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     OldFormattedPhoneAddressProperty.MaxLength = 100 
                 _schema.Add (OldFormattedPhoneAddressProperty    )
             '        '-------------------------------------------------------
@@ -562,13 +562,13 @@ Namespace CustomerInfo
                 OldPrimaryFlagProperty.Name = "OldPrimaryFlag"
                 OldPrimaryFlagProperty.ColumnName = "OLD_PRIMARY_FLAG"
                 OldPrimaryFlagProperty.Type=GetType(Boolean)
-                OldPrimaryFlagProperty.PropertyType = PropertyTypeEnum.Unique
+                OldPrimaryFlagProperty.PropertyType = PropertyTypeEnum.Value
                 OldPrimaryFlagProperty.Caption = "Old Primary"
                 OldPrimaryFlagProperty.IsValueType = True
                 OldPrimaryFlagProperty.IsNumberGeneratedUpfront = False
                 OldPrimaryFlagProperty.Unicode = False
                 OldPrimaryFlagProperty.TypeRef = "YES_NO"
-                OldPrimaryFlagProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                OldPrimaryFlagProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     
                 _schema.Add (OldPrimaryFlagProperty    )
             '        '-------------------------------------------------------
@@ -578,13 +578,13 @@ Namespace CustomerInfo
                 OldActiveFlagProperty.Name = "OldActiveFlag"
                 OldActiveFlagProperty.ColumnName = "OLD_ACTIVE_FLAG"
                 OldActiveFlagProperty.Type=GetType(Boolean)
-                OldActiveFlagProperty.PropertyType = PropertyTypeEnum.Unique
+                OldActiveFlagProperty.PropertyType = PropertyTypeEnum.Value
                 OldActiveFlagProperty.Caption = "Old Active"
                 OldActiveFlagProperty.IsValueType = True
                 OldActiveFlagProperty.IsNumberGeneratedUpfront = False
                 OldActiveFlagProperty.Unicode = False
                 OldActiveFlagProperty.TypeRef = "YES_NO"
-                OldActiveFlagProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                OldActiveFlagProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     
                 _schema.Add (OldActiveFlagProperty    )
             '        '-------------------------------------------------------
@@ -594,13 +594,13 @@ Namespace CustomerInfo
                 OldCommentsProperty.Name = "OldComments"
                 OldCommentsProperty.ColumnName = "OLD_COMMENTS"
                 OldCommentsProperty.Type=GetType(String)
-                OldCommentsProperty.PropertyType = PropertyTypeEnum.Unique
+                OldCommentsProperty.PropertyType = PropertyTypeEnum.Value
                 OldCommentsProperty.Caption = "Old Comments"
                 OldCommentsProperty.IsValueType = True
                 OldCommentsProperty.IsNumberGeneratedUpfront = False
                 OldCommentsProperty.Unicode = False
                 OldCommentsProperty.TypeRef = "varchar"
-                OldCommentsProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                OldCommentsProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     OldCommentsProperty.MaxLength = 80 
                 _schema.Add (OldCommentsProperty    )
             '        '-------------------------------------------------------
@@ -610,13 +610,13 @@ Namespace CustomerInfo
                 OldPublishFlagProperty.Name = "OldPublishFlag"
                 OldPublishFlagProperty.ColumnName = "OLD_PUBLISH_FLAG"
                 OldPublishFlagProperty.Type=GetType(Boolean)
-                OldPublishFlagProperty.PropertyType = PropertyTypeEnum.Unique
+                OldPublishFlagProperty.PropertyType = PropertyTypeEnum.Value
                 OldPublishFlagProperty.Caption = "Old Publish"
                 OldPublishFlagProperty.IsValueType = True
                 OldPublishFlagProperty.IsNumberGeneratedUpfront = False
                 OldPublishFlagProperty.Unicode = False
                 OldPublishFlagProperty.TypeRef = "YES_NO"
-                OldPublishFlagProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                OldPublishFlagProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     
                 _schema.Add (OldPublishFlagProperty    )
             '        '-------------------------------------------------------
@@ -626,13 +626,13 @@ Namespace CustomerInfo
                 OldCountryCodeProperty.Name = "OldCountryCode"
                 OldCountryCodeProperty.ColumnName = "OLD_COUNTRY_CODE"
                 OldCountryCodeProperty.Type=GetType(String)
-                OldCountryCodeProperty.PropertyType = PropertyTypeEnum.Unique
+                OldCountryCodeProperty.PropertyType = PropertyTypeEnum.Value
                 OldCountryCodeProperty.Caption = "Old Country"
                 OldCountryCodeProperty.IsValueType = True
                 OldCountryCodeProperty.IsNumberGeneratedUpfront = False
                 OldCountryCodeProperty.Unicode = False
                 OldCountryCodeProperty.TypeRef = "COUNTRY_CODE"
-                OldCountryCodeProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                OldCountryCodeProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     OldCountryCodeProperty.MaxLength = 5 
                 _schema.Add (OldCountryCodeProperty    )
             '        '-------------------------------------------------------
@@ -642,7 +642,7 @@ Namespace CustomerInfo
                 AddedByProperty.Name = "AddedBy"
                 AddedByProperty.ColumnName = "ADDOPER"
                 AddedByProperty.Type=GetType(String)
-                AddedByProperty.PropertyType = PropertyTypeEnum.Unique
+                AddedByProperty.PropertyType = PropertyTypeEnum.Value
                 AddedByProperty.Caption = "Added by"
                 AddedByProperty.IsValueType = True
                 ' AddedBy is required, but AddedOn below is not marked required.
@@ -650,7 +650,7 @@ Namespace CustomerInfo
                 AddedByProperty.IsNumberGeneratedUpfront = False
                 AddedByProperty.Unicode = False
                 AddedByProperty.TypeRef = "USER_ID"
-                AddedByProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                AddedByProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     AddedByProperty.MaxLength = 20 
                 _schema.Add (AddedByProperty    )
             '        '-------------------------------------------------------
@@ -660,13 +660,13 @@ Namespace CustomerInfo
                 AddedOnProperty.Name = "AddedOn"
                 AddedOnProperty.ColumnName = "ADDDATE"
                 AddedOnProperty.Type=GetType(DateTime)
-                AddedOnProperty.PropertyType = PropertyTypeEnum.Unique
+                AddedOnProperty.PropertyType = PropertyTypeEnum.Value
                 AddedOnProperty.Caption = "Added on"
                 AddedOnProperty.IsValueType = True
                 AddedOnProperty.IsNumberGeneratedUpfront = False
                 AddedOnProperty.Unicode = False
                 AddedOnProperty.TypeRef = "datetime"
-                AddedOnProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                AddedOnProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     
                 _schema.Add (AddedOnProperty    )
             '        '-------------------------------------------------------
@@ -676,13 +676,13 @@ Namespace CustomerInfo
                 NewDoNotCallFlagProperty.Name = "NewDoNotCallFlag"
                 NewDoNotCallFlagProperty.ColumnName = "NEW_DO_NOT_CALL_FLAG"
                 NewDoNotCallFlagProperty.Type=GetType(Boolean)
-                NewDoNotCallFlagProperty.PropertyType = PropertyTypeEnum.Unique
+                NewDoNotCallFlagProperty.PropertyType = PropertyTypeEnum.Value
                 NewDoNotCallFlagProperty.Caption = "Do Not Call"
                 NewDoNotCallFlagProperty.IsValueType = True
                 NewDoNotCallFlagProperty.IsNumberGeneratedUpfront = False
                 NewDoNotCallFlagProperty.Unicode = False
                 NewDoNotCallFlagProperty.TypeRef = "YES_NO"
-                NewDoNotCallFlagProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                NewDoNotCallFlagProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     
                 _schema.Add (NewDoNotCallFlagProperty    )
             '        '-------------------------------------------------------
@@ -692,13 +692,13 @@ Namespace CustomerInfo
                 OldDoNotCallFlagProperty.Name = "OldDoNotCallFlag"
                 OldDoNotCallFlagProperty.ColumnName = "OLD_DO_NOT_CALL_FLAG"
                 OldDoNotCallFlagProperty.Type=GetType(Boolean)
-                OldDoNotCallFlagProperty.PropertyType = PropertyTypeEnum.Unique
+                OldDoNotCallFlagProperty.PropertyType = PropertyTypeEnum.Value
                 OldDoNotCallFlagProperty.Caption = "Do Not Call"
                 OldDoNotCallFlagProperty.IsValueType = True
                 OldDoNotCallFlagProperty.IsNumberGeneratedUpfront = False
                 OldDoNotCallFlagProperty.Unicode = False
                 OldDoNotCallFlagProperty.TypeRef = "YES_NO"
-                OldDoNotCallFlagProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                OldDoNotCallFlagProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     
                 _schema.Add (OldDoNotCallFlagProperty    )
             '        '-------------------------------------------------------
@@ -708,13 +708,13 @@ Namespace CustomerInfo
                 NewDoNotCallDateProperty.Name = "NewDoNotCallDate"
                 NewDoNotCallDateProperty.ColumnName = "NEW_DO_NOT_CALL_DATE"
                 NewDoNotCallDateProperty.Type=GetType(DateTime)
-                NewDoNotCallDateProperty.PropertyType = PropertyTypeEnum.Unique
+                NewDoNotCallDateProperty.PropertyType = PropertyTypeEnum.Value
                 NewDoNotCallDateProperty.Caption = "Do Not Call Date"
                 NewDoNotCallDateProperty.IsValueType = True
                 NewDoNotCallDateProperty.IsNumberGeneratedUpfront = False
                 NewDoNotCallDateProperty.Unicode = False
                 NewDoNotCallDateProperty.TypeRef = "datetime"
-                NewDoNotCallDateProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                NewDoNotCallDateProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     
                 _schema.Add (NewDoNotCallDateProperty    )
             '        '-------------------------------------------------------
@@ -724,13 +724,13 @@ Namespace CustomerInfo
                 OldDoNotCallDateProperty.Name = "OldDoNotCallDate"
                 OldDoNotCallDateProperty.ColumnName = "OLD_DO_NOT_CALL_DATE"
                 OldDoNotCallDateProperty.Type=GetType(DateTime)
-                OldDoNotCallDateProperty.PropertyType = PropertyTypeEnum.Unique
+                OldDoNotCallDateProperty.PropertyType = PropertyTypeEnum.Value
                 OldDoNotCallDateProperty.Caption = "Do Not Call Date"
                 OldDoNotCallDateProperty.IsValueType = True
                 OldDoNotCallDateProperty.IsNumberGeneratedUpfront = False
                 OldDoNotCallDateProperty.Unicode = False
                 OldDoNotCallDateProperty.TypeRef = "datetime"
-                OldDoNotCallDateProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                OldDoNotCallDateProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                     
                 _schema.Add (OldDoNotCallDateProperty    )
             '        '-------------------------------------------------------
@@ -755,7 +755,7 @@ Namespace CustomerInfo
                 CommTypeCodeProperty.IsAvailableforAdvancedSearch = True
                 CommTypeCodeProperty.Unicode = False
                 CommTypeCodeProperty.TypeRef = "CODE_CODE"
-                CommTypeCodeProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                CommTypeCodeProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                 
                 ' The Subsystem and Type parameters pick which code list AppCodeLookup reads. Here
                 ' that is CUS with COMM_TYPE. A value outside that list will not resolve through
@@ -779,7 +779,7 @@ Namespace CustomerInfo
                 CommLocationCodeProperty.IsAvailableforAdvancedSearch = True
                 CommLocationCodeProperty.Unicode = False
                 CommLocationCodeProperty.TypeRef = "CODE_CODE"
-                CommLocationCodeProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                CommLocationCodeProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                 
                 CommLocationCodeProperty.Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
                 ' COMM_LOCATION is a different code list from the OLD_LOCATION list used for
@@ -801,7 +801,7 @@ Namespace CustomerInfo
                 ' Unlike the other two code columns, this one is not flagged for advanced search.
                 OldLocationCodeProperty.Unicode = False
                 OldLocationCodeProperty.TypeRef = "CODE_CODE"
-                OldLocationCodeProperty.AccessModifier = AccessModifiers.Friend 'direct access to the variable
+                OldLocationCodeProperty.AccessModifier = AccessModifiers.Public 'direct access to the variable
                 
                 OldLocationCodeProperty.Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
                 OldLocationCodeProperty.Parameters.Add(New CodeParameter("Type", "OLD_LOCATION", False))

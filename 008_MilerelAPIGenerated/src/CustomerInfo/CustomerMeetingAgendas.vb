@@ -246,7 +246,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True                  'DNN
@@ -255,7 +255,7 @@ Namespace CustomerInfo
                 .Unicode = False
 ' System.String,8,True,False	
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' Both organization fields hold at most 8 characters and share the ORG type
                 ' reference.
@@ -269,7 +269,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True                  'DNN
@@ -278,7 +278,7 @@ Namespace CustomerInfo
                 .Unicode = False
 ' System.String,8,True,False	
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
 
@@ -290,7 +290,7 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True                  'DNN
@@ -299,7 +299,7 @@ Namespace CustomerInfo
                 .Unicode = False
 ' System.String,30,True,False	
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' Unlike the other lengths, the maximum length of the master customer id is not
                 ' fixed here. It is read from the cached CUS / CUSTOMER_ID_LENGTH application
@@ -316,7 +316,7 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True                  'DNN
@@ -325,7 +325,7 @@ Namespace CustomerInfo
                 .Unicode = False
 ' System.Int32,4,True,False	
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' Sub customer ids are limited to 0 through 999.
                 .MaxValue = 999
@@ -338,7 +338,7 @@ Namespace CustomerInfo
                 .Name = "AppointmentId"
                 .ColumnName = "APPOINTMENT_ID"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Appointment Id"
                 .IsAutoNumbered = True
                 .IsValueType = True
@@ -351,7 +351,7 @@ Namespace CustomerInfo
                 .Unicode = False
 ' System.Int64,8,True,False	
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' Appointment ids range from 0 to 999999999999, i.e. up to twelve digits, and are
                 ' never negative. The product ids below allow the same magnitude with a minus
@@ -366,7 +366,7 @@ Namespace CustomerInfo
                 .Name = "AppointmentStartDateTime"
                 .ColumnName = "APPOINTMENT_START_DATE_TIME"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Appointment Start Date Time"
                 .IsValueType = True
                 ' The start date time is required, while the end date time below is not.
@@ -375,7 +375,7 @@ Namespace CustomerInfo
                 .Unicode = False
 ' System.DateTime,8,True,False	
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             objSchema.Add(datPropAppointmentStartDateTime)
@@ -385,7 +385,7 @@ Namespace CustomerInfo
                 .Name = "AppointmentEndDateTime"
                 .ColumnName = "APPOINTMENT_END_DATE_TIME"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Appointment End Date Time"
                 ' Unlike the start date time, the end date time is not marked required, so an
                 ' entry may have a start with no end.
@@ -394,7 +394,7 @@ Namespace CustomerInfo
                 .Unicode = False
 ' System.DateTime,8,True,False	
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             objSchema.Add(datPropAppointmentEndDateTime)
@@ -404,7 +404,7 @@ Namespace CustomerInfo
                 .Name = "AppointmentTitle"
                 .ColumnName = "APPOINTMENT_TITLE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Appointment Title"
                 .IsValueType = True
                 ' The title is required, and the description below is not.
@@ -413,7 +413,7 @@ Namespace CustomerInfo
                 .Unicode = False
 ' System.String,500,True,False	
                 .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 500
 
@@ -425,14 +425,14 @@ Namespace CustomerInfo
                 .Name = "AppointmentDescription"
                 .ColumnName = "APPOINTMENT_DESCRIPTION"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Appointment Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 ' System.String,2000,True,False	
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 2000
 
@@ -444,14 +444,14 @@ Namespace CustomerInfo
                 .Name = "MeetingProductId"
                 .ColumnName = "MEETING_PRODUCT_ID"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Meeting Product Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 ' System.Int64,8,True,False	
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Product ids accept negative values down to -999999999999, unlike the appointment
                 ' id, whose minimum is 0.
                 .MinValue = -999999999999
@@ -465,14 +465,14 @@ Namespace CustomerInfo
                 .Name = "MeetingProductCode"
                 .ColumnName = "MEETING_PRODUCT_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Meeting Product Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 ' System.String,24,True,False	
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
 
@@ -484,14 +484,14 @@ Namespace CustomerInfo
                 .Name = "MeetingParentProductCode"
                 .ColumnName = "MEETING_PARENT_PRODUCT_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Meeting Parent Product Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 ' System.String,24,True,False	
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
 
@@ -503,14 +503,14 @@ Namespace CustomerInfo
                 .Name = "SessionProductId"
                 .ColumnName = "SESSION_PRODUCT_ID"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Session Product Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 ' System.Int64,8,True,False	
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
 
@@ -522,14 +522,14 @@ Namespace CustomerInfo
                 .Name = "SessionProductCode"
                 .ColumnName = "SESSION_PRODUCT_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Session Product Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 ' System.String,24,True,False	
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
 
@@ -541,14 +541,14 @@ Namespace CustomerInfo
                 .Name = "SessionParentProductCode"
                 .ColumnName = "SESSION_PARENT_PRODUCT_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Session Parent Product Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 ' System.String,24,True,False	
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
 
@@ -560,14 +560,14 @@ Namespace CustomerInfo
                 .Name = "SpeakerName"
                 .ColumnName = "SPEAKER_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Speaker Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 ' System.String,-1,True,False	
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' The column note gives length -1, while the schema caps the value at 8000
                 ' characters.
@@ -581,14 +581,14 @@ Namespace CustomerInfo
                 .Name = "SessionTrackCode"
                 .ColumnName = "SESSION_TRACK_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Session Track_Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 ' System.String,24,True,False	
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
 
@@ -600,14 +600,14 @@ Namespace CustomerInfo
                 .Name = "SessionTypeCode"
                 .ColumnName = "SESSION_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Session Type Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 ' System.String,24,True,False	
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
 
@@ -619,14 +619,14 @@ Namespace CustomerInfo
                 .Name = "SessionLocation"
                 .ColumnName = "SESSION_LOCATION"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Session Location"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 ' System.String,-1,True,False	
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' The column note gives length -1 here too, and the schema applies the same 8000
                 ' character cap as for SpeakerName.
@@ -640,14 +640,14 @@ Namespace CustomerInfo
                 .Name = "SessionFee"
                 .ColumnName = "SESSION_FEE"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Session Fee"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 ' System.Decimal,8,True,False	
                 .TypeRef = "PRICE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The fee allows ten integer digits and two decimal places, so values run from
                 ' -9999999999.99 up to 9999999999.99, and negative fees pass the range check.
                 .MinValue = -9999999999.99D
@@ -661,14 +661,14 @@ Namespace CustomerInfo
                 .Name = "AvailableToOrders"
                 .ColumnName = "AVAILABLE_TO_ORDERS_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Available to Orders"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 ' System.Boolean,1,True,False	
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             objSchema.Add(blPropAvailableToOrders)
@@ -680,7 +680,7 @@ Namespace CustomerInfo
                 ' ChangedOn are optional.
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True                  'DNN
@@ -688,7 +688,7 @@ Namespace CustomerInfo
                 .Unicode = False
 ' System.String,20,True,False	
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
 
@@ -700,7 +700,7 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True                  'DNN
@@ -708,7 +708,7 @@ Namespace CustomerInfo
                 .Unicode = False
 ' System.DateTime,8,True,False	
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             objSchema.Add(datPropAddedOn)
@@ -718,14 +718,14 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 ' System.String,20,True,False	
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
 
@@ -737,14 +737,14 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
 ' System.DateTime,8,True,False	
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             objSchema.Add(datPropChangedOn)
@@ -756,7 +756,7 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True                  'DNN
@@ -764,7 +764,7 @@ Namespace CustomerInfo
                 .Unicode = False
 ' System.Int64,8,True,False	
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
 
@@ -785,7 +785,7 @@ Namespace CustomerInfo
                 .Unicode = False
 ' System.String,12,True,False	
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Codes are looked up through AppCodeLookup with the Type parameter set to
                 ' APPOINTMENT_TYPE, so the allowed values come from that code list rather than
                 ' from this schema.
@@ -799,10 +799,10 @@ Namespace CustomerInfo
                 ' property above, so none of them is tied to a column of the table.
                 .Name = "AppointmentEndDate"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "AppointmentEndDate"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             objSchema.Add(datPropAppointmentEndDate)
@@ -812,10 +812,10 @@ Namespace CustomerInfo
                 .Name = "AppointmentEndTime"
                 ' Holds a TimeSpan rather than a DateTime, so it carries no date part.
                 .Type = GetType(System.TimeSpan)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "AppointmentEndTime"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             objSchema.Add(objPropAppointmentEndTime)
@@ -824,10 +824,10 @@ Namespace CustomerInfo
             With datPropAppointmentStartDate
                 .Name = "AppointmentStartDate"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Appointment Start Date"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             objSchema.Add(datPropAppointmentStartDate)
@@ -838,10 +838,10 @@ Namespace CustomerInfo
                 ' Typed as System.DayOfWeek, so its values are the Sunday to Saturday enumeration
                 ' members.
                 .Type = GetType(System.DayOfWeek)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "AppointmentStartDayOfTheWeek"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             objSchema.Add(objPropAppointmentStartDayOfTheWeek)
@@ -850,10 +850,10 @@ Namespace CustomerInfo
             With objPropAppointmentStartTime
                 .Name = "AppointmentStartTime"
                 .Type = GetType(System.TimeSpan)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "AppointmentStartTime"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Write
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             objSchema.Add(objPropAppointmentStartTime)

@@ -290,7 +290,7 @@ Namespace CustomerInfo
                 .Name = "CustomerOptInId"
                 .ColumnName = "CUS_OPT_IN_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer Opt-In Id"
                 ' The key is auto-numbered and not generated upfront, so a new item has no usable
                 ' CustomerOptInId until it is saved. KeyPosition 1 makes it the only key column.
@@ -316,7 +316,7 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -343,7 +343,7 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -365,7 +365,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -387,7 +387,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -407,7 +407,7 @@ Namespace CustomerInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product Id"
                 .IsValueType = True
                 ' Sequence numbers are not in declaration order and have gaps. The Option Type
@@ -428,7 +428,7 @@ Namespace CustomerInfo
                 .Name = "OptionDescription"
                 .ColumnName = "OPTION_DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsRequired = True
@@ -448,7 +448,7 @@ Namespace CustomerInfo
                 .Name = "OptedInFlag"
                 .ColumnName = "OPTED_IN_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Opted-In"
                 .IsValueType = True
                 .PropertySequenceNumber = 13
@@ -464,7 +464,7 @@ Namespace CustomerInfo
                 .Name = "OptedInDate"
                 .ColumnName = "OPTED_IN_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Opted In Date"
                 .IsValueType = True
                 .PropertySequenceNumber = 11
@@ -480,7 +480,7 @@ Namespace CustomerInfo
                 .Name = "OptInExpirationDate"
                 .ColumnName = "OPT_IN_EXPIRATION_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Exp"
                 .IsValueType = True
                 .PropertySequenceNumber = 14
@@ -496,7 +496,7 @@ Namespace CustomerInfo
                 .Name = "OptedOutDate"
                 .ColumnName = "OPTED_OUT_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Opted Out Date"
                 .IsValueType = True
                 .PropertySequenceNumber = 12
@@ -514,7 +514,7 @@ Namespace CustomerInfo
                 .Name = "PreferredCommunicationMethodCode"
                 .ColumnName = "PREFERRED_COMMUNICATION_METHOD_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Communication Method"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -531,7 +531,7 @@ Namespace CustomerInfo
                 .Name = "PreferredCommunicatinSeq"
                 .ColumnName = "PREFERRED_COMMUNICATION_SEQ"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Preferred Communicatin Seq"
                 .IsValueType = True
                 .PropertySequenceNumber = 19
@@ -549,7 +549,7 @@ Namespace CustomerInfo
                 .Name = "PreferredAddressId"
                 .ColumnName = "PREFERRED_ADDRESS_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Address Id"
                 .IsValueType = True
                 .PropertySequenceNumber = 21
@@ -567,7 +567,7 @@ Namespace CustomerInfo
                 .Name = "PreferredAddressTypeCode"
                 .ColumnName = "PREFERRED_ADDRESS_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Preferred Address Type"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -582,7 +582,7 @@ Namespace CustomerInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .PropertySequenceNumber = 23
@@ -600,7 +600,7 @@ Namespace CustomerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 ' AddedBy and AddedOn are required. ChangedBy and ChangedOn are not, so a record
@@ -621,7 +621,7 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
@@ -641,7 +641,7 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .PropertySequenceNumber = 26
@@ -659,7 +659,7 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .PropertySequenceNumber = 27
@@ -675,7 +675,7 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -698,7 +698,7 @@ Namespace CustomerInfo
                 .Name = "OptionTypeCode"
                 .ColumnName = "OPTION_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Option Type"
                 .IsValueType = True
                 .IsRequired = True
@@ -720,7 +720,7 @@ Namespace CustomerInfo
                 .Name = "OptionShortName"
                 .ColumnName = "OPTION_SHORT_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Option Short Name"
                 .IsValueType = True
                 .IsRequired = True
@@ -743,7 +743,7 @@ Namespace CustomerInfo
                 .Name = "OptionShortSubName"
                 .ColumnName = "OPTION_SHORT_SUBNAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Option Short SubName"
                 .IsValueType = True
                 ' OptionShortSubName is not required, but it is read-only on update like the short
@@ -770,7 +770,7 @@ Namespace CustomerInfo
                 .Name = "OptOutReasonCode"
                 .ColumnName = "OPT_OUT_REASON_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Opted-Out Reason"
                 .IsValueType = True
                 .PropertySequenceNumber = 15
@@ -789,7 +789,7 @@ Namespace CustomerInfo
                 .Name = "CommunicationChoiceCode"
                 .ColumnName = "COMMUNICATION_CHOICE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Use Option Communication Method"
                 .IsValueType = True
                 .PropertySequenceNumber = 16
@@ -808,7 +808,7 @@ Namespace CustomerInfo
                 .Name = "EmailFaxUseCode"
                 .ColumnName = "EMAIL_FAX_USE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Email Or Fax"
                 .IsValueType = True
                 .PropertySequenceNumber = 18
@@ -827,7 +827,7 @@ Namespace CustomerInfo
                 .Name = "AddressUseCode"
                 .ColumnName = "ADDRESS_USE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Address to Use"
                 .IsValueType = True
                 .PropertySequenceNumber = 20
@@ -844,7 +844,7 @@ Namespace CustomerInfo
             With propDeliveryMethodCode
                 .Name = "DeliveryMethodCode"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Delivery Method Code"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -856,7 +856,7 @@ Namespace CustomerInfo
             With propDeliveryMethodCodeList
                 .Name = "DeliveryMethodCodeList"
                 .Type = GetType(ICodeItemList)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Deleivery Method Code List"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -867,7 +867,7 @@ Namespace CustomerInfo
             With propCustomerAddress
                 .Name = "CustomerAddress"
                 .Type = GetType(CustomerAddress)
-                .PropertyType = PropertyTypeEnum.ListProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "CustomerAddress"
                 ' CustomerAddress is a list property holding related objects, so IsValueType is
                 ' False.
@@ -877,16 +877,16 @@ Namespace CustomerInfo
                 .Relationship.MinOccurs = "0"
                 .Relationship.MaxOccurs = "1"
                 ' Composite relationship with Mutable propagation on every pair.
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composite
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
                 ' The address link matches on three pairs: sub customer id, PreferredAddressId to
                 ' CustomerAddressId, and master customer id. For example, an opt-in with
                 ' PreferredAddressId 17 links only to address 17 of the same master and sub
                 ' customer, and to at most one address (MaxOccurs 1).
-                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Mutable))
-                .Relationship.Add(New RelationshipPair("PreferredAddressId", "CustomerAddressId", True, TIMSS.Enumerations.ValuePropogationFlags.Mutable))
+                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("PreferredAddressId", "CustomerAddressId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
                 ' Master customer id is the third key pair, so an address belonging to a different
                 ' customer with the same address id never matches.
-                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Mutable))
+                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             tmpSchema.Add(propCustomerAddress)
 
@@ -894,18 +894,18 @@ Namespace CustomerInfo
             With propCustomerInfo
                 .Name = "CustomerInfo"
                 .Type = GetType(Customer)
-                .PropertyType = PropertyTypeEnum.ListProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "CustomerInfo"
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Customers)
                 .Relationship.MinOccurs = "0"
                 .Relationship.MaxOccurs = "1"
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composite
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
                 ' The customer link matches on master and sub customer id only, so an opt-in
                 ' relates to at most one Customer.
-                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Mutable))
-                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Mutable))
+                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             tmpSchema.Add(propCustomerInfo)
 #End Region

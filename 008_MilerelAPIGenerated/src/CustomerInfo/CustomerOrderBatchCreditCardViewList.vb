@@ -52,7 +52,7 @@ Namespace CustomerInfo
 				Me.Name = "CustomerOrderBatchCreditCardViewList"
 			End If
 
-			Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.Customer_Base
+			Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.CustomerInfo
 			' _List and _Item are the declared types, and _ListType and _ItemType are resolved at
 			' runtime through App.GetAPITypeForInterface. The casts in this class need the
 			' resolved types to be assignable to the declared ones. InitializeSchema reads _List,
@@ -194,7 +194,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -216,7 +216,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -235,7 +235,7 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -258,7 +258,7 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -275,7 +275,7 @@ Namespace CustomerInfo
                 .Name = "Batch"
                 .ColumnName = "BATCH"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Batch"
                 .IsValueType = True
                 .IsRequired = True
@@ -295,7 +295,7 @@ Namespace CustomerInfo
                 .Name = "CustomerCreditCardProfileId"
                 .ColumnName = "CUS_CREDIT_CARD_PROFILE_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer Credit Card Profile Id"
                 .IsValueType = True
                 .KeyPosition = 6
@@ -311,7 +311,7 @@ Namespace CustomerInfo
                 .Name = "ProfileDate"
                 .ColumnName = "PROFILE_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Profile Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -331,7 +331,7 @@ Namespace CustomerInfo
                 .Name = "MerchantId"
                 .ColumnName = "MERCHANT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Merchant Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -349,7 +349,7 @@ Namespace CustomerInfo
                 .Name = "CCReference"
                 .ColumnName = "CC_REFERENCE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Card Reference"
                 .IsValueType = True
                 .IsRequired = True
@@ -367,7 +367,7 @@ Namespace CustomerInfo
                 .Name = "CCExpirationDate"
                 .ColumnName = "CC_EXPIRATION_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "CC Expiration Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -383,7 +383,7 @@ Namespace CustomerInfo
                 .Name = "PartialCCAccountNumber"
                 .ColumnName = "PARTIAL_CC_ACCT_NO"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Partial CC Account Number"
                 .IsValueType = True
                 .IsRequired = True
@@ -401,7 +401,7 @@ Namespace CustomerInfo
                 .Name = "CCName"
                 .ColumnName = "CC_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "CC Name"
                 .IsValueType = True
                 .IsRequired = True
@@ -419,7 +419,7 @@ Namespace CustomerInfo
                 .Name = "CCAddress1"
                 .ColumnName = "CC_ADDRESS_1"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "CC Address 1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -436,7 +436,7 @@ Namespace CustomerInfo
                 .Name = "CCCity"
                 .ColumnName = "CC_CITY"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "CC City"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -453,7 +453,7 @@ Namespace CustomerInfo
                 .Name = "CCState"
                 .ColumnName = "CC_STATE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "CC State"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -470,7 +470,7 @@ Namespace CustomerInfo
                 .Name = "CCPostalCode"
                 .ColumnName = "CC_POSTAL_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "CC Postal"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -487,7 +487,7 @@ Namespace CustomerInfo
                 .Name = "CCCountryCode"
                 .ColumnName = "CC_COUNTRY_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "CC Country"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -504,7 +504,7 @@ Namespace CustomerInfo
                 .Name = "CCStartDate"
                 .ColumnName = "CC_START_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "CC Start Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -519,7 +519,7 @@ Namespace CustomerInfo
                 .Name = "CCIssuerNumber"
                 .ColumnName = "CC_ISSUER_NO"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "CC Issuer Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -537,7 +537,7 @@ Namespace CustomerInfo
                 .Name = "ReceiptTypeDescription"
                 .ColumnName = "RECEIPT_TYPE_DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Receipt Type Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -552,7 +552,7 @@ Namespace CustomerInfo
                 .Name = "CurrencyCode"
                 .ColumnName = "CURRENCY_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Currency Code"
                 .IsValueType = True
                 .KeyPosition = 8
@@ -570,7 +570,7 @@ Namespace CustomerInfo
                 .Name = "CreditCardType"
                 .ColumnName = "CREDIT_CARD_TYPE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Credit Card Type"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -587,7 +587,7 @@ Namespace CustomerInfo
                 .Name = "UsedInOrder"
                 .ColumnName = "USED_IN_ORDER"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Used In Order"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -602,7 +602,7 @@ Namespace CustomerInfo
                 .Name = "ExpDate"
                 .ColumnName = "EXP_DATE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Declared
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Exp. Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -621,7 +621,7 @@ Namespace CustomerInfo
 				.Name = "PaymentHandler"
 				.ColumnName = "PAYMENT_HANDLER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.CodeValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Payment Handler"
 				.IsValueType = True
 				.IsRequired = True
@@ -640,7 +640,7 @@ Namespace CustomerInfo
 				.Name = "ReceiptTypeCode"
 				.ColumnName = "RECEIPT_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.CodeValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Receipt Type"
 				.IsValueType = True
 				.KeyPosition = 7
@@ -660,7 +660,7 @@ Namespace CustomerInfo
 			With AllowEditPropertiesPropertyInfo
 				.Name = "AllowEditProperties"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Declared
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Allow Edit"
 				.IsValueType = True
 				.AccessModifier = AccessModifiers.Public

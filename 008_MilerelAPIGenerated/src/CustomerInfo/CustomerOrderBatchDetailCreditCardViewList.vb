@@ -204,7 +204,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _OrganizationId.Type = GetType(String)
         _OrganizationId.MinLength = 0
         _OrganizationId.MaxLength = 8
-        _OrganizationId.PropertyType = PropertyTypeEnum.DatabaseField
+        _OrganizationId.PropertyType = PropertyTypeEnum.Value
         _OrganizationId.Caption = "Organization Id"
         _OrganizationId.IsValueType = True
         _OrganizationId.IsRequired = True
@@ -223,7 +223,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _OrganizationUnitId.Type = GetType(String)
         _OrganizationUnitId.MinLength = 0
         _OrganizationUnitId.MaxLength = 8
-        _OrganizationUnitId.PropertyType = PropertyTypeEnum.DatabaseField
+        _OrganizationUnitId.PropertyType = PropertyTypeEnum.Value
         _OrganizationUnitId.Caption = "Organization Unit Id"
         _OrganizationUnitId.IsValueType = True
         _OrganizationUnitId.IsRequired = True
@@ -243,7 +243,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         ' CUSTOMER_ID_LENGTH each time a schema is built, using a new BusinessContext. A value of
         ' "10" gives MaxLength 10. CInt throws if the value is not numeric.
         _MasterCustomerId.MaxLength = CInt(API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-        _MasterCustomerId.PropertyType = PropertyTypeEnum.DatabaseField
+        _MasterCustomerId.PropertyType = PropertyTypeEnum.Value
         _MasterCustomerId.Caption = "Master Customer Id"
         _MasterCustomerId.IsValueType = True
         _MasterCustomerId.IsRequired = True
@@ -258,7 +258,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _SubCustomerId.Name = "SubCustomerId"
         _SubCustomerId.ColumnName = "SUB_CUSTOMER_ID"
         _SubCustomerId.Type = GetType(Integer)
-        _SubCustomerId.PropertyType = PropertyTypeEnum.DatabaseField
+        _SubCustomerId.PropertyType = PropertyTypeEnum.Value
         _SubCustomerId.Caption = "Sub Customer Id"
         _SubCustomerId.IsValueType = True
         ' SubCustomerId is part of the key but IsRequired is not set, unlike OrganizationId and
@@ -277,7 +277,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _Batch.MinLength = 0
         ' Batch is a key column with a maximum length of 8000 characters.
         _Batch.MaxLength = 8000
-        _Batch.PropertyType = PropertyTypeEnum.DatabaseField
+        _Batch.PropertyType = PropertyTypeEnum.Value
         _Batch.Caption = "Batch"
         _Batch.IsValueType = True
         ' Batch is key position 5 and is not marked required.
@@ -292,7 +292,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _CustomerCreditCardProfileId.Name = "CustomerCreditCardProfileId"
         _CustomerCreditCardProfileId.ColumnName = "CUS_CREDIT_CARD_PROFILE_ID"
         _CustomerCreditCardProfileId.Type = GetType(Long)
-        _CustomerCreditCardProfileId.PropertyType = PropertyTypeEnum.DatabaseField
+        _CustomerCreditCardProfileId.PropertyType = PropertyTypeEnum.Value
         _CustomerCreditCardProfileId.Caption = "Customer Credit Card Profile Id"
         _CustomerCreditCardProfileId.IsValueType = True
         _CustomerCreditCardProfileId.IsRequired = True
@@ -307,7 +307,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _ProfileDate.Name = "ProfileDate"
         _ProfileDate.ColumnName = "PROFILE_DATE"
         _ProfileDate.Type = GetType(DateTime)
-        _ProfileDate.PropertyType = PropertyTypeEnum.DatabaseField
+        _ProfileDate.PropertyType = PropertyTypeEnum.Value
         _ProfileDate.Caption = "Profile Date"
         _ProfileDate.IsValueType = True
         _ProfileDate.IsNumberGeneratedUpfront = False
@@ -322,7 +322,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _MerchantId.Type = GetType(String)
         _MerchantId.MinLength = 0
         _MerchantId.MaxLength = 30
-        _MerchantId.PropertyType = PropertyTypeEnum.DatabaseField
+        _MerchantId.PropertyType = PropertyTypeEnum.Value
         _MerchantId.Caption = "Merchant Id"
         _MerchantId.IsValueType = True
         _MerchantId.IsRequired = True
@@ -338,7 +338,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _CCReference.Type = GetType(String)
         _CCReference.MinLength = 0
         _CCReference.MaxLength = 50
-        _CCReference.PropertyType = PropertyTypeEnum.DatabaseField
+        _CCReference.PropertyType = PropertyTypeEnum.Value
         ' The caption shown for the CC_REFERENCE column is "Card Number".
         _CCReference.Caption = "Card Number"
         _CCReference.IsValueType = True
@@ -353,7 +353,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _CCExpirationDate.Name = "CCExpirationDate"
         _CCExpirationDate.ColumnName = "CC_EXPIRATION_DATE"
         _CCExpirationDate.Type = GetType(DateTime)
-        _CCExpirationDate.PropertyType = PropertyTypeEnum.DatabaseField
+        _CCExpirationDate.PropertyType = PropertyTypeEnum.Value
         _CCExpirationDate.Caption = "CC Expiration Date"
         _CCExpirationDate.IsValueType = True
         _CCExpirationDate.IsRequired = True
@@ -370,7 +370,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _PartialCCAccountNumber.MinLength = 0
         ' At most 19 characters are allowed here.
         _PartialCCAccountNumber.MaxLength = 19
-        _PartialCCAccountNumber.PropertyType = PropertyTypeEnum.DatabaseField
+        _PartialCCAccountNumber.PropertyType = PropertyTypeEnum.Value
         _PartialCCAccountNumber.Caption = "Partial CC Account Number"
         _PartialCCAccountNumber.IsValueType = True
         _PartialCCAccountNumber.IsRequired = True
@@ -386,7 +386,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _CCName.Type = GetType(String)
         _CCName.MinLength = 0
         _CCName.MaxLength = 80
-        _CCName.PropertyType = PropertyTypeEnum.DatabaseField
+        _CCName.PropertyType = PropertyTypeEnum.Value
         _CCName.Caption = "Name"
         _CCName.IsValueType = True
         _CCName.IsRequired = True
@@ -402,7 +402,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _CCAddress1.Type = GetType(String)
         _CCAddress1.MinLength = 0
         _CCAddress1.MaxLength = 80
-        _CCAddress1.PropertyType = PropertyTypeEnum.DatabaseField
+        _CCAddress1.PropertyType = PropertyTypeEnum.Value
         _CCAddress1.Caption = "CC Address 1"
         _CCAddress1.IsValueType = True
         _CCAddress1.IsNumberGeneratedUpfront = False
@@ -417,7 +417,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _CCCity.Type = GetType(String)
         _CCCity.MinLength = 0
         _CCCity.MaxLength = 40
-        _CCCity.PropertyType = PropertyTypeEnum.DatabaseField
+        _CCCity.PropertyType = PropertyTypeEnum.Value
         _CCCity.Caption = "CC City"
         _CCCity.IsValueType = True
         _CCCity.IsNumberGeneratedUpfront = False
@@ -432,7 +432,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _CCState.Type = GetType(String)
         _CCState.MinLength = 0
         _CCState.MaxLength = 40
-        _CCState.PropertyType = PropertyTypeEnum.DatabaseField
+        _CCState.PropertyType = PropertyTypeEnum.Value
         _CCState.Caption = "CC State"
         _CCState.IsValueType = True
         _CCState.IsNumberGeneratedUpfront = False
@@ -447,7 +447,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _CCPostalCode.Type = GetType(String)
         _CCPostalCode.MinLength = 0
         _CCPostalCode.MaxLength = 15
-        _CCPostalCode.PropertyType = PropertyTypeEnum.DatabaseField
+        _CCPostalCode.PropertyType = PropertyTypeEnum.Value
         _CCPostalCode.Caption = "CC Postal"
         _CCPostalCode.IsValueType = True
         _CCPostalCode.IsNumberGeneratedUpfront = False
@@ -462,7 +462,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _CCCountryCode.Type = GetType(String)
         _CCCountryCode.MinLength = 0
         _CCCountryCode.MaxLength = 5
-        _CCCountryCode.PropertyType = PropertyTypeEnum.DatabaseField
+        _CCCountryCode.PropertyType = PropertyTypeEnum.Value
         _CCCountryCode.Caption = "CC Country"
         _CCCountryCode.IsValueType = True
         _CCCountryCode.IsNumberGeneratedUpfront = False
@@ -475,7 +475,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _CCStartDate.Name = "CCStartDate"
         _CCStartDate.ColumnName = "CC_START_DATE"
         _CCStartDate.Type = GetType(DateTime)
-        _CCStartDate.PropertyType = PropertyTypeEnum.DatabaseField
+        _CCStartDate.PropertyType = PropertyTypeEnum.Value
         _CCStartDate.Caption = "CC Start Date"
         _CCStartDate.IsValueType = True
         _CCStartDate.IsNumberGeneratedUpfront = False
@@ -491,7 +491,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         ' Issuer numbers are bounded to the range 0 through 99999.
         _CCIssuerNumber.MinValue = 0
         _CCIssuerNumber.MaxValue = 99999
-        _CCIssuerNumber.PropertyType = PropertyTypeEnum.DatabaseField
+        _CCIssuerNumber.PropertyType = PropertyTypeEnum.Value
         _CCIssuerNumber.Caption = "CC Issuer Number"
         _CCIssuerNumber.IsValueType = True
         _CCIssuerNumber.IsNumberGeneratedUpfront = False
@@ -505,7 +505,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _ExpDateString.Name = "ExpDateString"
         _ExpDateString.ColumnName = "EXP_DATE"
         _ExpDateString.Type = GetType(String)
-        _ExpDateString.PropertyType = PropertyTypeEnum.DatabaseField
+        _ExpDateString.PropertyType = PropertyTypeEnum.Value
         _ExpDateString.Caption = "Exp. Date"
         _ExpDateString.IsValueType = True
         _ExpDateString.IsNumberGeneratedUpfront = False
@@ -522,7 +522,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _PaymentHandler.Name = "PaymentHandler"
         _PaymentHandler.ColumnName = "PAYMENT_HANDLER"
         _PaymentHandler.Type = GetType(String)
-        _PaymentHandler.PropertyType = PropertyTypeEnum.CodeReference
+        _PaymentHandler.PropertyType = PropertyTypeEnum.Code
         _PaymentHandler.Caption = "Payment Handler"
         _PaymentHandler.IsValueType = True
         _PaymentHandler.IsRequired = True
@@ -544,7 +544,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         _ReceiptTypeCode.Name = "ReceiptTypeCode"
         _ReceiptTypeCode.ColumnName = "RECEIPT_TYPE_CODE"
         _ReceiptTypeCode.Type = GetType(String)
-        _ReceiptTypeCode.PropertyType = PropertyTypeEnum.CodeReference
+        _ReceiptTypeCode.PropertyType = PropertyTypeEnum.Code
         _ReceiptTypeCode.Caption = "Type"
         _ReceiptTypeCode.IsValueType = True
         ' ReceiptTypeCode is the last key part, position 7, and is not marked required.
@@ -561,7 +561,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         Dim _AllowEditProperties As API.Core.StringValuePropertyInfo = New API.Core.StringValuePropertyInfo
         _AllowEditProperties.Name = "AllowEditProperties"
         _AllowEditProperties.Type = GetType(String)
-        _AllowEditProperties.PropertyType = PropertyTypeEnum.DatabaseField
+        _AllowEditProperties.PropertyType = PropertyTypeEnum.Value
         _AllowEditProperties.Caption = "Allow Edit"
         _AllowEditProperties.IsValueType = True
         _AllowEditProperties.AccessModifier = AccessModifiers.Private
@@ -570,7 +570,7 @@ Public Class CustomerOrderBatchDetailCreditCardViewList
         Dim _ReceiptTypeDescription As API.Core.StringValuePropertyInfo = New API.Core.StringValuePropertyInfo
         _ReceiptTypeDescription.Name = "ReceiptTypeDescription"
         _ReceiptTypeDescription.Type = GetType(String)
-        _ReceiptTypeDescription.PropertyType = PropertyTypeEnum.DatabaseField
+        _ReceiptTypeDescription.PropertyType = PropertyTypeEnum.Value
         _ReceiptTypeDescription.Caption = "Receipt Type Description"
         _ReceiptTypeDescription.IsValueType = True
         _ReceiptTypeDescription.AccessModifier = AccessModifiers.Private

@@ -170,13 +170,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "DRATATIXReceiptTypeDescription"
             .ColumnName = "RECEIPT_TYPE_DESCR"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "DRATATIX Receipt Type Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinLength = 0
             .MaxLength = 50
         End With
@@ -188,7 +188,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Id"
             .IsValueType = True
             .IsRequired = True
@@ -199,7 +199,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinLength = 0
             .MaxLength = 8
         End With
@@ -211,7 +211,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .IsRequired = True
@@ -219,7 +219,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinLength = 0
             .MaxLength = 8
         End With
@@ -231,7 +231,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "MasterCustomerId"
             .ColumnName = "MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Master Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -242,7 +242,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinLength = 0
             ' The maximum length is not fixed here. It comes from the cached application parameter
             ' CUS / CUSTOMER_ID_LENGTH each time the schema is built, using a new BusinessContext.
@@ -258,7 +258,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "SubCustomerId"
             .ColumnName = "SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Sub Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -267,7 +267,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schema.Add(SubCustomerIdProp)
         
@@ -277,14 +277,14 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CustomerCreditCardProfileId"
             .ColumnName = "CUS_CREDIT_CARD_PROFILE_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Customer Credit Card Profile Id"
             .IsValueType = True
             .KeyPosition = 5
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinValue = 0
             ' The limit 999999999999 has twelve digits, which exceeds Integer, so this property
             ' must stay Long.
@@ -298,14 +298,14 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "ProfileDate"
             .ColumnName = "PROFILE_DATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Profile Date"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The default is read once, when the schema is built, not when each record is created.
             ' A record added later gets this build-time server time unless something else sets
             ' ProfileDate.
@@ -319,14 +319,14 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "MerchantId"
             .ColumnName = "MERCHANT_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Merchant Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinLength = 0
             .MaxLength = 30
         End With
@@ -338,7 +338,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCReference"
             .ColumnName = "CC_REFERENCE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Card Number"
             .IsValueType = True
             .IsRequired = True
@@ -346,7 +346,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CREDIT_CARD_NUMBER"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinLength = 0
             .MaxLength = 50
         End With
@@ -358,14 +358,14 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCExpirationDate"
             .ColumnName = "CC_EXPIRATION_DATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Expiration"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schema.Add(CCExpirationDateProp)
         
@@ -375,14 +375,14 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "PartialCCAccountNumber"
             .ColumnName = "PARTIAL_CC_ACCT_NO"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Ends With"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinLength = 0
             .MaxLength = 19
         End With
@@ -394,14 +394,14 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCName"
             .ColumnName = "CC_NAME"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Name"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "FULL_NAME"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinLength = 0
             .MaxLength = 80
         End With
@@ -413,13 +413,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCAddress1"
             .ColumnName = "CC_ADDRESS_1"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Street"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ADDRESS_LINE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinLength = 0
             .MaxLength = 80
         End With
@@ -431,13 +431,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCCity"
             .ColumnName = "CC_CITY"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "CC City"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ADDRESS_CITY"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinLength = 0
             .MaxLength = 40
         End With
@@ -449,13 +449,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCState"
             .ColumnName = "CC_STATE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "CC State"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "STATE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinLength = 0
             .MaxLength = 40
         End With
@@ -467,13 +467,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCPostalCode"
             .ColumnName = "CC_POSTAL_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Postal Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "POSTAL_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinLength = 0
             .MaxLength = 15
         End With
@@ -485,13 +485,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCCountryCode"
             .ColumnName = "CC_COUNTRY_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Country"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COUNTRY_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinLength = 0
             .MaxLength = 5
         End With
@@ -503,13 +503,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCStartDate"
             .ColumnName = "CC_START_DATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Start Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schema.Add(CCStartDateProp)
         
@@ -519,13 +519,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CCIssuerNumber"
             .ColumnName = "CC_ISSUER_NO"
             .Type = GetType(Integer)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Issuer Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 ' The issuer number range is symmetric, from -99999 to 99999.
 .MinValue = -99999
             .MaxValue = 99999
@@ -538,13 +538,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "AffluenceIndicator"
             .ColumnName = "AFFLUENCE_INDICATOR_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Affluence Indicator"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinLength = 0
             .MaxLength = 24
         End With
@@ -556,13 +556,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "CardHolderType"
             .ColumnName = "CARDHOLDER_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "CardHolder Type"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinLength = 0
             .MaxLength = 24
         End With
@@ -574,13 +574,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "PrepaidCardFlag"
             .ColumnName = "PREPAID_CARD_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Prepaid Card"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schema.Add(PrepaidCardFlagProp)
         
@@ -590,13 +590,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "SourceCountry"
             .ColumnName = "SOURCE_COUNTRY_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Source Country"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 .MinLength = 0
             .MaxLength = 24
         End With
@@ -608,13 +608,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "ExpDateString"
             .ColumnName = "EXP_DATE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Exp. Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schema.Add(ExpDateStringProp)
         
@@ -624,13 +624,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "UsedInOrder"
             .ColumnName = "USED_IN_ORDER"
             .Type = GetType(Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Used In Order"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schema.Add(UsedInOrderProp)
         
@@ -640,13 +640,13 @@ Public Class CustomerOrderCreditCardDetailViewList
             .Name = "ValidFlag"
             .ColumnName = "VALID_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Valid"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' New rows default to valid.
             .DefaultValue = True
         End With
@@ -665,7 +665,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The payment handler lookup is fixed to subsystem CCP and type PAYMENT_HANDLER
             ' through AppCodeLookup.
             .Parameters.Add(New Core.CodeParameter("Subsystem", "CCP", False))
@@ -690,7 +690,7 @@ Public Class CustomerOrderCreditCardDetailViewList
             .KeyPosition = 6
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' These parameter values name properties of this schema, and the third argument is
             ' True. In PaymentHandler the values are literal codes and the argument is False. As a
             ' result, receipt types are listed per OrganizationId and OrganizationUnitId.
@@ -706,10 +706,10 @@ Public Class CustomerOrderCreditCardDetailViewList
         With AffluenceDescriptionProp
             .Name = "AffluenceDescription"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Level of Affluence"
             .IsValueType = True
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schema.Add(AffluenceDescriptionProp)
         
@@ -718,10 +718,10 @@ Public Class CustomerOrderCreditCardDetailViewList
         With AllowEditPropertiesProp
             .Name = "AllowEditProperties"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Allow Edit"
             .IsValueType = True
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schema.Add(AllowEditPropertiesProp)
         
@@ -730,10 +730,10 @@ Public Class CustomerOrderCreditCardDetailViewList
         With CardholderTypeDescriptionProp
             .Name = "CardholderTypeDescription"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Cardholder Type"
             .IsValueType = True
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schema.Add(CardholderTypeDescriptionProp)
         
@@ -743,10 +743,10 @@ Public Class CustomerOrderCreditCardDetailViewList
         With CustomerCreditCardProp
             .Name = "CustomerCreditCard"
             .Type = GetType(CustomerCreditCard)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Customer Credit Card"
             .IsValueType = True
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schema.Add(CustomerCreditCardProp)
         
@@ -755,10 +755,10 @@ Public Class CustomerOrderCreditCardDetailViewList
         With Cvv2NumberProp
             .Name = "Cvv2Number"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Security Number"
             .IsValueType = True
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schema.Add(Cvv2NumberProp)
         
@@ -767,10 +767,10 @@ Public Class CustomerOrderCreditCardDetailViewList
         With ReceiptTypeDescriptionProp
             .Name = "ReceiptTypeDescription"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Card Type"
             .IsValueType = True
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schema.Add(ReceiptTypeDescriptionProp)
         
@@ -779,10 +779,10 @@ Public Class CustomerOrderCreditCardDetailViewList
         With SourceCountryDescriptionProp
             .Name = "SourceCountryDescription"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Source Country"
             .IsValueType = True
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         schema.Add(SourceCountryDescriptionProp)
         
@@ -794,18 +794,18 @@ Public Class CustomerOrderCreditCardDetailViewList
             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
             .Caption = "Customer"
             .IsValueType = False
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Unrestricted
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The parent-child link allows zero or one Customer per row, looked up through the
             ' Customers collection.
             .Relationship.TargetCollectionInterface = GetType(Customers)
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 1
-            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ParentChild
+            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
             ' The Customer link matches on SubCustomerId and MasterCustomerId by property name
             ' string, so renaming either property on either side breaks the pair without a compile
             ' error.
-            .Relationship.Add(New Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.SynchChild))
-            .Relationship.Add(New Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.SynchChild))
+            .Relationship.Add(New Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+            .Relationship.Add(New Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
         End With
 
         schema.Add(CustomerProp)

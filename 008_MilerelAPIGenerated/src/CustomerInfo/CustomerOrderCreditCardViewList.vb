@@ -167,7 +167,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -178,7 +178,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -189,7 +189,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -197,7 +197,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -208,7 +208,7 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -216,7 +216,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' The maximum length is read from the cached CUS / CUSTOMER_ID_LENGTH application
                 ' parameter each time the schema is built. CType throws InvalidCastException if
@@ -231,7 +231,7 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -239,7 +239,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objSubCustomerIdProperty)
 
@@ -248,7 +248,7 @@ Namespace CustomerInfo
                 .Name = "CustomerCreditCardProfileId"
                 .ColumnName = "CUS_CREDIT_CARD_PROFILE_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Customer Credit Card Profile Id"
                 ' This is the only key column that is auto-numbered and generated upfront. The
                 ' other four key columns are supplied by the caller.
@@ -259,7 +259,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = True
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objCustomerCreditCardProfileIdProperty)
 
@@ -268,14 +268,14 @@ Namespace CustomerInfo
                 .Name = "ProfileDate"
                 .ColumnName = "PROFILE_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Profile Date"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' ServerDateTime is read once, when the schema is built. The default is therefore
                 ' the time the schema was created, not the time a row is created.
                 .DefaultValue = [Global].App.ServerDateTime
@@ -287,14 +287,14 @@ Namespace CustomerInfo
                 .Name = "MerchantId"
                 .ColumnName = "MERCHANT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Merchant Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' MaxLength values here are character counts for non-Unicode columns. For example,
                 ' MerchantId allows up to 30 characters.
@@ -307,7 +307,7 @@ Namespace CustomerInfo
                 .Name = "CCReference"
                 .ColumnName = "CC_REFERENCE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 ' The caption differs from the property name. Screens show "Card Number" for the
                 ' CCReference column, with up to 50 characters.
                 .Caption = "Card Number"
@@ -316,7 +316,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CREDIT_CARD_NUMBER"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 50
             End With
@@ -327,14 +327,14 @@ Namespace CustomerInfo
                 .Name = "CCExpirationDate"
                 .ColumnName = "CC_EXPIRATION_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Expiration Date"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objCCExpirationDateProperty)
 
@@ -343,7 +343,7 @@ Namespace CustomerInfo
                 .Name = "PartialCCAccountNumber"
                 .ColumnName = "PARTIAL_CC_ACCT_NO"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 ' The caption "Ends With" is the label shown for PARTIAL_CC_ACCT_NO, which allows
                 ' up to 19 characters.
                 .Caption = "Ends With"
@@ -352,7 +352,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 19
             End With
@@ -363,14 +363,14 @@ Namespace CustomerInfo
                 .Name = "CCName"
                 .ColumnName = "CC_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Name on Credit Card"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 80
             End With
@@ -383,13 +383,13 @@ Namespace CustomerInfo
                 .Name = "CCAddress1"
                 .ColumnName = "CC_ADDRESS_1"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Street"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 80
             End With
@@ -400,13 +400,13 @@ Namespace CustomerInfo
                 .Name = "CCCity"
                 .ColumnName = "CC_CITY"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "City"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ADDRESS_CITY"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 40
             End With
@@ -417,13 +417,13 @@ Namespace CustomerInfo
                 .Name = "CCState"
                 .ColumnName = "CC_STATE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "State"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "STATE_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 40
             End With
@@ -434,13 +434,13 @@ Namespace CustomerInfo
                 .Name = "CCPostalCode"
                 .ColumnName = "CC_POSTAL_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Postal Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "POSTAL_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 15
             End With
@@ -451,13 +451,13 @@ Namespace CustomerInfo
                 .Name = "CCCountryCode"
                 .ColumnName = "CC_COUNTRY_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Country"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COUNTRY_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 5
             End With
@@ -468,13 +468,13 @@ Namespace CustomerInfo
                 .Name = "CCStartDate"
                 .ColumnName = "CC_START_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Start Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objCCStartDateProperty)
 
@@ -483,13 +483,13 @@ Namespace CustomerInfo
                 .Name = "CCIssuerNumber"
                 .ColumnName = "CC_ISSUER_NO"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Issuer Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' The issuer number is limited to 0 to 99999, which is at most five digits.
                 .MinValue = 0
                 .MaxValue = 99999
@@ -501,13 +501,13 @@ Namespace CustomerInfo
                 .Name = "ReceiptTypeDescription"
                 .ColumnName = "RECEIPT_TYPE_DESCRIPTION"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Receipt Type Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objReceiptTypeDescriptionProperty)
 
@@ -516,13 +516,13 @@ Namespace CustomerInfo
                 .Name = "CreditCardType"
                 .ColumnName = "CREDIT_CARD_TYPE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Credit Card Type"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' CreditCardType allows up to 8000 characters, far more than the other string
                 ' columns.
@@ -535,13 +535,13 @@ Namespace CustomerInfo
                 .Name = "UsedInOrder"
                 .ColumnName = "USED_IN_ORDER"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Used In Order"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objUsedInOrderProperty)
 
@@ -552,13 +552,13 @@ Namespace CustomerInfo
                 .Name = "ValidFlag"
                 .ColumnName = "VALID_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Valid"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = True
             End With
             objSchema.Add(objValidFlagProperty)
@@ -573,13 +573,13 @@ Namespace CustomerInfo
                 .Name = "PaymentHandler"
                 .ColumnName = "PAYMENT_HANDLER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ObjectProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Payment Handler"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' These parameters are fixed literal values. The receipt-type parameters below, by
                 ' contrast, name properties of the row.
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "CCP"))
@@ -596,12 +596,12 @@ Namespace CustomerInfo
                 .Name = "ReceiptTypeCode"
                 .ColumnName = "RECEIPT_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ObjectProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Receipt Type"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' The parameter values "OrganizationId" and "OrganizationUnitId" are property
                 ' names declared above. The receipt-type lookup therefore depends on each row's
                 ' organization. Renaming either property means updating these strings too.
@@ -615,10 +615,10 @@ Namespace CustomerInfo
             With objAllowEditPropertiesProperty
                 .Name = "AllowEditProperties"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Allow Edit"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objAllowEditPropertiesProperty)
 

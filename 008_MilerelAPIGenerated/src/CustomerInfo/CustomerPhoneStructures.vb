@@ -55,7 +55,7 @@ Namespace CustomerInfo
                 Me.Name = "CustomerPhoneStructures"
             End If
 
-            Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.Customers
+            Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.CustomerInfo
 
 
             'S60 - Interface cast (e.g. ICustomer.Key) write in Collection.
@@ -214,7 +214,7 @@ Namespace CustomerInfo
                 .Name = "CountryCode"
                 .ColumnName = "COUNTRY_CODE"
                 .Type = GetType(String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StandardType
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Country Code"
                 .IsValueType = True
                 ' CountryCode and FieldName form a two-part key in this order; Fill filters on the
@@ -223,7 +223,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COUNTRY_CODE"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.PublicModifier
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' Country codes longer than 5 characters exceed the column length.
                 .MaxLength = 5
@@ -236,7 +236,7 @@ End With
                 .Name = "FieldName"
                 .ColumnName = "FIELD_NAME"
                 .Type = GetType(String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StandardType
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Field Name"
                 .IsValueType = True
                 ' Second key part, up to 30 characters.
@@ -244,7 +244,7 @@ End With
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "TABLE_VIEW_NAME"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.PublicModifier
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 30
 End With
@@ -256,13 +256,13 @@ End With
                 .Name = "Prefix"
                 .ColumnName = "PREFIX"
                 .Type = GetType(String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StandardType
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Prefix"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.PublicModifier
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
 End With
@@ -274,13 +274,13 @@ End With
                 .Name = "Suffix"
                 .ColumnName = "SUFFIX"
                 .Type = GetType(String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StandardType
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Suffix"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.PublicModifier
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
 End With
@@ -292,13 +292,13 @@ End With
                 .Name = "MaxLength"
                 .ColumnName = "MAX_LENGTH"
                 .Type = GetType(Decimal)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StandardType
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Max Length"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.PublicModifier
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 ' Limits of 18 nines on each side, so MaxLength accepts any value from
                 ' -999999999999999999 to 999999999999999999.
                 .MinValue = -999999999999999999D
@@ -312,13 +312,13 @@ End With
                 .Name = "Format"
                 .ColumnName = "FORMAT"
                 .Type = GetType(String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StandardType
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Format"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.PublicModifier
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
 End With
@@ -330,13 +330,13 @@ End With
                 .Name = "AvailableFlag"
                 .ColumnName = "AVAILABLE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StandardType
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Available Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.PublicModifier
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
                 ' New rows are marked available unless set otherwise.
                 .DefaultValue = True
@@ -349,13 +349,13 @@ End With
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StandardType
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.PublicModifier
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
 End With
@@ -367,13 +367,13 @@ End With
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StandardType
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.PublicModifier
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
                 ' The server time is read once, while the schema is built, so this default stays
                 ' that moment rather than the time each item is added.
@@ -387,13 +387,13 @@ End With
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StandardType
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.PublicModifier
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
 End With
@@ -405,14 +405,14 @@ End With
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StandardType
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
                 ' Unlike AddedOn, ChangedOn has no default value.
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.PublicModifier
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 End With
             sch.Add(piChangedOn)
 
@@ -422,13 +422,13 @@ End With
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StandardType
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.PublicModifier
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
                 ' ConcurrencyId starts at 0 and is limited to 0 through 999999999999, which is 12
                 ' digits.
@@ -444,13 +444,13 @@ End With
                 .Name = "MinLength"
                 .ColumnName = "MIN_LENGTH"
                 .Type = GetType(Decimal)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StandardType
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Min Length"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.PublicModifier
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
                 ' MinLength defaults to 0, while MaxLength has no default.
                 .DefaultValue = 0

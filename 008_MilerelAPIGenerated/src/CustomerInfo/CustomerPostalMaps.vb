@@ -180,7 +180,7 @@ Public Class  CustomerPostalMaps
 			.ColumnName = "MASTER_CUSTOMER_ID"
 			.Type = GetType(String)
 
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Master Customer Id" 
 			.IsValueType = True
 			.IsRequired = True
@@ -189,7 +189,7 @@ Public Class  CustomerPostalMaps
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CUSTOMER_ID"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 			'NOTE: The MinLength and MaxLength values may be overridden below.  Make sure the values
 			'      here match the overridden values below (if present).
 			.MinLength = 0
@@ -207,7 +207,7 @@ Public Class  CustomerPostalMaps
 			.ColumnName = "SUB_CUSTOMER_ID"
 			.Type = GetType(Integer)
 
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Sub Customer Id" 
 			.IsValueType = True
 			.IsRequired = True
@@ -216,7 +216,7 @@ Public Class  CustomerPostalMaps
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 			'NOTE: The MinValue and MaxValue values may be overridden below.  Make sure the values
 			'      here match the overridden values below (if present).
 			.MinValue = -999
@@ -231,7 +231,7 @@ Public Class  CustomerPostalMaps
 			.ColumnName = "POSTAL_CODE"
 			.Type = GetType(String)
 
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Postal Code" 
 			.IsValueType = True
 			.IsRequired = True
@@ -243,7 +243,7 @@ Public Class  CustomerPostalMaps
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "POSTAL_CODE"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 			'NOTE: The MinLength and MaxLength values may be overridden below.  Make sure the values
 			'      here match the overridden values below (if present).
 			.MinLength = 0
@@ -257,7 +257,7 @@ Public Class  CustomerPostalMaps
 			.ColumnName = "PRIMARY_SEARCH_GROUP"
 			.Type = GetType(String)
 
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Primary Search Group" 
 			.IsValueType = True
 			.IsRequired = True
@@ -266,7 +266,7 @@ Public Class  CustomerPostalMaps
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "varchar"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 			'NOTE: The MinLength and MaxLength values may be overridden below.  Make sure the values
 			'      here match the overridden values below (if present).
 			.MinLength = 0
@@ -281,14 +281,14 @@ Public Class  CustomerPostalMaps
 			.ColumnName = "ORG_ID"
 			.Type = GetType(String)
 
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Organization ID" 
 			.IsValueType = True
 
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "varchar"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 		End With
 		oSchema.Add(pi5)
 
@@ -298,14 +298,14 @@ Public Class  CustomerPostalMaps
 			.ColumnName = "ORG_UNIT_ID"
 			.Type = GetType(String)
 
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Organization Unit ID" 
 			.IsValueType = True
 
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "varchar"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 		End With
 		oSchema.Add(pi6)
 
@@ -315,7 +315,7 @@ Public Class  CustomerPostalMaps
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
 
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Added By" 
 			.IsValueType = True
 			.IsRequired = True
@@ -323,7 +323,7 @@ Public Class  CustomerPostalMaps
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 			'NOTE: The MinLength and MaxLength values may be overridden below.  Make sure the values
 			'      here match the overridden values below (if present).
 			.MinLength = 0
@@ -337,7 +337,7 @@ Public Class  CustomerPostalMaps
 			.ColumnName = "ADDDATE"
 			.Type = GetType(DateTime)
 
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Added On" 
 			.IsValueType = True
 			.IsRequired = True
@@ -345,7 +345,7 @@ Public Class  CustomerPostalMaps
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 		End With
 		oSchema.Add(pi8)
 
@@ -355,14 +355,14 @@ Public Class  CustomerPostalMaps
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
 
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Changed By" 
 			.IsValueType = True
 
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 			'NOTE: The MinLength and MaxLength values may be overridden below.  Make sure the values
 			'      here match the overridden values below (if present).
 			.MinLength = 0
@@ -376,14 +376,14 @@ Public Class  CustomerPostalMaps
 			.ColumnName = "MODDATE"
 			.Type = GetType(DateTime)
 
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Changed On" 
 			.IsValueType = True
 
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 		End With
 		oSchema.Add(pi10)
 
@@ -393,7 +393,7 @@ Public Class  CustomerPostalMaps
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
 
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Concurrency Id" 
 			.IsValueType = True
 			.IsRequired = True
@@ -401,7 +401,7 @@ Public Class  CustomerPostalMaps
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 			'NOTE: The MinValue and MaxValue values may be overridden below.  Make sure the values
 			'      here match the overridden values below (if present).
 			.MinValue = -999999999999
@@ -421,7 +421,7 @@ Public Class  CustomerPostalMaps
 
 			' Only the code is kept, checked against the static AppCountryLookup list. No
 			' description text is carried with it.
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.CodeTextOnly
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Code
 			.Caption = "Country Code" 
 			.IsValueType = True
 			.IsRequired = True
@@ -435,7 +435,7 @@ Public Class  CustomerPostalMaps
 			.KeyPosition = 3
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 		End With
 		oSchema.Add(pi12)
 

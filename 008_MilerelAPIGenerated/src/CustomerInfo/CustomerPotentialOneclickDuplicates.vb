@@ -85,7 +85,7 @@ Public Class CustomerPotentialOneclickDuplicates
         If Name.Length = 0 Then
             Name = "CustomerPotentialOneclickDuplicates"
         End If
-        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.[Customer]
+        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo
         ' _List and _Item hold the declared types; _ListType and _ItemType hold the types App
         ' returns for them, so each declared type must be set before its lookup.
         Me._List = GetType(CustomerPotentialOneclickDuplicates)
@@ -317,7 +317,7 @@ Public Class CustomerPotentialOneclickDuplicates
             .Name = "MasterCustomerId"
             .ColumnName = "MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Master Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -343,7 +343,7 @@ Public Class CustomerPotentialOneclickDuplicates
             .Name = "SubCustomerId"
             .ColumnName = "SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Sub Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -365,7 +365,7 @@ Public Class CustomerPotentialOneclickDuplicates
             .Name = "DuplicateMasterCustomerId"
             .ColumnName = "DUP_MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Duplicate Master Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -386,7 +386,7 @@ Public Class CustomerPotentialOneclickDuplicates
             .Name = "DuplicateSubCustomerId"
             .ColumnName = "DUP_SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Duplicate Sub Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -407,7 +407,7 @@ Public Class CustomerPotentialOneclickDuplicates
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsRequired = True
@@ -427,7 +427,7 @@ Public Class CustomerPotentialOneclickDuplicates
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True
@@ -450,7 +450,7 @@ Public Class CustomerPotentialOneclickDuplicates
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -469,7 +469,7 @@ Public Class CustomerPotentialOneclickDuplicates
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -486,7 +486,7 @@ Public Class CustomerPotentialOneclickDuplicates
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -505,20 +505,20 @@ Public Class CustomerPotentialOneclickDuplicates
         With PotentialDuplicateCustomerInfo
             .Name = "PotentialDuplicateCustomerInfo"
             .Type = GetType(Customer)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ListHead
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
             .Caption = "Potential Duplicate Customer Info"
             .IsValueType = False
             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Relationship.TargetCollectionInterface = GetType(Customers)
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 1
-            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneTOOneOrMore
+            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
             ' These pairs map this row's duplicate keys onto the Customer's own keys, so the link
             ' reaches the duplicate customer's record, not the one named by MasterCustomerId and
             ' SubCustomerId. MinOccurs 0 and MaxOccurs 1 mean it finds at most one customer and
             ' may find none.
-            .Relationship.Add(New Milerel.API.Core.RelationshipPair("DuplicateSubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.OnlyWhenSaving))
-            .Relationship.Add(New Milerel.API.Core.RelationshipPair("DuplicateMasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.OnlyWhenSaving))
+            .Relationship.Add(New Milerel.API.Core.RelationshipPair("DuplicateSubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+            .Relationship.Add(New Milerel.API.Core.RelationshipPair("DuplicateMasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 
         End With
         schema.Add(PotentialDuplicateCustomerInfo)

@@ -183,7 +183,7 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 ' MasterCustomerId is the first part of the key and SubCustomerId the second. Fill
@@ -192,7 +192,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' The maximum length comes from the cached CUS application parameter
                 ' CUSTOMER_ID_LENGTH when the schema is built, not from a literal here. CType
@@ -208,14 +208,14 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .KeyPosition() = 2
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' SubCustomerId is limited to 0 through 999.
                 .MinValue = 0
                 .MaxValue = 999
@@ -226,13 +226,13 @@ Namespace CustomerInfo
                 .Name = "ImageId"
                 .ColumnName = "IMAGE_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Image Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' 999999999999 has twelve digits and exceeds the Integer range, which is why
                 ' ImageId is a Long.
@@ -244,13 +244,13 @@ Namespace CustomerInfo
                 .Name = "LabelName"
                 .ColumnName = "LABEL_NAME"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Label Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 80
             End With
@@ -260,13 +260,13 @@ Namespace CustomerInfo
                 .Name = "PrimaryJobTitle"
                 .ColumnName = "PRIMARY_JOB_TITLE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Job Title"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "ADDRESS_LINE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 80
             End With
@@ -276,13 +276,13 @@ Namespace CustomerInfo
                 .Name = "PrimaryPhone"
                 .ColumnName = "PRIMARY_PHONE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Phone"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
                 .ValidationExpression = "^.+@\w+.\w+"
@@ -293,13 +293,13 @@ Namespace CustomerInfo
                 .Name = "PrimaryMobilePhone"
                 .ColumnName = "PRIMARY_MOBILE_PHONE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Mobile Phone"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
                 .ValidationExpression = "^.+@\w+.\w+"
@@ -310,13 +310,13 @@ Namespace CustomerInfo
                 .Name = "PrimaryEmailAddress"
                 .ColumnName = "PRIMARY_EMAIL_ADDRESS"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Email Address"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
                 .ValidationExpression = "^.+@\w+.\w+"
@@ -327,13 +327,13 @@ Namespace CustomerInfo
                 .Name = "RecordType"
                 .ColumnName = "RECORD_TYPE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Record Type"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "char"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' RecordType holds at most one character, and an empty value is allowed.
                 .MaxLength = 1
@@ -344,13 +344,13 @@ Namespace CustomerInfo
                 .Name = "PrimaryContactPrimaryPhone"
                 .ColumnName = "PRIMARY_CONTACT_PRIMARY_PHONE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Contact Primary Phone"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
                 .ValidationExpression = "^.+@\w+.\w+"
@@ -361,13 +361,13 @@ Namespace CustomerInfo
                 .Name = "PrimaryContactPrimaryEmailAddress"
                 .ColumnName = "PRIMARY_CONTACT_PRIMARY_EMAIL_ADDRESS"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Contact Primary Email Address"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
                 .ValidationExpression = "^.+@\w+.\w+"
@@ -378,13 +378,13 @@ Namespace CustomerInfo
                 .Name = "PrimaryContactLabelName"
                 .ColumnName = "PRIMARY_CONTACT_LABEL_NAME"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Contact Label Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 80
             End With
@@ -394,13 +394,13 @@ Namespace CustomerInfo
                 .Name = "PrimaryContactWebRecord"
                 .ColumnName = "PRIMARY_CONTACT_WEB_RECORD"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Contact Web Record"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
                 .ValidationExpression = "^.+@\w+.\w+"
@@ -411,13 +411,13 @@ Namespace CustomerInfo
                 .Name = "State"
                 .ColumnName = "STATE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "State"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "STATE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 40
                 .Capitalization = CapitalizationRuleEnum.UpperCase
@@ -428,17 +428,17 @@ Namespace CustomerInfo
                 .Name = "City"
                 .ColumnName = "CITY"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "City"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "ADDRESS_CITY"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 40
                 ' City is stored in mixed case, while State is forced to upper case.
-                .Capitalization = CapitalizationRuleEnum.Mixed
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             s.Add(pi_City)
             Dim pi_PrimaryAddress As New StringValuePropertyInfo
@@ -446,13 +446,13 @@ Namespace CustomerInfo
                 .Name = "PrimaryAddress"
                 .ColumnName = "PRIMARY_ADDRESS"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Address"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' PrimaryAddress allows up to 400 characters, five times the 80 allowed for the
                 ' label names.
@@ -464,13 +464,13 @@ Namespace CustomerInfo
                 .Name = "PrimaryContactPrimaryMobilePhone"
                 .ColumnName = "PRIMARY_CONTACT_PRIMARY_MOBILE_PHONE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Contact Primary Mobile Phone"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront() = false
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
                 .ValidationExpression = "^.+@\w+.\w+"
@@ -488,7 +488,7 @@ Namespace CustomerInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Lookup values come from the CUS subsystem. The Type parameter selects the code
                 ' list, and its spelling must match the stored lookup type exactly.
                 .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
@@ -507,7 +507,7 @@ Namespace CustomerInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
                 ' Status codes come from the CUSTOMER_STATUS list of the CUS subsystem.
                 .Parameters.Add(New CodeParameter("Type", "CUSTOMER_STATUS", False))
@@ -525,7 +525,7 @@ Namespace CustomerInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
                 ' Address type codes come from the ADDRESS_TYPE list of the CUS subsystem.
                 .Parameters.Add(New CodeParameter("Type", "ADDRESS_TYPE", False))
@@ -535,21 +535,21 @@ Namespace CustomerInfo
             With pl_CustomerInfo
                 .Name = "CustomerInfo"
                 .Type = GetType(Customer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CollectionList
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "CustomerInfo"
                 .IsValueType = False
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Customers)
                 .Relationship.MinOccurs = 0
                 ' MinOccurs 0 and MaxOccurs 1: a row links to at most one Customer and may link to
                 ' none.
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Aggregation
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
                 ' Both key pairs link the row to its Customer by the same names on each side, and
                 ' values flow from parent to child only. Renaming MasterCustomerId or
                 ' SubCustomerId in the schema, in Fill or here must be done in all three places.
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.ParentToChild))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             s.Add(pl_CustomerInfo)
             ' The schema is registered only after every property has been added to it.

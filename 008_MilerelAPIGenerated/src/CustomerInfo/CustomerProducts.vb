@@ -53,7 +53,7 @@ Namespace CustomerInfo
 			' A caller-supplied name is kept. Only an empty name gets the default. Name.Length
 			' throws if Name is Nothing.
 			If Name.Length = 0 Then Name = "CustomerProducts"
-			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CUS
+			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo
 
 			' Both the list type and the item type are resolved through
 			' App.GetAPITypeForInterface. The schema name and the PropertyDescriptors method both
@@ -249,7 +249,7 @@ Namespace CustomerInfo
                 .Name = "CustomerProductId"
                 .ColumnName = "CUS_PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product ID"
                 ' The value is auto-numbered but not generated upfront.
                 .IsAutoNumbered = True
@@ -274,7 +274,7 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 ' The caption shown for MasterCustomerId is "Exhibitor ID", not the property name.
                 .Caption = "Exhibitor ID"
                 .IsValueType = True
@@ -295,7 +295,7 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -314,7 +314,7 @@ Namespace CustomerInfo
                 .Name = "ProductBrandName"
                 .ColumnName = "PRODUCT_BRAND_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Brand Name"
                 .IsValueType = True
                 .IsRequired = True
@@ -332,7 +332,7 @@ Namespace CustomerInfo
                 .Name = "DirectoryDescription"
                 .ColumnName = "DIRECTORY_DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Directory Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -349,7 +349,7 @@ Namespace CustomerInfo
                 .Name = "DefaultToShowsFlag"
                 .ColumnName = "DEFAULT_TO_SHOWS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Default to Shows"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -366,7 +366,7 @@ Namespace CustomerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
@@ -383,7 +383,7 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -398,7 +398,7 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -414,7 +414,7 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -430,7 +430,7 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -447,7 +447,7 @@ Namespace CustomerInfo
                 .Name = "DefaultToAdvFlag"
                 .ColumnName = "DEFAULT_TO_ADV_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Default To Advertising"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -469,7 +469,7 @@ Namespace CustomerInfo
                 .Name = "ProductCategoryCode"
                 .ColumnName = "PRODUCT_CATEGORY_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Lookup
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Product Category"
                 .IsValueType = True
                 .IsRequired = True
@@ -489,7 +489,7 @@ Namespace CustomerInfo
                 .Name = "ProductCategorySubCode"
                 .ColumnName = "PRODUCT_CATEGORY_SUBCODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Lookup
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Sub-Category"
                 .IsValueType = True
                 .Unicode = False

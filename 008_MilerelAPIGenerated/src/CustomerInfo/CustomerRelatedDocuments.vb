@@ -196,7 +196,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicProperty
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' 999999999999 allows identifiers of up to twelve digits.
                 .MaxValue = 999999999999
@@ -216,7 +216,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicProperty
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The maximum length comes from the cached CUS / CUSTOMER_ID_LENGTH application
                 ' parameter each time the schema is built. If that value cannot convert to
                 ' Integer, CType throws and schema setup fails.
@@ -237,7 +237,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicProperty
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' The sub identifier ranges from 0 to 999, at most three digits.
                 .MaxValue = 999
@@ -257,7 +257,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "LONG_DESCRIPTION"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicProperty
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 255
             End With
             s.Add(p3)
@@ -275,7 +275,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicProperty
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 255
             End With
             s.Add(p4)
@@ -293,7 +293,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicProperty
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             s.Add(p5)
 
@@ -309,7 +309,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicProperty
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The year is limited to 1900 through 2100. It is not marked required, unlike the
                 ' document date.
                 .MinValue = 1900
@@ -330,7 +330,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicProperty
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             s.Add(p7)
@@ -347,7 +347,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicProperty
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             s.Add(p8)
 
@@ -363,7 +363,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicProperty
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             s.Add(p9)
@@ -380,7 +380,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicProperty
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             s.Add(p10)
 
@@ -396,7 +396,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicProperty
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' Same twelve-digit range as the document identifier.
                 .MaxValue = 999999999999
@@ -415,7 +415,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "LONG_DESCRIPTION"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicProperty
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 255
             End With
             s.Add(p12)
@@ -434,7 +434,7 @@ Namespace CustomerInfo
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicProperty
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Codes are drawn from the CUS subsystem under type CUSTOMER_DOCS. The subcode
                 ' property must use the same pair to stay consistent.
                 .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
@@ -455,7 +455,7 @@ Namespace CustomerInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicProperty
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Code is flagged True and names the RelatedDocumentCode property, unlike the
                 ' literal CUS and CUSTOMER_DOCS values. The subcode lookup therefore depends on
                 ' the chosen document code.
@@ -475,7 +475,7 @@ Namespace CustomerInfo
                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Is File Upload Required"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicProperty
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
             s.Add(p15)

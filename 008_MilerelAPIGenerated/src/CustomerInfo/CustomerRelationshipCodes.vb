@@ -37,7 +37,7 @@ Namespace CustomerInfo
 
             'Property values
             If Name.Length = 0 Then Me.Name = "CustomerRelationshipCodes"
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Subsystems_CUS
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo
 
             ' Start Class/List definitions
             _List = GetType(CustomerRelationshipCodes)
@@ -172,7 +172,7 @@ Namespace CustomerInfo
                 .Name = "BeginDate"
                 .ColumnName = "BEGIN_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 ' BeginDate is required but has the server-date default above, so a new item
@@ -196,7 +196,7 @@ Namespace CustomerInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -213,7 +213,7 @@ Namespace CustomerInfo
                 .Name = "CustomerRelationshipId"
                 .ColumnName = "CUS_RELATIONSHIP_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Relationship ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -241,7 +241,7 @@ Namespace CustomerInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -258,7 +258,7 @@ Namespace CustomerInfo
                 .Name = "FullTimeFlag"
                 .ColumnName = "FULL_TIME_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Full Time"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -275,7 +275,7 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Customer ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -303,7 +303,7 @@ Namespace CustomerInfo
                 .Name = "PrimaryContactFlag"
                 .ColumnName = "PRIMARY_CONTACT_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Contact"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -320,7 +320,7 @@ Namespace CustomerInfo
                 .Name = "PrimaryEmployerFlag"
                 .ColumnName = "PRIMARY_EMPLOYER_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Employer"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -337,7 +337,7 @@ Namespace CustomerInfo
                 .Name = "ReciprocalId"
                 .ColumnName = "RECIPROCAL_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Reciprocal ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -359,7 +359,7 @@ Namespace CustomerInfo
                 .Name = "RelatedMasterCustomerId"
                 .ColumnName = "RELATED_MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Related Customer ID"
                 .IsValueType = True
                 .IsReadOnly.OnUpdate = True
@@ -380,7 +380,7 @@ Namespace CustomerInfo
                 .Name = "RelatedName"
                 .ColumnName = "RELATED_NAME"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Related Customer"
                 .IsValueType = True
                 .IsRequired = True
@@ -402,7 +402,7 @@ Namespace CustomerInfo
                 .Name = "RelatedSubCustomerId"
                 .ColumnName = "RELATED_SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsReadOnly.OnUpdate = True
@@ -424,7 +424,7 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -445,7 +445,7 @@ Namespace CustomerInfo
                 .Name = "SupervisorName"
                 .ColumnName = "SUPERVISOR_NAME"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Supervisor"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -462,7 +462,7 @@ Namespace CustomerInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Current"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -478,7 +478,7 @@ Namespace CustomerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
@@ -496,7 +496,7 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -512,7 +512,7 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -529,7 +529,7 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -545,7 +545,7 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -656,7 +656,7 @@ Namespace CustomerInfo
                 ' This property and the ones after it have no ColumnName, unlike the fields above
                 ' that name CUS_RELATIONSHIP_CODE columns.
                 .Type = GetType(TIMSS.Interfaces.IRequestSet)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Additional Requests"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -668,7 +668,7 @@ Namespace CustomerInfo
             With propCustomerRecordType
                 .Name = "CustomerRecordType"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Customer Record Type"
                 .IsValueType = True
                 ' CustomerRecordType and RelationshipCodes are the only properties declared
@@ -682,7 +682,7 @@ Namespace CustomerInfo
             With propEndDateString
                 .Name = "EndDateString"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -694,7 +694,7 @@ Namespace CustomerInfo
             With propIsEntryAutoCreated
                 .Name = "IsEntryAutoCreated"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Is Entry Auto Created"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -706,7 +706,7 @@ Namespace CustomerInfo
             With propPrimaryFamilyContact
                 .Name = "PrimaryFamilyContact"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Family Contact"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -718,7 +718,7 @@ Namespace CustomerInfo
             With propReciprocalCodeDescription
                 .Name = "ReciprocalCodeDescription"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Reciprocal Code Description"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -730,7 +730,7 @@ Namespace CustomerInfo
             With propRelationshipTypeDescription
                 .Name = "RelationshipTypeDescription"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Relationship Type Description"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -742,7 +742,7 @@ Namespace CustomerInfo
             With propRelationshipTypeFilteredList
                 .Name = "RelationshipTypeFilteredList"
                 .Type = GetType(ICodeItemList)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Relationship Type List"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -754,7 +754,7 @@ Namespace CustomerInfo
             With propUpdateReciprocalRelationshipRequest
                 .Name = "UpdateReciprocalRelationshipRequest"
                 .Type = GetType(TIMSS.Interfaces.IRequest)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Database
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Update Reciprocal Relationship Request"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
@@ -766,7 +766,7 @@ Namespace CustomerInfo
             With propCustomer
                 .Name = "Customer"
                 .Type = GetType(CustomerInfo.Customer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Relationship
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 
@@ -774,12 +774,12 @@ Namespace CustomerInfo
                 .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Aggregation
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
                 ' In each pair the first name is a property of this item and the second is a
                 ' property of Customer. This link joins on the item's own MasterCustomerId and
                 ' SubCustomerId. The strings must match the Name values above.
-                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Create))
-                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Create))
+                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             mySchema.Add(propCustomer)
 
@@ -788,7 +788,7 @@ Namespace CustomerInfo
             With propRelatedCustomer
                 .Name = "RelatedCustomer"
                 .Type = GetType(CustomerInfo.Customer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Relationship
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Private
 
@@ -796,11 +796,11 @@ Namespace CustomerInfo
                 .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Aggregation
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
                 ' This link has the same target type as Customer but joins through the Related*
                 ' fields. So one row points at two customers: the owner and the related one.
-                .Relationship.Add(New RelationshipPair("RelatedSubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Create))
-                .Relationship.Add(New RelationshipPair("RelatedMasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Create))
+                .Relationship.Add(New RelationshipPair("RelatedSubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("RelatedMasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             mySchema.Add(propRelatedCustomer)
 
@@ -812,15 +812,15 @@ Namespace CustomerInfo
                 ' item reaches the codes that share its type. MaxOccurs is 0 here, whereas the
                 ' customer links use 1.
                 .Type = GetType(CustomerInfo.CustomerRelationshipCodes)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Relationship
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Relationship Codes"
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
                 .Relationship.TargetCollectionInterface = GetType(CustomerInfo.CustomerRelationshipCodes)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Aggregation
-                .Relationship.Add(New RelationshipPair("RelationshipType", "RelationshipType", True, TIMSS.Enumerations.ValuePropogationFlags.Create))
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+                .Relationship.Add(New RelationshipPair("RelationshipType", "RelationshipType", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             mySchema.Add(propRelationshipCodes)
 

@@ -52,7 +52,7 @@ Namespace CustomerInfo
             ' A name given through a constructor is kept. Only an empty name falls back to the
             ' class name.
             If MyBase.Name.Length = 0 Then MyBase.Name = "CustomerRelationshipTypes"
-            MyBase.MilerelNamespace = NamespaceEnum.Customer_Info
+            MyBase.MilerelNamespace = NamespaceEnum.CustomerInfo
             ' List and item types are mapped through App.GetAPITypeForInterface. The declared
             ' types and the runtime types can differ.
             _List = GetType(CustomerRelationshipTypes)
@@ -177,7 +177,7 @@ Namespace CustomerInfo
                .Name = "DisplayOrder", _
                .ColumnName = "DISPLAY_ORDER", _
                .Type = GetType(Integer), _
-               .PropertyType = PropertyTypeEnum.DataValue, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Display Order", _
                .IsValueType = True, _
                .IsRequired = True, _
@@ -204,7 +204,7 @@ Namespace CustomerInfo
                .Name = "RelationshipType", _
                .ColumnName = "RELATIONSHIP_TYPE", _
                .Type = GetType(String), _
-               .PropertyType = PropertyTypeEnum.DataValue, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Main Relationship", _
                .IsValueType = True, _
                .IsRequired = True, _
@@ -227,7 +227,7 @@ Namespace CustomerInfo
                .Name = "ActiveFlag", _
                .ColumnName = "ACTIVE_FLAG", _
                .Type = GetType(Boolean), _
-               .PropertyType = PropertyTypeEnum.DataValue, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Active", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
@@ -245,7 +245,7 @@ Namespace CustomerInfo
                .Name = "EmploymentFlag", _
                .ColumnName = "EMPLOYMENT_FLAG", _
                .Type = GetType(Boolean), _
-               .PropertyType = PropertyTypeEnum.DataValue, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Employment", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
@@ -263,7 +263,7 @@ Namespace CustomerInfo
                .Name = "FndSphereOfInfluenceFlag", _
                .ColumnName = "FND_SPHERE_OF_INFLUENCE_FLAG", _
                .Type = GetType(Boolean), _
-               .PropertyType = PropertyTypeEnum.DataValue, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Fnd Sphere Of Influence", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
@@ -281,7 +281,7 @@ Namespace CustomerInfo
                .Name = "HierarchicalFlag", _
                .ColumnName = "HIERARCHICAL_FLAG", _
                .Type = GetType(Boolean), _
-               .PropertyType = PropertyTypeEnum.DataValue, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Hierarchical", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
@@ -299,7 +299,7 @@ Namespace CustomerInfo
                .Name = "SystemFlag", _
                .ColumnName = "SYSTEM_FLAG", _
                .Type = GetType(Boolean), _
-               .PropertyType = PropertyTypeEnum.DataValue, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "System Level", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
@@ -317,7 +317,7 @@ Namespace CustomerInfo
                .Name = "Description", _
                .ColumnName = "DESCR", _
                .Type = GetType(String), _
-               .PropertyType = PropertyTypeEnum.DataValue, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Description", _
                .IsValueType = True, _
                .IsRequired = True, _
@@ -341,7 +341,7 @@ Namespace CustomerInfo
                .Name = "ForRecordType", _
                .ColumnName = "FOR_RECORD_TYPE", _
                .Type = GetType(String), _
-               .PropertyType = PropertyTypeEnum.DataValue, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Record Type", _
                .IsValueType = True, _
                .IsRequired = True, _
@@ -364,7 +364,7 @@ Namespace CustomerInfo
                .Name = "AddedBy", _
                .ColumnName = "ADDOPER", _
                .Type = GetType(String), _
-               .PropertyType = PropertyTypeEnum.DataValue, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Added By", _
                .IsValueType = True, _
                .IsRequired = True, _
@@ -386,7 +386,7 @@ Namespace CustomerInfo
                .Name = "AddedOn", _
                .ColumnName = "ADDDATE", _
                .Type = GetType(DateTime), _
-               .PropertyType = PropertyTypeEnum.DataValue, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Added On", _
                .IsValueType = True, _
                .IsRequired = True, _
@@ -408,7 +408,7 @@ Namespace CustomerInfo
                .Name = "ChangedBy", _
                .ColumnName = "MODOPER", _
                .Type = GetType(String), _
-               .PropertyType = PropertyTypeEnum.DataValue, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Changed By", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
@@ -429,7 +429,7 @@ Namespace CustomerInfo
                .Name = "ChangedOn", _
                .ColumnName = "MODDATE", _
                .Type = GetType(DateTime), _
-               .PropertyType = PropertyTypeEnum.DataValue, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Changed On", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
@@ -447,7 +447,7 @@ Namespace CustomerInfo
                .Name = "ConcurrencyId", _
                .ColumnName = "CONCURRENCY_ID", _
                .Type = GetType(Long), _
-               .PropertyType = PropertyTypeEnum.DataValue, _
+               .PropertyType = PropertyTypeEnum.Value, _
                .Caption = "Concurrency ID", _
                .IsValueType = True, _
                .IsNumberGeneratedUpfront = False, _
@@ -478,11 +478,11 @@ Namespace CustomerInfo
             ' MinOccurs 0 lets a relationship type have no codes at all.
             ioCodes.Relationship.MinOccurs = 0
             ioCodes.Relationship.MaxOccurs = 0
-            ioCodes.Relationship.RelationshipType = RelationshipTypeEnum.ParentChild
+            ioCodes.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
             ' Children are linked by matching their RelationshipType to this type's
             ' RelationshipType. The Insert flag is what governs propagation of that value when
             ' children are inserted. Renaming either property breaks the link.
-            ioCodes.Relationship.Add(New RelationshipPair("RelationshipType", "RelationshipType", True, ValuePropogationFlags.None Or ValuePropogationFlags.Insert))
+            ioCodes.Relationship.Add(New RelationshipPair("RelationshipType", "RelationshipType", True, ValuePropogationFlags.DoNotCopy Or ValuePropogationFlags.Copy))
             oSchema.Add(ioCodes)
 
             ' The schema is registered only after every property has been added to it.

@@ -240,7 +240,7 @@ Namespace CustomerInfo
              .Name = "DRATATIXAffiliateManagerFlag",
              .ColumnName = "USR_Y_AFFILIATE_MANAGER_FLAG",
              .Type = GetType(System.Boolean),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Cmt Y Affiliate Manager Flag",
              .IsValueType = True,
              .IsNumberGeneratedUpfront = False,
@@ -258,7 +258,7 @@ Namespace CustomerInfo
              .Name = "CustomerRelationshipId",
              .ColumnName = "CUS_RELATIONSHIP_ID",
              .Type = GetType(System.Int64),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Relationship ID",
              .IsValueType = True,
              .IsRequired = True,
@@ -281,7 +281,7 @@ Namespace CustomerInfo
              .Name = "MasterCustomerId",
              .ColumnName = "MASTER_CUSTOMER_ID",
              .Type = GetType(System.String),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Customer ID",
              .IsValueType = True,
              .IsRequired = True,
@@ -304,7 +304,7 @@ Namespace CustomerInfo
              .Name = "SubCustomerId",
              .ColumnName = "SUB_CUSTOMER_ID",
              .Type = GetType(System.Int32),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Sub ID",
              .IsValueType = True,
              .IsRequired = True,
@@ -326,7 +326,7 @@ Namespace CustomerInfo
              .Name = "RelatedMasterCustomerId",
              .ColumnName = "RELATED_MASTER_CUSTOMER_ID",
              .Type = GetType(System.String),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Related Customer ID",
              .IsValueType = True,
              .PropertySequenceNumber = 5,
@@ -346,7 +346,7 @@ Namespace CustomerInfo
              .Name = "RelatedSubCustomerId",
              .ColumnName = "RELATED_SUB_CUSTOMER_ID",
              .Type = GetType(System.Int32),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Sub ID",
              .IsValueType = True,
              .PropertySequenceNumber = 6,
@@ -366,7 +366,7 @@ Namespace CustomerInfo
              .Name = "RelatedName",
              .ColumnName = "RELATED_NAME",
              .Type = GetType(System.String),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Related Customer",
              .IsValueType = True,
              .IsRequired = True,
@@ -389,7 +389,7 @@ Namespace CustomerInfo
              .Name = "ReciprocalId",
              .ColumnName = "RECIPROCAL_ID",
              .Type = GetType(System.Int64),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Reciprocal ID",
              .IsValueType = True,
              .IsRequired = True,
@@ -411,7 +411,7 @@ Namespace CustomerInfo
              .Name = "BeginDate",
              .ColumnName = "BEGIN_DATE",
              .Type = GetType(System.DateTime),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Begin Date",
              .IsValueType = True,
              .IsRequired = True,
@@ -429,7 +429,7 @@ Namespace CustomerInfo
              .Name = "EndDate",
              .ColumnName = "END_DATE",
              .Type = GetType(System.DateTime),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "End Date",
              .IsValueType = True,
              .IsAvailableforAdvancedSearch = True,
@@ -445,7 +445,7 @@ Namespace CustomerInfo
              .Name = "PrimaryEmployerFlag",
              .ColumnName = "PRIMARY_EMPLOYER_FLAG",
              .Type = GetType(System.Boolean),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Primary Employer",
              .IsValueType = True,
              .IsAvailableforAdvancedSearch = True,
@@ -461,7 +461,7 @@ Namespace CustomerInfo
              .Name = "FullTimeFlag",
              .ColumnName = "FULL_TIME_FLAG",
              .Type = GetType(System.Boolean),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Full Time",
              .IsValueType = True,
              .IsAvailableforAdvancedSearch = True,
@@ -477,7 +477,7 @@ Namespace CustomerInfo
              .Name = "SupervisorName",
              .ColumnName = "SUPERVISOR_NAME",
              .Type = GetType(System.String),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Supervisor",
              .IsValueType = True,
              .IsNumberGeneratedUpfront = False,
@@ -493,7 +493,7 @@ Namespace CustomerInfo
              .Name = "PrimaryContactFlag",
              .ColumnName = "PRIMARY_CONTACT_FLAG",
              .Type = GetType(System.Boolean),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Primary Contact",
              .IsValueType = True,
              .IsAvailableforAdvancedSearch = True,
@@ -509,7 +509,7 @@ Namespace CustomerInfo
              .Name = "AddedBy",
              .ColumnName = "ADDOPER",
              .Type = GetType(System.String),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Added by",
              .IsValueType = True,
              .IsRequired = True,
@@ -526,7 +526,7 @@ Namespace CustomerInfo
              .Name = "AddedOn",
              .ColumnName = "ADDDATE",
              .Type = GetType(System.DateTime),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Added on",
              .IsValueType = True,
              .IsNumberGeneratedUpfront = False,
@@ -541,7 +541,7 @@ Namespace CustomerInfo
              .Name = "ChangedBy",
              .ColumnName = "MODOPER",
              .Type = GetType(System.String),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Modified by",
              .IsValueType = True,
              .IsNumberGeneratedUpfront = False,
@@ -557,7 +557,7 @@ Namespace CustomerInfo
              .Name = "ChangedOn",
              .ColumnName = "MODDATE",
              .Type = GetType(System.DateTime),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Modified on",
              .IsValueType = True,
              .IsNumberGeneratedUpfront = False,
@@ -572,7 +572,7 @@ Namespace CustomerInfo
              .Name = "ConcurrencyId",
              .ColumnName = "CONCURRENCY_ID",
              .Type = GetType(System.Int64),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Concurrency ID",
              .IsValueType = True,
              .IsNumberGeneratedUpfront = False,
@@ -589,7 +589,7 @@ Namespace CustomerInfo
              .Name = "Comments",
              .ColumnName = "COMMENTS",
              .Type = GetType(System.String),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Comments",
              .IsValueType = True,
              .IsNumberGeneratedUpfront = False,
@@ -605,7 +605,7 @@ Namespace CustomerInfo
              .Name = "ActiveFlag",
              .ColumnName = "ACTIVE_FLAG",
              .Type = GetType(System.Boolean),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Current",
              .IsValueType = True,
              .IsNumberGeneratedUpfront = False,
@@ -626,7 +626,7 @@ Namespace CustomerInfo
              .Name = "RelationshipType",
              .ColumnName = "RELATIONSHIP_TYPE",
              .Type = GetType(System.String),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code,
              .Caption = "Relationship Type",
              .IsValueType = True,
              .IsRequired = True,
@@ -647,7 +647,7 @@ Namespace CustomerInfo
              .Name = "RelationshipCode",
              .ColumnName = "RELATIONSHIP_CODE",
              .Type = GetType(System.String),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code,
              .Caption = "Relationship",
              .IsValueType = True,
              .IsRequired = True,
@@ -666,7 +666,7 @@ Namespace CustomerInfo
              .Name = "ReciprocalCode",
              .ColumnName = "RECIPROCAL_CODE",
              .Type = GetType(System.String),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code,
              .Caption = "Reciprocal",
              .IsValueType = True,
              .IsRequired = True,
@@ -686,7 +686,7 @@ Namespace CustomerInfo
              .Name = "JobFunctionCode",
              .ColumnName = "JOB_FUNCTION_CODE",
              .Type = GetType(System.String),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code,
              .Caption = "Job Function",
              .IsValueType = True,
              .IsAvailableforAdvancedSearch = True,
@@ -706,7 +706,7 @@ Namespace CustomerInfo
             Dim DRATATIXAge = New StringValuePropertyInfo With {
              .Name = "DRATATIXAge",
              .Type = GetType(System.String),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Age",
              .IsValueType = True,
              .AccessModifier = AccessModifiers.Private
@@ -717,7 +717,7 @@ Namespace CustomerInfo
             Dim ConsitituentName = New StringValuePropertyInfo With {
              .Name = "ConsitituentName",
              .Type = GetType(System.String),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .IsValueType = True,
              .AccessModifier = AccessModifiers.Private
              }
@@ -727,7 +727,7 @@ Namespace CustomerInfo
             Dim RecordType = New StringValuePropertyInfo With {
              .Name = "RecordType",
              .Type = GetType(System.String),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
              .Caption = "Customer Record Type",
              .IsValueType = True,
              .AccessModifier = AccessModifiers.Private
@@ -748,11 +748,11 @@ Namespace CustomerInfo
             Customer.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
             Customer.Relationship.MinOccurs = 0
             Customer.Relationship.MaxOccurs = 1
-            Customer.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Association
+            Customer.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
             ' Both pairs must match for the association to resolve. A row with only one of the two
             ' IDs set finds no Customer.
-            Customer.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.SameName))
-            Customer.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.SameName))
+            Customer.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+            Customer.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             oSchema.Add(Customer)
 
             ' Maps this row's RelatedMasterCustomerId and RelatedSubCustomerId onto the target's
@@ -769,9 +769,9 @@ Namespace CustomerInfo
             RelatedCustomer.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
             RelatedCustomer.Relationship.MinOccurs = 0
             RelatedCustomer.Relationship.MaxOccurs = 1
-            RelatedCustomer.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Association
-            RelatedCustomer.Relationship.Add(New RelationshipPair("RelatedSubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.SameName))
-            RelatedCustomer.Relationship.Add(New RelationshipPair("RelatedMasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.SameName))
+            RelatedCustomer.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+            RelatedCustomer.Relationship.Add(New RelationshipPair("RelatedSubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+            RelatedCustomer.Relationship.Add(New RelationshipPair("RelatedMasterCustomerId", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             oSchema.Add(RelatedCustomer)
 
             ' The schema is registered only after every property and relationship has been added

@@ -404,7 +404,7 @@ Namespace CustomerInfo
                 .Name = "CustomerSalesAssignmentId"
                 .ColumnName = "CUS_SALES_ASSIGNMENT_ID"
                 .Type = GetType(Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Customer Sales Assignment Id"
                 ' The key is auto-numbered and is not generated upfront, so a new item has no real
                 ' id until it is saved. It is read-only on update, so it cannot change after the
@@ -418,7 +418,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The range allows up to twelve digits either side of zero, from -999999999999 to
                 ' 999999999999.
                 .MinValue = -999999999999
@@ -437,14 +437,14 @@ Namespace CustomerInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' MinLength 0 alongside IsRequired means the required check, not a length rule,
                 ' decides whether a value must be present.
                 .MinLength = 0
@@ -463,7 +463,7 @@ Namespace CustomerInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -471,7 +471,7 @@ Namespace CustomerInfo
                 .Unicode = False
                 ' This uses the same ORG type reference and 8-character limit as OrganizationId.
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
 
@@ -488,14 +488,14 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' The length limit comes from the CUS / CUSTOMER_ID_LENGTH application parameter
                 ' each time the schema is built, not from a fixed number. If the parameter value
@@ -515,14 +515,14 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The sub customer id must stay within -999 to 999.
                 .MinValue = -999
                 .MaxValue = 999
@@ -540,13 +540,13 @@ Namespace CustomerInfo
                 .Name = "SalesTerritory"
                 .ColumnName = "SALES_TERRITORY"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sales Territory"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
 
@@ -563,13 +563,13 @@ Namespace CustomerInfo
                 .Name = "Subsystem"
                 .ColumnName = "SUBSYSTEM"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Subsystem"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUBSYSTEM_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 4
 
@@ -586,13 +586,13 @@ Namespace CustomerInfo
                 .Name = "SalesForceAutomationSalesRepSubsystemID"
                 .ColumnName = "SFA_SALES_REP_SUBSYSTEM_ID"
                 .Type = GetType(Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sales Force Automation Sales Rep Subsystem Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Unlike the primary key, this id cannot be negative; the range is 0 to
                 ' 999999999999.
                 .MinValue = 0
@@ -611,13 +611,13 @@ Namespace CustomerInfo
                 .Name = "SalesForceAutomationSalesTerritorySalesRepID"
                 .ColumnName = "SFA_SALES_TERRITORY_SALES_REP_ID"
                 .Type = GetType(Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sales Force Automation SalesTerritory Sales Rep Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The range is 0 to 999999999999, the same as the other sales force automation
                 ' ids.
                 .MinValue = 0
@@ -637,13 +637,13 @@ Namespace CustomerInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Active Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
 
@@ -658,7 +658,7 @@ Namespace CustomerInfo
                 .Name = "BeginDate"
                 .ColumnName = "BEGIN_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 ' BeginDate is required, while EndDate below is not, so an assignment can be left
@@ -667,7 +667,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
 
@@ -682,13 +682,13 @@ Namespace CustomerInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
 
@@ -703,13 +703,13 @@ Namespace CustomerInfo
                 .Name = "MapToAddressFlag"
                 .ColumnName = "MAP_TO_ADDRESS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Map To Address"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' A new item starts with this flag set to False.
                 .DefaultValue = False
 
@@ -726,13 +726,13 @@ Namespace CustomerInfo
                 .Name = "MapToCustomerClassFlag"
                 .ColumnName = "MAP_TO_CUSTOMER_CLASS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Map To Customer Class"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
 
             End With
@@ -748,13 +748,13 @@ Namespace CustomerInfo
                 .Name = "MapToCustomerDemographicFlag"
                 .ColumnName = "MAP_TO_CUSTOMER_DEMOGRAPHIC_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Map To Customer Demographic"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
 
             End With
@@ -770,13 +770,13 @@ Namespace CustomerInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' Comments may hold up to 2000 characters.
                 .MaxLength = 2000
@@ -794,13 +794,13 @@ Namespace CustomerInfo
                 .Name = "SalesForceAutomationSalesTerritoryMappingId"
                 .ColumnName = "SFA_SALES_TERRITORY_MAPPING_ID"
                 .Type = GetType(Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sales Force Automation Sales Territory Mapping Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The range is 0 to 999999999999, the same as the other sales force automation
                 ' ids.
                 .MinValue = 0
@@ -819,14 +819,14 @@ Namespace CustomerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' AddedBy is required and limited to 20 characters. ChangedBy below has the same
                 ' limit but is optional.
@@ -845,14 +845,14 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
 
@@ -867,13 +867,13 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
 
@@ -890,13 +890,13 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
 
@@ -911,7 +911,7 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 ' The concurrency id is required and uses the same twelve-digit range as the
@@ -920,7 +920,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
 
@@ -949,7 +949,7 @@ Namespace CustomerInfo
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Type", "SALES_ASSIGNMENT_TYPE", False))
 
             End With
@@ -966,10 +966,10 @@ Namespace CustomerInfo
             With _IsAddedFromValidationIssue
                 .Name = "IsAddedFromValidationIssue"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Is Added From Validation Issue"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
 
             End With
@@ -985,10 +985,10 @@ Namespace CustomerInfo
             With _IsAutoCreateSalesAssignUpdate
                 .Name = "IsAutoCreateSalesAssignUpdate"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Is Auto Create Sales Assign Update"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
 
             End With

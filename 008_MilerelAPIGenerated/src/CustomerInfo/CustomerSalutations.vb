@@ -195,7 +195,7 @@ Namespace CustomerInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Master Customer Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -218,7 +218,7 @@ Namespace CustomerInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(System.Int32)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub Customer Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -238,7 +238,7 @@ Namespace CustomerInfo
 				.Name = "Salutation"
 				.ColumnName = "SALUTATION"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Salutation"
 				.IsValueType = True
 				.IsRequired = True
@@ -256,7 +256,7 @@ Namespace CustomerInfo
 				.Name = "DefaultFlag"
 				.ColumnName = "DEFAULT_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Default"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -273,7 +273,7 @@ Namespace CustomerInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsRequired = True
@@ -291,7 +291,7 @@ Namespace CustomerInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsRequired = True
@@ -311,7 +311,7 @@ Namespace CustomerInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -328,7 +328,7 @@ Namespace CustomerInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -343,7 +343,7 @@ Namespace CustomerInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsRequired = True

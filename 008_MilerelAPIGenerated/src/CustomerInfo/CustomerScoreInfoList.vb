@@ -303,7 +303,7 @@ Public Class CustomerScoreInfoList
             .Name = "MasterCustomerId"
             .ColumnName = "MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Master Customer Id"
             .IsValueType = true
             .IsRequired = True
@@ -329,7 +329,7 @@ Public Class CustomerScoreInfoList
             .Name = "SubCustomerId"
             .ColumnName = "SUB_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub Customer Id"
             .IsValueType = true
             .IsRequired = True
@@ -353,7 +353,7 @@ Public Class CustomerScoreInfoList
             .Name = "TotalInvolvementLifetime"
             .ColumnName = "Total_Involvement_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Total Involvement Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -373,7 +373,7 @@ Public Class CustomerScoreInfoList
             .Name = "TotalInvolvementFytd"
             .ColumnName = "Total_Involvement_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Total Involvement Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -391,7 +391,7 @@ Public Class CustomerScoreInfoList
             .Name = "TotalTransactionLifetime"
             .ColumnName = "Total_Transaction_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Total Transaction Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -409,7 +409,7 @@ Public Class CustomerScoreInfoList
             .Name = "TotalTransactionFYTD"
             .ColumnName = "Total_Transaction_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Total Transaction FYTD"
             .IsValueType = True
             .IsRequired = True
@@ -427,7 +427,7 @@ Public Class CustomerScoreInfoList
             .Name = "TotalSocialLifetime"
             .ColumnName = "Total_Social_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Total Social Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -445,7 +445,7 @@ Public Class CustomerScoreInfoList
             .Name = "TotalSocialFYTD"
             .ColumnName = "Total_Social_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Total Social FYTD"
             .IsValueType = True
             .IsRequired = True
@@ -463,7 +463,7 @@ Public Class CustomerScoreInfoList
             .Name = "TotalScoreLifetime"
             .ColumnName = "Total_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Total Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -481,7 +481,7 @@ Public Class CustomerScoreInfoList
             .Name = "TotalScoreFYTD"
             .ColumnName = "Total_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Total Score FYTD"
             .IsValueType = True
             .IsRequired = True
@@ -499,7 +499,7 @@ Public Class CustomerScoreInfoList
             .Name = "MeetingScoreLifetime"
             .ColumnName = "Meeting_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Meeting Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -519,7 +519,7 @@ Public Class CustomerScoreInfoList
             .Name = "MeetingScoreFytd"
             .ColumnName = "Meeting_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Meeting Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -541,7 +541,7 @@ Public Class CustomerScoreInfoList
             ' ABS_, VOL_ and AWD_ columns below follow the same pattern.
             .ColumnName = "INV_Product_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Inventory Product Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -560,7 +560,7 @@ Public Class CustomerScoreInfoList
             .Name = "InventoryProductScoreFytd"
             .ColumnName = "INV_Product_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Inventory Product Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -579,7 +579,7 @@ Public Class CustomerScoreInfoList
             .Name = "GiftScoreLifetime"
             .ColumnName = "Gift_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Gift Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -598,7 +598,7 @@ Public Class CustomerScoreInfoList
             .Name = "GiftScoreFytd"
             .ColumnName = "Gift_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Gift Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -617,7 +617,7 @@ Public Class CustomerScoreInfoList
             .Name = "PledgeScoreLifetime"
             .ColumnName = "Pledge_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Pledge Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -636,7 +636,7 @@ Public Class CustomerScoreInfoList
             .Name = "PledgeScoreFytd"
             .ColumnName = "Pledge_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Pledge Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -655,7 +655,7 @@ Public Class CustomerScoreInfoList
             .Name = "SubscriptionsScoreLifetime"
             .ColumnName = "Subscriptions_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subscriptions Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -674,7 +674,7 @@ Public Class CustomerScoreInfoList
             .Name = "SubscriptionsScoreFytd"
             .ColumnName = "Subscriptions_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subscriptions Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -693,7 +693,7 @@ Public Class CustomerScoreInfoList
             .Name = "ExhibitsScoreLifetime"
             .ColumnName = "Exhibits_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Exhibits Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -712,7 +712,7 @@ Public Class CustomerScoreInfoList
             .Name = "ExhibitsScoreFytd"
             .ColumnName = "Exhibits_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Exhibits Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -731,7 +731,7 @@ Public Class CustomerScoreInfoList
             .Name = "AdvertisingScoreLifetime"
             .ColumnName = "Advertising_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Advertising Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -750,7 +750,7 @@ Public Class CustomerScoreInfoList
             .Name = "AdvertisingScoreFytd"
             .ColumnName = "Advertising_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Advertising Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -771,7 +771,7 @@ Public Class CustomerScoreInfoList
             ' OtherTransactions.
             .ColumnName = "OtherTransactions_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Othertransactions Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -790,7 +790,7 @@ Public Class CustomerScoreInfoList
             .Name = "OthertransactionsScoreFytd"
             .ColumnName = "OtherTransactions_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Othertransactions Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -811,7 +811,7 @@ Public Class CustomerScoreInfoList
             .Name = "SponsorshipsScoreLifetime"
             .ColumnName = "Sponsorships_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sponsorships Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -830,7 +830,7 @@ Public Class CustomerScoreInfoList
             .Name = "SponsorshipsScoreFytd"
             .ColumnName = "Sponsorships_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sponsorships Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -849,7 +849,7 @@ Public Class CustomerScoreInfoList
             .Name = "CommitteeScoreLifetime"
             .ColumnName = "Committee_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Committee Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -868,7 +868,7 @@ Public Class CustomerScoreInfoList
             .Name = "CommitteeScoreFytd"
             .ColumnName = "Committee_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Committee Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -888,7 +888,7 @@ Public Class CustomerScoreInfoList
             .Name = "MembershipScoreLifetime"
             .ColumnName = "Membership_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Membership Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -907,7 +907,7 @@ Public Class CustomerScoreInfoList
             .Name = "MembershipScoreFytd"
             .ColumnName = "Membership_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Membership Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -926,7 +926,7 @@ Public Class CustomerScoreInfoList
             .Name = "AbstractAuthoredScoreLifetime"
             .ColumnName = "ABS_Authored_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Abstract Authored Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -945,7 +945,7 @@ Public Class CustomerScoreInfoList
             .Name = "AbstractAuthoredScoreFytd"
             .ColumnName = "ABS_Authored_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Abstract Authored Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -964,7 +964,7 @@ Public Class CustomerScoreInfoList
             .Name = "AbstractReviewedScoreLifetime"
             .ColumnName = "ABS_Reviewed_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Abstract Reviewed Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -983,7 +983,7 @@ Public Class CustomerScoreInfoList
             .Name = "AbstractReviewedScoreFytd"
             .ColumnName = "ABS_Reviewed_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Abstract Reviewed Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -1002,7 +1002,7 @@ Public Class CustomerScoreInfoList
             .Name = "VolunteerJobAssignmentScoreLifetime"
             .ColumnName = "VOL_Job_Assignment_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Volunteer Job Assignment Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -1021,7 +1021,7 @@ Public Class CustomerScoreInfoList
             .Name = "VolunteerJobAssignmentScoreFytd"
             .ColumnName = "VOL_Job_Assignment_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Volunteer Job Assignment Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -1040,7 +1040,7 @@ Public Class CustomerScoreInfoList
             .Name = "AwardNomineeScoreLifetime"
             .ColumnName = "AWD_Nominee_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Award Nominee Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -1059,7 +1059,7 @@ Public Class CustomerScoreInfoList
             .Name = "AwardNomineeScoreFytd"
             .ColumnName = "AWD_Nominee_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Award Nominee Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -1078,7 +1078,7 @@ Public Class CustomerScoreInfoList
             .Name = "AwardNominationSubmittedScoreLifetime"
             .ColumnName = "AWD_Nomination_Submitted_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Award Nomination Submitted Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -1097,7 +1097,7 @@ Public Class CustomerScoreInfoList
             .Name = "AwardNominationSubmittedScoreFytd"
             .ColumnName = "AWD_Nomination_Submitted_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Award Nomination Submitted Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -1116,7 +1116,7 @@ Public Class CustomerScoreInfoList
             .Name = "AwardReviewedScoreLifetime"
             .ColumnName = "AWD_Reviewed_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Award Reviewed Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -1135,7 +1135,7 @@ Public Class CustomerScoreInfoList
             .Name = "AwardReviewedScoreFytd"
             .ColumnName = "AWD_Reviewed_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Award Reviewed Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -1154,7 +1154,7 @@ Public Class CustomerScoreInfoList
             .Name = "MembershipDuesScoreLifetime"
             .ColumnName = "Membership_Dues_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Membership Dues Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -1173,7 +1173,7 @@ Public Class CustomerScoreInfoList
             .Name = "MembershipDuesScoreFytd"
             .ColumnName = "Membership_Dues_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Membership Dues Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -1192,7 +1192,7 @@ Public Class CustomerScoreInfoList
             .Name = "CertificationScoreLifetime"
             .ColumnName = "Certification_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Certification Score Lifetime"
             .IsValueType = True
             .IsRequired = True
@@ -1211,7 +1211,7 @@ Public Class CustomerScoreInfoList
             .Name = "CertificationScoreFytd"
             .ColumnName = "Certification_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Certification Score Fytd"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1229,7 +1229,7 @@ Public Class CustomerScoreInfoList
             .Name = "SocialCommunityScoreLifetime"
             .ColumnName = "Social_Community_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "SocialCommunityScoreLifetime"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1245,7 +1245,7 @@ Public Class CustomerScoreInfoList
             .Name = "SocialCommunityScoreFytd"
             .ColumnName = "Social_Community_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Social Community Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -1264,7 +1264,7 @@ Public Class CustomerScoreInfoList
             .Name = "SocialCommunityContributorScoreLifetime"
             .ColumnName = "Social_Community_Contributor_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "SocialCommunityContributorScoreLifetime"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1280,7 +1280,7 @@ Public Class CustomerScoreInfoList
             .Name = "SocialCommunityContributorScoreFytd"
             .ColumnName = "Social_Community_Contributor_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Social Community Contributor Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -1299,7 +1299,7 @@ Public Class CustomerScoreInfoList
             .Name = "SocialInfluencerScoreLifetime"
             .ColumnName = "Social_Influencer_Score_Lifetime"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "SocialInfluencerScoreLifetime"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1315,7 +1315,7 @@ Public Class CustomerScoreInfoList
             .Name = "SocialInfluencerScoreFytd"
             .ColumnName = "Social_Influencer_Score_FYTD"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Social Influencer Score Fytd"
             .IsValueType = True
             .IsRequired = True
@@ -1337,7 +1337,7 @@ Public Class CustomerScoreInfoList
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True
@@ -1361,7 +1361,7 @@ Public Class CustomerScoreInfoList
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1379,7 +1379,7 @@ Public Class CustomerScoreInfoList
             .Name = "CustomerScoreInfoId"
             .ColumnName = "CUS_SCORE_INFO_ID"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Customer Score Info ID"
             .IsValueType = True
             .IsRequired = True
@@ -1403,7 +1403,7 @@ Public Class CustomerScoreInfoList
         With prASFDisplay
             .Name = "AbstractAuthoredScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "AbstractAuthoredScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1414,7 +1414,7 @@ Public Class CustomerScoreInfoList
         With prASLDisplay
             .Name = "AbstractAuthoredScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "AbstractAuthoredScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1424,7 +1424,7 @@ Public Class CustomerScoreInfoList
         With prARFDisplay
             .Name = "AbstractReviewedScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "AbstractReviewedScoreFytd"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1435,7 +1435,7 @@ Public Class CustomerScoreInfoList
         With prARLDisplay
             .Name = "AbstractReviewedScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "AbstractReviewedScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1447,7 +1447,7 @@ Public Class CustomerScoreInfoList
         With prASFDisplay1
             .Name = "AdvertisingScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "AdvertisingScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1458,7 +1458,7 @@ Public Class CustomerScoreInfoList
         With prASLDisplay1
             .Name = "AdvertisingScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "AdvertisingScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1469,7 +1469,7 @@ Public Class CustomerScoreInfoList
         With prANSFDisplay
             .Name = "AwardNominationSubmittedScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "AwardNominationSubmittedScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1480,7 +1480,7 @@ Public Class CustomerScoreInfoList
         With prANSLDisplay
             .Name = "AwardNominationSubmittedScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "AwardNominationSubmittedScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1491,7 +1491,7 @@ Public Class CustomerScoreInfoList
         With prANFDisplay
             .Name = "AwardNomineeScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "AwardNomineeScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1502,7 +1502,7 @@ Public Class CustomerScoreInfoList
         With prANLDisplay
             .Name = "AwardNomineeScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "AwardNomineeScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1513,7 +1513,7 @@ Public Class CustomerScoreInfoList
         With prARFDisplay1
             .Name = "AwardReviewedScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "AwardReviewedScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1524,7 +1524,7 @@ Public Class CustomerScoreInfoList
         With prARLDisplay1
             .Name = "AwardReviewedScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "AwardReviewedScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1535,7 +1535,7 @@ Public Class CustomerScoreInfoList
         With prCFDisplay
             .Name = "CertificationScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "CertificationScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1546,7 +1546,7 @@ Public Class CustomerScoreInfoList
         With prCLDisplay
             .Name = "CertificationScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "CertificationScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1557,7 +1557,7 @@ Public Class CustomerScoreInfoList
         With prCScFDisplay
             .Name = "CommitteeScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "CommitteeScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1570,7 +1570,7 @@ Public Class CustomerScoreInfoList
         With prCLDisplay1
             .Name = "CommitteeScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "CommitteeScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1581,7 +1581,7 @@ Public Class CustomerScoreInfoList
         With prEFDisplay
             .Name = "ExhibitsScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "ExhibitsScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1592,7 +1592,7 @@ Public Class CustomerScoreInfoList
         With prELDisplay
             .Name = "ExhibitsScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "ExhibitsScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1603,7 +1603,7 @@ Public Class CustomerScoreInfoList
         With prGSDisplay
             .Name = "GiftScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "GiftScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1614,7 +1614,7 @@ Public Class CustomerScoreInfoList
         With prGLDisplay
             .Name = "GiftScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "GiftScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1625,7 +1625,7 @@ Public Class CustomerScoreInfoList
         With prIPFDisplay
             .Name = "InventoryProductScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "InventoryProductScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1636,7 +1636,7 @@ Public Class CustomerScoreInfoList
         With prIPLDisplay
             .Name = "InventoryProductScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "InventoryProductScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1647,7 +1647,7 @@ Public Class CustomerScoreInfoList
         With prMFDisplay
             .Name = "MeetingScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "MeetingScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1658,7 +1658,7 @@ Public Class CustomerScoreInfoList
         With prMLDisplay
             .Name = "MeetingScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "MeetingScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1669,7 +1669,7 @@ Public Class CustomerScoreInfoList
         With prMDFDisplay
             .Name = "MembershipDuesScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "MembershipDuesScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1680,7 +1680,7 @@ Public Class CustomerScoreInfoList
         With prMDLDisplay
             .Name = "MembershipDuesScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "MembershipDuesScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1691,7 +1691,7 @@ Public Class CustomerScoreInfoList
         With prMFDisplay1
             .Name = "MembershipScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "MembershipScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1702,7 +1702,7 @@ Public Class CustomerScoreInfoList
         With prMLDisplay1
             .Name = "MembershipScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "MembershipScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1713,7 +1713,7 @@ Public Class CustomerScoreInfoList
         With prOFDisplay
             .Name = "OthertransactionsScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "OthertransactionsScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1724,7 +1724,7 @@ Public Class CustomerScoreInfoList
         With prOLDisplay
             .Name = "OthertransactionsScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "OthertransactionsScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1735,7 +1735,7 @@ Public Class CustomerScoreInfoList
         With prPFDisplay
             .Name = "PledgeScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "PledgeScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1746,7 +1746,7 @@ Public Class CustomerScoreInfoList
         With prPLDisplay
             .Name = "PledgeScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "PledgeScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1757,7 +1757,7 @@ Public Class CustomerScoreInfoList
         With prSCFDisplay
             .Name = "SocialCommunityContributorScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "SocialCommunityContributorScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1768,7 +1768,7 @@ Public Class CustomerScoreInfoList
         With prSCLDisplay
             .Name = "SocialCommunityContributorScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "SocialCommunityContributorScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1779,7 +1779,7 @@ Public Class CustomerScoreInfoList
         With prSCFDisplay1
             .Name = "SocialCommunityScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "SocialCommunityScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1790,7 +1790,7 @@ Public Class CustomerScoreInfoList
         With prSCLDisplay1
             .Name = "SocialCommunityScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "SocialCommunityScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1801,7 +1801,7 @@ Public Class CustomerScoreInfoList
         With prSIFDisplay
             .Name = "SocialInfluencerScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "SocialInfluencerScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1812,7 +1812,7 @@ Public Class CustomerScoreInfoList
         With prSILDisplay
             .Name = "SocialInfluencerScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "SocialInfluencerScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1823,7 +1823,7 @@ Public Class CustomerScoreInfoList
         With prSSFDisplay
             .Name = "SponsorshipsScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "SponsorshipsScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1834,7 +1834,7 @@ Public Class CustomerScoreInfoList
         With prSSLDisplay
             .Name = "SponsorshipsScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "SponsorshipsScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1845,7 +1845,7 @@ Public Class CustomerScoreInfoList
         With prSFDisplay
             .Name = "SubscriptionsScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "SubscriptionsScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1856,7 +1856,7 @@ Public Class CustomerScoreInfoList
         With prSLDisplay
             .Name = "SubscriptionsScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "SubscriptionsScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1867,7 +1867,7 @@ Public Class CustomerScoreInfoList
         With prTIFDisplay
             .Name = "TotalInvolvementFYTDDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "TotalInvolvementFYTDDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1878,7 +1878,7 @@ Public Class CustomerScoreInfoList
         With prTILDisplay
             .Name = "TotalInvolvementLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "TotalInvolvementLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1889,7 +1889,7 @@ Public Class CustomerScoreInfoList
         With prTSFDisplay
             .Name = "TotalScoreFYTDDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "TotalScoreFYTDDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1900,7 +1900,7 @@ Public Class CustomerScoreInfoList
         With prTSLDisplay
             .Name = "TotalScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "TotalScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1912,7 +1912,7 @@ Public Class CustomerScoreInfoList
         With prTSFDisplay1
             .Name = "TotalSocialFYTDDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "TotalSocialFYTDDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1924,7 +1924,7 @@ Public Class CustomerScoreInfoList
         With prTSLDisplay1
             .Name = "TotalSocialLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "TotalSocialLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1935,7 +1935,7 @@ Public Class CustomerScoreInfoList
         With prTTFDisplay
             .Name = "TotalTransactionFYTDDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "TotalTransactionFYTDDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1946,7 +1946,7 @@ Public Class CustomerScoreInfoList
         With prTTLDisplay
             .Name = "TotalTransactionLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "TotalTransactionLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1957,7 +1957,7 @@ Public Class CustomerScoreInfoList
         With prVJAFDisplay
             .Name = "VolunteerJobAssignmentScoreFytdDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "VolunteerJobAssignmentScoreFytdDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -1968,7 +1968,7 @@ Public Class CustomerScoreInfoList
         With prVJALDisplay
             .Name = "VolunteerJobAssignmentScoreLifetimeDisplay"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "VolunteerJobAssignmentScoreLifetimeDisplay"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private

@@ -236,14 +236,14 @@ Namespace CustomerInfo
                 ' Both strings are matched exactly, so keep them apart when editing.
                 .ColumnName = "ABS_AUTHORED_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Abstract Authored Score FYTD"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' 0 is the default for every per-area score. The Total entries further down are
                 ' also required but set no DefaultValue.
                 .DefaultValue = 0
@@ -254,14 +254,14 @@ Namespace CustomerInfo
                 .Name = "AbstractAuthoredScoreLifetime"
                 .ColumnName = "ABS_AUTHORED_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Abstract Authored Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objAbstractAuthoredScoreLifetime)
@@ -270,14 +270,14 @@ Namespace CustomerInfo
                 .Name = "AbstractReviewedScoreFytd"
                 .ColumnName = "ABS_REVIEWED_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Abstract Reviewed Score FYTD"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objAbstractReviewedScoreFytd)
@@ -286,14 +286,14 @@ Namespace CustomerInfo
                 .Name = "AbstractReviewedScoreLifetime"
                 .ColumnName = "ABS_REVIEWED_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Abstract Reviewed Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objAbstractReviewedScoreLifetime)
@@ -302,14 +302,14 @@ Namespace CustomerInfo
                 .Name = "AdvertisingScoreFytd"
                 .ColumnName = "ADVERTISING_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Advertising Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objAdvertisingScoreFytd)
@@ -318,14 +318,14 @@ Namespace CustomerInfo
                 .Name = "AdvertisingScoreLifetime"
                 .ColumnName = "ADVERTISING_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Advertising Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objAdvertisingScoreLifetime)
@@ -336,14 +336,14 @@ Namespace CustomerInfo
                 ' split as the ABS_ columns above.
                 .ColumnName = "AWD_NOMINATION_SUBMITTED_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Award Nomination Submitted Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objAwardNominationSubmittedScoreFytd)
@@ -352,14 +352,14 @@ Namespace CustomerInfo
                 .Name = "AwardNominationSubmittedScoreLifetime"
                 .ColumnName = "AWD_NOMINATION_SUBMITTED_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Award Nomination Submitted Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objAwardNominationSubmittedScoreLifetime)
@@ -368,14 +368,14 @@ Namespace CustomerInfo
                 .Name = "AwardNomineeScoreFytd"
                 .ColumnName = "AWD_NOMINEE_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Award Nominee Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objAwardNomineeScoreFytd)
@@ -384,14 +384,14 @@ Namespace CustomerInfo
                 .Name = "AwardNomineeScoreLifetime"
                 .ColumnName = "AWD_NOMINEE_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Award Nominee Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objAwardNomineeScoreLifetime)
@@ -400,14 +400,14 @@ Namespace CustomerInfo
                 .Name = "AwardReviewedScoreFytd"
                 .ColumnName = "AWD_REVIEWED_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Award Reviewed Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objAwardReviewedScoreFytd)
@@ -416,14 +416,14 @@ Namespace CustomerInfo
                 .Name = "AwardReviewedScoreLifetime"
                 .ColumnName = "AWD_REVIEWED_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Award Reviewed Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objAwardReviewedScoreLifetime)
@@ -432,14 +432,14 @@ Namespace CustomerInfo
                 .Name = "CertificationScoreFytd"
                 .ColumnName = "CERTIFICATION_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Certification Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objCertificationScoreFytd)
@@ -448,14 +448,14 @@ Namespace CustomerInfo
                 .Name = "CertificationScoreLifetime"
                 .ColumnName = "CERTIFICATION_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Certification Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objCertificationScoreLifetime)
@@ -464,14 +464,14 @@ Namespace CustomerInfo
                 .Name = "CommitteeScoreFytd"
                 .ColumnName = "COMMITTEE_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Committee Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objCommitteeScoreFytd)
@@ -480,14 +480,14 @@ Namespace CustomerInfo
                 .Name = "CommitteeScoreLifetime"
                 .ColumnName = "COMMITTEE_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Committee Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objCommitteeScoreLifetime)
@@ -496,14 +496,14 @@ Namespace CustomerInfo
                 .Name = "ExhibitsScoreFytd"
                 .ColumnName = "EXHIBITS_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Exhibits Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objExhibitsScoreFytd)
@@ -512,14 +512,14 @@ Namespace CustomerInfo
                 .Name = "ExhibitsScoreLifetime"
                 .ColumnName = "EXHIBITS_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Exhibits Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objExhibitsScoreLifetime)
@@ -528,14 +528,14 @@ Namespace CustomerInfo
                 .Name = "GiftScoreFytd"
                 .ColumnName = "GIFT_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Gift Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objGiftScoreFytd)
@@ -544,14 +544,14 @@ Namespace CustomerInfo
                 .Name = "GiftScoreLifetime"
                 .ColumnName = "GIFT_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Gift Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objGiftScoreLifetime)
@@ -561,14 +561,14 @@ Namespace CustomerInfo
                 ' The INV_ column prefix differs from the Inventory property Name in the same way.
                 .ColumnName = "INV_PRODUCT_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Inventory Product Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objInventoryProductScoreFytd)
@@ -577,14 +577,14 @@ Namespace CustomerInfo
                 .Name = "InventoryProductScoreLifetime"
                 .ColumnName = "INV_PRODUCT_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Inventory Product Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objInventoryProductScoreLifetime)
@@ -593,14 +593,14 @@ Namespace CustomerInfo
                 .Name = "MeetingScoreFytd"
                 .ColumnName = "MEETING_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Meeting Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objMeetingScoreFytd)
@@ -609,14 +609,14 @@ Namespace CustomerInfo
                 .Name = "MeetingScoreLifetime"
                 .ColumnName = "MEETING_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Meeting Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objMeetingScoreLifetime)
@@ -625,14 +625,14 @@ Namespace CustomerInfo
                 .Name = "MembershipDuesScoreFytd"
                 .ColumnName = "MEMBERSHIP_DUES_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Membership Dues Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objMembershipDuesScoreFytd)
@@ -641,14 +641,14 @@ Namespace CustomerInfo
                 .Name = "MembershipDuesScoreLifetime"
                 .ColumnName = "MEMBERSHIP_DUES_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Membership Dues Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objMembershipDuesScoreLifetime)
@@ -657,14 +657,14 @@ Namespace CustomerInfo
                 .Name = "MembershipScoreFytd"
                 .ColumnName = "MEMBERSHIP_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Membership Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objMembershipScoreFytd)
@@ -673,14 +673,14 @@ Namespace CustomerInfo
                 .Name = "MembershipScoreLifetime"
                 .ColumnName = "MEMBERSHIP_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Membership Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objMembershipScoreLifetime)
@@ -689,14 +689,14 @@ Namespace CustomerInfo
                 .Name = "OthertransactionsScoreFytd"
                 .ColumnName = "OTHERTRANSACTIONS_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Othertransactions Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objOthertransactionsScoreFytd)
@@ -705,14 +705,14 @@ Namespace CustomerInfo
                 .Name = "OthertransactionsScoreLifetime"
                 .ColumnName = "OTHERTRANSACTIONS_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Othertransactions Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objOthertransactionsScoreLifetime)
@@ -721,14 +721,14 @@ Namespace CustomerInfo
                 .Name = "PledgeScoreFytd"
                 .ColumnName = "PLEDGE_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Pledge Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objPledgeScoreFytd)
@@ -737,14 +737,14 @@ Namespace CustomerInfo
                 .Name = "PledgeScoreLifetime"
                 .ColumnName = "PLEDGE_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Pledge Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objPledgeScoreLifetime)
@@ -753,14 +753,14 @@ Namespace CustomerInfo
                 .Name = "SocialCommunityContributorScoreFytd"
                 .ColumnName = "SOCIAL_COMMUNITY_CONTRIBUTOR_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Social Community Contributor Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objSocialCommunityContributorScoreFytd)
@@ -769,14 +769,14 @@ Namespace CustomerInfo
                 .Name = "SocialCommunityContributorScoreLifetime"
                 .ColumnName = "SOCIAL_COMMUNITY_CONTRIBUTOR_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Social Community Contributor Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objSocialCommunityContributorScoreLifetime)
@@ -785,14 +785,14 @@ Namespace CustomerInfo
                 .Name = "SocialCommunityScoreFytd"
                 .ColumnName = "SOCIAL_COMMUNITY_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Social Community Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objSocialCommunityScoreFytd)
@@ -801,14 +801,14 @@ Namespace CustomerInfo
                 .Name = "SocialCommunityScoreLifetime"
                 .ColumnName = "SOCIAL_COMMUNITY_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Social Community Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objSocialCommunityScoreLifetime)
@@ -817,14 +817,14 @@ Namespace CustomerInfo
                 .Name = "SocialInfluencerScoreFytd"
                 .ColumnName = "SOCIAL_INFLUENCER_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Social Influencer Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objSocialInfluencerScoreFytd)
@@ -833,14 +833,14 @@ Namespace CustomerInfo
                 .Name = "SocialInfluencerScoreLifetime"
                 .ColumnName = "SOCIAL_INFLUENCER_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Social Influencer Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objSocialInfluencerScoreLifetime)
@@ -849,14 +849,14 @@ Namespace CustomerInfo
                 .Name = "SponsorshipsScoreFytd"
                 .ColumnName = "SPONSORSHIPS_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sponsorships Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objSponsorshipsScoreFytd)
@@ -865,14 +865,14 @@ Namespace CustomerInfo
                 .Name = "SponsorshipsScoreLifetime"
                 .ColumnName = "SPONSORSHIPS_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sponsorships Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objSponsorshipsScoreLifetime)
@@ -881,14 +881,14 @@ Namespace CustomerInfo
                 .Name = "SubscriptionsScoreFytd"
                 .ColumnName = "SUBSCRIPTIONS_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Subscriptions Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objSubscriptionsScoreFytd)
@@ -897,14 +897,14 @@ Namespace CustomerInfo
                 .Name = "SubscriptionsScoreLifetime"
                 .ColumnName = "SUBSCRIPTIONS_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Subscriptions Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objSubscriptionsScoreLifetime)
@@ -914,14 +914,14 @@ Namespace CustomerInfo
                 ' The VOL_ column prefix differs from the Volunteer property Name in the same way.
                 .ColumnName = "VOL_JOB_ASSIGNMENT_SCORE_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Volunteer Job Assignment Score Fytd"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objVolunteerJobAssignmentScoreFytd)
@@ -930,14 +930,14 @@ Namespace CustomerInfo
                 .Name = "VolunteerJobAssignmentScoreLifetime"
                 .ColumnName = "VOL_JOB_ASSIGNMENT_SCORE_LIFETIME"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Volunteer Job Assignment Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
             End With
             oSchema.Add(objVolunteerJobAssignmentScoreLifetime)
@@ -948,14 +948,14 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' The maximum length comes from the cached application parameter
                 ' CUSTOMER_ID_LENGTH under CUS. It is read each time the schema is built, using a
@@ -973,14 +973,14 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objSubCustomerId)
             ' The Total entries use mixed-case column names, unlike the upper-case per-area
@@ -992,14 +992,14 @@ Namespace CustomerInfo
                 .Name = "TotalInvolvementLifetime"
                 .ColumnName = "Total_Involvement_Lifetime"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Total Involvement Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objTotalInvolvementLifetime)
             ' The FYTD suffix is upper case in the Total names, while the per-area names use Fytd.
@@ -1009,14 +1009,14 @@ Namespace CustomerInfo
                 .Name = "TotalInvolvementFYTD"
                 .ColumnName = "Total_Involvement_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Total Involvement FYTD"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objTotalInvolvementFYTD)
             Dim objTotalTransactionLifetime As New DecimalValuePropertyInfo()
@@ -1024,14 +1024,14 @@ Namespace CustomerInfo
                 .Name = "TotalTransactionLifetime"
                 .ColumnName = "Total_Transaction_Lifetime"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Total Transaction Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objTotalTransactionLifetime)
             Dim objTotalTransactionFYTD As New DecimalValuePropertyInfo()
@@ -1039,14 +1039,14 @@ Namespace CustomerInfo
                 .Name = "TotalTransactionFYTD"
                 .ColumnName = "Total_Transaction_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Total Transaction FYTD"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objTotalTransactionFYTD)
             Dim objTotalSocialLifetime As New DecimalValuePropertyInfo()
@@ -1054,14 +1054,14 @@ Namespace CustomerInfo
                 .Name = "TotalSocialLifetime"
                 .ColumnName = "Total_Social_Lifetime"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Total Social Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objTotalSocialLifetime)
             Dim objTotalSocialFYTD As New DecimalValuePropertyInfo()
@@ -1069,14 +1069,14 @@ Namespace CustomerInfo
                 .Name = "TotalSocialFYTD"
                 .ColumnName = "Total_Social_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Total Social FYTD"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objTotalSocialFYTD)
             Dim objTotalScoreLifetime As New DecimalValuePropertyInfo()
@@ -1084,14 +1084,14 @@ Namespace CustomerInfo
                 .Name = "TotalScoreLifetime"
                 .ColumnName = "Total_Score_Lifetime"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Total Score Lifetime"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objTotalScoreLifetime)
             Dim objTotalScoreFYTD As New DecimalValuePropertyInfo()
@@ -1099,14 +1099,14 @@ Namespace CustomerInfo
                 .Name = "TotalScoreFYTD"
                 .ColumnName = "Total_Score_FYTD"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Total Score FYTD"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "float"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objTotalScoreFYTD)
             ' AddedOn maps to ADDDATE and is required. Its default is the only one here taken from
@@ -1116,14 +1116,14 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' The server time is read once, when this schema is built, and stored as a fixed
                 ' DateTime value. Every use of this default sees that same moment, not the time a
                 ' record is created. Only rebuilding the schema captures a new time.
@@ -1136,7 +1136,7 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 ' With no IsRequired and no DefaultValue, this is the only date entry that may be
@@ -1144,7 +1144,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objChangedOn)
             ' The key is an Integer with TypeRef int. Fill(CustomerScoreRollupInfoId) passes its
@@ -1157,7 +1157,7 @@ Namespace CustomerInfo
                 .ColumnName = "CUS_SCORE_ROLLUP_INFO_ID"
                 ' The key is Integer, so the id passed to Fill is an Integer as well.
                 .Type = GetType(Integer)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Customer Score Rollup Info ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -1167,11 +1167,11 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "int"
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objCustomerScoreRollupInfoId)
             ' Display entries set no ColumnName, TypeRef, IsRequired or DefaultValue, and their
-            ' Caption equals their Name. They still use PropertyTypeEnum.Column. Every per-area
+            ' Caption equals their Name. They still use PropertyTypeEnum.Value. Every per-area
             ' score and every total has one, named by adding Display to the source Name. For
             ' example, AbstractAuthoredScoreFytd pairs with AbstractAuthoredScoreFytdDisplay. A
             ' new score needs both entries to keep that pairing.
@@ -1179,420 +1179,420 @@ Namespace CustomerInfo
             With objAbstractAuthoredScoreFytdDisplay
                 .Name = "AbstractAuthoredScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "AbstractAuthoredScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objAbstractAuthoredScoreFytdDisplay)
             Dim objAbstractAuthoredScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objAbstractAuthoredScoreLifetimeDisplay
                 .Name = "AbstractAuthoredScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "AbstractAuthoredScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objAbstractAuthoredScoreLifetimeDisplay)
             Dim objAbstractReviewedScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objAbstractReviewedScoreFytdDisplay
                 .Name = "AbstractReviewedScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "AbstractReviewedScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objAbstractReviewedScoreFytdDisplay)
             Dim objAbstractReviewedScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objAbstractReviewedScoreLifetimeDisplay
                 .Name = "AbstractReviewedScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "AbstractReviewedScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objAbstractReviewedScoreLifetimeDisplay)
             Dim objAdvertisingScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objAdvertisingScoreFytdDisplay
                 .Name = "AdvertisingScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "AdvertisingScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objAdvertisingScoreFytdDisplay)
             Dim objAdvertisingScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objAdvertisingScoreLifetimeDisplay
                 .Name = "AdvertisingScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "AdvertisingScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objAdvertisingScoreLifetimeDisplay)
             Dim objAwardNominationSubmittedScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objAwardNominationSubmittedScoreFytdDisplay
                 .Name = "AwardNominationSubmittedScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "AwardNominationSubmittedScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objAwardNominationSubmittedScoreFytdDisplay)
             Dim objAwardNominationSubmittedScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objAwardNominationSubmittedScoreLifetimeDisplay
                 .Name = "AwardNominationSubmittedScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "AwardNominationSubmittedScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objAwardNominationSubmittedScoreLifetimeDisplay)
             Dim objAwardNomineeScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objAwardNomineeScoreFytdDisplay
                 .Name = "AwardNomineeScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "AwardNomineeScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objAwardNomineeScoreFytdDisplay)
             Dim objAwardNomineeScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objAwardNomineeScoreLifetimeDisplay
                 .Name = "AwardNomineeScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "AwardNomineeScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objAwardNomineeScoreLifetimeDisplay)
             Dim objAwardReviewedScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objAwardReviewedScoreFytdDisplay
                 .Name = "AwardReviewedScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "AwardReviewedScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objAwardReviewedScoreFytdDisplay)
             Dim objAwardReviewedScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objAwardReviewedScoreLifetimeDisplay
                 .Name = "AwardReviewedScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "AwardReviewedScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objAwardReviewedScoreLifetimeDisplay)
             Dim objCertificationScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objCertificationScoreFytdDisplay
                 .Name = "CertificationScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "CertificationScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objCertificationScoreFytdDisplay)
             Dim objCertificationScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objCertificationScoreLifetimeDisplay
                 .Name = "CertificationScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "CertificationScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objCertificationScoreLifetimeDisplay)
             Dim objCommitteeScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objCommitteeScoreFytdDisplay
                 .Name = "CommitteeScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "CommitteeScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objCommitteeScoreFytdDisplay)
             Dim objCommitteeScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objCommitteeScoreLifetimeDisplay
                 .Name = "CommitteeScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "CommitteeScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objCommitteeScoreLifetimeDisplay)
             Dim objExhibitsScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objExhibitsScoreFytdDisplay
                 .Name = "ExhibitsScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "ExhibitsScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objExhibitsScoreFytdDisplay)
             Dim objExhibitsScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objExhibitsScoreLifetimeDisplay
                 .Name = "ExhibitsScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "ExhibitsScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objExhibitsScoreLifetimeDisplay)
             Dim objGiftScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objGiftScoreFytdDisplay
                 .Name = "GiftScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "GiftScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objGiftScoreFytdDisplay)
             Dim objGiftScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objGiftScoreLifetimeDisplay
                 .Name = "GiftScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "GiftScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objGiftScoreLifetimeDisplay)
             Dim objInventoryProductScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objInventoryProductScoreFytdDisplay
                 .Name = "InventoryProductScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "InventoryProductScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objInventoryProductScoreFytdDisplay)
             Dim objInventoryProductScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objInventoryProductScoreLifetimeDisplay
                 .Name = "InventoryProductScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "InventoryProductScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objInventoryProductScoreLifetimeDisplay)
             Dim objMeetingScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objMeetingScoreFytdDisplay
                 .Name = "MeetingScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "MeetingScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objMeetingScoreFytdDisplay)
             Dim objMeetingScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objMeetingScoreLifetimeDisplay
                 .Name = "MeetingScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "MeetingScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objMeetingScoreLifetimeDisplay)
             Dim objMembershipDuesScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objMembershipDuesScoreFytdDisplay
                 .Name = "MembershipDuesScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "MembershipDuesScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objMembershipDuesScoreFytdDisplay)
             Dim objMembershipDuesScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objMembershipDuesScoreLifetimeDisplay
                 .Name = "MembershipDuesScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "MembershipDuesScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objMembershipDuesScoreLifetimeDisplay)
             Dim objMembershipScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objMembershipScoreFytdDisplay
                 .Name = "MembershipScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "MembershipScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objMembershipScoreFytdDisplay)
             Dim objMembershipScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objMembershipScoreLifetimeDisplay
                 .Name = "MembershipScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "MembershipScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objMembershipScoreLifetimeDisplay)
             Dim objOthertransactionsScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objOthertransactionsScoreFytdDisplay
                 .Name = "OthertransactionsScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "OthertransactionsScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objOthertransactionsScoreFytdDisplay)
             Dim objOthertransactionsScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objOthertransactionsScoreLifetimeDisplay
                 .Name = "OthertransactionsScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "OthertransactionsScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objOthertransactionsScoreLifetimeDisplay)
             Dim objPledgeScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objPledgeScoreFytdDisplay
                 .Name = "PledgeScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "PledgeScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objPledgeScoreFytdDisplay)
             Dim objPledgeScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objPledgeScoreLifetimeDisplay
                 .Name = "PledgeScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "PledgeScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objPledgeScoreLifetimeDisplay)
             Dim objSocialCommunityContributorScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objSocialCommunityContributorScoreFytdDisplay
                 .Name = "SocialCommunityContributorScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "SocialCommunityContributorScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objSocialCommunityContributorScoreFytdDisplay)
             Dim objSocialCommunityContributorScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objSocialCommunityContributorScoreLifetimeDisplay
                 .Name = "SocialCommunityContributorScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "SocialCommunityContributorScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objSocialCommunityContributorScoreLifetimeDisplay)
             Dim objSocialCommunityScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objSocialCommunityScoreFytdDisplay
                 .Name = "SocialCommunityScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "SocialCommunityScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objSocialCommunityScoreFytdDisplay)
             Dim objSocialCommunityScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objSocialCommunityScoreLifetimeDisplay
                 .Name = "SocialCommunityScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "SocialCommunityScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objSocialCommunityScoreLifetimeDisplay)
             Dim objSocialInfluencerScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objSocialInfluencerScoreFytdDisplay
                 .Name = "SocialInfluencerScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "SocialInfluencerScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objSocialInfluencerScoreFytdDisplay)
             Dim objSocialInfluencerScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objSocialInfluencerScoreLifetimeDisplay
                 .Name = "SocialInfluencerScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "SocialInfluencerScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objSocialInfluencerScoreLifetimeDisplay)
             Dim objSponsorshipsScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objSponsorshipsScoreFytdDisplay
                 .Name = "SponsorshipsScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "SponsorshipsScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objSponsorshipsScoreFytdDisplay)
             Dim objSponsorshipsScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objSponsorshipsScoreLifetimeDisplay
                 .Name = "SponsorshipsScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "SponsorshipsScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objSponsorshipsScoreLifetimeDisplay)
             Dim objSubscriptionsScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objSubscriptionsScoreFytdDisplay
                 .Name = "SubscriptionsScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "SubscriptionsScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objSubscriptionsScoreFytdDisplay)
             Dim objSubscriptionsScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objSubscriptionsScoreLifetimeDisplay
                 .Name = "SubscriptionsScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "SubscriptionsScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objSubscriptionsScoreLifetimeDisplay)
             ' The total Display names keep the FYTD casing of their sources, such as
@@ -1602,100 +1602,100 @@ Namespace CustomerInfo
             With objTotalInvolvementFYTDDisplay
                 .Name = "TotalInvolvementFYTDDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "TotalInvolvementFYTDDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objTotalInvolvementFYTDDisplay)
             Dim objTotalInvolvementLifetimeDisplay As New DecimalValuePropertyInfo()
             With objTotalInvolvementLifetimeDisplay
                 .Name = "TotalInvolvementLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "TotalInvolvementLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objTotalInvolvementLifetimeDisplay)
             Dim objTotalScoreFYTDDisplay As New DecimalValuePropertyInfo()
             With objTotalScoreFYTDDisplay
                 .Name = "TotalScoreFYTDDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "TotalScoreFYTDDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objTotalScoreFYTDDisplay)
             Dim objTotalScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objTotalScoreLifetimeDisplay
                 .Name = "TotalScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "TotalScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objTotalScoreLifetimeDisplay)
             Dim objTotalSocialFYTDDisplay As New DecimalValuePropertyInfo()
             With objTotalSocialFYTDDisplay
                 .Name = "TotalSocialFYTDDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "TotalSocialFYTDDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objTotalSocialFYTDDisplay)
             Dim objTotalSocialLifetimeDisplay As New DecimalValuePropertyInfo()
             With objTotalSocialLifetimeDisplay
                 .Name = "TotalSocialLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "TotalSocialLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objTotalSocialLifetimeDisplay)
             Dim objTotalTransactionFYTDDisplay As New DecimalValuePropertyInfo()
             With objTotalTransactionFYTDDisplay
                 .Name = "TotalTransactionFYTDDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "TotalTransactionFYTDDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objTotalTransactionFYTDDisplay)
             Dim objTotalTransactionLifetimeDisplay As New DecimalValuePropertyInfo()
             With objTotalTransactionLifetimeDisplay
                 .Name = "TotalTransactionLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "TotalTransactionLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objTotalTransactionLifetimeDisplay)
             Dim objVolunteerJobAssignmentScoreFytdDisplay As New DecimalValuePropertyInfo()
             With objVolunteerJobAssignmentScoreFytdDisplay
                 .Name = "VolunteerJobAssignmentScoreFytdDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "VolunteerJobAssignmentScoreFytdDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objVolunteerJobAssignmentScoreFytdDisplay)
             Dim objVolunteerJobAssignmentScoreLifetimeDisplay As New DecimalValuePropertyInfo()
             With objVolunteerJobAssignmentScoreLifetimeDisplay
                 .Name = "VolunteerJobAssignmentScoreLifetimeDisplay"
                 .Type = GetType(Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Column
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "VolunteerJobAssignmentScoreLifetimeDisplay"
                 .IsValueType = True
-                .AccessModifier = Enumerations.AccessModifiers.Friend
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             oSchema.Add(objVolunteerJobAssignmentScoreLifetimeDisplay)
 

@@ -206,13 +206,13 @@ Namespace CustomerInfo
         .Name = "OrganizationId"
         .ColumnName = "ORG_ID"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseValue
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Organization Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "ORG"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         ' Organization ids are limited to 8 characters. The same limit applies to
         ' OrganizationUnitId.
@@ -226,13 +226,13 @@ Namespace CustomerInfo
         .Name = "OrganizationUnitId"
         .ColumnName = "ORG_UNIT_ID"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseValue
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Organization Unit Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "ORG"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8
       End With
@@ -244,13 +244,13 @@ Namespace CustomerInfo
         .Name = "MasterCustomerId"
         .ColumnName = "MASTER_CUSTOMER_ID"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseValue
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Master Customer Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CUSTOMER_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         ' The maximum length is read from the cached CUS / CUSTOMER_ID_LENGTH parameter each time
         ' the schema is built. If the value does not convert to Integer, CType throws, and the
@@ -265,13 +265,13 @@ Namespace CustomerInfo
         .Name = "SubcustomerId"
         .ColumnName = "SUB_CUSTOMER_ID"
         .Type = GetType(Decimal)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseValue
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Subcustomer Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "numeric"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         ' The range is plus or minus 999999999999999999, which is 10^18 - 1, so at most 18 whole
         ' digits.
         .MinValue = -999999999999999999D
@@ -285,13 +285,13 @@ Namespace CustomerInfo
         .Name = "SegmentRuleCode"
         .ColumnName = "SEGMENT_RULE_CODE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseValue
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Segment Rule Code"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         ' The varchar columns below all allow up to 8000 characters.
         .MaxLength = 8000
@@ -304,13 +304,13 @@ Namespace CustomerInfo
         .Name = "SegmentQualifier1"
         .ColumnName = "SEGMENT_QUALIFIER1"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseValue
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Segment Qualifier1"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
       End With
@@ -322,13 +322,13 @@ Namespace CustomerInfo
         .Name = "SegmentQualifier2"
         .ColumnName = "SEGMENT_QUALIFIER2"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseValue
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Segment Qualifier2"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
       End With
@@ -340,13 +340,13 @@ Namespace CustomerInfo
         .Name = "SegmentDescription"
         .ColumnName = "SEGMENT_DESCR"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseValue
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Segment Description"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
       End With

@@ -56,7 +56,7 @@ Namespace CustomerInfo
             If Me.Name.Length = 0 Then
                 Me.Name = "CustomerSegmentsViewList"
             End If
-            Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.CUS
+            Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.CustomerInfo
             ' _List and _Item hold the declared types; the API types resolved from them through
             ' App are stored beside them in _ListType and _ItemType.
             _List = GetType(CustomerInfo.CustomerSegmentsViewList)
@@ -223,13 +223,13 @@ Namespace CustomerInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DatabaseProp
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
                 ' The string columns are declared as non-Unicode varchar, with lengths from 0 to
                 ' 8000.
@@ -242,13 +242,13 @@ Namespace CustomerInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DatabaseProp
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 8000
@@ -259,13 +259,13 @@ Namespace CustomerInfo
                 .Name = "SegmentRuleCode"
                 .ColumnName = "SEGMENT_RULE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DatabaseProp
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Segment Rule Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 8000
@@ -276,13 +276,13 @@ Namespace CustomerInfo
                 .Name = "SegmentQualifier1"
                 .ColumnName = "SEGMENT_QUALIFIER1"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DatabaseProp
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Segment Qualifier1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 8000
@@ -293,13 +293,13 @@ Namespace CustomerInfo
                 .Name = "SegmentQualifier2"
                 .ColumnName = "SEGMENT_QUALIFIER2"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DatabaseProp
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Segment Qualifier2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 8000
@@ -310,13 +310,13 @@ Namespace CustomerInfo
                 .Name = "SegmentDescription"
                 .ColumnName = "SEGMENT_DESCR"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DatabaseProp
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Segment Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 8000
@@ -327,13 +327,13 @@ Namespace CustomerInfo
                 .Name = "SegmentActualDescription"
                 .ColumnName = "SEGMENT_ACTUAL_DESCR"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DatabaseProp
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Segment Actual Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 8000
@@ -344,13 +344,13 @@ Namespace CustomerInfo
                 .Name = "Subsystem"
                 .ColumnName = "SUBSYSTEM"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DatabaseProp
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Subsystem"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 8000
@@ -361,13 +361,13 @@ Namespace CustomerInfo
                 .Name = "SegmentOwnerMasterCustomerId"
                 .ColumnName = "SEGMENT_OWNER_MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DatabaseProp
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Segment Owner Master Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 8000
@@ -380,13 +380,13 @@ Namespace CustomerInfo
                 .Name = "SegmentOwnerSubcustomerId"
                 .ColumnName = "SEGMENT_OWNER_SUB_CUSTOMER_ID"
                 .Type = GetType(System.Decimal)
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DatabaseProp
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Segment Owner Subcustomer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
                 ' The bounds are 18 nines, so any value with at most 18 integer digits fits. For
                 ' example, 123456789012345678 is accepted, and 1000000000000000000 (19 digits) is

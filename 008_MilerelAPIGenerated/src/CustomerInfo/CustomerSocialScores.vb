@@ -208,7 +208,7 @@ Public Class CustomerSocialScores
       .Name = "CustomerSocialScoreId"
       .ColumnName = "CUS_SOCIAL_SCORE_ID"
       .Type = GetType(Long)
-      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Customer Social Score Id"
       .IsAutoNumbered = True
       .IsValueType = True
@@ -219,7 +219,7 @@ Public Class CustomerSocialScores
       .IsNumberGeneratedUpfront = True
       .Unicode = False
       .TypeRef = "NUMERIC_ID"
-      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Friend
+      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
       .MinValue = 0
       ' The range 0 to 999999999999 allows at most 12 digits.
       .MaxValue = 999999999999
@@ -231,20 +231,20 @@ Public Class CustomerSocialScores
       .Name = "MasterCustomerId"
       .ColumnName = "MASTER_CUSTOMER_ID"
       .Type = GetType(String)
-      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Master Customer Id"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "CUSTOMER_ID"
-      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Friend
+      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
       .MinLength = 0
       ' The length comes from the CUS/CUSTOMER_ID_LENGTH application parameter when the schema is
       ' built. CInt throws if that value is not numeric. The employer id below reads the same
       ' parameter and must stay in step.
       .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-      .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+      .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
     End With
     schema.Add(propMasterCustomerId)
 
@@ -253,14 +253,14 @@ Public Class CustomerSocialScores
       .Name = "SubCustomerId"
       .ColumnName = "SUB_CUSTOMER_ID"
       .Type = GetType(Integer)
-      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Sub Customer Id"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "SUB_SEQUENCE"
-      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Friend
+      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
       .MinValue = 0
       ' Sub customer ids run from 0 to 999, at most three digits.
       .MaxValue = 999
@@ -272,13 +272,13 @@ Public Class CustomerSocialScores
       .Name = "SocialScoreDescription"
       .ColumnName = "SOCIAL_SCORE_DESCR"
       .Type = GetType(String)
-      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Social Score Description"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "LONG_DESCRIPTION"
-      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Friend
+      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
       .MinLength = 0
       .MaxLength = 255
     End With
@@ -289,14 +289,14 @@ Public Class CustomerSocialScores
       .Name = "SocialScore"
       .ColumnName = "SOCIAL_SCORE"
       .Type = GetType(Decimal)
-      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Community Score"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "decimal"
-      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Friend
+      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
       .DefaultValue = 0
       ' The range allows five whole digits and two decimals, e.g. -99999.99 to 99999.99.
       .MinValue = -99999.99D
@@ -309,13 +309,13 @@ Public Class CustomerSocialScores
       .Name = "Comments"
       .ColumnName = "COMMENTS"
       .Type = GetType(String)
-      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Comments"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "COMMENTS_MEDIUM"
-      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Friend
+      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
       .MinLength = 0
       .MaxLength = 255
     End With
@@ -326,16 +326,16 @@ Public Class CustomerSocialScores
       .Name = "AddedBy"
       .ColumnName = "ADDOPER"
       .Type = GetType(String)
-      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Added By"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "USER_ID"
-      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Friend
+      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
       .MinLength = 0
       .MaxLength = 20
-      .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+      .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
     End With
     schema.Add(propCreatedOperator)
 
@@ -344,13 +344,13 @@ Public Class CustomerSocialScores
       .Name = "AddedOn"
       .ColumnName = "ADDDATE"
       .Type = GetType(Date)
-      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Added On"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Friend
+      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
       ' The default is taken once, when the schema is built, from server time and cut to the date,
       ' e.g. 14:30 becomes 00:00 of the same day.
       .DefaultValue = App.ServerDateTime.Date
@@ -362,16 +362,16 @@ Public Class CustomerSocialScores
       .Name = "ChangedBy"
       .ColumnName = "MODOPER"
       .Type = GetType(String)
-      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Changed By"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "USER_ID"
-      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Friend
+      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
       .MinLength = 0
       .MaxLength = 20
-      .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+      .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
     End With
     schema.Add(propModifiedOperator)
 
@@ -380,13 +380,13 @@ Public Class CustomerSocialScores
       .Name = "ChangedOn"
       .ColumnName = "MODDATE"
       .Type = GetType(Date)
-      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Changed On"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Friend
+      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
     End With
     schema.Add(propModifiedDate)
 
@@ -395,13 +395,13 @@ Public Class CustomerSocialScores
       .Name = "ConcurrencyId"
       .ColumnName = "CONCURRENCY_ID"
       .Type = GetType(Long)
-      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Concurrency Id"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "CONCURRENCY_ID"
-      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Friend
+      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
       ' New records start with concurrency id 0.
       .DefaultValue = 0
       .MinValue = 0
@@ -414,16 +414,16 @@ Public Class CustomerSocialScores
       .Name = "EmployerMasterCustomerId"
       .ColumnName = "EMPLOYER_MASTER_CUSTOMER_ID"
       .Type = GetType(String)
-      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Employer Master Customer Id"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "CUSTOMER_ID"
-      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Friend
+      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
       .MinLength = 0
       .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-      .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+      .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
     End With
     schema.Add(EmployerMasterCustomerId)
 
@@ -432,13 +432,13 @@ Public Class CustomerSocialScores
       .Name = "EmployerSubCustomerId"
       .ColumnName = "EMPLOYER_SUB_CUSTOMER_ID"
       .Type = GetType(Integer)
-      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Employer Sub Customer Id"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "SUB_SEQUENCE"
-      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Friend
+      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
       .MinValue = 0
       .MaxValue = 999
     End With
@@ -451,13 +451,13 @@ Public Class CustomerSocialScores
       .Name = "SocialScoreTypeCode"
       .ColumnName = "SOCIAL_SCORE_TYPE_CODE"
       .Type = GetType(String)
-      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.CodeLookup
+      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Code
       .Caption = "Community Score Type Code"
       .IsValueType = True
       .IsRequired = True
       .Unicode = False
       .TypeRef = "CODE_CODE"
-      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Friend
+      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
       ' The type code list is limited to the CUS subsystem and the SOCIAL_SCORE_TYPE code type.
       .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
       .Parameters.Add(New CodeParameter("Type", "SOCIAL_SCORE_TYPE", False))
@@ -471,12 +471,12 @@ Public Class CustomerSocialScores
       .Name = "SocialScoreTypeSubcode"
       .ColumnName = "SOCIAL_SCORE_TYPE_SUBCODE"
       .Type = GetType(String)
-      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.CodeLookup
+      .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Code
       .Caption = "Social Score Type Subcode"
       .IsValueType = True
       .Unicode = False
       .TypeRef = "CODE_CODE"
-      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Friend
+      .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
       ' The value matches the Name of the code property above, so the subcode list follows the
       ' chosen type code. Renaming SocialScoreTypeCode must be mirrored here.
       .Parameters.Add(New CodeParameter("Code", "SocialScoreTypeCode", True))

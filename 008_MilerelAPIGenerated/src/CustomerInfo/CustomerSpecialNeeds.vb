@@ -157,7 +157,7 @@ Namespace CustomerInfo
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Max length is not fixed here. It is read from the cached CUS/CUSTOMER_ID_LENGTH
             ' application parameter each time the schema is built.
             .MaxLength = Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue
@@ -176,7 +176,7 @@ Namespace CustomerInfo
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Sub IDs are limited to 0 through 999.
             .MinValue = 0
             .MaxValue = 999
@@ -195,7 +195,7 @@ Namespace CustomerInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SUBSYSTEM_CODE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         ' New rows default to subsystem "CUS", which fits the 4-character limit.
         .DefaultValue = "CUS"
         .MaxLength = 4
@@ -213,7 +213,7 @@ Namespace CustomerInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "MEDIUM_DESCRIPTION"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MaxLength = 50
     End With
     objSchema.Add(propDescription)
@@ -228,7 +228,7 @@ Namespace CustomerInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "COMMENTS_LONG"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MaxLength = 2000
     End With
     objSchema.Add(propComments)
@@ -244,7 +244,7 @@ Namespace CustomerInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "USER_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MaxLength = 20
     End With
     objSchema.Add(propAddedBy)
@@ -259,7 +259,7 @@ Namespace CustomerInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     objSchema.Add(propAddedOn)
     Dim propChangedBy As New StringValuePropertyInfo
@@ -273,7 +273,7 @@ Namespace CustomerInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "USER_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MaxLength = 20
     End With
     objSchema.Add(propChangedBy)
@@ -288,7 +288,7 @@ Namespace CustomerInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     objSchema.Add(propChangedOn)
     Dim propConcurrencyId As New LongValuePropertyInfo
@@ -302,7 +302,7 @@ Namespace CustomerInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CONCURRENCY_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinValue = 0
         ' Upper bound is twelve nines (999,999,999,999), well within Long.
         .MaxValue = 999999999999
@@ -325,7 +325,7 @@ Namespace CustomerInfo
         .PropertySequenceNumber = 2
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         ' The Code parameter names the NeedTypeCode property (flag True), while the two parameters
         ' below carry fixed values (flag False). So the set of valid needs depends on the chosen
         ' need type, which is why NeedTypeCode has sequence 1 and this property sequence 2.
@@ -349,7 +349,7 @@ Namespace CustomerInfo
         .PropertySequenceNumber = 1
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
         .Parameters.Add(New CodeParameter("Type", "SPECIAL_NEEDS", False))
     End With

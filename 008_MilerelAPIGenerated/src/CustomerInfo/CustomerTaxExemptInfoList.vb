@@ -137,7 +137,7 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType([String])
-                .PropertyType = PropertyTypeEnum.Local
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -157,7 +157,7 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType([String])
-                .PropertyType = PropertyTypeEnum.Local
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -176,7 +176,7 @@ Namespace CustomerInfo
                 .Name = "BeginDate"
                 .ColumnName = "BEGIN_DATE"
                 .Type = GetType([DateTime])
-                .PropertyType = PropertyTypeEnum.Local
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -191,7 +191,7 @@ Namespace CustomerInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType([DateTime])
-                .PropertyType = PropertyTypeEnum.Local
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -205,7 +205,7 @@ Namespace CustomerInfo
                 .Name = "TaxExemptId"
                 .ColumnName = "TAX_EXEMPT_ID"
                 .Type = GetType([String])
-                .PropertyType = PropertyTypeEnum.Local
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Tax Exempt Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -222,7 +222,7 @@ Namespace CustomerInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType([String])
-                .PropertyType = PropertyTypeEnum.Local
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -238,7 +238,7 @@ Namespace CustomerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType([String])
-                .PropertyType = PropertyTypeEnum.Local
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
@@ -255,7 +255,7 @@ Namespace CustomerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType([DateTime])
-                .PropertyType = PropertyTypeEnum.Local
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
@@ -273,7 +273,7 @@ Namespace CustomerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType([String])
-                .PropertyType = PropertyTypeEnum.Local
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -289,7 +289,7 @@ Namespace CustomerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType([DateTime])
-                .PropertyType = PropertyTypeEnum.Local
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -303,7 +303,7 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType([String])
-                .PropertyType = PropertyTypeEnum.Local
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -322,7 +322,7 @@ Namespace CustomerInfo
                 .Name = "CustomerTaxExemptId"
                 .ColumnName = "CUS_TAX_EXEMPT_ID"
                 .Type = GetType([String])
-                .PropertyType = PropertyTypeEnum.Local
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer Tax Exempt Id"
                 ' This is the only property with a KeyPosition, so it alone identifies a record.
                 ' Its value is auto-numbered but not generated up front, so a new item has no id
@@ -344,7 +344,7 @@ Namespace CustomerInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType([Boolean])
-                .PropertyType = PropertyTypeEnum.Local
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False

@@ -153,7 +153,7 @@ Public Class CustomerVolunteerEvaluations
 			.Name = "CustomerVolunteerEvaluationId"
 			.ColumnName = "CUS_VOLUNTEER_EVALUATION_ID"
 			.Type = GetType(Long)
-			 .PropertyType = PropertyTypeEnum.PersistentProperty
+			 .PropertyType = PropertyTypeEnum.Value
 			.Caption = "Customer Volunteer Evaluation Id"
 			' The key is numbered before insert, and the application cannot set it. Its range is 0
 			' to 999999999999, twelve digits.
@@ -164,7 +164,7 @@ Public Class CustomerVolunteerEvaluations
 			.IsNumberGeneratedUpfront = True
 			.Unicode = False
 			.TypeRef = "NUMERIC_ID"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinValue = 0
 			.MaxValue = 999999999999
 		End With
@@ -175,14 +175,14 @@ Public Class CustomerVolunteerEvaluations
 			.Name = "OrganizationId"
 			.ColumnName = "ORG_ID"
 			.Type = GetType(String)
-			 .PropertyType = PropertyTypeEnum.PersistentProperty
+			 .PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "ORG"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 8
 		End With
@@ -193,14 +193,14 @@ Public Class CustomerVolunteerEvaluations
 			.Name = "OrganizationUnitId"
 			.ColumnName = "ORG_UNIT_ID"
 			.Type = GetType(String)
-			 .PropertyType = PropertyTypeEnum.PersistentProperty
+			 .PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Unit Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "ORG"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 8
 		End With
@@ -211,14 +211,14 @@ Public Class CustomerVolunteerEvaluations
 			.Name = "MasterCustomerId"
 			.ColumnName = "MASTER_CUSTOMER_ID"
 			.Type = GetType(String)
-			 .PropertyType = PropertyTypeEnum.PersistentProperty
+			 .PropertyType = PropertyTypeEnum.Value
 			.Caption = "Master Customer Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CUSTOMER_ID"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			' The length limit comes from the CUS CUSTOMER_ID_LENGTH application parameter each
 			' time the schema is built. CInt throws if that value is not numeric.
@@ -231,14 +231,14 @@ Public Class CustomerVolunteerEvaluations
 			.Name = "SubCustomerId"
 			.ColumnName = "SUB_CUSTOMER_ID"
 			.Type = GetType(Integer)
-			 .PropertyType = PropertyTypeEnum.PersistentProperty
+			 .PropertyType = PropertyTypeEnum.Value
 			.Caption = "Sub Customer Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = 0
 			' Sub customer ids run from -999 to 999, and a new record starts at 0.
 			.MinValue = - 999
@@ -251,13 +251,13 @@ Public Class CustomerVolunteerEvaluations
 			.Name = "EvaluationDate"
 			.ColumnName = "EVALUATION_DATE"
 			.Type = GetType(Date)
-			 .PropertyType = PropertyTypeEnum.PersistentProperty
+			 .PropertyType = PropertyTypeEnum.Value
 			.Caption = "Evaluation Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 		End With
 		enumSchema.Add(EvaluationDate)
 
@@ -266,13 +266,13 @@ Public Class CustomerVolunteerEvaluations
 			.Name = "EvaluatedByUserId"
 			.ColumnName = "EVALUATED_BY_USER_ID"
 			.Type = GetType(String)
-			 .PropertyType = PropertyTypeEnum.PersistentProperty
+			 .PropertyType = PropertyTypeEnum.Value
 			.Caption = "Assigned To"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
 		End With
@@ -283,13 +283,13 @@ Public Class CustomerVolunteerEvaluations
 			.Name = "EvaluationPeriodBeginDate"
 			.ColumnName = "EVALUATION_PERIOD_BEGIN_DATE"
 			.Type = GetType(Date)
-			 .PropertyType = PropertyTypeEnum.PersistentProperty
+			 .PropertyType = PropertyTypeEnum.Value
 			.Caption = "Evaluation Period Begin Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 		End With
 		enumSchema.Add(EvaluationPeriodBeginDate)
 
@@ -298,13 +298,13 @@ Public Class CustomerVolunteerEvaluations
 			.Name = "EvaluationPeriodEndDate"
 			.ColumnName = "EVALUATION_PERIOD_END_DATE"
 			.Type = GetType(Date)
-			 .PropertyType = PropertyTypeEnum.PersistentProperty
+			 .PropertyType = PropertyTypeEnum.Value
 			.Caption = "Evaluation Period End Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 		End With
 		enumSchema.Add(EvaluationPeriodEndDate)
 
@@ -313,13 +313,13 @@ Public Class CustomerVolunteerEvaluations
 			.Name = "EvaluationComments"
 			.ColumnName = "EVALUATION_COMMENTS"
 			.Type = GetType(String)
-			 .PropertyType = PropertyTypeEnum.PersistentProperty
+			 .PropertyType = PropertyTypeEnum.Value
 			.Caption = "Comments"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "COMMENTS_LONG"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 2000
 		End With
@@ -330,14 +330,14 @@ Public Class CustomerVolunteerEvaluations
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			 .PropertyType = PropertyTypeEnum.PersistentProperty
+			 .PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added By"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
 		End With
@@ -348,14 +348,14 @@ Public Class CustomerVolunteerEvaluations
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(Date)
-			 .PropertyType = PropertyTypeEnum.PersistentProperty
+			 .PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added On"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = [Global].App.ServerDateTime
 		End With
 		enumSchema.Add(AddedOn)
@@ -365,13 +365,13 @@ Public Class CustomerVolunteerEvaluations
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			 .PropertyType = PropertyTypeEnum.PersistentProperty
+			 .PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
 		End With
@@ -382,13 +382,13 @@ Public Class CustomerVolunteerEvaluations
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(Date)
-			 .PropertyType = PropertyTypeEnum.PersistentProperty
+			 .PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 		End With
 		enumSchema.Add(ChangedOn)
 
@@ -397,14 +397,14 @@ Public Class CustomerVolunteerEvaluations
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
-			 .PropertyType = PropertyTypeEnum.PersistentProperty
+			 .PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = 0
 			' The concurrency id starts at 0 and is allowed to be negative, within twelve digits
 			' either way.
@@ -426,7 +426,7 @@ Public Class CustomerVolunteerEvaluations
 			.IsValueType = True
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			' These parameters restrict the code lookup to the VOL subsystem and the
 			' EVALUATION_SCORE type.
 			.Parameters.Add(New codeParameter("Subsystem", "VOL", False))
@@ -441,14 +441,14 @@ Public Class CustomerVolunteerEvaluations
 			.Type = GetType(PersonaSecurityUser)
 			 .PropertyType = PropertyTypeEnum.List
 			.IsValueType = False
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 			.Relationship.TargetCollectionInterface = GetType(PersonaSecurityUsers)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
 			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToOne
 			' The link matches EvaluatedByUserId to UserId. With DoNotPropogate, a value is not
 			' copied from one side of the link to the other.
-			.Relationship.Add(New RelationshipPair("EvaluatedByUserId", "UserId", True, ValuePropogationFlags.DoNotPropogate))
+			.Relationship.Add(New RelationshipPair("EvaluatedByUserId", "UserId", True, ValuePropogationFlags.DoNotCopy))
 		End With
 		enumSchema.Add(EvaluatorInfo)
 		' The schema is registered only after every property and the relationship have been added.

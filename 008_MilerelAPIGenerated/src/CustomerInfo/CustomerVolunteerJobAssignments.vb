@@ -42,7 +42,7 @@ Namespace CustomerInfo
             ' A name passed to the (Name, ParentObject) constructor is kept. Only an empty name
             ' falls back to the class name.
             If Name.Length = 0 Then Name = "CustomerVolunteerJobAssignments"
-            MilerelNamespace = NamespaceEnum.Customer_Information_Management
+            MilerelNamespace = NamespaceEnum.CustomerInfo
             ' InitializeSchema reads _List.FullName for the default schema name, so _List must be
             ' set before the schema is built.
             _List = GetType(CustomerVolunteerJobAssignments)
@@ -257,7 +257,7 @@ Namespace CustomerInfo
                 .Name = "VolCustomerJobAssignmentId" ' a.k.a VolCustomerJobAssignmentId
                 .ColumnName = "VOL_CUSTOMER_JOB_ASSIGNMENT_ID" ' a.k.a. VolCustomerJobAssignmentId
                 .Type = GetType(System.Int64) ' a.k.a Int64 (long)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Vol Customer Job Assignment Id" ' ID is a reserved word and is spaced in caption. If additional ID occurs at end of string it will not be spaced
                 .IsAutoNumbered = True
                 .IsValueType = True
@@ -267,7 +267,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = True
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The range -999999999999 to 999999999999 allows at most 12 digits, which is well
                 ' inside Int64.
                 .MinValue = -999999999999
@@ -281,14 +281,14 @@ Namespace CustomerInfo
                 .Name = "OrganizationId" ' a.k.a OrganizationId
                 .ColumnName = "ORG_ID" ' a.k.a. OrganizationId
                 .Type = GetType(System.String) ' a.k.a String (string)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id" ' ID is a reserved word and is spaced in caption. If additional ID occurs at end of string it will not be spaced
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Organization and unit ids are required yet allow a zero MinLength, so an empty
                 ' string meets the length rule. They allow at most 8 characters.
                 .MinLength = 0
@@ -302,14 +302,14 @@ Namespace CustomerInfo
                 .Name = "OrganizationUnitId" ' a.k.a OrganizationUnitId
                 .ColumnName = "ORG_UNIT_ID" ' a.k.a. OrganizationUnitId
                 .Type = GetType(System.String) ' a.k.a String (string)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id" ' ID is a reserved word and is spaced in caption. If additional ID occurs at end of string it will not be spaced
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -321,14 +321,14 @@ Namespace CustomerInfo
                 .Name = "VolEventId" ' a.k.a VolEventId
                 .ColumnName = "VOL_EVENT_ID" ' a.k.a. VolEventId
                 .Type = GetType(System.Int64) ' a.k.a Int64 (long)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Vol Event Id" ' ID is a reserved word and is spaced in caption. If additional ID occurs at end of string it will not be spaced
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
             End With
@@ -340,7 +340,7 @@ Namespace CustomerInfo
                 .Name = "JobCode" ' a.k.a JobCode
                 .ColumnName = "JOB_CODE" ' a.k.a. JobCode
                 .Type = GetType(System.String) ' a.k.a String (string)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Job"
                 .IsValueType = True
                 .IsRequired = True
@@ -350,7 +350,7 @@ Namespace CustomerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             newSchema.Add(jobCode)
 #End Region
@@ -360,14 +360,14 @@ Namespace CustomerInfo
                 .Name = "MasterCustomerId" ' a.k.a MasterCustomerId
                 .ColumnName = "MASTER_CUSTOMER_ID" ' a.k.a. MasterCustomerId
                 .Type = GetType(System.String) ' a.k.a String (string)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Customer Id" ' ID is a reserved word and is spaced in caption. If additional ID occurs at end of string it will not be spaced
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' The maximum length is not fixed. It is read from the CUS application parameter
                 ' CUSTOMER_ID_LENGTH each time the schema is built. That parameter must be
@@ -382,14 +382,14 @@ Namespace CustomerInfo
                 .Name = "SubCustomerId" ' a.k.a SubCustomerId
                 .ColumnName = "SUB_CUSTOMER_ID" ' a.k.a. SubCustomerId
                 .Type = GetType(System.Int32) ' a.k.a Int32 (Integer)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id" ' ID is a reserved word and is spaced in caption. If additional ID occurs at end of string it will not be spaced
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' SubCustomerId is limited to three digits either way, -999 to 999. It pairs with
                 ' MasterCustomerId to identify the customer, as the CustomerInfo relationship
                 ' shows.
@@ -404,14 +404,14 @@ Namespace CustomerInfo
                 .Name = "AssignmentStatusDate" ' a.k.a AssignmentStatusDate
                 .ColumnName = "ASSIGNMENT_STATUS_DATE" ' a.k.a. AssignmentStatusDate
                 .Type = GetType(System.DateTime) ' a.k.a DateTime (DateTime)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Assignment Status Date"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             newSchema.Add(assignmentStatusDate)
 #End Region
@@ -421,13 +421,13 @@ Namespace CustomerInfo
                 .Name = "FulfillingJobPercentage" ' a.k.a FulfillingJobPercentage
                 .ColumnName = "FULFILLING_JOB_PERCENTAGE" ' a.k.a. FulfillingJobPercentage
                 .Type = GetType(System.Decimal) ' a.k.a Decimal (decimal)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Job Fulfillment"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PERCENTAGE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The default of 100 lies inside the 0 to 100 range, so a new assignment counts as
                 ' fully fulfilling the job unless changed.
                 .DefaultValue = 100
@@ -442,13 +442,13 @@ Namespace CustomerInfo
                 .Name = "JobScheduleId" ' a.k.a JobScheduleId
                 .ColumnName = "JOB_SCHEDULE_ID" ' a.k.a. JobScheduleId
                 .Type = GetType(System.Int64) ' a.k.a Int64 (long)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Job Schedule Id" ' ID is a reserved word and is spaced in caption. If additional ID occurs at end of string it will not be spaced
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
             End With
@@ -460,13 +460,13 @@ Namespace CustomerInfo
                 .Name = "JobAssignmentComments" ' a.k.a JobAssignmentComments
                 .ColumnName = "JOB_ASSIGNMENT_COMMENTS" ' a.k.a. JobAssignmentComments
                 .Type = GetType(System.String) ' a.k.a String (string)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Job Assignment Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_MEDIUM"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' Both comment fields allow up to 255 characters and may be empty.
                 .MaxLength = 255
@@ -479,13 +479,13 @@ Namespace CustomerInfo
                 .Name = "EvaluationComments" ' a.k.a EvaluationComments
                 .ColumnName = "EVALUATION_COMMENTS" ' a.k.a. EvaluationComments
                 .Type = GetType(System.String) ' a.k.a String (string)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Evaluation Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_MEDIUM"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 255
             End With
@@ -497,13 +497,13 @@ Namespace CustomerInfo
                 .Name = "MondayFlag" ' a.k.a MondayFlag
                 .ColumnName = "MONDAY_FLAG" ' a.k.a. MondayFlag
                 .Type = GetType(System.Boolean) ' a.k.a Boolean (bool)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Mon"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' All seven weekday flags default to False, so a new assignment marks no available
                 ' day until one is set.
                 .DefaultValue = False
@@ -516,13 +516,13 @@ Namespace CustomerInfo
                 .Name = "TuesdayFlag" ' a.k.a TuesdayFlag
                 .ColumnName = "TUESDAY_FLAG" ' a.k.a. TuesdayFlag
                 .Type = GetType(System.Boolean) ' a.k.a Boolean (bool)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Tue"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             newSchema.Add(tuesdayFlag)
@@ -533,13 +533,13 @@ Namespace CustomerInfo
                 .Name = "WednesdayFlag" ' a.k.a WednesdayFlag
                 .ColumnName = "WEDNESDAY_FLAG" ' a.k.a. WednesdayFlag
                 .Type = GetType(System.Boolean) ' a.k.a Boolean (bool)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Wed"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             newSchema.Add(wednesdayFlag)
@@ -550,13 +550,13 @@ Namespace CustomerInfo
                 .Name = "ThursdayFlag" ' a.k.a ThursdayFlag
                 .ColumnName = "THURSDAY_FLAG" ' a.k.a. ThursdayFlag
                 .Type = GetType(System.Boolean) ' a.k.a Boolean (bool)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Thu"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             newSchema.Add(thursdayFlag)
@@ -567,13 +567,13 @@ Namespace CustomerInfo
                 .Name = "FridayFlag" ' a.k.a FridayFlag
                 .ColumnName = "FRIDAY_FLAG" ' a.k.a. FridayFlag
                 .Type = GetType(System.Boolean) ' a.k.a Boolean (bool)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fri"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             newSchema.Add(fridayFlag)
@@ -584,13 +584,13 @@ Namespace CustomerInfo
                 .Name = "SaturdayFlag" ' a.k.a SaturdayFlag
                 .ColumnName = "SATURDAY_FLAG" ' a.k.a. SaturdayFlag
                 .Type = GetType(System.Boolean) ' a.k.a Boolean (bool)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sat"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             newSchema.Add(saturdayFlag)
@@ -601,13 +601,13 @@ Namespace CustomerInfo
                 .Name = "SundayFlag" ' a.k.a SundayFlag
                 .ColumnName = "SUNDAY_FLAG" ' a.k.a. SundayFlag
                 .Type = GetType(System.Boolean) ' a.k.a Boolean (bool)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sun"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             newSchema.Add(sundayFlag)
@@ -618,14 +618,14 @@ Namespace CustomerInfo
                 .Name = "AddedBy" ' a.k.a AddedBy
                 .ColumnName = "ADDOPER" ' a.k.a. AddedBy
                 .Type = GetType(System.String) ' a.k.a String (string)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' Audit user ids allow up to 20 characters. AddedBy is required; ChangedBy is not.
                 .MaxLength = 20
@@ -638,14 +638,14 @@ Namespace CustomerInfo
                 .Name = "AddedOn" ' a.k.a AddedOn
                 .ColumnName = "ADDDATE" ' a.k.a. AddedOn
                 .Type = GetType(System.DateTime) ' a.k.a DateTime (DateTime)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' ServerDateTime is read once, when this line runs during schema build. The
                 ' default is therefore the server time at that moment, not at each record's
                 ' creation, unless the value is set elsewhere.
@@ -659,13 +659,13 @@ Namespace CustomerInfo
                 .Name = "ChangedBy" ' a.k.a ChangedBy
                 .ColumnName = "MODOPER" ' a.k.a. ChangedBy
                 .Type = GetType(System.String) ' a.k.a String (string)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -677,13 +677,13 @@ Namespace CustomerInfo
                 .Name = "ChangedOn" ' a.k.a ChangedOn
                 .ColumnName = "MODDATE" ' a.k.a. ChangedOn
                 .Type = GetType(System.DateTime) ' a.k.a DateTime (DateTime)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             newSchema.Add(changedOn)
 #End Region
@@ -693,14 +693,14 @@ Namespace CustomerInfo
                 .Name = "ConcurrencyId" ' a.k.a ConcurrencyId
                 .ColumnName = "CONCURRENCY_ID" ' a.k.a. ConcurrencyId
                 .Type = GetType(System.Int64) ' a.k.a Int64 (long)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' ConcurrencyId is required and starts at 0, and it is checked against the same
                 ' 12-digit range as the ids.
                 .DefaultValue = 0
@@ -715,14 +715,14 @@ Namespace CustomerInfo
                 .Name = "VolunteerEventJobId" ' a.k.a VolunteerEventJobId
                 .ColumnName = "VOL_EVENT_JOB_ID" ' a.k.a. VolunteerEventJobId
                 .Type = GetType(System.Int64) ' a.k.a Int64 (long)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Volunteer Event Job Id" ' ID is a reserved word and is spaced in caption. If additional ID occurs at end of string it will not be spaced
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
                 ' Unlike the other numeric ids, VolunteerEventJobId sets no MinValue or MaxValue.
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             newSchema.Add(volunteerEventJobId)
 #End Region
@@ -732,13 +732,13 @@ Namespace CustomerInfo
                 .Name = "EmployerMasterCustomerId" ' a.k.a EmployerMasterCustomerId
                 .ColumnName = "EMPLOYER_MASTER_CUSTOMER_ID" ' a.k.a. EmployerMasterCustomerId
                 .Type = GetType(System.String) ' a.k.a String (string)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Employer Master Customer Id" ' ID is a reserved word and is spaced in caption. If additional ID occurs at end of string it will not be spaced
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The employer customer id is optional and takes its maximum length from the same
                 ' CUSTOMER_ID_LENGTH parameter as MasterCustomerId.
                 .MaxLength = GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue
@@ -751,13 +751,13 @@ Namespace CustomerInfo
                 .Name = "EmployerSubCustomerId" ' a.k.a EmployerSubCustomerId
                 .ColumnName = "EMPLOYER_SUB_CUSTOMER_ID" ' a.k.a. EmployerSubCustomerId
                 .Type = GetType(System.Int32) ' a.k.a Int32 (Integer)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Employer Sub Customer Id" ' ID is a reserved word and is spaced in caption. If additional ID occurs at end of string it will not be spaced
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Only an upper bound of 999 is set for the employer sub id.
                 .MaxValue = 999
             End With
@@ -779,7 +779,7 @@ Namespace CustomerInfo
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The status code is narrowed by both Subsystem VOL and Type ASSIGNMENT_STATUS. It
                 ' is also the only required code of the three.
                 .Parameters.Add(New CodeParameter("Subsystem", "VOL", False))
@@ -800,7 +800,7 @@ Namespace CustomerInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The score lookups are narrowed by Type only, with no Subsystem parameter.
                 .Parameters.Add(New CodeParameter("Type", "ATTENDANCE_SCORE", False))
             End With
@@ -819,7 +819,7 @@ Namespace CustomerInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Type", "JOB_PERFORMANCE_SCORE", False))
             End With
             newSchema.Add(jobPerformanceScoreCode)
@@ -833,10 +833,10 @@ Namespace CustomerInfo
                 'The property name and column name cannot be identical for Dynamic Property.
                 .Type = GetType(System.String) ' a.k.a String (string)
                 'For Dynamic Property, the property type will always be 0; and, the property ColumnName is always null.
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Assignment Status Date"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             newSchema.Add(assignmentStatusDateString)
 #End Region
@@ -848,10 +848,10 @@ Namespace CustomerInfo
                 'The property name and column name cannot be identical for Dynamic Property.
                 .Type = GetType(System.String) ' a.k.a String (string)
                 'For Dynamic Property, the property type will always be 0; and, the property ColumnName is always null.
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer Label Name"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             newSchema.Add(customerLabelName)
 #End Region
@@ -866,11 +866,11 @@ Namespace CustomerInfo
                 .PropertyType = PropertyTypeEnum.List
                 .Caption = "Customer Information"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.Association
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' The customer is matched on both SubCustomerId and MasterCustomerId. Both pairs
                 ' use the same propagation flag value, so the two keys are handled alike. Changing
                 ' one pair without the other would break the match.

@@ -174,7 +174,7 @@ Public Class CustomerVolunteerQualifActivities
     Dim propCustomerVolunteerQualifActivityId As New LongValuePropertyInfo With {.Name = "CustomerVolunteerQualifActivityId",
                                                                                  .ColumnName = "CUS_VOLUNTEER_QUALIF_ACTIVITY_ID",
                                                                                  .Type = GetType(Long),
-                                                                                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal,
+                                                                                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
                                                                                  .Caption = "Customer Volunteer Qualif Activity Id",
                                                                                  .IsAutoNumbered = True,
                                                                                  .IsValueType = True,
@@ -183,7 +183,7 @@ Public Class CustomerVolunteerQualifActivities
                                                                                  .IsNumberGeneratedUpfront = True,
                                                                                  .Unicode = False,
                                                                                  .TypeRef = "NUMERIC_ID",
-                                                                                 .AccessModifier = AccessModifiers.Internal,
+                                                                                 .AccessModifier = AccessModifiers.Public,
                                                                                  .MinValue = -999999999999,
                                                                                  .MaxValue = 999999999999}
     s.Add(propCustomerVolunteerQualifActivityId)
@@ -193,14 +193,14 @@ Public Class CustomerVolunteerQualifActivities
       .Name = "OrganizationId"
       .ColumnName = "ORG_ID"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Organization Id"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "ORG"
-      .AccessModifier = AccessModifiers.Internal
+      .AccessModifier = AccessModifiers.Public
       .MinLength = 0
       ' The length is limited to 8 characters. OrganizationUnitId below has the same limit.
       .MaxLength = 8
@@ -212,14 +212,14 @@ Public Class CustomerVolunteerQualifActivities
       .Name = "OrganizationUnitId"
       .ColumnName = "ORG_UNIT_ID"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Organization Unit Id"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "ORG"
-      .AccessModifier = AccessModifiers.Internal
+      .AccessModifier = AccessModifiers.Public
       .MinLength = 0
       .MaxLength = 8
     End With
@@ -230,14 +230,14 @@ Public Class CustomerVolunteerQualifActivities
       .Name = "MasterCustomerId"
       .ColumnName = "MASTER_CUSTOMER_ID"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Master Customer Id"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "CUSTOMER_ID"
-      .AccessModifier = AccessModifiers.Internal
+      .AccessModifier = AccessModifiers.Public
       .MinLength = 0
       ' The maximum length comes from the CUS CUSTOMER_ID_LENGTH application parameter, read once
       ' while the schema is built. A later change to that parameter does not affect a schema
@@ -251,14 +251,14 @@ Public Class CustomerVolunteerQualifActivities
       .Name = "SubCustomerId"
       .ColumnName = "SUB_CUSTOMER_ID"
       .Type = GetType(Integer)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Sub Customer Id"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "SUB_SEQUENCE"
-      .AccessModifier = AccessModifiers.Internal
+      .AccessModifier = AccessModifiers.Public
       .DefaultValue = 0
       ' The allowed range is -999 to 999, and the default is 0.
       .MinValue = -999
@@ -271,14 +271,14 @@ Public Class CustomerVolunteerQualifActivities
       .Name = "QualificationStatusDate"
       .ColumnName = "QUALIF_STATUS_DATE"
       .Type = GetType(DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Status Date"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = AccessModifiers.Internal
+      .AccessModifier = AccessModifiers.Public
       
     End With
     s.Add(propQualificationStatusDate) 
@@ -288,14 +288,14 @@ Public Class CustomerVolunteerQualifActivities
       .Name = "EffectiveDate"
       .ColumnName = "EFFECTIVE_DATE"
       .Type = GetType(DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Effective Date"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = AccessModifiers.Internal
+      .AccessModifier = AccessModifiers.Public
       
     End With
     s.Add(propEffectiveDate) 
@@ -305,13 +305,13 @@ Public Class CustomerVolunteerQualifActivities
       .Name = "EndDate"
       .ColumnName = "END_DATE"
       .Type = GetType(DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "End Date"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = AccessModifiers.Internal
+      .AccessModifier = AccessModifiers.Public
       
     End With
     s.Add(propEndDate) 
@@ -321,13 +321,13 @@ Public Class CustomerVolunteerQualifActivities
       .Name = "Comments"
       .ColumnName = "COMMENTS"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Comments"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "COMMENTS_MEDIUM"
-      .AccessModifier = AccessModifiers.Internal
+      .AccessModifier = AccessModifiers.Public
       .MinLength = 0
       ' Text longer than 255 characters is outside the declared range.
       .MaxLength = 255
@@ -339,14 +339,14 @@ Public Class CustomerVolunteerQualifActivities
       .Name = "AddedBy"
       .ColumnName = "ADDOPER"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Added By"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "USER_ID"
-      .AccessModifier = AccessModifiers.Internal
+      .AccessModifier = AccessModifiers.Public
       .MinLength = 0
       ' The length is limited to 20 characters. The same limit applies to the other USER_ID
       ' columns, ChangedBy and AssignedToUserId.
@@ -359,14 +359,14 @@ Public Class CustomerVolunteerQualifActivities
       .Name = "AddedOn"
       .ColumnName = "ADDDATE"
       .Type = GetType(DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Added On"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = AccessModifiers.Internal
+      .AccessModifier = AccessModifiers.Public
       ' Global.App.ServerDateTime is read once here, when the schema is built, and the result is
       ' stored as the default.
       .DefaultValue = [Global].App.ServerDateTime
@@ -378,13 +378,13 @@ Public Class CustomerVolunteerQualifActivities
       .Name = "ChangedBy"
       .ColumnName = "MODOPER"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Changed By"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "USER_ID"
-      .AccessModifier = AccessModifiers.Internal
+      .AccessModifier = AccessModifiers.Public
       .MinLength = 0
       .MaxLength = 20
     End With
@@ -395,13 +395,13 @@ Public Class CustomerVolunteerQualifActivities
       .Name = "ChangedOn"
       .ColumnName = "MODDATE"
       .Type = GetType(DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Changed On"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = AccessModifiers.Internal
+      .AccessModifier = AccessModifiers.Public
       
     End With
     s.Add(propChangedOn) 
@@ -411,14 +411,14 @@ Public Class CustomerVolunteerQualifActivities
       .Name = "ConcurrencyId"
       .ColumnName = "CONCURRENCY_ID"
       .Type = GetType(Long)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Concurrency Id"
       .IsValueType = True
       .IsRequired = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "CONCURRENCY_ID"
-      .AccessModifier = AccessModifiers.Internal
+      .AccessModifier = AccessModifiers.Public
       ' This column is required and starts at 0 when no value is given. It shares the twelve-digit
       ' range of the key.
       .DefaultValue = 0
@@ -432,13 +432,13 @@ Public Class CustomerVolunteerQualifActivities
       .Name = "QualificationActivityDescription"
       .ColumnName = "QUALIFICATION_ACTIVITY_DESCR"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Activity Description"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "LONG_DESCRIPTION"
-      .AccessModifier = AccessModifiers.Internal
+      .AccessModifier = AccessModifiers.Public
       .MaxLength = 255
     End With
     s.Add(propQualificationActivityDescription)
@@ -448,13 +448,13 @@ Public Class CustomerVolunteerQualifActivities
       .Name = "QualificationActivityDate"
       .ColumnName = "QUALIFICATION_ACTIVITY_DATE"
       .Type = GetType(DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Activity Date"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = AccessModifiers.Internal
+      .AccessModifier = AccessModifiers.Public
     End With
     s.Add(propQualificationActivityDate) 
 
@@ -463,13 +463,13 @@ Public Class CustomerVolunteerQualifActivities
       .Name = "AssignedToUserId"
       .ColumnName = "ASSIGNED_TO_USER_ID"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Assigned To"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "USER_ID"
-      .AccessModifier = AccessModifiers.Internal
+      .AccessModifier = AccessModifiers.Public
       .MaxLength = 20
     End With
     s.Add(propAssignedToUserId)
@@ -485,7 +485,7 @@ Public Class CustomerVolunteerQualifActivities
                                                                 .IsRequired = True,
                                                                 .Unicode = False,
                                                                 .TypeRef = "CODE_CODE",
-                                                                .AccessModifier = AccessModifiers.Internal}
+                                                                .AccessModifier = AccessModifiers.Public}
     ' The qualification type codes are looked up in the VOL subsystem under QUALIFICATION_TYPE.
     With propQualificationTypeCode.Parameters
       .Add(New CodeParameter("Subsystem", "VOL", False))
@@ -504,7 +504,7 @@ Public Class CustomerVolunteerQualifActivities
                                                                    .IsRequired = True,
                                                                    .Unicode = False,
                                                                    .TypeRef = "CODE_CODE",
-                                                                   .AccessModifier = AccessModifiers.Internal}
+                                                                   .AccessModifier = AccessModifiers.Public}
     s.Add(propQualificationTypeSubcode)
 
     Dim propQualificationLevelCode As New CodePropertyInfo With {.LookupType = LookupConfigType.AppCodeLookup,
@@ -517,7 +517,7 @@ Public Class CustomerVolunteerQualifActivities
                                                                  .IsValueType = True,
                                                                  .Unicode = False,
                                                                  .TypeRef = "CODE_CODE",
-                                                                 .AccessModifier = AccessModifiers.Internal}
+                                                                 .AccessModifier = AccessModifiers.Public}
     With propQualificationLevelCode.Parameters
       .Add(New CodeParameter("Subsystem", "VOL", False))
       .Add(New CodeParameter("Type", "QUALIFICATION_LEVEL", False))
@@ -535,7 +535,7 @@ Public Class CustomerVolunteerQualifActivities
                                                                   .IsRequired = True,
                                                                   .Unicode = False,
                                                                   .TypeRef = "CODE_CODE",
-                                                                  .AccessModifier = AccessModifiers.Internal}
+                                                                  .AccessModifier = AccessModifiers.Public}
     With propQualificationStatusCode.Parameters
       .Add(New CodeParameter("Subsystem", "VOL", False))
       .Add(New CodeParameter("Type", "QUALIFICATION_STATUS", False))
@@ -552,7 +552,7 @@ Public Class CustomerVolunteerQualifActivities
                                                              .IsValueType = True,
                                                              .Unicode = False,
                                                              .TypeRef = "CODE_CODE",
-                                                             .AccessModifier = AccessModifiers.Internal}
+                                                             .AccessModifier = AccessModifiers.Public}
     With propCreationSourceCode.Parameters
       .Add(New CodeParameter("Subsystem", "VOL", False))
       .Add(New CodeParameter("Type", "CREATION_SOURCE", False))
@@ -569,7 +569,7 @@ Public Class CustomerVolunteerQualifActivities
                                                                     .IsValueType = True,
                                                                     .Unicode = False,
                                                                     .TypeRef = "CODE_CODE",
-                                                                    .AccessModifier = AccessModifiers.Internal}
+                                                                    .AccessModifier = AccessModifiers.Public}
     With propQualificationActivityCode.Parameters
       .Add(New CodeParameter("Subsystem", "VOL", False))
       .Add(New CodeParameter("Type", "QUALIFICATION_ACTIVITY", False))
@@ -586,7 +586,7 @@ Public Class CustomerVolunteerQualifActivities
                                                                        .IsValueType = True,
                                                                        .Unicode = False,
                                                                        .TypeRef = "CODE_CODE",
-                                                                       .AccessModifier = AccessModifiers.Internal}
+                                                                       .AccessModifier = AccessModifiers.Public}
     With propQualificationActivitySubcode.Parameters
       ' This parameter is flagged True and names the QualificationActivityCode property, while the
       ' others carry literal values flagged False. The sub-activity choices therefore follow the
@@ -599,10 +599,10 @@ Public Class CustomerVolunteerQualifActivities
 
     Dim propAssignedUserInfo As New ListPropertyInfo() With {.Name = "AssignedUserInfo",
                                                                .Type = GetType(PersonaSecurityInfo.PersonaSecurityUser),
-                                                               .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Member,
+                                                               .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List,
                                                                .Caption = "AssignedUserInfo",
                                                                .IsValueType = False,
-                                                               .AccessModifier = AccessModifiers.Internal}
+                                                               .AccessModifier = AccessModifiers.Public}
     With propAssignedUserInfo.Relationship
       .TargetCollectionInterface = GetType(PersonaSecurityInfo.PersonaSecurityUsers)
       .MinOccurs = 0
@@ -610,7 +610,7 @@ Public Class CustomerVolunteerQualifActivities
       .RelationshipType = RelationshipTypeEnum.OneToMany
        ' The record's AssignedToUserId is paired with UserId on the user, and the pairing carries
        ' the key. MinOccurs 0 and MaxOccurs 1 allow at most one assigned user per record, or none.
-       .Add(New RelationshipPair("AssignedToUserId", "UserId", True, ValuePropogationFlags.Key))
+       .Add(New RelationshipPair("AssignedToUserId", "UserId", True, ValuePropogationFlags.Copy))
     End With
     s.Add(propAssignedUserInfo)
 

@@ -202,7 +202,7 @@ Public Class CustomerVolunteerReferences
             .Name = "CustomerVolunteerReferenceId"
             .ColumnName = "CUS_VOLUNTEER_REFERENCE_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Customer Volunteer Reference Id"
             .IsAutoNumbered = True
             .IsValueType = True
@@ -224,7 +224,7 @@ Public Class CustomerVolunteerReferences
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization Id"
             .IsValueType = True
             .IsRequired = True
@@ -245,7 +245,7 @@ Public Class CustomerVolunteerReferences
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .IsRequired = True
@@ -264,7 +264,7 @@ Public Class CustomerVolunteerReferences
             .Name = "MasterCustomerId"
             .ColumnName = "MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Master Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -287,7 +287,7 @@ Public Class CustomerVolunteerReferences
             .Name = "SubCustomerId"
             .ColumnName = "SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -308,7 +308,7 @@ Public Class CustomerVolunteerReferences
             .Name = "ReferenceMasterCustomerId"
             .ColumnName = "REFERENCE_MAST_CUST_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Reference Master Customer Id"
             .IsValueType = True
             ' Once a row is saved, the referenced customer cannot be changed on update. Unlike the
@@ -329,7 +329,7 @@ Public Class CustomerVolunteerReferences
             .Name = "ReferenceSubCustomerId"
             .ColumnName = "REFERENCE_SUB_CUST_ID"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Reference Sub Customer Id"
             .IsValueType = True
             .IsReadOnly.OnUpdate = True
@@ -349,7 +349,7 @@ Public Class CustomerVolunteerReferences
             .Name = "ReferenceLabelName"
             .ColumnName = "REFERENCE_LABEL_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Reference Label Name"
             .IsValueType = True
             ' Each reference must carry a label name of up to 80 characters.
@@ -369,7 +369,7 @@ Public Class CustomerVolunteerReferences
             .Name = "ReferencePrimaryPhone"
             .ColumnName = "REFERENCE_PRIMARY_PHONE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Primary Phone"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -387,7 +387,7 @@ Public Class CustomerVolunteerReferences
             .Name = "ReferencePrimaryEmailAddress"
             .ColumnName = "REFERENCE_PRIMARY_EMAIL_ADDRESS"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Primary Email"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -405,7 +405,7 @@ Public Class CustomerVolunteerReferences
             .Name = "Comments"
             .ColumnName = "COMMENTS"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Comments"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -423,7 +423,7 @@ Public Class CustomerVolunteerReferences
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsRequired = True
@@ -442,7 +442,7 @@ Public Class CustomerVolunteerReferences
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True
@@ -462,7 +462,7 @@ Public Class CustomerVolunteerReferences
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsRequired = True
@@ -481,7 +481,7 @@ Public Class CustomerVolunteerReferences
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -498,7 +498,7 @@ Public Class CustomerVolunteerReferences
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsRequired = True
@@ -520,7 +520,7 @@ Public Class CustomerVolunteerReferences
             .Name = "ReferenceReceivedDate"
             .ColumnName = "REFERENCE_RECEIVED_DATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Reference Received Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -536,7 +536,7 @@ Public Class CustomerVolunteerReferences
             .Name = "ReferenceContactDate"
             .ColumnName = "REFERENCE_CONTACT_DATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Reference Contact Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -552,7 +552,7 @@ Public Class CustomerVolunteerReferences
             .Name = "ReferenceStatusDate"
             .ColumnName = "REFERENCE_STATUS_DATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Reference Status Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -568,7 +568,7 @@ Public Class CustomerVolunteerReferences
             .Name = "AssignedToUserId"
             .ColumnName = "ASSIGNED_TO_USER_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DatabaseValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Assigned To:"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -590,7 +590,7 @@ Public Class CustomerVolunteerReferences
             .Name = "ContactMethodCode"
             .ColumnName = "CONTACT_METHOD_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Contact Method"
             .IsValueType = True
             .Unicode = False
@@ -607,7 +607,7 @@ Public Class CustomerVolunteerReferences
             .Name = "ReferenceStatusCode"
             .ColumnName = "REFERENCE_STATUS_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Reference Status"
             .IsValueType = True
             .Unicode = False
@@ -627,7 +627,7 @@ Public Class CustomerVolunteerReferences
             ' The target type is the PersonaSecurityUser item, and the target collection is
             ' PersonaSecurityUsers.
             .Type = GetType(API.Generated.PersonaSecurityInfo.PersonaSecurityUser)
-            .PropertyType = PropertyTypeEnum.ListObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Assigned User Info"
             .IsValueType = False
             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
@@ -636,8 +636,8 @@ Public Class CustomerVolunteerReferences
             .Relationship.TargetCollectionInterface = GetType(API.Generated.PersonaSecurityInfo.PersonaSecurityUsers)
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 1
-            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ManyToOne
-            .Relationship.Add(New RelationshipPair("AssignedToUserId", "UserId", True, ValuePropogationFlags.Both))
+            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+            .Relationship.Add(New RelationshipPair("AssignedToUserId", "UserId", True, ValuePropogationFlags.Copy))
         End With
         sch.Add(nameAssignedUserInfo)
 
@@ -647,18 +647,18 @@ Public Class CustomerVolunteerReferences
             .Name = "ReferenceCustomerInfo"
             ' The target type is Customer, and the target collection is Customers.
             .Type = GetType(Customer)
-            .PropertyType = PropertyTypeEnum.ListObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "ReferenceCustomer"
             .IsValueType = False
             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Relationship.TargetCollectionInterface = GetType(Customers)
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 1
-            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ManyToOne
+            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
             ' The referenced customer is matched on both master and sub id. Both pairs are needed
             ' to identify one customer.
-            .Relationship.Add(New RelationshipPair("ReferenceSubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Both))
-            .Relationship.Add(New RelationshipPair("ReferenceMasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Both))
+            .Relationship.Add(New RelationshipPair("ReferenceSubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
+            .Relationship.Add(New RelationshipPair("ReferenceMasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
         End With
         sch.Add(nameReferenceCustomerInfo)
 

@@ -165,7 +165,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsNumberGeneratedUpfront = True
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Allows up to twelve digits either way, from -999,999,999,999 to 999,999,999,999.
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
@@ -186,7 +186,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -204,7 +204,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -222,7 +222,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' The maximum length is read from the cached CUS application parameter
                 ' CUSTOMER_ID_LENGTH each time the schema is built, so it follows configuration
@@ -244,7 +244,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = CInt(0)
             ' Sub customer ids default to 0 and must lie between -999 and 999.
             .MinValue = CLng(-999)
@@ -264,7 +264,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objServiceStartDatePropertyInfo)
 
@@ -281,7 +281,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objServiceEndDatePropertyInfo)
 
@@ -297,7 +297,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_MEDIUM"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 255
             End With
@@ -315,7 +315,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -333,7 +333,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The server date and time is read once here, when the schema is built, so this
                 ' default is fixed at that moment.
                 .DefaultValue = [Global].App.ServerDateTime
@@ -353,7 +353,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -370,7 +370,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objChangedOnPropertyInfo)
 
@@ -386,7 +386,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = CInt(0)
             .MinValue = CLng(-999999999999)
             .MaxValue = CLng(999999999999)
@@ -408,7 +408,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objVolunteerTypeCodePropertyInfo)
 
@@ -426,7 +426,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Type", "VOLUNTEER_CLASS", False))
             End With
             objSchema.Add(objVolunteerClassCodePropertyInfo)
@@ -443,7 +443,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Type", "SECURITY_LEVEL", False))
             End With
             objSchema.Add(objSecurityLevelCodePropertyInfo)
@@ -460,7 +460,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Type", "VOLUNTEER_LEVEL", False))
             End With
             objSchema.Add(objVolunteerLevelCodePropertyInfo)
@@ -477,7 +477,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Type", "TERMINATION_REASON", False))
             End With
             objSchema.Add(objTerminationReasonCodePropertyInfo)
@@ -495,7 +495,7 @@ Public Class CustomerVolunteerServiceHistories
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' This lookup is narrowed by both subsystem and type, where the other code lookups
                 ' use only a type.
                 .Parameters.Add(New CodeParameter("Subsystem", "VOL", False))
@@ -512,7 +512,7 @@ Public Class CustomerVolunteerServiceHistories
                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objServiceEndDateStringPropertyInfo)
 

@@ -221,7 +221,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "OrganizationId",
                 .ColumnName = "ORG_ID",
                 .Type = GetType (String),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Organization Id",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -240,7 +240,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "OrganizationUnitId",
                 .ColumnName = "ORG_UNIT_ID",
                 .Type = GetType (String),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Organization Unit Id",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -259,7 +259,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "MasterCustomerId",
                 .ColumnName = "MASTER_CUSTOMER_ID",
                 .Type = GetType (String),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Master Customer Id",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -278,7 +278,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "SubCustomerId",
                 .ColumnName = "SUB_CUSTOMER_ID",
                 .Type = GetType (Integer),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Sub Customer Id",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -297,7 +297,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "InterviewDate",
                 .ColumnName = "INTERVIEW_DATE",
                 .Type = GetType (Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Interview Date",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -312,7 +312,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "ApplicationDate",
                 .ColumnName = "APPLICATION_DATE",
                 .Type = GetType (Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Application Date",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -327,7 +327,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "VolunteerLevelDate",
                 .ColumnName = "VOLUNTEER_LEVEL_DATE",
                 .Type = GetType (Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Volunteer Level Date",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -342,7 +342,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "VolunteerStatusDate",
                 .ColumnName = "VOLUNTEER_STATUS_DATE",
                 .Type = GetType (Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Date",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -358,7 +358,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "ExperienceUpdateDate",
                 .ColumnName = "EXPERIENCE_UPDATE_DATE",
                 .Type = GetType (Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Experience Update Date",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -375,7 +375,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AvailableMondayAmFlag",
                 .ColumnName = "AVAILABLE_MONDAY_AM_FLAG",
                 .Type = GetType (Boolean),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Monday AM",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -391,7 +391,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AvailableMondayPmFlag",
                 .ColumnName = "AVAILABLE_MONDAY_PM_FLAG",
                 .Type = GetType (Boolean),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Monday PM",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -407,7 +407,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AvailableTuesdayAmFlag",
                 .ColumnName = "AVAILABLE_TUESDAY_AM_FLAG",
                 .Type = GetType (Boolean),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Tuesday AM",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -423,7 +423,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AvailableTuesdayPmFlag",
                 .ColumnName = "AVAILABLE_TUESDAY_PM_FLAG",
                 .Type = GetType (Boolean),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Tuesday PM",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -439,7 +439,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AvailableWednesdayAmFlag",
                 .ColumnName = "AVAILABLE_WEDNESDAY_AM_FLAG",
                 .Type = GetType (Boolean),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Wednesday AM",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -455,7 +455,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AvailableWednesdayPmFlag",
                 .ColumnName = "AVAILABLE_WEDNESDAY_PM_FLAG",
                 .Type = GetType (Boolean),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Wednesday PM",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -471,7 +471,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AvailableThursdayAmFlag",
                 .ColumnName = "AVAILABLE_THURSDAY_AM_FLAG",
                 .Type = GetType (Boolean),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Thursday AM",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -487,7 +487,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AvailableThursdayPmFlag",
                 .ColumnName = "AVAILABLE_THURSDAY_PM_FLAG",
                 .Type = GetType (Boolean),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Thursday PM",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -503,7 +503,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AvailableFridayAmFlag",
                 .ColumnName = "AVAILABLE_FRIDAY_AM_FLAG",
                 .Type = GetType (Boolean),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Friday AM",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -519,7 +519,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AvailableFridayPmFlag",
                 .ColumnName = "AVAILABLE_FRIDAY_PM_FLAG",
                 .Type = GetType (Boolean),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Friday PM",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -535,7 +535,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AvailableSaturdayAmFlag",
                 .ColumnName = "AVAILABLE_SATURDAY_AM_FLAG",
                 .Type = GetType (Boolean),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Saturday AM",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -551,7 +551,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AvailableSaturdayPmFlag",
                 .ColumnName = "AVAILABLE_SATURDAY_PM_FLAG",
                 .Type = GetType (Boolean),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Saturday PM",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -567,7 +567,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AvailableSundayAmFlag",
                 .ColumnName = "AVAILABLE_SUNDAY_AM_FLAG",
                 .Type = GetType (Boolean),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Sunday AM",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -583,7 +583,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AvailableSundayPmFlag",
                 .ColumnName = "AVAILABLE_SUNDAY_PM_FLAG",
                 .Type = GetType (Boolean),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Sunday PM",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -599,7 +599,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "RecruitedByMasterCustomerId",
                 .ColumnName = "RECRUITED_BY_MAST_CUST_ID",
                 .Type = GetType (String),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Recruited By Master Customer Id",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -616,7 +616,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "RecruitedBySubCustomerId",
                 .ColumnName = "RECRUITED_BY_SUB_CUST_ID",
                 .Type = GetType (Integer),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Recruited By Sub Customer Id",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -634,7 +634,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "DriversLicenseExpirationDate",
                 .ColumnName = "DRIVERS_LICENSE_EXPIRATION_DATE",
                 .Type = GetType (Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Drivers License Expiration Date",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -649,7 +649,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "DriversLicenseNumber",
                 .ColumnName = "DRIVERS_LICENSE_NO",
                 .Type = GetType (String),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Driver's License No",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -666,7 +666,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "PreferredVolunteerLocation",
                 .ColumnName = "PREFERRED_VOLUNTEER_LOCATION",
                 .Type = GetType (String),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Preferred Location",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -683,7 +683,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "LocationNotPreferred",
                 .ColumnName = "LOCATION_NOT_PREFERRED",
                 .Type = GetType (String),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Location Not Preferred",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -700,7 +700,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "VolunteerInitialBeginDate",
                 .ColumnName = "VOLUNTEER_INITIAL_BEGIN_DATE",
                 .Type = GetType (Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Volunteer Since",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -715,7 +715,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "LifetimeVolunteerHours",
                 .ColumnName = "LIFETIME_VOLUNTEER_HOURS",
                 .Type = GetType (Decimal),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Lifetime Volunteer Hours",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -733,7 +733,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AnnualVolunteerHours",
                 .ColumnName = "ANNUAL_VOLUNTEER_HOURS",
                 .Type = GetType (Decimal),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Volunteer Hours This Year",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -751,7 +751,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "VolunteerHoursUpdateDate",
                 .ColumnName = "VOLUNTEER_HOURS_UPDATE_DATE",
                 .Type = GetType (Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Date Hours Last Updated",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -766,7 +766,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "LastVolunteerDate",
                 .ColumnName = "LAST_VOLUNTEER_DATE",
                 .Type = GetType (Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Last Volunteer Date",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -781,7 +781,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AnnualRecognitionAwardDate",
                 .ColumnName = "ANNUAL_RECOGNITION_AWARD_DATE",
                 .Type = GetType (Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Annual Recognition Award Date",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -796,7 +796,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "LifetimeRecognitionAwardDate",
                 .ColumnName = "LIFETIME_RECOGNITION_AWARD_DATE",
                 .Type = GetType (Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Lifetime Recognition Award Date",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -811,7 +811,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "Comments",
                 .ColumnName = "COMMENTS",
                 .Type = GetType (String),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Comments",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -828,7 +828,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AddedBy",
                 .ColumnName = "ADDOPER",
                 .Type = GetType (String),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Added By",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -846,7 +846,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "AddedOn",
                 .ColumnName = "ADDDATE",
                 .Type = GetType (Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Added On",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -863,7 +863,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "ChangedBy",
                 .ColumnName = "MODOPER",
                 .Type = GetType (String),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Changed By",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -880,7 +880,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "ChangedOn",
                 .ColumnName = "MODDATE",
                 .Type = GetType (Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Changed On",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -897,7 +897,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Name = "ConcurrencyId",
                 .ColumnName = "CONCURRENCY_ID",
                 .Type = GetType (Long),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Concurrency Id",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -1180,7 +1180,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
             {
 				.Name = "ManagerName",
 				.Type = GetType (String),
-				.PropertyType = PropertyTypeEnum.DataValue,
+				.PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Manager",
 				.IsValueType = True,
                 .AccessModifier = AccessModifiers.Public 
@@ -1192,7 +1192,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
             {
 				.Name = "TerminationComments",
 				.Type = GetType (String),
-				.PropertyType = PropertyTypeEnum.DataValue,
+				.PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Comments",
 				.IsValueType = True,
                 .AccessModifier = AccessModifiers.Public 
@@ -1204,7 +1204,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
             {
 				.Name = "TerminationDate",
 				.Type = GetType (Date),
-				.PropertyType = PropertyTypeEnum.DataValue,
+				.PropertyType = PropertyTypeEnum.Value,
 				.Caption  = "Termination Date",
 				.IsValueType = True,
                 .AccessModifier = AccessModifiers.Public 
@@ -1216,23 +1216,23 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
             {
                 .Name  = "Evaluations",
                 .Type  = GetType(CustomerVolunteerEvaluations),
-                .PropertyType  = PropertyTypeEnum.OneToMany,
+                .PropertyType  = PropertyTypeEnum.List,
 				.Caption  = "Evaluations",
                 .IsValueType  = False,
                 .AccessModifier = AccessModifiers.Public 
             }
 				
 			' The child list is a Composition paired on the full four-part key. Every pair passes
-			' True and propagates values with ValuePropogationFlags.Both.
+			' True and propagates values with ValuePropogationFlags.Copy.
 			With prpEvaluations
                 .Relationship.TargetCollectionInterface = GetType(CustomerVolunteerEvaluations)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Both))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
 			End With
 			
 		newSchema.Add(prpEvaluations)
@@ -1241,7 +1241,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
             {
                 .Name  = "JobAssignments",
                 .Type  = GetType(CustomerVolunteerJobAssignments),
-                .PropertyType  = PropertyTypeEnum.OneToMany,
+                .PropertyType  = PropertyTypeEnum.List,
                 .IsValueType  = False,
                 .AccessModifier = AccessModifiers.Public 
             }
@@ -1250,11 +1250,11 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Relationship.TargetCollectionInterface = GetType(CustomerVolunteerJobAssignments)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Both))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Copy))
 			End With
 			
 		newSchema.Add(prpJobAssignments)
@@ -1263,7 +1263,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
             {
                 .Name  = "QualifActivities",
                 .Type  = GetType(CustomerVolunteerQualifActivities),
-                .PropertyType  = PropertyTypeEnum.OneToMany,
+                .PropertyType  = PropertyTypeEnum.List,
                 .IsValueType  = False,
                 .AccessModifier = AccessModifiers.Public 
             }
@@ -1272,11 +1272,11 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Relationship.TargetCollectionInterface = GetType(CustomerVolunteerQualifActivities)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Both))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Copy))
 			End With
 			
 		newSchema.Add(prpQualifActivities)
@@ -1285,7 +1285,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
             {
                 .Name  = "RecruitedBy",
                 .Type  = GetType(Customer),
-                .PropertyType  = PropertyTypeEnum.OneToMany,
+                .PropertyType  = PropertyTypeEnum.List,
 				.Caption  = "Recruited By",
                 .IsValueType  = False,
                 .AccessModifier = AccessModifiers.Public 
@@ -1295,11 +1295,11 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Relationship.TargetCollectionInterface = GetType(Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.Aggregation
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' Only the two RecruitedBy fields are paired with the customer's SubCustomerId and
                 ' MasterCustomerId. No organization fields take part, and MaxOccurs is 1.
-                .Relationship.Add(New RelationshipPair("RecruitedBySubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("RecruitedByMasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Both))
+                .Relationship.Add(New RelationshipPair("RecruitedBySubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("RecruitedByMasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
 			End With
 			
 		newSchema.Add(prpRecruitedBy)
@@ -1308,7 +1308,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
             {
                 .Name  = "References",
                 .Type  = GetType(CustomerVolunteerReferences),
-                .PropertyType  = PropertyTypeEnum.OneToMany,
+                .PropertyType  = PropertyTypeEnum.List,
                 .IsValueType  = False,
                 .AccessModifier = AccessModifiers.Public 
             }
@@ -1317,11 +1317,11 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Relationship.TargetCollectionInterface = GetType(CustomerVolunteerReferences)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Both))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Copy))
 			End With
 			
 		newSchema.Add(prpReferences)
@@ -1330,7 +1330,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
             {
                 .Name  = "ServiceHistories",
                 .Type  = GetType(CustomerVolunteerServiceHistories),
-                .PropertyType  = PropertyTypeEnum.OneToMany,
+                .PropertyType  = PropertyTypeEnum.List,
                 .IsValueType  = False,
                 .AccessModifier = AccessModifiers.Public 
             }
@@ -1339,17 +1339,17 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Relationship.TargetCollectionInterface = GetType(CustomerVolunteerServiceHistories)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Both))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
                 ' Beyond the four key fields, service histories also pair four code fields. These
                 ' pairs pass False as the third argument, where the key pairs pass True.
-                .Relationship.Add(New RelationshipPair("VolunteerTypeCode", "VolunteerTypeCode", False, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("VolunteerClassCode", "VolunteerClassCode", False, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("SecurityLevelCode", "SecurityLevelCode", False, ValuePropogationFlags.Both))
-                .Relationship.Add(New RelationshipPair("VolunteerLevelCode", "VolunteerLevelCode", False, ValuePropogationFlags.Both))
+                .Relationship.Add(New RelationshipPair("VolunteerTypeCode", "VolunteerTypeCode", False, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("VolunteerClassCode", "VolunteerClassCode", False, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("SecurityLevelCode", "SecurityLevelCode", False, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("VolunteerLevelCode", "VolunteerLevelCode", False, ValuePropogationFlags.Copy))
 			End With
 			
 		newSchema.Add(prpServiceHistories)
@@ -1358,7 +1358,7 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
             {
                 .Name  = "VolunteerCustomerInfo",
                 .Type  = GetType(Customer),
-                .PropertyType  = PropertyTypeEnum.OneToMany,
+                .PropertyType  = PropertyTypeEnum.List,
 				.Caption  = "Volunteer Customer Info",
                 .IsValueType  = False,
                 .AccessModifier = AccessModifiers.Public 
@@ -1368,12 +1368,12 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
                 .Relationship.TargetCollectionInterface = GetType(Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.Aggregation
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' This link targets the same Customers collection as RecruitedBy, but it is keyed
                 ' on the volunteer's own master and sub customer ids, not the recruiter's. It uses
-                ' ValuePropogationFlags.None where RecruitedBy uses Both.
-                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.None))
+                ' ValuePropogationFlags.DoNotCopy where RecruitedBy uses Both.
+                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.DoNotCopy))
 			End With
 			
 		newSchema.Add(prpVolunteerCustomerInfo)
@@ -1382,24 +1382,24 @@ Private Shared ReadOnly _logger As Milerel.Logging.Logger = Milerel.Logging.LogM
             {
                 .Name  = "VolunteerJobAssignments",
                 .Type  = GetType(CustomerJobAssignmentViewList),
-                .PropertyType  = PropertyTypeEnum.OneToMany,
+                .PropertyType  = PropertyTypeEnum.List,
 				.Caption  = "VolunteerJobAssignments",
                 .IsValueType  = False,
                 .AccessModifier = AccessModifiers.Public 
             }
 				
 			' This second link to job assignment data is an Aggregation over
-			' CustomerJobAssignmentViewList with ValuePropogationFlags.None. JobAssignments, by
+			' CustomerJobAssignmentViewList with ValuePropogationFlags.DoNotCopy. JobAssignments, by
 			' contrast, is a Composition that uses Both.
 			With prpVolunteerJobAssignments
                 .Relationship.TargetCollectionInterface = GetType(CustomerJobAssignmentViewList)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Aggregation
-                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.None))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
+                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.DoNotCopy))
 			End With
 			
 		newSchema.Add(prpVolunteerJobAssignments)

@@ -194,19 +194,19 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
         MyBase.InitializeSchema(_List.FullName, "IndividualCustomers")
 
 		' The DRATATIX fields map to USR_Y_ columns. Like every field here, they are declared with
-		' AccessModifiers.Read.
+		' AccessModifiers.Public.
 		Dim propDRATATIXDefaultBillToFlag As New BooleanValuePropertyInfo With _
 		{
 			.Name = "DRATATIXDefaultBillToFlag",
 			.ColumnName = "USR_Y_DEFAULT_BILL_TO_FLAG",
 			.Type = GetType(Boolean),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Default Bill To Flag",
 			.IsValueType = True,
 			.IsNumberGeneratedUpfront = False,
 			.Unicode = False,
 			.TypeRef = "YES_NO",
-			.AccessModifier = AccessModifiers.Read,
+			.AccessModifier = AccessModifiers.Public,
 			.DefaultValue = False
 		}
 		Schema.Add(propDRATATIXDefaultBillToFlag)
@@ -216,13 +216,13 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Name = "DRATATIXDefaultBillToLabelName",
 			.ColumnName = "USR_Y_DEFAULT_BILL_TO_LABEL_NAME",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Default Bill To Label Name",
 			.IsValueType = True,
 			.IsNumberGeneratedUpfront = False,
 			.Unicode = False,
 			.TypeRef = "varchar",
-			.AccessModifier = AccessModifiers.Read,
+			.AccessModifier = AccessModifiers.Public,
 			.MinLength = 0,
 			.MaxLength = 50
 		}
@@ -237,16 +237,16 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Name = "DRATATIXDefaultBillToMasterCustomerId",
 			.ColumnName = "USR_Y_DEFAULT_BILL_TO_MASTER_CUSTOMER_ID",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Default Bill To Master Customer Id",
 			.IsValueType = True,
 			.IsNumberGeneratedUpfront = False,
 			.Unicode = False,
 			.TypeRef = "CUSTOMER_ID",
-			.AccessModifier = AccessModifiers.Read,
+			.AccessModifier = AccessModifiers.Public,
 			.MinLength = 0,
 			.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue),
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		}
 		Schema.Add(propDRATATIXDefaultBillToMasterCustomerId)
 
@@ -257,13 +257,13 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Name = "DRATATIXDefaultBillToSubCustomerId",
 			.ColumnName = "USR_Y_DEFAULT_BILL_TO_SUB_CUSTOMER_ID",
 			.Type = GetType(Integer),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Default Bill To Sub Customer Id",
 			.IsValueType = True,
 			.IsNumberGeneratedUpfront = False,
 			.Unicode = False,
 			.TypeRef = "SUB_SEQUENCE",
-			.AccessModifier = AccessModifiers.Read,
+			.AccessModifier = AccessModifiers.Public,
 			.DefaultValue = 0,
 			.MinValue = 0,
 			.MaxValue = 999
@@ -275,13 +275,13 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Name = "DRATATIXMaidenName",
 			.ColumnName = "USR_Y_MAIDENNAME",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Maidenname",
 			.IsValueType = True,
 			.IsNumberGeneratedUpfront = False,
 			.Unicode = False,
 			.TypeRef = "varchar",
-			.AccessModifier = AccessModifiers.Read,
+			.AccessModifier = AccessModifiers.Public,
 			.MinLength = 0,
 			.MaxLength = 50
 		}
@@ -293,14 +293,14 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Name = "BillPrimaryAccountFlag",
 			.ColumnName = "BILL_PRIMARY_ACCOUNT_FLAG",
 			.Type = GetType(Boolean),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Bill Master Account",
 			.IsValueType = True,
 			.IsAvailableforAdvancedSearch = True,
 			.IsNumberGeneratedUpfront = False,
 			.Unicode = False,
 			.TypeRef = "YES_NO",
-			.AccessModifier = AccessModifiers.Read,
+			.AccessModifier = AccessModifiers.Public,
 			.DefaultValue = True
 		}
 		Schema.Add(propBillPrimaryAccountFlag)
@@ -310,13 +310,13 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
             .Name = "MiddleName",
             .ColumnName = "MIDDLE_NAME",
             .Type = GetType(String),
-            .PropertyType = PropertyTypeEnum.DataValue,
+            .PropertyType = PropertyTypeEnum.Value,
             .Caption = "Middle Name",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
             .Unicode = False,
             .TypeRef = "varchar",
-            .AccessModifier = AccessModifiers.Read,
+            .AccessModifier = AccessModifiers.Public,
             .MaxLength = 40
         }
         Schema.Add(propMiddleName)
@@ -326,14 +326,14 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
             .Name = "Ssn",
             .ColumnName = "SSN",
             .Type = GetType(String),
-            .PropertyType = PropertyTypeEnum.DataValue,
+            .PropertyType = PropertyTypeEnum.Value,
             .Caption = "SSN",
             .IsValueType = True,
             .IsAvailableforAdvancedSearch = True,
             .IsNumberGeneratedUpfront = False,
             .Unicode = False,
             .TypeRef = "varchar",
-            .AccessModifier = AccessModifiers.Read,
+            .AccessModifier = AccessModifiers.Public,
             .MaxLength = 11
         }
         Schema.Add(propSsn)
@@ -343,14 +343,14 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
             .Name = "BirthDate",
             .ColumnName = "BIRTH_DATE",
             .Type = GetType(Date),
-            .PropertyType = PropertyTypeEnum.DataValue,
+            .PropertyType = PropertyTypeEnum.Value,
             .Caption = "Birth Date",
             .IsValueType = True,
             .IsAvailableforAdvancedSearch = True,
             .IsNumberGeneratedUpfront = False,
             .Unicode = False,
             .TypeRef = "datetime",
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
         Schema.Add(propBirthDate)
 
@@ -359,14 +359,14 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
             .Name = "HomePhone",
             .ColumnName = "HOME_PHONE",
             .Type = GetType(String),
-            .PropertyType = PropertyTypeEnum.DataValue,
+            .PropertyType = PropertyTypeEnum.Value,
             .Caption = "Home Phone",
             .IsValueType = True,
             .IsAvailableforAdvancedSearch = True,
             .IsNumberGeneratedUpfront = False,
             .Unicode = False,
             .TypeRef = "EMAIL_ADDRESS",
-            .AccessModifier = AccessModifiers.Read,
+            .AccessModifier = AccessModifiers.Public,
             .MaxLength = 100
         }
         Schema.Add(propHomePhone)
@@ -376,13 +376,13 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
             .Name = "PublishHomePhoneFlag",
             .ColumnName = "PUBLISH_HOME_PHONE_FLAG",
             .Type = GetType(Boolean),
-            .PropertyType = PropertyTypeEnum.DataValue,
+            .PropertyType = PropertyTypeEnum.Value,
             .Caption = "Publish Home Phone",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
             .Unicode = False,
             .TypeRef = "YES_NO",
-            .AccessModifier = AccessModifiers.Read,
+            .AccessModifier = AccessModifiers.Public,
             .DefaultValue = False
         }
         Schema.Add(propPublishHomePhoneFlag)
@@ -392,14 +392,14 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
             .Name = "SpouseFirstName",
             .ColumnName = "SPOUSE_FIRST_NAME",
             .Type = GetType(String),
-            .PropertyType = PropertyTypeEnum.DataValue,
+            .PropertyType = PropertyTypeEnum.Value,
             .Caption = "Spouse First Name",
             .IsValueType = True,
             .IsAvailableforAdvancedSearch = True,
             .IsNumberGeneratedUpfront = False,
             .Unicode = False,
             .TypeRef = "FULL_NAME",
-            .AccessModifier = AccessModifiers.Read,
+            .AccessModifier = AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 40
         }
@@ -410,14 +410,14 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
             .Name = "FamilyFlag",
             .ColumnName = "FAMILY_FLAG",
             .Type = GetType(Boolean),
-            .PropertyType = PropertyTypeEnum.DataValue,
+            .PropertyType = PropertyTypeEnum.Value,
             .Caption = "Is a Family",
             .IsValueType = True,
             .IsAvailableforAdvancedSearch = True,
             .IsNumberGeneratedUpfront = False,
             .Unicode = False,
             .TypeRef = "YES_NO",
-            .AccessModifier = AccessModifiers.Read,
+            .AccessModifier = AccessModifiers.Public,
             .DefaultValue = False
         }
         Schema.Add(propFamilyFlag)
@@ -427,13 +427,13 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
             .Name = "NameCredentialsDesc",
             .ColumnName = "NAME_CREDENTIALS_DESC",
             .Type = GetType(String),
-            .PropertyType = PropertyTypeEnum.DataValue,
+            .PropertyType = PropertyTypeEnum.Value,
             .Caption = "Credentials Description",
             .IsValueType = True,
             .IsNumberGeneratedUpfront = False,
             .Unicode = False,
             .TypeRef = "varchar",
-            .AccessModifier = AccessModifiers.Read,
+            .AccessModifier = AccessModifiers.Public,
             .MaxLength = 1000
         }
         Schema.Add(propNameCredentialsDesc)
@@ -445,13 +445,13 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Name = "PrimaryFamilyContactMasterCustomerId",
 			.ColumnName = "PRIMARY_FAMILY_CONTACT_MAST_CUST_ID",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Primary Family Contact Master Customer Id",
 			.IsValueType = True,
 			.IsNumberGeneratedUpfront = False,
 			.Unicode = False,
 			.TypeRef = "CUSTOMER_ID",
-			.AccessModifier = AccessModifiers.Read,
+			.AccessModifier = AccessModifiers.Public,
 			.MinLength = 0,
 			.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
 		}
@@ -462,13 +462,13 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Name = "PrimaryFamilyContactSubCustomerId",
 			.ColumnName = "PRIMARY_FAMILY_CONTACT_SUB_CUST_ID",
 			.Type = GetType(Integer),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Primary Family Contact Sub Id",
 			.IsValueType = True,
 			.IsNumberGeneratedUpfront = False,
 			.Unicode = False,
 			.TypeRef = "SUB_SEQUENCE",
-			.AccessModifier = AccessModifiers.Read,
+			.AccessModifier = AccessModifiers.Public,
 			.MinValue = 0,
 			.MaxValue = 999
 		}
@@ -484,12 +484,12 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Name = "NamePrefix",
 			.ColumnName = "NAME_PREFIX",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.DataValueWithCodes,
+			.PropertyType = PropertyTypeEnum.Code,
 			.Caption = "Prefix",
 			.IsValueType = True,
 			.Unicode = False,
 			.TypeRef = "CODE_CODE",
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 		}
 		propNamePrefix.Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
 		propNamePrefix.Parameters.Add(New CodeParameter("Type", "NAME_PREFIX", False))
@@ -502,12 +502,12 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Name = "NameSuffix",
 			.ColumnName = "NAME_SUFFIX",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.DataValueWithCodes,
+			.PropertyType = PropertyTypeEnum.Code,
 			.Caption = "Suffix",
 			.IsValueType = True,
 			.Unicode = False,
 			.TypeRef = "CODE_CODE",
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 		}
 		propNameSuffix.Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
 		propNameSuffix.Parameters.Add(New CodeParameter("Type", "NAME_SUFFIX", False))
@@ -521,13 +521,13 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Name = "NameCredentials",
 			.ColumnName = "NAME_CREDENTIALS",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.DataValueWithCodes,
+			.PropertyType = PropertyTypeEnum.Code,
 			.Caption = "Credentials",
 			.IsValueType = True,
 			.IsAvailableforAdvancedSearch = True,
 			.Unicode = False,
 			.TypeRef = "CODE_CODE",
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 		}
 		propNameCredentials.Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
 		propNameCredentials.Parameters.Add(New CodeParameter("Type", "CREDENTIALS", False))
@@ -540,13 +540,13 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Name = "GenderCode",
 			.ColumnName = "GENDER_CODE",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.DataValueWithCodes,
+			.PropertyType = PropertyTypeEnum.Code,
 			.Caption = "Gender",
 			.IsValueType = True,
             .IsAvailableforAdvancedSearch = True,
 			.Unicode = False,
 			.TypeRef = "CODE_CODE",
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 		}
 		propGenderCode.Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
 		propGenderCode.Parameters.Add(New CodeParameter("Type", "GENDER", False))
@@ -559,13 +559,13 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Name = "EthnicityCode",
 			.ColumnName = "ETHNICITY_CODE",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.DataValueWithCodes,
+			.PropertyType = PropertyTypeEnum.Code,
 			.Caption = "Ethnicity",
 			.IsValueType = True,
             .IsAvailableforAdvancedSearch = True,
 			.Unicode = False,
 			.TypeRef = "CODE_CODE",
-			.AccessModifier = AccessModifiers.Read
+			.AccessModifier = AccessModifiers.Public
 		}
 		propEthnicityCode.Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
 		propEthnicityCode.Parameters.Add(New CodeParameter("Type", "ETHNICITY", False))
@@ -578,12 +578,12 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Name = "AnnualIncomeRangeCode",
 			.ColumnName = "ANNUAL_INCOME_RANGE_CODE",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.DataValueWithCodes,
+			.PropertyType = PropertyTypeEnum.Code,
 			.Caption = "Annual Income Range",
 			.IsValueType = True,
 			.Unicode = False,
 			.TypeRef = "CODE_CODE",
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		propAnnualIncomeRangeCode.Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
 		propAnnualIncomeRangeCode.Parameters.Add(New CodeParameter("Type", "ANNUAL_INCOME_RANGE", False))
@@ -596,13 +596,13 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Name = "JobFunctionCode",
 			.ColumnName = "JOB_FUNCTION_CODE",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.DataValueWithCodes,
+			.PropertyType = PropertyTypeEnum.Code,
 			.Caption = "Job Function",
 			.IsValueType = True,
             .IsAvailableforAdvancedSearch = True,
 			.Unicode = False,
 			.TypeRef = "CODE_CODE",
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		propJobFunctionCode.Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
 		propJobFunctionCode.Parameters.Add(New CodeParameter("Type", "JOB_FUNCTION", False))
@@ -616,13 +616,13 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Name = "MaritalStatusCode",
 			.ColumnName = "MARITAL_STATUS_CODE",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.DataValueWithCodes,
+			.PropertyType = PropertyTypeEnum.Code,
 			.Caption = "Marital Status",
 			.IsValueType = True,
             .IsAvailableforAdvancedSearch = True,
 			.Unicode = False,
 			.TypeRef = "CODE_CODE",
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		propMaritalStatusCode.Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
 		propMaritalStatusCode.Parameters.Add(New CodeParameter("Type", "CUS_MARITAL_STATUS", False))
@@ -634,10 +634,10 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 		{
 			.Name = "Age",
 			.Type = GetType(Integer),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Age",
             .IsValueType = True,
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		Schema.Add(propAge)
 
@@ -645,9 +645,9 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 		{
 			.Name = "CanCreateSSOLogin",
 			.Type = GetType(Boolean),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
 			.IsValueType = True,
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		Schema.Add(propCanCreateSSOLogin)
 
@@ -655,9 +655,9 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 		{
 			.Name = "ChildAge18",
 			.Type = GetType(Boolean),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
 			.IsValueType = True,
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		Schema.Add(propChildAge18)
 
@@ -667,10 +667,10 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 		{
 			.Name = "DRATATIXAge",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Age",
             .IsValueType = True,
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		Schema.Add(propDRATATIXAge)
 
@@ -678,10 +678,10 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 		{
 			.Name = "IsNickNameSameAsFirstName",
 			.Type = GetType(Boolean),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Is Nick Name Same As FirstName",
             .IsValueType = True,
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		Schema.Add(propIsNickNameSameAsFirstName)
 
@@ -689,9 +689,9 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 		{
 			.Name = "IsPrimaryJobTitleChangedByAddress",
 			.Type = GetType(Boolean),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
             .IsValueType = True,
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		Schema.Add(propIsPrimaryJobTitleChangedByAddress)
 
@@ -699,10 +699,10 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 		{
 			.Name = "PrimaryFamilyContact",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Primary Family Contact",
             .IsValueType = True,
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		Schema.Add(propPrimaryFamilyContact)
 
@@ -710,9 +710,9 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 		{
 			.Name = "PrimaryFamilyContactCaption",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
             .IsValueType = True,
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		Schema.Add(propPrimaryFamilyContactCaption)
 
@@ -720,10 +720,10 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 		{
 			.Name = "SsnEncrypted",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.DataValue,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Ssn Encrypted",
             .IsValueType = True,
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		Schema.Add(propSsnEncrypted)
 
@@ -736,16 +736,16 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.PropertyType = PropertyTypeEnum.List,
 			.Caption = "Community Customer Demographics",
             .IsValueType = False,
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		propDRATATIXCusDemographics.Relationship.TargetCollectionInterface = GetType(DRATATIXCustomerDemographics)
 		propDRATATIXCusDemographics.Relationship.MinOccurs = 0
 		propDRATATIXCusDemographics.Relationship.MaxOccurs = 1
-		propDRATATIXCusDemographics.Relationship.RelationshipType = RelationshipTypeEnum.Owned
+		propDRATATIXCusDemographics.Relationship.RelationshipType = RelationshipTypeEnum.Cascading
 		' Both key pairs are needed. With only the master id, children of every sub customer under
 		' that master would link.
-		propDRATATIXCusDemographics.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Key))
-		propDRATATIXCusDemographics.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Key))
+		propDRATATIXCusDemographics.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+		propDRATATIXCusDemographics.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
 		Schema.Add(propDRATATIXCusDemographics)
 
 		Dim propDRATATIXCustomerHealthIncentives As New ListPropertyInfo With _
@@ -754,14 +754,14 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Type = GetType(DRATATIXCustomerHealthIncentive),
 			.PropertyType = PropertyTypeEnum.List,
             .IsValueType = False,
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		propDRATATIXCustomerHealthIncentives.Relationship.TargetCollectionInterface = GetType(DRATATIXCustomerHealthIncentives)
 		propDRATATIXCustomerHealthIncentives.Relationship.MinOccurs = 0
 		propDRATATIXCustomerHealthIncentives.Relationship.MaxOccurs = 1
-		propDRATATIXCustomerHealthIncentives.Relationship.RelationshipType = RelationshipTypeEnum.Owned
-		propDRATATIXCustomerHealthIncentives.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Key))
-		propDRATATIXCustomerHealthIncentives.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Key))
+		propDRATATIXCustomerHealthIncentives.Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+		propDRATATIXCustomerHealthIncentives.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+		propDRATATIXCustomerHealthIncentives.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
 		Schema.Add(propDRATATIXCustomerHealthIncentives)
 
 		Dim propDRATATIXCustomerHealthInfos As New ListPropertyInfo With _
@@ -770,14 +770,14 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Type = GetType(DRATATIXCustomerHealthInfo),
 			.PropertyType = PropertyTypeEnum.List,
             .IsValueType = False,
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		propDRATATIXCustomerHealthInfos.Relationship.TargetCollectionInterface = GetType(DRATATIXCustomerHealthInfoList)
 		propDRATATIXCustomerHealthInfos.Relationship.MinOccurs = 0
 		propDRATATIXCustomerHealthInfos.Relationship.MaxOccurs = 1
-		propDRATATIXCustomerHealthInfos.Relationship.RelationshipType = RelationshipTypeEnum.Owned
-		propDRATATIXCustomerHealthInfos.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Key))
-		propDRATATIXCustomerHealthInfos.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Key))
+		propDRATATIXCustomerHealthInfos.Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+		propDRATATIXCustomerHealthInfos.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+		propDRATATIXCustomerHealthInfos.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
 		Schema.Add(propDRATATIXCustomerHealthInfos)
 
 		Dim propDRATATIXCustomerSaleCamphistInfos As New ListPropertyInfo With _
@@ -786,14 +786,14 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.Type = GetType(DRATATIXCustomerSaleCamphistInfo),
 			.PropertyType = PropertyTypeEnum.List,
             .IsValueType = False,
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		propDRATATIXCustomerSaleCamphistInfos.Relationship.TargetCollectionInterface = GetType(DRATATIXCustomerSaleCamphistInfoList)
 		propDRATATIXCustomerSaleCamphistInfos.Relationship.MinOccurs = 0
 		propDRATATIXCustomerSaleCamphistInfos.Relationship.MaxOccurs = 1
-		propDRATATIXCustomerSaleCamphistInfos.Relationship.RelationshipType = RelationshipTypeEnum.Owned
-		propDRATATIXCustomerSaleCamphistInfos.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Key))
-		propDRATATIXCustomerSaleCamphistInfos.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Key))
+		propDRATATIXCustomerSaleCamphistInfos.Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+		propDRATATIXCustomerSaleCamphistInfos.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+		propDRATATIXCustomerSaleCamphistInfos.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
 		Schema.Add(propDRATATIXCustomerSaleCamphistInfos)
 
 		Dim propDRATATIXUsedGuestPasses As New ListPropertyInfo With _
@@ -803,14 +803,14 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.PropertyType = PropertyTypeEnum.List,
 			.Caption = "Used Guest Passes",
             .IsValueType = False,
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		propDRATATIXUsedGuestPasses.Relationship.TargetCollectionInterface = GetType(DRATATIXGuestInfoList)
 		propDRATATIXUsedGuestPasses.Relationship.MinOccurs = 0
 		propDRATATIXUsedGuestPasses.Relationship.MaxOccurs = 0
-		propDRATATIXUsedGuestPasses.Relationship.RelationshipType = RelationshipTypeEnum.Owned
-		propDRATATIXUsedGuestPasses.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Key))
-		propDRATATIXUsedGuestPasses.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Key))
+		propDRATATIXUsedGuestPasses.Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+		propDRATATIXUsedGuestPasses.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+		propDRATATIXUsedGuestPasses.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
 		Schema.Add(propDRATATIXUsedGuestPasses)
 
 		' Links by reference to a Customer through the PrimaryFamilyContact id fields. Propagation
@@ -822,16 +822,16 @@ Public Sub New(ByVal Name As String, ByVal ParentObject As BusinessObject)
 			.PropertyType = PropertyTypeEnum.List,
 			.Caption = "Primary Family Contact",
             .IsValueType = False,
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         }
 		propPrimaryFamilyContactInfo.Relationship.TargetCollectionInterface = GetType(Global.Milerel.API.Generated.CustomerInfo.Customers)
 		propPrimaryFamilyContactInfo.Relationship.MinOccurs = 0
 		propPrimaryFamilyContactInfo.Relationship.MaxOccurs = 1
-		propPrimaryFamilyContactInfo.Relationship.RelationshipType = RelationshipTypeEnum.Reference
+		propPrimaryFamilyContactInfo.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 		' Maps the stored contact ids onto the target Customer's SubCustomerId and
 		' MasterCustomerId. A change to either id changes which customer the link resolves to.
-		propPrimaryFamilyContactInfo.Relationship.Add(New RelationshipPair("PrimaryFamilyContactSubCustomerId", "SubCustomerId", True, ValuePropogationFlags.None))
-		propPrimaryFamilyContactInfo.Relationship.Add(New RelationshipPair("PrimaryFamilyContactMasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.None))
+		propPrimaryFamilyContactInfo.Relationship.Add(New RelationshipPair("PrimaryFamilyContactSubCustomerId", "SubCustomerId", True, ValuePropogationFlags.DoNotCopy))
+		propPrimaryFamilyContactInfo.Relationship.Add(New RelationshipPair("PrimaryFamilyContactMasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.DoNotCopy))
 		Schema.Add(propPrimaryFamilyContactInfo)
 
 		_logger.Debug("Exiting InitializeSchema")

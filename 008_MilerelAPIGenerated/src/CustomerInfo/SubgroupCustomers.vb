@@ -55,7 +55,7 @@ Namespace CustomerInfo
             _logger.Debug("Entering InitializeClass()")
             ' The default name applies only when no name was given.
             If Name.Length = 0 Then Name = "SubgroupCustomers"
-            MilerelNamespace = NamespaceEnum.Customer
+            MilerelNamespace = NamespaceEnum.CustomerInfo
             _List = GetType(SubgroupCustomers)
             ' Maps the interface type to the concrete API type that the application registers for
             ' it.

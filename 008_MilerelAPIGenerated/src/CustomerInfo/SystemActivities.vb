@@ -162,7 +162,7 @@ Namespace CustomerInfo
 				.Name = "ParentProduct"
 				.ColumnName = "PARENT_PRODUCT"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Parent Product"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -182,7 +182,7 @@ Namespace CustomerInfo
 				.Name = "ProductCode"
 				.ColumnName = "PRODUCT_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Product Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -200,7 +200,7 @@ Namespace CustomerInfo
 				.Name = "BaseTotalAmount"
 				.ColumnName = "BASE_TOTAL_AMOUNT"
 				.Type = GetType(System.Decimal)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Total Amount"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -220,7 +220,7 @@ Namespace CustomerInfo
 				.Name = "OrderQuantity"
 				.ColumnName = "ORDER_QTY"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Order Quantity"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -240,7 +240,7 @@ Namespace CustomerInfo
 				.Name = "CommitteeMemberId"
 				.ColumnName = "COM_COMMITTEE_MEMBER_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Member"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -258,7 +258,7 @@ Namespace CustomerInfo
 				.Name = "CommitteeTermBeginDate"
 				.ColumnName = "COMMITTEE_TERM_BEGIN_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Term Begin"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -273,7 +273,7 @@ Namespace CustomerInfo
 				.Name = "CommitteeTermEndDate"
 				.ColumnName = "COMMITTEE_TERM_END_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Term End"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -288,7 +288,7 @@ Namespace CustomerInfo
 				.Name = "RepresentingMasterCustomer"
 				.ColumnName = "REPRESENTING_MAST_CUST"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Representing"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -307,7 +307,7 @@ Namespace CustomerInfo
 				.Name = "RepresentingSubCustomer"
 				.ColumnName = "REPRESENTING_SUB_CUST"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -325,7 +325,7 @@ Namespace CustomerInfo
 				.Name = "AbstractSubmissionId"
 				.ColumnName = "ABS_SUBMISSION_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Abstract Submission Id"
 				.IsValueType = True
 				' AbstractSubmissionId is read-only on insert and on update, so it cannot be set
@@ -348,7 +348,7 @@ Namespace CustomerInfo
 				.Name = "RateStructure"
 				.ColumnName = "RATE_STRUCTURE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.CodeProperty
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Rate Structure"
 				.IsValueType = True
 				' Sequence numbers put the code fields in this order: position 10, sub-position
@@ -371,7 +371,7 @@ Namespace CustomerInfo
 				.Name = "RateCode"
 				.ColumnName = "RATE_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.CodeProperty
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Rate Code"
 				.IsValueType = True
 				.PropertySequenceNumber = 13
@@ -390,7 +390,7 @@ Namespace CustomerInfo
 				.Name = "CommitteePositionCode"
 				.ColumnName = "COMMITTEE_POSITION_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.CodeProperty
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Committee Position"
 				.IsValueType = True
 				.PropertySequenceNumber = 10
@@ -410,7 +410,7 @@ Namespace CustomerInfo
 				.Name = "CommitteePositionSubCode"
 				.ColumnName = "COMMITTEE_POSITION_SUBCODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.CodeProperty
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Sub-Position"
 				.IsValueType = True
 				.PropertySequenceNumber = 11

@@ -46,7 +46,7 @@ Namespace DigitalContentDeliveryInfo
             ' An empty name is replaced by the class name, and Name must not be Nothing because
             ' Length is read first.
             If Name.Length = 0 Then Name = "DigitalContentDeliveryProducts"
-            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.DigitalContentDelivery
+            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.DigitalContentDeliveryInfo
             ' InitializeSchema falls back to _List.FullName when no full name is given, so _List
             ' has to be set before that runs.
             _List = GetType(DigitalContentDeliveryProducts)
@@ -196,7 +196,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValuePropertyInfo
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .MinValue = CType(0&, Long)
                 ' The range is 0 to 999999999999999999, eighteen nines, which stays below
                 ' Long.MaxValue of 9223372036854775807.
@@ -209,7 +209,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.IsPublic
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objProductId)
             objISBN = New StringValuePropertyInfo
@@ -217,7 +217,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "ISBN"
                 .ColumnName = "ISBN"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValuePropertyInfo
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .MinLength = CType(0, Integer)
                 ' At most 20 characters are allowed; a hyphenated ISBN-13 has 13 digits plus 4
                 ' hyphens, which is 17.
@@ -230,7 +230,7 @@ Namespace DigitalContentDeliveryInfo
                 .TypeRef = "varchar"
                 ' The value is stored in upper case, so an ISBN-10 check character x is kept as X.
                 .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.IsPublic
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objISBN)
             objAddedBy = New StringValuePropertyInfo
@@ -238,7 +238,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValuePropertyInfo
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .MinLength = CType(0, Integer)
                 ' User ids are limited to 20 characters and stored in upper case, and ChangedBy
                 ' follows the same rule.
@@ -249,7 +249,7 @@ Namespace DigitalContentDeliveryInfo
                 .Unicode = False
                 .TypeRef = "USER_ID"
                 .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.IsPublic
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objAddedBy)
             objAddedOn = New DateValuePropertyInfo
@@ -257,7 +257,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValuePropertyInfo
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 ' The default is the server date with the time cut to midnight, taken when this
                 ' schema is built, so a schema kept across midnight keeps the earlier date.
                 .DefaultValue = CType([Global].App.ServerDateTime.Date, DateTime)
@@ -266,7 +266,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.IsPublic
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objAddedOn)
             objChangedBy = New StringValuePropertyInfo
@@ -274,7 +274,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValuePropertyInfo
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .MinLength = CType(0, Integer)
                 .MaxLength = CType(20, Integer)
                 .Caption = "Changed By"
@@ -283,7 +283,7 @@ Namespace DigitalContentDeliveryInfo
                 .Unicode = False
                 .TypeRef = "USER_ID"
                 .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.IsPublic
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objChangedBy)
             objChangedOn = New DateValuePropertyInfo
@@ -291,14 +291,14 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValuePropertyInfo
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 ' Unlike AddedOn, ChangedOn has no default value.
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.IsPublic
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objChangedOn)
             objConcurrencyId = New LongValuePropertyInfo
@@ -306,7 +306,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValuePropertyInfo
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .DefaultValue = 0
                 .MinValue = CType(0&, Long)
                 ' ConcurrencyId starts at 0 and is bounded to 0 through 999999999999, twelve
@@ -317,7 +317,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.IsPublic
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objConcurrencyId)
             objPreorderAvailableDate = New DateValuePropertyInfo
@@ -325,14 +325,14 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "PreorderAvailableDate"
                 .ColumnName = "PREORDER_AVAILABLE_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValuePropertyInfo
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 ' No default value is set for the preorder date.
                 .Caption = "Preorder Available Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.IsPublic
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objPreorderAvailableDate)
             ' The schema is registered only after all eight properties have been added.

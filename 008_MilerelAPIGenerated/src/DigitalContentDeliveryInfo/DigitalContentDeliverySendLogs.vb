@@ -271,7 +271,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "SendLogId"
                 .ColumnName = "SEND_LOG_ID"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Send Log Id"
                 ' SendLogId is auto-numbered and is the only property given a KeyPosition, so it
                 ' alone identifies a row. IsNumberGeneratedUpfront is False, so the number is not
@@ -298,7 +298,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .IsRequired = true
@@ -312,7 +312,7 @@ Namespace DigitalContentDeliveryInfo
                 ' rather than this collection's. CInt throws if the parameter value is not integer
                 ' text. For example, "8" gives a limit of 8 characters.
                 .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             schema.Add(MasterCustomerIdPI)
 
@@ -323,7 +323,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "SubcustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(integer)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Subcustomer Id"
                 .IsValueType = True
                 .IsRequired = true
@@ -344,7 +344,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(long)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product Id"
                 .IsValueType = True
                 .IsRequired = true
@@ -365,7 +365,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "FileId"
                 .ColumnName = "FILE_ID"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "File Id"
                 .IsValueType = True
                 .IsRequired = true
@@ -385,7 +385,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "FileToSend"
                 .ColumnName = "FILE_TO_SEND"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "File To Send"
                 .IsValueType = True
                 .IsRequired = true
@@ -397,7 +397,7 @@ Namespace DigitalContentDeliveryInfo
                 ' FileToSend, DocumentTitle and RemoteIp all allow up to 8000 characters and are
                 ' marked for uppercase capitalization.
                 .MaxLength = 8000
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             schema.Add(FileToSendPI)
 
@@ -408,7 +408,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "DocumentTitle"
                 .ColumnName = "DOCUMENT_TITLE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Document Title"
                 .IsValueType = True
                 .IsRequired = true
@@ -418,7 +418,7 @@ Namespace DigitalContentDeliveryInfo
                 .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             schema.Add(DocumentTitlePI)
 
@@ -429,7 +429,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "FileSize"
                 .ColumnName = "FILE_SIZE"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "File Size"
                 .IsValueType = True
                 .IsRequired = true
@@ -449,7 +449,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "BytesSent"
                 .ColumnName = "BYTES_SENT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Bytes Sent"
                 .IsValueType = True
                 .IsRequired = true
@@ -471,7 +471,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "StatusDate"
                 .ColumnName = "STATUS_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Status Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -488,7 +488,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "RemoteIp"
                 .ColumnName = "REMOTE_IP"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Remote Ip Address"
                 .IsValueType = True
                 .IsRequired = true
@@ -498,7 +498,7 @@ Namespace DigitalContentDeliveryInfo
                 .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             schema.Add(RemoteIpPI)
 
@@ -509,7 +509,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "StartTime"
                 .ColumnName = "START_TIME"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Start Date and Time"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -526,7 +526,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "EndTime"
                 .ColumnName = "END_TIME"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "End Time"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -543,7 +543,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -554,7 +554,7 @@ Namespace DigitalContentDeliveryInfo
                 ' Order numbers are limited to 10 characters and OrderLineNumber to 0 to 999.
                 ' Neither is marked required, so a send log need not be tied to an order.
                 .MaxLength = 10
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             schema.Add(OrderNumberPI)
 
@@ -565,7 +565,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "OrderLineNumber"
                 .ColumnName = "ORDER_LINE_NO"
                 .Type = GetType(integer)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Line"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -584,7 +584,7 @@ Namespace DigitalContentDeliveryInfo
                 .Name = "ConfirmationNumber"
                 .ColumnName = "CONFIRMATION_NO"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Confirmation"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -603,7 +603,7 @@ Namespace DigitalContentDeliveryInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Persistent
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -612,7 +612,7 @@ Namespace DigitalContentDeliveryInfo
 				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0 
 				.MaxLength = 20
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 		
 			schema.Add(AddedByPI)			
@@ -626,7 +626,7 @@ Namespace DigitalContentDeliveryInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.Persistent
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -650,7 +650,7 @@ Namespace DigitalContentDeliveryInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Persistent
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -659,7 +659,7 @@ Namespace DigitalContentDeliveryInfo
 				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0 
 				.MaxLength = 20
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 		
 			schema.Add(ChangedByPI)			
@@ -673,7 +673,7 @@ Namespace DigitalContentDeliveryInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.Persistent
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -693,7 +693,7 @@ Namespace DigitalContentDeliveryInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.Persistent
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -721,7 +721,7 @@ Namespace DigitalContentDeliveryInfo
                 ' Status is the only property here marked ReadOnly rather than Persistent,
                 ' although it is still required. Its values come from an application code lookup
                 ' rather than free text.
-                .PropertyType = PropertyTypeEnum.ReadOnly
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Status"
                 .IsValueType = True
                 .IsRequired = True

@@ -223,7 +223,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = True
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = CLng(0)
                 ' Eighteen nines, 10^18 - 1, stays under Long.MaxValue of about 9.22 x 10^18, so
                 ' the bound itself fits the type.
@@ -246,7 +246,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = CLng(0)
                 .MaxValue = CLng(999999999999999999)
             End With
@@ -265,10 +265,10 @@ Namespace DigitalContentDeliveryInfo
                 ' FileName and DocumentTitle share this type and are both capped at 255
                 ' characters.
                 .TypeRef = "LONG_DESCRIPTION"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 255
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             schema.Add(pFileName)
 
@@ -284,10 +284,10 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "LONG_DESCRIPTION"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 255
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             schema.Add(pDocumentTitle)
 
@@ -302,10 +302,10 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 2000
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             schema.Add(pDescription)
 
@@ -321,7 +321,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' The default is the server date, taken once when the schema is built and cut to
                 ' midnight. A server time of 14:35 gives that same day at 00:00, and the value
                 ' does not move forward while this schema lives.
@@ -340,7 +340,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             schema.Add(pValidTo)
 
@@ -355,7 +355,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             schema.Add(pLimitedDownloadsFlag)
@@ -372,7 +372,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "QUANTITY"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' DownloadsAllowed is required even when LimitedDownloadsFlag is False, so the
                 ' default of 1 lets a new entry meet that rule without the caller setting it.
                 .DefaultValue = 1
@@ -394,7 +394,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             schema.Add(pDisplayCopyrightFlag)
@@ -412,8 +412,8 @@ Namespace DigitalContentDeliveryInfo
                 ' Typed as "text" with no MaxLength set, unlike the LONG_DESCRIPTION fields capped
                 ' at 255. WatermarkText below follows the same pattern.
                 .TypeRef = "text"
-                .AccessModifier = AccessModifiers.ReadOnly
-                .Capitalization = CapitalizationRuleEnum.None
+                .AccessModifier = AccessModifiers.Public
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             schema.Add(pCopyrightText)
 
@@ -429,7 +429,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COUNT_SMALL"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' The range 0 to 99999 fits an Integer.
                 .MinValue = CInt(0)
                 .MaxValue = CInt(99999)
@@ -447,12 +447,12 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' User ids in the audit columns are capped at 20 characters, the same for
                 ' ChangedBy.
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             schema.Add(pAddedBy)
 
@@ -467,7 +467,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' As with ValidFrom, the date is captured when the schema is built and carries no
                 ' time part.
                 .DefaultValue = App.ServerDateTime.Date
@@ -485,10 +485,10 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             schema.Add(pChangedBy)
 
@@ -503,7 +503,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             schema.Add(pChangedOn)
 
@@ -518,7 +518,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = CLng(0)
                 ' Twelve nines, a smaller bound than the ids above. A new entry starts at 0.
@@ -537,7 +537,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             schema.Add(pDisplayCopyrightAccessFlag)
@@ -553,7 +553,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = True
             End With
             schema.Add(pAccessDownloadFlag)
@@ -569,7 +569,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             schema.Add(pAccessViewFlag)
@@ -585,7 +585,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             schema.Add(pAllowPrintFlag)
@@ -601,7 +601,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
             schema.Add(pDisplayWatermarkFlag)
@@ -617,12 +617,12 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' Size is stored as text of up to 8000 characters, not as a number, so no numeric
                 ' range applies to it.
                 .MaxLength = 8000
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             schema.Add(pContentSize)
 
@@ -637,8 +637,8 @@ Namespace DigitalContentDeliveryInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "text"
-                .AccessModifier = AccessModifiers.ReadOnly
-                .Capitalization = CapitalizationRuleEnum.None
+                .AccessModifier = AccessModifiers.Public
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             schema.Add(pWatermarkText)
 
@@ -654,7 +654,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' Values are looked up in the app code lookup for subsystem ECD and type
                 ' TIME_TO_DOWNLOAD_UNIT. This code is optional, unlike the source and type codes
                 ' below.
@@ -679,7 +679,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "ECD", False))
                 .Parameters.Add(New CodeParameter("Type", "CONTENT_SOURCE", False))
 
@@ -700,7 +700,7 @@ Namespace DigitalContentDeliveryInfo
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "ECD", False))
                 .Parameters.Add(New CodeParameter("Type", "CONTENT_TYPE", False))
 

@@ -47,7 +47,7 @@ Namespace ExhibitionInfo
 			If Name.Length = 0 Then
 				Name = "ExhibitionBoothRequests"
 			End If
-			MilerelNamespace = NamespaceEnum.Exhibit
+			MilerelNamespace = NamespaceEnum.ExhibitionInfo
 			' InitializeSchema falls back to _List.FullName for the schema name, so _List must be
 			' set before the schema is built.
 			_List = GetType(Generated.ExhibitionInfo.ExhibitionBoothRequests)
@@ -192,14 +192,14 @@ Namespace ExhibitionInfo
 					.Name = "AddedBy",
 					.ColumnName = "ADDOPER",
 					.Type = GetType(String),
-					.PropertyType = PropertyTypeEnum.Data,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Added by",
 					.IsValueType = True,
 					.IsRequired = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "USER_ID",
-					.AccessModifier = AccessModifiers.ReadOnly,
+					.AccessModifier = AccessModifiers.Public,
 					.MaxLength = 20
 		})
 
@@ -207,27 +207,27 @@ Namespace ExhibitionInfo
 					.Name = "AddedOn",
 					.ColumnName = "ADDDATE",
 					.Type = GetType(DateTime),
-					.PropertyType = PropertyTypeEnum.Data,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Added on",
 					.IsValueType = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "datetime",
-					.AccessModifier = AccessModifiers.ReadOnly
+					.AccessModifier = AccessModifiers.Public
 			})
 
 			schema.Add(New StringValuePropertyInfo With {
 					.Name = "BoothNumber",
 					.ColumnName = "BOOTH_NO",
 					.Type = GetType(String),
-					.PropertyType = PropertyTypeEnum.Data,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Booth Number",
 					.IsValueType = True,
 					.IsAvailableforAdvancedSearch = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "BOOTH_NUMBER",
-					.AccessModifier = AccessModifiers.ReadOnly,
+					.AccessModifier = AccessModifiers.Public,
 					.MaxLength = 6
 			})
 
@@ -235,13 +235,13 @@ Namespace ExhibitionInfo
 					.Name = "BoothSize",
 					.ColumnName = "BOOTH_SIZE",
 					.Type = GetType(String),
-					.PropertyType = PropertyTypeEnum.Data,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Booth Size",
 					.IsValueType = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "varchar",
-					.AccessModifier = AccessModifiers.ReadOnly,
+					.AccessModifier = AccessModifiers.Public,
 					.MaxLength = 20
 		})
 
@@ -249,13 +249,13 @@ Namespace ExhibitionInfo
 					.Name = "ChangedBy",
 					.ColumnName = "MODOPER",
 					.Type = GetType(String),
-					.PropertyType = PropertyTypeEnum.Data,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Modified by",
 					.IsValueType = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "USER_ID",
-					.AccessModifier = AccessModifiers.ReadOnly,
+					.AccessModifier = AccessModifiers.Public,
 					.MaxLength = 20
 		})
 
@@ -263,26 +263,26 @@ Namespace ExhibitionInfo
 					.Name = "ChangedOn",
 					.ColumnName = "MODDATE",
 					.Type = GetType(DateTime),
-					.PropertyType = PropertyTypeEnum.Data,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Modified on",
 					.IsValueType = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "datetime",
-					.AccessModifier = AccessModifiers.ReadOnly
+					.AccessModifier = AccessModifiers.Public
 		})
 
 			schema.Add(New StringValuePropertyInfo With {
 					.Name = "Comments",
 					.ColumnName = "COMMENTS",
 					.Type = GetType(String),
-					.PropertyType = PropertyTypeEnum.Data,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Comments",
 					.IsValueType = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "COMMENTS_MEDIUM",
-					.AccessModifier = AccessModifiers.ReadOnly,
+					.AccessModifier = AccessModifiers.Public,
 					.MinLength = 0,
 					.MaxLength = 255
 		})
@@ -291,13 +291,13 @@ Namespace ExhibitionInfo
 					.Name = "ConcurrencyId",
 					.ColumnName = "CONCURRENCY_ID",
 					.Type = GetType(Long),
-					.PropertyType = PropertyTypeEnum.Data,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Concurrency ID",
 					.IsValueType = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "CONCURRENCY_ID",
-					.AccessModifier = AccessModifiers.ReadOnly,
+					.AccessModifier = AccessModifiers.Public,
 					.MinValue = 0,
 					.MaxValue = 999999999999
 		})
@@ -306,7 +306,7 @@ Namespace ExhibitionInfo
 					.Name = "ExhibitionBoothRequestId",
 					.ColumnName = "XBT_BOOTH_REQUEST_ID",
 					.Type = GetType(Long),
-					.PropertyType = PropertyTypeEnum.Data,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Booth Request Number",
 					.IsAutoNumbered = True,
 					.IsValueType = True,
@@ -315,7 +315,7 @@ Namespace ExhibitionInfo
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "NUMERIC_ID",
-					.AccessModifier = AccessModifiers.ReadOnly,
+					.AccessModifier = AccessModifiers.Public,
 					.MinValue = 0,
 					.MaxValue = 999999999999
 		})
@@ -324,14 +324,14 @@ Namespace ExhibitionInfo
 					.Name = "Length",
 					.ColumnName = "LENGTH",
 					.Type = GetType(Decimal),
-					.PropertyType = PropertyTypeEnum.Data,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Length",
 					.IsValueType = True,
 					.IsAvailableforAdvancedSearch = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "numeric",
-					.AccessModifier = AccessModifiers.ReadOnly,
+					.AccessModifier = AccessModifiers.Public,
 					.MinValue = 0,
 					.MaxValue = 999.99D
 		})
@@ -340,7 +340,7 @@ Namespace ExhibitionInfo
 					.Name = "MasterCustomerId",
 					.ColumnName = "MASTER_CUSTOMER_ID",
 					.Type = GetType(String),
-					.PropertyType = PropertyTypeEnum.Data,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Exhibitor ID",
 					.IsValueType = True,
 					.IsRequired = True,
@@ -348,7 +348,7 @@ Namespace ExhibitionInfo
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "CUSTOMER_ID",
-					.AccessModifier = AccessModifiers.ReadOnly,
+					.AccessModifier = AccessModifiers.Public,
 					.MaxLength = CInt(Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
 		})
 
@@ -356,13 +356,13 @@ Namespace ExhibitionInfo
 					.Name = "Priority",
 					.ColumnName = "PRIORITY",
 					.Type = GetType(Integer),
-					.PropertyType = PropertyTypeEnum.Data,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Priority",
 					.IsValueType = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "SORT_ORDER",
-					.AccessModifier = AccessModifiers.ReadOnly,
+					.AccessModifier = AccessModifiers.Public,
 					.MinValue = -999,
 					.MaxValue = 999
 		})
@@ -371,7 +371,7 @@ Namespace ExhibitionInfo
 					.Name = "ProductId",
 					.ColumnName = "PRODUCT_ID",
 					.Type = GetType(Long),
-					.PropertyType = PropertyTypeEnum.Data,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Product ID",
 					.IsValueType = True,
 					.IsRequired = True,
@@ -379,7 +379,7 @@ Namespace ExhibitionInfo
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "NUMERIC_ID",
-					.AccessModifier = AccessModifiers.ReadOnly,
+					.AccessModifier = AccessModifiers.Public,
 					.MinValue = 0,
 					.MaxValue = 999999999999
 		})
@@ -392,14 +392,14 @@ Namespace ExhibitionInfo
 				.Name = "RequestDate"
 				.ColumnName = "REQUEST_DATE"
 				.Type = GetType(DateTime)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Booth Request Date"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 			End With
 			schema.Add(requestDate)
 
@@ -407,7 +407,7 @@ Namespace ExhibitionInfo
 					.Name = "SubCustomerId",
 					.ColumnName = "SUB_CUSTOMER_ID",
 					.Type = GetType(Integer),
-					.PropertyType = PropertyTypeEnum.Data,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Sub ID",
 					.IsValueType = True,
 					.IsRequired = True,
@@ -415,7 +415,7 @@ Namespace ExhibitionInfo
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "SUB_SEQUENCE",
-					.AccessModifier = AccessModifiers.ReadOnly,
+					.AccessModifier = AccessModifiers.Public,
 					.MinValue = 0,
 					.MaxValue = 999
 		})
@@ -424,14 +424,14 @@ Namespace ExhibitionInfo
 					.Name = "Width",
 					.ColumnName = "WIDTH",
 					.Type = GetType(Decimal),
-					.PropertyType = PropertyTypeEnum.Data,
+					.PropertyType = PropertyTypeEnum.Value,
 					.Caption = "Width",
 					.IsValueType = True,
 					.IsAvailableforAdvancedSearch = True,
 					.IsNumberGeneratedUpfront = False,
 					.Unicode = False,
 					.TypeRef = "numeric",
-					.AccessModifier = AccessModifiers.ReadOnly,
+					.AccessModifier = AccessModifiers.Public,
 					.MinValue = 0,
 					.MaxValue = 999.99D
 		})
@@ -452,7 +452,7 @@ Namespace ExhibitionInfo
 				.IsAvailableforAdvancedSearch = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Subsystem", "XBT", False))
 				.Parameters.Add(New CodeParameter("Type", "BOOTH_TYPE", False))
 			End With
@@ -472,7 +472,7 @@ Namespace ExhibitionInfo
 				.IsAvailableforAdvancedSearch = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.ReadOnly
+				.AccessModifier = AccessModifiers.Public
 				' Unlike the booth type parameters, this one passes True and the string
 				' "ProductId", which matches the Name given to the ProductId property above.
 				' Renaming that property means changing this string too.

@@ -507,7 +507,7 @@ Namespace ExhibitionInfo
 					.MinOccurs = 0
 					.MaxOccurs = 1
 					.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
-					.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.MasterOnly))
+					.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 				End With
 			End With
 			sc.Add(prop18)

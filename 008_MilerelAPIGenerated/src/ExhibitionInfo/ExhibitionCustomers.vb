@@ -98,7 +98,7 @@ Namespace ExhibitionInfo
             End If
 
             'The API Namespace as defined in the Design Metadata
-            MilerelNamespace = NamespaceEnum.Exhibition
+            MilerelNamespace = NamespaceEnum.ExhibitionInfo
 
             ' The interface that this collection implements when getting our Collection from the API. 
             ' NOTE: Should Be Set to the most current interface version. This can default to the base interface.
@@ -341,7 +341,7 @@ Namespace ExhibitionInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required, limited to 20 characters and typed as USER_ID. ChangedBy
@@ -352,7 +352,7 @@ Namespace ExhibitionInfo
                 .TypeRef = "USER_ID"
 
                 ' Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
                 'Max length for string property.
                 .MaxLength = 20
@@ -372,7 +372,7 @@ Namespace ExhibitionInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -380,7 +380,7 @@ Namespace ExhibitionInfo
                 .TypeRef = "datetime"
 
                 ' Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
             End With
 
@@ -397,7 +397,7 @@ Namespace ExhibitionInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -405,7 +405,7 @@ Namespace ExhibitionInfo
                 .TypeRef = "USER_ID"
 
                 ' Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
                 'Max length for string property.
                 .MaxLength = 20
@@ -425,7 +425,7 @@ Namespace ExhibitionInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -433,7 +433,7 @@ Namespace ExhibitionInfo
                 .TypeRef = "datetime"
 
                 ' Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
             End With
 
@@ -450,7 +450,7 @@ Namespace ExhibitionInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -458,7 +458,7 @@ Namespace ExhibitionInfo
                 .TypeRef = "CONCURRENCY_ID"
 
                 ' Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
                 ' Min and Max vlaues for the numeric property
                 .MinValue = 0
@@ -481,7 +481,7 @@ Namespace ExhibitionInfo
                 .Name = "ContactMasterCustomer"
                 .ColumnName = "CONTACT_MAST_CUST"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Contact ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -489,7 +489,7 @@ Namespace ExhibitionInfo
                 .TypeRef = "CUSTOMER_ID"
 
                 ' Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
                 'Max length for string property.
                 .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
@@ -509,14 +509,14 @@ Namespace ExhibitionInfo
                 .Name = "ContactSubCustomer"
                 .ColumnName = "CONTACT_SUB_CUST"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
                 ' Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
                 ' Min and Max vlaues for the numeric property
                 .MinValue = -999
@@ -536,14 +536,14 @@ Namespace ExhibitionInfo
                 .Name = "CustomerAddressId"
                 .ColumnName = "CUS_ADDRESS_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Address ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
                 ' Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
                 ' Min and Max vlaues for the numeric property
                 .MinValue = 0
@@ -565,7 +565,7 @@ Namespace ExhibitionInfo
                 .Name = "DirectoryName"
                 .ColumnName = "DIRECTORY_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Directory Name"
                 .IsValueType = True
                 ' DirectoryName is required and limited to 200 characters. SignageName, by
@@ -575,7 +575,7 @@ Namespace ExhibitionInfo
                 .Unicode = False
                 .TypeRef = "varchar"
                 ' Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
                 'Max length for string property.
                 .MaxLength = 200
@@ -595,7 +595,7 @@ Namespace ExhibitionInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Exhibitor ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -610,7 +610,7 @@ Namespace ExhibitionInfo
                 .TypeRef = "CUSTOMER_ID"
 
                 ' Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
                 'Max length for string property.
                 .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
@@ -627,14 +627,14 @@ Namespace ExhibitionInfo
                 .Name = "SignageName"
                 .ColumnName = "SIGNAGE_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sign Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
                 ' Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
                 'Max length for string property.
                 .MaxLength = 80
@@ -654,7 +654,7 @@ Namespace ExhibitionInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -667,7 +667,7 @@ Namespace ExhibitionInfo
                 .TypeRef = "SUB_SEQUENCE"
 
                 ' Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
                 ' Min and Max vlaues for the numeric property
                 .MinValue = 0
@@ -688,7 +688,7 @@ Namespace ExhibitionInfo
                 .Name = "UsePrimaryAddressFlag"
                 .ColumnName = "USE_PRIMARY_ADDRESS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Use Primary Address"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -696,7 +696,7 @@ Namespace ExhibitionInfo
                 .TypeRef = "YES_NO"
 
                 ' Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
                 ' Default value initially set to False
                 .DefaultValue = False
@@ -718,14 +718,14 @@ Namespace ExhibitionInfo
                 .Name = "AddressTypeCode"
                 .ColumnName = "ADDRESS_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataCode
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Address Type"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
 
                 ' Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
                 ' Address Type Code parameters
                 .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
@@ -750,10 +750,10 @@ Namespace ExhibitionInfo
                 ' this schema they are not mapped to a column of XBT_CUSTOMER, and unlike the
                 ' mapped fields they carry no TypeRef or range limits.
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Priority Value"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
             End With
 
@@ -769,10 +769,10 @@ Namespace ExhibitionInfo
                 'Identity.
                 .Name = "SpaceCreditBalance"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Space Credit Balance"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
             End With
 
@@ -788,10 +788,10 @@ Namespace ExhibitionInfo
                 'Identity.
                 .Name = "TotalBonusPoints"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total Bonus Points"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
             End With
 
@@ -807,10 +807,10 @@ Namespace ExhibitionInfo
                 'Identity.
                 .Name = "TotalPoints"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total Points"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
             End With
 
@@ -826,10 +826,10 @@ Namespace ExhibitionInfo
                 'Identity.
                 .Name = "TotalShowPoints"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total Show Points"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
             End With
 
@@ -845,10 +845,10 @@ Namespace ExhibitionInfo
                 'Identity.
                 .Name = "TotalShows"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total Shows"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
             End With
 
@@ -864,10 +864,10 @@ Namespace ExhibitionInfo
                 'Identity.
                 .Name = "TotalSpacePoints"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total Space Points"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
             End With
 
@@ -883,10 +883,10 @@ Namespace ExhibitionInfo
                 'Identity.
                 .Name = "TotalViolations"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total Violations"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
 
             End With
 
@@ -902,21 +902,21 @@ Namespace ExhibitionInfo
                 .Name = "Customer"
 
                 .Type = GetType(CustomerInfo.Customer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.AssociatedList
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Customer"
                 .IsValueType = False
                 'Default Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 ' Standard Relationship.
                 .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.ReferenceLookup
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' The Customer link joins on both key fields in the same order as the key
                 ' positions. MinOccurs 0 and MaxOccurs 1 allow at most one customer per exhibitor,
                 ' and none is required.
-                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.All))
-                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.All))
+                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
 
             End With
 
@@ -932,22 +932,22 @@ Namespace ExhibitionInfo
                 .Name = "Points"
 
                 .Type = GetType(ExhibitionCustomerPoints)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.AssociatedList
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Exhibition Customer Points"
                 .IsValueType = False
                 'Default Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 ' Standard Relationship.
                 .Relationship.TargetCollectionInterface = GetType(ExhibitionCustomerPoints)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
                 ' Points is the only relationship here declared Composite. Customer and
                 ' SpaceCredits are declared ReferenceLookup.
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composite
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
                 ' The Points link joins on the same two key fields, in key order, as the Customer
                 ' link.
-                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.All))
-                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.All))
+                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
 
             End With
 
@@ -963,20 +963,20 @@ Namespace ExhibitionInfo
                 .Name = "SpaceCredits"
 
                 .Type = GetType(ExhibitionSpaceCredits)
-                .PropertyType = PropertyTypeEnum.AssociatedList
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Exhibition Space Credits"
                 .IsValueType = False
                 'Default Accessor modifiers.
-                .AccessModifier = AccessModifiers.Assembly
+                .AccessModifier = AccessModifiers.Public
                 ' Standard Relationship.
                 .Relationship.TargetCollectionInterface = GetType(ExhibitionSpaceCredits)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.ReferenceLookup
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' SpaceCredits joins on the same key pair as Points, but it uses ReferenceLookup
                 ' rather than Composite.
-                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.All))
-                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.All))
+                .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
 
             End With
 

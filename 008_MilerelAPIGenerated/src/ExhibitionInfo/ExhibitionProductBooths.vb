@@ -185,7 +185,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "AddedBy"
 		  .ColumnName = "ADDOPER"
 		  .Type = GetType(String)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Added by"
 		  .IsValueType = True
           .IsRequired= True
@@ -204,7 +204,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "AddedOn"
 		  .ColumnName = "ADDDATE"
 		  .Type = GetType(DateTime)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Added on"
 		  .IsValueType = True
           
@@ -221,7 +221,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "AdjustmentSquareUnits"
 		  .ColumnName = "ADJUSTMENT_SQ_UNITS"
 		  .Type = GetType(Decimal)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Adjustment Square Units"
 		  .IsValueType = True
           
@@ -242,7 +242,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "BoothNumber"
 		  .ColumnName = "BOOTH_NO"
 		  .Type = GetType(String)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Booth Number"
 		  .IsValueType = True
           
@@ -261,7 +261,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "BoothProductId"
 		  .ColumnName = "BOOTH_PRODUCT_ID"
 		  .Type = GetType(Long)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Booth Product ID"
 		  .IsValueType = True
           .IsRequired= True
@@ -285,7 +285,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "BoothRateLinkFlag"
 		  .ColumnName = "BOOTH_RATE_LINK_FLAG"
 		  .Type = GetType(Boolean)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Link Booth Rate"
 		  .IsValueType = True
           
@@ -304,7 +304,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "ChangedBy"
 		  .ColumnName = "MODOPER"
 		  .Type = GetType(String)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Modified by"
 		  .IsValueType = True
           
@@ -323,7 +323,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "ChangedOn"
 		  .ColumnName = "MODDATE"
 		  .Type = GetType(DateTime)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Modified on"
 		  .IsValueType = True
           
@@ -340,7 +340,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "ConcurrencyId"
 		  .ColumnName = "CONCURRENCY_ID"
 		  .Type = GetType(Long)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Concurrency ID"
 		  .IsValueType = True
           
@@ -360,7 +360,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "DirectoryDescription"
 		  .ColumnName = "DIRECTORY_DESCRIPTION"
 		  .Type = GetType(String)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Directory Description"
 		  .IsValueType = True
           
@@ -380,7 +380,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "DirectoryName"
 		  .ColumnName = "DIRECTORY_NAME"
 		  .Type = GetType(String)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Directory Name"
 		  .IsValueType = True
           
@@ -400,7 +400,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "ExhibitionProductBoothId"
 		  .ColumnName = "XBT_PRODUCT_BOOTH_ID"
 		  .Type = GetType(Long)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Exhibition Booth ID"
           	' This is the key (KeyPosition 1) and the only property whose number is generated
           	' upfront, so a new booth has its ID before it is saved.
@@ -425,7 +425,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "FreeBadges"
 		  .ColumnName = "FREE_BADGES"
 		  .Type = GetType(Integer)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Free Badges"
 		  .IsValueType = True
           
@@ -446,7 +446,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "Length"
 		  .ColumnName = "LENGTH"
 		  .Type = GetType(Decimal)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Length"
 		  .IsValueType = True
           .IsRequired= True
@@ -467,7 +467,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "MasterCustomerId"
 		  .ColumnName = "MASTER_CUSTOMER_ID"
 		  .Type = GetType(String)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Exhibitor ID"
 		  .IsValueType = True
           
@@ -489,7 +489,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "OrderLineNumber"
 		  .ColumnName = "ORDER_LINE_NO"
 		  .Type = GetType(Integer)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Line"
 		  .IsValueType = True
           
@@ -511,7 +511,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "OrderNumber"
 		  .ColumnName = "ORDER_NO"
 		  .Type = GetType(String)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Order Number"
 		  .IsValueType = True
           .IsAvailableforAdvancedSearch = True
@@ -530,7 +530,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "ProductId"
 		  .ColumnName = "PRODUCT_ID"
 		  .Type = GetType(Long)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Product ID"
 		  .IsValueType = True
           .IsRequired= True
@@ -553,7 +553,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "Signage"
 		  .ColumnName = "SIGNAGE"
 		  .Type = GetType(String)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Sign Name"
 		  .IsValueType = True
           
@@ -573,7 +573,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "SortAs"
 		  .ColumnName = "SORT_AS"
 		  .Type = GetType(String)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Sort As"
 		  .IsValueType = True
           
@@ -593,7 +593,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "SquareUnits"
 		  .ColumnName = "SQ_UNITS"
 		  .Type = GetType(Decimal)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Square Units"
 		  .IsValueType = True
           .IsRequired= True
@@ -616,7 +616,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "SubCustomerId"
 		  .ColumnName = "SUB_CUSTOMER_ID"
 		  .Type = GetType(Integer)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Sub ID"
 		  .IsValueType = True
           
@@ -636,7 +636,7 @@ Public Class ExhibitionProductBooths
 		  .Name = "Width"
 		  .ColumnName = "WIDTH"
 		  .Type = GetType(Decimal)
-		  .PropertyType = PropertyTypeEnum.GeneralProperty
+		  .PropertyType = PropertyTypeEnum.Value
 		  .Caption = "Width"
 		  .IsValueType = True
           .IsRequired= True
@@ -730,9 +730,9 @@ Public Class ExhibitionProductBooths
 		  .Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
 		  ' Booth requests are matched on ProductId, BoothNumber and Location together. Renaming
 		  ' or removing any of these properties breaks the link on both sides.
-		  .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.UpdateSource))
-		  .Relationship.Add(New RelationshipPair("BoothNumber", "BoothNumber", True, ValuePropogationFlags.UpdateSource))
-		  .Relationship.Add(New RelationshipPair("Location", "Location", True, ValuePropogationFlags.UpdateSource))
+		  .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
+		  .Relationship.Add(New RelationshipPair("BoothNumber", "BoothNumber", True, ValuePropogationFlags.Copy))
+		  .Relationship.Add(New RelationshipPair("Location", "Location", True, ValuePropogationFlags.Copy))
     End With
     ListInfo.Add(pi27)
 
@@ -752,8 +752,8 @@ Public Class ExhibitionProductBooths
 		  .Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
 		  ' The order line is identified by OrderNumber and OrderLineNumber together, so both must
 		  ' be set for the link to resolve.
-		  .Relationship.Add(New RelationshipPair("OrderNumber", "OrderNumber", True, ValuePropogationFlags.UpdateSource))
-		  .Relationship.Add(New RelationshipPair("OrderLineNumber", "OrderLineNumber", True, ValuePropogationFlags.UpdateSource))
+		  .Relationship.Add(New RelationshipPair("OrderNumber", "OrderNumber", True, ValuePropogationFlags.Copy))
+		  .Relationship.Add(New RelationshipPair("OrderLineNumber", "OrderLineNumber", True, ValuePropogationFlags.Copy))
     End With
     ListInfo.Add(pi28)
 
@@ -770,7 +770,7 @@ Public Class ExhibitionProductBooths
 		  .Relationship.MaxOccurs = 1
 		  .Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
 		  ' The product is linked on ProductId alone.
-		  .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.UpdateSource))
+		  .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
     End With
     ListInfo.Add(pi29)
 

@@ -42,7 +42,7 @@ Public Class ExhibitionProductLocations
         If Me.Name.Length = 0 Then
             Me.Name = "ExhibitionProductLocations"
         End If
-        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Exhibition
+        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ExhibitionInfo
         Me._List = GetType(ExhibitionProductLocations)
         ' Both the list and the item API types are resolved through App from their interface
         ' types.
@@ -190,7 +190,7 @@ Public Class ExhibitionProductLocations
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Added by"
 			.IsValueType = True
 			
@@ -198,7 +198,7 @@ Public Class ExhibitionProductLocations
 			.IsNumberGeneratedUpfront = False
 		    .Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 		End With
 		newSchema.Add(propAddedBy)
@@ -208,14 +208,14 @@ Public Class ExhibitionProductLocations
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(DateTime)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Added on"
 			.IsValueType = True
 			
 			.IsNumberGeneratedUpfront = False
 		    .Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		End With
 		newSchema.Add(propAddedOn)
 		
@@ -224,7 +224,7 @@ Public Class ExhibitionProductLocations
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Modified by"
 			.IsValueType = True
 			
@@ -232,7 +232,7 @@ Public Class ExhibitionProductLocations
 			.IsNumberGeneratedUpfront = False
 		    .Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 		End With
 		newSchema.Add(propChangedBy)
@@ -242,14 +242,14 @@ Public Class ExhibitionProductLocations
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(DateTime)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Modified on"
 			.IsValueType = True
 			
 			.IsNumberGeneratedUpfront = False
 		    .Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		End With
 		newSchema.Add(propChangedOn)
 		
@@ -258,14 +258,14 @@ Public Class ExhibitionProductLocations
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Concurrency ID"
 			.IsValueType = True
 			
 			.IsNumberGeneratedUpfront = False
 		    .Unicode = False
 			.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' 999999999999 has 12 digits, which is beyond Integer, so these properties are
 				' Long.
@@ -278,14 +278,14 @@ Public Class ExhibitionProductLocations
 			.Name = "FacilityMasterCustomer"
 			.ColumnName = "FACILITY_MAST_CUST"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Primary Facility ID"
 			.IsValueType = True
 			
 			.IsNumberGeneratedUpfront = False
 		    .Unicode = False
 			.TypeRef = "CUSTOMER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The maximum length comes from the CUS application parameter CUSTOMER_ID_LENGTH,
 				' read when the schema is built, so it follows the configured customer ID length.
 				' CInt throws if that parameter value is not numeric.
@@ -298,14 +298,14 @@ Public Class ExhibitionProductLocations
 			.Name = "FacilitySubCustomer"
 			.ColumnName = "FACILITY_SUB_CUST"
 			.Type = GetType(Integer)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Sub ID"
 			.IsValueType = True
 			
 			.IsNumberGeneratedUpfront = False
 		    .Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.DefaultValue = 0
 				' The sub ID stays within -999 to 999 and starts at 0.
 				.MinValue = -999
@@ -318,7 +318,7 @@ Public Class ExhibitionProductLocations
 			.Name = "Location"
 			.ColumnName = "LOCATION"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Location"
 			.IsValueType = True
 			
@@ -330,7 +330,7 @@ Public Class ExhibitionProductLocations
 			.IsNumberGeneratedUpfront = False
 		    .Unicode = False
 			.TypeRef = "varchar"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 24
 		End With
 		newSchema.Add(propLocation)
@@ -340,7 +340,7 @@ Public Class ExhibitionProductLocations
 			.Name = "ProductId"
 			.ColumnName = "PRODUCT_ID"
 			.Type = GetType(Long)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Product ID"
 			.IsValueType = True
 			
@@ -349,7 +349,7 @@ Public Class ExhibitionProductLocations
 			.IsNumberGeneratedUpfront = False
 		    .Unicode = False
 			.TypeRef = "NUMERIC_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 999999999999
 		End With
@@ -361,12 +361,12 @@ Public Class ExhibitionProductLocations
 			' so they are not mapped to a column of XBT_PRODUCT_LOCATION.
 			.Name = "FacilityName"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Facility Name"
 			.IsValueType = True
 			
 			
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		End With
 		newSchema.Add(propFacilityName)
 		
@@ -374,12 +374,12 @@ Public Class ExhibitionProductLocations
 		With propIsBoothHistoryExisting
 			.Name = "IsBoothHistoryExisting"
 			.Type = GetType(Boolean)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Is Booth History Existing"
 			.IsValueType = True
 			
 			
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		End With
 		newSchema.Add(propIsBoothHistoryExisting)
 		
@@ -387,22 +387,22 @@ Public Class ExhibitionProductLocations
 		With propBoothRequests
 			.Name = "BoothRequests"
 			.Type = GetType(ExhibitionBoothRequests)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Collection
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 			.Caption = "Booth Requests"
 			.IsValueType = False
 			
 			
 		    
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.Relationship.TargetCollectionInterface = GetType(ExhibitionBoothRequests)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 0
 			.Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
 				' Both child collections join on the full key, ProductId and Location, and these
 				' values are propagated down to each child.
-				.Relationship.Add(New RelationshipPair("ProductId","ProductId", True, ValuePropogationFlags.ToChild))
+				.Relationship.Add(New RelationshipPair("ProductId","ProductId", True, ValuePropogationFlags.Copy))
 			
-				.Relationship.Add(New RelationshipPair("Location","Location", True, ValuePropogationFlags.ToChild))
+				.Relationship.Add(New RelationshipPair("Location","Location", True, ValuePropogationFlags.Copy))
 			
 		End With
 		newSchema.Add(propBoothRequests)
@@ -411,20 +411,20 @@ Public Class ExhibitionProductLocations
 		With propBooths
 			.Name = "Booths"
 			.Type = GetType(ExhibitionProductBooths)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Collection
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 			.Caption = "Booths"
 			.IsValueType = False
 			
 			
 		    
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.Relationship.TargetCollectionInterface = GetType(ExhibitionProductBooths)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 0
 			.Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
-				.Relationship.Add(New RelationshipPair("ProductId","ProductId", True, ValuePropogationFlags.ToChild))
+				.Relationship.Add(New RelationshipPair("ProductId","ProductId", True, ValuePropogationFlags.Copy))
 			
-				.Relationship.Add(New RelationshipPair("Location","Location", True, ValuePropogationFlags.ToChild))
+				.Relationship.Add(New RelationshipPair("Location","Location", True, ValuePropogationFlags.Copy))
 			
 		End With
 		newSchema.Add(propBooths)
@@ -433,21 +433,21 @@ Public Class ExhibitionProductLocations
 		With propCustomerInfo
 			.Name = "CustomerInfo"
 			.Type = GetType(Milerel.API.Generated.CustomerInfo.Customer)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Collection
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 			.Caption = "Customer Info"
 			.IsValueType = False
 			
 			
 		    
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
 			.Relationship.RelationshipType = RelationshipTypeEnum.OneToOne
 				' The customer link joins on the pair FacilityMasterCustomer and
 				' FacilitySubCustomer, matched to MasterCustomerId and SubCustomerId.
-				.Relationship.Add(New RelationshipPair("FacilityMasterCustomer","MasterCustomerId", True, ValuePropogationFlags.ToChild))
-				.Relationship.Add(New RelationshipPair("FacilitySubCustomer","SubCustomerId", True, ValuePropogationFlags.ToChild))
+				.Relationship.Add(New RelationshipPair("FacilityMasterCustomer","MasterCustomerId", True, ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("FacilitySubCustomer","SubCustomerId", True, ValuePropogationFlags.Copy))
 
 		End With
 		newSchema.Add(propCustomerInfo)
@@ -456,18 +456,18 @@ Public Class ExhibitionProductLocations
 		With propProductInfo
 			.Name = "ProductInfo"
 			.Type = GetType(Milerel.API.Generated.ProductInfo.Product)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Collection
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 			.Caption = "Product Info"
 			.IsValueType = False
 			
 			
 		    
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Hidden
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.Products)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
 			.Relationship.RelationshipType = RelationshipTypeEnum.OneToOne
-				.Relationship.Add(New RelationshipPair("ProductId","ProductId", True, ValuePropogationFlags.ToChild))
+				.Relationship.Add(New RelationshipPair("ProductId","ProductId", True, ValuePropogationFlags.Copy))
 
 		End With
 		newSchema.Add(propProductInfo)

@@ -69,7 +69,7 @@ Namespace ExhibitionInfo
             If Me.Name.Length = 0 Then
                 Me.Name = "ExhibitionProducts"
             End If
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ExhibitionManagement
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ExhibitionInfo
             ' _List and _Item are each assigned before the lookup that reads them, so these four
             ' lines must stay in this order.
             Me._List = GetType(Milerel.API.Generated.ExhibitionInfo.ExhibitionProducts)
@@ -247,7 +247,7 @@ Namespace ExhibitionInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' Only the Added by audit field is required. Modified by, Added on and Modified on
@@ -267,7 +267,7 @@ Namespace ExhibitionInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -283,7 +283,7 @@ Namespace ExhibitionInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -300,7 +300,7 @@ Namespace ExhibitionInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -316,7 +316,7 @@ Namespace ExhibitionInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -336,7 +336,7 @@ Namespace ExhibitionInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -353,7 +353,7 @@ Namespace ExhibitionInfo
                 .Name = "EnforceInventoryFlag"
                 .ColumnName = "ENFORCE_INVENTORY_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Enforce Inventory"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -369,7 +369,7 @@ Namespace ExhibitionInfo
                 .Name = "FacilityMasterCustomer"
                 .ColumnName = "FACILITY_MAST_CUST"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Facility ID"
                 .IsValueType = True
                 ' The facility ID, Sub ID and Location are all read-only on insert through
@@ -392,7 +392,7 @@ Namespace ExhibitionInfo
                 .Name = "FacilitySubCustomer"
                 .ColumnName = "FACILITY_SUB_CUST"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsReadOnly.OnInsert = True
@@ -413,7 +413,7 @@ Namespace ExhibitionInfo
                 .Name = "FreeBadgePerSquareUnit"
                 .ColumnName = "FREE_BADGE_PER_SQ_UNIT"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Free Badge Per Square Unit"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -433,7 +433,7 @@ Namespace ExhibitionInfo
                 .Name = "FreeBadgesPer"
                 .ColumnName = "FREE_BADGES_PER"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Free Badges per"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -452,7 +452,7 @@ Namespace ExhibitionInfo
                 .Name = "LastRefundDate"
                 .ColumnName = "LAST_REFUND_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Last Refund"
                 .IsValueType = True
                 .IsRequired = True
@@ -469,7 +469,7 @@ Namespace ExhibitionInfo
                 .Name = "LastRegistrationDate"
                 .ColumnName = "LAST_REGISTRATION_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Last Registration"
                 .IsValueType = True
                 .IsRequired = True
@@ -486,7 +486,7 @@ Namespace ExhibitionInfo
                 .Name = "MinFreeBadgesPrimary"
                 .ColumnName = "MIN_FREE_BADGES_PRIMARY"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Min Primary Free Badges"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -505,7 +505,7 @@ Namespace ExhibitionInfo
                 .Name = "MinFreeBadgesShare"
                 .ColumnName = "MIN_FREE_BADGES_SHARE"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Min Shared Free Badges"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -524,7 +524,7 @@ Namespace ExhibitionInfo
                 .Name = "PointsPerBooth"
                 .ColumnName = "POINTS_PER_BOOTH"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Points per Booth"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -545,7 +545,7 @@ Namespace ExhibitionInfo
                 .Name = "PointsPerDollar"
                 .ColumnName = "POINTS_PER_DOLLAR"
                 .Type = GetType(System.Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Points per Dollar"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -565,7 +565,7 @@ Namespace ExhibitionInfo
                 .Name = "PointsPerSquareUnit"
                 .ColumnName = "POINTS_PER_SQ_UNIT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Points per Square Unit"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -586,7 +586,7 @@ Namespace ExhibitionInfo
                 .Name = "PointsThisProduct"
                 .ColumnName = "POINTS_THIS_PRODUCT"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Points for this Product"
                 .IsValueType = True
                 ' Points for this product is required but defaults to 0, so a new item can satisfy
@@ -608,7 +608,7 @@ Namespace ExhibitionInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -631,7 +631,7 @@ Namespace ExhibitionInfo
                 .Name = "StartDate"
                 .ColumnName = "START_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -650,7 +650,7 @@ Namespace ExhibitionInfo
                 .Name = "BoothPricingCode"
                 .ColumnName = "BOOTH_PRICING_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValueList
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Booth Pricing"
                 .IsValueType = True
                 ' Booth pricing and free badge rule are required codes; booth type is not. Each
@@ -672,7 +672,7 @@ Namespace ExhibitionInfo
                 .Name = "BoothTypeCode"
                 .ColumnName = "BOOTH_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValueList
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Booth Type"
                 .IsValueType = True
                 .Unicode = False
@@ -691,7 +691,7 @@ Namespace ExhibitionInfo
                 .Name = "FreeBadgeRuleCode"
                 .ColumnName = "FREE_BADGE_RULE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValueList
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Free Badge Rule"
                 .IsValueType = True
                 .IsRequired = True
@@ -715,7 +715,7 @@ Namespace ExhibitionInfo
                 .Name = "Location"
                 .ColumnName = "LOCATION"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValueList
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Location"
                 .IsValueType = True
                 .IsReadOnly.OnInsert = True
@@ -734,7 +734,7 @@ Namespace ExhibitionInfo
             With BoothRequestsProperty
                 .Name = "BoothRequests"
                 .Type = GetType(Milerel.API.Generated.ExhibitionInfo.ExhibitionBoothRequests)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Booth Requests"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
@@ -746,7 +746,7 @@ Namespace ExhibitionInfo
             With SpaceCreditsProperty
                 .Name = "SpaceCredits"
                 .Type = GetType(Milerel.API.Generated.ExhibitionInfo.ExhibitionSpaceCredits)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Space Credits"
                 .IsValueType = True
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
@@ -758,7 +758,7 @@ Namespace ExhibitionInfo
             With ExhibitionBoothsListProperty
                 .Name = "ExhibitionBooths"
                 .Type = GetType(Milerel.API.Generated.ExhibitionInfo.ExhibitionProductBooths)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataObjectList
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Exhibition Product Booths"
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
@@ -768,11 +768,11 @@ Namespace ExhibitionInfo
                 ' info pairs MaxOccurs 1 with One_To_One. Keep each bound in step with its
                 ' relationship type when changing either.
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.One_To_Many
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
                 ' Booths are joined to this product by ProductId on both sides, and the
                 ' TargetCollection flag controls value propagation. The space reduction fee and
                 ' product info relationships below use the same pair.
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.TargetCollection))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             oSchema.Add(ExhibitionBoothsListProperty)
 
@@ -783,15 +783,15 @@ Namespace ExhibitionInfo
                 ' Here Type is the single Product item while the target interface is the Products
                 ' collection. The other two lists use the collection type for both.
                 .Type = GetType(Milerel.API.Generated.ProductInfo.Product)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataObjectList
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Product Info"
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.Products)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.One_To_One
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.TargetCollection))
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             oSchema.Add(ProductInfoListProperty)
 
@@ -800,15 +800,15 @@ Namespace ExhibitionInfo
             With SpaceReductionFeesListProperty
                 .Name = "SpaceReductionFees"
                 .Type = GetType(Milerel.API.Generated.ExhibitionInfo.ExhibitionSpaceReductionFees)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataObjectList
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Space Reduction Fees"
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ExhibitionInfo.ExhibitionSpaceReductionFees)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.One_To_Many
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.TargetCollection))
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             oSchema.Add(SpaceReductionFeesListProperty)
 

@@ -43,7 +43,7 @@ Namespace ExhibitionInfo
 			' The default name applies only when none was given, so a name passed to the named
 			' constructor is kept.
 			If Me.Name.Length = 0 Then Me.Name = "ExhibitionSpaceCredits"
-			Me.MilerelNamespace = NamespaceEnum.XBT
+			Me.MilerelNamespace = NamespaceEnum.ExhibitionInfo
 			' Both the list type and the item type are resolved through the application, so the
 			' concrete types used at run time may differ from the declared ones.
 			Me._List = GetType(ExhibitionSpaceCredits)
@@ -154,7 +154,7 @@ Namespace ExhibitionInfo
         .Name = "AddedBy"
         .ColumnName = "ADDOPER"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Added by"
         .IsValueType = True
         .IsRequired = True
@@ -171,7 +171,7 @@ Namespace ExhibitionInfo
         .Name = "AddedOn"
         .ColumnName = "ADDDATE"
         .Type = GetType(Date)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Added on"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -186,7 +186,7 @@ Namespace ExhibitionInfo
         .Name = "ARTransactionFlag"
         .ColumnName = "FAR_TXN_FLAG"
         .Type = GetType(Boolean)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "AR Txn"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -201,7 +201,7 @@ Namespace ExhibitionInfo
         .Name = "ChangedBy"
         .ColumnName = "MODOPER"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Modified by"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -217,7 +217,7 @@ Namespace ExhibitionInfo
         .Name = "ChangedOn"
         .ColumnName = "MODDATE"
         .Type = GetType(Date)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Modified on"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -232,7 +232,7 @@ Namespace ExhibitionInfo
         .Name = "Comments"
         .ColumnName = "COMMENTS"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Comments"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -248,7 +248,7 @@ Namespace ExhibitionInfo
         .Name = "ConcurrencyId"
         .ColumnName = "CONCURRENCY_ID"
         .Type = GetType(Long)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Concurrency ID"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -266,7 +266,7 @@ Namespace ExhibitionInfo
         .Name = "CreditAmount"
         .ColumnName = "CREDIT_AMOUNT"
         .Type = GetType(Decimal)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Credit Amount"
         .IsValueType = True
         .IsRequired = True
@@ -289,7 +289,7 @@ Namespace ExhibitionInfo
         .Name = "ExhibitionSpaceCreditId"
         .ColumnName = "XBT_SPACE_CREDIT_ID"
         .Type = GetType(Long)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Space Credit ID"
         .IsAutoNumbered = True
         .IsValueType = True
@@ -311,7 +311,7 @@ Namespace ExhibitionInfo
         .Name = "LinkedOrderLineNumber"
         .ColumnName = "LINKED_ORDER_LINE_NO"
         .Type = GetType(Integer)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Linked Line"
         .IsValueType = True
         .IsRequired = True
@@ -331,7 +331,7 @@ Namespace ExhibitionInfo
         .Name = "LinkedOrderNumber"
         .ColumnName = "LINKED_ORDER_NO"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Linked Order Number"
         .IsValueType = True
         .IsRequired = True
@@ -348,7 +348,7 @@ Namespace ExhibitionInfo
         .Name = "LinkedShowCode"
         .ColumnName = "LINKED_SHOW_CODE"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Linked Exhibition"
         .IsValueType = True
         .IsRequired = True
@@ -365,7 +365,7 @@ Namespace ExhibitionInfo
         .Name = "MasterCustomerId"
         .ColumnName = "MASTER_CUSTOMER_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Exhibitor ID"
         .IsValueType = True
         .IsRequired = True
@@ -385,7 +385,7 @@ Namespace ExhibitionInfo
         .Name = "OrderLineNumber"
         .ColumnName = "ORDER_LINE_NO"
         .Type = GetType(Integer)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Line"
         .IsValueType = True
         .IsRequired = True
@@ -404,7 +404,7 @@ Namespace ExhibitionInfo
         .Name = "OrderNumber"
         .ColumnName = "ORDER_NO"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Order Number"
         .IsValueType = True
         .IsRequired = True
@@ -421,7 +421,7 @@ Namespace ExhibitionInfo
         .Name = "OrganizationId"
         .ColumnName = "ORG_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Organization"
         .IsValueType = True
         .IsRequired = True
@@ -438,7 +438,7 @@ Namespace ExhibitionInfo
         .Name = "OrganizationUnitId"
         .ColumnName = "ORG_UNIT_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Org Unit"
         .IsValueType = True
         .IsRequired = True
@@ -455,7 +455,7 @@ Namespace ExhibitionInfo
         .Name = "ShowCode"
         .ColumnName = "SHOW_CODE"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Exhibition"
         .IsValueType = True
         .IsRequired = True
@@ -472,7 +472,7 @@ Namespace ExhibitionInfo
         .Name = "SubCustomerId"
         .ColumnName = "SUB_CUSTOMER_ID"
         .Type = GetType(Integer)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Sub ID"
         .IsValueType = True
         .IsRequired = True
@@ -491,7 +491,7 @@ Namespace ExhibitionInfo
         .Name = "TransactionDate"
         .ColumnName = "TXN_DATE"
         .Type = GetType(Date)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Txn Date"
         .IsValueType = True
         .IsRequired = True
@@ -509,7 +509,7 @@ Namespace ExhibitionInfo
         .Name = "ActionCode"
         .ColumnName = "ACTION_CODE"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.CodeProperty
+        .PropertyType = PropertyTypeEnum.Code
         .Caption = "Action"
         .IsValueType = True
         .IsRequired = True

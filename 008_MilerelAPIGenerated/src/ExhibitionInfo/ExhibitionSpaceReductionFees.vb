@@ -41,7 +41,7 @@ Namespace ExhibitionInfo
 			If Name.Length = 0 Then
 				name = "ExhibitionSpaceReductionFees"
 			End If
-			Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.Business
+			Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.ExhibitionInfo
 			' InitializeSchema falls back to _List.FullName for the schema name, so _List must
 			' hold this type.
 			_List = getType(ExhibitionSpaceReductionFees)
@@ -308,14 +308,14 @@ Namespace ExhibitionInfo
 			With productInfoList
 				.Name = "ProductInfo"
 				.Type = GetType(Milerel.API.Generated.ProductInfo.Product)
-				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Object
+				.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Product Info"
 				.IsValueType = False
 				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.Products)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Composition
+				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Cascading
 				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ProductId", "ProductId", True, CType(4, TIMSS.Enumerations.ValuePropogationFlags)))
 			End with
 			tableSchema.Add(productInfoList)

@@ -65,7 +65,7 @@ Namespace FundRaisingInfo
             If Me.Name.Length = 0 Then Me.Name = "FundRaisingAppealActivities"
 
             'This is the namespace of the Milerel product.
-            Me.MilerelNamespace = NamespaceEnum.Fundraising
+            Me.MilerelNamespace = NamespaceEnum.FundRaisingInfo
 
             'These are set by the code gen to allow methods within the BusinessObjectCollection
             '  to create new instances of this class. If you modify the name, remember to modify
@@ -221,7 +221,7 @@ Namespace FundRaisingInfo
                 .Name = "ActivityDate"
                 .ColumnName = "ACTIVITY_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Activity Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -237,7 +237,7 @@ Namespace FundRaisingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
@@ -257,7 +257,7 @@ Namespace FundRaisingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -272,7 +272,7 @@ Namespace FundRaisingInfo
                 .Name = "Appeal"
                 .ColumnName = "APPEAL"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Appeal"
                 .IsValueType = True
                 .IsRequired = True
@@ -291,7 +291,7 @@ Namespace FundRaisingInfo
                 .Name = "Campaign"
                 .ColumnName = "CAMPAIGN"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Campaign"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -307,7 +307,7 @@ Namespace FundRaisingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -323,7 +323,7 @@ Namespace FundRaisingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -338,7 +338,7 @@ Namespace FundRaisingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -356,7 +356,7 @@ Namespace FundRaisingInfo
                 .Name = "ContactCount"
                 .ColumnName = "CONTACT_COUNT"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Contact Count"
                 .IsValueType = True
                 .IsRequired = True
@@ -376,7 +376,7 @@ Namespace FundRaisingInfo
                 .Name = "Description"
                 .ColumnName = "DESCRIPTION"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsRequired = True
@@ -393,7 +393,7 @@ Namespace FundRaisingInfo
                 .Name = "Fund"
                 .ColumnName = "FUND"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fund"
                 .IsValueType = True
                 ' Fund is the only property here marked for advanced search.
@@ -411,7 +411,7 @@ Namespace FundRaisingInfo
                 .Name = "FundRaisingAppealActivityId"
                 .ColumnName = "FND_APPEAL_ACTIVITY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Appeal Activity ID"
                 ' The ID is the first key column and is auto-numbered, with the number generated
                 ' upfront. It can be set on insert but not changed on update. Its range is 0 to
@@ -435,7 +435,7 @@ Namespace FundRaisingInfo
                 .Name = "KeyCode"
                 .ColumnName = "KEY_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Key Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -451,7 +451,7 @@ Namespace FundRaisingInfo
                 .Name = "ListCode"
                 .ColumnName = "LIST_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "List Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -467,7 +467,7 @@ Namespace FundRaisingInfo
                 .Name = "MarketCode"
                 .ColumnName = "MARKET_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Market Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -483,7 +483,7 @@ Namespace FundRaisingInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -503,7 +503,7 @@ Namespace FundRaisingInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.AttributeProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -525,7 +525,7 @@ Namespace FundRaisingInfo
                 .Name = "AppealActivityCode"
                 .ColumnName = "APPEAL_ACTIVITY_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.LookupProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Appeal Activity"
                 .IsValueType = True
                 .IsRequired = True

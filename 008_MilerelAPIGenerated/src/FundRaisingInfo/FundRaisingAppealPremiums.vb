@@ -175,14 +175,14 @@ Public Class FundRaisingAppealPremiums
                 .Name = "AddedBy",
                 .ColumnName = "ADDOPER",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.DataProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Added by",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "USER_ID",
-                .AccessModifier = AccessModifiers.ReadOnly,
+                .AccessModifier = AccessModifiers.Public,
                 .MaxLength = 20
             })
 
@@ -191,13 +191,13 @@ Public Class FundRaisingAppealPremiums
                 .Name = "AddedOn",
                 .ColumnName = "ADDDATE",
                 .Type = GetType(Date),
-                .PropertyType = PropertyTypeEnum.DataProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Added on",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             })
 
         schema.Add(New BooleanValuePropertyInfo() With _
@@ -205,13 +205,13 @@ Public Class FundRaisingAppealPremiums
                 .Name = "AddToOrderFlag",
                 .ColumnName = "ADD_TO_ORDER_FLAG",
                 .Type = GetType(Boolean),
-                .PropertyType = PropertyTypeEnum.DataProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Add to Order",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "YES_NO",
-                .AccessModifier = AccessModifiers.ReadOnly,
+                .AccessModifier = AccessModifiers.Public,
                 .DefaultValue = False
             })
 
@@ -220,7 +220,7 @@ Public Class FundRaisingAppealPremiums
             .Name = "Appeal"
             .ColumnName = "APPEAL"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Appeal"
             .IsValueType = True
             .IsRequired = True
@@ -230,7 +230,7 @@ Public Class FundRaisingAppealPremiums
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "APPEAL_CODE"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             ' Appeal codes longer than 24 characters exceed the column limit.
             .MaxLength = 24
         End With
@@ -241,13 +241,13 @@ Public Class FundRaisingAppealPremiums
                 .Name = "ChangedBy",
                 .ColumnName = "MODOPER",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.DataProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Modified by",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "USER_ID",
-                .AccessModifier = AccessModifiers.ReadOnly,
+                .AccessModifier = AccessModifiers.Public,
                 .MaxLength = 20
             })
 
@@ -256,13 +256,13 @@ Public Class FundRaisingAppealPremiums
                 .Name = "ChangedOn",
                 .ColumnName = "MODDATE",
                 .Type = GetType(Date),
-                .PropertyType = PropertyTypeEnum.DataProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Modified on",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             })
 
         schema.Add(New LongValuePropertyInfo() With _
@@ -270,13 +270,13 @@ Public Class FundRaisingAppealPremiums
                 .Name = "ConcurrencyId",
                 .ColumnName = "CONCURRENCY_ID",
                 .Type = GetType(Long),
-                .PropertyType = PropertyTypeEnum.DataProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Concurrency ID",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "CONCURRENCY_ID",
-                .AccessModifier = AccessModifiers.ReadOnly,
+                .AccessModifier = AccessModifiers.Public,
                 .MinValue = 0,
                 .MaxValue = 999999999999
             })
@@ -286,7 +286,7 @@ Public Class FundRaisingAppealPremiums
                 .Name = "FairMarketValue",
                 .ColumnName = "FAIR_MARKET_VALUE",
                 .Type = GetType(Decimal),
-                .PropertyType = PropertyTypeEnum.DataProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Fair Market Value",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -294,7 +294,7 @@ Public Class FundRaisingAppealPremiums
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "PRICE",
-                .AccessModifier = AccessModifiers.ReadOnly,
+                .AccessModifier = AccessModifiers.Public,
                 .DefaultValue = 0.0,
                 .MinValue = 0,
                 .MaxValue = 9999999999999.99D
@@ -305,7 +305,7 @@ Public Class FundRaisingAppealPremiums
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization"
             .IsValueType = True
             .IsRequired = True
@@ -314,7 +314,7 @@ Public Class FundRaisingAppealPremiums
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             ' The organization and org unit codes are each limited to 8 characters.
             .MaxLength = 8
         End With
@@ -325,7 +325,7 @@ Public Class FundRaisingAppealPremiums
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Org Unit"
             .IsValueType = True
             .IsRequired = True
@@ -334,7 +334,7 @@ Public Class FundRaisingAppealPremiums
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 8
         End With
         schema.Add(organizationUnitIdInfo)
@@ -344,7 +344,7 @@ Public Class FundRaisingAppealPremiums
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product ID"
             .IsValueType = True
             .IsRequired = True
@@ -353,7 +353,7 @@ Public Class FundRaisingAppealPremiums
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
         End With
@@ -364,14 +364,14 @@ Public Class FundRaisingAppealPremiums
                 .Name = "QualifyingAmount",
                 .ColumnName = "QUALIFYING_AMOUNT",
                 .Type = GetType(Decimal),
-                .PropertyType = PropertyTypeEnum.DataProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Qualifying Amount",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "AMOUNT",
-                .AccessModifier = AccessModifiers.ReadOnly,
+                .AccessModifier = AccessModifiers.Public,
                 .DefaultValue = 0,
                 .MinValue = 0,
                 .MaxValue = 9999999999999.99D
@@ -382,7 +382,7 @@ Public Class FundRaisingAppealPremiums
             .Name = "Quantity"
             .ColumnName = "QUANTITY"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Quantity"
             .IsValueType = True
             .IsRequired = True
@@ -395,7 +395,7 @@ Public Class FundRaisingAppealPremiums
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "QUANTITY"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             ' A new premium defaults to a quantity of 1, though 0 is still within range.
             .DefaultValue = 1
             .MinValue = 0
@@ -411,12 +411,12 @@ Public Class FundRaisingAppealPremiums
             .Name = "RateCode"
             .ColumnName = "RATE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.LookupProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Rate Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             ' ORDER_DATE is bound to no property. The rate code lookup is narrowed by ProductId
             ' and by the chosen RateStructure.
             .Parameters.Add(New CodeParameter("ORDER_DATE", "", False))
@@ -432,12 +432,12 @@ Public Class FundRaisingAppealPremiums
             .Name = "RateStructure"
             .ColumnName = "RATE_STRUCTURE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.LookupProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Rate Structure"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             ' RateStructure depends on ProductId, and RateCode depends on both. Changing the
             ' product can leave either code no longer valid.
             .Parameters.Add(New CodeParameter("PRODUCT_ID", "ProductId", True))

@@ -43,7 +43,7 @@ Namespace FundRaisingInfo
             If Name.Length = 0 Then
                 Name = "FundRaisingCampaigns"
             End If
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.GEN
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.FundRaisingInfo
             ' _List and _Item hold the declared types. The types actually used come from
             ' GetAPITypeForInterface.
             _List = GetType(Milerel.API.Generated.FundRaisingInfo.FundRaisingCampaigns)
@@ -214,13 +214,13 @@ Namespace FundRaisingInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             MySchema.Add(ActiveFlagPO)
 
@@ -229,7 +229,7 @@ Namespace FundRaisingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' Only AddedBy is marked required; ChangedBy and the date audit columns are not.
@@ -237,7 +237,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             MySchema.Add(AddedByPO)
@@ -247,13 +247,13 @@ Namespace FundRaisingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             MySchema.Add(AddedOnPO)
 
@@ -262,13 +262,13 @@ Namespace FundRaisingInfo
                 .Name = "BeginDate"
                 .ColumnName = "BEGIN_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Date.Today is read once, when InitializeSchema runs, not each time a campaign is
                 ' created. A schema built before midnight keeps that earlier date as the default
                 ' begin date.
@@ -281,7 +281,7 @@ Namespace FundRaisingInfo
                 .Name = "Campaign"
                 .ColumnName = "CAMPAIGN"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Campaign"
                 .IsValueType = True
                 .IsRequired = True
@@ -293,7 +293,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CAMPAIGN_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 24
                 ' This allows 1 to 24 word characters, which are letters, digits and underscore,
                 ' and matches MaxLength 24. "SPRING_APPEAL" passes, while "SPRING APPEAL" and an
@@ -308,13 +308,13 @@ Namespace FundRaisingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             MySchema.Add(ChangedByPO)
@@ -324,13 +324,13 @@ Namespace FundRaisingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             MySchema.Add(ChangedOnPO)
 
@@ -339,13 +339,13 @@ Namespace FundRaisingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' That is twelve nines, which fits in Int64. The minimum is 0.
                 .MaxValue = 999999999999
@@ -357,13 +357,13 @@ Namespace FundRaisingInfo
                 .Name = "DateRestrictedFlag"
                 .ColumnName = "DATE_RESTRICTED_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Restricted"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' DateRestrictedFlag defaults to False, while ActiveFlag has no default set in
                 ' this schema.
                 .DefaultValue = False
@@ -375,13 +375,13 @@ Namespace FundRaisingInfo
                 .Name = "DefaultHardCreditAckStandardLetterId"
                 .ColumnName = "DEFAULT_HARD_CREDIT_ACK_STANDARD_LETTER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Default Hard Credit Standard Letter"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             MySchema.Add(DefaultHardCreditAckStandardLetterIdPO)
 
@@ -390,13 +390,13 @@ Namespace FundRaisingInfo
                 .Name = "DefaultSoftCreditAckStandardLetterId"
                 .ColumnName = "DEFAULT_SOFT_CREDIT_ACK_STANDARD_LETTER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Default Soft Credit Standard Letter"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             MySchema.Add(DefaultSoftCreditAckStandardLetterIdPO)
 
@@ -405,14 +405,14 @@ Namespace FundRaisingInfo
                 .Name = "Description"
                 .ColumnName = "DESCRIPTION"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 50
             End With
             MySchema.Add(DescriptionPO)
@@ -422,13 +422,13 @@ Namespace FundRaisingInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             MySchema.Add(EndDatePO)
 
@@ -437,14 +437,14 @@ Namespace FundRaisingInfo
                 .Name = "GoalAmount"
                 .ColumnName = "GOAL_AMOUNT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Goal Amount"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0D
                 ' The goal allows 13 integer digits and 2 decimals, from 0 up to 9999999999999.99.
@@ -458,13 +458,13 @@ Namespace FundRaisingInfo
                 .Name = "InTributeToDescription"
                 .ColumnName = "IN_TRIBUTE_TO_DESCR"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "In Tribute To Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "LONG_DESCRIPTION"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' MinLength 0 lets the description be empty, up to 255 characters.
                 .MaxLength = 255
@@ -476,13 +476,13 @@ Namespace FundRaisingInfo
                 .Name = "InTributeToMasterCustomer"
                 .ColumnName = "IN_TRIBUTE_TO_MAST_CUST"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "In Tribute To"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' The maximum length comes from the cached application parameter CUS /
                 ' CUSTOMER_ID_LENGTH, read while the schema is built. It is converted with CInt,
@@ -498,14 +498,14 @@ Namespace FundRaisingInfo
                 .Name = "InTributeToSubCustomer"
                 .ColumnName = "IN_TRIBUTE_TO_SUB_CUST"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "In Tribute To"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
                 ' The range here includes negative values down to -999.
                 ' TributePrimaryContactSubCustomer, by contrast, starts at 0.
@@ -519,7 +519,7 @@ Namespace FundRaisingInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -528,7 +528,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 8
             End With
             MySchema.Add(OrganizationIdPO)
@@ -538,7 +538,7 @@ Namespace FundRaisingInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -547,7 +547,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 8
             End With
             MySchema.Add(OrganizationUnitIdPO)
@@ -557,13 +557,13 @@ Namespace FundRaisingInfo
                 .Name = "ParentCampaign"
                 .ColumnName = "PARENT_CAMPAIGN"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Parent Campaign"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CAMPAIGN_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 24
             End With
             MySchema.Add(ParentCampaignPO)
@@ -573,13 +573,13 @@ Namespace FundRaisingInfo
                 .Name = "TributePrimaryContactAddressId"
                 .ColumnName = "TRIBUTE_PRIMARY_CONT_ADDRESS_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Tribute Primary Contact Address Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Only an upper bound of twelve nines is set for this column; no MinValue is given
                 ' here.
                 .MaxValue = 999999999999
@@ -591,13 +591,13 @@ Namespace FundRaisingInfo
                 .Name = "TributePrimaryContactMasterCustomer"
                 .ColumnName = "TRIBUTE_PRIMARY_CONT_MAST_CUST"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Tribute Primary Contact"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
             End With
@@ -608,14 +608,14 @@ Namespace FundRaisingInfo
                 .Name = "TributePrimaryContactSubCustomer"
                 .ColumnName = "TRIBUTE_PRIMARY_CONT_SUB_CUST"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Tribute Primary Contact"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 .MaxValue = 999
@@ -638,7 +638,7 @@ Namespace FundRaisingInfo
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "FND", False))
                 .Parameters.Add(New CodeParameter("Type", "CAMPAIGN_CLASS", False))
             End With
@@ -656,7 +656,7 @@ Namespace FundRaisingInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "FND", False))
                 .Parameters.Add(New CodeParameter("Type", "ACK_LETTER_SIGNOR", False))
             End With
@@ -674,7 +674,7 @@ Namespace FundRaisingInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
                 .Parameters.Add(New CodeParameter("Type", "CUS_SALUTATION", False))
             End With
@@ -693,7 +693,7 @@ Namespace FundRaisingInfo
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Unlike the code lookups, which pass fixed literals with False, these parameters
                 ' name properties of the same campaign and pass True. The recognition structure
                 ' list is therefore scoped by the campaign's own organisation and unit, and it
@@ -715,7 +715,7 @@ Namespace FundRaisingInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
                 .Parameters.Add(New CodeParameter("Type", "ADDRESS_TYPE", False))
             End With
@@ -733,7 +733,7 @@ Namespace FundRaisingInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "FND", False))
                 .Parameters.Add(New CodeParameter("Type", "TRIBUTE_TYPE", False))
             End With

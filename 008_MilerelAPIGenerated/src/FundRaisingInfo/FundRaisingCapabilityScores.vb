@@ -243,7 +243,7 @@ Namespace FundRaisingInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -258,7 +258,7 @@ Namespace FundRaisingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 ' AddedBy and AddedOn are required, but ChangedBy and ChangedOn are not. A row can
@@ -278,7 +278,7 @@ Namespace FundRaisingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
@@ -294,7 +294,7 @@ Namespace FundRaisingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -311,7 +311,7 @@ Namespace FundRaisingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -326,7 +326,7 @@ Namespace FundRaisingInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -343,7 +343,7 @@ Namespace FundRaisingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -363,7 +363,7 @@ Namespace FundRaisingInfo
                 .Name = "DateFrom"
                 .ColumnName = "DATE_FROM"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Date From"
                 .IsValueType = True
                 ' DateFrom is required and DateTo is optional, so an entry can have no end date.
@@ -380,7 +380,7 @@ Namespace FundRaisingInfo
                 .Name = "DateTo"
                 .ColumnName = "DATE_TO"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Date To"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -395,7 +395,7 @@ Namespace FundRaisingInfo
                 .Name = "FundRaisingCustomerCapabilityScoreId"
                 .ColumnName = "FND_CUSTOMER_CAPABILITY_SCORE_ID"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fund Raising Customer Capability Score Id"
                 ' This is the first key column. It is auto-numbered, with the number generated
                 ' upfront, and may range from 0 to 999999999999.
@@ -417,7 +417,7 @@ Namespace FundRaisingInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -439,7 +439,7 @@ Namespace FundRaisingInfo
                 .Name = "OrganizationID"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization ID"
                 .IsValueType = True
                 ' OrganizationID and OrganizationUnitID are key positions 2 and 3. Together with
@@ -457,7 +457,7 @@ Namespace FundRaisingInfo
                 .Name = "OrganizationUnitID"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit ID"
                 .IsValueType = True
                 .KeyPosition = 3
@@ -473,7 +473,7 @@ Namespace FundRaisingInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -494,7 +494,7 @@ Namespace FundRaisingInfo
                 .Name = "AssignedCapabilityScoreCode"
                 .ColumnName = "ASSIGNED_CAPABILITY_SCORE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeTable
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Assigned Capability Score"
                 .IsValueType = True
                 .Unicode = False
@@ -514,7 +514,7 @@ Namespace FundRaisingInfo
                 .Name = "CalculatedCapabilityScoreCode"
                 .ColumnName = "CALCULATED_CAPABILITY_SCORE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeTable
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Calculated Capability Score"
                 .IsValueType = True
                 .Unicode = False
@@ -532,7 +532,7 @@ Namespace FundRaisingInfo
                 .Name = "CapabilityCode"
                 .ColumnName = "CAPABILITY_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeTable
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Capability"
                 .IsValueType = True
                 ' CapabilityCode is the only code lookup marked required. The score and
@@ -553,7 +553,7 @@ Namespace FundRaisingInfo
                 .Name = "InclinationCode"
                 .ColumnName = "INCLINATION_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeTable
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Inclination"
                 .IsValueType = True
                 .Unicode = False

@@ -170,7 +170,7 @@ Namespace FundRaisingInfo
 					.Name = "AckLetterPrintDate"
 					.ColumnName = "ACK_LETTER_PRINT_DATE"
 					.Type = GetType(System.DateTime)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Print Date"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -184,7 +184,7 @@ Namespace FundRaisingInfo
 					.Name = "AckStandardLetterId"
 					.ColumnName = "ACK_STANDARD_LETTER_ID"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Letter Code"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -198,7 +198,7 @@ Namespace FundRaisingInfo
 					.Name = "AddedBy"
 					.ColumnName = "ADDOPER"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Added by"
 					.IsValueType = True
 					 ' The audit user is required and limited to 20 characters, the same limit as
@@ -216,7 +216,7 @@ Namespace FundRaisingInfo
 					.Name = "AddedOn"
 					.ColumnName = "ADDDATE"
 					.Type = GetType(System.DateTime)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Added on"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -230,7 +230,7 @@ Namespace FundRaisingInfo
 					.Name = "Appeal"
 					.ColumnName = "APPEAL"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Appeal"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -245,7 +245,7 @@ Namespace FundRaisingInfo
 					.Name = "Campaign"
 					.ColumnName = "CAMPAIGN"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Campaign"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -260,7 +260,7 @@ Namespace FundRaisingInfo
 					.Name = "ChangedBy"
 					.ColumnName = "MODOPER"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Modified by"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -275,7 +275,7 @@ Namespace FundRaisingInfo
 					.Name = "ChangedOn"
 					.ColumnName = "MODDATE"
 					.Type = GetType(System.DateTime)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Modified on"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -289,7 +289,7 @@ Namespace FundRaisingInfo
 					.Name = "Comments"
 					.ColumnName = "COMMENTS"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Comments"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -304,7 +304,7 @@ Namespace FundRaisingInfo
 					.Name = "ConcurrencyId"
 					.ColumnName = "CONCURRENCY_ID"
 					.Type = GetType(System.Int64)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Concurrency ID"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -322,7 +322,7 @@ Namespace FundRaisingInfo
 					.Name = "CreditAmount"
 					.ColumnName = "CREDIT_AMOUNT"
 					.Type = GetType(System.Decimal)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Credit Amount"
 					.IsValueType = True
 					 .IsRequired = True
@@ -343,7 +343,7 @@ Namespace FundRaisingInfo
 					.Name = "Description"
 					.ColumnName = "DESCRIPTION"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Description"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -358,7 +358,7 @@ Namespace FundRaisingInfo
 					.Name = "DonorName"
 					.ColumnName = "DONOR_NAME"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Donor"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -373,7 +373,7 @@ Namespace FundRaisingInfo
 					.Name = "Fund"
 					.ColumnName = "FUND"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Fund"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -388,7 +388,7 @@ Namespace FundRaisingInfo
 					.Name = "FundRaisingCreditId"
 					.ColumnName = "FND_CREDIT_ID"
 					.Type = GetType(System.Int64)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "FND Credit ID"
 					' The ID is auto-numbered and is not generated up front, so a new credit has
 					' no ID value until it is saved. KeyPosition 1 makes it the only key column of
@@ -410,7 +410,7 @@ Namespace FundRaisingInfo
 					.Name = "MasterCustomerId"
 					.ColumnName = "MASTER_CUSTOMER_ID"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Donor ID"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -428,7 +428,7 @@ Namespace FundRaisingInfo
 					.Name = "OrderLineNumber"
 					.ColumnName = "ORDER_LINE_NO"
 					.Type = GetType(System.Int32)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Line"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -445,7 +445,7 @@ Namespace FundRaisingInfo
 					.Name = "OrderNumber"
 					.ColumnName = "ORDER_NO"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Order Number"
 					.IsValueType = True
                     .IsAvailableforAdvancedSearch = True
@@ -461,7 +461,7 @@ Namespace FundRaisingInfo
 					.Name = "OrganizationId"
 					.ColumnName = "ORG_ID"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Organization"
 					.IsValueType = True
 					 ' Both the organization and the organization unit are required and limited to
@@ -479,7 +479,7 @@ Namespace FundRaisingInfo
 					.Name = "OrganizationUnitId"
 					.ColumnName = "ORG_UNIT_ID"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Org Unit"
 					.IsValueType = True
 					 .IsRequired = True
@@ -495,7 +495,7 @@ Namespace FundRaisingInfo
 					.Name = "ParentProduct"
 					.ColumnName = "PARENT_PRODUCT"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Parent Product"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -509,7 +509,7 @@ Namespace FundRaisingInfo
 					.Name = "PaymentBasedFlag"
 					.ColumnName = "PAYMENT_BASED_FLAG"
 					.Type = GetType(System.Boolean)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Payment Based"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -526,7 +526,7 @@ Namespace FundRaisingInfo
 					.Name = "ProductCode"
 					.ColumnName = "PRODUCT_CODE"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Product Code"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -540,7 +540,7 @@ Namespace FundRaisingInfo
 					.Name = "ProductId"
 					.ColumnName = "PRODUCT_ID"
 					.Type = GetType(System.Int64)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Product ID"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -556,7 +556,7 @@ Namespace FundRaisingInfo
 					.Name = "ProductTypeCode"
 					.ColumnName = "PRODUCT_TYPE_CODE"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Gift Type"
 					.IsValueType = True
 					 .IsRequired = True
@@ -575,7 +575,7 @@ Namespace FundRaisingInfo
 					.Name = "SoftCreditFlag"
 					.ColumnName = "SOFT_CREDIT_FLAG"
 					.Type = GetType(System.Boolean)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Soft Credit"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -590,7 +590,7 @@ Namespace FundRaisingInfo
 					.Name = "SolicitorMasterCustomer"
 					.ColumnName = "SOLICITOR_MAST_CUST"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Solicitor ID"
 					.IsValueType = True
                     .IsAvailableforAdvancedSearch = True
@@ -610,7 +610,7 @@ Namespace FundRaisingInfo
 					.Name = "SolicitorSubCustomer"
 					.ColumnName = "SOLICITOR_SUB_CUST"
 					.Type = GetType(System.Int32)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Sub ID"
 					.IsValueType = True
                     .IsAvailableforAdvancedSearch = True
@@ -629,7 +629,7 @@ Namespace FundRaisingInfo
 					.Name = "SolicitorTeam"
 					.ColumnName = "SOLICITOR_TEAM"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Solicitor Team"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -643,7 +643,7 @@ Namespace FundRaisingInfo
 					.Name = "SubCustomerId"
 					.ColumnName = "SUB_CUSTOMER_ID"
 					.Type = GetType(System.Int32)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Sub ID"
 					.IsValueType = True
                     .IsNumberGeneratedUpfront = False
@@ -661,7 +661,7 @@ Namespace FundRaisingInfo
 					.Name = "TransactionDate"
 					.ColumnName = "TXN_DATE"
 					.Type = GetType(System.DateTime)
-					.PropertyType =  PropertyTypeEnum.DatabaseField
+					.PropertyType =  PropertyTypeEnum.Value
 					.Caption = "Txn Date"
 					.IsValueType = True
 					 .IsRequired = True
@@ -683,7 +683,7 @@ Namespace FundRaisingInfo
 				.Name = "AckLetterCode"
 					.ColumnName = "ACK_LETTER_CODE"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.CodeField
+					.PropertyType =  PropertyTypeEnum.Code
 					.Caption = "Ack Letter"
 					.IsValueType = True
                     .Unicode = False
@@ -702,7 +702,7 @@ Namespace FundRaisingInfo
 				.Name = "AckLetterSignorCode"
 					.ColumnName = "ACK_LETTER_SIGNOR_CODE"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.CodeField
+					.PropertyType =  PropertyTypeEnum.Code
 					.Caption = "Signor"
 					.IsValueType = True
                     .Unicode = False
@@ -719,7 +719,7 @@ Namespace FundRaisingInfo
 				.Name = "AppealActivityCode"
 					.ColumnName = "APPEAL_ACTIVITY_CODE"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.CodeField
+					.PropertyType =  PropertyTypeEnum.Code
 					.Caption = "Appeal Activity"
 					.IsValueType = True
                     .Unicode = False
@@ -736,7 +736,7 @@ Namespace FundRaisingInfo
 				.Name = "CreditRoleCode"
 					.ColumnName = "CREDIT_ROLE_CODE"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.CodeField
+					.PropertyType =  PropertyTypeEnum.Code
 					.Caption = "Credit Role"
 					.IsValueType = True
                     .Unicode = False
@@ -753,7 +753,7 @@ Namespace FundRaisingInfo
 				.Name = "CreditTypeCode"
 					.ColumnName = "CREDIT_TYPE_CODE"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.CodeField
+					.PropertyType =  PropertyTypeEnum.Code
 					.Caption = "Credit Type"
 					.IsValueType = True
                     .Unicode = False
@@ -770,7 +770,7 @@ Namespace FundRaisingInfo
 				.Name = "RecordTypeCode"
 					.ColumnName = "RECORD_TYPE_CODE"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.CodeField
+					.PropertyType =  PropertyTypeEnum.Code
 					.Caption = "Record Type"
 					.IsValueType = True
                     .Unicode = False
@@ -787,7 +787,7 @@ Namespace FundRaisingInfo
 				.Name = "SalutationTypeCode"
 					.ColumnName = "SALUTATION_TYPE_CODE"
 					.Type = GetType(System.String)
-					.PropertyType =  PropertyTypeEnum.CodeField
+					.PropertyType =  PropertyTypeEnum.Code
 					.Caption = "Salutation Type"
 					.IsValueType = True
                     .Unicode = False

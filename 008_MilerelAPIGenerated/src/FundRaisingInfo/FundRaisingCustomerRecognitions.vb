@@ -186,7 +186,7 @@ Namespace FundRaisingInfo
 			objAddedBy.Name = "AddedBy"
 			objAddedBy.ColumnName = "ADDOPER"
 			objAddedBy.Type = GetType(String)
-			objAddedBy.PropertyType = PropertyTypeEnum.DataValue
+			objAddedBy.PropertyType = PropertyTypeEnum.Value
 			objAddedBy.Caption = "Added by"
 			objAddedBy.IsValueType = True
 			
@@ -198,7 +198,7 @@ Namespace FundRaisingInfo
 			
 			objAddedBy.Unicode = false
 			objAddedBy.TypeRef = "USER_ID"
-			objAddedBy.AccessModifier = AccessModifiers.ReadOnly
+			objAddedBy.AccessModifier = AccessModifiers.Public
 			
 			'type facets
 			'DA-- if value is unlimited or not assigned then MaxLength = -1
@@ -209,7 +209,7 @@ Namespace FundRaisingInfo
 			objAddedOn.Name = "AddedOn"
 			objAddedOn.ColumnName = "ADDDATE"
 			objAddedOn.Type = GetType(Date)
-			objAddedOn.PropertyType = PropertyTypeEnum.DataValue
+			objAddedOn.PropertyType = PropertyTypeEnum.Value
 			objAddedOn.Caption = "Added on"
 			objAddedOn.IsValueType = True
 			
@@ -218,7 +218,7 @@ Namespace FundRaisingInfo
 			
 			objAddedOn.Unicode = false
 			objAddedOn.TypeRef = "datetime"
-			objAddedOn.AccessModifier = AccessModifiers.ReadOnly
+			objAddedOn.AccessModifier = AccessModifiers.Public
 			
 			
 			objSchema.Add(objAddedOn)
@@ -226,7 +226,7 @@ Namespace FundRaisingInfo
 			objAwardDate.Name = "AwardDate"
 			objAwardDate.ColumnName = "AWARD_DATE"
 			objAwardDate.Type = GetType(Date)
-			objAwardDate.PropertyType = PropertyTypeEnum.DataValue
+			objAwardDate.PropertyType = PropertyTypeEnum.Value
 			objAwardDate.Caption = "Award Date"
 			objAwardDate.IsValueType = True
 			
@@ -235,7 +235,7 @@ Namespace FundRaisingInfo
 			
 			objAwardDate.Unicode = false
 			objAwardDate.TypeRef = "datetime"
-			objAwardDate.AccessModifier = AccessModifiers.ReadOnly
+			objAwardDate.AccessModifier = AccessModifiers.Public
 			
 			
 			objSchema.Add(objAwardDate)
@@ -243,7 +243,7 @@ Namespace FundRaisingInfo
 			objCampaign.Name = "Campaign"
 			objCampaign.ColumnName = "CAMPAIGN"
 			objCampaign.Type = GetType(String)
-			objCampaign.PropertyType = PropertyTypeEnum.DataValue
+			objCampaign.PropertyType = PropertyTypeEnum.Value
 			objCampaign.Caption = "Campaign"
 			objCampaign.IsValueType = True
 			
@@ -252,7 +252,7 @@ Namespace FundRaisingInfo
 			
 			objCampaign.Unicode = false
 			objCampaign.TypeRef = "CAMPAIGN_CODE"
-			objCampaign.AccessModifier = AccessModifiers.ReadOnly
+			objCampaign.AccessModifier = AccessModifiers.Public
 			
 			'type facets
 			'DA-- if value is unlimited or not assigned then MaxLength = -1
@@ -263,7 +263,7 @@ Namespace FundRaisingInfo
 			objChangedBy.Name = "ChangedBy"
 			objChangedBy.ColumnName = "MODOPER"
 			objChangedBy.Type = GetType(String)
-			objChangedBy.PropertyType = PropertyTypeEnum.DataValue
+			objChangedBy.PropertyType = PropertyTypeEnum.Value
 			objChangedBy.Caption = "Modified by"
 			objChangedBy.IsValueType = True
 			
@@ -272,7 +272,7 @@ Namespace FundRaisingInfo
 			
 			objChangedBy.Unicode = false
 			objChangedBy.TypeRef = "USER_ID"
-			objChangedBy.AccessModifier = AccessModifiers.ReadOnly
+			objChangedBy.AccessModifier = AccessModifiers.Public
 			
 			'type facets
 			'DA-- if value is unlimited or not assigned then MaxLength = -1
@@ -283,7 +283,7 @@ Namespace FundRaisingInfo
 			objChangedOn.Name = "ChangedOn"
 			objChangedOn.ColumnName = "MODDATE"
 			objChangedOn.Type = GetType(Date)
-			objChangedOn.PropertyType = PropertyTypeEnum.DataValue
+			objChangedOn.PropertyType = PropertyTypeEnum.Value
 			objChangedOn.Caption = "Modified on"
 			objChangedOn.IsValueType = True
 			
@@ -292,7 +292,7 @@ Namespace FundRaisingInfo
 			
 			objChangedOn.Unicode = false
 			objChangedOn.TypeRef = "datetime"
-			objChangedOn.AccessModifier = AccessModifiers.ReadOnly
+			objChangedOn.AccessModifier = AccessModifiers.Public
 			
 			
 			objSchema.Add(objChangedOn)
@@ -300,7 +300,7 @@ Namespace FundRaisingInfo
 			objConcurrencyId.Name = "ConcurrencyId"
 			objConcurrencyId.ColumnName = "CONCURRENCY_ID"
 			objConcurrencyId.Type = GetType(Long)
-			objConcurrencyId.PropertyType = PropertyTypeEnum.DataValue
+			objConcurrencyId.PropertyType = PropertyTypeEnum.Value
 			objConcurrencyId.Caption = "Concurrency ID"
 			objConcurrencyId.IsValueType = True
 			
@@ -309,7 +309,7 @@ Namespace FundRaisingInfo
 			
 			objConcurrencyId.Unicode = false
 			objConcurrencyId.TypeRef = "CONCURRENCY_ID"
-			objConcurrencyId.AccessModifier = AccessModifiers.ReadOnly
+			objConcurrencyId.AccessModifier = AccessModifiers.Public
 			
 			'type facets
 			
@@ -324,7 +324,7 @@ Namespace FundRaisingInfo
 			objCustomerRecognitionId.Name = "CustomerRecognitionId"
 			objCustomerRecognitionId.ColumnName = "CUSTOMER_RECOGNITION_ID"
 			objCustomerRecognitionId.Type = GetType(Long)
-			objCustomerRecognitionId.PropertyType = PropertyTypeEnum.DataValue
+			objCustomerRecognitionId.PropertyType = PropertyTypeEnum.Value
 			objCustomerRecognitionId.Caption = "Recognition ID"
 			objCustomerRecognitionId.IsValueType = True
 			
@@ -336,7 +336,7 @@ Namespace FundRaisingInfo
 			
 			objCustomerRecognitionId.Unicode = false
 			objCustomerRecognitionId.TypeRef = "NUMERIC_ID"
-			objCustomerRecognitionId.AccessModifier = AccessModifiers.ReadOnly
+			objCustomerRecognitionId.AccessModifier = AccessModifiers.Public
 			
 			'type facets
 			
@@ -351,7 +351,7 @@ Namespace FundRaisingInfo
 			objDonationAmount.Name = "DonationAmount"
 			objDonationAmount.ColumnName = "DONATION_AMOUNT"
 			objDonationAmount.Type = GetType(Decimal)
-			objDonationAmount.PropertyType = PropertyTypeEnum.DataValue
+			objDonationAmount.PropertyType = PropertyTypeEnum.Value
 			objDonationAmount.Caption = "Donation Amount"
 			objDonationAmount.IsValueType = True
 			
@@ -360,7 +360,7 @@ Namespace FundRaisingInfo
 			
 			objDonationAmount.Unicode = false
 			objDonationAmount.TypeRef = "AMOUNT"
-			objDonationAmount.AccessModifier = AccessModifiers.ReadOnly
+			objDonationAmount.AccessModifier = AccessModifiers.Public
 			
 			'type facets
 			'DA-- MinValueExclusive
@@ -373,7 +373,7 @@ Namespace FundRaisingInfo
 			objFund.Name = "Fund"
 			objFund.ColumnName = "FUND"
 			objFund.Type = GetType(String)
-			objFund.PropertyType = PropertyTypeEnum.DataValue
+			objFund.PropertyType = PropertyTypeEnum.Value
 			objFund.Caption = "Fund"
 			objFund.IsValueType = True
 			
@@ -382,7 +382,7 @@ Namespace FundRaisingInfo
 			
 			objFund.Unicode = false
 			objFund.TypeRef = "FUND_CODE"
-			objFund.AccessModifier = AccessModifiers.ReadOnly
+			objFund.AccessModifier = AccessModifiers.Public
 			
 			'type facets
 			'DA-- if value is unlimited or not assigned then MaxLength = -1
@@ -393,7 +393,7 @@ Namespace FundRaisingInfo
 			objMasterCustomerId.Name = "MasterCustomerId"
 			objMasterCustomerId.ColumnName = "MASTER_CUSTOMER_ID"
 			objMasterCustomerId.Type = GetType(String)
-			objMasterCustomerId.PropertyType = PropertyTypeEnum.DataValue
+			objMasterCustomerId.PropertyType = PropertyTypeEnum.Value
 			objMasterCustomerId.Caption = "Bill-To ID"
 			objMasterCustomerId.IsValueType = True
 			
@@ -402,7 +402,7 @@ Namespace FundRaisingInfo
 			
 			objMasterCustomerId.Unicode = false
 			objMasterCustomerId.TypeRef = "CUSTOMER_ID"
-			objMasterCustomerId.AccessModifier = AccessModifiers.ReadOnly
+			objMasterCustomerId.AccessModifier = AccessModifiers.Public
 			
 			'type facets
 			'DA-- if value is unlimited or not assigned then MaxLength = -1
@@ -413,7 +413,7 @@ Namespace FundRaisingInfo
 			objOrganizationId.Name = "OrganizationId"
 			objOrganizationId.ColumnName = "ORG_ID"
 			objOrganizationId.Type = GetType(String)
-			objOrganizationId.PropertyType = PropertyTypeEnum.DataValue
+			objOrganizationId.PropertyType = PropertyTypeEnum.Value
 			objOrganizationId.Caption = "Organization"
 			objOrganizationId.IsValueType = True
 			
@@ -422,7 +422,7 @@ Namespace FundRaisingInfo
 			
 			objOrganizationId.Unicode = false
 			objOrganizationId.TypeRef = "ORG"
-			objOrganizationId.AccessModifier = AccessModifiers.ReadOnly
+			objOrganizationId.AccessModifier = AccessModifiers.Public
 			
 			'type facets
 			'DA-- if value is unlimited or not assigned then MaxLength = -1
@@ -433,7 +433,7 @@ Namespace FundRaisingInfo
 			objOrganizationUnitId.Name = "OrganizationUnitId"
 			objOrganizationUnitId.ColumnName = "ORG_UNIT_ID"
 			objOrganizationUnitId.Type = GetType(String)
-			objOrganizationUnitId.PropertyType = PropertyTypeEnum.DataValue
+			objOrganizationUnitId.PropertyType = PropertyTypeEnum.Value
 			objOrganizationUnitId.Caption = "Org Unit"
 			objOrganizationUnitId.IsValueType = True
 			
@@ -442,7 +442,7 @@ Namespace FundRaisingInfo
 			
 			objOrganizationUnitId.Unicode = false
 			objOrganizationUnitId.TypeRef = "ORG"
-			objOrganizationUnitId.AccessModifier = AccessModifiers.ReadOnly
+			objOrganizationUnitId.AccessModifier = AccessModifiers.Public
 			
 			'type facets
 			'DA-- if value is unlimited or not assigned then MaxLength = -1
@@ -453,7 +453,7 @@ Namespace FundRaisingInfo
 			objSubCustomerId.Name = "SubCustomerId"
 			objSubCustomerId.ColumnName = "SUB_CUSTOMER_ID"
 			objSubCustomerId.Type = GetType(Integer)
-			objSubCustomerId.PropertyType = PropertyTypeEnum.DataValue
+			objSubCustomerId.PropertyType = PropertyTypeEnum.Value
 			objSubCustomerId.Caption = "Sub ID"
 			objSubCustomerId.IsValueType = True
 			
@@ -462,7 +462,7 @@ Namespace FundRaisingInfo
 			
 			objSubCustomerId.Unicode = false
 			objSubCustomerId.TypeRef = "SUB_SEQUENCE"
-			objSubCustomerId.AccessModifier = AccessModifiers.ReadOnly
+			objSubCustomerId.AccessModifier = AccessModifiers.Public
 			
 			'type facets
 			
@@ -479,7 +479,7 @@ Namespace FundRaisingInfo
 			objCustomerTypeCode.Name = "CustomerTypeCode"
 			objCustomerTypeCode.ColumnName = "CUSTOMER_TYPE_CODE"
 			objCustomerTypeCode.Type = GetType(String)
-			objCustomerTypeCode.PropertyType = PropertyTypeEnum.CodeValue
+			objCustomerTypeCode.PropertyType = PropertyTypeEnum.Code
 			objCustomerTypeCode.Caption = "Customer Type"
 			objCustomerTypeCode.IsValueType = True
 			
@@ -490,7 +490,7 @@ Namespace FundRaisingInfo
 			
 			objCustomerTypeCode.Unicode = false
 			objCustomerTypeCode.TypeRef = "CODE_CODE"
-			objCustomerTypeCode.AccessModifier = AccessModifiers.ReadOnly
+			objCustomerTypeCode.AccessModifier = AccessModifiers.Public
 			
 			' Unlike the parameters of the recognition level and structure, these pass fixed
 			' values: the FND subsystem and the CUSTOMER_TYPE code type.
@@ -505,7 +505,7 @@ Namespace FundRaisingInfo
 			objRecognitionLevelCode.Name = "RecognitionLevelCode"
 			objRecognitionLevelCode.ColumnName = "RECOGNITION_LEVEL_CODE"
 			objRecognitionLevelCode.Type = GetType(String)
-			objRecognitionLevelCode.PropertyType = PropertyTypeEnum.CodeValue
+			objRecognitionLevelCode.PropertyType = PropertyTypeEnum.Code
 			objRecognitionLevelCode.Caption = "Recognition Level"
 			objRecognitionLevelCode.IsValueType = True
 			
@@ -514,7 +514,7 @@ Namespace FundRaisingInfo
 			
 			objRecognitionLevelCode.Unicode = false
 			objRecognitionLevelCode.TypeRef = "CODE_CODE"
-			objRecognitionLevelCode.AccessModifier = AccessModifiers.ReadOnly
+			objRecognitionLevelCode.AccessModifier = AccessModifiers.Public
 			
 			' The second argument of each parameter names a property defined in this schema. The
 			' level lookup depends on the record's customer type, organization, org unit and
@@ -530,7 +530,7 @@ Namespace FundRaisingInfo
 			objRecognitionStructure.Name = "RecognitionStructure"
 			objRecognitionStructure.ColumnName = "RECOGNITION_STRUCTURE"
 			objRecognitionStructure.Type = GetType(String)
-			objRecognitionStructure.PropertyType = PropertyTypeEnum.CodeValue
+			objRecognitionStructure.PropertyType = PropertyTypeEnum.Code
 			objRecognitionStructure.Caption = "Recognition Structure"
 			objRecognitionStructure.IsValueType = True
 			
@@ -539,7 +539,7 @@ Namespace FundRaisingInfo
 			
 			objRecognitionStructure.Unicode = false
 			objRecognitionStructure.TypeRef = "CODE_CODE"
-			objRecognitionStructure.AccessModifier = AccessModifiers.ReadOnly
+			objRecognitionStructure.AccessModifier = AccessModifiers.Public
 			
 			' The structure lookup depends only on the organization and org unit of the record.
 			objRecognitionStructure.Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", true))

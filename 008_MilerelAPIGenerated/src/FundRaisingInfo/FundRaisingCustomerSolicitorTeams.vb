@@ -44,7 +44,7 @@ Namespace FundRaisingInfo
       ' A name given through the constructor is kept. The class name is only a fallback when none
       ' was set.
       If Me.Name.Length = 0 Then Me.Name = "FundRaisingCustomerSolicitorTeams"
-      Me.MilerelNamespace = NamespaceEnum.FUND_RAISE_SERVICE
+      Me.MilerelNamespace = NamespaceEnum.FundRaisingInfo
       Me._List = GetType(FundRaisingCustomerSolicitorTeams)
       ' The interface types are mapped to their API implementation types. Later lookups, including
       ' PropertyDescriptors, depend on this mapping.
@@ -155,7 +155,7 @@ Namespace FundRaisingInfo
         .Name = "ActiveFlag", _
         .ColumnName = "ACTIVE_FLAG", _
         .Type = GetType(Boolean), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "Active Flag", _
         .IsValueType = True, _
         .IsNumberGeneratedUpfront = False, _
@@ -169,7 +169,7 @@ Namespace FundRaisingInfo
         .Name = "AddedBy", _
         .ColumnName = "ADDOPER", _
         .Type = GetType(String), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "Added By", _
         .IsValueType = True, _
         .IsRequired = True, _
@@ -187,7 +187,7 @@ Namespace FundRaisingInfo
         .Name = "AddedOn", _
         .ColumnName = "ADDDATE", _
         .Type = GetType(Date), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "Added On", _
         .IsValueType = True, _
         .IsRequired = True, _
@@ -202,7 +202,7 @@ Namespace FundRaisingInfo
         .Name = "Appeal", _
         .ColumnName = "APPEAL", _
         .Type = GetType(String), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "Appeal", _
         .IsValueType = True, _
         .IsNumberGeneratedUpfront = False, _
@@ -218,7 +218,7 @@ Namespace FundRaisingInfo
         .Name = "BeginDate", _
         .ColumnName = "BEGIN_DATE", _
         .Type = GetType(Date), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "Begin Date", _
         .IsValueType = True, _
         .IsRequired = True, _
@@ -233,7 +233,7 @@ Namespace FundRaisingInfo
         .Name = "Campaign", _
         .ColumnName = "CAMPAIGN", _
         .Type = GetType(String), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "Campaign", _
         .IsValueType = True, _
         .IsNumberGeneratedUpfront = False, _
@@ -247,7 +247,7 @@ Namespace FundRaisingInfo
         .Name = "ChangedBy", _
         .ColumnName = "MODOPER", _
         .Type = GetType(String), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "Changed By", _
         .IsValueType = True, _
         .IsNumberGeneratedUpfront = False, _
@@ -262,7 +262,7 @@ Namespace FundRaisingInfo
         .Name = "ChangedOn", _
         .ColumnName = "MODDATE", _
         .Type = GetType(Date), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "Changed On", _
         .IsValueType = True, _
         .IsNumberGeneratedUpfront = False, _
@@ -275,7 +275,7 @@ Namespace FundRaisingInfo
         .Name = "Comments", _
         .ColumnName = "COMMENTS", _
         .Type = GetType(String), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "Comments", _
         .IsValueType = True, _
         .IsNumberGeneratedUpfront = False, _
@@ -291,7 +291,7 @@ Namespace FundRaisingInfo
         .Name = "ConcurrencyId", _
         .ColumnName = "CONCURRENCY_ID", _
         .Type = GetType(Long), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "Concurrency Id", _
         .IsValueType = True, _
         .IsRequired = True, _
@@ -308,7 +308,7 @@ Namespace FundRaisingInfo
         .Name = "EndDate", _
         .ColumnName = "END_DATE", _
         .Type = GetType(Date), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "End Date", _
         .IsValueType = True, _
         .IsNumberGeneratedUpfront = False, _
@@ -321,7 +321,7 @@ Namespace FundRaisingInfo
         .Name = "Fund", _
         .ColumnName = "FUND", _
         .Type = GetType(String), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "Fund", _
         .IsValueType = True, _
         .IsNumberGeneratedUpfront = False, _
@@ -337,7 +337,7 @@ Namespace FundRaisingInfo
         .Name = "FundRaisingCustomerSolicitorTeamId"
         .ColumnName = "FND_CUSTOMER_SOLICITOR_TEAM_ID"
         .Type = GetType(Long)
-        .PropertyType = PropertyTypeEnum.Persistent
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Fundraising Customer Solicitor Team Id"
         .IsAutoNumbered = True
         .IsValueType = True
@@ -360,7 +360,7 @@ Namespace FundRaisingInfo
         .Name = "MasterCustomerId", _
         .ColumnName = "MASTER_CUSTOMER_ID", _
         .Type = GetType(String), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "Master Customer Id", _
         .IsValueType = True, _
         .IsNumberGeneratedUpfront = False, _
@@ -376,7 +376,7 @@ Namespace FundRaisingInfo
         .Name = "OrganizationId"
         .ColumnName = "ORG_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.Persistent
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Organization Id"
         .IsValueType = True
         .IsRequired = True
@@ -394,7 +394,7 @@ Namespace FundRaisingInfo
         .Name = "OrganizationUnitId"
         .ColumnName = "ORG_UNIT_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.Persistent
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Organization Unit Id"
         .IsValueType = True
         .IsRequired = True
@@ -414,7 +414,7 @@ Namespace FundRaisingInfo
         .Name = "SolicitorMasterCustomer", _
         .ColumnName = "SOLICITOR_MAST_CUST", _
         .Type = GetType(String), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "Solicitor Master Customer", _
         .IsValueType = True, _
         .IsRequired = True, _
@@ -431,7 +431,7 @@ Namespace FundRaisingInfo
         .Name = "SolicitorSubCustomer", _
         .ColumnName = "SOLICITOR_SUB_CUST", _
         .Type = GetType(Integer), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "Solicitor Sub Customer", _
         .IsValueType = True, _
         .IsRequired = True, _
@@ -448,7 +448,7 @@ Namespace FundRaisingInfo
         .Name = "SubCustomerId", _
         .ColumnName = "SUB_CUSTOMER_ID", _
         .Type = GetType(Integer), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "Sub Customer Id", _
         .IsValueType = True, _
         .IsNumberGeneratedUpfront = False, _
@@ -464,7 +464,7 @@ Namespace FundRaisingInfo
         .Name = "Team", _
         .ColumnName = "TEAM", _
         .Type = GetType(String), _
-        .PropertyType = PropertyTypeEnum.Persistent, _
+        .PropertyType = PropertyTypeEnum.Value, _
         .Caption = "Team", _
         .IsValueType = True, _
         .IsNumberGeneratedUpfront = False, _
@@ -484,7 +484,7 @@ Namespace FundRaisingInfo
         .Name = "TeamClassCode"
         .ColumnName = "TEAM_CLASS_CODE"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.ForeignKey
+        .PropertyType = PropertyTypeEnum.Code
         .Caption = "Solicitor Role"
         .IsValueType = True
         .Unicode = False

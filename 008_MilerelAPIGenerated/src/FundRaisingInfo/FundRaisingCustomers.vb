@@ -44,7 +44,7 @@ Public Class FundRaisingCustomers
     If Name.Length = 0 Then
       Name = "FundRaisingCustomers"
     End If
-    MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Core
+    MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ApplicationInfo
     _List = GetType(Global.Milerel.API.Generated.FundRaisingInfo.FundRaisingCustomers)
     ' The list and item types are stored as interfaces, and the types actually used are whatever
     ' App resolves for those interfaces.
@@ -180,7 +180,7 @@ Public Class FundRaisingCustomers
       .Name = "AccountManager"
       .ColumnName = "ACCOUNT_MANAGER"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Account Manager"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -195,7 +195,7 @@ Public Class FundRaisingCustomers
       .Name = "AcknowledgementName"
       .ColumnName = "ACKNOWLEDGEMENT_NAME"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Acknowledgement"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -210,7 +210,7 @@ Public Class FundRaisingCustomers
       .Name = "AddedBy"
       .ColumnName = "ADDOPER"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Added by"
       .IsValueType = True
       ' AddedBy is required, while AddedOn, ChangedBy and ChangedOn are optional in the schema.
@@ -227,7 +227,7 @@ Public Class FundRaisingCustomers
       .Name = "AddedOn"
       .ColumnName = "ADDDATE"
       .Type = GetType(Date)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Added on"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -241,7 +241,7 @@ Public Class FundRaisingCustomers
       .Name = "AnonymousFlag"
       .ColumnName = "ANONYMOUS_FLAG"
       .Type = GetType(Boolean)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Anonymous"
       .IsValueType = True
       .IsAvailableforAdvancedSearch = True
@@ -259,7 +259,7 @@ Public Class FundRaisingCustomers
       .Name = "ChangedBy"
       .ColumnName = "MODOPER"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Modified by"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -274,7 +274,7 @@ Public Class FundRaisingCustomers
       .Name = "ChangedOn"
       .ColumnName = "MODDATE"
       .Type = GetType(Date)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Modified on"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -288,7 +288,7 @@ Public Class FundRaisingCustomers
       .Name = "ChildrenNames"
       .ColumnName = "CHILDREN_NAMES"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Children Names"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -303,7 +303,7 @@ Public Class FundRaisingCustomers
       .Name = "Comments"
       .ColumnName = "COMMENTS"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Comments"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -319,7 +319,7 @@ Public Class FundRaisingCustomers
       .Name = "ConcurrencyId"
       .ColumnName = "CONCURRENCY_ID"
       .Type = GetType(Long)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Concurrency ID"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -337,7 +337,7 @@ Public Class FundRaisingCustomers
       .Name = "ExternalWealthDate"
       .ColumnName = "EXTERNAL_WEALTH_DATE"
       .Type = GetType(Date)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "External Wealth Date"
       .IsValueType = True
       .IsAvailableforAdvancedSearch = True
@@ -352,7 +352,7 @@ Public Class FundRaisingCustomers
       .Name = "FoundationFlag"
       .ColumnName = "FOUNDATION_FLAG"
       .Type = GetType(Boolean)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Foundation"
       .IsValueType = True
       .IsAvailableforAdvancedSearch = True
@@ -368,7 +368,7 @@ Public Class FundRaisingCustomers
       .Name = "FundRaisingMatchingFlag"
       .ColumnName = "FND_MATCHING_FLAG"
       .Type = GetType(Boolean)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Match Fund"
       .IsValueType = True
       .IsAvailableforAdvancedSearch = True
@@ -384,7 +384,7 @@ Public Class FundRaisingCustomers
       .Name = "FundRaisingMatchingLimit"
       .ColumnName = "FND_MATCHING_LIMIT"
       .Type = GetType(Decimal)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Matching Limit"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -404,7 +404,7 @@ Public Class FundRaisingCustomers
       .Name = "FundRaisingMatchingPercent"
       .ColumnName = "FND_MATCHING_PERCENT"
       .Type = GetType(Decimal)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Matching Percent"
       .IsValueType = True
       .IsRequired = True
@@ -424,7 +424,7 @@ Public Class FundRaisingCustomers
       .Name = "FundRaisingYearlyMatchingLimit"
       .ColumnName = "FND_YEARLY_MATCHING_LIMIT"
       .Type = GetType(Decimal)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Annual Matching Limit"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -441,7 +441,7 @@ Public Class FundRaisingCustomers
       .Name = "IncomeUpdateDate"
       .ColumnName = "INCOME_UPDATE_DATE"
       .Type = GetType(Date)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Income Updated"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -455,7 +455,7 @@ Public Class FundRaisingCustomers
       .Name = "MasterCustomerId"
       .ColumnName = "MASTER_CUSTOMER_ID"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Bill-To ID"
       .IsValueType = True
       .IsRequired = True
@@ -477,7 +477,7 @@ Public Class FundRaisingCustomers
       .Name = "OrganizationId"
       .ColumnName = "ORG_ID"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Organization Id"
       .IsValueType = True
       ' The organization keys allow MinLength 0, so an empty organization value passes the length
@@ -496,7 +496,7 @@ Public Class FundRaisingCustomers
       .Name = "OrganizationUnitId"
       .ColumnName = "ORG_UNIT_ID"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Organization Unit Id"
       .IsValueType = True
       .KeyPosition = 2
@@ -513,7 +513,7 @@ Public Class FundRaisingCustomers
       .Name = "SpouseBirthday"
       .ColumnName = "SPOUSE_BIRTHDAY"
       .Type = GetType(Date)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Spouse Birthday"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -527,7 +527,7 @@ Public Class FundRaisingCustomers
       .Name = "SpouseName"
       .ColumnName = "SPOUSE_NAME"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Spouse Name"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -542,7 +542,7 @@ Public Class FundRaisingCustomers
       .Name = "SubCustomerId"
       .ColumnName = "SUB_CUSTOMER_ID"
       .Type = GetType(Integer)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Sub ID"
       .IsValueType = True
       .IsRequired = True
@@ -563,7 +563,7 @@ Public Class FundRaisingCustomers
       .Name = "YearlyGivingEstimate"
       .ColumnName = "YEARLY_GIVING_ESTIMATE"
       .Type = GetType(Decimal)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Annual Giving Estimate"
       .IsValueType = True
       .IsAvailableforAdvancedSearch = True
@@ -583,7 +583,7 @@ Public Class FundRaisingCustomers
       .Name = "DonorClassCode"
       .ColumnName = "DONOR_CLASS_CODE"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
       .Caption = "Donor Class"
       .IsValueType = True
       .IsAvailableforAdvancedSearch = True
@@ -603,7 +603,7 @@ Public Class FundRaisingCustomers
       .Name = "DonorGivingClassCode"
       .ColumnName = "DONOR_GIVING_CLASS_CODE"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
       .Caption = "Donor Giving Class"
       .IsValueType = True
       .IsAvailableforAdvancedSearch = True
@@ -621,7 +621,7 @@ Public Class FundRaisingCustomers
       .Name = "DonorGivingStatusCode"
       .ColumnName = "DONOR_GIVING_STATUS_CODE"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
       .Caption = "Donor Giving Status"
       .IsValueType = True
       .IsAvailableforAdvancedSearch = True
@@ -639,7 +639,7 @@ Public Class FundRaisingCustomers
       .Name = "ExternalWealthCode"
       .ColumnName = "EXTERNAL_WEALTH_CODE"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
       .Caption = "External Wealth"
       .IsValueType = True
       .IsAvailableforAdvancedSearch = True
@@ -657,7 +657,7 @@ Public Class FundRaisingCustomers
       .Name = "IncomeRangeCode"
       .ColumnName = "INCOME_RANGE_CODE"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
       .Caption = "Income Range"
       .IsValueType = True
       .Unicode = False
@@ -676,7 +676,7 @@ Public Class FundRaisingCustomers
       .Name = "IncomeSourceCode"
       .ColumnName = "INCOME_SOURCE_CODE"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
       .Caption = "Income Source"
       .IsValueType = True
       .Unicode = False

@@ -37,7 +37,7 @@ Public Class FundRaisingExpenses
 		If Name.Length = 0 Then
 			Name = "FundRaisingExpenses"
 		End If
-		MilerelNamespace = NamespaceEnum.FundRaising
+		MilerelNamespace = NamespaceEnum.FundRaisingInfo
 		_List = GetType(FundRaisingExpenses)
 		' The interface types are mapped to the concrete API types that the base collection
 		' creates and casts to.
@@ -161,14 +161,14 @@ Public Class FundRaisingExpenses
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added by"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.ReadOnlyAccess
+			.AccessModifier = AccessModifiers.Public
 			.MaxLength = 20
 		End With
 		objSchema.Add(pi)
@@ -177,13 +177,13 @@ Public Class FundRaisingExpenses
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added on"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.ReadOnlyAccess
+			.AccessModifier = AccessModifiers.Public
 		End With
 		objSchema.Add(dtvpi)
 		' Each entry gets a new instance before it is filled. Reusing the instance already added
@@ -193,13 +193,13 @@ Public Class FundRaisingExpenses
 			.Name = "Appeal"
 			.ColumnName = "APPEAL"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Appeal"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "APPEAL_CODE"
-			.AccessModifier = AccessModifiers.ReadOnlyAccess
+			.AccessModifier = AccessModifiers.Public
 			.MaxLength = 24
 		End With
 		objSchema.Add(pi)
@@ -208,13 +208,13 @@ Public Class FundRaisingExpenses
 			.Name = "Campaign"
 			.ColumnName = "CAMPAIGN"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Campaign"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CAMPAIGN_CODE"
-			.AccessModifier = AccessModifiers.ReadOnlyAccess
+			.AccessModifier = AccessModifiers.Public
 			.MaxLength = 24
 		End With
 		objSchema.Add(pi)
@@ -223,13 +223,13 @@ Public Class FundRaisingExpenses
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Modified by"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.ReadOnlyAccess
+			.AccessModifier = AccessModifiers.Public
 			.MaxLength = 20
 		End With
 		objSchema.Add(pi)
@@ -238,13 +238,13 @@ Public Class FundRaisingExpenses
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Modified on"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.ReadOnlyAccess
+			.AccessModifier = AccessModifiers.Public
 		End With
 		objSchema.Add(dtvpi)
 		Dim lvpi As LongValuePropertyInfo
@@ -253,13 +253,13 @@ Public Class FundRaisingExpenses
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(System.Int64)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency ID"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = AccessModifiers.ReadOnlyAccess
+			.AccessModifier = AccessModifiers.Public
 			.MinValue = 0
 			' The range is 0 to twelve nines, the same bounds as the key.
 			.MaxValue = 999999999999
@@ -270,14 +270,14 @@ Public Class FundRaisingExpenses
 			.Name = "Description"
 			.ColumnName = "DESCRIPTION"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Description"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "COMMENTS_SHORT"
-			.AccessModifier = AccessModifiers.ReadOnlyAccess
+			.AccessModifier = AccessModifiers.Public
 			.MaxLength = 100
 		End With
 		objSchema.Add(pi)
@@ -286,7 +286,7 @@ Public Class FundRaisingExpenses
 			.Name = "ExpenseAmount"
 			.ColumnName = "EXPENSE_AMOUNT"
 			.Type = GetType(System.Decimal)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Expense Amount"
 			.IsValueType = True
 			.IsRequired = True
@@ -294,7 +294,7 @@ Public Class FundRaisingExpenses
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "AMOUNT"
-			.AccessModifier = AccessModifiers.ReadOnlyAccess
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = 0
 			.MinValue = 0D
 			' Negative amounts are outside the range. The maximum allows 13 integer digits and 2
@@ -307,7 +307,7 @@ Public Class FundRaisingExpenses
 			.Name = "ExpenseDate"
 			.ColumnName = "EXPENSE_DATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Expense Date"
 			.IsValueType = True
 			.IsRequired = True
@@ -315,7 +315,7 @@ Public Class FundRaisingExpenses
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.ReadOnlyAccess
+			.AccessModifier = AccessModifiers.Public
 			' The default is read once, when the schema is built. It holds only the server date,
 			' with the time at midnight.
 			.DefaultValue = App.ServerDateTime.Date
@@ -326,13 +326,13 @@ Public Class FundRaisingExpenses
 			.Name = "ExpenseReference"
 			.ColumnName = "EXPENSE_REFERENCE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Reference Number"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "COMMENTS_SHORT"
-			.AccessModifier = AccessModifiers.ReadOnlyAccess
+			.AccessModifier = AccessModifiers.Public
 			.MaxLength = 100
 		End With
 		objSchema.Add(pi)
@@ -341,13 +341,13 @@ Public Class FundRaisingExpenses
 			.Name = "Fund"
 			.ColumnName = "FUND"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Fund"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "FUND_CODE"
-			.AccessModifier = AccessModifiers.ReadOnlyAccess
+			.AccessModifier = AccessModifiers.Public
 			.MaxLength = 24
 		End With
 		objSchema.Add(pi)
@@ -356,7 +356,7 @@ Public Class FundRaisingExpenses
 			.Name = "FundRaisingExpenseId"
 			.ColumnName = "FND_EXPENSE_ID"
 			.Type = GetType(System.Int64)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "FND Expense ID"
 			' The key is auto-numbered and, unlike every other property here, generated upfront.
 			' KeyPosition 1 makes it the first and only key column.
@@ -367,7 +367,7 @@ Public Class FundRaisingExpenses
 			.IsNumberGeneratedUpfront = True
 			.Unicode = False
 			.TypeRef = "NUMERIC_ID"
-			.AccessModifier = AccessModifiers.ReadOnlyAccess
+			.AccessModifier = AccessModifiers.Public
 			.MinValue = 0
 			' The range is 0 to 999999999999, twelve digits.
 			.MaxValue = 999999999999
@@ -378,14 +378,14 @@ Public Class FundRaisingExpenses
 			.Name = "OrganizationId"
 			.ColumnName = "ORG_ID"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "ORG"
-			.AccessModifier = AccessModifiers.ReadOnlyAccess
+			.AccessModifier = AccessModifiers.Public
 			.MaxLength = 8
 		End With
 		objSchema.Add(pi)
@@ -394,14 +394,14 @@ Public Class FundRaisingExpenses
 			.Name = "OrganizationUnitId"
 			.ColumnName = "ORG_UNIT_ID"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Org Unit"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "ORG"
-			.AccessModifier = AccessModifiers.ReadOnlyAccess
+			.AccessModifier = AccessModifiers.Public
 			.MaxLength = 8
 		End With
 		objSchema.Add(pi)
@@ -413,14 +413,14 @@ Public Class FundRaisingExpenses
 			.Name = "ExpenseClassCode"
 			.ColumnName = "EXPENSE_CLASS_CODE"
 			.Type = GetType(System.String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.LookUp
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 			.Caption = "Expense Class"
 			.IsValueType = True
 			.IsRequired = True
 			.IsAvailableforAdvancedSearch = True
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = AccessModifiers.ReadOnlyAccess
+			.AccessModifier = AccessModifiers.Public
 			' The Subsystem FND and Type EXPENSE_CLASS parameters narrow the lookup to expense
 			' class codes.
 			.Parameters.Add(New CodeParameter("Subsystem", "FND", False))

@@ -50,7 +50,7 @@ Namespace FundRaisingInfo
 				Me.Name = "FundRaisingFundProductAccountDefaults"
 			End If
 
-			MilerelNamespace = NamespaceEnum.FundraisingInfo
+			MilerelNamespace = NamespaceEnum.FundRaisingInfo
 			_List = GetType(FundRaisingFundProductAccountDefaults)
 			' _List and _Item hold the declared types; _ListType and _ItemType hold whatever
 			' [Global].App resolves for them.
@@ -207,7 +207,7 @@ Namespace FundRaisingInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Attribute
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				' AddedBy is required, while ChangedBy is not. A MinLength of 0 does not relax
@@ -216,7 +216,7 @@ Namespace FundRaisingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 
@@ -232,14 +232,14 @@ Namespace FundRaisingInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.Attribute
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				' Date.Today is read once, when the schema is built, not when each record is made.
 				' A schema built one day keeps giving that day's date afterwards.
 				.DefaultValue = Date.Today.Date
@@ -257,13 +257,13 @@ Namespace FundRaisingInfo
 				.Name = "AgencyDeferredDiscAccount"
 				.ColumnName = "AGENCY_DEFERRED_DISC_ACCOUNT"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Attribute
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Agency Deferred Discount Account"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ACCOUNT_NO"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 
 			End With
 			objSchema.Add(objAgencyDeferredDiscAccount3)
@@ -277,13 +277,13 @@ Namespace FundRaisingInfo
 				.Name = "AgencyDiscAccount"
 				.ColumnName = "AGENCY_DISC_ACCOUNT"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Attribute
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Agency Discount Account"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ACCOUNT_NO"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 
 			End With
 			objSchema.Add(objAgencyDiscAccount4)
@@ -297,13 +297,13 @@ Namespace FundRaisingInfo
 				.Name = "ARAccount"
 				.ColumnName = "AR_ACCOUNT"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Attribute
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "AR Account"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ACCOUNT_NO"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 
 			End With
 			objSchema.Add(objARAccount5)
@@ -317,13 +317,13 @@ Namespace FundRaisingInfo
 				.Name = "ARAccountCompanyNumber"
 				.ColumnName = "AR_ACCOUNT_COMPANY_NUMBER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Attribute
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "AR Account Company Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COMPANY_NUMBER"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 5
 
@@ -339,13 +339,13 @@ Namespace FundRaisingInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Attribute
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 
@@ -361,13 +361,13 @@ Namespace FundRaisingInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.Attribute
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 
 			End With
 			objSchema.Add(objChangedOn8)
@@ -381,14 +381,14 @@ Namespace FundRaisingInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.Attribute
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				' Range is ±999,999,999,999 (12 digits), well inside Int64. The default 0 falls
 				' within it.
 				.DefaultValue = 0
@@ -407,13 +407,13 @@ Namespace FundRaisingInfo
 				.Name = "DeferredRevenueAccount"
 				.ColumnName = "DEFERRED_REVENUE_ACCOUNT"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Attribute
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Deferred Revenue Account"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ACCOUNT_NO"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 
 			End With
 			objSchema.Add(objDeferredRevenueAccount10)
@@ -427,7 +427,7 @@ Namespace FundRaisingInfo
 				.Name = "Fund"
 				.ColumnName = "FUND"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Attribute
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Fund"
 				.IsValueType = True
 				.IsRequired = True
@@ -437,7 +437,7 @@ Namespace FundRaisingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "FUND_CODE"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 
@@ -453,7 +453,7 @@ Namespace FundRaisingInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Attribute
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -462,7 +462,7 @@ Namespace FundRaisingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 
@@ -478,7 +478,7 @@ Namespace FundRaisingInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Attribute
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -486,7 +486,7 @@ Namespace FundRaisingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 
@@ -502,7 +502,7 @@ Namespace FundRaisingInfo
 				.Name = "PplAccount"
 				.ColumnName = "PPL_ACCOUNT"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Attribute
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "PPL Account"
 				.IsValueType = True
 				' PplAccount is read-only on both insert and update, while AccessModifier stays
@@ -512,7 +512,7 @@ Namespace FundRaisingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ACCOUNT_NO"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 
 			End With
 			objSchema.Add(objPplAccount14)
@@ -526,13 +526,13 @@ Namespace FundRaisingInfo
 				.Name = "RevenueAccount"
 				.ColumnName = "REVENUE_ACCOUNT"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Attribute
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Revenue Account"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ACCOUNT_NO"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 
 			End With
 			objSchema.Add(objRevenueAccount15)
@@ -546,13 +546,13 @@ Namespace FundRaisingInfo
 				.Name = "WriteoffAccount"
 				.ColumnName = "WRITEOFF_ACCOUNT"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Attribute
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Write off Account"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ACCOUNT_NO"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 
 			End With
 			objSchema.Add(objWriteoffAccount16)

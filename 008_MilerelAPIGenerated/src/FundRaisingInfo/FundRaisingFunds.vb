@@ -42,7 +42,7 @@ Public Class FundRaisingFunds
         ' The default name applies only when no name was given. A name passed to the constructor
         ' is kept.
         If Me.Name.Length = 0 Then Me.Name = "FundRaisingFunds"
-        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.BusinessObject_FundRaising
+        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.FundRaisingInfo
 
         ' _List and _Item are the declared types. _ListType and _ItemType are the API types that
         ' App resolves for them, and may differ.
@@ -196,7 +196,7 @@ Public Class FundRaisingFunds
             .Unicode = False
             ' YES_NO flags are stored as Boolean values.
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objActiveFlag)
 
@@ -214,7 +214,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 20
         End With
         objSchema.Add(objAddedBy)
@@ -230,7 +230,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objAddedOn)
 
@@ -245,7 +245,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Date.Today is evaluated once, when this schema is built. The default is that day,
             ' not the day a record is added.
             .DefaultValue = Date.Today
@@ -263,7 +263,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 20
         End With
         objSchema.Add(objChangedBy)
@@ -279,7 +279,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objChangedOn)
 
@@ -294,7 +294,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The allowed range is 0 to 999999999999, which is twelve digits.
             .MinValue = 0
             .MaxValue = 999999999999
@@ -312,7 +312,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDateRestrictedFlag)
 
@@ -327,7 +327,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDefaultHardCreditAckStandardLetterId)
 
@@ -342,7 +342,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDefaultSoftCreditAckStandardLetterId)
 
@@ -359,7 +359,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 50
         End With
         objSchema.Add(objDescription)
@@ -375,7 +375,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objEndDate)
 
@@ -398,7 +398,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "FUND_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 24
             ' The pattern allows 1 to 24 word characters, which matches MaxLength. For example,
             ' "GENERAL_FUND" passes, while "GENERAL-FUND" and an empty string fail.
@@ -420,7 +420,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "AMOUNT"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The goal must be between 0 and 9999999999999.99. That is 13 integer digits and 2
             ' decimals, so negative goals are rejected.
             .MinValue = 0D
@@ -439,7 +439,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' A MinLength of 0 lets this description be empty. Text longer than 255 characters is
             ' rejected.
             .MinLength = 0
@@ -458,7 +458,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' The length limit comes from the cached CUS / CUSTOMER_ID_LENGTH parameter when the
             ' schema is built, not when a value is checked. CType throws if that parameter value
@@ -479,7 +479,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
             ' This sub-customer field accepts -999 to 999. The primary contact's sub-customer
             ' field below starts at 0. Both default to 0 and are required.
@@ -502,7 +502,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Organization ids are at most 8 characters. The org unit below has the same limit.
             .MaxLength = 8
         End With
@@ -522,7 +522,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 8
         End With
         objSchema.Add(objOrganizationUnitId)
@@ -538,7 +538,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objRestrictedFlag)
 
@@ -553,7 +553,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 255
         End With
         objSchema.Add(objRestriction)
@@ -569,7 +569,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxValue = 999999999999
         End With
         objSchema.Add(objTributePrimaryContactAddressId)
@@ -585,7 +585,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' Reads the same cached parameter again, so both customer-id fields share one limit.
             .MaxLength = CType(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
@@ -604,7 +604,7 @@ Public Class FundRaisingFunds
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
             ' Unlike InTributeToSubCustomer, negative values are rejected here, so the range is 0
             ' to 999.
@@ -625,7 +625,7 @@ Public Class FundRaisingFunds
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' App code lookups choose their list by Subsystem and Type. Changing either code
             ' points this field at a different code table.
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "FND", False))
@@ -645,7 +645,7 @@ Public Class FundRaisingFunds
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "CUS", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "CUS_SALUTATION", False))
         End With
@@ -666,7 +666,7 @@ Public Class FundRaisingFunds
             .IsAvailableforAdvancedSearch = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "FND", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "FUND_CLASS", False))
         End With
@@ -684,7 +684,7 @@ Public Class FundRaisingFunds
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' This custom lookup takes its parameters from the record's own OrganizationId and
             ' OrganizationUnitId properties. The other lookups pass fixed subsystem and type
             ' codes, so this one's choices depend on which org a fund belongs to.
@@ -705,7 +705,7 @@ Public Class FundRaisingFunds
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "CUS", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "ADDRESS_TYPE", False))
         End With
@@ -723,7 +723,7 @@ Public Class FundRaisingFunds
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "FND", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "TRIBUTE_TYPE", False))
         End With
@@ -736,17 +736,17 @@ Public Class FundRaisingFunds
             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
             .Caption = "AccountDefaults"
             .IsValueType = False
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Relationship.TargetCollectionInterface = GetType(FundRaisingFundProductAccountDefaults)
             ' A fund has zero or one AccountDefaults child. The link is an aggregation.
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 1
-            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Aggregation
+            .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
             ' The children are joined on the full three-part key. Bidirectional propagation means
             ' key values flow between the fund and its account defaults in both directions.
-            .Relationship.Add(New Milerel.API.Core.RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.Bidirectional))
-            .Relationship.Add(New Milerel.API.Core.RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.Bidirectional))
-            .Relationship.Add(New Milerel.API.Core.RelationshipPair("Fund", "Fund", True, TIMSS.Enumerations.ValuePropogationFlags.Bidirectional))
+            .Relationship.Add(New Milerel.API.Core.RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+            .Relationship.Add(New Milerel.API.Core.RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+            .Relationship.Add(New Milerel.API.Core.RelationshipPair("Fund", "Fund", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
         End With
         objSchema.Add(objAccountDefaults)
 

@@ -208,14 +208,14 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(System.String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.System
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Added By"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.WebGet
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			' User IDs are limited to 20 characters, the same as ChangedBy.
 			.MaxLength = CInt(20)
@@ -227,14 +227,14 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.System
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Added On"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.WebGet
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		End With
 		_schema.Add(_addedOn)
 		
@@ -243,13 +243,13 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(System.String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.System
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Changed By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.WebGet
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = CInt(20)
 		End With
@@ -260,13 +260,13 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.System
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Changed On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.WebGet
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		End With
 		_schema.Add(_changedOn)
 		
@@ -275,14 +275,14 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(System.Int64)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.System
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Concurrency Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.WebGet
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' The concurrency value is bounded to plus or minus 999999999999, twelve nines.
 			.MinValue = CLng(-999999999999)
 			.MaxValue = CLng(999999999999)
@@ -294,13 +294,13 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.Name = "DurationInDays"
 			.ColumnName = "DURATION_IN_DAYS"
 			.Type = GetType(System.Int32)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.System
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Duration In Days"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "COUNT_SMALL"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.WebGet
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinValue = CType(0,Int32)
 			' Durations range from 0 to 99999 days, so a zero-day task is valid.
 			.MaxValue = CType(99999,Int32)
@@ -312,7 +312,7 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.Name = "FundRaisingMovesPlanTemplateId"
 			.ColumnName = "FND_MOVES_PLAN_TEMPLATE_ID"
 			.Type = GetType(System.Decimal)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.System
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Plan Template ID"
 			.IsValueType = True
 			.IsRequired = True
@@ -324,7 +324,7 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "numeric"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.WebGet
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinValue = CType(0,System.Decimal)
 			.MaxValue = CType(999999999999,System.Decimal)
 		End With
@@ -335,13 +335,13 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.Name = "IfNotSuccessfulNextTaskName"
 			.ColumnName = "IF_NOT_SUCCESSFUL_NEXT_TASK_NAME"
 			.Type = GetType(System.String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.System
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "If unsuccessful move to task"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "varchar"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.WebGet
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		End With
 		_schema.Add(_ifNotSuccessfulNextTaskName)
 		
@@ -350,13 +350,13 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.Name = "IfSuccessfulNextTaskName"
 			.ColumnName = "IF_SUCCESSFUL_NEXT_TASK_NAME"
 			.Type = GetType(System.String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.System
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "If successful move to task"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "varchar"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.WebGet
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		End With
 		_schema.Add(_ifSuccessfulNextTaskName)
 		
@@ -365,13 +365,13 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.Name = "TaskDescription"
 			.ColumnName = "TASK_DESCR"
 			.Type = GetType(System.String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.System
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Task Description"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "LONG_DESCRIPTION"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.WebGet
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			' Descriptions are limited to 255 characters.
 			.MaxLength = CInt(255)
@@ -383,7 +383,7 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.Name = "TaskName"
 			.ColumnName = "TASK_NAME"
 			.Type = GetType(System.String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.System
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Task Name"
 			.IsValueType = True
 			.IsRequired = True
@@ -395,7 +395,7 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "varchar"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.WebGet
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		End With
 		_schema.Add(_taskName)
 		
@@ -404,14 +404,14 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.Name = "TaskSortOrder"
 			.ColumnName = "TASK_SORT_ORDER"
 			.Type = GetType(System.Int32)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.System
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Task Sort Order"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "SORT_ORDER"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.WebGet
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' Sort order allows negative values, from -999 to 999.
 			.MinValue = CType(-999,Int32)
 			.MaxValue = CType(999,Int32)
@@ -432,7 +432,7 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.IsAvailableforAdvancedSearch = True
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.WebGet
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' The two parameters restrict the lookup to codes of subsystem FND and type TASK_TYPE.
 			.Parameters.Add(New CodeParameter("SubSystem", "FND", False))
 			.Parameters.Add(New CodeParameter("Type", "TASK_TYPE", False))

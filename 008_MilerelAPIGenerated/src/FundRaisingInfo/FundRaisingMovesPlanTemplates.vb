@@ -247,13 +247,13 @@ Public Class FundRaisingMovesPlanTemplates
 			.Name = "ActiveFlag"
 			.ColumnName = "ACTIVE_FLAG"
 			.Type = GetType(System.Boolean)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Active"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 		End With
 		sch.Add(ActiveFlagPropertyInfo)
  
@@ -262,14 +262,14 @@ Public Class FundRaisingMovesPlanTemplates
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added By"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
 		End With
@@ -280,14 +280,14 @@ Public Class FundRaisingMovesPlanTemplates
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added On"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 		End With
 		sch.Add(AddedOnPropertyInfo)
  
@@ -296,13 +296,13 @@ Public Class FundRaisingMovesPlanTemplates
 			.Name = "Campaign"
 			.ColumnName = "CAMPAIGN"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Campaign"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CAMPAIGN_CODE"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 24
 		End With
@@ -313,13 +313,13 @@ Public Class FundRaisingMovesPlanTemplates
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
 		End With
@@ -330,13 +330,13 @@ Public Class FundRaisingMovesPlanTemplates
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 		End With
 		sch.Add(ChangedOnPropertyInfo)
  
@@ -345,14 +345,14 @@ Public Class FundRaisingMovesPlanTemplates
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(System.Int64)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 			' Twelve digits either way, which fits easily in Int64.
 			.MinValue = -999999999999
 			.MaxValue = 999999999999
@@ -364,13 +364,13 @@ Public Class FundRaisingMovesPlanTemplates
 			.Name = "Fund"
 			.ColumnName = "FUND"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Fund"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "FUND_CODE"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 24
 		End With
@@ -383,7 +383,7 @@ Public Class FundRaisingMovesPlanTemplates
 			.Name = "FundRaisingMovesPlanTemplateId"
 			.ColumnName = "FND_MOVES_PLAN_TEMPLATE_ID"
 			.Type = GetType(System.Decimal)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Plan Template Id"
 			.IsAutoNumbered = True
 			.IsValueType = True
@@ -394,7 +394,7 @@ Public Class FundRaisingMovesPlanTemplates
 			.IsNumberGeneratedUpfront = True
 			.Unicode = False
 			.TypeRef = "NUMERIC_ID"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 			.MinValue = 0D
 			.MaxValue = 999999999999D
 		End With
@@ -405,14 +405,14 @@ Public Class FundRaisingMovesPlanTemplates
 			.Name = "MovesPlanType"
 			.ColumnName = "MOVES_PLAN_TYPE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Moves Plan Type"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 		End With
 		sch.Add(MovesPlanTypePropertyInfo)
  
@@ -421,7 +421,7 @@ Public Class FundRaisingMovesPlanTemplates
 			.Name = "MovesPlanTypeTemplateName"
 			.ColumnName = "MOVES_PLAN_TYPE_TEMPLATE_NAME"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Template Name"
 			.IsValueType = True
 			' Template name is the only field here offered to advanced search.
@@ -429,7 +429,7 @@ Public Class FundRaisingMovesPlanTemplates
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "MEDIUM_DESCRIPTION"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 50
 		End With
@@ -440,7 +440,7 @@ Public Class FundRaisingMovesPlanTemplates
 			.Name = "OrganizationId"
 			.ColumnName = "ORG_ID"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Id"
 			.IsValueType = True
 			.IsRequired = True
@@ -449,7 +449,7 @@ Public Class FundRaisingMovesPlanTemplates
 			' Organization and organization unit both use the ORG type and hold at most 8
 			' characters.
 			.TypeRef = "ORG"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 8
 		End With
@@ -460,14 +460,14 @@ Public Class FundRaisingMovesPlanTemplates
 			.Name = "OrganizationUnitId"
 			.ColumnName = "ORG_UNIT_ID"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Unit Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "ORG"
-			.AccessModifier = AccessModifiers.None
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 8
 		End With

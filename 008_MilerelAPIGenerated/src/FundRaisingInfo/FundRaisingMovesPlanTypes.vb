@@ -39,7 +39,7 @@ Namespace FundRaisingInfo
             ' A name already supplied, for example through the named constructor, is kept. Only an
             ' empty name gets the default.
             If Me.Name.Length = 0 Then Me.Name = "FundRaisingMovesPlanTypes"
-            Me.MilerelNamespace = NamespaceEnum.FundRaising
+            Me.MilerelNamespace = NamespaceEnum.FundRaisingInfo
             _List = GetType(FundRaisingMovesPlanTypes)
             ' The concrete list and item types are resolved from the application at run time, not
             ' taken directly from these declared types.
@@ -163,13 +163,13 @@ Namespace FundRaisingInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.StandardProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Serializable
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = True
             End With
             objSchema.Add(pActiveFlag)
@@ -180,14 +180,14 @@ Namespace FundRaisingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.StandardProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Serializable
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -199,14 +199,14 @@ Namespace FundRaisingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.StandardProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Serializable
+                .AccessModifier = AccessModifiers.Public
                 ' This default is fixed to the date on which the schema is built, not the date
                 ' each entry is created.
                 .DefaultValue = Date.Today.Date
@@ -219,13 +219,13 @@ Namespace FundRaisingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.StandardProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Serializable
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -237,13 +237,13 @@ Namespace FundRaisingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.StandardProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Serializable
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(pChangedOn)
 
@@ -253,14 +253,14 @@ Namespace FundRaisingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.StandardProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Serializable
+                .AccessModifier = AccessModifiers.Public
                 ' Allows up to twelve digits either way, from -999,999,999,999 to 999,999,999,999.
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
@@ -273,7 +273,7 @@ Namespace FundRaisingInfo
                 .Name = "MovesPlanType"
                 .ColumnName = "MOVES_PLAN_TYPE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.StandardProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Moves Plan Type"
                 .IsValueType = True
                 .IsRequired = True
@@ -284,7 +284,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = AccessModifiers.Serializable
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
                 ' Requires 1 to 24 word characters (letters, digits, underscore). An empty code
@@ -300,7 +300,7 @@ Namespace FundRaisingInfo
                 .Name = "MovesPlanTypeDescription"
                 .ColumnName = "MOVES_PLAN_TYPE_DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.StandardProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Moves Plan Type Description"
                 .IsValueType = True
                 .IsRequired = True
@@ -308,7 +308,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Serializable
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 500
             End With
@@ -320,7 +320,7 @@ Namespace FundRaisingInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.StandardProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -331,7 +331,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Serializable
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -343,7 +343,7 @@ Namespace FundRaisingInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.StandardProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -352,7 +352,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Serializable
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With

@@ -72,7 +72,7 @@ Namespace FundRaisingInfo
             If Me.Name.Length = 0 Then
                 Me.Name = "FundRaisingPlannedGivings"
             End If      'can be called from deserialization, where name has already been filled in
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.FND
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.FundRaisingInfo
             _List = GetType(FundRaisingPlannedGivings)
             ' The list and item runtime types both come from Global.App.GetAPITypeForInterface,
             ' not directly from GetType. Keep _List/_ListType and _Item/_ItemType changed as
@@ -276,14 +276,14 @@ Namespace FundRaisingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             s.Add(spi)
@@ -293,13 +293,13 @@ Namespace FundRaisingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
             End With
             s.Add(dpi)
             
@@ -308,13 +308,13 @@ Namespace FundRaisingInfo
                 .Name = "AnnualIncomeAmount"
                 .ColumnName = "ANNUAL_INCOME_AMOUNT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Annual Income"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' 1000000000000000D is 10^15. The same bound is used for every non-required AMOUNT
                 ' field here. Each has a lower bound of 0, so negative amounts fall outside the
@@ -328,13 +328,13 @@ Namespace FundRaisingInfo
                 .Name = "AnnualPaymentAmount"
                 .ColumnName = "ANNUAL_PAYMENT_AMOUNT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Annual Payment"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 1000000000000000D
             End With
@@ -345,13 +345,13 @@ Namespace FundRaisingInfo
                 .Name = "AnnuityRatePct"
                 .ColumnName = "ANNUITY_RATE_PCT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Annuity Rate"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PERCENTAGE"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' PERCENTAGE fields here are bounded 0 to 100. AnnuityRatePct,
                 ' FundRateOfReturnPct, InterestRate and PayoutRate all share this range.
@@ -364,13 +364,13 @@ Namespace FundRaisingInfo
                 .Name = "Beneficiary1"
                 .ColumnName = "BENEFICIARY_1"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Beneficiary 1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             s.Add(spi)
@@ -380,13 +380,13 @@ Namespace FundRaisingInfo
                 .Name = "Beneficiary1BirthDate"
                 .ColumnName = "BENEFICIARY_1_BIRTH_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Beneficiary 1 DOB"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
             End With
             s.Add(dpi)
             
@@ -395,13 +395,13 @@ Namespace FundRaisingInfo
                 .Name = "Beneficiary2"
                 .ColumnName = "BENEFICIARY_2"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Beneficiary 2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             s.Add(spi)
@@ -411,13 +411,13 @@ Namespace FundRaisingInfo
                 .Name = "Beneficiary2BirthDate"
                 .ColumnName = "BENEFICIARY_2_BIRTH_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Beneficiary 2 DOB"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
             End With
             s.Add(dpi)
             
@@ -426,13 +426,13 @@ Namespace FundRaisingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             s.Add(spi)
@@ -442,13 +442,13 @@ Namespace FundRaisingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
             End With
             s.Add(dpi)
             
@@ -457,13 +457,13 @@ Namespace FundRaisingInfo
                 .Name = "CharitableDeductionAmount"
                 .ColumnName = "CHARITABLE_DEDUCTION_AMOUNT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Charitable Deduction"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 1000000000000000D
             End With
@@ -474,13 +474,13 @@ Namespace FundRaisingInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 2000
             End With
             s.Add(spi)
@@ -491,13 +491,13 @@ Namespace FundRaisingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' This is an Int64 bound to 999,999,999,999 (twelve nines). That is far above the
                 ' Int32 limit of 2,147,483,647, which is why the field uses LongValuePropertyInfo.
@@ -510,14 +510,14 @@ Namespace FundRaisingInfo
                 .Name = "CostBasis"
                 .ColumnName = "COST_BASIS"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cost Basis"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 ' CostBasis is required and defaults to 0. InterestRate, PayoutRate,
                 ' PrincipalAmount and TermsInYears follow the same required-with-zero-default
                 ' pattern.
@@ -535,13 +535,13 @@ Namespace FundRaisingInfo
                 .Name = "DepreciableValueAmount"
                 .ColumnName = "DEPRECIABLE_VALUE_AMOUNT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Depreciable Value"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 1000000000000000D
             End With
@@ -552,14 +552,14 @@ Namespace FundRaisingInfo
                 .Name = "Description"
                 .ColumnName = "DESCRIPTION"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_SHORT"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 100
             End With
             s.Add(spi)
@@ -569,13 +569,13 @@ Namespace FundRaisingInfo
                 .Name = "DonorDeathDate"
                 .ColumnName = "DONOR_DEATH_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Date of Death"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
             End With
             s.Add(dpi)
             
@@ -584,13 +584,13 @@ Namespace FundRaisingInfo
                 .Name = "ExecutorAddress"
                 .ColumnName = "EXECUTOR_ADDRESS"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "ExecutorAddress"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 ' MinLength 0 allows an empty string for this and the other optional executor and
                 ' professional fields.
                 .MinLength = 0
@@ -603,13 +603,13 @@ Namespace FundRaisingInfo
                 .Name = "ExecutorEmailAddress"
                 .ColumnName = "EXECUTOR_EMAIL_ADDRESS"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Executor Email"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
             End With
@@ -620,13 +620,13 @@ Namespace FundRaisingInfo
                 .Name = "ExecutorFax"
                 .ColumnName = "EXECUTOR_FAX"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Executor Fax"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
             End With
@@ -637,13 +637,13 @@ Namespace FundRaisingInfo
                 .Name = "ExecutorName"
                 .ColumnName = "EXECUTOR_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Executor Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FILE_NAME"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 60
             End With
@@ -654,13 +654,13 @@ Namespace FundRaisingInfo
                 .Name = "ExecutorPhone"
                 .ColumnName = "EXECUTOR_PHONE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Executor Phone"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
             End With
@@ -671,13 +671,13 @@ Namespace FundRaisingInfo
                 .Name = "FirstPaymentDate"
                 .ColumnName = "FIRST_PAYMENT_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "First Payment"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
             End With
             s.Add(dpi)
             
@@ -686,13 +686,13 @@ Namespace FundRaisingInfo
                 .Name = "FundRateOfReturnPct"
                 .ColumnName = "FUND_RATE_OF_RETURN_PCT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fund Rate Of Return"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PERCENTAGE"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 100
             End With
@@ -703,14 +703,14 @@ Namespace FundRaisingInfo
                 .Name = "InterestRate"
                 .ColumnName = "INTEREST_RATE"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Interest Rate"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PERCENTAGE"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 .MaxValue = 100
@@ -722,7 +722,7 @@ Namespace FundRaisingInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Bill-To ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -733,7 +733,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 ' The maximum length is read from the cached CUS / CUSTOMER_ID_LENGTH application
                 ' parameter each time the schema is built. It is not fixed here. The same lookup
                 ' sets PlannedGivingProfessionalMasterCustomerId, so both customer ID fields
@@ -747,13 +747,13 @@ Namespace FundRaisingInfo
                 .Name = "OrdinaryIncomeAmount"
                 .ColumnName = "ORDINARY_INCOME_AMOUNT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Ordinary Income"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 1000000000000000D
             End With
@@ -764,7 +764,7 @@ Namespace FundRaisingInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -776,7 +776,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 8
             End With
             s.Add(spi)
@@ -786,7 +786,7 @@ Namespace FundRaisingInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -795,7 +795,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 8
             End With
             s.Add(spi)
@@ -805,14 +805,14 @@ Namespace FundRaisingInfo
                 .Name = "PayoutRate"
                 .ColumnName = "PAYOUT_RATE"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Payout Rate"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PERCENTAGE"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 .MaxValue = 100
@@ -824,7 +824,7 @@ Namespace FundRaisingInfo
                 .Name = "PlanId"
                 .ColumnName = "PLAN_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Plan"
                 .IsAutoNumbered = True
                 .IsValueType = True
@@ -838,7 +838,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = True
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 1
                 .MaxLength = 24
             End With
@@ -849,13 +849,13 @@ Namespace FundRaisingInfo
                 .Name = "PlannedGivingProfessionalMasterCustomerId"
                 .ColumnName = "PLANNED_GIVING_PROFESSIONAL_MAST_CUST"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Professional Master Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' This uses the same CUSTOMER_ID_LENGTH parameter as MasterCustomerId, so both
                 ' fields always share one maximum length. MinLength 0 lets this one be left empty.
@@ -868,13 +868,13 @@ Namespace FundRaisingInfo
                 .Name = "PlannedGivingProfessionalName"
                 .ColumnName = "PLANNED_GIVING_PROFESSIONAL_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Professional Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 80
             End With
@@ -886,13 +886,13 @@ Namespace FundRaisingInfo
                 .Name = "PlannedGivingProfessionalSubCustomerId"
                 .ColumnName = "PLANNED_GIVING_PROFESSIONAL_SUB_CUST"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Professional Sub Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
             End With
             s.Add(ipi)
             
@@ -901,14 +901,14 @@ Namespace FundRaisingInfo
                 .Name = "PlanStatusDate"
                 .ColumnName = "PLAN_STATUS_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Status Date"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
             End With
             s.Add(dpi)
             
@@ -917,14 +917,14 @@ Namespace FundRaisingInfo
                 .Name = "PrincipalAmount"
                 .ColumnName = "PRINCIPAL_AMOUNT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Principal Amount"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 .MaxValue = 9999999999999.99D
@@ -936,14 +936,14 @@ Namespace FundRaisingInfo
                 .Name = "RecordCreationDate"
                 .ColumnName = "RECORD_CREATION_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Record Creation"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
             End With
             s.Add(dpi)
             
@@ -952,13 +952,13 @@ Namespace FundRaisingInfo
                 .Name = "SalvageValueAmount"
                 .ColumnName = "SALVAGE_VALUE_AMOUNT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Salvage Value"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 1000000000000000D
             End With
@@ -969,13 +969,13 @@ Namespace FundRaisingInfo
                 .Name = "StaffAssigned"
                 .ColumnName = "STAFF_ASSIGNED"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Staff Assigned"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             s.Add(spi)
@@ -985,13 +985,13 @@ Namespace FundRaisingInfo
                 .Name = "StaffUserId"
                 .ColumnName = "STAFF_USER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Staff User Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -1002,7 +1002,7 @@ Namespace FundRaisingInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -1010,7 +1010,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' SubCustomerId is required, read-only on update and limited to 0 to 999.
                 .MaxValue = 999
@@ -1022,13 +1022,13 @@ Namespace FundRaisingInfo
                 .Name = "TaxFreePortionAmount"
                 .ColumnName = "TAX_FREE_PORTION_AMOUNT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Tax Free Portion"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 1000000000000000D
             End With
@@ -1039,14 +1039,14 @@ Namespace FundRaisingInfo
                 .Name = "TermsInYears"
                 .ColumnName = "TERMS_IN_YEARS"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Terms in Years"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 ' TermsInYears allows 0 to 999 years. UsefulLifeInYears below allows 0 to 9999.
@@ -1059,13 +1059,13 @@ Namespace FundRaisingInfo
                 .Name = "TransferDate"
                 .ColumnName = "TRANSFER_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Transfer Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
             End With
             s.Add(dpi)
             
@@ -1074,13 +1074,13 @@ Namespace FundRaisingInfo
                 .Name = "Trustee"
                 .ColumnName = "TRUSTEE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Trustee"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 80
             End With
             s.Add(spi)
@@ -1090,13 +1090,13 @@ Namespace FundRaisingInfo
                 .Name = "UsefulLifeInYears"
                 .ColumnName = "USEFUL_LIFE_IN_YEARS"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Useful Life In Years"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "int"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 9999
             End With
@@ -1107,13 +1107,13 @@ Namespace FundRaisingInfo
                 .Name = "ValuationDate"
                 .ColumnName = "VALUATION_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Valuation Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
             End With
             s.Add(dpi)
             
@@ -1130,7 +1130,7 @@ Namespace FundRaisingInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "APPEAL_CODE"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 ' Appeal, Campaign and Fund lookups pass ORG_ID and ORG_UNIT_ID tied to the
                 ' OrganizationId and OrganizationUnitId names. This differs from the AppCodeLookup
                 ' fields, which pass only fixed Subsystem and Type values.
@@ -1151,7 +1151,7 @@ Namespace FundRaisingInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 ' AppCodeLookup fields share one lookup name and are told apart only by the Type
                 ' parameter. Here that is ASSET_TYPE under subsystem FND, and PAYOUT_FREQUENCY,
                 ' PLAN_STATUS and PLAN_TYPE below.
@@ -1172,7 +1172,7 @@ Namespace FundRaisingInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CAMPAIGN_CODE"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New  Milerel.API.Core.CodeParameter("ORG_ID", "OrganizationId", True))
                 .Parameters.Add(New  Milerel.API.Core.CodeParameter("ORG_UNIT_ID", "OrganizationUnitId", True))
             End With
@@ -1190,7 +1190,7 @@ Namespace FundRaisingInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "FUND_CODE"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New  Milerel.API.Core.CodeParameter("ORG_ID", "OrganizationId", True))
                 .Parameters.Add(New  Milerel.API.Core.CodeParameter("ORG_UNIT_ID", "OrganizationUnitId", True))
             End With
@@ -1208,7 +1208,7 @@ Namespace FundRaisingInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New  Milerel.API.Core.CodeParameter("Subsystem", "FND", False))
                 .Parameters.Add(New  Milerel.API.Core.CodeParameter("Type", "PAYOUT_FREQUENCY", False))
             End With
@@ -1230,7 +1230,7 @@ Namespace FundRaisingInfo
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New  Milerel.API.Core.CodeParameter("Subsystem", "FND", False))
                 .Parameters.Add(New  Milerel.API.Core.CodeParameter("Type", "PLAN_STATUS", False))
             End With
@@ -1250,7 +1250,7 @@ Namespace FundRaisingInfo
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Unrestricted
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New  Milerel.API.Core.CodeParameter("Subsystem", "FND", False))
                 .Parameters.Add(New  Milerel.API.Core.CodeParameter("Type", "PLAN_TYPE", False))
             End With

@@ -42,7 +42,7 @@ Namespace FundRaisingInfo
 				' The name is defaulted only when empty, so a name given to the (Name,
 				' ParentObject) constructor is kept.
 				If Name.Length = 0 Then Name = "FundRaisingProducts"
-				MilerelNamespace = NamespaceEnum.Fnd
+				MilerelNamespace = NamespaceEnum.FundRaisingInfo
 				' _List and _Item are the interface types. _ListType and _ItemType hold whatever
 				' App.GetAPITypeForInterface maps them to.
 				_List = GetType(FundRaisingProducts)

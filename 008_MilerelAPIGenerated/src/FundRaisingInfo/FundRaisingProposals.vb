@@ -61,7 +61,7 @@ Namespace FundRaisingInfo
             ' A name already given, for example by the Name and ParentObject constructor, is kept.
             ' The default applies only when the name is empty.
             If Not Me.Name.Length > 0 Then Me.Name = "FundRaisingProposals"
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.APISys
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.FundRaisingInfo
             ' The list and item types are stored as interfaces and then resolved to their concrete
             ' API types. The casts in Expand and Add depend on these four fields.
             MyBase._List = GetType(FundRaisingInfo.FundRaisingProposals)
@@ -233,7 +233,7 @@ Namespace FundRaisingInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				' AddedBy is required, but AddedOn and the modified fields are not.
@@ -241,7 +241,7 @@ Namespace FundRaisingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			objSchema.Add(objAddedBy)
@@ -251,13 +251,13 @@ Namespace FundRaisingInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objAddedOn)
 			
@@ -266,13 +266,13 @@ Namespace FundRaisingInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			objSchema.Add(objChangedBy)
@@ -282,13 +282,13 @@ Namespace FundRaisingInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objChangedOn)
 			
@@ -297,13 +297,13 @@ Namespace FundRaisingInfo
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Comments"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COMMENTS_MEDIUM"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 225
 			End With
 			objSchema.Add(objComments)
@@ -313,13 +313,13 @@ Namespace FundRaisingInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' The concurrency ID is a non-negative Long capped at twelve nines.
 				.MaxValue = 999999999999
@@ -331,13 +331,13 @@ Namespace FundRaisingInfo
 				.Name = "ContactEmailAddress"
 				.ColumnName = "CONTACT_EMAIL_ADDRESS"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Contact Email"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "EMAIL_ADDRESS"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 100
 			End With
 			objSchema.Add(objContactEmailAddress)
@@ -347,13 +347,13 @@ Namespace FundRaisingInfo
 				.Name = "ContactPerson"
 				.ColumnName = "CONTACT_PERSON"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Person Contacted"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "FULL_NAME"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 80
 			End With
 			objSchema.Add(objContactPerson)
@@ -363,13 +363,13 @@ Namespace FundRaisingInfo
 				.Name = "ContactPhone"
 				.ColumnName = "CONTACT_PHONE"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Phone"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 100
 			End With
 			objSchema.Add(objContactPhone)
@@ -379,14 +379,14 @@ Namespace FundRaisingInfo
 				.Name = "DeadlineDate"
 				.ColumnName = "DEADLINE_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Due Date"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objDeadlineDate)
 			
@@ -395,13 +395,13 @@ Namespace FundRaisingInfo
 				.Name = "DecisionDate"
 				.ColumnName = "DECISION_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Decision Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objDecisionDate)
 			
@@ -410,14 +410,14 @@ Namespace FundRaisingInfo
 				.Name = "Description"
 				.ColumnName = "DESCRIPTION"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Description"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COMMENTS_SHORT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 100
 			End With
 			objSchema.Add(objDescription)
@@ -427,14 +427,14 @@ Namespace FundRaisingInfo
 				.Name = "ExpectedAmount"
 				.ColumnName = "EXPECTED_AMOUNT"
 				.Type = GetType(System.Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Expected Amount"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The default of 0 equals MinValue, so a new proposal starts with an amount that
 				' is already in range. The same holds for RequestedAmount.
 				.DefaultValue = 0
@@ -450,7 +450,7 @@ Namespace FundRaisingInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Bill-To ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -460,7 +460,7 @@ Namespace FundRaisingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The length limit comes from the cached CUS CUSTOMER_ID_LENGTH application
 				' parameter, read each time the schema is initialized. CInt throws if the
 				' parameter value cannot be converted to an integer.
@@ -473,7 +473,7 @@ Namespace FundRaisingInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization"
 				.IsValueType = True
 				.IsRequired = True
@@ -482,7 +482,7 @@ Namespace FundRaisingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 8
 			End With
 			objSchema.Add(objOrganizationId)
@@ -492,7 +492,7 @@ Namespace FundRaisingInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Org Unit"
 				.IsValueType = True
 				.IsRequired = True
@@ -501,7 +501,7 @@ Namespace FundRaisingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 8
 			End With
 			objSchema.Add(objOrganizationUnitId)
@@ -511,7 +511,7 @@ Namespace FundRaisingInfo
 				.Name = "ProposalId"
 				.ColumnName = "PROPOSAL_ID"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Proposal ID"
 				' The proposal ID is auto-numbered and generated upfront, so it is assigned before
 				' the row is saved rather than supplied by the caller.
@@ -526,7 +526,7 @@ Namespace FundRaisingInfo
 				.IsNumberGeneratedUpfront = True
 				.Unicode = False
 				.TypeRef = "CODE_TYPE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objProposalId)
 			
@@ -535,13 +535,13 @@ Namespace FundRaisingInfo
 				.Name = "Purpose"
 				.ColumnName = "PURPOSE"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Purpose"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COMMENTS_LONG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 2000
 			End With
 			objSchema.Add(objPurpose)
@@ -551,14 +551,14 @@ Namespace FundRaisingInfo
 				.Name = "RequestedAmount"
 				.ColumnName = "REQUESTED_AMOUNT"
 				.Type = GetType(System.Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Requested Amount"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = 0
 				.MaxValue = 9999999999999.99D
@@ -570,13 +570,13 @@ Namespace FundRaisingInfo
 				.Name = "ReviewDate"
 				.ColumnName = "REVIEW_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Review Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objReviewDate)
 			
@@ -585,7 +585,7 @@ Namespace FundRaisingInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(System.Int32)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -593,7 +593,7 @@ Namespace FundRaisingInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' The sub ID is limited to 0 through 999 and, like MasterCustomerId, is required
 				' and fixed after insert.
@@ -606,13 +606,13 @@ Namespace FundRaisingInfo
 				.Name = "SubmissionDate"
 				.ColumnName = "SUBMISSION_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Submission Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objSubmissionDate)
 			
@@ -623,12 +623,12 @@ Namespace FundRaisingInfo
 				.Name = "Appeal"
 				.ColumnName = "APPEAL"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Reference
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Appeal"
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "APPEAL_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The second argument here names a property of this proposal. The appeal list
 				' therefore follows the row's own organization and unit, and renaming either
 				' property would break this lookup. Campaign and Fund use the same pair.
@@ -644,12 +644,12 @@ Namespace FundRaisingInfo
 				.Name = "Campaign"
 				.ColumnName = "CAMPAIGN"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Reference
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Campaign"
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CAMPAIGN_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
 				.Parameters.Add(New CodeParameter("ORG_UNIT_ID", "OrganizationUnitId", True))
 			End With
@@ -662,12 +662,12 @@ Namespace FundRaisingInfo
 				.Name = "Fund"
 				.ColumnName = "FUND"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Reference
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Fund"
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "FUND_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
 				.Parameters.Add(New CodeParameter("ORG_UNIT_ID", "OrganizationUnitId", True))
 			End With
@@ -682,14 +682,14 @@ Namespace FundRaisingInfo
 				.Name = "ProposalStatusCode"
 				.ColumnName = "PROPOSAL_STATUS_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Reference
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Proposal Status"
 				.IsValueType = True
 				.IsRequired = True
 				.IsAvailableforAdvancedSearch = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoChange
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' Unlike the dynamic lookups above, these parameters carry fixed values with the
 				' flag False. Status codes are restricted to subsystem FND and type
 				' PROPOSAL_STATUS.

@@ -202,7 +202,7 @@ Public Class FundRaisingProspectMovesPlanComments
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsRequired = True
@@ -221,7 +221,7 @@ Public Class FundRaisingProspectMovesPlanComments
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True
@@ -238,7 +238,7 @@ Public Class FundRaisingProspectMovesPlanComments
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -255,7 +255,7 @@ Public Class FundRaisingProspectMovesPlanComments
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -270,7 +270,7 @@ Public Class FundRaisingProspectMovesPlanComments
             .Name = "CommentDate"
             .ColumnName = "COMMENT_DATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Comment Date"
             .IsValueType = True
             .IsRequired = True
@@ -286,7 +286,7 @@ Public Class FundRaisingProspectMovesPlanComments
             .Name = "Comments"
             .ColumnName = "COMMENTS"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Comments"
             .IsValueType = True
             .IsRequired = True
@@ -305,7 +305,7 @@ Public Class FundRaisingProspectMovesPlanComments
             .Name = "CommentSeq"
             .ColumnName = "COMMENT_SEQ"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Comment Seq"
             .IsValueType = True
             .IsRequired = True
@@ -326,7 +326,7 @@ Public Class FundRaisingProspectMovesPlanComments
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsRequired = True
@@ -344,7 +344,7 @@ Public Class FundRaisingProspectMovesPlanComments
             .Name = "FundRaisingProspectMovesPlanId"
             .ColumnName = "FND_PROSPECT_MOVES_PLAN_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Fund Raising Prospect Moves Plan Id"
             .IsValueType = True
             .IsRequired = True

@@ -198,7 +198,7 @@ Public Class FundRaisingProspectMovesPlanStages
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added By" 
 			.IsValueType = true
 			.IsRequired = True
@@ -215,7 +215,7 @@ Public Class FundRaisingProspectMovesPlanStages
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added On" 
 			.IsValueType = true
 			.IsRequired = True
@@ -231,7 +231,7 @@ Public Class FundRaisingProspectMovesPlanStages
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed By" 
 			.IsValueType = true
 			.IsNumberGeneratedUpfront = False
@@ -247,7 +247,7 @@ Public Class FundRaisingProspectMovesPlanStages
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed On" 
 			.IsValueType = true
 			.IsNumberGeneratedUpfront = False
@@ -261,7 +261,7 @@ Public Class FundRaisingProspectMovesPlanStages
 			.Name = "Comments"
 			.ColumnName = "COMMENTS"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Comments" 
 			.IsValueType = true
 			.IsNumberGeneratedUpfront = False
@@ -277,7 +277,7 @@ Public Class FundRaisingProspectMovesPlanStages
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency Id" 
 			.IsValueType = true
 			.IsRequired = True
@@ -296,7 +296,7 @@ Public Class FundRaisingProspectMovesPlanStages
 			.Name = "FundRaisingProspectMovesPlanId"
 			.ColumnName = "FND_PROSPECT_MOVES_PLAN_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Fund Raising Prospect Moves Plan Id" 
 			.IsValueType = true
 			.IsRequired = True
@@ -313,7 +313,7 @@ Public Class FundRaisingProspectMovesPlanStages
 			.Name = "FundRaisingProspectMovesPlanStageId"
 			.ColumnName = "FND_PROSPECT_MOVES_PLAN_STAGE_ID"
 			.Type = GetType(Decimal)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Fund Raising Prospect Moves Plan Stage Id" 
 			' Only this property sets KeyPosition, so the stage id alone is the key in this
 			' schema. It is also the only property whose number is generated upfront.
@@ -336,7 +336,7 @@ Public Class FundRaisingProspectMovesPlanStages
 			.Name = "MovesStageCode"
 			.ColumnName = "MOVES_STAGE_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Moves Stage" 
 			.IsValueType = true
 			.IsRequired = True
@@ -353,7 +353,7 @@ Public Class FundRaisingProspectMovesPlanStages
 			.Name = "MovesStageDate"
 			.ColumnName = "MOVES_STAGE_DATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Moves Stage Date" 
 			.IsValueType = true
 			.IsRequired = True
@@ -368,7 +368,7 @@ Public Class FundRaisingProspectMovesPlanStages
 			.Name = "SolicitorMasterCustomerId"
 			.ColumnName = "SOLICITOR_MAST_CUST_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Solicitor Customer ID" 
 			.IsValueType = true
 			.IsNumberGeneratedUpfront = False
@@ -386,7 +386,7 @@ Public Class FundRaisingProspectMovesPlanStages
 			.Name = "SolicitorSubCustomerID"
 			.ColumnName = "SOLICITOR_SUB_CUST_ID"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "SolicitorSub Customer" 
 			.IsValueType = true
 			.IsNumberGeneratedUpfront = False

@@ -188,7 +188,7 @@ Namespace FundRaisingInfo
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             ' The added-by user is required, while ChangedBy and ChangedOn below are not.
@@ -196,7 +196,7 @@ Namespace FundRaisingInfo
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' The limit is 20 characters, the same as ChangedBy.
             .MaxLength = 20
@@ -208,14 +208,14 @@ Namespace FundRaisingInfo
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDatePropInfo)
 
@@ -225,13 +225,13 @@ Namespace FundRaisingInfo
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -243,13 +243,13 @@ Namespace FundRaisingInfo
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDatePropInfo)
 
@@ -258,14 +258,14 @@ Namespace FundRaisingInfo
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The range is twelve digits either way, from -999999999999 to 999999999999.
             .MinValue = -999999999999
             .MaxValue = 999999999999
@@ -277,13 +277,13 @@ Namespace FundRaisingInfo
             .Name = "ConsiderPlanCompletedFlag"
             .ColumnName = "CONSIDER_PLAN_COMPLETED_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Consider Plan Completed"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' An unset flag starts as False.
             .DefaultValue = False
         End With
@@ -294,13 +294,13 @@ Namespace FundRaisingInfo
             .Name = "DurationInDays"
             .ColumnName = "DURATION_IN_DAYS"
             .Type = GetType(Integer)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Duration In Days"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COUNT_SMALL"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The range is five digits either way, from -99999 to 99999 days.
             .MinValue = -99999
             .MaxValue = 99999
@@ -312,13 +312,13 @@ Namespace FundRaisingInfo
             .Name = "EmailSentFlag"
             .ColumnName = "EMAIL_SENT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Email Sent Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' An unset flag starts as False.
             .DefaultValue = False
         End With
@@ -329,7 +329,7 @@ Namespace FundRaisingInfo
             .Name = "FundRaisingProspectMovesPlanId"
             .ColumnName = "FND_PROSPECT_MOVES_PLAN_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Fund Raising Prospect Moves Plan Id"
             .IsValueType = True
             .IsRequired = True
@@ -340,7 +340,7 @@ Namespace FundRaisingInfo
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Plan ids may not be negative, unlike ProductId, which allows the full signed
             ' twelve-digit range.
             .MinValue = 0
@@ -353,13 +353,13 @@ Namespace FundRaisingInfo
             .Name = "IfNotSuccessfulNextTaskName"
             .ColumnName = "IF_NOT_SUCCESSFUL_NEXT_TASK_NAME"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "If Not Successful Next Task Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' This field has the same 24-character limit as TaskName, since it holds a task name.
             .MaxLength = 24
@@ -371,13 +371,13 @@ Namespace FundRaisingInfo
             .Name = "IfSuccessfulNextTaskName"
             .ColumnName = "IF_SUCCESSFUL_NEXT_TASK_NAME"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "If Successful Next Task Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' This field has the same 24-character limit as TaskName, since it holds a task name.
             .MaxLength = 24
@@ -389,13 +389,13 @@ Namespace FundRaisingInfo
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Product Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinValue = -999999999999
             .MaxValue = 999999999999
         End With
@@ -406,13 +406,13 @@ Namespace FundRaisingInfo
             .Name = "ProjectedCompletionDate"
             .ColumnName = "PROJECTED_COMPLETION_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Projected Completion Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDatePropInfo)
 
@@ -421,13 +421,13 @@ Namespace FundRaisingInfo
             .Name = "TaskDescription"
             .ColumnName = "TASK_DESCR"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Task Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' Descriptions allow up to 255 characters.
             .MaxLength = 255
@@ -439,7 +439,7 @@ Namespace FundRaisingInfo
             .Name = "TaskName"
             .ColumnName = "TASK_NAME"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Task Name"
             .IsValueType = True
             .IsRequired = True
@@ -448,7 +448,7 @@ Namespace FundRaisingInfo
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -459,13 +459,13 @@ Namespace FundRaisingInfo
             .Name = "TaskSortOrder"
             .ColumnName = "TASK_SORT_ORDER"
             .Type = GetType(Integer)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Task Sort Order"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SORT_ORDER"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The range is three digits either way, from -999 to 999.
             .MinValue = -999
             .MaxValue = 999
@@ -477,7 +477,7 @@ Namespace FundRaisingInfo
             .Name = "TaskStatusDate"
             .ColumnName = "TASK_STATUS_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Task Status Date"
             .IsValueType = True
             ' The status date is required, as is the status code below.
@@ -485,7 +485,7 @@ Namespace FundRaisingInfo
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objDatePropInfo)
 
@@ -498,12 +498,12 @@ Namespace FundRaisingInfo
             .Name = "LetterId"
             .ColumnName = "LETTER_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.AppCodeProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Letter Id"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Codes are looked up by subsystem and type, here FND and LETTER_ID. Unlike the status
             ' and type codes, this one is not required.
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "FND", False))
@@ -519,14 +519,14 @@ Namespace FundRaisingInfo
             .Name = "TaskStatusCode"
             .ColumnName = "TASK_STATUS_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.AppCodeProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Task Status"
             .IsValueType = True
             ' This field is required, and its values come from the FND TASK_STATUS code list.
             .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "FND", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "TASK_STATUS", False))
         End With
@@ -540,14 +540,14 @@ Namespace FundRaisingInfo
             .Name = "TaskTypeCode"
             .ColumnName = "TASK_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.AppCodeProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Task Type"
             .IsValueType = True
             ' This field is required, and its values come from the FND TASK_TYPE code list.
             .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Pubic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "FND", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "TASK_TYPE", False))
         End With

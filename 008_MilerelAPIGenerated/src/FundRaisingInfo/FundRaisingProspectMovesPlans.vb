@@ -169,14 +169,14 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added By"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength= 0
 			.MaxLength= 20
 
@@ -189,14 +189,14 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added On"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 
 		End With
@@ -207,13 +207,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "Campaign"
 			.ColumnName = "CAMPAIGN"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Campaign"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CAMPAIGN_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength= 0
 			.MaxLength= 24
 
@@ -226,13 +226,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength= 0
 			.MaxLength= 20
 
@@ -245,13 +245,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 
 		End With
@@ -262,14 +262,14 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "CompletedFlag"
 			.ColumnName = "MOVES_PLAN_COMPLETED_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Completed Flag"
 			.IsValueType = True
 			.IsAvailableforAdvancedSearch = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 
 		End With
@@ -280,14 +280,14 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' The range is symmetric with 12 digits each side, from -999999999999 to 999999999999.
 			.MinValue= -999999999999
 			.MaxValue= 999999999999
@@ -301,13 +301,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "Fund"
 			.ColumnName = "FUND"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Fund"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "FUND_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength= 0
 			.MaxLength= 24
 
@@ -320,13 +320,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "FundRaisingMovesPlanTemplateId"
 			.ColumnName = "FND_MOVES_PLAN_TEMPLATE_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Fund Raising Moves Plan Template Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "NUMERIC_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinValue= 0
 			.MaxValue= 999999999999
 		
@@ -339,7 +339,7 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "FundRaisingProspectMovesPlanId"
 			.ColumnName = "FND_PROSPECT_MOVES_PLAN_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Fund Raising Prospect Moves Plan Id"
 			' This is the only key column, at KeyPosition 1. It is auto-numbered and generated
 			' upfront, so a new item can carry its id before it is saved.
@@ -351,7 +351,7 @@ Public Class FundRaisingProspectMovesPlans
 			.IsNumberGeneratedUpfront = True
 			.Unicode = False
 			.TypeRef = "NUMERIC_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinValue= 0
 			.MaxValue= 999999999999
 		
@@ -364,13 +364,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "GiftAmount"
 			.ColumnName = "GIFT_AMOUNT"
 			.Type = GetType(Decimal)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "GiftAmount"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "AMOUNT"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 
 		End With
@@ -381,13 +381,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "GiftDate"
 			.ColumnName = "GIFT_DATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Gift Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 
 		End With
@@ -398,14 +398,14 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "GiftGoalAmount"
 			.ColumnName = "GIFT_GOAL_AMOUNT"
 			.Type = GetType(Decimal)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Gift Goal Amount"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "AMOUNT"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' The bounds allow 13 digits before the point and 2 after, for example
 			' 9999999999999.99. GiftAmount shares the AMOUNT type reference but sets no range.
 			.MinValue= -9999999999999.99D
@@ -420,13 +420,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "LeadVolunteerMasterCustomerId"
 			.ColumnName = "LEAD_VOLUNTEER_MAST_CUST_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Lead Volunteer Master Customer Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CUSTOMER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength= 0
 			' The length comes from the cached CUS / CUSTOMER_ID_LENGTH application parameter, not
 			' from a fixed number. The same lookup is repeated for every CUSTOMER_ID column, so
@@ -443,13 +443,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "LeadVolunteerSubCustomerId"
 			.ColumnName = "LEAD_VOLUNTEER_SUB_CUST_ID"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Lead Volunteer Sub Customer Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' Defaults to 0. The range -999 to 999 is shared with the other sub customer ids,
 			' except the solicitor one.
 			.DefaultValue= 0
@@ -465,13 +465,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "ListCode"
 			.ColumnName = "LIST_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "List Code"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength= 0
 			.MaxLength= 24
 
@@ -484,14 +484,14 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "MasterCustomerId"
 			.ColumnName = "MASTER_CUSTOMER_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Master Customer Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CUSTOMER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength= 0
 			.MaxLength= CType(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
 
@@ -504,7 +504,7 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "MovesPlanStageCode"
 			.ColumnName = "MOVES_STAGE_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Moves Plan Stage"
 			.IsValueType = True
 			.IsRequired = True
@@ -512,7 +512,7 @@ Public Class FundRaisingProspectMovesPlans
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength= 0
 			.MaxLength= 24
 
@@ -525,13 +525,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "MovesPlanStatusDate"
 			.ColumnName = "MOVES_PLAN_STATUS_DATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Moves Plan Status Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 
 		End With
@@ -542,13 +542,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "MovesPlanType"
 			.ColumnName = "MOVES_PLAN_TYPE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Moves Plan Type"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 
 		End With
@@ -559,14 +559,14 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "OrganizationId"
 			.ColumnName = "ORG_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "ORG"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength= 0
 			.MaxLength= 8
 
@@ -579,14 +579,14 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "OrganizationUnitId"
 			.ColumnName = "ORG_UNIT_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Unit Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "ORG"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength= 0
 			.MaxLength= 8
 
@@ -599,13 +599,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "PrimaryContactMasterCustomerId"
 			.ColumnName = "PRIMARY_CONTACT_MAST_CUST_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Primary Contact Master Customer Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CUSTOMER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength= 0
 			.MaxLength= CType(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
 
@@ -618,13 +618,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "PrimaryContactSubCustomerId"
 			.ColumnName = "PRIMARY_CONTACT_SUB_CUST_ID"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Primary Contact Sub Customer Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinValue= -999
 			.MaxValue= 999
 
@@ -638,14 +638,14 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "PrimarySearchGroup"
 			.ColumnName = "PRIMARY_SEARCH_GROUP"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Group"
 			.IsValueType = True
 			.IsAvailableforAdvancedSearch = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "SHORT_DESCRIPTION"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength= 0
 			.MaxLength= 24
 
@@ -658,13 +658,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "ProjectedPlanCompletionDate"
 			.ColumnName = "PROJECTED_PLAN_COMPLETION_DATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Projected Completion Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 
 		End With
@@ -675,13 +675,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "ProspectSource"
 			.ColumnName = "PROSPECT_SOURCE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Prospect Source"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "COMMENTS_SHORT"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength= 0
 			.MaxLength= 100
 
@@ -694,7 +694,7 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "SolicitorMastCustId"
 			.ColumnName = "SOLICITOR_MAST_CUST_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Solicitor Master Customer Id"
 			.IsValueType = True
 			.IsRequired = True
@@ -702,7 +702,7 @@ Public Class FundRaisingProspectMovesPlans
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CUSTOMER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength= 0
 			.MaxLength= CType(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
 
@@ -715,13 +715,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "SolicitorSubCustId"
 			.ColumnName = "SOLICITOR_SUB_CUST_ID"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Solicitor Sub Customer Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.DefaultValue= 0
 			' Unlike the other sub customer ids, the solicitor sub id cannot be negative: 0 to
 			' 999, with a default of 0.
@@ -737,13 +737,13 @@ Public Class FundRaisingProspectMovesPlans
 			.Name = "SubCustomerId"
 			.ColumnName = "SUB_CUSTOMER_ID"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.DbField
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Sub Customer Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.DefaultValue= 0
 			.MinValue= -999
 			.MaxValue= 999
@@ -767,7 +767,7 @@ Public Class FundRaisingProspectMovesPlans
 			.IsAvailableforAdvancedSearch = True			
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 
 			' The Subsystem and Type parameter pair picks the code list. Here it is FND /
@@ -789,7 +789,7 @@ Public Class FundRaisingProspectMovesPlans
 			.IsValueType = True			
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 
 			' The same lookup as the status code, but with Type PRIORITY_RATING. This column is

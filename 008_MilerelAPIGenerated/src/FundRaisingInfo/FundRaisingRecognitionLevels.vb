@@ -43,7 +43,7 @@ Namespace FundRaisingInfo
             ' A name passed to a constructor is kept; the default applies only when Name is empty.
             If Name.Length = 0 Then Name = "FundRaisingRecognitionLevels"
 
-            MilerelNamespace = NamespaceEnum.GeneratedAPI
+            MilerelNamespace = NamespaceEnum.FundRaisingInfo
 
             ' _List and _Item hold the declared types. The matching API types are looked up from
             ' them, so these assignments must come before the lookups.
@@ -184,7 +184,7 @@ Namespace FundRaisingInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -202,7 +202,7 @@ Namespace FundRaisingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required, but ChangedBy is not, so a record that has never been
@@ -222,7 +222,7 @@ Namespace FundRaisingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -238,7 +238,7 @@ Namespace FundRaisingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -255,7 +255,7 @@ Namespace FundRaisingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -271,7 +271,7 @@ Namespace FundRaisingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -292,7 +292,7 @@ Namespace FundRaisingInfo
                 .Name = "MaximumAmount"
                 .ColumnName = "MAX_AMOUNT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Maximum Amount"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -312,7 +312,7 @@ Namespace FundRaisingInfo
                 .Name = "MinimumAmount"
                 .ColumnName = "MIN_AMOUNT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Minimum Amount"
                 .IsValueType = True
                 .IsRequired = True
@@ -332,7 +332,7 @@ Namespace FundRaisingInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -356,7 +356,7 @@ Namespace FundRaisingInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -376,7 +376,7 @@ Namespace FundRaisingInfo
                 .Name = "RecognitionLevelCode"
                 .ColumnName = "RECOGNITION_LEVEL_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Recognition Level"
                 .IsValueType = True
                 .IsRequired = True
@@ -400,7 +400,7 @@ Namespace FundRaisingInfo
                 .Name = "RecognitionStructure"
                 .ColumnName = "RECOGNITION_STRUCTURE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Recognition Structure"
                 .IsValueType = True
                 .IsRequired = True

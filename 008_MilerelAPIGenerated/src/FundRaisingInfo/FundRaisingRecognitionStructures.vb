@@ -56,7 +56,7 @@ Public Class FundRaisingRecognitionStructures
             Me.Name = "FundRaisingRecognitionStructures"
         End If
 
-        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.FND
+        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.FundRaisingInfo
 
         ' _List and _Item hold the declared types. _ListType and _ItemType hold the API types that
         ' [Global].App resolves for them, and PropertyDescriptors resolves the item type the same
@@ -209,7 +209,7 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "ActiveFlag", _
                 .ColumnName = "ACTIVE_FLAG", _
                 .Type = GetType(Boolean), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Active", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
@@ -232,7 +232,7 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "AddedBy", _
                 .ColumnName = "ADDOPER", _
                 .Type = GetType(String), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Added by", _
                 .IsValueType = True, _
                 .IsRequired = True, _
@@ -253,7 +253,7 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "AddedOn", _
                 .ColumnName = "ADDDATE", _
                 .Type = GetType(DateTime), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Added on", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
@@ -270,7 +270,7 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "AlwaysProcessFlag", _
                 .ColumnName = "ALWAYS_PROCESS_FLAG", _
                 .Type = GetType(Boolean), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Always Process", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
@@ -290,7 +290,7 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "ChangedBy", _
                 .ColumnName = "MODOPER", _
                 .Type = GetType(String), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Modified by", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
@@ -309,7 +309,7 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "ChangedOn", _
                 .ColumnName = "MODDATE", _
                 .Type = GetType(DateTime), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Modified on", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
@@ -326,7 +326,7 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "ConcurrencyId", _
                 .ColumnName = "CONCURRENCY_ID", _
                 .Type = GetType(Long), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Concurrency ID", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
@@ -348,7 +348,7 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "Description", _
                 .ColumnName = "DESCRIPTION", _
                 .Type = GetType(String), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Description", _
                 .IsValueType = True, _
                 .IsRequired = True, _
@@ -369,7 +369,7 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "LifetimeFlag", _
                 .ColumnName = "LIFETIME_FLAG", _
                 .Type = GetType(Boolean), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Lifetime", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
@@ -388,7 +388,7 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "OrganizationId", _
                 .ColumnName = "ORG_ID", _
                 .Type = GetType(String), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Organization", _
                 .IsValueType = True, _
                 .IsRequired = True, _
@@ -411,7 +411,7 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "OrganizationUnitId", _
                 .ColumnName = "ORG_UNIT_ID", _
                 .Type = GetType(String), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Org Unit", _
                 .IsValueType = True, _
                 .IsRequired = True, _
@@ -434,7 +434,7 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "QualifyingMonths", _
                 .ColumnName = "QUALIFYING_MONTHS", _
                 .Type = GetType(Integer), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Qualifying Months", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
@@ -457,7 +457,7 @@ Public Class FundRaisingRecognitionStructures
                {.Name = "RecognitionStructure", _
                 .ColumnName = "RECOGNITION_STRUCTURE", _
                 .Type = GetType(String), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Text, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Recognition Structure", _
                 .IsValueType = True, _
                 .IsRequired = True, _

@@ -46,7 +46,7 @@ Namespace FundRaisingInfo
 			If Me.Name.Length = 0 Then
 				Me.Name = "FundRaisingSolicitorGoals"
 			End If
-			Me.MilerelNamespace = NamespaceEnum.Generated
+			Me.MilerelNamespace = NamespaceEnum.CustomerInfo
 			_List = GetType(FundRaisingSolicitorGoals)
 			' The list and item types are resolved through App.GetAPITypeForInterface rather than
 			' being used directly.
@@ -159,11 +159,11 @@ Namespace FundRaisingInfo
 			sc.DatabaseObjectType = DatabaseObjectTypeEnum.Table
 
 			Dim objActiveFlag As New BooleanValuePropertyInfo With _
-				{.Name = "ActiveFlag", .ColumnName = "ACTIVE_FLAG", .Type = GetType(Boolean), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Active Flag", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "YES_NO", .AccessModifier = AccessModifiers.Public, .DefaultValue = True}
+				{.Name = "ActiveFlag", .ColumnName = "ACTIVE_FLAG", .Type = GetType(Boolean), .PropertyType = PropertyTypeEnum.Value, .Caption = "Active Flag", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "YES_NO", .AccessModifier = AccessModifiers.Public, .DefaultValue = True}
 			sc.Add(objActiveFlag)
 
 			Dim objActualGivingAmount As New DecimalValuePropertyInfo With _
-				{.Name = "ActualDonationAmount", .ColumnName = "ACTUAL_DONATION_AMOUNT", .Type = GetType(Decimal), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Actual Giving Amount", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "AMOUNT", .AccessModifier = AccessModifiers.Public, .DefaultValue = 0, .MinValue = CDec(0), .MaxValue = 9999999999999.99D}
+				{.Name = "ActualDonationAmount", .ColumnName = "ACTUAL_DONATION_AMOUNT", .Type = GetType(Decimal), .PropertyType = PropertyTypeEnum.Value, .Caption = "Actual Giving Amount", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "AMOUNT", .AccessModifier = AccessModifiers.Public, .DefaultValue = 0, .MinValue = CDec(0), .MaxValue = 9999999999999.99D}
 			' Actual giving is read-only on both insert and update, so it cannot be supplied
 			' through this object. GoalAmount is the editable amount.
 			objActualGivingAmount.IsReadOnly.OnInsert = True
@@ -171,92 +171,92 @@ Namespace FundRaisingInfo
 			sc.Add(objActualGivingAmount)
 
 			Dim objAddedBy As New StringValuePropertyInfo With _
-				{.Name = "AddedBy", .ColumnName = "ADDOPER", .Type = GetType(String), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Added By", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = 20}
+				{.Name = "AddedBy", .ColumnName = "ADDOPER", .Type = GetType(String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Added By", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = 20}
 			sc.Add(objAddedBy)
 
 			Dim objAddedOn As New DateValuePropertyInfo With _
-				{.Name = "AddedOn", .ColumnName = "ADDDATE", .Type = GetType(Date), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Added On", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = AccessModifiers.Public, .DefaultValue = Today.Date}
+				{.Name = "AddedOn", .ColumnName = "ADDDATE", .Type = GetType(Date), .PropertyType = PropertyTypeEnum.Value, .Caption = "Added On", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = AccessModifiers.Public, .DefaultValue = Today.Date}
 			sc.Add(objAddedOn)
 
 			Dim objAppeal As New StringValuePropertyInfo With _
-				{.Name = "Appeal", .ColumnName = "APPEAL", .Type = GetType(String), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Appeal", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "APPEAL_CODE", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = 24}
+				{.Name = "Appeal", .ColumnName = "APPEAL", .Type = GetType(String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Appeal", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "APPEAL_CODE", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = 24}
 			sc.Add(objAppeal)
 
 			Dim objBeginDate As New DateValuePropertyInfo With _
-				{.Name = "BeginDate", .ColumnName = "BEGIN_DATE", .Type = GetType(Date), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Begin Date", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = AccessModifiers.Public}
+				{.Name = "BeginDate", .ColumnName = "BEGIN_DATE", .Type = GetType(Date), .PropertyType = PropertyTypeEnum.Value, .Caption = "Begin Date", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = AccessModifiers.Public}
 			sc.Add(objBeginDate)
 
 			Dim objCampaign As New StringValuePropertyInfo With _
-				{.Name = "Campaign", .ColumnName = "CAMPAIGN", .Type = GetType(String), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Campaign", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CAMPAIGN_CODE", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = 24}
+				{.Name = "Campaign", .ColumnName = "CAMPAIGN", .Type = GetType(String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Campaign", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CAMPAIGN_CODE", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = 24}
 			sc.Add(objCampaign)
 
 			Dim objChangedBy As New StringValuePropertyInfo With _
-				{.Name = "ChangedBy", .ColumnName = "MODOPER", .Type = GetType(String), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Changed By", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = 20}
+				{.Name = "ChangedBy", .ColumnName = "MODOPER", .Type = GetType(String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Changed By", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = 20}
 			sc.Add(objChangedBy)
 
 			Dim objChangedOn As New DateValuePropertyInfo With _
-				{.Name = "ChangedOn", .ColumnName = "MODDATE", .Type = GetType(Date), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Changed On", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = AccessModifiers.Public}
+				{.Name = "ChangedOn", .ColumnName = "MODDATE", .Type = GetType(Date), .PropertyType = PropertyTypeEnum.Value, .Caption = "Changed On", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = AccessModifiers.Public}
 			sc.Add(objChangedOn)
 
 			Dim objComments As New StringValuePropertyInfo With _
-				{.Name = "Comments", .ColumnName = "COMMENTS", .Type = GetType(String), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Comments", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "COMMENTS_LONG", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = 2000}
+				{.Name = "Comments", .ColumnName = "COMMENTS", .Type = GetType(String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Comments", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "COMMENTS_LONG", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = 2000}
 			sc.Add(objComments)
 
 			Dim objConcurrencyId As New LongValuePropertyInfo With _
-				{.Name = "ConcurrencyId", .ColumnName = "CONCURRENCY_ID", .Type = GetType(Long), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Concurrency Id", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CONCURRENCY_ID", .AccessModifier = AccessModifiers.Public, .DefaultValue = 0, .MinValue = CType(-999999999999, Long), .MaxValue = CLng(999999999999)}
+				{.Name = "ConcurrencyId", .ColumnName = "CONCURRENCY_ID", .Type = GetType(Long), .PropertyType = PropertyTypeEnum.Value, .Caption = "Concurrency Id", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CONCURRENCY_ID", .AccessModifier = AccessModifiers.Public, .DefaultValue = 0, .MinValue = CType(-999999999999, Long), .MaxValue = CLng(999999999999)}
 			sc.Add(objConcurrencyId)
 
 			Dim objFiscalYear As New StringValuePropertyInfo With _
-				{.Name = "FiscalYear", .ColumnName = "FISCAL_YEAR", .Type = GetType(String), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Fiscal Year", .IsValueType = True, .IsRequired = True, .IsAvailableforAdvancedSearch = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "varchar", .AccessModifier = AccessModifiers.Public, .MinLength = 4, .MaxLength = 4}
+				{.Name = "FiscalYear", .ColumnName = "FISCAL_YEAR", .Type = GetType(String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Fiscal Year", .IsValueType = True, .IsRequired = True, .IsAvailableforAdvancedSearch = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "varchar", .AccessModifier = AccessModifiers.Public, .MinLength = 4, .MaxLength = 4}
 			sc.Add(objFiscalYear)
 
 			Dim objFund As New StringValuePropertyInfo With _
-				{.Name = "Fund", .ColumnName = "FUND", .Type = GetType(String), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Fund", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "FUND_CODE", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = 24}
+				{.Name = "Fund", .ColumnName = "FUND", .Type = GetType(String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Fund", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "FUND_CODE", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = 24}
 			sc.Add(objFund)
 
 			Dim objFundRaisingSolicitorGoalId As New LongValuePropertyInfo With _
-				{.Name = "FundRaisingSolicitorGoalId", .ColumnName = "FND_SOLICITOR_GOAL_ID", .Type = GetType(Long), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Fundraising Solicitor Goal Id", .IsAutoNumbered = True, .IsValueType = True, .IsRequired = True, .KeyPosition = 1, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "NUMERIC_ID", .AccessModifier = AccessModifiers.Public, .MinValue = CType(-999999999999, Long), .MaxValue = CLng(999999999999)}
+				{.Name = "FundRaisingSolicitorGoalId", .ColumnName = "FND_SOLICITOR_GOAL_ID", .Type = GetType(Long), .PropertyType = PropertyTypeEnum.Value, .Caption = "Fundraising Solicitor Goal Id", .IsAutoNumbered = True, .IsValueType = True, .IsRequired = True, .KeyPosition = 1, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "NUMERIC_ID", .AccessModifier = AccessModifiers.Public, .MinValue = CType(-999999999999, Long), .MaxValue = CLng(999999999999)}
 			objFundRaisingSolicitorGoalId.IsReadOnly.OnUpdate = True
 			sc.Add(objFundRaisingSolicitorGoalId)
 
 			Dim objGoalAmount As New DecimalValuePropertyInfo With _
-				{.Name = "GoalAmount", .ColumnName = "GOAL_AMOUNT", .Type = GetType(Decimal), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Goal Amount", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "AMOUNT", .AccessModifier = AccessModifiers.Public, .DefaultValue = 0, .MinValue = CDec(0), .MaxValue = 9999999999999.99D}
+				{.Name = "GoalAmount", .ColumnName = "GOAL_AMOUNT", .Type = GetType(Decimal), .PropertyType = PropertyTypeEnum.Value, .Caption = "Goal Amount", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "AMOUNT", .AccessModifier = AccessModifiers.Public, .DefaultValue = 0, .MinValue = CDec(0), .MaxValue = 9999999999999.99D}
 			sc.Add(objGoalAmount)
 
 			Dim objGoalBeginDate As New DateValuePropertyInfo With _
-				{.Name = "GoalBeginDate", .ColumnName = "GOAL_BEGIN_DATE", .Type = GetType(Date), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Goal Begin Date", .DefaultValue = App.ServerDateTime.Date, .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = AccessModifiers.Public}
+				{.Name = "GoalBeginDate", .ColumnName = "GOAL_BEGIN_DATE", .Type = GetType(Date), .PropertyType = PropertyTypeEnum.Value, .Caption = "Goal Begin Date", .DefaultValue = App.ServerDateTime.Date, .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = AccessModifiers.Public}
 			sc.Add(objGoalBeginDate)
 
 			Dim objGoalEndDate As New DateValuePropertyInfo With _
-				{.Name = "GoalEndDate", .ColumnName = "GOAL_END_DATE", .Type = GetType(Date), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Goal End Date", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = AccessModifiers.Public}
+				{.Name = "GoalEndDate", .ColumnName = "GOAL_END_DATE", .Type = GetType(Date), .PropertyType = PropertyTypeEnum.Value, .Caption = "Goal End Date", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = AccessModifiers.Public}
 			sc.Add(objGoalEndDate)
 
 			Dim objOrganizationId As New StringValuePropertyInfo With _
-				{.Name = "OrganizationId", .ColumnName = "ORG_ID", .Type = GetType(String), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Organization ID", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "ORG", .AccessModifier = AccessModifiers.Public}
+				{.Name = "OrganizationId", .ColumnName = "ORG_ID", .Type = GetType(String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Organization ID", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "ORG", .AccessModifier = AccessModifiers.Public}
 			' The organization and organization unit are required and fixed once the record
 			' exists.
 			objOrganizationId.IsReadOnly.OnUpdate = True
 			sc.Add(objOrganizationId)
 
 			Dim objOrganizationUnitId As New StringValuePropertyInfo With _
-				{.Name = "OrganizationUnitId", .ColumnName = "ORG_UNIT_ID", .Type = GetType(String), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Organization Unit ID", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "ORG", .AccessModifier = AccessModifiers.Public}
+				{.Name = "OrganizationUnitId", .ColumnName = "ORG_UNIT_ID", .Type = GetType(String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Organization Unit ID", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "ORG", .AccessModifier = AccessModifiers.Public}
 			objOrganizationUnitId.IsReadOnly.OnUpdate = True
 			sc.Add(objOrganizationUnitId)
 
 			Dim objSolicitorMasterCustomer As New StringValuePropertyInfo With _
-				{.Name = "SolicitorMasterCustomer", .ColumnName = "SOLICITOR_MAST_CUST", .Type = GetType(String), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Solicitor Master Customer", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CUSTOMER_ID", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)}
+				{.Name = "SolicitorMasterCustomer", .ColumnName = "SOLICITOR_MAST_CUST", .Type = GetType(String), .PropertyType = PropertyTypeEnum.Value, .Caption = "Solicitor Master Customer", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CUSTOMER_ID", .AccessModifier = AccessModifiers.Public, .MinLength = 0, .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)}
 			' The solicitor's master and sub customer cannot change on update. Moving a goal to
 			' another solicitor needs a new record.
 			objSolicitorMasterCustomer.IsReadOnly.OnUpdate = True
 			sc.Add(objSolicitorMasterCustomer)
 
 			Dim objSolicitorSubCustomer As New IntegerValuePropertyInfo With _
-				{.Name = "SolicitorSubCustomer", .ColumnName = "SOLICITOR_SUB_CUST", .Type = GetType(Integer), .PropertyType = PropertyTypeEnum.DataProperty, .Caption = "Solicitor Sub Customer", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "SUB_SEQUENCE", .AccessModifier = AccessModifiers.Public, .DefaultValue = 0, .MinValue = -999, .MaxValue = 999}
+				{.Name = "SolicitorSubCustomer", .ColumnName = "SOLICITOR_SUB_CUST", .Type = GetType(Integer), .PropertyType = PropertyTypeEnum.Value, .Caption = "Solicitor Sub Customer", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "SUB_SEQUENCE", .AccessModifier = AccessModifiers.Public, .DefaultValue = 0, .MinValue = -999, .MaxValue = 999}
 			objSolicitorSubCustomer.IsReadOnly.OnUpdate = True
 			sc.Add(objSolicitorSubCustomer)
 
 			Dim objExpectedDonationTypeCode As New CodePropertyInfo() With _
-				  {.LookupType = LookupEnums.LookupConfigType.AppCodeLookup, .LookupName = "AppCodeLookup", .Name = "ExpectedDonationTypeCode", .ColumnName = "EXPECTED_DONATION_TYPE_CODE", .Type = GetType(String), .PropertyType = PropertyTypeEnum.CodeProperty, .Caption = "Expected Donation Type", .IsValueType = True, .Unicode = False, .TypeRef = "CODE_CODE", .AccessModifier = AccessModifiers.Public}
+				  {.LookupType = LookupEnums.LookupConfigType.AppCodeLookup, .LookupName = "AppCodeLookup", .Name = "ExpectedDonationTypeCode", .ColumnName = "EXPECTED_DONATION_TYPE_CODE", .Type = GetType(String), .PropertyType = PropertyTypeEnum.Code, .Caption = "Expected Donation Type", .IsValueType = True, .Unicode = False, .TypeRef = "CODE_CODE", .AccessModifier = AccessModifiers.Public}
 			' The expected donation type codes come from the app-code lookup, scoped by the FND
 			' subsystem and the PRODUCT_TYPE type.
 			objExpectedDonationTypeCode.Parameters.Add(New CodeParameter("SubSystem", "FND", False))

@@ -264,7 +264,7 @@ Dim objActiveFlag As New BooleanValuePropertyInfo With
     .IsNumberGeneratedUpfront = False,
     .Unicode = False,
     .TypeRef = "YES_NO",
-    .AccessModifier = AccessModifiers.ReadOnlyAppObj,
+    .AccessModifier = AccessModifiers.Public,
     .DefaultValue = True
 }
 ListSchema.Add(objActiveFlag)
@@ -282,7 +282,7 @@ Dim objAddedBy As New StringValuePropertyInfo With
     .IsNumberGeneratedUpfront = False,
     .Unicode = False,
     .TypeRef = "USER_ID",
-    .AccessModifier = AccessModifiers.ReadOnlyAppObj,
+    .AccessModifier = AccessModifiers.Public,
     .MinLength = 0,
     .MaxLength = 20
 }
@@ -301,7 +301,7 @@ Dim objAddedOn As New DateValuePropertyInfo With
     .IsNumberGeneratedUpfront = False,
     .Unicode = False,
     .TypeRef = "datetime",
-    .AccessModifier = AccessModifiers.ReadOnlyAppObj,
+    .AccessModifier = AccessModifiers.Public,
     .DefaultValue = DateTime.Today.Date
 }
 ListSchema.Add(objAddedOn)
@@ -320,7 +320,7 @@ Dim objBeginDate As New DateValuePropertyInfo With
     .IsNumberGeneratedUpfront = False,
     .Unicode = False,
     .TypeRef = "datetime",
-    .AccessModifier = AccessModifiers.ReadOnlyAppObj,
+    .AccessModifier = AccessModifiers.Public,
     .DefaultValue = App.ServerDateTime.Date
 }
 ListSchema.Add(objBeginDate)
@@ -336,7 +336,7 @@ Dim objChangedBy As New StringValuePropertyInfo With
     .IsNumberGeneratedUpfront = False,
     .Unicode = False,
     .TypeRef = "USER_ID",
-    .AccessModifier = AccessModifiers.ReadOnlyAppObj,
+    .AccessModifier = AccessModifiers.Public,
     .MinLength = 0,
     .MaxLength = 20
 }
@@ -353,7 +353,7 @@ Dim objChangedOn As New DateValuePropertyInfo With
     .IsNumberGeneratedUpfront = False,
     .Unicode = False,
     .TypeRef = "datetime",
-    .AccessModifier = AccessModifiers.ReadOnlyAppObj
+    .AccessModifier = AccessModifiers.Public
 }
 ListSchema.Add(objChangedOn)
 
@@ -369,7 +369,7 @@ Dim objComments As New StringValuePropertyInfo With
     .IsNumberGeneratedUpfront = False,
     .Unicode = False,
     .TypeRef = "COMMENTS_LONG",
-    .AccessModifier = AccessModifiers.ReadOnlyAppObj,
+    .AccessModifier = AccessModifiers.Public,
     .MinLength = 0,
     .MaxLength = 2000
 }
@@ -389,7 +389,7 @@ Dim objConcurrencyId As New LongValuePropertyInfo With
     .IsNumberGeneratedUpfront = False,
     .Unicode = False,
     .TypeRef = "CONCURRENCY_ID",
-    .AccessModifier = AccessModifiers.ReadOnlyAppObj,
+    .AccessModifier = AccessModifiers.Public,
     .DefaultValue = 0,
     .MinValue = -999999999999,
     .MaxValue = 999999999999
@@ -407,7 +407,7 @@ Dim objEndDate As New DateValuePropertyInfo With
     .IsNumberGeneratedUpfront = False,
     .Unicode = False,
     .TypeRef = "datetime",
-    .AccessModifier = AccessModifiers.ReadOnlyAppObj
+    .AccessModifier = AccessModifiers.Public
 }
 ListSchema.Add(objEndDate)
 
@@ -424,7 +424,7 @@ Dim objOrganizationId As New StringValuePropertyInfo With
     .IsNumberGeneratedUpfront = False,
     .Unicode = False,
     .TypeRef = "ORG",
-    .AccessModifier = AccessModifiers.ReadOnlyAppObj,
+    .AccessModifier = AccessModifiers.Public,
     .MinLength = 0,
     .MaxLength = 8
 }
@@ -446,7 +446,7 @@ Dim objOrganizationUnitId As New StringValuePropertyInfo With
     .IsNumberGeneratedUpfront = False,
     .Unicode = False,
     .TypeRef = "ORG",
-    .AccessModifier = AccessModifiers.ReadOnlyAppObj,
+    .AccessModifier = AccessModifiers.Public,
     .MinLength = 0,
     .MaxLength = 8
 }
@@ -468,7 +468,7 @@ Dim objSolicitorMasterCustomer As New StringValuePropertyInfo With
     .IsNumberGeneratedUpfront = False,
     .Unicode = False,
     .TypeRef = "CUSTOMER_ID",
-    .AccessModifier = AccessModifiers.ReadOnlyAppObj,
+    .AccessModifier = AccessModifiers.Public,
     .MinLength = 0,
     .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
 }
@@ -489,7 +489,7 @@ Dim objSolicitorSubCustomer As New IntegerValuePropertyInfo With
     .IsNumberGeneratedUpfront = False,
     .Unicode = False,
     .TypeRef = "SUB_SEQUENCE",
-    .AccessModifier = AccessModifiers.ReadOnlyAppObj,
+    .AccessModifier = AccessModifiers.Public,
     .DefaultValue = 0,
     .MinValue = 0,
     .MaxValue = 99

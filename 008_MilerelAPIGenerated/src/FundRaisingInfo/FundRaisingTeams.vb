@@ -62,7 +62,7 @@ Namespace FundRaisingInfo
             _logger.Debug("Entering InitializeClass()")       ' entering InitializeClass()
             ' Only an empty name is replaced; any other value, including whitespace, is kept.
             If Name.Length = 0 Then Name = "FundRaisingTeams" ' Provide default when none is specified.
-            MilerelNamespace = NamespaceEnum.Fund_Raising              ' Associate this class with its appropriate base entity.
+            MilerelNamespace = NamespaceEnum.FundRaisingInfo              ' Associate this class with its appropriate base entity.
             ' The item and list types set here drive the casts in Add() and Expand().
             _List = GetType(FundRaisingTeams)                   ' Identify the type of this list.
             _ListType = App.GetAPITypeForInterface(_List)       ' Ensure the list type being instantiated is implemented as an Interface Provider
@@ -95,13 +95,13 @@ Namespace FundRaisingInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objPropActiveFlag)
 
@@ -111,7 +111,7 @@ Namespace FundRaisingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' The creating user is required, while ChangedBy is optional until the first
@@ -120,7 +120,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             objSchema.Add(objPropAddedBy)
@@ -131,13 +131,13 @@ Namespace FundRaisingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objPropAddedOn)
 
@@ -147,13 +147,13 @@ Namespace FundRaisingInfo
                 .Name = "BeginDate"
                 .ColumnName = "BEGIN_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' The default is evaluated once, when the schema is built, not per new item.
                 ' Date() drops the time, so 14:35 on the server becomes midnight of that day.
                 .DefaultValue = App.ServerDateTime.Date()
@@ -166,13 +166,13 @@ Namespace FundRaisingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             objSchema.Add(objPropChangedBy)
@@ -183,13 +183,13 @@ Namespace FundRaisingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objPropChangedOn)
 
@@ -199,13 +199,13 @@ Namespace FundRaisingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' Range is 0 to 999,999,999,999 (twelve nines), well inside Int64.
                 .MaxValue = 999999999999
@@ -218,7 +218,7 @@ Namespace FundRaisingInfo
                 .Name = "Description"
                 .ColumnName = "DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 ' Required and capped at 50 characters.
@@ -226,7 +226,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 50
             End With
             objSchema.Add(objPropDescription)
@@ -237,13 +237,13 @@ Namespace FundRaisingInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(objPropEndDate)
 
@@ -253,7 +253,7 @@ Namespace FundRaisingInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -265,7 +265,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 8
             End With
             objSchema.Add(objPropOrganizationId)
@@ -276,7 +276,7 @@ Namespace FundRaisingInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -286,7 +286,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 8
             End With
             objSchema.Add(objPropOrganizationUnitId)
@@ -297,7 +297,7 @@ Namespace FundRaisingInfo
                 .Name = "Team"
                 .ColumnName = "TEAM"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Team"
                 .IsValueType = True
                 .IsRequired = True
@@ -308,7 +308,7 @@ Namespace FundRaisingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "TEAM_CODE"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 24
                 ' Allows 1 to 24 word characters (letters, digits, underscore) and matches
                 ' MaxLength. "SPRING_2" passes; "Team A" and "TEAM-1" fail.
@@ -333,7 +333,7 @@ Namespace FundRaisingInfo
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' Limits valid codes to the FND subsystem's lookup entries.
                 .Parameters.Add(New CodeParameter("Subsystem", "FND", False))
                 ' Together with Subsystem, restricts values to the TEAM_CLASS code type.

@@ -62,7 +62,7 @@ Namespace GeneralLedgerInfo
             ' Only fills in a default, so a name given to the constructor is kept.
             If Me.Name.Length = 0 Then Me.Name = "GLARAccountPairs"
 
-            Me.MilerelNamespace = Enumerations.NamespaceEnum.FinancialLedger
+            Me.MilerelNamespace = Enumerations.NamespaceEnum.GeneralLedgerInfo
 
             ' InitializeSchema falls back to _List.FullName when no name is passed, so _List must
             ' be set before the schema is built.
@@ -223,38 +223,38 @@ Namespace GeneralLedgerInfo
 
             Dim propAddedBy As New StringValuePropertyInfo With
             {
-                .Name = "AddedBy", .ColumnName = "ADDOPER", .Type = GetType(System.String), .PropertyType = Enumerations.PropertyTypeEnum.Normal, .Caption = "Added by", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = Enumerations.AccessModifiers.All, .MaxLength = 20
+                .Name = "AddedBy", .ColumnName = "ADDOPER", .Type = GetType(System.String), .PropertyType = Enumerations.PropertyTypeEnum.Value, .Caption = "Added by", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = Enumerations.AccessModifiers.Public, .MaxLength = 20
             }
             schemaGLARAccountPair.Add(propAddedBy)
 
             Dim propAddedOn As New DateValuePropertyInfo With
             {
-                .Name = "AddedOn", .ColumnName = "ADDDATE", .Type = GetType(System.DateTime), .PropertyType = Enumerations.PropertyTypeEnum.Normal, .Caption = "Added on", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = Enumerations.AccessModifiers.All
+                .Name = "AddedOn", .ColumnName = "ADDDATE", .Type = GetType(System.DateTime), .PropertyType = Enumerations.PropertyTypeEnum.Value, .Caption = "Added on", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = Enumerations.AccessModifiers.Public
             }
             schemaGLARAccountPair.Add(propAddedOn)
 
             Dim propARAccount As New StringValuePropertyInfo With
             {
-                .Name = "ARAccount", .ColumnName = "AR_ACCOUNT", .Type = GetType(System.String), .PropertyType = Enumerations.PropertyTypeEnum.Normal, .Caption = "AR Account", .IsValueType = True, .IsRequired = True, .KeyPosition = 4, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "ACCOUNT_NO", .AccessModifier = Enumerations.AccessModifiers.All
+                .Name = "ARAccount", .ColumnName = "AR_ACCOUNT", .Type = GetType(System.String), .PropertyType = Enumerations.PropertyTypeEnum.Value, .Caption = "AR Account", .IsValueType = True, .IsRequired = True, .KeyPosition = 4, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "ACCOUNT_NO", .AccessModifier = Enumerations.AccessModifiers.Public
             }
             schemaGLARAccountPair.Add(propARAccount)
 
             Dim propChangedBy As New StringValuePropertyInfo With
             {
-                .Name = "ChangedBy", .ColumnName = "MODOPER", .Type = GetType(System.String), .PropertyType = Enumerations.PropertyTypeEnum.Normal, .Caption = "Modified by", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = Enumerations.AccessModifiers.All, .MaxLength = 20
+                .Name = "ChangedBy", .ColumnName = "MODOPER", .Type = GetType(System.String), .PropertyType = Enumerations.PropertyTypeEnum.Value, .Caption = "Modified by", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = Enumerations.AccessModifiers.Public, .MaxLength = 20
             }
             schemaGLARAccountPair.Add(propChangedBy)
 
             Dim propChangedOn As New DateValuePropertyInfo With
             {
-                .Name = "ChangedOn", .ColumnName = "MODDATE", .Type = GetType(System.DateTime), .PropertyType = Enumerations.PropertyTypeEnum.Normal, .Caption = "Modified on", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = Enumerations.AccessModifiers.All
+                .Name = "ChangedOn", .ColumnName = "MODDATE", .Type = GetType(System.DateTime), .PropertyType = Enumerations.PropertyTypeEnum.Value, .Caption = "Modified on", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = Enumerations.AccessModifiers.Public
             }
             schemaGLARAccountPair.Add(propChangedOn)
 
             ' Bounded to 12 decimal digits, 0 to 999999999999, well inside Int64.
             Dim propConcurrencyId As New LongValuePropertyInfo With
             {
-                .Name = "ConcurrencyId", .ColumnName = "CONCURRENCY_ID", .Type = GetType(System.Int64), .PropertyType = Enumerations.PropertyTypeEnum.Normal, .Caption = "Concurrency ID", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CONCURRENCY_ID", .AccessModifier = Enumerations.AccessModifiers.All, .MinValue = 0L, .MaxValue = 999999999999L
+                .Name = "ConcurrencyId", .ColumnName = "CONCURRENCY_ID", .Type = GetType(System.Int64), .PropertyType = Enumerations.PropertyTypeEnum.Value, .Caption = "Concurrency ID", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CONCURRENCY_ID", .AccessModifier = Enumerations.AccessModifiers.Public, .MinValue = 0L, .MaxValue = 999999999999L
             }
             schemaGLARAccountPair.Add(propConcurrencyId)
 
@@ -262,25 +262,25 @@ Namespace GeneralLedgerInfo
             ' positions 1 to 5. Fill filters on the same five.
             Dim propOrganizationId As New StringValuePropertyInfo With
             {
-                .Name = "OrganizationId", .ColumnName = "ORG_ID", .Type = GetType(System.String), .PropertyType = Enumerations.PropertyTypeEnum.Normal, .Caption = "Organization", .IsValueType = True, .IsRequired = True, .KeyPosition = 1, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "ORG", .AccessModifier = Enumerations.AccessModifiers.All, .MaxLength = 8
+                .Name = "OrganizationId", .ColumnName = "ORG_ID", .Type = GetType(System.String), .PropertyType = Enumerations.PropertyTypeEnum.Value, .Caption = "Organization", .IsValueType = True, .IsRequired = True, .KeyPosition = 1, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "ORG", .AccessModifier = Enumerations.AccessModifiers.Public, .MaxLength = 8
             }
             schemaGLARAccountPair.Add(propOrganizationId)
 
             Dim propOrganizationUnitId As New StringValuePropertyInfo With
             {
-                .Name = "OrganizationUnitId", .ColumnName = "ORG_UNIT_ID", .Type = GetType(System.String), .PropertyType = Enumerations.PropertyTypeEnum.Normal, .Caption = "Org Unit", .IsValueType = True, .IsRequired = True, .KeyPosition = 2, .IsAvailableforAdvancedSearch = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "ORG", .AccessModifier = Enumerations.AccessModifiers.All, .MaxLength = 8
+                .Name = "OrganizationUnitId", .ColumnName = "ORG_UNIT_ID", .Type = GetType(System.String), .PropertyType = Enumerations.PropertyTypeEnum.Value, .Caption = "Org Unit", .IsValueType = True, .IsRequired = True, .KeyPosition = 2, .IsAvailableforAdvancedSearch = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "ORG", .AccessModifier = Enumerations.AccessModifiers.Public, .MaxLength = 8
             }
             schemaGLARAccountPair.Add(propOrganizationUnitId)
 
             Dim propPPLAccount As New StringValuePropertyInfo With
             {
-                .Name = "PPLAccount", .ColumnName = "PPL_ACCOUNT", .Type = GetType(System.String), .PropertyType = Enumerations.PropertyTypeEnum.Normal, .Caption = "Prepayment Account", .IsValueType = True, .IsRequired = True, .KeyPosition = 5, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "ACCOUNT_NO", .AccessModifier = Enumerations.AccessModifiers.All
+                .Name = "PPLAccount", .ColumnName = "PPL_ACCOUNT", .Type = GetType(System.String), .PropertyType = Enumerations.PropertyTypeEnum.Value, .Caption = "Prepayment Account", .IsValueType = True, .IsRequired = True, .KeyPosition = 5, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "ACCOUNT_NO", .AccessModifier = Enumerations.AccessModifiers.Public
             }
             schemaGLARAccountPair.Add(propPPLAccount)
 
             Dim propPurpose As New StringValuePropertyInfo With
             {
-                .Name = "Purpose", .ColumnName = "PURPOSE", .Type = GetType(System.String), .PropertyType = Enumerations.PropertyTypeEnum.Normal, .Caption = "Purpose", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "COMMENTS_SHORT", .AccessModifier = Enumerations.AccessModifiers.All, .MaxLength = 100
+                .Name = "Purpose", .ColumnName = "PURPOSE", .Type = GetType(System.String), .PropertyType = Enumerations.PropertyTypeEnum.Value, .Caption = "Purpose", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "COMMENTS_SHORT", .AccessModifier = Enumerations.AccessModifiers.Public, .MaxLength = 100
             }
             schemaGLARAccountPair.Add(propPurpose)
 
@@ -297,7 +297,7 @@ Namespace GeneralLedgerInfo
                 .IsRequired = True,
                 .Unicode = False,
                 .TypeRef = "COMPANY_NUMBER",
-                .AccessModifier = Enumerations.AccessModifiers.All
+                .AccessModifier = Enumerations.AccessModifiers.Public
             }
             propCompanyNumber.Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
             schemaGLARAccountPair.Add(propCompanyNumber)
@@ -316,7 +316,7 @@ Namespace GeneralLedgerInfo
                 .KeyPosition = 3,
                 .Unicode = False,
                 .TypeRef = "SUBSYSTEM_CODE",
-                .AccessModifier = Enumerations.AccessModifiers.All
+                .AccessModifier = Enumerations.AccessModifiers.Public
             }
             ' Subsystem, key position 3, can't be changed on update. The other key columns set no
             ' such flag here.

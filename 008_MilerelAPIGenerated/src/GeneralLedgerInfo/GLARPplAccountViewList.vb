@@ -201,7 +201,7 @@ Namespace GeneralLedgerInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Active Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -220,7 +220,7 @@ Namespace GeneralLedgerInfo
                 .Name = "ARAccount"
                 .ColumnName = "AR_ACCOUNT"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "AR Account"
                 .IsValueType = True
                 ' AR account is required, with a maximum length of 32, the same as the prepayment
@@ -242,7 +242,7 @@ Namespace GeneralLedgerInfo
                 .Name = "ARAccountClassDescription"
                 .ColumnName = "AR_ACCOUNT_CLASS_DESCR"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "AR Account Class Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -263,7 +263,7 @@ Namespace GeneralLedgerInfo
                 .Name = "ARAccountDescription"
                 .ColumnName = "AR_ACCOUNT_DESCR"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "AR Account Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -282,7 +282,7 @@ Namespace GeneralLedgerInfo
                 .Name = "ARCompanyNumber"
                 .ColumnName = "AR_COMPANY_NUMBER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "AR Company Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -301,7 +301,7 @@ Namespace GeneralLedgerInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 ' Organization and organization unit ids are both required and limited to 8
@@ -323,7 +323,7 @@ Namespace GeneralLedgerInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -343,7 +343,7 @@ Namespace GeneralLedgerInfo
                 .Name = "PplAccount"
                 .ColumnName = "PPL_ACCOUNT"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Prepayment Account"
                 .IsValueType = True
                 ' The prepayment account is required and shares the ACCOUNT_NO type reference and
@@ -365,7 +365,7 @@ Namespace GeneralLedgerInfo
                 .Name = "PplAccountClass"
                 .ColumnName = "PPL_ACCOUNT_CLASS"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Prepayment Account Class"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -384,7 +384,7 @@ Namespace GeneralLedgerInfo
                 .Name = "PplAccountClassDescription"
                 .ColumnName = "PPL_ACCOUNT_CLASS_DESCR"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Prepayment Account Class Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -403,7 +403,7 @@ Namespace GeneralLedgerInfo
                 .Name = "PplAccountDescription"
                 .ColumnName = "PPL_ACCOUNT_DESCR"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Prepayment Account Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -422,7 +422,7 @@ Namespace GeneralLedgerInfo
                 .Name = "PplCompanyNumber"
                 .ColumnName = "PPL_COMPANY_NUMBER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Prepayment Company Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -441,7 +441,7 @@ Namespace GeneralLedgerInfo
                 .Name = "Purpose"
                 .ColumnName = "PURPOSE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Purpose"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -462,7 +462,7 @@ Namespace GeneralLedgerInfo
                 .Name = "Subsystem"
                 .ColumnName = "SUBSYSTEM"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Subsystem"
                 .IsValueType = True
                 ' Subsystem is required and limited to 4 characters.

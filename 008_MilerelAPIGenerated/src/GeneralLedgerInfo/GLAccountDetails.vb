@@ -57,7 +57,7 @@ Namespace GeneralLedgerInfo
             If (Me.Name.Length = 0) Then
                 Me.Name = "GLAccountDetails"
             End If
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.FGL
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.GeneralLedgerInfo
             ' InitializeSchema falls back to _List.FullName when no name is passed, so _List must
             ' be set before the schema is built.
             _List = GetType(GLAccountDetails)
@@ -227,13 +227,13 @@ Namespace GeneralLedgerInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.All
+                .AccessModifier = AccessModifiers.Public
                 ' New records start active unless the caller clears the flag.
                 .DefaultValue = true
             End With
@@ -245,7 +245,7 @@ Namespace GeneralLedgerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = true
                 ' Only AddedBy is required among the audit columns. ChangedBy and both dates may
@@ -254,7 +254,7 @@ Namespace GeneralLedgerInfo
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.All
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             schema.Add(pAddedBy)
@@ -265,13 +265,13 @@ Namespace GeneralLedgerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.All
+                .AccessModifier = AccessModifiers.Public
             End With
             schema.Add(pAddedOn)
             
@@ -281,13 +281,13 @@ Namespace GeneralLedgerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.All
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             schema.Add(pChangedBy)
@@ -298,13 +298,13 @@ Namespace GeneralLedgerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.All
+                .AccessModifier = AccessModifiers.Public
             End With
             schema.Add(pChangedOn)
             
@@ -314,13 +314,13 @@ Namespace GeneralLedgerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.All
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' Allowed range is 0 to 999999999999, which is twelve digits.
                 .MaxValue = 999999999999
@@ -333,7 +333,7 @@ Namespace GeneralLedgerInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = true
                 .IsRequired = true
@@ -347,7 +347,7 @@ Namespace GeneralLedgerInfo
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.All
+                .AccessModifier = AccessModifiers.Public
                 ' Organization ids are limited to 8 characters.
                 .MaxLength = 8
             End With
@@ -359,7 +359,7 @@ Namespace GeneralLedgerInfo
                 .Name = "SegmentNumber"
                 .ColumnName = "SEGMENT_NO"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Segment Number"
                 .IsValueType = true
                 .IsRequired = true
@@ -370,7 +370,7 @@ Namespace GeneralLedgerInfo
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.All
+                .AccessModifier = AccessModifiers.Public
                 ' Eighteen nines still fits in a Long, whose maximum is about 9.22 times 10 to the
                 ' 18th. No minimum is set, unlike ConcurrencyId.
                 .MaxValue = 999999999999999999
@@ -383,7 +383,7 @@ Namespace GeneralLedgerInfo
                 .Name = "SegmentValue"
                 .ColumnName = "SEGMENT_VALUE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Segment Value"
                 .IsValueType = true
                 .IsRequired = true
@@ -391,7 +391,7 @@ Namespace GeneralLedgerInfo
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "ACCOUNT_NO"
-                .AccessModifier = AccessModifiers.All
+                .AccessModifier = AccessModifiers.Public
                 ' Segment values are limited to 32 characters. A longer value passed to Fill can
                 ' match no row.
                 .MaxLength = 32
@@ -404,7 +404,7 @@ Namespace GeneralLedgerInfo
                 .Name = "SegmentValueDescription"
                 .ColumnName = "SEGMENT_VALUE_DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = true
                 ' The description is required, so a new detail needs text here as well as its
@@ -413,7 +413,7 @@ Namespace GeneralLedgerInfo
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.All
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 50
             End With
             schema.Add(pSegmentValueDescription)

@@ -307,7 +307,7 @@ _logger.Debug("Entering InitializeSchema")
   .Name="AddedBy"
   .ColumnName = "ADDOPER"
   .Type = GetType(String)
-  .PropertyType=PropertyTypeEnum.ColumnProperty
+  .PropertyType=PropertyTypeEnum.Value
   .Caption="Added by"
   .IsValueType=True
   ' AddedBy and ChangedBy are both capped at 20 characters, and only AddedBy is required.
@@ -315,7 +315,7 @@ _logger.Debug("Entering InitializeSchema")
   .IsNumberGeneratedUpfront = false
   .Unicode=False
   .TypeRef="USER_ID"
-  .AccessModifier = AccessModifiers.Read
+  .AccessModifier = AccessModifiers.Public
 .MaxLength=20
   End with
 	schema.Add(p)
@@ -324,13 +324,13 @@ _logger.Debug("Entering InitializeSchema")
   .Name="AddedOn"
   .ColumnName = "ADDDATE"
   .Type = GetType(Date)
-  .PropertyType=PropertyTypeEnum.ColumnProperty
+  .PropertyType=PropertyTypeEnum.Value
   .Caption="Added on"
   .IsValueType=True
   .IsNumberGeneratedUpfront = false
   .Unicode=False
   .TypeRef="datetime"
-  .AccessModifier = AccessModifiers.Read
+  .AccessModifier = AccessModifiers.Public
   End with
 	schema.Add(p1)
 	p2 = new StringValuePropertyInfo
@@ -338,13 +338,13 @@ _logger.Debug("Entering InitializeSchema")
   .Name="ChangedBy"
   .ColumnName = "MODOPER"
   .Type = GetType(String)
-  .PropertyType=PropertyTypeEnum.ColumnProperty
+  .PropertyType=PropertyTypeEnum.Value
   .Caption="Modified by"
   .IsValueType=True
   .IsNumberGeneratedUpfront = false
   .Unicode=False
   .TypeRef="USER_ID"
-  .AccessModifier = AccessModifiers.Read
+  .AccessModifier = AccessModifiers.Public
 .MaxLength=20
   End with
 	schema.Add(p2)
@@ -353,13 +353,13 @@ _logger.Debug("Entering InitializeSchema")
   .Name="ChangedOn"
   .ColumnName = "MODDATE"
   .Type = GetType(Date)
-  .PropertyType=PropertyTypeEnum.ColumnProperty
+  .PropertyType=PropertyTypeEnum.Value
   .Caption="Modified on"
   .IsValueType=True
   .IsNumberGeneratedUpfront = false
   .Unicode=False
   .TypeRef="datetime"
-  .AccessModifier = AccessModifiers.Read
+  .AccessModifier = AccessModifiers.Public
   End with
 	schema.Add(p3)
 	p4 = new BooleanValuePropertyInfo
@@ -367,13 +367,13 @@ _logger.Debug("Entering InitializeSchema")
   .Name="CompanySegmentFlag"
   .ColumnName = "COMPANY_SEGMENT_FLAG"
   .Type = GetType(Boolean)
-  .PropertyType=PropertyTypeEnum.ColumnProperty
+  .PropertyType=PropertyTypeEnum.Value
   .Caption="Company Segment"
   .IsValueType=True
   .IsNumberGeneratedUpfront = false
   .Unicode=False
   .TypeRef="YES_NO"
-  .AccessModifier = AccessModifiers.Read
+  .AccessModifier = AccessModifiers.Public
 ' A new segment is not a company segment unless set otherwise.
 .DefaultValue =  false
   End with
@@ -383,13 +383,13 @@ _logger.Debug("Entering InitializeSchema")
   .Name="ConcurrencyId"
   .ColumnName = "CONCURRENCY_ID"
   .Type = GetType(Long)
-  .PropertyType=PropertyTypeEnum.ColumnProperty
+  .PropertyType=PropertyTypeEnum.Value
   .Caption="Concurrency ID"
   .IsValueType=True
   .IsNumberGeneratedUpfront = false
   .Unicode=False
   .TypeRef="CONCURRENCY_ID"
-  .AccessModifier = AccessModifiers.Read
+  .AccessModifier = AccessModifiers.Public
 .MinValue=0
 ' 999999999999 is twelve nines. Together with MinValue 0 it keeps the concurrency id non-negative.
 .MaxValue=999999999999
@@ -400,7 +400,7 @@ _logger.Debug("Entering InitializeSchema")
   .Name="OrganizationId"
   .ColumnName = "ORG_ID"
   .Type = GetType(String)
-  .PropertyType=PropertyTypeEnum.ColumnProperty
+  .PropertyType=PropertyTypeEnum.Value
   .Caption="Organization"
   .IsValueType=True
   .IsRequired = True
@@ -410,7 +410,7 @@ _logger.Debug("Entering InitializeSchema")
   .IsNumberGeneratedUpfront = false
   .Unicode=False
   .TypeRef="ORG"
-  .AccessModifier = AccessModifiers.Read
+  .AccessModifier = AccessModifiers.Public
 ' The organization id is limited to 8 characters.
 .MaxLength=8
   End with
@@ -420,14 +420,14 @@ _logger.Debug("Entering InitializeSchema")
   .Name="SegmentDescription"
   .ColumnName = "SEGMENT_DESCRIPTION"
   .Type = GetType(String)
-  .PropertyType=PropertyTypeEnum.ColumnProperty
+  .PropertyType=PropertyTypeEnum.Value
   .Caption="Description"
   .IsValueType=True
   .IsRequired = True
   .IsNumberGeneratedUpfront = false
   .Unicode=False
   .TypeRef="MEDIUM_DESCRIPTION"
-  .AccessModifier = AccessModifiers.Read
+  .AccessModifier = AccessModifiers.Public
 ' The description is required and limited to 50 characters.
 .MaxLength=50
   End with
@@ -437,14 +437,14 @@ _logger.Debug("Entering InitializeSchema")
   .Name="SegmentLength"
   .ColumnName = "SEGMENT_LENGTH"
   .Type = GetType(Long)
-  .PropertyType=PropertyTypeEnum.ColumnProperty
+  .PropertyType=PropertyTypeEnum.Value
   .Caption="Segment Length"
   .IsValueType=True
   .IsRequired = True
   .IsNumberGeneratedUpfront = false
   .Unicode=False
   .TypeRef="numeric"
-  .AccessModifier = AccessModifiers.Read
+  .AccessModifier = AccessModifiers.Public
 ' Only an upper bound is set here. No MinValue is given, unlike ConcurrencyId.
 .MaxValue=999
   End with
@@ -454,7 +454,7 @@ _logger.Debug("Entering InitializeSchema")
   .Name="SegmentNumber"
   .ColumnName = "SEGMENT_NO"
   .Type = GetType(Long)
-  .PropertyType=PropertyTypeEnum.ColumnProperty
+  .PropertyType=PropertyTypeEnum.Value
   .Caption="Segment Number"
   .IsValueType=True
   .IsRequired = True
@@ -466,7 +466,7 @@ _logger.Debug("Entering InitializeSchema")
   .IsNumberGeneratedUpfront = false
   .Unicode=False
   .TypeRef="numeric"
-  .AccessModifier = AccessModifiers.Read
+  .AccessModifier = AccessModifiers.Public
 ' Eighteen nines (about 1e18) is still below the Long maximum of about 9.22e18, so the bound fits
 ' the declared type.
 .MaxValue=999999999999999999
@@ -477,14 +477,14 @@ _logger.Debug("Entering InitializeSchema")
   .Name="SegmentStartPosition"
   .ColumnName = "SEGMENT_START_POSITION"
   .Type = GetType(Long)
-  .PropertyType=PropertyTypeEnum.ColumnProperty
+  .PropertyType=PropertyTypeEnum.Value
   .Caption="Segment Start Position"
   .IsValueType=True
   .IsRequired = True
   .IsNumberGeneratedUpfront = false
   .Unicode=False
   .TypeRef="int"
-  .AccessModifier = AccessModifiers.Read
+  .AccessModifier = AccessModifiers.Public
 ' The start position is capped at 9999, while the length is capped at 999.
 .MaxValue=9999
   End with
@@ -498,13 +498,13 @@ _logger.Debug("Entering InitializeSchema")
   .Name="GLSegmentTypeCode"
   .ColumnName = "GL_SEGMENT_TYPE_CODE"
   .Type = GetType(String)
-  .PropertyType=PropertyTypeEnum.LookupProperty
+  .PropertyType=PropertyTypeEnum.Code
   .Caption="GL Segment Type"
   .IsValueType=True
   .IsRequired = True
   .Unicode=False
   .TypeRef="CODE_CODE"
-  .AccessModifier = AccessModifiers.Read
+  .AccessModifier = AccessModifiers.Public
        ' These two parameters narrow the lookup to the FGL subsystem's GL_SEGMENT_TYPE codes.
        .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "FGL", False))
        .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "GL_SEGMENT_TYPE", False))

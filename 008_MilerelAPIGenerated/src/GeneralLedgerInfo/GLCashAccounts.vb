@@ -212,7 +212,7 @@ Public Class GLCashAccounts
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
 
@@ -222,7 +222,7 @@ Public Class GLCashAccounts
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 20
         End With
         newSchema.Add(pi_AddedBy)
@@ -232,14 +232,14 @@ Public Class GLCashAccounts
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
 
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
 
         End With
         newSchema.Add(pi_AddedOn)
@@ -249,14 +249,14 @@ Public Class GLCashAccounts
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
 
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 20
         End With
         newSchema.Add(pi_ChangedBy)
@@ -266,14 +266,14 @@ Public Class GLCashAccounts
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
 
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
 
         End With
         newSchema.Add(pi_ChangedOn)
@@ -283,7 +283,7 @@ Public Class GLCashAccounts
             .Name = "Company"
             .ColumnName = "COMPANY_NUMBER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Company"
             .IsValueType = True
 
@@ -291,7 +291,7 @@ Public Class GLCashAccounts
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COMPANY_NUMBER"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 5
         End With
         newSchema.Add(pi_Company)
@@ -303,14 +303,14 @@ Public Class GLCashAccounts
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
 
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
         End With
@@ -321,7 +321,7 @@ Public Class GLCashAccounts
             .Name = "CurrencyCode"
             .ColumnName = "CURRENCY_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Currency"
             .IsValueType = True
 
@@ -329,7 +329,7 @@ Public Class GLCashAccounts
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CURRENCY"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 6
         End With
         newSchema.Add(pi_CurrencyCode)
@@ -341,7 +341,7 @@ Public Class GLCashAccounts
             .Name = "DebitAccount"
             .ColumnName = "DEBIT_ACCOUNT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "GL Debit Account"
             .IsValueType = True
 
@@ -350,7 +350,7 @@ Public Class GLCashAccounts
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ACCOUNT_NO"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 32
         End With
         newSchema.Add(pi_DebitAccount)
@@ -360,14 +360,14 @@ Public Class GLCashAccounts
             .Name = "DefaultFlag"
             .ColumnName = "DEFAULT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Default for Milerel"
             .IsValueType = True
 
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             ' A new row is not the default until this is set explicitly. DefaultForWebFlag works
             ' the same way.
             .DefaultValue = False
@@ -379,14 +379,14 @@ Public Class GLCashAccounts
             .Name = "DefaultForWebFlag"
             .ColumnName = "DEFAULT_FOR_WEB_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Default for Web"
             .IsValueType = True
 
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         newSchema.Add(pi_DefaultForWebFlag)
@@ -396,14 +396,14 @@ Public Class GLCashAccounts
             .Name = "MerchantId"
             .ColumnName = "MERCHANT_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Merchant ID"
             .IsValueType = True
 
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 30
         End With
         newSchema.Add(pi_MerchantId)
@@ -415,7 +415,7 @@ Public Class GLCashAccounts
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization"
             .IsValueType = True
 
@@ -424,7 +424,7 @@ Public Class GLCashAccounts
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 8
         End With
         newSchema.Add(pi_OrganizationId)
@@ -434,7 +434,7 @@ Public Class GLCashAccounts
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Org Unit"
             .IsValueType = True
 
@@ -443,7 +443,7 @@ Public Class GLCashAccounts
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 8
         End With
         newSchema.Add(pi_OrganizationUnitId)
@@ -453,7 +453,7 @@ Public Class GLCashAccounts
             .Name = "ReceiptTypeCode"
             .ColumnName = "RECEIPT_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Receipt Type"
             .IsValueType = True
 
@@ -462,7 +462,7 @@ Public Class GLCashAccounts
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 24
         End With
         newSchema.Add(pi_ReceiptTypeCode)

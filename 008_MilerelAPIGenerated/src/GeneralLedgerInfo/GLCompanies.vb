@@ -173,14 +173,14 @@ Public Class GLCompanies
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MaxLength = 20
         End With
         s.Add(AddedByPropertyInfo)
@@ -190,13 +190,13 @@ Public Class GLCompanies
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         s.Add(AddedOnPropertyInfo)
 
@@ -205,13 +205,13 @@ Public Class GLCompanies
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MaxLength = 20
         End With
         s.Add(ChangedByPropertyInfo)
@@ -221,13 +221,13 @@ Public Class GLCompanies
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
         End With
         s.Add(ChangedOnPropertyInfo)
 
@@ -236,7 +236,7 @@ Public Class GLCompanies
             .Name = "CompanyName"
             .ColumnName = "COMPANY_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Company Name"
             .IsValueType = True
             .IsRequired = True
@@ -244,7 +244,7 @@ Public Class GLCompanies
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG_NAME"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MaxLength = 50
         End With
         s.Add(CompanyNamePropertyInfo)
@@ -254,7 +254,7 @@ Public Class GLCompanies
             .Name = "CompanyNumber"
             .ColumnName = "COMPANY_NUMBER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Company Number"
             .IsValueType = True
             .IsRequired = True
@@ -265,7 +265,7 @@ Public Class GLCompanies
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COMPANY_NUMBER"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MaxLength = 5
         End With
         s.Add(CompanyNumberPropertyInfo)
@@ -275,13 +275,13 @@ Public Class GLCompanies
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             ' Allowed range is 0 to 999999999999, which is at most twelve digits.
             .MinValue = 0
             .MaxValue = 999999999999
@@ -293,7 +293,7 @@ Public Class GLCompanies
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization"
             .IsValueType = True
             .IsRequired = True
@@ -303,7 +303,7 @@ Public Class GLCompanies
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
         End With
@@ -314,14 +314,14 @@ Public Class GLCompanies
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Org Unit"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = Enumerations.AccessModifiers.Public
             .MaxLength = 8
         End With
         s.Add(OrganizationUnitIdPropertyInfo)

@@ -64,7 +64,7 @@ Namespace GeneralLedgerInfo
                 Name = "GLIntercompanyAccounts"
             End If
     
-            MilerelNamespace = NamespaceEnum.ApiCommon
+            MilerelNamespace = NamespaceEnum.GeneralLedgerInfo
             ' _ListType and _ItemType are resolved from _List and _Item, so these assignments must
             ' stay in this order.
             _List = GetType(GLIntercompanyAccounts)
@@ -238,7 +238,7 @@ Namespace GeneralLedgerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Field
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required, but ChangedBy below is not. A new row can have no modifier
@@ -247,7 +247,7 @@ Namespace GeneralLedgerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 ' User ids are limited to 20 characters, both here and for ChangedBy.
                 .MaxLength = 20
             End With
@@ -258,13 +258,13 @@ Namespace GeneralLedgerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Field
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
             
             End With
             sCollection.Add(dtAddedOnProp)
@@ -274,13 +274,13 @@ Namespace GeneralLedgerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Field
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
                 
             End With
@@ -291,13 +291,13 @@ Namespace GeneralLedgerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Field
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
             
             End With
             sCollection.Add(dtChangedOnProp)
@@ -307,13 +307,13 @@ Namespace GeneralLedgerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Field
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 ' The concurrency value must stay between 0 and 999999999999, which is twelve
                 ' digits.
                 .MinValue = 0
@@ -326,7 +326,7 @@ Namespace GeneralLedgerInfo
                 .Name = "CreditAccount"
                 .ColumnName = "CREDIT_ACCOUNT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Field
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Credit Account"
                 .IsValueType = True
                 ' Both the credit and the debit account are required, so a pairing cannot be saved
@@ -335,7 +335,7 @@ Namespace GeneralLedgerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ACCOUNT_NO"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
             
             End With
             sCollection.Add(sCreditAccountProperty)
@@ -345,14 +345,14 @@ Namespace GeneralLedgerInfo
                 .Name = "DebitAccount"
                 .ColumnName = "DEBIT_ACCOUNT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Field
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Debit Account"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ACCOUNT_NO"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
             
             End With
             sCollection.Add(sDebitAccountProperty)
@@ -362,7 +362,7 @@ Namespace GeneralLedgerInfo
                 .Name = "ExternalCompanyNumber"
                 .ColumnName = "EXTERNAL_COMPANY_NUMBER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Field
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "External Company"
                 .IsValueType = True
                 .IsRequired = True
@@ -373,7 +373,7 @@ Namespace GeneralLedgerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMPANY_NUMBER"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
             
             End With
             sCollection.Add(sExternalCompanyNumberProperty)
@@ -383,7 +383,7 @@ Namespace GeneralLedgerInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Field
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -391,7 +391,7 @@ Namespace GeneralLedgerInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 ' Organization ids are limited to 8 characters.
                 .MaxLength = 8
             End With
@@ -404,7 +404,7 @@ Namespace GeneralLedgerInfo
                 .Name = "CompanyNumber"
                 .ColumnName = "COMPANY_NUMBER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Reference
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Company"
                 .IsValueType = True
                 .IsRequired = True
@@ -414,7 +414,7 @@ Namespace GeneralLedgerInfo
                 .KeyPosition = 2
                 .Unicode = False
                 .TypeRef = "COMPANY_NUMBER"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 
                 ' The company lookup takes ORG_ID from this row's OrganizationId. The list of
                 ' companies offered therefore depends on the organization, so OrganizationId

@@ -44,7 +44,7 @@ Public Class GLProductAccountDefaults
         ' Only an empty name is replaced, so a name given through the Name/ParentObject
         ' constructor is kept.
         If Me.Name.Length = 0 Then Me.Name = "GLProductAccountDefaults"
-        MilerelNamespace = NamespaceEnum.GeneralLedger
+        MilerelNamespace = NamespaceEnum.GeneralLedgerInfo
         ' InitializeSchema falls back to _List.FullName for the schema name, so _List must be
         ' assigned before the schema is built. _List and _Item hold the interface types, and the
         ' concrete types are resolved through [Global].App at run time.
@@ -280,7 +280,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "USER_ID",
-        .AccessModifier = AccessModifiers.ReadOnly,
+        .AccessModifier = AccessModifiers.Public,
         .MaxLength = 20}
         ' AddedBy and ChangedBy are capped at 20 characters, but only AddedBy is marked required.
         ocs.Add(op)
@@ -294,7 +294,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "datetime",
-        .AccessModifier = AccessModifiers.ReadOnly}
+        .AccessModifier = AccessModifiers.Public}
         ocs.Add(oa)
         ' This and the other ACCOUNT_NO columns are neither required nor given a MaxLength.
         Dim ob As New StringValuePropertyInfo With {
@@ -307,7 +307,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "ACCOUNT_NO",
-        .AccessModifier = AccessModifiers.ReadOnly}
+        .AccessModifier = AccessModifiers.Public}
         ocs.Add(ob)
         Dim oc As New StringValuePropertyInfo With {
         .Name = "AgencyDiscAccount",
@@ -319,7 +319,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "ACCOUNT_NO",
-        .AccessModifier = AccessModifiers.ReadOnly}
+        .AccessModifier = AccessModifiers.Public}
         ocs.Add(oc)
         Dim od As New StringValuePropertyInfo With {
         .Name = "ARAccount",
@@ -331,7 +331,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "ACCOUNT_NO",
-        .AccessModifier = AccessModifiers.ReadOnly}
+        .AccessModifier = AccessModifiers.Public}
         ocs.Add(od)
         Dim oe As New StringValuePropertyInfo With {
         .Name = "CancellationAccount",
@@ -343,7 +343,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "ACCOUNT_NO",
-        .AccessModifier = AccessModifiers.ReadOnly}
+        .AccessModifier = AccessModifiers.Public}
         ocs.Add(oe)
         ' Of is a Visual Basic keyword, so this variable name must be bracketed.
         Dim [of] As New StringValuePropertyInfo With {
@@ -356,7 +356,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "USER_ID",
-        .AccessModifier = AccessModifiers.ReadOnly,
+        .AccessModifier = AccessModifiers.Public,
         .MaxLength = 20}
         ocs.Add([of])
         Dim og As New DateValuePropertyInfo With {
@@ -369,7 +369,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "datetime",
-        .AccessModifier = AccessModifiers.ReadOnly}
+        .AccessModifier = AccessModifiers.Public}
         ocs.Add(og)
         Dim oh As New LongValuePropertyInfo With {
         .Name = "ConcurrencyId",
@@ -381,7 +381,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "CONCURRENCY_ID",
-        .AccessModifier = AccessModifiers.ReadOnly,
+        .AccessModifier = AccessModifiers.Public,
         .MinValue = 0,
         .MaxValue = 999999999999}
         ' ConcurrencyId is limited to 0 through 999999999999, twelve digits, which fits well
@@ -397,7 +397,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "ACCOUNT_NO",
-        .AccessModifier = AccessModifiers.ReadOnly}
+        .AccessModifier = AccessModifiers.Public}
         ocs.Add(oi)
         Dim oj As New StringValuePropertyInfo With {
         .Name = "DeferredShippingAccount",
@@ -409,7 +409,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "ACCOUNT_NO",
-        .AccessModifier = AccessModifiers.ReadOnly}
+        .AccessModifier = AccessModifiers.Public}
         ocs.Add(oj)
         Dim ok As New StringValuePropertyInfo With {
         .Name = "DiscountAccount",
@@ -421,7 +421,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "ACCOUNT_NO",
-        .AccessModifier = AccessModifiers.ReadOnly}
+        .AccessModifier = AccessModifiers.Public}
         ocs.Add(ok)
         Dim ol As New StringValuePropertyInfo With {
         .Name = "FundRaisingAssetAccount",
@@ -433,7 +433,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "ACCOUNT_NO",
-        .AccessModifier = AccessModifiers.ReadOnly}
+        .AccessModifier = AccessModifiers.Public}
         ocs.Add(ol)
         Dim om As New StringValuePropertyInfo With {
         .Name = "InKindExpenseAccount",
@@ -445,7 +445,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "ACCOUNT_NO",
-        .AccessModifier = AccessModifiers.ReadOnly}
+        .AccessModifier = AccessModifiers.Public}
         ocs.Add(om)
         ' Key position 1. OrganizationId and OrganizationUnitId are both required, use TypeRef ORG
         ' and are limited to 8 characters.
@@ -461,7 +461,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "ORG",
-        .AccessModifier = AccessModifiers.ReadOnly,
+        .AccessModifier = AccessModifiers.Public,
         .MaxLength = 8}
         ocs.Add(onn)
         ' Key position 2.
@@ -477,7 +477,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "ORG",
-        .AccessModifier = AccessModifiers.ReadOnly,
+        .AccessModifier = AccessModifiers.Public,
         .MaxLength = 8}
         ocs.Add(oo)
         Dim op1 As New StringValuePropertyInfo With {
@@ -490,7 +490,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "ACCOUNT_NO",
-        .AccessModifier = AccessModifiers.ReadOnly}
+        .AccessModifier = AccessModifiers.Public}
         ocs.Add(op1)
         Dim oq As New StringValuePropertyInfo With {
         .Name = "SpaceCreditAccount",
@@ -502,7 +502,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "ACCOUNT_NO",
-        .AccessModifier = AccessModifiers.ReadOnly}
+        .AccessModifier = AccessModifiers.Public}
         ocs.Add(oq)
         Dim orr As New StringValuePropertyInfo With {
         .Name = "TradeForServicesAccount",
@@ -514,7 +514,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "ACCOUNT_NO",
-        .AccessModifier = AccessModifiers.ReadOnly}
+        .AccessModifier = AccessModifiers.Public}
         ocs.Add(orr)
         Dim os As New StringValuePropertyInfo With {
         .Name = "WriteoffAccount",
@@ -526,7 +526,7 @@ Public Class GLProductAccountDefaults
         .IsNumberGeneratedUpfront = False,
         .Unicode = False,
         .TypeRef = "ACCOUNT_NO",
-        .AccessModifier = AccessModifiers.ReadOnly}
+        .AccessModifier = AccessModifiers.Public}
         ocs.Add(os)
         Dim ot As New CodePropertyInfo With {
         .LookupType = LookupEnums.LookupConfigType.LookupApp,
@@ -534,14 +534,14 @@ Public Class GLProductAccountDefaults
         .Name = "Subsystem",
         .ColumnName = "SUBSYSTEM",
         .Type = GetType(String),
-        .PropertyType = PropertyTypeEnum.Lookup,
+        .PropertyType = PropertyTypeEnum.Code,
         .Caption = "Subsystem",
         .IsValueType = True,
         .IsRequired = True,
         .KeyPosition = 3,
         .Unicode = False,
         .TypeRef = "SUBSYSTEM_CODE",
-        .AccessModifier = AccessModifiers.ReadOnly}
+        .AccessModifier = AccessModifiers.Public}
         ' Subsystem is key position 3, so it cannot be changed on update. Together with
         ' OrganizationId and OrganizationUnitId it forms the key.
         ot.IsReadOnly.OnUpdate = True

@@ -163,13 +163,13 @@ Namespace GeneralLedgerInfo
 					.Name = "ActiveFlag"
 					.ColumnName = "ACTIVE_FLAG"
 					.Type = GetType(System.Boolean)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Active"
 					.IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "YES_NO"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					' New pairs start out active unless the caller clears the flag.
 					.DefaultValue = True
 				End With
@@ -180,7 +180,7 @@ Namespace GeneralLedgerInfo
 					.Name = "AddedBy"
 					.ColumnName = "ADDOPER"
 					.Type = GetType(System.String)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Added by"
 					.IsValueType = True
 					' AddedBy is required with a 20-character limit, while ChangedBy below is
@@ -189,7 +189,7 @@ Namespace GeneralLedgerInfo
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "USER_ID"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					.MaxLength = 20
 				End With
 				schema.Add(AddedByProperty)
@@ -199,13 +199,13 @@ Namespace GeneralLedgerInfo
 					.Name = "AddedOn"
 					.ColumnName = "ADDDATE"
 					.Type = GetType(System.DateTime)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Added on"
 					.IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "datetime"
-          .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+          .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				End With
 				schema.Add(AddedOnProperty)
 
@@ -214,13 +214,13 @@ Namespace GeneralLedgerInfo
 					.Name = "ChangedBy"
 					.ColumnName = "MODOPER"
 					.Type = GetType(System.String)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Modified by"
 					.IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "USER_ID"
-          .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+          .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					.MaxLength = 20
 				End With
 				schema.Add(ChangedByProperty)
@@ -230,13 +230,13 @@ Namespace GeneralLedgerInfo
 					.Name = "ChangedOn"
 					.ColumnName = "MODDATE"
 					.Type = GetType(System.DateTime)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Modified on"
 					.IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "datetime"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				End With
 				schema.Add(ChangedOnProperty)
 
@@ -245,13 +245,13 @@ Namespace GeneralLedgerInfo
 					.Name = "ConcurrencyId"
 					.ColumnName = "CONCURRENCY_ID"
 					.Type = GetType(System.Int64)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Concurrency ID"
 					.IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "CONCURRENCY_ID"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					.MinValue = 0
 					' The allowed range is 0 to 999999999999, which is twelve decimal digits.
 					.MaxValue = 999999999999
@@ -263,7 +263,7 @@ Namespace GeneralLedgerInfo
 					.Name = "DeferredAccount"
 					.ColumnName = "DEFERRED_ACCOUNT"
 					.Type = GetType(System.String)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Deferred Account"
 					.IsValueType = True
 					.IsRequired = True
@@ -275,7 +275,7 @@ Namespace GeneralLedgerInfo
           ' No MaxLength is set on either account column, unlike the organization columns, which
           ' are limited to 8.
           .TypeRef = "ACCOUNT_NO"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				End With
 				schema.Add(DeferredAccountProperty)
 
@@ -284,7 +284,7 @@ Namespace GeneralLedgerInfo
 					.Name = "OrganizationId"
 					.ColumnName = "ORG_ID"
 					.Type = GetType(System.String)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Organization"
 					.IsValueType = True
 					.IsRequired = True
@@ -292,7 +292,7 @@ Namespace GeneralLedgerInfo
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "ORG"
-          .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+          .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					.MaxLength = 8
 				End With
 				schema.Add(OrganizationIdProperty)
@@ -302,7 +302,7 @@ Namespace GeneralLedgerInfo
 					.Name = "OrganizationUnitId"
 					.ColumnName = "ORG_UNIT_ID"
 					.Type = GetType(System.String)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Org Unit"
 					.IsValueType = True
 					.IsRequired = True
@@ -311,7 +311,7 @@ Namespace GeneralLedgerInfo
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "ORG"
-          .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+          .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
           .MaxLength = 8
         End With
 				schema.Add(OrganizationUnitIdProperty)
@@ -321,7 +321,7 @@ Namespace GeneralLedgerInfo
 					.Name = "RevenueAccount"
 					.ColumnName = "REVENUE_ACCOUNT"
 					.Type = GetType(System.String)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "Revenue Account"
 					.IsValueType = True
 					.IsRequired = True
@@ -329,7 +329,7 @@ Namespace GeneralLedgerInfo
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "ACCOUNT_NO"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				End With
 				schema.Add(RevenueAccountProperty)
 
@@ -338,13 +338,13 @@ Namespace GeneralLedgerInfo
 					.Name = "SystemDefaultFlag"
 					.ColumnName = "SYSTEM_DEFAULT_FLAG"
 					.Type = GetType(System.Boolean)
-					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+					.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 					.Caption = "System Default"
 					.IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "YES_NO"
-					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				End With
 				schema.Add(SystemDefaultFlagProperty)
 
@@ -364,7 +364,7 @@ Namespace GeneralLedgerInfo
           .IsRequired = True
           .Unicode = False
           .TypeRef = "COMPANY_NUMBER"
-          .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+          .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					.Parameters.Add(New Core.CodeParameter("ORG_ID", "OrganizationId", True))
 				End With
 				schema.Add(DeferredCompanyAccountProperty)
@@ -382,7 +382,7 @@ Namespace GeneralLedgerInfo
           .IsRequired = True
           .Unicode = False
           .TypeRef = "COMPANY_NUMBER"
-          .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+          .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					' Same lookup and ORG_ID binding as DeferredCompanyAccount; the two company
 					' fields are configured independently.
 					.Parameters.Add(New Core.CodeParameter("ORG_ID", "OrganizationId", True))
@@ -405,7 +405,7 @@ Namespace GeneralLedgerInfo
           .KeyPosition = 3
           .Unicode = False
           .TypeRef = "SUBSYSTEM_CODE"
-          .AccessModifier = TIMSS.Enumerations.AccessModifiers.Internal
+          .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					.Parameters.Add(New Core.CodeParameter("PRODUCT_FLAG", "Y", False))
 				End With
 				schema.Add(SubsystemProperty)

@@ -115,7 +115,7 @@ Namespace GeneralLedgerInfo
         .Name = "ActiveFlag"
         .ColumnName = "ACTIVE_FLAG"
         .Type = GetType(Boolean)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Active Flag"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -131,7 +131,7 @@ Namespace GeneralLedgerInfo
         .Name = "DeferredAccount"
         .ColumnName = "DEFERRED_ACCOUNT"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Deferred Account"
         .IsValueType = True
         .IsRequired = True
@@ -155,7 +155,7 @@ Namespace GeneralLedgerInfo
         .Name = "DefinitionAccountDescription"
         .ColumnName = "DEF_ACCOUNT_DESCR"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Definition Account Description"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -174,7 +174,7 @@ Namespace GeneralLedgerInfo
         .Name = "DefinitionCompanyNumber"
         .ColumnName = "DEF_COMPANY_NUMBER"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Definition Company Number"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -191,7 +191,7 @@ Namespace GeneralLedgerInfo
         .Name = "OrganizationId"
         .ColumnName = "ORG_ID"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Organization Id"
         .IsValueType = True
         .IsRequired = True
@@ -210,7 +210,7 @@ Namespace GeneralLedgerInfo
         .Name = "OrganizationUnitId"
         .ColumnName = "ORG_UNIT_ID"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Organization Unit Id"
         .IsValueType = True
         .IsRequired = True
@@ -229,7 +229,7 @@ Namespace GeneralLedgerInfo
         .Name = "RevAccountDescription"
         .ColumnName = "REV_ACCOUNT_DESCR"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Rev Account Description"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -246,7 +246,7 @@ Namespace GeneralLedgerInfo
         .Name = "RevCompanyNumber"
         .ColumnName = "REV_COMPANY_NUMBER"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Rev Company Number"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -263,7 +263,7 @@ Namespace GeneralLedgerInfo
         .Name = "RevenueAccount"
         .ColumnName = "REVENUE_ACCOUNT"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Revenue Account"
         .IsValueType = True
         .IsRequired = True
@@ -282,7 +282,7 @@ Namespace GeneralLedgerInfo
         .Name = "Subsystem"
         .ColumnName = "SUBSYSTEM"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Subsystem"
         .IsValueType = True
         .IsRequired = True

@@ -73,7 +73,7 @@ Namespace GeneralLedgerInfo
         Name = "GLRevenueAccountViewList"
       End If
       'set the namespace
-      Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.FIN
+      Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.GeneralLedgerInfo
       'Set the type of the list
       _List = GetType(GLRevenueAccountViewList)
       ' InitializeSchema reads _List for the default schema name. If _List is still Nothing there,

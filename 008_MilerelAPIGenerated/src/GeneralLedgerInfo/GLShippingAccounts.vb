@@ -41,7 +41,7 @@ Public Class GLShippingAccounts
         ' A name given through the constructor is kept; the default applies only when the name is
         ' empty.
         If MyBase.Name.Length = 0 Then MyBase.Name = "GLShippingAccounts"
-        MyBase.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.GeneralLedger
+        MyBase.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.GeneralLedgerInfo
         Me._List = GetType(GLShippingAccounts)
         ' The list and item types used at run time are the ones App maps from these declared
         ' types, not necessarily the declared types themselves.
@@ -177,7 +177,7 @@ Public Class GLShippingAccounts
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
             ' AddedBy is required, and AddedOn is not.
@@ -185,7 +185,7 @@ Public Class GLShippingAccounts
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PrivateSet
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 20 
         End With
         newSchema.Add(AddedByProperty)
@@ -196,13 +196,13 @@ Public Class GLShippingAccounts
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PrivateSet
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         newSchema.Add(AddedOnProperty)
 
@@ -212,13 +212,13 @@ Public Class GLShippingAccounts
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PrivateSet
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 20 
         End With
         newSchema.Add(ChangedByProperty)
@@ -229,13 +229,13 @@ Public Class GLShippingAccounts
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PrivateSet
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         newSchema.Add(ChangedOnProperty)
 
@@ -245,13 +245,13 @@ Public Class GLShippingAccounts
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PrivateSet
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinValue = 0
             ' The upper bound has 12 digits, which fits easily in an Int64.
             .MaxValue = 999999999999
@@ -264,7 +264,7 @@ Public Class GLShippingAccounts
             .Name = "DeferredShippingAccount"
             .ColumnName = "DEFERRED_SHIPPING_ACCOUNT"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Deferred Shipping Account"
             .IsValueType = True
             .IsRequired = True
@@ -273,7 +273,7 @@ Public Class GLShippingAccounts
             ' Both GL account columns use the COMPANY_NUMBER type reference. Neither sets
             ' MaxLength.
             .TypeRef = "COMPANY_NUMBER"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PrivateSet
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         newSchema.Add(DeferredShippingAccountProperty)
 
@@ -283,7 +283,7 @@ Public Class GLShippingAccounts
             .Name = "EffectiveBeginDate"
             .ColumnName = "EFFECTIVE_BEGIN_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Begin Date"
             .IsValueType = True
             .IsRequired = True
@@ -294,7 +294,7 @@ Public Class GLShippingAccounts
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PrivateSet
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         newSchema.Add(EffectiveBeginDateProperty)
 
@@ -304,7 +304,7 @@ Public Class GLShippingAccounts
             .Name = "EffectiveEndDate"
             .ColumnName = "EFFECTIVE_END_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "End Date"
             .IsValueType = True
             ' The end date is neither required nor part of the key, but it is still read-only on
@@ -313,7 +313,7 @@ Public Class GLShippingAccounts
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PrivateSet
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         newSchema.Add(EffectiveEndDateProperty)
 
@@ -323,7 +323,7 @@ Public Class GLShippingAccounts
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization"
             .IsValueType = True
             .IsRequired = True
@@ -333,7 +333,7 @@ Public Class GLShippingAccounts
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PrivateSet
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 8 
         End With
         newSchema.Add(OrganizationIdProperty)
@@ -344,7 +344,7 @@ Public Class GLShippingAccounts
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Org Unit"
             .IsValueType = True
             .IsRequired = True
@@ -352,7 +352,7 @@ Public Class GLShippingAccounts
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PrivateSet
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 8 
         End With
         newSchema.Add(OrganizationUnitIdProperty)
@@ -363,14 +363,14 @@ Public Class GLShippingAccounts
             .Name = "ShippingRevenueAccount"
             .ColumnName = "SHIPPING_REVENUE_ACCOUNT"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Simple
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Shipping Revenue Account"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COMPANY_NUMBER"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PrivateSet
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         newSchema.Add(ShippingRevenueAccountProperty)
 
@@ -391,7 +391,7 @@ Public Class GLShippingAccounts
             .KeyPosition = 3
             .Unicode = False
             .TypeRef = "COMPANY_NUMBER"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PrivateSet
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The company lookup is narrowed by this record's own OrganizationId value, so the
             ' organization should be set before the company is chosen.
             .Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
@@ -413,7 +413,7 @@ Public Class GLShippingAccounts
             .IsReadOnly.OnUpdate =  True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PrivateSet
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Packing Slip Group By uses the same ORD / SHIP_VIA code parameters as Ship-Via
             ' below.
             .Parameters.Add(New CodeParameter("Subsystem", "ORD", False))  
@@ -438,7 +438,7 @@ Public Class GLShippingAccounts
             .KeyPosition = 5
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PrivateSet
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "ORD", False))  
             .Parameters.Add(New CodeParameter("Type", "SHIP_VIA", False))  
         End With
@@ -461,7 +461,7 @@ Public Class GLShippingAccounts
             .KeyPosition = 4
             .Unicode = False
             .TypeRef = "SUBSYSTEM_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PrivateSet
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Only subsystems with PRODUCT_FLAG Y are offered.
             .Parameters.Add(New CodeParameter("PRODUCT_FLAG", "Y", False))  
         End With

@@ -47,7 +47,7 @@ Namespace GeneralLedgerInfo
             If (Me.Name.Length = 0) Then
                 Me.Name = "GLSystemAccounts"
             End If
-            Me.MilerelNamespace = NamespaceEnum.FinancialsGL
+            Me.MilerelNamespace = NamespaceEnum.GeneralLedgerInfo
             _List = GetType(GLSystemAccounts)
             _ListType = App.GetAPITypeForInterface(_List)
             _Item = GetType(GLSystemAccount)
@@ -185,14 +185,14 @@ Namespace GeneralLedgerInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.[ReadOnly]
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             _schema.Add(AddedBy)
@@ -202,13 +202,13 @@ Namespace GeneralLedgerInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.[ReadOnly]
+                .AccessModifier = AccessModifiers.Public
             End With
             _schema.Add(AddedOn)
             '  ChangedBy
@@ -217,13 +217,13 @@ Namespace GeneralLedgerInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.[ReadOnly]
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             _schema.Add(ChangedBy)
@@ -233,13 +233,13 @@ Namespace GeneralLedgerInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.[ReadOnly]
+                .AccessModifier = AccessModifiers.Public
             End With
             _schema.Add(ChangedOn)
             '  ConcurrencyId
@@ -248,13 +248,13 @@ Namespace GeneralLedgerInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.[ReadOnly]
+                .AccessModifier = AccessModifiers.Public
                 ' The range 0 to 999999999999 is a twelve-digit maximum, which fits well inside
                 ' Int64.
                 .MinValue = CType(0,Int64)
@@ -267,14 +267,14 @@ Namespace GeneralLedgerInfo
                 .Name = "CurrencyCorrectionAccount"
                 .ColumnName = "CURRENCY_CORR_ACCOUNT"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Currency Correction Account"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "ACCOUNT_NO"
-                .AccessModifier = AccessModifiers.[ReadOnly]
+                .AccessModifier = AccessModifiers.Public
             End With
             _schema.Add(CurrencyCorrectionAccount)
             '  ExternalPayableAccount
@@ -283,14 +283,14 @@ Namespace GeneralLedgerInfo
                 .Name = "ExternalPayableAccount"
                 .ColumnName = "EXTERNAL_PAYABLE_ACCOUNT"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "External Payable Account"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "ACCOUNT_NO"
-                .AccessModifier = AccessModifiers.[ReadOnly]
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 32
             End With
@@ -301,7 +301,7 @@ Namespace GeneralLedgerInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = true
                 .IsRequired = true
@@ -311,7 +311,7 @@ Namespace GeneralLedgerInfo
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.[ReadOnly]
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 8
             End With
             _schema.Add(OrganizationId)
@@ -321,7 +321,7 @@ Namespace GeneralLedgerInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = true
                 .IsRequired = true
@@ -329,7 +329,7 @@ Namespace GeneralLedgerInfo
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.[ReadOnly]
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 8
             End With
             _schema.Add(OrganizationUnitId)
@@ -339,14 +339,14 @@ Namespace GeneralLedgerInfo
                 .Name = "PayableAccount"
                 .ColumnName = "PAYABLE_ACCOUNT"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Payable Account"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "ACCOUNT_NO"
-                .AccessModifier = AccessModifiers.[ReadOnly]
+                .AccessModifier = AccessModifiers.Public
             End With
             _schema.Add(PayableAccount)
             '  ReceiptTransferAccount
@@ -355,14 +355,14 @@ Namespace GeneralLedgerInfo
                 .Name = "ReceiptTransferAccount"
                 .ColumnName = "RCPT_TRANSFER_ACCOUNT"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Receipt Transfer Account"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "ACCOUNT_NO"
-                .AccessModifier = AccessModifiers.[ReadOnly]
+                .AccessModifier = AccessModifiers.Public
             End With
             _schema.Add(ReceiptTransferAccount)
             '  UnappliedReceiptAccount
@@ -371,14 +371,14 @@ Namespace GeneralLedgerInfo
                 .Name = "UnappliedReceiptAccount"
                 .ColumnName = "UNAPPLIED_RECEIPT_ACCOUNT"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Unapplied Receipt Account"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "ACCOUNT_NO"
-                .AccessModifier = AccessModifiers.[ReadOnly]
+                .AccessModifier = AccessModifiers.Public
             End With
             _schema.Add(UnappliedReceiptAccount)
             '  UnearnedIncomeAccount
@@ -387,14 +387,14 @@ Namespace GeneralLedgerInfo
                 .Name = "UnearnedIncomeAccount"
                 .ColumnName = "UNEARNED_INCOME_ACCOUNT"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Unearned Income Account"
                 .IsValueType = true
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
                 .TypeRef = "ACCOUNT_NO"
-                .AccessModifier = AccessModifiers.[ReadOnly]
+                .AccessModifier = AccessModifiers.Public
             End With
             _schema.Add(UnearnedIncomeAccount)
             '  CompanyNumber
@@ -405,7 +405,7 @@ Namespace GeneralLedgerInfo
                 .Name = "CompanyNumber"
                 .ColumnName = "COMPANY_NUMBER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeEntry
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Company"
                 .IsValueType = true
                 .IsRequired = true
@@ -415,7 +415,7 @@ Namespace GeneralLedgerInfo
                 .KeyPosition = 3
                 .Unicode = false
                 .TypeRef = "COMPANY_NUMBER"
-                .AccessModifier = AccessModifiers.[ReadOnly]
+                .AccessModifier = AccessModifiers.Public
                 ' Maps the lookup's ORG_ID parameter to this entry's OrganizationId property; the
                 ' next line does the same for the unit. Both should be set before the company list
                 ' is read.

@@ -40,7 +40,7 @@ Namespace GlobalDataCacheInfo
 
             Dim cacheList As New List(Of CachedApplicationCountry)
 
-            oCollection = [Global].GetCollectionReadOnly(context, NamespaceEnum.Company, "ApplicationCountries")
+            oCollection = [Global].GetCollectionReadOnly(context, NamespaceEnum.ApplicationInfo, "ApplicationCountries")
             ' Only rows flagged active are cached, so inactive countries are never returned by the
             ' lookups.
             oCollection.Filter.Add("ActiveFlag", QueryOperatorEnum.equalto, "Y")
@@ -144,7 +144,7 @@ Namespace GlobalDataCacheInfo
 
             ' Does nothing if the list has not been loaded yet. The next read fills it in full.
             If cacheList IsNot Nothing Then
-                oCollection = [Global].GetCollectionReadOnly(context, NamespaceEnum.Company, "ApplicationCountries")
+                oCollection = [Global].GetCollectionReadOnly(context, NamespaceEnum.ApplicationInfo, "ApplicationCountries")
                 oCollection.Filter.Add("CountryCode", countrycode)
                 oCollection.Filter.Add("ActiveFlag", QueryOperatorEnum.equalto, "Y")
                 oCollection.Fill()

@@ -36,7 +36,7 @@ Namespace GlobalDataCacheInfo
 
             Dim cacheList As New List(Of CachedApplicationCurrency)
 
-            oCollection = [Global].GetCollectionReadOnly(context, NamespaceEnum.Company, "ApplicationCurrencies")
+            oCollection = [Global].GetCollectionReadOnly(context, NamespaceEnum.ApplicationInfo, "ApplicationCurrencies")
             ' No filter is applied here, so every currency row is cached.
             oCollection.Fill()
 
@@ -134,7 +134,7 @@ Namespace GlobalDataCacheInfo
 
             ' Does nothing if the list has not been loaded yet. The next read fills it in full.
             If cacheList IsNot Nothing Then
-                oCollection = [Global].GetCollectionReadOnly(context, NamespaceEnum.Company, "ApplicationCurrencies")
+                oCollection = [Global].GetCollectionReadOnly(context, NamespaceEnum.ApplicationInfo, "ApplicationCurrencies")
                 oCollection.Filter.Add("CurrencyCode", currencycode)
                 oCollection.Fill()
 

@@ -44,7 +44,7 @@ Public Class CachedApplicationExchangeRate
             Dim oCollection As ApplicationExchangeRates
             Dim cacheList As New List(Of CachedApplicationExchangeRate)
 
-            oCollection = GetCollectionReadOnly(context, Enumerations.NamespaceEnum.Install, "ApplicationExchangeRates")
+            oCollection = GetCollectionReadOnly(context, Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationExchangeRates")
             oCollection.Filter.Add("CurrencyCode", currencycode)
             oCollection.filter.Add("BaseCurrencyCode", basecurrencycode)
             oCollection.Fill()
@@ -143,7 +143,7 @@ Public Class CachedApplicationExchangeRate
         If Not oCacheList Is Nothing Then
 
             Dim oCollection As ApplicationExchangeRates
-            oCollection = GetCollectionReadOnly(context, Enumerations.NamespaceEnum.Install, "ApplicationExchangeRates")
+            oCollection = GetCollectionReadOnly(context, Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationExchangeRates")
             oCollection.Filter.Add("CurrencyCode", currencycode)
             oCollection.filter.Add("BaseCurrencyCode", basecurrencycode)
             oCollection.filter.Add("XrateDate", xratedate)

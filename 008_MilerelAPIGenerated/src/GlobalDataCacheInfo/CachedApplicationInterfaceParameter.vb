@@ -40,7 +40,7 @@ Public Class CachedApplicationInterfaceParameter
         Dim oCollection As ApplicationInterfaceParameters
         Dim cacheList As New List(Of CachedApplicationInterfaceParameter)
 
-        oCollection = GetCollectionReadOnly(context, Enumerations.NamespaceEnum.Install, "ApplicationInterfaceParameters")
+        oCollection = GetCollectionReadOnly(context, Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationInterfaceParameters")
         oCollection.Fill()
         _logger.Debug(context, $"Collection count after oCollection.Fill is {oCollection.Count}")
         ' cacheList starts empty rather than Nothing, so UpdateList copies the rows instead of
@@ -147,7 +147,7 @@ Public Class CachedApplicationInterfaceParameter
         If Not oCacheList Is Nothing Then
 
             Dim oCollection As ApplicationInterfaceParameters
-            oCollection = GetCollectionReadOnly(context, Enumerations.NamespaceEnum.Install, "ApplicationInterfaceParameters")
+            oCollection = GetCollectionReadOnly(context, Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationInterfaceParameters")
             oCollection.Filter.Add("OrganizationId", organizationid)
             oCollection.filter.Add("OrganizationUnitId", organizationunitid)
             oCollection.filter.Add("InterfaceName", interfacename)

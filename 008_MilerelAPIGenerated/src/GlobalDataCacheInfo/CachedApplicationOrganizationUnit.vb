@@ -82,7 +82,7 @@ Public Class CachedApplicationOrganizationUnit
         _logger.Debug(context, "Executing CachedApplicationOrganizationUnit.FillData")
         Dim oCollection As ApplicationInfo.ApplicationOrganizationUnits
         Dim cacheList As New List(Of CachedApplicationOrganizationUnit)
-        oCollection = [Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.Settings, "ApplicationOrganizationUnits")
+        oCollection = [Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationOrganizationUnits")
         ' Inactive units never reach the cache, and lookups for them return Nothing.
         oCollection.Filter.Add("ActiveFlag", TIMSS.Enumerations.QueryOperatorEnum.Equal, "Y")
         oCollection.Fill()
@@ -224,7 +224,7 @@ Public Class CachedApplicationOrganizationUnit
         Dim cacheList As List(Of CachedApplicationOrganizationUnit)
         cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationOrganizationUnit))(GetCacheKey())
         If cacheList IsNot Nothing Then
-            oCollection = [Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.Settings, "ApplicationOrganizationUnits")
+            oCollection = [Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationOrganizationUnits")
             ' Filtering by both ids and ActiveFlag limits the fill to the single unit being
             ' refreshed. The result has no rows when that unit is now inactive.
             oCollection.Filter.Add("OrganizationId", organizationid)

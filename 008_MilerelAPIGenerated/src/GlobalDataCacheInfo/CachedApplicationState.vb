@@ -40,7 +40,7 @@ Public Class CachedApplicationState
         Dim oCollection As ApplicationInfo.ApplicationStates
         Dim oList As New List(Of CachedApplicationState)
 
-        oCollection = GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.Publisher, "ApplicationStates")
+        oCollection = GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationStates")
         oCollection.Filter.Add("CountryCode", countrycode)
         oCollection.Filter.Add("ActiveFlag", TIMSS.Enumerations.QueryOperatorEnum.Equal, "Y")
         oCollection.Fill()
@@ -137,7 +137,7 @@ Public Class CachedApplicationState
         _logger.Debug(context, "Entering CachedApplicationState.RefreshCachedData")
         oList = CacheManager.Provider.GetItem(Of List(Of CachedApplicationState))(GetCacheKey(countrycode))
         If oList IsNot Nothing Then
-            oCollection = GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.Publisher, "ApplicationStates")
+            oCollection = GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationStates")
             oCollection.Filter.Add("CountryCode", countrycode)
             oCollection.Filter.Add("StateCode", statecode)
             oCollection.Filter.Add("ActiveFlag", TIMSS.Enumerations.QueryOperatorEnum.Equal, "Y")

@@ -61,7 +61,7 @@ Public Class CachedApplicationSubCode
         Dim oCollection As ApplicationInfo.ApplicationSubcodes
         Dim oList As New List(Of CachedApplicationSubCode)
 
-        oCollection = GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.Publisher, "ApplicationSubCodes")
+        oCollection = GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationSubCodes")
         oCollection.Filter.Add("Code", code)
         oCollection.Filter.Add("Subsystem", subsystem)
         oCollection.Filter.Add("Type", type)
@@ -170,7 +170,7 @@ Public Class CachedApplicationSubCode
         _logger.Debug(context, "Entering CachedApplicationSubCode.RefreshCachedData")
         oList = CacheManager.Provider.GetItem(Of List(Of CachedApplicationSubCode))(GetCacheKey(code, subsystem, type))
         If oList IsNot Nothing Then
-            oCollection = GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.Publisher, "ApplicationSubCodes")
+            oCollection = GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationSubCodes")
             ' The filter order differs from FillData, but the same fields are restricted, plus
             ' SubCode.
             oCollection.Filter.Add("Subsystem", subsystem)

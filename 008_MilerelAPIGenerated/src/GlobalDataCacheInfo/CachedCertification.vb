@@ -65,7 +65,7 @@ Namespace GlobalDataCacheInfo
             _logger.Debug(context, "Executing CachedCertification.FillData")
             Dim oCollection As API.Generated.CertificationInfo.Certifications
             Dim list = New Collections.Generic.List(Of CachedCertification)()
-            oCollection = GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.Setup, "Certifications")
+            oCollection = GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.CertificationInfo, "Certifications")
             ' No filter is set, so every certification is loaded. An empty result is still cached
             ' as an empty list, and it is not reloaded until the cache entry is removed.
             oCollection.Fill()
@@ -186,7 +186,7 @@ Namespace GlobalDataCacheInfo
             ' Only an existing cached list is patched. If nothing is cached yet, nothing is loaded
             ' here, and the next GetCachedData call does a full load instead.
             If Not (cachedData Is Nothing) Then
-                oCollection = GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.Setup, "Certifications")
+                oCollection = GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.CertificationInfo, "Certifications")
                 oCollection.Filter.Add("CertificationCode", certificationcode)
                 oCollection.Filter.Add("OrganizationId", organizationid)
                 oCollection.Filter.Add("OrganizationUnitId", organizationunitid)

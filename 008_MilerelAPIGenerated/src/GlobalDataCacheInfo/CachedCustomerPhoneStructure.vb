@@ -50,7 +50,7 @@ Public Class CachedCustomerPhoneStructure
             Dim oCollection As CustomerInfo.CustomerPhoneStructures
             Dim cacheList = New List(Of CachedCustomerPhoneStructure)()
 
-            oCollection = GetCollectionReadOnly(context, NamespaceEnum.Generated, "CustomerPhoneStructures")
+            oCollection = GetCollectionReadOnly(context, NamespaceEnum.CustomerInfo, "CustomerPhoneStructures")
             oCollection.Filter.Add("CountryCode", countrycode)
             oCollection.Fill()
             _logger.Debug(context, String.Format("Collection count after oCollection.Fill is {0}", oCollection.Count))
@@ -137,7 +137,7 @@ Public Class CachedCustomerPhoneStructure
             Dim oCollection As CustomerInfo.CustomerPhoneStructures
             Dim cacheList As List(Of CachedCustomerPhoneStructure) = CacheManager.Provider.GetItem(Of List(Of CachedCustomerPhoneStructure))(GetCacheKey(countrycode))
             If cacheList IsNot Nothing Then
-                oCollection = GetCollectionReadOnly(context, NamespaceEnum.Generated, "CustomerPhoneStructures")
+                oCollection = GetCollectionReadOnly(context, NamespaceEnum.CustomerInfo, "CustomerPhoneStructures")
                 oCollection.Filter.Add("CountryCode", countrycode)
                 oCollection.Filter.Add("FieldName", fieldname)
                 oCollection.Fill()

@@ -45,7 +45,7 @@ Public Class CachedCustomerRelationshipType
         Dim oCollection As CustomerInfo.CustomerRelationshipTypes
         Dim cacheList = New List(Of CachedCustomerRelationshipType)()
 
-        oCollection = GetCollectionReadOnly(context, NamespaceEnum.Generated, "CustomerRelationshipTypes")
+        oCollection = GetCollectionReadOnly(context, NamespaceEnum.CustomerInfo, "CustomerRelationshipTypes")
         oCollection.Fill()
         _logger.Debug(context, String.Format("Collection count after oCollection.Fill is {0}", oCollection.Count))
 
@@ -126,7 +126,7 @@ Public Class CachedCustomerRelationshipType
         Dim oCollection As CustomerInfo.CustomerRelationshipTypes
         Dim cacheList As List(Of CachedCustomerRelationshipType) = CacheManager.Provider.GetItem(Of List(Of CachedCustomerRelationshipType))(GetCacheKey())
         If cacheList IsNot Nothing Then
-            oCollection = GetCollectionReadOnly(context, NamespaceEnum.Generated, "CustomerRelationshipTypes")
+            oCollection = GetCollectionReadOnly(context, NamespaceEnum.CustomerInfo, "CustomerRelationshipTypes")
             oCollection.Filter.Add("DisplayOrder", CStr(displayorder))
             oCollection.Fill()
             _logger.Debug(context, String.Format("Collection count after oCollection.Fill is {0}", oCollection.Count))

@@ -41,7 +41,7 @@ Private Shared Sub FillData(context as BusinessContext, ByVal userid as String, 
 	_logger.Debug(context, "Executing CachedDRATATIXUserBranch.FillData")
 	Dim oCollection as API.Generated.CommunityInfo.DRATATIXUserBranches
 	Dim oList as New List(Of CachedDRATATIXUserBranch)
-	oCollection = [Global].GetCollectionReadOnly(context, Enumerations.NamespaceEnum.Community, "DRATATIXUserBranches")
+	oCollection = [Global].GetCollectionReadOnly(context, Enumerations.NamespaceEnum.CommunityInfo, "DRATATIXUserBranches")
 	oCollection.Filter.Add("UserId", userid)
 	oCollection.Filter.Add("OrganizationId", organizationid)
 	oCollection.Filter.Add("OrganizationUnitId", organizationunitid)
@@ -125,7 +125,7 @@ _logger.Debug(context, "Entering CachedDRATATIXUserBranch.RefreshCachedData")
 	' Refresh only acts on a list that is already cached. Otherwise nothing is loaded, and the
 	' next GetCachedData call reads the whole set.
 	If oCachedData IsNot Nothing Then
-		Dim oCollection as API.Generated.CommunityInfo.DRATATIXUserBranches = [Global].GetCollectionReadOnly(context, Enumerations.NamespaceEnum.Community, "DRATATIXUserBranches")
+		Dim oCollection as API.Generated.CommunityInfo.DRATATIXUserBranches = [Global].GetCollectionReadOnly(context, Enumerations.NamespaceEnum.CommunityInfo, "DRATATIXUserBranches")
 		oCollection.Filter.Add("UserId", userid)
 		oCollection.Filter.Add("GroupId", groupid)
 		oCollection.Fill()

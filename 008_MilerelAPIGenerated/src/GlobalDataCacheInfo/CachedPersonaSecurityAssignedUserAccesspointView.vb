@@ -45,7 +45,7 @@ Namespace GlobalDataCacheInfo
         Private Shared Sub FillData(context As API.Core.BusinessContext, organizationid As String, organizationunitid As String, userid As String)
             _logger.Debug(context, "Executing CachedPersonaSecurityAssignedUserAccesspointView.FillData")
             Dim cachedList As New List(Of CachedPersonaSecurityAssignedUserAccesspointView)
-            Dim oCollection = DirectCast([Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.ABO, "PersonaSecurityAssignedUserAccesspointViewList"), PersonaSecurityAssignedUserAccesspointViewList)
+            Dim oCollection = DirectCast([Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.PersonaSecurityInfo, "PersonaSecurityAssignedUserAccesspointViewList"), PersonaSecurityAssignedUserAccesspointViewList)
             oCollection.Filter.Add("OrganizationId", organizationid)
             oCollection.Filter.Add("OrganizationUnitId", organizationunitid)
             oCollection.Filter.Add("UserId", userid)
@@ -123,7 +123,7 @@ Namespace GlobalDataCacheInfo
             ' Only an entry that is already cached is patched. When none exists, nothing is loaded
             ' here, and the next GetCachedData loads the full list.
             If cachedList IsNot Nothing Then
-                Dim oCollection = DirectCast([Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.ABO, "PersonaSecurityAssignedUserAccesspointViewList"), PersonaSecurityAssignedUserAccesspointViewList)
+                Dim oCollection = DirectCast([Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.PersonaSecurityInfo, "PersonaSecurityAssignedUserAccesspointViewList"), PersonaSecurityAssignedUserAccesspointViewList)
                 oCollection.Filter.Add("UserId", userid)
                 oCollection.Filter.Add("OrganizationId", organizationid)
                 oCollection.Filter.Add("OrganizationUnitId", organizationunitid)

@@ -51,7 +51,7 @@ Namespace GlobalDataCacheInfo
         Private Shared Sub FillData(context As API.Core.BusinessContext, organizationid As String, organizationunitid As String, applicationtypecode As String, userid As String)
             _logger.Debug(context, "Executing CachedPersonaSecurityAssignedUserApplicationView.FillData")
             Dim cachedList As New List(Of CachedPersonaSecurityAssignedUserApplicationView)
-            Dim oCollection = DirectCast([Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.ABO, "PersonaSecurityAssignedUserApplicationViewList"), PersonaSecurityAssignedUserApplicationViewList)
+            Dim oCollection = DirectCast([Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.PersonaSecurityInfo, "PersonaSecurityAssignedUserApplicationViewList"), PersonaSecurityAssignedUserApplicationViewList)
             oCollection.Filter.Add("OrganizationId", organizationid)
             oCollection.Filter.Add("OrganizationUnitId", organizationunitid)
             oCollection.Filter.Add("ApplicationTypeCode", applicationtypecode)
@@ -137,7 +137,7 @@ Namespace GlobalDataCacheInfo
             ' Only an entry that is already cached is patched. When none exists, nothing is loaded
             ' here, and the next GetCachedData loads the full list.
             If cachedList IsNot Nothing Then
-                Dim oCollection = DirectCast([Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.ABO, "PersonaSecurityAssignedUserApplicationViewList"), PersonaSecurityAssignedUserApplicationViewList)
+                Dim oCollection = DirectCast([Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.PersonaSecurityInfo, "PersonaSecurityAssignedUserApplicationViewList"), PersonaSecurityAssignedUserApplicationViewList)
                 oCollection.Filter.Add("OrganizationId", organizationid)
                 oCollection.Filter.Add("OrganizationUnitId", organizationunitid)
                 oCollection.Filter.Add("ApplicationTypeCode", applicationtypecode)

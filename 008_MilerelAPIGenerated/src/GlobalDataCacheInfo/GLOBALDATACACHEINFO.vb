@@ -27,7 +27,7 @@ Namespace GlobalDataCacheInfo
             _logger.Debug(context, "Executing CachedApplicationInterfaceParameterDetail.FillData")
             Dim lstCached As New List(Of CachedApplicationInterfaceParameterDetail)()
             Dim oCollection As ApplicationInterfaceParameterDetails
-            oCollection = [Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.Configuration, "ApplicationInterfaceParameterDetails")
+            oCollection = [Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationInterfaceParameterDetails")
             oCollection.Fill()
             _logger.Debug(context, $"Collection count after oCollection.Fill is {oCollection.Count}")
             lstCached = UpdateList(lstCached, oCollection)
@@ -113,7 +113,7 @@ Namespace GlobalDataCacheInfo
             Dim oCollection As ApplicationInterfaceParameterDetails
             Dim cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationInterfaceParameterDetail))(GetCacheKey())
             If cacheList IsNot Nothing Then
-                oCollection = [Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.Configuration, "ApplicationInterfaceParameterDetails")
+                oCollection = [Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationInterfaceParameterDetails")
                 oCollection.Filter.Add("OrganizationId", organizationid)
                 oCollection.Filter.Add("OrganizationUnitId", organizationunitid)
                 oCollection.Filter.Add("InterfaceName", interfacename)
@@ -159,7 +159,7 @@ Namespace GlobalDataCacheInfo
             _logger.Debug(context, "Executing CachedApplicationLanguage.FillData")
             Dim lstCached As New List(Of CachedApplicationLanguage)()
             Dim oCollection As ApplicationLanguages
-            oCollection = [Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.Configuration, "ApplicationLanguages")
+            oCollection = [Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationLanguages")
             ' Only rows with ActiveFlag "Y" are loaded, so lookups never return an inactive
             ' language.
             oCollection.Filter.Add("ActiveFlag", TIMSS.Enumerations.QueryOperatorEnum.IsEqualTo, "Y")
@@ -230,7 +230,7 @@ Namespace GlobalDataCacheInfo
             Dim oCollection As ApplicationLanguages
             Dim cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationLanguage))(GetCacheKey())
             If cacheList IsNot Nothing Then
-                oCollection = [Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.Configuration, "ApplicationLanguages")
+                oCollection = [Global].GetCollectionReadOnly(context, TIMSS.Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationLanguages")
                 oCollection.Filter.Add("Language", language)
                 ' With this filter, a language that has been deactivated is removed by RemoveAll
                 ' and not added back.

@@ -43,7 +43,7 @@ Namespace GlobalDataCacheInfo
             Dim cacheList = New List(Of CachedApplicationSubsystem)
 
             ' Subsystems are loaded with no filter, so every row is cached.
-            oCollection = CType(GetCollectionReadOnly(context, NamespaceEnum.Application, "ApplicationSubsystems"), ApplicationInfo.ApplicationSubsystems)
+            oCollection = CType(GetCollectionReadOnly(context, NamespaceEnum.ApplicationInfo, "ApplicationSubsystems"), ApplicationInfo.ApplicationSubsystems)
             oCollection.Fill()
             _logger.Debug(context, $"Collection count after oCollection.Fill is {oCollection.Count}")
             ' UpdateList appends to the list it is given and returns that same list, so this
@@ -149,7 +149,7 @@ Namespace GlobalDataCacheInfo
             ' A refresh only patches a list that is already cached. With no list present it does
             ' nothing, and the next GetCachedData call loads the full list.
             If cacheData IsNot Nothing Then
-                oCollection = CType(GetCollectionReadOnly(context, NamespaceEnum.Application, "ApplicationSubsystems"), ApplicationInfo.ApplicationSubsystems)
+                oCollection = CType(GetCollectionReadOnly(context, NamespaceEnum.ApplicationInfo, "ApplicationSubsystems"), ApplicationInfo.ApplicationSubsystems)
                 oCollection.Filter.Add("Subsystem", subsystem)
                 oCollection.Fill()
                 _logger.Debug(context, $"Collection count after oCollection.Fill is {oCollection.Count}")
@@ -209,7 +209,7 @@ Namespace GlobalDataCacheInfo
             Dim oCollection As ApplicationInfo.ApplicationTypes
             Dim cacheList = New List(Of CachedApplicationType)
 
-            oCollection = CType(GetCollectionReadOnly(context, NamespaceEnum.Application, "ApplicationTypes"), ApplicationInfo.ApplicationTypes)
+            oCollection = CType(GetCollectionReadOnly(context, NamespaceEnum.ApplicationInfo, "ApplicationTypes"), ApplicationInfo.ApplicationTypes)
             ' Only active types are cached, so lookups for inactive types return Nothing.
             oCollection.Filter.Add("ActiveFlag", QueryOperatorEnum.Equal, "Y")
             oCollection.Fill()
@@ -304,7 +304,7 @@ Namespace GlobalDataCacheInfo
             Dim cacheData As List(Of CachedApplicationType) = CacheManager.Provider.GetItem(Of List(Of CachedApplicationType))(GetCacheKey)
 
             If cacheData IsNot Nothing Then
-                oCollection = CType(GetCollectionReadOnly(context, NamespaceEnum.Application, "ApplicationTypes"), ApplicationInfo.ApplicationTypes)
+                oCollection = CType(GetCollectionReadOnly(context, NamespaceEnum.ApplicationInfo, "ApplicationTypes"), ApplicationInfo.ApplicationTypes)
                 oCollection.Filter.Add("Subsystem", subsystem)
                 oCollection.Filter.Add("Type", type)
                 ' The refresh uses the same active-only filter as FillData. A type that has become

@@ -58,7 +58,7 @@ Public Class CachedCustomerAddressDetailStructure
         ' match the record type.
         Dim cache = New List(Of CachedCustomerAddressDetailStructure)()
 
-        Dim oCollection = DirectCast(GetCollectionReadOnly(context, NamespaceEnum.Generated, NameOf(CustomerInfo.CustomerAddressDetailStructures)), CustomerInfo.CustomerAddressDetailStructures)
+        Dim oCollection = DirectCast(GetCollectionReadOnly(context, NamespaceEnum.CustomerInfo, NameOf(CustomerInfo.CustomerAddressDetailStructures)), CustomerInfo.CustomerAddressDetailStructures)
 
         oCollection.Filter.Add("RecordType", CStr(recordtype))
 
@@ -172,7 +172,7 @@ Public Class CachedCustomerAddressDetailStructure
 
         If cacheList IsNot Nothing Then
 
-            Dim oCollection = DirectCast(GetCollectionReadOnly(context, NamespaceEnum.Generated, NameOf(CustomerInfo.CustomerAddressDetailStructures)), CustomerInfo.CustomerAddressDetailStructures)
+            Dim oCollection = DirectCast(GetCollectionReadOnly(context, NamespaceEnum.CustomerInfo, NameOf(CustomerInfo.CustomerAddressDetailStructures)), CustomerInfo.CustomerAddressDetailStructures)
 
             oCollection.Filter.Add("FieldName", fieldname)
             oCollection.Filter.Add("RecordType", CStr(recordtype))
@@ -250,7 +250,7 @@ Public Class CachedCustomerAddressStructure
         ' rows exist for the country.
         Dim cache = New List(Of CachedCustomerAddressStructure)()
 
-        Dim oCollection = DirectCast(GetCollectionReadOnly(context, NamespaceEnum.Generated, NameOf(CustomerInfo.CustomerAddressStructures)), CustomerInfo.CustomerAddressStructures)
+        Dim oCollection = DirectCast(GetCollectionReadOnly(context, NamespaceEnum.CustomerInfo, NameOf(CustomerInfo.CustomerAddressStructures)), CustomerInfo.CustomerAddressStructures)
 
         oCollection.Filter.Add("CountryCode", countrycode)
         ' Only active rows are cached. The refresh applies the same filter so that inactive rows
@@ -364,7 +364,7 @@ Public Class CachedCustomerAddressStructure
 
         If cacheList IsNot Nothing Then
 
-            Dim oCollection = DirectCast(GetCollectionReadOnly(context, NamespaceEnum.Generated, NameOf(CustomerInfo.CustomerAddressStructures)), CustomerInfo.CustomerAddressStructures)
+            Dim oCollection = DirectCast(GetCollectionReadOnly(context, NamespaceEnum.CustomerInfo, NameOf(CustomerInfo.CustomerAddressStructures)), CustomerInfo.CustomerAddressStructures)
 
             oCollection.Filter.Add("CountryCode", countrycode)
             oCollection.Filter.Add("FieldName", fieldname)

@@ -166,7 +166,7 @@ Namespace InventoriedProductInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Preserve
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
@@ -186,7 +186,7 @@ Namespace InventoriedProductInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Preserve
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
@@ -205,7 +205,7 @@ Namespace InventoriedProductInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Preserve
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -221,7 +221,7 @@ Namespace InventoriedProductInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Preserve
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -235,7 +235,7 @@ Namespace InventoriedProductInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Preserve
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -254,7 +254,7 @@ Namespace InventoriedProductInfo
                 .Name = "FieldLength"
                 .ColumnName = "FIELD_LENGTH"
                 .Type = GetType(Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Preserve
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Field Length"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -273,7 +273,7 @@ Namespace InventoriedProductInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Preserve
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -290,7 +290,7 @@ Namespace InventoriedProductInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Preserve
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -307,7 +307,7 @@ Namespace InventoriedProductInfo
                 .Name = "SequenceNumber"
                 .ColumnName = "SEQUENCE_NO"
                 .Type = GetType(Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Preserve
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sequence Number"
                 .IsValueType = True
                 .IsRequired = True
@@ -328,7 +328,7 @@ Namespace InventoriedProductInfo
                 .Name = "WarehouseId"
                 .ColumnName = "WAREHOUSE_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Preserve
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Warehouse Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -354,7 +354,7 @@ Namespace InventoriedProductInfo
                 .Type = GetType(String)
                 ' This is the only column declared with the Define property type. All other
                 ' columns use Preserve.
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Define
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Field Name Code"
                 .IsValueType = True
                 .IsRequired = True

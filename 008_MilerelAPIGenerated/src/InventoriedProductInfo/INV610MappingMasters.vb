@@ -41,7 +41,7 @@ Namespace InventoriedProductInfo
             ' ParentObject) constructor is kept.
             If Name.Length = 0 Then Name = "INV610MappingMasters"
 
-            MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.InventoryProduct
+            MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.InventoriedProductInfo
 
             ' Both the list type and the item type are mapped through App.GetAPITypeForInterface,
             ' so the concrete types may differ from the declared ones.
@@ -171,7 +171,7 @@ Namespace InventoriedProductInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 ' AddedBy and AddedOn are required and have defaults. ChangedBy and ChangedOn are
@@ -194,7 +194,7 @@ Namespace InventoriedProductInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
@@ -214,7 +214,7 @@ Namespace InventoriedProductInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -232,7 +232,7 @@ Namespace InventoriedProductInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -248,7 +248,7 @@ Namespace InventoriedProductInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -270,7 +270,7 @@ Namespace InventoriedProductInfo
                 .Name = "FixedFieldLength"
                 .ColumnName = "FIXED_FIELD_LENGTH"
                 .Type = GetType(Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Fixed Field Length"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -290,7 +290,7 @@ Namespace InventoriedProductInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -313,7 +313,7 @@ Namespace InventoriedProductInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -333,7 +333,7 @@ Namespace InventoriedProductInfo
                 .Name = "WarehouseId"
                 .ColumnName = "WAREHOUSE_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Warehouse Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -358,7 +358,7 @@ Namespace InventoriedProductInfo
                 .Name = "DateFormatCode"
                 .ColumnName = "DATE_FORMAT_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Date Format Code"
                 .IsValueType = True
                 .Unicode = False
@@ -380,7 +380,7 @@ Namespace InventoriedProductInfo
                 .Name = "DelimiterCode"
                 .ColumnName = "DELIMITER_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Delimiter Code"
                 .IsValueType = True
                 .Unicode = False
@@ -399,7 +399,7 @@ Namespace InventoriedProductInfo
                 .Name = "EnclosedByCode"
                 .ColumnName = "ENCLOSED_BY_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Enclosed By Code"
                 .IsValueType = True
                 .Unicode = False
@@ -418,7 +418,7 @@ Namespace InventoriedProductInfo
                 .Name = "FileFormatCode"
                 .ColumnName = "FILE_FORMAT_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "File Format Code"
                 .IsValueType = True
                 ' FileFormatCode is the only one of the four code columns marked required. The

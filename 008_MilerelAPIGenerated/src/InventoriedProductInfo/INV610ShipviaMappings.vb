@@ -195,7 +195,7 @@ Namespace InventoriedProductInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = true
                 .IsRequired = true
@@ -213,7 +213,7 @@ Namespace InventoriedProductInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = true
                 .IsRequired = true
@@ -231,7 +231,7 @@ Namespace InventoriedProductInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = true
                 ' ChangedBy and ChangedOn are optional and have no default, so they stay empty
@@ -249,7 +249,7 @@ Namespace InventoriedProductInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
@@ -263,7 +263,7 @@ Namespace InventoriedProductInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = true
                 .IsRequired = true
@@ -282,7 +282,7 @@ Namespace InventoriedProductInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = true
                 .IsRequired = true
@@ -302,7 +302,7 @@ Namespace InventoriedProductInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit"
                 .IsValueType = true
                 .IsRequired = true
@@ -319,7 +319,7 @@ Namespace InventoriedProductInfo
                 .Name = "VendorShipViaCode"
                 .ColumnName = "VENDOR_SHIP_VIA_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Vendor Ship Via Code"
                 .IsValueType = true
                 .IsRequired = true
@@ -338,7 +338,7 @@ Namespace InventoriedProductInfo
                 .Name = "WarehouseId"
                 .ColumnName = "WAREHOUSE_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Warehouse Id"
                 .IsValueType = true
                 .IsRequired = true
@@ -361,7 +361,7 @@ Namespace InventoriedProductInfo
                 .Name = "MilerelShipviaCode"
                 .ColumnName = "MILEREL_SHIPVIA_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Milerel Shipvia Code"
                 .IsValueType = true
                 .IsRequired = true

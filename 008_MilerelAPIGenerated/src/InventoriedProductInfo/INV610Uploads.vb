@@ -164,14 +164,14 @@ Namespace InventoriedProductInfo
                     .Name = "AddedBy", _
                     .ColumnName = "ADDOPER", _
                     .Type = GetType(String), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Added By", _
                     .IsValueType = True, _
                     .IsRequired = True, _
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "USER_ID", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public, _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                     .DefaultValue = "user_name", _
                     .MinLength = 0, _
                     .MaxLength = 20 _
@@ -182,14 +182,14 @@ Namespace InventoriedProductInfo
                     .Name = "AddedOn", _
                     .ColumnName = "ADDDATE", _
                     .Type = GetType(Date), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Added On", _
                     .IsValueType = True, _
                     .IsRequired = True, _
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "datetime", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public, _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                     .DefaultValue = Date.Today.Date _
                    }
             oSchema.Add(addedOn_prop)
@@ -198,13 +198,13 @@ Namespace InventoriedProductInfo
                     .Name = "ChangedBy", _
                     .ColumnName = "MODOPER", _
                     .Type = GetType(String), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Changed By", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "USER_ID", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public, _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                     .MinLength = 0, _
                     .MaxLength = 20 _
                    }
@@ -214,13 +214,13 @@ Namespace InventoriedProductInfo
                     .Name = "ChangedOn", _
                     .ColumnName = "MODDATE", _
                     .Type = GetType(Date), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Changed On", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "datetime", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                    }
             oSchema.Add(changedOn_prop)
             ' The allowed range is plus or minus 999999999999, twelve digits, and new rows default
@@ -230,14 +230,14 @@ Namespace InventoriedProductInfo
                     .Name = "ConcurrencyId", _
                     .ColumnName = "CONCURRENCY_ID", _
                     .Type = GetType(Long), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Concurrency Id", _
                     .IsValueType = True, _
                     .IsRequired = True, _
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "CONCURRENCY_ID", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public, _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                     .DefaultValue = 0, _
                     .MinValue = -999999999999, _
                     .MaxValue = 999999999999 _
@@ -248,13 +248,13 @@ Namespace InventoriedProductInfo
                     .Name = "ErrorText", _
                     .ColumnName = "ERROR_TEXT", _
                     .Type = GetType(String), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Error Text", _
                     .IsValueType = True, _
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "varchar", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public, _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                     .MinLength = 0, _
                     .MaxLength = 8000 _
                    }
@@ -265,7 +265,7 @@ Namespace InventoriedProductInfo
                     .Name = "OrderLineNumber", _
                     .ColumnName = "ORDER_LINE_NO", _
                     .Type = GetType(Decimal), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Order Line Number", _
                     .IsValueType = True, _
                     .IsRequired = True, _
@@ -273,7 +273,7 @@ Namespace InventoriedProductInfo
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "numeric", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public, _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                     .MinValue = 0, _
                     .MaxValue = 999 _
                    }
@@ -284,7 +284,7 @@ Namespace InventoriedProductInfo
                     .Name = "OrderNumber", _
                     .ColumnName = "ORDER_no", _
                     .Type = GetType(String), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Order Number", _
                     .IsValueType = True, _
                     .IsRequired = True, _
@@ -292,7 +292,7 @@ Namespace InventoriedProductInfo
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "ORDER_NO", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public, _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                     .MinLength = 0, _
                     .MaxLength = 10 _
                    }
@@ -303,14 +303,14 @@ Namespace InventoriedProductInfo
                     .Name = "OrderQuantity", _
                     .ColumnName = "ORDER_QTY", _
                     .Type = GetType(Long), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Order Quantity", _
                     .IsValueType = True, _
                     .IsRequired = True, _
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "QUANTITY", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public, _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                     .MinValue = 0, _
                     .MaxValue = 9999999999 _
                    }
@@ -320,14 +320,14 @@ Namespace InventoriedProductInfo
                     .Name = "ParentProduct", _
                     .ColumnName = "PARENT_PRODUCT", _
                     .Type = GetType(String), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Parent Product", _
                     .IsValueType = True, _
                     .IsRequired = True, _
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "PRODUCT_CODE", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public, _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                     .MinLength = 0, _
                     .MaxLength = 24 _
                    }
@@ -337,14 +337,14 @@ Namespace InventoriedProductInfo
                     .Name = "ProductCode", _
                     .ColumnName = "PRODUCT_CODE", _
                     .Type = GetType(String), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Product Code", _
                     .IsValueType = True, _
                     .IsRequired = True, _
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "PRODUCT_CODE", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public, _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                     .MinLength = 0, _
                     .MaxLength = 24 _
                    }
@@ -355,7 +355,7 @@ Namespace InventoriedProductInfo
                     .Name = "ReportingJobId", _
                     .ColumnName = "TRS_JOB_ID", _
                     .Type = GetType(Long), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Reporting Job Id", _
                     .IsValueType = True, _
                     .IsRequired = True, _
@@ -363,7 +363,7 @@ Namespace InventoriedProductInfo
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "NUMERIC_ID", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public, _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                     .MinValue = 0, _
                     .MaxValue = 999999999999 _
                    }
@@ -377,14 +377,14 @@ Namespace InventoriedProductInfo
                     .Name = "ShipDate", _
                     .ColumnName = "SHIP_DATE", _
                     .Type = GetType(Date), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Ship Date", _
                     .IsValueType = True, _
                     .IsRequired = True, _
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "datetime", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                    }
             oSchema.Add(shipDate_prop)
             ' MaxLength is read from the CUS application parameter CUSTOMER_ID_LENGTH each time
@@ -395,7 +395,7 @@ Namespace InventoriedProductInfo
                     .Name = "ShipMasterCustomerId", _
                     .ColumnName = "SHIP_MASTER_CUSTOMER_ID", _
                     .Type = GetType(String), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Ship Master Customer Id", _
                     .IsValueType = True, _
                     .IsRequired = True, _
@@ -403,7 +403,7 @@ Namespace InventoriedProductInfo
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "CUSTOMER_ID", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public, _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                     .MinLength = 0, _
                     .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue) _
                    }
@@ -415,7 +415,7 @@ Namespace InventoriedProductInfo
                     .Name = "ShipSubCustomerId", _
                     .ColumnName = "SHIP_SUB_CUSTOMER_ID", _
                     .Type = GetType(Integer), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Ship Sub Customer Id", _
                     .IsValueType = True, _
                     .IsRequired = True, _
@@ -423,7 +423,7 @@ Namespace InventoriedProductInfo
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "SUB_SEQUENCE", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public, _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                     .MinValue = 0, _
                     .MaxValue = 999 _
                    }
@@ -435,14 +435,14 @@ Namespace InventoriedProductInfo
                     .Name = "ShipViaCode", _
                     .ColumnName = "SHIP_VIA_CODE", _
                     .Type = GetType(String), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Ship Via", _
                     .IsValueType = True, _
                     .IsRequired = True, _
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "CODE_CODE", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public, _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                     .MinLength = 1, _
                     .MaxLength = 24 _
                    }
@@ -452,14 +452,14 @@ Namespace InventoriedProductInfo
                     .Name = "TrackingNumber", _
                     .ColumnName = "TRACKING_NO", _
                     .Type = GetType(String), _
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data, _
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                     .Caption = "Tracking Number", _
                     .IsValueType = True, _
                     .IsRequired = True, _
                     .IsNumberGeneratedUpfront = False, _
                     .Unicode = False, _
                     .TypeRef = "varchar", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public, _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                     .MinLength = 0, _
                     .MaxLength = 8000 _
                    }
@@ -478,7 +478,7 @@ Namespace InventoriedProductInfo
                     .IsAvailableforAdvancedSearch = True, _
                     .Unicode = False, _
                     .TypeRef = "CODE_CODE", _
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public _
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                    }
             ' These two parameters restrict the AppCode lookup to the INV subsystem's
             ' RECORD_STATUS codes. Both must be added before the property goes into the schema.

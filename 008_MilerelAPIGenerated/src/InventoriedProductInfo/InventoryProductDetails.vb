@@ -57,7 +57,7 @@ Namespace InventoriedProductInfo
                 Name = "InventoryProductDetails"
             End If
 
-            MilerelNamespace = NamespaceEnum.PRODUCT
+            MilerelNamespace = NamespaceEnum.ProductInfo
 
             ' _List and _Item hold the interface types; the classes actually created are resolved
             ' at runtime through Global.App.GetAPITypeForInterface.
@@ -240,7 +240,7 @@ Namespace InventoriedProductInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -257,7 +257,7 @@ Namespace InventoriedProductInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required while ChangedBy is not, so a row that was never modified may
@@ -276,7 +276,7 @@ Namespace InventoriedProductInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -291,7 +291,7 @@ Namespace InventoriedProductInfo
                 .Name = "AdjustedQuantity"
                 .ColumnName = "ADJUSTED_QTY"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Adjusted"
                 .IsValueType = True
                 .IsRequired = True
@@ -313,7 +313,7 @@ Namespace InventoriedProductInfo
                 .Name = "AvailableQuantity"
                 .ColumnName = "AVAILABLE_QTY"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Available"
                 .IsValueType = True
                 .IsRequired = True
@@ -332,7 +332,7 @@ Namespace InventoriedProductInfo
                 .Name = "BackorderDate"
                 .ColumnName = "BACKORDER_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Back Order Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -347,7 +347,7 @@ Namespace InventoriedProductInfo
                 .Name = "BackorderedQuantity"
                 .ColumnName = "BACKORDERED_QTY"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Back Order"
                 .IsValueType = True
                 .IsRequired = True
@@ -368,7 +368,7 @@ Namespace InventoriedProductInfo
                 .Name = "BinLocation"
                 .ColumnName = "BIN_LOCATION"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Bin Location"
                 .IsValueType = True
                 .IsRequired = True
@@ -390,7 +390,7 @@ Namespace InventoriedProductInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -406,7 +406,7 @@ Namespace InventoriedProductInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -421,7 +421,7 @@ Namespace InventoriedProductInfo
                 .Name = "CommittedQtyWithNoPackingSlip"
                 .ColumnName = "COMMITTED_NOPS_QTY"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Committed with No Packing Slip"
                 .IsValueType = True
                 .IsRequired = True
@@ -440,7 +440,7 @@ Namespace InventoriedProductInfo
                 .Name = "CommittedQtyWithPackingSlip"
                 .ColumnName = "COMMITTED_WPS_QTY"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Committed with Packing Slip"
                 .IsValueType = True
                 .IsRequired = True
@@ -459,7 +459,7 @@ Namespace InventoriedProductInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -478,7 +478,7 @@ Namespace InventoriedProductInfo
                 .Name = "IncludeOnPackingSlipFlag"
                 .ColumnName = "INCLUDE_ON_PACKING_SLIP_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Include on Packing Slip"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -494,7 +494,7 @@ Namespace InventoriedProductInfo
                 .Name = "OnBooksQuantity"
                 .ColumnName = "ON_BOOKS_QTY"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "On The Books"
                 .IsValueType = True
                 .IsRequired = True
@@ -513,7 +513,7 @@ Namespace InventoriedProductInfo
                 .Name = "OnShelfQuantity"
                 .ColumnName = "ON_SHELF_QTY"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "On The Shelf"
                 .IsValueType = True
                 .IsRequired = True
@@ -532,7 +532,7 @@ Namespace InventoriedProductInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -549,7 +549,7 @@ Namespace InventoriedProductInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -565,7 +565,7 @@ Namespace InventoriedProductInfo
                 .Name = "PrioritySeq"
                 .ColumnName = "PRIORITY_SEQ"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fulfillment Priority"
                 .IsValueType = True
                 .IsRequired = True
@@ -585,7 +585,7 @@ Namespace InventoriedProductInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -606,7 +606,7 @@ Namespace InventoriedProductInfo
                 .Name = "ShippedNumberInventoryQuantity"
                 .ColumnName = "SHIPPED_NO_INV_QTY"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Shipped"
                 .IsValueType = True
                 .IsRequired = True
@@ -625,7 +625,7 @@ Namespace InventoriedProductInfo
                 .Name = "WarehouseId"
                 .ColumnName = "WAREHOUSE_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Warehouse"
                 .IsValueType = True
                 .IsRequired = True
@@ -647,7 +647,7 @@ Namespace InventoriedProductInfo
                 ' tied to a column of INV_PRODUCT_DETAIL.
                 .Name = "CanSkipUpdateCheck"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Can Skip Update Check"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Private
@@ -658,7 +658,7 @@ Namespace InventoriedProductInfo
             With pi23
                 .Name = "NetAvailableQuantity"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Net Available Quantity"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Private
@@ -669,7 +669,7 @@ Namespace InventoriedProductInfo
             With pi24
                 .Name = "WarehouseInfo"
                 .Type = GetType(Milerel.API.Generated.ProductInfo.ProductWarehouse)
-                .PropertyType = PropertyTypeEnum.ListValue
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Warehouse Info"
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Private
@@ -679,10 +679,10 @@ Namespace InventoriedProductInfo
                     ' warehouse record or exactly one.
                     .MinOccurs = 0
                     .MaxOccurs = 1
-                    .RelationshipType = RelationshipTypeEnum.Parent
+                    .RelationshipType = RelationshipTypeEnum.Prerequisite
                     ' The link matches this record's WarehouseId to the WarehouseId of
                     ' ProductWarehouses; renaming either property breaks the relationship.
-                    .Add(New RelationshipPair("WarehouseId", "WarehouseId", True, ValuePropogationFlags.All))
+                    .Add(New RelationshipPair("WarehouseId", "WarehouseId", True, ValuePropogationFlags.Copy))
                 End With
             End With
             objSchema.Add(pi24)

@@ -189,7 +189,7 @@ Namespace InventoriedProductInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				.IsRequired = True
@@ -208,7 +208,7 @@ Namespace InventoriedProductInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -226,7 +226,7 @@ Namespace InventoriedProductInfo
 				.Name = "AllowBackordersFlag"
 				.ColumnName = "ALLOW_BACKORDERS_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Allow Back Order"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -242,7 +242,7 @@ Namespace InventoriedProductInfo
 				.Name = "AverageUnitCost"
 				.ColumnName = "AVERAGE_UNIT_COST"
 				.Type = GetType(System.Decimal)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Average Unit Cost"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -262,7 +262,7 @@ Namespace InventoriedProductInfo
 				.Name = "AverageUnitCostExtended"
 				.ColumnName = "AVERAGE_UNIT_COST_EXTENDED"
 				.Type = GetType(System.Decimal)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Average Unit Cost Extended"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -282,7 +282,7 @@ Namespace InventoriedProductInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -298,7 +298,7 @@ Namespace InventoriedProductInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -313,7 +313,7 @@ Namespace InventoriedProductInfo
 				.Name = "CogsAccount"
 				.ColumnName = "COGS_ACCOUNT"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "COGS Account"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -328,7 +328,7 @@ Namespace InventoriedProductInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -346,7 +346,7 @@ Namespace InventoriedProductInfo
 				.Name = "CostDate"
 				.ColumnName = "COST_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cost Calc Date"
 				.IsValueType = True
 				' CostDate can be given a value when a record is inserted but is read-only on
@@ -367,7 +367,7 @@ Namespace InventoriedProductInfo
 				.Name = "InventoriedFlag"
 				.ColumnName = "INVENTORIED_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Inventoried"
 				.IsValueType = True
 				' InventoriedFlag and ProductId are the properties offered for advanced search on
@@ -386,7 +386,7 @@ Namespace InventoriedProductInfo
 				.Name = "InventoryAccount"
 				.ColumnName = "INVENTORY_ACCOUNT"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Inventory Account"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -401,7 +401,7 @@ Namespace InventoriedProductInfo
 				.Name = "ISBN"
 				.ColumnName = "ISBN"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "ISBN"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -417,7 +417,7 @@ Namespace InventoriedProductInfo
 				.Name = "LimitedQuantityThreshold"
 				.ColumnName = "LIMITED_QTY_THRESHOLD"
 				.Type = GetType(System.Int32)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Limited Quantity Threshold"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -432,7 +432,7 @@ Namespace InventoriedProductInfo
 				.Name = "NextInventoryReceiptDate"
 				.ColumnName = "NEXT_INVENTORY_RECEIPT_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Next Inventory Arrival"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -447,7 +447,7 @@ Namespace InventoriedProductInfo
 				.Name = "PreorderAvailableDate"
 				.ColumnName = "PREORDER_AVAILABLE_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Pre-Order Available"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -462,7 +462,7 @@ Namespace InventoriedProductInfo
 				.Name = "ProductId"
 				.ColumnName = "PRODUCT_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Product ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -485,7 +485,7 @@ Namespace InventoriedProductInfo
 				.Name = "ReorderLevel"
 				.ColumnName = "REORDER_LEVEL"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Reorder Level"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -505,7 +505,7 @@ Namespace InventoriedProductInfo
 				.Name = "ReorderQuantity"
 				.ColumnName = "REORDER_QTY"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Reorder Quantity"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -523,7 +523,7 @@ Namespace InventoriedProductInfo
 				.Name = "UnitWeight"
 				.ColumnName = "UNIT_WEIGHT"
 				.Type = GetType(System.Decimal)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Unit Weight"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -542,7 +542,7 @@ Namespace InventoriedProductInfo
 				.Name = "VendorMasterCustomer"
 				.ColumnName = "VENDOR_MAST_CUST"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Vendor ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -562,7 +562,7 @@ Namespace InventoriedProductInfo
 				.Name = "VendorSubCustomer"
 				.ColumnName = "VENDOR_SUB_CUST"
 				.Type = GetType(System.Int32)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -580,7 +580,7 @@ Namespace InventoriedProductInfo
 				.Name = "WebDisplayOutOfStockFlag"
 				.ColumnName = "WEB_DISPLAY_OUT_OF_STOCK_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = PropertyTypeEnum.NormalProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Display Out-of-Stock on Web"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -598,7 +598,7 @@ Namespace InventoriedProductInfo
 				.Name = "CostMethodCode"
 				.ColumnName = "COST_METHOD_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.SingleReference
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Cost Method"
 				.IsValueType = True
 				.Unicode = False
@@ -615,17 +615,17 @@ Namespace InventoriedProductInfo
 			With pi_Details
 				.Name = "Details"
 				.Type = GetType(Milerel.API.Generated.InventoriedProductInfo.InventoryProductDetails)
-				.PropertyType = PropertyTypeEnum.ChildCollectionProperty
+				.PropertyType = PropertyTypeEnum.List
 				.Caption = "Details"
 				.IsValueType = False
 				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Private
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.InventoriedProductInfo.InventoryProductDetails)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 0
-				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Association
+				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' Child detail rows are linked by ProductId on both sides. The value propagates
 				' both ways, so a change to this record's ProductId carries to its details.
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ProductId", "ProductId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.BothWays))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ProductId", "ProductId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			oSchema.Add(pi_Details)
 
@@ -633,16 +633,16 @@ Namespace InventoriedProductInfo
 			With pi_Transactions
 				.Name = "Transactions"
 				.Type = GetType(Milerel.API.Generated.InventoriedProductInfo.InventoryTransactions)
-				.PropertyType = PropertyTypeEnum.ChildCollectionProperty
+				.PropertyType = PropertyTypeEnum.List
 				.Caption = "Transactions"
 				.IsValueType = False
 				.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Private
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.InventoriedProductInfo.InventoryTransactions)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 0
-				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Association
+				.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' Transactions use the same ProductId link and two-way propagation as Details.
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ProductId", "ProductId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.BothWays))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ProductId", "ProductId", True, Global.TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			oSchema.Add(pi_Transactions)
 

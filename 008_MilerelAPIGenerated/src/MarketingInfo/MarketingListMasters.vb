@@ -61,7 +61,7 @@ Namespace MarketingInfo
             ' The name is set only when it is empty, so a name already assigned, such as one given
             ' to New(Name, ParentObject), is kept.
             If Me.Name.Length = 0 Then Me.Name = "MarketingListMasters"
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Mkt
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.MarketingInfo
             ' _List and _Item keep the declared types. _ListType and _ItemType hold whatever
             ' App.GetAPITypeForInterface maps them to. Both pairs are set here before
             ' InitializeSchema reads _List.
@@ -225,7 +225,7 @@ Namespace MarketingInfo
                             {.Name = "OrganizationId",
                             .ColumnName = "ORG_ID",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Organization Id",
                             .IsValueType = True,
                             .KeyPosition = 1,
@@ -235,7 +235,7 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 8,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objOrganizationId)
             ' OrganizationUnitId shares the ORG TypeRef and the 8-character limit with
             ' OrganizationId.
@@ -243,7 +243,7 @@ Namespace MarketingInfo
                             {.Name = "OrganizationUnitId",
                             .ColumnName = "ORG_UNIT_ID",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Organization Unit Id",
                             .IsValueType = True,
                             .KeyPosition = 2,
@@ -253,7 +253,7 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 8,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objOrganizationUnitId)
             ' ListCode is the only column marked IsAutoNumbered, and it sets
             ' IsNumberGeneratedUpfront to False. Like the other code-typed strings, it is capped
@@ -262,7 +262,7 @@ Namespace MarketingInfo
                             {.Name = "ListCode",
                             .ColumnName = "LIST_CODE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "List Code",
                             .IsAutoNumbered = True,
                             .IsValueType = True,
@@ -273,13 +273,13 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 24,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objListCode)
             Dim objListCategory As New StringValuePropertyInfo With _
                             {.Name = "ListCategory",
                             .ColumnName = "LIST_CATEGORY",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "List Category",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -288,13 +288,13 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 24,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objListCategory)
             Dim objDescription As New StringValuePropertyInfo With _
                             {.Name = "Description",
                             .ColumnName = "DESCRIPTION",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Description",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -303,7 +303,7 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 255,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objDescription)
             ' ListOwner, ListDeletedOperator, AddedBy and ChangedBy all use the USER_ID TypeRef
             ' with a 20-character limit.
@@ -311,7 +311,7 @@ Namespace MarketingInfo
                             {.Name = "ListOwner",
                             .ColumnName = "LIST_OWNER",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "List Owner",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -320,7 +320,7 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 20,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objListOwner)
             ' The range ±9999999999999.99 allows 13 digits before the point and 2 after, 15 digits
             ' in all. For example, 1234567890123.45 is accepted and 10000000000000.00 is above the
@@ -329,7 +329,7 @@ Namespace MarketingInfo
                             {.Name = "ListCost",
                             .ColumnName = "LIST_COST",
                             .Type = GetType(Decimal),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "List Cost",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -343,7 +343,7 @@ Namespace MarketingInfo
                             {.Name = "ListCreationDate",
                             .ColumnName = "LIST_CREATION_DATE",
                             .Type = GetType(Date),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "List Creation Date",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -355,7 +355,7 @@ Namespace MarketingInfo
                             {.Name = "ListExpirationDate",
                             .ColumnName = "LIST_EXPIRATION_DATE",
                             .Type = GetType(Date),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "List Expiration Date",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -370,7 +370,7 @@ Namespace MarketingInfo
                             {.Name = "ExcludeRemovalFlag",
                             .ColumnName = "EXCLUDE_REMOVAL_FLAG",
                             .Type = GetType(Boolean),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Exclude Removal Flag",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -386,7 +386,7 @@ Namespace MarketingInfo
                             {.Name = "RecordsUploaded",
                             .ColumnName = "RECORDS_UPLOADED",
                             .Type = GetType(Long),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Records Uploaded",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -401,7 +401,7 @@ Namespace MarketingInfo
                             {.Name = "RecordsRejected",
                             .ColumnName = "RECORDS_REJECTED",
                             .Type = GetType(Long),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Records Rejected",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -416,7 +416,7 @@ Namespace MarketingInfo
                             {.Name = "CustomersReferenced",
                             .ColumnName = "CUSTOMERS_REFERENCED",
                             .Type = GetType(Long),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Customers Referenced",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -431,7 +431,7 @@ Namespace MarketingInfo
                             {.Name = "ProspectsReferenced",
                             .ColumnName = "PROSPECTS_REFERENCED",
                             .Type = GetType(Long),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Prospects Referenced",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -446,7 +446,7 @@ Namespace MarketingInfo
                             {.Name = "NewProspectsAdded",
                             .ColumnName = "NEW_PROSPECTS_ADDED",
                             .Type = GetType(Long),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "New Prospects Added",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -461,7 +461,7 @@ Namespace MarketingInfo
                             {.Name = "RemovalsRejected",
                             .ColumnName = "REMOVALS_REJECTED",
                             .Type = GetType(Long),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Removals Rejected",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -478,7 +478,7 @@ Namespace MarketingInfo
                             {.Name = "MailUseFlag",
                             .ColumnName = "MAIL_USE_FLAG",
                             .Type = GetType(Boolean),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Mail Use Flag",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -494,7 +494,7 @@ Namespace MarketingInfo
                             {.Name = "MailUseNumber",
                             .ColumnName = "MAIL_USE_NUMBER",
                             .Type = GetType(Decimal),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Mail Use Number",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -508,7 +508,7 @@ Namespace MarketingInfo
                             {.Name = "PhoneUseFlag",
                             .ColumnName = "PHONE_USE_FLAG",
                             .Type = GetType(Boolean),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Phone Use Flag",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -521,7 +521,7 @@ Namespace MarketingInfo
                             {.Name = "PhoneUseNumber",
                             .ColumnName = "PHONE_USE_NUMBER",
                             .Type = GetType(Decimal),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Phone Use Number",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -535,7 +535,7 @@ Namespace MarketingInfo
                             {.Name = "FaxUseFlag",
                             .ColumnName = "FAX_USE_FLAG",
                             .Type = GetType(Boolean),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Fax Use Flag",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -548,7 +548,7 @@ Namespace MarketingInfo
                             {.Name = "FaxUseNumber",
                             .ColumnName = "FAX_USE_NUMBER",
                             .Type = GetType(Decimal),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Fax Use Number",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -562,7 +562,7 @@ Namespace MarketingInfo
                             {.Name = "EmailUseFlag",
                             .ColumnName = "EMAIL_USE_FLAG",
                             .Type = GetType(Boolean),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Email Use Flag",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -575,7 +575,7 @@ Namespace MarketingInfo
                             {.Name = "EmailUseNumber",
                             .ColumnName = "EMAIL_USE_NUMBER",
                             .Type = GetType(Decimal),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Email Use Number",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -589,7 +589,7 @@ Namespace MarketingInfo
                             {.Name = "CombinedUseFlag",
                             .ColumnName = "COMBINED_USE_FLAG",
                             .Type = GetType(Boolean),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Combined Use Flag",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -602,7 +602,7 @@ Namespace MarketingInfo
                             {.Name = "CombinedUseNumber",
                             .ColumnName = "COMBINED_USE_NUMBER",
                             .Type = GetType(Decimal),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Combined Use Number",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -618,7 +618,7 @@ Namespace MarketingInfo
                             {.Name = "Comments",
                             .ColumnName = "COMMENTS",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Comments",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -627,13 +627,13 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 2000,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objComments)
             Dim objUsageExhaustedFlag As New BooleanValuePropertyInfo With _
                             {.Name = "UsageExhaustedFlag",
                             .ColumnName = "USAGE_EXHAUSTED_FLAG",
                             .Type = GetType(Boolean),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Usage Exhausted Flag",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -646,7 +646,7 @@ Namespace MarketingInfo
                             {.Name = "ListDeletedFlag",
                             .ColumnName = "LIST_DELETED_FLAG",
                             .Type = GetType(Boolean),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "List Deleted Flag",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -661,7 +661,7 @@ Namespace MarketingInfo
                             {.Name = "ListDeletedDate",
                             .ColumnName = "LIST_DELETED_DATE",
                             .Type = GetType(Date),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "List Deleted Date",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -673,7 +673,7 @@ Namespace MarketingInfo
                             {.Name = "ListDeletedOperator",
                             .ColumnName = "LIST_DELETED_OPERATOR",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "List Deleted Operator",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -682,13 +682,13 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 20,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objListDeletedOperator)
             Dim objListFilePath As New StringValuePropertyInfo With _
                             {.Name = "ListFilePath",
                             .ColumnName = "LIST_FILE_PATH",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "List File Path",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -697,7 +697,7 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 200,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objListFilePath)
             ' ListQueryName, QueryCustomerField and DaQueryCategory share the TABLE_VIEW_NAME
             ' TypeRef and a 30-character limit.
@@ -705,7 +705,7 @@ Namespace MarketingInfo
                             {.Name = "ListQueryName",
                             .ColumnName = "LIST_QUERY_NAME",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "List Query Name",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -714,13 +714,13 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 30,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objListQueryName)
             Dim objQueryCustomerField As New StringValuePropertyInfo With _
                             {.Name = "QueryCustomerField",
                             .ColumnName = "QUERY_CUSTOMER_FIELD",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Query Customer Field",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -729,7 +729,7 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 30,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objQueryCustomerField)
             ' The bound ±999999999999999999 has 18 digits and fits within Long's maximum of
             ' 9223372036854775807, which has 19. There is no default, unlike the count columns.
@@ -738,7 +738,7 @@ Namespace MarketingInfo
                             {.Name = "SubmittedJobId",
                             .ColumnName = "SUBMITTED_JOB_ID",
                             .Type = GetType(Long),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Submitted Job Id",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -752,7 +752,7 @@ Namespace MarketingInfo
                             {.Name = "AddedBy",
                             .ColumnName = "ADDOPER",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Added By",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -761,13 +761,13 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 20,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objAddedBy)
             Dim objAddedOn As New DateValuePropertyInfo With _
                             {.Name = "AddedOn",
                             .ColumnName = "ADDDATE",
                             .Type = GetType(Date),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Added On",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -783,7 +783,7 @@ Namespace MarketingInfo
                             {.Name = "ChangedBy",
                             .ColumnName = "MODOPER",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Changed By",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -792,14 +792,14 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 20,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objChangedBy)
             ' ChangedOn has no default. Only AddedOn among the date columns takes one.
             Dim objChangedOn As New DateValuePropertyInfo With _
                             {.Name = "ChangedOn",
                             .ColumnName = "MODDATE",
                             .Type = GetType(Date),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Changed On",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -812,7 +812,7 @@ Namespace MarketingInfo
                             {.Name = "ConcurrencyId",
                             .ColumnName = "CONCURRENCY_ID",
                             .Type = GetType(Long),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Concurrency Id",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -827,7 +827,7 @@ Namespace MarketingInfo
                             {.Name = "SendToLyrisFlag",
                             .ColumnName = "SEND_TO_LYRIS_FLAG",
                             .Type = GetType(Boolean),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Send To Lyris Flag",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -840,7 +840,7 @@ Namespace MarketingInfo
                             {.Name = "LyrisTemplate",
                             .ColumnName = "LYRIS_TEMPLATE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Lyris Template",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -849,7 +849,7 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 8000,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objLyrisTemplate)
             ' This flag is a String column, not a Boolean like the other flags, and it defaults to
             ' the one-letter value "N". Its TypeRef is "char", yet it allows up to 8000
@@ -858,7 +858,7 @@ Namespace MarketingInfo
                             {.Name = "LyrisSegmentFlag",
                             .ColumnName = "LYRIS_SEGMENT_FLAG",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Lyris Segment Flag",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -868,13 +868,13 @@ Namespace MarketingInfo
                             .DefaultValue = "N",
                             .MinLength = 0,
                             .MaxLength = 8000,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objLyrisSegmentFlag)
             Dim objLyrisSegmentName As New StringValuePropertyInfo With _
                             {.Name = "LyrisSegmentName",
                             .ColumnName = "LYRIS_SEGMENT_NAME",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Lyris Segment Name",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -883,13 +883,13 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 8000,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objLyrisSegmentName)
             Dim objMemberOnlyFlag As New BooleanValuePropertyInfo With _
                             {.Name = "MemberOnlyFlag",
                             .ColumnName = "MEMBER_ONLY_FLAG",
                             .Type = GetType(Boolean),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Member Only Flag",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -902,7 +902,7 @@ Namespace MarketingInfo
                             {.Name = "PromotionalCommunicationListFlag",
                             .ColumnName = "PROMOTIONAL_COMMUNICATION_LIST_FLAG",
                             .Type = GetType(Boolean),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Promotional Communication List Flag",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -915,7 +915,7 @@ Namespace MarketingInfo
                             {.Name = "DaQueryCategory",
                             .ColumnName = "DA_QUERY_CATEGORY",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Da Query Category",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -924,13 +924,13 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 30,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objDaQueryCategory)
             Dim objBoQueryName As New StringValuePropertyInfo With _
                             {.Name = "BoQueryName",
                             .ColumnName = "BO_QUERY_NAME",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Bo Query Name",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -939,13 +939,13 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 8000,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objBoQueryName)
             Dim objBoParentFolder As New StringValuePropertyInfo With _
                             {.Name = "BoParentFolder",
                             .ColumnName = "BO_PARENT_FOLDER",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Bo Parent Folder",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -954,7 +954,7 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 8000,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objBoParentFolder)
             ' HouseholdsReferenced follows the other count columns: range 0 to 9999999999 with a
             ' default of 0.
@@ -962,7 +962,7 @@ Namespace MarketingInfo
                             {.Name = "HouseholdsReferenced",
                             .ColumnName = "HOUSEHOLDS_REFERENCED",
                             .Type = GetType(Long),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Households Referenced",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -977,7 +977,7 @@ Namespace MarketingInfo
                             {.Name = "ExcludedCampaignFundAppeal",
                             .ColumnName = "EXCLUDED_CAMPAIGN_FUND_APPEAL",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Excluded Campaign Fund Appeal",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -986,13 +986,13 @@ Namespace MarketingInfo
                             .AccessModifier = AccessModifiers.Public,
                             .MinLength = 0,
                             .MaxLength = 24,
-                            .Capitalization = CapitalizationRuleEnum.None}
+                            .Capitalization = CapitalizationRuleEnum.NoChange}
             objSchema.Add(objExcludedCampaignFundAppeal)
             Dim objExcludedProductId As New LongValuePropertyInfo With _
                             {.Name = "ExcludedProductId",
                             .ColumnName = "EXCLUDED_PRODUCT_ID",
                             .Type = GetType(Long),
-                            .PropertyType = PropertyTypeEnum.Normal,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Excluded Product Id",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -1011,7 +1011,7 @@ Namespace MarketingInfo
                             .Name = "CreationMethodCode",
                             .ColumnName = "CREATION_METHOD_CODE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Lookup,
+                            .PropertyType = PropertyTypeEnum.Code,
                             .Caption = "Creation Method Code",
                             .IsValueType = True,
                             .Unicode = False,
@@ -1028,7 +1028,7 @@ Namespace MarketingInfo
                             .Name = "ListSourceCode",
                             .ColumnName = "LIST_SOURCE_CODE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Lookup,
+                            .PropertyType = PropertyTypeEnum.Code,
                             .Caption = "List Source Code",
                             .IsValueType = True,
                             .Unicode = False,
@@ -1045,7 +1045,7 @@ Namespace MarketingInfo
                             .Name = "DepartmentCode",
                             .ColumnName = "DEPARTMENT_CODE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Lookup,
+                            .PropertyType = PropertyTypeEnum.Code,
                             .Caption = "Department Code",
                             .IsValueType = True,
                             .Unicode = False,
@@ -1062,7 +1062,7 @@ Namespace MarketingInfo
                             .Name = "CampaignCode",
                             .ColumnName = "CAMPAIGN_CODE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Lookup,
+                            .PropertyType = PropertyTypeEnum.Code,
                             .Caption = "Campaign Code",
                             .IsValueType = True,
                             .Unicode = False,
@@ -1079,7 +1079,7 @@ Namespace MarketingInfo
                             .Name = "UsageLimitCode",
                             .ColumnName = "USAGE_LIMIT_CODE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Lookup,
+                            .PropertyType = PropertyTypeEnum.Code,
                             .Caption = "Usage Limit Code",
                             .IsValueType = True,
                             .Unicode = False,
@@ -1096,7 +1096,7 @@ Namespace MarketingInfo
                             .Name = "RegenerationFrequencyCode",
                             .ColumnName = "REGENERATION_FREQUENCY_CODE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Lookup,
+                            .PropertyType = PropertyTypeEnum.Code,
                             .Caption = "Regeneration Frequency Code",
                             .IsValueType = True,
                             .Unicode = False,
@@ -1117,7 +1117,7 @@ Namespace MarketingInfo
                             .Name = "CommunicationPurposeCode",
                             .ColumnName = "COMMUNICATION_PURPOSE_CODE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Lookup,
+                            .PropertyType = PropertyTypeEnum.Code,
                             .Caption = "Communication Purpose Code",
                             .IsValueType = True,
                             .Unicode = False,
@@ -1134,7 +1134,7 @@ Namespace MarketingInfo
                             .Name = "ListSubjectCode",
                             .ColumnName = "LIST_SUBJECT_CODE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Lookup,
+                            .PropertyType = PropertyTypeEnum.Code,
                             .Caption = "List Subject Code",
                             .IsValueType = True,
                             .Unicode = False,
@@ -1151,7 +1151,7 @@ Namespace MarketingInfo
                             .Name = "OptInInterestAreaCode",
                             .ColumnName = "OPT_IN_INTEREST_AREA_CODE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Lookup,
+                            .PropertyType = PropertyTypeEnum.Code,
                             .Caption = "Opt In Interest Area Code",
                             .IsValueType = True,
                             .Unicode = False,
@@ -1171,7 +1171,7 @@ Namespace MarketingInfo
                             .Name = "OptInProcessingCode",
                             .ColumnName = "OPT_IN_PROCESSING_CODE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Lookup,
+                            .PropertyType = PropertyTypeEnum.Code,
                             .Caption = "Opt In Processing Code",
                             .IsValueType = True,
                             .Unicode = False,
@@ -1188,7 +1188,7 @@ Namespace MarketingInfo
                             .Name = "HouseholdInclusionRuleCode",
                             .ColumnName = "HOUSEHOLD_INCLUSION_RULE_CODE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Lookup,
+                            .PropertyType = PropertyTypeEnum.Code,
                             .Caption = "Household Inclusion Rule Code",
                             .IsValueType = True,
                             .Unicode = False,
@@ -1207,7 +1207,7 @@ Namespace MarketingInfo
                             .Name = "ExclusionOrderTypeCode",
                             .ColumnName = "EXCLUSION_ORDER_TYPE_CODE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Lookup,
+                            .PropertyType = PropertyTypeEnum.Code,
                             .Caption = "Exclusion Order Type Code",
                             .IsValueType = True,
                             .Unicode = False,
@@ -1224,7 +1224,7 @@ Namespace MarketingInfo
                             .Name = "ExclusionOrderObjectCode",
                             .ColumnName = "EXCLUSION_ORDER_OBJECT_CODE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Lookup,
+                            .PropertyType = PropertyTypeEnum.Code,
                             .Caption = "Exclusion Order Object Code",
                             .IsValueType = True,
                             .Unicode = False,
@@ -1241,7 +1241,7 @@ Namespace MarketingInfo
                             .Name = "ExclusionTimeframeCode",
                             .ColumnName = "EXCLUSION_TIMEFRAME_CODE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Lookup,
+                            .PropertyType = PropertyTypeEnum.Code,
                             .Caption = "Exclusion Timeframe Code",
                             .IsValueType = True,
                             .Unicode = False,
@@ -1260,7 +1260,7 @@ Namespace MarketingInfo
                             .Name = "OptInInterestAreaSubcode",
                             .ColumnName = "OPT_IN_INTEREST_AREA_SUBCODE",
                             .Type = GetType(String),
-                            .PropertyType = PropertyTypeEnum.Lookup,
+                            .PropertyType = PropertyTypeEnum.Code,
                             .Caption = "Opt In Interest Area Subcode",
                             .IsValueType = True,
                             .Unicode = False,

@@ -213,10 +213,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "ORG"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strOrganizationId)
 
@@ -233,10 +233,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "ORG"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strOrganizationUnitId)
 
@@ -253,10 +253,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strKeyCode)
 
@@ -272,10 +272,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strEmailMessageCode)
 
@@ -291,10 +291,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "LONG_DESCRIPTION"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 255
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strDescription)
 
@@ -310,10 +310,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strMarketCode)
 
@@ -329,10 +329,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strListCode)
 
@@ -348,7 +348,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
       End With
       Schema.Add(dtProcessDate)
 
@@ -364,7 +364,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
       End With
       Schema.Add(dtMailDate)
 
@@ -380,7 +380,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SORT_ORDER"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = 0
         .MinValue = 0
         ' Control orders range from 0 to 999, and the default of 0 lies inside that range. The
@@ -402,7 +402,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SORT_ORDER"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = 0
         .MinValue = 0
         .MaxValue = 999
@@ -421,7 +421,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SORT_ORDER"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = 0
         .MinValue = 0
         .MaxValue = 999
@@ -440,7 +440,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SORT_ORDER"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = 0
         .MinValue = 0
         .MaxValue = 999
@@ -459,7 +459,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "YES_NO"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = False
       End With
       Schema.Add(blTelemarketFlag)
@@ -476,10 +476,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "USER_ID"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 20
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strAssignedTo)
 
@@ -495,7 +495,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "COUNT_LARGE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = 0
         .MinValue = 0
         ' Ten nines, which is above Integer.MaxValue (2147483647). That is why the COUNT_LARGE
@@ -517,7 +517,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "COUNT_LARGE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = 0
         .MinValue = 0
         .MaxValue = 9999999999
@@ -536,7 +536,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "COUNT_LARGE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = 0
         .MinValue = 0
         .MaxValue = 9999999999
@@ -555,7 +555,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "COUNT_LARGE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = 0
         .MinValue = 0
         .MaxValue = 9999999999
@@ -574,7 +574,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "COUNT_LARGE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = 0
         .MinValue = 0
         .MaxValue = 9999999999
@@ -593,7 +593,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "COUNT_LARGE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = 0
         .MinValue = 0
         .MaxValue = 9999999999
@@ -612,7 +612,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "YES_NO"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = False
       End With
       Schema.Add(blExcludeDuplicateMarketFlag)
@@ -629,7 +629,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "YES_NO"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         ' This is the only Boolean property here that defaults to True. Every other flag defaults
         ' to False.
         .DefaultValue = True
@@ -648,10 +648,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "FILE_PATH"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 200
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strMergeFilePath)
 
@@ -667,10 +667,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "FILE_PATH"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 200
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strAttachmentFilePath)
 
@@ -686,10 +686,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "EMAIL_ADDRESS"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 100
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strSendersEmailAddress)
 
@@ -705,10 +705,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CAMPAIGN_CODE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strCampaign)
 
@@ -724,10 +724,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "APPEAL_CODE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strAppeal)
 
@@ -743,10 +743,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "FUND_CODE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strFund)
 
@@ -762,10 +762,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "USER_ID"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 20
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strAddedBy)
 
@@ -781,7 +781,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         ' This default is fixed when this line runs, while the schema is being built, not when a
         ' row is later created. The .Date call drops the time of day, so a server time of 14:30
         ' gives midnight of that same day.
@@ -801,10 +801,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "USER_ID"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 20
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strChangedBy)
 
@@ -822,7 +822,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
       End With
       Schema.Add(dtChangedOn)
 
@@ -838,7 +838,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CONCURRENCY_ID"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = 0
         .MinValue = 0
         ' Twelve digits, again outside Integer range, so the property is Long. New rows start at
@@ -859,10 +859,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SUBSYSTEM_CODE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 4
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strSubsystem)
 
@@ -878,7 +878,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SORT_ORDER"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = 0
         .MinValue = 0
         .MaxValue = 999
@@ -897,14 +897,14 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "char"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         ' ListDestination and LyrisSegmentFlag are char columns with one-letter defaults, "T" here
         ' and "N" below. Both defaults are already uppercase, matching the capitalization rule set
         ' on the same property.
         .DefaultValue = "T"
         .MinLength = 0
         .MaxLength = 8000
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strListDestination)
 
@@ -920,10 +920,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strLyrisTemplate)
 
@@ -939,7 +939,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "YES_NO"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = False
       End With
       Schema.Add(blCreateActivityFlag)
@@ -956,10 +956,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strDisplayName)
 
@@ -975,11 +975,11 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "char"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = "N"
         .MinLength = 0
         .MaxLength = 8000
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strLyrisSegmentFlag)
 
@@ -995,10 +995,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strLyrisSegmentName)
 
@@ -1014,7 +1014,7 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "YES_NO"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = False
       End With
       Schema.Add(blExcludeDoNotCallFlag)
@@ -1031,10 +1031,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strStandardLetterId)
 
@@ -1050,10 +1050,10 @@ Namespace MarketingInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "EMAIL_BODY"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         ' No MinLength or MaxLength is set here, unlike every other string property in this
         ' schema.
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       Schema.Add(strEmailMessageTemplate)
 
@@ -1073,7 +1073,7 @@ Namespace MarketingInfo
         .IsValueType = True
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .Parameters.Add(New CodeParameter("Subsystem", "FND", False))
         .Parameters.Add(New CodeParameter("Type", "APPEAL_ACTIVITY", False))
 
@@ -1093,7 +1093,7 @@ Namespace MarketingInfo
         .IsValueType = True
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
         .Parameters.Add(New CodeParameter("Type", "LABEL_FORMAT", False))
 
@@ -1113,7 +1113,7 @@ Namespace MarketingInfo
         .IsValueType = True
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .Parameters.Add(New CodeParameter("Subsystem", "MKT", False))
         .Parameters.Add(New CodeParameter("Type", "Department", False))
 
@@ -1133,7 +1133,7 @@ Namespace MarketingInfo
         .IsValueType = True
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         .Parameters.Add(New CodeParameter("Subsystem", "MRM", False))
         .Parameters.Add(New CodeParameter("Type", "CALL_TOPIC", False))
 
@@ -1153,7 +1153,7 @@ Namespace MarketingInfo
         .IsValueType = True
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.Persistent
+        .AccessModifier = AccessModifiers.Public
         ' The "Code" parameter names the CallTopicCode property of this schema rather than giving
         ' a literal code. It is the only parameter here passed True. The subcode lookup is tied to
         ' CallTopicCode, so renaming that property must be matched in this string. Its Subsystem

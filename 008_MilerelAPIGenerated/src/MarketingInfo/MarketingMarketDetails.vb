@@ -62,7 +62,7 @@ Public Class MarketingMarketDetails
         ' A name already supplied, for example by the constructor taking a name and parent object,
         ' is kept. Only an empty name gets the default.
         If Me.Name.Length = 0 Then Me.Name = "MarketingMarketDetails"
-        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Marketing
+        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.MarketingInfo
         'the list will be of this type
         _List = GetType(MarketingMarketDetails)
         ' _List must be assigned before this line because it is the value being mapped. The same
@@ -228,7 +228,7 @@ Public Class MarketingMarketDetails
             .Name = "MarketingMarketDetailId"
             .ColumnName = "MKT_MARKET_DETAIL_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Marketing Market Detail Id"
             .IsValueType = True
             ' This is the only property with a key position, so the key is this single column.
@@ -237,7 +237,7 @@ Public Class MarketingMarketDetails
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Both limits are 18 nines, which stays inside the Int64 range of about 9.22 × 10^18.
             .MinValue = -999999999999999999
             .MaxValue = 999999999999999999
@@ -248,18 +248,18 @@ Public Class MarketingMarketDetails
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' MinLength 0 allows an empty organization id. Values are uppercased and limited to 8
             ' characters, the same as OrganizationUnitId.
             .MaxLength = 8
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         sch.Add(propOrganizationId)
         Dim propOrganizationUnitId As New StringValuePropertyInfo
@@ -267,16 +267,16 @@ Public Class MarketingMarketDetails
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         sch.Add(propOrganizationUnitId)
         Dim propMarketCode As New StringValuePropertyInfo
@@ -284,18 +284,18 @@ Public Class MarketingMarketDetails
             .Name = "MarketCode"
             .ColumnName = "MARKET_CODE"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Market Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' Market and product codes share a 24-character upper limit and uppercase rule. Data
             ' longer than 24 characters does not fit these rules.
             .MaxLength = 24
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         sch.Add(propMarketCode)
         Dim propParentProduct As New StringValuePropertyInfo
@@ -303,16 +303,16 @@ Public Class MarketingMarketDetails
             .Name = "ParentProduct"
             .ColumnName = "PARENT_PRODUCT"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Parent Product"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         sch.Add(propParentProduct)
         Dim propProductCode As New StringValuePropertyInfo
@@ -320,16 +320,16 @@ Public Class MarketingMarketDetails
             .Name = "ProductCode"
             .ColumnName = "PRODUCT_CODE"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Product Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         sch.Add(propProductCode)
         Dim propAddedBy As New StringValuePropertyInfo
@@ -337,18 +337,18 @@ Public Class MarketingMarketDetails
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' User ids for AddedBy and ChangedBy are limited to 20 characters and stored in
             ' uppercase.
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         sch.Add(propAddedBy)
         Dim propAddedOn As New DateValuePropertyInfo
@@ -356,13 +356,13 @@ Public Class MarketingMarketDetails
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Only the date part of the server time is kept, so 14:30 becomes 00:00 of the same
             ' day. The value is read once when the schema is built, not per record.
             .DefaultValue = [Global].App.ServerDateTime.Date
@@ -373,16 +373,16 @@ Public Class MarketingMarketDetails
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         sch.Add(propChangedBy)
         Dim propChangedOn As New DateValuePropertyInfo
@@ -390,14 +390,14 @@ Public Class MarketingMarketDetails
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
 			' ChangedOn has no default, unlike AddedOn.
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         sch.Add(propChangedOn)
         Dim propConcurrencyId As New LongValuePropertyInfo
@@ -405,13 +405,13 @@ Public Class MarketingMarketDetails
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' New records start at 0, the bottom of the allowed range. The upper limit is 12
             ' nines.
             .DefaultValue = 0
@@ -430,12 +430,12 @@ Public Class MarketingMarketDetails
             .Type = GetType(System.String)
             ' CodeOnly marks the subsystem as a code property, unlike the Standard properties
             ' above.
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeOnly
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Subsystem"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "SUBSYSTEM_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.NoAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The lookup is called with PRODUCT_FLAG set to "Y".
             .Parameters.Add(New CodeParameter("PRODUCT_FLAG", "Y", False))
         End With

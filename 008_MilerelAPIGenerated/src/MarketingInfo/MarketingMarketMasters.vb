@@ -164,7 +164,7 @@ Public Class MarketingMarketMasters
         .Name = "OrganizationId"
         .ColumnName = "ORG_ID"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Organization Id"
         .IsValueType = True
         ' OrganizationId, OrganizationUnitId and MarketCode, at key positions 1, 2 and 3, form the
@@ -173,14 +173,14 @@ Public Class MarketingMarketMasters
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "ORG"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       ' This is the same object as above, cast again to set its string-specific rules.
       With DirectCast(propItem, StringValuePropertyInfo)
         .MinLength = 0
         .MaxLength = 8
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       sch.Add(propItem)
 
@@ -189,20 +189,20 @@ Public Class MarketingMarketMasters
         .Name = "OrganizationUnitId"
         .ColumnName = "ORG_UNIT_ID"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Organization Unit Id"
         .IsValueType = True
         .KeyPosition = 2
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "ORG"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       With DirectCast(propItem, StringValuePropertyInfo)
         .MinLength = 0
         .MaxLength = 8
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       sch.Add(propItem)
 
@@ -211,20 +211,20 @@ Public Class MarketingMarketMasters
         .Name = "MarketCode"
         .ColumnName = "MARKET_CODE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Market Code"
         .IsValueType = True
         .KeyPosition = 3
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       With DirectCast(propItem, StringValuePropertyInfo)
         .MinLength = 0
         .MaxLength = 24
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       sch.Add(propItem)
 
@@ -233,20 +233,20 @@ Public Class MarketingMarketMasters
         .Name = "Description"
         .ColumnName = "DESCRIPTION"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Description"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "LONG_DESCRIPTION"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       With DirectCast(propItem, StringValuePropertyInfo)
         .MinLength = 0
         .MaxLength = 255
         ' Descriptions are stored uppercase, like the other string columns here.
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       sch.Add(propItem)
 
@@ -255,13 +255,13 @@ Public Class MarketingMarketMasters
         .Name = "MarketDate"
         .ColumnName = "MARKET_DATE"
         .Type = GetType(Date)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Market Date"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       sch.Add(propItem)
@@ -271,13 +271,13 @@ Public Class MarketingMarketMasters
         .Name = "AgencyMasterCustomer"
         .ColumnName = "AGENCY_MAST_CUST"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Agency Master Customer"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CUSTOMER_ID"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       With DirectCast(propItem, StringValuePropertyInfo)
@@ -286,7 +286,7 @@ Public Class MarketingMarketMasters
         ' time this schema is built, not fixed here. CInt throws if that parameter value cannot be
         ' converted to an integer, which stops the whole schema from being built.
         .MaxLength = CInt(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       sch.Add(propItem)
 
@@ -295,13 +295,13 @@ Public Class MarketingMarketMasters
         .Name = "AgencySubcustomer"
         .ColumnName = "AGENCY_SUB_CUST"
         .Type = GetType(Integer)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Agency Subcustomer"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SUB_SEQUENCE"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       With DirectCast(propItem, IntegerValuePropertyInfo)
@@ -317,13 +317,13 @@ Public Class MarketingMarketMasters
         .Name = "MarketingCost"
         .ColumnName = "MARKETING_COST"
         .Type = GetType(Decimal)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Marketing Cost"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "AMOUNT"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       With DirectCast(propItem, DecimalValuePropertyInfo)
@@ -339,13 +339,13 @@ Public Class MarketingMarketMasters
         .Name = "ActiveFlag"
         .ColumnName = "ACTIVE_FLAG"
         .Type = GetType(Boolean)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Active Flag"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "YES_NO"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       With DirectCast(propItem, BooleanValuePropertyInfo)
@@ -360,13 +360,13 @@ Public Class MarketingMarketMasters
         .Name = "ValidFrom"
         .ColumnName = "VALID_FROM"
         .Type = GetType(Date)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Valid From"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       sch.Add(propItem)
@@ -376,13 +376,13 @@ Public Class MarketingMarketMasters
         .Name = "ValidTo"
         .ColumnName = "VALID_TO"
         .Type = GetType(Date)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Valid To"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       sch.Add(propItem)
@@ -392,19 +392,19 @@ Public Class MarketingMarketMasters
         .Name = "AddedBy"
         .ColumnName = "ADDOPER"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Added By"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "USER_ID"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       With DirectCast(propItem, StringValuePropertyInfo)
         .MinLength = 0
         .MaxLength = 20
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       sch.Add(propItem)
 
@@ -413,13 +413,13 @@ Public Class MarketingMarketMasters
         .Name = "AddedOn"
         .ColumnName = "ADDDATE"
         .Type = GetType(Date)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Added On"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       With DirectCast(propItem, DateValuePropertyInfo)
@@ -436,19 +436,19 @@ Public Class MarketingMarketMasters
         .Name = "ChangedBy"
         .ColumnName = "MODOPER"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Changed By"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "USER_ID"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       With DirectCast(propItem, StringValuePropertyInfo)
         .MinLength = 0
         .MaxLength = 20
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       sch.Add(propItem)
 
@@ -457,13 +457,13 @@ Public Class MarketingMarketMasters
         .Name = "ChangedOn"
         .ColumnName = "MODDATE"
         .Type = GetType(Date)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Changed On"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       sch.Add(propItem)
@@ -473,13 +473,13 @@ Public Class MarketingMarketMasters
         .Name = "ConcurrencyId"
         .ColumnName = "CONCURRENCY_ID"
         .Type = GetType(Long)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Concurrency Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CONCURRENCY_ID"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       With DirectCast(propItem, LongValuePropertyInfo)
@@ -496,13 +496,13 @@ Public Class MarketingMarketMasters
         .Name = "QualifiesForFreeShippingFlag"
         .ColumnName = "QUALIFIES_FOR_FREE_SHIPPING_FLAG"
         .Type = GetType(Boolean)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Qualifies For Free Shipping Flag"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "YES_NO"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       With DirectCast(propItem, BooleanValuePropertyInfo)
@@ -517,20 +517,20 @@ Public Class MarketingMarketMasters
         .Name = "FreeShippingId"
         .ColumnName = "FREE_SHIPPING_ID"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ScalarProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Free Shipping Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
       End With
 
       With DirectCast(propItem, StringValuePropertyInfo)
         .MinLength = 0
         ' Up to 8000 characters, far more than the other string columns here.
         .MaxLength = 8000
-        .Capitalization = CapitalizationRuleEnum.Uppercase
+        .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       sch.Add(propItem)
 
@@ -542,12 +542,12 @@ Public Class MarketingMarketMasters
         .ColumnName = "CAMPAIGN_CODE"
 
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
         .Caption = "Campaign Code"
         .IsValueType = True
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
 
         ' Campaign codes are looked up under subsystem MKT and type CAMPAIGN. The department and
         ' promotion codes below differ only in type.
@@ -565,12 +565,12 @@ Public Class MarketingMarketMasters
         .ColumnName = "DEPARTMENT_CODE"
 
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
         .Caption = "Department Code"
         .IsValueType = True
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
 
         .Parameters.Add(New CodeParameter("Subsystem", "MKT", False))
         .Parameters.Add(New CodeParameter("Type", "DEPARTMENT", False))
@@ -586,12 +586,12 @@ Public Class MarketingMarketMasters
         .ColumnName = "PROMOTION_CODE"
 
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
         .Caption = "Promotion Code"
         .IsValueType = True
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
 
         .Parameters.Add(New CodeParameter("Subsystem", "MKT", False))
         .Parameters.Add(New CodeParameter("Type", "PROMOTION", False))
@@ -604,19 +604,19 @@ Public Class MarketingMarketMasters
         .Name = "Details"
         ' Composition: the details belong to this master and take its key values.
         .Type = GetType(MarketingMarketDetails)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ListProperty
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
         .Caption = "Details"
         .IsValueType = False
-        .AccessModifier = AccessModifiers.ReadWrite
+        .AccessModifier = AccessModifiers.Public
         .Relationship.TargetCollectionInterface = GetType(MarketingMarketDetails)
         .Relationship.MinOccurs = 0
         .Relationship.MaxOccurs = 0
-        .Relationship.RelationshipType = RelationshipTypeEnum.CompositionManyToOne
+        .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
         ' The Details rows are tied to their master by the same three key columns, at key
         ' positions 1 to 3. If the key changes, these pairs and Fill must change with it.
-        .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.ValueIsKey))
-        .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.ValueIsKey))
-        .Relationship.Add(New RelationshipPair("MarketCode", "MarketCode", True, ValuePropogationFlags.ValueIsKey))
+        .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Copy))
+        .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Copy))
+        .Relationship.Add(New RelationshipPair("MarketCode", "MarketCode", True, ValuePropogationFlags.Copy))
 
       End With
       sch.Add(propItem)

@@ -45,7 +45,7 @@ Namespace MarketingInfo
             If (Me.Name.Length = 0) Then
                 Name = "MarketingMarketSearchViewList"
             End If
-            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.MKT
+            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.MarketingInfo
             _List = GetType(MarketingMarketSearchViewList)
             ' _List is the interface type; _ListType is the concrete API type that Global.App maps
             ' to it. The same pairing is repeated for the item type.
@@ -195,7 +195,7 @@ Namespace MarketingInfo
                 .Name = "Rownumber"
                 .ColumnName = "RowNumber"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Expandable
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Rownumber"
                 .IsValueType = True
                 ' Rownumber is the only column given a key position, so it alone identifies a row
@@ -205,7 +205,7 @@ Namespace MarketingInfo
 
                 .Unicode = False
                 .TypeRef = "bigint"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 ' The range is ±999,999,999, narrower than the bigint column type named in
                 ' TypeRef.
@@ -221,14 +221,14 @@ Namespace MarketingInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Expandable
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
 
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 ' A minimum length of 0 allows an empty value. The 8-character limit applies to
                 ' both organization columns, which share TypeRef ORG.
@@ -244,14 +244,14 @@ Namespace MarketingInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Expandable
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
 
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 8
@@ -265,14 +265,14 @@ Namespace MarketingInfo
                 .Name = "MarketCode"
                 .ColumnName = "MARKET_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Expandable
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Market Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
 
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 24
@@ -286,14 +286,14 @@ Namespace MarketingInfo
                 .Name = "Description"
                 .ColumnName = "DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Expandable
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
 
                 .Unicode = False
                 .TypeRef = "LONG_DESCRIPTION"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 255
@@ -308,14 +308,14 @@ Namespace MarketingInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Expandable
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Active Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
 
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             sch.Add(pBooleanValuePropertyInfo)
@@ -327,14 +327,14 @@ Namespace MarketingInfo
                 .Name = "ValidFrom"
                 .ColumnName = "VALID_FROM"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Expandable
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Valid From"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
 
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             sch.Add(pDateValuePropertyInfo)
@@ -345,14 +345,14 @@ Namespace MarketingInfo
                 .Name = "ValidTo"
                 .ColumnName = "VALID_TO"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Expandable
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Valid To"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
 
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             sch.Add(pDateValuePropertyInfo1)
@@ -363,14 +363,14 @@ Namespace MarketingInfo
                 .Name = "MarketDate"
                 .ColumnName = "MARKET_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Expandable
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Market Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
 
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             sch.Add(pDateValuePropertyInfo2)
@@ -381,14 +381,14 @@ Namespace MarketingInfo
                 .Name = "AgencyMasterCustomer"
                 .ColumnName = "AGENCY_MAST_CUST"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Expandable
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Agency Master Customer"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
 
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 ' The maximum length of the agency customer id is not fixed here. It comes from
@@ -406,14 +406,14 @@ Namespace MarketingInfo
                 .Name = "AgencySubcustomer"
                 .ColumnName = "AGENCY_SUB_CUST"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Expandable
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Agency Subcustomer"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
 
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinValue = 0
                 ' The sub-customer is limited to three digits, 0 through 999.
@@ -428,14 +428,14 @@ Namespace MarketingInfo
                 .Name = "MarketingCost"
                 .ColumnName = "MARKETING_COST"
                 .Type = GetType(Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Expandable
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Marketing Cost"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
 
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 ' The range allows 13 integer digits and 2 decimals, e.g. 9,999,999,999,999.99.
                 .MinValue = -9999999999999.99D
@@ -451,14 +451,14 @@ Namespace MarketingInfo
                 .Name = "Subsystem"
                 .ColumnName = "SUBSYSTEM"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Expandable
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Subsystem"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
 
                 .Unicode = False
                 .TypeRef = "SUBSYSTEM_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 4
@@ -474,14 +474,14 @@ Namespace MarketingInfo
                 .Name = "ParentProduct"
                 .ColumnName = "PARENT_PRODUCT"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Expandable
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Parent Product"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
 
                 .Unicode = False
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 24
@@ -495,14 +495,14 @@ Namespace MarketingInfo
                 .Name = "ProductCode"
                 .ColumnName = "PRODUCT_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Expandable
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
 
                 .Unicode = False
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 24
@@ -521,13 +521,13 @@ Namespace MarketingInfo
                 .Type = GetType(String)
                 ' The three code columns use PropertyType View, while every other column is
                 ' Expandable.
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.View
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Department Code"
                 .IsValueType = True
 
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 ' These two parameters restrict the department lookup to MKT codes of type
                 ' DEPARTMENT. Campaign and promotion differ only in the Type value.
@@ -545,13 +545,13 @@ Namespace MarketingInfo
                 .Name = "CampaignCode"
                 .ColumnName = "CAMPAIGN_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.View
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Campaign Code"
                 .IsValueType = True
 
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .Parameters.Add(New CodeParameter("Subsystem", "MKT", False))
                 .Parameters.Add(New CodeParameter("Type", "CAMPAIGN", False))
@@ -567,13 +567,13 @@ Namespace MarketingInfo
                 .Name = "PromotionCode"
                 .ColumnName = "PROMOTION_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.View
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Promotion Code"
                 .IsValueType = True
 
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Instance
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .Parameters.Add(New CodeParameter("Subsystem", "MKT", False))
                 .Parameters.Add(New CodeParameter("Type", "PROMOTION", False))

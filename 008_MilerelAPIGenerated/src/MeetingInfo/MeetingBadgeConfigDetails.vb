@@ -208,7 +208,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             propertyAddedBy.Name = "AddedBy"
             propertyAddedBy.ColumnName = "ADDOPER"
             propertyAddedBy.Type = GetType(String)
-            propertyAddedBy.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+            propertyAddedBy.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             propertyAddedBy.Caption = "Added By"
             propertyAddedBy.IsValueType = True
             ' AddedBy, AddedOn and ConcurrencyId are required. ChangedBy and ChangedOn are not, so
@@ -231,7 +231,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             propertyAddedOn.Name = "AddedOn"
             propertyAddedOn.ColumnName = "ADDDATE"
             propertyAddedOn.Type = GetType(Date)
-            propertyAddedOn.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+            propertyAddedOn.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             propertyAddedOn.Caption = "Added On"
             propertyAddedOn.IsValueType = True
             propertyAddedOn.IsRequired = True
@@ -249,7 +249,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             propertyBoldFlag.Name = "BoldFlag"
             propertyBoldFlag.ColumnName = "BOLD_FLAG"
             propertyBoldFlag.Type = GetType(Boolean)
-            propertyBoldFlag.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+            propertyBoldFlag.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             propertyBoldFlag.Caption = "Bold"
             propertyBoldFlag.IsValueType = True
             propertyBoldFlag.IsNumberGeneratedUpfront = False
@@ -266,7 +266,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             propertyChangedBy.Name = "ChangedBy"
             propertyChangedBy.ColumnName = "MODOPER"
             propertyChangedBy.Type = GetType(String)
-            propertyChangedBy.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+            propertyChangedBy.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             propertyChangedBy.Caption = "Changed By"
             propertyChangedBy.IsValueType = True
             propertyChangedBy.IsNumberGeneratedUpfront = False
@@ -285,7 +285,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             propertyChangedOn.Name = "ChangedOn"
             propertyChangedOn.ColumnName = "MODDATE"
             propertyChangedOn.Type = GetType(Date)
-            propertyChangedOn.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+            propertyChangedOn.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             propertyChangedOn.Caption = "Changed On"
             propertyChangedOn.IsValueType = True
             propertyChangedOn.IsNumberGeneratedUpfront = False
@@ -301,7 +301,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             propertyConcurrencyId.Name = "ConcurrencyId"
             propertyConcurrencyId.ColumnName = "CONCURRENCY_ID"
             propertyConcurrencyId.Type = GetType(Long)
-            propertyConcurrencyId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+            propertyConcurrencyId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             propertyConcurrencyId.Caption = "Concurrency Id"
             propertyConcurrencyId.IsValueType = True
             propertyConcurrencyId.IsRequired = True
@@ -323,7 +323,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             propertyDelimiter.Name = "Delimiter"
             propertyDelimiter.ColumnName = "DELIMITER"
             propertyDelimiter.Type = GetType(String)
-            propertyDelimiter.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+            propertyDelimiter.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             propertyDelimiter.Caption = "Delimiter"
             propertyDelimiter.IsValueType = True
             propertyDelimiter.IsNumberGeneratedUpfront = False
@@ -343,7 +343,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             propertyDisplayForInternationalOnlyFlag.Name = "DisplayForInternationalOnlyFlag"
             propertyDisplayForInternationalOnlyFlag.ColumnName = "DISPLAY_FOR_INTERNATIONAL_ONLY_FLAG"
             propertyDisplayForInternationalOnlyFlag.Type = GetType(Boolean)
-            propertyDisplayForInternationalOnlyFlag.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+            propertyDisplayForInternationalOnlyFlag.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             propertyDisplayForInternationalOnlyFlag.Caption = "Display For International Only"
             propertyDisplayForInternationalOnlyFlag.IsValueType = True
             propertyDisplayForInternationalOnlyFlag.IsNumberGeneratedUpfront = False
@@ -360,7 +360,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             propertyDisplayOnWeb.Name = "DisplayOnWeb"
             propertyDisplayOnWeb.ColumnName = "DISPLAY_ON_WEB_FLAG"
             propertyDisplayOnWeb.Type = GetType(Boolean)
-            propertyDisplayOnWeb.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+            propertyDisplayOnWeb.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             propertyDisplayOnWeb.Caption = "Display on Web"
             propertyDisplayOnWeb.IsValueType = True
             propertyDisplayOnWeb.IsNumberGeneratedUpfront = False
@@ -377,7 +377,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             propertyFieldCaptionOnScreen.Name = "FieldCaptionOnScreen"
             propertyFieldCaptionOnScreen.ColumnName = "FIELD_CAPTION_ON_SCREEN"
             propertyFieldCaptionOnScreen.Type = GetType(String)
-            propertyFieldCaptionOnScreen.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+            propertyFieldCaptionOnScreen.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             propertyFieldCaptionOnScreen.Caption = "Field Caption on Screen"
             propertyFieldCaptionOnScreen.IsValueType = True
             propertyFieldCaptionOnScreen.IsRequired = True
@@ -398,7 +398,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             propertyItalicsFlag.Name = "ItalicsFlag"
             propertyItalicsFlag.ColumnName = "ITALICS_FLAG"
             propertyItalicsFlag.Type = GetType(Boolean)
-            propertyItalicsFlag.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+            propertyItalicsFlag.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             propertyItalicsFlag.Caption = "Italics"
             propertyItalicsFlag.IsValueType = True
             propertyItalicsFlag.IsNumberGeneratedUpfront = False
@@ -415,7 +415,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             propertyMeetingBadgeConfigDetailId.Name = "MeetingBadgeConfigDetailId"
             propertyMeetingBadgeConfigDetailId.ColumnName = "MTG_BADGE_CONFIG_DETAIL_ID"
             propertyMeetingBadgeConfigDetailId.Type = GetType(Long)
-            propertyMeetingBadgeConfigDetailId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+            propertyMeetingBadgeConfigDetailId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             propertyMeetingBadgeConfigDetailId.Caption = "Meeting Badge Config Detail Id"
             ' This is the only property with IsAutoNumbered, KeyPosition 1 and
             ' IsNumberGeneratedUpfront True, which makes it the key that Fill(Long) filters on. It
@@ -442,7 +442,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             propertyMeetingBadgeConfigMasterId.Name = "MeetingBadgeConfigMasterId"
             propertyMeetingBadgeConfigMasterId.ColumnName = "MTG_BADGE_CONFIG_MASTER_ID"
             propertyMeetingBadgeConfigMasterId.Type = GetType(Long)
-            propertyMeetingBadgeConfigMasterId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+            propertyMeetingBadgeConfigMasterId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             propertyMeetingBadgeConfigMasterId.Caption = "Meeting Badge Config Master Id"
             propertyMeetingBadgeConfigMasterId.IsValueType = True
             propertyMeetingBadgeConfigMasterId.IsRequired = True
@@ -461,7 +461,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             propertyRequiredFlag.Name = "RequiredFlag"
             propertyRequiredFlag.ColumnName = "REQUIRED_FLAG"
             propertyRequiredFlag.Type = GetType(Boolean)
-            propertyRequiredFlag.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Standard
+            propertyRequiredFlag.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
             propertyRequiredFlag.Caption = "Required"
             propertyRequiredFlag.IsValueType = True
             propertyRequiredFlag.IsNumberGeneratedUpfront = False

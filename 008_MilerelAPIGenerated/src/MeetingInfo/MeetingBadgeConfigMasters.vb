@@ -62,7 +62,7 @@ Public Class MeetingBadgeConfigMasters
         ' A name given through the (Name, ParentObject) constructor is kept; the class name is
         ' used only when Name is empty. Name must not be Nothing here, since its Length is read.
         If Me.Name.Length = 0 Then Me.Name = "MeetingBadgeConfigMasters"
-        Me.MilerelNamespace = NamespaceEnum.Meeting
+        Me.MilerelNamespace = NamespaceEnum.MeetingInfo
         _List = GetType(MeetingBadgeConfigMasters)
         ' _List and _Item hold the interface types; App maps each to the type actually created,
         ' which Add() and the DirectCasts below depend on.
@@ -229,7 +229,7 @@ Public Class MeetingBadgeConfigMasters
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsRequired = True
@@ -251,7 +251,7 @@ Public Class MeetingBadgeConfigMasters
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True
@@ -269,7 +269,7 @@ Public Class MeetingBadgeConfigMasters
             .Name = "BadgeConfigurationCode"
             .ColumnName = "BADGE_CONFIGURATION_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Badge Configuration"
             .IsValueType = True
             .IsRequired = True
@@ -290,7 +290,7 @@ Public Class MeetingBadgeConfigMasters
             .Name = "BadgeDescription"
             .ColumnName = "BADGE_DESCR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Badge Description"
             .IsValueType = True
             .IsRequired = True
@@ -310,7 +310,7 @@ Public Class MeetingBadgeConfigMasters
             .Name = "BadgeFormat"
             .ColumnName = "BADGE_FORMAT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Badge Format"
             .IsValueType = True
 
@@ -330,7 +330,7 @@ Public Class MeetingBadgeConfigMasters
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             ' ChangedBy and ChangedOn are not required, unlike AddedBy and AddedOn, so a row can
@@ -350,7 +350,7 @@ Public Class MeetingBadgeConfigMasters
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -367,7 +367,7 @@ Public Class MeetingBadgeConfigMasters
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsRequired = True
@@ -390,7 +390,7 @@ Public Class MeetingBadgeConfigMasters
             .Name = "DefaultFlag"
             .ColumnName = "DEFAULT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Default"
             .IsValueType = True
 
@@ -410,7 +410,7 @@ Public Class MeetingBadgeConfigMasters
             .Name = "DisplayBadgeOnWebFlag"
             .ColumnName = "DISPLAY_BADGE_ON_WEB_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Display Badge On Web"
             .IsValueType = True
 
@@ -429,7 +429,7 @@ Public Class MeetingBadgeConfigMasters
             .Name = "DisplayLogoFlag"
             .ColumnName = "DISPLAY_LOGO_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Display Logo"
             .IsValueType = True
 
@@ -448,7 +448,7 @@ Public Class MeetingBadgeConfigMasters
             .Name = "DisplayRegistrantPhotoFlag"
             .ColumnName = "DISPLAY_REGISTRANT_PHOTO_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Display Registrant Photo"
             .IsValueType = True
 
@@ -467,7 +467,7 @@ Public Class MeetingBadgeConfigMasters
             .Name = "MeetingBadgeConfigMasterId"
             .ColumnName = "MTG_BADGE_CONFIG_MASTER_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Meeting Badge Config Master Id"
             ' This is the only key (KeyPosition 1). It is numbered before insert and cannot change
             ' on update. Its Name must match the filter name used in Fill(Long), or that lookup
@@ -491,7 +491,7 @@ Public Class MeetingBadgeConfigMasters
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Org Id"
             .IsValueType = True
             .IsRequired = True
@@ -510,7 +510,7 @@ Public Class MeetingBadgeConfigMasters
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Org Unit"
             .IsValueType = True
             .IsRequired = True
@@ -532,7 +532,7 @@ Public Class MeetingBadgeConfigMasters
             .Name = "BadgeSizeCode"
             .ColumnName = "BADGE_SIZE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Badge Size"
             .IsValueType = True
             .IsRequired = True

@@ -190,14 +190,14 @@ Public Class MeetingFacilityRooms
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.NormalProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added by"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.CodeOnly
+			.AccessModifier = AccessModifiers.Public
 
 			.MaxLength = 20
 		End With
@@ -208,13 +208,13 @@ Public Class MeetingFacilityRooms
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.NormalProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added on"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.CodeOnly
+			.AccessModifier = AccessModifiers.Public
 		End With
 		newSchema.Add(DirectCast(addedOnProperty, PropertyInfo))
 
@@ -223,13 +223,13 @@ Public Class MeetingFacilityRooms
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.NormalProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Modified by"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.CodeOnly
+			.AccessModifier = AccessModifiers.Public
 
 			.MaxLength = 20
 		End With
@@ -240,13 +240,13 @@ Public Class MeetingFacilityRooms
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.NormalProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Modified on"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.CodeOnly
+			.AccessModifier = AccessModifiers.Public
 		End With
 		newSchema.Add(DirectCast(changedOnProperty, PropertyInfo))
 
@@ -255,13 +255,13 @@ Public Class MeetingFacilityRooms
 			.Name = "Comments"
 			.ColumnName = "COMMENTS"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.NormalProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Comments"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "COMMENTS_LONG"
-			.AccessModifier = AccessModifiers.CodeOnly
+			.AccessModifier = AccessModifiers.Public
 
 			.MaxLength = 2000
 		End With
@@ -272,13 +272,13 @@ Public Class MeetingFacilityRooms
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.NormalProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency ID"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = AccessModifiers.CodeOnly
+			.AccessModifier = AccessModifiers.Public
 
 			.MinValue = 0L
 			' Twelve nines, which is beyond Integer range, so the literal needs the L suffix.
@@ -291,13 +291,13 @@ Public Class MeetingFacilityRooms
 			.Name = "DefaultBreakDownTime"
 			.ColumnName = "DEFAULT_BREAKDOWN_TIME"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.NormalProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Default Break Down Time"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "numeric"
-			.AccessModifier = AccessModifiers.CodeOnly
+			.AccessModifier = AccessModifiers.Public
 
 			.DefaultValue = 0
 			.MinValue = 0
@@ -310,13 +310,13 @@ Public Class MeetingFacilityRooms
 			.Name = "DefaultSetUpTime"
 			.ColumnName = "DEFAULT_SETUP_TIME"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.NormalProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Defaul tSet UpTime"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "numeric"
-			.AccessModifier = AccessModifiers.CodeOnly
+			.AccessModifier = AccessModifiers.Public
 
 			.MinValue = 0
 			.MaxValue = 999
@@ -328,14 +328,14 @@ Public Class MeetingFacilityRooms
 			.Name = "Description"
 			.ColumnName = "DESCRIPTION"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.NormalProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Room Description"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "MEDIUM_DESCRIPTION"
-			.AccessModifier = AccessModifiers.CodeOnly
+			.AccessModifier = AccessModifiers.Public
 
 			.MaxLength = 50
 		End With
@@ -346,13 +346,13 @@ Public Class MeetingFacilityRooms
 			.Name = "EnforceConflictCheckFlag"
 			.ColumnName = "FAC_ENFORCE_CONFLICT_CHECKING_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = PropertyTypeEnum.NormalProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Enforce Conflict Check"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = AccessModifiers.CodeOnly
+			.AccessModifier = AccessModifiers.Public
 
 			.DefaultValue = False
 		End With
@@ -363,7 +363,7 @@ Public Class MeetingFacilityRooms
 			.Name = "FacilityMasterCustomer"
 			.ColumnName = "FACILITY_MAST_CUST"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.NormalProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Facility ID"
 			.IsValueType = True
 			.IsRequired = True
@@ -377,7 +377,7 @@ Public Class MeetingFacilityRooms
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CUSTOMER_ID"
-			.AccessModifier = AccessModifiers.CodeOnly
+			.AccessModifier = AccessModifiers.Public
 
 			' The maximum length comes from the cached CUS application parameter
 			' CUSTOMER_ID_LENGTH each time the schema is built. A new BusinessContext is made just
@@ -391,7 +391,7 @@ Public Class MeetingFacilityRooms
 			.Name = "FacilityRoomId"
 			.ColumnName = "FACILITY_ROOM_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.NormalProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Facility Room ID"
 			.IsValueType = True
 			.IsRequired = True
@@ -400,7 +400,7 @@ Public Class MeetingFacilityRooms
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "varchar"
-			.AccessModifier = AccessModifiers.CodeOnly
+			.AccessModifier = AccessModifiers.Public
 
 			.MinLength = 0
 			.MaxLength = 24
@@ -412,7 +412,7 @@ Public Class MeetingFacilityRooms
 			.Name = "FacilitySubCustomer"
 			.ColumnName = "FACILITY_SUB_CUST"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.NormalProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Sub ID"
 			.IsValueType = True
 			.IsRequired = True
@@ -422,7 +422,7 @@ Public Class MeetingFacilityRooms
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = AccessModifiers.CodeOnly
+			.AccessModifier = AccessModifiers.Public
 
 			.DefaultValue = 0
 			' Sub customer is limited to 0 to 999 and defaults to 0.
@@ -436,14 +436,14 @@ Public Class MeetingFacilityRooms
 			.Name = "Length"
 			.ColumnName = "LENGTH"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.NormalProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Length"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "numeric"
-			.AccessModifier = AccessModifiers.CodeOnly
+			.AccessModifier = AccessModifiers.Public
 
 			.DefaultValue = 0
 			.MinValue = 0
@@ -456,14 +456,14 @@ Public Class MeetingFacilityRooms
 			.Name = "Width"
 			.ColumnName = "WIDTH"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.NormalProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Width"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "numeric"
-			.AccessModifier = AccessModifiers.CodeOnly
+			.AccessModifier = AccessModifiers.Public
 
 			.DefaultValue = 0
 			.MinValue = 0
@@ -486,7 +486,7 @@ Public Class MeetingFacilityRooms
 			.IsReadOnly.OnUpdate = True
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = AccessModifiers.CodeOnly
+			.AccessModifier = AccessModifiers.Public
 
 			' The lookup offers only codes from the MTG subsystem with type ROOM_TYPE.
 			.Parameters.Add(New CodeParameter("Subsystem", "MTG", False))

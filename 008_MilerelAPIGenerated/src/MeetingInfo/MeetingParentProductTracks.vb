@@ -152,14 +152,14 @@ Public Class MeetingParentProductTracks
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Unknown
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_Write
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' Both user columns take at most 20 characters, matching the USER_ID type reference.
             .MaxLength = 20
@@ -171,14 +171,14 @@ Public Class MeetingParentProductTracks
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Unknown
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_Write
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Date.Today is read once, when this schema is built, so every new row gets that date
             ' and not the date it is created.
             .DefaultValue = Date.Today.Date
@@ -190,13 +190,13 @@ Public Class MeetingParentProductTracks
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Unknown
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_Write
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -207,13 +207,13 @@ Public Class MeetingParentProductTracks
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Unknown
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_Write
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objChangedOn)
 
@@ -222,14 +222,14 @@ Public Class MeetingParentProductTracks
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Unknown
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_Write
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The limits allow up to 12 digits either way, from -999999999999 to 999999999999.
             .MinValue = -999999999999
             .MaxValue = 999999999999
@@ -241,7 +241,7 @@ Public Class MeetingParentProductTracks
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Unknown
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Product ID"
             .IsAutoNumbered = True
             .IsValueType = True
@@ -254,7 +254,7 @@ Public Class MeetingParentProductTracks
             .IsNumberGeneratedUpfront = True
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_Write
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Product ids stop at zero, so negative ids fall outside the range.
             .MinValue = 0
             .MaxValue = 999999999999
@@ -266,13 +266,13 @@ Public Class MeetingParentProductTracks
             .Name = "SessionSummary"
             .ColumnName = "SESSION_SUMMARY"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Unknown
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Session Summary"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_Write
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' Up to 8000 non-Unicode characters are allowed for the summary.
             .MaxLength = 8000
@@ -286,7 +286,7 @@ Public Class MeetingParentProductTracks
             .Name = "SessionTrackCode"
             .ColumnName = "SESSION_TRACK_CODE"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.[Set]
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Session Track Code"
             .IsValueType = True
             .IsRequired = True
@@ -294,7 +294,7 @@ Public Class MeetingParentProductTracks
             .KeyPosition = 2
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read_Write
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' These parameters restrict valid codes to the MTG subsystem's SESSION_TRACK type.
             .Parameters.Add(New CodeParameter("Subsystem", "MTG", False))
             .Parameters.Add(New CodeParameter("Type", "SESSION_TRACK", False))

@@ -42,7 +42,7 @@ Namespace MeetingInfo
 		If Me.Name.Length = 0 Then
 			Me.Name = "MeetingProductLocations"
 		End If
-		Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Meeting
+		Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.MeetingInfo
 
 		' The collection and item types are resolved to their registered API implementations
 		' through [Global].App.
@@ -160,7 +160,7 @@ Namespace MeetingInfo
 			.Name = "AddedBy",
 			.ColumnName = "ADDOPER",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.Unknown,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Added by",
 			.IsValueType = True,
 			.IsRequired = True,
@@ -176,7 +176,7 @@ Namespace MeetingInfo
 			.Name = "AddedOn",
 			.ColumnName = "ADDDATE",
 			.Type = GetType(Date),
-			.PropertyType = PropertyTypeEnum.Unknown,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Added on",
 			.IsValueType = True,
 			.IsNumberGeneratedUpfront = False,
@@ -190,7 +190,7 @@ Namespace MeetingInfo
 			.Name = "ChangedBy",
 			.ColumnName = "MODOPER",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.Unknown,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Modified by",
 			.IsValueType = True,
 			.IsNumberGeneratedUpfront = False,
@@ -205,7 +205,7 @@ Namespace MeetingInfo
 			.Name = "ChangedOn",
 			.ColumnName = "MODDATE",
 			.Type = GetType(Date),
-			.PropertyType = PropertyTypeEnum.Unknown,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Modified on",
 			.IsValueType = True,
 			.IsNumberGeneratedUpfront = False,
@@ -219,7 +219,7 @@ Namespace MeetingInfo
 			.Name = "ConcurrencyId",
 			.ColumnName = "CONCURRENCY_ID",
 			.Type = GetType(Long),
-			.PropertyType = PropertyTypeEnum.Unknown,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Concurrency ID",
 			.IsValueType = True,
 			.IsNumberGeneratedUpfront = False,
@@ -235,7 +235,7 @@ Namespace MeetingInfo
 			.Name = "Location",
 			.ColumnName = "LOCATION",
 			.Type = GetType(String),
-			.PropertyType = PropertyTypeEnum.Unknown,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Location",
 			.IsValueType = True,
 			.IsNumberGeneratedUpfront = False,
@@ -251,7 +251,7 @@ Namespace MeetingInfo
 			.Name = "MasterCustomerId"
 			.ColumnName = "MASTER_CUSTOMER_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Unknown
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Facility ID"
 			.IsValueType = True
 			.IsRequired = True
@@ -274,7 +274,7 @@ Namespace MeetingInfo
 			.Name = "PrimaryLocationFlag",
 			.ColumnName = "PRIMARY_LOCATION_FLAG",
 			.Type = GetType(Boolean),
-			.PropertyType = PropertyTypeEnum.Unknown,
+			.PropertyType = PropertyTypeEnum.Value,
 			.Caption = "Primary Location",
 			.IsValueType = True,
 			.IsNumberGeneratedUpfront = False,
@@ -289,7 +289,7 @@ Namespace MeetingInfo
 			.Name = "ProductId"
 			.ColumnName = "PRODUCT_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.Unknown
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Product ID"
 			.IsValueType = True
 			.IsRequired = True
@@ -310,7 +310,7 @@ Namespace MeetingInfo
 			.Name = "SubCustomerId"
 			.ColumnName = "SUB_CUSTOMER_ID"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.Unknown
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Sub ID"
 			.IsValueType = True
 			.IsRequired = True
@@ -338,12 +338,12 @@ Namespace MeetingInfo
 			.TargetCollectionInterface = GetType(MeetingRoomScheduleDetails)
 			.MinOccurs = 0
 			.MaxOccurs = 0
-			.RelationshipType = RelationshipTypeEnum.OneOrMoreToZeroOrMore
+			.RelationshipType = RelationshipTypeEnum.ManyToMany
 			' Detail links carry no propagation flags. The facility key maps to
 			' FacilityMasterCustomer and FacilitySubCustomer on the child rows.
-			.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.None))
-			.Add(New RelationshipPair("MasterCustomerId", "FacilityMasterCustomer", True, ValuePropogationFlags.None))
-			.Add(New RelationshipPair("SubCustomerId", "FacilitySubCustomer", True, ValuePropogationFlags.None))
+			.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.DoNotCopy))
+			.Add(New RelationshipPair("MasterCustomerId", "FacilityMasterCustomer", True, ValuePropogationFlags.DoNotCopy))
+			.Add(New RelationshipPair("SubCustomerId", "FacilitySubCustomer", True, ValuePropogationFlags.DoNotCopy))
 		End With
 		s.Add(pRoomScheduleDetails)
 		Dim pRoomScheduleMasters As New ListPropertyInfo With 
@@ -359,12 +359,12 @@ Namespace MeetingInfo
 			.TargetCollectionInterface = GetType(MeetingRoomScheduleMasters)
 			.MinOccurs = 0
 			.MaxOccurs = 0
-			.RelationshipType = RelationshipTypeEnum.OneOrMoreToZeroOrMore
+			.RelationshipType = RelationshipTypeEnum.ManyToMany
 			' Unlike the detail links, the master links use FillBeforeChildren on every key pair.
 			' Keep all three pairs consistent if this flag changes.
-			.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.FillBeforeChildren))
-			.Add(New RelationshipPair("MasterCustomerId", "FacilityMasterCustomer", True, ValuePropogationFlags.FillBeforeChildren))
-			.Add(New RelationshipPair("SubCustomerId", "FacilitySubCustomer", True, ValuePropogationFlags.FillBeforeChildren))
+			.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
+			.Add(New RelationshipPair("MasterCustomerId", "FacilityMasterCustomer", True, ValuePropogationFlags.Copy))
+			.Add(New RelationshipPair("SubCustomerId", "FacilitySubCustomer", True, ValuePropogationFlags.Copy))
 		End With
 		s.Add(pRoomScheduleMasters)
 		Me.Schemas.Add(s)

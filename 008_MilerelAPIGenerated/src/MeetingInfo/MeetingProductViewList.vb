@@ -171,13 +171,13 @@ Public Class MeetingProductViewList
             .Name = "AllowSessionConflictFlag"
             .ColumnName = "ALLOW_SESSION_CONFLICT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Allow Session Conflict Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             ' Boolean flags use the YES_NO type reference. Defaults differ per flag: this one
             ' starts True, while the exclusive flags and ValidFlag start False.
             .DefaultValue = True
@@ -188,13 +188,13 @@ Public Class MeetingProductViewList
             .Name = "Appeal"
             .ColumnName = "APPEAL"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Appeal"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "APPEAL_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             ' MinLength 0 places no lower bound on the code's length. MaxLength 24 matches the
             ' other code columns typed APPEAL_CODE, CAMPAIGN_CODE, FUND_CODE and PRODUCT_CODE.
             .MinLength = 0
@@ -206,13 +206,13 @@ Public Class MeetingProductViewList
             .Name = "AppealExclusiveFlag"
             .ColumnName = "APPEAL_EXCLUSIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Appeal Exclusive Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             ' The exclusive flags for appeal, campaign and fund all default to False.
             .DefaultValue = False
         End With
@@ -222,7 +222,7 @@ Public Class MeetingProductViewList
             .Name = "AvailableDate"
             .ColumnName = "AVAILABLE_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Available Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -230,7 +230,7 @@ Public Class MeetingProductViewList
             ' Date columns set no DefaultValue and no range. Only ProductStatusDate is marked
             ' required.
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
         End With
         Schema.Add(AvailableDateInfo)
         Dim AvailableToOrdersFlagInfo As New BooleanValuePropertyInfo
@@ -238,13 +238,13 @@ Public Class MeetingProductViewList
             .Name = "AvailableToOrdersFlag"
             .ColumnName = "AVAILABLE_TO_ORDERS_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Available To Orders Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = True
         End With
         Schema.Add(AvailableToOrdersFlagInfo)
@@ -253,13 +253,13 @@ Public Class MeetingProductViewList
             .Name = "Campaign"
             .ColumnName = "CAMPAIGN"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Campaign"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CAMPAIGN_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -269,13 +269,13 @@ Public Class MeetingProductViewList
             .Name = "CampaignExclusiveFlag"
             .ColumnName = "CAMPAIGN_EXCLUSIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Campaign Exclusive Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         Schema.Add(CampaignExclusiveFlagInfo)
@@ -284,14 +284,14 @@ Public Class MeetingProductViewList
             .Name = "Capacity"
             .ColumnName = "CAPACITY"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Capacity"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             ' Five digits either way. The column is required and defaults to 0, so a new item
             ' starts within range.
@@ -304,13 +304,13 @@ Public Class MeetingProductViewList
             .Name = "Committee"
             .ColumnName = "COMMITTEE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Committee"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' The limit is not fixed in code. It is read from the cached CUS application parameter
             ' CUSTOMER_ID_LENGTH each time the schema is built, and CInt turns its text into the
@@ -324,13 +324,13 @@ Public Class MeetingProductViewList
             .Name = "Coordinator"
             .ColumnName = "COORDINATOR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Coordinator"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' Same cached CUSTOMER_ID_LENGTH lookup as Committee, with its own BusinessContext.
             ' The three customer-id columns stay equal in length only because they read the same
@@ -343,14 +343,14 @@ Public Class MeetingProductViewList
             .Name = "CumSoldQuantity"
             .ColumnName = "CUM_SOLD_QTY"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cum Sold Quantity"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "QUANTITY"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             ' Ten digits either way. The bound exceeds the Integer range, which is why this column
             ' is a Long.
@@ -363,13 +363,13 @@ Public Class MeetingProductViewList
             .Name = "DescriptionTextId"
             .ColumnName = "DESCRIPTION_TEXT_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description Text Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             ' Twelve-digit bounds for a numeric id, held in a Long.
             .MinValue = -999999999999
             .MaxValue = 999999999999
@@ -380,13 +380,13 @@ Public Class MeetingProductViewList
             .Name = "EndDate"
             .ColumnName = "END_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "End Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
         End With
         Schema.Add(EndDateInfo)
         Dim EnforceInventoryFlagInfo As New BooleanValuePropertyInfo
@@ -394,13 +394,13 @@ Public Class MeetingProductViewList
             .Name = "EnforceInventoryFlag"
             .ColumnName = "ENFORCE_INVENTORY_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Enforce Inventory Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = True
         End With
         Schema.Add(EnforceInventoryFlagInfo)
@@ -409,13 +409,13 @@ Public Class MeetingProductViewList
             .Name = "EnforceMasterBlockFlag"
             .ColumnName = "ENFORCE_MASTER_BLOCK_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Enforce Master Block Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = True
         End With
         Schema.Add(EnforceMasterBlockFlagInfo)
@@ -424,13 +424,13 @@ Public Class MeetingProductViewList
             .Name = "ExpirationDate"
             .ColumnName = "EXPIRATION_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Expiration Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
         End With
         Schema.Add(ExpirationDateInfo)
         Dim FacilityMasterCustomerInfo As New StringValuePropertyInfo
@@ -438,13 +438,13 @@ Public Class MeetingProductViewList
             .Name = "FacilityMasterCustomer"
             .ColumnName = "FACILITY_MAST_CUST"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Facility Master Customer"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' Third read of CUSTOMER_ID_LENGTH. Changing the parameter changes this limit together
             ' with Committee and Coordinator.
@@ -456,13 +456,13 @@ Public Class MeetingProductViewList
             .Name = "FacilitySubCustomer"
             .ColumnName = "FACILITY_SUB_CUST"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Facility Sub Customer"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             ' Three digits either way, stored as Integer.
             .MinValue = -999
             .MaxValue = 999
@@ -473,13 +473,13 @@ Public Class MeetingProductViewList
             .Name = "FillDate"
             .ColumnName = "FILL_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Fill Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
         End With
         Schema.Add(FillDateInfo)
         Dim FundInfo As New StringValuePropertyInfo
@@ -487,13 +487,13 @@ Public Class MeetingProductViewList
             .Name = "Fund"
             .ColumnName = "FUND"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Fund"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "FUND_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -503,13 +503,13 @@ Public Class MeetingProductViewList
             .Name = "FundExclusiveFlag"
             .ColumnName = "FUND_EXCLUSIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Fund Exclusive Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         Schema.Add(FundExclusiveFlagInfo)
@@ -518,13 +518,13 @@ Public Class MeetingProductViewList
             .Name = "LastRefundDate"
             .ColumnName = "LAST_REFUND_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Last Refund Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
         End With
         Schema.Add(LastRefundDateInfo)
         Dim LastRegistrationDateInfo As New DateValuePropertyInfo
@@ -532,13 +532,13 @@ Public Class MeetingProductViewList
             .Name = "LastRegistrationDate"
             .ColumnName = "LAST_REGISTRATION_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Last Registration Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
         End With
         Schema.Add(LastRegistrationDateInfo)
         Dim LastSoldDateInfo As New DateValuePropertyInfo
@@ -546,13 +546,13 @@ Public Class MeetingProductViewList
             .Name = "LastSoldDate"
             .ColumnName = "LAST_SOLD_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Last Sold Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
         End With
         Schema.Add(LastSoldDateInfo)
         Dim LongNameInfo As New StringValuePropertyInfo
@@ -560,14 +560,14 @@ Public Class MeetingProductViewList
             .Name = "LongName"
             .ColumnName = "LONG_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Long Name"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_LONG_DESCRIPTION"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' LongName allows 1000 characters, twice the 500 allowed for ShortName.
             .MaxLength = 1000
@@ -578,13 +578,13 @@ Public Class MeetingProductViewList
             .Name = "MasterProductFlag"
             .ColumnName = "MASTER_PRODUCT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Master Product Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = True
         End With
         Schema.Add(MasterProductFlagInfo)
@@ -593,14 +593,14 @@ Public Class MeetingProductViewList
             .Name = "MaxTickets"
             .ColumnName = "MAX_TICKETS"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Max Tickets"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             .MinValue = -99999
             .MaxValue = 99999
@@ -611,13 +611,13 @@ Public Class MeetingProductViewList
             .Name = "MultiDayId"
             .ColumnName = "MULTI_DAY_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Multi Day Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -627,14 +627,14 @@ Public Class MeetingProductViewList
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' Organization and organization unit ids are capped at 8 characters and are both
             ' required.
@@ -646,14 +646,14 @@ Public Class MeetingProductViewList
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
         End With
@@ -663,14 +663,14 @@ Public Class MeetingProductViewList
             .Name = "PackageDiscountPercent"
             .ColumnName = "PACKAGE_DISCOUNT_PCT"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Package Discount Percent"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PERCENTAGE_MEDIUM"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             ' The D suffix makes these Decimal literals. The bounds allow three integer digits and
             ' four decimal places, so 12.5 is in range and 1000 is not.
@@ -683,14 +683,14 @@ Public Class MeetingProductViewList
             .Name = "ParentProduct"
             .ColumnName = "PARENT_PRODUCT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Parent Product"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' ParentProduct is required, while MultiDayId and RepeatedEventId share the same code
             ' type but are optional.
@@ -702,14 +702,14 @@ Public Class MeetingProductViewList
             .Name = "ProductCode"
             .ColumnName = "PRODUCT_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Code"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -719,14 +719,14 @@ Public Class MeetingProductViewList
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinValue = -999999999999
             ' Twelve-digit bounds. ProductId is required but has no DefaultValue, unlike the
             ' required decimal columns.
@@ -738,7 +738,7 @@ Public Class MeetingProductViewList
             .Name = "ProductStatusDate"
             .ColumnName = "PRODUCT_STATUS_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Status Date"
             .IsValueType = True
             ' The only required date column here.
@@ -746,7 +746,7 @@ Public Class MeetingProductViewList
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
         End With
         Schema.Add(ProductStatusDateInfo)
         Dim ProductUrlInfo As New StringValuePropertyInfo
@@ -754,13 +754,13 @@ Public Class MeetingProductViewList
             .Name = "ProductUrl"
             .ColumnName = "PRODUCT_URL"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Url"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "URL"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' URLs are capped at 150 characters.
             .MaxLength = 150
@@ -771,14 +771,14 @@ Public Class MeetingProductViewList
             .Name = "QuantityPerUnit"
             .ColumnName = "QUANTITY_PER_UNIT"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Quantity Per Unit"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             ' Six digits either way, one more than the other quantity columns.
             .MinValue = -999999
@@ -790,14 +790,14 @@ Public Class MeetingProductViewList
             .Name = "Registrations"
             .ColumnName = "REGISTRATIONS"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Registrations"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             .MinValue = -99999
             .MaxValue = 99999
@@ -808,13 +808,13 @@ Public Class MeetingProductViewList
             .Name = "RenewableFlag"
             .ColumnName = "RENEWABLE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Renewable Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = True
         End With
         Schema.Add(RenewableFlagInfo)
@@ -823,13 +823,13 @@ Public Class MeetingProductViewList
             .Name = "RepeatedEventId"
             .ColumnName = "REPEATED_EVENT_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Repeated Event Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -839,13 +839,13 @@ Public Class MeetingProductViewList
             .Name = "ReturnableFlag"
             .ColumnName = "RETURNABLE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Returnable Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = True
         End With
         Schema.Add(ReturnableFlagInfo)
@@ -857,13 +857,13 @@ Public Class MeetingProductViewList
             .Name = "SessionDate"
             .ColumnName = "START_DATE_PART"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Start Date Part"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
         End With
         Schema.Add(SessionDateInfo)
         Dim ShortNameInfo As New StringValuePropertyInfo
@@ -871,14 +871,14 @@ Public Class MeetingProductViewList
             .Name = "ShortName"
             .ColumnName = "SHORT_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Short Name"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 500
         End With
@@ -888,13 +888,13 @@ Public Class MeetingProductViewList
             .Name = "StandingOrderBackissFlag"
             .ColumnName = "STANDING_ORDER_BACKISS_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Standing Order Backiss Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = True
         End With
         Schema.Add(StandingOrderBackissFlagInfo)
@@ -903,13 +903,13 @@ Public Class MeetingProductViewList
             .Name = "StartDate"
             .ColumnName = "START_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Start Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
         End With
         Schema.Add(StartDateInfo)
         Dim SubsystemInfo As New StringValuePropertyInfo
@@ -917,14 +917,14 @@ Public Class MeetingProductViewList
             .Name = "Subsystem"
             .ColumnName = "SUBSYSTEM"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subsystem"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUBSYSTEM_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' Subsystem is required and capped at 4 characters.
             .MaxLength = 4
@@ -935,14 +935,14 @@ Public Class MeetingProductViewList
             .Name = "ToleranceAfter"
             .ColumnName = "TOLERANCE_AFTER"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Tolerance After"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             ' Two digits either way, and the same range as ToleranceBefore.
             .MinValue = -99
@@ -954,14 +954,14 @@ Public Class MeetingProductViewList
             .Name = "ToleranceBefore"
             .ColumnName = "TOLERANCE_BEFORE"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Tolerance Before"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             ' Same two-digit range as ToleranceAfter. Keep both in step if either changes.
             .MinValue = -99
@@ -975,13 +975,13 @@ Public Class MeetingProductViewList
             ' property name. It has no length limits set.
             .ColumnName = "Tracks"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Tracks"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
         End With
         Schema.Add(TracksInfo)
         Dim ValidFlagInfo As New BooleanValuePropertyInfo
@@ -989,13 +989,13 @@ Public Class MeetingProductViewList
             .Name = "ValidFlag"
             .ColumnName = "VALID_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Valid Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             ' ValidFlag defaults to False, unlike most other flags here.
             .DefaultValue = False
         End With
@@ -1005,14 +1005,14 @@ Public Class MeetingProductViewList
             .Name = "WaitListCapacity"
             .ColumnName = "WAIT_LIST_CAPACITY"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Wait List Capacity"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             .MinValue = -99999
             .MaxValue = 99999
@@ -1023,14 +1023,14 @@ Public Class MeetingProductViewList
             .Name = "WaitListRegistrations"
             .ColumnName = "WAIT_LIST_REGISTRATIONS"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Wait List Registrations"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             .MinValue = -99999
             .MaxValue = 99999
@@ -1041,14 +1041,14 @@ Public Class MeetingProductViewList
             .Name = "YtdSoldQuantity"
             .ColumnName = "YTD_SOLD_QTY"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Ytd Sold Quantity"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "QUANTITY"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             .MinValue = -9999999999
             .MaxValue = 9999999999
@@ -1063,12 +1063,12 @@ Public Class MeetingProductViewList
             .Name = "CourseCode"
             .ColumnName = "COURSE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.LookupCode
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Course Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             ' Course codes come from the MTG subsystem, COURSE type.
             .Parameters.Add(New CodeParameter("Subsystem", "MTG", False))
             .Parameters.Add(New CodeParameter("Type", "COURSE", False))
@@ -1081,12 +1081,12 @@ Public Class MeetingProductViewList
             .Name = "ExamCode"
             .ColumnName = "EXAM_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.LookupCode
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Exam Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "MTG", False))
             .Parameters.Add(New CodeParameter("Type", "EXAM", False))
         End With
@@ -1098,7 +1098,7 @@ Public Class MeetingProductViewList
             .Name = "PricingMethodCode"
             .ColumnName = "PRICING_METHOD_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.LookupCode
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Pricing Method Code"
             .IsValueType = True
             ' One of four required lookup codes here. Course, exam and session track codes are
@@ -1106,7 +1106,7 @@ Public Class MeetingProductViewList
             .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             ' Pricing method codes come from the ORD subsystem, not MTG like most codes here.
             .Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
             .Parameters.Add(New CodeParameter("Type", "PRICING_METHOD", False))
@@ -1119,13 +1119,13 @@ Public Class MeetingProductViewList
             .Name = "ProductClassCode"
             .ColumnName = "PRODUCT_CLASS_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.LookupCode
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Product Class Code"
             .IsValueType = True
             .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "MTG", False))
             .Parameters.Add(New CodeParameter("Type", "PRODUCT_CLASS", False))
         End With
@@ -1137,13 +1137,13 @@ Public Class MeetingProductViewList
             .Name = "ProductStatusCode"
             .ColumnName = "PRODUCT_STATUS_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.LookupCode
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Product Status Code"
             .IsValueType = True
             .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "MTG", False))
             .Parameters.Add(New CodeParameter("Type", "PRODUCT_STATUS", False))
         End With
@@ -1155,13 +1155,13 @@ Public Class MeetingProductViewList
             .Name = "ProductTypeCode"
             .ColumnName = "PRODUCT_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.LookupCode
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Product Type Code"
             .IsValueType = True
             .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "MTG", False))
             .Parameters.Add(New CodeParameter("Type", "PRODUCT_TYPE", False))
         End With
@@ -1173,12 +1173,12 @@ Public Class MeetingProductViewList
             .Name = "SessionTrackCode"
             .ColumnName = "SESSION_TRACK_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.LookupCode
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Session Track Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "MTG", False))
             .Parameters.Add(New CodeParameter("Type", "SESSION_TRACK", False))
         End With
@@ -1190,13 +1190,13 @@ Public Class MeetingProductViewList
             .Name = "UnitOfMeasureCode"
             .ColumnName = "UNIT_OF_MEASURE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.LookupCode
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Unit Of Measure Code"
             .IsValueType = True
             .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.None
+            .AccessModifier = AccessModifiers.Public
             ' Units of measure also come from the ORD subsystem.
             .Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
             .Parameters.Add(New CodeParameter("Type", "UNIT_OF_MEASURE", False))

@@ -49,7 +49,7 @@ Namespace MeetingInfo
 			If (Me.Name.Length = 0) Then
 				Me.Name = "MeetingProducts"
 			End If
-			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.MTG
+			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.MeetingInfo
 			' InitializeSchema falls back to _List.FullName when no schema name is passed, so
 			' _List must be set before the schema is built.
 			Me._List = GetType(MeetingProducts)
@@ -211,7 +211,7 @@ Namespace MeetingInfo
 					.Name = "AddedBy"
 					.ColumnName = "ADDOPER"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					' AddedBy and ChangedBy share the USER_ID type and the 20-character limit.
 					' Only AddedBy is required.
 					.Caption = "Added by"
@@ -230,7 +230,7 @@ Namespace MeetingInfo
 					.Name = "AddedOn"
 					.ColumnName = "ADDDATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Added on"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -245,7 +245,7 @@ Namespace MeetingInfo
 					.Name = "AllowCapacityOverride"
 					.ColumnName = "ALLOW_CAPACITY_OVERRIDE_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Allow Capacity Override"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -264,7 +264,7 @@ Namespace MeetingInfo
 					.Name = "AllowRegistrationOfOthersFlag"
 					.ColumnName = "ALLOW_REGISTRATION_OF_OTHERS_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Allow Registrant to Register Others"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -280,7 +280,7 @@ Namespace MeetingInfo
 					.Name = "AllowSessionConflictFlag"
 					.ColumnName = "ALLOW_SESSION_CONFLICT_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Allow Registration Time Conflicts"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -296,7 +296,7 @@ Namespace MeetingInfo
 					.Name = "AttendanceDefaultFlag"
 					.ColumnName = "ATTENDANCE_DEFAULT_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Default attendance to 'Y'"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -312,7 +312,7 @@ Namespace MeetingInfo
 					.Name = "AvailableForDailyRatesFlag"
 					.ColumnName = "AVAILABLE_FOR_ALL_DAILY_RATES_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Available to All Daily Registrants"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -328,7 +328,7 @@ Namespace MeetingInfo
 					.Name = "Capacity"
 					.ColumnName = "CAPACITY"
 					.Type = GetType(Int32)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Capacity"
 					.IsValueType = True
 					.IsRequired = True
@@ -349,7 +349,7 @@ Namespace MeetingInfo
 					.Name = "ChangedBy"
 					.ColumnName = "MODOPER"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Modified by"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -365,7 +365,7 @@ Namespace MeetingInfo
 					.Name = "ChangedOn"
 					.ColumnName = "MODDATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Modified on"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -380,7 +380,7 @@ Namespace MeetingInfo
 					.Name = "DRATATIXBillingEligibleFlag"
 					.ColumnName = "USR_Y_BILLING_ELIGIBLE_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Cmt Y Billing Eligible Flag"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -396,7 +396,7 @@ Namespace MeetingInfo
 					.Name = "DRATATIXCccFlag"
 					.ColumnName = "USR_Y_CCC_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Ccc Flag"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -412,7 +412,7 @@ Namespace MeetingInfo
 					.Name = "Committee"
 					.ColumnName = "COMMITTEE"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Committee"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -432,7 +432,7 @@ Namespace MeetingInfo
 					.Name = "ConcurrencyId"
 					.ColumnName = "CONCURRENCY_ID"
 					.Type = GetType(Long)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Concurrency ID"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -451,7 +451,7 @@ Namespace MeetingInfo
 					.Name = "Coordinator"
 					.ColumnName = "COORDINATOR"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Coordinator"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -467,7 +467,7 @@ Namespace MeetingInfo
 					.Name = "CreateSessionDetailPage"
 					.ColumnName = "CREATE_SESSION_DETAIL_PAGE_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Create Session Detail Page"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -482,7 +482,7 @@ Namespace MeetingInfo
 					.Name = "DailyFlag"
 					.ColumnName = "DAILY_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Daily Registration Product"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -498,7 +498,7 @@ Namespace MeetingInfo
 					.Name = "DefaultRegistrantTypeSource"
 					.ColumnName = "DEFAULT_REGISTRANT_TYPE_SOURCE"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Default Passkey Registrant Type Source"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -513,7 +513,7 @@ Namespace MeetingInfo
 					.Name = "DisplayEmergencyContact"
 					.ColumnName = "DISPLAY_EMERGENCY_CONTACT_INFO_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Display Emergency Contact"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -528,7 +528,7 @@ Namespace MeetingInfo
 					.Name = "DisplaySpecialNeedsControl"
 					.ColumnName = "DISPLAY_SPECIAL_NEEDS_CONTROL_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Display Special Needs Control"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -543,7 +543,7 @@ Namespace MeetingInfo
 					.Name = "EnableHotelReservationFlag"
 					.ColumnName = "ENABLE_HOTEL_RESERVATION_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Enable Hotel Reservation"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -559,7 +559,7 @@ Namespace MeetingInfo
 					.Name = "EndDate"
 					.ColumnName = "END_DATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "End Date and Time"
 					.IsValueType = True
 					.IsRequired = True
@@ -580,7 +580,7 @@ Namespace MeetingInfo
 					.Name = "EnforceInventoryFlag"
 					.ColumnName = "ENFORCE_INVENTORY_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Predefine Requirements Inventory"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -596,7 +596,7 @@ Namespace MeetingInfo
 					.Name = "EnforceMasterBlockFlag"
 					.ColumnName = "ENFORCE_MASTER_BLOCK_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Predefine Conference Room Inventory"
 					.IsValueType = True
 					.IsAvailableforAdvancedSearch = True
@@ -613,7 +613,7 @@ Namespace MeetingInfo
 					.Name = "FacilityMasterCustomer"
 					.ColumnName = "FACILITY_MAST_CUST"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Facility ID"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -631,7 +631,7 @@ Namespace MeetingInfo
 					.Name = "FacilitySubCustomer"
 					.ColumnName = "FACILITY_SUB_CUST"
 					.Type = GetType(Int32)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Sub ID"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -649,7 +649,7 @@ Namespace MeetingInfo
 					.Name = "FillDate"
 					.ColumnName = "FILL_DATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Fill Date"
 					.IsValueType = True
 					' Read-only on both insert and update, so FillDate can be read but never set
@@ -668,7 +668,7 @@ Namespace MeetingInfo
 					.Name = "HotelReservationEventID"
 					.ColumnName = "HOTEL_RESERVATION_EVENT_ID"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Passkey Event ID"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -687,7 +687,7 @@ Namespace MeetingInfo
 					.Name = "IncludeInProgramFlag"
 					.ColumnName = "INCLUDE_IN_PROGRAM_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Include in Program"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -703,7 +703,7 @@ Namespace MeetingInfo
 					.Name = "LastRefundDate"
 					.ColumnName = "LAST_REFUND_DATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Last Refund"
 					.IsValueType = True
 					.IsRequired = True
@@ -720,7 +720,7 @@ Namespace MeetingInfo
 					.Name = "LastRegistrationDate"
 					.ColumnName = "LAST_REGISTRATION_DATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Last Registration"
 					.IsValueType = True
 					.IsRequired = True
@@ -737,7 +737,7 @@ Namespace MeetingInfo
 					.Name = "LimitedSeatsThreshold"
 					.ColumnName = "LIMITED_SEATS_THRESHOLD"
 					.Type = GetType(Int32)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Limited Seats Threshold"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -754,7 +754,7 @@ Namespace MeetingInfo
 					.Name = "Location"
 					.ColumnName = "LOCATION"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Location"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -770,7 +770,7 @@ Namespace MeetingInfo
 					.Name = "MaxRegistrantRegistrations"
 					.ColumnName = "MAX_REGISTRANT_REGISTRATIONS"
 					.Type = GetType(Int32)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Max Registrations Per Registrant"
 					.IsValueType = True
 					.IsRequired = True
@@ -789,7 +789,7 @@ Namespace MeetingInfo
 					.Name = "MaxTickets"
 					.ColumnName = "MAX_TICKETS"
 					.Type = GetType(Int32)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Tickets"
 					.IsValueType = True
 					.IsRequired = True
@@ -810,7 +810,7 @@ Namespace MeetingInfo
 					.Name = "MeetingLength"
 					.ColumnName = "MTG_LENGTH"
 					.Type = GetType(Int32)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Meeting Length"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -830,7 +830,7 @@ Namespace MeetingInfo
 					.Name = "MinRequiredRegistrations"
 					.ColumnName = "MIN_REQUIRED_REGISTRATIONS"
 					.Type = GetType(Int32)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Min Required Registrations"
 					.IsValueType = True
 					.IsRequired = True
@@ -849,7 +849,7 @@ Namespace MeetingInfo
 					.Name = "MultiDayFlag"
 					.ColumnName = "MULTI_DAY_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Multi-Day"
 					.IsValueType = True
 					.IsAvailableforAdvancedSearch = True
@@ -866,7 +866,7 @@ Namespace MeetingInfo
 					.Name = "MultiDayId"
 					.ColumnName = "MULTI_DAY_ID"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Multi-Day"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -882,7 +882,7 @@ Namespace MeetingInfo
 					.Name = "ParentProductID"
 					.ColumnName = "PARENT_PRODUCT_ID"
 					.Type = GetType(Long)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Parent Product ID"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -897,7 +897,7 @@ Namespace MeetingInfo
 					.Name = "ProductId"
 					.ColumnName = "PRODUCT_ID"
 					.Type = GetType(Long)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Product ID"
 					.IsValueType = True
 					.IsRequired = True
@@ -921,7 +921,7 @@ Namespace MeetingInfo
 					.Name = "RegistrantTypeSource"
 					.ColumnName = "REGISTRANT_TYPE_SOURCE"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Passkey Registrant Type Source"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -936,7 +936,7 @@ Namespace MeetingInfo
 					.Name = "Registrations"
 					.ColumnName = "REGISTRATIONS"
 					.Type = GetType(Int32)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Registered"
 					.IsValueType = True
 					.IsRequired = True
@@ -959,7 +959,7 @@ Namespace MeetingInfo
 					.Name = "RepeatedEventId"
 					.ColumnName = "REPEATED_EVENT_ID"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Repeated Event"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -975,7 +975,7 @@ Namespace MeetingInfo
 					.Name = "RepeatingFlag"
 					.ColumnName = "REPEATING_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Repeating"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -991,7 +991,7 @@ Namespace MeetingInfo
 					.Name = "RepeatingRootProductId"
 					.ColumnName = "REPEATING_ROOT_PRODUCT_ID"
 					.Type = GetType(Long)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Repeating Root Product Id"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -1006,7 +1006,7 @@ Namespace MeetingInfo
 					.Name = "StartDate"
 					.ColumnName = "START_DATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Begin Date and Time"
 					.IsValueType = True
 					.IsRequired = True
@@ -1023,7 +1023,7 @@ Namespace MeetingInfo
 					.Name = "ToleranceAfter"
 					.ColumnName = "TOLERANCE_AFTER"
 					.Type = GetType(Int32)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Tolerance After"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -1042,7 +1042,7 @@ Namespace MeetingInfo
 					.Name = "ToleranceBefore"
 					.ColumnName = "TOLERANCE_BEFORE"
 					.Type = GetType(Int32)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Tolerance Before"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -1059,7 +1059,7 @@ Namespace MeetingInfo
 					.Name = "TwitterHashtag"
 					.ColumnName = "TWITTER_HASHTAG"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Twitter Hashtag"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -1075,7 +1075,7 @@ Namespace MeetingInfo
 					.Name = "WaitListCapacity"
 					.ColumnName = "WAIT_LIST_CAPACITY"
 					.Type = GetType(Int32)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Waitlist Capacity"
 					.IsValueType = True
 					.IsRequired = True
@@ -1095,7 +1095,7 @@ Namespace MeetingInfo
 					.Name = "WaitListRegistrations"
 					.ColumnName = "WAIT_LIST_REGISTRATIONS"
 					.Type = GetType(Int32)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Current Waitlist"
 					.IsValueType = True
 					.IsRequired = True
@@ -1116,7 +1116,7 @@ Namespace MeetingInfo
 					.Name = "WebDisplayRegistrantContactInfoFlag"
 					.ColumnName = "WEB_DISPLAY_REGISTRANT_CONTACT_INFO_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Display Registrant Contact Info"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -1132,7 +1132,7 @@ Namespace MeetingInfo
 					.Name = "InviteOnlyFlag"
 					.ColumnName = "INVITE_ONLY_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Normal
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Invite Only Flag"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
@@ -1236,10 +1236,10 @@ Namespace MeetingInfo
 					' The composition lists below set MinOccurs and MaxOccurs to 0.
 					' PrimaryLocation and Product use MaxOccurs 1 for a single related record.
 					.Relationship.MaxOccurs = 0
-					.Relationship.RelationshipType = RelationshipTypeEnum.Composition
+					.Relationship.RelationshipType = RelationshipTypeEnum.Cascading
 					' Tracks join this product's ProductId to the track's ProductId. The flag and
-					' ValuePropogationFlags.OnUpdate are set on this pair.
-					.Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.OnUpdate))
+					' ValuePropogationFlags.Copy are set on this pair.
+					.Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
 				End With
 				oSchema.Add(MeetingParentProductTracksProp)
 
@@ -1255,11 +1255,11 @@ Namespace MeetingInfo
 					.Relationship.TargetCollectionInterface = GetType(MeetingSessionProductTracks)
 					.Relationship.MinOccurs = 0
 					.Relationship.MaxOccurs = 0
-					.Relationship.RelationshipType = RelationshipTypeEnum.Composition
-					.Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.OnUpdate))
+					.Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+					.Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
 					' Session tracks match on two pairs: ProductId, and ParentProductID to the
 					' target's ParentProductId, spelled as the target names it.
-					.Relationship.Add(New RelationshipPair("ParentProductID", "ParentProductId", True, ValuePropogationFlags.OnUpdate))
+					.Relationship.Add(New RelationshipPair("ParentProductID", "ParentProductId", True, ValuePropogationFlags.Copy))
 				End With
 				oSchema.Add(MeetingSessionProductTracksProp)
 
@@ -1275,10 +1275,10 @@ Namespace MeetingInfo
 					.Relationship.TargetCollectionInterface = GetType(MeetingProductLocations)
 					.Relationship.MinOccurs = 0
 					.Relationship.MaxOccurs = 0
-					.Relationship.RelationshipType = RelationshipTypeEnum.Composition
+					.Relationship.RelationshipType = RelationshipTypeEnum.Cascading
 					' Joins on this product's ParentProductID rather than its ProductId, so these
 					' locations are those held by the parent product.
-					.Relationship.Add(New RelationshipPair("ParentProductID", "ProductId", True, ValuePropogationFlags.OnUpdate))
+					.Relationship.Add(New RelationshipPair("ParentProductID", "ProductId", True, ValuePropogationFlags.Copy))
 				End With
 				oSchema.Add(ParentProductLocationsProp)
 
@@ -1296,7 +1296,7 @@ Namespace MeetingInfo
 					.Relationship.TargetCollectionInterface = GetType(MeetingProductLocations)
 					.Relationship.MinOccurs = 0
 					.Relationship.MaxOccurs = 1
-					.Relationship.RelationshipType = RelationshipTypeEnum.Aggregation
+					.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 					' Aggregation with no propagation flags. The primary location is matched on
 					' the parent product and the facility master and sub customer IDs, and none of
 					' those values are pushed into it.
@@ -1319,8 +1319,8 @@ Namespace MeetingInfo
 					.Relationship.TargetCollectionInterface = GetType(ProductInfo.Products)
 					.Relationship.MinOccurs = 0
 					.Relationship.MaxOccurs = 1
-					.Relationship.RelationshipType = RelationshipTypeEnum.Aggregation
-					.Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.OnUpdate))
+					.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
+					.Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
 				End With
 				oSchema.Add(ProductProp)
 
@@ -1336,10 +1336,10 @@ Namespace MeetingInfo
 					.Relationship.TargetCollectionInterface = GetType(MeetingRequirementInventories)
 					.Relationship.MinOccurs = 0
 					.Relationship.MaxOccurs = 0
-					.Relationship.RelationshipType = RelationshipTypeEnum.Composition
+					.Relationship.RelationshipType = RelationshipTypeEnum.Cascading
 					' Requirement inventories, like ParentProductLocations, are joined through
 					' ParentProductID.
-					.Relationship.Add(New RelationshipPair("ParentProductID", "ProductId", True, ValuePropogationFlags.OnUpdate))
+					.Relationship.Add(New RelationshipPair("ParentProductID", "ProductId", True, ValuePropogationFlags.Copy))
 				End With
 				oSchema.Add(RequirementInventoriesProp)
 
@@ -1355,7 +1355,7 @@ Namespace MeetingInfo
 					.Relationship.TargetCollectionInterface = GetType(MeetingRoomScheduleDetails)
 					.Relationship.MinOccurs = 0
 					.Relationship.MaxOccurs = 0
-					.Relationship.RelationshipType = RelationshipTypeEnum.Composition
+					.Relationship.RelationshipType = RelationshipTypeEnum.Cascading
 					' This is the only composition here whose pair has no propagation flags.
 					' RoomScheduleMasters uses the same ProductId join with OnUpdate.
 					.Relationship.Add(New RelationshipPair("ProductId", "ProductId"))
@@ -1374,8 +1374,8 @@ Namespace MeetingInfo
 					.Relationship.TargetCollectionInterface = GetType(MeetingRoomScheduleMasters)
 					.Relationship.MinOccurs = 0
 					.Relationship.MaxOccurs = 0
-					.Relationship.RelationshipType = RelationshipTypeEnum.Composition
-					.Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.OnUpdate))
+					.Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+					.Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
 				End With
 				oSchema.Add(RoomScheduleMastersProp)
 

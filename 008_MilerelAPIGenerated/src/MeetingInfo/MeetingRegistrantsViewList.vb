@@ -65,7 +65,7 @@ Namespace MeetingInfo
 			If Me.Name.Length = 0 Then 
 				Me.Name = "MeetingRegistrantsViewList"
 			End If
-			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Meeting  
+			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.MeetingInfo  
 			_List = GetType(MeetingRegistrantsViewList)
 			_ListType =  [Global].App.GetAPITypeForInterface(_List)
 			_Item = GetType(MeetingRegistrantsView)
@@ -219,7 +219,7 @@ Namespace MeetingInfo
 				.Name = "LastFirstName"
 				.ColumnName = "LAST_FIRST_NAME"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Last First Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -238,7 +238,7 @@ Namespace MeetingInfo
 				.Name = "RateStructure"
 				.ColumnName = "RATE_STRUCTURE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Rate Structure"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -255,7 +255,7 @@ Namespace MeetingInfo
 				.Name = "RateCode"
 				.ColumnName = "RATE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Rate Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -272,7 +272,7 @@ Namespace MeetingInfo
 				.Name = "FirstName"
 				.ColumnName = "FIRST_NAME"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "First Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -288,7 +288,7 @@ Namespace MeetingInfo
 				.Name = "MiddleName"
 				.ColumnName = "MIDDLE_NAME"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Middle Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -304,7 +304,7 @@ Namespace MeetingInfo
 				.Name = "LastName"
 				.ColumnName = "LAST_NAME"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Last Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -313,7 +313,7 @@ Namespace MeetingInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public   
 				.MinLength = 0 
 				.MaxLength = 60  
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Proper 
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ProperCase 
 			 End With
 			 newSchema.Add(lastNameProp)	
 			Dim namePrefixProp As New StringValuePropertyInfo
@@ -321,7 +321,7 @@ Namespace MeetingInfo
 				.Name = "NamePrefix"
 				.ColumnName = "NAME_PREFIX"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Name Prefix"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -337,7 +337,7 @@ Namespace MeetingInfo
 				.Name = "NameSuffix"
 				.ColumnName = "NAME_SUFFIX"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Name Suffix"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -353,7 +353,7 @@ Namespace MeetingInfo
 				.Name = "Address1"
 				.ColumnName = "ADDRESS_1"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Address 1"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -369,7 +369,7 @@ Namespace MeetingInfo
 				.Name = "Address2"
 				.ColumnName = "ADDRESS_2"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Address 2"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -385,7 +385,7 @@ Namespace MeetingInfo
 				.Name = "City"
 				.ColumnName = "CITY"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "City"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -394,7 +394,7 @@ Namespace MeetingInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public   
 				.MinLength = 0 
 				.MaxLength = 40  
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Proper 
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ProperCase 
 			 End With
 			 newSchema.Add(cityProp)	
 			Dim stateProp As New StringValuePropertyInfo
@@ -402,7 +402,7 @@ Namespace MeetingInfo
 				.Name = "State"
 				.ColumnName = "STATE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "State"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -419,7 +419,7 @@ Namespace MeetingInfo
 				.Name = "PostalCode"
 				.ColumnName = "POSTAL_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Postal Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -437,7 +437,7 @@ Namespace MeetingInfo
 				.Name = "CountryCode"
 				.ColumnName = "COUNTRY_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Country Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -455,7 +455,7 @@ Namespace MeetingInfo
 				.Name = "BadgeSeq"
 				.ColumnName = "BADGE_SEQ"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Badge Seq"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -471,7 +471,7 @@ Namespace MeetingInfo
 				.Name = "Badgetypedescr"
 				.ColumnName = "BADGETYPEDESCR"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Badgetypedescr"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -487,7 +487,7 @@ Namespace MeetingInfo
 				.Name = "BadgeFirstName"
 				.ColumnName = "BADGE_FIRST_NAME"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Badge First Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -503,7 +503,7 @@ Namespace MeetingInfo
 				.Name = "BadgeLastName"
 				.ColumnName = "BADGE_LAST_NAME"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Badge Last Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -512,7 +512,7 @@ Namespace MeetingInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public   
 				.MinLength = 0 
 				.MaxLength = 60  
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Proper 
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ProperCase 
 			 End With
 			 newSchema.Add(badLNameProp)	
 			Dim badNickProp As New StringValuePropertyInfo
@@ -520,7 +520,7 @@ Namespace MeetingInfo
 				.Name = "BadgeNickname"
 				.ColumnName = "BADGE_NICKNAME"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Badge Nickname"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -536,7 +536,7 @@ Namespace MeetingInfo
 				.Name = "BadgeFullName"
 				.ColumnName = "BADGE_FULL_NAME"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Badge Full Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -552,7 +552,7 @@ Namespace MeetingInfo
 				.Name = "BadgeCompanyName"
 				.ColumnName = "BADGE_COMPANY_NAME"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Badge Company Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -561,7 +561,7 @@ Namespace MeetingInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public   
 				.MinLength = 0 
 				.MaxLength = 60  
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Proper 
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ProperCase 
 			 End With
 			 newSchema.Add(badCompProp)	
 			Dim badBoothProp As New StringValuePropertyInfo
@@ -569,7 +569,7 @@ Namespace MeetingInfo
 				.Name = "BadgeBoothNumber"
 				.ColumnName = "BADGE_BOOTH_NO"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Badge Booth Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -588,7 +588,7 @@ Namespace MeetingInfo
 				.Name = "BadgePaidFlag"
 				.ColumnName = "BADGE_PAID_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Badge Paid Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -602,7 +602,7 @@ Namespace MeetingInfo
 				.Name = "BadgeCity"
 				.ColumnName = "BADGE_CITY"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Badge City"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -611,7 +611,7 @@ Namespace MeetingInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public   
 				.MinLength = 0 
 				.MaxLength = 40  
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Proper 
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ProperCase 
 			 End With
 			 newSchema.Add(badCityProp)	
 			Dim badStateProp As New StringValuePropertyInfo
@@ -619,7 +619,7 @@ Namespace MeetingInfo
 				.Name = "BadgeState"
 				.ColumnName = "BADGE_STATE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Badge State"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -636,7 +636,7 @@ Namespace MeetingInfo
 				.Name = "BadgeCountryCode"
 				.ColumnName = "BADGE_COUNTRY_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Badge Country Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -653,7 +653,7 @@ Namespace MeetingInfo
 				.Name = "BadgePrimaryJobTitle"
 				.ColumnName = "BADGE_PRIMARY_JOB_TITLE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Badge Primary Job Title"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -671,7 +671,7 @@ Namespace MeetingInfo
 				.Name = "OrderNumber"
 				.ColumnName = "ORDER_NO"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Number"
 				.IsValueType = True
 				.KeyPosition = 4
@@ -690,7 +690,7 @@ Namespace MeetingInfo
 				.Name = "OrderLineNumber"
 				.ColumnName = "ORDER_LINE_NO"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Line Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -708,7 +708,7 @@ Namespace MeetingInfo
 				.Name = "OrderQuantity"
 				.ColumnName = "ORDER_QTY"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Quantity"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -726,7 +726,7 @@ Namespace MeetingInfo
 				.Name = "ProductId"
 				.ColumnName = "PRODUCT_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Product Id"
 				.IsValueType = True
 				' Key positions run ProductId 1, MasterCustomerId 2, SubCustomerId 3, OrderNumber
@@ -745,7 +745,7 @@ Namespace MeetingInfo
 				.Name = "PrimaryPhone"
 				.ColumnName = "PRIMARY_PHONE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Primary Phone"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -762,7 +762,7 @@ Namespace MeetingInfo
 				.Name = "PrimaryEmailAddress"
 				.ColumnName = "PRIMARY_EMAIL_ADDRESS"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Primary Email Address"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -780,7 +780,7 @@ Namespace MeetingInfo
 				.Name = "OrderDate"
 				.ColumnName = "ORDER_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -794,7 +794,7 @@ Namespace MeetingInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Master Customer Id"
 				.IsValueType = True
 				.KeyPosition = 2
@@ -818,7 +818,7 @@ Namespace MeetingInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub Customer Id"
 				.IsValueType = True
 				.KeyPosition = 3
@@ -837,7 +837,7 @@ Namespace MeetingInfo
 				.Name = "RecordType"
 				.ColumnName = "RECORD_TYPE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Record Type"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -853,7 +853,7 @@ Namespace MeetingInfo
 				.Name = "PrimaryEmployer"
 				.ColumnName = "PRIMARY_EMPLOYER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Primary Employer"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -869,7 +869,7 @@ Namespace MeetingInfo
 				.Name = "EmpMasterCustomerId"
 				.ColumnName = "EMP_MASTER_CUST_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Emp Master Customer Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -889,7 +889,7 @@ Namespace MeetingInfo
 				.Name = "EmpSubCustomerId"
 				.ColumnName = "EMP_SUB_CUST_ID"
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Common
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Emp Sub Customer Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False

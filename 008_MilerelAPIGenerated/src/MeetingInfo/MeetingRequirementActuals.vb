@@ -564,7 +564,7 @@ Public Class MeetingRequirementActuals
             .Relationship.MaxOccurs = 1
             .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
             ' The product is matched by equal ProductId values on both sides.
-            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.None))
+            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
         End With
         S.Add(P34)
 

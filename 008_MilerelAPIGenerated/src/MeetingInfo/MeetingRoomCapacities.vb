@@ -41,7 +41,7 @@ Namespace MeetingInfo
             ' A name given through a constructor is kept. Only an empty name is replaced by the
             ' default.
             If Me.Name.Length = 0 Then Me.Name = "MeetingRoomCapacities"
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.MTG
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.MeetingInfo
             _List = GetType(MeetingRoomCapacities)
             ' The collection and item types are resolved to their registered API implementations,
             ' so the concrete types may differ from MeetingRoomCapacities and MeetingRoomCapacity.
@@ -159,14 +159,14 @@ Namespace MeetingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Primitive
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             s.Add(AddedBy)
@@ -176,13 +176,13 @@ Namespace MeetingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Primitive
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             s.Add(AddedOn)
 
@@ -191,14 +191,14 @@ Namespace MeetingInfo
                 .Name = "Capacity"
                 .ColumnName = "CAPACITY"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Primitive
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Capacity"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 ' A new record starts at 0 capacity and may hold up to 99999.
@@ -211,13 +211,13 @@ Namespace MeetingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Primitive
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             s.Add(ChangedBy)
@@ -227,13 +227,13 @@ Namespace MeetingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Primitive
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             s.Add(ChangedOn)
 
@@ -242,13 +242,13 @@ Namespace MeetingInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Primitive
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 2000
             End With
             s.Add(Comments)
@@ -258,13 +258,13 @@ Namespace MeetingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Primitive
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' At 999999999999, the maximum exceeds Integer.MaxValue (2147483647), so this
                 ' property has to be a Long.
@@ -277,7 +277,7 @@ Namespace MeetingInfo
                 .Name = "FacilityMasterCustomer"
                 .ColumnName = "FACILITY_MAST_CUST"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Primitive
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Facility ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -291,7 +291,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The maximum length is read from the CUS CUSTOMER_ID_LENGTH application parameter
                 ' each time the schema is built. Changing that parameter changes validation
                 ' without a code change.
@@ -304,7 +304,7 @@ Namespace MeetingInfo
                 .Name = "FacilityRoomId"
                 .ColumnName = "FACILITY_ROOM_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Primitive
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Room Type"
                 .IsValueType = True
                 .IsRequired = True
@@ -313,7 +313,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
             End With
@@ -324,7 +324,7 @@ Namespace MeetingInfo
                 .Name = "FacilitySubCustomer"
                 .ColumnName = "FACILITY_SUB_CUST"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Primitive
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -333,7 +333,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' The sub ID is limited to 0 to 999.
                 .MaxValue = 999
@@ -355,7 +355,7 @@ Namespace MeetingInfo
                 .KeyPosition = 4
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The lookup offers only codes of type ROOM_CONFIGURATION in the MTG subsystem.
                 .Parameters.Add(New CodeParameter("Subsystem", "MTG", False))
                 .Parameters.Add(New CodeParameter("Type", "ROOM_CONFIGURATION", False))
@@ -369,7 +369,7 @@ Namespace MeetingInfo
                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Room Masters"
                 .IsValueType = False
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(MeetingRoomScheduleMasters)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
@@ -377,10 +377,10 @@ Namespace MeetingInfo
                 ' Each of the four key fields is paired with the same-named field on
                 ' MeetingRoomScheduleMasters. Child rows are therefore matched on the full
                 ' composite key, not on the facility alone.
-                .Relationship.Add(New RelationshipPair("FacilityMasterCustomer", "FacilityMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("FacilitySubCustomer", "FacilitySubCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("ConfigurationCode", "ConfigurationCode", True, TIMSS.Enumerations.ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("FacilityRoomId", "FacilityRoomID", True, TIMSS.Enumerations.ValuePropogationFlags.None))
+                .Relationship.Add(New RelationshipPair("FacilityMasterCustomer", "FacilityMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("FacilitySubCustomer", "FacilitySubCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("ConfigurationCode", "ConfigurationCode", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("FacilityRoomId", "FacilityRoomID", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
             End With
             s.Add(RoomMasters)
 

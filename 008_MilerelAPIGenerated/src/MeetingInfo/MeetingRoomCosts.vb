@@ -215,7 +215,7 @@ Namespace MeetingInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				.IsRequired = True
@@ -232,7 +232,7 @@ Namespace MeetingInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -247,7 +247,7 @@ Namespace MeetingInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -263,7 +263,7 @@ Namespace MeetingInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -278,7 +278,7 @@ Namespace MeetingInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -296,7 +296,7 @@ Namespace MeetingInfo
 				.Name = "Cost"
 				.ColumnName = "COST"
 				.Type = GetType(Decimal)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Cost"
 				.IsValueType = True
 				.IsRequired = True
@@ -317,7 +317,7 @@ Namespace MeetingInfo
 				.Name = "EffectiveBeginDate"
 				.ColumnName = "EFFECTIVE_BEGIN_DATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Valid from"
 				.IsValueType = True
 				.IsRequired = True
@@ -337,7 +337,7 @@ Namespace MeetingInfo
 				.Name = "EffectiveEndDate"
 				.ColumnName = "EFFECTIVE_END_DATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Valid thru"
 				.IsValueType = True
 				' Read-only on both insert and update, so the end date cannot be set through this
@@ -356,7 +356,7 @@ Namespace MeetingInfo
 				.Name = "FacilityMasterCustomer"
 				.ColumnName = "FACILITY_MAST_CUST"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Facility ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -380,7 +380,7 @@ Namespace MeetingInfo
 				.Name = "FacilityRoomId"
 				.ColumnName = "FACILITY_ROOM_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Room Type"
 				.IsValueType = True
 				.IsRequired = True
@@ -400,7 +400,7 @@ Namespace MeetingInfo
 				.Name = "FacilitySubCustomer"
 				.ColumnName = "FACILITY_SUB_CUST"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.DatabaseField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -423,7 +423,7 @@ Namespace MeetingInfo
 				.Name = "ConfigurationCode"
 				.ColumnName = "CONFIGURATION_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.CodeField
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Configuration"
 				.IsValueType = True
 				.IsRequired = True
@@ -446,7 +446,7 @@ Namespace MeetingInfo
 				.Name = "CurrencyCode"
 				.ColumnName = "CURRENCY_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.CodeField
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Currency"
 				.IsValueType = True
 				.IsRequired = True

@@ -64,7 +64,7 @@ Public Class MeetingRoomScheduleDetails
         If Name.Length = 0 Then
             Name = "MeetingRoomScheduleDetails"
         End If
-        MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.MeetingRooms ' ie: Meeting, Renewals, Membership, etc...
+        MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.MeetingInfo ' ie: Meeting, Renewals, Membership, etc...
         _List = GetType(MeetingRoomScheduleDetails)
         ' _List and _Item hold the declared types, and the matching API types are resolved through
         ' App.GetAPITypeForInterface. Instances come from the resolved types, not necessarily from
@@ -240,14 +240,14 @@ Public Class MeetingRoomScheduleDetails
              .Name = "AddedBy" _
             ,.ColumnName = "ADDOPER" _
             ,.Type = GetType(String) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "Added by" _
             ,.IsValueType = True _
             ,.IsRequired = True _
             ,.IsNumberGeneratedUpfront = False _
             ,.Unicode = False _
             ,.TypeRef = "USER_ID" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
             ,.MaxLength = 20 _
         }
         _Schema.Add(_MeetingRoomScheduleDetailAddedBy)
@@ -255,13 +255,13 @@ Public Class MeetingRoomScheduleDetails
              .Name = "AddedOn" _
             ,.ColumnName = "ADDDATE" _
             ,.Type = GetType(DateTime) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "Added on" _
             ,.IsValueType = True _
             ,.IsNumberGeneratedUpfront = False _
             ,.Unicode = False _
             ,.TypeRef = "datetime" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
         }
         _Schema.Add(_MeetingRoomScheduleDetailAddedOn)
         ' This field is required, defaults to 0 and allows 0 to 999; SetupTime uses the same
@@ -270,14 +270,14 @@ Public Class MeetingRoomScheduleDetails
              .Name = "BreakdownTime" _
             ,.ColumnName = "BREAKDOWN_TIME" _
             ,.Type = GetType(Integer) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "Breakdown Time" _
             ,.IsValueType = True _
             ,.IsRequired = True _
             ,.IsNumberGeneratedUpfront = False _
             ,.Unicode = False _
             ,.TypeRef = "numeric" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
             ,.DefaultValue = 0 _
             ,.MinValue = 0 _
             ,.MaxValue = 999 _
@@ -287,13 +287,13 @@ Public Class MeetingRoomScheduleDetails
              .Name = "ChangedBy" _
             ,.ColumnName = "MODOPER" _
             ,.Type = GetType(String) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "Modified by" _
             ,.IsValueType = True _
             ,.IsNumberGeneratedUpfront = False _
             ,.Unicode = False _
             ,.TypeRef = "USER_ID" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
             ,.MaxLength = 20 _
         }
         _Schema.Add(_MeetingRoomScheduleDetailChangedBy)
@@ -301,13 +301,13 @@ Public Class MeetingRoomScheduleDetails
              .Name = "ChangedOn" _
             ,.ColumnName = "MODDATE" _
             ,.Type = GetType(DateTime) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "Modified on" _
             ,.IsValueType = True _
             ,.IsNumberGeneratedUpfront = False _
             ,.Unicode = False _
             ,.TypeRef = "datetime" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
         }
         _Schema.Add(_MeetingRoomScheduleDetailChangedOn)
         ' Comments may be empty and holds up to 255 characters; Description uses the same rule
@@ -316,13 +316,13 @@ Public Class MeetingRoomScheduleDetails
              .Name = "Comments" _
             ,.ColumnName = "COMMENTS" _
             ,.Type = GetType(String) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "Comments" _
             ,.IsValueType = True _
             ,.IsNumberGeneratedUpfront = False _
             ,.Unicode = False _
             ,.TypeRef = "COMMENTS_MEDIUM" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
             ,.MinLength = 0 _
             ,.MaxLength = 255 _
         }
@@ -333,13 +333,13 @@ Public Class MeetingRoomScheduleDetails
              .Name = "ConcurrencyId" _
             ,.ColumnName = "CONCURRENCY_ID" _
             ,.Type = GetType(Long) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "Concurrency ID" _
             ,.IsValueType = True _
             ,.IsNumberGeneratedUpfront = False _
             ,.Unicode = False _
             ,.TypeRef = "CONCURRENCY_ID" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
             ,.MinValue = 0 _
             ,.MaxValue = 999999999999 _
         }
@@ -350,14 +350,14 @@ Public Class MeetingRoomScheduleDetails
              .Name = "Cost" _
             ,.ColumnName = "COST" _
             ,.Type = GetType(Decimal) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "Cost" _
             ,.IsValueType = True _
             ,.IsRequired = True _
             ,.IsNumberGeneratedUpfront = False _
             ,.Unicode = False _
             ,.TypeRef = "PRICE" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
             ,.DefaultValue = 0 _
             ,.MinValue = 0D _
             ,.MaxValue = 9999999999.99D _
@@ -367,13 +367,13 @@ Public Class MeetingRoomScheduleDetails
              .Name = "Description" _
             ,.ColumnName = "DESCRIPTION" _
             ,.Type = GetType(String) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "Description" _
             ,.IsValueType = True _
             ,.IsNumberGeneratedUpfront = False _
             ,.Unicode = False _
             ,.TypeRef = "COMMENTS_SHORT" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
             ,.MinLength = 0 _
             ,.MaxLength = 100 _
         }
@@ -384,28 +384,28 @@ Public Class MeetingRoomScheduleDetails
              .Name = "EndDate" _
             ,.ColumnName = "END_DATE" _
             ,.Type = GetType(DateTime) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "End Date" _
             ,.IsValueType = True _
             ,.IsRequired = True _
             ,.IsNumberGeneratedUpfront = False _
             ,.Unicode = False _
             ,.TypeRef = "datetime" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
         }
         _Schema.Add(_MeetingRoomScheduleDetailEndDate)
         Dim _MeetingRoomScheduleDetailFacilityMasterCustomer As New StringValuePropertyInfo With { _
              .Name = "FacilityMasterCustomer" _
             ,.ColumnName = "FACILITY_MAST_CUST" _
             ,.Type = GetType(String) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "Facility ID" _
             ,.IsValueType = True _
             ,.IsRequired = True _
             ,.IsNumberGeneratedUpfront = False _
             ,.Unicode = False _
             ,.TypeRef = "CUSTOMER_ID" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
             ,.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue) _
         }
         ' The facility, sub ID and detail ID can be given when a row is inserted but are read-only
@@ -418,14 +418,14 @@ Public Class MeetingRoomScheduleDetails
              .Name = "FacilitySubCustomer" _
             ,.ColumnName = "FACILITY_SUB_CUST" _
             ,.Type = GetType(Integer) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "Sub ID" _
             ,.IsValueType = True _
             ,.IsRequired = True _
             ,.IsNumberGeneratedUpfront = False _
             ,.Unicode = False _
             ,.TypeRef = "SUB_SEQUENCE" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
             ,.MinValue = -999 _
             ,.MaxValue = 999 _
         }
@@ -437,7 +437,7 @@ Public Class MeetingRoomScheduleDetails
              .Name = "MeetingRoomScheduleDetailId" _
             ,.ColumnName = "MTG_ROOM_SCHEDULE_DETAIL_ID" _
             ,.Type = GetType(Long) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "Meeting Room Schedule Detail" _
             ,.IsAutoNumbered = True _
             ,.IsValueType = True _
@@ -446,7 +446,7 @@ Public Class MeetingRoomScheduleDetails
             ,.IsNumberGeneratedUpfront = True _
             ,.Unicode = False _
             ,.TypeRef = "numeric" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
         }
         _MeetingRoomScheduleDetailMeetingRoomScheduleDetailId.IsReadOnly.OnUpdate = True
         _Schema.Add(_MeetingRoomScheduleDetailMeetingRoomScheduleDetailId)
@@ -455,13 +455,13 @@ Public Class MeetingRoomScheduleDetails
              .Name = "ParentProductID" _
             ,.ColumnName = "PARENT_PRODUCT_ID" _
             ,.Type = GetType(Long) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "Parent Product ID" _
             ,.IsValueType = True _
             ,.IsNumberGeneratedUpfront = False _
             ,.Unicode = False _
             ,.TypeRef = "NUMERIC_ID" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
         }
         _Schema.Add(_MeetingRoomScheduleDetailParentProductID)
         ' This field is required, ranges from 0 to 999999999999, and is the join key for the
@@ -470,14 +470,14 @@ Public Class MeetingRoomScheduleDetails
              .Name = "ProductId" _
             ,.ColumnName = "PRODUCT_ID" _
             ,.Type = GetType(Long) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "Product ID" _
             ,.IsValueType = True _
             ,.IsRequired = True _
             ,.IsNumberGeneratedUpfront = False _
             ,.Unicode = False _
             ,.TypeRef = "NUMERIC_ID" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
             ,.MinValue = 0 _
             ,.MaxValue = 999999999999 _
         }
@@ -486,14 +486,14 @@ Public Class MeetingRoomScheduleDetails
              .Name = "SetupTime" _
             ,.ColumnName = "SETUP_TIME" _
             ,.Type = GetType(Integer) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "Setup Time" _
             ,.IsValueType = True _
             ,.IsRequired = True _
             ,.IsNumberGeneratedUpfront = False _
             ,.Unicode = False _
             ,.TypeRef = "numeric" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
             ,.DefaultValue = 0 _
             ,.MinValue = 0 _
             ,.MaxValue = 999 _
@@ -503,14 +503,14 @@ Public Class MeetingRoomScheduleDetails
              .Name = "StartDate" _
             ,.ColumnName = "START_DATE" _
             ,.Type = GetType(DateTime) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.ValueProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value _
             ,.Caption = "Begin Date" _
             ,.IsValueType = True _
             ,.IsRequired = True _
             ,.IsNumberGeneratedUpfront = False _
             ,.Unicode = False _
             ,.TypeRef = "datetime" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
         }
         _Schema.Add(_MeetingRoomScheduleDetailStartDate)
         Dim _MeetingRoomScheduleDetailConfigurationCode As New CodePropertyInfo With { _
@@ -519,13 +519,13 @@ Public Class MeetingRoomScheduleDetails
             ,.Name = "ConfigurationCode" _
             ,.ColumnName = "CONFIGURATION_CODE" _
             ,.Type = GetType(String) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.CodeProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Code _
             ,.Caption = "Configuration" _
             ,.IsValueType = True _
             ,.IsRequired = True _
             ,.Unicode = False _
             ,.TypeRef = "CODE_CODE" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
         }
         ' The configuration lookup is keyed by facility, room and sub ID, so
         ' FacilityMasterCustomer, FacilityRoomId and FacilitySubCustomer need values before a
@@ -541,13 +541,13 @@ Public Class MeetingRoomScheduleDetails
             ,.Name = "FacilityRoomId" _
             ,.ColumnName = "FACILITY_ROOM_ID" _
             ,.Type = GetType(String) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.CodeProperty _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Code _
             ,.Caption = "Room Type" _
             ,.IsValueType = True _
             ,.IsRequired = True _
             ,.Unicode = False _
             ,.TypeRef = "CODE_CODE" _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
         }
         ' The room lookup is keyed by facility master and sub ID. The dependency chain is
         ' facility, then room, then configuration.
@@ -557,10 +557,10 @@ Public Class MeetingRoomScheduleDetails
         Dim _MeetingRoomScheduleDetailProductInfo As New ListPropertyInfo With { _
              .Name = "ProductInfo" _
             ,.Type = GetType(Global.Milerel.API.Generated.ProductInfo.Product) _
-            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Relationship _
+            ,.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.List _
             ,.Caption = "Product Info" _
             ,.IsValueType = False _
-            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWriteEditable _
+            ,.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public _
         }
         _MeetingRoomScheduleDetailProductInfo.Relationship.TargetCollectionInterface = GetType(Global.Milerel.API.Generated.ProductInfo.Products)
         ' A detail links to at most one product (0 or 1). The match is made on ProductId in both
@@ -568,7 +568,7 @@ Public Class MeetingRoomScheduleDetails
         _MeetingRoomScheduleDetailProductInfo.Relationship.MinOccurs = 0
         _MeetingRoomScheduleDetailProductInfo.Relationship.MaxOccurs = 1
         _MeetingRoomScheduleDetailProductInfo.Relationship.RelationshipType = Global.TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
-        _MeetingRoomScheduleDetailProductInfo.Relationship.Add(New RelationshipPair("ProductId","ProductId",True, Global.TIMSS.Enumerations.ValuePropogationFlags.None))
+        _MeetingRoomScheduleDetailProductInfo.Relationship.Add(New RelationshipPair("ProductId","ProductId",True, Global.TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
         _Schema.Add(_MeetingRoomScheduleDetailProductInfo)
 
         ' The schema is registered only after every property has been added. The name and caption

@@ -282,7 +282,7 @@ Namespace MeetingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' Added-by is required, while changed-by below is not. The limit of 20 characters
@@ -301,7 +301,7 @@ Namespace MeetingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -316,7 +316,7 @@ Namespace MeetingInfo
                 .Name = "BillMasterCustomerId"
                 .ColumnName = "BILL_MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -335,7 +335,7 @@ Namespace MeetingInfo
                 .Name = "BillSubCustomerId"
                 .ColumnName = "BILL_SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub Customer"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -353,7 +353,7 @@ Namespace MeetingInfo
                 .Name = "BreakdownTime"
                 .ColumnName = "BREAKDOWN_TIME"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Breakdown Time"
                 .IsValueType = True
                 .IsRequired = True
@@ -374,7 +374,7 @@ Namespace MeetingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -390,7 +390,7 @@ Namespace MeetingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -405,7 +405,7 @@ Namespace MeetingInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -422,7 +422,7 @@ Namespace MeetingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -440,7 +440,7 @@ Namespace MeetingInfo
                 .Name = "ContactEmail"
                 .ColumnName = "CONTACT_EMAIL"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Contact Email"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -457,7 +457,7 @@ Namespace MeetingInfo
                 .Name = "ContactPhone"
                 .ColumnName = "CONTACT_PHONE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Phone"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -474,7 +474,7 @@ Namespace MeetingInfo
                 .Name = "Description"
                 .ColumnName = "DESCRIPTION"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -491,7 +491,7 @@ Namespace MeetingInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -507,7 +507,7 @@ Namespace MeetingInfo
                 .Name = "ExpectedAttendance"
                 .ColumnName = "EXPECTED_ATTENDANCE"
                 .Type = GetType(System.Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Expected Attendance"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -527,7 +527,7 @@ Namespace MeetingInfo
                 .Name = "FacilityMasterCustomer"
                 .ColumnName = "FACILITY_MAST_CUST"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Facility ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -548,7 +548,7 @@ Namespace MeetingInfo
                 .Name = "FacilitySubCustomer"
                 .ColumnName = "FACILITY_SUB_CUST"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -567,7 +567,7 @@ Namespace MeetingInfo
                 .Name = "MeetingRoomScheduleMasterId"
                 .ColumnName = "MTG_ROOM_SCHEDULE_MASTER_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Meeting Room Schedule Master"
                 ' Key column of the table. It is auto-numbered, with the number generated upfront,
                 ' required, and fixed after insert.
@@ -590,7 +590,7 @@ Namespace MeetingInfo
                 .Name = "MeetingScheduleParameterId"
                 .ColumnName = "MTG_SCHEDULE_PARAMETER_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Meeting Schedule"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -609,7 +609,7 @@ Namespace MeetingInfo
                 .Name = "MultiDayEventFlag"
                 .ColumnName = "MULTI_DAY_EVENT_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Multi-Day Event"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -626,7 +626,7 @@ Namespace MeetingInfo
                 .Name = "OrderLineNumber"
                 .ColumnName = "ORDER_LINE_NO"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Line"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -644,7 +644,7 @@ Namespace MeetingInfo
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -660,7 +660,7 @@ Namespace MeetingInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -675,7 +675,7 @@ Namespace MeetingInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "OrganizationUnitId"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -690,7 +690,7 @@ Namespace MeetingInfo
                 .Name = "PrimaryContact"
                 .ColumnName = "PRIMARY_CONTACT"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Contact"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -707,7 +707,7 @@ Namespace MeetingInfo
                 .Name = "PrimaryContactCustomerID"
                 .ColumnName = "PRIMARY_CONTACT_MAST_CUST_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Contact Customer ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -723,7 +723,7 @@ Namespace MeetingInfo
                 .Name = "PrimaryContactSubCustomer"
                 .ColumnName = "PRIMARY_CONTACT_SUB_CUST_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary Contact Sub Customer"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -739,7 +739,7 @@ Namespace MeetingInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -759,7 +759,7 @@ Namespace MeetingInfo
                 .Name = "RequirementsText"
                 .ColumnName = "REQUIREMENTS_TEXT"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Requirements"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -776,7 +776,7 @@ Namespace MeetingInfo
                 .Name = "ReservationId"
                 .ColumnName = "RESERVATION_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Reservation Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -793,7 +793,7 @@ Namespace MeetingInfo
                 .Name = "ScheduleSourceCode"
                 .ColumnName = "SCHEDULE_SOURCE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Schedule Source"
                 .IsValueType = True
                 .IsRequired = True
@@ -814,7 +814,7 @@ Namespace MeetingInfo
                 .Name = "SetupTime"
                 .ColumnName = "SETUP_TIME"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Setup Time"
                 .IsValueType = True
                 .IsRequired = True
@@ -833,7 +833,7 @@ Namespace MeetingInfo
                 .Name = "ShipMasterCustomerId"
                 .ColumnName = "SHIP_MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Ship Master Custome rId"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -849,7 +849,7 @@ Namespace MeetingInfo
                 .Name = "ShipSubCustomerId"
                 .ColumnName = "SHIP_SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Ship Sub Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -865,7 +865,7 @@ Namespace MeetingInfo
                 .Name = "StartDate"
                 .ColumnName = "START_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -960,14 +960,14 @@ Namespace MeetingInfo
                 ' At most one capacity row. It is matched on the facility, the room and the
                 ' configuration code together.
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ParentChild
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 
-                .Relationship.Add(New RelationshipPair("FacilityMasterCustomer", "FacilityMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("FacilitySubCustomer", "FacilitySubCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.None))
+                .Relationship.Add(New RelationshipPair("FacilityMasterCustomer", "FacilityMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("FacilitySubCustomer", "FacilitySubCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
                 ' The target property on the capacity type is spelled FacilityRoomId. The source
                 ' here is FacilityRoomID. Each must match its own type.
-                .Relationship.Add(New RelationshipPair("FacilityRoomID", "FacilityRoomId", True, TIMSS.Enumerations.ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("ConfigurationCode", "ConfigurationCode", True, TIMSS.Enumerations.ValuePropogationFlags.None))
+                .Relationship.Add(New RelationshipPair("FacilityRoomID", "FacilityRoomId", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("ConfigurationCode", "ConfigurationCode", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
 
             End With
             oSchema.Add(oCapacityInfo)
@@ -985,11 +985,11 @@ Namespace MeetingInfo
                 ' MaxOccurs is 0 here against 1 for CapacityInfo. The pairs leave out
                 ' ConfigurationCode, so rows are matched on the facility and room alone.
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ParentChild
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 
-                .Relationship.Add(New RelationshipPair("FacilityMasterCustomer", "FacilityMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("FacilitySubCustomer", "FacilitySubCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("FacilityRoomID", "FacilityRoomId", True, TIMSS.Enumerations.ValuePropogationFlags.None))
+                .Relationship.Add(New RelationshipPair("FacilityMasterCustomer", "FacilityMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("FacilitySubCustomer", "FacilitySubCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("FacilityRoomID", "FacilityRoomId", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
 
             End With
             oSchema.Add(oCapacityList)
@@ -1009,19 +1009,19 @@ Namespace MeetingInfo
                 ' pairs carry Create and Expand, so their values are passed to detail rows when
                 ' those rows are created or expanded. StartDate and EndDate are marked False with
                 ' no propagation, so they are not carried over the same way.
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Autofill
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
 
                 ' The flags are combined with + rather than Or. This gives the same value only
                 ' while Create and Expand share no bits. Adding a flag that is already in the sum
                 ' would produce a different value.
-                .Relationship.Add(New RelationshipPair("FacilityMasterCustomer", "FacilityMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.Create + TIMSS.Enumerations.ValuePropogationFlags.Expand))
-                .Relationship.Add(New RelationshipPair("FacilitySubCustomer", "FacilitySubCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.Create + TIMSS.Enumerations.ValuePropogationFlags.Expand))
-                .Relationship.Add(New RelationshipPair("FacilityRoomID", "FacilityRoomId", True, TIMSS.Enumerations.ValuePropogationFlags.Create + TIMSS.Enumerations.ValuePropogationFlags.Expand))
+                .Relationship.Add(New RelationshipPair("FacilityMasterCustomer", "FacilityMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.Copy + TIMSS.Enumerations.ValuePropogationFlags.ObjectToObject))
+                .Relationship.Add(New RelationshipPair("FacilitySubCustomer", "FacilitySubCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.Copy + TIMSS.Enumerations.ValuePropogationFlags.ObjectToObject))
+                .Relationship.Add(New RelationshipPair("FacilityRoomID", "FacilityRoomId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy + TIMSS.Enumerations.ValuePropogationFlags.ObjectToObject))
                 ' On the detail rows the product id lands in ParentProductID, not ProductId.
                 ' Renaming either side breaks this pairing.
-                .Relationship.Add(New RelationshipPair("ProductId", "ParentProductID", True, TIMSS.Enumerations.ValuePropogationFlags.Create + TIMSS.Enumerations.ValuePropogationFlags.Expand))
-                .Relationship.Add(New RelationshipPair("StartDate", "StartDate", False, TIMSS.Enumerations.ValuePropogationFlags.None))
-                .Relationship.Add(New RelationshipPair("EndDate", "EndDate", False, TIMSS.Enumerations.ValuePropogationFlags.None))
+                .Relationship.Add(New RelationshipPair("ProductId", "ParentProductID", True, TIMSS.Enumerations.ValuePropogationFlags.Copy + TIMSS.Enumerations.ValuePropogationFlags.ObjectToObject))
+                .Relationship.Add(New RelationshipPair("StartDate", "StartDate", False, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
+                .Relationship.Add(New RelationshipPair("EndDate", "EndDate", False, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
 
             End With
             oSchema.Add(oFacilityScheduleDetails)
@@ -1037,9 +1037,9 @@ Namespace MeetingInfo
                 .Relationship.TargetCollectionInterface = GetType(MeetingInfo.MeetingProducts)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ParentChild
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.None))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
 
             End With
             oSchema.Add(oMeetingProduct)
@@ -1055,9 +1055,9 @@ Namespace MeetingInfo
                 .Relationship.TargetCollectionInterface = GetType(ProductInfo.Products)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ParentChild
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.None))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
 
             End With
             oSchema.Add(oProductInfo)
@@ -1073,14 +1073,14 @@ Namespace MeetingInfo
                 .Relationship.TargetCollectionInterface = GetType(MeetingInfo.MeetingFacilityRooms)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ParentChild
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 
                 ' Only the master-customer pair is marked True here. The sub-customer and room
                 ' pairs are False, unlike the other relationships that use the same facility
                 ' fields.
-                .Relationship.Add(New RelationshipPair("FacilityMasterCustomer", "FacilityMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.Create + TIMSS.Enumerations.ValuePropogationFlags.Expand))
-                .Relationship.Add(New RelationshipPair("FacilitySubCustomer", "FacilitySubCustomer", False, TIMSS.Enumerations.ValuePropogationFlags.Create + TIMSS.Enumerations.ValuePropogationFlags.Expand))
-                .Relationship.Add(New RelationshipPair("FacilityRoomID", "FacilityRoomId", False, TIMSS.Enumerations.ValuePropogationFlags.Create + TIMSS.Enumerations.ValuePropogationFlags.Expand))
+                .Relationship.Add(New RelationshipPair("FacilityMasterCustomer", "FacilityMasterCustomer", True, TIMSS.Enumerations.ValuePropogationFlags.Copy + TIMSS.Enumerations.ValuePropogationFlags.ObjectToObject))
+                .Relationship.Add(New RelationshipPair("FacilitySubCustomer", "FacilitySubCustomer", False, TIMSS.Enumerations.ValuePropogationFlags.Copy + TIMSS.Enumerations.ValuePropogationFlags.ObjectToObject))
+                .Relationship.Add(New RelationshipPair("FacilityRoomID", "FacilityRoomId", False, TIMSS.Enumerations.ValuePropogationFlags.Copy + TIMSS.Enumerations.ValuePropogationFlags.ObjectToObject))
 
             End With
             oSchema.Add(oRoom)

@@ -60,7 +60,7 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             Me.Name = "MeetingRoomScheduleSearchViewList"
         End If
 
-        MilerelNamespace = NamespaceEnum.Meeting
+        MilerelNamespace = NamespaceEnum.MeetingInfo
         _List = GetType(MeetingRoomScheduleSearchViewList)
         ' The concrete list and item types are resolved at run time. _ListType and _ItemType can
         ' therefore differ from the declared _List and _Item.
@@ -109,13 +109,13 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "CustomerLastFirstName"
             CustomerLastFirstName.ColumnName = "CUSTOMER_LAST_FIRST_NAME"
             CustomerLastFirstName.Type = GetType(String)
-            CustomerLastFirstName.PropertyType = PropertyTypeEnum.Normal
+            CustomerLastFirstName.PropertyType = PropertyTypeEnum.Value
             CustomerLastFirstName.Caption = "Customer Name"
             CustomerLastFirstName.IsValueType = True
             CustomerLastFirstName.IsNumberGeneratedUpfront = False
             CustomerLastFirstName.Unicode = False
             CustomerLastFirstName.TypeRef = "varchar"
-            CustomerLastFirstName.AccessModifier = AccessModifiers.AccessPublic
+            CustomerLastFirstName.AccessModifier = AccessModifiers.Public
             CustomerLastFirstName.MinLength = 0
             ' 8000 is the largest length a non-max varchar column can declare. This matches
             ' Unicode = False and TypeRef "varchar".
@@ -128,13 +128,13 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "CustomerName"
             CustomerName.ColumnName = "CUSTOMER_NAME"
             CustomerName.Type = GetType(String)
-            CustomerName.PropertyType = PropertyTypeEnum.Normal
+            CustomerName.PropertyType = PropertyTypeEnum.Value
             CustomerName.Caption = "Customer Name"
             CustomerName.IsValueType = True
             CustomerName.IsNumberGeneratedUpfront = False
             CustomerName.Unicode = False
             CustomerName.TypeRef = "varchar"
-            CustomerName.AccessModifier = AccessModifiers.AccessPublic
+            CustomerName.AccessModifier = AccessModifiers.Public
             CustomerName.MinLength = 0
             CustomerName.MaxLength = 8000
         End With
@@ -148,13 +148,13 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "EndDatetime"
             EndDatetime.ColumnName = "END_DATETIME"
             EndDatetime.Type = GetType(DateTime)
-            EndDatetime.PropertyType = PropertyTypeEnum.Normal
+            EndDatetime.PropertyType = PropertyTypeEnum.Value
             EndDatetime.Caption = "Reservation End Date"
             EndDatetime.IsValueType = True
             EndDatetime.IsNumberGeneratedUpfront = False
             EndDatetime.Unicode = False
             EndDatetime.TypeRef = "datetime"
-            EndDatetime.AccessModifier = AccessModifiers.AccessPublic
+            EndDatetime.AccessModifier = AccessModifiers.Public
         End With
         Schema.Add(EndDatetime)
 
@@ -163,13 +163,13 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "FacilityLastFirstName"
             FacilityLastFirstName.ColumnName = "FACILITY_LAST_FIRST_NAME"
             FacilityLastFirstName.Type = GetType(String)
-            FacilityLastFirstName.PropertyType = PropertyTypeEnum.Normal
+            FacilityLastFirstName.PropertyType = PropertyTypeEnum.Value
             FacilityLastFirstName.Caption = "Facility Name"
             FacilityLastFirstName.IsValueType = True
             FacilityLastFirstName.IsNumberGeneratedUpfront = False
             FacilityLastFirstName.Unicode = False
             FacilityLastFirstName.TypeRef = "varchar"
-            FacilityLastFirstName.AccessModifier = AccessModifiers.AccessPublic
+            FacilityLastFirstName.AccessModifier = AccessModifiers.Public
             FacilityLastFirstName.MinLength = 0
             FacilityLastFirstName.MaxLength = 8000
         End With
@@ -180,14 +180,14 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "FacilityMasterCustomer"
             FacilityMasterCustomer.ColumnName = "FACILITY_MAST_CUST"
             FacilityMasterCustomer.Type = GetType(String)
-            FacilityMasterCustomer.PropertyType = PropertyTypeEnum.Normal
+            FacilityMasterCustomer.PropertyType = PropertyTypeEnum.Value
             FacilityMasterCustomer.Caption = "Facility Master Customer"
             FacilityMasterCustomer.IsValueType = True
             FacilityMasterCustomer.IsRequired = True
             FacilityMasterCustomer.IsNumberGeneratedUpfront = False
             FacilityMasterCustomer.Unicode = False
             FacilityMasterCustomer.TypeRef = "CUSTOMER_ID"
-            FacilityMasterCustomer.AccessModifier = AccessModifiers.AccessPublic
+            FacilityMasterCustomer.AccessModifier = AccessModifiers.Public
             FacilityMasterCustomer.MinLength = 0
             ' The customer ID length is read from the CUS application parameter CUSTOMER_ID_LENGTH
             ' each time the schema is built, so the limit follows configuration instead of a fixed
@@ -202,13 +202,13 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "FacilityName"
             FacilityName.ColumnName = "FACILITY_NAME"
             FacilityName.Type = GetType(String)
-            FacilityName.PropertyType = PropertyTypeEnum.Normal
+            FacilityName.PropertyType = PropertyTypeEnum.Value
             FacilityName.Caption = "Facility Name"
             FacilityName.IsValueType = True
             FacilityName.IsNumberGeneratedUpfront = False
             FacilityName.Unicode = False
             FacilityName.TypeRef = "varchar"
-            FacilityName.AccessModifier = AccessModifiers.AccessPublic
+            FacilityName.AccessModifier = AccessModifiers.Public
             FacilityName.MinLength = 0
             FacilityName.MaxLength = 8000
         End With
@@ -219,14 +219,14 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "FacilityRoomId"
             FacilityRoomId.ColumnName = "FACILITY_ROOM_ID"
             FacilityRoomId.Type = GetType(String)
-            FacilityRoomId.PropertyType = PropertyTypeEnum.Normal
+            FacilityRoomId.PropertyType = PropertyTypeEnum.Value
             FacilityRoomId.Caption = "Facility Room Id"
             FacilityRoomId.IsValueType = True
             FacilityRoomId.IsRequired = True
             FacilityRoomId.IsNumberGeneratedUpfront = False
             FacilityRoomId.Unicode = False
             FacilityRoomId.TypeRef = "CODE_CODE"
-            FacilityRoomId.AccessModifier = AccessModifiers.AccessPublic
+            FacilityRoomId.AccessModifier = AccessModifiers.Public
             FacilityRoomId.MinLength = 0
             ' Room IDs follow the CODE_CODE type with at most 24 characters.
             FacilityRoomId.MaxLength = 24
@@ -238,14 +238,14 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "FacilitySubCustomer"
             FacilitySubCustomer.ColumnName = "FACILITY_SUB_CUST"
             FacilitySubCustomer.Type = GetType(Integer)
-            FacilitySubCustomer.PropertyType = PropertyTypeEnum.Normal
+            FacilitySubCustomer.PropertyType = PropertyTypeEnum.Value
             FacilitySubCustomer.Caption = "Facility Sub Customer"
             FacilitySubCustomer.IsValueType = True
             FacilitySubCustomer.IsRequired = True
             FacilitySubCustomer.IsNumberGeneratedUpfront = False
             FacilitySubCustomer.Unicode = False
             FacilitySubCustomer.TypeRef = "SUB_SEQUENCE"
-            FacilitySubCustomer.AccessModifier = AccessModifiers.AccessPublic
+            FacilitySubCustomer.AccessModifier = AccessModifiers.Public
             FacilitySubCustomer.minValue = -999
             ' Sub-customer values are limited to three digits either way, -999 through 999.
             ' ShipSubCustomerId uses the same SUB_SEQUENCE range.
@@ -258,14 +258,14 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "MeetingRoomScheduleMasterId"
             MeetingRoomScheduleMasterId.ColumnName = "MTG_ROOM_SCHEDULE_MASTER_ID"
             MeetingRoomScheduleMasterId.Type = GetType(Long)
-            MeetingRoomScheduleMasterId.PropertyType = PropertyTypeEnum.Normal
+            MeetingRoomScheduleMasterId.PropertyType = PropertyTypeEnum.Value
             MeetingRoomScheduleMasterId.Caption = "Meeting Room Schedule Master Id"
             MeetingRoomScheduleMasterId.IsValueType = True
             MeetingRoomScheduleMasterId.IsRequired = True
             MeetingRoomScheduleMasterId.IsNumberGeneratedUpfront = False
             MeetingRoomScheduleMasterId.Unicode = False
             MeetingRoomScheduleMasterId.TypeRef = "NUMERIC_ID"
-            MeetingRoomScheduleMasterId.AccessModifier = AccessModifiers.AccessPublic
+            MeetingRoomScheduleMasterId.AccessModifier = AccessModifiers.Public
             MeetingRoomScheduleMasterId.minValue = -999999999999L
             ' NUMERIC_ID allows up to twelve digits either way, ±999999999999. The L suffix keeps
             ' the literals Long.
@@ -278,13 +278,13 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "OrderLineNumber"
             OrderLineNumber.ColumnName = "ORDER_LINE_NO"
             OrderLineNumber.Type = GetType(Decimal)
-            OrderLineNumber.PropertyType = PropertyTypeEnum.Normal
+            OrderLineNumber.PropertyType = PropertyTypeEnum.Value
             OrderLineNumber.Caption = "Order Line Number"
             OrderLineNumber.IsValueType = True
             OrderLineNumber.IsNumberGeneratedUpfront = False
             OrderLineNumber.Unicode = False
             OrderLineNumber.TypeRef = "numeric"
-            OrderLineNumber.AccessModifier = AccessModifiers.AccessPublic
+            OrderLineNumber.AccessModifier = AccessModifiers.Public
             OrderLineNumber.minValue = -999D
             ' The order line number is a Decimal limited to -999 through 999. A value like 1000 is
             ' outside the declared range.
@@ -297,13 +297,13 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "OrderNumber"
             OrderNumber.ColumnName = "ORDER_NO"
             OrderNumber.Type = GetType(String)
-            OrderNumber.PropertyType = PropertyTypeEnum.Normal
+            OrderNumber.PropertyType = PropertyTypeEnum.Value
             OrderNumber.Caption = "Order Number"
             OrderNumber.IsValueType = True
             OrderNumber.IsNumberGeneratedUpfront = False
             OrderNumber.Unicode = False
             OrderNumber.TypeRef = "ORDER_NO"
-            OrderNumber.AccessModifier = AccessModifiers.AccessPublic
+            OrderNumber.AccessModifier = AccessModifiers.Public
             OrderNumber.MinLength = 0
             ' Order numbers are at most 10 characters.
             OrderNumber.MaxLength = 10
@@ -315,13 +315,13 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "PrimaryContact"
             PrimaryContact.ColumnName = "PRIMARY_CONTACT"
             PrimaryContact.Type = GetType(String)
-            PrimaryContact.PropertyType = PropertyTypeEnum.Normal
+            PrimaryContact.PropertyType = PropertyTypeEnum.Value
             PrimaryContact.Caption = "Primary Contact"
             PrimaryContact.IsValueType = True
             PrimaryContact.IsNumberGeneratedUpfront = False
             PrimaryContact.Unicode = False
             PrimaryContact.TypeRef = "MEDIUM_DESCRIPTION"
-            PrimaryContact.AccessModifier = AccessModifiers.AccessPublic
+            PrimaryContact.AccessModifier = AccessModifiers.Public
             PrimaryContact.MinLength = 0
             PrimaryContact.MaxLength = 50
         End With
@@ -332,13 +332,13 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "ReservationEndDate"
             ReservationEndDate.ColumnName = "RESERVATION_END_DATE"
             ReservationEndDate.Type = GetType(DateTime)
-            ReservationEndDate.PropertyType = PropertyTypeEnum.Normal
+            ReservationEndDate.PropertyType = PropertyTypeEnum.Value
             ReservationEndDate.Caption = "Reservation End Date"
             ReservationEndDate.IsValueType = True
             ReservationEndDate.IsNumberGeneratedUpfront = False
             ReservationEndDate.Unicode = False
             ReservationEndDate.TypeRef = "datetime"
-            ReservationEndDate.AccessModifier = AccessModifiers.AccessPublic
+            ReservationEndDate.AccessModifier = AccessModifiers.Public
         End With
         Schema.Add(ReservationEndDate)
 
@@ -347,13 +347,13 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "ReservationStartDate"
             ReservationStartDate.ColumnName = "RESERVATION_START_DATE"
             ReservationStartDate.Type = GetType(DateTime)
-            ReservationStartDate.PropertyType = PropertyTypeEnum.Normal
+            ReservationStartDate.PropertyType = PropertyTypeEnum.Value
             ReservationStartDate.Caption = "Reservation Start Date"
             ReservationStartDate.IsValueType = True
             ReservationStartDate.IsNumberGeneratedUpfront = False
             ReservationStartDate.Unicode = False
             ReservationStartDate.TypeRef = "datetime"
-            ReservationStartDate.AccessModifier = AccessModifiers.AccessPublic
+            ReservationStartDate.AccessModifier = AccessModifiers.Public
         End With
         Schema.Add(ReservationStartDate)
 
@@ -362,13 +362,13 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "RoomName"
             RoomName.ColumnName = "ROOM_NAME"
             RoomName.Type = GetType(String)
-            RoomName.PropertyType = PropertyTypeEnum.Normal
+            RoomName.PropertyType = PropertyTypeEnum.Value
             RoomName.Caption = "Room"
             RoomName.IsValueType = True
             RoomName.IsNumberGeneratedUpfront = False
             RoomName.Unicode = False
             RoomName.TypeRef = "varchar"
-            RoomName.AccessModifier = AccessModifiers.AccessPublic
+            RoomName.AccessModifier = AccessModifiers.Public
             RoomName.MinLength = 0
             RoomName.MaxLength = 8000
         End With
@@ -379,13 +379,13 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "ShipMasterCustomerId"
             ShipMasterCustomerId.ColumnName = "SHIP_MASTER_CUSTOMER_ID"
             ShipMasterCustomerId.Type = GetType(String)
-            ShipMasterCustomerId.PropertyType = PropertyTypeEnum.Normal
+            ShipMasterCustomerId.PropertyType = PropertyTypeEnum.Value
             ShipMasterCustomerId.Caption = "Ship Master Customer Id"
             ShipMasterCustomerId.IsValueType = True
             ShipMasterCustomerId.IsNumberGeneratedUpfront = False
             ShipMasterCustomerId.Unicode = False
             ShipMasterCustomerId.TypeRef = "CUSTOMER_ID"
-            ShipMasterCustomerId.AccessModifier = AccessModifiers.AccessPublic
+            ShipMasterCustomerId.AccessModifier = AccessModifiers.Public
             ShipMasterCustomerId.MinLength = 0
             ' This reads the same parameter as FacilityMasterCustomer, so both customer ID columns
             ' share one length limit. If one of them changes, the other should change with it.
@@ -398,13 +398,13 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "ShipSubCustomerId"
             ShipSubCustomerId.ColumnName = "SHIP_SUB_CUSTOMER_ID"
             ShipSubCustomerId.Type = GetType(Integer)
-            ShipSubCustomerId.PropertyType = PropertyTypeEnum.Normal
+            ShipSubCustomerId.PropertyType = PropertyTypeEnum.Value
             ShipSubCustomerId.Caption = "Ship Sub Customer Id"
             ShipSubCustomerId.IsValueType = True
             ShipSubCustomerId.IsNumberGeneratedUpfront = False
             ShipSubCustomerId.Unicode = False
             ShipSubCustomerId.TypeRef = "SUB_SEQUENCE"
-            ShipSubCustomerId.AccessModifier = AccessModifiers.AccessPublic
+            ShipSubCustomerId.AccessModifier = AccessModifiers.Public
             ShipSubCustomerId.minValue = -999
             ShipSubCustomerId.maxValue = 999
         End With
@@ -415,13 +415,13 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "StartDatetime"
             StartDatetime.ColumnName = "START_DATETIME"
             StartDatetime.Type = GetType(DateTime)
-            StartDatetime.PropertyType = PropertyTypeEnum.Normal
+            StartDatetime.PropertyType = PropertyTypeEnum.Value
             StartDatetime.Caption = "Reservation Start Date"
             StartDatetime.IsValueType = True
             StartDatetime.IsNumberGeneratedUpfront = False
             StartDatetime.Unicode = False
             StartDatetime.TypeRef = "datetime"
-            StartDatetime.AccessModifier = AccessModifiers.AccessPublic
+            StartDatetime.AccessModifier = AccessModifiers.Public
         End With
         Schema.Add(StartDatetime)
 
@@ -433,13 +433,13 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "LineStatusCode"
             LineStatusCode.ColumnName = "LINE_STATUS_CODE"
             LineStatusCode.Type = GetType(String)
-            LineStatusCode.PropertyType = PropertyTypeEnum.CodeValue
+            LineStatusCode.PropertyType = PropertyTypeEnum.Code
             LineStatusCode.Caption = "Order Line Status"
             LineStatusCode.IsValueType = True
             LineStatusCode.IsRequired = True
             LineStatusCode.Unicode = False
             LineStatusCode.TypeRef = "CODE_CODE"
-            LineStatusCode.AccessModifier = AccessModifiers.AccessPublic
+            LineStatusCode.AccessModifier = AccessModifiers.Public
             ' The order line status is looked up in the MTG subsystem under type LINE_STATUS. The
             ' column is required.
             .Parameters.Add(New CodeParameter("Subsystem", "MTG", False))
@@ -455,12 +455,12 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
             .Name = "RoomReservationStatusCode"
             RoomReservationStatusCode.ColumnName = "ROOM_RESERVATION_STATUS_CODE"
             RoomReservationStatusCode.Type = GetType(String)
-            RoomReservationStatusCode.PropertyType = PropertyTypeEnum.CodeValue
+            RoomReservationStatusCode.PropertyType = PropertyTypeEnum.Code
             RoomReservationStatusCode.Caption = "Room Reservation Status"
             RoomReservationStatusCode.IsValueType = True
             RoomReservationStatusCode.Unicode = False
             RoomReservationStatusCode.TypeRef = "CODE_CODE"
-            RoomReservationStatusCode.AccessModifier = AccessModifiers.AccessPublic
+            RoomReservationStatusCode.AccessModifier = AccessModifiers.Public
             ' The reservation status is looked up in the FAC subsystem, not MTG, under type
             ' ROOM_RESERVATION_STATUS. Unlike LineStatusCode, this column is not marked required.
             .Parameters.Add(New CodeParameter("Subsystem", "FAC", False))

@@ -54,7 +54,7 @@ Namespace MeetingInfo
                 Name = "MeetingScheduleParameters"
             End If
 
-            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Meetings
+            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.MeetingInfo
             ' _List and _Item hold the interface-level types, and the next line in each pair
             ' resolves the concrete type from them. Each assignment must stay ahead of its lookup.
             _List = GetType(MeetingScheduleParameters)
@@ -214,7 +214,7 @@ Namespace MeetingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy, AddedOn, ConcurrencyId, the key, ReservationId and both multiday dates
@@ -223,7 +223,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' User ids are limited to 20 characters, and an empty value passes the length
                 ' check.
@@ -236,14 +236,14 @@ Namespace MeetingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With : oSchema.Add(oDateProperty)
 
             'Property: ChangedBy
@@ -252,13 +252,13 @@ Namespace MeetingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With : oSchema.Add(oProperty)
@@ -269,13 +269,13 @@ Namespace MeetingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With : oSchema.Add(oDateProperty)
 
             'Property: ConcurrencyId
@@ -284,14 +284,14 @@ Namespace MeetingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' A new entry starts with concurrency id 0. The bounds of plus or minus
                 ' 999999999999 allow up to twelve digits in either direction, as with the other
                 ' Long ids.
@@ -306,13 +306,13 @@ Namespace MeetingInfo
                 .Name = "DailyRecurEvery"
                 .ColumnName = "DAILY_RECUR_EVERY"
                 .Type = GetType(Int32)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Daily Recur Every"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COUNT_SMALL"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' All COUNT_SMALL integers are bounded at -99999 to 99999, five digits each way.
                 ' This schema does not reject zero or negative values.
                 .MinValue = -99999
@@ -325,7 +325,7 @@ Namespace MeetingInfo
                 .Name = "MeetingScheduleParameterId"
                 .ColumnName = "MTG_SCHEDULE_PARAMETER_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Meeting Schedule"
                 .IsValueType = True
                 .IsRequired = True
@@ -335,7 +335,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
             End With : oSchema.Add(oLongProperty)
@@ -346,13 +346,13 @@ Namespace MeetingInfo
                 .Name = "MonthlyNthDayNum"
                 .ColumnName = "MONTHLY_NTH_DAY_NUM"
                 .Type = GetType(Int32)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Monthly Nth Day Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COUNT_SMALL"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -99999
                 .MaxValue = 99999
             End With : oSchema.Add(oIntegerProperty)
@@ -363,13 +363,13 @@ Namespace MeetingInfo
                 .Name = "MonthlyNthMonth"
                 .ColumnName = "MONTHLY_NTH_MONTH"
                 .Type = GetType(Int32)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Monthly Nth Month"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COUNT_SMALL"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -99999
                 .MaxValue = 99999
             End With : oSchema.Add(oIntegerProperty)
@@ -380,13 +380,13 @@ Namespace MeetingInfo
                 .Name = "MonthlyNthMonth2"
                 .ColumnName = "MONTHLY_NTH_MONTH2"
                 .Type = GetType(Int32)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Monthly Nth Month2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COUNT_SMALL"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -99999
                 .MaxValue = 99999
             End With : oSchema.Add(oIntegerProperty)
@@ -397,7 +397,7 @@ Namespace MeetingInfo
                 .Name = "MultidayEndDate"
                 .ColumnName = "MULTIDAY_END_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "End Date & Time"
                 .IsValueType = True
                 ' Both multiday dates are required, but nothing in this schema relates the end to
@@ -406,7 +406,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With : oSchema.Add(oDateProperty)
 
             'Property: MultidayStartDate
@@ -415,14 +415,14 @@ Namespace MeetingInfo
                 .Name = "MultidayStartDate"
                 .ColumnName = "MULTIDAY_START_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Begin Date & Time"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With : oSchema.Add(oDateProperty)
 
             'Property: ReservationId
@@ -431,14 +431,14 @@ Namespace MeetingInfo
                 .Name = "ReservationId"
                 .ColumnName = "RESERVATION_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Reservation Number"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
             End With : oSchema.Add(oLongProperty)
@@ -449,13 +449,13 @@ Namespace MeetingInfo
                 .Name = "WeeklyEveryNth"
                 .ColumnName = "WEEKLY_EVERY_NTH"
                 .Type = GetType(Int32)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Weekly Every Nth"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COUNT_SMALL"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -99999
                 .MaxValue = 99999
             End With : oSchema.Add(oIntegerProperty)
@@ -466,13 +466,13 @@ Namespace MeetingInfo
                 .Name = "WeeklyFridayFlag"
                 .ColumnName = "WEEKLY_FRIDAY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Weekly Friday"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Every weekday flag defaults to False, so a new weekly rule selects no day until
                 ' at least one flag is set.
                 .DefaultValue = False
@@ -484,13 +484,13 @@ Namespace MeetingInfo
                 .Name = "WeeklyMondayFlag"
                 .ColumnName = "WEEKLY_MONDAY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Weekly Monday"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With : oSchema.Add(oBooleanProperty)
 
@@ -500,13 +500,13 @@ Namespace MeetingInfo
                 .Name = "WeeklySaturdayFlag"
                 .ColumnName = "WEEKLY_SATURDAY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Weekly Saturday"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With : oSchema.Add(oBooleanProperty)
 
@@ -516,13 +516,13 @@ Namespace MeetingInfo
                 .Name = "WeeklySundayFlag"
                 .ColumnName = "WEEKLY_SUNDAY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Weekly Sunday"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With : oSchema.Add(oBooleanProperty)
 
@@ -532,13 +532,13 @@ Namespace MeetingInfo
                 .Name = "WeeklyThursdayFlag"
                 .ColumnName = "WEEKLY_THURSDAY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Weekly Thursday"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With : oSchema.Add(oBooleanProperty)
 
@@ -548,13 +548,13 @@ Namespace MeetingInfo
                 .Name = "WeeklyTuesdayFlag"
                 .ColumnName = "WEEKLY_TUESDAY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Weekly Tuesday"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With : oSchema.Add(oBooleanProperty)
 
@@ -564,13 +564,13 @@ Namespace MeetingInfo
                 .Name = "WeeklyWednesdayFlag"
                 .ColumnName = "WEEKLY_WEDNESDAY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Weekly Wednesday"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With : oSchema.Add(oBooleanProperty)
 
@@ -582,12 +582,12 @@ Namespace MeetingInfo
                 .Name = "DailyRecurMethod"
                 .ColumnName = "DAILY_RECUR_METHOD"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeAttribute
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Daily Recur Method"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Every code property below resolves through AppCodeLookup with subsystem FAC plus
                 ' a per-property type. Changing either parameter changes which code list the value
                 ' is checked against.
@@ -603,12 +603,12 @@ Namespace MeetingInfo
                 .Name = "MonthlyNthCode"
                 .ColumnName = "MONTHLY_NTH_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeAttribute
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Monthly Nth Number"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "FAC", False))
                 ' The lookup type here is MONTHLY_NTH, not the column name MONTHLY_NTH_CODE. Every
                 ' other code property uses its column name as the type, so keep the two apart when
@@ -624,12 +624,12 @@ Namespace MeetingInfo
                 .Name = "MonthlyNthDayCode"
                 .ColumnName = "MONTHLY_NTH_DAY_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeAttribute
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Monthly Nth Day"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "FAC", False))
                 .Parameters.Add(New CodeParameter("Type", "MONTHLY_NTH_DAY", False))
             End With : oSchema.Add(oCodeProperty)
@@ -642,12 +642,12 @@ Namespace MeetingInfo
                 .Name = "MonthlyRecurMethod"
                 .ColumnName = "MONTHLY_RECUR_METHOD"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeAttribute
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Monthly Recur Method"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "FAC", False))
                 .Parameters.Add(New CodeParameter("Type", "MONTHLY_RECUR_METHOD", False))
             End With : oSchema.Add(oCodeProperty)
@@ -660,12 +660,12 @@ Namespace MeetingInfo
                 .Name = "RecurrencePattern"
                 .ColumnName = "RECURRENCE_PATTERN"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeAttribute
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Recurrence Pattern"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "FAC", False))
                 .Parameters.Add(New CodeParameter("Type", "RECURRENCE_PATTERN", False))
             End With : oSchema.Add(oCodeProperty)

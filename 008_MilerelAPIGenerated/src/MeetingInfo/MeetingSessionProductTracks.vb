@@ -219,7 +219,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Stored as non-Unicode text of at most 20 characters; the minimum of zero lets an
                 ' empty string through the length check.
                 .MinLength = CType(0, Integer)
@@ -238,7 +238,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Date.Today already has no time part. This default is taken once, when the schema
                 ' is built, not at the moment each row is added.
                 .DefaultValue = Date.Today.Date
@@ -256,7 +256,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = CType(0, Integer)
                 .MaxLength = CType(20, Integer)
             End With
@@ -272,7 +272,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             newSchema.Add(piDateChangedOn)
             Dim piLongConcurrencyId As New LongValuePropertyInfo()
@@ -287,7 +287,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The range is twelve nines either way, well inside Int64, so this bound, not the
                 ' type, limits the value.
                 .MinValue = CType(-999999999999, Int64)  'Min:-999999999999
@@ -308,7 +308,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = CType(0, Int64)     'Min:0
                 .MaxValue = CType(999999999999, Int64)   'Max:999999999999 
             End With
@@ -330,7 +330,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = True
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = CType(0, Int64)     'Min:0
                 .MaxValue = CType(999999999999, Int64)   'Max:999999999999 
             End With
@@ -342,7 +342,7 @@ Namespace MeetingInfo
                 .Name = "SessionTrackCode"
                 .ColumnName = "SESSION_TRACK_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Lookup
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Session Track Code"
                 .IsValueType = True
                 .IsRequired = True
@@ -353,7 +353,7 @@ Namespace MeetingInfo
                 .KeyPosition = 2
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Full
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The lookup only offers codes whose subsystem is MTG and whose type is
                 ' SESSION_TRACK.
                 .Parameters.Add(New CodeParameter("Subsystem", "MTG", False))

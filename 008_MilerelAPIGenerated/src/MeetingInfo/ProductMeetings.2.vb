@@ -34,17 +34,17 @@ Namespace MeetingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                ' Every property in this schema uses AccessModifiers.Read. Whether a value can
+                ' Every property in this schema uses AccessModifiers.Public. Whether a value can
                 ' change is governed by IsReadOnly.OnInsert and OnUpdate, which only the key,
                 ' identity and counter properties set.
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
 
@@ -54,13 +54,13 @@ Namespace MeetingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piAddedOn)
@@ -69,13 +69,13 @@ Namespace MeetingInfo
                 .Name = "AppealExclusiveFlag"
                 .ColumnName = "APPEAL_EXCLUSIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Appeal Exclusive"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -85,7 +85,7 @@ Namespace MeetingInfo
                 .Name = "AvailableDate"
                 .ColumnName = "AVAILABLE_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Available from"
                 .IsValueType = True
                 .IsRequired = True
@@ -93,7 +93,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The default is evaluated once, when this schema is built, not when a row is
                 ' created. `.Date` keeps only the day. A schema built before midnight keeps the
                 ' earlier day as the default for rows made after it.
@@ -106,14 +106,14 @@ Namespace MeetingInfo
                 .Name = "AvailableToOrdersFlag"
                 .ColumnName = "AVAILABLE_TO_ORDERS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Available to Order"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -123,13 +123,13 @@ Namespace MeetingInfo
                 .Name = "CampaignExclusiveFlag"
                 .ColumnName = "CAMPAIGN_EXCLUSIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Campaign Exclusive"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -139,13 +139,13 @@ Namespace MeetingInfo
                 .Name = "CCBillingDescription"
                 .ColumnName = "CREDIT_CARD_BILLING_DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Billing Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 25
             End With
@@ -155,13 +155,13 @@ Namespace MeetingInfo
                 .Name = "CCCityBillingDescription"
                 .ColumnName = "CREDIT_CARD_CITY_BILLING_DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "City"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 35
             End With
@@ -171,13 +171,13 @@ Namespace MeetingInfo
                 .Name = "CCPhoneBillingDescription"
                 .ColumnName = "CREDIT_CARD_PHONE_BILLING_DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Phone"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 13
             End With
@@ -187,13 +187,13 @@ Namespace MeetingInfo
                 .Name = "CCURLBillingDescription"
                 .ColumnName = "CREDIT_CARD_URL_BILLING_DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "URL"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 13
             End With
@@ -203,13 +203,13 @@ Namespace MeetingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
 
@@ -219,13 +219,13 @@ Namespace MeetingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piChangedOn)
@@ -238,13 +238,13 @@ Namespace MeetingInfo
                 .Name = "Product_DRATATIXCccFlag"
                 .ColumnName = "USR_Y_CCC_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Y Ccc Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -254,18 +254,18 @@ Namespace MeetingInfo
                 .Name = "DRATATIXProductSubclassCode"
                 .ColumnName = "USR_Y_PRODUCT_SUBCLASS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product Subclass Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
                 ' Uppercase is applied to this code, so values compare without regard to the case
                 ' typed.
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
 
             objSchema.Add(piDratatixProductSubclassCode)
@@ -274,13 +274,13 @@ Namespace MeetingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' ConcurrencyId is capped at 999,999,999,999 (twelve nines), so it must stay Long.
                 .MaxValue = 999999999999
@@ -292,13 +292,13 @@ Namespace MeetingInfo
                 .Name = "CourseCode"
                 .ColumnName = "COURSE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Course Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piCourseCode)
@@ -307,13 +307,13 @@ Namespace MeetingInfo
                 .Name = "CreateTransactionFlag"
                 .ColumnName = "CREATE_TRANSACTION_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Create Transactions"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -323,13 +323,13 @@ Namespace MeetingInfo
                 .Name = "CumSoldQuantity"
                 .ColumnName = "CUM_SOLD_QTY"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total Sold Quantity"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "QUANTITY"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Long is needed here. The range is -9,999,999,999 to 9,999,999,999, ten nines
                 ' each way, which is past the Integer limit of 2,147,483,647. Negative totals are
                 ' allowed.
@@ -343,13 +343,13 @@ Namespace MeetingInfo
                 .Name = "DescriptionTextId"
                 .ColumnName = "DESCRIPTION_TEXT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description Text ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999999999999
             End With
@@ -360,13 +360,13 @@ Namespace MeetingInfo
                 .Name = "DirectPriceUpdateFlag"
                 .ColumnName = "DIRECT_PRICE_UPDATE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Allow Price Update"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -376,13 +376,13 @@ Namespace MeetingInfo
                 .Name = "EligibleForAgencyCommissionFlag"
                 .ColumnName = "ELIGIBLE_FOR_AGENCY_COMMISSION_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Eligible For Agency Commission Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -392,13 +392,13 @@ Namespace MeetingInfo
                 .Name = "EligibleForCommissionFlag"
                 .ColumnName = "ELIGIBLE_FOR_COMMISSION_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Eligible For Sales Commission"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -408,13 +408,13 @@ Namespace MeetingInfo
                 .Name = "EligibleForFreeShipping"
                 .ColumnName = "ELIGIBLE_FOR_FREE_SHIPPING_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Eligible For Free Shipping"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -424,13 +424,13 @@ Namespace MeetingInfo
                 .Name = "ExamCode"
                 .ColumnName = "EXAM_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Exam Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piExamCode)
@@ -439,13 +439,13 @@ Namespace MeetingInfo
                 .Name = "ExcludeFromDiscountFlag"
                 .ColumnName = "EXCLUDE_FROM_DISCOUNT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Exclude from Discount"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piExcludeFromDiscountFlag)
@@ -454,14 +454,14 @@ Namespace MeetingInfo
                 .Name = "ExpirationDate"
                 .ColumnName = "EXPIRATION_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Available thru"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piExpirationDate)
@@ -470,13 +470,13 @@ Namespace MeetingInfo
                 .Name = "FundExclusiveFlag"
                 .ColumnName = "FUND_EXCLUSIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fund Exclusive"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -486,13 +486,13 @@ Namespace MeetingInfo
                 .Name = "HasAssignedSalesRepFlag"
                 .ColumnName = "HAS_ASSIGNED_SALES_REP_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Has Assigned Sales Rep"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -502,13 +502,13 @@ Namespace MeetingInfo
                 .Name = "IsDonationFlag"
                 .ColumnName = "DONATION_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Is a Donation"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piIsDonationFlag)
@@ -517,13 +517,13 @@ Namespace MeetingInfo
                 .Name = "LastSoldDate"
                 .ColumnName = "LAST_SOLD_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Last Sold"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piLastSoldDate)
@@ -532,7 +532,7 @@ Namespace MeetingInfo
                 .Name = "LongName"
                 .ColumnName = "LONG_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product Name"
                 .IsValueType = True
                 .IsRequired = True
@@ -540,7 +540,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_LONG_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 1000
             End With
             objSchema.Add(piLongName)
@@ -549,14 +549,14 @@ Namespace MeetingInfo
                 .Name = "MasterProductFlag"
                 .ColumnName = "MASTER_PRODUCT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Product"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -566,13 +566,13 @@ Namespace MeetingInfo
                 .Name = "MeetingBadgeConfigMasterId"
                 .ColumnName = "MTG_BADGE_CONFIG_MASTER_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Meeting Badge Config Master Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxValue = 999999999999
             End With
 
@@ -582,13 +582,13 @@ Namespace MeetingInfo
                 .Name = "MembersOnlyFlag"
                 .ColumnName = "MEMBERS_ONLY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Members Only"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -598,13 +598,13 @@ Namespace MeetingInfo
                 .Name = "OnePriceOnlyFlag"
                 .ColumnName = "ONE_PRICE_ONLY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "One Price Only Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piOnePriceOnlyFlag)
@@ -613,7 +613,7 @@ Namespace MeetingInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -621,7 +621,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' OrganizationId is required and at most 8 characters. It feeds the Appeal,
                 ' Campaign, Fund and currency lookups and the SubsystemRateDefaults pairs.
                 .MaxLength = 8
@@ -633,7 +633,7 @@ Namespace MeetingInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -641,7 +641,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' OrganizationUnitId is also required and at most 8 characters. It feeds the same
                 ' lookups except currency.
                 .MaxLength = 8
@@ -653,13 +653,13 @@ Namespace MeetingInfo
                 .Name = "PackageDiscountPct"
                 .ColumnName = "PACKAGE_DISCOUNT_PCT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Package Discount"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PERCENTAGE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The range 0 to 100 puts the discount on a percent scale. 25 means a quarter off,
                 ' while 0.25 would mean a quarter of one percent.
                 .MinValue = 0
@@ -672,7 +672,7 @@ Namespace MeetingInfo
                 .Name = "ParentProduct"
                 .ColumnName = "PARENT_PRODUCT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Parent Product"
                 .IsValueType = True
                 .IsRequired = True
@@ -683,7 +683,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 24
             End With
 
@@ -693,13 +693,13 @@ Namespace MeetingInfo
                 .Name = "PrimarySearchGroup"
                 .ColumnName = "PRIMARY_SEARCH_GROUP"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Primary Search Group"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 12
             End With
@@ -710,7 +710,7 @@ Namespace MeetingInfo
                 .Name = "ProductCode"
                 .ColumnName = "PRODUCT_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product Code"
                 .IsValueType = True
                 .IsRequired = True
@@ -722,7 +722,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 24
             End With
 
@@ -732,7 +732,7 @@ Namespace MeetingInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product ID"
                 ' ProductId is both auto-numbered and read-only on update. Callers never supply or
                 ' change it. The range 0 to 999,999,999,999 (twelve nines) needs Long, since it is
@@ -746,12 +746,12 @@ Namespace MeetingInfo
                 .KeyPosition = 1
                 .IsAvailableforAdvancedSearch = True
                 ' ProductId is the only property here with IsNumberGeneratedUpfront set to True.
-                ' Most lists below pair on ProductId with ValuePropogationFlags.All, so the id
+                ' Most lists below pair on ProductId with ValuePropogationFlags.Copy, so the id
                 ' needs a value before those child rows can be keyed to it.
                 .IsNumberGeneratedUpfront = True
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999999999999
             End With
@@ -762,13 +762,13 @@ Namespace MeetingInfo
                 .Name = "ProductManagerEmail"
                 .ColumnName = "PRODUCT_MGR_EMAIL"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product Manager Email"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piProductManagerEmail)
@@ -777,14 +777,14 @@ Namespace MeetingInfo
                 .Name = "ProductStatusDate"
                 .ColumnName = "PRODUCT_STATUS_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Status Date"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' ProductStatusDate is required and uses the same build-time server date as
                 ' AvailableDate. A new row passes the required check without the caller setting
                 ' it.
@@ -797,13 +797,13 @@ Namespace MeetingInfo
                 .Name = "ProductSubLine"
                 .ColumnName = "PRODUCT_SUB_LINE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product Sub-Title"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_SHORT"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 100
             End With
 
@@ -813,13 +813,13 @@ Namespace MeetingInfo
                 .Name = "ProductUrl"
                 .ColumnName = "PRODUCT_URL"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product URL"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "URL"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 150
             End With
 
@@ -829,14 +829,14 @@ Namespace MeetingInfo
                 .Name = "QuantityPerUnit"
                 .ColumnName = "QUANTITY_PER_UNIT"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Quantity"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' QuantityPerUnit is required and defaults to 1. The range -999,999 to 999,999
                 ' fits in Integer, and negative values are accepted.
                 .DefaultValue = 1
@@ -850,13 +850,13 @@ Namespace MeetingInfo
                 .Name = "QuestionnaireActiveFlag"
                 .ColumnName = "QUESTIONNAIRE_ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Is Questionnaire Active"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piQuestionnaireActiveFlag)
@@ -865,13 +865,13 @@ Namespace MeetingInfo
                 .Name = "QuestionnaireTitle"
                 .ColumnName = "QUESTIONNAIRE_TITLE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Questionnaire Title"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 500
             End With
 
@@ -881,13 +881,13 @@ Namespace MeetingInfo
                 .Name = "RenewableFlag"
                 .ColumnName = "RENEWABLE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Renewable"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -897,13 +897,13 @@ Namespace MeetingInfo
                 .Name = "ReturnableFlag"
                 .ColumnName = "RETURNABLE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Returnable"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -913,13 +913,13 @@ Namespace MeetingInfo
                 .Name = "SegmentControlFlag"
                 .ColumnName = "SEGMENT_CONTROL_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Create Segment Member Records for Customers Purchasing this Product"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -929,13 +929,13 @@ Namespace MeetingInfo
                 .Name = "SegmentDescription"
                 .ColumnName = "SEGMENT_DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piSegmentDescription)
@@ -944,13 +944,13 @@ Namespace MeetingInfo
                 .Name = "SegmentQualifier1"
                 .ColumnName = "SEGMENT_QUALIFIER1"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Qualifier1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' The two segment qualifiers allow up to 8000 characters each, with MinLength 0 so
                 ' empty is valid.
@@ -963,13 +963,13 @@ Namespace MeetingInfo
                 .Name = "SegmentQualifier2"
                 .ColumnName = "SEGMENT_QUALIFIER2"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Qualifier2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -980,7 +980,7 @@ Namespace MeetingInfo
                 .Name = "ShortName"
                 .ColumnName = "SHORT_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Invoice Description"
                 .IsValueType = True
                 .IsRequired = True
@@ -988,7 +988,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 500
             End With
 
@@ -998,13 +998,13 @@ Namespace MeetingInfo
                 .Name = "StandingOrderBackissFlag"
                 .ColumnName = "STANDING_ORDER_BACKISS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Provide Standing Orders Back Issues"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1014,14 +1014,14 @@ Namespace MeetingInfo
                 .Name = "ValidFlag"
                 .ColumnName = "VALID_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Valid"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1031,13 +1031,13 @@ Namespace MeetingInfo
                 .Name = "YtdSoldQuantity"
                 .ColumnName = "YTD_SOLD_QTY"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "YTD Sold Quantity"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "QUANTITY"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = -9999999999
                 .MaxValue = 9999999999
@@ -1049,13 +1049,13 @@ Namespace MeetingInfo
                 .Name = "ZeroPriceFlag"
                 .ColumnName = "ZEROPRICE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Zero Price"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1065,7 +1065,7 @@ Namespace MeetingInfo
                 .Name = "AllowCapacityOverride"
                 .ColumnName = "ALLOW_CAPACITY_OVERRIDE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Allow Capacity Override"
                 .IsValueType = True
                 ' This is the first property marked with ParentObject "MeetingProduct". The block
@@ -1076,7 +1076,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1086,14 +1086,14 @@ Namespace MeetingInfo
                 .Name = "AllowRegistrationOfOthersFlag"
                 .ColumnName = "ALLOW_REGISTRATION_OF_OTHERS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Allow Registrant to Register Others"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' This flag and AttendanceDefaultFlag default to True. The other YES_NO flags here
                 ' with a default start at False.
                 .DefaultValue = True
@@ -1105,14 +1105,14 @@ Namespace MeetingInfo
                 .Name = "AllowSessionConflictFlag"
                 .ColumnName = "ALLOW_SESSION_CONFLICT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Allow Registration Time Conflicts"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1122,14 +1122,14 @@ Namespace MeetingInfo
                 .Name = "AttendanceDefaultFlag"
                 .ColumnName = "ATTENDANCE_DEFAULT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Default attendance to 'Y'"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = True
             End With
 
@@ -1139,14 +1139,14 @@ Namespace MeetingInfo
                 .Name = "AvailableForDailyRatesFlag"
                 .ColumnName = "AVAILABLE_FOR_ALL_DAILY_RATES_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Available to All Daily Registrants"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1156,7 +1156,7 @@ Namespace MeetingInfo
                 .Name = "Capacity"
                 .ColumnName = "CAPACITY"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Capacity"
                 .IsValueType = True
                 .IsRequired = True
@@ -1164,7 +1164,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Capacity defaults to 99999, which is also its MaxValue. A new meeting starts at
                 ' the top of the allowed range. Any real limit has to be lowered from there, never
                 ' raised.
@@ -1179,14 +1179,14 @@ Namespace MeetingInfo
                 .Name = "DRATATIXBillingEligibleFlag"
                 .ColumnName = "USR_Y_BILLING_ELIGIBLE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cmt Y Billing Eligible Flag"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1199,14 +1199,14 @@ Namespace MeetingInfo
                 .Name = "MeetingProduct_DRATATIXCccFlag"
                 .ColumnName = "USR_Y_CCC_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Ccc Flag"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1216,14 +1216,14 @@ Namespace MeetingInfo
                 .Name = "Committee"
                 .ColumnName = "COMMITTEE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Committee"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' MaxLength comes from the cached application parameter CUS / CUSTOMER_ID_LENGTH.
                 ' It is read once per schema build with a new BusinessContext. A later change to
                 ' that parameter does not reach a schema already built.
@@ -1236,14 +1236,14 @@ Namespace MeetingInfo
                 .Name = "Coordinator"
                 .ColumnName = "COORDINATOR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Coordinator"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Same cached CUSTOMER_ID_LENGTH lookup as Committee. Both Coordinator and
                 ' Committee use TypeRef CUSTOMER_ID, so they share the same length.
                 .MaxLength = GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue
@@ -1255,14 +1255,14 @@ Namespace MeetingInfo
                 .Name = "CreateSessionDetailPage"
                 .ColumnName = "CREATE_SESSION_DETAIL_PAGE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Create Session Detail Page"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piCreateSessionDetailPage)
@@ -1271,14 +1271,14 @@ Namespace MeetingInfo
                 .Name = "DailyFlag"
                 .ColumnName = "DAILY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Daily Registration Product"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1288,14 +1288,14 @@ Namespace MeetingInfo
                 .Name = "DefaultRegistrantTypeSource"
                 .ColumnName = "DEFAULT_REGISTRANT_TYPE_SOURCE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Default Passkey Registrant Type Source"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "LONG_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piDefaultRegistrantTypeSource)
@@ -1304,14 +1304,14 @@ Namespace MeetingInfo
                 .Name = "DisplayEmergencyContact"
                 .ColumnName = "DISPLAY_EMERGENCY_CONTACT_INFO_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Display Emergency Contact"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piDisplayEmergencyContact)
@@ -1320,14 +1320,14 @@ Namespace MeetingInfo
                 .Name = "DisplaySpecialNeedsControl"
                 .ColumnName = "DISPLAY_SPECIAL_NEEDS_CONTROL_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Display Special Needs Control"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piDisplaySpecialNeedsControl)
@@ -1336,14 +1336,14 @@ Namespace MeetingInfo
                 .Name = "EnableHotelReservationFlag"
                 .ColumnName = "ENABLE_HOTEL_RESERVATION_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Enable Hotel Reservation"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1353,7 +1353,7 @@ Namespace MeetingInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "End Date and Time"
                 .IsValueType = True
                 .IsRequired = True
@@ -1361,7 +1361,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' EndDate and StartDate both default to the same build-time server date. A new
                 ' meeting therefore begins and ends at the start of that day until the caller sets
                 ' times. Nothing in this schema orders the two dates.
@@ -1374,14 +1374,14 @@ Namespace MeetingInfo
                 .Name = "EnforceInventoryFlag"
                 .ColumnName = "ENFORCE_INVENTORY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Predefine Requirements Inventory"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1391,7 +1391,7 @@ Namespace MeetingInfo
                 .Name = "EnforceMasterBlockFlag"
                 .ColumnName = "ENFORCE_MASTER_BLOCK_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Predefine Conference Room Inventory"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -1399,7 +1399,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1409,14 +1409,14 @@ Namespace MeetingInfo
                 .Name = "FacilityMasterCustomer"
                 .ColumnName = "FACILITY_MAST_CUST"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Facility ID"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' FacilityMasterCustomer is a CUSTOMER_ID too. It takes its MaxLength from the
                 ' same cached parameter, so all three customer fields change length together.
                 .MaxLength = GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue
@@ -1428,14 +1428,14 @@ Namespace MeetingInfo
                 .Name = "FacilitySubCustomer"
                 .ColumnName = "FACILITY_SUB_CUST"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The sub id ranges over -999 to 999 and pairs with FacilityMasterCustomer.
                 .MinValue = -999
                 .MaxValue = 999
@@ -1447,7 +1447,7 @@ Namespace MeetingInfo
                 .Name = "FillDate"
                 .ColumnName = "FILL_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fill Date"
                 .IsValueType = True
                 ' FillDate is read-only on both insert and update. Callers never set it through
@@ -1458,7 +1458,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piFillDate)
@@ -1467,14 +1467,14 @@ Namespace MeetingInfo
                 .Name = "HotelReservationEventID"
                 .ColumnName = "HOTEL_RESERVATION_EVENT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Passkey Event ID"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 50
             End With
@@ -1485,14 +1485,14 @@ Namespace MeetingInfo
                 .Name = "IncludeInProgramFlag"
                 .ColumnName = "INCLUDE_IN_PROGRAM_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Include in Program"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1502,7 +1502,7 @@ Namespace MeetingInfo
                 .Name = "LastRefundDate"
                 .ColumnName = "LAST_REFUND_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Last Refund"
                 .IsValueType = True
                 .IsRequired = True
@@ -1510,7 +1510,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' LastRefundDate and LastRegistrationDate are required. They default to the same
                 ' build-time date as the meeting dates, so all four match on a new row.
                 .DefaultValue = App.ServerDateTime.Date
@@ -1522,7 +1522,7 @@ Namespace MeetingInfo
                 .Name = "LastRegistrationDate"
                 .ColumnName = "LAST_REGISTRATION_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Last Registration"
                 .IsValueType = True
                 .IsRequired = True
@@ -1530,7 +1530,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' LastRegistrationDate takes the same build-time server date default as
                 ' LastRefundDate.
                 .DefaultValue = App.ServerDateTime.Date
@@ -1542,14 +1542,14 @@ Namespace MeetingInfo
                 .Name = "LimitedSeatsThreshold"
                 .ColumnName = "LIMITED_SEATS_THRESHOLD"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Limited Seats Threshold"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "int"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' The threshold shares the 0 to 99999 range with Capacity. Nothing here keeps it
                 ' below Capacity.
@@ -1562,14 +1562,14 @@ Namespace MeetingInfo
                 .Name = "Location"
                 .ColumnName = "LOCATION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Location"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 100
             End With
 
@@ -1579,7 +1579,7 @@ Namespace MeetingInfo
                 .Name = "MaxRegistrantRegistrations"
                 .ColumnName = "MAX_REGISTRANT_REGISTRATIONS"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Max Registrations Per Registrant"
                 .IsValueType = True
                 .IsRequired = True
@@ -1587,7 +1587,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' A default of 0 sits on the MinValue. The required check passes without the
                 ' caller setting a value.
                 .DefaultValue = 0
@@ -1601,7 +1601,7 @@ Namespace MeetingInfo
                 .Name = "MaxTickets"
                 .ColumnName = "MAX_TICKETS"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Tickets"
                 .IsValueType = True
                 .IsRequired = True
@@ -1609,7 +1609,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 1
                 ' MaxTickets has MinValue 1 and defaults to 1. Zero tickets is out of range, while
                 ' the registration counts above may be 0.
@@ -1623,14 +1623,14 @@ Namespace MeetingInfo
                 .Name = "MeetingLength"
                 .ColumnName = "MTG_LENGTH"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Meeting Length"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COUNT_SMALL"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' MeetingLength defaults to 0 within 0 to 99999. The schema does not derive it
                 ' from StartDate and EndDate.
                 .DefaultValue = 0
@@ -1644,7 +1644,7 @@ Namespace MeetingInfo
                 .Name = "MinRequiredRegistrations"
                 .ColumnName = "MIN_REQUIRED_REGISTRATIONS"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Min Required Registrations"
                 .IsValueType = True
                 .IsRequired = True
@@ -1652,7 +1652,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 .MaxValue = 99999
@@ -1664,7 +1664,7 @@ Namespace MeetingInfo
                 .Name = "MultiDayFlag"
                 .ColumnName = "MULTI_DAY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Multi-Day"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -1672,7 +1672,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1682,14 +1682,14 @@ Namespace MeetingInfo
                 .Name = "MultiDayId"
                 .ColumnName = "MULTI_DAY_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Multi-Day"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 24
             End With
 
@@ -1701,14 +1701,14 @@ Namespace MeetingInfo
                 .Name = "ParentProductID"
                 .ColumnName = "PARENT_PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Parent Product ID"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piParentProductID)
@@ -1717,14 +1717,14 @@ Namespace MeetingInfo
                 .Name = "RegistrantTypeSource"
                 .ColumnName = "REGISTRANT_TYPE_SOURCE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Passkey Registrant Type Source"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "LONG_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piRegistrantTypeSource)
@@ -1733,7 +1733,7 @@ Namespace MeetingInfo
                 .Name = "Registrations"
                 .ColumnName = "REGISTRATIONS"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Registered"
                 .IsValueType = True
                 .IsRequired = True
@@ -1745,7 +1745,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 .MaxValue = 99999
@@ -1757,14 +1757,14 @@ Namespace MeetingInfo
                 .Name = "RepeatedEventId"
                 .ColumnName = "REPEATED_EVENT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Repeated Event"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 24
             End With
 
@@ -1774,14 +1774,14 @@ Namespace MeetingInfo
                 .Name = "RepeatingFlag"
                 .ColumnName = "REPEATING_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Repeating"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1791,14 +1791,14 @@ Namespace MeetingInfo
                 .Name = "RepeatingRootProductId"
                 .ColumnName = "REPEATING_ROOT_PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Repeating Root Product Id"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piRepeatingRootProductId)
@@ -1807,7 +1807,7 @@ Namespace MeetingInfo
                 .Name = "StartDate"
                 .ColumnName = "START_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Begin Date and Time"
                 .IsValueType = True
                 .IsRequired = True
@@ -1815,7 +1815,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' StartDate takes the same default as EndDate, so the pair are equal on a new row.
                 .DefaultValue = App.ServerDateTime.Date
             End With
@@ -1826,14 +1826,14 @@ Namespace MeetingInfo
                 .Name = "ToleranceAfter"
                 .ColumnName = "TOLERANCE_AFTER"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Tolerance After"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' ToleranceAfter allows -99 to 99, so negative values are in range.
                 .MinValue = -99
                 .MaxValue = 99
@@ -1845,14 +1845,14 @@ Namespace MeetingInfo
                 .Name = "ToleranceBefore"
                 .ColumnName = "TOLERANCE_BEFORE"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Tolerance Before"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' ToleranceBefore has the same -99 to 99 range as ToleranceAfter. Keep the two in
                 ' step if one range changes.
                 .MinValue = -99
@@ -1865,14 +1865,14 @@ Namespace MeetingInfo
                 .Name = "TwitterHashtag"
                 .ColumnName = "TWITTER_HASHTAG"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Twitter Hashtag"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 140
             End With
 
@@ -1882,7 +1882,7 @@ Namespace MeetingInfo
                 .Name = "WaitListCapacity"
                 .ColumnName = "WAIT_LIST_CAPACITY"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Waitlist Capacity"
                 .IsValueType = True
                 .IsRequired = True
@@ -1890,7 +1890,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 .MaxValue = 99999
@@ -1902,7 +1902,7 @@ Namespace MeetingInfo
                 .Name = "WaitListRegistrations"
                 .ColumnName = "WAIT_LIST_REGISTRATIONS"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Current Waitlist"
                 .IsValueType = True
                 .IsRequired = True
@@ -1914,7 +1914,7 @@ Namespace MeetingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 .MaxValue = 99999
@@ -1926,14 +1926,14 @@ Namespace MeetingInfo
                 .Name = "WebDisplayRegistrantContactInfoFlag"
                 .ColumnName = "WEB_DISPLAY_REGISTRANT_CONTACT_INFO_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Display Registrant Contact Info"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1943,14 +1943,14 @@ Namespace MeetingInfo
                 .Name = "InviteOnlyFlag"
                 .ColumnName = "INVITE_ONLY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Invite Only Flag"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1962,13 +1962,13 @@ Namespace MeetingInfo
                 .Name = "UseProductClassConfTextFlag"
                 .ColumnName = "USE_PRODUCT_CLASS_CONF_TEXT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Use Product Class Conf Text Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -1978,13 +1978,13 @@ Namespace MeetingInfo
                 .Name = "OrderConfText"
                 .ColumnName = "ORDER_CONF_TEXT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Conf Text"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "nvarchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(piOrderConfText)
 
@@ -1995,13 +1995,13 @@ Namespace MeetingInfo
                 .Name = "Appeal"
                 .ColumnName = "APPEAL"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Appeal"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "APPEAL_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Appeal, Campaign and Fund lists are filtered by this row's OrganizationId and
                 ' OrganizationUnitId. Both are required, so the lookup always has both values. A
                 ' change of either can leave a chosen code outside the new list.
@@ -2017,13 +2017,13 @@ Namespace MeetingInfo
                 .Name = "Campaign"
                 .ColumnName = "CAMPAIGN"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Campaign"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CAMPAIGN_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
                 .Parameters.Add(New CodeParameter("ORG_UNIT_ID", "OrganizationUnitId", True))
             End With
@@ -2036,12 +2036,12 @@ Namespace MeetingInfo
                 .Name = "DRATATIXBranch"
                 .ColumnName = "USR_BRANCH"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Branch"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Unlike the other org-filtered lookups, this one reads properties named DRATATIXOrgId
                 ' and DRATATIXOrgUnitId rather than OrganizationId and OrganizationUnitId.
                 .Parameters.Add(New CodeParameter("ORG_ID", "DRATATIXOrgId", True))
@@ -2056,12 +2056,12 @@ Namespace MeetingInfo
                 .Name = "CurrencyLockCode"
                 .ColumnName = "CURRENCY_LOCK_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Currency Code"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The currency list is filtered by OrganizationId only, not by the unit.
                 .Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
             End With
@@ -2074,13 +2074,13 @@ Namespace MeetingInfo
                 .Name = "Fund"
                 .ColumnName = "FUND"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Fund"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "FUND_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
                 .Parameters.Add(New CodeParameter("ORG_UNIT_ID", "OrganizationUnitId", True))
             End With
@@ -2095,12 +2095,12 @@ Namespace MeetingInfo
                 .Name = "PackageSelectionTypeCode"
                 .ColumnName = "PACKAGE_SELECTION_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Package Selection Type"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "PCK", False))
                 .Parameters.Add(New CodeParameter("Type", "PACKAGE_SELECTION_TYPE", False))
             End With
@@ -2113,13 +2113,13 @@ Namespace MeetingInfo
                 .Name = "PricingMethodCode"
                 .ColumnName = "PRICING_METHOD_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Pricing Method"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
                 .Parameters.Add(New CodeParameter("Type", "PRICING_METHOD", False))
                 ' "PROD" is fixed text and is not checked here against the ORD / PRICING_METHOD
@@ -2135,14 +2135,14 @@ Namespace MeetingInfo
                 .Name = "ProductClassCode"
                 .ColumnName = "PRODUCT_CLASS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Product Class"
                 .IsValueType = True
                 .IsRequired = True
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' In this CodeParameter, True marks the second argument as a property name. The
                 ' class list follows this row's Subsystem. ProductTypeCode below works the same
                 ' way. Fixed parameters such as "PRODUCT_CLASS" are passed with False.
@@ -2158,14 +2158,14 @@ Namespace MeetingInfo
                 .Name = "ProductStatusCode"
                 .ColumnName = "PRODUCT_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Product Status"
                 .IsValueType = True
                 .IsRequired = True
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
                 .Parameters.Add(New CodeParameter("Type", "PRODUCT_STATUS", False))
                 ' The default status "A" is likewise fixed text. It is not validated against ORD /
@@ -2181,7 +2181,7 @@ Namespace MeetingInfo
                 .Name = "ProductTypeCode"
                 .ColumnName = "PRODUCT_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Product Type"
                 .IsValueType = True
                 .IsRequired = True
@@ -2191,7 +2191,7 @@ Namespace MeetingInfo
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The type list depends on this row's Subsystem. Subsystem is read-only on update,
                 ' so the set of valid types does not shift after insert.
                 .Parameters.Add(New CodeParameter("Subsystem", "Subsystem", True))
@@ -2206,12 +2206,12 @@ Namespace MeetingInfo
                 .Name = "SegmentRuleCode"
                 .ColumnName = "SEGMENT_RULE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Segment Rule"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
                 .Parameters.Add(New CodeParameter("Type", "SEGMENT_RULE", False))
             End With
@@ -2224,7 +2224,7 @@ Namespace MeetingInfo
                 .Name = "Subsystem"
                 .ColumnName = "SUBSYSTEM"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Subsystem"
                 .IsValueType = True
                 .IsRequired = True
@@ -2235,7 +2235,7 @@ Namespace MeetingInfo
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The subsystem list is filtered with the fixed value "Y" for PRODUCT_FLAG, passed
                 ' as a literal (False) rather than a property name.
                 .Parameters.Add(New CodeParameter("PRODUCT_FLAG", "Y", False))
@@ -2249,13 +2249,13 @@ Namespace MeetingInfo
                 .Name = "UnitOfMeasureCode"
                 .ColumnName = "UNIT_OF_MEASURE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Unit Measure"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
                 .Parameters.Add(New CodeParameter("Type", "UNIT_OF_MEASURE", False))
                 ' "EACH" is the fixed default for the required unit of measure, drawn from ORD /
@@ -2272,13 +2272,13 @@ Namespace MeetingInfo
                 .Name = "EventFormatCode"
                 .ColumnName = "EVENT_FORMAT_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Event Format"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("SUBSYSTEM", "MTG", False))
                 .Parameters.Add(New CodeParameter("Type", "EVENT_FORMAT", False))
             End With
@@ -2291,13 +2291,13 @@ Namespace MeetingInfo
                 .Name = "SessionTrackCode"
                 .ColumnName = "SESSION_TRACK_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Session Track"
                 .IsValueType = True
                 .ParentObject = "MeetingProduct"
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "MTG", False))
                 .Parameters.Add(New CodeParameter("Type", "SESSION_TRACK", False))
             End With
@@ -2310,14 +2310,14 @@ Namespace MeetingInfo
                 .Name = "TimeZoneCode"
                 .ColumnName = "TIME_ZONE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Time Zone"
                 .IsValueType = True
                 .IsRequired = True
                 .ParentObject = "MeetingProduct"
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "MTG", False))
                 .Parameters.Add(New CodeParameter("Type", "TIME_ZONE", False))
                 ' TimeZoneCode is required. It defaults to "UNDEFINED", so a new meeting passes
@@ -2334,10 +2334,10 @@ Namespace MeetingInfo
             With piCapacityAvailable
                 .Name = "CapacityAvailable"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Capacity Available"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piCapacityAvailable)
@@ -2348,10 +2348,10 @@ Namespace MeetingInfo
             With piWaitListAvailable
                 .Name = "WaitListAvailable"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Wait List Available"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
 
             objSchema.Add(piWaitListAvailable)
@@ -2362,19 +2362,19 @@ Namespace MeetingInfo
             With piMeetingParentProductTracks
                 .Name = "MeetingParentProductTracks"
                 .Type = GetType(MeetingParentProductTracks)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Meeting Parent Product Tracks"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(MeetingParentProductTracks)
                 .Relationship.MinOccurs = 0
                 ' Every list whose Type is itself a collection uses MaxOccurs 0. Lists holding a
                 ' single item use 1.
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
                 ' Parent tracks pair on ProductId alone. Session tracks below also pair on the
                 ' parent id.
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piMeetingParentProductTracks)
@@ -2383,19 +2383,19 @@ Namespace MeetingInfo
             With piMeetingSessionProductTracks
                 .Name = "MeetingSessionProductTracks"
                 .Type = GetType(MeetingSessionProductTracks)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Meeting Session Product Tracks"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(MeetingSessionProductTracks)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
                 ' This list needs two pairs, ProductId and the meeting row's ParentProductID. The
                 ' target property is spelled ParentProductId. Names here are matched to the target
                 ' collection as written.
-                .Relationship.Add(New RelationshipPair("ParentProductID", "ParentProductId", True, ValuePropogationFlags.All))
+                .Relationship.Add(New RelationshipPair("ParentProductID", "ParentProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piMeetingSessionProductTracks)
@@ -2404,18 +2404,18 @@ Namespace MeetingInfo
             With piParentProductLocations
                 .Name = "ParentProductLocations"
                 .Type = GetType(MeetingProductLocations)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Parent Product Locations"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(MeetingProductLocations)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
                 ' The source side is the meeting row's ParentProductID, not this row's ProductId.
                 ' Locations are keyed by the parent meeting's product id, so sessions under one
                 ' parent see the same list.
-                .Relationship.Add(New RelationshipPair("ParentProductID", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.Add(New RelationshipPair("ParentProductID", "ProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piParentProductLocations)
@@ -2424,17 +2424,17 @@ Namespace MeetingInfo
             With piRequirementInventories
                 .Name = "RequirementInventories"
                 .Type = GetType(MeetingRequirementInventories)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Requirement Inventories"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(MeetingRequirementInventories)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
                 ' Requirement inventories are keyed the same way as ParentProductLocations. The
                 ' meeting row's ParentProductID is matched to the child's ProductId.
-                .Relationship.Add(New RelationshipPair("ParentProductID", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.Add(New RelationshipPair("ParentProductID", "ProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piRequirementInventories)
@@ -2443,15 +2443,15 @@ Namespace MeetingInfo
             With piRoomScheduleDetails
                 .Name = "RoomScheduleDetails"
                 .Type = GetType(MeetingRoomScheduleDetails)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Room Schedule Details"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(MeetingRoomScheduleDetails)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piRoomScheduleDetails)
@@ -2460,15 +2460,15 @@ Namespace MeetingInfo
             With piRoomScheduleMasters
                 .Name = "RoomScheduleMasters"
                 .Type = GetType(MeetingRoomScheduleMasters)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Room Schedule Masters"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(MeetingRoomScheduleMasters)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piRoomScheduleMasters)
@@ -2477,15 +2477,15 @@ Namespace MeetingInfo
             With piAccounts
                 .Name = "Accounts"
                 .Type = GetType(Milerel.API.Generated.ProductInfo.ProductAccounts)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Accounts"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductAccounts)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piAccounts)
@@ -2494,15 +2494,15 @@ Namespace MeetingInfo
             With piCancellationFees
                 .Name = "CancellationFees"
                 .Type = GetType(Milerel.API.Generated.ProductInfo.ProductCancelFees)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "ProductCancelFees"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductCancelFees)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piCancellationFees)
@@ -2510,15 +2510,15 @@ Namespace MeetingInfo
             With piComponents
                 .Name = "Components"
                 .Type = GetType(Milerel.API.Generated.ProductInfo.ProductComponents)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Components"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductComponents)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piComponents)
@@ -2526,10 +2526,10 @@ Namespace MeetingInfo
             With piMembershipProduct
                 .Name = "MembershipProduct"
                 .Type = GetType(Milerel.API.Generated.MembershipInfo.MembershipProduct)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Membership Product"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.MembershipInfo.MembershipProducts)
                 .Relationship.MinOccurs = 0
                 ' MaxOccurs 1 is used where Type is the single item class, here MembershipProduct.
@@ -2537,12 +2537,12 @@ Namespace MeetingInfo
                 ' for ParentProductInfo, ProductClassText, ProductSeo, WebControl and
                 ' MeetingProduct.
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
                 ' The second pair maps ParentProduct to the membership row's MemberGroup. Its
                 ' third argument is False while every other pair in this schema passes True. Keep
                 ' the two pairs in this form.
-                .Relationship.Add(New RelationshipPair("ParentProduct", "MemberGroup", False, ValuePropogationFlags.All))
+                .Relationship.Add(New RelationshipPair("ParentProduct", "MemberGroup", False, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piMembershipProduct)
@@ -2550,26 +2550,26 @@ Namespace MeetingInfo
             With piParentProductInfo
                 .Name = "ParentProductInfo"
                 .Type = GetType(Milerel.API.Generated.ProductInfo.Product)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Parent Product Info"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.Products)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
                 ' This is a CompositeReference, not a Composition. It points at a product row
                 ' rather than owning one. At most one row is expected.
-                .Relationship.RelationshipType = RelationshipTypeEnum.CompositeReference
-                .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.All))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
+                .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.Copy))
                 ' The pairs below match the product whose ProductCode equals this row's
                 ' ParentProduct. That product must also have ParentProduct equal to it and share
                 ' the Subsystem. With ParentProduct "X", only a product coded "X" whose own parent
                 ' is "X" qualifies.
-                .Relationship.Add(New RelationshipPair("ParentProduct", "ProductCode", True, ValuePropogationFlags.All))
+                .Relationship.Add(New RelationshipPair("ParentProduct", "ProductCode", True, ValuePropogationFlags.Copy))
                 ' This pair also maps ParentProduct to ParentProduct, so the target is the product
                 ' that is its own parent. Dropping this pair would widen the match to any product
                 ' with that code in the subsystem.
-                .Relationship.Add(New RelationshipPair("ParentProduct", "ParentProduct", True, ValuePropogationFlags.All))
+                .Relationship.Add(New RelationshipPair("ParentProduct", "ParentProduct", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piParentProductInfo)
@@ -2577,15 +2577,15 @@ Namespace MeetingInfo
             With piPaymentSchedules
                 .Name = "PaymentSchedules"
                 .Type = GetType(Milerel.API.Generated.ProductInfo.ProductPaymentSchedules)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Payment Schedules"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductPaymentSchedules)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piPaymentSchedules)
@@ -2593,17 +2593,17 @@ Namespace MeetingInfo
             With piPricingList
                 .Name = "PricingList"
                 .Type = GetType(Milerel.API.Generated.ProductInfo.ProductPricingList)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "PricingList"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductPricingList)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
                 ' PricingList is a CompositeReference even though it pairs on ProductId. The other
                 ' ProductId-keyed lists, such as Accounts and PaymentSchedules, are Composition.
-                .Relationship.RelationshipType = RelationshipTypeEnum.CompositeReference
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piPricingList)
@@ -2611,19 +2611,19 @@ Namespace MeetingInfo
             With piProductClassText
                 .Name = "ProductClassText"
                 .Type = GetType(Milerel.API.Generated.ProductInfo.ProductClassText)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Product Class Text"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductClassTextList)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.All))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.Copy))
                 ' Class text is keyed by Subsystem and ProductClassCode, not by ProductId.
                 ' Products of the same subsystem and class resolve to the same text row. It
                 ' relates to UseProductClassConfTextFlag and OrderConfText above.
-                .Relationship.Add(New RelationshipPair("ProductClassCode", "ProductClassCode", True, ValuePropogationFlags.All))
+                .Relationship.Add(New RelationshipPair("ProductClassCode", "ProductClassCode", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piProductClassText)
@@ -2631,14 +2631,14 @@ Namespace MeetingInfo
             With piProductSeo
                 .Name = "ProductSeo"
                 .Type = GetType(Milerel.API.Generated.ProductInfo.ProductSeo)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductSeoList)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piProductSeo)
@@ -2646,15 +2646,15 @@ Namespace MeetingInfo
             With piRateCodes
                 .Name = "RateCodes"
                 .Type = GetType(Milerel.API.Generated.ProductInfo.ProductRateCodes)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "RateCodes"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductRateCodes)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piRateCodes)
@@ -2662,15 +2662,15 @@ Namespace MeetingInfo
             With piRelations
                 .Name = "Relations"
                 .Type = GetType(Milerel.API.Generated.ProductInfo.ProductRelations)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Product Relations"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductRelations)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piRelations)
@@ -2678,15 +2678,15 @@ Namespace MeetingInfo
             With piRevenueDistributionMasters
                 .Name = "RevenueDistributionMasters"
                 .Type = GetType(Milerel.API.Generated.ProductInfo.ProductRevenueDistributionMasters)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Revenue Distribution Masters"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductRevenueDistributionMasters)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piRevenueDistributionMasters)
@@ -2694,19 +2694,19 @@ Namespace MeetingInfo
             With piSubProductsWithParent
                 .Name = "SubProductsWithParent"
                 .Type = GetType(Milerel.API.Generated.ProductInfo.Products)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Sub Products With Parent"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.Products)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.CompositeReference
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' The list matches every product in the same Subsystem with the same
                 ' ParentProduct. This row matches itself. So does the parent product, whose
                 ' ParentProduct is its own code.
-                .Relationship.Add(New RelationshipPair("ParentProduct", "ParentProduct", True, ValuePropogationFlags.All))
-                .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.All))
+                .Relationship.Add(New RelationshipPair("ParentProduct", "ParentProduct", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piSubProductsWithParent)
@@ -2714,20 +2714,20 @@ Namespace MeetingInfo
             With piSubsystemRateDefaults
                 .Name = "SubsystemRateDefaults"
                 .Type = GetType(Milerel.API.Generated.ProductInfo.RateStructureDefaultRates)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Subsystem Rate Defaults"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.RateStructureDefaultRates)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.CompositeReference
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' Rate defaults are keyed by organization, unit and subsystem, not by product.
                 ' Many products share the same rows, and this is a reference rather than an owned
                 ' list.
-                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.All))
-                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.All))
-                .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.All))
+                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piSubsystemRateDefaults)
@@ -2735,14 +2735,14 @@ Namespace MeetingInfo
             With piWebControl
                 .Name = "WebControl"
                 .Type = GetType(Milerel.API.Generated.ProductInfo.ProductWebControl)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductWebControls)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piWebControl)
@@ -2751,21 +2751,21 @@ Namespace MeetingInfo
             With piMeetingProduct
                 .Name = "MeetingProduct"
                 .Type = GetType(MeetingProduct)
-                .PropertyType = PropertyTypeEnum.CollectionProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Meeting Product"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(MeetingProducts)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
                 ' AutoInsert and AutoDelete tie the MeetingProduct row to this product row. That
                 ' row holds every property marked with ParentObject "MeetingProduct" above, so
                 ' those values have a row to land in. Its only pair is ProductId, so it relies on
                 ' the id that is generated upfront.
                 .Relationship.AutoInsert = True
                 .Relationship.AutoDelete = True
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.All))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             End With
 
             objSchema.Add(piMeetingProduct)

@@ -179,14 +179,14 @@ Namespace MembershipInfo
                 .Name = "ActiveCount"
                 .ColumnName = "ACTIVE_COUNT"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Active Count"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "COUNT_LARGE"
                 ' Every column in this schema is registered with read access.
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -9999999999L
                 .MaxValue = 9999999999L
             End With
@@ -197,7 +197,7 @@ Namespace MembershipInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Added by"
                 .IsValueType = True
                 ' AddedBy is required, while ChangedBy is optional.
@@ -205,7 +205,7 @@ Namespace MembershipInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             Schema.Add(purAddedBy)
@@ -215,13 +215,13 @@ Namespace MembershipInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             Schema.Add(purAddedOn)
 
@@ -230,13 +230,13 @@ Namespace MembershipInfo
                 .Name = "CancelledCount"
                 .ColumnName = "CANCELLED_COUNT"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Cancelled Count"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "COUNT_LARGE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -9999999999L
                 .MaxValue = 9999999999L
             End With
@@ -247,13 +247,13 @@ Namespace MembershipInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             Schema.Add(purChangedBy)
@@ -263,13 +263,13 @@ Namespace MembershipInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             Schema.Add(purChangedOn)
 
@@ -278,13 +278,13 @@ Namespace MembershipInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Range is 0 to 999,999,999,999 (12 digits), so negative values are out of range.
                 .MinValue = 0L
                 .MaxValue = 999999999999L
@@ -296,13 +296,13 @@ Namespace MembershipInfo
                 .Name = "ContinuingCount"
                 .ColumnName = "CONTINUING_COUNT"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Continuing Count"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "COUNT_LARGE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -9999999999L
                 .MaxValue = 9999999999L
             End With
@@ -313,7 +313,7 @@ Namespace MembershipInfo
                 .Name = "CountDate"
                 .ColumnName = "COUNT_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Count Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -322,7 +322,7 @@ Namespace MembershipInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             Schema.Add(purCountDate)
 
@@ -331,7 +331,7 @@ Namespace MembershipInfo
                 .Name = "Description"
                 .ColumnName = "DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Description"
                 .IsValueType = True
                 ' Description, OrganizationId, OrganizationUnitId and MemberGroup are the only
@@ -340,7 +340,7 @@ Namespace MembershipInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 50
             End With
             Schema.Add(purDescription)
@@ -350,13 +350,13 @@ Namespace MembershipInfo
                 .Name = "Level1"
                 .ColumnName = "LEVEL1"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Level 1"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "MBR_LEVEL"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 12
             End With
             Schema.Add(purLevel1)
@@ -366,13 +366,13 @@ Namespace MembershipInfo
                 .Name = "Level2"
                 .ColumnName = "LEVEL2"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Level 2"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "MBR_LEVEL"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 12
             End With
             Schema.Add(purLevel2)
@@ -382,13 +382,13 @@ Namespace MembershipInfo
                 .Name = "Level3"
                 .ColumnName = "LEVEL3"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Level 3"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "MBR_LEVEL"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 12
             End With
             Schema.Add(purLevel3)
@@ -398,13 +398,13 @@ Namespace MembershipInfo
                 .Name = "NewCount"
                 .ColumnName = "NEW_COUNT"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="New Count"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "COUNT_LARGE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -9999999999L
                 .MaxValue = 9999999999L
             End With
@@ -415,7 +415,7 @@ Namespace MembershipInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Organization"
                 .IsValueType = True
                 ' OrganizationId and OrganizationUnitId are both required. MemberGroup's code
@@ -425,7 +425,7 @@ Namespace MembershipInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 8
             End With
             Schema.Add(purOrganizationId)
@@ -435,7 +435,7 @@ Namespace MembershipInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -443,7 +443,7 @@ Namespace MembershipInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 8
             End With
             Schema.Add(purOrganizationUnitId)
@@ -453,7 +453,7 @@ Namespace MembershipInfo
                 .Name = "ParentProduct"
                 .ColumnName = "PARENT_PRODUCT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Parent Product"
                 .IsValueType = True
                 ' ParentProduct and ProductCode share the PRODUCT_CODE type ref and the
@@ -462,7 +462,7 @@ Namespace MembershipInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 24
             End With
             Schema.Add(purParentProduct)
@@ -472,14 +472,14 @@ Namespace MembershipInfo
                 .Name = "ProductCode"
                 .ColumnName = "PRODUCT_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Product Code"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 24
             End With
             Schema.Add(purProductCode)
@@ -489,7 +489,7 @@ Namespace MembershipInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Product ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -499,7 +499,7 @@ Namespace MembershipInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Same 12-digit, non-negative range as ConcurrencyId.
                 .MinValue = 0L
                 .MaxValue = 999999999999L
@@ -511,13 +511,13 @@ Namespace MembershipInfo
                 .Name = "ProformaCount"
                 .ColumnName = "PROFORMA_COUNT"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Proforma Count"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "COUNT_LARGE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -9999999999L
                 .MaxValue = 9999999999L
             End With
@@ -528,13 +528,13 @@ Namespace MembershipInfo
                 .Name = "RenewedCount"
                 .ColumnName = "RENEWED_COUNT"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Renewed Count"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "COUNT_LARGE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -9999999999L
                 .MaxValue = 9999999999L
             End With
@@ -545,13 +545,13 @@ Namespace MembershipInfo
                 .Name = "SubgroupMasterCustomer"
                 .ColumnName = "SUBGROUP_MAST_CUST"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Sub-Group ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The length limit comes from the cached application parameter CUS /
                 ' CUSTOMER_ID_LENGTH when the schema is built. The parameter must exist and hold a
                 ' whole number, or the Integer conversion throws and no schema is registered.
@@ -564,13 +564,13 @@ Namespace MembershipInfo
                 .Name = "SubgroupSubCustomer"
                 .ColumnName = "SUBGROUP_SUB_CUST"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Signed three-digit range, -999 to 999, stored as Integer rather than Long.
                 .MinValue = -999
                 .MaxValue = 999
@@ -582,13 +582,13 @@ Namespace MembershipInfo
                 .Name = "TransferredInCount"
                 .ColumnName = "TRANSFERRED_IN_COUNT"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Transferred In Count"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "COUNT_LARGE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Same COUNT_LARGE type ref, but this limit is narrower: 7 digits, ±9,999,999.
                 .MinValue = -9999999L
                 .MaxValue = 9999999L
@@ -600,13 +600,13 @@ Namespace MembershipInfo
                 .Name = "TransferredOutCount"
                 .ColumnName = "TRANSFERRED_OUT_COUNT"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Column
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption="Transferred Out Count"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = FALSE
                 .TypeRef = "COUNT_LARGE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Narrower again: 6 digits, ±999,999. Do not copy the COUNT_LARGE range onto this
                 ' field from the others.
                 .MinValue = -999999L
@@ -629,7 +629,7 @@ Namespace MembershipInfo
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = FALSE
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The second argument is the schema property that supplies the lookup value.
                 ' Member group codes are therefore looked up per organization and org unit.
                 ' Renaming OrganizationId or OrganizationUnitId breaks this lookup.

@@ -281,14 +281,14 @@ Namespace MembershipInfo
         .Name = "AddedBy"
         .ColumnName = "ADDOPER"
         .Type = GetType(System.String)
-        .PropertyType = MilerelEnums.PropertyTypeEnum.Persistent
+        .PropertyType = MilerelEnums.PropertyTypeEnum.Value
         .Caption = "Added By"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "USER_ID"
-        .AccessModifier = MilerelEnums.AccessModifiers.ReadOnly
+        .AccessModifier = MilerelEnums.AccessModifiers.Public
         .DefaultValue = "user_name"
         .MinLength = 0
         .MaxLength = 20
@@ -300,14 +300,14 @@ Namespace MembershipInfo
         .Name = "AddedOn"
         .ColumnName = "ADDDATE"
         .Type = GetType(System.DateTime)
-        .PropertyType = MilerelEnums.PropertyTypeEnum.Persistent
+        .PropertyType = MilerelEnums.PropertyTypeEnum.Value
         .Caption = "Added On"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = MilerelEnums.AccessModifiers.ReadOnly
+        .AccessModifier = MilerelEnums.AccessModifiers.Public
         ' DateTime.Today is read when the schema is built, not when a row is added. If a built
         ' schema is kept past midnight, new rows default to the day it was built.
         .DefaultValue = DateTime.Today.Date
@@ -320,13 +320,13 @@ Namespace MembershipInfo
         .Name = "AppearsInPageHeaderFlag"
         .ColumnName = "APPEARS_IN_PAGE_HEADER_FLAG"
         .Type = GetType(System.Boolean)
-        .PropertyType = MilerelEnums.PropertyTypeEnum.Persistent
+        .PropertyType = MilerelEnums.PropertyTypeEnum.Value
         .Caption = "Appears in Page Header"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "YES_NO"
-        .AccessModifier = MilerelEnums.AccessModifiers.ReadOnly
+        .AccessModifier = MilerelEnums.AccessModifiers.Public
         .DefaultValue = False
       End With
       sch.Add(pibool)
@@ -337,13 +337,13 @@ Namespace MembershipInfo
         .Name = "CaptionText"
         .ColumnName = "CAPTION_TEXT"
         .Type = GetType(System.String)
-        .PropertyType = MilerelEnums.PropertyTypeEnum.Persistent
+        .PropertyType = MilerelEnums.PropertyTypeEnum.Value
         .Caption = "Caption Text"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "MEDIUM_DESCRIPTION"
-        .AccessModifier = MilerelEnums.AccessModifiers.ReadOnly
+        .AccessModifier = MilerelEnums.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 50
       End With
@@ -355,13 +355,13 @@ Namespace MembershipInfo
         .Name = "ChangedBy"
         .ColumnName = "MODOPER"
         .Type = GetType(System.String)
-        .PropertyType = MilerelEnums.PropertyTypeEnum.Persistent
+        .PropertyType = MilerelEnums.PropertyTypeEnum.Value
         .Caption = "Changed By"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "USER_ID"
-        .AccessModifier = MilerelEnums.AccessModifiers.ReadOnly
+        .AccessModifier = MilerelEnums.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 20
       End With
@@ -372,13 +372,13 @@ Namespace MembershipInfo
         .Name = "ChangedOn"
         .ColumnName = "MODDATE"
         .Type = GetType(System.DateTime)
-        .PropertyType = MilerelEnums.PropertyTypeEnum.Persistent
+        .PropertyType = MilerelEnums.PropertyTypeEnum.Value
         .Caption = "Changed On"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = MilerelEnums.AccessModifiers.ReadOnly
+        .AccessModifier = MilerelEnums.AccessModifiers.Public
       End With
       sch.Add(pidtm2)
 
@@ -388,14 +388,14 @@ Namespace MembershipInfo
         .Name = "ColumnName"
         .ColumnName = "COLUMN_NAME"
         .Type = GetType(System.String)
-        .PropertyType = MilerelEnums.PropertyTypeEnum.Persistent
+        .PropertyType = MilerelEnums.PropertyTypeEnum.Value
         .Caption = "Column Name"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "META_COLUMN_NAME"
-        .AccessModifier = MilerelEnums.AccessModifiers.ReadOnly
+        .AccessModifier = MilerelEnums.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 60
       End With
@@ -408,14 +408,14 @@ Namespace MembershipInfo
         .Name = "ConcurrencyId"
         .ColumnName = "CONCURRENCY_ID"
         .Type = GetType(System.String)
-        .PropertyType = MilerelEnums.PropertyTypeEnum.Persistent
+        .PropertyType = MilerelEnums.PropertyTypeEnum.Value
         .Caption = "Concurrency Id"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CONCURRENCY_ID"
-        .AccessModifier = MilerelEnums.AccessModifiers.ReadOnly
+        .AccessModifier = MilerelEnums.AccessModifiers.Public
         .DefaultValue = "0"
         .MinLength = 0
         .MaxLength = 9
@@ -429,13 +429,13 @@ Namespace MembershipInfo
         ' working at database level, DisplayFlag in code.
         .ColumnName = "DISPLAY_IN_RESULTS_FLAG"
         .Type = GetType(System.Boolean)
-        .PropertyType = MilerelEnums.PropertyTypeEnum.Persistent
+        .PropertyType = MilerelEnums.PropertyTypeEnum.Value
         .Caption = "Display in Results"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "YES_NO"
-        .AccessModifier = MilerelEnums.AccessModifiers.ReadOnly
+        .AccessModifier = MilerelEnums.AccessModifiers.Public
         .DefaultValue = False
       End With
       sch.Add(pibool2)
@@ -447,7 +447,7 @@ Namespace MembershipInfo
         .Name = "MembershipDirSetupDetailSectionDetailId"
         .ColumnName = "MBR_DIR_SETUP_DETAIL_SECTION_DETAIL_ID"
         .Type = GetType(System.Int64)
-        .PropertyType = MilerelEnums.PropertyTypeEnum.Persistent
+        .PropertyType = MilerelEnums.PropertyTypeEnum.Value
         .Caption = "Membership Dir Setup Detail Section Detail Id"
         .IsAutoNumbered = True
         .IsValueType = True
@@ -457,7 +457,7 @@ Namespace MembershipInfo
         .IsNumberGeneratedUpfront = True
         .Unicode = False
         .TypeRef = "NUMERIC_ID"
-        .AccessModifier = MilerelEnums.AccessModifiers.ReadOnly
+        .AccessModifier = MilerelEnums.AccessModifiers.Public
         .MinValue = 0
         .MaxValue = 999999999999
       End With
@@ -469,14 +469,14 @@ Namespace MembershipInfo
         .Name = "MembershipDirSetupDetailSectionId"
         .ColumnName = "MBR_DIR_SETUP_DETAIL_SECTION_ID"
         .Type = GetType(System.Int64)
-        .PropertyType = MilerelEnums.PropertyTypeEnum.Persistent
+        .PropertyType = MilerelEnums.PropertyTypeEnum.Value
         .Caption = "Membership Dir Setup Detail Section Id"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "NUMERIC_ID"
-        .AccessModifier = MilerelEnums.AccessModifiers.ReadOnly
+        .AccessModifier = MilerelEnums.AccessModifiers.Public
         .MinValue = 0
         .MaxValue = 999999999999
       End With
@@ -488,14 +488,14 @@ Namespace MembershipInfo
         .Name = "MembershipDirSetupId"
         .ColumnName = "MBR_DIR_SETUP_ID"
         .Type = GetType(System.Int64)
-        .PropertyType = MilerelEnums.PropertyTypeEnum.Persistent
+        .PropertyType = MilerelEnums.PropertyTypeEnum.Value
         .Caption = "Membership Dir Setup Id"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "NUMERIC_ID"
-        .AccessModifier = MilerelEnums.AccessModifiers.ReadOnly
+        .AccessModifier = MilerelEnums.AccessModifiers.Public
         .MinValue = 0
         .MaxValue = 999999999999
       End With
@@ -507,13 +507,13 @@ Namespace MembershipInfo
         .Name = "SortOrder"
         .ColumnName = "SORT_ORDER"
         .Type = GetType(System.Int32)
-        .PropertyType = MilerelEnums.PropertyTypeEnum.Persistent
+        .PropertyType = MilerelEnums.PropertyTypeEnum.Value
         .Caption = "Sort Order"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SORT_ORDER"
-        .AccessModifier = MilerelEnums.AccessModifiers.ReadOnly
+        .AccessModifier = MilerelEnums.AccessModifiers.Public
         .DefaultValue = 0
       End With
       sch.Add(pii)

@@ -207,7 +207,7 @@ Namespace MembershipInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
@@ -229,7 +229,7 @@ Namespace MembershipInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
@@ -250,7 +250,7 @@ Namespace MembershipInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 ' Unlike AddedBy, ChangedBy is not required and has no default.
@@ -270,7 +270,7 @@ Namespace MembershipInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 ' No default is set, so ChangedOn has no value until something assigns one.
@@ -288,7 +288,7 @@ Namespace MembershipInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -310,7 +310,7 @@ Namespace MembershipInfo
                 .Name = "MembershipDirSetupDetailSectionId"
                 .ColumnName = "MBR_DIR_SETUP_DETAIL_SECTION_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Membership Dir Setup Detail Section Id"
                 ' The id is auto-numbered and generated before insert, is the first key column,
                 ' and cannot be changed on update.
@@ -335,7 +335,7 @@ Namespace MembershipInfo
                 .Name = "MembershipDirSetupId"
                 .ColumnName = "MBR_DIR_SETUP_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Membership Dir Setup Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -356,7 +356,7 @@ Namespace MembershipInfo
                 .Name = "SectionTitle"
                 .ColumnName = "SECTION_TITLE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Section Title"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -375,7 +375,7 @@ Namespace MembershipInfo
                 .Name = "SortOrder"
                 .ColumnName = "SORT_ORDER"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sort Order"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -394,7 +394,7 @@ Namespace MembershipInfo
                 .Name = "TableIndex"
                 .ColumnName = "TABLE_INDEX"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Table Name"
                 .IsValueType = True
                 .IsRequired = True
@@ -416,7 +416,7 @@ Namespace MembershipInfo
                 .Name = "TableName"
                 .ColumnName = "TABLE_NAME"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Table Name"
                 .IsValueType = True
                 .IsRequired = True

@@ -176,7 +176,7 @@ Namespace MembershipInfo
                 .Name = "AccessDeniedErrorMessage"
                 .ColumnName = "ACCESS_DENIED_ERROR_MESSAGE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Access Denied Error Message"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -193,7 +193,7 @@ Namespace MembershipInfo
                 .Name = "AccessLimitCount"
                 .ColumnName = "ACCESS_LIMIT_COUNT"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Access Limit Count"
                 .IsValueType = True
                 .IsRequired = True
@@ -213,7 +213,7 @@ Namespace MembershipInfo
                 .Name = "AccessLimitWindow"
                 .ColumnName = "ACCESS_LIMIT_WINDOW"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Access Limit Window"
                 .IsValueType = True
                 .IsRequired = True
@@ -234,7 +234,7 @@ Namespace MembershipInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
@@ -253,7 +253,7 @@ Namespace MembershipInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
@@ -272,7 +272,7 @@ Namespace MembershipInfo
                 .Name = "AutoSearchFlag"
                 .ColumnName = "AUTO_SEARCH_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Automatically Display Results"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -288,7 +288,7 @@ Namespace MembershipInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -305,7 +305,7 @@ Namespace MembershipInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -320,7 +320,7 @@ Namespace MembershipInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -341,7 +341,7 @@ Namespace MembershipInfo
                 .Name = "DetailSpName"
                 .ColumnName = "DETAIL_SP_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Detail Sp Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -358,7 +358,7 @@ Namespace MembershipInfo
                 .Name = "DirectoryCode"
                 .ColumnName = "DIRECTORY_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Directory Code"
                 .IsValueType = True
                 .IsRequired = True
@@ -378,7 +378,7 @@ Namespace MembershipInfo
                 .Name = "DirectoryDescription"
                 .ColumnName = "DIRECTORY_DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Directory Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -395,7 +395,7 @@ Namespace MembershipInfo
                 .Name = "DirectoryTitle"
                 .ColumnName = "DIRECTORY_TITLE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Directory Title"
                 .IsValueType = True
                 .IsRequired = True
@@ -413,7 +413,7 @@ Namespace MembershipInfo
                 .Name = "EncryptQueryStringFlag"
                 .ColumnName = "ENCRYPT_QUERY_STRING_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Encrypt Query String"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -429,7 +429,7 @@ Namespace MembershipInfo
                 .Name = "GhostText"
                 .ColumnName = "GHOST_TEXT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Free Text' Ghost Text"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -446,7 +446,7 @@ Namespace MembershipInfo
                 .Name = "GobuttonText"
                 .ColumnName = "GOBUTTON_TEXT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Go Button Text"
                 .IsValueType = True
                 .IsRequired = True
@@ -465,7 +465,7 @@ Namespace MembershipInfo
                 .Name = "IncludeSearchOptionsFlag"
                 .ColumnName = "INCLUDE_SEARCH_OPTIONS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Include Search Options"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -481,7 +481,7 @@ Namespace MembershipInfo
                 .Name = "LimitAccessFlag"
                 .ColumnName = "LIMIT_ACCESS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Limit Access"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -497,7 +497,7 @@ Namespace MembershipInfo
                 .Name = "LocationSearchFlag"
                 .ColumnName = "LOCATION_SEARCH_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Include Location Search"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -513,7 +513,7 @@ Namespace MembershipInfo
                 .Name = "MaxResultsPerSearch"
                 .ColumnName = "MAX_RESULTS_PER_SEARCH"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Max Results per Search"
                 .IsValueType = True
                 .IsRequired = True
@@ -534,7 +534,7 @@ Namespace MembershipInfo
                 .Name = "MembershipDirSetupId"
                 .ColumnName = "MBR_DIR_SETUP_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Membership Dir Setup Id"
                 ' This is the single key column (KeyPosition 1). It is auto-numbered with the
                 ' number generated upfront, and it cannot change on update.
@@ -557,7 +557,7 @@ Namespace MembershipInfo
                 .Name = "NoResultsMessageText"
                 .ColumnName = "NO_RESULTS_MESSAGE_TEXT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "No 'Free Text' Results Message"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -574,7 +574,7 @@ Namespace MembershipInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -594,7 +594,7 @@ Namespace MembershipInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -612,7 +612,7 @@ Namespace MembershipInfo
                 .Name = "PublishToWebFlag"
                 .ColumnName = "PUBLISH_TO_WEB_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Publish To Web Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -628,7 +628,7 @@ Namespace MembershipInfo
                 .Name = "SearchSpName"
                 .ColumnName = "SEARCH_SP_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Search Sp Name"
                 .IsValueType = True
                 .IsRequired = True

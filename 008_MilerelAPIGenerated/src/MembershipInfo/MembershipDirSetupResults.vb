@@ -162,7 +162,7 @@ Namespace MembershipInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
@@ -181,7 +181,7 @@ Namespace MembershipInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
@@ -202,7 +202,7 @@ Namespace MembershipInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -219,7 +219,7 @@ Namespace MembershipInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -234,7 +234,7 @@ Namespace MembershipInfo
                 .Name = "ColumnCaption"
                 .ColumnName = "COLUMN_CAPTION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Caption"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -251,7 +251,7 @@ Namespace MembershipInfo
                 .Name = "ColumnName"
                 .ColumnName = "COLUMN_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Field"
                 .IsValueType = True
                 ' The column name is required and allows 60 characters, while the caption and the
@@ -271,7 +271,7 @@ Namespace MembershipInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -292,7 +292,7 @@ Namespace MembershipInfo
                 .Name = "DisplayInResultsFlag"
                 .ColumnName = "DISPLAY_IN_RESULTS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Display in Results"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -308,7 +308,7 @@ Namespace MembershipInfo
                 .Name = "IncludeInQueryStringFlag"
                 .ColumnName = "INCLUDE_IN_QUERY_STRING_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Include In Query String"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -324,7 +324,7 @@ Namespace MembershipInfo
                 .Name = "MembershipDirSetupId"
                 .ColumnName = "MBR_DIR_SETUP_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Membership Dir Setup Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -344,7 +344,7 @@ Namespace MembershipInfo
                 .Name = "MembershipDirSetupResultId"
                 .ColumnName = "MBR_DIR_SETUP_RESULT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Membership Dir Setup Results Id"
                 ' This is the only column given a KeyPosition, so it is the row key that
                 ' Fill(Long) filters on. Because it is read-only on update, the key cannot change
@@ -368,7 +368,7 @@ Namespace MembershipInfo
                 .Name = "QueryStringParameterName"
                 .ColumnName = "QUERY_STRING_PARAMETER_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Query String Parameter"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -385,7 +385,7 @@ Namespace MembershipInfo
                 .Name = "SortOrder"
                 .ColumnName = "SORT_ORDER"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataBound
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sort Order"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False

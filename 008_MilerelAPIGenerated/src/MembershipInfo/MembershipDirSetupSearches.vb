@@ -44,7 +44,7 @@ Namespace MembershipInfo
 			If Me.Name.Length = 0 Then
 				Me.Name = "MembershipDirSetupSearches"
 			End If
-			Me.MilerelNamespace = NamespaceEnum.Membership
+			Me.MilerelNamespace = NamespaceEnum.MembershipInfo
 			' InitializeSchema falls back to _List.FullName when no name is passed, so it relies
 			' on _List being set here. _ListType and _ItemType hold whatever concrete types
 			' Global.App maps to these types.
@@ -176,7 +176,7 @@ Namespace MembershipInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "Added By"
 				.IsValueType = True
@@ -199,7 +199,7 @@ Namespace MembershipInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "Added On"
 				.IsValueType = True
@@ -221,7 +221,7 @@ Namespace MembershipInfo
 				.Name = "AdvancedFilterFlag"
 				.ColumnName = "ADVANCED_FILTER_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "Include in Advanced Search"
 				.IsValueType = True
@@ -239,7 +239,7 @@ Namespace MembershipInfo
 				.Name = "AllowMultipleSelections"
 				.ColumnName = "ALLOW_MULTIPLE_SELECTIONS_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "Allow Multiple Selections"
 				.IsValueType = True
@@ -257,7 +257,7 @@ Namespace MembershipInfo
 				.Name = "CaptionText"
 				.ColumnName = "CAPTION_TEXT"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "Caption"
 				.IsValueType = True
@@ -276,7 +276,7 @@ Namespace MembershipInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "Changed By"
 				.IsValueType = True
@@ -295,7 +295,7 @@ Namespace MembershipInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "Changed On"
 				.IsValueType = True
@@ -312,7 +312,7 @@ Namespace MembershipInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "Concurrency Id"
 				.IsValueType = True
@@ -335,7 +335,7 @@ Namespace MembershipInfo
 				.Name = "DataSourceText"
 				.ColumnName = "DATA_SOURCE_TEXT"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "Data Source Property"
 				.IsValueType = True
@@ -354,7 +354,7 @@ Namespace MembershipInfo
 				.Name = "DisplayByDefault"
 				.ColumnName = "DISPLAY_BY_DEFAULT"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "Display by Default"
 				.IsValueType = True
@@ -376,7 +376,7 @@ Namespace MembershipInfo
 				.Name = "MembershipDirSetupId"
 				.ColumnName = "MBR_DIR_SETUP_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "Membership Dir Setup Id"
 				.IsValueType = True
@@ -398,7 +398,7 @@ Namespace MembershipInfo
 				.Name = "MembershipDirSetupSearchId"
 				.ColumnName = "MBR_DIR_SETUP_SEARCH_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "Membership Dir Setup Search Id"
 				' This is the only key column, at KeyPosition 1. It is auto-numbered, assigned
@@ -424,7 +424,7 @@ Namespace MembershipInfo
 				.Name = "ParameterName"
 				.ColumnName = "PARAMETER_NAME"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "Field"
 				.IsValueType = True
@@ -444,7 +444,7 @@ Namespace MembershipInfo
 				.Name = "PrefilterFlag"
 				.ColumnName = "PREFILTER_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "Prefilter Results"
 				.IsValueType = True
@@ -462,7 +462,7 @@ Namespace MembershipInfo
 				.Name = "PrefilterQueryString"
 				.ColumnName = "PREFILTER_QUERY_STRING"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "URL Query Syntax"
 				.IsValueType = True
@@ -481,7 +481,7 @@ Namespace MembershipInfo
 				.Name = "PrefilterValue"
 				.ColumnName = "PREFILTER_VALUE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "Prefilter Criteria"
 				.IsValueType = True
@@ -501,7 +501,7 @@ Namespace MembershipInfo
 				.Name = "SortOrder"
 				.ColumnName = "SORT_ORDER"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.ColumnBased
+				.PropertyType = PropertyTypeEnum.Value
 
 				.Caption = "Sort Order"
 				.IsValueType = True
@@ -527,7 +527,7 @@ Namespace MembershipInfo
 				' This is the only entry marked ChildName rather than ColumnBased. Its values are
 				' looked up as application codes restricted by the Subsystem and Type parameters
 				' below.
-				.PropertyType = PropertyTypeEnum.ChildName
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Data Source"
 				.IsValueType = True
 				.Unicode = False

@@ -60,7 +60,7 @@ Namespace MembershipInfo
             ' Keeps a name already given through the (Name, ParentObject) constructor and only
             ' fills in the default when the name is empty.
             If Name.Length = 0 Then Name = "MembershipDuesScheduleDetailAssociates"
-            MilerelNamespace = NamespaceEnum.Membership
+            MilerelNamespace = NamespaceEnum.MembershipInfo
 
             ' The declared list and item types are mapped to the concrete API types registered
             ' with [Global].App. The rest of the class casts to and from these types.
@@ -190,7 +190,7 @@ Namespace MembershipInfo
                             .Name = "AddedBy",
                             .ColumnName = "ADDOPER",
                             .Type = GetType(System.String),
-                            .PropertyType = PropertyTypeEnum.DataProperty,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Added By",
                             .IsValueType = True,
                             .IsRequired = True,
@@ -208,7 +208,7 @@ Namespace MembershipInfo
                             .Name = "AddedOn",
                             .ColumnName = "ADDDATE",
                             .Type = GetType(System.DateTime),
-                            .PropertyType = PropertyTypeEnum.DataProperty,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Added On",
                             .IsValueType = True,
                             .IsRequired = True,
@@ -225,7 +225,7 @@ Namespace MembershipInfo
                 .Name = "AssociateClassCode"
                 .ColumnName = "ASSOCIATE_CLASS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Associate Class"
                 .IsValueType = True
                 .IsRequired = True
@@ -249,7 +249,7 @@ Namespace MembershipInfo
                             .Name = "AssociatesAllowed",
                             .ColumnName = "ASSOCIATES_ALLOWED",
                             .Type = GetType(System.Int32),
-                            .PropertyType = PropertyTypeEnum.DataProperty,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Number Allowed",
                             .IsValueType = True,
                             .IsRequired = True,
@@ -268,7 +268,7 @@ Namespace MembershipInfo
                 .Name = "BasisFrom"
                 .ColumnName = "BASIS_FROM"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Basis From"
                 .IsValueType = True
                 .IsRequired = True
@@ -293,7 +293,7 @@ Namespace MembershipInfo
                             .Name = "CACParentProduct",
                             .ColumnName = "CAC_PARENT_PRODUCT",
                             .Type = GetType(System.String),
-                            .PropertyType = PropertyTypeEnum.DataProperty,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Member Group",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -310,7 +310,7 @@ Namespace MembershipInfo
                             .Name = "CACProductCode",
                             .ColumnName = "CAC_PRODUCT_CODE",
                             .Type = GetType(System.String),
-                            .PropertyType = PropertyTypeEnum.DataProperty,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Product Code",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -327,7 +327,7 @@ Namespace MembershipInfo
                             .Name = "CACRateStructure",
                             .ColumnName = "CAC_RATE_STRUCTURE",
                             .Type = GetType(System.String),
-                            .PropertyType = PropertyTypeEnum.DataProperty,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Rate Structure",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -344,7 +344,7 @@ Namespace MembershipInfo
                             .Name = "ChangedBy",
                             .ColumnName = "MODOPER",
                             .Type = GetType(System.String),
-                            .PropertyType = PropertyTypeEnum.DataProperty,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Changed By",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -361,7 +361,7 @@ Namespace MembershipInfo
                             .Name = "ChangedOn",
                             .ColumnName = "MODDATE",
                             .Type = GetType(System.DateTime),
-                            .PropertyType = PropertyTypeEnum.DataProperty,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Changed On",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -377,7 +377,7 @@ Namespace MembershipInfo
                             .Name = "ConcurrencyId",
                             .ColumnName = "CONCURRENCY_ID",
                             .Type = GetType(System.Int64),
-                            .PropertyType = PropertyTypeEnum.DataProperty,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Concurrency Id",
                             .IsValueType = True,
                             .IsRequired = True,
@@ -397,7 +397,7 @@ Namespace MembershipInfo
                             .Name = "CreateCACOrderLineFlag",
                             .ColumnName = "CREATE_CAC_ORDER_LINE_FLAG",
                             .Type = GetType(System.Boolean),
-                            .PropertyType = PropertyTypeEnum.DataProperty,
+                            .PropertyType = PropertyTypeEnum.Value,
                             .Caption = "Automatically Create Associate Memberships",
                             .IsValueType = True,
                             .IsNumberGeneratedUpfront = False,
@@ -415,7 +415,7 @@ Namespace MembershipInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -434,7 +434,7 @@ Namespace MembershipInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -453,7 +453,7 @@ Namespace MembershipInfo
                 .Name = "ScheduleId"
                 .ColumnName = "SCHEDULE_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Schedule Id"
                 .IsValueType = True
                 .IsRequired = True

@@ -173,7 +173,7 @@ Namespace MembershipInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required while ChangedBy is not, since a new row has no modifier yet.
@@ -195,7 +195,7 @@ Namespace MembershipInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -212,7 +212,7 @@ Namespace MembershipInfo
                 .Name = "AssociatesAllowed"
                 .ColumnName = "ASSOCIATES_ALLOWED"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Associates"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -233,7 +233,7 @@ Namespace MembershipInfo
                 .Name = "BasisFrom"
                 .ColumnName = "BASIS_FROM"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Min Basis"
                 .IsValueType = True
                 .IsRequired = True
@@ -260,7 +260,7 @@ Namespace MembershipInfo
                 .Name = "BasisTo"
                 .ColumnName = "BASIS_TO"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Max Basis"
                 .IsValueType = True
                 .IsRequired = True
@@ -282,7 +282,7 @@ Namespace MembershipInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -301,7 +301,7 @@ Namespace MembershipInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -318,7 +318,7 @@ Namespace MembershipInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -339,7 +339,7 @@ Namespace MembershipInfo
                 .Name = "CumulativeFlag"
                 .ColumnName = "CUMULATIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Cumulative"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -356,7 +356,7 @@ Namespace MembershipInfo
                 .Name = "DuesAmount"
                 .ColumnName = "DUES_AMOUNT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Full Dues"
                 .IsValueType = True
                 .IsRequired = True
@@ -380,7 +380,7 @@ Namespace MembershipInfo
                 .Name = "MaxAmount"
                 .ColumnName = "MAX_AMOUNT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Max Adjust"
                 .IsValueType = True
                 .IsRequired = True
@@ -402,7 +402,7 @@ Namespace MembershipInfo
                 .Name = "MinAmount"
                 .ColumnName = "MIN_AMOUNT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Min Adjust"
                 .IsValueType = True
                 .IsRequired = True
@@ -424,7 +424,7 @@ Namespace MembershipInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -446,7 +446,7 @@ Namespace MembershipInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -468,7 +468,7 @@ Namespace MembershipInfo
                 .Name = "Percentage"
                 .ColumnName = "PERCENTAGE"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Percentage"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -489,7 +489,7 @@ Namespace MembershipInfo
                 .Name = "ScheduleId"
                 .ColumnName = "SCHEDULE_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Schedule"
                 .IsValueType = True
                 .IsRequired = True
@@ -513,7 +513,7 @@ Namespace MembershipInfo
                 .Name = "WriteoffTolerance"
                 .ColumnName = "WRITEOFF_TOLERANCE"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DatabaseField
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "WO Limit"
                 .IsValueType = True
                 .IsRequired = True

@@ -61,7 +61,7 @@ Namespace MembershipInfo
 			' This default name applies only when no name was passed in, for example when the
 			' (Name, ParentObject) constructor was not used.
 			If Name.Length = 0 Then Name = "MembershipDuesSchedules"
-			MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Generated
+			MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.CustomerInfo
 			' _List and _Item hold the interface types. The API types are resolved from them, so
 			' each assignment must come before the lookup that uses it.
 			_List = GetType(MembershipDuesSchedules)
@@ -225,7 +225,7 @@ Namespace MembershipInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -242,7 +242,7 @@ Namespace MembershipInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required, but ChangedBy is not, so a row that has never been modified
@@ -260,7 +260,7 @@ Namespace MembershipInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -274,7 +274,7 @@ Namespace MembershipInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -289,7 +289,7 @@ Namespace MembershipInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -303,7 +303,7 @@ Namespace MembershipInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -320,7 +320,7 @@ Namespace MembershipInfo
                 .Name = "DefaultAssociatesAllowed"
                 .ColumnName = "DEFAULT_ASSOCIATES_ALLOWED"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Default Associates Allowed"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -337,7 +337,7 @@ Namespace MembershipInfo
                 .Name = "Description"
                 .ColumnName = "DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsRequired = True
@@ -354,7 +354,7 @@ Namespace MembershipInfo
                 .Name = "LimitAssociatesFlag"
                 .ColumnName = "LIMIT_ASSOCIATES_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Limit Associates"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -368,7 +368,7 @@ Namespace MembershipInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -387,7 +387,7 @@ Namespace MembershipInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -404,7 +404,7 @@ Namespace MembershipInfo
                 .Name = "ScheduleId"
                 .ColumnName = "SCHEDULE_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Schedule"
                 ' ScheduleId is the single key (KeyPosition 1) and is auto-numbered up front. A
                 ' new schedule therefore has its key before it is saved, and Fill(ScheduleId) and
@@ -429,7 +429,7 @@ Namespace MembershipInfo
                 .Name = "BasisCategoryCode"
                 .ColumnName = "BASIS_CATEGORY_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeId
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Basis Category"
                 .IsValueType = True
                 .IsRequired = True
@@ -451,7 +451,7 @@ Namespace MembershipInfo
                 .Name = "BasisTypeCode"
                 .ColumnName = "BASIS_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeId
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Basis Type"
                 .IsValueType = True
                 .IsRequired = True
@@ -470,7 +470,7 @@ Namespace MembershipInfo
                 .Name = "ScheduleApproachCode"
                 .ColumnName = "SCHEDULE_APPROACH_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeId
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Schedule Approach"
                 .IsValueType = True
                 .IsRequired = True
@@ -488,7 +488,7 @@ Namespace MembershipInfo
             With pid_Details
                 .Name = "Details"
                 .Type = GetType(MembershipDuesScheduleDetails)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.BusinessObjectCollection
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Member Dues Schedule Details"
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
@@ -497,11 +497,11 @@ Namespace MembershipInfo
                     ' A MinOccurs of 0 lets a schedule be saved with no detail rows.
                     .MinOccurs = 0
                     .MaxOccurs = 0
-                    .RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Detail
+                    .RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
                     ' Details are joined to their schedule on ScheduleId. Because ScheduleId is
                     ' read-only on update, this link cannot be broken by editing the key after
                     ' insert.
-                    .Add(New RelationshipPair("ScheduleId", "ScheduleId", True, TIMSS.Enumerations.ValuePropogationFlags.Default))
+                    .Add(New RelationshipPair("ScheduleId", "ScheduleId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
                 End With
             End With
             schema.Add(pid_Details)

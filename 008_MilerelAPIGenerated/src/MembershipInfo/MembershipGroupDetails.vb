@@ -161,13 +161,13 @@ Namespace MembershipInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PersistentProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -177,7 +177,7 @@ Namespace MembershipInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PersistentProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required while ChangedBy is not. Both are limited to 20 characters.
@@ -185,7 +185,7 @@ Namespace MembershipInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
 
@@ -195,13 +195,13 @@ Namespace MembershipInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PersistentProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
 
             objSchema.Add(objAddedOnPropertyInfo)
@@ -210,13 +210,13 @@ Namespace MembershipInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PersistentProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
 
@@ -226,13 +226,13 @@ Namespace MembershipInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PersistentProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
 
             objSchema.Add(objChangedOnPropertyInfo)
@@ -241,13 +241,13 @@ Namespace MembershipInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PersistentProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = CLng(0)
                 ' This allows 0 to 999,999,999,999, which is twelve digits.
                 .MaxValue = CLng(999999999999)
@@ -259,14 +259,14 @@ Namespace MembershipInfo
                 .Name = "Description"
                 .ColumnName = "DESCR"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PersistentProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 50
             End With
 
@@ -276,13 +276,13 @@ Namespace MembershipInfo
                 .Name = "IncludeZipLinksFlag"
                 .ColumnName = "INCLUDE_ZIP_LINKS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PersistentProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Include Zip Links"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -292,7 +292,7 @@ Namespace MembershipInfo
                 .Name = "Level1"
                 .ColumnName = "LEVEL1"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PersistentProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Level 1"
                 .IsValueType = True
                 .IsRequired = True
@@ -303,7 +303,7 @@ Namespace MembershipInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "MBR_LEVEL"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 12
             End With
 
@@ -313,7 +313,7 @@ Namespace MembershipInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PersistentProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -321,7 +321,7 @@ Namespace MembershipInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 8
             End With
 
@@ -331,7 +331,7 @@ Namespace MembershipInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PersistentProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -339,7 +339,7 @@ Namespace MembershipInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 8
             End With
 
@@ -349,7 +349,7 @@ Namespace MembershipInfo
                 .Name = "PrimaryFlag"
                 .ColumnName = "PRIMARY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PersistentProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -357,7 +357,7 @@ Namespace MembershipInfo
                 .TypeRef = "YES_NO"
                 ' Unlike ActiveFlag, IncludeZipLinksFlag and ZipLinkedFlag, this flag sets no
                 ' DefaultValue.
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
 
             objSchema.Add(objPrimaryFlagPropertyInfo)
@@ -366,13 +366,13 @@ Namespace MembershipInfo
                 .Name = "ZipLinkedFlag"
                 .ColumnName = "ZIP_LINKED_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PersistentProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Zip Linked"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With
 
@@ -384,7 +384,7 @@ Namespace MembershipInfo
                 .Name = "MemberGroup"
                 .ColumnName = "MEMBER_GROUP"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.LookupProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Member Group"
                 .IsValueType = True
                 .IsRequired = True
@@ -392,7 +392,7 @@ Namespace MembershipInfo
                 .KeyPosition = 3
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The member group lookup is parameterised by this record's own OrganizationId and
                 ' OrganizationUnitId. Here the second argument names a property and is paired with
                 ' True, whereas the record type parameters below pass literal values paired with
@@ -409,13 +409,13 @@ Namespace MembershipInfo
                 .Name = "RecordTypeCode"
                 .ColumnName = "RECORD_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.LookupProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Record Type"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Record type codes come from the fixed subsystem "MBR" and the code type
                 ' "RECORD_TYPE", independent of the record's organization.
                 .Parameters.Add(New CodeParameter("Subsystem", "MBR", False))

@@ -151,7 +151,7 @@ Namespace MembershipInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -168,7 +168,7 @@ Namespace MembershipInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required but ChangedBy is not, so a row that has never been modified
@@ -187,7 +187,7 @@ Namespace MembershipInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -201,7 +201,7 @@ Namespace MembershipInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -216,7 +216,7 @@ Namespace MembershipInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -230,7 +230,7 @@ Namespace MembershipInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -248,7 +248,7 @@ Namespace MembershipInfo
                 .Name = "DefaultGraceMonths"
                 .ColumnName = "DEFAULT_GRACE_MONTHS"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Grace Months"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -266,7 +266,7 @@ Namespace MembershipInfo
                 .Name = "DefaultProrateAmountFlag"
                 .ColumnName = "DEFAULT_PRORATE_AMOUNT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Prorate Amount"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -281,7 +281,7 @@ Namespace MembershipInfo
                 .Name = "Description"
                 .ColumnName = "DESCR"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsRequired = True
@@ -297,7 +297,7 @@ Namespace MembershipInfo
                 .Name = "EndDateChngFlag"
                 .ColumnName = "END_DATE_CHNG_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Can Change End Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -312,7 +312,7 @@ Namespace MembershipInfo
                 .Name = "IncludeInMemberCountsFlag"
                 .ColumnName = "INCLUDE_IN_MEMBER_COUNTS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Include in Member Counts"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -326,7 +326,7 @@ Namespace MembershipInfo
                 .Name = "MemberGroup"
                 .ColumnName = "MEMBER_GROUP"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Member Group"
                 .IsValueType = True
                 .IsRequired = True
@@ -349,7 +349,7 @@ Namespace MembershipInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -367,7 +367,7 @@ Namespace MembershipInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -384,7 +384,7 @@ Namespace MembershipInfo
                 .Name = "PrimaryFlag"
                 .ColumnName = "PRIMARY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Primary"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -398,7 +398,7 @@ Namespace MembershipInfo
                 .Name = "StartDateChngFlag"
                 .ColumnName = "START_DATE_CHNG_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Can Change Start Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -418,7 +418,7 @@ Namespace MembershipInfo
                 .Name = "DefaultEndMask"
                 .ColumnName = "DEFAULT_END_MASK"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Rowset
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "End Mask"
                 .IsValueType = True
                 .IsRequired = True
@@ -436,7 +436,7 @@ Namespace MembershipInfo
                 .Name = "DefaultStartMask"
                 .ColumnName = "DEFAULT_START_MASK"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Rowset
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Start Mask"
                 .IsValueType = True
                 .IsRequired = True
@@ -454,7 +454,7 @@ Namespace MembershipInfo
                 .Name = "ProrationIntervalCode"
                 .ColumnName = "PRORATION_INTERVAL_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Rowset
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Proration Interval"
                 .IsValueType = True
                 ' ProrationIntervalCode is the only property in this schema marked available for
@@ -483,9 +483,9 @@ Namespace MembershipInfo
                 .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
                 ' The source and target property names are the same, so MembershipGroupDetails
                 ' must expose properties with these exact names.
-                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.FilterMode))
-                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.FilterMode))
-                .Relationship.Add(New RelationshipPair("MemberGroup", "MemberGroup", True, TIMSS.Enumerations.ValuePropogationFlags.FilterMode))
+                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("MemberGroup", "MemberGroup", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             objSchema.Add(objDetails)
             ' The schema is registered only after every property has been added to it.

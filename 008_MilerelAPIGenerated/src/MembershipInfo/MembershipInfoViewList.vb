@@ -200,7 +200,7 @@ Public Class MembershipInfoViewList
             .Name = "ActiveLevel1Flag"
             .ColumnName = "active_level1_flag"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Active Level1 Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -218,7 +218,7 @@ Public Class MembershipInfoViewList
             .Name = "Batch"
             .ColumnName = "batch"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Batch"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -236,7 +236,7 @@ Public Class MembershipInfoViewList
             .Name = "CurrencyCode"
             .ColumnName = "currency_code"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Currency"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -250,7 +250,7 @@ Public Class MembershipInfoViewList
             .Name = "CycleBeginDate"
             .ColumnName = "cycle_begin_date"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cycle Begin Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -264,7 +264,7 @@ Public Class MembershipInfoViewList
             .Name = "CycleEndDate"
             .ColumnName = "cycle_end_date"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cycle End Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -278,7 +278,7 @@ Public Class MembershipInfoViewList
             .Name = "DueDate"
             .ColumnName = "DUE_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Due Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -292,7 +292,7 @@ Public Class MembershipInfoViewList
             .Name = "FulfillDate"
             .ColumnName = "FULFILL_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Fulfill Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -306,7 +306,7 @@ Public Class MembershipInfoViewList
             .Name = "FulfillStatusCode"
             .ColumnName = "fulfill_status_code"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Fulfill Status Code"
             .IsValueType = True
             .IsRequired = True
@@ -325,7 +325,7 @@ Public Class MembershipInfoViewList
             .Name = "GraceDate"
             .ColumnName = "grace_date"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Grace Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -339,7 +339,7 @@ Public Class MembershipInfoViewList
             .Name = "InitialBeginDate"
             .ColumnName = "initial_begin_date"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Initial Begin Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -353,7 +353,7 @@ Public Class MembershipInfoViewList
             .Name = "InvoiceDate"
             .ColumnName = "INVOICE_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Invoice Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -367,7 +367,7 @@ Public Class MembershipInfoViewList
             .Name = "InvoiceNumber"
             .ColumnName = "INVOICE_NO"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Invoice Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -383,7 +383,7 @@ Public Class MembershipInfoViewList
             .Name = "KeyCode"
             .ColumnName = "KEY_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Key Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -399,7 +399,7 @@ Public Class MembershipInfoViewList
             .Name = "Level1"
             .ColumnName = "level1"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Level1"
             .IsValueType = True
             .IsRequired = True
@@ -417,7 +417,7 @@ Public Class MembershipInfoViewList
             .Name = "Level1Description"
             .ColumnName = "level1_descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Level1 Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -433,7 +433,7 @@ Public Class MembershipInfoViewList
             .Name = "Level2"
             .ColumnName = "level2"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Level2"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -449,7 +449,7 @@ Public Class MembershipInfoViewList
             .Name = "Level3"
             .ColumnName = "level3"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Level3"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -465,7 +465,7 @@ Public Class MembershipInfoViewList
             .Name = "LineStatusCode"
             .ColumnName = "LINE_STATUS_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Line Status Code"
             .IsValueType = True
             .IsRequired = True
@@ -482,7 +482,7 @@ Public Class MembershipInfoViewList
             .Name = "LineStatusDate"
             .ColumnName = "LINE_STATUS_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Line Status Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -496,7 +496,7 @@ Public Class MembershipInfoViewList
             .Name = "LineStatusReasonCode"
             .ColumnName = "LINE_STATUS_REASON_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Line Status Reason Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -512,7 +512,7 @@ Public Class MembershipInfoViewList
             .Name = "LineTypeCode"
             .ColumnName = "LINE_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Line Type Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -528,7 +528,7 @@ Public Class MembershipInfoViewList
             .Name = "ListCode"
             .ColumnName = "LIST_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "List Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -544,7 +544,7 @@ Public Class MembershipInfoViewList
             .Name = "MarketCode"
             .ColumnName = "MARKET_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Market Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -560,7 +560,7 @@ Public Class MembershipInfoViewList
             .Name = "MasterProductFlag"
             .ColumnName = "MASTER_PRODUCT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Master Product Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -577,7 +577,7 @@ Public Class MembershipInfoViewList
             .Name = "MemberGroup"
             .ColumnName = "member_group"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Member Group"
             .IsValueType = True
             .IsRequired = True
@@ -594,7 +594,7 @@ Public Class MembershipInfoViewList
             .Name = "MembershipGroupDescription"
             .ColumnName = "mbr_group_descr"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Membership Group Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -610,7 +610,7 @@ Public Class MembershipInfoViewList
             .Name = "OrderDate"
             .ColumnName = "order_date"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Order Date"
             .IsValueType = True
             .IsRequired = True
@@ -625,7 +625,7 @@ Public Class MembershipInfoViewList
             .Name = "OrderLineNumber"
             .ColumnName = "ORDER_LINE_NO"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Order Line Number"
             .IsValueType = True
             .IsRequired = True
@@ -645,7 +645,7 @@ Public Class MembershipInfoViewList
             .Name = "OrderNumber"
             .ColumnName = "ORDER_NO"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Order Number"
             .IsValueType = True
             .IsRequired = True
@@ -666,7 +666,7 @@ Public Class MembershipInfoViewList
             .Name = "OrganizationId"
             .ColumnName = "org_id"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization Id"
             .IsValueType = True
             .IsRequired = True
@@ -685,7 +685,7 @@ Public Class MembershipInfoViewList
             .Name = "OrganizationUnitId"
             .ColumnName = "org_unit_id"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .IsRequired = True
@@ -702,7 +702,7 @@ Public Class MembershipInfoViewList
             .Name = "OriginalOrderLineNumber"
             .ColumnName = "ORIGINAL_ORDER_LINE_NO"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Original Order Line Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -718,7 +718,7 @@ Public Class MembershipInfoViewList
             .Name = "OriginalOrderNumber"
             .ColumnName = "ORIGINAL_ORDER_NO"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Original Order Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -734,7 +734,7 @@ Public Class MembershipInfoViewList
             .Name = "PackageDiscountPercent"
             .ColumnName = "PACKAGE_DISCOUNT_PCT"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Package Discount Percent"
             .IsValueType = True
             .IsRequired = True
@@ -754,7 +754,7 @@ Public Class MembershipInfoViewList
             .Name = "PackageFlag"
             .ColumnName = "PACKAGE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Package Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -769,7 +769,7 @@ Public Class MembershipInfoViewList
             .Name = "PackageProductId"
             .ColumnName = "PACKAGE_PRODUCT_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Package Product Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -787,7 +787,7 @@ Public Class MembershipInfoViewList
             .Name = "ParentProduct"
             .ColumnName = "parent_product"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Parent Product"
             .IsValueType = True
             .IsRequired = True
@@ -804,7 +804,7 @@ Public Class MembershipInfoViewList
             .Name = "PriceBeginDate"
             .ColumnName = "PRICE_BEGIN_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Price Begin Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -818,7 +818,7 @@ Public Class MembershipInfoViewList
             .Name = "PricingCurrencyCode"
             .ColumnName = "PRICING_CURRENCY_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Pricing Currency Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -835,7 +835,7 @@ Public Class MembershipInfoViewList
             .Name = "PricingMethodCode"
             .ColumnName = "PRICING_METHOD_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Pricing Method Code"
             .IsValueType = True
             .IsRequired = True
@@ -852,7 +852,7 @@ Public Class MembershipInfoViewList
             .Name = "PrimaryLevel1Flag"
             .ColumnName = "primary_level1_flag"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Primary Level1 Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -868,7 +868,7 @@ Public Class MembershipInfoViewList
             .Name = "PrimaryMemberGroupFlag"
             .ColumnName = "primary_member_group_flag"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Primary Member Group Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -884,7 +884,7 @@ Public Class MembershipInfoViewList
             .Name = "ProductClassCode"
             .ColumnName = "PRODUCT_CLASS_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Class Code"
             .IsValueType = True
             .IsRequired = True
@@ -901,7 +901,7 @@ Public Class MembershipInfoViewList
             .Name = "ProductCode"
             .ColumnName = "product_Code"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Code"
             .IsValueType = True
             .IsRequired = True
@@ -918,7 +918,7 @@ Public Class MembershipInfoViewList
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Id"
             .IsValueType = True
             .IsRequired = True
@@ -935,7 +935,7 @@ Public Class MembershipInfoViewList
             .Name = "ProductLongName"
             .ColumnName = "product_long_name"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Long Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -951,7 +951,7 @@ Public Class MembershipInfoViewList
             .Name = "ProductShortName"
             .ColumnName = "product_short_name"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Short Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -967,7 +967,7 @@ Public Class MembershipInfoViewList
             .Name = "ProductStatusCode"
             .ColumnName = "PRODUCT_STATUS_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Status Code"
             .IsValueType = True
             .IsRequired = True
@@ -984,7 +984,7 @@ Public Class MembershipInfoViewList
             .Name = "ProductStatusDate"
             .ColumnName = "PRODUCT_STATUS_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Status Date"
             .IsValueType = True
             .IsRequired = True
@@ -999,7 +999,7 @@ Public Class MembershipInfoViewList
             .Name = "RateCode"
             .ColumnName = "RATE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Rate Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1015,7 +1015,7 @@ Public Class MembershipInfoViewList
             .Name = "RateStructure"
             .ColumnName = "RATE_STRUCTURE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Rate Structure"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1031,7 +1031,7 @@ Public Class MembershipInfoViewList
             .Name = "RecordTypeCode"
             .ColumnName = "record_type_code"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Record Type Code"
             .IsValueType = True
             .IsRequired = True
@@ -1048,7 +1048,7 @@ Public Class MembershipInfoViewList
             .Name = "RenewalDate"
             .ColumnName = "renewal_date"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Renewal Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1062,7 +1062,7 @@ Public Class MembershipInfoViewList
             .Name = "RenewalDateNextOrder"
             .ColumnName = "renewal_date_next_order"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Renewal Date Next Order"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1076,7 +1076,7 @@ Public Class MembershipInfoViewList
             .Name = "RenewalDateThisOrder"
             .ColumnName = "renewal_date_this_order"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Renewal Date This Order"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1090,7 +1090,7 @@ Public Class MembershipInfoViewList
             .Name = "ShipMasterCustomerId"
             .ColumnName = "ship_master_customer_id"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Ship Master Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -1110,7 +1110,7 @@ Public Class MembershipInfoViewList
             .Name = "ShipSubCustomerId"
             .ColumnName = "ship_sub_customer_id"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Ship Sub Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -1128,7 +1128,7 @@ Public Class MembershipInfoViewList
             .Name = "SubgroupMasterCustomer"
             .ColumnName = "SUBGROUP_MAST_CUST"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subgroup Master Customer"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1146,7 +1146,7 @@ Public Class MembershipInfoViewList
             .Name = "SubgroupSubCustomer"
             .ColumnName = "SUBGROUP_SUB_CUST"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subgroup Sub Customer"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1162,7 +1162,7 @@ Public Class MembershipInfoViewList
             .Name = "Subsystem"
             .ColumnName = "SUBSYSTEM"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subsystem"
             .IsValueType = True
             .IsRequired = True

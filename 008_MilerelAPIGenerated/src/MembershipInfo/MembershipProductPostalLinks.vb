@@ -34,7 +34,7 @@ Namespace MembershipInfo
             ' Keeps a name given through a constructor and falls back to the class name only when
             ' none was set.
             If Me.Name.Length = 0 Then Me.Name = "MembershipProductPostalLinks"
-            Me.MilerelNamespace = NamespaceEnum.Membership
+            Me.MilerelNamespace = NamespaceEnum.MembershipInfo
             ' Both the list and item interfaces are mapped to their concrete API types; the schema
             ' name and PropertyDescriptors rely on these fields.
             _List = GetType(MembershipProductPostalLinks)
@@ -172,7 +172,7 @@ Namespace MembershipInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' The audit user columns are limited to 20 characters. AddedBy is required, while
@@ -190,7 +190,7 @@ Namespace MembershipInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -204,7 +204,7 @@ Namespace MembershipInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -219,7 +219,7 @@ Namespace MembershipInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -233,7 +233,7 @@ Namespace MembershipInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -251,7 +251,7 @@ Namespace MembershipInfo
                 .Name = "MembershipProductPostalLinkId"
                 .ColumnName = "MBR_PRODUCT_POSTAL_LINK_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Membership Product Postal Link ID"
                 ' This is the only key column (KeyPosition 1). It is auto-numbered and not
                 ' generated up front, so a new row has no final value until it is stored.
@@ -272,7 +272,7 @@ Namespace MembershipInfo
                 .Name = "PostalCodeFrom"
                 .ColumnName = "POSTAL_CODE_FROM"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Postal Code from"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -288,7 +288,7 @@ Namespace MembershipInfo
                 .Name = "PostalCodeTo"
                 .ColumnName = "POSTAL_CODE_TO"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Postal Code To"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -303,7 +303,7 @@ Namespace MembershipInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product ID"
                 .IsValueType = True
                 .IsRequired = True

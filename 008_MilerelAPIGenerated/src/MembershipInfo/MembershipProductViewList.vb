@@ -68,7 +68,7 @@ Namespace MembershipInfo
             If Me.Name.Length = 0 Then
                 Me.Name = "MembershipProductViewList"
             End If
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.PRODUCTS
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ProductInfo
             ' _List and _Item are the declared types. _ListType and _ItemType are whatever App
             ' maps them to, which may be another concrete type.
             _List = GetType(MembershipProductViewList)
@@ -223,7 +223,7 @@ Namespace MembershipInfo
                 .Name = "AvailableDate"
                 .ColumnName = "AVAILABLE_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Available Date"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
@@ -242,7 +242,7 @@ Namespace MembershipInfo
                 .Name = "AvailableToOrdersFlag"
                 .ColumnName = "AVAILABLE_TO_ORDERS_FLAG"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Available To Orders"
                 .IsValueType = true
                 .IsRequired = true
@@ -265,7 +265,7 @@ Namespace MembershipInfo
                 .Name = "CumSoldQuantity"
                 .ColumnName = "CUM_SOLD_QTY"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Cum Sold Quantity"
                 .IsValueType = true
                 .IsRequired = true
@@ -285,7 +285,7 @@ Namespace MembershipInfo
                 .Name = "DefaultEndMask"
                 .ColumnName = "DEFAULT_END_MASK"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Default End Mask"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
@@ -303,7 +303,7 @@ Namespace MembershipInfo
                 .Name = "Description"
                 .ColumnName = "DESCR"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
@@ -323,7 +323,7 @@ Namespace MembershipInfo
                 .Name = "DescriptionTextId"
                 .ColumnName = "DESCRIPTION_TEXT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Description Text Id"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
@@ -341,7 +341,7 @@ Namespace MembershipInfo
                 .Name = "ExpirationDate"
                 .ColumnName = "EXPIRATION_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Expiration Date"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
@@ -357,7 +357,7 @@ Namespace MembershipInfo
                 .Name = "LastSoldDate"
                 .ColumnName = "LAST_SOLD_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Last Sold Date"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
@@ -374,7 +374,7 @@ Namespace MembershipInfo
                 .Name = "Level1"
                 .ColumnName = "LEVEL1"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Level1"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
@@ -392,7 +392,7 @@ Namespace MembershipInfo
                 .Name = "Level2"
                 .ColumnName = "LEVEL2"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Level2"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
@@ -410,7 +410,7 @@ Namespace MembershipInfo
                 .Name = "Level3"
                 .ColumnName = "LEVEL3"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Level3"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
@@ -431,7 +431,7 @@ Namespace MembershipInfo
                 .Name = "LongName"
                 .ColumnName = "LONG_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Long Name"
                 .IsValueType = true
                 .IsRequired = true
@@ -450,7 +450,7 @@ Namespace MembershipInfo
                 .Name = "MasterProductFlag"
                 .ColumnName = "MASTER_PRODUCT_FLAG"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Master Product"
                 .IsValueType = true
                 .IsRequired = true
@@ -470,7 +470,7 @@ Namespace MembershipInfo
                 .Name = "MemberGroup"
                 .ColumnName = "MEMBER_GROUP"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Member Group"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
@@ -488,7 +488,7 @@ Namespace MembershipInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = true
                 .IsRequired = true
@@ -507,7 +507,7 @@ Namespace MembershipInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = true
                 .IsRequired = true
@@ -528,7 +528,7 @@ Namespace MembershipInfo
                 .Name = "PackageDiscountPercent"
                 .ColumnName = "PACKAGE_DISCOUNT_PCT"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Package Discount Percent"
                 .IsValueType = true
                 .IsRequired = true
@@ -548,7 +548,7 @@ Namespace MembershipInfo
                 .Name = "ParentProduct"
                 .ColumnName = "PARENT_PRODUCT"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Parent Product"
                 .IsValueType = true
                 .IsRequired = true
@@ -567,7 +567,7 @@ Namespace MembershipInfo
                 .Name = "PricingMethodCode"
                 .ColumnName = "PRICING_METHOD_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Pricing Method"
                 .IsValueType = true
                 .IsRequired = true
@@ -586,7 +586,7 @@ Namespace MembershipInfo
                 .Name = "ProductClassCode"
                 .ColumnName = "PRODUCT_CLASS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product Class"
                 .IsValueType = true
                 .IsRequired = true
@@ -605,7 +605,7 @@ Namespace MembershipInfo
                 .Name = "ProductCode"
                 .ColumnName = "PRODUCT_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product"
                 .IsValueType = true
                 .IsRequired = true
@@ -626,7 +626,7 @@ Namespace MembershipInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product Id"
                 .IsValueType = true
                 .IsRequired = true
@@ -646,7 +646,7 @@ Namespace MembershipInfo
                 .Name = "ProductStatusCode"
                 .ColumnName = "PRODUCT_STATUS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product Status"
                 .IsValueType = true
                 .IsRequired = true
@@ -665,7 +665,7 @@ Namespace MembershipInfo
                 .Name = "ProductStatusDate"
                 .ColumnName = "PRODUCT_STATUS_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product Status Date"
                 .IsValueType = true
                 .IsRequired = true
@@ -682,7 +682,7 @@ Namespace MembershipInfo
                 .Name = "ProductTypeCode"
                 .ColumnName = "PRODUCT_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product Type"
                 .IsValueType = true
                 .IsRequired = true
@@ -701,7 +701,7 @@ Namespace MembershipInfo
                 .Name = "ProductUrl"
                 .ColumnName = "PRODUCT_URL"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product Url"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
@@ -721,7 +721,7 @@ Namespace MembershipInfo
                 .Name = "QuantityPerUnit"
                 .ColumnName = "QUANTITY_PER_UNIT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Quantity Per Unit"
                 .IsValueType = true
                 .IsRequired = true
@@ -741,7 +741,7 @@ Namespace MembershipInfo
                 .Name = "RecalculateRenewalFlag"
                 .ColumnName = "RECALCULATE_RENEWAL_FLAG"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Recalculate Renewal"
                 .IsValueType = true
                 .IsRequired = true
@@ -761,7 +761,7 @@ Namespace MembershipInfo
                 .Name = "RenewableFlag"
                 .ColumnName = "RENEWABLE_FLAG"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Renewable"
                 .IsValueType = true
                 .IsRequired = true
@@ -781,7 +781,7 @@ Namespace MembershipInfo
                 .Name = "RenewalAllComponentsFlag"
                 .ColumnName = "RENEW_ALL_COMPONENTS_FLAG"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Renewal All Componen"
                 .IsValueType = true
                 .IsRequired = true
@@ -801,7 +801,7 @@ Namespace MembershipInfo
                 .Name = "ReturnableFlag"
                 .ColumnName = "RETURNABLE_FLAG"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Returnable"
                 .IsValueType = true
                 .IsRequired = true
@@ -821,7 +821,7 @@ Namespace MembershipInfo
                 .Name = "ShortName"
                 .ColumnName = "SHORT_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Short Name"
                 .IsValueType = true
                 .IsRequired = true
@@ -840,7 +840,7 @@ Namespace MembershipInfo
                 .Name = "StandingOrderBackissFlag"
                 .ColumnName = "STANDING_ORDER_BACKISS_FLAG"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Standing Order Backiss"
                 .IsValueType = true
                 .IsRequired = true
@@ -860,7 +860,7 @@ Namespace MembershipInfo
                 .Name = "SubgroupMasterCustomer"
                 .ColumnName = "SUBGROUP_MAST_CUST"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Subgroup Master Customer"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
@@ -884,7 +884,7 @@ Namespace MembershipInfo
                 .Name = "SubgroupSubCustomer"
                 .ColumnName = "SUBGROUP_SUB_CUST"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Subgroup Sub Customer"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = false
@@ -902,7 +902,7 @@ Namespace MembershipInfo
                 .Name = "Subsystem"
                 .ColumnName = "SUBSYSTEM"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Subsystem"
                 .IsValueType = true
                 .IsRequired = true
@@ -921,7 +921,7 @@ Namespace MembershipInfo
                 .Name = "UnitOfMeasureCode"
                 .ColumnName = "UNIT_OF_MEASURE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Unit Of Measure"
                 .IsValueType = true
                 .IsRequired = true
@@ -940,7 +940,7 @@ Namespace MembershipInfo
                 .Name = "YtdSoldQuantity"
                 .ColumnName = "YTD_SOLD_QTY"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Ytd Sold Quantity"
                 .IsValueType = true
                 .IsRequired = true

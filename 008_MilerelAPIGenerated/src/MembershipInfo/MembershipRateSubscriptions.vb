@@ -39,7 +39,7 @@ Namespace MembershipInfo
 
   ' A name that was passed in is kept. Only an empty name is replaced.
   If Me.Name.Length = 0 Then Me.Name = "MembershipRateSubscriptions"
-  Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Membership
+  Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.MembershipInfo
   _List = GetType(MembershipRateSubscriptions)
   ' The list and item types are resolved through App from the interface types, so the concrete API
   ' types can differ from the ones declared here.
@@ -174,7 +174,7 @@ Namespace MembershipInfo
       .IsNumberGeneratedUpfront = false
       .Unicode = False
       .TypeRef = "YES_NO"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     objSchema.Add(vpActiveFlag)
 
@@ -194,7 +194,7 @@ Namespace MembershipInfo
       .IsNumberGeneratedUpfront = false
       .Unicode = false
       .TypeRef = "USER_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MaxLength = 20
     End With
     objSchema.Add(vpAddedBy)
@@ -212,7 +212,7 @@ Namespace MembershipInfo
       .IsNumberGeneratedUpfront = false
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     objSchema.Add(vpAddedOn)
 
@@ -229,7 +229,7 @@ Namespace MembershipInfo
       .IsNumberGeneratedUpfront = false
       .Unicode = False
       .TypeRef = "YES_NO"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     objSchema.Add(vpAssociatesFlag)
 
@@ -246,7 +246,7 @@ Namespace MembershipInfo
       .IsNumberGeneratedUpfront = false
       .Unicode = False
       .TypeRef = "USER_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MaxLength = 20
     End With
     objSchema.Add(vpChangedBy)
@@ -264,7 +264,7 @@ Namespace MembershipInfo
       .IsNumberGeneratedUpfront = false
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     objSchema.Add(vpChangedOn)
 
@@ -281,7 +281,7 @@ Namespace MembershipInfo
       .IsNumberGeneratedUpfront = false
       .Unicode = False
       .TypeRef = "CONCURRENCY_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MinValue = 0
       ' At most 12 digits. The same limit applies to the other Long IDs in this schema.
       .MaxValue = 999999999999
@@ -302,7 +302,7 @@ Namespace MembershipInfo
       .IsNumberGeneratedUpfront = false
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
   ' This default is computed once, when the schema is built, not once per new record. The time
   ' part is dropped, so a server time of 14:35 becomes 00:00 of the same day.
   .DefaultValue = ([Global].App.ServerDateTime).Date
@@ -323,7 +323,7 @@ Namespace MembershipInfo
       .IsNumberGeneratedUpfront = false
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     ' The end date is optional and has no default, so a record can be open-ended.
     objSchema.Add(vpEffectiveEndDate)
@@ -341,7 +341,7 @@ Namespace MembershipInfo
       .IsNumberGeneratedUpfront = false
       .Unicode = False
       .TypeRef = "PRICE"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
   ' A new record starts with 0 allocated, which is also the minimum allowed.
   .DefaultValue = 0
 
@@ -370,7 +370,7 @@ Namespace MembershipInfo
       .IsNumberGeneratedUpfront = true
       .Unicode = False
       .TypeRef = "NUMERIC_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MinValue = 0
       .MaxValue = 999999999999
     End With
@@ -390,7 +390,7 @@ Namespace MembershipInfo
       .IsNumberGeneratedUpfront = false
       .Unicode = False
       .TypeRef = "NUMERIC_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MinValue = 0
       .MaxValue = 999999999999
     End With
@@ -410,7 +410,7 @@ Namespace MembershipInfo
       .IsNumberGeneratedUpfront = false
       .Unicode = False
       .TypeRef = "NUMERIC_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MinValue = 0
       .MaxValue = 999999999999
     End With
@@ -431,7 +431,7 @@ Namespace MembershipInfo
       .IsRequired = True
       .Unicode = False
       .TypeRef = "CODE_CODE"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     ' RateCode is looked up among app codes with subsystem MBR and type RATE. SubRateCode below
     ' uses subsystem SUB instead.
     .Parameters.Add(New CodeParameter("Subsystem", "MBR",False))
@@ -452,7 +452,7 @@ Namespace MembershipInfo
       .IsRequired = True
       .Unicode = False
       .TypeRef = "CODE_CODE"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     ' Both rate structure lookups take ORG_ID and ORG_UNIT_ID, with True as the third argument.
     ' The app code lookups pass False there.
     .Parameters.Add(New CodeParameter("ORG_ID","ORG_ID",True))
@@ -473,7 +473,7 @@ Namespace MembershipInfo
       ' ShipViaCode is the only code property here that is not marked required.
       .Unicode = False
       .TypeRef = "CODE_CODE"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     .Parameters.Add(New CodeParameter("Subsystem", "ORD",False))
     .Parameters.Add(New CodeParameter("Type", "SHIP_VIA",False))
   End With
@@ -492,7 +492,7 @@ Namespace MembershipInfo
       .IsRequired = True
       .Unicode = False
       .TypeRef = "CODE_CODE"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     .Parameters.Add(New CodeParameter("Subsystem", "SUB",False))
     .Parameters.Add(New CodeParameter("Type", "RATE",False))
   End With
@@ -511,7 +511,7 @@ Namespace MembershipInfo
       .IsRequired = True
       .Unicode = False
       .TypeRef = "CODE_CODE"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.World
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     .Parameters.Add(New CodeParameter("ORG_ID","ORG_ID",True))
     .Parameters.Add(New CodeParameter("ORG_UNIT_ID","ORG_UNIT_ID",True))
   End With

@@ -186,7 +186,7 @@ Public Class ProductMemberships
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
             ' AddedBy is required, while ChangedBy is not. A row can exist with no modifier
@@ -205,7 +205,7 @@ Public Class ProductMemberships
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -220,7 +220,7 @@ Public Class ProductMemberships
             .Name = "AppealExclusiveFlag"
             .ColumnName = "APPEAL_EXCLUSIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Appeal Exclusive"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -236,7 +236,7 @@ Public Class ProductMemberships
             .Name = "AvailableDate"
             .ColumnName = "AVAILABLE_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Available from"
             .IsValueType = True
             .IsRequired = True
@@ -256,7 +256,7 @@ Public Class ProductMemberships
             .Name = "AvailableToOrdersFlag"
             .ColumnName = "AVAILABLE_TO_ORDERS_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Available to Order"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
@@ -273,7 +273,7 @@ Public Class ProductMemberships
             .Name = "CampaignExclusiveFlag"
             .ColumnName = "CAMPAIGN_EXCLUSIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Campaign Exclusive"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -289,7 +289,7 @@ Public Class ProductMemberships
             .Name = "CCBillingDescription"
             .ColumnName = "CREDIT_CARD_BILLING_DESCR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Billing Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -308,7 +308,7 @@ Public Class ProductMemberships
             .Name = "CCCityBillingDescription"
             .ColumnName = "CREDIT_CARD_CITY_BILLING_DESCR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "City"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -325,7 +325,7 @@ Public Class ProductMemberships
             .Name = "CCPhoneBillingDescription"
             .ColumnName = "CREDIT_CARD_PHONE_BILLING_DESCR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Phone"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -342,7 +342,7 @@ Public Class ProductMemberships
             .Name = "CCURLBillingDescription"
             .ColumnName = "CREDIT_CARD_URL_BILLING_DESCR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "URL"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -359,7 +359,7 @@ Public Class ProductMemberships
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -375,7 +375,7 @@ Public Class ProductMemberships
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -390,7 +390,7 @@ Public Class ProductMemberships
             .Name = "DRATATIXCccFlag"
             .ColumnName = "USR_Y_CCC_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cmt Y Ccc Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -406,7 +406,7 @@ Public Class ProductMemberships
             .Name = "DRATATIXProductSubclassCode"
             .ColumnName = "USR_Y_PRODUCT_SUBCLASS_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Subclass Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -416,7 +416,7 @@ Public Class ProductMemberships
             .MinLength = 0
             .MaxLength = 24
             ' Values are stored upper-cased, up to 24 characters.
-            .Capitalization = CapitalizationRuleEnum.Upper
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         sch.Add(piDRATATIXProductSubclassCode)
 
@@ -425,7 +425,7 @@ Public Class ProductMemberships
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -443,7 +443,7 @@ Public Class ProductMemberships
             .Name = "CourseCode"
             .ColumnName = "COURSE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Course Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -458,7 +458,7 @@ Public Class ProductMemberships
             .Name = "CreateTransactionFlag"
             .ColumnName = "CREATE_TRANSACTION_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Create Transactions"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -474,7 +474,7 @@ Public Class ProductMemberships
             .Name = "CumSoldQuantity"
             .ColumnName = "CUM_SOLD_QTY"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Total Sold Quantity"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -493,7 +493,7 @@ Public Class ProductMemberships
             .Name = "DescriptionTextId"
             .ColumnName = "DESCRIPTION_TEXT_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description Text ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -510,7 +510,7 @@ Public Class ProductMemberships
             .Name = "DirectPriceUpdateFlag"
             .ColumnName = "DIRECT_PRICE_UPDATE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Allow Price Update"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -526,7 +526,7 @@ Public Class ProductMemberships
             .Name = "EligibleForAgencyCommissionFlag"
             .ColumnName = "ELIGIBLE_FOR_AGENCY_COMMISSION_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Eligible For Agency Commission Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -542,7 +542,7 @@ Public Class ProductMemberships
             .Name = "EligibleForCommissionFlag"
             .ColumnName = "ELIGIBLE_FOR_COMMISSION_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Eligible For Sales Commission"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -558,7 +558,7 @@ Public Class ProductMemberships
             .Name = "EligibleForFreeShipping"
             .ColumnName = "ELIGIBLE_FOR_FREE_SHIPPING_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Eligible For Free Shipping"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -574,7 +574,7 @@ Public Class ProductMemberships
             .Name = "ExamCode"
             .ColumnName = "EXAM_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Exam Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -589,7 +589,7 @@ Public Class ProductMemberships
             .Name = "ExcludeFromDiscountFlag"
             .ColumnName = "EXCLUDE_FROM_DISCOUNT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Exclude from Discount"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -606,7 +606,7 @@ Public Class ProductMemberships
             .Name = "ExpirationDate"
             .ColumnName = "EXPIRATION_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Available thru"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
@@ -622,7 +622,7 @@ Public Class ProductMemberships
             .Name = "FundExclusiveFlag"
             .ColumnName = "FUND_EXCLUSIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Fund Exclusive"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -638,7 +638,7 @@ Public Class ProductMemberships
             .Name = "HasAssignedSalesRepFlag"
             .ColumnName = "HAS_ASSIGNED_SALES_REP_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Has Assigned Sales Rep"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -654,7 +654,7 @@ Public Class ProductMemberships
             .Name = "IsDonationFlag"
             .ColumnName = "DONATION_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Is a Donation"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -669,7 +669,7 @@ Public Class ProductMemberships
             .Name = "LastSoldDate"
             .ColumnName = "LAST_SOLD_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Last Sold"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -684,7 +684,7 @@ Public Class ProductMemberships
             .Name = "LongName"
             .ColumnName = "LONG_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Name"
             .IsValueType = True
             .IsRequired = True
@@ -704,7 +704,7 @@ Public Class ProductMemberships
             .Name = "MasterProductFlag"
             .ColumnName = "MASTER_PRODUCT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Master Product"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
@@ -721,7 +721,7 @@ Public Class ProductMemberships
             .Name = "MeetingBadgeConfigMasterId"
             .ColumnName = "MTG_BADGE_CONFIG_MASTER_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Meeting Badge Config Master Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -737,7 +737,7 @@ Public Class ProductMemberships
             .Name = "MembersOnlyFlag"
             .ColumnName = "MEMBERS_ONLY_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Members Only"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -753,7 +753,7 @@ Public Class ProductMemberships
             .Name = "OnePriceOnlyFlag"
             .ColumnName = "ONE_PRICE_ONLY_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "One Price Only Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -768,7 +768,7 @@ Public Class ProductMemberships
             .Name = "Product_OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization"
             .IsValueType = True
             .IsRequired = True
@@ -786,7 +786,7 @@ Public Class ProductMemberships
             .Name = "Product_OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Org Unit"
             .IsValueType = True
             .IsRequired = True
@@ -804,7 +804,7 @@ Public Class ProductMemberships
             .Name = "PackageDiscountPct"
             .ColumnName = "PACKAGE_DISCOUNT_PCT"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Package Discount"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -822,7 +822,7 @@ Public Class ProductMemberships
             .Name = "ParentProduct"
             .ColumnName = "PARENT_PRODUCT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Parent Product"
             .IsValueType = True
             .IsRequired = True
@@ -843,7 +843,7 @@ Public Class ProductMemberships
             .Name = "PrimarySearchGroup"
             .ColumnName = "PRIMARY_SEARCH_GROUP"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Primary Search Group"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -860,7 +860,7 @@ Public Class ProductMemberships
             .Name = "ProductCode"
             .ColumnName = "PRODUCT_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Code"
             .IsValueType = True
             .IsRequired = True
@@ -881,7 +881,7 @@ Public Class ProductMemberships
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product ID"
             .IsAutoNumbered = True
             .IsValueType = True
@@ -905,7 +905,7 @@ Public Class ProductMemberships
             .Name = "ProductManagerEmail"
             .ColumnName = "PRODUCT_MGR_EMAIL"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Manager Email"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -920,7 +920,7 @@ Public Class ProductMemberships
             .Name = "ProductStatusDate"
             .ColumnName = "PRODUCT_STATUS_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Status Date"
             .IsValueType = True
             .IsRequired = True
@@ -939,7 +939,7 @@ Public Class ProductMemberships
             .Name = "ProductSubLine"
             .ColumnName = "PRODUCT_SUB_LINE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Sub-Title"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -955,7 +955,7 @@ Public Class ProductMemberships
             .Name = "ProductUrl"
             .ColumnName = "PRODUCT_URL"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product URL"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -971,7 +971,7 @@ Public Class ProductMemberships
             .Name = "QuantityPerUnit"
             .ColumnName = "QUANTITY_PER_UNIT"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Quantity"
             .IsValueType = True
             .IsRequired = True
@@ -992,7 +992,7 @@ Public Class ProductMemberships
             .Name = "QuestionnaireActiveFlag"
             .ColumnName = "QUESTIONNAIRE_ACTIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Is Questionnaire Active"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1007,7 +1007,7 @@ Public Class ProductMemberships
             .Name = "QuestionnaireTitle"
             .ColumnName = "QUESTIONNAIRE_TITLE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Questionnaire Title"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1023,7 +1023,7 @@ Public Class ProductMemberships
             .Name = "RenewableFlag"
             .ColumnName = "RENEWABLE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Renewable"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1039,7 +1039,7 @@ Public Class ProductMemberships
             .Name = "ReturnableFlag"
             .ColumnName = "RETURNABLE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Returnable"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1055,7 +1055,7 @@ Public Class ProductMemberships
             .Name = "SegmentControlFlag"
             .ColumnName = "SEGMENT_CONTROL_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Create Segment Member Records for Customers Purchasing this Product"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1071,7 +1071,7 @@ Public Class ProductMemberships
             .Name = "SegmentDescription"
             .ColumnName = "SEGMENT_DESCR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1086,7 +1086,7 @@ Public Class ProductMemberships
             .Name = "SegmentQualifier1"
             .ColumnName = "SEGMENT_QUALIFIER1"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Qualifier1"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1104,7 +1104,7 @@ Public Class ProductMemberships
             .Name = "SegmentQualifier2"
             .ColumnName = "SEGMENT_QUALIFIER2"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Qualifier2"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1121,7 +1121,7 @@ Public Class ProductMemberships
             .Name = "ShortName"
             .ColumnName = "SHORT_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Invoice Description"
             .IsValueType = True
             .IsRequired = True
@@ -1139,7 +1139,7 @@ Public Class ProductMemberships
             .Name = "StandingOrderBackissFlag"
             .ColumnName = "STANDING_ORDER_BACKISS_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Provide Standing Orders Back Issues"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1155,7 +1155,7 @@ Public Class ProductMemberships
             .Name = "ValidFlag"
             .ColumnName = "VALID_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Valid"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
@@ -1172,7 +1172,7 @@ Public Class ProductMemberships
             .Name = "YtdSoldQuantity"
             .ColumnName = "YTD_SOLD_QTY"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "YTD Sold Quantity"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1191,7 +1191,7 @@ Public Class ProductMemberships
             .Name = "ZeroPriceFlag"
             .ColumnName = "ZEROPRICE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Zero Price"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1207,7 +1207,7 @@ Public Class ProductMemberships
             .Name = "DrataTixMembershipNumber"
             .ColumnName = "USR_Y_MEMBERSHIP_NUMBER"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cmt Y Membership Number"
             .IsValueType = True
             ' ParentObject "MembershipProduct" matches the Name of the child list defined near the
@@ -1230,7 +1230,7 @@ Public Class ProductMemberships
             .Name = "Description"
             .ColumnName = "DESCR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsRequired = True
@@ -1249,7 +1249,7 @@ Public Class ProductMemberships
             .Name = "IncludeInCountFlag"
             .ColumnName = "INCLUDE_IN_COUNT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Include In Count"
             .IsValueType = True
             .ParentObject = "MembershipProduct"
@@ -1266,7 +1266,7 @@ Public Class ProductMemberships
             .Name = "Level1"
             .ColumnName = "LEVEL1"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Level 1"
             .IsValueType = True
             .IsRequired = True
@@ -1287,7 +1287,7 @@ Public Class ProductMemberships
             .Name = "Level2"
             .ColumnName = "LEVEL2"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Level 2"
             .IsValueType = True
             .IsRequired = True
@@ -1306,7 +1306,7 @@ Public Class ProductMemberships
             .Name = "Level3"
             .ColumnName = "LEVEL3"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Level 3"
             .IsValueType = True
             .IsRequired = True
@@ -1325,7 +1325,7 @@ Public Class ProductMemberships
             .Name = "OnlineContentURL"
             .ColumnName = "ONLINE_CONTENT_URL"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Online Content URL"
             .IsValueType = True
             .ParentObject = "MembershipProduct"
@@ -1345,7 +1345,7 @@ Public Class ProductMemberships
             .Name = "MembershipProduct_OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization"
             .IsValueType = True
             .IsRequired = True
@@ -1365,7 +1365,7 @@ Public Class ProductMemberships
             .Name = "MembershipProduct_OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Org Unit"
             .IsValueType = True
             .IsRequired = True
@@ -1383,7 +1383,7 @@ Public Class ProductMemberships
             .Name = "RecalculateRenewalFlag"
             .ColumnName = "RECALCULATE_RENEWAL_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Recalculate Renewal"
             .IsValueType = True
             .ParentObject = "MembershipProduct"
@@ -1402,7 +1402,7 @@ Public Class ProductMemberships
             .Name = "RenewAllComponentsFlag"
             .ColumnName = "RENEW_ALL_COMPONENTS_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Renew Components"
             .IsValueType = True
             .ParentObject = "MembershipProduct"
@@ -1419,7 +1419,7 @@ Public Class ProductMemberships
             .Name = "SubgroupMasterCustomer"
             .ColumnName = "SUBGROUP_MAST_CUST"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub-Group ID"
             .IsValueType = True
             .ParentObject = "MembershipProduct"
@@ -1440,7 +1440,7 @@ Public Class ProductMemberships
             .Name = "SubgroupSubCustomer"
             .ColumnName = "SUBGROUP_SUB_CUST"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub ID"
             .IsValueType = True
             .ParentObject = "MembershipProduct"
@@ -1460,7 +1460,7 @@ Public Class ProductMemberships
             .Name = "UseProductClassConfTextFlag"
             .ColumnName = "USE_PRODUCT_CLASS_CONF_TEXT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Use Product Class Conf Text Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1476,7 +1476,7 @@ Public Class ProductMemberships
             .Name = "OrderConfText"
             .ColumnName = "ORDER_CONF_TEXT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Order Conf Text"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1493,7 +1493,7 @@ Public Class ProductMemberships
             .Name = "Appeal"
             .ColumnName = "APPEAL"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Appeal"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
@@ -1514,7 +1514,7 @@ Public Class ProductMemberships
             .Name = "Campaign"
             .ColumnName = "CAMPAIGN"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Campaign"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
@@ -1533,7 +1533,7 @@ Public Class ProductMemberships
             .Name = "DRATATIXBranch"
             .ColumnName = "USR_BRANCH"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Branch"
             .IsValueType = True
             .Unicode = False
@@ -1553,7 +1553,7 @@ Public Class ProductMemberships
             .Name = "CurrencyLockCode"
             .ColumnName = "CURRENCY_LOCK_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Currency Code"
             .IsValueType = True
             .Unicode = False
@@ -1572,7 +1572,7 @@ Public Class ProductMemberships
             .Name = "Fund"
             .ColumnName = "FUND"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Fund"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
@@ -1591,7 +1591,7 @@ Public Class ProductMemberships
             .Name = "PackageSelectionTypeCode"
             .ColumnName = "PACKAGE_SELECTION_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Package Selection Type"
             .IsValueType = True
             .Unicode = False
@@ -1609,7 +1609,7 @@ Public Class ProductMemberships
             .Name = "PricingMethodCode"
             .ColumnName = "PRICING_METHOD_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Pricing Method"
             .IsValueType = True
             .IsRequired = True
@@ -1631,7 +1631,7 @@ Public Class ProductMemberships
             .Name = "ProductClassCode"
             .ColumnName = "PRODUCT_CLASS_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Product Class"
             .IsValueType = True
             .IsRequired = True
@@ -1654,7 +1654,7 @@ Public Class ProductMemberships
             .Name = "ProductStatusCode"
             .ColumnName = "PRODUCT_STATUS_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Product Status"
             .IsValueType = True
             .IsRequired = True
@@ -1677,7 +1677,7 @@ Public Class ProductMemberships
             .Name = "ProductTypeCode"
             .ColumnName = "PRODUCT_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Product Type"
             .IsValueType = True
             .IsRequired = True
@@ -1701,7 +1701,7 @@ Public Class ProductMemberships
             .Name = "SegmentRuleCode"
             .ColumnName = "SEGMENT_RULE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Segment Rule"
             .IsValueType = True
             .Unicode = False
@@ -1719,7 +1719,7 @@ Public Class ProductMemberships
             .Name = "Subsystem"
             .ColumnName = "SUBSYSTEM"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Subsystem"
             .IsValueType = True
             .IsRequired = True
@@ -1744,7 +1744,7 @@ Public Class ProductMemberships
             .Name = "UnitOfMeasureCode"
             .ColumnName = "UNIT_OF_MEASURE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Unit Measure"
             .IsValueType = True
             .IsRequired = True
@@ -1765,7 +1765,7 @@ Public Class ProductMemberships
             .Name = "AssociateClassCode"
             .ColumnName = "ASSOCIATE_CLASS_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Associate Class"
             .IsValueType = True
             .ParentObject = "MembershipProduct"
@@ -1784,7 +1784,7 @@ Public Class ProductMemberships
             .Name = "DefaultEndMask"
             .ColumnName = "DEFAULT_END_MASK"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "End Mask"
             .IsValueType = True
             .ParentObject = "MembershipProduct"
@@ -1803,7 +1803,7 @@ Public Class ProductMemberships
             .Name = "DefaultStartMask"
             .ColumnName = "DEFAULT_START_MASK"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Start Mask"
             .IsValueType = True
             .ParentObject = "MembershipProduct"
@@ -1822,7 +1822,7 @@ Public Class ProductMemberships
             .Name = "MemberGroup"
             .ColumnName = "MEMBER_GROUP"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Member Group"
             .IsValueType = True
             .ParentObject = "MembershipProduct"
@@ -1836,7 +1836,7 @@ Public Class ProductMemberships
         With piAccounts
             .Name = "Accounts"
             .Type = GetType(ProductAccounts)
-            .PropertyType = PropertyTypeEnum.ChildList
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Accounts"
             .IsValueType = False
             .AccessModifier = AccessModifiers.Private
@@ -1846,7 +1846,7 @@ Public Class ProductMemberships
             .Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
             ' Accounts rows link by ProductId. The auto-numbered key must be assigned before
             ' children can carry it.
-            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.DefaultValue))
+            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
         End With
         sch.Add(piAccounts)
 
@@ -1854,7 +1854,7 @@ Public Class ProductMemberships
         With piCancellationFees
             .Name = "CancellationFees"
             .Type = GetType(ProductCancelFees)
-            .PropertyType = PropertyTypeEnum.ChildList
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "ProductCancelFees"
             .IsValueType = False
             .AccessModifier = AccessModifiers.Private
@@ -1862,7 +1862,7 @@ Public Class ProductMemberships
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 0
             .Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
-            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.DefaultValue))
+            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
         End With
         sch.Add(piCancellationFees)
 
@@ -1870,7 +1870,7 @@ Public Class ProductMemberships
         With piComponents
             .Name = "Components"
             .Type = GetType(ProductComponents)
-            .PropertyType = PropertyTypeEnum.ChildList
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Components"
             .IsValueType = False
             .AccessModifier = AccessModifiers.Private
@@ -1878,7 +1878,7 @@ Public Class ProductMemberships
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 0
             .Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
-            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.DefaultValue))
+            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
         End With
         sch.Add(piComponents)
 
@@ -1886,7 +1886,7 @@ Public Class ProductMemberships
         With piMembershipProduct
             .Name = "MembershipProduct"
             .Type = GetType(MembershipProduct)
-            .PropertyType = PropertyTypeEnum.ChildList
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Membership Product"
             .IsValueType = False
             .AccessModifier = AccessModifiers.Private
@@ -1896,10 +1896,10 @@ Public Class ProductMemberships
             .Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
             ' Membership data hangs off the product's ProductId. MaxOccurs 1 allows at most one
             ' MembershipProduct row per product.
-            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.DefaultValue))
+            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             ' The second pair links ParentProduct to the target's MemberGroup. It is marked False,
             ' unlike the key pairs used everywhere else in this schema.
-            .Relationship.Add(New RelationshipPair("ParentProduct", "MemberGroup", False, ValuePropogationFlags.DefaultValue))
+            .Relationship.Add(New RelationshipPair("ParentProduct", "MemberGroup", False, ValuePropogationFlags.Copy))
         End With
         sch.Add(piMembershipProduct)
 
@@ -1907,7 +1907,7 @@ Public Class ProductMemberships
         With piParentProductInfo
             .Name = "ParentProductInfo"
             .Type = GetType(Milerel.API.Generated.ProductInfo.Product)
-            .PropertyType = PropertyTypeEnum.ChildList
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Parent Product Info"
             .IsValueType = False
             .AccessModifier = AccessModifiers.Private
@@ -1917,9 +1917,9 @@ Public Class ProductMemberships
             .Relationship.RelationshipType = RelationshipTypeEnum.OneToOne
             ' The parent product is found by Subsystem plus ParentProduct matched against the
             ' target's ProductCode. ParentProduct is also paired with the target's ParentProduct.
-            .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.DefaultValue))
-            .Relationship.Add(New RelationshipPair("ParentProduct", "ProductCode", True, ValuePropogationFlags.DefaultValue))
-            .Relationship.Add(New RelationshipPair("ParentProduct", "ParentProduct", True, ValuePropogationFlags.DefaultValue))
+            .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.Copy))
+            .Relationship.Add(New RelationshipPair("ParentProduct", "ProductCode", True, ValuePropogationFlags.Copy))
+            .Relationship.Add(New RelationshipPair("ParentProduct", "ParentProduct", True, ValuePropogationFlags.Copy))
         End With
         sch.Add(piParentProductInfo)
 
@@ -1927,7 +1927,7 @@ Public Class ProductMemberships
         With piPaymentSchedules
             .Name = "PaymentSchedules"
             .Type = GetType(ProductPaymentSchedules)
-            .PropertyType = PropertyTypeEnum.ChildList
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Payment Schedules"
             .IsValueType = False
             .AccessModifier = AccessModifiers.Private
@@ -1935,7 +1935,7 @@ Public Class ProductMemberships
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 0
             .Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
-            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.DefaultValue))
+            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
         End With
         sch.Add(piPaymentSchedules)
 
@@ -1943,7 +1943,7 @@ Public Class ProductMemberships
         With piPricingList
             .Name = "PricingList"
             .Type = GetType(ProductPricingList)
-            .PropertyType = PropertyTypeEnum.ChildList
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "PricingList"
             .IsValueType = False
             .AccessModifier = AccessModifiers.Private
@@ -1952,7 +1952,7 @@ Public Class ProductMemberships
             .Relationship.MaxOccurs = 0
             ' This list is declared OneToOne but linked by ProductId like the OneToMany lists.
             .Relationship.RelationshipType = RelationshipTypeEnum.OneToOne
-            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.DefaultValue))
+            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
         End With
         sch.Add(piPricingList)
 
@@ -1960,7 +1960,7 @@ Public Class ProductMemberships
         With piProductClassText
             .Name = "ProductClassText"
             .Type = GetType(ProductClassText)
-            .PropertyType = PropertyTypeEnum.ChildList
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Product Class Text"
             .IsValueType = False
             .AccessModifier = AccessModifiers.Private
@@ -1970,8 +1970,8 @@ Public Class ProductMemberships
             .Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
             ' Class text is keyed on Subsystem and ProductClassCode, not ProductId. All products
             ' of the same class in a subsystem share these rows.
-            .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.DefaultValue))
-            .Relationship.Add(New RelationshipPair("ProductClassCode", "ProductClassCode", True, ValuePropogationFlags.DefaultValue))
+            .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.Copy))
+            .Relationship.Add(New RelationshipPair("ProductClassCode", "ProductClassCode", True, ValuePropogationFlags.Copy))
         End With
         sch.Add(piProductClassText)
 
@@ -1979,7 +1979,7 @@ Public Class ProductMemberships
         With piProductSeo
             .Name = "ProductSeo"
             .Type = GetType(ProductSeo)
-            .PropertyType = PropertyTypeEnum.ChildList
+            .PropertyType = PropertyTypeEnum.List
             .IsValueType = False
             .AccessModifier = AccessModifiers.Private
             .Relationship.TargetCollectionInterface = GetType(ProductSeoList)
@@ -1987,7 +1987,7 @@ Public Class ProductMemberships
             .Relationship.MaxOccurs = 1
             .Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
             ' At most one SEO row per product (MaxOccurs 1), linked by ProductId.
-            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.DefaultValue))
+            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
         End With
         sch.Add(piProductSeo)
 
@@ -1995,7 +1995,7 @@ Public Class ProductMemberships
         With piRateCodes
             .Name = "RateCodes"
             .Type = GetType(ProductRateCodes)
-            .PropertyType = PropertyTypeEnum.ChildList
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "RateCodes"
             .IsValueType = False
             .AccessModifier = AccessModifiers.Private
@@ -2003,7 +2003,7 @@ Public Class ProductMemberships
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 0
             .Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
-            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.DefaultValue))
+            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
         End With
         sch.Add(piRateCodes)
 
@@ -2011,7 +2011,7 @@ Public Class ProductMemberships
         With piRelations
             .Name = "Relations"
             .Type = GetType(ProductRelations)
-            .PropertyType = PropertyTypeEnum.ChildList
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Product Relations"
             .IsValueType = False
             .AccessModifier = AccessModifiers.Private
@@ -2019,7 +2019,7 @@ Public Class ProductMemberships
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 0
             .Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
-            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.DefaultValue))
+            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
         End With
         sch.Add(piRelations)
 
@@ -2027,7 +2027,7 @@ Public Class ProductMemberships
         With piRevenueDistributionMasters
             .Name = "RevenueDistributionMasters"
             .Type = GetType(ProductRevenueDistributionMasters)
-            .PropertyType = PropertyTypeEnum.ChildList
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Revenue Distribution Masters"
             .IsValueType = False
             .AccessModifier = AccessModifiers.Private
@@ -2035,7 +2035,7 @@ Public Class ProductMemberships
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 0
             .Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
-            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.DefaultValue))
+            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
         End With
         sch.Add(piRevenueDistributionMasters)
 
@@ -2043,7 +2043,7 @@ Public Class ProductMemberships
         With piSubProductsWithParent
             .Name = "SubProductsWithParent"
             .Type = GetType(Products)
-            .PropertyType = PropertyTypeEnum.ChildList
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Sub Products With Parent"
             .IsValueType = False
             .AccessModifier = AccessModifiers.Private
@@ -2053,8 +2053,8 @@ Public Class ProductMemberships
             .Relationship.RelationshipType = RelationshipTypeEnum.OneToOne
             ' Siblings are matched on ParentProduct and Subsystem, not on ProductId. Every product
             ' that shares both values appears in this list.
-            .Relationship.Add(New RelationshipPair("ParentProduct", "ParentProduct", True, ValuePropogationFlags.DefaultValue))
-            .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.DefaultValue))
+            .Relationship.Add(New RelationshipPair("ParentProduct", "ParentProduct", True, ValuePropogationFlags.Copy))
+            .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.Copy))
         End With
         sch.Add(piSubProductsWithParent)
 
@@ -2062,7 +2062,7 @@ Public Class ProductMemberships
         With piSubsystemRateDefaults
             .Name = "SubsystemRateDefaults"
             .Type = GetType(RateStructureDefaultRates)
-            .PropertyType = PropertyTypeEnum.ChildList
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Subsystem Rate Defaults"
             .IsValueType = False
             .AccessModifier = AccessModifiers.Private
@@ -2072,9 +2072,9 @@ Public Class ProductMemberships
             .Relationship.RelationshipType = RelationshipTypeEnum.OneToOne
             ' Rate defaults are keyed on organization, org unit and subsystem, so every product in
             ' that combination sees the same rows.
-            .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.DefaultValue))
-            .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.DefaultValue))
-            .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.DefaultValue))
+            .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Copy))
+            .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Copy))
+            .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.Copy))
         End With
         sch.Add(piSubsystemRateDefaults)
 
@@ -2082,7 +2082,7 @@ Public Class ProductMemberships
         With piWebControl
             .Name = "WebControl"
             .Type = GetType(ProductWebControl)
-            .PropertyType = PropertyTypeEnum.ChildList
+            .PropertyType = PropertyTypeEnum.List
             .IsValueType = False
             .AccessModifier = AccessModifiers.Private
             .Relationship.TargetCollectionInterface = GetType(ProductWebControls)
@@ -2090,7 +2090,7 @@ Public Class ProductMemberships
             .Relationship.MaxOccurs = 1
             .Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
             ' At most one web control row per product, linked by ProductId.
-            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.DefaultValue))
+            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
         End With
         sch.Add(piWebControl)
 

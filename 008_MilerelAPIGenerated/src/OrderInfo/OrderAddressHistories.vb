@@ -194,7 +194,7 @@ Public Class OrderAddressHistories : Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicRead
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 20
         End With
 
@@ -214,7 +214,7 @@ Public Class OrderAddressHistories : Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicRead
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
 
         sc.Add(pvAddedOn)
@@ -233,7 +233,7 @@ Public Class OrderAddressHistories : Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicRead
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 1000
         End With
 
@@ -253,7 +253,7 @@ Public Class OrderAddressHistories : Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicRead
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 24
         End With
 
@@ -273,7 +273,7 @@ Public Class OrderAddressHistories : Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicRead
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 24
         End With
 
@@ -293,7 +293,7 @@ Public Class OrderAddressHistories : Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicRead
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinValue = 0L
             ' The allowed range is 0 to 999999999999, twelve nines. The same bounds apply to the
             ' other NUMERIC_ID longs.
@@ -316,7 +316,7 @@ Public Class OrderAddressHistories : Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicRead
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinValue = 0L
             .MaxValue = 999999999999L
         End With
@@ -337,7 +337,7 @@ Public Class OrderAddressHistories : Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicRead
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The length limit is read from the cached CUS/CUSTOMER_ID_LENGTH application
             ' parameter each time the schema is built. CInt throws if that value is not numeric,
             ' which would fail schema setup.
@@ -363,7 +363,7 @@ Public Class OrderAddressHistories : Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicRead
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinValue = 0L
             .MaxValue = 999999999999L
         End With
@@ -385,7 +385,7 @@ Public Class OrderAddressHistories : Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicRead
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Line numbers may be negative, anywhere from -999 to 999.
             .MinValue = -999
             .MaxValue = 999
@@ -408,7 +408,7 @@ Public Class OrderAddressHistories : Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORDER_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicRead
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 10
         End With
 
@@ -428,7 +428,7 @@ Public Class OrderAddressHistories : Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicRead
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Sub ids run from 0 to 999, so unlike line numbers they cannot be negative.
             .MinValue = 0
             .MaxValue = 999
@@ -450,7 +450,7 @@ Public Class OrderAddressHistories : Inherits BusinessObjectCollection
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicRead
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
 
         sc.Add(pvUseDate)

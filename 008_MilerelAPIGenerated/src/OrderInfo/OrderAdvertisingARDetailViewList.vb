@@ -190,13 +190,13 @@ Namespace OrderInfo
 			.Name = "AdDate"
 			.ColumnName = "AD_DATE"
 			.Type = GetType(DateTime)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Ad Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
            End With
 		objSchema.PropertyInfoList.Add(objDateValuePropInfo_AdDate)
@@ -207,13 +207,13 @@ Namespace OrderInfo
 			.Name = "AdvertisingAgencyMasterCustomerId"
 			.ColumnName = "ADV_AGENCY_MAST_CUST_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Advertising Agency Master Customer Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CUSTOMER_ID"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .MinLength = 0
         ' This is the only length here that comes from configuration. It is read from the cached
@@ -230,13 +230,13 @@ Namespace OrderInfo
 			.Name = "AdvertisingAgencySubCustomerId"
 			.ColumnName = "ADV_AGENCY_SUB_CUST_ID"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Advertising Agency Sub Customer Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         ' SUB_SEQUENCE allows at most three digits either side of zero, from -999 to 999.
         .MinValue = -999
@@ -250,13 +250,13 @@ Namespace OrderInfo
 			.Name = "AdvertisingContractId"
 			.ColumnName = "ADV_CONTRACT_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Advertising Contract Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "NUMERIC_ID"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         ' NUMERIC_ID allows up to twelve digits, for example 999999999999.
         .MinValue = -999999999999L
@@ -270,13 +270,13 @@ Namespace OrderInfo
 			.Name = "AgencyUnitDiscount"
 			.ColumnName = "AGENCY_UNIT_DISCOUNT"
 			.Type = GetType(Decimal)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Agency Unit Discount"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "PRICE"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .DefaultValue = 0
         ' PRICE columns allow ten integer digits and two decimals, for example 9999999999.99.
@@ -291,13 +291,13 @@ Namespace OrderInfo
 			.Name = "BaseAdjustment"
 			.ColumnName = "BASE_ADJUSTMENT"
 			.Type = GetType(Decimal)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Base Adjustment"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "PRICE"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .DefaultValue = 0
         .MinValue = -9999999999.99D
@@ -311,13 +311,13 @@ Namespace OrderInfo
 			.Name = "BaseCouponAmount"
 			.ColumnName = "BASE_COUPON_AMOUNT"
 			.Type = GetType(Decimal)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Base Coupon Amount"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "AMOUNT"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         ' AMOUNT columns allow thirteen integer digits and two decimals, which is wider than
         ' PRICE. This column sets no DefaultValue.
@@ -332,13 +332,13 @@ Namespace OrderInfo
 			.Name = "BasePaidAmount"
 			.ColumnName = "BASE_PAID_AMOUNT"
 			.Type = GetType(Decimal)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Base Paid Amount"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "numeric"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         ' Its TypeRef is "numeric", but it uses the same range as the AMOUNT columns. No
         ' DefaultValue is set.
@@ -353,14 +353,14 @@ Namespace OrderInfo
 			.Name = "BaseTotalAmount"
 			.ColumnName = "BASE_TOTAL_AMOUNT"
 			.Type = GetType(Decimal)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Base Total Amount"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "AMOUNT"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         ' Required, and defaults to 0, unlike the two base amounts above.
         .DefaultValue = 0
@@ -375,13 +375,13 @@ Namespace OrderInfo
 			.Name = "BaseUnitDiscount"
 			.ColumnName = "BASE_UNIT_DISCOUNT"
 			.Type = GetType(Decimal)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Base Unit Discount"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "PRICE"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .DefaultValue = 0
         .MinValue = -9999999999.99D
@@ -395,14 +395,14 @@ Namespace OrderInfo
 			.Name = "BaseUnitPrice"
 			.ColumnName = "BASE_UNIT_PRICE"
 			.Type = GetType(Decimal)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Base Unit Price"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "PRICE"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .DefaultValue = 0
         .MinValue = -9999999999.99D
@@ -416,13 +416,13 @@ Namespace OrderInfo
 			.Name = "CycleBeginDate"
 			.ColumnName = "CYCLE_BEGIN_DATE"
 			.Type = GetType(DateTime)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Cycle Begin Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
            End With
 		objSchema.PropertyInfoList.Add(objDateValuePropInfo_CycleBeginDate)
@@ -433,13 +433,13 @@ Namespace OrderInfo
 			.Name = "CycleEndDate"
 			.ColumnName = "CYCLE_END_DATE"
 			.Type = GetType(DateTime)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Cycle End Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
            End With
 		objSchema.PropertyInfoList.Add(objDateValuePropInfo_CycleEndDate)
@@ -450,14 +450,14 @@ Namespace OrderInfo
 			.Name = "Description"
 			.ColumnName = "DESCRIPTION"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Description"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .MinLength = 0
         .MaxLength = 500
@@ -470,13 +470,13 @@ Namespace OrderInfo
 			.Name = "DueDate"
 			.ColumnName = "DUE_DATE"
 			.Type = GetType(DateTime)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Due Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
            End With
 		objSchema.PropertyInfoList.Add(objDateValuePropInfo_DueDate)
@@ -487,14 +487,14 @@ Namespace OrderInfo
 			.Name = "FulfillStatusCode"
 			.ColumnName = "FULFILL_STATUS_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Fulfill Status Code"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .MinLength = 0
         .MaxLength = 24
@@ -507,13 +507,13 @@ Namespace OrderInfo
 			.Name = "InvoiceDate"
 			.ColumnName = "INVOICE_DATE"
 			.Type = GetType(DateTime)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Invoice Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
            End With
 		objSchema.PropertyInfoList.Add(objDateValuePropInfo_InvoiceDate)
@@ -526,13 +526,13 @@ Namespace OrderInfo
 			.Name = "InvoicedBaseBalance"
 			.ColumnName = "INVOICED_BASE_BALANCE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Invoiced Base Balance"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "varchar"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .MinLength = 0
         .MaxLength = 8000
@@ -545,13 +545,13 @@ Namespace OrderInfo
 			.Name = "InvoiceNumber"
 			.ColumnName = "INVOICE_NO"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Invoice Number"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "INVOICE_NO"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .MinLength = 0
         .MaxLength = 10
@@ -564,13 +564,13 @@ Namespace OrderInfo
 			.Name = "IssueDate"
 			.ColumnName = "ISSUE_DATE"
 			.Type = GetType(DateTime)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Issue Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
            End With
 		objSchema.PropertyInfoList.Add(objDateValuePropInfo_IssueDate)
@@ -581,13 +581,13 @@ Namespace OrderInfo
 			.Name = "IssueDescription"
 			.ColumnName = "ISSUE_DESCR"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Issue Description"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "MEDIUM_DESCRIPTION"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .MinLength = 0
         .MaxLength = 50
@@ -600,14 +600,14 @@ Namespace OrderInfo
 			.Name = "LineStatusCode"
 			.ColumnName = "LINE_STATUS_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Line Status Code"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .MinLength = 0
         .MaxLength = 24
@@ -621,13 +621,13 @@ Namespace OrderInfo
 			.Name = "MasterProductFlag"
 			.ColumnName = "MASTER_PRODUCT_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Master Product Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         End With
 		objSchema.PropertyInfoList.Add(objBooleanValuePropInfo_MasterProductFlag)
@@ -638,7 +638,7 @@ Namespace OrderInfo
 			.Name = "OrderLineNumber"
 			.ColumnName = "ORDER_LINE_NO"
 			.Type = GetType(Decimal)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Line Number"
 			.IsValueType = True
 			.IsRequired = True
@@ -647,7 +647,7 @@ Namespace OrderInfo
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "numeric"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .MinValue = -999D
         .MaxValue = 999D
@@ -660,7 +660,7 @@ Namespace OrderInfo
 			.Name = "OrderNumber"
 			.ColumnName = "ORDER_NO"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Number"
 			.IsValueType = True
 			.IsRequired = True
@@ -670,7 +670,7 @@ Namespace OrderInfo
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "ORDER_NO"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .MinLength = 0
         .MaxLength = 10
@@ -683,14 +683,14 @@ Namespace OrderInfo
 			.Name = "OrderQuantity"
 			.ColumnName = "ORDER_QTY"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Quantity"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "QUANTITY"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .DefaultValue = 0
         ' QUANTITY allows up to ten digits either side of zero, with a default of 0.
@@ -705,14 +705,14 @@ Namespace OrderInfo
 			.Name = "OrganizationId"
 			.ColumnName = "ORG_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "ORG"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .MinLength = 0
         ' ORG identifiers are limited to 8 characters. The same limit applies to
@@ -727,14 +727,14 @@ Namespace OrderInfo
 			.Name = "OrganizationUnitId"
 			.ColumnName = "ORG_UNIT_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Unit Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "ORG"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .MinLength = 0
         .MaxLength = 8
@@ -747,14 +747,14 @@ Namespace OrderInfo
 			.Name = "ParentProduct"
 			.ColumnName = "PARENT_PRODUCT"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Parent Product"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "PRODUCT_CODE"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .MinLength = 0
         .MaxLength = 24
@@ -767,14 +767,14 @@ Namespace OrderInfo
 			.Name = "PayPriority"
 			.ColumnName = "PAY_PRIORITY"
 			.Type = GetType(Decimal)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Pay Priority"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "numeric"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         ' PAY_PRIORITY allows up to six digits.
         .MinValue = -999999D
@@ -788,14 +788,14 @@ Namespace OrderInfo
 			.Name = "ProductCode"
 			.ColumnName = "PRODUCT_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Product Code"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "PRODUCT_CODE"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .MinLength = 0
         .MaxLength = 24
@@ -808,14 +808,14 @@ Namespace OrderInfo
 			.Name = "ProductId"
 			.ColumnName = "PRODUCT_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Product Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "NUMERIC_ID"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .MinValue = -999999999999L
         .MaxValue = 999999999999L
@@ -829,13 +829,13 @@ Namespace OrderInfo
 			.Name = "TaxShipCancelFee"
 			.ColumnName = "TAX_SHIP_CANCEL_FEE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Tax Ship Cancel Fee"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "varchar"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .MinLength = 0
         .MaxLength = 8000
@@ -848,13 +848,13 @@ Namespace OrderInfo
 			.Name = "UninvoicedBaseBalance"
 			.ColumnName = "UNINVOICED_BASE_BALANCE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.GeneralProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Uninvoiced Base Balance"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "varchar"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 
         .MinLength = 0
         .MaxLength = 8000

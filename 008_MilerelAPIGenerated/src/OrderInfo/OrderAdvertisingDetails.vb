@@ -202,13 +202,13 @@ Namespace OrderInfo
 				.Name = "AdColorWebmediaCode"
 				.ColumnName = "AD_COLOR_WEBMEDIA_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Color/Webmedia"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' MinLength 0 lets an empty string through. The same 0 to 8000 length range is
 				' used by the other plain varchar code columns in this schema.
 				.MinLength = 0
@@ -221,13 +221,13 @@ Namespace OrderInfo
 				.Name = "AdDate"
 				.ColumnName = "AD_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Ad Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(adDateInfo)
 
@@ -236,7 +236,7 @@ Namespace OrderInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				' AddedBy and AddedOn are required. ChangedBy and ChangedOn below are not.
@@ -244,7 +244,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 			End With
@@ -255,14 +255,14 @@ Namespace OrderInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(addedOnInfo)
 
@@ -271,13 +271,13 @@ Namespace OrderInfo
 				.Name = "AdPremiumPositionCode"
 				.ColumnName = "AD_PREMIUM_POSITION_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Prem. Position"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -288,13 +288,13 @@ Namespace OrderInfo
 				.Name = "AdSizeCode"
 				.ColumnName = "AD_SIZE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Ad Size"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -305,13 +305,13 @@ Namespace OrderInfo
 				.Name = "AdSizePercent"
 				.ColumnName = "AD_SIZE_PCT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Ad Size Percent"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "PERCENTAGE_LONG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = 0
 				' Up to six integer digits and eight decimal places: 999999.99999999 is the
@@ -325,13 +325,13 @@ Namespace OrderInfo
 				.Name = "AdTypeCode"
 				.ColumnName = "AD_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Ad Type"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -342,13 +342,13 @@ Namespace OrderInfo
 				.Name = "AdvertisementDescription"
 				.ColumnName = "ADVERTISEMENT_DESCR"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Advertisement Description"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "MEDIUM_DESCRIPTION"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 50
 			End With
 			c.Add(advertisementDescriptionInfo)
@@ -358,13 +358,13 @@ Namespace OrderInfo
 				.Name = "AdvertisementId"
 				.ColumnName = "ADVERTISEMENT_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Advertisement ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' Twelve-digit range from 0 to 999999999999, the same range used by the other
 				' NUMERIC_ID columns here (IssueSeq, LinkedProductId, LinkedSubProductId,
@@ -378,13 +378,13 @@ Namespace OrderInfo
 				.Name = "AdvertisementStatusCode"
 				.ColumnName = "ADVERTISEMENT_STATUS_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Advertisement Status"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -395,13 +395,13 @@ Namespace OrderInfo
 				.Name = "AdvertisementText"
 				.ColumnName = "ADVERTISEMENT_TEXT"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Ad Text"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COMMENTS_LONG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 2000
 			End With
@@ -412,7 +412,7 @@ Namespace OrderInfo
 				.Name = "AdvertisementTypeCode"
 				.ColumnName = "ADVERTISEMENT_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				' Shares the caption "Ad Type" with AdTypeCode, so the two can only be told apart
 				' by Name and column, not by caption.
 				.Caption = "Ad Type"
@@ -420,7 +420,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -431,13 +431,13 @@ Namespace OrderInfo
 				.Name = "AdvertiserTearSheetQuantity"
 				.ColumnName = "ADVERTISER_TEAR_SHEET_QTY"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Advertiser Tear Sheet Quantity"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "numeric"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' Stored as Decimal but limited to 0 through 999. AgencyTearSheetQuantity below
 				' uses the same range.
@@ -450,13 +450,13 @@ Namespace OrderInfo
 				.Name = "AdvertisingRateCardYearCode"
 				.ColumnName = "ADV_RATE_CARD_YEAR_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Rate Card Yr"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(advertisingRateCardYearCodeInfo)
 
@@ -465,13 +465,13 @@ Namespace OrderInfo
 				.Name = "AgencyMasterCustomerID"
 				.ColumnName = "ADV_AGENCY_MAST_CUST_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Agency Master Customer ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				' The limit is read from the cached "CUS" / "CUSTOMER_ID_LENGTH" application
 				' parameter every time the schema is built, not fixed here. Changing that
@@ -487,13 +487,13 @@ Namespace OrderInfo
 				.Name = "AgencySubCustomerID"
 				.ColumnName = "ADV_AGENCY_SUB_CUST_ID"
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Agency Sub ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' Defaults to 0 and is limited to 0 through 999. It takes part in the agency
 				' customer link together with the master ID.
 				.DefaultValue = 0
@@ -507,13 +507,13 @@ Namespace OrderInfo
 				.Name = "AgencyTearSheetQuantity"
 				.ColumnName = "AGENCY_TEAR_SHEET_QTY"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Agency Tear Sheet Quantity"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "numeric"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 999
 			End With
@@ -524,13 +524,13 @@ Namespace OrderInfo
 				.Name = "ArtDueDate"
 				.ColumnName = "ART_DUE_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Art Due"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(artDueDateInfo)
 
@@ -539,13 +539,13 @@ Namespace OrderInfo
 				.Name = "ArtReceivedDate"
 				.ColumnName = "ART_RECEIVED_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Art Received"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(artReceivedDateInfo)
 
@@ -554,13 +554,13 @@ Namespace OrderInfo
 				.Name = "AssociatedProductTypeCode"
 				.ColumnName = "ASSOCIATED_PRODUCT_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Associated Product Type"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 24
 			End With
 			c.Add(associatedProductTypeCodeInfo)
@@ -570,13 +570,13 @@ Namespace OrderInfo
 				.Name = "AvailableToInvoiceDate"
 				.ColumnName = "AVAILABLE_TO_INVOICE_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Available on Invoice"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(availableToInvoiceDateInfo)
 
@@ -585,13 +585,13 @@ Namespace OrderInfo
 				.Name = "BleedInstructions"
 				.ColumnName = "BLEED_INSTRUCTIONS"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Bleed Instructions"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "MEDIUM_DESCRIPTION"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 50
 			End With
@@ -602,13 +602,13 @@ Namespace OrderInfo
 				.Name = "BoothNumber"
 				.ColumnName = "BOOTH_NO"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Booth Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -619,13 +619,13 @@ Namespace OrderInfo
 				.Name = "CameraReadyDueDate"
 				.ColumnName = "CAMERA_READY_DUE_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Camera Ready Due"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(cameraReadyDueDateInfo)
 
@@ -634,13 +634,13 @@ Namespace OrderInfo
 				.Name = "CameraReadyReceivedDate"
 				.ColumnName = "CAMERA_READY_RECEIVED_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Camera Ready Received"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(cameraReadyReceivedDateInfo)
 
@@ -649,13 +649,13 @@ Namespace OrderInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 			End With
@@ -666,13 +666,13 @@ Namespace OrderInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(changedOnInfo)
 
@@ -681,13 +681,13 @@ Namespace OrderInfo
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Comments"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COMMENTS_LONG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 2000
 			End With
@@ -698,14 +698,14 @@ Namespace OrderInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' Required and starts at 0. The range is symmetric, from -999999999999 to
 				' 999999999999, so negative values pass validation.
 				.DefaultValue = 0
@@ -719,13 +719,13 @@ Namespace OrderInfo
 				.Name = "CopyDueDate"
 				.ColumnName = "COPY_DUE_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Copy Due"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(copyDueDateInfo)
 
@@ -734,13 +734,13 @@ Namespace OrderInfo
 				.Name = "CopyReceivedDate"
 				.ColumnName = "COPY_RECEIVED_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Copy Received"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(copyReceivedDateInfo)
 
@@ -749,13 +749,13 @@ Namespace OrderInfo
 				.Name = "CreditsFulfillFreqFlag"
 				.ColumnName = "CREDITS_FULFILL_FREQ_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Fulfills Freq"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			c.Add(creditsFulfillFreqFlagInfo)
@@ -765,13 +765,13 @@ Namespace OrderInfo
 				.Name = "DigitalFileDueDate"
 				.ColumnName = "DIGITAL_FILE_DUE_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Digital File Due Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(digitalFileDueDateInfo)
 
@@ -780,13 +780,13 @@ Namespace OrderInfo
 				.Name = "DigitalFileReceivedDate"
 				.ColumnName = "DIGITAL_FILE_RECEIVED_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Digital File Received Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(digitalFileReceivedDateInfo)
 
@@ -795,13 +795,13 @@ Namespace OrderInfo
 				.Name = "DirectoryDescription"
 				.ColumnName = "DIRECTORY_DESCR"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Directory Description"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COMMENTS_LONG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 2000
 			End With
 			c.Add(directoryDescriptionInfo)
@@ -811,13 +811,13 @@ Namespace OrderInfo
 				.Name = "DirectoryName"
 				.ColumnName = "DIRECTORY_NAME"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Directory Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 200
 			End With
 			c.Add(directoryNameInfo)
@@ -827,13 +827,13 @@ Namespace OrderInfo
 				.Name = "EarnedPagePercent"
 				.ColumnName = "EARNED_PAGE_PCT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Earned Page"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "PERCENTAGE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' Unlike AdSizePercent, this allows negatives, from -999.999 to 999.999 with three
 				' decimal places, and sets no default.
 				.MinValue = -999.999D
@@ -846,13 +846,13 @@ Namespace OrderInfo
 				.Name = "EndPage"
 				.ColumnName = "END_PAGE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "End Page"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 12
 			End With
 			c.Add(endPageInfo)
@@ -862,13 +862,13 @@ Namespace OrderInfo
 				.Name = "ExhibitionCode"
 				.ColumnName = "EXHIBITION_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Exhibition"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -879,13 +879,13 @@ Namespace OrderInfo
 				.Name = "FrequencyCreditQuantity"
 				.ColumnName = "FREQUENCY_CREDIT_QTY"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Freq"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "QUANTITY"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 9999999999
 			End With
@@ -896,13 +896,13 @@ Namespace OrderInfo
 				.Name = "HouseAdFlag"
 				.ColumnName = "HOUSE_AD_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "House"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			c.Add(houseAdFlagInfo)
@@ -912,7 +912,7 @@ Namespace OrderInfo
 				.Name = "InsertionOrderNumber"
 				.ColumnName = "INSERTION_ORDER_NO"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Insertion No"
 				.IsValueType = True
 				' Required, and it is the only required column outside the audit fields, the keys,
@@ -921,7 +921,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(insertionOrderNumberInfo)
 
@@ -930,13 +930,13 @@ Namespace OrderInfo
 				.Name = "InvoiceRuleCode"
 				.ColumnName = "INVOICE_RULE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Invoice Rule"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -947,13 +947,13 @@ Namespace OrderInfo
 				.Name = "IssueDate"
 				.ColumnName = "ISSUE_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Issue Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(issueDateInfo)
 
@@ -962,13 +962,13 @@ Namespace OrderInfo
 				.Name = "IssueDescription"
 				.ColumnName = "ISSUE_DESCR"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Issue Description"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "MEDIUM_DESCRIPTION"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 50
 			End With
@@ -979,13 +979,13 @@ Namespace OrderInfo
 				.Name = "IssueSeq"
 				.ColumnName = "ISSUE_SEQ"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Issue"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 999999999999
 			End With
@@ -996,13 +996,13 @@ Namespace OrderInfo
 				.Name = "LinkedParentProduct"
 				.ColumnName = "LINKED_PARENT_PRODUCT"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Linked Parent Product"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "PRODUCT_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -1013,13 +1013,13 @@ Namespace OrderInfo
 				.Name = "LinkedProductCode"
 				.ColumnName = "LINKED_PRODUCT_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Linked Product"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "PRODUCT_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -1030,13 +1030,13 @@ Namespace OrderInfo
 				.Name = "LinkedProductId"
 				.ColumnName = "LINKED_PRODUCT_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Linked Product ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 999999999999
 			End With
@@ -1047,13 +1047,13 @@ Namespace OrderInfo
 				.Name = "LinkedProductSubsystem"
 				.ColumnName = "LINKED_PRODUCT_SUBSYSTEM"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Linked Subsystem"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUBSYSTEM_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 4
 			End With
@@ -1064,13 +1064,13 @@ Namespace OrderInfo
 				.Name = "LinkedProductTypeCode"
 				.ColumnName = "LINKED_PRODUCT_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Linked Product Type"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -1081,13 +1081,13 @@ Namespace OrderInfo
 				.Name = "LinkedSubProductId"
 				.ColumnName = "LINKED_SUBPRODUCT_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Linked Sub Product Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 999999999999
 			End With
@@ -1098,7 +1098,7 @@ Namespace OrderInfo
 				.Name = "MasterProductFlag"
 				.ColumnName = "MASTER_PRODUCT_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Master Product Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -1106,7 +1106,7 @@ Namespace OrderInfo
 				.TypeRef = "YES_NO"
 				' No DefaultValue is set here, unlike the other YES_NO flags in this schema, which
 				' default to False.
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(masterProductFlagInfo)
 
@@ -1115,13 +1115,13 @@ Namespace OrderInfo
 				.Name = "NewReuseCode"
 				.ColumnName = "NEW_REUSE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "New Reuse"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -1132,7 +1132,7 @@ Namespace OrderInfo
 				.Name = "OrderLineNumber"
 				.ColumnName = "ORDER_LINE_NO"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Line"
 				.IsValueType = True
 				.IsRequired = True
@@ -1143,7 +1143,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "numeric"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = -999
 				.MaxValue = 999
 			End With
@@ -1154,7 +1154,7 @@ Namespace OrderInfo
 				.Name = "OrderNumber"
 				.ColumnName = "ORDER_NO"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Number"
 				.IsValueType = True
 				.IsRequired = True
@@ -1163,7 +1163,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORDER_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 10
 			End With
@@ -1174,7 +1174,7 @@ Namespace OrderInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization"
 				.IsValueType = True
 				' OrganizationId and OrganizationUnitId are required and also form part of the
@@ -1183,7 +1183,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 			End With
@@ -1194,14 +1194,14 @@ Namespace OrderInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Org Unit"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 			End With
@@ -1212,13 +1212,13 @@ Namespace OrderInfo
 				.Name = "PageOrientationCode"
 				.ColumnName = "PAGE_ORIENTATION_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Orientation"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(pageOrientationCodeInfo)
 
@@ -1227,13 +1227,13 @@ Namespace OrderInfo
 				.Name = "PagePositionCode"
 				.ColumnName = "PAGE_POSITION_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Page Position"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(pagePositionCodeInfo)
 
@@ -1242,13 +1242,13 @@ Namespace OrderInfo
 				.Name = "PositionRequest"
 				.ColumnName = "POSITION_REQUEST"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Position Requested"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "MEDIUM_DESCRIPTION"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 50
 			End With
@@ -1259,13 +1259,13 @@ Namespace OrderInfo
 				.Name = "ProofSheetSentDate"
 				.ColumnName = "PROOF_SHEET_SENT_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Proof Sheet Sent"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(proofSheetSentDateInfo)
 
@@ -1274,13 +1274,13 @@ Namespace OrderInfo
 				.Name = "PsaAdFlag"
 				.ColumnName = "PSA_AD_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "PSA"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			c.Add(psaAdFlagInfo)
@@ -1290,13 +1290,13 @@ Namespace OrderInfo
 				.Name = "ReaderServiceCardNumber"
 				.ColumnName = "READER_SERVICE_CARD_NO"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Reader Service Card No"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -1307,13 +1307,13 @@ Namespace OrderInfo
 				.Name = "RedirectUrl"
 				.ColumnName = "REDIRECT_URL"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Redirect URL"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "URL"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 150
 			End With
@@ -1324,13 +1324,13 @@ Namespace OrderInfo
 				.Name = "SectionCode"
 				.ColumnName = "SECTION_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Section"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -1341,13 +1341,13 @@ Namespace OrderInfo
 				.Name = "SignatureDate"
 				.ColumnName = "SIGNATURE_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Signature Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(signatureDateInfo)
 
@@ -1356,13 +1356,13 @@ Namespace OrderInfo
 				.Name = "SpecialInstructions"
 				.ColumnName = "SPECIAL_INSTRUCTIONS"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Special Instructions"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "MEDIUM_DESCRIPTION"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 50
 			End With
@@ -1373,13 +1373,13 @@ Namespace OrderInfo
 				.Name = "StartPage"
 				.ColumnName = "START_PAGE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Start Page"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 12
 			End With
 			c.Add(startPageInfo)
@@ -1389,13 +1389,13 @@ Namespace OrderInfo
 				.Name = "SupplementSeq"
 				.ColumnName = "SUPPLEMENT_SEQ"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Supp Sequence"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 999999999999
 			End With
@@ -1406,13 +1406,13 @@ Namespace OrderInfo
 				.Name = "TearSheetSentDate"
 				.ColumnName = "TEAR_SHEET_SENT_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Tear Sheet Sent"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			c.Add(tearSheetSentDateInfo)
 
@@ -1421,13 +1421,13 @@ Namespace OrderInfo
 				.Name = "WebDeliveryMethodCode"
 				.ColumnName = "WEB_DELIVERY_METHOD_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Web Delivery Method"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -1438,13 +1438,13 @@ Namespace OrderInfo
 				.Name = "WordCount"
 				.ColumnName = "WORD_COUNT"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "WordCount"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "QUANTITY"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = 0
 				.MaxValue = 9999999999
@@ -1455,17 +1455,17 @@ Namespace OrderInfo
 			With advertisementInfo
 				.Name = "Advertisement"
 				.Type = GetType(Milerel.API.Generated.AdvertisingInfo.Advertisement)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReferenceValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Advertisement"
 				.IsValueType = False
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.AdvertisingInfo.Advertisements)
 				' MinOccurs 0 and MaxOccurs 1 mean a detail line refers to at most one
 				' advertisement and may refer to none. The match is on AdvertisementId alone.
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Reference_Single_Target
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("AdvertisementId", "AdvertisementId", True, TIMSS.Enumerations.ValuePropogationFlags.Disabled))
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("AdvertisementId", "AdvertisementId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			c.Add(advertisementInfo)
 
@@ -1473,17 +1473,17 @@ Namespace OrderInfo
 			With advertisingAdSizeInfo
 				.Name = "AdvertisingAdSize"
 				.Type = GetType(Milerel.API.Generated.AdvertisingInfo.AdvertisingAdSize)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReferenceValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Advertising Ad Size"
 				.IsValueType = False
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.AdvertisingInfo.AdvertisingAdSizes)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Reference_Single_Target
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' The ad size is matched on AdSizeCode alone, with no organization columns. It too
 				' may be absent.
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("AdSizeCode", "AdSizeCode", True, TIMSS.Enumerations.ValuePropogationFlags.Disabled))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("AdSizeCode", "AdSizeCode", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			c.Add(advertisingAdSizeInfo)
 
@@ -1491,19 +1491,19 @@ Namespace OrderInfo
 			With agencyCustomerInfo
 				.Name = "AgencyCustomerInfo"
 				.Type = GetType(Milerel.API.Generated.CustomerInfo.Customer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReferenceValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Agency Customer Info"
 				.IsValueType = False
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Reference_Single_Target
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' The agency customer is matched on both pairs, AgencyMasterCustomerID to
 				' MasterCustomerId and AgencySubCustomerID to SubCustomerId. Because the sub ID
 				' defaults to 0, a line that only has a master ID set looks for sub ID 0.
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("AgencyMasterCustomerID", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Disabled))
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("AgencySubCustomerID", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Disabled))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("AgencyMasterCustomerID", "MasterCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("AgencySubCustomerID", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			c.Add(agencyCustomerInfo)
 
@@ -1511,20 +1511,20 @@ Namespace OrderInfo
 			With linkedProductInfo
 				.Name = "LinkedProductInfo"
 				.Type = GetType(Milerel.API.Generated.ProductInfo.Product)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ReferenceValue
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 				.Caption = "Linked Product Info"
 				.IsValueType = False
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.Products)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Reference_Single_Target
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' The linked product is matched on LinkedProductId together with the line's
 				' OrganizationId and OrganizationUnitId. The same product ID under a different
 				' organization or unit resolves to a different product, or to none.
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("LinkedProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Disabled))
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.Disabled))
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.Disabled))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("LinkedProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("OrganizationId", "OrganizationId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			c.Add(linkedProductInfo)
 

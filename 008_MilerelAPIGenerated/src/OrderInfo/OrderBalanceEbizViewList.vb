@@ -163,7 +163,7 @@ Public Class OrderBalanceEbizViewList
         .Name = "BaseBalanceAmount"
         .ColumnName = "BASE_BALANCE_AMOUNT"
         .Type = GetType(Decimal)
-        .PropertyType = PropertyTypeEnum.DataValue
+        .PropertyType = PropertyTypeEnum.Value
 		.Caption = "Base Balance Amount"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -181,7 +181,7 @@ Public Class OrderBalanceEbizViewList
         .Name = "BillMasterCustomerId"
         .ColumnName = "BILL_MASTER_CUSTOMER_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataValue
+        .PropertyType = PropertyTypeEnum.Value
 		.Caption = "Bill Master Customer Id"
         .IsValueType = True
 			.IsRequired = True
@@ -204,7 +204,7 @@ Public Class OrderBalanceEbizViewList
         .Name = "BillSubCustomerId"
         .ColumnName = "BILL_SUB_CUSTOMER_ID"
         .Type = GetType(Integer)
-        .PropertyType = PropertyTypeEnum.DataValue
+        .PropertyType = PropertyTypeEnum.Value
 		.Caption = "Bill Sub Customer Id"
         .IsValueType = True
 			.IsRequired = True
@@ -221,7 +221,7 @@ Public Class OrderBalanceEbizViewList
         .Name = "CurrencyCode"
         .ColumnName = "CURRENCY_CODE"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataValue
+        .PropertyType = PropertyTypeEnum.Value
 		.Caption = "Currency"
         .IsValueType = True
 			.IsRequired = True
@@ -241,7 +241,7 @@ Public Class OrderBalanceEbizViewList
         .Name = "OrganizationId"
         .ColumnName = "ORG_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataValue
+        .PropertyType = PropertyTypeEnum.Value
 		.Caption = "Organization Id"
         .IsValueType = True
 			.IsRequired = True
@@ -258,7 +258,7 @@ Public Class OrderBalanceEbizViewList
         .Name = "OrganizationUnitId"
         .ColumnName = "ORG_UNIT_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataValue
+        .PropertyType = PropertyTypeEnum.Value
 		.Caption = "Organization Unit Id"
         .IsValueType = True
 			.IsRequired = True

@@ -190,7 +190,7 @@ Namespace OrderInfo
         .Name = "ActualBalanceAmount"
         .ColumnName = "ACTUAL_BALANCE_AMOUNT"
         .Type = GetType(Decimal)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Actual Balance Amount"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -198,7 +198,7 @@ Namespace OrderInfo
         ' All amount properties share TypeRef AMOUNT, but range and default are set per property,
         ' not by the TypeRef.
         .TypeRef = "AMOUNT"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       objSchema.Properties.Add(ActualBalanceAmountProperty)
 
@@ -208,13 +208,13 @@ Namespace OrderInfo
         .Name = "ActualDeferredAmount"
         .ColumnName = "ACTUAL_DEFERRED_AMOUNT"
         .Type = GetType(Decimal)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Actual Deferred Amount"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "AMOUNT"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       objSchema.Properties.Add(ActualDeferredAmountProperty)
 
@@ -224,13 +224,13 @@ Namespace OrderInfo
         .Name = "ActualTotalAmount"
         .ColumnName = "ACTUAL_TOTAL_AMOUNT"
         .Type = GetType(Decimal)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Actual Total Amount"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "AMOUNT"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .DefaultValue = 0
         ' The range allows 13 digits before the point and 2 after, up to 9,999,999,999,999.99
         ' either side of zero. Among the amounts, only this total sets a range and a default of 0.
@@ -245,13 +245,13 @@ Namespace OrderInfo
         .Name = "Address1"
         .ColumnName = "ADDRESS_1"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Address 1"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "ADDRESS_LINE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 80
       End With
@@ -263,13 +263,13 @@ Namespace OrderInfo
         .Name = "Address2"
         .ColumnName = "ADDRESS_2"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Address 2"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "ADDRESS_LINE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 80
       End With
@@ -281,13 +281,13 @@ Namespace OrderInfo
         .Name = "AllowPaymentFlag"
         .ColumnName = "ALLOW_PAYMENT_FLAG"
         .Type = GetType(Boolean)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Allow Payment Flag"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "YES_NO"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         ' A new row starts with payment allowed.
         .DefaultValue = True
       End With
@@ -299,13 +299,13 @@ Namespace OrderInfo
         .Name = "AutoPayMethodCode"
         .ColumnName = "AUTO_PAY_METHOD_CODE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Auto Pay Method Code"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
       End With
@@ -317,13 +317,13 @@ Namespace OrderInfo
         .Name = "BaseBalanceAmount"
         .ColumnName = "BASE_BALANCE_AMOUNT"
         .Type = GetType(Decimal)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Base Balance Amount"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "AMOUNT"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       objSchema.Properties.Add(BaseBalanceAmountProperty)
 
@@ -333,13 +333,13 @@ Namespace OrderInfo
         .Name = "BaseDeferredAmount"
         .ColumnName = "BASE_DEFERRED_AMOUNT"
         .Type = GetType(Decimal)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Base Deferred Amount"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "AMOUNT"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       objSchema.Properties.Add(BaseDeferredAmountProperty)
 
@@ -349,13 +349,13 @@ Namespace OrderInfo
         .Name = "BaseTotalAmount"
         .ColumnName = "BASE_TOTAL_AMOUNT"
         .Type = GetType(Decimal)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Base Total Amount"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "AMOUNT"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       objSchema.Properties.Add(BaseTotalAmountProperty)
 
@@ -365,13 +365,13 @@ Namespace OrderInfo
         .Name = "BillLabelName"
         .ColumnName = "BILL_LABEL_NAME"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Bill Label Name"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
       End With
@@ -383,13 +383,13 @@ Namespace OrderInfo
         .Name = "BillMasterCustomerId"
         .ColumnName = "BILL_MASTER_CUSTOMER_ID"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Bill Master Customer Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CUSTOMER_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         ' Same lookup as the ship-to customer id, so bill-to and ship-to ids always get the same
         ' maximum length.
@@ -404,13 +404,13 @@ Namespace OrderInfo
         .Name = "BillSearchName"
         .ColumnName = "BILL_SEARCH_NAME"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Bill Search Name"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
       End With
@@ -422,13 +422,13 @@ Namespace OrderInfo
         .Name = "BillSubCustomerId"
         .ColumnName = "BILL_SUB_CUSTOMER_ID"
         .Type = GetType(Int32)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Bill Sub Customer Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SUB_SEQUENCE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .IsRequired = True
         .MinValue = -999
         ' A range of ±999 allows bill-to sub customer ids of up to three digits.
@@ -442,13 +442,13 @@ Namespace OrderInfo
         .Name = "CCBillingDescription"
         .ColumnName = "CREDIT_CARD_BILLING_DESCR"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Credit Card Billing Description"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 25
       End With
@@ -460,13 +460,13 @@ Namespace OrderInfo
         .Name = "CCCityBillingDescription"
         .ColumnName = "CREDIT_CARD_CITY_BILLING_DESCR"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Credit Card City Billing Description"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 35
       End With
@@ -478,13 +478,13 @@ Namespace OrderInfo
         .Name = "CCPhoneBillingDescription"
         .ColumnName = "CREDIT_CARD_PHONE_BILLING_DESCR"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Credit Card Phone Billing Description"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 13
       End With
@@ -496,13 +496,13 @@ Namespace OrderInfo
         .Name = "CCURLBillingDescription"
         .ColumnName = "CREDIT_CARD_URL_BILLING_DESCR"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Credit Card URL Billing Description"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 13
       End With
@@ -514,13 +514,13 @@ Namespace OrderInfo
         .Name = "City"
         .ColumnName = "CITY"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "City"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "ADDRESS_CITY"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 40
       End With
@@ -532,13 +532,13 @@ Namespace OrderInfo
         .Name = "CurrencyCode"
         .ColumnName = "CURRENCY_CODE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Currency Code"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CURRENCY"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
         .IsRequired = True
@@ -551,13 +551,13 @@ Namespace OrderInfo
         .Name = "Description"
         .ColumnName = "DESCRIPTION"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Description"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "COMMENTS_SHORT"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 100
         .IsRequired = True
@@ -570,13 +570,13 @@ Namespace OrderInfo
         .Name = "DueDate"
         .ColumnName = "DUE_DATE"
         .Type = GetType(Date)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Due Date"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       objSchema.Properties.Add(DUE_DATEProperty)
 
@@ -586,13 +586,13 @@ Namespace OrderInfo
         .Name = "ExchangeRate"
         .ColumnName = "XRATE"
         .Type = GetType(Decimal)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Exchange Rate"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "EXCHANGE_RATE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .IsRequired = True
         .MinValue = -1000000000
         ' The exchange rate may run from -1,000,000,000 to 1,000,000,000. It is required, as is
@@ -607,13 +607,13 @@ Namespace OrderInfo
         .Name = "ExchangeRateDate"
         .ColumnName = "XRATE_DATE"
         .Type = GetType(Date)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Exchange Rate Date"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .IsRequired = True
       End With
       objSchema.Properties.Add(XRATE_DATEProperty)
@@ -624,13 +624,13 @@ Namespace OrderInfo
         .Name = "FirstName"
         .ColumnName = "FIRST_NAME"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "First Name"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
       End With
@@ -642,13 +642,13 @@ Namespace OrderInfo
         .Name = "FulfillStatusCode"
         .ColumnName = "FULFILL_STATUS_CODE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Fulfill Status Code"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
         .IsRequired = True
@@ -661,13 +661,13 @@ Namespace OrderInfo
         .Name = "InvoiceDate"
         .ColumnName = "INVOICE_DATE"
         .Type = GetType(Date)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Invoice Date"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       objSchema.Properties.Add(InvoiceDateProperty)
 
@@ -677,13 +677,13 @@ Namespace OrderInfo
         .Name = "InvoiceNumber"
         .ColumnName = "INVOICE_NO"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Invoice Number"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "INVOICE_NO"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 10
       End With
@@ -695,13 +695,13 @@ Namespace OrderInfo
         .Name = "InvoicePostedFlag"
         .ColumnName = "INVOICE_POSTED_FLAG"
         .Type = GetType(Boolean)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Invoice Posted"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "YES_NO"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         ' A new row starts as not posted.
         .DefaultValue = False
       End With
@@ -713,13 +713,13 @@ Namespace OrderInfo
         .Name = "LastName"
         .ColumnName = "LAST_NAME"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Last Name"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "LAST_NAME"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 60
       End With
@@ -731,13 +731,13 @@ Namespace OrderInfo
         .Name = "LineStatusCode"
         .ColumnName = "LINE_STATUS_CODE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Line Status Code"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
         .IsRequired = True
@@ -750,13 +750,13 @@ Namespace OrderInfo
         .Name = "LineTypeCode"
         .ColumnName = "LINE_TYPE_CODE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Line Type Code"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .IsRequired = True
       End With
       objSchema.Properties.Add(LINE_TYPE_CODEProperty)
@@ -767,13 +767,13 @@ Namespace OrderInfo
         .Name = "NoOfDays"
         .ColumnName = "No_Of_Days"
         .Type = GetType(Int32)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "No Of Days"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "int"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinValue = -99999
         ' A range of ±99999 allows day counts of up to five digits either side of zero.
         .MaxValue = 99999
@@ -786,13 +786,13 @@ Namespace OrderInfo
         .Name = "OrderDate"
         .ColumnName = "Order_Date"
         .Type = GetType(Date)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Order Date"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       objSchema.Properties.Add(OrderDateProperty)
 
@@ -802,13 +802,13 @@ Namespace OrderInfo
         .Name = "OrderLineNumber"
         .ColumnName = "ORDER_LINE_NO"
         .Type = GetType(Int32)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Order Line Number"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "numeric"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .IsRequired = True
         ' Fourth key column. The range of ±999 allows order line numbers of up to three digits.
         .KeyPosition = 4
@@ -823,13 +823,13 @@ Namespace OrderInfo
         .Name = "OrderNumber"
         .ColumnName = "ORDER_NO"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Order Number"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "ORDER_NO"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 10
         .IsRequired = True
@@ -844,13 +844,13 @@ Namespace OrderInfo
         .Name = "OrderQuantity"
         .ColumnName = "ORDER_QTY"
         .Type = GetType(Int64)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Order Quantity"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "QUANTITY"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .DefaultValue = 0
         .IsRequired = True
         .MinValue = -9999999999
@@ -866,13 +866,13 @@ Namespace OrderInfo
         .Name = "OrganizationId"
         .ColumnName = "ORG_ID"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Organization Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "ORG"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8
         .IsRequired = True
@@ -889,13 +889,13 @@ Namespace OrderInfo
         .Name = "OrganizationUnitId"
         .ColumnName = "ORG_UNIT_ID"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Organization Unit Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "ORG"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8
         .IsRequired = True
@@ -910,13 +910,13 @@ Namespace OrderInfo
         .Name = "ParentProduct"
         .ColumnName = "PARENT_PRODUCT"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Parent Product"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "PRODUCT_CODE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
         .IsRequired = True
@@ -929,13 +929,13 @@ Namespace OrderInfo
         .Name = "PayPriority"
         .ColumnName = "PAY_PRIORITY"
         .Type = GetType(Decimal)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Pay Priority"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "numeric"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .IsRequired = True
         .MinValue = -999999
         ' The priority is a Decimal within ±999,999 and must be present.
@@ -949,13 +949,13 @@ Namespace OrderInfo
         .Name = "PostalCode"
         .ColumnName = "POSTAL_CODE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Postal Code"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "POSTAL_CODE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 15
       End With
@@ -967,13 +967,13 @@ Namespace OrderInfo
         .Name = "PricingCurrencyCode"
         .ColumnName = "PRICING_CURRENCY_CODE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Pricing Currency Code"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CURRENCY"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         ' The pricing currency allows 6 characters, while CurrencyCode above allows 24. The two
         ' limits are set separately.
@@ -987,13 +987,13 @@ Namespace OrderInfo
         .Name = "PrimaryEmailAddress"
         .ColumnName = "PRIMARY_EMAIL_ADDRESS"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Primary Email Address"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "EMAIL_ADDRESS"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 100
       End With
@@ -1005,13 +1005,13 @@ Namespace OrderInfo
         .Name = "PrimaryFax"
         .ColumnName = "PRIMARY_FAX"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Primary Fax"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "EMAIL_ADDRESS"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 100
       End With
@@ -1023,13 +1023,13 @@ Namespace OrderInfo
         .Name = "PrimaryPhone"
         .ColumnName = "PRIMARY_PHONE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Primary Phone"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "EMAIL_ADDRESS"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 100
       End With
@@ -1041,13 +1041,13 @@ Namespace OrderInfo
         .Name = "ProductCode"
         .ColumnName = "PRODUCT_CODE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Product Code"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "PRODUCT_CODE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
         .IsRequired = True
@@ -1060,13 +1060,13 @@ Namespace OrderInfo
         .Name = "ProductId"
         .ColumnName = "PRODUCT_ID"
         .Type = GetType(Int64)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Product Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "NUMERIC_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .IsRequired = True
         .MinValue = -999999999999
         ' A limit of 12 digits, 999,999,999,999, is beyond Int32's maximum, so the product id is
@@ -1081,13 +1081,13 @@ Namespace OrderInfo
         .Name = "ShipLabelName"
         .ColumnName = "SHIP_LABEL_NAME"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Ship Label Name"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
       End With
@@ -1099,13 +1099,13 @@ Namespace OrderInfo
         .Name = "ShipMasterCustomerId"
         .ColumnName = "SHIP_MASTER_CUSTOMER_ID"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Ship Master Customer Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CUSTOMER_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         ' The ship-to customer id length is not fixed here. It is read from the CUS application
         ' parameter CUSTOMER_ID_LENGTH each time the schema is built, using a new BusinessContext.
@@ -1124,13 +1124,13 @@ Namespace OrderInfo
         .Name = "ShipSearchName"
         .ColumnName = "SHIP_SEARCH_NAME"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Ship Search Name"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
       End With
@@ -1142,13 +1142,13 @@ Namespace OrderInfo
         .Name = "ShipSubCustomerId"
         .ColumnName = "SHIP_SUB_CUSTOMER_ID"
         .Type = GetType(Int32)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Ship Sub Customer Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SUB_SEQUENCE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .IsRequired = True
         ' Sixth and last key column. The same ±999 range applies as for the bill-to sub customer
         ' id.
@@ -1164,13 +1164,13 @@ Namespace OrderInfo
         .Name = "ShortName"
         .ColumnName = "SHORT_NAME"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Short Name"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 500
       End With
@@ -1182,13 +1182,13 @@ Namespace OrderInfo
         .Name = "State"
         .ColumnName = "STATE"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "State"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "ADDRESS_CITY"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 40
       End With
@@ -1200,13 +1200,13 @@ Namespace OrderInfo
         .Name = "Subsystem"
         .ColumnName = "SUBSYSTEM"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Subsystem"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SUBSYSTEM_CODE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 4
         .IsRequired = True
@@ -1219,13 +1219,13 @@ Namespace OrderInfo
         .Name = "TaxRatio"
         .ColumnName = "TAX_RATIO"
         .Type = GetType(Decimal)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Tax Ratio"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "AMOUNT"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .IsRequired = True
         .MinValue = 0
         ' Both ends, 0 and 1, are allowed, so 0.25 is valid and 1.5 is not. The value is a Decimal
@@ -1242,13 +1242,13 @@ Namespace OrderInfo
         .Name = "Writeoff"
         .ColumnName = "ACTUAL_WRITEOFF_AMOUNT"
         .Type = GetType(Decimal)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.PropertyType
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Write off"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "AMOUNT"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Default_
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       objSchema.Properties.Add(WriteoffProperty)
 

@@ -233,14 +233,14 @@ Namespace OrderInfo
 					.Name = "AddedBy"
 					.ColumnName = "ADDOPER"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Added by"
 					.IsValueType = True
 					.IsRequired = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "USER_ID"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.MinLength = 0
 					.MaxLength = 20
 				End With
@@ -251,14 +251,14 @@ Namespace OrderInfo
 					.Name = "AddedOn"
 					.ColumnName = "ADDDATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Added on"
 					.IsValueType = True
 					.IsRequired = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					' The default is read once, when this schema is built, and .Date drops the
 					' time part. Rows created later still get that build-time date, not the date
 					' at which they are added.
@@ -271,13 +271,13 @@ Namespace OrderInfo
 					.Name = "ChangedBy"
 					.ColumnName = "MODOPER"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Modified by"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "USER_ID"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.MinLength = 0
 					.MaxLength = 20
 				End With
@@ -288,13 +288,13 @@ Namespace OrderInfo
 					.Name = "ChangedOn"
 					.ColumnName = "MODDATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Modified on"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 				End With
 				s.Add(piChangedOn)
 
@@ -303,13 +303,13 @@ Namespace OrderInfo
 					.Name = "CombineWithDiscountsFlag"
 					.ColumnName = "COMBINE_WITH_DISCOUNTS_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Combine with Discounts"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "YES_NO"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.DefaultValue = True
 				End With
 				s.Add(piCombineWithDiscountsFlag)
@@ -319,14 +319,14 @@ Namespace OrderInfo
 					.Name = "ConcurrencyId"
 					.ColumnName = "CONCURRENCY_ID"
 					.Type = GetType(Int64)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Concurrency ID"
 					.IsValueType = True
 					.IsRequired = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "CONCURRENCY_ID"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.DefaultValue = 0
 					' The range is twelve nines either way, well inside Int64, so any stored
 					' concurrency value of up to 12 digits passes.
@@ -340,7 +340,7 @@ Namespace OrderInfo
 					.Name = "CouponCode"
 					.ColumnName = "COUPON_CODE"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Coupon"
 					.IsValueType = True
 					.IsRequired = True
@@ -351,7 +351,7 @@ Namespace OrderInfo
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "CODE_CODE"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.MinLength = 0
 					.MaxLength = 24
 				End With
@@ -362,7 +362,7 @@ Namespace OrderInfo
 					.Name = "CouponScopeRuleCode"
 					.ColumnName = "COUPON_SCOPE_RULE_CODE"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Coupon Scope Rule"
 					.IsValueType = True
 					.IsRequired = True
@@ -370,7 +370,7 @@ Namespace OrderInfo
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "CODE_CODE"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.DefaultValue = "OPEN"
 					.MinLength = 0
 					.MaxLength = 24
@@ -382,13 +382,13 @@ Namespace OrderInfo
 					.Name = "CustomerExpirationDate"
 					.ColumnName = "CUS_EXPIRATION_DATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Expiration Date"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 				End With
 				s.Add(piCustomerExpirationDate)
 
@@ -397,14 +397,14 @@ Namespace OrderInfo
 					.Name = "DeferredDiscountAccount"
 					.ColumnName = "DEFERRED_DISCOUNT_ACCOUNT"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Deferred Discount Account"
 					.IsValueType = True
 					.IsRequired = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "ACCOUNT_NO"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.MinLength = 0
 					.MaxLength = 32
 				End With
@@ -415,14 +415,14 @@ Namespace OrderInfo
 					.Name = "Description"
 					.ColumnName = "DESCRIPTION"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Description"
 					.IsValueType = True
 					.IsRequired = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "varchar"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.MinLength = 0
 					.MaxLength = 8000
 				End With
@@ -433,14 +433,14 @@ Namespace OrderInfo
 					.Name = "DiscountAccount"
 					.ColumnName = "DISCOUNT_ACCOUNT"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Discount Account"
 					.IsValueType = True
 					.IsRequired = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "ACCOUNT_NO"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 				End With
 				s.Add(piDiscountAccount)
 
@@ -449,14 +449,14 @@ Namespace OrderInfo
 					.Name = "EffectiveBeginDate"
 					.ColumnName = "EFFECTIVE_BEGIN_DATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Valid from"
 					.IsValueType = True
 					.IsRequired = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					' Like AddedOn, this takes the server date without time, captured when the
 					' schema is built rather than when a coupon is created.
 					.DefaultValue = [Global].App.ServerDateTime.Date
@@ -468,13 +468,13 @@ Namespace OrderInfo
 					.Name = "EffectiveEndDate"
 					.ColumnName = "EFFECTIVE_END_DATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Valid thru"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 				End With
 				s.Add(piEffectiveEndDate)
 
@@ -483,13 +483,13 @@ Namespace OrderInfo
 					.Name = "ExpirationNumber"
 					.ColumnName = "EXPIRATION_NUMBER"
 					.Type = GetType(Decimal)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Expiration Count"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "numeric"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					' Counts run from 0 to 99999, so negative expiration counts are outside the
 					' range.
 					.MinValue = 0
@@ -502,13 +502,13 @@ Namespace OrderInfo
 					.Name = "FreeShippingId"
 					.ColumnName = "FREE_SHIPPING_ID"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Free Shipping ID"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "varchar"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.MinLength = 0
 					.MaxLength = 12
 				End With
@@ -519,13 +519,13 @@ Namespace OrderInfo
 					.Name = "Instructions"
 					.ColumnName = "INSTRUCTIONS"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Instructions"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "varchar"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.MinLength = 0
 					.MaxLength = 8000
 				End With
@@ -536,13 +536,13 @@ Namespace OrderInfo
 					.Name = "MembersOnlyFlag"
 					.ColumnName = "MEMBERS_ONLY_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Members Only"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "YES_NO"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 				End With
 				s.Add(piMembersOnlyFlag)
 
@@ -551,7 +551,7 @@ Namespace OrderInfo
 					.Name = "OrderScopeRuleCode"
 					.ColumnName = "ORDER_SCOPE_RULE_CODE"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Order Scope Rule"
 					.IsValueType = True
 					.IsRequired = True
@@ -559,7 +559,7 @@ Namespace OrderInfo
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "CODE_CODE"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.DefaultValue = "LINE"
 					.MinLength = 0
 					.MaxLength = 24
@@ -571,7 +571,7 @@ Namespace OrderInfo
 					.Name = "OrganizationId"
 					.ColumnName = "ORG_ID"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Organization"
 					.IsValueType = True
 					.IsRequired = True
@@ -581,7 +581,7 @@ Namespace OrderInfo
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "ORG"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.MinLength = 0
 					.MaxLength = 8
 				End With
@@ -592,7 +592,7 @@ Namespace OrderInfo
 					.Name = "OrganizationUnitId"
 					.ColumnName = "ORG_UNIT_ID"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Org Unit"
 					.IsValueType = True
 					.IsRequired = True
@@ -600,7 +600,7 @@ Namespace OrderInfo
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "ORG"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.MinLength = 0
 					.MaxLength = 8
 				End With
@@ -611,13 +611,13 @@ Namespace OrderInfo
 					.Name = "ParentProduct"
 					.ColumnName = "PARENT_PRODUCT"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Parent Product"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "PRODUCT_CODE"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.MinLength = 0
 					.MaxLength = 24
 				End With
@@ -628,13 +628,13 @@ Namespace OrderInfo
 					.Name = "ProductCode"
 					.ColumnName = "PRODUCT_CODE"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Product Code"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "PRODUCT_CODE"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.MinLength = 0
 					.MaxLength = 24
 				End With
@@ -645,13 +645,13 @@ Namespace OrderInfo
 					.Name = "ProductType"
 					.ColumnName = "PRODUCT_TYPE"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Product Type"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "CODE_CODE"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.MinLength = 0
 					.MaxLength = 24
 				End With
@@ -662,13 +662,13 @@ Namespace OrderInfo
 					.Name = "QualifiesForFreeShippingFlag"
 					.ColumnName = "QUALIFIES_FOR_FREE_SHIPPING_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Qualifies for Free Shipping"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "YES_NO"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.DefaultValue = False
 				End With
 				s.Add(piQualifiesForFreeShippingFlag)
@@ -678,13 +678,13 @@ Namespace OrderInfo
 					.Name = "StatusDate"
 					.ColumnName = "STATUS_DATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Status Date"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 				End With
 				s.Add(piStatusDate)
 
@@ -693,13 +693,13 @@ Namespace OrderInfo
 					.Name = "Subsystem"
 					.ColumnName = "SUBSYSTEM"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Subsystem"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "SUBSYSTEM_CODE"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 				End With
 				s.Add(piSubsystem)
 
@@ -708,13 +708,13 @@ Namespace OrderInfo
 					.Name = "ValueAmount"
 					.ColumnName = "VALUE_AMOUNT"
 					.Type = GetType(Decimal)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Value Amount"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "numeric"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					' This allows up to 8 integer digits and 2 decimals. 99999999.99 is the
 					' largest accepted amount, and -99999999.99 the smallest.
 					.MinValue = -99999999.99D
@@ -727,13 +727,13 @@ Namespace OrderInfo
 					.Name = "ValuePercent"
 					.ColumnName = "VALUE_PCT"
 					.Type = GetType(Decimal)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Value Percent"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "PERCENTAGE"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					' This allows three integer and three fractional digits, for example 999.999
 					' or -12.345.
 					.MinValue = -999.999D
@@ -746,13 +746,13 @@ Namespace OrderInfo
 					.Name = "ValueRuleCode"
 					.ColumnName = "VALUE_RULE_CODE"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.Data
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Value Rule"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "CODE_CODE"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.MinLength = 0
 					.MaxLength = 24
 				End With
@@ -772,7 +772,7 @@ Namespace OrderInfo
 					.IsAvailableforAdvancedSearch = True
 					.Unicode = False
 					.TypeRef = "CODE_CODE"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					' All three code properties use AppCodeLookup with Subsystem "CPN". Only the
 					' Type parameter picks the code list: COUPON_TYPE, EXPIRATION_RULE or
 					' COUPON_STATUS.
@@ -796,7 +796,7 @@ Namespace OrderInfo
 					.IsAvailableforAdvancedSearch = True
 					.Unicode = False
 					.TypeRef = "CODE_CODE"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.Parameters.Add(New CodeParameter("Subsystem", "CPN", False))
 					' Same lookup as CouponTypeCode, with the EXPIRATION_RULE list selected by the
 					' Type parameter.
@@ -819,7 +819,7 @@ Namespace OrderInfo
 					.IsAvailableforAdvancedSearch = True
 					.Unicode = False
 					.TypeRef = "CODE_CODE"
-					.AccessModifier = AccessModifiers.Read
+					.AccessModifier = AccessModifiers.Public
 					.Parameters.Add(New CodeParameter("Subsystem", "CPN", False))
 					' Same lookup as CouponTypeCode, with the COUPON_STATUS list selected by the
 					' Type parameter.

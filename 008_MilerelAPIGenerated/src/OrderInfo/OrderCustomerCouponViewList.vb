@@ -194,7 +194,7 @@ Namespace OrderInfo
             .Name = "AvailableQuantity"
             .ColumnName = "AVAILABLE_QTY"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
       .Caption="Available Quantity"
             .IsValueType = True
             .IsRequired = True
@@ -211,7 +211,7 @@ Namespace OrderInfo
             .Name = "CouponCode"
             .ColumnName = "COUPON_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
       .Caption="Coupon"
             .IsValueType = True
             .IsRequired = True
@@ -232,7 +232,7 @@ Namespace OrderInfo
             .Name = "CouponTypeCode"
             .ColumnName = "COUPON_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
       .Caption="Coupon Type"
             .IsValueType = True
             .IsRequired = True
@@ -253,7 +253,7 @@ Namespace OrderInfo
             .Name = "CustomerExpirationDate"
             .ColumnName = "CUS_EXPIRATION_DATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
       .Caption="Customer Expiration Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
@@ -267,7 +267,7 @@ Namespace OrderInfo
             .Name = "Description"
             .ColumnName = "DESCRIPTION"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
       .Caption="Description"
             .IsValueType = True
             .IsRequired = True
@@ -284,7 +284,7 @@ Namespace OrderInfo
             .Name = "EffectiveBeginDate"
             .ColumnName = "EFFECTIVE_BEGIN_DATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
       .Caption="Effective Begin Date"
             .IsValueType = True
             .IsRequired = True
@@ -304,7 +304,7 @@ Namespace OrderInfo
             .Name = "EffectiveEndDate"
             .ColumnName = "EFFECTIVE_END_DATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
       .Caption="Effective End Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
@@ -318,7 +318,7 @@ Namespace OrderInfo
             .Name = "ExpirationRuleCode"
             .ColumnName = "EXPIRATION_RULE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
       .Caption="Expiration Rule"
             .IsValueType = True
             .IsRequired = True
@@ -337,7 +337,7 @@ Namespace OrderInfo
             .Name = "MasterCustomerId"
             .ColumnName = "MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
       .Caption="Master Customer Id"
             .IsValueType = True
             .IsRequired = True
@@ -358,7 +358,7 @@ Namespace OrderInfo
             .Name = "MembersOnlyFlag"
             .ColumnName = "MEMBERS_ONLY_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
       .Caption="Members Only"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
@@ -375,7 +375,7 @@ Namespace OrderInfo
             .Name = "OrderScopeRuleCode"
             .ColumnName = "ORDER_SCOPE_RULE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
       .Caption="Order Scope Rule"
             .IsValueType = True
             .IsRequired = True
@@ -394,7 +394,7 @@ Namespace OrderInfo
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
       .Caption="Organization Id"
             .IsValueType = True
             .IsRequired = True
@@ -413,7 +413,7 @@ Namespace OrderInfo
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
       .Caption="Organization Unit Id"
             .IsValueType = True
             .IsRequired = True
@@ -431,7 +431,7 @@ Namespace OrderInfo
             .Name = "ProductCode"
             .ColumnName = "PRODUCT_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
       .Caption="Product"
             .IsValueType = True
             .IsNumberGeneratedUpfront = false
@@ -448,7 +448,7 @@ Namespace OrderInfo
             .Name = "StatusCode"
             .ColumnName = "STATUS_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
       .Caption="Status"
             .IsValueType = True
             .IsRequired = True
@@ -467,7 +467,7 @@ Namespace OrderInfo
             .Name = "SubCustomerId"
             .ColumnName = "SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
       .Caption="Sub Customer Id"
             .IsValueType = True
             .IsRequired = True

@@ -153,14 +153,14 @@ Namespace OrderInfo
         .Name = "AddedBy"
         .ColumnName = "ADDOPER"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Added By"
         .IsValueType = true
         .IsRequired = true
         .IsNumberGeneratedUpfront = false
         .Unicode = false
         .TypeRef = "USER_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         ' MinLength 0 allows an empty string. Values longer than 20 characters exceed the declared
         ' length of ADDOPER.
@@ -172,14 +172,14 @@ Namespace OrderInfo
         .Name = "AddedOn"
         .ColumnName = "ADDDATE"
         .Type = GetType(DateTime)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Added On"
         .IsValueType = true
         .IsRequired = true
         .IsNumberGeneratedUpfront = false
         .Unicode = false
         .TypeRef = "datetime"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         ' Today.Date is evaluated once, when the schema is built, so the default is that day's
         ' local date rather than the date a row is created.
         .DefaultValue = Today.Date
@@ -192,13 +192,13 @@ Namespace OrderInfo
         .Name = "ChangedBy"
         .ColumnName = "MODOPER"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Changed By"
         .IsValueType = true
         .IsNumberGeneratedUpfront = false
         .Unicode = false
         .TypeRef = "USER_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 20
       End With
@@ -208,13 +208,13 @@ Namespace OrderInfo
         .Name = "ChangedOn"
         .ColumnName = "MODDATE"
         .Type = GetType(DateTime)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Changed On"
         .IsValueType = true
         .IsNumberGeneratedUpfront = false
         .Unicode = false
         .TypeRef = "datetime"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       objSchema.Add(objChangedOn)
       Dim objConcurrencyId As New Milerel.API.Core.StringValuePropertyInfo
@@ -222,14 +222,14 @@ Namespace OrderInfo
         .Name = "ConcurrencyId"
         .ColumnName = "CONCURRENCY_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Concurrency Id"
         .IsValueType = true
         .IsRequired = true
         .IsNumberGeneratedUpfront = false
         .Unicode = false
         .TypeRef = "CONCURRENCY_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         ' The default is the string "0", which fits within the declared maximum length of 9
         ' characters.
         .DefaultValue = "0"
@@ -242,14 +242,14 @@ Namespace OrderInfo
         .Name = "CustomerCreditCardProfileId"
         .ColumnName = "CUS_CREDIT_CARD_PROFILE_ID"
         .Type = GetType(Long)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Customer Credit Card Profile Id"
         .IsValueType = true
         .IsRequired = true
         .IsNumberGeneratedUpfront = false
         .Unicode = false
         .TypeRef = "NUMERIC_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       objSchema.Add(objCustomerCreditCardProfileId)
       Dim objDeferredAuthReference As New Milerel.API.Core.StringValuePropertyInfo
@@ -257,7 +257,7 @@ Namespace OrderInfo
         .Name = "DeferredAuthReference"
         .ColumnName = "DEFERRED_AUTH_REFERENCE"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Deferred Auth Reference"
         .IsValueType = true
         .IsRequired = true
@@ -268,7 +268,7 @@ Namespace OrderInfo
         .IsNumberGeneratedUpfront = false
         .Unicode = false
         .TypeRef = "varchar"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 30
       End With
@@ -278,13 +278,13 @@ Namespace OrderInfo
         .Name = "DeferredCCAuthExpDate"
         .ColumnName = "DEFERRED_CC_AUTH_EXP_DATE"
         .Type = GetType(DateTime)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Deferred CC Auth Exp Date"
         .IsValueType = true
         .IsNumberGeneratedUpfront = false
         .Unicode = false
         .TypeRef = "datetime"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       objSchema.Add(objDeferredCCAuthExpDate)
       Dim objDeferredReceiptNumber As New Milerel.API.Core.LongValuePropertyInfo
@@ -292,7 +292,7 @@ Namespace OrderInfo
         .Name = "DeferredReceiptNumber"
         .ColumnName = "DEFERRED_RECEIPT_NO"
         .Type = GetType(Long)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Deferred Receipt Number"
         .IsValueType = true
         .IsRequired = true
@@ -300,7 +300,7 @@ Namespace OrderInfo
         .IsNumberGeneratedUpfront = false
         .Unicode = false
         .TypeRef = "NUMERIC_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       objSchema.Add(objDeferredReceiptNumber)
       Dim objOrderLineNumber As New Milerel.API.Core.IntegerValuePropertyInfo
@@ -308,7 +308,7 @@ Namespace OrderInfo
         .Name = "OrderLineNumber"
         .ColumnName = "ORDER_LINE_NO"
         .Type = GetType(Integer)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Order Line Number"
         .IsValueType = true
         .IsRequired = true
@@ -316,7 +316,7 @@ Namespace OrderInfo
         .IsNumberGeneratedUpfront = false
         .Unicode = false
         .TypeRef = "SUB_SEQUENCE"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       End With
       objSchema.Add(objOrderLineNumber)
       Dim objOrderNumber As New Milerel.API.Core.StringValuePropertyInfo
@@ -324,7 +324,7 @@ Namespace OrderInfo
         .Name = "OrderNumber"
         .ColumnName = "ORDER_NO"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DataProperty
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Order Number"
         .IsValueType = true
         .IsRequired = true
@@ -332,7 +332,7 @@ Namespace OrderInfo
         .IsNumberGeneratedUpfront = false
         .Unicode = false
         .TypeRef = "ORDER_NO"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 10
       End With

@@ -63,7 +63,7 @@ Namespace OrderInfo
 			If (MyBase.Name.Length = 0) Then
 				MyBase.Name = "OrderDetAdvertisingProductServices"
 			End If
-			MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Orders
+			MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.OrderInfo
 			' _List and _Item hold the interface types, and the concrete API types are resolved
 			' from them. InitializeSchema reads _List.FullName, so _List must be set before the
 			' schema is built.
@@ -236,7 +236,7 @@ Namespace OrderInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GetSet
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
@@ -256,7 +256,7 @@ Namespace OrderInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GetSet
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsRequired = True
@@ -273,7 +273,7 @@ Namespace OrderInfo
                 .Name = "AdvertisingCustomerProductServiceId"
                 .ColumnName = "ADV_CUS_PRODUCT_SERVICE_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GetSet
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Advertising Customer Product Service ID"
                 ' The ID is auto-numbered and not generated upfront, so a new item has no final
                 ' value for this third key part until it is numbered.
@@ -298,7 +298,7 @@ Namespace OrderInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GetSet
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -317,7 +317,7 @@ Namespace OrderInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GetSet
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -333,7 +333,7 @@ Namespace OrderInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GetSet
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -355,7 +355,7 @@ Namespace OrderInfo
                 .Name = "OrderLineNumber"
                 .ColumnName = "ORDER_LINE_NO"
                 .Type = GetType(Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GetSet
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Line"
                 .IsValueType = True
                 .IsRequired = True
@@ -377,7 +377,7 @@ Namespace OrderInfo
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GetSet
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsRequired = True
@@ -400,7 +400,7 @@ Namespace OrderInfo
                 .Name = "ProductBrandName"
                 .ColumnName = "PRODUCT_BRAND_NAME"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GetSet
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Brand Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -419,7 +419,7 @@ Namespace OrderInfo
                 .Name = "ProductCategoryCode"
                 .ColumnName = "PRODUCT_CATEGORY_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GetSet
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product Category"
                 .IsValueType = True
                 .IsRequired = True
@@ -439,7 +439,7 @@ Namespace OrderInfo
                 .Name = "ProductCategorySubcode"
                 .ColumnName = "PRODUCT_CATEGORY_SUBCODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GetSet
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub-Category"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -459,7 +459,7 @@ Namespace OrderInfo
                 .Name = "ShipMasterCustomerId"
                 .ColumnName = "SHIP_MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GetSet
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Ship-To ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -484,7 +484,7 @@ Namespace OrderInfo
                 .Name = "ShipSubCustomerId"
                 .ColumnName = "SHIP_SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GetSet
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsRequired = True

@@ -43,7 +43,7 @@ Public Class OrderDetailAsyncs
         ' The name is assigned only when empty, so a name passed to the (Name, ParentObject)
         ' constructor is kept.
         If Me.Name.Length = 0 Then Me.Name = "OrderDetailAsyncs"
-        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Order
+        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.OrderInfo
         ' _List and _Item keep the declared types, while _ListType and _ItemType hold whatever App
         ' resolves for them; base code may create instances from either pair.
         MyBase._List = GetType(OrderDetailAsyncs)
@@ -196,7 +196,7 @@ Public Class OrderDetailAsyncs
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsRequired = True
@@ -215,7 +215,7 @@ Public Class OrderDetailAsyncs
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = System.Type.GetType("System.DateTime")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True
@@ -234,7 +234,7 @@ Public Class OrderDetailAsyncs
             .Name = "Amount"
             .ColumnName = "AMOUNT"
             .Type = System.Type.GetType("System.Decimal")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Amount"
             .IsValueType = True
             .IsRequired = True
@@ -259,7 +259,7 @@ Public Class OrderDetailAsyncs
             .Name = "AnonymousFlag"
             .ColumnName = "ANONYMOUS_FLAG"
             .Type = System.Type.GetType("System.Boolean")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Anonymous"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -273,7 +273,7 @@ Public Class OrderDetailAsyncs
             .Name = "Appeal"
             .ColumnName = "APPEAL"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Appeal"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -289,7 +289,7 @@ Public Class OrderDetailAsyncs
             .Name = "BidNumber"
             .ColumnName = "BID_NUMBER"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Bid Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -305,7 +305,7 @@ Public Class OrderDetailAsyncs
             .Name = "Campaign"
             .ColumnName = "CAMPAIGN"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Campaign"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -321,7 +321,7 @@ Public Class OrderDetailAsyncs
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -337,7 +337,7 @@ Public Class OrderDetailAsyncs
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = System.Type.GetType("System.DateTime")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -352,7 +352,7 @@ Public Class OrderDetailAsyncs
             .Name = "Comments"
             .ColumnName = "COMMENTS"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Comments"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -368,7 +368,7 @@ Public Class OrderDetailAsyncs
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = System.Type.GetType("System.Int64")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             ' ConcurrencyId is required, defaults to 0 and is limited to 0 through 9999999.
@@ -387,7 +387,7 @@ Public Class OrderDetailAsyncs
             .Name = "Description"
             .ColumnName = "DESCRIPTION"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -403,7 +403,7 @@ Public Class OrderDetailAsyncs
             .Name = "ExistingPledgePaymentFlag"
             .ColumnName = "EXISTING_PLEDGE_PAYMENT_FLAG"
             .Type = System.Type.GetType("System.Boolean")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Existing Pledge Payment"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -417,7 +417,7 @@ Public Class OrderDetailAsyncs
             .Name = "Fund"
             .ColumnName = "FUND"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Fund"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -433,7 +433,7 @@ Public Class OrderDetailAsyncs
             .Name = "FundEventTeamId"
             .ColumnName = "FUND_EVENT_TEAM_ID"
             .Type = System.Type.GetType("System.Int64")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Fund Event Team Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -449,7 +449,7 @@ Public Class OrderDetailAsyncs
             .Name = "FundRaisingEventDetailId"
             .ColumnName = "FND_EVENT_DETAIL_ID"
             .Type = System.Type.GetType("System.Int64")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Fund Raising Event Detail Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -465,7 +465,7 @@ Public Class OrderDetailAsyncs
             .Name = "FundRaisingEventId"
             .ColumnName = "FND_EVENT_ID"
             .Type = System.Type.GetType("System.Int64")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Fund Raising Event Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -481,7 +481,7 @@ Public Class OrderDetailAsyncs
             .Name = "GiftFrequencyCode"
             .ColumnName = "GIFT_FREQUENCY_CODE"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Gift Frequency"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -495,7 +495,7 @@ Public Class OrderDetailAsyncs
             .Name = "ItemId"
             .ColumnName = "ITEM_ID"
             .Type = System.Type.GetType("System.Int64")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Item Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -511,7 +511,7 @@ Public Class OrderDetailAsyncs
             .Name = "KeyCode"
             .ColumnName = "KEY_CODE"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
@@ -526,7 +526,7 @@ Public Class OrderDetailAsyncs
             .Name = "LineStatusCode"
             .ColumnName = "LINE_STATUS_CODE"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Line Status"
             .IsValueType = True
             ' LineStatusCode is required but has no default here, so it must be set before a row
@@ -545,7 +545,7 @@ Public Class OrderDetailAsyncs
             .Name = "ListCode"
             .ColumnName = "LIST_CODE"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "List Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -561,7 +561,7 @@ Public Class OrderDetailAsyncs
             .Name = "ListDonorAs"
             .ColumnName = "LIST_DONOR_AS"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "List Donor As"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -577,7 +577,7 @@ Public Class OrderDetailAsyncs
             .Name = "LoadNumber"
             .ColumnName = "LOAD_NO"
             .Type = System.Type.GetType("System.Decimal")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Load Number"
             .IsValueType = True
             ' LoadNumber is required, has no default here and is limited to 0 through 9999999.
@@ -596,7 +596,7 @@ Public Class OrderDetailAsyncs
             .Name = "MappedApproachFlag"
             .ColumnName = "MAPPED_APPROACH_FLAG"
             .Type = System.Type.GetType("System.Boolean")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Mapped Approach "
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -611,7 +611,7 @@ Public Class OrderDetailAsyncs
             .Name = "MarketCode"
             .ColumnName = "MARKET_CODE"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Market Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -627,7 +627,7 @@ Public Class OrderDetailAsyncs
             .Name = "NextRecurringGiftDate"
             .ColumnName = "NEXT_RECURRING_GIFT_DATE"
             .Type = System.Type.GetType("System.DateTime")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Next Recurring Gift Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -642,7 +642,7 @@ Public Class OrderDetailAsyncs
             .Name = "OnsiteOrderLineNumber"
             .ColumnName = "ONSITE_ORDER_LINE_NO"
             .Type = System.Type.GetType("System.Decimal")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Onsite Order Line Number"
             .IsValueType = True
             .IsRequired = True
@@ -664,7 +664,7 @@ Public Class OrderDetailAsyncs
             .Name = "OrderFailedReason"
             .ColumnName = "ORDER_FAILED_REASON"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Order Failed Reason"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -680,7 +680,7 @@ Public Class OrderDetailAsyncs
             .Name = "OrderLineNumber"
             .ColumnName = "ORDER_LINE_NO"
             .Type = System.Type.GetType("System.Decimal")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Order Line Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -697,7 +697,7 @@ Public Class OrderDetailAsyncs
             .Name = "OrderMasterAsyncId"
             .ColumnName = "ORDER_MASTER_ASYNC_ID"
             .Type = System.Type.GetType("System.Int64")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Order Master Async Id"
             .IsValueType = True
             .IsRequired = True
@@ -720,7 +720,7 @@ Public Class OrderDetailAsyncs
             .Name = "OrderNumber"
             .ColumnName = "ORDER_NO"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Order Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -736,7 +736,7 @@ Public Class OrderDetailAsyncs
             .Name = "PledgeEndDate"
             .ColumnName = "PLEDGE_END_DATE"
             .Type = System.Type.GetType("System.DateTime")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Pledge End Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -751,7 +751,7 @@ Public Class OrderDetailAsyncs
             .Name = "PledgePaymentFrequencyCode"
             .ColumnName = "PLEDGE_PAYMENT_FREQUENCY_CODE"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Pledge Payment Frequency"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -765,7 +765,7 @@ Public Class OrderDetailAsyncs
             .Name = "PledgePeriod"
             .ColumnName = "PLEDGE_PERIODS"
             .Type = System.Type.GetType("System.Decimal")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Pledge Period"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -782,7 +782,7 @@ Public Class OrderDetailAsyncs
             .Name = "PledgeStartDate"
             .ColumnName = "PLEDGE_START_DATE"
             .Type = System.Type.GetType("System.DateTime")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "PledgeStartDate"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -797,7 +797,7 @@ Public Class OrderDetailAsyncs
             .Name = "ProcessedToProductionDate"
             .ColumnName = "PROCESSED_TO_PRODUCTION_DATE"
             .Type = System.Type.GetType("System.DateTime")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Processed to Production Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -812,7 +812,7 @@ Public Class OrderDetailAsyncs
             .Name = "ProcessedToProductionFlag"
             .ColumnName = "PROCESSED_TO_PRODUCTION_FLAG"
             .Type = System.Type.GetType("System.Boolean")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Processed to Production Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -827,7 +827,7 @@ Public Class OrderDetailAsyncs
             .Name = "ProcessingComments"
             .ColumnName = "PROCESSING_COMMENTS"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Processiong Comments"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -843,7 +843,7 @@ Public Class OrderDetailAsyncs
             .Name = "ProcessingStatusCode"
             .ColumnName = "PROCESSING_STATUS_CODE"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Processing Status Code"
             .IsValueType = True
             .IsRequired = True
@@ -861,7 +861,7 @@ Public Class OrderDetailAsyncs
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = System.Type.GetType("System.Int64")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Product Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -877,7 +877,7 @@ Public Class OrderDetailAsyncs
             .Name = "ProductMapId"
             .ColumnName = "PRODUCT_MAP_ID"
             .Type = System.Type.GetType("System.Int64")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Product Map Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -893,7 +893,7 @@ Public Class OrderDetailAsyncs
             .Name = "ReceivedAtSiteFlag"
             .ColumnName = "RECEIVED_AT_SITE_FLAG"
             .Type = System.Type.GetType("System.Boolean")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Received At Site"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -908,7 +908,7 @@ Public Class OrderDetailAsyncs
             .Name = "RecurringGiftFlag"
             .ColumnName = "RECURRING_GIFT_FLAG"
             .Type = System.Type.GetType("System.Boolean")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Recurring Gift"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -923,7 +923,7 @@ Public Class OrderDetailAsyncs
             .Name = "RecurringGiftStatusCode"
             .ColumnName = "RECURRING_GIFT_STATUS_CODE"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Recurring Gift Status"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -937,7 +937,7 @@ Public Class OrderDetailAsyncs
             .Name = "SolicitorMastCust"
             .ColumnName = "SOLICITOR_MAST_CUST"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Solicitor Master Customer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -957,7 +957,7 @@ Public Class OrderDetailAsyncs
             .Name = "SolicitorSubCust"
             .ColumnName = "SOLICITOR_SUB_CUST"
             .Type = System.Type.GetType("System.Int32")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Solicitor Sub Customer Id"
             .IsValueType = True
             ' This is the only property in the schema given a PropertySequenceNumber.
@@ -973,7 +973,7 @@ Public Class OrderDetailAsyncs
             .Name = "SubItemId"
             .ColumnName = "SUB_ITEM_ID"
             .Type = System.Type.GetType("System.Int64")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Sub Item Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -989,7 +989,7 @@ Public Class OrderDetailAsyncs
             .Name = "TotalPledgeAmount"
             .ColumnName = "TOTAL_PLEDGE_AMOUNT"
             .Type = System.Type.GetType("System.Decimal")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Total Pledge Amount"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1006,7 +1006,7 @@ Public Class OrderDetailAsyncs
             .Name = "TRSJobId"
             .ColumnName = "TRS_JOB_ID"
             .Type = System.Type.GetType("System.Int64")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "TRS Job Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1022,7 +1022,7 @@ Public Class OrderDetailAsyncs
             .Name = "WalkerMasterCustomerId"
             .ColumnName = "WALKER_MASTER_CUSTOMER_ID"
             .Type = System.Type.GetType("System.String")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Walker Master Customer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1038,7 +1038,7 @@ Public Class OrderDetailAsyncs
             .Name = "WalkerSubCustomerId"
             .ColumnName = "WALKER_SUB_CUSTOMER_ID"
             .Type = System.Type.GetType("System.Int32")
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Walker Sub Customer Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False

@@ -167,7 +167,7 @@ Namespace OrderInfo
         .Name = "AwardNomineeNominationId"
         .ColumnName = "AWARD_NOMINEE_NOMINATION_ID"
         .Type = GetType(Long)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal 
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
         .Caption = "Award Nominee Nomination Id"
         .IsValueType = True
         .IsRequired = True
@@ -189,7 +189,7 @@ Namespace OrderInfo
         .Name = "NomineeLastFirstName"
         .ColumnName = "NOMINEE_LAST_FIRST_NAME"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal 
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
         .Caption = "Nominee Last First Name"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -210,7 +210,7 @@ Namespace OrderInfo
         .Name = "OrderLineNumber"
         .ColumnName = "ORDER_LINE_NO"
         .Type = GetType(Decimal)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal 
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
         .Caption = "Order Line Number"
         .IsValueType = True
         .IsRequired = True
@@ -233,7 +233,7 @@ Namespace OrderInfo
         .Name = "OrderNumber"
         .ColumnName = "ORDER_NO"
         .Type = GetType(String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal 
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
         .Caption = "Order Number"
         .IsValueType = True
         .IsRequired = True

@@ -38,7 +38,7 @@ Namespace OrderInfo
             If Name.Length = 0 Then
                 Name = "OrderDetailAwardNominations"
             End If
-            MilerelNamespace = NamespaceEnum.Current
+            MilerelNamespace = NamespaceEnum.OrderInfo
             _List = GetType(OrderDetailAwardNominations)
             ' List and item types are resolved through App, so the types actually used can differ
             ' from the declared ones.
@@ -143,14 +143,14 @@ Namespace OrderInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.PublicReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 			End With
@@ -160,14 +160,14 @@ Namespace OrderInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = PropertyTypeEnum.DataField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.PublicReadOnly
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(objAddedOnPropertyInfo)
 			Dim objAwardNomineeNominationIdPropertyInfo As New LongValuePropertyInfo
@@ -175,7 +175,7 @@ Namespace OrderInfo
 				.Name = "AwardNomineeNominationId"
 				.ColumnName = "AWARD_NOMINEE_NOMINATION_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Award Nominee Nomination Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -184,7 +184,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = AccessModifiers.PublicReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = 0
 				' At most eight digits, from 0 to 99999999.
 				.MaxValue = 99999999
@@ -195,13 +195,13 @@ Namespace OrderInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.PublicReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 			End With
@@ -211,13 +211,13 @@ Namespace OrderInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = PropertyTypeEnum.DataField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.PublicReadOnly
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.Add(objChangedOnPropertyInfo)
 			Dim objConcurrencyIdPropertyInfo As New LongValuePropertyInfo
@@ -225,14 +225,14 @@ Namespace OrderInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = AccessModifiers.PublicReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = 0
 				' At most twelve digits, from 0 to 999999999999.
 				.MaxValue = 999999999999
@@ -243,7 +243,7 @@ Namespace OrderInfo
 				.Name = "OrderLineNumber"
 				.ColumnName = "ORDER_LINE_NO"
 				.Type = GetType(Decimal)
-				.PropertyType = PropertyTypeEnum.DataField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Order Line Number"
 				.IsValueType = True
 				.IsRequired = True
@@ -254,7 +254,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "numeric"
-				.AccessModifier = AccessModifiers.PublicReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = 0
 				' Order line numbers range from 0 to 999.
 				.MaxValue = 999
@@ -265,7 +265,7 @@ Namespace OrderInfo
 				.Name = "OrderNumber"
 				.ColumnName = "ORDER_NO"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataField
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Order Number"
 				.IsValueType = True
 				.IsRequired = True
@@ -274,7 +274,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORDER_NO"
-				.AccessModifier = AccessModifiers.PublicReadOnly
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				' Order numbers are stored as non-Unicode text of at most 10 characters.
 				.MaxLength = 10

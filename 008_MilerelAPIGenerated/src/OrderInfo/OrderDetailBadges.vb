@@ -204,14 +204,14 @@ Public Class OrderDetailBadges
                             .Name = "AddedBy"
                             .ColumnName = "ADDOPER"
                             .Type = GetType(System.String)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Added by"
                             .IsValueType = true
                             .IsRequired = True
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "USER_ID"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             .MaxLength = 20
                         End With
 		iSchema.Add(iProp_AddedBy)
@@ -221,13 +221,13 @@ Public Class OrderDetailBadges
                             .Name = "AddedOn"
                             .ColumnName = "ADDDATE"
                             .Type = GetType(System.DateTime)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Added on"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "datetime"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                         End With
 		iSchema.Add(iProp_AddedOn)
 
@@ -236,7 +236,7 @@ Public Class OrderDetailBadges
                             .Name = "BadgeSeq"
                             .ColumnName = "BADGE_SEQ"
                             .Type = GetType(System.Int32)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Badge Sequence"
                             .IsValueType = true
                             .IsRequired = True
@@ -247,7 +247,7 @@ Public Class OrderDetailBadges
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "SUB_SEQUENCE"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             ' The range allows at most four digits of either sign, from -9999 to
                             ' 9999.
                             .MinValue = -9999
@@ -260,13 +260,13 @@ Public Class OrderDetailBadges
                             .Name = "BoothNumber"
                             .ColumnName = "BOOTH_NO"
                             .Type = GetType(System.String)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Booth Number"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "BOOTH_NUMBER"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             .MaxLength = 9
                         End With
 		iSchema.Add(iProp_BoothNumber)
@@ -276,13 +276,13 @@ Public Class OrderDetailBadges
                             .Name = "ChangedBy"
                             .ColumnName = "MODOPER"
                             .Type = GetType(System.String)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Modified by"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "USER_ID"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             .MaxLength = 20
                         End With
 		iSchema.Add(iProp_ChangedBy)
@@ -292,13 +292,13 @@ Public Class OrderDetailBadges
                             .Name = "ChangedOn"
                             .ColumnName = "MODDATE"
                             .Type = GetType(System.DateTime)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Modified on"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "datetime"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                         End With
 		iSchema.Add(iProp_ChangedOn)
 
@@ -307,13 +307,13 @@ Public Class OrderDetailBadges
                             .Name = "City"
                             .ColumnName = "CITY"
                             .Type = GetType(System.String)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "City"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "ADDRESS_CITY"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             .MaxLength = 40
                         End With
 		iSchema.Add(iProp_City)
@@ -323,13 +323,13 @@ Public Class OrderDetailBadges
                             .Name = "CompanyName"
                             .ColumnName = "COMPANY_NAME"
                             .Type = GetType(System.String)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Company"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "COMPANY_NAME"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             .MaxLength = 60
                         End With
 		iSchema.Add(iProp_CompanyName)
@@ -339,13 +339,13 @@ Public Class OrderDetailBadges
                             .Name = "ConcurrencyId"
                             .ColumnName = "CONCURRENCY_ID"
                             .Type = GetType(System.Int64)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Concurrency ID"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "CONCURRENCY_ID"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             .MinValue = 0
                             ' The upper bound of 999999999999 is twelve digits and does not fit in
                             ' Int32, which is why this column is Int64.
@@ -358,13 +358,13 @@ Public Class OrderDetailBadges
                             .Name = "FirstName"
                             .ColumnName = "FIRST_NAME"
                             .Type = GetType(System.String)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "First Name"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "varchar"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             .MaxLength = 40
                         End With
 		iSchema.Add(iProp_FirstName)
@@ -374,14 +374,14 @@ Public Class OrderDetailBadges
                             .Name = "FullName"
                             .ColumnName = "FULL_NAME"
                             .Type = GetType(System.String)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Full Name"
                             .IsValueType = true
                             .IsRequired = True
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "FULL_NAME"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             .MaxLength = 80
                         End With
 		iSchema.Add(iProp_FullName)
@@ -391,13 +391,13 @@ Public Class OrderDetailBadges
                             .Name = "LastName"
                             .ColumnName = "LAST_NAME"
                             .Type = GetType(System.String)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Last Name"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "LAST_NAME"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             .MaxLength = 60
                         End With
 		iSchema.Add(iProp_LastName)
@@ -407,13 +407,13 @@ Public Class OrderDetailBadges
                             .Name = "MeetingBadgeConfigMasterId"
                             .ColumnName = "MTG_BADGE_CONFIG_MASTER_ID"
                             .Type = GetType(System.Int64)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Meeting Badge Config Master Id"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "NUMERIC_ID"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             ' Only an upper bound is set here. RelatedProductId, by contrast, also
                             ' sets a lower bound of 0.
                             .MaxValue = 999999999999
@@ -425,13 +425,13 @@ Public Class OrderDetailBadges
                             .Name = "Nickname"
                             .ColumnName = "NICKNAME"
                             .Type = GetType(System.String)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Nickname"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "varchar"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             .MaxLength = 40
                         End With
 		iSchema.Add(iProp_Nickname)
@@ -441,7 +441,7 @@ Public Class OrderDetailBadges
                             .Name = "OrderLineNumber"
                             .ColumnName = "ORDER_LINE_NO"
                             .Type = GetType(System.Int32)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Line"
                             .IsValueType = true
                             .IsRequired = True
@@ -451,7 +451,7 @@ Public Class OrderDetailBadges
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "numeric"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             .MinValue = -999
                             .MaxValue = 999
                         End With
@@ -462,7 +462,7 @@ Public Class OrderDetailBadges
                             .Name = "OrderNumber"
                             .ColumnName = "ORDER_NO"
                             .Type = GetType(System.String)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Order Number"
                             .IsValueType = true
                             .IsRequired = True
@@ -472,7 +472,7 @@ Public Class OrderDetailBadges
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "ORDER_NO"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             .MaxLength = 10
                         End With
 		iSchema.Add(iProp_OrderNumber)
@@ -482,13 +482,13 @@ Public Class OrderDetailBadges
                             .Name = "PaidFlag"
                             .ColumnName = "PAID_FLAG"
                             .Type = GetType(System.Boolean)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Paid"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "YES_NO"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             ' A new badge starts as unpaid unless PaidFlag is set.
                             .DefaultValue = False
                         End With
@@ -499,13 +499,13 @@ Public Class OrderDetailBadges
                             .Name = "PostalCode"
                             .ColumnName = "POSTAL_CODE"
                             .Type = GetType(System.String)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Postal Code"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "POSTAL_CODE"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             .MaxLength = 15
                         End With
 		iSchema.Add(iProp_PostalCode)
@@ -515,13 +515,13 @@ Public Class OrderDetailBadges
                             .Name = "PrimaryJobTitle"
                             .ColumnName = "PRIMARY_JOB_TITLE"
                             .Type = GetType(System.String)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Primary Job Title"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "varchar"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             .MaxLength = 80
                         End With
 		iSchema.Add(iProp_PrimaryJobTitle)
@@ -531,13 +531,13 @@ Public Class OrderDetailBadges
                             .Name = "PrintCount"
                             .ColumnName = "PRINT_COUNT"
                             .Type = GetType(System.Int32)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Print Count"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "COUNT_SMALL"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             ' PrintCount is limited to five digits of either sign, from -99999 to
                             ' 99999.
                             .MinValue = -99999
@@ -550,13 +550,13 @@ Public Class OrderDetailBadges
                             .Name = "PrintDate"
                             .ColumnName = "PRINT_DATE"
                             .Type = GetType(System.DateTime)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Print Date"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "datetime"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                         End With
 		iSchema.Add(iProp_PrintDate)
 
@@ -565,13 +565,13 @@ Public Class OrderDetailBadges
                             .Name = "RelatedProductId"
                             .ColumnName = "RELATED_PRODUCT_ID"
                             .Type = GetType(System.Int64)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Related Product Id"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "NUMERIC_ID"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             .MinValue = 0
                             .MaxValue = 999999999999
                         End With
@@ -582,13 +582,13 @@ Public Class OrderDetailBadges
                             .Name = "State"
                             .ColumnName = "STATE"
                             .Type = GetType(System.String)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "State"
                             .IsValueType = true
                             .IsNumberGeneratedUpfront = False
                             .Unicode = False
                             .TypeRef = "ADDRESS_CITY"
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                             .MaxLength = 40
                         End With
 		iSchema.Add(iProp_State)
@@ -600,7 +600,7 @@ Public Class OrderDetailBadges
 							.Name = "BadgeTypeCode"
 							.ColumnName = "BADGE_TYPE_CODE"
 							.Type = GetType(System.String)
-							.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeValueText
+							.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 							.Caption = "Badge Type"
 							.IsValueType = True
 							' BadgeTypeCode is the only code property marked required and the only
@@ -609,7 +609,7 @@ Public Class OrderDetailBadges
 							.IsAvailableforAdvancedSearch = True
                             .Unicode = False
 							.TypeRef = "CODE_CODE"
-							.AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+							.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 							' Badge type values come from the shared code lookup, narrowed to
 							' subsystem MTG and type BADGE_TYPE. The same lookup name with other
 							' parameters yields a different code list.
@@ -627,12 +627,12 @@ Public Class OrderDetailBadges
 							.Name = "CountryCode"
 							.ColumnName = "COUNTRY_CODE"
 							.Type = GetType(System.String)
-							.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeValueText
+							.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 							.Caption = "Country Code"
 							.IsValueType = True
                             .Unicode = False
 							.TypeRef = "COUNTRY_CODE"
-							.AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+							.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 						End With
 		iSchema.Add(iProp_CountryCode)
@@ -644,12 +644,12 @@ Public Class OrderDetailBadges
 							.Name = "RateCode"
 							.ColumnName = "RATE_CODE"
 							.Type = GetType(System.String)
-							.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeValueText
+							.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 							.Caption = "Rate Code"
 							.IsValueType = True
                             .Unicode = False
 							.TypeRef = "CODE_CODE"
-							.AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+							.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 							.Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "MTG", False))
 							' Rate codes use the same lookup as badge type, but with type RATE.
 							.Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "RATE", False))
@@ -663,10 +663,10 @@ Public Class OrderDetailBadges
                         with iProp_BadgeFields
                             .Name = "BadgeFields"
                             .Type = GetType(Milerel.API.Generated.MeetingInfo.MeetingBadgeConfigDetails)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Badge Fields"
                             .IsValueType = true
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                         End With
 		iSchema.Add(iProp_BadgeFields)
 
@@ -676,10 +676,10 @@ Public Class OrderDetailBadges
                         with iProp_MasterCustomerId
                             .Name = "MasterCustomerId"
                             .Type = GetType(System.String)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Master Customer Id"
                             .IsValueType = true
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                         End With
 		iSchema.Add(iProp_MasterCustomerId)
 
@@ -687,10 +687,10 @@ Public Class OrderDetailBadges
                         with iProp_MiddleName
                             .Name = "MiddleName"
                             .Type = GetType(System.String)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Middle Name"
                             .IsValueType = true
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                         End With
 		iSchema.Add(iProp_MiddleName)
 
@@ -698,10 +698,10 @@ Public Class OrderDetailBadges
                         with iProp_SubCustomerId
                             .Name = "SubCustomerId"
                             .Type = GetType(System.Int32)
-                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                             .Caption = "Sub Customer Id"
                             .IsValueType = true
-                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.R
+                            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                         End With
 		iSchema.Add(iProp_SubCustomerId)
 

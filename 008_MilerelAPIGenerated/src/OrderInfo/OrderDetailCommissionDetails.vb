@@ -186,14 +186,14 @@ Namespace OrderInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -204,14 +204,14 @@ Namespace OrderInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpAddedOn)
 
@@ -222,13 +222,13 @@ Namespace OrderInfo
                 .Name = "AdjustmentReasonCode"
                 .ColumnName = "ADJUSTMENT_REASON_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Adjustment Reason Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
             End With
@@ -241,7 +241,7 @@ Namespace OrderInfo
                 .Name = "BaseCommissionableAmount"
                 .ColumnName = "BASE_COMMISSIONABLE_AMOUNT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Base Commissionable Amount"
                 .IsValueType = True
                 .IsRequired = True
@@ -250,7 +250,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpBaseCommissionableAmount)
 
@@ -259,7 +259,7 @@ Namespace OrderInfo
                 .Name = "BaseCommissionAmount"
                 .ColumnName = "BASE_COMMISSION_AMOUNT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Base Commission Amount"
                 .IsValueType = True
                 .IsRequired = True
@@ -268,7 +268,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpBaseCommissionAmount)
 
@@ -277,13 +277,13 @@ Namespace OrderInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -294,13 +294,13 @@ Namespace OrderInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpChangedOn)
 
@@ -310,13 +310,13 @@ Namespace OrderInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_MEDIUM"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 255
             End With
@@ -327,14 +327,14 @@ Namespace OrderInfo
                 .Name = "CommissionActivityCode"
                 .ColumnName = "COMMISSION_ACTIVITY_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Commission Activity Code"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' Flagged read-only on update, like OrderDetailCommissionId and the key.
                 .IsReadOnly.OnUpdate = True
                 .MinLength = 0
@@ -347,14 +347,14 @@ Namespace OrderInfo
                 .Name = "CommissionActivityDate"
                 .ColumnName = "COMMISSION_ACTIVITY_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Commission Activity Date"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpCommissionActivityDate)
 
@@ -366,14 +366,14 @@ Namespace OrderInfo
                 ' same way.
                 .ColumnName = "COMMISSION_ACT_STATUS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Commission Activity Status Code"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
             End With
@@ -384,13 +384,13 @@ Namespace OrderInfo
                 .Name = "CommissionActivityStatusDate"
                 .ColumnName = "COMMISSION_ACTIVITY_STATUS_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Commission Activity Status Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpCommissionActivityStatusDate)
 
@@ -401,7 +401,7 @@ Namespace OrderInfo
                 .Name = "CommissionPaymentId"
                 .ColumnName = "COMMISSION_PAYMENT_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Commission Payment Id"
                 .IsValueType = True
                 .MinValue = 0
@@ -409,7 +409,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpCommissionPaymentId)
 
@@ -418,14 +418,14 @@ Namespace OrderInfo
                 .Name = "CommissionPaymentStatusCode"
                 .ColumnName = "COMMISSION_PYMT_STATUS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Commission Payment Status Code"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
             End With
@@ -438,7 +438,7 @@ Namespace OrderInfo
                 .Name = "CommissionPercent"
                 .ColumnName = "COMMISSION_PCT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Commission Percent"
                 .IsValueType = True
                 .IsRequired = True
@@ -447,7 +447,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PERCENTAGE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpCommissionPercent)
 
@@ -456,14 +456,14 @@ Namespace OrderInfo
                 .Name = "CommissionPriceSourceCode"
                 .ColumnName = "COMMISSION_PRICE_SOURCE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Commission Price Source Code"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
             End With
@@ -475,7 +475,7 @@ Namespace OrderInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -484,7 +484,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpConcurrencyId)
 
@@ -494,13 +494,13 @@ Namespace OrderInfo
                 .Name = "ManualUpdateFlag"
                 .ColumnName = "MANUAL_UPDATE_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Manual Update Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpManualUpdateFlag)
 
@@ -512,7 +512,7 @@ Namespace OrderInfo
                 .Name = "OrderDetailCommissionDetailId"
                 .ColumnName = "ORDER_DETAIL_COMMISSION_DETAIL_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Detail Commission Detail Id"
                 .MinValue = 0
                 .MaxValue = 999999999999
@@ -524,7 +524,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpOrderDetailCommissionDetailId)
 
@@ -533,7 +533,7 @@ Namespace OrderInfo
                 .Name = "OrderDetailCommissionId"
                 .ColumnName = "ORDER_DETAIL_COMMISSION_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Detail Commission Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -542,7 +542,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .IsReadOnly.OnUpdate = True
             End With
             objSchema.Add(prpOrderDetailCommissionId)
@@ -552,13 +552,13 @@ Namespace OrderInfo
                 .Name = "OverrideFlag"
                 .ColumnName = "OVERRIDE_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Override Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(prpOverrideFlag)
 

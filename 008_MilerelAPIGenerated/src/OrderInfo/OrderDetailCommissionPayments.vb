@@ -186,7 +186,7 @@ Namespace OrderInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				' The audit "added" fields are required, while the matching "changed" fields below
@@ -195,7 +195,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 			End With
@@ -206,14 +206,14 @@ Namespace OrderInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 			End With
 			newSchema.Add(prop_AddedOn)
 
@@ -222,14 +222,14 @@ Namespace OrderInfo
 				.Name = "BaseCommissionPaymentAmount"
 				.ColumnName = "BASE_COMMISSION_PYMT_AMOUNT"
 				.Type = GetType(System.Decimal)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Base Commission Payment Amount"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 				' The range allows 13 digits before the decimal point and 2 after, positive or
 				' negative. That is 15 significant digits in all.
 				.MinValue = -9999999999999.99D
@@ -242,13 +242,13 @@ Namespace OrderInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 			End With
@@ -259,13 +259,13 @@ Namespace OrderInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 			End With
 			newSchema.Add(prop_ChangedOn)
 
@@ -274,13 +274,13 @@ Namespace OrderInfo
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Comments"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COMMENTS_MEDIUM"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 255
 			End With
@@ -291,14 +291,14 @@ Namespace OrderInfo
 				.Name = "CommissionCustomerMasterCustomerId"
 				.ColumnName = "COMMISSION_CUSTOMER_MAST_CUST_ID"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Commission Customer Master Customer Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				' The length limit comes from the CUS/CUSTOMER_ID_LENGTH application parameter
 				' each time the schema is built, not from a fixed number. CInt throws if the
@@ -312,14 +312,14 @@ Namespace OrderInfo
 				.Name = "CommissionCustomerSubCustomerId"
 				.ColumnName = "COMMISSION_CUSTOMER_SUB_CUST_ID"
 				.Type = GetType(System.Int32)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Commission Customer Sub Customer Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 				' 000 is just 0, so valid sub customer ids run from 0 to 999.
 				.MinValue = 000
 				.MaxValue = 999
@@ -331,13 +331,13 @@ Namespace OrderInfo
 				.Name = "CommissionPaymentCheckNumber"
 				.ColumnName = "COMMISSION_PYMT_CHECK_NO"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Commission Payment Check Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 			End With
@@ -348,13 +348,13 @@ Namespace OrderInfo
 				.Name = "CommissionPaymentDate"
 				.ColumnName = "COMMISSION_PYMT_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Commission Payment Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 			End With
 			newSchema.Add(prop_CommissionPaymentDate)
 
@@ -363,7 +363,7 @@ Namespace OrderInfo
 				.Name = "CommissionPaymentId"
 				.ColumnName = "COMMISSION_PAYMENT_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Commission Payment Id"
 				' The key is auto numbered and not generated upfront, so new items carry no final
 				' id until it is assigned.
@@ -376,7 +376,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = 0
 				' The literal is 12 digits and too large for Integer, so it is typed as Long,
 				' matching the Int64 property.
@@ -389,13 +389,13 @@ Namespace OrderInfo
 				.Name = "CommissionPaymentMethodCode"
 				.ColumnName = "COMMISSION_PYMT_METHOD_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Commission Payment Method Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -406,14 +406,14 @@ Namespace OrderInfo
 				.Name = "CommissionPaymentStatusCode"
 				.ColumnName = "COMMISSION_PYMT_STATUS_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Commission Payment Status Code"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -424,14 +424,14 @@ Namespace OrderInfo
 				.Name = "CommissionPaymentStatusDate"
 				.ColumnName = "COMMISSION_PYMT_STATUS_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Commission Payment Status Date"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 			End With
 			newSchema.Add(prop_CommissionPaymentStatusDate)
 
@@ -440,14 +440,14 @@ Namespace OrderInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 				' Unlike the payment id, the concurrency id range is symmetric and admits negative
 				' values.
 				.MinValue = -999999999999
@@ -460,13 +460,13 @@ Namespace OrderInfo
 				.Name = "ORD640Operator"
 				.ColumnName = "ORD640_OPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "ORD640 Operator"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 			End With
@@ -477,13 +477,13 @@ Namespace OrderInfo
 				.Name = "PaymentStatusReasonCode"
 				.ColumnName = "PYMT_STATUS_REASON_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Friendly
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Payment Status Reason Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.Published
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With

@@ -45,7 +45,7 @@ Namespace OrderInfo
 			' Only an empty name is replaced, so a name given through the Name, ParentObject
 			' constructor is kept.
 			If (Name.Length = 0) Then Name = "OrderDetailCommissions"
-			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Master
+			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.OrderInfo
 			' _List and _Item hold the declared types, and _ListType and _ItemType hold the API
 			' types mapped to them. Each pair has to stay consistent, because Expand and Add
 			' return results cast to these classes.
@@ -175,7 +175,7 @@ Namespace OrderInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsRequired = True
@@ -194,7 +194,7 @@ Namespace OrderInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsRequired = True
@@ -211,7 +211,7 @@ Namespace OrderInfo
 				.Name = "AssignedToBillCustomerFlag"
 				.ColumnName = "ASSIGNED_TO_BILL_CUSTOMER_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Assigned To Bill Customer Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -227,7 +227,7 @@ Namespace OrderInfo
 				.Name = "AssignedToProductFlag"
 				.ColumnName = "ASSIGNED_TO_PRODUCT_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Assigned To Product Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -243,7 +243,7 @@ Namespace OrderInfo
 				.Name = "AssignedToShipCustomerFlag"
 				.ColumnName = "ASSIGNED_TO_SHIP_CUSTOMER_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Assigned To Ship Customer Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -259,7 +259,7 @@ Namespace OrderInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -277,7 +277,7 @@ Namespace OrderInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -293,7 +293,7 @@ Namespace OrderInfo
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Comments"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -311,7 +311,7 @@ Namespace OrderInfo
 				.Name = "CommissionCustomerMasterCustomerId"
 				.ColumnName = "COMMISSION_CUSTOMER_MAST_CUST_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Commission Customer Master Customer Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -335,7 +335,7 @@ Namespace OrderInfo
 				.Name = "CommissionCustomerSubCustomerId"
 				.ColumnName = "COMMISSION_CUSTOMER_SUB_CUST_ID"
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Commission Customer Sub Customer Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -356,7 +356,7 @@ Namespace OrderInfo
 				.Name = "CommissionSplitCalcCode"
 				.ColumnName = "COMMISSION_SPLIT_CALC_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Commission Split Calc Code"
 				.IsValueType = True
 				.IsRequired = True
@@ -375,7 +375,7 @@ Namespace OrderInfo
 				.Name = "CommissionSplitPercent"
 				.ColumnName = "COMMISSION_SPLIT_PCT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Commission Split Percent"
 				.IsValueType = True
 				.IsRequired = True
@@ -395,7 +395,7 @@ Namespace OrderInfo
 				.Name = "CommissionTypeCode"
 				.ColumnName = "COMMISSION_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Commission Type Code"
 				.IsValueType = True
 				.IsRequired = True
@@ -415,7 +415,7 @@ Namespace OrderInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -436,7 +436,7 @@ Namespace OrderInfo
 				.Name = "OrderDetailCommissionId"
 				.ColumnName = "ORDER_DETAIL_COMMISSION_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Detail Commission Id"
 				' The id is auto-numbered, and IsNumberGeneratedUpfront is False.
 				.IsAutoNumbered = True
@@ -461,7 +461,7 @@ Namespace OrderInfo
 				.Name = "OrderLineNumber"
 				.ColumnName = "ORDER_LINE_NO"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Line Number"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
@@ -482,7 +482,7 @@ Namespace OrderInfo
 				.Name = "OrderNumber"
 				.ColumnName = "ORDER_NO"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Number"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
@@ -501,7 +501,7 @@ Namespace OrderInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -521,7 +521,7 @@ Namespace OrderInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -541,7 +541,7 @@ Namespace OrderInfo
 				.Name = "ProductContractId"
 				.ColumnName = "PRODUCT_CONTRACT_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Product Contract Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -560,7 +560,7 @@ Namespace OrderInfo
 				.Name = "SalesForceAutomationSalesRepId"
 				.ColumnName = "SFA_SALES_REP_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sales Force Automation Sales Rep Id"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
@@ -579,7 +579,7 @@ Namespace OrderInfo
 				.Name = "SalesForceAutomationSalesRepSubsystemId"
 				.ColumnName = "SFA_SALES_REP_SUBSYSTEM_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sales Force Automation Sales Rep Subsystem Id"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
@@ -598,7 +598,7 @@ Namespace OrderInfo
 				.Name = "SalesForceAutomationSalesTerritorySalesRepId"
 				.ColumnName = "SFA_SALES_TERRITORY_SALES_REP_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sales Force Automation Sales Territory Sales Rep Id"
 				.IsValueType = True
 				.IsReadOnly.OnUpdate = True
@@ -617,7 +617,7 @@ Namespace OrderInfo
 				.Name = "SalesRepSalesTeam"
 				.ColumnName = "SALES_REP_SALES_TEAM"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sales Rep Sales Team"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -635,7 +635,7 @@ Namespace OrderInfo
 				.Name = "SalesRepSalesTerritory"
 				.ColumnName = "SALES_REP_SALES_TERRITORY"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sales Rep Sales Territory"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False

@@ -175,7 +175,7 @@ Namespace OrderInfo
 				.Name = "CCReference"
 				.ColumnName = "CC_REFERENCE"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Column
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "CC Reference"
 				.IsValueType =  True 
 				.IsRequired =  True 
@@ -192,7 +192,7 @@ Namespace OrderInfo
 				.Name = "Description"
 				.ColumnName = "DESCRIPTION"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Column
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Description"
 				.IsValueType =  True 
 				.IsRequired =  True 
@@ -209,7 +209,7 @@ Namespace OrderInfo
 				.Name = "LineStatus"
 				.ColumnName = "LINE_STATUS"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Column
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Line Status"
 				.IsValueType =  True 
 				.IsNumberGeneratedUpfront =  False 
@@ -225,7 +225,7 @@ Namespace OrderInfo
 				.Name = "LineStatusCode"
 				.ColumnName = "LINE_STATUS_CODE"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Column
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Line Status Code"
 				.IsValueType =  True 
 				.IsNumberGeneratedUpfront =  False 
@@ -241,7 +241,7 @@ Namespace OrderInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Column
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Master Customer Id"
 				.IsValueType =  True 
 				.IsRequired =  True 
@@ -261,7 +261,7 @@ Namespace OrderInfo
 				.Name = "NextPaymentDate"
 				.ColumnName = "NEXT_PAYMENT_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = Enumerations.PropertyTypeEnum.Column
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Next Payment Date"
 				.IsValueType =  True 
 				.IsNumberGeneratedUpfront =  False 
@@ -275,7 +275,7 @@ Namespace OrderInfo
 				.Name = "OrderDate"
 				.ColumnName = "ORDER_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = Enumerations.PropertyTypeEnum.Column
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Date"
 				.IsValueType =  True 
 				.IsRequired =  True 
@@ -290,7 +290,7 @@ Namespace OrderInfo
 				.Name = "OrderLineNumber"
 				.ColumnName = "ORDER_LINE_NO"
 				.Type = GetType(Integer)
-				.PropertyType = Enumerations.PropertyTypeEnum.Column
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Orde rLine Number"
 				.IsValueType =  True 
 				.KeyPosition = 2
@@ -305,7 +305,7 @@ Namespace OrderInfo
 				.Name = "OrderNumber"
 				.ColumnName = "ORDER_NO"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Column
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order And Line Number"
 				.IsValueType =  True 
 				' OrderNumber is key position 1 and OrderLineNumber is position 2. This is the
@@ -324,7 +324,7 @@ Namespace OrderInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Column
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				.IsValueType =  True 
 				.IsRequired =  True 
@@ -341,7 +341,7 @@ Namespace OrderInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Column
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType =  True 
 				.IsRequired =  True 
@@ -358,7 +358,7 @@ Namespace OrderInfo
 				.Name = "PaymentScheduledFlag"
 				.ColumnName = "PAYMENT_SCHEDULED_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = Enumerations.PropertyTypeEnum.Column
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Payment Scheduled"
 				.IsValueType =  True 
 				.IsNumberGeneratedUpfront =  False 
@@ -372,7 +372,7 @@ Namespace OrderInfo
 				.Name = "RenewalToCCFlag"
 				.ColumnName = "RENEW_TO_CC_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = Enumerations.PropertyTypeEnum.Column
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Renewal To "
 				.IsValueType =  True 
 				.IsNumberGeneratedUpfront =  False 
@@ -388,7 +388,7 @@ Namespace OrderInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Column
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub Customer Id"
 				.IsValueType =  True 
 				.IsRequired =  True 
@@ -405,7 +405,7 @@ Namespace OrderInfo
 				.Name = "Subsystem"
 				.ColumnName = "SUBSYSTEM"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Column
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Subsystem"
 				.IsValueType =  True 
 				.IsNumberGeneratedUpfront =  False 

@@ -172,7 +172,7 @@ Namespace OrderInfo
                 .Name = "Account"
                 .ColumnName = "account"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Account"
                 .IsValueType = True
                 .IsRequired = True
@@ -180,7 +180,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ACCOUNT_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 32
             End With
@@ -190,14 +190,14 @@ Namespace OrderInfo
                 .Name = "Amount"
                 .ColumnName = "amount"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Amount"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 ' The range allows 13 integer digits and 2 decimals, from -9999999999999.99 to
                 ' 9999999999999.99.
@@ -210,7 +210,7 @@ Namespace OrderInfo
                 .Name = "CompanyNumber"
                 .ColumnName = "company_number"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Company Number"
                 .IsValueType = True
                 .IsRequired = True
@@ -218,7 +218,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMPANY_NUMBER"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 5
             End With
@@ -228,14 +228,14 @@ Namespace OrderInfo
                 .Name = "Description"
                 .ColumnName = "description"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 50
             End With
@@ -245,7 +245,7 @@ Namespace OrderInfo
                 .Name = "OrderLineNumber"
                 .ColumnName = "order_line_no"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Line Number"
                 .IsValueType = True
                 .IsRequired = True
@@ -253,7 +253,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' The line number is limited to three digits either side of zero, -999 to 999.
                 .MinValue = -999
                 .MaxValue = 999
@@ -264,7 +264,7 @@ Namespace OrderInfo
                 .Name = "OrderNumber"
                 .ColumnName = "order_no"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsRequired = True
@@ -272,7 +272,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORDER_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 10
             End With

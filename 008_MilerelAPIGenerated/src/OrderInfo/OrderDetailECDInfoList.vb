@@ -34,7 +34,7 @@ Namespace OrderInfo
             ' A name passed to a constructor is kept, and the class name is only a default.
             If Me.Name.Length = 0 Then Me.Name = "OrderDetailECDInfoList"
 
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.[Order]
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.OrderInfo
 
             ' _List must be set before InitializeSchema runs, because the schema name falls back
             ' to _List.FullName.
@@ -172,14 +172,14 @@ Namespace OrderInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -189,14 +189,14 @@ Namespace OrderInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
                 ' Only the date part is taken, so a server time of 14:30 gives midnight of that
                 ' day. The value is captured when this schema is built, not when a record is
                 ' added.
@@ -208,13 +208,13 @@ Namespace OrderInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -224,13 +224,13 @@ Namespace OrderInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
             End With
             oSchema.Add(objChangedOn)
             Dim objConcurrencyId As New LongValuePropertyInfo()
@@ -238,14 +238,14 @@ Namespace OrderInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Int64)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 ' Twelve nines either way. FileId below allows eighteen, so the three numeric
                 ' ranges differ.
@@ -258,13 +258,13 @@ Namespace OrderInfo
                 .Name = "DownloadCount"
                 .ColumnName = "DOWNLOAD_COUNT"
                 .Type = GetType(Int64)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Download Count"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
             End With
@@ -274,13 +274,13 @@ Namespace OrderInfo
                 .Name = "DownloadUntilDate"
                 .ColumnName = "DOWNLOAD_UNTIL_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Download Until Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
             End With
             oSchema.Add(objDownloadUntilDate)
             Dim objFileId As New LongValuePropertyInfo()
@@ -288,7 +288,7 @@ Namespace OrderInfo
                 .Name = "FileId"
                 .ColumnName = "FILE_ID"
                 .Type = GetType(Int64)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "File Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -297,7 +297,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -999999999999999999
                 .MaxValue = 999999999999999999
             End With
@@ -307,7 +307,7 @@ Namespace OrderInfo
                 .Name = "OrderLineNumber"
                 .ColumnName = "ORDER_LINE_NO"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Line Number"
                 .IsValueType = True
                 .IsRequired = True
@@ -315,7 +315,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
                 ' Line numbers are limited to -999 through 999, so 1000 is out of range.
                 .MinValue = -999D
                 .MaxValue = 999D
@@ -326,7 +326,7 @@ Namespace OrderInfo
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsRequired = True
@@ -334,7 +334,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORDER_NO"
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' Order numbers are limited to 10 characters, and an empty string passes the
                 ' length rule.
@@ -346,13 +346,13 @@ Namespace OrderInfo
                 .Name = "StatusDate"
                 .ColumnName = "STATUS_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Status Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
             End With
             oSchema.Add(objStatusDate)
             Dim objStatus As New CodePropertyInfo()
@@ -362,13 +362,13 @@ Namespace OrderInfo
                 .Name = "Status"
                 .ColumnName = "STATUS"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Lookup
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Status"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
                 ' Status codes come from the application code lookup with subsystem ECD and type
                 ' FILE_AVAILABILITY_STATUS, so only codes of that type are valid.
                 .Parameters.Add(New CodeParameter("Subsystem", "ECD", False))
@@ -381,30 +381,30 @@ Namespace OrderInfo
                 ' column of ORDER_DETAIL_ECD_INFO.
                 .Name = "DownloadUntilDateString"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Download Until Date String"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
             End With
             oSchema.Add(objDownloadUntilDateString)
             Dim objFileName As New StringValuePropertyInfo()
             With objFileName
                 .Name = "FileName"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "File Name"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
             End With
             oSchema.Add(objFileName)
             Dim objNumberOfDownloadsPurchased As New LongValuePropertyInfo()
             With objNumberOfDownloadsPurchased
                 .Name = "NumberOfDownloadsPurchased"
                 .Type = GetType(Int64)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Number of downloads purchased"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
                 ' Zero when nothing sets it, unlike DownloadCount, which has no default.
                 .DefaultValue = 0
             End With
@@ -413,10 +413,10 @@ Namespace OrderInfo
             With objStatusDateString
                 .Name = "StatusDateString"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Attribute
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Status Date String"
                 .IsValueType = True
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
             End With
             oSchema.Add(objStatusDateString)
             Dim objDCDFileDetails As New ListPropertyInfo()
@@ -426,15 +426,15 @@ Namespace OrderInfo
                 .PropertyType = PropertyTypeEnum.List
                 .Caption = "DCD File Details"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(DigitalContentDeliveryInfo.DigitalContentDeliverySetupList)
                 .Relationship.MinOccurs = 0
                 ' MaxOccurs is 0 here but 1 for OrderDetail, so the two links are configured
                 ' differently.
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = RelationshipTypeEnum.[External]
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' Links to digital content setup records by matching FileId on both sides.
-                .Relationship.Add(New RelationshipPair("FileId", "FileId", True, ValuePropogationFlags.NewOnly))
+                .Relationship.Add(New RelationshipPair("FileId", "FileId", True, ValuePropogationFlags.Copy))
             End With
             oSchema.Add(objDCDFileDetails)
             Dim objOrderDetail As New ListPropertyInfo()
@@ -446,15 +446,15 @@ Namespace OrderInfo
                 .PropertyType = PropertyTypeEnum.List
                 .Caption = "Order Detail"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Constant
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(OrderInfo.OrderDetails)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.[External]
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' Matches on the first two key parts, OrderNumber and OrderLineNumber, so all
                 ' files of one order line share the same order detail.
-                .Relationship.Add(New RelationshipPair("OrderNumber", "OrderNumber", True, ValuePropogationFlags.NewOnly))
-                .Relationship.Add(New RelationshipPair("OrderLineNumber", "OrderLineNumber", True, ValuePropogationFlags.NewOnly))
+                .Relationship.Add(New RelationshipPair("OrderNumber", "OrderNumber", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("OrderLineNumber", "OrderLineNumber", True, ValuePropogationFlags.Copy))
             End With
             oSchema.Add(objOrderDetail)
             ' The schema is registered only after every property has been added to it.

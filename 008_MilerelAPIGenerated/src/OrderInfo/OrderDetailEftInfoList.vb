@@ -171,12 +171,12 @@ Namespace OrderInfo
                 .ColumnName = "ACCOUNT_TYPE_CODE"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Account Type"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
             End With
             groupOrderDetailEftInfo.Add(propAccountTypeCode)
 
@@ -186,13 +186,13 @@ Namespace OrderInfo
                 .ColumnName = "ADDOPER"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
 
                 ' Length limits of 0 to 20 characters. The limits alone do not exclude an empty
                 ' string, and IsRequired is set separately above.
@@ -207,13 +207,13 @@ Namespace OrderInfo
                 .ColumnName = "ADDDATE"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
             End With
             groupOrderDetailEftInfo.Add(propAddedOn)
 
@@ -223,13 +223,13 @@ Namespace OrderInfo
                 .ColumnName = "BANK_ACCOUNT_NUMBER"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Bank Account Number"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
 
                 ' The bank account number may hold up to 30 characters.
                 .MinLength = 0
@@ -243,13 +243,13 @@ Namespace OrderInfo
                 .ColumnName = "BANK_NAME"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Bank"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
 
                 ' The bank name may hold up to 23 characters.
                 .MinLength = 0
@@ -263,12 +263,12 @@ Namespace OrderInfo
                 .ColumnName = "BASE_LAST_INSTALLMENT_AMOUNT"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Base Last Installment"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
 
                 ' The limits allow 13 integer digits and 2 decimal places, from
                 ' -9,999,999,999,999.99 to 9,999,999,999,999.99.
@@ -283,13 +283,13 @@ Namespace OrderInfo
                 .ColumnName = "BEGIN_DATE"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
             End With
             groupOrderDetailEftInfo.Add(propBeginDate)
 
@@ -299,12 +299,12 @@ Namespace OrderInfo
                 .ColumnName = "MODOPER"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 20
@@ -317,12 +317,12 @@ Namespace OrderInfo
                 .ColumnName = "MODDATE"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
             End With
             groupOrderDetailEftInfo.Add(propChangedOn)
 
@@ -332,14 +332,14 @@ Namespace OrderInfo
                 .ColumnName = "CONCURRENCY_ID"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
                 .DefaultValue = 0
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
 
                 ' The limits allow up to 12 digits either side of zero. The field is required and
                 ' defaults to 0.
@@ -354,12 +354,12 @@ Namespace OrderInfo
                 .ColumnName = "CUS_EFT_INFO_ID"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer Eft Info Id"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
 
                 ' MinValue 0 excludes negative ids. The field is not required, so it may be left
                 ' unset.
@@ -374,12 +374,12 @@ Namespace OrderInfo
                 .ColumnName = "EFT_END_REASON_CODE"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "EFT End Reason"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
 
                 ' The end reason code may hold up to 24 characters.
                 .MinLength = 0
@@ -393,12 +393,12 @@ Namespace OrderInfo
                 .ColumnName = "END_DATE"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
             End With
             groupOrderDetailEftInfo.Add(propEndDate)
 
@@ -408,12 +408,12 @@ Namespace OrderInfo
                 .ColumnName = "LAST_INSTALLMENT_DATE"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Last Installment Due"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
             End With
             groupOrderDetailEftInfo.Add(propLastInstallmentDate)
 
@@ -423,7 +423,7 @@ Namespace OrderInfo
                 .ColumnName = "ORDER_LINE_NO"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Line"
                 .IsValueType = True
                 .IsRequired = True
@@ -432,7 +432,7 @@ Namespace OrderInfo
                 ' these two values.
                 .KeyPosition = 2
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
 
                 ' The line number is a Decimal limited to -999 through 999.
                 .MinValue = -999
@@ -446,7 +446,7 @@ Namespace OrderInfo
                 .ColumnName = "ORDER_NO"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsRequired = True
@@ -454,7 +454,7 @@ Namespace OrderInfo
                 ' First key part. It is limited to 10 characters below.
                 .KeyPosition = 1
                 .TypeRef = "ORDER_NO"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
 
                 .MinLength = 0
                 .MaxLength = 10
@@ -467,12 +467,12 @@ Namespace OrderInfo
                 .ColumnName = "PRENOTE_DATE"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Prenote Date"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
             End With
             groupOrderDetailEftInfo.Add(propPrenoteDate)
 
@@ -482,14 +482,14 @@ Namespace OrderInfo
                 .ColumnName = "PRENOTE_REQUIRED_FLAG"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Prenote Required"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "YES_NO"
                 ' The prenote flag defaults to False when no value is given.
                 .DefaultValue = False
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
             End With
             groupOrderDetailEftInfo.Add(propPrenoteRequiredFlag)
 
@@ -499,13 +499,13 @@ Namespace OrderInfo
                 .ColumnName = "ROUTING_NUMBER"
                 .IsNumberGeneratedUpfront = False
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Routing Number"
                 .IsValueType = True
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.PublicVariable
+                .AccessModifier = AccessModifiers.Public
 
                 ' MinLength and MaxLength are both 9, so only a routing number of exactly 9
                 ' characters fits.

@@ -196,14 +196,14 @@ Public Class OrderDetailEftRejectedPaymentDetails
             .Name = "AchReturnCode"
             .ColumnName = "ACH_RETURN_CODE"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.Data
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Ach Return"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             ' This column takes its values from a code table.
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Shared
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -213,14 +213,14 @@ Public Class OrderDetailEftRejectedPaymentDetails
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.Data
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Shared
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -231,14 +231,14 @@ Public Class OrderDetailEftRejectedPaymentDetails
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.Data
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Shared
+            .AccessModifier = AccessModifiers.Public
         End With
         sh.Add(dpi)
         ipi = New StringValuePropertyInfo
@@ -246,13 +246,13 @@ Public Class OrderDetailEftRejectedPaymentDetails
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.Data
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Shared
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -262,13 +262,13 @@ Public Class OrderDetailEftRejectedPaymentDetails
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.Data
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Shared
+            .AccessModifier = AccessModifiers.Public
         End With
         sh.Add(dpi)
         dpi = New DateValuePropertyInfo
@@ -276,14 +276,14 @@ Public Class OrderDetailEftRejectedPaymentDetails
             .Name = "CollectionAttemptDate"
             .ColumnName = "COLLECTION_ATTEMPT_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.Data
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Collection Attempt Date"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Shared
+            .AccessModifier = AccessModifiers.Public
         End With
         sh.Add(dpi)
         ipi = New StringValuePropertyInfo
@@ -291,14 +291,14 @@ Public Class OrderDetailEftRejectedPaymentDetails
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.Data
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.Shared
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' The concurrency value is held as text of at most 9 characters, not as a number.
             .MaxLength = 9
@@ -310,13 +310,13 @@ Public Class OrderDetailEftRejectedPaymentDetails
             .Name = "EFT681ReportingJobId"
             .ColumnName = "EFT681_TRS_JOB_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = PropertyTypeEnum.Data
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "EFT681 Reporting Job Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.Shared
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             ' Ids range from 0 to twelve nines, well inside Int64.
             .MaxValue = 999999999999
@@ -327,7 +327,7 @@ Public Class OrderDetailEftRejectedPaymentDetails
             .Name = "OrderDetailEftRejectedPymtDetailId"
             .ColumnName = "ORDER_DETAIL_EFT_REJECTED_PYMT_DETAIL_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = PropertyTypeEnum.Data
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Order Detail Eft Rejected Pymt Detail Id"
             .IsValueType = True
             .IsRequired = True
@@ -337,7 +337,7 @@ Public Class OrderDetailEftRejectedPaymentDetails
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.Shared
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
         End With
@@ -347,14 +347,14 @@ Public Class OrderDetailEftRejectedPaymentDetails
             .Name = "OrderDetailEftRejectedPymtId"
             .ColumnName = "ORDER_DETAIL_EFT_REJECTED_PYMT_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = PropertyTypeEnum.Data
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Order Detail Eft Rejected Pymt Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.Shared
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
         End With

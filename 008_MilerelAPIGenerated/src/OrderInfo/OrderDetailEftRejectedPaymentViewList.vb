@@ -206,7 +206,7 @@ Namespace OrderInfo
                 .Name = "AccountDescription"
                 .ColumnName = "ACCOUNT_DESCR"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Account Description"
                 .IsValueType = True
                 .IsRequired = True
@@ -226,7 +226,7 @@ Namespace OrderInfo
                 .Name = "BillMasterCustomerId"
                 .ColumnName = "BILL_MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Bill Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -249,7 +249,7 @@ Namespace OrderInfo
                 .Name = "BillSubCustomerId"
                 .ColumnName = "BILL_SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Bill Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -270,7 +270,7 @@ Namespace OrderInfo
                 .Name = "Collected"
                 .ColumnName = "COLLECTED"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Collected"
                 .IsValueType = True
                 ' IsRequired is not set here, unlike most other columns.
@@ -290,7 +290,7 @@ Namespace OrderInfo
                 .Name = "Description"
                 .ColumnName = "DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsRequired = True
@@ -312,7 +312,7 @@ Namespace OrderInfo
                 ' The amount is held as a String, not a number, so any ordering on it is by text.
                 ' For example, "100.00" sorts before "20.00".
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Due Amount"
                 .IsValueType = True
                 .IsRequired = True
@@ -332,7 +332,7 @@ Namespace OrderInfo
                 .Name = "DueDate"
                 .ColumnName = "DUE_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Due Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -350,7 +350,7 @@ Namespace OrderInfo
                 .Name = "OrderDetailEftRejectedPymtId"
                 .ColumnName = "ORDER_DETAIL_EFT_REJECTED_PYMT_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Detail Eft Rejected Pymt Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -374,7 +374,7 @@ Namespace OrderInfo
                 .Name = "OrderLineNumber"
                 .ColumnName = "ORDER_LINE_NO"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Line Number"
                 .IsValueType = True
                 .IsRequired = True
@@ -396,7 +396,7 @@ Namespace OrderInfo
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsRequired = True
@@ -416,7 +416,7 @@ Namespace OrderInfo
                 .Name = "RejectedPymtCollectionAttempts"
                 .ColumnName = "REJECTED_PYMT_COLLECTION_ATTEMPTS"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Rejected Pymt Collection Attempts"
                 .IsValueType = True
                 .IsRequired = True
@@ -437,7 +437,7 @@ Namespace OrderInfo
                 .Name = "Subsystem"
                 .ColumnName = "SUBSYSTEM"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Subsystem"
                 .IsValueType = True
                 .IsRequired = True
@@ -457,7 +457,7 @@ Namespace OrderInfo
                 .Name = "CustomerEftInfoId"
                 .ColumnName = "CUS_EFT_INFO_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Customer Eft Info Id"
                 .IsValueType = True
                 ' IsRequired is not set here, unlike the record id, which shares this type

@@ -285,7 +285,7 @@ Namespace OrderInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.GeneralProperty 'ADDED for CSLA
+                .PropertyType = PropertyTypeEnum.Value 'ADDED for CSLA
                 .Caption = "Added By"
                 .IsValueType = True
 
@@ -306,7 +306,7 @@ Namespace OrderInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.GeneralProperty 'ADDED for CSLA
+                .PropertyType = PropertyTypeEnum.Value 'ADDED for CSLA
                 .Caption = "Added On"
                 .IsValueType = True
 
@@ -323,7 +323,7 @@ Namespace OrderInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.GeneralProperty 'ADDED for CSLA
+                .PropertyType = PropertyTypeEnum.Value 'ADDED for CSLA
                 .Caption = "Changed By"
                 .IsValueType = True
 
@@ -342,7 +342,7 @@ Namespace OrderInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.GeneralProperty 'ADDED for CSLA
+                .PropertyType = PropertyTypeEnum.Value 'ADDED for CSLA
                 .Caption = "Changed On"
                 .IsValueType = True
 
@@ -358,7 +358,7 @@ Namespace OrderInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.GeneralProperty 'ADDED for CSLA
+                .PropertyType = PropertyTypeEnum.Value 'ADDED for CSLA
                 .Caption = "Concurrency Id"
                 .IsValueType = True
 
@@ -379,7 +379,7 @@ Namespace OrderInfo
                 .Name = "CustomerEftInfoId"
                 .ColumnName = "CUS_EFT_INFO_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.GeneralProperty 'ADDED for CSLA
+                .PropertyType = PropertyTypeEnum.Value 'ADDED for CSLA
                 .Caption = "Customer Eft Info Id"
                 .IsValueType = True
 
@@ -403,7 +403,7 @@ Namespace OrderInfo
                 .Name = "DueAmount"
                 .ColumnName = "DUE_AMOUNT"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.GeneralProperty 'ADDED for CSLA
+                .PropertyType = PropertyTypeEnum.Value 'ADDED for CSLA
                 .Caption = "Due Amount"
                 .IsValueType = True
 
@@ -422,7 +422,7 @@ Namespace OrderInfo
                 .Name = "DueDate"
                 .ColumnName = "DUE_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.GeneralProperty 'ADDED for CSLA
+                .PropertyType = PropertyTypeEnum.Value 'ADDED for CSLA
                 .Caption = "Due Date"
                 .IsValueType = True
 
@@ -439,7 +439,7 @@ Namespace OrderInfo
                 .Name = "OrderDetailEftRejectedPymtId"
                 .ColumnName = "ORDER_DETAIL_EFT_REJECTED_PYMT_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.GeneralProperty 'ADDED for CSLA
+                .PropertyType = PropertyTypeEnum.Value 'ADDED for CSLA
                 .Caption = "Order Detail Eft Rejected Pymt Id"
                 ' The id is auto-numbered and is the only key column in this schema. It is also
                 ' the column that Fill(Long) filters on.
@@ -463,7 +463,7 @@ Namespace OrderInfo
                 .Name = "OrderLineNumber"
                 .ColumnName = "ORDER_LINE_NO"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.GeneralProperty 'ADDED for CSLA
+                .PropertyType = PropertyTypeEnum.Value 'ADDED for CSLA
                 .Caption = "Order Line Number"
                 .IsValueType = True
 
@@ -483,7 +483,7 @@ Namespace OrderInfo
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.GeneralProperty 'ADDED for CSLA
+                .PropertyType = PropertyTypeEnum.Value 'ADDED for CSLA
                 .Caption = "Order Number"
                 .IsValueType = True
 
@@ -502,7 +502,7 @@ Namespace OrderInfo
                 .Name = "OrderPaymentScheduleNumber"
                 .ColumnName = "ORDER_PAYMENT_SCHEDULE_NO"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.GeneralProperty 'ADDED for CSLA
+                .PropertyType = PropertyTypeEnum.Value 'ADDED for CSLA
                 .Caption = "Order Payment Schedule Number"
                 .IsValueType = True
 
@@ -522,7 +522,7 @@ Namespace OrderInfo
                 .Name = "OrderPaymentScheduleSeq"
                 .ColumnName = "ORDER_PAYMENT_SCHEDULE_SEQ"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.GeneralProperty 'ADDED for CSLA
+                .PropertyType = PropertyTypeEnum.Value 'ADDED for CSLA
                 .Caption = "Order Payment Schedule Seq"
                 .IsValueType = True
 
@@ -542,7 +542,7 @@ Namespace OrderInfo
                 .Name = "RejectedPymtCollectionAttempts"
                 .ColumnName = "REJECTED_PYMT_COLLECTION_ATTEMPTS"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.GeneralProperty 'ADDED for CSLA
+                .PropertyType = PropertyTypeEnum.Value 'ADDED for CSLA
                 .Caption = "Rejected Pymt Collection Attempts"
                 .IsValueType = True
 

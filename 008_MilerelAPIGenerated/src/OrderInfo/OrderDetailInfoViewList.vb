@@ -246,7 +246,7 @@ Public Class OrderDetailInfoViewList
             .Name = "ActualTotalAmount"
             .ColumnName = "actual_total_amount"
             .Type = GetType(System.Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Actual Total Amount"
             .IsValueType = True
             .IsRequired = True
@@ -267,7 +267,7 @@ Public Class OrderDetailInfoViewList
             .Name = "BaseTotalAmount"
             .ColumnName = "base_total_amount"
             .Type = GetType(System.Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Base Total Amount"
             .IsValueType = True
             .IsRequired = True
@@ -285,7 +285,7 @@ Public Class OrderDetailInfoViewList
             .Name = "Batch"
             .ColumnName = "batch"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Batch"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -301,7 +301,7 @@ Public Class OrderDetailInfoViewList
             .Name = "BillMasterCustomerId"
             .ColumnName = "bill_master_customer_id"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Bill-To ID"
             .IsValueType = True
             ' The bill-to and ship-to master IDs share sequence number 4.
@@ -322,7 +322,7 @@ Public Class OrderDetailInfoViewList
             .Name = "BillSubCustomerId"
             .ColumnName = "bill_sub_customer_id"
             .Type = GetType(System.Int32)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Bill-To Sub ID"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
@@ -339,7 +339,7 @@ Public Class OrderDetailInfoViewList
             .Name = "BillToLabelName"
             .ColumnName = "bill_to_label_name"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Bill To Label Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -356,7 +356,7 @@ Public Class OrderDetailInfoViewList
             .Name = "CurrencyCode"
             .ColumnName = "currency_code"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Currency Code"
             .IsValueType = True
             .IsRequired = True
@@ -373,7 +373,7 @@ Public Class OrderDetailInfoViewList
             .Name = "Description"
             .ColumnName = "description"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsRequired = True
@@ -390,7 +390,7 @@ Public Class OrderDetailInfoViewList
             .Name = "InvoiceDate"
             .ColumnName = "invoice_date"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Invoice Date"
             ' No range is set for either date column. InvoiceDate is optional, while OrderDate is
             ' required.
@@ -406,7 +406,7 @@ Public Class OrderDetailInfoViewList
             .Name = "InvoiceNumber"
             .ColumnName = "invoice_no"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Invoice Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -422,7 +422,7 @@ Public Class OrderDetailInfoViewList
             .Name = "LineStatusCode"
             .ColumnName = "line_status_code"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Line Status Code"
             .IsValueType = True
             .IsRequired = True
@@ -439,7 +439,7 @@ Public Class OrderDetailInfoViewList
             .Name = "OrderDate"
             .ColumnName = "order_date"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Order Date"
             .IsValueType = True
             .IsRequired = True
@@ -454,7 +454,7 @@ Public Class OrderDetailInfoViewList
             .Name = "OrderLineNumber"
             .ColumnName = "order_line_no"
             .Type = GetType(System.Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Order Line Number"
             .IsValueType = True
             .IsRequired = True
@@ -474,7 +474,7 @@ Public Class OrderDetailInfoViewList
             .Name = "OrderNumber"
             .ColumnName = "order_no"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Order Number"
             .IsValueType = True
             .IsRequired = True
@@ -493,7 +493,7 @@ Public Class OrderDetailInfoViewList
             .Name = "OrderQuantity"
             .ColumnName = "order_qty"
             .Type = GetType(System.Int64)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Order Quantity"
             .IsValueType = True
             .IsRequired = True
@@ -512,7 +512,7 @@ Public Class OrderDetailInfoViewList
             .Name = "OrganizationId"
             .ColumnName = "org_id"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Id"
             .IsValueType = True
             .IsRequired = True
@@ -532,7 +532,7 @@ Public Class OrderDetailInfoViewList
             .Name = "OrganizationUnitId"
             .ColumnName = "org_unit_id"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .IsRequired = True
@@ -551,7 +551,7 @@ Public Class OrderDetailInfoViewList
             .Name = "ParentProduct"
             .ColumnName = "parent_product"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Parent Product"
             .IsValueType = True
             .IsRequired = True
@@ -568,7 +568,7 @@ Public Class OrderDetailInfoViewList
             .Name = "PayPriority"
             .ColumnName = "pay_priority"
             .Type = GetType(System.Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Pay Priority"
             .IsValueType = True
             .IsRequired = True
@@ -586,7 +586,7 @@ Public Class OrderDetailInfoViewList
             .Name = "ProductCode"
             .ColumnName = "product_code"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Product Code"
             .IsValueType = True
             .IsRequired = True
@@ -603,7 +603,7 @@ Public Class OrderDetailInfoViewList
             .Name = "ProductId"
             .ColumnName = "product_id"
             .Type = GetType(System.Int64)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Product Id"
             .IsValueType = True
             .IsRequired = True
@@ -621,7 +621,7 @@ Public Class OrderDetailInfoViewList
             .Name = "ShipMasterCustomerId"
             .ColumnName = "ship_master_customer_id"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Ship-To ID"
             .IsValueType = True
             .PropertySequenceNumber = 4
@@ -640,7 +640,7 @@ Public Class OrderDetailInfoViewList
             .Name = "ShipSubCustomerId"
             .ColumnName = "ship_sub_customer_id"
             .Type = GetType(System.Int32)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Ship-To Sub ID"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
@@ -657,7 +657,7 @@ Public Class OrderDetailInfoViewList
             .Name = "ShipToLabelName"
             .ColumnName = "ship_to_label_name"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Ship To Label Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -673,7 +673,7 @@ Public Class OrderDetailInfoViewList
             .Name = "ShortName"
             .ColumnName = "short_name"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Short Name"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
@@ -691,7 +691,7 @@ Public Class OrderDetailInfoViewList
             .Name = "Subsystem"
             .ColumnName = "subsystem"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Subsystem"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True

@@ -205,7 +205,7 @@ Namespace OrderInfo
                 .Name = "AttendanceFlag"
                 .ColumnName = "ATTENDANCE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Attendance Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -223,7 +223,7 @@ Namespace OrderInfo
                 .Name = "Balancedue"
                 .ColumnName = "BalanceDue"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Balance Due"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -241,7 +241,7 @@ Namespace OrderInfo
                 .Name = "CourseCode"
                 .ColumnName = "COURSE_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "CourseCode"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -256,7 +256,7 @@ Namespace OrderInfo
                 .Name = "Employer"
                 .ColumnName = "Employer"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Employer"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -273,7 +273,7 @@ Namespace OrderInfo
                 .Name = "Employerid"
                 .ColumnName = "EmployerID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Employer ID"
                 .IsValueType = True
                 ' Employerid is the last key part, position 8, and is also the last value Fill
@@ -293,7 +293,7 @@ Namespace OrderInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "EndDate"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -308,7 +308,7 @@ Namespace OrderInfo
                 .Name = "ExamCode"
                 .ColumnName = "EXAM_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "ExamCode"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -323,7 +323,7 @@ Namespace OrderInfo
                 .Name = "ExamID"
                 .ColumnName = "EXAM_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "ExamID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -339,7 +339,7 @@ Namespace OrderInfo
                 .Name = "FirstName"
                 .ColumnName = "FIRST_NAME"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "First Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -356,7 +356,7 @@ Namespace OrderInfo
                 .Name = "GradeCode"
                 .ColumnName = "GRADE_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Grade Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -371,7 +371,7 @@ Namespace OrderInfo
                 .Name = "LastFirstName"
                 .ColumnName = "LAST_FIRST_NAME"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Last First Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -388,7 +388,7 @@ Namespace OrderInfo
                 .Name = "LastName"
                 .ColumnName = "LAST_NAME"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Last Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -406,7 +406,7 @@ Namespace OrderInfo
                 .Name = "LocationName"
                 .ColumnName = "LOCATION_NAME"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "LocationName"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -421,7 +421,7 @@ Namespace OrderInfo
                 .Name = "MtgEndDate"
                 .ColumnName = "MTG_END_DATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Meeting End Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -436,7 +436,7 @@ Namespace OrderInfo
                 .Name = "MtgStartDate"
                 .ColumnName = "MTG_START_DATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Meeting Start Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -451,7 +451,7 @@ Namespace OrderInfo
                 .Name = "Orderdate"
                 .ColumnName = "OrderDate"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -468,7 +468,7 @@ Namespace OrderInfo
                 .Name = "OrderLineNumber"
                 .ColumnName = "ORDER_LINE_NO"
                 .Type = GetType(Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Line Number"
                 .IsValueType = True
                 ' IsRequired is set on all eight key fields except Employerid, and also on
@@ -492,7 +492,7 @@ Namespace OrderInfo
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsRequired = True
@@ -514,7 +514,7 @@ Namespace OrderInfo
                 .Name = "Ordernumber_lineno"
                 .ColumnName = "OrderNumber/LineNo"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Number/Line Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -531,7 +531,7 @@ Namespace OrderInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -553,7 +553,7 @@ Namespace OrderInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -572,7 +572,7 @@ Namespace OrderInfo
                 .Name = "ParentProduct"
                 .ColumnName = "PARENT_PRODUCT"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Parent Product"
                 .IsValueType = True
                 .IsRequired = True
@@ -590,7 +590,7 @@ Namespace OrderInfo
                 .Name = "Parentshortname"
                 .ColumnName = "ParentShortName"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Parentshortname"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -607,7 +607,7 @@ Namespace OrderInfo
                 .Name = "ProductCode"
                 .ColumnName = "PRODUCT_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product Code"
                 .IsValueType = True
                 .IsRequired = True
@@ -626,7 +626,7 @@ Namespace OrderInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -647,7 +647,7 @@ Namespace OrderInfo
                 .Name = "Productshortname"
                 .ColumnName = "ProductShortName"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Productshortname"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -664,7 +664,7 @@ Namespace OrderInfo
                 .Name = "ProductTypeCode"
                 .ColumnName = "PRODUCT_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product Type Code"
                 .IsValueType = True
                 .IsRequired = True
@@ -682,7 +682,7 @@ Namespace OrderInfo
                 .Name = "ProgramID"
                 .ColumnName = "PROGRAM_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "ProgramID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -698,7 +698,7 @@ Namespace OrderInfo
                 .Name = "ProgramTitle"
                 .ColumnName = "PROGRAM_TITLE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "ProgramTitle"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -713,7 +713,7 @@ Namespace OrderInfo
                 .Name = "RateCode"
                 .ColumnName = "RATE_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Rate Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -730,7 +730,7 @@ Namespace OrderInfo
                 .Name = "RateStructure"
                 .ColumnName = "RATE_STRUCTURE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Rate Structure"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -747,7 +747,7 @@ Namespace OrderInfo
                 .Name = "Registrantid"
                 .ColumnName = "RegistrantID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Registrant ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -764,7 +764,7 @@ Namespace OrderInfo
                 .Name = "ShipMasterCustomerId"
                 .ColumnName = "SHIP_MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Ship Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -788,7 +788,7 @@ Namespace OrderInfo
                 .Name = "ShipSubCustomerId"
                 .ColumnName = "SHIP_SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Ship Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -808,7 +808,7 @@ Namespace OrderInfo
                 .Name = "StartDate"
                 .ColumnName = "START_DATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "StartDate"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -823,7 +823,7 @@ Namespace OrderInfo
                 .Name = "TestCode"
                 .ColumnName = "TEST_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "TestCode"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -838,7 +838,7 @@ Namespace OrderInfo
                 .Name = "TranscriptCreatedFlag"
                 .ColumnName = "TRANSCRIPT_CREATED_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persisted
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Transcript Created Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False

@@ -44,7 +44,7 @@ Namespace OrderInfo
             ' A name already set, such as one passed to the Name/ParentObject constructor, is
             ' kept. The default applies only when the name is empty.
             If Me.Name.Length = 0 Then Me.Name = "OrderDetailSalesReps"
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Order
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.OrderInfo
 
             ' _List and _Item hold the declared types. _ListType and _ItemType hold whatever types
             ' the application registers for them, which may be subclasses. Each resolution uses
@@ -168,7 +168,7 @@ Namespace OrderInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy and AddedOn are required. ChangedBy and ChangedOn below are optional.
@@ -188,7 +188,7 @@ Namespace OrderInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsRequired = True
@@ -205,7 +205,7 @@ Namespace OrderInfo
                 .Name = "AssignedToBillCustomerFlag"
                 .ColumnName = "ASSIGNED_TO_BILL_CUSTOMER_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Assign Bill-To"
                 .IsValueType = True
                 ' Read-only both on insert and on update, so this flag cannot be set through this
@@ -226,7 +226,7 @@ Namespace OrderInfo
                 .Name = "AssignedToShipCustomerFlag"
                 .ColumnName = "ASSIGNED_TO_SHIP_CUSTOMER_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Assign Ship-To"
                 .IsValueType = True
                 ' The same rule as the bill-to flag applies. It is read-only on insert and update
@@ -247,7 +247,7 @@ Namespace OrderInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -265,7 +265,7 @@ Namespace OrderInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -281,7 +281,7 @@ Namespace OrderInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -300,7 +300,7 @@ Namespace OrderInfo
                 .Name = "CommissionPaymentCheckNumber"
                 .ColumnName = "COMMISSION_PYMT_CK_NO"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Commission Payment Check Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -319,7 +319,7 @@ Namespace OrderInfo
                 .Name = "CommissionTypeCode"
                 .ColumnName = "COMMISSION_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Commission Type"
                 .IsValueType = True
                 .IsRequired = True
@@ -341,7 +341,7 @@ Namespace OrderInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -363,7 +363,7 @@ Namespace OrderInfo
                 .Name = "ManualOverrideFlag"
                 .ColumnName = "MANUAL_OVERRIDE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Override Manually"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -380,7 +380,7 @@ Namespace OrderInfo
                 .Name = "ORD640Operator"
                 .ColumnName = "ORD640_OPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "ORD640 Operator"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -397,7 +397,7 @@ Namespace OrderInfo
                 .Name = "OrderDetailSalesRepId"
                 .ColumnName = "ORDER_DETAIL_SALES_REP_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Detail Sales Rep"
                 ' This is the auto-numbered primary key at key position 1. It is read-only on
                 ' update, so the id never changes once assigned.
@@ -421,7 +421,7 @@ Namespace OrderInfo
                 .Name = "OrderLineNumber"
                 .ColumnName = "ORDER_LINE_NO"
                 .Type = GetType(Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Line"
                 .IsValueType = True
                 .IsRequired = True
@@ -443,7 +443,7 @@ Namespace OrderInfo
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsRequired = True
@@ -463,7 +463,7 @@ Namespace OrderInfo
                 .Name = "OrderSalesRepCustomerId"
                 .ColumnName = "ORD_SALES_REP_CUSTOMER_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Sales Rep"
                 ' Unlike most columns this one is not required, and its range starts at 0, so
                 ' negative ids are rejected.
@@ -483,7 +483,7 @@ Namespace OrderInfo
                 .Name = "SalesRepCommissionPercent"
                 .ColumnName = "SALES_REP_COMMISSION_PCT"
                 .Type = GetType(Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Commission Percent"
                 .IsValueType = True
                 .IsRequired = True
@@ -505,7 +505,7 @@ Namespace OrderInfo
                 .Name = "SalesRepMasterCustomerId"
                 .ColumnName = "SALES_REP_MAST_CUST_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sales Rep ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -529,7 +529,7 @@ Namespace OrderInfo
                 .Name = "SalesRepSubCustomerId"
                 .ColumnName = "SALES_REP_SUB_CUST_ID"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 ' This pairs with SalesRepMasterCustomerId to identify the rep. It is required,

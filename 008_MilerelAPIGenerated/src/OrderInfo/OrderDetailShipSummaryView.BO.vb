@@ -201,13 +201,13 @@ Namespace OrderInfo
                 .Name = "ActualBalanceAmount"
                 .ColumnName = "actual_balance_amount"
                 .Type = GetType(Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Balance"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' These limits allow 13 integer digits and 2 decimals, 15 digits in all. For
                 ' example, 9999999999999.99 is the largest accepted value.
                 .MinValue = -9999999999999.99D
@@ -219,13 +219,13 @@ Namespace OrderInfo
                 .Name = "ActualBilledAmount"
                 .ColumnName = "actual_billed_amount"
                 .Type = GetType(Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Inv. Billed"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -9999999999999.99D
                 .MaxValue = 9999999999999.99D
             End With
@@ -235,14 +235,14 @@ Namespace OrderInfo
                 .Name = "AddedBy"
                 .ColumnName = "addoper"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -252,14 +252,14 @@ Namespace OrderInfo
                 .Name = "AddedOn"
                 .ColumnName = "adddate"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The default is evaluated once, when InitializeSchema runs, and keeps only the
                 ' date part of the server time. For example, a server time of 14:30 gives that
                 ' same day at 00:00. Items created later still get the date from when the schema
@@ -272,7 +272,7 @@ Namespace OrderInfo
                 .Name = "BaseBalanceAmount"
                 .ColumnName = "base_balance_amount"
                 .Type = GetType(Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 ' This uses the same caption as ActualBalanceAmount, so the Name is what tells the
                 ' two columns apart.
                 .Caption = "Balance"
@@ -280,7 +280,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -9999999999999.99D
                 .MaxValue = 9999999999999.99D
             End With
@@ -290,13 +290,13 @@ Namespace OrderInfo
                 .Name = "BaseBilledAmount"
                 .ColumnName = "base_billed_amount"
                 .Type = GetType(Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Billed"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -9999999999999.99D
                 .MaxValue = 9999999999999.99D
             End With
@@ -306,13 +306,13 @@ Namespace OrderInfo
                 .Name = "Batch"
                 .ColumnName = "batch"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Batch"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "BATCH_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 10
             End With
@@ -322,13 +322,13 @@ Namespace OrderInfo
                 .Name = "ChangedBy"
                 .ColumnName = "modoper"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -338,13 +338,13 @@ Namespace OrderInfo
                 .Name = "ChangedOn"
                 .ColumnName = "moddate"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objChangedOn)
             Dim objCurrencyCode As New StringValuePropertyInfo()
@@ -352,14 +352,14 @@ Namespace OrderInfo
                 .Name = "CurrencyCode"
                 .ColumnName = "currency_code"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Currency"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objCurrencyCode)
             Dim objDueDate As New DateValuePropertyInfo()
@@ -367,13 +367,13 @@ Namespace OrderInfo
                 .Name = "DueDate"
                 .ColumnName = "due_date"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Due Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objDueDate)
             Dim objFulfillDate As New DateValuePropertyInfo()
@@ -381,13 +381,13 @@ Namespace OrderInfo
                 .Name = "FulfillDate"
                 .ColumnName = "fulfill_date"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Fulfill Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objFulfillDate)
             Dim objFulfillStatusCode As New StringValuePropertyInfo()
@@ -395,14 +395,14 @@ Namespace OrderInfo
                 .Name = "FulfillStatusCode"
                 .ColumnName = "fulfill_status_code"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Fulfill Status Code"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
             End With
@@ -412,13 +412,13 @@ Namespace OrderInfo
                 .Name = "InvoiceDate"
                 .ColumnName = "invoice_date"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Invoice Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objInvoiceDate)
             Dim objInvoiceNumber As New StringValuePropertyInfo()
@@ -426,13 +426,13 @@ Namespace OrderInfo
                 .Name = "InvoiceNumber"
                 .ColumnName = "invoice_no"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Invoice Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "INVOICE_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 10
             End With
@@ -442,14 +442,14 @@ Namespace OrderInfo
                 .Name = "LineStatusCode"
                 .ColumnName = "line_status_code"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Line Status Code"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
             End With
@@ -459,14 +459,14 @@ Namespace OrderInfo
                 .Name = "OrderLineNumber"
                 .ColumnName = "order_line_no"
                 .Type = GetType(Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Line"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The range -999 to 999 allows at most three integer digits.
                 .MinValue = -999D
                 .MaxValue = 999D
@@ -477,7 +477,7 @@ Namespace OrderInfo
                 .Name = "OrderNumber"
                 .ColumnName = "order_no"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsRequired = True
@@ -487,7 +487,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORDER_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 10
             End With
@@ -497,14 +497,14 @@ Namespace OrderInfo
                 .Name = "OrderQuantity"
                 .ColumnName = "order_qty"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Quantity"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "QUANTITY"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
                 ' The limits of 9999999999 (ten digits) are above Integer.MaxValue (2147483647),
                 ' which is why the type is Long.
@@ -517,7 +517,7 @@ Namespace OrderInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "OrganizationId"
                 .IsValueType = True
                 .IsRequired = True
@@ -528,7 +528,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -538,7 +538,7 @@ Namespace OrderInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "OrganizationId Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -547,7 +547,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG_UNIT_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
             End With
@@ -557,13 +557,13 @@ Namespace OrderInfo
                 .Name = "PackageProductId"
                 .ColumnName = "package_product_id"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Package Product Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The limits allow 12 digits, which is why this is Long and not Integer.
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
@@ -574,13 +574,13 @@ Namespace OrderInfo
                 .Name = "ProductDescription"
                 .ColumnName = "product_description"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -590,14 +590,14 @@ Namespace OrderInfo
                 .Name = "ShipLabelName"
                 .ColumnName = "ship_label_name"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Ship-to"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8000
             End With
@@ -607,14 +607,14 @@ Namespace OrderInfo
                 .Name = "ShipMasterCustomerId"
                 .ColumnName = "ship_master_customer_id"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Ship Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' The length limit comes from the "CUS" / "CUSTOMER_ID_LENGTH" application
                 ' parameter at the moment the schema is built. A later change to that parameter
@@ -629,14 +629,14 @@ Namespace OrderInfo
                 .Name = "ShipSubCustomerId"
                 .ColumnName = "ship_sub_customer_id"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Ship Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.[ReadOnly]
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The range -999 to 999 fits in Integer, unlike the Long ids above.
                 .MinValue = -999
                 .MaxValue = 999

@@ -96,13 +96,13 @@ Namespace OrderInfo
                 "AddressHistories=OrderInfo.OrderAddressHistories")
             ' The meeting's location and room are worked out by the line, not read from a column.
             For Each computed As String In {"MeetingFacilityLocation", "MeetingRoomDescription"}
-                s.Add(New StringValuePropertyInfo() With {.Name = computed, .Type = GetType(String), .PropertyType = PropertyTypeEnum.DataValue,
-                    .IsValueType = True, .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read})
+                s.Add(New StringValuePropertyInfo() With {.Name = computed, .Type = GetType(String), .PropertyType = PropertyTypeEnum.Value,
+                    .IsValueType = True, .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public})
             Next
             ' So are the line's balance, payments, refunds, deferred and written-off amounts.
             For Each computed As String In {"CurrentActualLineBalance", "ActualLinePaymentAmount", "ActualTotalRefundAmount", "DeferredAmount", "WriteOffAmount"}
-                s.Add(New DecimalValuePropertyInfo() With {.Name = computed, .Type = GetType(Decimal), .PropertyType = PropertyTypeEnum.DataValue,
-                    .IsValueType = True, .AccessModifier = TIMSS.Enumerations.AccessModifiers.Read})
+                s.Add(New DecimalValuePropertyInfo() With {.Name = computed, .Type = GetType(Decimal), .PropertyType = PropertyTypeEnum.Value,
+                    .IsValueType = True, .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public})
             Next
             Schemas.Add(s)
         End Sub

@@ -199,7 +199,7 @@ Namespace OrderInfo
             .Name = "Account"
             .ColumnName = "account"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Account"
             .IsValueType = True
             .IsRequired = True
@@ -209,7 +209,7 @@ Namespace OrderInfo
             .IsNumberGeneratedUpfront = False
             .Unicode = False
 			.TypeRef = "ACCOUNT_NO"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 32
 		End With
@@ -221,14 +221,14 @@ Namespace OrderInfo
             .Name = "Amount"
             .ColumnName = "amount"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Amount"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
 			.TypeRef = "AMOUNT"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 			.DefaultValue = 0
 			' This range allows 13 integer digits and 2 decimals, so 9999999999999.99 has 15
 			' significant digits.
@@ -243,7 +243,7 @@ Namespace OrderInfo
             .Name = "CompanyNumber"
             .ColumnName = "company_number"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Company Number"
             .IsValueType = True
             .IsRequired = True
@@ -251,7 +251,7 @@ Namespace OrderInfo
             .IsNumberGeneratedUpfront = False
             .Unicode = False
 			.TypeRef = "COMPANY_NUMBER"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 5
 		End With
@@ -263,14 +263,14 @@ Namespace OrderInfo
             .Name = "Description"
             .ColumnName = "description"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
 			.TypeRef = "MEDIUM_DESCRIPTION"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 50
 		End With
@@ -282,7 +282,7 @@ Namespace OrderInfo
             .Name = "OrderNumber"
             .ColumnName = "order_no"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Normal
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Order Number"
             .IsValueType = True
             .IsRequired = True
@@ -290,7 +290,7 @@ Namespace OrderInfo
             .IsNumberGeneratedUpfront = False
             .Unicode = False
 			.TypeRef = "ORDER_NO"
-			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 10
 		End With

@@ -272,14 +272,14 @@ Public Class OrderDomesticShipCountries
 					.Name="AddedBy"
 					.ColumnName="ADDOPER"
 					.Type=GetType(string)
-					.PropertyType=PropertyTypeEnum.Standard
+					.PropertyType=PropertyTypeEnum.Value
 					.Caption="Added by"
 					.IsValueType =True
 					.IsRequired = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "USER_ID"
-					.AccessModifier = AccessModifiers.AllowRead
+					.AccessModifier = AccessModifiers.Public
 					.MaxLength = 20
 				End With
 				newSchema.Add(AddedBy)
@@ -290,13 +290,13 @@ Public Class OrderDomesticShipCountries
 					.Name="AddedOn"
 					.ColumnName="ADDDATE"
 					.Type=GetType(DateTime)
-					.PropertyType=PropertyTypeEnum.Standard
+					.PropertyType=PropertyTypeEnum.Value
 					.Caption="Added on"
 					.IsValueType =True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = AccessModifiers.AllowRead
+					.AccessModifier = AccessModifiers.Public
 				End With
 				newSchema.Add(AddedOn)
 
@@ -306,13 +306,13 @@ Public Class OrderDomesticShipCountries
 					.Name="ChangedBy"
 					.ColumnName="MODOPER"
 					.Type=GetType(string)
-					.PropertyType=PropertyTypeEnum.Standard
+					.PropertyType=PropertyTypeEnum.Value
 					.Caption="Modified by"
 					.IsValueType =True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "USER_ID"
-					.AccessModifier = AccessModifiers.AllowRead
+					.AccessModifier = AccessModifiers.Public
 					.MaxLength = 20
 				End With
 				newSchema.Add(ChangedBy)
@@ -323,13 +323,13 @@ Public Class OrderDomesticShipCountries
 					.Name="ChangedOn"
 					.ColumnName="MODDATE"
 					.Type=GetType(DateTime)
-					.PropertyType=PropertyTypeEnum.Standard
+					.PropertyType=PropertyTypeEnum.Value
 					.Caption="Modified on"
 					.IsValueType =True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "datetime"
-					.AccessModifier = AccessModifiers.AllowRead
+					.AccessModifier = AccessModifiers.Public
 				End With
 				newSchema.Add(ChangedOn)
 
@@ -339,13 +339,13 @@ Public Class OrderDomesticShipCountries
 					.Name="ConcurrencyId"
 					.ColumnName="CONCURRENCY_ID"
 					.Type=GetType(long)
-					.PropertyType=PropertyTypeEnum.Standard
+					.PropertyType=PropertyTypeEnum.Value
 					.Caption="Concurrency ID"
 					.IsValueType =True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "CONCURRENCY_ID"
-					.AccessModifier = AccessModifiers.AllowRead
+					.AccessModifier = AccessModifiers.Public
 					' This allows 0 through 999999999999, the largest 12-digit value.
 					.MinValue = 0L
 					.MaxValue = 999999999999L
@@ -358,7 +358,7 @@ Public Class OrderDomesticShipCountries
 					.Name="CountryCode"
 					.ColumnName="COUNTRY_CODE"
 					.Type=GetType(string)
-					.PropertyType=PropertyTypeEnum.Standard
+					.PropertyType=PropertyTypeEnum.Value
 					.Caption="Country"
 					.IsValueType =True
 					.IsRequired = True
@@ -368,7 +368,7 @@ Public Class OrderDomesticShipCountries
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "COUNTRY_CODE"
-					.AccessModifier = AccessModifiers.AllowRead
+					.AccessModifier = AccessModifiers.Public
 					' Country codes are limited to 5 characters. Organization and unit IDs are
 					' limited to 8, and user IDs to 20.
 					.MaxLength = 5
@@ -381,7 +381,7 @@ Public Class OrderDomesticShipCountries
 					.Name="OrganizationId"
 					.ColumnName="ORG_ID"
 					.Type=GetType(string)
-					.PropertyType=PropertyTypeEnum.Standard
+					.PropertyType=PropertyTypeEnum.Value
 					.Caption="Organization"
 					.IsValueType =True
 					.IsRequired = True
@@ -391,7 +391,7 @@ Public Class OrderDomesticShipCountries
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "ORG"
-					.AccessModifier = AccessModifiers.AllowRead
+					.AccessModifier = AccessModifiers.Public
 					.MaxLength = 8
 				End With
 				newSchema.Add(OrganizationId)
@@ -402,7 +402,7 @@ Public Class OrderDomesticShipCountries
 					.Name="OrganizationUnitId"
 					.ColumnName="ORG_UNIT_ID"
 					.Type=GetType(string)
-					.PropertyType=PropertyTypeEnum.Standard
+					.PropertyType=PropertyTypeEnum.Value
 					.Caption="Org Unit"
 					.IsValueType =True
 					.IsRequired = True
@@ -412,7 +412,7 @@ Public Class OrderDomesticShipCountries
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef = "ORG"
-					.AccessModifier = AccessModifiers.AllowRead
+					.AccessModifier = AccessModifiers.Public
 					.MaxLength = 8
 				End With
 				newSchema.Add(OrganizationUnitId)

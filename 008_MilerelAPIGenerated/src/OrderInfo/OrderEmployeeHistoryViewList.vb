@@ -240,13 +240,13 @@ Public Class OrderEmployeeHistoryViewList
         ' ActualTotalAmount is a string of up to 8000 characters, so any comparison on it in .NET
         ' is textual, not numeric.
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Actual Total Amount"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
     End With
@@ -258,13 +258,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "AdvContractID"
         .ColumnName = "ADV_CONTRACT_ID"
         .Type = GetType(System.Int64)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Contract ID"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "NUMERIC_ID"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinValue = CType(0, Int64)
         ' The range 0 to 999,999,999,999 (twelve nines) lies well inside Int64. Negative contract
         ' IDs fall outside it.
@@ -278,13 +278,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "BalLessDefinitionReceipt"
         .ColumnName = "BAL_LESS_DEF_RCPT"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Balance Less Deferred Receipt"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
     End With
@@ -296,13 +296,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "BillLabelName"
         .ColumnName = "BILL_LABEL_NAME"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Bill Label Name"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
     End With
     objSchema.Add(objBillLabelName)
 
@@ -312,14 +312,14 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "BillMasterCustomerId"
         .ColumnName = "BILL_MASTER_CUSTOMER_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Bill-To ID"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CUSTOMER_ID"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         ' MaxLength comes from the cached CUS application parameter CUSTOMER_ID_LENGTH each time
         ' the schema is built. CInt throws if that value is not numeric, and the exception leaves
@@ -334,14 +334,14 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "BillSubCustomerId"
         .ColumnName = "BILL_SUB_CUSTOMER_ID"
         .Type = GetType(Integer)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Sub ID"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SUB_SEQUENCE"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         ' Bill-to sub IDs range from -999 to 999. The ship-to sub ID uses the same range, and the
         ' employer sub ID sets none.
         .MinValue = CType(-999, Integer)
@@ -355,12 +355,12 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "CustomerName"
         .ColumnName = "LABEL_NAME"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
     End With
     objSchema.Add(objCustomerName)
 
@@ -370,13 +370,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "CycleBeginDate"
         .ColumnName = "CYCLE_BEGIN_DATE"
         .Type = GetType(Date)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Cycle Begin Date"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
     End With
     objSchema.Add(objCycleBeginDate)
 
@@ -386,13 +386,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "EmployerMasterCustomerId"
         .ColumnName = "EMPLOYER_MASTER_CUSTOMER_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Employe rMaster Customer Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CUSTOMER_ID"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         ' This uses the same cached customer-ID length as the bill-to ID but sets no MinLength.
         ' All three customer-ID columns read the one parameter, so their limits stay equal.
         .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
@@ -405,13 +405,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "EmployerName"
         .ColumnName = "EMPLOYER_NAME"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Employer Name"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MaxLength = 50
     End With
     objSchema.Add(objEmployerName)
@@ -422,13 +422,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "EmployerSubCustomerId"
         .ColumnName = "EMPLOYER_SUB_CUSTOMER_ID"
         .Type = GetType(Integer)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Employer Sub Customer Id"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SUB_SEQUENCE"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
     End With
     objSchema.Add(objEmployerSubCustomerId)
 
@@ -438,13 +438,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "FulfillStatusCode"
         .ColumnName = "FULFILL_STATUS_CODE"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Fulfill Status"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
     End With
     objSchema.Add(objFulfillStatusCode)
 
@@ -455,13 +455,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "FulfillStatusDescription"
         .ColumnName = "FULFILL_STATUS_DESC"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Fulfill Status"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
     End With
@@ -473,14 +473,14 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "InvoiceDate"
         .ColumnName = "INVOICE_DATE"
         .Type = GetType(Date)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Invoice Date"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         ' InvoiceDate's TypeRef is date, while the order and cycle dates use datetime.
         .TypeRef = "date"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
     End With
     objSchema.Add(objInvoiceDate)
 
@@ -490,13 +490,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "InvoiceNumber"
         .ColumnName = "INVOICE_NO"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Invoice Number"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "INVOICE_NO"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         ' Invoice numbers and order numbers share a maximum length of 10.
         .MaxLength = 10
@@ -510,13 +510,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "IsDonationFlag"
         .ColumnName = "DONATION_FLAG"
         .Type = GetType(Boolean)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Is a Donation"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "YES_NO"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         ' YES_NO flag that defaults to False.
         .DefaultValue = CType(False, Boolean)
     End With
@@ -529,13 +529,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "IssuesArchivedFlag"
         .ColumnName = "ISSUES_ARCHIVED_FLAG"
         .Type = GetType(Boolean)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Issues Archived"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "YES_NO"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         ' YES_NO flag that defaults to False, like IsDonationFlag.
         .DefaultValue = CType(False, Boolean)
     End With
@@ -547,13 +547,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "LineStatusCode"
         .ColumnName = "LINE_STATUS_CODE"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Line Status"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
     End With
     objSchema.Add(objLineStatusCode)
 
@@ -564,13 +564,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "LineStatusDescription"
         .ColumnName = "LINE_STATUS_DESC"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Line Status"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
     End With
@@ -585,14 +585,14 @@ Public Class OrderEmployeeHistoryViewList
         ' OpenBalance is a string, and Fill passes it as a string. As strings, "10.00" and "10"
         ' are different values, and "10.00" sorts before "9.00".
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Open Balance"
         .IsValueType = True
         .KeyPosition = 3
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8000
     End With
@@ -604,14 +604,14 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "OrderDate"
         .ColumnName = "ORDER_DATE"
         .Type = GetType(Date)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Order Date"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
     End With
     objSchema.Add(objOrderDate)
 
@@ -621,7 +621,7 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "OrderLineNumber"
         .ColumnName = "ORDER_LINE_NO"
         .Type = GetType(Decimal)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Line"
         .IsValueType = True
         .IsRequired = True
@@ -629,7 +629,7 @@ Public Class OrderEmployeeHistoryViewList
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "numeric"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         ' Line numbers are Decimal from -999 to 999, the same type Fill takes for OrderLineNumber.
         .MinValue = CType(-999, Decimal)
         .MaxValue = CType(999, Decimal)
@@ -642,7 +642,7 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "OrderNumber"
         .ColumnName = "ORDER_NO"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Order Number"
         .IsValueType = True
         .IsRequired = true
@@ -652,7 +652,7 @@ Public Class OrderEmployeeHistoryViewList
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "ORDER_NO"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 10
     End With
@@ -665,14 +665,14 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "OrderQuantity"
         .ColumnName = "order_qty"
         .Type = GetType(Long)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Order Quantity"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "QUANTITY"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .DefaultValue = 0
         ' The range ±9,999,999,999 has ten digits and exceeds Integer's maximum of 2,147,483,647,
         ' which is why this quantity is a Long. The default is 0.
@@ -687,13 +687,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "OrderStatusCode"
         .ColumnName = "ORDER_STATUS_CODE"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Order Status"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
     End With
     objSchema.Add(objOrderStatusCode)
 
@@ -703,14 +703,14 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "OrganizationId"
         .ColumnName = "ORG_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Organization"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "ORG"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         ' Organization and org unit IDs are limited to 8 characters.
         .MaxLength = 8
@@ -723,14 +723,14 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "OrganizationUnitId"
         .ColumnName = "ORG_UNIT_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Org Unit"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "ORG"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 8
     End With
@@ -742,14 +742,14 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "ParentProduct"
         .ColumnName = "PARENT_PRODUCT"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Parent Product"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "PRODUCT_CODE"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
     End With
@@ -761,14 +761,14 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "ProductCode"
         .ColumnName = "PRODUCT_CODE"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Product Code"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "PRODUCT_CODE"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
     End With
@@ -780,13 +780,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "ProductId"
         .ColumnName = "PRODUCT_ID"
         .Type = GetType(System.Int64)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Product ID"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "NUMERIC_ID"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinValue = CType(0, Int64)
         .MaxValue = CType(999999999999, Int64)
     End With
@@ -798,13 +798,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "ProductTypeCode"
         .ColumnName = "PRODUCT_TYPE_CODE"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Product Type"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
     End With
     objSchema.Add(objProductTypeCode)
 
@@ -814,13 +814,13 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "ProductTypeDescription"
         .ColumnName = "PRODUCT_TYPE_DESC"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "ProductType"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "varchar"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
     End With
     objSchema.Add(objProductTypeDescription)
 
@@ -831,14 +831,14 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "RateCode"
         .ColumnName = "RATE_CODE"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "RateCode"
         .IsValueType = True
         .IsRequired = true
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MaxLength = 24
     End With
     objSchema.Add(objRateCode)
@@ -849,14 +849,14 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "RateStructure"
         .ColumnName = "RATE_STRUCTURE"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Rate Structure"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CODE_CODE"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 24
     End With
@@ -869,7 +869,7 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "RecordType"
         .ColumnName = "RECORD_TYPE"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Record Type"
         .IsValueType = True
         .IsRequired = True
@@ -880,7 +880,7 @@ Public Class OrderEmployeeHistoryViewList
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "char"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MaxLength = 1
     End With
     objSchema.Add(objRecordType)
@@ -891,14 +891,14 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "ShipMasterCustomerId"
         .ColumnName = "SHIP_MASTER_CUSTOMER_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Ship-To ID"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CUSTOMER_ID"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         ' The ship-to ID takes its length from the same cached parameter as the bill-to and
         ' employer IDs.
@@ -912,14 +912,14 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "ShipSubCustomerId"
         .ColumnName = "SHIP_SUB_CUSTOMER_ID"
         .Type = GetType(Integer)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Sub ID"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SUB_SEQUENCE"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinValue = CType(-999, Integer)
         .MaxValue = CType(999, Integer)
     End With
@@ -931,14 +931,14 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "ShortName"
         .ColumnName = "SHORT_NAME"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Product Name"
         .IsValueType = True
         .IsRequired = true
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "MEDIUM_DESCRIPTION"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 50
     End With
@@ -950,14 +950,14 @@ Public Class OrderEmployeeHistoryViewList
         .Name = "Subsystem"
         .ColumnName = "SUBSYSTEM"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.DatabaseColumn
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Subsystem"
         .IsValueType = True
         .IsRequired = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "SUBSYSTEM_CODE"
-        .AccessModifier = AccessModifiers.PublicScope
+        .AccessModifier = AccessModifiers.Public
         .MinLength = 0
         ' Subsystem codes are limited to 4 characters.
         .MaxLength = 4

@@ -223,7 +223,7 @@ Namespace OrderInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				.IsRequired = True
@@ -231,7 +231,7 @@ Namespace OrderInfo
 				.Unicode = False
 				.TypeRef = "USER_ID"
 				' Every property in this schema is ReadOnly_, the same as this one.
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			s.Add(pi)
@@ -241,13 +241,13 @@ Namespace OrderInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			s.Add(pi_AddedOn)
 
@@ -256,13 +256,13 @@ Namespace OrderInfo
 				.Name = "AdjustmentSquareUnits"
 				.ColumnName = "ADJUSTMENT_SQ_UNITS"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Adjustment Square Units"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "BOOTH_SQ_UNITS"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' 99999999.99 allows 8 digits before the decimal point and 2 after. The minimum of
 				' 0 means this value cannot be negative.
@@ -275,13 +275,13 @@ Namespace OrderInfo
 				.Name = "BoothNumber"
 				.ColumnName = "BOOTH_NO"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Booth Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "BOOTH_NUMBER"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 9
 			End With
 			s.Add(pi_BoothNumber)
@@ -291,13 +291,13 @@ Namespace OrderInfo
 				.Name = "BoothProductId"
 				.ColumnName = "BOOTH_PRODUCT_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Booth Product ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' 999999999999 has 12 digits. That is beyond Integer's 2,147,483,647, which is why
 				' this is a Long. The same range applies to every ID property here.
@@ -310,14 +310,14 @@ Namespace OrderInfo
 				.Name = "BoothTypeCode"
 				.ColumnName = "BOOTH_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Booth Type"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 24
 			End With
 			s.Add(pi_BoothTypeCode)
@@ -327,14 +327,14 @@ Namespace OrderInfo
 				.Name = "ChangeDate"
 				.ColumnName = "CHANGE_DATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Status Date"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = DateTime.Now
 			End With
 			s.Add(pi_ChangeDate)
@@ -344,14 +344,14 @@ Namespace OrderInfo
 				.Name = "ChangeTypeCode"
 				.ColumnName = "CHANGE_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Change Type"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' MinLength 0 sets no lower bound on length. Presence of a value is governed by
 				' IsRequired.
 				.MinLength = 0
@@ -364,14 +364,14 @@ Namespace OrderInfo
 				.Name = "Length"
 				.ColumnName = "LENGTH"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Length"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "numeric"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' 999.99 allows 3 digits before the decimal point and 2 after. Width, NewLength
 				' and NewWidth share this range.
@@ -384,14 +384,14 @@ Namespace OrderInfo
 				.Name = "Location"
 				.ColumnName = "LOCATION"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Location"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 24
 			End With
 			s.Add(pi_Location)
@@ -401,13 +401,13 @@ Namespace OrderInfo
 				.Name = "NewAdjustmentSquareUnits"
 				.ColumnName = "NEW_ADJUSTMENT_SQ_UNITS"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "New Adjusted Square Units"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "BOOTH_SQ_UNITS"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' Unlike AdjustmentSquareUnits and SquareUnits, this value may be negative, down
 				' to -99999999.99.
 				.MinValue = -99999999.99D
@@ -420,13 +420,13 @@ Namespace OrderInfo
 				.Name = "NewBoothNumber"
 				.ColumnName = "NEW_BOOTH_NO"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "New Booth Number"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "BOOTH_NUMBER"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' 6 characters, while BoothNumber allows 9 with the same TypeRef. A value longer
 				' than 6 does not fit here.
 				.MaxLength = 6
@@ -438,13 +438,13 @@ Namespace OrderInfo
 				.Name = "NewBoothProductId"
 				.ColumnName = "NEW_BOOTH_PRODUCT_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "New Booth Product ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 999999999999
 			End With
@@ -455,13 +455,13 @@ Namespace OrderInfo
 				.Name = "NewBoothTypeCode"
 				.ColumnName = "NEW_BOOTH_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "New Booth Type"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 24
 			End With
 			s.Add(pi_NewBoothTypeCode)
@@ -471,13 +471,13 @@ Namespace OrderInfo
 				.Name = "NewLength"
 				.ColumnName = "NEW_LENGTH"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "New Length"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COUNT_SMALL"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 999.99D
 			End With
@@ -488,13 +488,13 @@ Namespace OrderInfo
 				.Name = "NewLocation"
 				.ColumnName = "NEW_LOCATION"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "New Location"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 24
 			End With
 			s.Add(pi_NewLocation)
@@ -504,13 +504,13 @@ Namespace OrderInfo
 				.Name = "NewSquareUnits"
 				.ColumnName = "NEW_SQ_UNITS"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "New Square Units"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "BOOTH_SQ_UNITS"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' As with NewAdjustmentSquareUnits, negative values are allowed, while SquareUnits
 				' has a minimum of 0.
 				.MinValue = -99999999.99D
@@ -523,13 +523,13 @@ Namespace OrderInfo
 				.Name = "NewWidth"
 				.ColumnName = "NEW_WIDTH"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "New Width"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COUNT_SMALL"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 999.99D
 			End With
@@ -540,7 +540,7 @@ Namespace OrderInfo
 				.Name = "OrderExhibitionBoothHistoryId"
 				.ColumnName = "ORDER_XBT_BOOTH_HISTORY_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Booth History ID"
 				.IsAutoNumbered = True
 				.IsValueType = True
@@ -551,7 +551,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 999999999999
 			End With
@@ -562,14 +562,14 @@ Namespace OrderInfo
 				.Name = "OrderLineNumber"
 				.ColumnName = "ORDER_LINE_NO"
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Line"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "numeric"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The line number allows at most 3 digits, signed, so values run from -999 to 999.
 				.MinValue = -999
 				.MaxValue = 999
@@ -581,14 +581,14 @@ Namespace OrderInfo
 				.Name = "OrderNumber"
 				.ColumnName = "ORDER_NO"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Number"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORDER_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 10
 			End With
 			s.Add(pi_OrderNumber)
@@ -598,13 +598,13 @@ Namespace OrderInfo
 				.Name = "SquareUnits"
 				.ColumnName = "SQ_UNITS"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Square Units"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "BOOTH_SQ_UNITS"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 99999999.99D
 			End With
@@ -615,14 +615,14 @@ Namespace OrderInfo
 				.Name = "Width"
 				.ColumnName = "WIDTH"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Plain
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Width"
 				.IsValueType = True
 				.IsAvailableforAdvancedSearch = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "numeric"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly_
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 999.99D
 			End With

@@ -203,7 +203,7 @@ Namespace OrderInfo
                     .Name = "AddedBy"
                     .ColumnName = "ADDOPER"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Added by"
                     .IsValueType = True
                     ' Required, while ChangedBy below is not, so a new row must carry its creator
@@ -214,7 +214,7 @@ Namespace OrderInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "USER_ID"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Population
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MaxLength = 20
                End With
                schema.Add(propStrAdded)
@@ -225,13 +225,13 @@ Namespace OrderInfo
                     .Name = "AddedOn"
                     .ColumnName = "ADDDATE"
                     .Type = GetType(DateTime)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Added on"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "datetime"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Population
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                End With
                schema.Add(propDtAdded)
 
@@ -241,13 +241,13 @@ Namespace OrderInfo
                     .Name = "ChangedBy"
                     .ColumnName = "MODOPER"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Modified by"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "USER_ID"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Population
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     ' MinLength 0 allows an empty modifier value; the upper limit of 20 matches
                     ' AddedBy.
                     .MinLength = 0
@@ -261,13 +261,13 @@ Namespace OrderInfo
                     .Name = "ChangedOn"
                     .ColumnName = "MODDATE"
                     .Type = GetType(DateTime)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Modified on"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "datetime"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Population
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                End With
                schema.Add(propDtChanged)
 
@@ -277,14 +277,14 @@ Namespace OrderInfo
                     .Name = "ConcurrencyId"
                     .ColumnName = "CONCURRENCY_ID"
                     .Type = GetType(Long)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Concurrency ID"
                     .IsValueType = True
                     .IsRequired = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "CONCURRENCY_ID"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Population
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     ' New items start at 0; the range allows 12 digits either side of zero, from
                     ' -999999999999 to 999999999999.
                     .DefaultValue = 0
@@ -299,13 +299,13 @@ Namespace OrderInfo
                     .Name = "CustomerProductId"
                     .ColumnName = "CUS_PRODUCT_ID"
                     .Type = GetType(Long)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Cus Product ID"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "NUMERIC_ID"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Population
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     ' Only non-negative ids up to 12 digits are accepted; no IsRequired is set, so
                     ' the value may be left out.
                     .MinValue = 0
@@ -319,13 +319,13 @@ Namespace OrderInfo
                     .Name = "DirectoryDescription"
                     .ColumnName = "DIRECTORY_DESCRIPTION"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Directory Description"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "COMMENTS_LONG"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Population
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     ' Long text is capped at 2000 characters; longer values exceed the declared
                     ' limit.
                     .MaxLength = 2000
@@ -340,7 +340,7 @@ Namespace OrderInfo
                     .Name = "OrderExhibitionBoothProductId"
                     .ColumnName = "ORDER_XBT_BOOTH_PRODUCT_ID"
                     .Type = GetType(Long)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Booth Product ID"
                     .IsAutoNumbered = True
                     .IsValueType = True
@@ -349,7 +349,7 @@ Namespace OrderInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "NUMERIC_ID"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Population
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MinValue = 0
                     .MaxValue = 999999999999
                End With
@@ -361,14 +361,14 @@ Namespace OrderInfo
                     .Name = "OrderLineNumber"
                     .ColumnName = "ORDER_LINE_NO"
                     .Type = GetType(Integer)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Line"
                     .IsValueType = True
                     .IsRequired = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "numeric"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Population
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     ' The line number may be negative; the valid range is -999 to 999, three
                     ' digits either way.
                     .MinValue = -999
@@ -382,14 +382,14 @@ Namespace OrderInfo
                     .Name = "OrderNumber"
                     .ColumnName = "ORDER_NO"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Order Number"
                     .IsValueType = True
                     .IsRequired = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "ORDER_NO"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Population
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     ' Order numbers are limited to 10 characters, and each entry must have one
                     ' together with a line number.
                     .MaxLength = 10
@@ -402,13 +402,13 @@ Namespace OrderInfo
                     .Name = "ProductBrandName"
                     .ColumnName = "PRODUCT_BRAND_NAME"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Brand Name"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "varchar"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Population
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MaxLength = 200
                End With
                schema.Add(propStrBrandName)
@@ -419,7 +419,7 @@ Namespace OrderInfo
                     .Name = "ProductCategoryCode"
                     .ColumnName = "PRODUCT_CATEGORY_CODE"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Product Category"
                     .IsValueType = True
                     ' The category code is required but the subcode is not; both allow 24
@@ -428,7 +428,7 @@ Namespace OrderInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "CODE_CODE"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Population
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MaxLength = 24
                End With
                schema.Add(propStrProductCategoryCode)
@@ -439,13 +439,13 @@ Namespace OrderInfo
                     .Name = "ProductCategorySubcode"
                     .ColumnName = "PRODUCT_CATEGORY_SUBCODE"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueType
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Sub-Category"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "CODE_CODE"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Population
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MaxLength = 24
                End With
                schema.Add(propStrProductCategorySubcode)

@@ -179,7 +179,7 @@ Namespace OrderInfo
             End If
 
             ' The source is a database view, and every property below is marked
-            ' AccessModifiers.Read.
+            ' AccessModifiers.Public.
             schOrderFreeShippingInfoView.TableName = "ORD_FREE_SHIPPING_INFO_VW"
             schOrderFreeShippingInfoView.UsePrimarySearchGroup = True
             schOrderFreeShippingInfoView.DatabaseObjectType = DatabaseObjectTypeEnum.View
@@ -192,13 +192,13 @@ Namespace OrderInfo
                 .Name = "CurrencyCode"
                 .ColumnName = "CURRENCY_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Currency"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CURRENCY"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 6
 
@@ -214,13 +214,13 @@ Namespace OrderInfo
                 .Name = "CurrencyPrecision"
                 .ColumnName = "CURRENCY_PRECISION"
                 .Type = GetType(Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Precision"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 .MaxValue = 2
@@ -236,13 +236,13 @@ Namespace OrderInfo
                 .Name = "CurrencySymbol"
                 .ColumnName = "CURRENCY_SYMBOL"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Currency Symbol"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 0
 
             End With
@@ -256,13 +256,13 @@ Namespace OrderInfo
                 .Name = "FreeShippingDomesticOnlyFlag"
                 .ColumnName = "FREE_SHIPPING_DOMESTIC_ONLY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Free Shipping Domestic Only"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
 
             End With
             schOrderFreeShippingInfoView.Add(bizPropertyInfo3)
@@ -275,13 +275,13 @@ Namespace OrderInfo
                 .Name = "FreeShippingDomesticShipViaDescription"
                 .ColumnName = "FREE_SHIPPING_DOMESTIC_SHIP_VIA_DESCR"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Free-Shipping Domestic Ship-Via Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 50
 
@@ -298,13 +298,13 @@ Namespace OrderInfo
                 .Name = "FreeShippingInternationalShipViaDescription"
                 .ColumnName = "FREE_SHIPPING_FOREIGN_SHIP_VIA_DESCR"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Free-Shipping International Ship-Via Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 50
 
@@ -319,13 +319,13 @@ Namespace OrderInfo
                 .Name = "FreeShippingOnlineOnlyFlag"
                 .ColumnName = "FREE_SHIPPING_ONLINE_ONLY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Free Shipping Online Only"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
 
             End With
             schOrderFreeShippingInfoView.Add(bizPropertyInfo6)
@@ -338,13 +338,13 @@ Namespace OrderInfo
                 .Name = "FreeShippingTextId"
                 .ColumnName = "FREE_SHIPPING_TEXT_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Free Shipping Text Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
 
             End With
             schOrderFreeShippingInfoView.Add(bizPropertyInfo7)
@@ -357,13 +357,13 @@ Namespace OrderInfo
                 .Name = "MobileLine1Text"
                 .ColumnName = "MOBILE_LINE_1_TEXT"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Mobile Line 1 Text"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 500
 
@@ -378,13 +378,13 @@ Namespace OrderInfo
                 .Name = "MobileLine2Text"
                 .ColumnName = "MOBILE_LINE_2_TEXT"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Mobile Line 2 Text"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 500
 
@@ -399,13 +399,13 @@ Namespace OrderInfo
                 .Name = "MobileShippingDetailUrl"
                 .ColumnName = "MOBILE_SHIPPING_DETAIL_URL"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Mobile Shipping Detail Url"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 500
 
@@ -420,7 +420,7 @@ Namespace OrderInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 ' OrganizationId is the first key part and OrganizationUnitId the second. These
@@ -430,7 +430,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
 
@@ -445,14 +445,14 @@ Namespace OrderInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .KeyPosition = 2
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
 
@@ -469,13 +469,13 @@ Namespace OrderInfo
                 .Name = "UseFreeShippingFlag"
                 .ColumnName = "USE_FREE_SHIPPING_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Use Free Shipping"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
 
             End With
             schOrderFreeShippingInfoView.Add(bizPropertyInfo13)
@@ -488,13 +488,13 @@ Namespace OrderInfo
                 .Name = "WebLine1Text"
                 .ColumnName = "WEB_LINE_1_TEXT"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Web Line 1 Text"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 500
 
@@ -509,13 +509,13 @@ Namespace OrderInfo
                 .Name = "WebLine2Text"
                 .ColumnName = "WEB_LINE_2_TEXT"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Web Line 2 Text"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 500
 
@@ -530,13 +530,13 @@ Namespace OrderInfo
                 .Name = "WebShippingDetailUrl"
                 .ColumnName = "WEB_SHIPPING_DETAIL_URL"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Web Shipping Detail Url"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 500
 

@@ -288,7 +288,7 @@ Namespace OrderInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -305,7 +305,7 @@ Namespace OrderInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 ' AddedBy and AddedOn are required; ChangedBy and ChangedOn are not, though
@@ -327,7 +327,7 @@ Namespace OrderInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
@@ -345,7 +345,7 @@ Namespace OrderInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -364,7 +364,7 @@ Namespace OrderInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -381,7 +381,7 @@ Namespace OrderInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -401,7 +401,7 @@ Namespace OrderInfo
                 .Name = "FreeShippingTextId"
                 .ColumnName = "FREE_SHIPPING_TEXT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Free Shipping Text Id"
                 .IsAutoNumbered = true
                 .IsValueType = True
@@ -426,7 +426,7 @@ Namespace OrderInfo
                 .Name = "MobileLine1Text"
                 .ColumnName = "MOBILE_LINE_1_TEXT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Mobile Line 1 Text"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -447,7 +447,7 @@ Namespace OrderInfo
                 .Name = "MobileLine2Text"
                 .ColumnName = "MOBILE_LINE_2_TEXT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Mobile Line 2 Text"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -466,7 +466,7 @@ Namespace OrderInfo
                 .Name = "MobileShippingDetailUrl"
                 .ColumnName = "MOBILE_SHIPPING_DETAIL_URL"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Mobile Shipping Detail URL"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -485,7 +485,7 @@ Namespace OrderInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -509,7 +509,7 @@ Namespace OrderInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -533,7 +533,7 @@ Namespace OrderInfo
                 .Name = "WebDisplayBeginDate"
                 .ColumnName = "WEB_DISPLAY_BEGIN_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Web Display Begin Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -554,7 +554,7 @@ Namespace OrderInfo
                 .Name = "WebDisplayEndDate"
                 .ColumnName = "WEB_DISPLAY_END_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Web Display End Date"
                 .IsValueType = True
                 ' Unlike WebDisplayBeginDate, the end date is neither required nor given a
@@ -573,7 +573,7 @@ Namespace OrderInfo
                 .Name = "WebLine1Text"
                 .ColumnName = "WEB_LINE_1_TEXT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Web Line 1 Text"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -592,7 +592,7 @@ Namespace OrderInfo
                 .Name = "WebLine2Text"
                 .ColumnName = "WEB_LINE_2_TEXT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Web Line 2 Text"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -611,7 +611,7 @@ Namespace OrderInfo
                 .Name = "WebShippingDetailUrl"
                 .ColumnName = "WEB_SHIPPING_DETAIL_URL"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Web Shipping Detail URL"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False

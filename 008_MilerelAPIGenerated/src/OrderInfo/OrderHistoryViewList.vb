@@ -187,13 +187,13 @@ Public Class OrderHistoryViewList
             .Name = "ActualTotalAmount"
             .ColumnName = "ACTUAL_TOTAL_AMOUNT"
             .Type = GetType(Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Actual Total Amount"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "AMOUNT"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
         End With
         objSchema.Add(objActualTotalAmount)
         Dim objAdvContractID As New LongValuePropertyInfo
@@ -201,13 +201,13 @@ Public Class OrderHistoryViewList
             .Name = "AdvContractID"
             .ColumnName = "ADV_CONTRACT_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Contract ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinValue = 0
             ' The 12-digit limit of 999,999,999,999 is far above Integer.MaxValue (2,147,483,647),
             ' which is why the type is Long.
@@ -219,13 +219,13 @@ Public Class OrderHistoryViewList
             .Name = "BalLessDefinitionReceipt"
             .ColumnName = "BAL_LESS_DEF_RCPT"
             .Type = GetType(Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Balance Less Deferred Receipt"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "AMOUNT"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
         End With
         objSchema.Add(objBalLessDefinitionReceipt)
         Dim objBillLabelName As New StringValuePropertyInfo
@@ -233,13 +233,13 @@ Public Class OrderHistoryViewList
             .Name = "BillLabelName"
             .ColumnName = "BILL_LABEL_NAME"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Bill Label Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
         End With
         objSchema.Add(objBillLabelName)
         Dim objBillMasterCustomerId As New StringValuePropertyInfo
@@ -247,14 +247,14 @@ Public Class OrderHistoryViewList
             .Name = "BillMasterCustomerId"
             .ColumnName = "BILL_MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Bill-To ID"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinLength = 0
             ' The maximum length is read from the cached application parameter CUS /
             ' CUSTOMER_ID_LENGTH each time the schema is built, with a new BusinessContext. CInt
@@ -268,14 +268,14 @@ Public Class OrderHistoryViewList
             .Name = "BillSubCustomerId"
             .ColumnName = "BILL_SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Sub ID"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             ' Sub IDs are limited to -999 through 999 here and for ShipSubCustomerId.
             .MinValue = -999
             .MaxValue = 999
@@ -288,12 +288,12 @@ Public Class OrderHistoryViewList
             ' also the only property here without a Caption.
             .ColumnName = "LABEL_NAME"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
         End With
         objSchema.Add(objCustomerName)
         Dim objCycleBeginDate As New DateValuePropertyInfo 'You can modify these to fit your needs
@@ -301,13 +301,13 @@ Public Class OrderHistoryViewList
             .Name = "CycleBeginDate"
             .ColumnName = "CYCLE_BEGIN_DATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Cycle Begin Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
         End With
         objSchema.Add(objCycleBeginDate)
         Dim objEmployerName As New StringValuePropertyInfo
@@ -315,13 +315,13 @@ Public Class OrderHistoryViewList
             .Name = "EmployerName"
             .ColumnName = "EMPLOYER_NAME"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Employer Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MaxLength = 50
         End With
         objSchema.Add(objEmployerName)
@@ -330,13 +330,13 @@ Public Class OrderHistoryViewList
             .Name = "FulfillStatusCode"
             .ColumnName = "FULFILL_STATUS_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Fulfill Status"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
         End With
         objSchema.Add(objFulfillStatusCode)
         Dim objFulfillStatusDescription As New StringValuePropertyInfo
@@ -344,13 +344,13 @@ Public Class OrderHistoryViewList
             .Name = "FulfillStatusDescription"
             .ColumnName = "FULFILL_STATUS_DESC"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Fulfill Status"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinLength = 0
             ' 8000 is the length limit for both status description columns.
             .MaxLength = 8000
@@ -361,13 +361,13 @@ Public Class OrderHistoryViewList
             .Name = "InvoiceDate"
             .ColumnName = "INVOICE_DATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Invoice Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "date"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
         End With
         objSchema.Add(objInvoiceDate)
         Dim objInvoiceNumber As New StringValuePropertyInfo
@@ -375,13 +375,13 @@ Public Class OrderHistoryViewList
             .Name = "InvoiceNumber"
             .ColumnName = "INVOICE_NO"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Invoice Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "INVOICE_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinLength = 0
             .MaxLength = 10
         End With
@@ -391,13 +391,13 @@ Public Class OrderHistoryViewList
             .Name = "IsDonationFlag"
             .ColumnName = "DONATION_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Is a Donation"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             ' The YES_NO flag defaults to False; IssuesArchivedFlag does the same.
             .DefaultValue = False
         End With
@@ -407,13 +407,13 @@ Public Class OrderHistoryViewList
             .Name = "IssuesArchivedFlag"
             .ColumnName = "ISSUES_ARCHIVED_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Issues Archived"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .DefaultValue = False
         End With
         objSchema.Add(objIssuesArchivedFlag)
@@ -422,13 +422,13 @@ Public Class OrderHistoryViewList
             .Name = "LineBalance"
             .ColumnName = "LINE_BALANCE"
             .Type = GetType(Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Line Balance"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "AMOUNT"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
         End With
         objSchema.Add(objLineBalance)
         Dim objLineStatusCode As New StringValuePropertyInfo
@@ -436,13 +436,13 @@ Public Class OrderHistoryViewList
             .Name = "LineStatusCode"
             .ColumnName = "LINE_STATUS_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Line Status"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
         End With
         objSchema.Add(objLineStatusCode)
         Dim objLineStatusDescription As New StringValuePropertyInfo
@@ -450,13 +450,13 @@ Public Class OrderHistoryViewList
             .Name = "LineStatusDescription"
             .ColumnName = "LINE_STATUS_DESC"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Line Status"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -466,14 +466,14 @@ Public Class OrderHistoryViewList
             .Name = "OpenBalance"
             .ColumnName = "OPEN_BALANCE"
             .Type = GetType(Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "OpenBalance"
             .IsValueType = True
             .KeyPosition = 3
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "AMOUNT"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
         End With
         objSchema.Add(objOpenBalance)
         Dim objOrderDate As New DateValuePropertyInfo 'You can modify these to fit your needs
@@ -481,14 +481,14 @@ Public Class OrderHistoryViewList
             .Name = "OrderDate"
             .ColumnName = "ORDER_DATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Order Date"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
         End With
         objSchema.Add(objOrderDate)
         Dim objOrderLineNumber As New DecimalValuePropertyInfo 'You can modify these to fit your needs
@@ -496,7 +496,7 @@ Public Class OrderHistoryViewList
             .Name = "OrderLineNumber"
             .ColumnName = "ORDER_LINE_NO"
             .Type = GetType(Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Line"
             .IsValueType = True
             .IsRequired = True
@@ -504,7 +504,7 @@ Public Class OrderHistoryViewList
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             ' The line number is a Decimal but limited to -999 through 999, the same range as the
             ' sub customer IDs.
             .MinValue = -999
@@ -516,7 +516,7 @@ Public Class OrderHistoryViewList
             .Name = "OrderNumber"
             .ColumnName = "ORDER_NO"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Order Number"
             .IsValueType = True
             .IsRequired = True
@@ -526,7 +526,7 @@ Public Class OrderHistoryViewList
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "ORDER_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinLength = 0
             .MaxLength = 10
         End With
@@ -536,14 +536,14 @@ Public Class OrderHistoryViewList
             .Name = "OrderQuantity"
             .ColumnName = "order_qty"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Order Quantity"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "QUANTITY"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .DefaultValue = 0
             ' The limit of plus or minus 9,999,999,999 has 10 digits and exceeds the Integer
             ' range, so Long is needed here as well.
@@ -556,13 +556,13 @@ Public Class OrderHistoryViewList
             .Name = "OrderStatusCode"
             .ColumnName = "ORDER_STATUS_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Order Status"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
         End With
         objSchema.Add(objOrderStatusCode)
         Dim objOrganizationId As New StringValuePropertyInfo
@@ -570,14 +570,14 @@ Public Class OrderHistoryViewList
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinLength = 0
             .MaxLength = 8
         End With
@@ -587,14 +587,14 @@ Public Class OrderHistoryViewList
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Org Unit"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinLength = 0
             .MaxLength = 8
         End With
@@ -604,14 +604,14 @@ Public Class OrderHistoryViewList
             .Name = "ParentProduct"
             .ColumnName = "PARENT_PRODUCT"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Parent Product"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "PRODUCT_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -621,14 +621,14 @@ Public Class OrderHistoryViewList
             .Name = "ProductCode"
             .ColumnName = "PRODUCT_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Product Code"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "PRODUCT_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -638,13 +638,13 @@ Public Class OrderHistoryViewList
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Product ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinValue = 0
             .MaxValue = 999999999999
         End With
@@ -654,13 +654,13 @@ Public Class OrderHistoryViewList
             .Name = "ProductTypeCode"
             .ColumnName = "PRODUCT_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Product Type"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
         End With
         objSchema.Add(objProductTypeCode)
         Dim objProductTypeDescription As New StringValuePropertyInfo
@@ -668,13 +668,13 @@ Public Class OrderHistoryViewList
             .Name = "ProductTypeDescription"
             .ColumnName = "PRODUCT_TYPE_DESC"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "ProductType"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
         End With
         objSchema.Add(objProductTypeDescription)
         Dim objRateCode As New StringValuePropertyInfo 'You can modify these to fit your needs
@@ -682,14 +682,14 @@ Public Class OrderHistoryViewList
             .Name = "RateCode"
             .ColumnName = "RATE_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "RateCode"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             ' Unlike RateStructure, this sets no MinLength.
             .MaxLength = 24
         End With
@@ -699,14 +699,14 @@ Public Class OrderHistoryViewList
             .Name = "RateStructure"
             .ColumnName = "RATE_STRUCTURE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Rate Structure"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -716,7 +716,7 @@ Public Class OrderHistoryViewList
             .Name = "RecordType"
             .ColumnName = "RECORD_TYPE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "RecordType"
             .IsValueType = True
             .IsRequired = True
@@ -727,7 +727,7 @@ Public Class OrderHistoryViewList
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "char"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             ' RecordType is a single character, so any longer value exceeds MaxLength.
             .MaxLength = 1
         End With
@@ -737,14 +737,14 @@ Public Class OrderHistoryViewList
             .Name = "ShipMasterCustomerId"
             .ColumnName = "SHIP_MASTER_CUSTOMER_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Ship-To ID"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinLength = 0
             ' Same parameter as BillMasterCustomerId; keep the two in step.
             .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
@@ -755,14 +755,14 @@ Public Class OrderHistoryViewList
             .Name = "ShipSubCustomerId"
             .ColumnName = "SHIP_SUB_CUSTOMER_ID"
             .Type = GetType(Integer)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Sub ID"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinValue = -999
             .MaxValue = 999
         End With
@@ -772,14 +772,14 @@ Public Class OrderHistoryViewList
             .Name = "ShortName"
             .ColumnName = "SHORT_NAME"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Product Name"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinLength = 0
             .MaxLength = 50
         End With
@@ -789,14 +789,14 @@ Public Class OrderHistoryViewList
             .Name = "Subsystem"
             .ColumnName = "SUBSYSTEM"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Subsystem"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "SUBSYSTEM_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinLength = 0
             .MaxLength = 4
         End With
@@ -806,13 +806,13 @@ Public Class OrderHistoryViewList
             .Name = "ProductName"
             .ColumnName = "PRODUCT_NAME"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Product Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
             .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.RD 'RD = Public Get; Private Set
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public 'RD = Public Get; Private Set
             .MinLength = 0
             .MaxLength = 500
         End With

@@ -187,13 +187,13 @@ Namespace OrderInfo
           .Name = "ActualTotalAmount"
           .ColumnName = "ACTUAL_TOTAL_AMOUNT"
           .Type = GetType(Decimal)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Actual Total Amount"
           .IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "AMOUNT"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(pi0)
 
@@ -204,13 +204,13 @@ Namespace OrderInfo
           .Name = "AdvertisingContractId"
           .ColumnName = "ADV_CONTRACT_ID"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Advertising Contract Id"
           .IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "NUMERIC_ID"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 9
         End With
@@ -221,13 +221,13 @@ Namespace OrderInfo
           .Name = "BalLessDefinitionReceipt"
           .ColumnName = "BAL_LESS_DEF_RCPT"
           .Type = GetType(Decimal)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Bal Less Definition Receipt"
           .IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "AMOUNT"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(pi2)
 
@@ -236,13 +236,13 @@ Namespace OrderInfo
           .Name = "BillLabelName"
           .ColumnName = "BILL_LABEL_NAME"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Bill Label Name"
           .IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "varchar"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -253,14 +253,14 @@ Namespace OrderInfo
           .Name = "BillMasterCustomerId"
           .ColumnName = "BILL_MASTER_CUSTOMER_ID"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Bill Master Customer Id"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "CUSTOMER_ID"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' The maximum length is not fixed. It is read from the cached CUS / CUSTOMER_ID_LENGTH
             ' application parameter each time the schema is built, and CType throws if that value
@@ -275,7 +275,7 @@ Namespace OrderInfo
           .Name = "BillSubCustomerId"
           .ColumnName = "BILL_SUB_CUSTOMER_ID"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Bill Sub Customer Id"
           .IsValueType = True
           .IsRequired = True
@@ -283,7 +283,7 @@ Namespace OrderInfo
           .Unicode = False
           ' Sub-customer ids are strings of at most 5 characters.
           .TypeRef = "SUB_SEQUENCE"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 5
         End With
@@ -294,13 +294,13 @@ Namespace OrderInfo
           .Name = "CustomerHouseHoldId"
           .ColumnName = "CUS_HOUSEHOLD_ID"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Customer House Hold Id"
           .IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "CUSTOMER_ID"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MaxLength = CType(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(new BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
         End With
         schema.Add(pi6)
@@ -310,13 +310,13 @@ Namespace OrderInfo
           .Name = "CycleBeginDate"
           .ColumnName = "CYCLE_BEGIN_DATE"
           .Type = GetType(DateTime)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Cycle Begin Date"
           .IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "datetime"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(pi7)
 
@@ -325,14 +325,14 @@ Namespace OrderInfo
           .Name = "DonationFlag"
           .ColumnName = "DONATION_FLAG"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Donation"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "YES_NO"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
           ' YES_NO flags are one character long and default to "N" when no value is supplied.
           .DefaultValue = "N"
             .MinLength = 0
@@ -345,7 +345,7 @@ Namespace OrderInfo
           .Name = "FulfillStatusCode"
           .ColumnName = "FULFILL_STATUS_CODE"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Fulfill Status"
           .IsValueType = True
           .IsRequired = True
@@ -354,7 +354,7 @@ Namespace OrderInfo
           ' Code columns share the CODE_CODE reference and a limit of 24 characters; their paired
           ' description columns are varchar up to 8000.
           .TypeRef = "CODE_CODE"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -365,13 +365,13 @@ Namespace OrderInfo
           .Name = "FulfillStatusDescription"
           .ColumnName = "FULFILL_STATUS_DESC"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Fulfill Status Description"
           .IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "varchar"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -382,13 +382,13 @@ Namespace OrderInfo
           .Name = "InvoiceDate"
           .ColumnName = "INVOICE_DATE"
           .Type = GetType(DateTime)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Invoice Date"
           .IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "datetime"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(pi11)
 
@@ -397,13 +397,13 @@ Namespace OrderInfo
           .Name = "InvoiceNumber"
           .ColumnName = "INVOICE_NO"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Invoice Number"
           .IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "INVOICE_NO"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 10
         End With
@@ -414,14 +414,14 @@ Namespace OrderInfo
           .Name = "IssuesArchivedFlag"
           .ColumnName = "ISSUES_ARCHIVED_FLAG"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Issues Archived"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "YES_NO"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
           ' Same one-character YES_NO rule as DonationFlag, with a default of "N".
           .DefaultValue = "N"
             .MinLength = 0
@@ -434,14 +434,14 @@ Namespace OrderInfo
           .Name = "LabelName"
           .ColumnName = "LAST_FIRST_NAME"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Label Name"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "varchar"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' Although the property is named LabelName, it maps to the LAST_FIRST_NAME column and
             ' is limited to 80 characters.
@@ -454,14 +454,14 @@ Namespace OrderInfo
           .Name = "LineStatusCode"
           .ColumnName = "LINE_STATUS_CODE"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Line Status"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "CODE_CODE"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -472,13 +472,13 @@ Namespace OrderInfo
           .Name = "LineStatusDescription"
           .ColumnName = "LINE_STATUS_DESC"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Line Status Description"
           .IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "varchar"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -489,13 +489,13 @@ Namespace OrderInfo
           .Name = "OpenBalance"
           .ColumnName = "OPEN_BALANCE"
           .Type = GetType(Decimal)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Open Balance"
           .IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "AMOUNT"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(pi17)
 
@@ -504,14 +504,14 @@ Namespace OrderInfo
           .Name = "OrderDate"
           .ColumnName = "ORDER_DATE"
           .Type = GetType(DateTime)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Order Date"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "datetime"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(pi18)
 
@@ -520,14 +520,14 @@ Namespace OrderInfo
           .Name = "OrderLineNumber"
           .ColumnName = "ORDER_LINE_NO"
           .Type = GetType(Decimal)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Order Line Number"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "numeric"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             ' The line number is a Decimal limited to -999 through 999.
             .MinValue = -999
             .MaxValue = 999
@@ -539,14 +539,14 @@ Namespace OrderInfo
           .Name = "OrderNumber"
           .ColumnName = "ORDER_NO"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Order Number"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "ORDER_NO"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 10
         End With
@@ -559,14 +559,14 @@ Namespace OrderInfo
           .Name = "OrderQuantity"
           .ColumnName = "ORDER_QTY"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Order Quantity"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "QUANTITY"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
           .DefaultValue = "0"
             .MinLength = 0
             .MaxLength = 9
@@ -578,14 +578,14 @@ Namespace OrderInfo
           .Name = "OrderStatusCode"
           .ColumnName = "ORDER_STATUS_CODE"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Order Status"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "CODE_CODE"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -596,14 +596,14 @@ Namespace OrderInfo
           .Name = "OrganizationId"
           .ColumnName = "ORG_ID"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Organization Id"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "ORG"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' Organization and organization unit ids share the ORG reference and a limit of 8
             ' characters.
@@ -616,14 +616,14 @@ Namespace OrderInfo
           .Name = "OrganizationUnitId"
           .ColumnName = "ORG_UNIT_ID"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Organization Unit Id"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "ORG"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
         End With
@@ -634,14 +634,14 @@ Namespace OrderInfo
           .Name = "ParentProduct"
           .ColumnName = "PARENT_PRODUCT"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Parent Product"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "PRODUCT_CODE"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -652,14 +652,14 @@ Namespace OrderInfo
           .Name = "ProductCode"
           .ColumnName = "PRODUCT_CODE"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Product"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "PRODUCT_CODE"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -670,14 +670,14 @@ Namespace OrderInfo
           .Name = "ProductId"
           .ColumnName = "PRODUCT_ID"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Product Id"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "NUMERIC_ID"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 9
         End With
@@ -688,14 +688,14 @@ Namespace OrderInfo
           .Name = "ProductTypeCode"
           .ColumnName = "PRODUCT_TYPE_CODE"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Product Type"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "CODE_CODE"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -706,13 +706,13 @@ Namespace OrderInfo
           .Name = "ProductTypeDescription"
           .ColumnName = "PRODUCT_TYPE_DESC"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Product Type Description"
           .IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "varchar"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -723,13 +723,13 @@ Namespace OrderInfo
           .Name = "RateCode"
           .ColumnName = "RATE_CODE"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Rate"
           .IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "CODE_CODE"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -740,13 +740,13 @@ Namespace OrderInfo
           .Name = "RateStructure"
           .ColumnName = "RATE_STRUCTURE"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Rate Structure"
           .IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "CODE_CODE"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
         End With
@@ -757,14 +757,14 @@ Namespace OrderInfo
           .Name = "ShipMasterCustomerId"
           .ColumnName = "SHIP_MASTER_CUSTOMER_ID"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Ship Master Customer Id"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "CUSTOMER_ID"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = CType(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(new BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
       End With
@@ -775,14 +775,14 @@ Namespace OrderInfo
           .Name = "ShipSubCustomerId"
           .ColumnName = "SHIP_SUB_CUSTOMER_ID"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Ship Sub Customer Id"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "SUB_SEQUENCE"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 5
         End With
@@ -793,13 +793,13 @@ Namespace OrderInfo
           .Name = "ShortName"
           .ColumnName = "SHORT_NAME"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Short Name"
           .IsValueType = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "varchar"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -810,14 +810,14 @@ Namespace OrderInfo
           .Name = "Subsystem"
           .ColumnName = "SUBSYSTEM"
           .Type = GetType(String)
-          .PropertyType = PropertyTypeEnum.Data
+          .PropertyType = PropertyTypeEnum.Value
           .Caption = "Subsystem"
           .IsValueType = True
           .IsRequired = True
           .IsNumberGeneratedUpfront = False
           .Unicode = False
           .TypeRef = "SUBSYSTEM_CODE"
-          .AccessModifier = AccessModifiers.Read
+          .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' Subsystem codes are at most 4 characters long.
             .MaxLength = 4

@@ -311,7 +311,7 @@ Namespace OrderInfo
                 .Name = "ActualBalanceAmount"
                 .ColumnName = "actual_balance_amount"
                 .Type = GetType(System.Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Actual Balance Amount"
                 .IsValueType = True
                 ' Among the columns defined here, only this one is flagged for advanced search.
@@ -321,7 +321,7 @@ Namespace OrderInfo
                 .TypeRef = "AMOUNT"
                 ' Every column is read-only because the schema maps to a database view, not a
                 ' table.
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' Allows 13 integer digits and 2 decimal places, so at most 15 significant digits.
                 ' Every amount column below uses the same bounds.
                 .MinValue = CType(-9999999999999.99, Decimal)
@@ -333,13 +333,13 @@ Namespace OrderInfo
                 .Name = "ActualNetBilledAmount"
                 .ColumnName = "actual_net_billed_amount"
                 .Type = GetType(System.Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Actual Net Billed Amount"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = CType(-9999999999999.99, Decimal)
                 .MaxValue = CType(9999999999999.99, Decimal)
             End With
@@ -349,13 +349,13 @@ Namespace OrderInfo
                 .Name = "ActualPostedPaidAmount"
                 .ColumnName = "Actual_Posted_Paid_Amount"
                 .Type = GetType(System.Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Actual Posted Paid Amount"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = CType(-9999999999999.99, Decimal)
                 .MaxValue = CType(9999999999999.99, Decimal)
             End With
@@ -365,13 +365,13 @@ Namespace OrderInfo
                 .Name = "BaseBalanceAmount"
                 .ColumnName = "base_balance_amount"
                 .Type = GetType(System.Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Base Balance Amount"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = CType(-9999999999999.99, Decimal)
                 .MaxValue = CType(9999999999999.99, Decimal)
             End With
@@ -381,13 +381,13 @@ Namespace OrderInfo
                 .Name = "BaseNetBilledAmount"
                 .ColumnName = "base_net_billed_amount"
                 .Type = GetType(System.Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Base Net Billed Amount"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = CType(-9999999999999.99, Decimal)
                 .MaxValue = CType(9999999999999.99, Decimal)
             End With
@@ -397,13 +397,13 @@ Namespace OrderInfo
                 .Name = "BasePostedPaidAmount"
                 .ColumnName = "base_posted_paid_amount"
                 .Type = GetType(System.Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Base Posted Paid Amount"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = CType(-9999999999999.99, Decimal)
                 .MaxValue = CType(9999999999999.99, Decimal)
             End With
@@ -413,7 +413,7 @@ Namespace OrderInfo
                 .Name = "CurrencyCode"
                 .ColumnName = "Currency_Code"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Currency"
                 .IsValueType = True
                 ' No length bounds are declared for this column, although LineStatusCode has the
@@ -422,7 +422,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(pi5)
             pi6 = New StringValuePropertyInfo()
@@ -430,14 +430,14 @@ Namespace OrderInfo
                 .Name = "Description"
                 .ColumnName = "description"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_SHORT"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' The length bounds allow an empty string. The separate IsRequired flag is what
                 ' marks the value as mandatory.
                 .MinLength = 0
@@ -449,13 +449,13 @@ Namespace OrderInfo
                 .Name = "InvoiceDate"
                 .ColumnName = "invoice_date"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Invoice Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.Add(pi7)
             pi8 = New StringValuePropertyInfo()
@@ -463,13 +463,13 @@ Namespace OrderInfo
                 .Name = "InvoiceNumber"
                 .ColumnName = "invoice_no"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Invoice Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "INVOICE_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' Invoice and order numbers share a maximum length of 10 characters.
                 .MaxLength = 10
@@ -480,14 +480,14 @@ Namespace OrderInfo
                 .Name = "LineStatusCode"
                 .ColumnName = "line_status_code"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Line Status Code"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
             End With
@@ -497,7 +497,7 @@ Namespace OrderInfo
                 .Name = "OrderLineNumber"
                 .ColumnName = "order_line_no"
                 .Type = GetType(System.Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Line Number"
                 .IsValueType = True
                 .IsRequired = True
@@ -507,7 +507,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' The line number is limited to three digits, from -999 to 999.
                 .MinValue = CType(-999, Decimal)
                 .MaxValue = CType(999, Decimal)
@@ -518,7 +518,7 @@ Namespace OrderInfo
                 .Name = "OrderNumber"
                 .ColumnName = "order_no"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsRequired = True
@@ -526,7 +526,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORDER_NO"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 10
             End With
@@ -536,14 +536,14 @@ Namespace OrderInfo
                 .Name = "PayPriority"
                 .ColumnName = "pay_priority"
                 .Type = GetType(System.Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Pay Priority"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
                 ' The pay priority is limited to six digits, from -999999 to 999999.
                 .MinValue = CType(-999999, Decimal)
                 .MaxValue = CType(999999, Decimal)

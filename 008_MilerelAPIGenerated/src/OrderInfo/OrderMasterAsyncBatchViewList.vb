@@ -160,7 +160,7 @@ Namespace OrderInfo
 				.Name = "Batch"
 				.ColumnName = "BATCH"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value	
 				.Caption = "Batch"
 				.IsValueType = True
 				.IsRequired = True
@@ -185,7 +185,7 @@ Namespace OrderInfo
 				.Name = "BatchDate"
 				.ColumnName = "BATCH_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value	
 				.Caption = "Batch Date"
 				.IsValueType = True
 				.IsRequired = True
@@ -204,7 +204,7 @@ Namespace OrderInfo
 				.Name = "BatchStatusCode"
 				.ColumnName = "BATCH_STATUS_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value	
 				.Caption = "Batch Status"
 				.IsValueType = True
 				.IsRequired = True
@@ -226,7 +226,7 @@ Namespace OrderInfo
 				.Name = "CCSettledFlag"
 				.ColumnName = "CC_SETTLED_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value	
 				.Caption = "CC Settled"
 				.IsValueType = True
 				
@@ -245,7 +245,7 @@ Namespace OrderInfo
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value	
 				.Caption = "Comments"
 				.IsValueType = True
 				
@@ -266,7 +266,7 @@ Namespace OrderInfo
 				.Name = "EditingOperator"
 				.ColumnName = "EDITING_OPERATOR"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value	
 				' The caption says "Authorized User" while the property is EditingOperator.
 				' Screens show the caption, and code uses the name.
 				.Caption = "Authorized User"
@@ -286,7 +286,7 @@ Namespace OrderInfo
 				.Name = "EditingUserGroup"
 				.ColumnName = "EDITING_USER_GROUP"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value	
 				.Caption = "Editing User Group"
 				.IsValueType = True
 				
@@ -304,7 +304,7 @@ Namespace OrderInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value	
 				.Caption = "Organization Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -327,7 +327,7 @@ Namespace OrderInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(System.String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value	
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -348,7 +348,7 @@ Namespace OrderInfo
 				.Name = "PostDate"
 				.ColumnName = "POST_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Undefined	
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value	
 				.Caption = "Post Date"
 				.IsValueType = True
 				

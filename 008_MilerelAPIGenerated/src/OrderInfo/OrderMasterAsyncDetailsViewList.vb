@@ -164,14 +164,14 @@ Namespace OrderInfo
 				.Name = "Amount"
 				.ColumnName = "AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Amount"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "AMOUNT"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = 0
 				' The range of plus or minus 9999999999999.99 allows 13 integer digits and 2
 				' decimal places. The column is required and starts at 0.
@@ -184,13 +184,13 @@ Namespace OrderInfo
 				.Name = "Appeal"
 				.ColumnName = "APPEAL"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Appeal"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "APPEAL_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' MinLength 0 accepts an empty string. Required string columns such as
 				' OrganizationId and ProcessingStatusCode also use 0, so "required" there does not
 				' mean non-empty by length.
@@ -203,13 +203,13 @@ Namespace OrderInfo
 				.Name = "Batch"
 				.ColumnName = "BATCH"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Batch"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "BATCH_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 10
 			End With
@@ -219,7 +219,7 @@ Namespace OrderInfo
 				.Name = "BillCustomerName"
 				.ColumnName = "BILL_CUSTOMER_NAME"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Bill Customer Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -228,7 +228,7 @@ Namespace OrderInfo
 				' length bound for it. GiftFrequencyCode, ProductCode and RecurringGiftStatusCode
 				' are declared the same way.
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objBillCustomerName)
 			Dim objBillMasterCustomerId As StringValuePropertyInfo = New StringValuePropertyInfo()
@@ -236,13 +236,13 @@ Namespace OrderInfo
 				.Name = "BillMasterCustomerId"
 				.ColumnName = "BILL_MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Bill Master Customer Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				' The maximum length comes from the CUS / CUSTOMER_ID_LENGTH application parameter
 				' and is read each time the schema is built. CInt throws if that value is not
@@ -256,13 +256,13 @@ Namespace OrderInfo
 				.Name = "BillSubCustomerId"
 				.ColumnName = "BILL_SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Bill Sub Customer Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' Sub customer ids are limited to three digits either side of zero, from -999 to
 				' 999. The payor and ship columns use the same range.
 				.MinValue = -999
@@ -274,13 +274,13 @@ Namespace OrderInfo
 				.Name = "Campaign"
 				.ColumnName = "CAMPAIGN"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Campaign"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CAMPAIGN_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -290,13 +290,13 @@ Namespace OrderInfo
 				.Name = "CCTransactionId"
 				.ColumnName = "CC_TXN_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "CC Transaction Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -306,13 +306,13 @@ Namespace OrderInfo
 				.Name = "CheckReference"
 				.ColumnName = "CHECK_REFERENCE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Check Reference"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8000
 			End With
@@ -322,13 +322,13 @@ Namespace OrderInfo
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Comments"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "COMMENTS_MEDIUM"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 255
 			End With
@@ -338,13 +338,13 @@ Namespace OrderInfo
 				.Name = "Description"
 				.ColumnName = "DESCRIPTION"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Description"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 500
 			End With
@@ -354,13 +354,13 @@ Namespace OrderInfo
 				.Name = "Fund"
 				.ColumnName = "FUND"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Fund"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "FUND_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -370,13 +370,13 @@ Namespace OrderInfo
 				.Name = "FundRaisingEventDetailId"
 				.ColumnName = "FND_EVENT_DETAIL_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Fund Raising Event Detail Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' NUMERIC_ID columns allow 12 digits either side of zero, up to 999999999999.
 				.MinValue = -999999999999
 				.MaxValue = 999999999999
@@ -387,13 +387,13 @@ Namespace OrderInfo
 				.Name = "FundRaisingEventId"
 				.ColumnName = "FND_EVENT_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Fund Raising Event Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = -999999999999
 				.MaxValue = 999999999999
 			End With
@@ -403,13 +403,13 @@ Namespace OrderInfo
 				.Name = "GiftFrequencyCode"
 				.ColumnName = "GIFT_FREQUENCY_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Gift Frequency"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objGiftFrequencyCode)
 			Dim objKeyCode As StringValuePropertyInfo = New StringValuePropertyInfo()
@@ -417,13 +417,13 @@ Namespace OrderInfo
 				.Name = "KeyCode"
 				.ColumnName = "KEY_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Key Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -433,13 +433,13 @@ Namespace OrderInfo
 				.Name = "ListCode"
 				.ColumnName = "LIST_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "List Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -449,13 +449,13 @@ Namespace OrderInfo
 				.Name = "MarketCode"
 				.ColumnName = "MARKET_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Market Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -465,13 +465,13 @@ Namespace OrderInfo
 				.Name = "NextRecurringGiftDate"
 				.ColumnName = "NEXT_RECURRING_GIFT_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Next Recurring Gift Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objNextRecurringGiftDate)
 			Dim objOnsiteOrderLineNo As IntegerValuePropertyInfo = New IntegerValuePropertyInfo()
@@ -479,7 +479,7 @@ Namespace OrderInfo
 				.Name = "OnsiteOrderLineNo"
 				.ColumnName = "ONSITE_ORDER_LINE_NO"
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Onsite Order Line No"
 				.IsValueType = True
 				.IsRequired = True
@@ -489,7 +489,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "int"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objOnsiteOrderLineNo)
 			Dim objOrderDate As DateValuePropertyInfo = New DateValuePropertyInfo()
@@ -497,14 +497,14 @@ Namespace OrderInfo
 				.Name = "OrderDate"
 				.ColumnName = "ORDER_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Date"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objOrderDate)
 			Dim objOrderMasterAsyncId As LongValuePropertyInfo = New LongValuePropertyInfo()
@@ -512,7 +512,7 @@ Namespace OrderInfo
 				.Name = "OrderMasterAsyncId"
 				.ColumnName = "ORDER_MASTER_ASYNC_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Master Async Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -522,7 +522,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				.MaxValue = 999999999999
 			End With
@@ -532,13 +532,13 @@ Namespace OrderInfo
 				.Name = "OrderNumber"
 				.ColumnName = "ORDER_NO"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "OrderNumber"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 10
 			End With
@@ -548,13 +548,13 @@ Namespace OrderInfo
 				.Name = "OrderRejectReason"
 				.ColumnName = "ORDER_REJECT_REASON"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Order Reject Reason"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 80
 			End With
@@ -564,14 +564,14 @@ Namespace OrderInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 			End With
@@ -581,14 +581,14 @@ Namespace OrderInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 			End With
@@ -598,14 +598,14 @@ Namespace OrderInfo
 				.Name = "PayorMasterCustomerId"
 				.ColumnName = "PAYOR_MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Payor Master Customer Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
 			End With
@@ -615,14 +615,14 @@ Namespace OrderInfo
 				.Name = "PayorSubCustomerId"
 				.ColumnName = "PAYOR_SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Payor Sub Customer Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = -999
 				.MaxValue = 999
 			End With
@@ -632,14 +632,14 @@ Namespace OrderInfo
 				.Name = "ProcessedToProductionDate"
 				.ColumnName = "PROCESSED_TO_PRODUCTION_DATE"
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Processed To Production Date"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objProcessedToProductionDate)
 			Dim objProcessedToProductionFlag As BooleanValuePropertyInfo = New BooleanValuePropertyInfo()
@@ -647,13 +647,13 @@ Namespace OrderInfo
 				.Name = "ProcessedToProductionFlag"
 				.ColumnName = "PROCESSED_TO_PRODUCTION_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Processed To Production Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' New rows start with this flag False. ReceivedAtSiteFlag and RecurringGiftFlag
 				' follow the same rule.
 				.DefaultValue = False
@@ -664,14 +664,14 @@ Namespace OrderInfo
 				.Name = "ProcessingStatusCode"
 				.ColumnName = "PROCESSING_STATUS_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Processing Status Code"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -681,13 +681,13 @@ Namespace OrderInfo
 				.Name = "ProductCode"
 				.ColumnName = "PRODUCT_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Product Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "PRODUCT_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objProductCode)
 			Dim objProductId As LongValuePropertyInfo = New LongValuePropertyInfo()
@@ -695,13 +695,13 @@ Namespace OrderInfo
 				.Name = "ProductId"
 				.ColumnName = "PRODUCT_ID"
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Product Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = -999999999999
 				.MaxValue = 999999999999
 			End With
@@ -711,14 +711,14 @@ Namespace OrderInfo
 				.Name = "ReceiptTypeCode"
 				.ColumnName = "RECEIPT_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Receipt Type Code"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With
@@ -728,13 +728,13 @@ Namespace OrderInfo
 				.Name = "ReceivedAtSiteFlag"
 				.ColumnName = "RECEIVED_AT_SITE_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Received At Site Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			objSchema.Add(objReceivedAtSiteFlag)
@@ -743,13 +743,13 @@ Namespace OrderInfo
 				.Name = "RecurringGiftFlag"
 				.ColumnName = "RECURRING_GIFT_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Recurring Gift Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.DefaultValue = False
 			End With
 			objSchema.Add(objRecurringGiftFlag)
@@ -758,13 +758,13 @@ Namespace OrderInfo
 				.Name = "RecurringGiftStatusCode"
 				.ColumnName = "RECURRING_GIFT_STATUS_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Recurring Gift Status Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			objSchema.Add(objRecurringGiftStatusCode)
 			Dim objShipMasterCustomerId As StringValuePropertyInfo = New StringValuePropertyInfo()
@@ -772,13 +772,13 @@ Namespace OrderInfo
 				.Name = "ShipMasterCustomerId"
 				.ColumnName = "SHIP_MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Ship Master Customer Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
 			End With
@@ -788,13 +788,13 @@ Namespace OrderInfo
 				.Name = "ShipSubCustomerId"
 				.ColumnName = "SHIP_SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.GeneralProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Ship Sub Customer Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = -999
 				.MaxValue = 999
 			End With

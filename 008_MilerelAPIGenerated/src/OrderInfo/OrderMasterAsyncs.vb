@@ -173,7 +173,7 @@ Namespace OrderInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 ' A MinLength of 0 does not make the field optional. The required flag is enforced
@@ -194,7 +194,7 @@ Namespace OrderInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
@@ -214,7 +214,7 @@ Namespace OrderInfo
                 .Name = "Batch"
                 .ColumnName = "BATCH"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Batch"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -231,7 +231,7 @@ Namespace OrderInfo
                 .Name = "BillMasterCustomerId"
                 .ColumnName = "BILL_MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Bill Master Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -248,7 +248,7 @@ Namespace OrderInfo
                 .Name = "BillSubCustomerId"
                 .ColumnName = "BILL_SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Bill Sub Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -267,7 +267,7 @@ Namespace OrderInfo
                 .Name = "CCTransactionId"
                 .ColumnName = "CC_TXN_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "CC Transaction Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -285,7 +285,7 @@ Namespace OrderInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -302,7 +302,7 @@ Namespace OrderInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -317,7 +317,7 @@ Namespace OrderInfo
                 .Name = "CheckReference"
                 .ColumnName = "CHECK_REFERENCE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Check Reference"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -334,7 +334,7 @@ Namespace OrderInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -355,7 +355,7 @@ Namespace OrderInfo
                 .Name = "CurrencyCode"
                 .ColumnName = "CURRENCY_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Currency Code"
                 .IsValueType = True
                 ' The currency code can be set on insert but is read-only on update.
@@ -372,7 +372,7 @@ Namespace OrderInfo
                 .Name = "OrderDate"
                 .ColumnName = "ORDER_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -387,7 +387,7 @@ Namespace OrderInfo
                 .Name = "OrderMasterAsyncId"
                 .ColumnName = "ORDER_MASTER_ASYNC_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Master Async Id"
                 ' The id is the only key column (position 1), is numbered automatically before the
                 ' insert, and cannot be changed by an update. Its range is 0 to 999999999999.
@@ -410,7 +410,7 @@ Namespace OrderInfo
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -427,7 +427,7 @@ Namespace OrderInfo
                 .Name = "OrderRejectReason"
                 .ColumnName = "ORDER_REJECT_REASON"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Order Reject Reason"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -444,7 +444,7 @@ Namespace OrderInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -462,7 +462,7 @@ Namespace OrderInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -480,7 +480,7 @@ Namespace OrderInfo
                 .Name = "PayorMasterCustomerId"
                 .ColumnName = "PAYOR_MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Payor Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -502,7 +502,7 @@ Namespace OrderInfo
                 .Name = "PayorSubCustomerId"
                 .ColumnName = "PAYOR_SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Payor Sub Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -520,7 +520,7 @@ Namespace OrderInfo
                 .Name = "ProcessedToProductionDate"
                 .ColumnName = "PROCESSED_TO_PRODUCTION_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Processed To Production Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -535,7 +535,7 @@ Namespace OrderInfo
                 .Name = "ProcessedToProductionFlag"
                 .ColumnName = "PROCESSED_TO_PRODUCTION_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Processed To Production "
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -551,7 +551,7 @@ Namespace OrderInfo
                 .Name = "ProcessingStatusCode"
                 .ColumnName = "PROCESSING_STATUS_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Processing Status"
                 .IsValueType = True
                 .IsRequired = True
@@ -569,7 +569,7 @@ Namespace OrderInfo
                 .Name = "ReceiptNumber"
                 .ColumnName = "RECEIPT_NO"
                 .Type = GetType(System.Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Receipt Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -584,7 +584,7 @@ Namespace OrderInfo
                 .Name = "ReceiptTypeCode"
                 .ColumnName = "RECEIPT_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Receipt Type"
                 .IsValueType = True
                 .IsRequired = True
@@ -602,7 +602,7 @@ Namespace OrderInfo
                 .Name = "ShipMasterCustomerId"
                 .ColumnName = "SHIP_MASTER_CUSTOMER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Ship Master Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -619,7 +619,7 @@ Namespace OrderInfo
                 .Name = "ShipSubCustomerId"
                 .ColumnName = "SHIP_SUB_CUSTOMER_ID"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Ship Sub Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False

@@ -565,7 +565,7 @@ Public Class OrderMasters
 			.MaxLength = 24
 			' DRATATIXOrderMethodCode is the only field in this schema with an uppercase
 			' capitalization rule.
-			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 		End With
         s.Add(newpi_DRATATIXOrderMethodCode)
 		'***************************************************
@@ -2759,13 +2759,13 @@ Public Class OrderMasters
 			.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
-			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ForeignAggregation
+			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 			' The agency customer is matched on both master id and sub id. Per the flag name, both
 			' values are copied from this order and pushed to the child on parent update,
 			' discovery, storage or commit.
-			.Relationship.Add(New RelationshipPair("AdvertisingAgencyMasterCustomerId","MasterCustomerId",true,TIMSS.Enumerations.ValuePropogationFlags.CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit))
+			.Relationship.Add(New RelationshipPair("AdvertisingAgencyMasterCustomerId","MasterCustomerId",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
             ' Both pairs are needed: a master id alone would not single out one customer record.
-            .Relationship.Add(New RelationshipPair("AdvertisingAgencySubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit))
+            .Relationship.Add(New RelationshipPair("AdvertisingAgencySubCustomerId", "SubCustomerId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 		End With
         s.Add(newpi_AdvertisingAgencyCustomer)
 		'***************************************************
@@ -2787,10 +2787,10 @@ Public Class OrderMasters
 			.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.AdvertisingInfo.AdvertisingContracts)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
-			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ForeignAggregation
+			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 			' The contract link uses one key, AdvertisingContractId to ContractId, with the same
 			' copy-from-parent flag as the customer links.
-			.Relationship.Add(New RelationshipPair("AdvertisingContractId","ContractId",true,TIMSS.Enumerations.ValuePropogationFlags.CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit))
+			.Relationship.Add(New RelationshipPair("AdvertisingContractId","ContractId",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
 		End With
         s.Add(newpi_AdvertisingContract)
 		'***************************************************
@@ -2812,10 +2812,10 @@ Public Class OrderMasters
 			.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.CustomerAddresses)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
-			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ForeignAggregation
+			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 			' The bill address is matched on the address id alone. Bill address type is not part
 			' of this match, unlike the ship address detail link below.
-			.Relationship.Add(New RelationshipPair("BillAddressId","CustomerAddressId",true,TIMSS.Enumerations.ValuePropogationFlags.CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit))
+			.Relationship.Add(New RelationshipPair("BillAddressId","CustomerAddressId",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
 		End With
         s.Add(newpi_BillAddressInfo)
 		'***************************************************
@@ -2837,11 +2837,11 @@ Public Class OrderMasters
 			.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
-			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ForeignAggregation
-			.Relationship.Add(New RelationshipPair("BillsubCustomerId","SubCustomerId",true,TIMSS.Enumerations.ValuePropogationFlags.CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit))
+			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+			.Relationship.Add(New RelationshipPair("BillsubCustomerId","SubCustomerId",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			' The bill-to master id pairs with MasterCustomerId, copied from parent to child like
 			' the other customer links.
-			.Relationship.Add(New RelationshipPair("BillMasterCustomerId","MasterCustomerId",true,TIMSS.Enumerations.ValuePropogationFlags.CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit))
+			.Relationship.Add(New RelationshipPair("BillMasterCustomerId","MasterCustomerId",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
 		End With
         s.Add(newpi_BillToCustomer)
 		'***************************************************
@@ -2864,19 +2864,19 @@ Public Class OrderMasters
 			' MaxOccurs is 0 here and on Transactions. These two ForeignPeer lists are the only
 			' relationships in this schema whose MaxOccurs is not 1.
 			.Relationship.MaxOccurs = 0
-			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ForeignPeer
+			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
 			' OrderNumber is the only Details pair that flows from the header down to every line.
 			' The same pair links Transactions, so the ORDER_NO form on detail and transaction
 			' rows has to stay in step with this header.
-			.Relationship.Add(New RelationshipPair("OrderNumber","OrderNumber",true,TIMSS.Enumerations.ValuePropogationFlags.CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit))
+			.Relationship.Add(New RelationshipPair("OrderNumber","OrderNumber",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			' Per the flag name, OrderDate, OrganizationId and OrganizationUnitId flow the other
 			' way from OrderNumber. They are copied from the detail lines up to this header, and
 			' the header is refreshed when a line is updated, discovered or stored. Editing one of
 			' these on a line can therefore change the order header. These three pairs also pass
 			' false as the third argument, where the key pair above passes true.
-			.Relationship.Add(New RelationshipPair("OrderDate","OrderDate",false,TIMSS.Enumerations.ValuePropogationFlags.CopyToParentAndUpdateParentOnChildUpdateOrDiscoveryOrStorage))
-			.Relationship.Add(New RelationshipPair("OrganizationId","OrganizationId",false,TIMSS.Enumerations.ValuePropogationFlags.CopyToParentAndUpdateParentOnChildUpdateOrDiscoveryOrStorage))
-			.Relationship.Add(New RelationshipPair("OrganizationUnitId","OrganizationUnitId",false,TIMSS.Enumerations.ValuePropogationFlags.CopyToParentAndUpdateParentOnChildUpdateOrDiscoveryOrStorage))
+			.Relationship.Add(New RelationshipPair("OrderDate","OrderDate",false,TIMSS.Enumerations.ValuePropogationFlags.Copy))
+			.Relationship.Add(New RelationshipPair("OrganizationId","OrganizationId",false,TIMSS.Enumerations.ValuePropogationFlags.Copy))
+			.Relationship.Add(New RelationshipPair("OrganizationUnitId","OrganizationUnitId",false,TIMSS.Enumerations.ValuePropogationFlags.Copy))
 		End With
         s.Add(newpi_Details)
 		'***************************************************
@@ -2898,10 +2898,10 @@ Public Class OrderMasters
 			.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.MarketingInfo.MarketingMailMasters)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
-			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ForeignAggregation
+			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 			' The marketing code links use the StorageAndCommit flag, not the copy-from-parent
 			' flag used by the customer and address links.
-			.Relationship.Add(New RelationshipPair("KeyCode","KeyCode",true,TIMSS.Enumerations.ValuePropogationFlags.StorageAndCommit))
+			.Relationship.Add(New RelationshipPair("KeyCode","KeyCode",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
 		End With
         s.Add(newpi_KeyCodeInfo)
 		'***************************************************
@@ -2923,10 +2923,10 @@ Public Class OrderMasters
 			.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.MarketingInfo.MarketingListMasters)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
-			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ForeignAggregation
+			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 			' The list code matches ListCode to ListCode with the same StorageAndCommit flag as
 			' the key code link.
-			.Relationship.Add(New RelationshipPair("ListCode","ListCode",true,TIMSS.Enumerations.ValuePropogationFlags.StorageAndCommit))
+			.Relationship.Add(New RelationshipPair("ListCode","ListCode",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
 		End With
         s.Add(newpi_ListCodeInfo)
 		'***************************************************
@@ -2948,9 +2948,9 @@ Public Class OrderMasters
 			.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.MarketingInfo.MarketingMarketMasters)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
-			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ForeignAggregation
+			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 			' The market code matches MarketCode to MarketCode, again with StorageAndCommit.
-			.Relationship.Add(New RelationshipPair("MarketCode","MarketCode",true,TIMSS.Enumerations.ValuePropogationFlags.StorageAndCommit))
+			.Relationship.Add(New RelationshipPair("MarketCode","MarketCode",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
 		End With
         s.Add(newpi_MarketCodeInfo)
 		'***************************************************
@@ -2972,13 +2972,13 @@ Public Class OrderMasters
 			.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.CustomerAddressDetails)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
-			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ForeignAggregation
+			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 			' This link matches on four fields: ship master id, sub id, address id and address
 			' type code. ShipAddressInfo below matches on the address id alone.
-			.Relationship.Add(New RelationshipPair("ShipMasterCustomerId","MasterCustomerId",true,TIMSS.Enumerations.ValuePropogationFlags.CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit))
-			.Relationship.Add(New RelationshipPair("ShipSubCustomerId","SubCustomerId",true,TIMSS.Enumerations.ValuePropogationFlags.CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit))
-			.Relationship.Add(New RelationshipPair("ShipAddressId","CustomerAddressId",true,TIMSS.Enumerations.ValuePropogationFlags.CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit))
-			.Relationship.Add(New RelationshipPair("ShipAddressTypeCode","AddressTypeCode",true,TIMSS.Enumerations.ValuePropogationFlags.CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit))
+			.Relationship.Add(New RelationshipPair("ShipMasterCustomerId","MasterCustomerId",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
+			.Relationship.Add(New RelationshipPair("ShipSubCustomerId","SubCustomerId",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
+			.Relationship.Add(New RelationshipPair("ShipAddressId","CustomerAddressId",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
+			.Relationship.Add(New RelationshipPair("ShipAddressTypeCode","AddressTypeCode",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
 		End With
         s.Add(newpi_ShipAddressDetailInfo)
 		'***************************************************
@@ -3000,9 +3000,9 @@ Public Class OrderMasters
 			.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.CustomerAddresses)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
-			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ForeignAggregation
+			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 			' This uses the same single-key match on the address id as BillAddressInfo.
-			.Relationship.Add(New RelationshipPair("ShipAddressId","CustomerAddressId",true,TIMSS.Enumerations.ValuePropogationFlags.CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit))
+			.Relationship.Add(New RelationshipPair("ShipAddressId","CustomerAddressId",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
 		End With
         s.Add(newpi_ShipAddressInfo)
 		'***************************************************
@@ -3024,11 +3024,11 @@ Public Class OrderMasters
 			.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.CustomerInfo.Customers)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
-			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ForeignAggregation
+			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 			' The ship-to customer is matched on both sub id and master id, copied from this
 			' order.
-			.Relationship.Add(New RelationshipPair("ShipSubCustomerId","SubCustomerId",true,TIMSS.Enumerations.ValuePropogationFlags.CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit))
-			.Relationship.Add(New RelationshipPair("ShipMasterCustomerId","MasterCustomerId",true,TIMSS.Enumerations.ValuePropogationFlags.CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit))
+			.Relationship.Add(New RelationshipPair("ShipSubCustomerId","SubCustomerId",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
+			.Relationship.Add(New RelationshipPair("ShipMasterCustomerId","MasterCustomerId",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
 		End With
         s.Add(newpi_ShipToCustomer)
 		'***************************************************
@@ -3050,9 +3050,9 @@ Public Class OrderMasters
 			.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.AccountingInfo.ARTransactions)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 0
-			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.ForeignPeer
+			.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
 			' Financial transactions are matched to the order by OrderNumber only.
-			.Relationship.Add(New RelationshipPair("OrderNumber","OrderNumber",true,TIMSS.Enumerations.ValuePropogationFlags.CopyFromParentAndUpdateChildOnParentUpdateOrDiscoveryOrStorageOrCommit))
+			.Relationship.Add(New RelationshipPair("OrderNumber","OrderNumber",true,TIMSS.Enumerations.ValuePropogationFlags.Copy))
 		End With
         s.Add(newpi_Transactions)
 		' s is a local variable, and this is the only place it is kept. The properties built above

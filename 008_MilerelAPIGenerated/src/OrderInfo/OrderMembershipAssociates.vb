@@ -217,7 +217,7 @@ Public Class OrderMembershipAssociates
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added by"
 			.IsValueType = True
 			.IsRequired = True
@@ -234,7 +234,7 @@ Public Class OrderMembershipAssociates
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added on"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -249,7 +249,7 @@ Public Class OrderMembershipAssociates
 			.Name = "AssociateStatusDate"
 			.ColumnName = "ASSOCIATE_STATUS_DATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Associate Status Date"
 			.IsValueType = True
 			.IsRequired = True
@@ -268,7 +268,7 @@ Public Class OrderMembershipAssociates
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Modified by"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -284,7 +284,7 @@ Public Class OrderMembershipAssociates
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Modified on"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -299,7 +299,7 @@ Public Class OrderMembershipAssociates
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(System.Int64)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency ID"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -317,7 +317,7 @@ Public Class OrderMembershipAssociates
 			.Name = "MasterCustomerId"
 			.ColumnName = "MASTER_CUSTOMER_ID"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Associate ID"
 			.IsValueType = True
 			.IsRequired = True
@@ -342,7 +342,7 @@ Public Class OrderMembershipAssociates
 			.Name = "OrderLineNumber"
 			.ColumnName = "ORDER_LINE_NO"
 			.Type = GetType(System.Int32)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Line"
 			.IsValueType = True
 			.IsRequired = True
@@ -362,7 +362,7 @@ Public Class OrderMembershipAssociates
 			.Name = "OrderNumber"
 			.ColumnName = "ORDER_NO"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Order Number"
 			.IsValueType = True
 			.IsRequired = True
@@ -380,7 +380,7 @@ Public Class OrderMembershipAssociates
 			.Name = "SubCustomerId"
 			.ColumnName = "SUB_CUSTOMER_ID"
 			.Type = GetType(System.Int32)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Sub ID"
 			.IsValueType = True
 			.IsRequired = True
@@ -401,7 +401,7 @@ Public Class OrderMembershipAssociates
 			.Name = "DRATATIXCycleEndDate"
 			.ColumnName = "USR_CYCLE_END_DATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Cmt Cycle End Date"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -418,7 +418,7 @@ Public Class OrderMembershipAssociates
 			.Name = "AssociateClassCode"
 			.ColumnName = "ASSOCIATE_CLASS_CODE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.CodeValue
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Classification"
 			.IsValueType = True
 			.Unicode = False
@@ -438,7 +438,7 @@ Public Class OrderMembershipAssociates
 			.Name = "AssociateStatusCode"
 			.ColumnName = "ASSOCIATE_STATUS_CODE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.CodeValue
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Associate Status"
 			.IsValueType = True
 			' The status code is required, while the class code above is optional.
@@ -457,7 +457,7 @@ Public Class OrderMembershipAssociates
 		With _AgeProp
 			.Name = "Age"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.IsValueType = True
 			.AccessModifier = AccessModifiers.Private
 		End With
@@ -467,7 +467,7 @@ Public Class OrderMembershipAssociates
 		With _AssociateJobTitleProp
 			.Name = "AssociateJobTitle"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.IsValueType = True
 			.AccessModifier = AccessModifiers.Private
 		End With
@@ -477,7 +477,7 @@ Public Class OrderMembershipAssociates
 		With _AssociateNameProp
 			.Name = "AssociateName"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "AssociateName"
 			.IsValueType = True
 			.AccessModifier = AccessModifiers.Private
@@ -488,7 +488,7 @@ Public Class OrderMembershipAssociates
 		With _FacilityCardNoProp
 			.Name = "FacilityCardNo"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.IsValueType = True
 			.AccessModifier = AccessModifiers.Private
 		End With
@@ -498,7 +498,7 @@ Public Class OrderMembershipAssociates
 		With _RelationshipProp
 			.Name = "Relationship"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataValue
+			.PropertyType = PropertyTypeEnum.Value
 			.IsValueType = True
 			.AccessModifier = AccessModifiers.Private
 		End With
@@ -508,7 +508,7 @@ Public Class OrderMembershipAssociates
         With _CustomerListProp
             .Name = "Customer"
             .Type = GetType(CustomerInfo.Customer)
-            .PropertyType = PropertyTypeEnum.ListValue
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Associate Member Customer"
             .IsValueType = False
             .AccessModifier = AccessModifiers.Private
@@ -517,7 +517,7 @@ Public Class OrderMembershipAssociates
             .Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 1
-            .Relationship.RelationshipType = RelationshipTypeEnum.BusinessObject
+            .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
             .Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId"))
             .Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId"))
 
@@ -528,7 +528,7 @@ Public Class OrderMembershipAssociates
 		With _OrderDetailListProp
 			.Name = "OrderDetail"
 			.Type = GetType(OrderDetail)
-			.PropertyType = PropertyTypeEnum.ListValue
+			.PropertyType = PropertyTypeEnum.List
 			.Caption = "OrderDetail"
 			.IsValueType = False
 			.AccessModifier = AccessModifiers.Private
@@ -537,7 +537,7 @@ Public Class OrderMembershipAssociates
 			.Relationship.TargetCollectionInterface = GetType(OrderDetails)
 			.Relationship.MinOccurs = 0
 			.Relationship.MaxOccurs = 1
-			.Relationship.RelationshipType = RelationshipTypeEnum.BusinessObject
+			.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 			.Relationship.Add(New RelationshipPair("OrderNumber", "OrderNumber"))
 			.Relationship.Add(New RelationshipPair("OrderLineNumber", "OrderLineNumber"))
 		End With

@@ -188,7 +188,7 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
         End If
 
         ' The source is a database view, and every property below is declared with
-        ' AccessModifiers.Read.
+        ' AccessModifiers.Public.
         collection.TableName = "ORD_MEMBERSHIP_INFO_HH_MEMBER_VW"  
         collection.UsePrimarySearchGroup = True
         ' Every property below follows one pattern: Name is the member and filter name, ColumnName
@@ -200,13 +200,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "AssociateClassCode"
                 .ColumnName = "ASSOCIATE_CLASS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Associate Class Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24  
             End With
@@ -217,13 +217,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "AssociateClassDescr"
                 .ColumnName = "ASSOCIATE_CLASS_DESC"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Associate Class Descr"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 50  
             End With
@@ -234,7 +234,7 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "AssociateStatusDate"
                 .ColumnName = "ASSOCIATE_STATUS_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Associate Status Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -242,7 +242,7 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .TypeRef = "datetime"
                 ' Date and Boolean properties carry no length or range limits; only their type is
                 ' declared.
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
         collection.Add(prop_AssociateStatusDate)
 
@@ -251,13 +251,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "AssociateStatusDescr"
                 .ColumnName = "ASSOCIATE_STATUS_DESC"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Associate Status Descr"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 50  
             End With
@@ -268,13 +268,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "Association"
                 .ColumnName = "ASSOCIATION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Association"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0 
                 ' Association allows up to 8000 characters, far more than the other text columns.
                 .MaxLength = 8000  
@@ -286,13 +286,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "CorpName"
                 .ColumnName = "CORP_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Corp Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 80  
             End With
@@ -303,13 +303,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "CorporateMasterCustomerID"
                 .ColumnName = "CORP_MAST_CUST_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Corporate Master Customer ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' MaxLength is not a constant here. It is read from the cached application
                 ' parameter "CUS" / "CUSTOMER_ID_LENGTH" each time InitializeSchema runs, and CInt
@@ -324,13 +324,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "CorporateSubCustomerID"
                 .ColumnName = "CORP_SUB_CUST_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Corporate Sub Customer ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' The range here is 0 to 999, whereas ShipSubCustomerId accepts -999 to 999.
                 .MaxValue = 999
@@ -342,14 +342,14 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "CurrencyCode"
                 .ColumnName = "CURRENCY_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "CurrencyCode"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
                 ' Unlike the other CODE_CODE columns, CurrencyCode sets no MinLength or MaxLength.
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
         collection.Add(prop_CurrencyCode)
 
@@ -358,13 +358,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "CustomerHouseholdId"
                 .ColumnName = "CUS_HOUSEHOLD_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer Household Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' IsRequired is set on several read-only properties. This describes the data in
                 ' the view; it is not a check on input the caller supplies.
                 .IsRequired = True
@@ -378,13 +378,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "CustomerHouseholdMemberId"
                 .ColumnName = "CUS_HH_MEMBER_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer Household Member Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .IsRequired = True
             End With
         collection.Add(prop_CustomerHouseholdMemberId)
@@ -394,13 +394,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "CycleBeginDate"
                 .ColumnName = "CYCLE_BEGIN_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
         collection.Add(prop_CycleBeginDate)
 
@@ -409,13 +409,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "CycleEndDate"
                 .ColumnName = "CYCLE_END_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
         collection.Add(prop_CycleEndDate)
 
@@ -424,13 +424,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "DonationFlag"
                 .ColumnName = "DONATION_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Donation"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
         collection.Add(prop_DonationFlag)
 
@@ -439,13 +439,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "FulfillStatusCode"
                 .ColumnName = "FULFILL_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fulfill Status"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .IsRequired = True
                 .MinLength = 0 
                 .MaxLength = 24  
@@ -457,13 +457,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "FulfillStatusDescr"
                 .ColumnName = "FULFILL_STATUS_DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fulfill Status Descr"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 50  
             End With
@@ -474,13 +474,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "GraceDate"
                 .ColumnName = "GRACE_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Grace Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
         collection.Add(prop_GraceDate)
 
@@ -489,13 +489,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "IncludeInMemberCountsFlag"
                 .ColumnName = "INCLUDE_IN_MEMBER_COUNTS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Include In Member Counts Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
         collection.Add(prop_IncludeInMemberCountsFlag)
 
@@ -504,13 +504,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "InitialBeginDate"
                 .ColumnName = "INITIAL_BEGIN_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Initial Begin Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
         collection.Add(prop_InitialBeginDate)
 
@@ -519,13 +519,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "IsAssociateFlag"
                 .ColumnName = "IS_ASSOCIATE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Is Associate"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' IsAssociateFlag is the only property in this schema with a DefaultValue.
                 .DefaultValue = False
             End With
@@ -536,13 +536,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "LastFirstName"
                 .ColumnName = "LAST_FIRST_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Last First Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 80  
             End With
@@ -553,13 +553,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "LineStatusCode"
                 .ColumnName = "LINE_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Line Status"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .IsRequired = True
                 .MinLength = 0 
                 .MaxLength = 24  
@@ -571,13 +571,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "LineStatusDescr"
                 .ColumnName = "LINE_STATUS_DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Line Status Descr"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 50  
             End With
@@ -588,13 +588,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "Membership"
                 .ColumnName = "MEMBERSHIP"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Membership"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0 
                 ' Membership allows up to 500 characters.
                 .MaxLength = 500  
@@ -606,13 +606,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "OrderDate"
                 .ColumnName = "ORDER_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
         collection.Add(prop_OrderDate)
 
@@ -621,14 +621,14 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "OrderLineNumber"
                 .ColumnName = "ORDER_LINE_NO"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Line"
                 .IsValueType = True
                 .KeyPosition = 2
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 ' The line number range is -999 to 999, so negative line numbers are accepted.
                 .MinValue = -999 
                 .MaxValue = 999
@@ -640,7 +640,7 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 ' OrderNumber is key position 1 and OrderLineNumber is key position 2. Together
@@ -649,7 +649,7 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORDER_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .IsRequired = True
                 .MinLength = 0
                 .MaxLength = 10
@@ -661,13 +661,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .IsRequired = True
                 .MinLength = 0
                 .MaxLength = 8
@@ -679,13 +679,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .IsRequired = True
                 .MinLength = 0
                 .MaxLength = 8
@@ -697,13 +697,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "ParentProduct"
                 .ColumnName = "PARENT_PRODUCT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Parent Product"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .IsRequired = True
                 .MinLength = 0 
                 .MaxLength = 24  
@@ -715,13 +715,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "Primaryassociationflag"
                 .ColumnName = "PRIMARYASSOCIATIONFLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Primary Association Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
         collection.Add(prop_Primaryassociationflag)
 
@@ -730,13 +730,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "PrimaryLevelFlag"
                 .ColumnName = "PRIMARYLEVELFLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Primary Level Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
             End With
         collection.Add(prop_PrimaryLevelFlag)
 
@@ -745,13 +745,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "ProductCode"
                 .ColumnName = "PRODUCT_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .IsRequired = True
                 .MinLength = 0 
                 .MaxLength = 24  
@@ -763,13 +763,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .IsRequired = True
                 ' The range is plus or minus 999,999,999,999, twelve digits, which fits easily in
                 ' a Long.
@@ -783,13 +783,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "RecordTypeCode"
                 .ColumnName = "RECORD_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Record Type"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .IsRequired = True
                 .MinLength = 0 
                 .MaxLength = 24  
@@ -801,13 +801,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "ShipMasterCustomerId"
                 .ColumnName = "SHIP_MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Ship-To ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .IsRequired = True
                 .MinLength = 0
                 .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
@@ -819,13 +819,13 @@ Public Class OrderMembershipInfoHouseholdMemberViewList
                 .Name = "ShipSubCustomerId"
                 .ColumnName = "SHIP_SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Standard
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Read
+                .AccessModifier = AccessModifiers.Public
                 .IsRequired = True
                 .MinValue = -999
                 .MaxValue = 999

@@ -50,7 +50,7 @@ Namespace OrderInfo
 			_logger.Debug("Entering InitializeClass()")
 			' An empty name is replaced with the class name; a name that is already set is kept.
 			If Name.Length = 0 Then Name = "OrderMembershipInfoViewList"
-			MilerelNamespace = NamespaceEnum.Order
+			MilerelNamespace = NamespaceEnum.OrderInfo
 			
 			' InitializeSchema uses _List.FullName as the default schema name, so _List must be
 			' set before the schema is built.
@@ -193,13 +193,13 @@ End Sub
 			propAssociateClassCode.Name = "AssociateClassCode"
 			propAssociateClassCode.ColumnName = "ASSOCIATE_CLASS_CODE"
 			propAssociateClassCode.Type = GetType(String)
-			propAssociateClassCode.PropertyType = PropertyTypeEnum.DataProperty
+			propAssociateClassCode.PropertyType = PropertyTypeEnum.Value
 			propAssociateClassCode.Caption = "Associate Class Code"
 			propAssociateClassCode.IsValueType = True
 			propAssociateClassCode.IsNumberGeneratedUpfront = False
 			propAssociateClassCode.Unicode = False
 			propAssociateClassCode.TypeRef = "varchar"
-			propAssociateClassCode.AccessModifier = AccessModifiers.Private_
+			propAssociateClassCode.AccessModifier = AccessModifiers.Public
 			
 			' MinLength 0 accepts an empty string, and MaxLength caps the value at 8000
 			' characters.
@@ -212,13 +212,13 @@ End Sub
 			propAssociateClassDescr.Name = "AssociateClassDescr"
 			propAssociateClassDescr.ColumnName = "Associate_class_desc"
 			propAssociateClassDescr.Type = GetType(String)
-			propAssociateClassDescr.PropertyType = PropertyTypeEnum.DataProperty
+			propAssociateClassDescr.PropertyType = PropertyTypeEnum.Value
 			propAssociateClassDescr.Caption = "Associate Class Descr"
 			propAssociateClassDescr.IsValueType = True
 			propAssociateClassDescr.IsNumberGeneratedUpfront = False
 			propAssociateClassDescr.Unicode = False
 			propAssociateClassDescr.TypeRef = "varchar"
-			propAssociateClassDescr.AccessModifier = AccessModifiers.Private_
+			propAssociateClassDescr.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propAssociateClassDescr)
 			
@@ -226,13 +226,13 @@ End Sub
 			propAssociateStatusDate.Name = "AssociateStatusDate"
 			propAssociateStatusDate.ColumnName = "Associate_Status_Date"
 			propAssociateStatusDate.Type = GetType(DateTime)
-			propAssociateStatusDate.PropertyType = PropertyTypeEnum.DataProperty
+			propAssociateStatusDate.PropertyType = PropertyTypeEnum.Value
 			propAssociateStatusDate.Caption = "Associate Status Date"
 			propAssociateStatusDate.IsValueType = True
 			propAssociateStatusDate.IsNumberGeneratedUpfront = False
 			propAssociateStatusDate.Unicode = False
 			propAssociateStatusDate.TypeRef = "varchar"
-			propAssociateStatusDate.AccessModifier = AccessModifiers.Private_
+			propAssociateStatusDate.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propAssociateStatusDate)
 			
@@ -240,13 +240,13 @@ End Sub
 			propAssociateStatusDescr.Name = "AssociateStatusDescr"
 			propAssociateStatusDescr.ColumnName = "Associate_status_desc"
 			propAssociateStatusDescr.Type = GetType(String)
-			propAssociateStatusDescr.PropertyType = PropertyTypeEnum.DataProperty
+			propAssociateStatusDescr.PropertyType = PropertyTypeEnum.Value
 			propAssociateStatusDescr.Caption = "Associate Status Descr"
 			propAssociateStatusDescr.IsValueType = True
 			propAssociateStatusDescr.IsNumberGeneratedUpfront = False
 			propAssociateStatusDescr.Unicode = False
 			propAssociateStatusDescr.TypeRef = "varchar"
-			propAssociateStatusDescr.AccessModifier = AccessModifiers.Private_
+			propAssociateStatusDescr.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propAssociateStatusDescr)
 			
@@ -254,13 +254,13 @@ End Sub
 			propAssociation.Name = "Association"
 			propAssociation.ColumnName = "Association"
 			propAssociation.Type = GetType(String)
-			propAssociation.PropertyType = PropertyTypeEnum.DataProperty
+			propAssociation.PropertyType = PropertyTypeEnum.Value
 			propAssociation.Caption = "Association"
 			propAssociation.IsValueType = True
 			propAssociation.IsNumberGeneratedUpfront = False
 			propAssociation.Unicode = False
 			propAssociation.TypeRef = "varchar"
-			propAssociation.AccessModifier = AccessModifiers.Private_
+			propAssociation.AccessModifier = AccessModifiers.Public
 			
 			propAssociation.MinLength = 0
 			propAssociation.MaxLength = 8000
@@ -271,13 +271,13 @@ End Sub
 			propCorpName.Name = "CorpName"
 			propCorpName.ColumnName = "CORP_NAME"
 			propCorpName.Type = GetType(String)
-			propCorpName.PropertyType = PropertyTypeEnum.DataProperty
+			propCorpName.PropertyType = PropertyTypeEnum.Value
 			propCorpName.Caption = "Corp Name"
 			propCorpName.IsValueType = True
 			propCorpName.IsNumberGeneratedUpfront = False
 			propCorpName.Unicode = False
 			propCorpName.TypeRef = "varchar"
-			propCorpName.AccessModifier = AccessModifiers.Private_
+			propCorpName.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propCorpName)
 			
@@ -285,13 +285,13 @@ End Sub
 			propCorporateMasterCustomerID.Name = "CorporateMasterCustomerID"
 			propCorporateMasterCustomerID.ColumnName = "CORP_MAST_CUST_ID"
 			propCorporateMasterCustomerID.Type = GetType(String)
-			propCorporateMasterCustomerID.PropertyType = PropertyTypeEnum.DataProperty
+			propCorporateMasterCustomerID.PropertyType = PropertyTypeEnum.Value
 			propCorporateMasterCustomerID.Caption = "Corporate Master Customer ID"
 			propCorporateMasterCustomerID.IsValueType = True
 			propCorporateMasterCustomerID.IsNumberGeneratedUpfront = False
 			propCorporateMasterCustomerID.Unicode = False
 			propCorporateMasterCustomerID.TypeRef = "CUSTOMER_ID"
-			propCorporateMasterCustomerID.AccessModifier = AccessModifiers.Private_
+			propCorporateMasterCustomerID.AccessModifier = AccessModifiers.Public
 			
 			propCorporateMasterCustomerID.MinLength = 0
 			' The maximum length is read from the CUS application parameter CUSTOMER_ID_LENGTH
@@ -305,13 +305,13 @@ End Sub
 			propCorporateSubCustomerID.Name = "CorporateSubCustomerID"
 			propCorporateSubCustomerID.ColumnName = "CORP_SUB_CUST_ID"
 			propCorporateSubCustomerID.Type = GetType(Integer)
-			propCorporateSubCustomerID.PropertyType = PropertyTypeEnum.DataProperty
+			propCorporateSubCustomerID.PropertyType = PropertyTypeEnum.Value
 			propCorporateSubCustomerID.Caption = "Corporate Sub Customer ID"
 			propCorporateSubCustomerID.IsValueType = True
 			propCorporateSubCustomerID.IsNumberGeneratedUpfront = False
 			propCorporateSubCustomerID.Unicode = False
 			propCorporateSubCustomerID.TypeRef = "SUB_SEQUENCE"
-			propCorporateSubCustomerID.AccessModifier = AccessModifiers.Private_
+			propCorporateSubCustomerID.AccessModifier = AccessModifiers.Public
 			
 			' Corporate sub customer IDs are limited to 0 through 999, so negative values fail the
 			' range check.
@@ -324,13 +324,13 @@ End Sub
 			propCurrencyCode.Name = "CurrencyCode"
 			propCurrencyCode.ColumnName = "CURRENCY_CODE"
 			propCurrencyCode.Type = GetType(String)
-			propCurrencyCode.PropertyType = PropertyTypeEnum.DataProperty
+			propCurrencyCode.PropertyType = PropertyTypeEnum.Value
 			propCurrencyCode.Caption = "CurrencyCode"
 			propCurrencyCode.IsValueType = True
 			propCurrencyCode.IsNumberGeneratedUpfront = False
 			propCurrencyCode.Unicode = False
 			propCurrencyCode.TypeRef = "CODE_CODE"
-			propCurrencyCode.AccessModifier = AccessModifiers.Private_
+			propCurrencyCode.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propCurrencyCode)
 			
@@ -338,13 +338,13 @@ End Sub
 			propCustomerCreditCardProfileId.Name = "CustomerCreditCardProfileId"
 			propCustomerCreditCardProfileId.ColumnName = "CUS_CREDIT_CARD_PROFILE_ID"
 			propCustomerCreditCardProfileId.Type = GetType(Long)
-			propCustomerCreditCardProfileId.PropertyType = PropertyTypeEnum.DataProperty
+			propCustomerCreditCardProfileId.PropertyType = PropertyTypeEnum.Value
 			propCustomerCreditCardProfileId.Caption = "Customer Credit Card Profile Id"
 			propCustomerCreditCardProfileId.IsValueType = True
 			propCustomerCreditCardProfileId.IsNumberGeneratedUpfront = False
 			propCustomerCreditCardProfileId.Unicode = False
 			propCustomerCreditCardProfileId.TypeRef = "NUMERIC_ID"
-			propCustomerCreditCardProfileId.AccessModifier = AccessModifiers.Private_
+			propCustomerCreditCardProfileId.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propCustomerCreditCardProfileId)
 			
@@ -352,13 +352,13 @@ End Sub
 			propCycleBeginDate.Name = "CycleBeginDate"
 			propCycleBeginDate.ColumnName = "CYCLE_BEGIN_DATE"
 			propCycleBeginDate.Type = GetType(DateTime)
-			propCycleBeginDate.PropertyType = PropertyTypeEnum.DataProperty
+			propCycleBeginDate.PropertyType = PropertyTypeEnum.Value
 			propCycleBeginDate.Caption = "Begin Date"
 			propCycleBeginDate.IsValueType = True
 			propCycleBeginDate.IsNumberGeneratedUpfront = False
 			propCycleBeginDate.Unicode = False
 			propCycleBeginDate.TypeRef = "datetime"
-			propCycleBeginDate.AccessModifier = AccessModifiers.Private_
+			propCycleBeginDate.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propCycleBeginDate)
 			
@@ -366,13 +366,13 @@ End Sub
 			propCycleEndDate.Name = "CycleEndDate"
 			propCycleEndDate.ColumnName = "CYCLE_END_DATE"
 			propCycleEndDate.Type = GetType(DateTime)
-			propCycleEndDate.PropertyType = PropertyTypeEnum.DataProperty
+			propCycleEndDate.PropertyType = PropertyTypeEnum.Value
 			propCycleEndDate.Caption = "End Date"
 			propCycleEndDate.IsValueType = True
 			propCycleEndDate.IsNumberGeneratedUpfront = False
 			propCycleEndDate.Unicode = False
 			propCycleEndDate.TypeRef = "datetime"
-			propCycleEndDate.AccessModifier = AccessModifiers.Private_
+			propCycleEndDate.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propCycleEndDate)
 			
@@ -380,13 +380,13 @@ End Sub
 			propDonationFlag.Name = "DonationFlag"
 			propDonationFlag.ColumnName = "DONATION_FLAG"
 			propDonationFlag.Type = GetType(Boolean)
-			propDonationFlag.PropertyType = PropertyTypeEnum.DataProperty
+			propDonationFlag.PropertyType = PropertyTypeEnum.Value
 			propDonationFlag.Caption = "Is a Donation"
 			propDonationFlag.IsValueType = True
 			propDonationFlag.IsNumberGeneratedUpfront = False
 			propDonationFlag.Unicode = False
 			propDonationFlag.TypeRef = "YES_NO"
-			propDonationFlag.AccessModifier = AccessModifiers.Private_
+			propDonationFlag.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propDonationFlag)
 			
@@ -394,13 +394,13 @@ End Sub
 			propFulfillStatusCode.Name = "FulfillStatusCode"
 			propFulfillStatusCode.ColumnName = "FULFILL_STATUS_CODE"
 			propFulfillStatusCode.Type = GetType(String)
-			propFulfillStatusCode.PropertyType = PropertyTypeEnum.DataProperty
+			propFulfillStatusCode.PropertyType = PropertyTypeEnum.Value
 			propFulfillStatusCode.Caption = "Fulfill Status"
 			propFulfillStatusCode.IsValueType = True
 			propFulfillStatusCode.IsNumberGeneratedUpfront = False
 			propFulfillStatusCode.Unicode = False
 			propFulfillStatusCode.TypeRef = "CODE_CODE"
-			propFulfillStatusCode.AccessModifier = AccessModifiers.Private_
+			propFulfillStatusCode.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propFulfillStatusCode)
 			
@@ -408,13 +408,13 @@ End Sub
 			propFulfillStatusDescr.Name = "FulfillStatusDescr"
 			propFulfillStatusDescr.ColumnName = "FULFILL_STATUS_DESCR"
 			propFulfillStatusDescr.Type = GetType(String)
-			propFulfillStatusDescr.PropertyType = PropertyTypeEnum.DataProperty
+			propFulfillStatusDescr.PropertyType = PropertyTypeEnum.Value
 			propFulfillStatusDescr.Caption = "Fulfill Status Descr"
 			propFulfillStatusDescr.IsValueType = True
 			propFulfillStatusDescr.IsNumberGeneratedUpfront = False
 			propFulfillStatusDescr.Unicode = False
 			propFulfillStatusDescr.TypeRef = "varchar"
-			propFulfillStatusDescr.AccessModifier = AccessModifiers.Private_
+			propFulfillStatusDescr.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propFulfillStatusDescr)
 			
@@ -422,13 +422,13 @@ End Sub
 			propGraceDate.Name = "GraceDate"
 			propGraceDate.ColumnName = "GRACE_DATE"
 			propGraceDate.Type = GetType(DateTime)
-			propGraceDate.PropertyType = PropertyTypeEnum.DataProperty
+			propGraceDate.PropertyType = PropertyTypeEnum.Value
 			propGraceDate.Caption = "Grace Date"
 			propGraceDate.IsValueType = True
 			propGraceDate.IsNumberGeneratedUpfront = False
 			propGraceDate.Unicode = False
 			propGraceDate.TypeRef = "datetime"
-			propGraceDate.AccessModifier = AccessModifiers.Private_
+			propGraceDate.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propGraceDate)
 			
@@ -436,13 +436,13 @@ End Sub
 			propIncludeInMemberCountsFlag.Name = "IncludeInMemberCountsFlag"
 			propIncludeInMemberCountsFlag.ColumnName = "INCLUDE_IN_MEMBER_COUNTS_FLAG"
 			propIncludeInMemberCountsFlag.Type = GetType(Boolean)
-			propIncludeInMemberCountsFlag.PropertyType = PropertyTypeEnum.DataProperty
+			propIncludeInMemberCountsFlag.PropertyType = PropertyTypeEnum.Value
 			propIncludeInMemberCountsFlag.Caption = "Include In Member Counts Flag"
 			propIncludeInMemberCountsFlag.IsValueType = True
 			propIncludeInMemberCountsFlag.IsNumberGeneratedUpfront = False
 			propIncludeInMemberCountsFlag.Unicode = False
 			propIncludeInMemberCountsFlag.TypeRef = "YES_NO"
-			propIncludeInMemberCountsFlag.AccessModifier = AccessModifiers.Private_
+			propIncludeInMemberCountsFlag.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propIncludeInMemberCountsFlag)
 			
@@ -450,13 +450,13 @@ End Sub
 			propInitialBeginDate.Name = "InitialBeginDate"
 			propInitialBeginDate.ColumnName = "INITIAL_BEGIN_DATE"
 			propInitialBeginDate.Type = GetType(DateTime)
-			propInitialBeginDate.PropertyType = PropertyTypeEnum.DataProperty
+			propInitialBeginDate.PropertyType = PropertyTypeEnum.Value
 			propInitialBeginDate.Caption = "Initial Begin Date"
 			propInitialBeginDate.IsValueType = True
 			propInitialBeginDate.IsNumberGeneratedUpfront = False
 			propInitialBeginDate.Unicode = False
 			propInitialBeginDate.TypeRef = "datetime"
-			propInitialBeginDate.AccessModifier = AccessModifiers.Private_
+			propInitialBeginDate.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propInitialBeginDate)
 			
@@ -464,13 +464,13 @@ End Sub
 			propLineStatusCode.Name = "LineStatusCode"
 			propLineStatusCode.ColumnName = "LINE_STATUS_CODE"
 			propLineStatusCode.Type = GetType(String)
-			propLineStatusCode.PropertyType = PropertyTypeEnum.DataProperty
+			propLineStatusCode.PropertyType = PropertyTypeEnum.Value
 			propLineStatusCode.Caption = "Line Status"
 			propLineStatusCode.IsValueType = True
 			propLineStatusCode.IsNumberGeneratedUpfront = False
 			propLineStatusCode.Unicode = False
 			propLineStatusCode.TypeRef = "CODE_CODE"
-			propLineStatusCode.AccessModifier = AccessModifiers.Private_
+			propLineStatusCode.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propLineStatusCode)
 			
@@ -478,13 +478,13 @@ End Sub
 			propLineStatusDescr.Name = "LineStatusDescr"
 			propLineStatusDescr.ColumnName = "LINE_STATUS_DESCR"
 			propLineStatusDescr.Type = GetType(String)
-			propLineStatusDescr.PropertyType = PropertyTypeEnum.DataProperty
+			propLineStatusDescr.PropertyType = PropertyTypeEnum.Value
 			propLineStatusDescr.Caption = "Line Status Descr"
 			propLineStatusDescr.IsValueType = True
 			propLineStatusDescr.IsNumberGeneratedUpfront = False
 			propLineStatusDescr.Unicode = False
 			propLineStatusDescr.TypeRef = "varchar"
-			propLineStatusDescr.AccessModifier = AccessModifiers.Private_
+			propLineStatusDescr.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propLineStatusDescr)
 			
@@ -492,13 +492,13 @@ End Sub
 			propMembership.Name = "Membership"
 			propMembership.ColumnName = "Membership"
 			propMembership.Type = GetType(String)
-			propMembership.PropertyType = PropertyTypeEnum.DataProperty
+			propMembership.PropertyType = PropertyTypeEnum.Value
 			propMembership.Caption = "Membership"
 			propMembership.IsValueType = True
 			propMembership.IsNumberGeneratedUpfront = False
 			propMembership.Unicode = False
 			propMembership.TypeRef = "varchar"
-			propMembership.AccessModifier = AccessModifiers.Private_
+			propMembership.AccessModifier = AccessModifiers.Public
 			
 			propMembership.MinLength = 0
 			propMembership.MaxLength = 8000
@@ -509,13 +509,13 @@ End Sub
 			propOrderDate.Name = "OrderDate"
 			propOrderDate.ColumnName = "ORDER_DATE"
 			propOrderDate.Type = GetType(String)
-			propOrderDate.PropertyType = PropertyTypeEnum.DataProperty
+			propOrderDate.PropertyType = PropertyTypeEnum.Value
 			propOrderDate.Caption = "Order Date"
 			propOrderDate.IsValueType = True
 			propOrderDate.IsNumberGeneratedUpfront = False
 			propOrderDate.Unicode = False
 			propOrderDate.TypeRef = "datetime"
-			propOrderDate.AccessModifier = AccessModifiers.Private_
+			propOrderDate.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propOrderDate)
 			
@@ -523,7 +523,7 @@ End Sub
 			propOrderLineNumber.Name = "OrderLineNumber"
 			propOrderLineNumber.ColumnName = "ORDER_LINE_NO"
 			propOrderLineNumber.Type = GetType(Decimal)
-			propOrderLineNumber.PropertyType = PropertyTypeEnum.DataProperty
+			propOrderLineNumber.PropertyType = PropertyTypeEnum.Value
 			propOrderLineNumber.Caption = "Line"
 			propOrderLineNumber.IsValueType = True
 			propOrderLineNumber.IsRequired = True
@@ -533,7 +533,7 @@ End Sub
 			propOrderLineNumber.IsNumberGeneratedUpfront = False
 			propOrderLineNumber.Unicode = False
 			propOrderLineNumber.TypeRef = "numeric"
-			propOrderLineNumber.AccessModifier = AccessModifiers.Private_
+			propOrderLineNumber.AccessModifier = AccessModifiers.Public
 			
 			propOrderLineNumber.MinValue = -999
 			propOrderLineNumber.MaxValue = 999
@@ -544,7 +544,7 @@ End Sub
 			propOrderNumber.Name = "OrderNumber"
 			propOrderNumber.ColumnName = "ORDER_NO"
 			propOrderNumber.Type = GetType(String)
-			propOrderNumber.PropertyType = PropertyTypeEnum.DataProperty
+			propOrderNumber.PropertyType = PropertyTypeEnum.Value
 			propOrderNumber.Caption = "Order Number"
 			propOrderNumber.IsValueType = True
 			propOrderNumber.IsRequired = True
@@ -554,7 +554,7 @@ End Sub
 			propOrderNumber.IsNumberGeneratedUpfront = False
 			propOrderNumber.Unicode = False
 			propOrderNumber.TypeRef = "ORDER_NO"
-			propOrderNumber.AccessModifier = AccessModifiers.Private_
+			propOrderNumber.AccessModifier = AccessModifiers.Public
 			
 			propOrderNumber.MinLength = 0
 			' Order numbers allow at most 10 characters; OriginalOrderNumber uses the same
@@ -567,7 +567,7 @@ End Sub
 			propOrganizationId.Name = "OrganizationId"
 			propOrganizationId.ColumnName = "ORG_ID"
 			propOrganizationId.Type = GetType(String)
-			propOrganizationId.PropertyType = PropertyTypeEnum.DataProperty
+			propOrganizationId.PropertyType = PropertyTypeEnum.Value
 			propOrganizationId.Caption = "Organization"
 			propOrganizationId.IsValueType = True
 			' Required but given no KeyPosition, so it is not part of the key that Fill filters
@@ -576,7 +576,7 @@ End Sub
 			propOrganizationId.IsNumberGeneratedUpfront = False
 			propOrganizationId.Unicode = False
 			propOrganizationId.TypeRef = "ORG"
-			propOrganizationId.AccessModifier = AccessModifiers.Private_
+			propOrganizationId.AccessModifier = AccessModifiers.Public
 			
 			propOrganizationId.MinLength = 0
 			propOrganizationId.MaxLength = 8
@@ -587,7 +587,7 @@ End Sub
 			propOrganizationUnitId.Name = "OrganizationUnitId"
 			propOrganizationUnitId.ColumnName = "ORG_UNIT_ID"
 			propOrganizationUnitId.Type = GetType(String)
-			propOrganizationUnitId.PropertyType = PropertyTypeEnum.DataProperty
+			propOrganizationUnitId.PropertyType = PropertyTypeEnum.Value
 			propOrganizationUnitId.Caption = "Org Unit"
 			propOrganizationUnitId.IsValueType = True
 			' Required but not a key column, like OrganizationId; both are limited to 8
@@ -596,7 +596,7 @@ End Sub
 			propOrganizationUnitId.IsNumberGeneratedUpfront = False
 			propOrganizationUnitId.Unicode = False
 			propOrganizationUnitId.TypeRef = "ORG"
-			propOrganizationUnitId.AccessModifier = AccessModifiers.Private_
+			propOrganizationUnitId.AccessModifier = AccessModifiers.Public
 			
 			propOrganizationUnitId.MinLength = 0
 			propOrganizationUnitId.MaxLength = 8
@@ -607,13 +607,13 @@ End Sub
 			propOriginalOrderNumber.Name = "OriginalOrderNumber"
 			propOriginalOrderNumber.ColumnName = "ORIGINAL_ORDER_NO"
 			propOriginalOrderNumber.Type = GetType(String)
-			propOriginalOrderNumber.PropertyType = PropertyTypeEnum.DataProperty
+			propOriginalOrderNumber.PropertyType = PropertyTypeEnum.Value
 			propOriginalOrderNumber.Caption = "Original Order Number"
 			propOriginalOrderNumber.IsValueType = True
 			propOriginalOrderNumber.IsNumberGeneratedUpfront = False
 			propOriginalOrderNumber.Unicode = False
 			propOriginalOrderNumber.TypeRef = "ORDER_NO"
-			propOriginalOrderNumber.AccessModifier = AccessModifiers.Private_
+			propOriginalOrderNumber.AccessModifier = AccessModifiers.Public
 			
 			propOriginalOrderNumber.MinLength = 0
 			propOriginalOrderNumber.MaxLength = 10
@@ -624,7 +624,7 @@ End Sub
 			propParentProduct.Name = "ParentProduct"
 			propParentProduct.ColumnName = "PARENT_PRODUCT"
 			propParentProduct.Type = GetType(String)
-			propParentProduct.PropertyType = PropertyTypeEnum.DataProperty
+			propParentProduct.PropertyType = PropertyTypeEnum.Value
 			propParentProduct.Caption = "Parent Product"
 			propParentProduct.IsValueType = True
 			' Required, with the same 24-character PRODUCT_CODE limit as ProductCode.
@@ -632,7 +632,7 @@ End Sub
 			propParentProduct.IsNumberGeneratedUpfront = False
 			propParentProduct.Unicode = False
 			propParentProduct.TypeRef = "PRODUCT_CODE"
-			propParentProduct.AccessModifier = AccessModifiers.Private_
+			propParentProduct.AccessModifier = AccessModifiers.Public
 			
 			propParentProduct.MinLength = 0
 			propParentProduct.MaxLength = 24
@@ -643,13 +643,13 @@ End Sub
 			propPrimaryAssociationFlag.Name = "PrimaryAssociationFlag"
 			propPrimaryAssociationFlag.ColumnName = "PrimaryAssociationFlag"
 			propPrimaryAssociationFlag.Type = GetType(Boolean)
-			propPrimaryAssociationFlag.PropertyType = PropertyTypeEnum.DataProperty
+			propPrimaryAssociationFlag.PropertyType = PropertyTypeEnum.Value
 			propPrimaryAssociationFlag.Caption = "Primary Association Flag"
 			propPrimaryAssociationFlag.IsValueType = True
 			propPrimaryAssociationFlag.IsNumberGeneratedUpfront = False
 			propPrimaryAssociationFlag.Unicode = False
 			propPrimaryAssociationFlag.TypeRef = "YES_NO"
-			propPrimaryAssociationFlag.AccessModifier = AccessModifiers.Private_
+			propPrimaryAssociationFlag.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propPrimaryAssociationFlag)
 			
@@ -657,13 +657,13 @@ End Sub
 			propPrimaryLevelFlag.Name = "PrimaryLevelFlag"
 			propPrimaryLevelFlag.ColumnName = "PrimaryLevelFlag"
 			propPrimaryLevelFlag.Type = GetType(Boolean)
-			propPrimaryLevelFlag.PropertyType = PropertyTypeEnum.DataProperty
+			propPrimaryLevelFlag.PropertyType = PropertyTypeEnum.Value
 			propPrimaryLevelFlag.Caption = "Primary Level Flag"
 			propPrimaryLevelFlag.IsValueType = True
 			propPrimaryLevelFlag.IsNumberGeneratedUpfront = False
 			propPrimaryLevelFlag.Unicode = False
 			propPrimaryLevelFlag.TypeRef = "YES_NO"
-			propPrimaryLevelFlag.AccessModifier = AccessModifiers.Private_
+			propPrimaryLevelFlag.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propPrimaryLevelFlag)
 			
@@ -671,14 +671,14 @@ End Sub
 			propProductCode.Name = "ProductCode"
 			propProductCode.ColumnName = "PRODUCT_CODE"
 			propProductCode.Type = GetType(String)
-			propProductCode.PropertyType = PropertyTypeEnum.DataProperty
+			propProductCode.PropertyType = PropertyTypeEnum.Value
 			propProductCode.Caption = "Product Code"
 			propProductCode.IsValueType = True
 			propProductCode.IsRequired = True
 			propProductCode.IsNumberGeneratedUpfront = False
 			propProductCode.Unicode = False
 			propProductCode.TypeRef = "PRODUCT_CODE"
-			propProductCode.AccessModifier = AccessModifiers.Private_
+			propProductCode.AccessModifier = AccessModifiers.Public
 			
 			propProductCode.MinLength = 0
 			propProductCode.MaxLength = 24
@@ -689,14 +689,14 @@ End Sub
 			propProductId.Name = "ProductId"
 			propProductId.ColumnName = "PRODUCT_ID"
 			propProductId.Type = GetType(Long)
-			propProductId.PropertyType = PropertyTypeEnum.DataProperty
+			propProductId.PropertyType = PropertyTypeEnum.Value
 			propProductId.Caption = "Product ID"
 			propProductId.IsValueType = True
 			propProductId.IsRequired = True
 			propProductId.IsNumberGeneratedUpfront = False
 			propProductId.Unicode = False
 			propProductId.TypeRef = "NUMERIC_ID"
-			propProductId.AccessModifier = AccessModifiers.Private_
+			propProductId.AccessModifier = AccessModifiers.Public
 			
 			' The range is twelve nines on each side, which fits well within Long.
 			propProductId.MinValue = -999999999999
@@ -708,13 +708,13 @@ End Sub
 			propProductRenewableFlag.Name = "ProductRenewableFlag"
 			propProductRenewableFlag.ColumnName = "RENEWABLE_FLAG"
 			propProductRenewableFlag.Type = GetType(Boolean)
-			propProductRenewableFlag.PropertyType = PropertyTypeEnum.DataProperty
+			propProductRenewableFlag.PropertyType = PropertyTypeEnum.Value
 			propProductRenewableFlag.Caption = "Product Renewable Flag"
 			propProductRenewableFlag.IsValueType = True
 			propProductRenewableFlag.IsNumberGeneratedUpfront = False
 			propProductRenewableFlag.Unicode = False
 			propProductRenewableFlag.TypeRef = "YES_NO"
-			propProductRenewableFlag.AccessModifier = AccessModifiers.Private_
+			propProductRenewableFlag.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propProductRenewableFlag)
 			
@@ -722,12 +722,12 @@ End Sub
 			propProductUrl.Name = "ProductUrl"
 			propProductUrl.ColumnName = "PRODUCT_URL"
 			propProductUrl.Type = GetType(String)
-			propProductUrl.PropertyType = PropertyTypeEnum.DataProperty
+			propProductUrl.PropertyType = PropertyTypeEnum.Value
 			propProductUrl.IsValueType = True
 			propProductUrl.IsNumberGeneratedUpfront = False
 			propProductUrl.Unicode = False
 			propProductUrl.TypeRef = "URL"
-			propProductUrl.AccessModifier = AccessModifiers.Private_
+			propProductUrl.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propProductUrl)
 			
@@ -735,13 +735,13 @@ End Sub
 			propRecordTypeCode.Name = "RecordTypeCode"
 			propRecordTypeCode.ColumnName = "RECORD_TYPE_CODE"
 			propRecordTypeCode.Type = GetType(String)
-			propRecordTypeCode.PropertyType = PropertyTypeEnum.DataProperty
+			propRecordTypeCode.PropertyType = PropertyTypeEnum.Value
 			propRecordTypeCode.Caption = "Record Type Code"
 			propRecordTypeCode.IsValueType = True
 			propRecordTypeCode.IsNumberGeneratedUpfront = False
 			propRecordTypeCode.Unicode = False
 			propRecordTypeCode.TypeRef = "varchar"
-			propRecordTypeCode.AccessModifier = AccessModifiers.Private_
+			propRecordTypeCode.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propRecordTypeCode)
 			
@@ -749,13 +749,13 @@ End Sub
 			propRecordTypeDescr.Name = "RecordTypeDescr"
 			propRecordTypeDescr.ColumnName = "RECORD_TYPE_DESCR"
 			propRecordTypeDescr.Type = GetType(String)
-			propRecordTypeDescr.PropertyType = PropertyTypeEnum.DataProperty
+			propRecordTypeDescr.PropertyType = PropertyTypeEnum.Value
 			propRecordTypeDescr.Caption = "Record Type Descr"
 			propRecordTypeDescr.IsValueType = True
 			propRecordTypeDescr.IsNumberGeneratedUpfront = False
 			propRecordTypeDescr.Unicode = False
 			propRecordTypeDescr.TypeRef = "varchar"
-			propRecordTypeDescr.AccessModifier = AccessModifiers.Private_
+			propRecordTypeDescr.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propRecordTypeDescr)
 			
@@ -763,14 +763,14 @@ End Sub
 			propRelatedLineNumber.Name = "RelatedLineNumber"
 			propRelatedLineNumber.ColumnName = "RELATED_LINE_NO"
 			propRelatedLineNumber.Type = GetType(Decimal)
-			propRelatedLineNumber.PropertyType = PropertyTypeEnum.DataProperty
+			propRelatedLineNumber.PropertyType = PropertyTypeEnum.Value
 			propRelatedLineNumber.Caption = "Related Line Number"
 			propRelatedLineNumber.IsValueType = True
 			propRelatedLineNumber.IsAvailableforAdvancedSearch = True
 			propRelatedLineNumber.IsNumberGeneratedUpfront = False
 			propRelatedLineNumber.Unicode = False
 			propRelatedLineNumber.TypeRef = "numeric"
-			propRelatedLineNumber.AccessModifier = AccessModifiers.Private_
+			propRelatedLineNumber.AccessModifier = AccessModifiers.Public
 			
 			' A missing related line number defaults to 0, which lies inside the -999 to 999
 			' range. The column is also offered in advanced search.
@@ -785,13 +785,13 @@ End Sub
 			propRenewalDateNextOrder.Name = "RenewalDateNextOrder"
 			propRenewalDateNextOrder.ColumnName = "RENEWAL_DATE_NEXT_ORDER"
 			propRenewalDateNextOrder.Type = GetType(DateTime)
-			propRenewalDateNextOrder.PropertyType = PropertyTypeEnum.DataProperty
+			propRenewalDateNextOrder.PropertyType = PropertyTypeEnum.Value
 			propRenewalDateNextOrder.Caption = "Renewal Date Next Order"
 			propRenewalDateNextOrder.IsValueType = True
 			propRenewalDateNextOrder.IsNumberGeneratedUpfront = False
 			propRenewalDateNextOrder.Unicode = False
 			propRenewalDateNextOrder.TypeRef = "datetime"
-			propRenewalDateNextOrder.AccessModifier = AccessModifiers.Private_
+			propRenewalDateNextOrder.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propRenewalDateNextOrder)
 			
@@ -799,13 +799,13 @@ End Sub
 			propRenewToCC.Name = "RenewToCC"
 			propRenewToCC.ColumnName = "RENEW_TO_CC_FLAG"
 			propRenewToCC.Type = GetType(Boolean)
-			propRenewToCC.PropertyType = PropertyTypeEnum.DataProperty
+			propRenewToCC.PropertyType = PropertyTypeEnum.Value
 			propRenewToCC.Caption = "Renew To Credit Card"
 			propRenewToCC.IsValueType = True
 			propRenewToCC.IsNumberGeneratedUpfront = False
 			propRenewToCC.Unicode = False
 			propRenewToCC.TypeRef = "YES_NO"
-			propRenewToCC.AccessModifier = AccessModifiers.Private_
+			propRenewToCC.AccessModifier = AccessModifiers.Public
 			
 			objSchema.Add(propRenewToCC)
 			
@@ -813,7 +813,7 @@ End Sub
 			propShipMasterCustomerId.Name = "ShipMasterCustomerId"
 			propShipMasterCustomerId.ColumnName = "SHIP_MASTER_CUSTOMER_ID"
 			propShipMasterCustomerId.Type = GetType(String)
-			propShipMasterCustomerId.PropertyType = PropertyTypeEnum.DataProperty
+			propShipMasterCustomerId.PropertyType = PropertyTypeEnum.Value
 			propShipMasterCustomerId.Caption = "Ship-To ID"
 			propShipMasterCustomerId.IsValueType = True
 			propShipMasterCustomerId.IsRequired = True
@@ -823,7 +823,7 @@ End Sub
 			propShipMasterCustomerId.IsNumberGeneratedUpfront = False
 			propShipMasterCustomerId.Unicode = False
 			propShipMasterCustomerId.TypeRef = "CUSTOMER_ID"
-			propShipMasterCustomerId.AccessModifier = AccessModifiers.Private_
+			propShipMasterCustomerId.AccessModifier = AccessModifiers.Public
 			
 			propShipMasterCustomerId.MinLength = 0
 			' Uses the same cached parameter as CorporateMasterCustomerID, so both customer ID
@@ -836,7 +836,7 @@ End Sub
 			propShipSubCustomerId.Name = "ShipSubCustomerId"
 			propShipSubCustomerId.ColumnName = "SHIP_SUB_CUSTOMER_ID"
 			propShipSubCustomerId.Type = GetType(Integer)
-			propShipSubCustomerId.PropertyType = PropertyTypeEnum.DataProperty
+			propShipSubCustomerId.PropertyType = PropertyTypeEnum.Value
 			propShipSubCustomerId.Caption = "Sub ID"
 			propShipSubCustomerId.IsValueType = True
 			propShipSubCustomerId.IsRequired = True
@@ -846,7 +846,7 @@ End Sub
 			propShipSubCustomerId.IsNumberGeneratedUpfront = False
 			propShipSubCustomerId.Unicode = False
 			propShipSubCustomerId.TypeRef = "SUB_SEQUENCE"
-			propShipSubCustomerId.AccessModifier = AccessModifiers.Private_
+			propShipSubCustomerId.AccessModifier = AccessModifiers.Public
 			
 			propShipSubCustomerId.MinValue = -999
 			propShipSubCustomerId.MaxValue = 999

@@ -51,7 +51,7 @@ Namespace OrderInfo
 				Me.Name = "OrderMembershipSubscriptions" '<- must match class name
 			End If
 
-			Me.MilerelNamespace = NamespaceEnum.CustOrders
+			Me.MilerelNamespace = NamespaceEnum.OrderInfo
 
 			' The types used for the list and its items are the ones resolved by
 			' GetAPITypeForInterface, not these GetType values directly.
@@ -205,7 +205,7 @@ Namespace OrderInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				.IsRequired = True
@@ -221,7 +221,7 @@ Namespace OrderInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -235,7 +235,7 @@ Namespace OrderInfo
 				.Name = "AddressTypeCode"
 				.ColumnName = "ADDRESS_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Address Type"
 				.IsValueType = True
 				.IsRequired = True
@@ -251,7 +251,7 @@ Namespace OrderInfo
 				.Name = "BackIssuesFlag"
 				.ColumnName = "BACK_ISSUES_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Back Issues"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -265,7 +265,7 @@ Namespace OrderInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -280,7 +280,7 @@ Namespace OrderInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -294,7 +294,7 @@ Namespace OrderInfo
 				.Name = "Comments"
 				.ColumnName = "COMMENTS"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Comments"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -308,7 +308,7 @@ Namespace OrderInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -326,7 +326,7 @@ Namespace OrderInfo
 				.Name = "CustomerAddressId"
 				.ColumnName = "CUS_ADDRESS_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Address ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -343,7 +343,7 @@ Namespace OrderInfo
 				.Name = "EmailNotificationForDigitalSubscriptionFlag"
 				.ColumnName = "SUB_EMAIL_NOTIFICATION_DIGITAL_ISSUE_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Opt in for Email Notification"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -357,7 +357,7 @@ Namespace OrderInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Ship-To ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -377,7 +377,7 @@ Namespace OrderInfo
 				.Name = "OptedOut"
 				.ColumnName = "OPTED_OUT_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Opted Out"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -394,7 +394,7 @@ Namespace OrderInfo
 				.Name = "OptedOutDate"
 				.ColumnName = "OPTED_OUT_DATE"
 				.Type = GetType(DateTime)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Opted Out Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -408,7 +408,7 @@ Namespace OrderInfo
 				.Name = "OrderLineNumber"
 				.ColumnName = "ORDER_LINE_NO"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Line"
 				.IsValueType = True
 				.IsRequired = True
@@ -428,7 +428,7 @@ Namespace OrderInfo
 				.Name = "OrderNumber"
 				.ColumnName = "ORDER_NO"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Order Number"
 				.IsValueType = True
 				.IsRequired = True
@@ -450,7 +450,7 @@ Namespace OrderInfo
 				.Name = "OrderQuantity"
 				.ColumnName = "ORDER_QTY"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Quantity"
 				.IsValueType = True
 				.IsRequired = True
@@ -470,7 +470,7 @@ Namespace OrderInfo
 				.Name = "ShipViaCode"
 				.ColumnName = "SHIP_VIA_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Ship-Via"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -487,7 +487,7 @@ Namespace OrderInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -505,7 +505,7 @@ Namespace OrderInfo
 				.Name = "SubProductId"
 				.ColumnName = "SUB_PRODUCT_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Subscription"
 				.IsValueType = True
 				.IsRequired = True
@@ -524,7 +524,7 @@ Namespace OrderInfo
 				.Name = "SubRateCode"
 				.ColumnName = "SUB_RATE_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Rate Code"
 				.IsValueType = True
 				.IsRequired = True
@@ -540,7 +540,7 @@ Namespace OrderInfo
 				.Name = "SubRateStructure"
 				.ColumnName = "SUB_RATE_STRUCTURE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Rate Structure"
 				.IsValueType = True
 				.IsRequired = True
@@ -556,7 +556,7 @@ Namespace OrderInfo
 				.Name = "TransferFromToProductId"
 				.ColumnName = "TRANSFER_FROM_TO_PRODUCT_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Transfer From To ProductId"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -570,7 +570,7 @@ Namespace OrderInfo
 				.Name = "TransferPrintDigitalCode"
 				.ColumnName = "TRANSFER_PRINT_DIGITAL_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Transfer Print Digita lCode"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -585,7 +585,7 @@ Namespace OrderInfo
 				.Name = "TransferPrintDigitalDate"
 				.ColumnName = "TRANSFER_PRINT_DIGITAL_DATE"
 				.Type = GetType(DateTime)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Transfer Print Digital Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -600,7 +600,7 @@ Namespace OrderInfo
 			With digitalSubscriptionEmailAddress
 				.Name = "DigitalSubscriptionEmailAddress"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Digital Subscription Email Address"
 				.IsValueType = True
 				.AccessModifier = AccessModifiers.Public
@@ -610,7 +610,7 @@ Namespace OrderInfo
 			With isMarkedForDelete
 				.Name = "IsMarkedForDelete"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Is Marked For Delete"
 				.IsValueType = True
 				.AccessModifier = AccessModifiers.Public
@@ -620,7 +620,7 @@ Namespace OrderInfo
 			With isMembershipAssociateActive
 				.Name = "IsMembershipAssociateActive"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Is Membership Associate Active"
 				.IsValueType = True
 				.AccessModifier = AccessModifiers.Public
@@ -633,7 +633,7 @@ Namespace OrderInfo
 			With refreshDigitalEmailAddress
 				.Name = "RefreshDigitalEmailAddress"
 				.Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Refresh Digital EmailAddress"
 				.IsValueType = True
 				.AccessModifier = AccessModifiers.Public
@@ -644,7 +644,7 @@ Namespace OrderInfo
 			With subscriberName
 				.Name = "SubscriberName"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Subscriber Name"
 				.IsValueType = True
 				.AccessModifier = AccessModifiers.Public
@@ -654,7 +654,7 @@ Namespace OrderInfo
 			With subscriptionProductName
 				.Name = "SubscriptionProductName"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Subscription Product Name"
 				.IsValueType = True
 				.AccessModifier = AccessModifiers.Public
@@ -674,7 +674,7 @@ Namespace OrderInfo
 				.Relationship.TargetCollectionInterface = GetType(CustomerInfo.Customers)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = RelationshipTypeEnum.Directional
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True))
 				.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True))
 			End With
@@ -693,7 +693,7 @@ Namespace OrderInfo
 				.Relationship.TargetCollectionInterface = GetType(OrderMembershipAssociates)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = RelationshipTypeEnum.Directional
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 				.Relationship.Add(New RelationshipPair("OrderNumber", "OrderNumber", True))
 				.Relationship.Add(New RelationshipPair("OrderLineNumber", "OrderLineNumber", True))
 				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True))
@@ -713,7 +713,7 @@ Namespace OrderInfo
 				.Relationship.TargetCollectionInterface = GetType(OrderDetails)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = RelationshipTypeEnum.Directional
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 				.Relationship.Add(New RelationshipPair("OrderNumber", "OrderNumber", True))
 				.Relationship.Add(New RelationshipPair("OrderLineNumber", "OrderLineNumber", True))
 			End With
@@ -729,7 +729,7 @@ Namespace OrderInfo
 				.Relationship.TargetCollectionInterface = GetType(ProductInfo.Products)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = RelationshipTypeEnum.Directional
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 				' The local SubProductId is matched to the product's ProductId. The names differ,
 				' so renaming either side breaks this pair.
 				.Relationship.Add(New RelationshipPair("SubProductId", "ProductId", True))

@@ -221,7 +221,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The default of 0 gives a new row an actual due amount before one is set. No
                 ' range is set here, unlike DueAmount.
                 .DefaultValue = 0
@@ -239,7 +239,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' User IDs for both audit columns are limited to 20 characters.
                 .MaxLength = 20
             End With
@@ -255,7 +255,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             newSchema.Add(CType(addedOnInfo, PropertyInfo))
             Dim changedByInfo As New StringValuePropertyInfo()
@@ -269,7 +269,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             newSchema.Add(CType(changedByInfo, PropertyInfo))
@@ -284,7 +284,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             newSchema.Add(CType(changedOnInfo, PropertyInfo))
             Dim concurrencyIdInfo As New LongValuePropertyInfo()
@@ -298,7 +298,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' Up to 12 digits, 0 to 999,999,999,999.
                 .MaxValue = 999999999999
@@ -315,7 +315,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             newSchema.Add(CType(currencyCodeInfo, PropertyInfo))
             Dim dueAmountInfo As New DecimalValuePropertyInfo()
@@ -330,7 +330,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "AMOUNT"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' 13 digits before the point and 2 after; negative amounts are allowed.
                 .MinValue = -9999999999999.99D
                 .MaxValue = 9999999999999.99D
@@ -348,7 +348,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             newSchema.Add(CType(dueDateInfo, PropertyInfo))
             Dim noticeInvoiceDateInfo As New DateValuePropertyInfo()
@@ -362,7 +362,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             newSchema.Add(CType(noticeInvoiceDateInfo, PropertyInfo))
             Dim orderLineNumberInfo As New IntegerValuePropertyInfo()
@@ -377,7 +377,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' A signed line number of up to three digits, -999 to 999. It must match the
                 ' ORDER_DETAIL line it belongs to, see the OrderDetail relationship below.
                 .MinValue = -999
@@ -396,7 +396,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORDER_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Order numbers are limited to 10 characters. With OrderLineNumber, this is half
                 ' of the join to OrderDetail.
                 .MaxLength = 10
@@ -418,7 +418,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' Same 12-digit range as ConcurrencyId, 0 to 999,999,999,999.
                 .MaxValue = 999999999999
@@ -440,7 +440,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SORT_ORDER"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Defaults to 0 and allows 0 to 99,999, so 0 is a valid first sequence.
                 .DefaultValue = 0
                 .MinValue = 0
@@ -459,7 +459,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PERCENTAGE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Three digits before and after the point, for example 33.333; negative
                 ' percentages are within range.
                 .MinValue = -999.999D
@@ -477,7 +477,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             newSchema.Add(CType(processDateInfo, PropertyInfo))
             Dim processMethodCodeInfo As New StringValuePropertyInfo()
@@ -491,7 +491,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             newSchema.Add(CType(processMethodCodeInfo, PropertyInfo))
             Dim rejectedPaymentFlagInfo As New BooleanValuePropertyInfo()
@@ -505,7 +505,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             newSchema.Add(CType(rejectedPaymentFlagInfo, PropertyInfo))
             ' Payment status values come from AppCodeLookup, limited to subsystem ORD and type
@@ -522,7 +522,7 @@ Namespace OrderInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "ORD", false))
                 .Parameters.Add(New CodeParameter("Type", "PAYMENT_STATUS", false))
             End With
@@ -536,7 +536,7 @@ Namespace OrderInfo
                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Can Edit Schedule"
                 .IsValueType = True
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             newSchema.Add(CType(canEditScheduleInfo, PropertyInfo))
             ' Links each entry to at most one OrderDetail (0 to 1) as a composite relationship.
@@ -547,20 +547,20 @@ Namespace OrderInfo
             With orderDetailInfo
                 .Name = "OrderDetail"
                 .Type = GetType(OrderDetail)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ListPropertyBag
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Order Detail"
                 .IsValueType = False
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(OrderDetails)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Composite
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
                 ' The same property name is used on both sides, so OrderDetail must expose an
                 ' OrderNumber property.
-                .Relationship.Add(New RelationshipPair("OrderNumber", "OrderNumber", true, TIMSS.Enumerations.ValuePropogationFlags.BetweenMasterAndRelatedItems))
+                .Relationship.Add(New RelationshipPair("OrderNumber", "OrderNumber", true, TIMSS.Enumerations.ValuePropogationFlags.Copy))
                 ' Line numbers also pair by name; OrderDetail must expose an OrderLineNumber
                 ' property.
-                .Relationship.Add(New RelationshipPair("OrderLineNumber", "OrderLineNumber", true, TIMSS.Enumerations.ValuePropogationFlags.BetweenMasterAndRelatedItems))
+                .Relationship.Add(New RelationshipPair("OrderLineNumber", "OrderLineNumber", true, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             newSchema.Add(CType(orderDetailInfo, PropertyInfo))
             ' The schema is registered only after every property has been added, so it is complete

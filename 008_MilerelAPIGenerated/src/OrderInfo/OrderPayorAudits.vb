@@ -222,7 +222,7 @@ Namespace OrderInfo
                     .Name = "AddedBy"
                     .ColumnName = "ADDOPER"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.ClientProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Added By"
                     .IsValueType = True
                     .IsRequired = True
@@ -241,7 +241,7 @@ Namespace OrderInfo
                     .Name = "AddedOn"
                     .ColumnName = "ADDDATE"
                     .Type = GetType(Date)
-                    .PropertyType = PropertyTypeEnum.ClientProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Added On"
                     .IsValueType = True
                     .IsRequired = True
@@ -257,7 +257,7 @@ Namespace OrderInfo
                     .Name = "ConcurrencyId"
                     .ColumnName = "CONCURRENCY_ID"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.ClientProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Concurrency Id"
                     .IsValueType = True
                     .IsRequired = True
@@ -276,7 +276,7 @@ Namespace OrderInfo
                     .Name = "NewPayorMasterCustomerId"
                     .ColumnName = "NEW_PAYOR_MASTER_CUSTOMER_ID"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.ClientProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "New Payor Customer Id"
                     .IsValueType = True
                     .IsRequired = True
@@ -297,7 +297,7 @@ Namespace OrderInfo
                     .Name = "NewPayorSubCustomerId"
                     .ColumnName = "NEW_PAYOR_SUB_CUSTOMER_ID"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.ClientProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "New Payor Sub Customer Id"
                     .IsValueType = True
                     .IsRequired = True
@@ -316,7 +316,7 @@ Namespace OrderInfo
                     .Name = "OrderPayorAuditId"
                     .ColumnName = "ORD_PAYOR_AUDIT_ID"
                     .Type = GetType(Int64)
-                    .PropertyType = PropertyTypeEnum.ClientProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Sales Tax ID"
                     ' The key is assigned by the database when the row is stored, not before,
                     ' because IsNumberGeneratedUpfront is False. It cannot be changed on update
@@ -341,7 +341,7 @@ Namespace OrderInfo
                     .Name = "OriginalPayorMasterCustomerId"
                     .ColumnName = "ORIGINAL_PAYOR_MASTER_CUSTOMER_ID"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.ClientProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Original Payor Customer Id"
                     .IsValueType = True
                     .IsRequired = True
@@ -359,7 +359,7 @@ Namespace OrderInfo
                     .Name = "OriginalPayorSubCustomerId"
                     .ColumnName = "ORIGINAL_PAYOR_SUB_CUSTOMER_ID"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.ClientProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Original Payor Sub Customer Id"
                     .IsValueType = True
                     .IsRequired = True
@@ -377,7 +377,7 @@ Namespace OrderInfo
                     .Name = "ReceiptNumber"
                     .ColumnName = "RECEIPT_NO"
                     .Type = GetType(String)
-                    .PropertyType = PropertyTypeEnum.ClientProperty
+                    .PropertyType = PropertyTypeEnum.Value
                     .Caption = "Receipt Number"
                     .IsValueType = True
                     .IsRequired = True

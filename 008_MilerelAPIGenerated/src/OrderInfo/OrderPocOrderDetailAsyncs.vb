@@ -209,14 +209,14 @@ Namespace OrderInfo
                 ' from .Name.
                 .ColumnName = "ADDOPER" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Added By" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 20 
             End with 
@@ -227,14 +227,14 @@ Namespace OrderInfo
                 .Name = "AddedOn" 
                 .ColumnName = "ADDDATE" 
                 .Type = GetType(Date) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Added On" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' Date.Today is read once, when the schema is built, not when each row is created.
 				' A schema that lives past midnight keeps handing out the earlier day as the
 				' default. .Date only strips a time part that Today already sets to midnight.
@@ -249,14 +249,14 @@ Namespace OrderInfo
                 .Name = "Amount" 
                 .ColumnName = "AMOUNT" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Amount" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "AMOUNT"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = "0" 
                 .MinLength = 0 
                 .MaxLength = 9 
@@ -268,14 +268,14 @@ Namespace OrderInfo
                 .Name = "AnonymousFlag" 
                 .ColumnName = "ANONYMOUS_FLAG" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Anonymous" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' YES_NO flags are one character long and default to "N".
                 ' ExistingPledgePaymentFlag, MappedApproachFlag, ProcessedToProductionFlag,
                 ' ReceivedAtSiteFlag and RecurringGiftFlag use the same length and default.
@@ -290,13 +290,13 @@ Namespace OrderInfo
                 .Name = "Appeal" 
                 .ColumnName = "APPEAL" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Appeal" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "APPEAL_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24 
             End with 
@@ -307,13 +307,13 @@ Namespace OrderInfo
                 .Name = "BidNumber" 
                 .ColumnName = "BID_NUMBER" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Bid Number" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 12 
             End with 
@@ -324,13 +324,13 @@ Namespace OrderInfo
                 .Name = "Campaign" 
                 .ColumnName = "CAMPAIGN" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Campaign" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CAMPAIGN_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24 
             End with 
@@ -341,13 +341,13 @@ Namespace OrderInfo
                 .Name = "ChangedBy" 
                 .ColumnName = "MODOPER" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Changed By" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 20 
             End with 
@@ -358,13 +358,13 @@ Namespace OrderInfo
                 .Name = "ChangedOn" 
                 .ColumnName = "MODDATE" 
                 .Type = GetType(Date) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Changed On" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End with 
             Schema.Add(tmpChangedOn) 
             
@@ -373,13 +373,13 @@ Namespace OrderInfo
                 .Name = "Comments" 
                 .ColumnName = "COMMENTS" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Comments" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "COMMENTS_MEDIUM"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 ' Comments are capped at 255 characters, under the COMMENTS_MEDIUM TypeRef, which
                 ' is shorter than the processing comment columns.
@@ -392,14 +392,14 @@ Namespace OrderInfo
                 .Name = "ConcurrencyId" 
                 .ColumnName = "CONCURRENCY_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Concurrency Id" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The concurrency id is required and starts at "0" for a new line.
                 .DefaultValue = "0" 
                 .MinLength = 0 
@@ -412,13 +412,13 @@ Namespace OrderInfo
                 .Name = "Description" 
                 .ColumnName = "DESCRIPTION" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Description" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 500 
             End with 
@@ -429,7 +429,7 @@ Namespace OrderInfo
                 .Name = "ExchangeRate" 
                 .ColumnName = "XRATE" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Exchange Rate" 
                 .IsValueType = True 
                 ' ExchangeRate and ExchangeRateDate are marked required and get no default here,
@@ -440,7 +440,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "EXCHANGE_RATE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 9 
             End with 
@@ -451,14 +451,14 @@ Namespace OrderInfo
                 .Name = "ExchangeRateDate" 
                 .ColumnName = "XRATE_DATE" 
                 .Type = GetType(Date) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Exchange Rate Date" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End with 
             Schema.Add(tmpExchangeRateDate) 
             
@@ -467,14 +467,14 @@ Namespace OrderInfo
                 .Name = "ExistingPledgePaymentFlag" 
                 .ColumnName = "EXISTING_PLEDGE_PAYMENT_FLAG" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Existing Pledge Payment" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = "N" 
                 .MinLength = 0 
                 .MaxLength = 1 
@@ -486,14 +486,14 @@ Namespace OrderInfo
                 .Name = "FulfillStatusCode" 
                 .ColumnName = "FULFILL_STATUS_CODE" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Fulfill Status" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24 
             End with 
@@ -504,13 +504,13 @@ Namespace OrderInfo
                 .Name = "Fund" 
                 .ColumnName = "FUND" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Fund" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "FUND_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24 
             End with 
@@ -521,13 +521,13 @@ Namespace OrderInfo
                 .Name = "FundEventTeamId" 
                 .ColumnName = "FUND_EVENT_TEAM_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Fund Event Team Id" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 9 
             End with 
@@ -540,13 +540,13 @@ Namespace OrderInfo
                 ' spells out FundRaisingEventDetailId.
                 .ColumnName = "FND_EVENT_DETAIL_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Fund Raising Event Detail Id" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 9 
             End with 
@@ -557,13 +557,13 @@ Namespace OrderInfo
                 .Name = "FundRaisingEventId" 
                 .ColumnName = "FND_EVENT_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Fund Raising Event Id" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 9 
             End with 
@@ -574,13 +574,13 @@ Namespace OrderInfo
                 .Name = "GiftFrequencyCode" 
                 .ColumnName = "GIFT_FREQUENCY_CODE" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Gift Frequency" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24 
             End with 
@@ -591,13 +591,13 @@ Namespace OrderInfo
                 .Name = "ItemId" 
                 .ColumnName = "ITEM_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Item Id" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 9 
             End with 
@@ -608,13 +608,13 @@ Namespace OrderInfo
                 .Name = "KeyCode" 
                 .ColumnName = "KEY_CODE" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Key" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24 
             End with 
@@ -625,14 +625,14 @@ Namespace OrderInfo
                 .Name = "LineStatusCode" 
                 .ColumnName = "LINE_STATUS_CODE" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Line Status" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24 
             End with 
@@ -643,13 +643,13 @@ Namespace OrderInfo
                 .Name = "ListCode" 
                 .ColumnName = "LIST_CODE" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "List" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24 
             End with 
@@ -660,13 +660,13 @@ Namespace OrderInfo
                 .Name = "ListDonorAs" 
                 .ColumnName = "LIST_DONOR_AS" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "List Donor As" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 80 
             End with 
@@ -677,14 +677,14 @@ Namespace OrderInfo
                 .Name = "LoadNumber" 
                 .ColumnName = "LOAD_NO" 
                 .Type = GetType(Decimal) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Load Number" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The range is nine digits of either sign, -999999999 to 999999999.
                 .MinValue = -999999999 
                 .MaxValue = 999999999 
@@ -696,14 +696,14 @@ Namespace OrderInfo
                 .Name = "MappedApproachFlag" 
                 .ColumnName = "MAPPED_APPROACH_FLAG" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Mapped Approach" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = "N" 
                 .MinLength = 0 
                 .MaxLength = 1 
@@ -715,13 +715,13 @@ Namespace OrderInfo
                 .Name = "MarketCode" 
                 .ColumnName = "MARKET_CODE" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Market" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24 
             End with 
@@ -732,13 +732,13 @@ Namespace OrderInfo
                 .Name = "NextRecurringGiftDate" 
                 .ColumnName = "NEXT_RECURRING_GIFT_DATE" 
                 .Type = GetType(Date) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Next Recurring Gift Date" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End with 
             Schema.Add(tmpNextRecurringGiftDate) 
             
@@ -747,7 +747,7 @@ Namespace OrderInfo
                 .Name = "OnsiteOrderLineNumber" 
                 .ColumnName = "ONSITE_ORDER_LINE_NO" 
                 .Type = GetType(Decimal) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Onsite Order Line Number" 
                 .IsValueType = True 
                 .IsRequired = true
@@ -757,7 +757,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The allowed range is -999 to 999, three digits of either sign. The Fill
                 ' parameter is Decimal, so a value outside this range can still reach the filter
                 ' unchecked by the type.
@@ -771,14 +771,14 @@ Namespace OrderInfo
                 .Name = "OrderDate" 
                 .ColumnName = "ORDER_DATE" 
                 .Type = GetType(Date) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Order Date" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End with 
             Schema.Add(tmpOrderDate) 
             
@@ -787,13 +787,13 @@ Namespace OrderInfo
                 .Name = "OrderFailedReason" 
                 .ColumnName = "ORDER_FAILED_REASON" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Order Failed Reason" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 ' OrderFailedReason and ProcessingComments both allow up to 2000 characters, under
                 ' the COMMENTS_LONG TypeRef.
@@ -808,13 +808,13 @@ Namespace OrderInfo
                 .Name = "OrderLineNumber" 
                 .ColumnName = "ORDER_LINE_NO" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Order Line Number" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 9 
             End with 
@@ -825,7 +825,7 @@ Namespace OrderInfo
                 .Name = "OrderMasterAsyncId" 
                 .ColumnName = "ORDER_MASTER_ASYNC_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Order Master Async Id" 
                 .IsValueType = True 
                 .IsRequired = true
@@ -836,7 +836,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 9 
             End with 
@@ -847,13 +847,13 @@ Namespace OrderInfo
                 .Name = "OrderNumber" 
                 .ColumnName = "ORDER_NO" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Order Number" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "ORDER_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 10 
             End with 
@@ -864,14 +864,14 @@ Namespace OrderInfo
                 .Name = "OrganizationId" 
                 .ColumnName = "ORG_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Organization Id" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 8 
             End with 
@@ -882,14 +882,14 @@ Namespace OrderInfo
                 .Name = "OrganizationUnitId" 
                 .ColumnName = "ORG_UNIT_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Organization Unit Id" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 8 
             End with 
@@ -900,14 +900,14 @@ Namespace OrderInfo
                 .Name = "ParentProduct" 
                 .ColumnName = "PARENT_PRODUCT" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Parent Product" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24 
             End with 
@@ -918,14 +918,14 @@ Namespace OrderInfo
                 .Name = "PayPriority" 
                 .ColumnName = "PAY_PRIORITY" 
                 .Type = GetType(Decimal) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Pay Priority" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The range is six digits of either sign, -999999 to 999999.
                 .MinValue = -999999 
                 .MaxValue = 999999 
@@ -937,13 +937,13 @@ Namespace OrderInfo
                 .Name = "PledgeEndDate" 
                 .ColumnName = "PLEDGE_END_DATE" 
                 .Type = GetType(Date) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Pledge End Date" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End with 
             Schema.Add(tmpPledgeEndDate) 
             
@@ -952,13 +952,13 @@ Namespace OrderInfo
                 .Name = "PledgePaymentFrequencyCode" 
                 .ColumnName = "PLEDGE_PAYMENT_FREQUENCY_CODE" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Pledge Payment Frequency" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24 
             End with 
@@ -969,13 +969,13 @@ Namespace OrderInfo
                 .Name = "PledgePeriods" 
                 .ColumnName = "PLEDGE_PERIODS" 
                 .Type = GetType(Decimal) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Pledge Periods" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The range is two digits of either sign, -99 to 99.
                 .MinValue = -99 
                 .MaxValue = 99 
@@ -987,13 +987,13 @@ Namespace OrderInfo
                 .Name = "PledgeStartDate" 
                 .ColumnName = "PLEDGE_START_DATE" 
                 .Type = GetType(Date) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Pledge Start Date" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End with 
             Schema.Add(tmpPledgeStartDate) 
             
@@ -1002,13 +1002,13 @@ Namespace OrderInfo
                 .Name = "ProcessedToProductionDate" 
                 .ColumnName = "PROCESSED_TO_PRODUCTION_DATE" 
                 .Type = GetType(Date) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Processed To Production Date" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End with 
             Schema.Add(tmpProcessedToProductionDate) 
             
@@ -1017,14 +1017,14 @@ Namespace OrderInfo
                 .Name = "ProcessedToProductionFlag" 
                 .ColumnName = "PROCESSED_TO_PRODUCTION_FLAG" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Processed To Production" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The flag defaults to "N", but ProcessedToProductionDate has no default. A new
                 ' line therefore starts with the flag set and the date empty.
                 .DefaultValue = "N" 
@@ -1038,13 +1038,13 @@ Namespace OrderInfo
                 .Name = "ProcessingComments" 
                 .ColumnName = "PROCESSING_COMMENTS" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Processing Comments" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 2000 
             End with 
@@ -1055,14 +1055,14 @@ Namespace OrderInfo
                 .Name = "ProcessingStatusCode" 
                 .ColumnName = "PROCESSING_STATUS_CODE" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Processing Status" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' A new line starts with the PENDING processing status unless the caller sets
                 ' another code.
                 .DefaultValue = "PENDING" 
@@ -1076,14 +1076,14 @@ Namespace OrderInfo
                 .Name = "ProductCode" 
                 .ColumnName = "PRODUCT_CODE" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Product" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24 
             End with 
@@ -1094,13 +1094,13 @@ Namespace OrderInfo
                 .Name = "ProductId" 
                 .ColumnName = "PRODUCT_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Product Id" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 9 
             End with 
@@ -1111,13 +1111,13 @@ Namespace OrderInfo
                 .Name = "ProductMapId" 
                 .ColumnName = "PRODUCT_MAP_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Product Map Id" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 9 
             End with 
@@ -1128,14 +1128,14 @@ Namespace OrderInfo
                 .Name = "ProductTypeCode" 
                 .ColumnName = "PRODUCT_TYPE_CODE" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Product Type" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24 
             End with 
@@ -1146,14 +1146,14 @@ Namespace OrderInfo
                 .Name = "ReceivedAtSiteFlag" 
                 .ColumnName = "RECEIVED_AT_SITE_FLAG" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Received At Site" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = "N" 
                 .MinLength = 0 
                 .MaxLength = 1 
@@ -1165,14 +1165,14 @@ Namespace OrderInfo
                 .Name = "RecognitionStatusCode" 
                 .ColumnName = "RECOGNITION_STATUS_CODE" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Recognition Status" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24 
             End with 
@@ -1183,14 +1183,14 @@ Namespace OrderInfo
                 .Name = "RecurringGiftFlag" 
                 .ColumnName = "RECURRING_GIFT_FLAG" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Recurring Gift" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = "N" 
                 .MinLength = 0 
                 .MaxLength = 1 
@@ -1202,13 +1202,13 @@ Namespace OrderInfo
                 .Name = "RecurringGiftStatusCode" 
                 .ColumnName = "RECURRING_GIFT_STATUS_CODE" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Recurring Gift Status" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24 
             End with 
@@ -1221,13 +1221,13 @@ Namespace OrderInfo
                 ' Filters use the property name, and the table uses the column name.
                 .ColumnName = "TRS_JOB_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Reporting Job Id" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 9 
             End with 
@@ -1238,14 +1238,14 @@ Namespace OrderInfo
                 .Name = "ShipAddressId" 
                 .ColumnName = "SHIP_ADDRESS_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Ship Address Id" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 9 
             End with 
@@ -1256,14 +1256,14 @@ Namespace OrderInfo
                 .Name = "ShipAddressTypeCode" 
                 .ColumnName = "SHIP_ADDRESS_TYPE_CODE" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Ship Address Type" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 24 
             End with 
@@ -1274,14 +1274,14 @@ Namespace OrderInfo
                 .Name = "ShipMasterCustomerId" 
                 .ColumnName = "SHIP_MASTER_CUSTOMER_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Ship Master Customer Id" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 ' The maximum length comes from the cached CUS / CUSTOMER_ID_LENGTH application
                 ' parameter, read while the schema is built. It is read under a fresh
@@ -1298,7 +1298,7 @@ Namespace OrderInfo
                 .Name = "ShipSubCustomerId" 
                 .ColumnName = "SHIP_SUB_CUSTOMER_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Ship Sub Customer Id" 
                 .IsValueType = True 
                 ' ShipSubCustomerId is required but has no default. WalkerSubCustomerId, which is
@@ -1307,7 +1307,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 ' Sub customer ids are limited to 5 characters, the SUB_SEQUENCE length shared by
                 ' the ship, solicitor and walker columns.
@@ -1320,13 +1320,13 @@ Namespace OrderInfo
                 .Name = "SolicitorMasterCustomer" 
                 .ColumnName = "SOLICITOR_MAST_CUST" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Solicitor Master Customer" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 ' This reads the same cached CUSTOMER_ID_LENGTH parameter as ShipMasterCustomerId,
                 ' so the solicitor id has the same cap and the same failure if the value is not
@@ -1340,13 +1340,13 @@ Namespace OrderInfo
                 .Name = "SolicitorSubCustomer" 
                 .ColumnName = "SOLICITOR_SUB_CUST" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Solicitor Sub Customer" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 5 
             End with 
@@ -1357,13 +1357,13 @@ Namespace OrderInfo
                 .Name = "SubItemId" 
                 .ColumnName = "SUB_ITEM_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Sub Item Id" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 9 
             End with 
@@ -1374,14 +1374,14 @@ Namespace OrderInfo
                 .Name = "Subsystem" 
                 .ColumnName = "SUBSYSTEM" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Subsystem" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "SUBSYSTEM_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 .MaxLength = 4 
             End with 
@@ -1392,14 +1392,14 @@ Namespace OrderInfo
                 .Name = "TotalPledgeAmount" 
                 .ColumnName = "TOTAL_PLEDGE_AMOUNT" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Total Pledge Amount" 
                 .IsValueType = True 
                 .IsRequired = true
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "AMOUNT"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = "0" 
                 .MinLength = 0 
                 .MaxLength = 9 
@@ -1411,13 +1411,13 @@ Namespace OrderInfo
                 .Name = "WalkerMasterCustomerId" 
                 .ColumnName = "WALKER_MASTER_CUSTOMER_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Walker Master Customer Id" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0 
                 ' This is the third read of CUSTOMER_ID_LENGTH. All three master customer id
                 ' columns share one maximum length, and a change to that parameter affects them
@@ -1431,13 +1431,13 @@ Namespace OrderInfo
                 .Name = "WalkerSubCustomerId" 
                 .ColumnName = "WALKER_SUB_CUSTOMER_ID" 
                 .Type = GetType(String) 
-                .PropertyType = PropertyTypeEnum.DataElement 
+                .PropertyType = PropertyTypeEnum.Value 
                 .Caption = "Walker Sub Customer Id" 
                 .IsValueType = True 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = false
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Regular
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' This "0" default is the only default among the sub customer id columns.
                 .DefaultValue = "0" 
                 .MinLength = 0 

@@ -40,7 +40,7 @@ Namespace OrderInfo
             AddedByPropertyInfo.Name = "AddedBy"
             AddedByPropertyInfo.ColumnName = "ADDOPER"
             AddedByPropertyInfo.Type = GetType(String)
-            AddedByPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            AddedByPropertyInfo.PropertyType = PropertyTypeEnum.Value
             AddedByPropertyInfo.Caption = "Added By"
             AddedByPropertyInfo.IsValueType = true
             AddedByPropertyInfo.IsRequired = true
@@ -57,7 +57,7 @@ Namespace OrderInfo
             AddedOnPropertyInfo.Name = "AddedOn"
             AddedOnPropertyInfo.ColumnName = "ADDDATE"
             AddedOnPropertyInfo.Type = GetType(System.DateTime)
-            AddedOnPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            AddedOnPropertyInfo.PropertyType = PropertyTypeEnum.Value
             AddedOnPropertyInfo.Caption = "Added On"
             AddedOnPropertyInfo.IsValueType = true
             AddedOnPropertyInfo.IsRequired = true
@@ -74,7 +74,7 @@ Namespace OrderInfo
             ApplicationPropertyInfo.Name = "Application"
             ApplicationPropertyInfo.ColumnName = "APPLICATION"
             ApplicationPropertyInfo.Type = GetType(String)
-            ApplicationPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ApplicationPropertyInfo.PropertyType = PropertyTypeEnum.Value
             ApplicationPropertyInfo.Caption = "Application"
             ApplicationPropertyInfo.IsValueType = true
             ApplicationPropertyInfo.IsRequired = true
@@ -91,7 +91,7 @@ Namespace OrderInfo
             BatchPropertyInfo.Name = "Batch"
             BatchPropertyInfo.ColumnName = "BATCH"
             BatchPropertyInfo.Type = GetType(String)
-            BatchPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            BatchPropertyInfo.PropertyType = PropertyTypeEnum.Value
             BatchPropertyInfo.Caption = "Batch"
             BatchPropertyInfo.IsValueType = true
             ' IsRequired is never set for Batch, so the batch column is optional.
@@ -106,7 +106,7 @@ Namespace OrderInfo
             BillAddressIdPropertyInfo.Name = "BillAddressId"
             BillAddressIdPropertyInfo.ColumnName = "BILL_ADDRESS_ID"
             BillAddressIdPropertyInfo.Type = GetType(String)
-            BillAddressIdPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            BillAddressIdPropertyInfo.PropertyType = PropertyTypeEnum.Value
             BillAddressIdPropertyInfo.Caption = "Bill Address Id"
             BillAddressIdPropertyInfo.IsValueType = true
             BillAddressIdPropertyInfo.IsRequired = true
@@ -123,7 +123,7 @@ Namespace OrderInfo
             BillAddressTypeCodePropertyInfo.Name = "BillAddressTypeCode"
             BillAddressTypeCodePropertyInfo.ColumnName = "BILL_ADDRESS_TYPE_CODE"
             BillAddressTypeCodePropertyInfo.Type = GetType(String)
-            BillAddressTypeCodePropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            BillAddressTypeCodePropertyInfo.PropertyType = PropertyTypeEnum.Value
             BillAddressTypeCodePropertyInfo.Caption = "Bill Address Type"
             BillAddressTypeCodePropertyInfo.IsValueType = true
             BillAddressTypeCodePropertyInfo.IsRequired = true
@@ -139,7 +139,7 @@ Namespace OrderInfo
             BillCustomerClassCodePropertyInfo.Name = "BillCustomerClassCode"
             BillCustomerClassCodePropertyInfo.ColumnName = "BILL_CUSTOMER_CLASS_CODE"
             BillCustomerClassCodePropertyInfo.Type = GetType(String)
-            BillCustomerClassCodePropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            BillCustomerClassCodePropertyInfo.PropertyType = PropertyTypeEnum.Value
             BillCustomerClassCodePropertyInfo.Caption = "Bill Customer Class"
             BillCustomerClassCodePropertyInfo.IsValueType = true
             BillCustomerClassCodePropertyInfo.IsRequired = true
@@ -154,7 +154,7 @@ Namespace OrderInfo
             BillCustomerStatusCodePropertyInfo.Name = "BillCustomerStatusCode"
             BillCustomerStatusCodePropertyInfo.ColumnName = "BILL_CUSTOMER_STATUS_CODE"
             BillCustomerStatusCodePropertyInfo.Type = GetType(String)
-            BillCustomerStatusCodePropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            BillCustomerStatusCodePropertyInfo.PropertyType = PropertyTypeEnum.Value
             BillCustomerStatusCodePropertyInfo.Caption = "Bill Customer Status"
             BillCustomerStatusCodePropertyInfo.IsValueType = true
             BillCustomerStatusCodePropertyInfo.IsRequired = true
@@ -169,7 +169,7 @@ Namespace OrderInfo
             BillMasterCustomerIdPropertyInfo.Name = "BillMasterCustomerId"
             BillMasterCustomerIdPropertyInfo.ColumnName = "BILL_MASTER_CUSTOMER_ID"
             BillMasterCustomerIdPropertyInfo.Type = GetType(String)
-            BillMasterCustomerIdPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            BillMasterCustomerIdPropertyInfo.PropertyType = PropertyTypeEnum.Value
             BillMasterCustomerIdPropertyInfo.Caption = "Bill Master Customer Id"
             BillMasterCustomerIdPropertyInfo.IsValueType = true
             ' The bill master customer id is optional, while the bill address id and the bill
@@ -190,7 +190,7 @@ Namespace OrderInfo
             BillSubCustomerIdPropertyInfo.Name = "BillSubCustomerId"
             BillSubCustomerIdPropertyInfo.ColumnName = "BILL_SUB_CUSTOMER_ID"
             BillSubCustomerIdPropertyInfo.Type = GetType(String)
-            BillSubCustomerIdPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            BillSubCustomerIdPropertyInfo.PropertyType = PropertyTypeEnum.Value
             BillSubCustomerIdPropertyInfo.Caption = "Bill Sub Customer Id"
             BillSubCustomerIdPropertyInfo.IsValueType = true
             BillSubCustomerIdPropertyInfo.IsNumberGeneratedUpfront = false
@@ -206,7 +206,7 @@ Namespace OrderInfo
             CCTransactionIdPropertyInfo.Name = "CCTransactionId"
             CCTransactionIdPropertyInfo.ColumnName = "CC_TXN_ID"
             CCTransactionIdPropertyInfo.Type = GetType(String)
-            CCTransactionIdPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            CCTransactionIdPropertyInfo.PropertyType = PropertyTypeEnum.Value
             CCTransactionIdPropertyInfo.Caption = "CC Transaction Id"
             CCTransactionIdPropertyInfo.IsValueType = true
             CCTransactionIdPropertyInfo.IsNumberGeneratedUpfront = false
@@ -221,7 +221,7 @@ Namespace OrderInfo
             ChangedByPropertyInfo.Name = "ChangedBy"
             ChangedByPropertyInfo.ColumnName = "MODOPER"
             ChangedByPropertyInfo.Type = GetType(String)
-            ChangedByPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ChangedByPropertyInfo.PropertyType = PropertyTypeEnum.Value
             ChangedByPropertyInfo.Caption = "Changed By"
             ChangedByPropertyInfo.IsValueType = true
             ChangedByPropertyInfo.IsNumberGeneratedUpfront = false
@@ -235,7 +235,7 @@ Namespace OrderInfo
             ChangedOnPropertyInfo.Name = "ChangedOn"
             ChangedOnPropertyInfo.ColumnName = "MODDATE"
             ChangedOnPropertyInfo.Type = GetType(System.DateTime)
-            ChangedOnPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ChangedOnPropertyInfo.PropertyType = PropertyTypeEnum.Value
             ChangedOnPropertyInfo.Caption = "Changed On"
             ChangedOnPropertyInfo.IsValueType = true
             ' ChangedOn has no default, unlike AddedOn, so it is only set when a caller sets it.
@@ -248,7 +248,7 @@ Namespace OrderInfo
             CheckReferencePropertyInfo.Name = "CheckReference"
             CheckReferencePropertyInfo.ColumnName = "CHECK_REFERENCE"
             CheckReferencePropertyInfo.Type = GetType(String)
-            CheckReferencePropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            CheckReferencePropertyInfo.PropertyType = PropertyTypeEnum.Value
             CheckReferencePropertyInfo.Caption = "Check Reference"
             CheckReferencePropertyInfo.IsValueType = true
             CheckReferencePropertyInfo.IsNumberGeneratedUpfront = false
@@ -262,7 +262,7 @@ Namespace OrderInfo
             ConcurrencyIdPropertyInfo.Name = "ConcurrencyId"
             ConcurrencyIdPropertyInfo.ColumnName = "CONCURRENCY_ID"
             ConcurrencyIdPropertyInfo.Type = GetType(String)
-            ConcurrencyIdPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ConcurrencyIdPropertyInfo.PropertyType = PropertyTypeEnum.Value
             ConcurrencyIdPropertyInfo.Caption = "Concurrency Id"
             ConcurrencyIdPropertyInfo.IsValueType = true
             ' The concurrency id is a required string, not a number. New records start at "0", and
@@ -280,7 +280,7 @@ Namespace OrderInfo
             CurrencyCodePropertyInfo.Name = "CurrencyCode"
             CurrencyCodePropertyInfo.ColumnName = "CURRENCY_CODE"
             CurrencyCodePropertyInfo.Type = GetType(String)
-            CurrencyCodePropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            CurrencyCodePropertyInfo.PropertyType = PropertyTypeEnum.Value
             CurrencyCodePropertyInfo.Caption = "Currency"
             CurrencyCodePropertyInfo.IsValueType = true
             CurrencyCodePropertyInfo.IsRequired = true
@@ -299,7 +299,7 @@ Namespace OrderInfo
             ' The exchange rate is stored as a string of at most 9 characters, with the decimal
             ' point counted. "1.2345678" fits, while "12.3456789" (10 characters) does not.
             ExchangeRatePropertyInfo.Type = GetType(String)
-            ExchangeRatePropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ExchangeRatePropertyInfo.PropertyType = PropertyTypeEnum.Value
             ExchangeRatePropertyInfo.Caption = "Exchange Rate"
             ExchangeRatePropertyInfo.IsValueType = true
             ExchangeRatePropertyInfo.IsRequired = true
@@ -314,7 +314,7 @@ Namespace OrderInfo
             ExchangeRateDatePropertyInfo.Name = "ExchangeRateDate"
             ExchangeRateDatePropertyInfo.ColumnName = "XRATE_DATE"
             ExchangeRateDatePropertyInfo.Type = GetType(System.DateTime)
-            ExchangeRateDatePropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ExchangeRateDatePropertyInfo.PropertyType = PropertyTypeEnum.Value
             ExchangeRateDatePropertyInfo.Caption = "Exchange Rate Date"
             ExchangeRateDatePropertyInfo.IsValueType = true
             ' ExchangeRateDate and OrderDate are required, yet unlike AddedOn no default is given
@@ -329,7 +329,7 @@ Namespace OrderInfo
             OrderDatePropertyInfo.Name = "OrderDate"
             OrderDatePropertyInfo.ColumnName = "ORDER_DATE"
             OrderDatePropertyInfo.Type = GetType(System.DateTime)
-            OrderDatePropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            OrderDatePropertyInfo.PropertyType = PropertyTypeEnum.Value
             OrderDatePropertyInfo.Caption = "Order Date"
             OrderDatePropertyInfo.IsValueType = true
             OrderDatePropertyInfo.IsRequired = true
@@ -342,7 +342,7 @@ Namespace OrderInfo
             OrderMasterAsyncIdPropertyInfo.Name = "OrderMasterAsyncId"
             OrderMasterAsyncIdPropertyInfo.ColumnName = "ORDER_MASTER_ASYNC_ID"
             OrderMasterAsyncIdPropertyInfo.Type = GetType(String)
-            OrderMasterAsyncIdPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            OrderMasterAsyncIdPropertyInfo.PropertyType = PropertyTypeEnum.Value
             OrderMasterAsyncIdPropertyInfo.Caption = "Order Master Async Id"
             OrderMasterAsyncIdPropertyInfo.IsValueType = true
             OrderMasterAsyncIdPropertyInfo.IsRequired = true
@@ -362,7 +362,7 @@ Namespace OrderInfo
             OrderNumberPropertyInfo.Name = "OrderNumber"
             OrderNumberPropertyInfo.ColumnName = "ORDER_NO"
             OrderNumberPropertyInfo.Type = GetType(String)
-            OrderNumberPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            OrderNumberPropertyInfo.PropertyType = PropertyTypeEnum.Value
             OrderNumberPropertyInfo.Caption = "Order Number"
             OrderNumberPropertyInfo.IsValueType = true
             ' The order number is optional and limited to 10 characters. Records are keyed on
@@ -378,7 +378,7 @@ Namespace OrderInfo
             OrderRejectReasonPropertyInfo.Name = "OrderRejectReason"
             OrderRejectReasonPropertyInfo.ColumnName = "ORDER_REJECT_REASON"
             OrderRejectReasonPropertyInfo.Type = GetType(String)
-            OrderRejectReasonPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            OrderRejectReasonPropertyInfo.PropertyType = PropertyTypeEnum.Value
             OrderRejectReasonPropertyInfo.Caption = "Order Reject Reason"
             OrderRejectReasonPropertyInfo.IsValueType = true
             OrderRejectReasonPropertyInfo.IsNumberGeneratedUpfront = false
@@ -393,7 +393,7 @@ Namespace OrderInfo
             OrderStatusCodePropertyInfo.Name = "OrderStatusCode"
             OrderStatusCodePropertyInfo.ColumnName = "ORDER_STATUS_CODE"
             OrderStatusCodePropertyInfo.Type = GetType(String)
-            OrderStatusCodePropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            OrderStatusCodePropertyInfo.PropertyType = PropertyTypeEnum.Value
             OrderStatusCodePropertyInfo.Caption = "Order Status"
             OrderStatusCodePropertyInfo.IsValueType = true
             ' The order status and the processing status further down are separate required code
@@ -410,7 +410,7 @@ Namespace OrderInfo
             OrganizationIdPropertyInfo.Name = "OrganizationId"
             OrganizationIdPropertyInfo.ColumnName = "ORG_ID"
             OrganizationIdPropertyInfo.Type = GetType(String)
-            OrganizationIdPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            OrganizationIdPropertyInfo.PropertyType = PropertyTypeEnum.Value
             OrganizationIdPropertyInfo.Caption = "Organization Id"
             OrganizationIdPropertyInfo.IsValueType = true
             OrganizationIdPropertyInfo.IsRequired = true
@@ -427,7 +427,7 @@ Namespace OrderInfo
             OrganizationUnitIdPropertyInfo.Name = "OrganizationUnitId"
             OrganizationUnitIdPropertyInfo.ColumnName = "ORG_UNIT_ID"
             OrganizationUnitIdPropertyInfo.Type = GetType(String)
-            OrganizationUnitIdPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            OrganizationUnitIdPropertyInfo.PropertyType = PropertyTypeEnum.Value
             OrganizationUnitIdPropertyInfo.Caption = "Organization Unit Id"
             OrganizationUnitIdPropertyInfo.IsValueType = true
             OrganizationUnitIdPropertyInfo.IsRequired = true
@@ -442,7 +442,7 @@ Namespace OrderInfo
             PayorMasterCustomerIdPropertyInfo.Name = "PayorMasterCustomerId"
             PayorMasterCustomerIdPropertyInfo.ColumnName = "PAYOR_MASTER_CUSTOMER_ID"
             PayorMasterCustomerIdPropertyInfo.Type = GetType(String)
-            PayorMasterCustomerIdPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            PayorMasterCustomerIdPropertyInfo.PropertyType = PropertyTypeEnum.Value
             PayorMasterCustomerIdPropertyInfo.Caption = "Payor Master Customer Id"
             PayorMasterCustomerIdPropertyInfo.IsValueType = true
             ' The payor master and payor sub customer ids are both required. The bill and ship
@@ -459,7 +459,7 @@ Namespace OrderInfo
             PayorSubCustomerIdPropertyInfo.Name = "PayorSubCustomerId"
             PayorSubCustomerIdPropertyInfo.ColumnName = "PAYOR_SUB_CUSTOMER_ID"
             PayorSubCustomerIdPropertyInfo.Type = GetType(String)
-            PayorSubCustomerIdPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            PayorSubCustomerIdPropertyInfo.PropertyType = PropertyTypeEnum.Value
             PayorSubCustomerIdPropertyInfo.Caption = "Payor Sub Customer Id"
             PayorSubCustomerIdPropertyInfo.IsValueType = true
             PayorSubCustomerIdPropertyInfo.IsRequired = true
@@ -474,7 +474,7 @@ Namespace OrderInfo
             ProcessedToProductionDatePropertyInfo.Name = "ProcessedToProductionDate"
             ProcessedToProductionDatePropertyInfo.ColumnName = "PROCESSED_TO_PRODUCTION_DATE"
             ProcessedToProductionDatePropertyInfo.Type = GetType(System.DateTime)
-            ProcessedToProductionDatePropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ProcessedToProductionDatePropertyInfo.PropertyType = PropertyTypeEnum.Value
             ProcessedToProductionDatePropertyInfo.Caption = "Processed To Production Date"
             ProcessedToProductionDatePropertyInfo.IsValueType = true
             ' The processed-to-production date is optional, while the flag below is required and
@@ -488,7 +488,7 @@ Namespace OrderInfo
             ProcessedToProductionFlagPropertyInfo.Name = "ProcessedToProductionFlag"
             ProcessedToProductionFlagPropertyInfo.ColumnName = "PROCESSED_TO_PRODUCTION_FLAG"
             ProcessedToProductionFlagPropertyInfo.Type = GetType(String)
-            ProcessedToProductionFlagPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ProcessedToProductionFlagPropertyInfo.PropertyType = PropertyTypeEnum.Value
             ProcessedToProductionFlagPropertyInfo.Caption = "Processed To Production"
             ProcessedToProductionFlagPropertyInfo.IsValueType = true
             ProcessedToProductionFlagPropertyInfo.IsRequired = true
@@ -505,7 +505,7 @@ Namespace OrderInfo
             ProcessingStatusCodePropertyInfo.Name = "ProcessingStatusCode"
             ProcessingStatusCodePropertyInfo.ColumnName = "PROCESSING_STATUS_CODE"
             ProcessingStatusCodePropertyInfo.Type = GetType(String)
-            ProcessingStatusCodePropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ProcessingStatusCodePropertyInfo.PropertyType = PropertyTypeEnum.Value
             ProcessingStatusCodePropertyInfo.Caption = "Processing Status"
             ProcessingStatusCodePropertyInfo.IsValueType = true
             ProcessingStatusCodePropertyInfo.IsRequired = true
@@ -520,7 +520,7 @@ Namespace OrderInfo
             RateStructurePropertyInfo.Name = "RateStructure"
             RateStructurePropertyInfo.ColumnName = "RATE_STRUCTURE"
             RateStructurePropertyInfo.Type = GetType(String)
-            RateStructurePropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            RateStructurePropertyInfo.PropertyType = PropertyTypeEnum.Value
             RateStructurePropertyInfo.Caption = "Rate Structure"
             RateStructurePropertyInfo.IsValueType = true
             ' The rate structure is a required code of up to 24 characters with no default.
@@ -536,7 +536,7 @@ Namespace OrderInfo
             ReceiptNumberPropertyInfo.Name = "ReceiptNumber"
             ReceiptNumberPropertyInfo.ColumnName = "RECEIPT_NO"
             ReceiptNumberPropertyInfo.Type = GetType(String)
-            ReceiptNumberPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ReceiptNumberPropertyInfo.PropertyType = PropertyTypeEnum.Value
             ReceiptNumberPropertyInfo.Caption = "Receipt Number"
             ReceiptNumberPropertyInfo.IsValueType = true
             ' The receipt number is optional, while the receipt type code below is required.
@@ -551,7 +551,7 @@ Namespace OrderInfo
             ReceiptTypeCodePropertyInfo.Name = "ReceiptTypeCode"
             ReceiptTypeCodePropertyInfo.ColumnName = "RECEIPT_TYPE_CODE"
             ReceiptTypeCodePropertyInfo.Type = GetType(String)
-            ReceiptTypeCodePropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ReceiptTypeCodePropertyInfo.PropertyType = PropertyTypeEnum.Value
             ReceiptTypeCodePropertyInfo.Caption = "Receipt Type"
             ReceiptTypeCodePropertyInfo.IsValueType = true
             ReceiptTypeCodePropertyInfo.IsRequired = true
@@ -566,7 +566,7 @@ Namespace OrderInfo
             ShipAddressIdPropertyInfo.Name = "ShipAddressId"
             ShipAddressIdPropertyInfo.ColumnName = "SHIP_ADDRESS_ID"
             ShipAddressIdPropertyInfo.Type = GetType(String)
-            ShipAddressIdPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ShipAddressIdPropertyInfo.PropertyType = PropertyTypeEnum.Value
             ShipAddressIdPropertyInfo.Caption = "Ship Address Id"
             ShipAddressIdPropertyInfo.IsValueType = true
             ShipAddressIdPropertyInfo.IsRequired = true
@@ -581,7 +581,7 @@ Namespace OrderInfo
             ShipAddressTypeCodePropertyInfo.Name = "ShipAddressTypeCode"
             ShipAddressTypeCodePropertyInfo.ColumnName = "SHIP_ADDRESS_TYPE_CODE"
             ShipAddressTypeCodePropertyInfo.Type = GetType(String)
-            ShipAddressTypeCodePropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ShipAddressTypeCodePropertyInfo.PropertyType = PropertyTypeEnum.Value
             ShipAddressTypeCodePropertyInfo.Caption = "Ship Address Type"
             ShipAddressTypeCodePropertyInfo.IsValueType = true
             ShipAddressTypeCodePropertyInfo.IsRequired = true
@@ -596,7 +596,7 @@ Namespace OrderInfo
             ShipCustomerClassCodePropertyInfo.Name = "ShipCustomerClassCode"
             ShipCustomerClassCodePropertyInfo.ColumnName = "SHIP_CUSTOMER_CLASS_CODE"
             ShipCustomerClassCodePropertyInfo.Type = GetType(String)
-            ShipCustomerClassCodePropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ShipCustomerClassCodePropertyInfo.PropertyType = PropertyTypeEnum.Value
             ShipCustomerClassCodePropertyInfo.Caption = "Ship Customer Class"
             ShipCustomerClassCodePropertyInfo.IsValueType = true
             ShipCustomerClassCodePropertyInfo.IsRequired = true
@@ -611,7 +611,7 @@ Namespace OrderInfo
             ShipCustomerStatusCodePropertyInfo.Name = "ShipCustomerStatusCode"
             ShipCustomerStatusCodePropertyInfo.ColumnName = "SHIP_CUSTOMER_STATUS_CODE"
             ShipCustomerStatusCodePropertyInfo.Type = GetType(String)
-            ShipCustomerStatusCodePropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ShipCustomerStatusCodePropertyInfo.PropertyType = PropertyTypeEnum.Value
             ShipCustomerStatusCodePropertyInfo.Caption = "Ship Customer Status"
             ShipCustomerStatusCodePropertyInfo.IsValueType = true
             ShipCustomerStatusCodePropertyInfo.IsRequired = true
@@ -626,7 +626,7 @@ Namespace OrderInfo
             ShipMasterCustomerIdPropertyInfo.Name = "ShipMasterCustomerId"
             ShipMasterCustomerIdPropertyInfo.ColumnName = "SHIP_MASTER_CUSTOMER_ID"
             ShipMasterCustomerIdPropertyInfo.Type = GetType(String)
-            ShipMasterCustomerIdPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ShipMasterCustomerIdPropertyInfo.PropertyType = PropertyTypeEnum.Value
             ShipMasterCustomerIdPropertyInfo.Caption = "Ship Master Customer Id"
             ShipMasterCustomerIdPropertyInfo.IsValueType = true
             ' The ship master customer id is optional, like the bill one, and its length limit
@@ -642,7 +642,7 @@ Namespace OrderInfo
             ShipSubCustomerIdPropertyInfo.Name = "ShipSubCustomerId"
             ShipSubCustomerIdPropertyInfo.ColumnName = "SHIP_SUB_CUSTOMER_ID"
             ShipSubCustomerIdPropertyInfo.Type = GetType(String)
-            ShipSubCustomerIdPropertyInfo.PropertyType = PropertyTypeEnum.DataProperty
+            ShipSubCustomerIdPropertyInfo.PropertyType = PropertyTypeEnum.Value
             ShipSubCustomerIdPropertyInfo.Caption = "Ship Sub Customer Id"
             ShipSubCustomerIdPropertyInfo.IsValueType = true
             ShipSubCustomerIdPropertyInfo.IsNumberGeneratedUpfront = false

@@ -208,14 +208,14 @@ Public Class OrderProductQuestionAnswers
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column 
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
 			.Caption = "Added By"
 			.IsValueType = true 
 			.IsRequired = true 
 			.IsNumberGeneratedUpfront = false 
 			.Unicode = false 
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0 
 			.MaxLength = 20 
 		End With
@@ -227,14 +227,14 @@ Public Class OrderProductQuestionAnswers
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(DateTime)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column 
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
 			.Caption = "Added On"
 			.IsValueType = true 
 			.IsRequired = true 
 			.IsNumberGeneratedUpfront = false 
 			.Unicode = false 
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			' The date is taken when this schema is built, not when a row is added.
 			.DefaultValue = DateTime.Today.Date 
 		End With
@@ -244,14 +244,14 @@ Public Class OrderProductQuestionAnswers
 			.Name = "Answer"
 			.ColumnName = "ANSWER"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column 
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
 			.Caption = "Answer"
 			.IsValueType = true 
 			.IsNumberGeneratedUpfront = false 
 			.Unicode = false 
 			.TypeRef = "varchar"
 			' Not required, so an answer may be left empty, up to 2000 characters.
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0 
 			.MaxLength = 2000 
 		End With
@@ -261,13 +261,13 @@ Public Class OrderProductQuestionAnswers
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column 
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
 			.Caption = "Changed By"
 			.IsValueType = true 
 			.IsNumberGeneratedUpfront = false 
 			.Unicode = false 
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0 
 			.MaxLength = 20 
 		End With
@@ -277,13 +277,13 @@ Public Class OrderProductQuestionAnswers
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(DateTime)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column 
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
 			.Caption = "Changed On"
 			.IsValueType = true 
 			.IsNumberGeneratedUpfront = false 
 			.Unicode = false 
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 		End With
 		s.Add(iChAngedOn) 
 		
@@ -292,14 +292,14 @@ Public Class OrderProductQuestionAnswers
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column 
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
 			.Caption = "Concurrency Id"
 			.IsValueType = true 
 			.IsRequired = true 
 			.IsNumberGeneratedUpfront = false 
 			.Unicode = false 
 			.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			' The default is 0 and the range is symmetric, -999999999999 to 999999999999.
 			.DefaultValue = 0 
 			.MinValue = -999999999999L 
@@ -311,13 +311,13 @@ Public Class OrderProductQuestionAnswers
 			.Name = "FundRaisingEventRegistrantId"
 			.ColumnName = "FND_EVENT_REGISTRANT_ID"
 			.Type = GetType(Long)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column 
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
 			.Caption = "Fund Raising Event Registrant Id"
 			.IsValueType = true 
 			.IsNumberGeneratedUpfront = false 
 			.Unicode = false 
 			.TypeRef = "BIGINT"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinValue = 0 
 			.MaxValue = 999999999999L 
 		End With
@@ -327,14 +327,14 @@ Public Class OrderProductQuestionAnswers
 			.Name = "MasterCustomerId"
 			.ColumnName = "MASTER_CUSTOMER_ID"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column 
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
 			.Caption = "Master Customer Id"
 			.IsValueType = true 
 			.IsRequired = true 
 			.IsNumberGeneratedUpfront = false 
 			.Unicode = false 
 			.TypeRef = "CUSTOMER_ID"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0 
 			' The length limit comes from the CUS CUSTOMER_ID_LENGTH application parameter, so it
 			' follows configuration. A value that cannot convert to Integer makes schema setup
@@ -347,13 +347,13 @@ Public Class OrderProductQuestionAnswers
 			.Name = "OrderLineNumber"
 			.ColumnName = "ORDER_LINE_NO"
 			.Type = GetType(Integer)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column 
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
 			.Caption = "Order Line Number"
 			.IsValueType = true 
 			.IsNumberGeneratedUpfront = false 
 			.Unicode = false 
 			.TypeRef = "numeric"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinValue = 0 
 			' Line numbers are limited to 0 through 999.
 			.MaxValue = 999 
@@ -364,13 +364,13 @@ Public Class OrderProductQuestionAnswers
 			.Name = "OrderNumber"
 			.ColumnName = "ORDER_NO"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column 
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
 			.Caption = "Order Number"
 			.IsValueType = true 
 			.IsNumberGeneratedUpfront = false 
 			.Unicode = false 
 			.TypeRef = "ORDER_NO"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0 
 			.MaxLength = 10 
 		End With
@@ -380,7 +380,7 @@ Public Class OrderProductQuestionAnswers
 			.Name = "OrderProductQuestionAnswerId"
 			.ColumnName = "ORD_PRODUCT_QUESTION_ANSWER_ID"
 			.Type = GetType(Long)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column 
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
 			.Caption = "Order Product Question Answer Id"
 			' This is the only key column, position 1. It is auto-numbered, generated before
 			' insert, and fixed once saved.
@@ -392,7 +392,7 @@ Public Class OrderProductQuestionAnswers
 			.IsNumberGeneratedUpfront = true 
 			.Unicode = false 
 			.TypeRef = "BIGINT"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinValue = 0 
 			' Twelve digits at most, 0 to 999999999999, the same range as the other BIGINT ids.
 			.MaxValue = 999999999999L 
@@ -403,14 +403,14 @@ Public Class OrderProductQuestionAnswers
 			.Name = "OrderProductQuestionId"
 			.ColumnName = "ORD_PRODUCT_QUESTION_ID"
 			.Type = GetType(Long)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column 
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
 			.Caption = "Order Product Question Id"
 			.IsValueType = true 
 			.IsRequired = true 
 			.IsNumberGeneratedUpfront = false 
 			.Unicode = false 
 			.TypeRef = "BIGINT"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinValue = 0 
 			.MaxValue = 999999999999L 
 		End With
@@ -420,14 +420,14 @@ Public Class OrderProductQuestionAnswers
 			.Name = "SubCustomerId"
 			.ColumnName = "SUB_CUSTOMER_ID"
 			.Type = GetType(Integer)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column 
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value 
 			.Caption = "Sub Customer Id"
 			.IsValueType = true 
 			.IsRequired = true 
 			.IsNumberGeneratedUpfront = false 
 			.Unicode = false 
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinValue = 0 
 			.MaxValue = 999 
 		End With

@@ -46,7 +46,7 @@ Namespace OrderInfo
                 Me.Name = "OrderProductQuestionOptions"
             End If
 
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ORD
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.OrderInfo
             _List = GetType(OrderProductQuestionOptions)
             ' The list and item types are resolved through App, so these fields may hold the
             ' registered implementing types rather than the declared ones.
@@ -158,7 +158,7 @@ Namespace OrderInfo
             strAddedBy.Name = "AddedBy"
             strAddedBy.ColumnName = "ADDOPER"
             strAddedBy.Type = GetType(System.String)
-            strAddedBy.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            strAddedBy.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             strAddedBy.Caption = "Added By"
             strAddedBy.IsValueType = True
             ' AddedBy and AddedOn are required, while ChangedBy and ChangedOn are not, so a row
@@ -167,7 +167,7 @@ Namespace OrderInfo
             strAddedBy.IsNumberGeneratedUpfront = False
             strAddedBy.Unicode = False
             strAddedBy.TypeRef = "USER_ID"
-            strAddedBy.AccessModifier = TIMSS.Enumerations.AccessModifiers.IsReadOnly
+            strAddedBy.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             strAddedBy.MinLength = 0
             ' User ids longer than 20 characters break this length rule.
             strAddedBy.MaxLength = 20
@@ -177,14 +177,14 @@ Namespace OrderInfo
             dtmAddedOn.Name = "AddedOn"
             dtmAddedOn.ColumnName = "ADDDATE"
             dtmAddedOn.Type = GetType(System.DateTime)
-            dtmAddedOn.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            dtmAddedOn.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             dtmAddedOn.Caption = "Added On"
             dtmAddedOn.IsValueType = True
             dtmAddedOn.IsRequired = True
             dtmAddedOn.IsNumberGeneratedUpfront = False
             dtmAddedOn.Unicode = False
             dtmAddedOn.TypeRef = "datetime"
-            dtmAddedOn.AccessModifier = TIMSS.Enumerations.AccessModifiers.IsReadOnly
+            dtmAddedOn.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The default is fixed when the schema is built, not when a row is saved, and holds
             ' the date only with the time at midnight, so a schema built before midnight gives the
             ' previous day.
@@ -195,14 +195,14 @@ Namespace OrderInfo
             lonAllowedTextLength.Name = "AllowedTextLength"
             lonAllowedTextLength.ColumnName = "ALLOWED_TEXT_LENGTH"
             lonAllowedTextLength.Type = GetType(System.Int64)
-            lonAllowedTextLength.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            lonAllowedTextLength.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             lonAllowedTextLength.Caption = "Allowed Text Length"
             lonAllowedTextLength.IsValueType = True
             lonAllowedTextLength.IsRequired = True
             lonAllowedTextLength.IsNumberGeneratedUpfront = False
             lonAllowedTextLength.Unicode = False
             lonAllowedTextLength.TypeRef = "numeric"
-            lonAllowedTextLength.AccessModifier = TIMSS.Enumerations.AccessModifiers.IsReadOnly
+            lonAllowedTextLength.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             lonAllowedTextLength.MinValue = 0
             ' Twelve nines (999,999,999,999) is written as a Long literal and fits Int64. It is
             ' the limit on every Long id and length column here.
@@ -213,13 +213,13 @@ Namespace OrderInfo
             strChangedBy.Name = "ChangedBy"
             strChangedBy.ColumnName = "MODOPER"
             strChangedBy.Type = GetType(System.String)
-            strChangedBy.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            strChangedBy.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             strChangedBy.Caption = "Changed By"
             strChangedBy.IsValueType = True
             strChangedBy.IsNumberGeneratedUpfront = False
             strChangedBy.Unicode = False
             strChangedBy.TypeRef = "USER_ID"
-            strChangedBy.AccessModifier = TIMSS.Enumerations.AccessModifiers.IsReadOnly
+            strChangedBy.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             strChangedBy.MinLength = 0
             strChangedBy.MaxLength = 20
             schemaOrderProductQuestionOption.Add(strChangedBy)
@@ -228,27 +228,27 @@ Namespace OrderInfo
             dtmChangedOn.Name = "ChangedOn"
             dtmChangedOn.ColumnName = "MODDATE"
             dtmChangedOn.Type = GetType(System.DateTime)
-            dtmChangedOn.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            dtmChangedOn.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             dtmChangedOn.Caption = "Changed On"
             dtmChangedOn.IsValueType = True
             dtmChangedOn.IsNumberGeneratedUpfront = False
             dtmChangedOn.Unicode = False
             dtmChangedOn.TypeRef = "datetime"
-            dtmChangedOn.AccessModifier = TIMSS.Enumerations.AccessModifiers.IsReadOnly
+            dtmChangedOn.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             schemaOrderProductQuestionOption.Add(dtmChangedOn)
 
             Dim lonConcurrencyId As New LongValuePropertyInfo
             lonConcurrencyId.Name = "ConcurrencyId"
             lonConcurrencyId.ColumnName = "CONCURRENCY_ID"
             lonConcurrencyId.Type = GetType(System.Int64)
-            lonConcurrencyId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            lonConcurrencyId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             lonConcurrencyId.Caption = "Concurrency Id"
             lonConcurrencyId.IsValueType = True
             lonConcurrencyId.IsRequired = True
             lonConcurrencyId.IsNumberGeneratedUpfront = False
             lonConcurrencyId.Unicode = False
             lonConcurrencyId.TypeRef = "CONCURRENCY_ID"
-            lonConcurrencyId.AccessModifier = TIMSS.Enumerations.AccessModifiers.IsReadOnly
+            lonConcurrencyId.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             lonConcurrencyId.DefaultValue = 0
             ' The only range here that allows negative values, from -999,999,999,999 to
             ' 999,999,999,999. A new row starts at 0.
@@ -260,13 +260,13 @@ Namespace OrderInfo
             blnDefaultFlag.Name = "DefaultFlag"
             blnDefaultFlag.ColumnName = "DEFAULT_FLAG"
             blnDefaultFlag.Type = GetType(System.Boolean)
-            blnDefaultFlag.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            blnDefaultFlag.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             blnDefaultFlag.Caption = "Default"
             blnDefaultFlag.IsValueType = True
             blnDefaultFlag.IsNumberGeneratedUpfront = False
             blnDefaultFlag.Unicode = False
             blnDefaultFlag.TypeRef = "YES_NO"
-            blnDefaultFlag.AccessModifier = TIMSS.Enumerations.AccessModifiers.IsReadOnly
+            blnDefaultFlag.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             blnDefaultFlag.DefaultValue = False
             schemaOrderProductQuestionOption.Add(blnDefaultFlag)
 
@@ -274,13 +274,13 @@ Namespace OrderInfo
             lonOrderProductQuestionId.Name = "OrderProductQuestionId"
             lonOrderProductQuestionId.ColumnName = "ORD_PRODUCT_QUESTION_ID"
             lonOrderProductQuestionId.Type = GetType(System.Int64)
-            lonOrderProductQuestionId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            lonOrderProductQuestionId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             lonOrderProductQuestionId.Caption = "Order Product Question Id"
             lonOrderProductQuestionId.IsValueType = True
             lonOrderProductQuestionId.IsNumberGeneratedUpfront = False
             lonOrderProductQuestionId.Unicode = False
             lonOrderProductQuestionId.TypeRef = "BIGINT"
-            lonOrderProductQuestionId.AccessModifier = TIMSS.Enumerations.AccessModifiers.IsReadOnly
+            lonOrderProductQuestionId.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             lonOrderProductQuestionId.MinValue = 0
             lonOrderProductQuestionId.MaxValue = 999999999999
             schemaOrderProductQuestionOption.Add(lonOrderProductQuestionId)
@@ -289,7 +289,7 @@ Namespace OrderInfo
             lonOrderProductQuestionOptionId.Name = "OrderProductQuestionOptionId"
             lonOrderProductQuestionOptionId.ColumnName = "ORD_PRODUCT_QUESTION_OPTION_ID"
             lonOrderProductQuestionOptionId.Type = GetType(System.Int64)
-            lonOrderProductQuestionOptionId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            lonOrderProductQuestionOptionId.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             lonOrderProductQuestionOptionId.Caption = "Order Product Question Option Id"
             ' The primary key. It is numbered automatically and generated up front, so a new
             ' option has its id before it is saved.
@@ -300,7 +300,7 @@ Namespace OrderInfo
             lonOrderProductQuestionOptionId.IsNumberGeneratedUpfront = True
             lonOrderProductQuestionOptionId.Unicode = False
             lonOrderProductQuestionOptionId.TypeRef = "BIGINT"
-            lonOrderProductQuestionOptionId.AccessModifier = TIMSS.Enumerations.AccessModifiers.IsReadOnly
+            lonOrderProductQuestionOptionId.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             lonOrderProductQuestionOptionId.MinValue = 0
             lonOrderProductQuestionOptionId.MaxValue = 999999999999
             schemaOrderProductQuestionOption.Add(lonOrderProductQuestionOptionId)
@@ -309,13 +309,13 @@ Namespace OrderInfo
             strPrefixText.Name = "PrefixText"
             strPrefixText.ColumnName = "PREFIX_TEXT"
             strPrefixText.Type = GetType(System.String)
-            strPrefixText.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            strPrefixText.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             strPrefixText.Caption = "Prefix Text"
             strPrefixText.IsValueType = True
             strPrefixText.IsNumberGeneratedUpfront = False
             strPrefixText.Unicode = False
             strPrefixText.TypeRef = "varchar"
-            strPrefixText.AccessModifier = TIMSS.Enumerations.AccessModifiers.IsReadOnly
+            strPrefixText.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             strPrefixText.MinLength = 0
             ' PrefixText allows up to 50 characters and ResponseValue up to 80.
             strPrefixText.MaxLength = 50
@@ -325,13 +325,13 @@ Namespace OrderInfo
             strResponseValue.Name = "ResponseValue"
             strResponseValue.ColumnName = "RESPONSE_VALUE"
             strResponseValue.Type = GetType(System.String)
-            strResponseValue.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            strResponseValue.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             strResponseValue.Caption = "Response Value"
             strResponseValue.IsValueType = True
             strResponseValue.IsNumberGeneratedUpfront = False
             strResponseValue.Unicode = False
             strResponseValue.TypeRef = "varchar"
-            strResponseValue.AccessModifier = TIMSS.Enumerations.AccessModifiers.IsReadOnly
+            strResponseValue.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             strResponseValue.MinLength = 0
             strResponseValue.MaxLength = 80
             schemaOrderProductQuestionOption.Add(strResponseValue)
@@ -340,14 +340,14 @@ Namespace OrderInfo
             intSortOrder.Name = "SortOrder"
             intSortOrder.ColumnName = "SORT_ORDER"
             intSortOrder.Type = GetType(System.Int32)
-            intSortOrder.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+            intSortOrder.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             intSortOrder.Caption = "Sort Order"
             intSortOrder.IsValueType = True
             intSortOrder.IsRequired = True
             intSortOrder.IsNumberGeneratedUpfront = False
             intSortOrder.Unicode = False
             intSortOrder.TypeRef = "SORT_ORDER"
-            intSortOrder.AccessModifier = TIMSS.Enumerations.AccessModifiers.IsReadOnly
+            intSortOrder.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             intSortOrder.MinValue = 0
             ' Five digits at most, 0 to 99,999, which fits Int32.
             intSortOrder.MaxValue = 99999

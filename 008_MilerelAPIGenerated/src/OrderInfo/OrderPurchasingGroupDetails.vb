@@ -41,7 +41,7 @@ Namespace OrderInfo
 
             ' A name given through the constructor is kept. Only an empty name gets the default.
             If Me.Name.Length = 0 Then Me.Name = "OrderPurchasingGroupDetails"
-            MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Order
+            MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.OrderInfo
 
             ' InitializeSchema uses the declared list type for its default schema name. The
             ' resolved types are stored alongside the declared ones.
@@ -155,13 +155,13 @@ Namespace OrderInfo
                 .Name = "ActiveFlag",
                 .ColumnName = "ACTIVE_FLAG",
                 .Type = GetType(Boolean),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Active",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "YES_NO",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             schema.Add(prop1c85a4683e48481283b45374a94bd34d)
 
@@ -170,14 +170,14 @@ Namespace OrderInfo
                 .Name = "AddedBy",
                 .ColumnName = "ADDOPER",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Added by",
                 .IsValueType = True,
                 .IsRequired = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "USER_ID",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             ' User IDs are limited to 20 characters.
             property3686c6dc3ae141f5b2a392ecd2c71f1f.MaxLength = 20
@@ -188,13 +188,13 @@ Namespace OrderInfo
                 .Name = "AddedOn",
                 .ColumnName = "ADDDATE",
                 .Type = GetType(Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Added on",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             schema.Add(property1d5ad23a3277423c9ef0c7c377590bed)
 
@@ -203,13 +203,13 @@ Namespace OrderInfo
                 .Name = "ChangedBy",
                 .ColumnName = "MODOPER",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Modified by",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "USER_ID",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             property8705ce2f3c924e6da1d87f759f279df6.MaxLength = 20
             schema.Add(property8705ce2f3c924e6da1d87f759f279df6)
@@ -219,13 +219,13 @@ Namespace OrderInfo
                 .Name = "ChangedOn",
                 .ColumnName = "MODDATE",
                 .Type = GetType(Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Modified on",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             schema.Add(propertyf5ea6f2aeb994e7fa858b688bc406a54)
 
@@ -234,13 +234,13 @@ Namespace OrderInfo
                 .Name = "ConcurrencyId",
                 .ColumnName = "CONCURRENCY_ID",
                 .Type = GetType(Int64),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Concurrency ID",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "CONCURRENCY_ID",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             ' Concurrency values are bounded to 0 through 999999999999 (twelve digits), which fits
             ' in Int64.
@@ -255,7 +255,7 @@ Namespace OrderInfo
                 .Name = "EffectiveBeginDate",
                 .ColumnName = "EFFECTIVE_BEGIN_DATE",
                 .Type = GetType(Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Effective Begin Date",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -264,7 +264,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite,
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
                 .DefaultValue = [Global].App.ServerDateTime.Date
             }
             schema.Add(propertyec8473f0387d4ca9924c8c6aa0af2c98)
@@ -274,14 +274,14 @@ Namespace OrderInfo
                 .Name = "EffectiveEndDate",
                 .ColumnName = "EFFECTIVE_END_DATE",
                 .Type = GetType(Date),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Effective End Date",
                 .IsValueType = True,
                 .IsAvailableforAdvancedSearch = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             schema.Add(property1164f111a8d144539d067551089f0ea5)
 
@@ -290,14 +290,14 @@ Namespace OrderInfo
                 .Name = "LastFirstName",
                 .ColumnName = "LAST_FIRST_NAME",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.DataValue,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Name",
                 .IsValueType = True,
                 .IsAvailableforAdvancedSearch = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "FULL_NAME",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             schema.Add(property58278d9a7e534974ac61d3c2aab7c469)
 
@@ -309,7 +309,7 @@ Namespace OrderInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -319,7 +319,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The length limit is read from the cached CUS / CUSTOMER_ID_LENGTH application
                 ' parameter each time the schema is built, rather than being a fixed number.
                 ' Changing that parameter changes the validation.
@@ -332,7 +332,7 @@ Namespace OrderInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -344,7 +344,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 8
             End With
             schema.Add(property47b2bfe5c7fd470f9820f8ce9a272ada)
@@ -354,7 +354,7 @@ Namespace OrderInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -364,7 +364,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 8
             End With
             schema.Add(property0522bfa5f383490ca70fcbaccbfe0dd8)
@@ -374,7 +374,7 @@ Namespace OrderInfo
                 .Name = "PurchasingGroup"
                 .ColumnName = "PURCHASING_GROUP"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Purchasing Group"
                 .IsValueType = True
                 .IsRequired = True
@@ -383,7 +383,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' MinLength 0 allows an empty code, even though the column is required.
                 .MinLength = 0
                 .MaxLength = 24
@@ -395,7 +395,7 @@ Namespace OrderInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -405,7 +405,7 @@ Namespace OrderInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Sub IDs range from 0 to 999, so 1000 is rejected.
                 .MinValue = 0
                 .MaxValue = 999
@@ -418,7 +418,7 @@ Namespace OrderInfo
                 .Type = GetType(OrderInfo.OrderPurchasingGroup),
                 .PropertyType = PropertyTypeEnum.List,
                 .IsValueType = False,
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             propertyd5735445f57e4c439f1220cbf2012cdf.Relationship.TargetCollectionInterface = GetType(OrderInfo.OrderPurchasingGroups)
             ' MinOccurs 0 allows a detail with no matching purchasing group. MaxOccurs 1 allows at
@@ -427,8 +427,8 @@ Namespace OrderInfo
             propertyd5735445f57e4c439f1220cbf2012cdf.Relationship.MaxOccurs = 1
             propertyd5735445f57e4c439f1220cbf2012cdf.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
             ' The link joins this record's PurchasingGroup to the group's PurchasingGroup. With
-            ' ValuePropogationFlags.None, no values are copied along the link.
-            propertyd5735445f57e4c439f1220cbf2012cdf.Relationship.Add(New Milerel.API.Core.RelationshipPair("PurchasingGroup", "PurchasingGroup", True, TIMSS.Enumerations.ValuePropogationFlags.None))
+            ' ValuePropogationFlags.DoNotCopy, no values are copied along the link.
+            propertyd5735445f57e4c439f1220cbf2012cdf.Relationship.Add(New Milerel.API.Core.RelationshipPair("PurchasingGroup", "PurchasingGroup", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
             schema.Add(propertyd5735445f57e4c439f1220cbf2012cdf)
 
             Me.Schemas.Add(schema)

@@ -58,7 +58,7 @@ Namespace OrderInfo
       ' A name already set by the (Name, ParentObject) constructor is kept. Only an empty name
       ' falls back to the class name, so a child list keeps the name its parent gave it.
       If Me.Name.Length = 0 Then Me.Name = "OrderReceiptInfoViewList"
-      Me.MilerelNamespace = Enumerations.NamespaceEnum.Order
+      Me.MilerelNamespace = Enumerations.NamespaceEnum.OrderInfo
       ' InitializeSchema falls back to _List.FullName when no full name is passed in, so _List
       ' needs a value before the schema is built.
       _List = GetType(OrderReceiptInfoViewList)
@@ -197,7 +197,7 @@ Namespace OrderInfo
         .Name = "ActualCurrencyCode"
         .ColumnName = "ActualCurrencyCode"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Actual Currency"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -214,7 +214,7 @@ Namespace OrderInfo
         .Name = "ActualDeferredAmount"
         .ColumnName = "ActualDeferredAmount"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Actual Deferred Amount"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -230,7 +230,7 @@ Namespace OrderInfo
         .Name = "ActualDepositAmount"
         .ColumnName = "ActualDepositAmount"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Actual Deposit Amount"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -246,7 +246,7 @@ Namespace OrderInfo
         .Name = "Application"
         .ColumnName = "Application"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Application"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -265,7 +265,7 @@ Namespace OrderInfo
         .Name = "BaseAmount"
         .ColumnName = "BaseAmount"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Base Amount"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -281,7 +281,7 @@ Namespace OrderInfo
         .Name = "BaseDeferredAmount"
         .ColumnName = "BaseDeferredAmount"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Base Deferred Amount"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -297,7 +297,7 @@ Namespace OrderInfo
         .Name = "BaseDepositAmount"
         .ColumnName = "BaseDepositAmount"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Base Deposit Amount"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -313,7 +313,7 @@ Namespace OrderInfo
         .Name = "Batch"
         .ColumnName = "Batch"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Batch"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -329,7 +329,7 @@ Namespace OrderInfo
         .Name = "BillMasterCustomer"
         .ColumnName = "BillMasterCustomer"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Bill-To ID"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -348,7 +348,7 @@ Namespace OrderInfo
         .Name = "BillSubCustomer"
         .ColumnName = "BillSubCustomer"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Sub ID"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -364,7 +364,7 @@ Namespace OrderInfo
         .Name = "CheckReference"
         .ColumnName = "CheckReference"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Check Number"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -380,7 +380,7 @@ Namespace OrderInfo
         .Name = "Comments"
         .ColumnName = "Comments"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Comments"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -396,7 +396,7 @@ Namespace OrderInfo
         .Name = "CreditCardAddress1"
         .ColumnName = "CreditCardAddress1"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Address"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -412,7 +412,7 @@ Namespace OrderInfo
         .Name = "CreditCardAuthorization"
         .ColumnName = "CreditCardAuthorization"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Authorization"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -428,7 +428,7 @@ Namespace OrderInfo
         .Name = "CreditCardBatch"
         .ColumnName = "CreditCardBatch"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "CC Batch"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -444,7 +444,7 @@ Namespace OrderInfo
         .Name = "CreditCardCity"
         .ColumnName = "CreditCardCity"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "City"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -460,7 +460,7 @@ Namespace OrderInfo
         .Name = "CreditCardCountryCode"
         .ColumnName = "CreditCardCountryCode"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Country"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -477,7 +477,7 @@ Namespace OrderInfo
         .Name = "CreditCardExpirationDate"
         .ColumnName = "CreditCardExpirationDate"
         .Type = GetType(Date)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Expiration"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -491,7 +491,7 @@ Namespace OrderInfo
         .Name = "CreditCardFlag"
         .ColumnName = "CreditCardFlag"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Credit Card"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -507,7 +507,7 @@ Namespace OrderInfo
         .Name = "CreditCardIssuerNumber"
         .ColumnName = "CreditCardIssuerNumber"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Issue Number"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -523,7 +523,7 @@ Namespace OrderInfo
         .Name = "CreditCardManualAuthorizationFlag"
         .ColumnName = "CreditCardManualAuthorizationFlag"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Manual Auth"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -539,7 +539,7 @@ Namespace OrderInfo
         .Name = "CreditCardName"
         .ColumnName = "CreditCardName"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Name"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -555,7 +555,7 @@ Namespace OrderInfo
         .Name = "CreditCardPostalCode"
         .ColumnName = "CreditCardPostalCode"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Postal Code"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -571,7 +571,7 @@ Namespace OrderInfo
         .Name = "CreditCardReference"
         .ColumnName = "CreditCardReference"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Credit Card Number"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -587,7 +587,7 @@ Namespace OrderInfo
         .Name = "CreditCardRejectReason"
         .ColumnName = "CreditCardRejectReason"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Reject Reason"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -603,7 +603,7 @@ Namespace OrderInfo
         .Name = "CreditCardSettlementNumber"
         .ColumnName = "CreditCardSettlementNumber"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Settlement Number"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -619,7 +619,7 @@ Namespace OrderInfo
         .Name = "CreditCardStartDate"
         .ColumnName = "CreditCardStartDate"
         .Type = GetType(Date)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Valid from"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -633,7 +633,7 @@ Namespace OrderInfo
         .Name = "CreditCardState"
         .ColumnName = "CreditCardState"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "State"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -649,7 +649,7 @@ Namespace OrderInfo
         .Name = "CreditCardTransactionId"
         .ColumnName = "CreditCardTransactionId"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Txn Number"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -665,7 +665,7 @@ Namespace OrderInfo
         .Name = "CurrencyCode"
         .ColumnName = "CurrencyCode"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Currency"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -681,7 +681,7 @@ Namespace OrderInfo
         .Name = "DeferredCCAuthorizationExpiryDate"
         .ColumnName = "DeferredCCAuthorizationExpiryDate"
         .Type = GetType(Date)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Deferred Auth Exp Date"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -695,7 +695,7 @@ Namespace OrderInfo
         .Name = "ExchangeRate"
         .ColumnName = "ExchangeRate"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Exchange Rate"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -711,7 +711,7 @@ Namespace OrderInfo
         .Name = "ExchangeRateDate"
         .ColumnName = "ExchangeRateDate"
         .Type = GetType(Date)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Exchange Date"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -725,7 +725,7 @@ Namespace OrderInfo
         .Name = "OrderLineNumber"
         .ColumnName = "OrderLineNumber"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Line"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -741,7 +741,7 @@ Namespace OrderInfo
         .Name = "OrderNumber"
         .ColumnName = "OrderNumber"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Order Number"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -757,7 +757,7 @@ Namespace OrderInfo
         .Name = "OrganizationId"
         .ColumnName = "OrganizationId"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Organization"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -773,7 +773,7 @@ Namespace OrderInfo
         .Name = "OrganizationUnitId"
         .ColumnName = "OrganizationUnitId"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Org Unit"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -791,7 +791,7 @@ Namespace OrderInfo
         .Name = "PaymentAmount"
         .ColumnName = "PaymentAmount"
         .Type = GetType(Decimal)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Payment Amount"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -805,7 +805,7 @@ Namespace OrderInfo
         .Name = "PostedFlag"
         .ColumnName = "PostedFlag"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Posted"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -821,7 +821,7 @@ Namespace OrderInfo
         .Name = "PurchaseOrderReference"
         .ColumnName = "PurchaseOrderReference"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "PO Number"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -837,7 +837,7 @@ Namespace OrderInfo
         .Name = "ReceiptDate"
         .ColumnName = "ReceiptDate"
         .Type = GetType(Date)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Receipt Date"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -851,7 +851,7 @@ Namespace OrderInfo
         .Name = "ReceiptNumber"
         .ColumnName = "ReceiptNumber"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Receipt Number"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -867,7 +867,7 @@ Namespace OrderInfo
         .Name = "ReceiptReference"
         .ColumnName = "ReceiptReference"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Reference Number"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -883,7 +883,7 @@ Namespace OrderInfo
         .Name = "ReceiptStatusCode"
         .ColumnName = "ReceiptStatusCode"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Receipt Status"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -899,7 +899,7 @@ Namespace OrderInfo
         .Name = "ReceiptTypeCode"
         .ColumnName = "ReceiptTypeCode"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Receipt Type"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -915,7 +915,7 @@ Namespace OrderInfo
         .Name = "ShipCustomerLabelName"
         .ColumnName = "ShipCustomerLabelName"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Ship-To Name"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -931,7 +931,7 @@ Namespace OrderInfo
         .Name = "ShipMasterCustomer"
         .ColumnName = "ShipMasterCustomer"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Ship-To ID"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -947,7 +947,7 @@ Namespace OrderInfo
         .Name = "ShipSubCustomer"
         .ColumnName = "ShipSubCustomer"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Sub ID"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -963,7 +963,7 @@ Namespace OrderInfo
         .Name = "TransactionTypeCode"
         .ColumnName = "TransactionTypeCode"
         .Type = GetType(String)
-        .PropertyType = Enumerations.PropertyTypeEnum.Column
+        .PropertyType = Enumerations.PropertyTypeEnum.Value
         .Caption = "Txn Type"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False

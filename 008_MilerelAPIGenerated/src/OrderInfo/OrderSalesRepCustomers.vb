@@ -333,7 +333,7 @@ Namespace OrderInfo
                     .Name = "AddedBy"
                     .ColumnName = "ADDOPER"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Added by"
                     .IsValueType = True
                     ' AddedBy is required and capped at 20 characters. MinLength 0 places no lower
@@ -342,7 +342,7 @@ Namespace OrderInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "USER_ID"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.pmadPublic
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MinLength = 0
                     .MaxLength = 20
                 End With
@@ -353,14 +353,14 @@ Namespace OrderInfo
                     .Name = "AddedOn"
                     .ColumnName = "ADDDATE"
                     .Type = GetType(Date)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Added on"
                     .IsValueType = True
                     .IsRequired = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "datetime"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.pmadPublic
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 End With
                 schema.Add(prpAddedOn)
 
@@ -371,13 +371,13 @@ Namespace OrderInfo
                     .Name = "ChangedBy"
                     .ColumnName = "MODOPER"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Modified by"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "USER_ID"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.pmadPublic
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MinLength = 0
                     .MaxLength = 20
                 End With
@@ -388,13 +388,13 @@ Namespace OrderInfo
                     .Name = "ChangedOn"
                     .ColumnName = "MODDATE"
                     .Type = GetType(Date)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Modified on"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "datetime"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.pmadPublic
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 End With
                 schema.Add(prpChangedOn)
 
@@ -403,14 +403,14 @@ Namespace OrderInfo
                     .Name = "ConcurrencyId"
                     .ColumnName = "CONCURRENCY_ID"
                     .Type = GetType(Long)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Concurrency ID"
                     .IsValueType = True
                     .IsRequired = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "CONCURRENCY_ID"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.pmadPublic
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     ' New records start at 0. The allowed range is -999999999999 to 999999999999,
                     ' twelve digits either way.
                     .DefaultValue = 0
@@ -424,7 +424,7 @@ Namespace OrderInfo
                     .Name = "MasterCustomerId"
                     .ColumnName = "MASTER_CUSTOMER_ID"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Customer ID"
                     .IsValueType = True
                     .IsRequired = True
@@ -435,7 +435,7 @@ Namespace OrderInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "CUSTOMER_ID"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.pmadPublic
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MinLength = 0
                     ' The maximum customer id length is read from the cached application parameter
                     ' CUSTOMER_ID_LENGTH under "CUS" each time the schema is built, so changing
@@ -452,7 +452,7 @@ Namespace OrderInfo
                     .Name = "OrderSalesRepCustomerId"
                     .ColumnName = "ORD_SALES_REP_CUSTOMER_ID"
                     .Type = GetType(Long)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Sales Rep ID"
                     ' The number is assigned automatically and is not generated upfront, so a new
                     ' item has no usable identifier until it is saved. MinValue 0 and MaxValue
@@ -467,7 +467,7 @@ Namespace OrderInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "NUMERIC_ID"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.pmadPublic
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MinValue = 0
                     .MaxValue = 999999999999
                 End With
@@ -478,7 +478,7 @@ Namespace OrderInfo
                     .Name = "OrganizationId"
                     .ColumnName = "ORG_ID"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Organization"
                     .IsValueType = True
                     .IsRequired = True
@@ -488,7 +488,7 @@ Namespace OrderInfo
                     ' Organization and organization unit share the ORG type reference and the same
                     ' 8-character limit.
                     .TypeRef = "ORG"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.pmadPublic
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MinLength = 0
                     .MaxLength = 8
                 End With
@@ -499,7 +499,7 @@ Namespace OrderInfo
                     .Name = "OrganizationUnitId"
                     .ColumnName = "ORG_UNIT_ID"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Org Unit"
                     .IsValueType = True
                     .IsRequired = True
@@ -507,7 +507,7 @@ Namespace OrderInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "ORG"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.pmadPublic
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MinLength = 0
                     .MaxLength = 8
                 End With
@@ -518,7 +518,7 @@ Namespace OrderInfo
                     .Name = "SalesRepClassCode"
                     .ColumnName = "SALES_REP_CLASS_CODE"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Class"
                     .IsValueType = True
                     .IsRequired = True
@@ -528,7 +528,7 @@ Namespace OrderInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "CODE_CODE"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.pmadPublic
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MinLength = 0
                     ' Class and status codes share the CODE_CODE type reference and a 24-character
                     ' limit.
@@ -541,7 +541,7 @@ Namespace OrderInfo
                     .Name = "SalesRepStatusCode"
                     .ColumnName = "SALES_REP_STATUS_CODE"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Status"
                     .IsValueType = True
                     .IsRequired = True
@@ -549,7 +549,7 @@ Namespace OrderInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "CODE_CODE"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.pmadPublic
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     .MinLength = 0
                     .MaxLength = 24
                 End With
@@ -560,14 +560,14 @@ Namespace OrderInfo
                     .Name = "SalesRepStatusDate"
                     .ColumnName = "SALES_REP_STATUS_DATE"
                     .Type = GetType(Date)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Status Date"
                     .IsValueType = True
                     .IsRequired = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "datetime"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.pmadPublic
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     ' The default is the server date with the time removed, taken once when the
                     ' schema is built. Records added later in a long-running process keep that
                     ' date as their default, not the current day.
@@ -580,7 +580,7 @@ Namespace OrderInfo
                     .Name = "SubCustomerId"
                     .ColumnName = "SUB_CUSTOMER_ID"
                     .Type = GetType(Integer)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Sub ID"
                     .IsValueType = True
                     .IsRequired = True
@@ -588,7 +588,7 @@ Namespace OrderInfo
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "SUB_SEQUENCE"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.pmadPublic
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                     ' Sub customer id defaults to 0 and must lie between 0 and 999, so at most
                     ' three digits.
                     .DefaultValue = 0
@@ -603,13 +603,13 @@ Namespace OrderInfo
                     .Name = "Subsystem"
                     .ColumnName = "SUBSYSTEM"
                     .Type = GetType(String)
-                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NotSet
+                    .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                     .Caption = "Subsystem"
                     .IsValueType = True
                     .IsNumberGeneratedUpfront = False
                     .Unicode = False
                     .TypeRef = "SUBSYSTEM_CODE"
-                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.pmadPublic
+                    .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 End With
                 schema.Add(prpSubsystem)
 

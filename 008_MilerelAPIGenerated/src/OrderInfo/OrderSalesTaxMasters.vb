@@ -46,7 +46,7 @@ Namespace OrderInfo
 			' A name already given through the parent-object constructor is kept. Only an empty
 			' name gets the default.
 			If (Name.Length = 0) Then Name = "OrderSalesTaxMasters"
-			MilerelNamespace = NamespaceEnum.Order
+			MilerelNamespace = NamespaceEnum.OrderInfo
 			_List = GetType(OrderSalesTaxMasters)
             ' The interface type in _List is turned into the API implementation type used for the
             ' list. The same is done for the item type below.
@@ -171,14 +171,14 @@ Namespace OrderInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 			End With
@@ -189,13 +189,13 @@ Namespace OrderInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
 			End With
 			sch.Add(piAddedOn)
 				
@@ -204,13 +204,13 @@ Namespace OrderInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 			End With
@@ -221,13 +221,13 @@ Namespace OrderInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed On"				
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
 			End With
 			sch.Add(piChangedOn)
 				
@@ -236,7 +236,7 @@ Namespace OrderInfo
 				.Name = "CompanyNumber"
 				.ColumnName = "COMPANY_NUMBER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Company"
 				.IsValueType = True
 				.IsRequired = True
@@ -246,7 +246,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
 			End With
 			sch.Add(piCompanyNumber)
 				
@@ -255,14 +255,14 @@ Namespace OrderInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
 				' Allowed values run from -999999999999 to 999999999999, twelve digits on either
 				' side of zero. The same range applies to the id column.
 				.MinValue = -999999999999L
@@ -275,7 +275,7 @@ Namespace OrderInfo
 				.Name = "CountryCode"
 				.ColumnName = "COUNTRY_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Country"
 				.IsValueType = True
 				.IsRequired = True
@@ -283,7 +283,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
 			End With
 			sch.Add(piCountryCode)
 				
@@ -292,7 +292,7 @@ Namespace OrderInfo
 				.Name = "OrderSalesTaxMasterId"
 				.ColumnName = "ORD_SALES_TAX_MASTER_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Order Sales Tax Master Id"
 				.IsAutoNumbered = True
 				.IsValueType = True
@@ -304,7 +304,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
 				.MinValue = -999999999999L
 				.MaxValue = 999999999999L
 			End With
@@ -315,14 +315,14 @@ Namespace OrderInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 			End With
@@ -333,14 +333,14 @@ Namespace OrderInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 			End With
@@ -351,7 +351,7 @@ Namespace OrderInfo
 				.Name = "TaxCategoryCode"
 				.ColumnName = "TAX_CATEGORY_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Data
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Tax Category"
 				.IsValueType = True
 				.IsRequired = True
@@ -359,7 +359,7 @@ Namespace OrderInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadOnly
+                .AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 			End With

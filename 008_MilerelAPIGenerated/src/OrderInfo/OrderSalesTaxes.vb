@@ -169,7 +169,7 @@ Public Class OrderSalesTaxes
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Added by"
 			.IsValueType = True 
 			.IsRequired = true 
@@ -186,7 +186,7 @@ Public Class OrderSalesTaxes
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(DateTime)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Added on"
 			.IsValueType = True 
 			.IsNumberGeneratedUpfront=False
@@ -201,7 +201,7 @@ Public Class OrderSalesTaxes
 			.Name = "CalcMethodCode"
 			.ColumnName = "CALC_METHOD_CODE"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Calculation Method"
 			.IsValueType = True 
 			.IsRequired = true 
@@ -218,7 +218,7 @@ Public Class OrderSalesTaxes
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Modified by"
 			.IsValueType = True 
 			.IsNumberGeneratedUpfront=False
@@ -234,7 +234,7 @@ Public Class OrderSalesTaxes
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(DateTime)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Modified on"
 			.IsValueType = True 
 			.IsNumberGeneratedUpfront=False
@@ -249,7 +249,7 @@ Public Class OrderSalesTaxes
 			.Name = "City"
 			.ColumnName = "CITY"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "City"
 			.IsValueType = True 
 			.IsNumberGeneratedUpfront=False
@@ -265,7 +265,7 @@ Public Class OrderSalesTaxes
 			.Name = "CompanyNumber"
 			.ColumnName = "COMPANY_NUMBER"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Company"
 			.IsValueType = True 
 			.IsRequired = true 
@@ -286,7 +286,7 @@ Public Class OrderSalesTaxes
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Concurrency ID"
 			.IsValueType = True 
 			.IsNumberGeneratedUpfront=False
@@ -303,7 +303,7 @@ Public Class OrderSalesTaxes
 			.Name = "CountryCode"
 			.ColumnName = "COUNTRY_CODE"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Country"
 			.IsValueType = True 
 			.IsRequired = true 
@@ -321,7 +321,7 @@ Public Class OrderSalesTaxes
 			.Name = "County"
 			.ColumnName = "COUNTY"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "County"
 			.IsValueType = True 
 			.IsNumberGeneratedUpfront=False
@@ -337,7 +337,7 @@ Public Class OrderSalesTaxes
 			.Name = "EffectiveBeginDate"
 			.ColumnName = "EFFECTIVE_BEGIN_DATE"
 			.Type = GetType(DateTime)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Valid from"
 			.IsValueType = True 
 			.IsRequired = true 
@@ -354,7 +354,7 @@ Public Class OrderSalesTaxes
 			.Name = "EffectiveEndDate"
 			.ColumnName = "EFFECTIVE_END_DATE"
 			.Type = GetType(DateTime)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Valid thru"
 			.IsValueType = True 
 			.IsNumberGeneratedUpfront=False
@@ -369,7 +369,7 @@ Public Class OrderSalesTaxes
 			.Name = "LiabilityAccount"
 			.ColumnName = "LIABILITY_ACCOUNT"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Liability Account"
 			.IsValueType = True 
 			.IsRequired = true 
@@ -389,7 +389,7 @@ Public Class OrderSalesTaxes
 			.Name = "OrderSalesTaxId"
 			.ColumnName = "ORD_SALES_TAX_ID"
 			.Type = GetType(Long)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Sales Tax ID"
 			.IsAutoNumbered = True
 			.IsValueType = True 
@@ -410,7 +410,7 @@ Public Class OrderSalesTaxes
 			.Name = "OrganizationId"
 			.ColumnName = "ORG_ID"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Organization"
 			.IsValueType = True 
 			.IsRequired = true 
@@ -427,7 +427,7 @@ Public Class OrderSalesTaxes
 			.Name = "OrganizationUnitId"
 			.ColumnName = "ORG_UNIT_ID"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Org Unit"
 			.IsValueType = True 
 			.IsRequired = true 
@@ -444,7 +444,7 @@ Public Class OrderSalesTaxes
 			.Name = "PosFlag"
 			.ColumnName = "POS_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "POS"
 			.IsValueType = True 
 			.IsNumberGeneratedUpfront=False
@@ -460,7 +460,7 @@ Public Class OrderSalesTaxes
 			.Name = "PostalHigh"
 			.ColumnName = "POSTAL_HIGH"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Postal Code High"
 			.IsValueType = True 
 			.IsNumberGeneratedUpfront=False
@@ -476,7 +476,7 @@ Public Class OrderSalesTaxes
 			.Name = "PostalLow"
 			.ColumnName = "POSTAL_LOW"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Postal Code Low"
 			.IsValueType = True 
 			.IsNumberGeneratedUpfront=False
@@ -492,7 +492,7 @@ Public Class OrderSalesTaxes
 			.Name = "ShippingTaxableFlag"
 			.ColumnName = "SHIPPING_TAXABLE_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Tax Shipping"
 			.IsValueType = True 
 			.IsNumberGeneratedUpfront=False
@@ -507,7 +507,7 @@ Public Class OrderSalesTaxes
 			.Name = "StateCode"
 			.ColumnName = "STATE_CODE"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "State"
 			.IsValueType = True 
 			.IsNumberGeneratedUpfront=False
@@ -522,7 +522,7 @@ Public Class OrderSalesTaxes
 			.Name = "TaxCategoryCode"
 			.ColumnName = "TAX_CATEGORY_CODE"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Tax Category"
 			.IsValueType = True 
 			.IsRequired = true 
@@ -540,7 +540,7 @@ Public Class OrderSalesTaxes
 			.Name = "TaxLevelCode"
 			.ColumnName = "TAX_LEVEL_CODE"
 			.Type = GetType(String)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Tax Level"
 			.IsValueType = True 
 			.IsNumberGeneratedUpfront=False
@@ -558,7 +558,7 @@ Public Class OrderSalesTaxes
 			.Name = "TaxPct"
 			.ColumnName = "TAX_PCT"
 			.Type = GetType(Decimal)
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Attribute
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Tax Percent"
 			.IsValueType = True 
 			.IsRequired = true 

@@ -199,7 +199,7 @@ Namespace OrderInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required, but AddedOn, ChangedBy and ChangedOn are not, so only the
@@ -210,7 +210,7 @@ Namespace OrderInfo
                 .Unicode = False
                 .TypeRef = "USER_ID"
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' User IDs are capped at 20 characters, in line with the USER_ID type reference.
                 .MaxLength = 20
             End With
@@ -222,7 +222,7 @@ Namespace OrderInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DatabaseColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
 
@@ -230,7 +230,7 @@ Namespace OrderInfo
                 .Unicode = False
                 .TypeRef = "datetime"
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             schema.Add(AddedOn)
 
@@ -240,7 +240,7 @@ Namespace OrderInfo
                 .Name = "AvailableToWebFlag"
                 .ColumnName = "AVAILABLE_TO_WEB_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DatabaseColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Available to Web"
                 .IsValueType = True
 
@@ -251,7 +251,7 @@ Namespace OrderInfo
                 .Unicode = False
                 .TypeRef = "YES_NO"
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' The three Boolean flags default to False on new records.
                 .DefaultValue = False
 
@@ -264,7 +264,7 @@ Namespace OrderInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
 
@@ -272,7 +272,7 @@ Namespace OrderInfo
                 .Unicode = False
                 .TypeRef = "USER_ID"
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             schema.Add(ChangedBy)
@@ -283,7 +283,7 @@ Namespace OrderInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DatabaseColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
 
@@ -291,7 +291,7 @@ Namespace OrderInfo
                 .Unicode = False
                 .TypeRef = "datetime"
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             schema.Add(ChangedOn)
 
@@ -301,7 +301,7 @@ Namespace OrderInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DatabaseColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
 
@@ -309,7 +309,7 @@ Namespace OrderInfo
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' The range 0 to 999999999999 allows at most 12 digits.
                 .MaxValue = 999999999999
@@ -323,7 +323,7 @@ Namespace OrderInfo
                 .Name = "CountryCode"
                 .ColumnName = "COUNTRY_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Country"
                 .IsValueType = True
                 .IsRequired = True
@@ -338,7 +338,7 @@ Namespace OrderInfo
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' New records start with country "USA" unless the caller sets another code.
                 .DefaultValue = "USA"
             End With
@@ -350,7 +350,7 @@ Namespace OrderInfo
                 .Name = "FixedShipFeeZeroLineCode"
                 .ColumnName = "FIXED_SHIP_FEE_ZERO_LINE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseColumn
+                .PropertyType = PropertyTypeEnum.Value
                 ' This column is required but has no default, so every new record needs it set
                 ' before saving.
                 .Caption = "Calculation for $0 Lines"
@@ -361,7 +361,7 @@ Namespace OrderInfo
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
             End With
             schema.Add(FixedShipFeeZeroLineCode)
 
@@ -373,7 +373,7 @@ Namespace OrderInfo
                 ' and relationships use the property name.
                 .ColumnName = "ALL_INTERNATIONAL_ONLY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DatabaseColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "International Only"
                 .IsValueType = True
 
@@ -381,7 +381,7 @@ Namespace OrderInfo
                 .Unicode = False
                 .TypeRef = "YES_NO"
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = False
 
             End With
@@ -393,7 +393,7 @@ Namespace OrderInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -402,7 +402,7 @@ Namespace OrderInfo
                 .Unicode = False
                 .TypeRef = "ORG"
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' Organization and unit IDs are limited to 8 characters each.
                 .MaxLength = 8
             End With
@@ -414,7 +414,7 @@ Namespace OrderInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -423,7 +423,7 @@ Namespace OrderInfo
                 .Unicode = False
                 .TypeRef = "ORG"
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MaxLength = 8
             End With
             schema.Add(OrganizationUnitId)
@@ -434,7 +434,7 @@ Namespace OrderInfo
                 .Name = "ShipViaCode"
                 .ColumnName = "SHIP_VIA_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Ship-Via"
                 .IsValueType = True
                 .IsRequired = True
@@ -445,7 +445,7 @@ Namespace OrderInfo
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 ' Ship-via and the VAT code columns allow up to 24 characters.
                 .MaxLength = 24
             End With
@@ -457,7 +457,7 @@ Namespace OrderInfo
                 .Name = "VATDeliveryTermCode"
                 .ColumnName = "VAT_DELIVERY_TERM_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "VAT Delivery Term"
                 .IsValueType = True
 
@@ -465,7 +465,7 @@ Namespace OrderInfo
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MaxLength = 24
             End With
             schema.Add(VATDeliveryTermCode)
@@ -476,7 +476,7 @@ Namespace OrderInfo
                 .Name = "VATRateCode"
                 .ColumnName = "VAT_RATE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "VAT Rate"
                 .IsValueType = True
 
@@ -484,7 +484,7 @@ Namespace OrderInfo
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MaxLength = 24
             End With
             schema.Add(VATRateCode)
@@ -495,7 +495,7 @@ Namespace OrderInfo
                 .Name = "VATTaxableFlag"
                 .ColumnName = "VAT_TAXABLE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DatabaseColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Calculate VAT"
                 .IsValueType = True
 
@@ -505,7 +505,7 @@ Namespace OrderInfo
                 .Unicode = False
                 .TypeRef = "YES_NO"
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .DefaultValue = False
 
             End With
@@ -517,7 +517,7 @@ Namespace OrderInfo
                 .Name = "VATTransportModeCode"
                 .ColumnName = "VAT_TRANSPORT_MODE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DatabaseColumn
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "VAT Transport Mode"
                 .IsValueType = True
 
@@ -525,7 +525,7 @@ Namespace OrderInfo
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .MaxLength = 24
             End With
             schema.Add(VATTransportModeCode)
@@ -535,22 +535,22 @@ Namespace OrderInfo
             With Details
                 .Name = "Details"
                 .Type = GetType(OrderShippingSimpleDetails)
-                .PropertyType = PropertyTypeEnum.CollectionList
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Details"
                 .IsValueType = False
 
-                .AccessModifier = Enumerations.AccessModifiers.Perm
+                .AccessModifier = Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(OrderShippingSimpleDetails)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
                 ' Composition with four FromParentToChild pairs copies the parent's full key onto
                 ' each OrderShippingSimpleDetails record. Details therefore always share their
                 ' master's organization, unit, ship-via and country.
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, Enumerations.ValuePropogationFlags.FromParentToChild))
-                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, Enumerations.ValuePropogationFlags.FromParentToChild))
-                .Relationship.Add(New RelationshipPair("ShipViaCode", "ShipViaCode", True, Enumerations.ValuePropogationFlags.FromParentToChild))
-                .Relationship.Add(New RelationshipPair("CountryCode", "CountryCode", True, Enumerations.ValuePropogationFlags.FromParentToChild))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("ShipViaCode", "ShipViaCode", True, Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("CountryCode", "CountryCode", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             schema.Add(Details)
 

@@ -58,7 +58,7 @@ Public Class OrderShippingSchedules
         ' A name passed in through the (Name, ParentObject) constructor is kept. The class name is
         ' used only when Name is empty.
         If Name.Length = 0 Then Name = "OrderShippingSchedules"
-        MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Order
+        MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.OrderInfo
 
         'Set the _List and _ListType properties.
         _List = GetType(Milerel.API.Generated.OrderInfo.OrderShippingSchedules)
@@ -299,14 +299,14 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "ACTIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Active"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
 
         End With
@@ -321,7 +321,7 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
             .IsRequired = True
@@ -329,7 +329,7 @@ Public Class OrderShippingSchedules
             .Unicode = False
             .TypeRef = "USER_ID"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
             .MaxLength = 20
 
@@ -345,14 +345,14 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "ADDDATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
 
         End With
@@ -367,7 +367,7 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "AMOUNT_OR_PERCENT"
             .Type = GetType(Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Amount or Percent"
             .IsValueType = True
             .IsRequired = True
@@ -375,7 +375,7 @@ Public Class OrderShippingSchedules
             .Unicode = False
             .TypeRef = "PRICE"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
             .DefaultValue = 0
             .MinValue = 0D
@@ -395,7 +395,7 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "BASE_ORDER_SHIP_AMOUNT"
             .Type = GetType(Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Base Ship Amount"
             .IsValueType = True
             .IsRequired = True
@@ -403,7 +403,7 @@ Public Class OrderShippingSchedules
             .Unicode = False
             .TypeRef = "PRICE"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
             .DefaultValue = 0
             .MinValue = 0D
@@ -421,14 +421,14 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
             .MaxLength = 20
 
@@ -444,14 +444,14 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "MODDATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
 
         End With
@@ -466,14 +466,14 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
             .MinValue = 0
             ' ConcurrencyId allows up to 12 digits, 999999999999, which fits in a Long.
@@ -491,7 +491,7 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "COUNTRY_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Country"
             .IsValueType = True
             .IsRequired = True
@@ -504,7 +504,7 @@ Public Class OrderShippingSchedules
             .Unicode = False
             .TypeRef = "CODE_CODE"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
             ' A new row's country defaults to "USA" unless the caller sets it.
             .DefaultValue = "USA"
@@ -521,7 +521,7 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "EFFECTIVE_BEGIN_DATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Begin Date"
             .IsValueType = True
             .IsRequired = True
@@ -530,7 +530,7 @@ Public Class OrderShippingSchedules
             .Unicode = False
             .TypeRef = "datetime"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
             ' This default is evaluated once, when the schema is built, not for each new row. The
             ' .Date part drops the time, so 14:35 on the server becomes midnight of that day.
@@ -548,14 +548,14 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "EFFECTIVE_END_DATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "End Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
 
         End With
@@ -570,7 +570,7 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "FIXED_PERCENT_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Fixed Percent"
             .IsValueType = True
             .IsRequired = True
@@ -578,7 +578,7 @@ Public Class OrderShippingSchedules
             .Unicode = False
             .TypeRef = "CODE_CODE"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
             .MaxLength = 24
 
@@ -594,7 +594,7 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "HIGH_LIMIT"
             .Type = GetType(Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Limit High"
             .IsValueType = True
             .IsRequired = True
@@ -602,7 +602,7 @@ Public Class OrderShippingSchedules
             .Unicode = False
             .TypeRef = "AMOUNT"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
             .DefaultValue = 0
             .MinValue = 0D
@@ -622,7 +622,7 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "LOW_LIMIT"
             .Type = GetType(Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Limit Low"
             .IsValueType = True
             .IsRequired = True
@@ -633,7 +633,7 @@ Public Class OrderShippingSchedules
             .Unicode = False
             .TypeRef = "AMOUNT"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
             .DefaultValue = 0
             .MinValue = 0D
@@ -651,7 +651,7 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization"
             .IsValueType = True
             .IsRequired = True
@@ -660,7 +660,7 @@ Public Class OrderShippingSchedules
             .Unicode = False
             .TypeRef = "ORG"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
             ' Organization and unit ids are limited to 8 characters, and user ids to 20.
             .MaxLength = 8
@@ -677,7 +677,7 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Org Unit"
             .IsValueType = True
             .IsRequired = True
@@ -686,7 +686,7 @@ Public Class OrderShippingSchedules
             .Unicode = False
             .TypeRef = "ORG"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
             .MaxLength = 8
 
@@ -702,14 +702,14 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "SCHEDULE_BY_WEIGHT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Schedule By Weight"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
             .DefaultValue = False
 
@@ -725,7 +725,7 @@ Public Class OrderShippingSchedules
 
             .ColumnName = "SHIP_VIA_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseColumn
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Ship-Via"
             .IsValueType = True
             .IsRequired = True
@@ -734,7 +734,7 @@ Public Class OrderShippingSchedules
             .Unicode = False
             .TypeRef = "CODE_CODE"
 
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
 
             ' Ship-via and fixed-percent codes allow up to 24 characters.
             .MaxLength = 24

@@ -154,7 +154,7 @@ Public Class OrderVATTaxMasters
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             ' AddedBy and ChangedBy are both capped at 20 characters, but only AddedBy is marked
@@ -163,7 +163,7 @@ Public Class OrderVATTaxMasters
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -174,13 +174,13 @@ Public Class OrderVATTaxMasters
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(addedOnInfo)
         
@@ -189,13 +189,13 @@ Public Class OrderVATTaxMasters
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -206,13 +206,13 @@ Public Class OrderVATTaxMasters
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(changedOnInfo)
         
@@ -221,7 +221,7 @@ Public Class OrderVATTaxMasters
             .Name = "CompanyNumber"
             .ColumnName = "COMPANY_NUMBER"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Company"
             .IsValueType = True
             .IsRequired = True
@@ -231,7 +231,7 @@ Public Class OrderVATTaxMasters
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(companyNumberInfo)
         
@@ -240,14 +240,14 @@ Public Class OrderVATTaxMasters
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The range is twelve nines either side of zero, far inside Int64. ConcurrencyId and
             ' the id share it.
             .MinValue = -999999999999
@@ -260,7 +260,7 @@ Public Class OrderVATTaxMasters
             .Name = "CountryCode"
             .ColumnName = "COUNTRY_CODE"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Country"
             .IsValueType = True
             .IsRequired = True
@@ -268,7 +268,7 @@ Public Class OrderVATTaxMasters
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(countryCodeInfo)
         
@@ -277,7 +277,7 @@ Public Class OrderVATTaxMasters
             .Name = "OrderVATTaxMasterId"
             .ColumnName = "ORD_VAT_TAX_MASTER_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Order VAT Tax Master Id"
             ' The id is auto-numbered and is the only property with a KeyPosition, so it is the
             ' sole key. Fill(id) filters on it.
@@ -289,7 +289,7 @@ Public Class OrderVATTaxMasters
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinValue = -999999999999
             .MaxValue = 999999999999
         End With
@@ -300,14 +300,14 @@ Public Class OrderVATTaxMasters
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' Organization and unit ids are capped at 8 characters.
             .MaxLength = 8
@@ -319,14 +319,14 @@ Public Class OrderVATTaxMasters
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
         End With
@@ -337,7 +337,7 @@ Public Class OrderVATTaxMasters
             .Name = "VATCategoryCode"
             .ColumnName = "VAT_CATEGORY_CODE"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "VAT Category"
             .IsValueType = True
             .IsRequired = True
@@ -345,7 +345,7 @@ Public Class OrderVATTaxMasters
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(vatCategoryCodeInfo)
         

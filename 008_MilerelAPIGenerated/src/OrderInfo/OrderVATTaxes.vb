@@ -172,7 +172,7 @@ Namespace OrderInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
@@ -190,7 +190,7 @@ Namespace OrderInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpFront = False
@@ -207,7 +207,7 @@ Namespace OrderInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpFront = False
@@ -224,7 +224,7 @@ Namespace OrderInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpFront = False
@@ -241,7 +241,7 @@ Namespace OrderInfo
                 .Name = "CompanyNumber"
                 .ColumnName = "COMPANY_NUMBER"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Company"
                 .IsValueType = True
                 .IsRequired = True
@@ -263,7 +263,7 @@ Namespace OrderInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpFront = False
@@ -283,7 +283,7 @@ Namespace OrderInfo
                 .Name = "CountryCode"
                 .ColumnName = "COUNTRY_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Country"
                 .IsValueType = True
                 .IsRequired = True
@@ -301,7 +301,7 @@ Namespace OrderInfo
                 .Name = "EffectiveBeginDate"
                 .ColumnName = "EFFECTIVE_BEGIN_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Begin Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -321,7 +321,7 @@ Namespace OrderInfo
                 .Name = "EffectiveEndDate"
                 .ColumnName = "EFFECTIVE_END_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "End Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpFront = False
@@ -337,7 +337,7 @@ Namespace OrderInfo
                 .Name = "LiabilityAccount"
                 .ColumnName = "LIABILITY_ACCOUNT"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Liability Account"
                 .IsValueType = True
                 .IsRequired = True
@@ -356,7 +356,7 @@ Namespace OrderInfo
                 .Name = "OrderVATTaxId"
                 .ColumnName = "ORD_VAT_TAX_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "VAT ID"
                 ' This is the only key column (KeyPosition 1), and it is auto-numbered.
                 ' Fill(OrderVATTaxId) filters on this property by name, so renaming it breaks that
@@ -380,7 +380,7 @@ Namespace OrderInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -399,7 +399,7 @@ Namespace OrderInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -418,7 +418,7 @@ Namespace OrderInfo
                 .Name = "VATCategoryCode"
                 .ColumnName = "VAT_CATEGORY_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "VAT Category"
                 .IsValueType = True
                 .IsRequired = True
@@ -440,7 +440,7 @@ Namespace OrderInfo
                 .Name = "VATPct"
                 .ColumnName = "VAT_PCT"
                 .Type = GetType(System.Decimal)
-                .PropertyType = Enumerations.PropertyTypeEnum.Standard
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "VAT Percent"
                 .IsValueType = True
                 .IsRequired = True

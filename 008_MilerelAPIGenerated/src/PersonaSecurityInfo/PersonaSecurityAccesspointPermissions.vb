@@ -49,7 +49,7 @@ Namespace PersonaSecurityInfo
                 MyBase.Name = "PersonaSecurityAccesspointPermissions"
             End If
 
-            MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.PSM
+            MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.PersonaSecurityInfo
 
             ' Initialize the list and item types - these can be directly overridden here
             ' if the fullname in the class definition is not desired
@@ -236,7 +236,7 @@ Namespace PersonaSecurityInfo
                 .Name = "GroupId"
                 .ColumnName = "GROUP_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Group Id"
                 .IsValueType = True
                 ' GroupId, OrganizationId, OrganizationUnitId and AccesspointCode form the key at
@@ -249,7 +249,7 @@ Namespace PersonaSecurityInfo
                 .MinLength = 0
                 ' MinLength of 0 allows an empty group id; MaxLength limits it to 30 characters.
                 .MaxLength = 30
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoCapitals
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             mySchema.Add(oProperty)
 
@@ -260,7 +260,7 @@ Namespace PersonaSecurityInfo
                 .Name = "AccesspointCode"
                 .ColumnName = "ACCESSPOINT_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Accesspoint Code"
                 .IsValueType = True
                 .KeyPosition = 4
@@ -271,7 +271,7 @@ Namespace PersonaSecurityInfo
                 .MinLength = 0
                 ' Access point codes are limited to 24 characters.
                 .MaxLength = 24
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoCapitals
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             mySchema.Add(oProperty4)
 
@@ -280,7 +280,7 @@ Namespace PersonaSecurityInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -289,7 +289,7 @@ Namespace PersonaSecurityInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoCapitals
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             mySchema.Add(oProperty2)
 
@@ -298,7 +298,7 @@ Namespace PersonaSecurityInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -316,7 +316,7 @@ Namespace PersonaSecurityInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -325,7 +325,7 @@ Namespace PersonaSecurityInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoCapitals
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             mySchema.Add(oProperty6)
 
@@ -334,7 +334,7 @@ Namespace PersonaSecurityInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -349,7 +349,7 @@ Namespace PersonaSecurityInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -372,7 +372,7 @@ Namespace PersonaSecurityInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .KeyPosition = 2
@@ -386,7 +386,7 @@ Namespace PersonaSecurityInfo
                 .MinLength = 0
                 ' Organization and unit ids are limited to 8 characters each.
                 .MaxLength = 8
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoCapitals
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             mySchema.Add(oProperty8)
 
@@ -397,7 +397,7 @@ Namespace PersonaSecurityInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .KeyPosition = 3
@@ -408,7 +408,7 @@ Namespace PersonaSecurityInfo
                 .DefaultValue = "STARTUP"
                 .MinLength = 0
                 .MaxLength = 8
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoCapitals
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
             End With
             mySchema.Add(oProperty9)
 

@@ -39,7 +39,7 @@ Namespace PersonaSecurityInfo
 			If Name.Length = 0 Then
 				Name = "PersonaSecurityApplicationPermissions"
 			End If
-			Me .MilerelNamespace = NamespaceEnum.PSM 
+			Me .MilerelNamespace = NamespaceEnum.PersonaSecurityInfo 
 			' Set Class information in BusinessObjectList
 			_List = GetType(PersonaSecurityApplicationPermissions)
 			' _List and _Item hold the declared types. _ListType and _ItemType hold whatever App
@@ -159,17 +159,17 @@ Namespace PersonaSecurityInfo
 				.Name = "Application"
 				.ColumnName = "APPLICATION"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.GeneralProperty 
+				.PropertyType = PropertyTypeEnum.Value 
 				.Caption = "Application"
 				.IsValueType = true 
 				.KeyPosition = 1 
 				.IsNumberGeneratedUpfront = false 
 				.Unicode = false 
 				.TypeRef = "APPLICATION_CODE_MEDIUM"  
-				.AccessModifier = AccessModifiers.ReadOnly  
+				.AccessModifier = AccessModifiers.Public  
 				.MinLength = 0 
 				.MaxLength = 12 
-				.Capitalization = CapitalizationRuleEnum.InheritedFromColumn
+				.Capitalization = CapitalizationRuleEnum.NoChange
 			End With
 			sch.Add(prop)
 			 prop = New StringValuePropertyInfo
@@ -177,17 +177,17 @@ Namespace PersonaSecurityInfo
 				.Name = "PermissionCode"
 				.ColumnName = "PERMISSION_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.GeneralProperty 
+				.PropertyType = PropertyTypeEnum.Value 
 				.Caption = "Permission Code"
 				.IsValueType = true 
 				.KeyPosition = 2 
 				.IsNumberGeneratedUpfront = false 
 				.Unicode = false 
 				.TypeRef = "CODE_CODE"  
-				.AccessModifier = AccessModifiers.ReadOnly  
+				.AccessModifier = AccessModifiers.Public  
 				.MinLength = 0 
 				.MaxLength = 24 
-				.Capitalization = CapitalizationRuleEnum.InheritedFromColumn
+				.Capitalization = CapitalizationRuleEnum.NoChange
 			End With
 			sch.Add(prop)
 			 prop = New StringValuePropertyInfo
@@ -195,17 +195,17 @@ Namespace PersonaSecurityInfo
 				.Name = "GroupId"
 				.ColumnName = "GROUP_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.GeneralProperty 
+				.PropertyType = PropertyTypeEnum.Value 
 				.Caption = "Group Id"
 				.IsValueType = true 
 				.KeyPosition = 3 
 				.IsNumberGeneratedUpfront = false 
 				.Unicode = false 
 				.TypeRef = "GROUP_CODE"  
-				.AccessModifier = AccessModifiers.ReadOnly  
+				.AccessModifier = AccessModifiers.Public  
 				.MinLength = 0 
 				.MaxLength = 30 
-				.Capitalization = CapitalizationRuleEnum.InheritedFromColumn
+				.Capitalization = CapitalizationRuleEnum.NoChange
 			End With
 			sch.Add(prop)
 			 prop = New StringValuePropertyInfo
@@ -213,16 +213,16 @@ Namespace PersonaSecurityInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.GeneralProperty 
+				.PropertyType = PropertyTypeEnum.Value 
 				.Caption = "Added By"
 				.IsValueType = true 
 				.IsNumberGeneratedUpfront = false 
 				.Unicode = false 
 				.TypeRef = "USER_ID"  
-				.AccessModifier = AccessModifiers.ReadOnly  
+				.AccessModifier = AccessModifiers.Public  
 				.MinLength = 0 
 				.MaxLength = 20 
-				.Capitalization = CapitalizationRuleEnum.InheritedFromColumn
+				.Capitalization = CapitalizationRuleEnum.NoChange
 			End With
 			sch.Add(prop)
 			Dim dtprop As DateValuePropertyInfo
@@ -231,13 +231,13 @@ Namespace PersonaSecurityInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.GeneralProperty 
+				.PropertyType = PropertyTypeEnum.Value 
 				.Caption = "Added On"
 				.IsValueType = true 
 				.IsNumberGeneratedUpfront = false 
 				.Unicode = false 
 				.TypeRef = "datetime"  
-				.AccessModifier = AccessModifiers.ReadOnly  
+				.AccessModifier = AccessModifiers.Public  
 				' This default is the server's date with the time cut to midnight. It is read
 				' once, when the schema is built, not when each row is created.
 				.DefaultValue = App.ServerDateTime.Date 
@@ -248,16 +248,16 @@ Namespace PersonaSecurityInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.GeneralProperty 
+				.PropertyType = PropertyTypeEnum.Value 
 				.Caption = "Changed By"
 				.IsValueType = true 
 				.IsNumberGeneratedUpfront = false 
 				.Unicode = false 
 				.TypeRef = "USER_ID"  
-				.AccessModifier = AccessModifiers.ReadOnly  
+				.AccessModifier = AccessModifiers.Public  
 				.MinLength = 0 
 				.MaxLength = 20 
-				.Capitalization = CapitalizationRuleEnum.InheritedFromColumn
+				.Capitalization = CapitalizationRuleEnum.NoChange
 			End With
 			sch.Add(prop)
 			dtprop = New DateValuePropertyInfo
@@ -265,14 +265,14 @@ Namespace PersonaSecurityInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.GeneralProperty 
+				.PropertyType = PropertyTypeEnum.Value 
 				.Caption = "Changed On"
 				.IsValueType = true 
 				.IsNumberGeneratedUpfront = false 
 				.Unicode = false 
 				.TypeRef = "datetime"  
 				' ChangedOn has no default, unlike AddedOn.
-				.AccessModifier = AccessModifiers.ReadOnly  
+				.AccessModifier = AccessModifiers.Public  
 			End With
 			sch.Add(dtprop)
 			Dim lprop As LongValuePropertyInfo
@@ -281,13 +281,13 @@ Namespace PersonaSecurityInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.GeneralProperty 
+				.PropertyType = PropertyTypeEnum.Value 
 				.Caption = "Concurrency Id"
 				.IsValueType = true 
 				.IsNumberGeneratedUpfront = false 
 				.Unicode = false 
 				.TypeRef = "CONCURRENCY_ID"  
-				.AccessModifier = AccessModifiers.ReadOnly  
+				.AccessModifier = AccessModifiers.Public  
 				.DefaultValue = 0
 				.MinValue = 0
 				' The limit of 999999999999 is the largest 12-digit value.
@@ -299,20 +299,20 @@ Namespace PersonaSecurityInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.GeneralProperty 
+				.PropertyType = PropertyTypeEnum.Value 
 				.Caption = "Organization Id"
 				.IsValueType = true 
 				.KeyPosition = 4 
 				.IsNumberGeneratedUpfront = false 
 				.Unicode = false 
 				.TypeRef = "ORG"  
-				.AccessModifier = AccessModifiers.ReadOnly  
+				.AccessModifier = AccessModifiers.Public  
 				' OrganizationId and OrganizationUnitId are each limited to 8 characters and share
 				' the same TypeRef and default.
 				.DefaultValue = "STARTUP"
 				.MinLength = 0 
 				.MaxLength = 8 
-				.Capitalization = CapitalizationRuleEnum.InheritedFromColumn
+				.Capitalization = CapitalizationRuleEnum.NoChange
 			End With
 			sch.Add(prop)
 			 prop = New StringValuePropertyInfo
@@ -320,18 +320,18 @@ Namespace PersonaSecurityInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.GeneralProperty 
+				.PropertyType = PropertyTypeEnum.Value 
 				.Caption = "Organization Unit Id"
 				.IsValueType = true 
 				.KeyPosition = 5 
 				.IsNumberGeneratedUpfront = false 
 				.Unicode = false 
 				.TypeRef = "ORG"  
-				.AccessModifier = AccessModifiers.ReadOnly  
+				.AccessModifier = AccessModifiers.Public  
 				.DefaultValue = "STARTUP"
 				.MinLength = 0 
 				.MaxLength = 8 
-				.Capitalization = CapitalizationRuleEnum.InheritedFromColumn
+				.Capitalization = CapitalizationRuleEnum.NoChange
 			End With
 			sch.Add(prop)
 			' The schema only takes effect once it is added to Schemas. All properties must be

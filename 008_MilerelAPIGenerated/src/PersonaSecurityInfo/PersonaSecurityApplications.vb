@@ -85,7 +85,7 @@ Public Class PersonaSecurityApplications
 		' A name passed to the constructor is kept. The default name applies only when none was
 		' given.
 		If Me.Name.Length = 0 Then Me.Name = "PersonaSecurityApplications"
-		Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Persona
+		Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.PersonaSecurityInfo
  	
 	 	' Both the list type and the item type are resolved through App.GetAPITypeForInterface, so
 	 	' the concrete types can differ from the declared ones.
@@ -240,7 +240,7 @@ Public Class PersonaSecurityApplications
 			.Name = "Application"
 			.ColumnName = "APPLICATION"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Application"
 			.IsValueType = True
 			' Application is the only column given a key position, so it alone identifies a
@@ -252,7 +252,7 @@ Public Class PersonaSecurityApplications
 			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 12
-			.Capitalization = CapitalizationRuleEnum.NONE
+			.Capitalization = CapitalizationRuleEnum.NoChange
 		End With
 		newSchema.Add(applicationInfo)
 
@@ -262,7 +262,7 @@ Public Class PersonaSecurityApplications
 			.Name = "ApplicationDescription"
 			.ColumnName = "APPLICATION_DESCR"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Application Description"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -271,7 +271,7 @@ Public Class PersonaSecurityApplications
 			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 255
-			.Capitalization = CapitalizationRuleEnum.NONE
+			.Capitalization = CapitalizationRuleEnum.NoChange
 		End With
 		newSchema.Add(applicationDescriptionInfo)
 
@@ -281,7 +281,7 @@ Public Class PersonaSecurityApplications
 			.Name = "ActiveFlag"
 			.ColumnName = "ACTIVE_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Active Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -300,7 +300,7 @@ Public Class PersonaSecurityApplications
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -309,7 +309,7 @@ Public Class PersonaSecurityApplications
 			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
-			.Capitalization = CapitalizationRuleEnum.NONE
+			.Capitalization = CapitalizationRuleEnum.NoChange
 		End With
 		newSchema.Add(addedByInfo)
 
@@ -319,7 +319,7 @@ Public Class PersonaSecurityApplications
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(DateTime)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -338,7 +338,7 @@ Public Class PersonaSecurityApplications
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -347,7 +347,7 @@ Public Class PersonaSecurityApplications
 			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
-			.Capitalization = CapitalizationRuleEnum.NONE
+			.Capitalization = CapitalizationRuleEnum.NoChange
 		End With
 		newSchema.Add(changedByInfo)
 
@@ -357,7 +357,7 @@ Public Class PersonaSecurityApplications
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(DateTime)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -373,7 +373,7 @@ Public Class PersonaSecurityApplications
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -394,7 +394,7 @@ Public Class PersonaSecurityApplications
 			.Name = "StandaloneFlag"
 			.ColumnName = "STANDALONE_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Standalone Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -411,7 +411,7 @@ Public Class PersonaSecurityApplications
 			.Name = "OverrideSecurityFlag"
 			.ColumnName = "OVERRIDE_SECURITY_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Override Security Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -428,7 +428,7 @@ Public Class PersonaSecurityApplications
 			.Name = "AdministrativeFlag"
 			.ColumnName = "ADMINISTRATIVE_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Administrative Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -445,7 +445,7 @@ Public Class PersonaSecurityApplications
 			.Name = "EnforceSegmentation"
 			.ColumnName = "ENFORCE_SEGMENTATION"
 			.Type = GetType(Boolean)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Enforce Segmentation"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -462,7 +462,7 @@ Public Class PersonaSecurityApplications
 			.Name = "AdvanceSearchFlag"
 			.ColumnName = "ADVANCE_SEARCH_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Advance Search Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -479,7 +479,7 @@ Public Class PersonaSecurityApplications
 			.Name = "AllowUserViewFlag"
 			.ColumnName = "ALLOW_USER_VIEW_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Allow User View Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -500,7 +500,7 @@ Public Class PersonaSecurityApplications
 			.Name = "ApplicationTypeCode"
 			.ColumnName = "APPLICATION_TYPE_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.ReferenceType
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Application Type Code"
 			.IsValueType = True
 			.Unicode = False

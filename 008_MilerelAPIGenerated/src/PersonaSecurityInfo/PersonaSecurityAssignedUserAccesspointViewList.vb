@@ -169,17 +169,17 @@ Public Class PersonaSecurityAssignedUserAccesspointViewList
 			.Name = "UserId",
 			.ColumnName = "USER_ID",
 			.Type = GetType(String),
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None,
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 			.Caption = "User Id",
 			.IsValueType = True,
 			.KeyPosition = 1,
 			.IsNumberGeneratedUpfront = false,
 			.Unicode = False,
 			.TypeRef = "USER_ID",
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite,
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 20,
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
         }
 		objSch.Add(objPropUserId)
 		
@@ -187,17 +187,17 @@ Public Class PersonaSecurityAssignedUserAccesspointViewList
 			.Name = "OrganizationId",
 			.ColumnName = "ORG_ID",
 			.Type = GetType(String),
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None,
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 			.Caption = "Organization Id",
 			.IsValueType = True,
 			.KeyPosition = 2,
 			.IsNumberGeneratedUpfront = false,
 			.Unicode = False,
 			.TypeRef = "ORG",
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite,
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 8,
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
         }
 		objSch.Add(objPropOrganizationId)
 		
@@ -205,17 +205,17 @@ Public Class PersonaSecurityAssignedUserAccesspointViewList
 			.Name = "OrganizationUnitId",
 			.ColumnName = "ORG_UNIT_ID",
 			.Type = GetType(String),
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None,
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 			.Caption = "Organization Unit Id",
 			.IsValueType = True,
 			.KeyPosition = 3,
 			.IsNumberGeneratedUpfront = false,
 			.Unicode = False,
 			.TypeRef = "ORG",
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite,
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 8,
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
         }
 		objSch.Add(objPropOrganizationUnitId)
 		
@@ -223,13 +223,13 @@ Public Class PersonaSecurityAssignedUserAccesspointViewList
 			.Name = "Description",
 			.ColumnName = "DESCRIPTION",
 			.Type = GetType(String),
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None,
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 			.Caption = "Description",
 			.IsValueType = True,
 			.IsNumberGeneratedUpfront = false,
 			.Unicode = False,
 			.TypeRef = "LONG_DESCRIPTION",
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite,
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 255
         }
@@ -239,17 +239,17 @@ Public Class PersonaSecurityAssignedUserAccesspointViewList
 			.Name = "Accesspoint",
 			.ColumnName = "ACCESSPOINT",
 			.Type = GetType(String),
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None,
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 			.Caption = "Accesspoint",
 			.IsValueType = True,
 			.KeyPosition = 4,
 			.IsNumberGeneratedUpfront = false,
 			.Unicode = False,
 			.TypeRef = "CODE_CODE",
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite,
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
             .MinLength = 0,
             .MaxLength = 24,
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
         }
 		objSch.Add(objPropAccesspoint)
 		

@@ -48,7 +48,7 @@ Namespace PersonaSecurityInfo
 			If Name.Length = 0 Then Name = "PersonaSecurityAssignedUserApplicationViewList"
             ' _List and _Item hold the declared types, and _ListType and _ItemType hold the types
             ' App maps them to at runtime.
-            MilerelNamespace = NamespaceEnum.Generated
+            MilerelNamespace = NamespaceEnum.CustomerInfo
             ' Class Type
             _List = GetType(PersonaSecurityAssignedUserApplicationViewList)
             ' Class Type
@@ -200,7 +200,7 @@ Namespace PersonaSecurityInfo
                 .Name = "OrganizationId",
                 .ColumnName = "ORG_ID",
                 .Type = GetType(System.String),
-                .PropertyType = PropertyTypeEnum.PrimitiveDataType,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Organization Id",
                 .IsValueType = True,
                 .KeyPosition = 1,
@@ -219,7 +219,7 @@ Namespace PersonaSecurityInfo
                 .Name = "OrganizationUnitId",
                 .ColumnName = "ORG_UNIT_ID",
                 .Type = GetType(System.String),
-                .PropertyType = PropertyTypeEnum.PrimitiveDataType,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Organization Unit Id",
                 .IsValueType = True,
                 .KeyPosition = 2,
@@ -240,7 +240,7 @@ Namespace PersonaSecurityInfo
                 .Name = "UserId",
                 .ColumnName = "USER_ID",
                 .Type = GetType(System.String),
-                .PropertyType = PropertyTypeEnum.PrimitiveDataType,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "User Id",
                 .IsValueType = True,
                 .KeyPosition = 5,
@@ -261,7 +261,7 @@ Namespace PersonaSecurityInfo
                 .Name = "ApplicationTypeDescription",
                 .ColumnName = "APPLICATION_TYPE_DESCR",
                 .Type = GetType(System.String),
-                .PropertyType = PropertyTypeEnum.PrimitiveDataType,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Application Type Description",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -278,7 +278,7 @@ Namespace PersonaSecurityInfo
                 .Name = "Application",
                 .ColumnName = "APPLICATION",
                 .Type = GetType(System.String),
-                .PropertyType = PropertyTypeEnum.PrimitiveDataType,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Application",
                 .IsValueType = True,
                 .KeyPosition = 4,
@@ -297,7 +297,7 @@ Namespace PersonaSecurityInfo
                 .Name = "ApplicationDescription",
                 .ColumnName = "APPLICATION_DESCR",
                 .Type = GetType(System.String),
-                .PropertyType = PropertyTypeEnum.PrimitiveDataType,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Application Description",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -314,7 +314,7 @@ Namespace PersonaSecurityInfo
                 .Name = "PermissionCode",
                 .ColumnName = "PERMISSION_CODE",
                 .Type = GetType(System.String),
-                .PropertyType = PropertyTypeEnum.PrimitiveDataType,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Permission Code",
                 .IsValueType = True,
                 .KeyPosition = 6,
@@ -333,7 +333,7 @@ Namespace PersonaSecurityInfo
                 .Name = "PermissionDescription",
                 .ColumnName = "PERMISSION_DESCR",
                 .Type = GetType(System.String),
-                .PropertyType = PropertyTypeEnum.PrimitiveDataType,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Permission Description",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -352,7 +352,7 @@ Namespace PersonaSecurityInfo
                 .Name = "ApplicationTypeCode",
                 .ColumnName = "APPLICATION_TYPE_CODE",
                 .Type = GetType(System.String),
-                .PropertyType = PropertyTypeEnum.BusinessType,
+                .PropertyType = PropertyTypeEnum.Code,
                 .Caption = "Application Type Code",
                 .IsValueType = True,
                 .KeyPosition = 3,

@@ -248,7 +248,7 @@ Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContex
                  .Name = "UserId"
                  .ColumnName = "user_id"
                 .Type = GetType(String)
-                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                  .Caption = "User Id"
                  .IsValueType = True
                 ' The four KeyPosition values 1 to 4 make user, organization, unit and group the
@@ -270,7 +270,7 @@ Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContex
                  .Name = "OrganizationId"
                  .ColumnName = "org_id"
                 .Type = GetType(String)
-                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                  .Caption = "Organization Id"
                  .IsValueType = True
                 .KeyPosition = 2
@@ -291,7 +291,7 @@ Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContex
                  .Name = "OrganizationUnitId"
                  .ColumnName = "org_unit_id"
                 .Type = GetType(String)
-                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                  .Caption = "Organization Unit Id"
                  .IsValueType = True
                 .KeyPosition = 3
@@ -310,7 +310,7 @@ Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContex
                  .Name = "GroupId"
                  .ColumnName = "group_id"
                 .Type = GetType(String)
-                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                  .Caption = "Group Id"
                  .IsValueType = True
                 .KeyPosition = 4
@@ -331,7 +331,7 @@ Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContex
                  .Name = "GroupName"
                  .ColumnName = "group_name"
                 .Type = GetType(String)
-                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                  .Caption = "Group Name"
                  .IsValueType = True
                 .IsNumberGeneratedUpfront = false
@@ -349,7 +349,7 @@ Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContex
                  .Name = "Selection"
                  .ColumnName = "selection"
                 .Type = GetType(String)
-                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                  .Caption = "Selection"
                  .IsValueType = True
                 .IsNumberGeneratedUpfront = false
@@ -367,7 +367,7 @@ Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContex
                  .Name = "ActiveFlag"
                  .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                  .Caption = "Active Flag"
                  .IsValueType = True
                 .IsNumberGeneratedUpfront = false

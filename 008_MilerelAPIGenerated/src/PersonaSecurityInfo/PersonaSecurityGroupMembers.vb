@@ -45,7 +45,7 @@ Namespace PersonaSecurityInfo
             ' The name is set only when empty, so a name passed to the (Name, ParentObject)
             ' constructor is kept.
             If Me.Name.Length = 0 Then Me.Name = "PersonaSecurityGroupMembers"
-            Me.MilerelNamespace = NamespaceEnum.PersonaSecurity
+            Me.MilerelNamespace = NamespaceEnum.PersonaSecurityInfo
             ' _List and _Item must be assigned before their GetAPITypeForInterface calls, which
             ' read them.
             _List = GetType(PersonaSecurityGroupMembers)
@@ -184,7 +184,7 @@ Namespace PersonaSecurityInfo
                 .Name = "GroupId"
                 .ColumnName = "GROUP_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Group Id"
                 .IsValueType = True
                 ' KeyPosition 1 to 4 on GroupId, UserId, OrganizationId and OrganizationUnitId
@@ -199,7 +199,7 @@ Namespace PersonaSecurityInfo
                 ' Group ids are limited to 30 characters and upper-cased, per the Capitalization
                 ' rule.
                 .MaxLength = 30
-                .Capitalization = CapitalizationRuleEnum.Upper
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.Add(objPropertyInfo)
 
@@ -209,7 +209,7 @@ Namespace PersonaSecurityInfo
                 .Name = "UserId"
                 .ColumnName = "USER_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "User Id"
                 .IsValueType = True
                 .KeyPosition = 2
@@ -219,7 +219,7 @@ Namespace PersonaSecurityInfo
                 .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.Upper
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.Add(objPropertyInfoStringValuePropertyInfo)
 
@@ -229,7 +229,7 @@ Namespace PersonaSecurityInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .KeyPosition = 3
@@ -239,7 +239,7 @@ Namespace PersonaSecurityInfo
                 .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
-                .Capitalization = CapitalizationRuleEnum.Upper
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.Add(objPropertyInfoStringValuePropertyInfo1)
 
@@ -249,7 +249,7 @@ Namespace PersonaSecurityInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .KeyPosition = 4
@@ -261,7 +261,7 @@ Namespace PersonaSecurityInfo
                 .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
-                .Capitalization = CapitalizationRuleEnum.Upper
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.Add(objPropertyInfoStringValuePropertyInfo2)
 
@@ -274,7 +274,7 @@ Namespace PersonaSecurityInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -283,7 +283,7 @@ Namespace PersonaSecurityInfo
                 .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.Upper
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.Add(objPropertyInfoStringValuePropertyInfo2)
 
@@ -293,7 +293,7 @@ Namespace PersonaSecurityInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -313,7 +313,7 @@ Namespace PersonaSecurityInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -322,7 +322,7 @@ Namespace PersonaSecurityInfo
                 .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.Upper
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.Add(objPropertyInfoStringValuePropertyInfo2)
 
@@ -332,7 +332,7 @@ Namespace PersonaSecurityInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -348,7 +348,7 @@ Namespace PersonaSecurityInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False

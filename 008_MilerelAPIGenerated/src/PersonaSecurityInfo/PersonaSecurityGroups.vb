@@ -193,7 +193,7 @@ Namespace PersonaSecurityInfo
 			.Name = "GroupId"
 			.ColumnName = "GROUP_ID"
 			.Type = GetType(String)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Group Id"
 			.IsValueType = True
 			' GroupId is the first of a three-part key, followed by OrganizationId (2) and
@@ -209,7 +209,7 @@ Namespace PersonaSecurityInfo
 			.MaxLength = 30
 			' Uppercase capitalization applies to every string column in this schema, including
 			' names and descriptions, not only to codes.
-			.Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+			.Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			Schema.Add(_GroupIdProperty)
 			
@@ -219,7 +219,7 @@ Namespace PersonaSecurityInfo
 			.Name = "GroupName"
 			.ColumnName = "GROUP_NAME"
 			.Type = GetType(String)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Group Name"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -228,7 +228,7 @@ Namespace PersonaSecurityInfo
 			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 80
-			.Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+			.Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			Schema.Add(_GroupNameProperty)
 			
@@ -238,7 +238,7 @@ Namespace PersonaSecurityInfo
 			.Name = "GroupDescription"
 			.ColumnName = "GROUP_DESCRIPTION"
 			.Type = GetType(String)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Group Description"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -247,7 +247,7 @@ Namespace PersonaSecurityInfo
 			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 255
-			.Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+			.Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			Schema.Add(_GroupDescriptionProperty)
 			
@@ -257,7 +257,7 @@ Namespace PersonaSecurityInfo
 			.Name = "ActiveFlag"
 			.ColumnName = "ACTIVE_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Active Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -276,7 +276,7 @@ Namespace PersonaSecurityInfo
 			.Name = "UseApplicationDesignerFlag"
 			.ColumnName = "USE_APP_DESIGNER_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Use Application Designer Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -293,7 +293,7 @@ Namespace PersonaSecurityInfo
 			.Name = "UseDbDesignerFlag"
 			.ColumnName = "USE_DB_DESIGNER_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Use Db Designer Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -310,7 +310,7 @@ Namespace PersonaSecurityInfo
 			.Name = "UseToolbarDesignerFlag"
 			.ColumnName = "USE_TOOLBAR_DESIGNER_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Use Toolbar Designer Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -327,7 +327,7 @@ Namespace PersonaSecurityInfo
 			.Name = "PublishScreensFlag"
 			.ColumnName = "PUBLISH_SCREENS_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Publish Screens Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -344,7 +344,7 @@ Namespace PersonaSecurityInfo
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Added By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -353,7 +353,7 @@ Namespace PersonaSecurityInfo
 			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
-			.Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+			.Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			Schema.Add(_AddedByProperty)
 			
@@ -363,7 +363,7 @@ Namespace PersonaSecurityInfo
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(Date)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Added On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -382,7 +382,7 @@ Namespace PersonaSecurityInfo
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Changed By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -391,7 +391,7 @@ Namespace PersonaSecurityInfo
 			.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
-			.Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+			.Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			Schema.Add(_ChangedByProperty)
 			
@@ -401,7 +401,7 @@ Namespace PersonaSecurityInfo
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(Date)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Changed On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -417,7 +417,7 @@ Namespace PersonaSecurityInfo
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Concurrency Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -438,7 +438,7 @@ Namespace PersonaSecurityInfo
 			.Name = "OrganizationId"
 			.ColumnName = "ORG_ID"
 			.Type = GetType(String)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Organization Id"
 			.IsValueType = True
 			.KeyPosition = 2
@@ -451,7 +451,7 @@ Namespace PersonaSecurityInfo
 			.DefaultValue = "STARTUP"
 			.MinLength = 0
 			.MaxLength = 8
-			.Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+			.Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			Schema.Add(_OrganizationIdProperty)
 			
@@ -461,7 +461,7 @@ Namespace PersonaSecurityInfo
 			.Name = "OrganizationUnitId"
 			.ColumnName = "ORG_UNIT_ID"
 			.Type = GetType(String)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Organization Unit Id"
 			.IsValueType = True
 			.KeyPosition = 3
@@ -474,7 +474,7 @@ Namespace PersonaSecurityInfo
 			.DefaultValue = "STARTUP"
 			.MinLength = 0
 			.MaxLength = 8
-			.Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+			.Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			Schema.Add(_OrganizationUnitIdProperty)
 			
@@ -484,7 +484,7 @@ Namespace PersonaSecurityInfo
 			.Name = "UseDebugToolsFlag"
 			.ColumnName = "USE_DEBUG_TOOLS_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Use Debug Tools Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -501,7 +501,7 @@ Namespace PersonaSecurityInfo
 			.Name = "UseStyleDesignerFlag"
 			.ColumnName = "USE_STYLE_DESIGNER_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Use Style Designer Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -518,7 +518,7 @@ Namespace PersonaSecurityInfo
 			.Name = "UseWebDesignerFlag"
 			.ColumnName = "USE_WEB_DESIGNER_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Use Web Designer Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -535,7 +535,7 @@ Namespace PersonaSecurityInfo
 			.Name = "UseUnifiedSearchFlag"
 			.ColumnName = "USE_UNIFIED_SEARCH_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Use Unified Search Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -552,7 +552,7 @@ Namespace PersonaSecurityInfo
 			.Name = "UseWsdFlag"
 			.ColumnName = "USE_WSD_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Use Wsd Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -569,7 +569,7 @@ Namespace PersonaSecurityInfo
 			.Name = "PublishWebserviceFlag"
 			.ColumnName = "PUBLISH_WEBSERVICE_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+			.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
 			.Caption = "Publish Webservice Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False

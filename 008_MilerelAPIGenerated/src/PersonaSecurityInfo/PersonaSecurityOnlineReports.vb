@@ -40,7 +40,7 @@ Public Class PersonaSecurityOnlineReports
             Me.Name = "PersonaSecurityOnlineReports"
         End If
 
-        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.TRS
+        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.PersonaSecurityInfo
 
         ' InitializeSchema falls back to _List.FullName when no name is passed, so _List has to be
         ' set before the schema is built.
@@ -206,13 +206,13 @@ Public Class PersonaSecurityOnlineReports
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                .TypeRef = "APPLICATION_CODE_MEDIUM",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
 
         ' Values are limited to 12 characters and stored in uppercase.
         reportId.MinLength = 0
         reportId.MaxLength = 12
-        reportId.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+        reportId.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 
         sch.Add(reportId)
 
@@ -228,13 +228,13 @@ Public Class PersonaSecurityOnlineReports
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "APPLICATION_CODE_MEDIUM",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
 
         ' Values are limited to 12 characters and stored in uppercase, the same rules as ReportId.
         application.MinLength = 0
         application.MaxLength = 12
-        application.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+        application.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 
         sch.Add(application)
 
@@ -251,7 +251,7 @@ Public Class PersonaSecurityOnlineReports
                .IsNumberGeneratedUpfront = False,
                .Unicode = False,
                .TypeRef = "YES_NO",
-               .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite,
+               .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
                .DefaultValue = True
            }
 
@@ -269,13 +269,13 @@ Public Class PersonaSecurityOnlineReports
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "USER_ID",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
 
         ' The user id columns allow up to 20 characters and are stored in uppercase.
         addedBy.MinLength = 0
         addedBy.MaxLength = 20
-        addedBy.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+        addedBy.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 
         sch.Add(addedBy)
 
@@ -290,7 +290,7 @@ Public Class PersonaSecurityOnlineReports
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite,
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
                 .DefaultValue = [Global].App.ServerDateTime
             }
 
@@ -308,12 +308,12 @@ Public Class PersonaSecurityOnlineReports
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "USER_ID",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
 
         changedBy.MinLength = 0
         changedBy.MaxLength = 20
-        changedBy.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+        changedBy.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 
         sch.Add(changedBy)
 
@@ -328,7 +328,7 @@ Public Class PersonaSecurityOnlineReports
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
 
         sch.Add(changedOn)
@@ -347,7 +347,7 @@ Public Class PersonaSecurityOnlineReports
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "CONCURRENCY_ID",
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite,
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
                 .DefaultValue = 0,
                 .MinValue = 0,
                 .MaxValue = 999999999999
@@ -367,7 +367,7 @@ Public Class PersonaSecurityOnlineReports
                .IsValueType = True,
                .Unicode = False,
                .TypeRef = "CODE_CODE",
-               .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+               .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
            }
 
         ' The code lookup is restricted to the TRS subsystem and the REPORT_CATEGORY type, so only

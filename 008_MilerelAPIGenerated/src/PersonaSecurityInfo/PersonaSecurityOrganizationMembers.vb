@@ -86,17 +86,17 @@ Namespace PersonaSecurityInfo
                 .Name = "UserId",
                 .ColumnName = "USER_ID",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.DataObjectProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "User Id",
                 .IsValueType = True,
                 .KeyPosition = 1,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "USER_ID",
-                .AccessModifier = AccessModifiers.Unrestricted,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 20,
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             }
             schema.Add(spi)
 
@@ -105,17 +105,17 @@ Namespace PersonaSecurityInfo
                 .Name = "OrganizationId",
                 .ColumnName = "ORG_ID",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.DataObjectProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Organization Id",
                 .IsValueType = True,
                 .KeyPosition = 2,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "ORG",
-                .AccessModifier = AccessModifiers.Unrestricted,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 8,
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             }
             schema.Add(spi)
 
@@ -126,17 +126,17 @@ Namespace PersonaSecurityInfo
                 .Name = "OrganizationUnitId",
                 .ColumnName = "ORG_UNIT_ID",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.DataObjectProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Organization Unit Id",
                 .IsValueType = True,
                 .KeyPosition = 3,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "ORG",
-                .AccessModifier = AccessModifiers.Unrestricted,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 8,
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             }
             schema.Add(spi)
 
@@ -146,13 +146,13 @@ Namespace PersonaSecurityInfo
                 .Name = "DefaultFlag",
                 .ColumnName = "DEFAULT_FLAG",
                 .Type = GetType(Boolean),
-                .PropertyType = PropertyTypeEnum.DataObjectProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Default Flag",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "YES_NO",
-                .AccessModifier = AccessModifiers.Unrestricted,
+                .AccessModifier = AccessModifiers.Public,
                 .DefaultValue = False
             }
             schema.Add(bpi)
@@ -162,16 +162,16 @@ Namespace PersonaSecurityInfo
                 .Name = "AddedBy",
                 .ColumnName = "ADDOPER",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.DataObjectProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Added By",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "USER_ID",
-                .AccessModifier = AccessModifiers.Unrestricted,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 20,
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             }
             schema.Add(spi)
 
@@ -183,13 +183,13 @@ Namespace PersonaSecurityInfo
                .Name = "AddedOn",
                .ColumnName = "ADDDATE",
                .Type = GetType(DateTime),
-               .PropertyType = PropertyTypeEnum.DataObjectProperty,
+               .PropertyType = PropertyTypeEnum.Value,
                .Caption = "Added On",
                .IsValueType = True,
                .IsNumberGeneratedUpfront = False,
                .Unicode = False,
                .TypeRef = "datetime",
-               .AccessModifier = AccessModifiers.Unrestricted,
+               .AccessModifier = AccessModifiers.Public,
                .DefaultValue = [Global].App.ServerDateTime
            }
             schema.Add(dpi)
@@ -199,16 +199,16 @@ Namespace PersonaSecurityInfo
                 .Name = "ChangedBy",
                 .ColumnName = "MODOPER",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.DataObjectProperty,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Changed By",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "USER_ID",
-                .AccessModifier = AccessModifiers.Unrestricted,
+                .AccessModifier = AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 20,
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             }
             schema.Add(spi)
 
@@ -218,13 +218,13 @@ Namespace PersonaSecurityInfo
                .Name = "ChangedOn",
                .ColumnName = "MODDATE",
                .Type = GetType(DateTime),
-               .PropertyType = PropertyTypeEnum.DataObjectProperty,
+               .PropertyType = PropertyTypeEnum.Value,
                .Caption = "Changed On",
                .IsValueType = True,
                .IsNumberGeneratedUpfront = False,
                .Unicode = False,
                .TypeRef = "datetime",
-               .AccessModifier = AccessModifiers.Unrestricted
+               .AccessModifier = AccessModifiers.Public
            }
             schema.Add(dpi)
 
@@ -235,13 +235,13 @@ Namespace PersonaSecurityInfo
                .Name = "ConcurrencyId",
                .ColumnName = "CONCURRENCY_ID",
                .Type = GetType(Long),
-               .PropertyType = PropertyTypeEnum.DataObjectProperty,
+               .PropertyType = PropertyTypeEnum.Value,
                .Caption = "Concurrency Id",
                .IsValueType = True,
                .IsNumberGeneratedUpfront = False,
                .Unicode = False,
                .TypeRef = "CONCURRENCY_ID",
-               .AccessModifier = AccessModifiers.Unrestricted,
+               .AccessModifier = AccessModifiers.Public,
                .DefaultValue = 0,
                .MinValue = 0,
                .MaxValue = 999999999999
@@ -255,16 +255,16 @@ Namespace PersonaSecurityInfo
                .Name = "BoUser",
                .ColumnName = "BO_USER",
                .Type = GetType(String),
-               .PropertyType = PropertyTypeEnum.DataObjectProperty,
+               .PropertyType = PropertyTypeEnum.Value,
                .Caption = "Bo User",
                .IsValueType = True,
                .IsNumberGeneratedUpfront = False,
                .Unicode = False,
                .TypeRef = "varchar",
-               .AccessModifier = AccessModifiers.Unrestricted,
+               .AccessModifier = AccessModifiers.Public,
                .MinLength = 0,
                .MaxLength = 8000,
-               .Capitalization = CapitalizationRuleEnum.Uppercase
+               .Capitalization = CapitalizationRuleEnum.UpperCase
             }
             schema.Add(spi)
 

@@ -209,12 +209,12 @@ Public Class PersonaSecurityPermissions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
             ' Codes are stored in uppercase. Values compared against this column, such as Fill
             ' arguments, should follow the same rule.
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
 
         objSchema.Add(objStringPropInfo)
@@ -230,11 +230,11 @@ Public Class PersonaSecurityPermissions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
             ' The description is uppercased as well, not only the code columns.
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         objSchema.Add(objPropInfo)
 
@@ -249,10 +249,10 @@ Public Class PersonaSecurityPermissions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         objSchema.Add(objPropInfo)
 
@@ -267,7 +267,7 @@ Public Class PersonaSecurityPermissions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The default is read once, when the schema is built. It holds the server time at
             ' initialization, not the time each row is added.
             .DefaultValue = [Global].App.ServerDateTime
@@ -285,10 +285,10 @@ Public Class PersonaSecurityPermissions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         objSchema.Add(objPropInfo)
 
@@ -303,7 +303,7 @@ Public Class PersonaSecurityPermissions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objPropInfo)
 
@@ -318,7 +318,7 @@ Public Class PersonaSecurityPermissions
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
             .MinValue = 0
             ' This is a 12-digit bound, above the Integer range, so it only fits the Long type
@@ -345,7 +345,7 @@ Public Class PersonaSecurityPermissions
             .KeyPosition = 1
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objPropInfo)
         ' The schema is registered only after every property has been added, so the collection

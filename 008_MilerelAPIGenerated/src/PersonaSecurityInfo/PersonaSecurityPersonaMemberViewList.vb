@@ -37,7 +37,7 @@ Namespace PersonaSecurityInfo
          If Me.Name.Length = 0 Then
             Me.Name = "PersonaSecurityPersonaMemberViewList"
          End If
-         Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.PersonaSecurity
+         Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.PersonaSecurityInfo
          ' _List and _Item hold the declared types, while _ListType and _ItemType hold the API
          ' types that App resolves for them.
          _List = GetType(PersonaSecurityPersonaMemberViewList)
@@ -178,7 +178,7 @@ Namespace PersonaSecurityInfo
             .Name = "UserId"
             .ColumnName = "user_id"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "User Id"
             .IsValueType = True
             ' UserId, OrganizationId, OrganizationUnitId and PersonaCode form the key in positions
@@ -187,7 +187,7 @@ Namespace PersonaSecurityInfo
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
          End With
@@ -198,14 +198,14 @@ Namespace PersonaSecurityInfo
             .Name = "OrganizationId"
             .ColumnName = "org_id"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Id"
             .IsValueType = True
             .KeyPosition = 2
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
          End With
@@ -217,7 +217,7 @@ Namespace PersonaSecurityInfo
             .Name = "OrganizationUnitId"
             .ColumnName = "org_unit_id"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .KeyPosition = 3
@@ -225,7 +225,7 @@ Namespace PersonaSecurityInfo
             .Unicode = False
             ' The unit id shares the ORG type reference and 8-character limit with OrganizationId.
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
          End With
@@ -236,14 +236,14 @@ Namespace PersonaSecurityInfo
             .Name = "PersonaCode"
             .ColumnName = "persona_code"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Persona Code"
             .IsValueType = True
             .KeyPosition = 4
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
          End With
@@ -254,13 +254,13 @@ Namespace PersonaSecurityInfo
             .Name = "PersonaDescription"
             .ColumnName = "persona_descr"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Persona Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
          End With
@@ -271,13 +271,13 @@ Namespace PersonaSecurityInfo
             .Name = "Selection"
             .ColumnName = "selection"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Selection"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
          End With
@@ -288,13 +288,13 @@ Namespace PersonaSecurityInfo
             .Name = "DefaultFlag"
             .ColumnName = "default_flag"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Default Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
          End With
@@ -307,13 +307,13 @@ Namespace PersonaSecurityInfo
             .Name = "ActiveFlag"
             .ColumnName = "ACTIVE_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.None
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Active Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
          End With
          objSchema.Add(ivd)
 

@@ -64,7 +64,7 @@ Namespace PersonaSecurityInfo
 			' Set only when empty, so a name passed to the named constructor is kept.
 			If Name.Length = 0 Then Name = "PersonaSecurityPersonaMembers"
 
-			MilerelNamespace = NamespaceEnum.PS
+			MilerelNamespace = NamespaceEnum.PersonaSecurityInfo
 
 			_List = GetType(PersonaSecurityPersonaMembers)
 			' Both type pairs are resolved through GetAPITypeForInterface, so _ListType and
@@ -226,7 +226,7 @@ Namespace PersonaSecurityInfo
 				.Name = "PersonaCode"
 				.ColumnName = "PERSONA_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Persisted
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Persona Code"
 				.IsValueType = True
 				' PersonaCode, UserId, OrganizationId and OrganizationUnitId form the four-part
@@ -235,7 +235,7 @@ Namespace PersonaSecurityInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.Shared
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				' The key lengths are 24, 20, 8 and 8, and all four key values are uppercased.
 				.MaxLength = 24
@@ -249,14 +249,14 @@ Namespace PersonaSecurityInfo
 				.Name = "UserId"
 				.ColumnName = "USER_ID"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Persisted
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "User Id"
 				.IsValueType = True
 				.KeyPosition = 2
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.Shared
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 				.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -269,14 +269,14 @@ Namespace PersonaSecurityInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Persisted
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				.IsValueType = True
 				.KeyPosition = 3
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = AccessModifiers.Shared
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 				.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -289,14 +289,14 @@ Namespace PersonaSecurityInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Persisted
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.KeyPosition = 4
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = AccessModifiers.Shared
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 				.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -309,13 +309,13 @@ Namespace PersonaSecurityInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Persisted
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.Shared
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 				.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -328,13 +328,13 @@ Namespace PersonaSecurityInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.Persisted
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.Shared
+				.AccessModifier = AccessModifiers.Public
 				' ServerDateTime is read once, when this schema is built, so this default is that
 				' moment and not the moment each item is added.
 				.DefaultValue = [Global].App.ServerDateTime
@@ -347,13 +347,13 @@ Namespace PersonaSecurityInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Persisted
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.Shared
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 				.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -366,14 +366,14 @@ Namespace PersonaSecurityInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.Persisted
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
 				' Unlike AddedOn, ChangedOn has no default value.
-				.AccessModifier = AccessModifiers.Shared
+				.AccessModifier = AccessModifiers.Public
 
 			End With
 			sch.Add(objPropInfo_ChangedOn)
@@ -383,13 +383,13 @@ Namespace PersonaSecurityInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.Persisted
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = AccessModifiers.Shared
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = 0
 				' Twelve nines, which fits easily in Int64. The value starts at 0.
@@ -403,13 +403,13 @@ Namespace PersonaSecurityInfo
 				.Name = "DefaultFlag"
 				.ColumnName = "DEFAULT_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = PropertyTypeEnum.Persisted
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Default Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.Shared
+				.AccessModifier = AccessModifiers.Public
 				' New members are not the default unless set explicitly.
 				.DefaultValue = False
 

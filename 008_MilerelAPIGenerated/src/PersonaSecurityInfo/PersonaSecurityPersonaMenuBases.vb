@@ -178,7 +178,7 @@ Namespace PersonaSecurityInfo
 				.Name = "MenuId"
 				.ColumnName = "MENU_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Menu Id"
 				.IsAutoNumbered = True
 				.IsValueType = True
@@ -188,7 +188,7 @@ Namespace PersonaSecurityInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				' The limits are ±999,999,999,999,999,999 (18 nines), which is within the Int64
 				' range of about ±9.22 × 10^18.
 				.MinValue = -999999999999999999L
@@ -201,18 +201,18 @@ Namespace PersonaSecurityInfo
 				.Name = "PersonaCode"
 				.ColumnName = "PERSONA_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Persona Code"
 				.IsValueType = True
 				.KeyPosition = 1
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 				' PersonaCode is limited to 24 characters and is stored uppercase.
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.PropertyInfoList.Add(objPersonaCode)
 
@@ -221,13 +221,13 @@ Namespace PersonaSecurityInfo
 				.Name = "ParentMenuId"
 				.ColumnName = "PARENT_MENU_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Parent Menu Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = -999999999999999999L
 				.MaxValue = 999999999999999999L
 			End With
@@ -238,13 +238,13 @@ Namespace PersonaSecurityInfo
 				.Name = "ActiveFlag"
 				.ColumnName = "ACTIVE_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Active Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				' New rows default to active.
 				.DefaultValue = True
 			End With
@@ -255,13 +255,13 @@ Namespace PersonaSecurityInfo
 				.Name = "DisplayOrder"
 				.ColumnName = "DISPLAY_ORDER"
 				.Type = GetType(System.Int32)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Display Order"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = 0
 				' DisplayOrder is limited to 0 through 999.
 				.MaxValue = 999
@@ -273,16 +273,16 @@ Namespace PersonaSecurityInfo
 				.Name = "MenuCaption"
 				.ColumnName = "MENU_CAPTION"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Menu Caption"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "MEDIUM_DESCRIPTION"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 50
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.PropertyInfoList.Add(objMenuCaption)
 
@@ -291,16 +291,16 @@ Namespace PersonaSecurityInfo
 				.Name = "ImageName"
 				.ColumnName = "IMAGE_NAME"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Image Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "FILE_PATH"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 200
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.PropertyInfoList.Add(objImageName)
 
@@ -309,16 +309,16 @@ Namespace PersonaSecurityInfo
 				.Name = "Command"
 				.ColumnName = "COMMAND"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Command"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SQLSTATEMENT"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 2000
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.PropertyInfoList.Add(objCommand)
 
@@ -327,16 +327,16 @@ Namespace PersonaSecurityInfo
 				.Name = "TooltipText"
 				.ColumnName = "TOOLTIP_TEXT"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Tooltip Text"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "LONG_DESCRIPTION"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 255
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.PropertyInfoList.Add(objTooltipText)
 
@@ -345,16 +345,16 @@ Namespace PersonaSecurityInfo
 				.Name = "AccesspointCode"
 				.ColumnName = "ACCESSPOINT_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Accesspoint Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.PropertyInfoList.Add(objAccesspointCode)
 
@@ -363,16 +363,16 @@ Namespace PersonaSecurityInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.PropertyInfoList.Add(objAddedBy)
 
@@ -381,13 +381,13 @@ Namespace PersonaSecurityInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				' ServerDateTime is read once, while this schema is built, so the default held
 				' here is the server time at that moment and not a fresh value per row. ChangedOn
 				' below has no default at all.
@@ -400,16 +400,16 @@ Namespace PersonaSecurityInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = CapitalizationRuleEnum.Uppercase
+				.Capitalization = CapitalizationRuleEnum.UpperCase
 			End With
 			objSchema.PropertyInfoList.Add(objChangedBy)
 
@@ -418,13 +418,13 @@ Namespace PersonaSecurityInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 			End With
 			objSchema.PropertyInfoList.Add(objChangedOn)
 
@@ -433,13 +433,13 @@ Namespace PersonaSecurityInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = 0
 				.MinValue = 0
 				' 999,999,999,999 is 12 nines, and the counter starts at 0 through DefaultValue.

@@ -48,7 +48,7 @@ Public Class PersonaSecurityPersonaMenus
 		_logger.Debug("Entering InitializeClass()")
 		' A name that is already set is kept; the default applies only when Name is empty.
 		If Name.Length = 0 Then Name = "PersonaSecurityPersonaMenus"
-		MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Custom
+		MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.PersonaSecurityInfo
 		_List = GetType(PersonaSecurityPersonaMenus)
 		' Each API type is resolved from the declared type assigned on the line before it, so that
 		' assignment must come first.
@@ -194,7 +194,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "MenuId"
 			.ColumnName = "MENU_ID"
 			.Type = GetType(System.Int64)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Menu Id"
 			.IsAutoNumbered = True
 			.IsValueType = True
@@ -215,7 +215,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "PersonaCode"
 			.ColumnName = "PERSONA_CODE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Persona Code"
 			.IsValueType = True
 			.KeyPosition = 1
@@ -225,7 +225,7 @@ Public Class PersonaSecurityPersonaMenus
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 24
-			.Capitalization = CapitalizationRuleEnum.UCaseNoBlank
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(StringValueProperty2)
 
@@ -234,7 +234,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "ParentMenuId"
 			.ColumnName = "PARENT_MENU_ID"
 			.Type = GetType(System.Int64)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Parent Menu Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -251,7 +251,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "ActiveFlag"
 			.ColumnName = "ACTIVE_FLAG"
 			.Type = GetType(System.Boolean)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Active Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -267,7 +267,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "DisplayOrder"
 			.ColumnName = "DISPLAY_ORDER"
 			.Type = GetType(System.Int32)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Display Order"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -285,7 +285,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "MenuCaption"
 			.ColumnName = "MENU_CAPTION"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Menu Caption"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -294,7 +294,7 @@ Public Class PersonaSecurityPersonaMenus
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 50
-			.Capitalization = CapitalizationRuleEnum.UCaseNoBlank
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(StringValueProperty6)
 
@@ -303,7 +303,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "ImageName"
 			.ColumnName = "IMAGE_NAME"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Image Name"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -312,7 +312,7 @@ Public Class PersonaSecurityPersonaMenus
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 200
-			.Capitalization = CapitalizationRuleEnum.UCaseNoBlank
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(StringValueProperty7)
 
@@ -321,7 +321,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "Command"
 			.ColumnName = "COMMAND"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Command"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -330,7 +330,7 @@ Public Class PersonaSecurityPersonaMenus
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 2000
-			.Capitalization = CapitalizationRuleEnum.UCaseNoBlank
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(StringValueProperty8)
 
@@ -339,7 +339,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "TooltipText"
 			.ColumnName = "TOOLTIP_TEXT"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Tooltip Text"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -348,7 +348,7 @@ Public Class PersonaSecurityPersonaMenus
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 255
-			.Capitalization = CapitalizationRuleEnum.UCaseNoBlank
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(StringValueProperty9)
 
@@ -357,7 +357,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "AccesspointCode"
 			.ColumnName = "ACCESSPOINT_CODE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Accesspoint Code"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -366,7 +366,7 @@ Public Class PersonaSecurityPersonaMenus
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 24
-			.Capitalization = CapitalizationRuleEnum.UCaseNoBlank
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(StringValueProperty10)
 
@@ -375,7 +375,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -384,7 +384,7 @@ Public Class PersonaSecurityPersonaMenus
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 20
-			.Capitalization = CapitalizationRuleEnum.UCaseNoBlank
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(StringValueProperty11)
 
@@ -393,7 +393,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -411,7 +411,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -420,7 +420,7 @@ Public Class PersonaSecurityPersonaMenus
 			.AccessModifier = AccessModifiers.Private
 			.MinLength = 0
 			.MaxLength = 20
-			.Capitalization = CapitalizationRuleEnum.UCaseNoBlank
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(StringValueProperty13)
 
@@ -429,7 +429,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -444,7 +444,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(System.Int64)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -464,7 +464,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "OrganizationId"
 			.ColumnName = "ORG_ID"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Id"
 			.IsValueType = True
 			.KeyPosition = 2
@@ -477,7 +477,7 @@ Public Class PersonaSecurityPersonaMenus
 			.DefaultValue = "STARTUP"
 			.MinLength = 0
 			.MaxLength = 8
-			.Capitalization = CapitalizationRuleEnum.UCaseNoBlank
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(StringValueProperty16)
 
@@ -486,7 +486,7 @@ Public Class PersonaSecurityPersonaMenus
 			.Name = "OrganizationUnitId"
 			.ColumnName = "ORG_UNIT_ID"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Unit Id"
 			.IsValueType = True
 			.KeyPosition = 3
@@ -497,7 +497,7 @@ Public Class PersonaSecurityPersonaMenus
 			.DefaultValue = "STARTUP"
 			.MinLength = 0
 			.MaxLength = 8
-			.Capitalization = CapitalizationRuleEnum.UCaseNoBlank
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
 		oSchema.Add(StringValueProperty17)
 

@@ -182,10 +182,10 @@ Public Class PersonaSecurityUserFavorites
         .IsNumberGeneratedUpfront = False
         .Unicode = False
       .TypeRef = "USER_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
 	  .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.As_Is
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
   End With
   oSchema.Add(oPropPersonaSecurityUserId)
   Dim oPropProductId As New LongValuePropertyInfo
@@ -201,7 +201,7 @@ Public Class PersonaSecurityUserFavorites
   .IsNumberGeneratedUpfront = False
   .Unicode = False
 	  .TypeRef = "NUMERIC_ID"
-  .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+  .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinValue = 0
         ' Allows up to 12 digits, from 0 to 999,999,999,999. This range needs a Long.
         .MaxValue = 999999999999
@@ -218,10 +218,10 @@ Public Class PersonaSecurityUserFavorites
 	  .IsNumberGeneratedUpfront = False
 	  .Unicode = False
 	  .TypeRef = "USER_ID"
-  .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+  .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
 	  .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.As_Is
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
   End With
   oSchema.Add(oPropAddedBy)
   Dim oPropAddedOn As New DateValuePropertyInfo
@@ -235,7 +235,7 @@ Public Class PersonaSecurityUserFavorites
 	  .IsNumberGeneratedUpfront = False
 	  .Unicode = False
 	  .TypeRef = "datetime"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         ' This default is evaluated when the schema is built. It holds the server's date with the
         ' time part dropped, not the moment a row is added.
         .DefaultValue = App.ServerDateTime.[Date]
@@ -252,10 +252,10 @@ Public Class PersonaSecurityUserFavorites
 	  .IsNumberGeneratedUpfront = False
 	  .Unicode = False
 	  .TypeRef = "USER_ID"
-  .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+  .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
 	  .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.As_Is
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
   End With
   oSchema.Add(oPropChangedBy)
   Dim oPropChangedOn As New DateValuePropertyInfo
@@ -269,7 +269,7 @@ Public Class PersonaSecurityUserFavorites
 	  .IsNumberGeneratedUpfront = False
 	  .Unicode = False
 	  .TypeRef = "datetime"
-	  .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+	  .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
   End With
   oSchema.Add(oPropChangedOn)
   Dim oPropConcurrencyId As New LongValuePropertyInfo
@@ -283,7 +283,7 @@ Public Class PersonaSecurityUserFavorites
   .IsNumberGeneratedUpfront = False
 	  .Unicode = False
 	  .TypeRef = "CONCURRENCY_ID"
-  .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+  .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         ' New rows start at concurrency 0.
         .DefaultValue = 0
         .MinValue = 0
@@ -301,7 +301,7 @@ Public Class PersonaSecurityUserFavorites
   .IsNumberGeneratedUpfront = False
 	  .Unicode = False
 	  .TypeRef = "int"
-  .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+  .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       ' Accepts up to 9 digits either way, well within the Integer range. Negative sort orders are
       ' allowed.
       .MinValue = - 999999999
@@ -315,14 +315,14 @@ Public Class PersonaSecurityUserFavorites
       .Name = "FavoriteTypeCode"
       .ColumnName = "FAVORITE_TYPE_CODE"
   .Type = GetType(String)
-  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeValue
+  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
   .Caption = "Favorite Type Code"
   .IsValueType = True
   .IsReadOnly.OnUpdate = True
     .KeyPosition = 2
 	  .Unicode = False
 	  .TypeRef = "CODE_CODE"
-  .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+  .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' The valid codes come from the ORD subsystem's FAVORITE_TYPE code table.
 			.Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
     	.Parameters.Add(New CodeParameter("Type", "FAVORITE_TYPE", False))
@@ -336,7 +336,7 @@ Public Class PersonaSecurityUserFavorites
       .Type = GetType(String)
       .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .IsValueType = True
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
   End With
   oSchema.Add(oPropParentProduct)
   Dim oPropProductCode As New StringValuePropertyInfo
@@ -346,7 +346,7 @@ Public Class PersonaSecurityUserFavorites
       .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Product Code"
       .IsValueType = True
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
   End With
   oSchema.Add(oPropProductCode)
   Dim oPropProductLongName As New ObjectValuePropertyInfo
@@ -356,7 +356,7 @@ Public Class PersonaSecurityUserFavorites
       .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Product Long Name"
       .IsValueType = True
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
   End With
   oSchema.Add(oPropProductLongName)
   Dim oPropSubsystem As New ObjectValuePropertyInfo
@@ -366,7 +366,7 @@ Public Class PersonaSecurityUserFavorites
       .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Subsystem"
       .IsValueType = True
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
   End With
   oSchema.Add(oPropSubsystem)
   Dim oPropProduct As New ListPropertyInfo
@@ -376,14 +376,14 @@ Public Class PersonaSecurityUserFavorites
 	  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
 	  .Caption = "Product"
 	  .IsValueType = False
-	  .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+	  .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.Products)
 	  ' The Product link is optional and single-valued: zero or one Product, joined on ProductId.
 	  ' Values propagate in both directions.
 	  .Relationship.MinOccurs = 0
 	  .Relationship.MaxOccurs = 1
-	  .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Join
-	  .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Both))
+	  .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+	  .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
   End With
   oSchema.Add(oPropProduct)
 

@@ -43,7 +43,7 @@ Public Class PersonaSecurityUserLoginHistories
     If Me.Name.Length = 0 Then 
       Me.Name = "PersonaSecurityUserLoginHistories"
     End If
-    MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.PersonaSecurity
+    MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.PersonaSecurityInfo
     
     _List = GetType(PersonaSecurityUserLoginHistories)
     ' Both the list type and the item type go through App.GetAPITypeForInterface, and the resolved
@@ -157,7 +157,7 @@ Public Class PersonaSecurityUserLoginHistories
       .Name = "PersonaSecurityUserLoginHistoryId"
       .ColumnName = "PSM_USER_LOGIN_HISTORY_ID"
       .Type = GetType(Long)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Persona Security User Login History Id"
       ' The record number is auto-numbered and is key position 1.
       .IsAutoNumbered = True
@@ -166,7 +166,7 @@ Public Class PersonaSecurityUserLoginHistories
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "NUMERIC_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ObjectLevelReadWrite
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' The bounds are 18 nines each way, about ±1.0E18, within Long's ±9.22E18.
 			.MinValue = CType( -999999999999999999, Long)
 			.MaxValue = CType( 999999999999999999, Long)
@@ -178,17 +178,17 @@ Public Class PersonaSecurityUserLoginHistories
       .Name = "UserId"
       .ColumnName = "USER_ID"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "User Id"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "USER_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ObjectLevelReadWrite
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			' This 20-character limit matches the other USER_ID columns, AddedBy and ChangedBy.
 			.MaxLength = 20
-			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Proper
+			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ProperCase
     End With
     schema.Add(pi_UserId)
     
@@ -197,17 +197,17 @@ Public Class PersonaSecurityUserLoginHistories
       .Name = "WorkStationIpAddress"
       .ColumnName = "WORK_STATION_IP_ADDRESS"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Work Station Ip Address"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "varchar"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ObjectLevelReadWrite
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			' This column holds up to 8000 characters and may be empty.
 			.MaxLength = 8000
-			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Proper
+			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ProperCase
     End With
     schema.Add(pi_WorkStationIpAddress)
     
@@ -216,13 +216,13 @@ Public Class PersonaSecurityUserLoginHistories
       .Name = "LoginTimestamp"
       .ColumnName = "LOGIN_TIMESTAMP"
       .Type = GetType(DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Login Timestamp"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ObjectLevelReadWrite
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' ServerDateTime is read once, here, so the default is the server time when the schema
 			' was built.
 			.DefaultValue = App.ServerDateTime
@@ -234,13 +234,13 @@ Public Class PersonaSecurityUserLoginHistories
       .Name = "LogoutTimestamp"
       .ColumnName = "LOGOUT_TIMESTAMP"
       .Type = GetType(DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Logout Timestamp"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ObjectLevelReadWrite
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     schema.Add(pi_LogoutTimestamp)
     
@@ -249,13 +249,13 @@ Public Class PersonaSecurityUserLoginHistories
       .Name = "SuccessfulFlag"
       .ColumnName = "SUCCESSFUL_FLAG"
       .Type = GetType(Boolean)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Successful Flag"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "YES_NO"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ObjectLevelReadWrite
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' A new record counts as unsuccessful until it is set otherwise.
 			.DefaultValue = False
     End With
@@ -266,16 +266,16 @@ Public Class PersonaSecurityUserLoginHistories
       .Name = "AddedBy"
       .ColumnName = "ADDOPER"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Added By"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "USER_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ObjectLevelReadWrite
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
-			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Proper
+			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ProperCase
     End With
     schema.Add(pi_AddedBy)
     
@@ -284,13 +284,13 @@ Public Class PersonaSecurityUserLoginHistories
       .Name = "AddedOn"
       .ColumnName = "ADDDATE"
       .Type = GetType(DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Added On"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ObjectLevelReadWrite
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' Like LoginTimestamp, the default is fixed when the schema is built.
 			.DefaultValue = App.ServerDateTime
     End With
@@ -301,16 +301,16 @@ Public Class PersonaSecurityUserLoginHistories
       .Name = "ChangedBy"
       .ColumnName = "MODOPER"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Changed By"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "USER_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ObjectLevelReadWrite
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
-			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Proper
+			.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.ProperCase
     End With
     schema.Add(pi_ChangedBy)
     
@@ -319,13 +319,13 @@ Public Class PersonaSecurityUserLoginHistories
       .Name = "ChangedOn"
       .ColumnName = "MODDATE"
       .Type = GetType(DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Changed On"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "datetime"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ObjectLevelReadWrite
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
     End With
     schema.Add(pi_ChangedOn)
     
@@ -334,13 +334,13 @@ Public Class PersonaSecurityUserLoginHistories
       .Name = "ConcurrencyId"
       .ColumnName = "CONCURRENCY_ID"
       .Type = GetType(Long)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Column
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Concurrency Id"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
       .Unicode = False
       .TypeRef = "CONCURRENCY_ID"
-      .AccessModifier = TIMSS.Enumerations.AccessModifiers.ObjectLevelReadWrite
+      .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' Starts at 0; the range allows 0 to 999,999,999,999 (12 nines).
 			.DefaultValue = 0
 			.MinValue = CType(0, Long)

@@ -45,7 +45,7 @@ Public Class PersonaSecurityUsers
         ' constructor, is kept. Only an empty name gets the class name.
         If Me.Name.Length = 0 Then Me.Name = "PersonaSecurityUsers"
         
-        Me.MilerelNamespace = NamespaceEnum.Connect
+        Me.MilerelNamespace = NamespaceEnum.PersonaSecurityInfo
         
         ' _List and _Item hold the interface types. The matching concrete types are looked up
         ' through App right after each one, so both pairs must be set together.
@@ -191,10 +191,10 @@ Public Class PersonaSecurityUsers
             .IsNumberGeneratedUpfront = false
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         objSchema.Add(objPropertyInfoUserId)
 
@@ -212,10 +212,10 @@ Public Class PersonaSecurityUsers
 
             ' FULL_NAME is also the TypeRef for FaxName, and both have a maximum of 80.
             .TypeRef = "FULL_NAME"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 80
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         objSchema.Add(objPropertyInfoUserName)
 
@@ -232,10 +232,10 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "LONG_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 255
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         objSchema.Add(objPropertyInfoDescription)
 
@@ -252,7 +252,7 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' ActiveFlag defaults to True. PasswordChangeReqFlag, AllowEmailAlertFlag and
             ' ContactTrackingStaffFlag also default to True. The other YES_NO flags in this schema
             ' default to False.
@@ -273,7 +273,7 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = False 
         End With
         objSchema.Add(objPropertyInfoSegmentControlFlag)
@@ -291,10 +291,10 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "LANGUAGE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 6
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         objSchema.Add(objPropertyInfoLanguageCode)
 
@@ -311,7 +311,7 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = False 
         End With
         objSchema.Add(objPropertyInfoSuperUserFlag)
@@ -332,10 +332,10 @@ Public Class PersonaSecurityUsers
             ' and the 20-character maximum with UserId. If the user id length changes, all of them
             ' need to change.
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         objSchema.Add(objPropertyInfoBroadcastUserId)
 
@@ -354,10 +354,10 @@ Public Class PersonaSecurityUsers
             .Unicode = True
 
             .TypeRef = "nvarchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         objSchema.Add(objPropertyInfoBroadcastPassword)
 
@@ -376,10 +376,10 @@ Public Class PersonaSecurityUsers
             ' The three e-mail fields share the EMAIL_ADDRESS TypeRef and a maximum of 100
             ' characters.
             .TypeRef = "EMAIL_ADDRESS"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 100
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         objSchema.Add(objPropertyInfoEmailAddress)
 
@@ -396,10 +396,10 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "EMAIL_ADDRESS"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 100
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         objSchema.Add(objPropertyInfoReplyToEmailAddress)
 
@@ -416,10 +416,10 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "EMAIL_ADDRESS"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 100
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         objSchema.Add(objPropertyInfoFaxEmailAddress)
 
@@ -436,10 +436,10 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "FULL_NAME"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 80
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         objSchema.Add(objPropertyInfoFaxName)
 
@@ -456,7 +456,7 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = True 
         End With
         objSchema.Add(objPropertyInfoPasswordChangeReqFlag)
@@ -475,7 +475,7 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objPropertyInfoLastPasswordChangeDate)
 
@@ -492,10 +492,10 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         objSchema.Add(objPropertyInfoAddedBy)
 
@@ -512,7 +512,7 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' App.ServerDateTime is read once, when this line runs during schema setup. It is
             ' stored as a value, so every later use of this default gets that same moment, not the
             ' time a row is added.
@@ -533,10 +533,10 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         objSchema.Add(objPropertyInfoChangedBy)
 
@@ -553,7 +553,7 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objPropertyInfoChangedOn)
 
@@ -570,7 +570,7 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The concurrency value starts at 0 for a new entry.
             .DefaultValue = 0 
             .MinValue = 0
@@ -593,7 +593,7 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = False 
         End With
         objSchema.Add(objPropertyInfoNetworkAccountFlag)
@@ -611,7 +611,7 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objPropertyInfoAccountExpirationDate)
 
@@ -628,7 +628,7 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = False 
         End With
         objSchema.Add(objPropertyInfoLockedFlag)
@@ -646,7 +646,7 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objPropertyInfoLockedoutTime)
 
@@ -663,14 +663,14 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' The maximum length is read from the cached application parameter CUS /
             ' CUSTOMER_ID_LENGTH each time this schema is built, using a new BusinessContext.
             ' CType to Integer throws if the stored parameter value cannot be converted, and that
             ' stops the schema from being built.
             .MaxLength = CType(Global.Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         objSchema.Add(objPropertyInfoMasterCustomerId)
 
@@ -687,7 +687,7 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinValue = 0
             ' The range is 0 to 999 inclusive, so at most three digits.
             .MaxValue = 999
@@ -708,10 +708,10 @@ Public Class PersonaSecurityUsers
 
             ' The varchar fields here allow up to 8000 characters.
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         objSchema.Add(objPropertyInfoPrimarySearchGroup)
 
@@ -728,10 +728,10 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         objSchema.Add(objPropertyInfoNetworkId)
 
@@ -748,7 +748,7 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = True 
         End With
         objSchema.Add(objPropertyInfoAllowEmailAlertFlag)
@@ -766,10 +766,10 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.StoreAsTyped 
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange 
         End With
         objSchema.Add(objPropertyInfoManagedByUserId)
 
@@ -786,7 +786,7 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = True 
         End With
         objSchema.Add(objPropertyInfoContactTrackingStaffFlag)
@@ -804,7 +804,7 @@ Public Class PersonaSecurityUsers
             .Unicode = False
 
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = False 
         End With
         objSchema.Add(objPropertyInfoAutoCreateBatchFlag)
@@ -821,13 +821,13 @@ Public Class PersonaSecurityUsers
 
             ' This property uses CodeValue with a CodePropertyInfo, unlike the plain Value
             ' properties. Its values come from the BranchLookup code lookup.
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeValue
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "User Defined Branch"
             .IsValueType = True
             .Unicode = False
                     
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Each CodeParameter links a lookup parameter name to a property of this item. If the
             ' property name here and the Name given below differ, the two no longer match.
             .Parameters.Add(New Milerel.API.Core.CodeParameter("ORG_ID", "DRATATIXOrgId", True))
@@ -846,7 +846,7 @@ Public Class PersonaSecurityUsers
             .Type = GetType(String)
             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objPropertyInfoChildObjectDRATATIXOrgId)
 
@@ -856,7 +856,7 @@ Public Class PersonaSecurityUsers
             .Type = GetType(String)
             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         objSchema.Add(objPropertyInfoChildObjectDRATATIXOrgUnitId)
 

@@ -166,7 +166,7 @@ Public Class ProductAbstracts
 			.Name = "AbstractId"
 			.ColumnName = "ABSTRACT_ID"
 			.Type = GetType(System.Int64)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Abstract Id"
 			.IsValueType = True
 			.IsRequired = True
@@ -176,7 +176,7 @@ Public Class ProductAbstracts
 			.IsNumberGeneratedUpfront = false
 			.Unicode = False
 			.TypeRef = "NUMERIC_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' The bounds allow at most 12 decimal digits in either sign, for example 999999999999.
 			.MinValue = -999999999999
 			.MaxValue = 999999999999
@@ -187,13 +187,13 @@ Public Class ProductAbstracts
 			.Name = "AbstractText"
 			.ColumnName = "ABSTRACT_TEXT"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Abstract Text"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
 			.Unicode = False
 			.TypeRef = "COMMENTS_LONG"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			' Longer text is outside the schema's limit. A limit of 2000 matches the width of the
 			' COMMENTS_LONG type.
@@ -205,14 +205,14 @@ Public Class ProductAbstracts
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added By"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = false
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
 		End With
@@ -222,14 +222,14 @@ Public Class ProductAbstracts
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added On"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = false
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' Date.Today is read once, when the schema is built, so a long-running process keeps
 			' that day as the default for every new record.
 			.DefaultValue = Date.Today.Date
@@ -240,13 +240,13 @@ Public Class ProductAbstracts
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
 		End With
@@ -256,13 +256,13 @@ Public Class ProductAbstracts
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = false
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		End With
 		schema.Add(p6)
 
@@ -270,14 +270,14 @@ Public Class ProductAbstracts
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(System.Int64)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = false
 			.Unicode = False
 			.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' A new record starts with concurrency id 0 before its first save.
 			.DefaultValue = 0
 			.MinValue = -999999999999
@@ -289,14 +289,14 @@ Public Class ProductAbstracts
 			.Name = "Title"
 			.ColumnName = "TITLE"
 			.Type = GetType(System.String)
-			.PropertyType = PropertyTypeEnum.DataProperty
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Title"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = false
 			.Unicode = False
 			.TypeRef = "MEDIUM_DESCRIPTION"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.PublicAccess
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 50
 		End With

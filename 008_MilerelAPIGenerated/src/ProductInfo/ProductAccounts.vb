@@ -224,7 +224,7 @@ Public Class ProductAccounts
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
             ' AddedBy is the only audit column marked required. Like ChangedBy, it is limited to
@@ -247,7 +247,7 @@ Public Class ProductAccounts
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -266,7 +266,7 @@ Public Class ProductAccounts
             .Name = "ARAccountCompanyNumber"
             .ColumnName = "AR_ACCOUNT_COMPANY_NUMBER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "AR Company"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -288,7 +288,7 @@ Public Class ProductAccounts
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -308,7 +308,7 @@ Public Class ProductAccounts
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -327,7 +327,7 @@ Public Class ProductAccounts
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -350,7 +350,7 @@ Public Class ProductAccounts
             .Name = "EffectiveBeginDate"
             .ColumnName = "EFFECTIVE_BEGIN_DATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Begin Date"
             .IsValueType = True
             .IsRequired = True
@@ -375,7 +375,7 @@ Public Class ProductAccounts
             .Name = "EffectiveEndDate"
             .ColumnName = "EFFECTIVE_END_DATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "End Date"
             .IsValueType = True
             ' EffectiveEndDate is read-only on both insert and update, so callers can never set it
@@ -399,7 +399,7 @@ Public Class ProductAccounts
             .Name = "ForceVatFlag"
             .ColumnName = "FORCE_VAT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Charge VAT to All Customers"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -418,7 +418,7 @@ Public Class ProductAccounts
             .Name = "PayPriority"
             .ColumnName = "PAY_PRIORITY"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Pay Priority"
             .IsValueType = True
             .IsRequired = True
@@ -443,7 +443,7 @@ Public Class ProductAccounts
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product ID"
             .IsValueType = True
             .IsRequired = True
@@ -468,7 +468,7 @@ Public Class ProductAccounts
             .Name = "RevenuePeriods"
             .ColumnName = "REVENUE_PERIODS"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Revenue Periods"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -490,7 +490,7 @@ Public Class ProductAccounts
             .Name = "RevenueRecogDate"
             .ColumnName = "REVENUE_RECOG_DATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Recognition Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -509,7 +509,7 @@ Public Class ProductAccounts
             .Name = "TaxableFlag"
             .ColumnName = "TAXABLE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Taxable"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -532,7 +532,7 @@ Public Class ProductAccounts
             .Name = "AgencyDeferredDiscAccount"
             .ColumnName = "AGENCY_DEFERRED_DISC_ACCOUNT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Agency Deferred Discount Account"
             .IsValueType = True
             .Unicode = False
@@ -556,7 +556,7 @@ Public Class ProductAccounts
             .Name = "AgencyDiscAccount"
             .ColumnName = "AGENCY_DISC_ACCOUNT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Agency Discount Account"
             .IsValueType = True
             .Unicode = False
@@ -577,7 +577,7 @@ Public Class ProductAccounts
             .Name = "ARAccount"
             .ColumnName = "AR_ACCOUNT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "AR Account"
             .IsValueType = True
             .Unicode = False
@@ -598,7 +598,7 @@ Public Class ProductAccounts
             .Name = "CancellationAccount"
             .ColumnName = "CANCELLATION_ACCOUNT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Cancellation Account"
             .IsValueType = True
             .Unicode = False
@@ -619,7 +619,7 @@ Public Class ProductAccounts
             .Name = "DeferredDiscountAccount"
             .ColumnName = "DEFERRED_DISCOUNT_ACCOUNT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Deferred Discount Account"
             .IsValueType = True
             .Unicode = False
@@ -640,7 +640,7 @@ Public Class ProductAccounts
             .Name = "DeferredShippingAccount"
             .ColumnName = "DEFERRED_SHIPPING_ACCOUNT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Deferred Shipping Account"
             .IsValueType = True
             .Unicode = False
@@ -661,7 +661,7 @@ Public Class ProductAccounts
             .Name = "DiscountAccount"
             .ColumnName = "DISCOUNT_ACCOUNT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Discount Account"
             .IsValueType = True
             .Unicode = False
@@ -682,7 +682,7 @@ Public Class ProductAccounts
             .Name = "FundRaisingAssetAccount"
             .ColumnName = "FND_ASSET_ACCOUNT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Fundraising Asset Account"
             .IsValueType = True
             .Unicode = False
@@ -703,7 +703,7 @@ Public Class ProductAccounts
             .Name = "InKindExpenseAccount"
             .ColumnName = "IN_KIND_EXPENSE_ACCOUNT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "In Kind Expense Account"
             .IsValueType = True
             .Unicode = False
@@ -724,7 +724,7 @@ Public Class ProductAccounts
             .Name = "PplAccount"
             .ColumnName = "PPL_ACCOUNT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "PPL Account"
             .IsValueType = True
             .Unicode = False
@@ -745,7 +745,7 @@ Public Class ProductAccounts
             .Name = "RevenueRecogMethodCode"
             .ColumnName = "REVENUE_RECOG_METHOD_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Recognition Method"
             .IsValueType = True
             ' RevenueRecogMethodCode is the only code field here marked required. The other
@@ -772,7 +772,7 @@ Public Class ProductAccounts
             .Name = "SpaceCreditAccount"
             .ColumnName = "SPACE_CREDIT_ACCOUNT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Space Credit Account"
             .IsValueType = True
             .Unicode = False
@@ -793,7 +793,7 @@ Public Class ProductAccounts
             .Name = "SubscriptionRecognitionDate"
             .ColumnName = "SUB_REV_RECOG_DATE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Subscription Recog. Date"
             .IsValueType = True
             .Unicode = False
@@ -815,7 +815,7 @@ Public Class ProductAccounts
             .Name = "TaxCategoryCode"
             .ColumnName = "TAX_CATEGORY_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Tax Category"
             .IsValueType = True
             .Unicode = False
@@ -837,7 +837,7 @@ Public Class ProductAccounts
             .Name = "TradeForServicesAccount"
             .ColumnName = "TRADE_FOR_SERVICES_ACCOUNT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Fundraising Asset Account"
             .IsValueType = True
             .Unicode = False
@@ -858,7 +858,7 @@ Public Class ProductAccounts
             .Name = "VATCategoryCode"
             .ColumnName = "VAT_CATEGORY_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "VAT Category"
             .IsValueType = True
             .Unicode = False
@@ -882,7 +882,7 @@ Public Class ProductAccounts
             .Name = "VatCountry"
             .ColumnName = "VAT_COUNTRY"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "VAT Country"
             .IsValueType = True
             .Unicode = False
@@ -902,7 +902,7 @@ Public Class ProductAccounts
             .Name = "WriteOffAccount"
             .ColumnName = "WRITEOFF_ACCOUNT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Write-off Account"
             .IsValueType = True
             .Unicode = False
@@ -921,7 +921,7 @@ Public Class ProductAccounts
         With pSubsystem
             .Name = "Subsystem"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subsystem"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Private
@@ -943,10 +943,10 @@ Public Class ProductAccounts
             ' AccountMasterInfo and ProductInfo allow at most one related record. Orders and
             ' RevenueDistributions set MaxOccurs to 0 instead.
             .Relationship.MaxOccurs = 1
-            .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.ParentChild
+            .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Prerequisite
             ' The link to the GL account master runs from ARAccount to Account. Changing ARAccount
             ' changes which master record, at most one, is related.
-            .Relationship.Add(New RelationshipPair("ARAccount", "Account", True, Enumerations.ValuePropogationFlags.LoadOnly))
+            .Relationship.Add(New RelationshipPair("ARAccount", "Account", True, Enumerations.ValuePropogationFlags.Copy))
 
         End With
         objSchema.Add(pAccountMasterInfo)
@@ -964,12 +964,12 @@ Public Class ProductAccounts
             .Relationship.TargetCollectionInterface = GetType(OrderInfo.OrderDetails)
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 0
-            .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.ParentChild
-            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.LoadOnly))
+            .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Prerequisite
+            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
             ' Orders match on both key columns, with EffectiveBeginDate paired to
             ' AccountBeginDate. An order detail therefore links to the account row for its own
             ' begin date, not to every row of the product.
-            .Relationship.Add(New RelationshipPair("EffectiveBeginDate", "AccountBeginDate", True, Enumerations.ValuePropogationFlags.LoadOnly))
+            .Relationship.Add(New RelationshipPair("EffectiveBeginDate", "AccountBeginDate", True, Enumerations.ValuePropogationFlags.Copy))
 
         End With
         objSchema.Add(pOrders)
@@ -988,8 +988,8 @@ Public Class ProductAccounts
             .Relationship.TargetCollectionInterface = GetType(Products)
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 1
-            .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.ParentChild
-            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.LoadOnly))
+            .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Prerequisite
+            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
 
         End With
         objSchema.Add(pProductInfo)
@@ -1007,10 +1007,10 @@ Public Class ProductAccounts
             .Relationship.TargetCollectionInterface = GetType(ProductRevenueDistributions)
             .Relationship.MinOccurs = 0
             .Relationship.MaxOccurs = 0
-            .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.ParentChild
+            .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Prerequisite
             ' Unlike Orders, revenue distributions match on ProductId alone. Every begin-date row
             ' of a product reaches the same distributions.
-            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.LoadOnly))
+            .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
 
         End With
         objSchema.Add(pRevenueDistributions)

@@ -40,7 +40,7 @@ protected overrides sub InitializeClass()
       _logger.Debug("Entering InitializeClass()")
 ' Set only when empty so a name passed to the Name/ParentObject constructor is kept.
 if Name.Length = 0 then name = "ProductCancelFeeScheduleDetails"
-MilerelNamespace = NamespaceEnum.ProductDefinition
+MilerelNamespace = NamespaceEnum.ProductInfo
 _List = GetType(Global.Milerel.API.Generated.ProductInfo.ProductCancelFeeScheduleDetails)
 ' The interface types above are resolved to the registered API types here.
 _ListType = [Global].App.GetAPITypeForInterface(_List)
@@ -191,14 +191,14 @@ With objAddedBy
     .Name="AddedBy"
     .ColumnName = "ADDOPER"
     .Type=GetType(String)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption = "Added By"
     .IsValueType=True
     .IsRequired=True
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef="USER_ID"
-    .AccessModifier=AccessModifiers.Read
+    .AccessModifier=AccessModifiers.Public
     .minLength=0
     .maxLength=20
 End With
@@ -209,14 +209,14 @@ With objAddedOn
     .Name="AddedOn"
     .ColumnName = "ADDDATE"
     .Type=GetType(Date)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption = "Added On"
     .IsValueType=True
     .IsRequired=True
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef="datetime"
-    .AccessModifier=AccessModifiers.Read
+    .AccessModifier=AccessModifiers.Public
 End With
 objSchema.Add(objAddedOn)
 
@@ -225,14 +225,14 @@ With objCancelAmount
     .Name="CancelAmount"
     .ColumnName = "CANCEL_AMOUNT"
     .Type=GetType(Decimal)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption = "Cancel Fee Amount"
     .IsValueType=True
     .IsRequired=True
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef="AMOUNT"
-    .AccessModifier=AccessModifiers.Read
+    .AccessModifier=AccessModifiers.Public
     .DefaultValue = 0
     .MinValue = 0
     ' Allows ten integer digits and two decimals; the D suffix keeps the literal Decimal.
@@ -245,14 +245,14 @@ With objCancelPCT
     .Name="CancelPCT"
     .ColumnName = "CANCEL_PCT"
     .Type=GetType(Decimal)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption = "Cancel Fee Percent"
     .IsValueType=True
     .IsRequired=True
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef="PERCENTAGE"
-    .AccessModifier=AccessModifiers.Read
+    .AccessModifier=AccessModifiers.Public
     .DefaultValue = 0
     .MinValue = 0
     ' A percent with up to three integer digits and three decimals; a negative value is below
@@ -266,14 +266,14 @@ With objChangedBy
     .Name="ChangedBy"
     .ColumnName = "MODOPER"
     .Type=GetType(String)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption = "Changed By"
     .IsValueType=True
     ' Not required, unlike AddedBy, since a row that was never changed has no value here.
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef="USER_ID"
-    .AccessModifier=AccessModifiers.Read
+    .AccessModifier=AccessModifiers.Public
     .minLength=0
     .maxLength=20
 End With
@@ -284,13 +284,13 @@ With objChangedOn
     .Name="ChangedOn"
     .ColumnName = "MODDATE"
     .Type=GetType(Date)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption = "Changed On"
     .IsValueType=True
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef="datetime"
-    .AccessModifier=AccessModifiers.Read
+    .AccessModifier=AccessModifiers.Public
 End With
 objSchema.Add(objChangedOn)
 
@@ -299,14 +299,14 @@ With objConcurrencyId
     .Name="ConcurrencyId"
     .ColumnName = "CONCURRENCY_ID"
     .Type=GetType(Long)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption = "Concurrency Id"
     .IsValueType=True
     .IsRequired=True
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef="CONCURRENCY_ID"
-    .AccessModifier=AccessModifiers.Read
+    .AccessModifier=AccessModifiers.Public
     .DefaultValue = 0
     ' Bounds of twelve digits either side of zero.
     .MinValue = -999999999999
@@ -319,13 +319,13 @@ With objMaximumUnitsToBasisDate
     .Name="MaximumUnitsToBasisDate"
     .ColumnName = "MAX_UNITS_TO_BASIS_DATE"
     .Type=GetType(Decimal)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption = "Max Units from Basis Date"
     .IsValueType=True
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef="numeric"
-    .AccessModifier=AccessModifiers.Read
+    .AccessModifier=AccessModifiers.Public
     ' Not required and not part of the key, unlike MinimumUnitsFromBasisDate.
     .MinValue = 0
     .MaxValue = 999
@@ -337,7 +337,7 @@ With objMinimumUnitsFromBasisDate
     .Name="MinimumUnitsFromBasisDate"
     .ColumnName = "MIN_UNITS_FROM_BASIS_DATE"
     .Type=GetType(Decimal)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption = "Min Units from Basis Date"
     .IsValueType=True
     .IsRequired=True
@@ -346,7 +346,7 @@ With objMinimumUnitsFromBasisDate
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef="numeric"
-    .AccessModifier=AccessModifiers.Read
+    .AccessModifier=AccessModifiers.Public
     .MinValue = 0
     .MaxValue = 999
 End With
@@ -357,7 +357,7 @@ With objOrganizationId
     .Name="OrganizationId"
     .ColumnName = "ORG_ID"
     .Type=GetType(String)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption = "Organization Id"
     .IsValueType=True
     .IsRequired=True
@@ -367,7 +367,7 @@ With objOrganizationId
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef="ORG"
-    .AccessModifier=AccessModifiers.Read
+    .AccessModifier=AccessModifiers.Public
     .minLength=0
     .maxLength=8
 End With
@@ -378,7 +378,7 @@ With objOrganizationUnitId
     .Name="OrganizationUnitId"
     .ColumnName = "ORG_UNIT_ID"
     .Type=GetType(String)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption = "Organization Unit Id"
     .IsValueType=True
     .IsRequired=True
@@ -387,7 +387,7 @@ With objOrganizationUnitId
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef="ORG"
-    .AccessModifier=AccessModifiers.Read
+    .AccessModifier=AccessModifiers.Public
     .minLength=0
     .maxLength=8
 End With
@@ -398,7 +398,7 @@ With objScheduleId
     .Name="ScheduleId"
     .ColumnName = "SCHEDULE_ID"
     .Type=GetType(String)
-    .PropertyType = PropertyTypeEnum.DataProperty
+    .PropertyType = PropertyTypeEnum.Value
     .Caption = "Schedule ID"
     .IsValueType=True
     .IsRequired=True
@@ -407,7 +407,7 @@ With objScheduleId
     .IsNumberGeneratedUpfront = False
     .Unicode = False
     .TypeRef="varchar"
-    .AccessModifier=AccessModifiers.Read
+    .AccessModifier=AccessModifiers.Public
     .minLength=0
     .maxLength=12
 End With

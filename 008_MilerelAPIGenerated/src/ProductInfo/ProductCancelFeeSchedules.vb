@@ -183,7 +183,7 @@ Namespace ProductInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = AccessModifiers.PublicRead
+				.AccessModifier = AccessModifiers.Public
 				' New schedules start active unless the caller changes the flag.
 				.DefaultValue = True
 			End With
@@ -201,7 +201,7 @@ Namespace ProductInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.PublicRead
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 			End With
@@ -219,7 +219,7 @@ Namespace ProductInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.PublicRead
+				.AccessModifier = AccessModifiers.Public
 			End With
 			.Add(AddedOnPropertyInfo)
 		
@@ -234,7 +234,7 @@ Namespace ProductInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.PublicRead
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 			End With
@@ -251,7 +251,7 @@ Namespace ProductInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.PublicRead
+				.AccessModifier = AccessModifiers.Public
 			End With
 			.Add(ChangedOnPropertyInfo)
 		
@@ -267,7 +267,7 @@ Namespace ProductInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = AccessModifiers.PublicRead
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = 0
 				' The concurrency id is bounded to twelve digits either way, -999999999999 to
 				' 999999999999, and starts at 0.
@@ -288,7 +288,7 @@ Namespace ProductInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "MEDIUM_DESCRIPTION"
-				.AccessModifier = AccessModifiers.PublicRead
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 50
 			End With
@@ -307,7 +307,7 @@ Namespace ProductInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = AccessModifiers.PublicRead
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 			End With
@@ -326,7 +326,7 @@ Namespace ProductInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = AccessModifiers.PublicRead
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 			End With
@@ -350,7 +350,7 @@ Namespace ProductInfo
 				.IsNumberGeneratedUpfront = True
 				.Unicode = False
 				.TypeRef = "varchar"
-				.AccessModifier = AccessModifiers.PublicRead
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 12
 			End With
@@ -370,7 +370,7 @@ Namespace ProductInfo
 				.IsAvailableforAdvancedSearch = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.PublicRead
+				.AccessModifier = AccessModifiers.Public
 				' The Subsystem and Type parameters limit the allowed codes to the ADV
 				' CANCEL_FEE_BASIS set.
 				.Parameters.Add(New CodeParameter("Subsystem", "ADV", False))
@@ -392,7 +392,7 @@ Namespace ProductInfo
 				.IsAvailableforAdvancedSearch = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.PublicRead
+				.AccessModifier = AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Subsystem", "ADV", False))
 				' Same subsystem as the basis code, but the CANCEL_FEE_BASIS_UNIT type selects a
 				' separate code set.
@@ -407,18 +407,18 @@ Namespace ProductInfo
 				.PropertyType = PropertyTypeEnum.List
 				.Caption = "Schedule Detail"
 				.IsValueType = False
-				.AccessModifier = AccessModifiers.PublicRead
+				.AccessModifier = AccessModifiers.Public
 				With .Relationship
 					.TargetCollectionInterface = GetType(ProductCancelFeeScheduleDetails)
 					.MinOccurs = 0
 					.MaxOccurs = 0
-					.RelationshipType = RelationshipTypeEnum.ParentChild
+					.RelationshipType = RelationshipTypeEnum.Prerequisite
 					' Organization, unit and schedule id are copied onto every child detail row
 					' with Always propagation, so the children stay keyed to this schedule. These
 					' pairs must match the KeyPosition 1 to 3 properties.
-					.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Always))
-					.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Always))
-					.Add(New RelationshipPair("ScheduleId", "ScheduleId", True, ValuePropogationFlags.Always))
+					.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Copy))
+					.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Copy))
+					.Add(New RelationshipPair("ScheduleId", "ScheduleId", True, ValuePropogationFlags.Copy))
 				End With
 			End With
 			.Add(aPropertyInfo)

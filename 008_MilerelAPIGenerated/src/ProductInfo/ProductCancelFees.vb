@@ -180,7 +180,7 @@ Namespace ProductInfo
 					.Name = "AddedBy"
 					.ColumnName = "ADDOPER"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.ValueProperty
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Added by"
 					.IsValueType = True
 					.IsRequired = True
@@ -189,7 +189,7 @@ Namespace ProductInfo
 					' Added and modified user names share the USER_ID type and a 20-character
 					' limit.
 					.TypeRef="USER_ID" 
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 					.MaxLength = 20
 			End With
 			s.Add(propAddedBy)
@@ -198,13 +198,13 @@ Namespace ProductInfo
 					.Name = "AddedOn"
 					.ColumnName = "ADDDATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.ValueProperty
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Added on"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef="datetime" 
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 			End With
 			s.Add(propAddedOn)
 			Dim propCancelAmount As Milerel.API.Core.DecimalValuePropertyInfo = New Milerel.API.Core.DecimalValuePropertyInfo()
@@ -212,14 +212,14 @@ Namespace ProductInfo
 					.Name = "CancelAmount"
 					.ColumnName = "CANCEL_AMOUNT"
 					.Type = GetType(Decimal)
-					.PropertyType = PropertyTypeEnum.ValueProperty
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Cancellation Amount"
 					.IsValueType = True
 					.IsRequired = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef="PRICE" 
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 					.DefaultValue = 0
 					.MinValue = 0D
 					' Limit of ten integer digits and two decimal places, e.g. 9999999999.99 is
@@ -232,13 +232,13 @@ Namespace ProductInfo
 					.Name = "CancelPct"
 					.ColumnName = "CANCEL_PCT"
 					.Type = GetType(Decimal)
-					.PropertyType = PropertyTypeEnum.ValueProperty
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Cancellation Percent"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef="PERCENTAGE" 
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 					.DefaultValue = 0
 					.MinValue = 0D
 					' Percent is stored on a 0 to 100 scale, so 25 means a quarter of the price,
@@ -251,13 +251,13 @@ Namespace ProductInfo
 					.Name = "ChangedBy"
 					.ColumnName = "MODOPER"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.ValueProperty
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Modified by"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef="USER_ID" 
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 					.MaxLength = 20
 			End With
 			s.Add(propChangedBy)
@@ -266,13 +266,13 @@ Namespace ProductInfo
 					.Name = "ChangedOn"
 					.ColumnName = "MODDATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.ValueProperty
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Modified on"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef="datetime" 
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 			End With
 			s.Add(propChangedOn)
 			Dim propConcurrencyId As Milerel.API.Core.LongValuePropertyInfo = New Milerel.API.Core.LongValuePropertyInfo()
@@ -280,13 +280,13 @@ Namespace ProductInfo
 					.Name = "ConcurrencyId"
 					.ColumnName = "CONCURRENCY_ID"
 					.Type = GetType(Long)
-					.PropertyType = PropertyTypeEnum.ValueProperty
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Concurrency ID"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef="CONCURRENCY_ID" 
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 					.MinValue = 0L
 					' Twelve-digit ceiling, the same as ProductId.
 					.MaxValue = 999999999999L
@@ -297,7 +297,7 @@ Namespace ProductInfo
 					.Name = "EffectiveBeginDate"
 					.ColumnName = "EFFECTIVE_BEGIN_DATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.ValueProperty
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Valid From"
 					.IsValueType = True
 					.IsRequired = True
@@ -305,7 +305,7 @@ Namespace ProductInfo
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef="datetime" 
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 			End With
 			s.Add(propEffectiveBeginDate)
 			Dim propEffectiveEndDate As Milerel.API.Core.DateValuePropertyInfo = New Milerel.API.Core.DateValuePropertyInfo()
@@ -313,13 +313,13 @@ Namespace ProductInfo
 					.Name = "EffectiveEndDate"
 					.ColumnName = "EFFECTIVE_END_DATE"
 					.Type = GetType(Date)
-					.PropertyType = PropertyTypeEnum.ValueProperty
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Valid Thru"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef="datetime" 
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 			End With
 			s.Add(propEffectiveEndDate)
 			Dim propProductId As Milerel.API.Core.LongValuePropertyInfo = New Milerel.API.Core.LongValuePropertyInfo()
@@ -327,7 +327,7 @@ Namespace ProductInfo
 					.Name = "ProductId"
 					.ColumnName = "PRODUCT_ID"
 					.Type = GetType(Long)
-					.PropertyType = PropertyTypeEnum.ValueProperty
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Product ID"
 					.IsValueType = True
 					.IsRequired = True
@@ -335,7 +335,7 @@ Namespace ProductInfo
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef="NUMERIC_ID" 
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 					.MinValue = 0L
 					.MaxValue = 999999999999L
 			End With
@@ -345,14 +345,14 @@ Namespace ProductInfo
 					.Name = "ScheduleId"
 					.ColumnName = "SCHEDULE_ID"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.ValueProperty
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Schedule Id"
 					.IsValueType = True
 					.IsAvailableforAdvancedSearch = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef="varchar" 
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 					.MinLength = 0
 					.MaxLength = 12
 			End With
@@ -362,13 +362,13 @@ Namespace ProductInfo
 					.Name = "UseScheduleIDFlag"
 					.ColumnName = "USE_SCHEDULE_FLAG"
 					.Type = GetType(Boolean)
-					.PropertyType = PropertyTypeEnum.ValueProperty
+					.PropertyType = PropertyTypeEnum.Value
 					.Caption = "Use Schedule"
 					.IsValueType = True
 					.IsNumberGeneratedUpfront = False
 					.Unicode = False
 					.TypeRef="YES_NO" 
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 			End With
 			s.Add(propUseScheduleIDFlag)
 			Dim propCurrencyCode As Milerel.API.Core.CodePropertyInfo = New Milerel.API.Core.CodePropertyInfo()
@@ -378,14 +378,14 @@ Namespace ProductInfo
 					.Name = "CurrencyCode"
 					.ColumnName = "CURRENCY_CODE"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.CodeProperty
+					.PropertyType = PropertyTypeEnum.Code
 					.Caption = "Currency"
 					.IsValueType = True
 					.IsRequired = True
 					.KeyPosition = 4
 					.Unicode = False
 					.TypeRef="CURRENCY" 
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 					' The currency lookup takes ORG_ID from the OrganizationId property of the
 					' row, so the valid currency codes depend on that value.
 					.Parameters.Add( New Milerel.API.Core.CodeParameter("ORG_ID","OrganizationId",True))
@@ -398,7 +398,7 @@ Namespace ProductInfo
 					.Name = "RateCode"
 					.ColumnName = "RATE_CODE"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.CodeProperty
+					.PropertyType = PropertyTypeEnum.Code
 					.Caption = "Rate Code"
 					.IsValueType = True
 					.IsRequired = True
@@ -406,7 +406,7 @@ Namespace ProductInfo
 					.IsAvailableforAdvancedSearch = True
 					.Unicode = False
 					.TypeRef="CODE_CODE" 
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 					' SUBSYSTEM and ORG_ID name properties of this schema with the flag True,
 					' while TYPE passes "RATE", which no property here is named, with the flag
 					' False.
@@ -421,7 +421,7 @@ Namespace ProductInfo
 					.Name = "RateStructure"
 					.ColumnName = "RATE_STRUCTURE"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.CodeProperty
+					.PropertyType = PropertyTypeEnum.Code
 					.Caption = "Rate Structure"
 					.IsValueType = True
 					.IsRequired = True
@@ -429,7 +429,7 @@ Namespace ProductInfo
 					.IsAvailableforAdvancedSearch = True
 					.Unicode = False
 					.TypeRef="varchar" 
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 					' The rate structure lookup is keyed by ProductId, so the valid rate
 					' structures depend on the product chosen.
 					.Parameters.Add( New Milerel.API.Core.CodeParameter("PRODUCT_ID","ProductId",True))
@@ -441,69 +441,69 @@ Namespace ProductInfo
 			With propOrganizationId
 					.Name = "OrganizationId"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.ValueProperty
+					.PropertyType = PropertyTypeEnum.Value
 					.IsValueType = True
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 			End With
 			s.Add(propOrganizationId)
 			Dim propSubsystem As Milerel.API.Core.StringValuePropertyInfo = New Milerel.API.Core.StringValuePropertyInfo()
 			With propSubsystem
 					.Name = "Subsystem"
 					.Type = GetType(String)
-					.PropertyType = PropertyTypeEnum.ValueProperty
+					.PropertyType = PropertyTypeEnum.Value
 					.IsValueType = True
-					.AccessModifier = AccessModifiers.ReadWrite 
+					.AccessModifier = AccessModifiers.Public 
 			End With
 			s.Add(propSubsystem)
 			Dim listProductInfo As Milerel.API.Core.ListPropertyInfo = New Milerel.API.Core.ListPropertyInfo()
 			With listProductInfo
 				.Name = "ProductInfo"
 				.Type = GetType(Milerel.API.Generated.ProductInfo.Product) 
-				.PropertyType = PropertyTypeEnum.ListProperty
+				.PropertyType = PropertyTypeEnum.List
 				.Caption = "ProductInfo"
 				.IsValueType = False
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.Products) 
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = RelationshipTypeEnum.ManyToOne 
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ProductId","ProductId",True,ValuePropogationFlags.All))
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite 
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ProductId","ProductId",True,ValuePropogationFlags.Copy))
 			End With
 			s.Add(listProductInfo)
 			Dim listProductRateCodeInfo As Milerel.API.Core.ListPropertyInfo = New Milerel.API.Core.ListPropertyInfo()
 			With listProductRateCodeInfo
 				.Name = "ProductRateCodeInfo"
 				.Type = GetType(Milerel.API.Generated.ProductInfo.ProductRateCode) 
-				.PropertyType = PropertyTypeEnum.ListProperty
+				.PropertyType = PropertyTypeEnum.List
 				.Caption = "ProductRateCodeInfo"
 				.IsValueType = False
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductRateCodes) 
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = RelationshipTypeEnum.ManyToOne 
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite 
 				' This link joins on the first three key fields together, so a rate code row
 				' matches only when product, rate structure and rate code all agree.
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ProductId","ProductId",True,ValuePropogationFlags.All))
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("RateStructure","RateStructure",True,ValuePropogationFlags.All))
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("RateCode","RateCode",True,ValuePropogationFlags.All))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ProductId","ProductId",True,ValuePropogationFlags.Copy))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("RateStructure","RateStructure",True,ValuePropogationFlags.Copy))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("RateCode","RateCode",True,ValuePropogationFlags.Copy))
 			End With
 			s.Add(listProductRateCodeInfo)
 			Dim listScheduleInfo As Milerel.API.Core.ListPropertyInfo = New Milerel.API.Core.ListPropertyInfo()
 			With listScheduleInfo
 				.Name = "ScheduleInfo"
 				.Type = GetType(Milerel.API.Generated.ProductInfo.ProductCancelFeeSchedule) 
-				.PropertyType = PropertyTypeEnum.ListProperty
+				.PropertyType = PropertyTypeEnum.List
 				.Caption = "Schedule Info"
 				.IsValueType = False
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductCancelFeeSchedules) 
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = RelationshipTypeEnum.ManyToOne 
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite 
 				' ScheduleId is optional (MinLength 0), so this link can resolve to no schedule;
 				' MinOccurs 0 allows that.
-				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ScheduleId","ScheduleId",True,ValuePropogationFlags.All))
+				.Relationship.Add(New Milerel.API.Core.RelationshipPair("ScheduleId","ScheduleId",True,ValuePropogationFlags.Copy))
 			End With
 			s.Add(listScheduleInfo)
 			' The schema is registered only after every property and link has been added to it.

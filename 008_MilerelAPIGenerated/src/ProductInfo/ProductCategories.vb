@@ -160,7 +160,7 @@ Namespace ProductInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DBField
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = true
                 .IsRequired = True
@@ -176,7 +176,7 @@ Namespace ProductInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DBField
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = False
@@ -190,7 +190,7 @@ Namespace ProductInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DBField
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = False
@@ -205,7 +205,7 @@ Namespace ProductInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DBField
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = False
@@ -219,7 +219,7 @@ Namespace ProductInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DBField
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = False
@@ -239,7 +239,7 @@ Namespace ProductInfo
                 .Name = "ProductCategoryId"
                 .ColumnName = "PRODUCT_CATEGORY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DBField
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product Category ID"
                 .IsAutoNumbered = True
                 .IsValueType = true
@@ -259,7 +259,7 @@ Namespace ProductInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DBField
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product ID"
                 .IsValueType = true
                 .IsRequired = True
@@ -276,7 +276,7 @@ Namespace ProductInfo
                 .Name = "ResourceId"
                 .ColumnName = "RESOURCE_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DBField
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Resource Id"
                 .IsValueType = true
                 .IsNumberGeneratedUpfront = False
@@ -295,7 +295,7 @@ Namespace ProductInfo
                 .Name = "Category"
                 .ColumnName = "CATEGORY"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeField
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Category"
                 .IsValueType = true
                 .IsRequired = True
@@ -311,7 +311,7 @@ Namespace ProductInfo
             With propInfo_9
                 .Name = "ImageURL"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DBField
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Image URL"
                 .IsValueType = true
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public

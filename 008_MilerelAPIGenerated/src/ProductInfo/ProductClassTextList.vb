@@ -136,7 +136,7 @@ Public Class ProductClassTextList
       .Name = "OrderConfirmationText"
       .ColumnName = "ORDER_CONFIRMATION_TEXT"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Order Confirmation Text"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -151,7 +151,7 @@ Public Class ProductClassTextList
       .Name = "AddedBy"
       .ColumnName = "ADDOPER"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Added By"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -161,7 +161,7 @@ Public Class ProductClassTextList
       .MinLength = 0
       ' User ids are limited to 20 characters and stored uppercase.
       .MaxLength = 20
-      .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+      .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
     End With
     schema.Add(spi)
    
@@ -170,7 +170,7 @@ Public Class ProductClassTextList
       .Name = "AddedOn"
       .ColumnName = "ADDDATE"
       .Type = GetType(System.DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Added On"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -188,7 +188,7 @@ Public Class ProductClassTextList
       .Name = "ChangedBy"
       .ColumnName = "MODOPER"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Changed By"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -197,7 +197,7 @@ Public Class ProductClassTextList
       .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
       .MinLength = 0
       .MaxLength = 20
-      .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+      .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
     End With
     schema.Add(spi)
    
@@ -206,7 +206,7 @@ Public Class ProductClassTextList
       .Name = "ChangedOn"
       .ColumnName = "MODDATE"
       .Type = GetType(System.DateTime)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Changed On"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -221,7 +221,7 @@ Public Class ProductClassTextList
       .Name = "ConcurrencyId"
       .ColumnName = "CONCURRENCY_ID"
       .Type = GetType(System.Int64)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Standard
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
       .Caption = "Concurrency Id"
       .IsValueType = True
       .IsNumberGeneratedUpfront = False
@@ -242,7 +242,7 @@ Public Class ProductClassTextList
       .ColumnName = "SUBSYSTEM"
       .Type = GetType(String)
       ' Subsystem and ProductClassCode together form the key, in KeyPosition order.
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Key
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
       .Caption = "Subsystem"
       .IsValueType = True
       .KeyPosition = 1
@@ -259,7 +259,7 @@ Public Class ProductClassTextList
       .Name = "ProductClassCode"
       .ColumnName = "PRODUCT_CLASS_CODE"
       .Type = GetType(String)
-      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Key
+      .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
       .Caption = "Product Class Code"
       .IsValueType = True
       .KeyPosition = 2

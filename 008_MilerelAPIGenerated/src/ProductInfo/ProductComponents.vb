@@ -556,7 +556,7 @@ Public Class ProductComponents : Inherits Milerel.API.Core.BusinessObjectCollect
 			' This links ComponentProductId on the component to ProductId on Product. With
 			' MinOccurs 0 and MaxOccurs 1, a component resolves to one product at most, and
 			' possibly none.
-			.Relationship.Add(New Milerel.API.Core.RelationshipPair("ComponentProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.E2B))
+			.Relationship.Add(New Milerel.API.Core.RelationshipPair("ComponentProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 		End With
 		objSchema.Add(objListPropertyInfo)
 

@@ -211,14 +211,14 @@ Public Class ProductDirectories
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Inherited 
+            .AccessModifier = AccessModifiers.Public 
 		    .MinLength = 0
             .MaxLength = 8000
         End With
@@ -229,14 +229,14 @@ Public Class ProductDirectories
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Inherited 
+            .AccessModifier = AccessModifiers.Public 
 		    ' The default is taken when InitializeSchema runs, not when a record is added. Today
 		    ' carries no time part, so the value is midnight of that day.
 		    .DefaultValue = DateTime.Today.Date 
@@ -248,13 +248,13 @@ Public Class ProductDirectories
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Inherited 
+            .AccessModifier = AccessModifiers.Public 
 		    .MinLength = 0
             .MaxLength = 8000
         End With
@@ -265,13 +265,13 @@ Public Class ProductDirectories
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Inherited 
+            .AccessModifier = AccessModifiers.Public 
         End With
         s.Add(pdv)
         
@@ -281,14 +281,14 @@ Public Class ProductDirectories
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = AccessModifiers.Inherited 
+            .AccessModifier = AccessModifiers.Public 
 		    ' The allowed range is twelve digits either way, from -999,999,999,999 to
 		    ' 999,999,999,999.
 		    .MinValue = -999999999999D
@@ -301,14 +301,14 @@ Public Class ProductDirectories
             .Name = "Description"
             .ColumnName = "DESCRIPTION"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Inherited 
+            .AccessModifier = AccessModifiers.Public 
 		    .MinLength = 0
             .MaxLength = 8000
         End With
@@ -320,7 +320,7 @@ Public Class ProductDirectories
             .Name = "ProductDirectoryId"
             .ColumnName = "PRODUCT_DIRECTORY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Directory Id"
             ' The id is the only key (KeyPosition 1) and is auto numbered.
             ' IsNumberGeneratedUpfront False means no number is assigned in advance.
@@ -331,7 +331,7 @@ Public Class ProductDirectories
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.Inherited 
+            .AccessModifier = AccessModifiers.Public 
 		    .MinValue = -999999999999 
             .MaxValue = 999999999999 
         End With
@@ -342,7 +342,7 @@ Public Class ProductDirectories
             .Name = "SearchTerm1"
             .ColumnName = "SEARCH_TERM1"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Search Term1"
             .IsValueType = True
             ' SearchTerm1 is required but SearchTerm2 is not. The same split applies to their type
@@ -352,7 +352,7 @@ Public Class ProductDirectories
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Inherited 
+            .AccessModifier = AccessModifiers.Public 
 		    .MinLength = 0
             .MaxLength = 8000
         End With
@@ -363,14 +363,14 @@ Public Class ProductDirectories
             .Name = "SearchTerm2"
             .ColumnName = "SEARCH_TERM2"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Search Term2"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Inherited 
+            .AccessModifier = AccessModifiers.Public 
 		    .MinLength = 0
             .MaxLength = 8000
         End With
@@ -391,7 +391,7 @@ Public Class ProductDirectories
             .IsAvailableforAdvancedSearch = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Inherited 
+            .AccessModifier = AccessModifiers.Public 
             ' Valid codes come from the AppCodeLookup table, limited to subsystem APP and type
             ' SEARCH_TERM_TYPE. Both search-term type codes share this list.
             .Parameters.Add(New CodeParameter("Subsystem", "APP", False))
@@ -412,7 +412,7 @@ Public Class ProductDirectories
             .IsAvailableforAdvancedSearch = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Inherited 
+            .AccessModifier = AccessModifiers.Public 
             .Parameters.Add(New CodeParameter("Subsystem", "APP", False))
             .Parameters.Add(New CodeParameter("Type", "SEARCH_TERM_TYPE", False))
 		End With

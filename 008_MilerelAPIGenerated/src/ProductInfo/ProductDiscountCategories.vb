@@ -179,7 +179,7 @@ Public Class ProductDiscountCategories
 			.Name = "ActiveFlag", _
 			.ColumnName = "ACTIVE_FLAG", _
 			.Type = GetType(Boolean), _
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueProperty, _
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
 			.Caption = "Active", _
 			.IsValueType = True, _
 			.IsNumberGeneratedUpfront = False, _
@@ -195,7 +195,7 @@ Public Class ProductDiscountCategories
 			.Name = "AddedBy", _
 			.ColumnName = "ADDOPER", _
 			.Type = GetType(String), _
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueProperty, _
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
 			.Caption = "Added By", _
 			.IsValueType = True, _
 			.IsRequired = True, _
@@ -214,7 +214,7 @@ Public Class ProductDiscountCategories
 			.Name = "AddedOn", _
 			.ColumnName = "ADDDATE", _
 			.Type = GetType(Date), _
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueProperty, _
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
 			.Caption = "Added On", _
 			.IsValueType = True, _
 			.IsRequired = True, _
@@ -230,7 +230,7 @@ Public Class ProductDiscountCategories
 			.Name = "ChangedBy", _
 			.ColumnName = "MODOPER", _
 			.Type = GetType(String), _
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueProperty, _
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
 			.Caption = "Changed By", _
 			.IsValueType = True, _
 			.IsNumberGeneratedUpfront = False, _
@@ -248,7 +248,7 @@ Public Class ProductDiscountCategories
 			.Name = "ChangedOn", _
 			.ColumnName = "MODDATE", _
 			.Type = GetType(Date), _
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueProperty, _
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
 			.Caption = "Changed On", _
 			.IsValueType = True, _
 			.IsNumberGeneratedUpfront = False, _
@@ -264,7 +264,7 @@ Public Class ProductDiscountCategories
 			.Name = "ConcurrencyId", _
 			.ColumnName = "CONCURRENCY_ID", _
 			.Type = GetType(Long), _
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueProperty, _
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
 			.Caption = "Concurrency Id", _
 			.IsValueType = True, _
 			.IsRequired = True, _
@@ -283,7 +283,7 @@ Public Class ProductDiscountCategories
 			.Name = "DiscountCategoryCode", _
 			.ColumnName = "DISCOUNT_CATEGORY_CODE", _
 			.Type = GetType(String), _
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueProperty, _
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
 			.Caption = "Discount Category", _
 			.IsValueType = True, _
 			.IsRequired = True, _
@@ -301,7 +301,7 @@ Public Class ProductDiscountCategories
 			.Name = "OrganizationId", _
 			.ColumnName = "ORG_ID", _
 			.Type = GetType(String), _
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueProperty, _
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
 			.Caption = "Organization Id", _
 			.IsValueType = True, _
 			.IsRequired = True, _
@@ -319,7 +319,7 @@ Public Class ProductDiscountCategories
 			.Name = "OrganizationUnitId", _
 			.ColumnName = "ORG_UNIT_ID", _
 			.Type = GetType(String), _
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueProperty, _
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
 			.Caption = "Organization Unit Id", _
 			.IsValueType = True, _
 			.IsRequired = True, _
@@ -338,7 +338,7 @@ Public Class ProductDiscountCategories
 			.Name = "ProductId", _
 			.ColumnName = "PRODUCT_ID", _
 			.Type = GetType(Long), _
-			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ValueProperty, _
+			.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
 			.Caption = "Product Id", _
 			.IsValueType = True, _
 			.IsRequired = True, _

@@ -49,7 +49,7 @@ Namespace ProductInfo
                 Me.Name = "ProductDiscountDetails"
             End If
 
-            MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.PRODUCT_INFO
+            MyBase.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ProductInfo
 
             'Locate Collection class
             '-----------------------------------------------------
@@ -211,13 +211,13 @@ Namespace ProductInfo
                 With {.Name = "ActiveFlag", _
                 .ColumnName = "ACTIVE_FLAG", _
                 .Type = GetType(Boolean), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Native, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Active", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "YES_NO", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_Renamed, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .DefaultValue = False _
                 }
             oSchema.Add(pActiveFlag)
@@ -228,14 +228,14 @@ Namespace ProductInfo
                 With {.Name = "AddedBy", _
                 .ColumnName = "ADDOPER", _
                 .Type = GetType(String), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Native, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Added by", _
                 .IsValueType = True, _
                 .IsRequired = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "USER_ID", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_Renamed, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .MaxLength = 20 _
                 }
             oSchema.Add(pAddedBy)
@@ -246,14 +246,14 @@ Namespace ProductInfo
                 With {.Name = "AddedOn", _
                 .ColumnName = "ADDDATE", _
                 .Type = GetType(Date), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Native, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Added on", _
                 .IsValueType = True, _
                 .IsRequired = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "datetime", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_Renamed _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                 }
             oSchema.Add(pAddedOn)
 
@@ -263,13 +263,13 @@ Namespace ProductInfo
                 With {.Name = "ChangedBy", _
                 .ColumnName = "MODOPER", _
                 .Type = GetType(String), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Native, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Modified by", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "USER_ID", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_Renamed, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .MaxLength = 20 _
                 }
             oSchema.Add(pChangedBy)
@@ -280,13 +280,13 @@ Namespace ProductInfo
                 With {.Name = "ChangedOn", _
                 .ColumnName = "MODDATE", _
                 .Type = GetType(Date), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Native, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Modified on", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "datetime", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_Renamed _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public _
                 }
             oSchema.Add(pChangedOn)
 
@@ -297,13 +297,13 @@ Namespace ProductInfo
                 With {.Name = "ConcurrencyId", _
                 .ColumnName = "CONCURRENCY_ID", _
                 .Type = GetType(Long), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Native, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Concurrency ID", _
                 .IsValueType = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "CONCURRENCY_ID", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_Renamed, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .MinValue = 0, _
                 .MaxValue = 999999999999 _
                 }
@@ -316,14 +316,14 @@ Namespace ProductInfo
                 With {.Name = "OrganizationId", _
                 .ColumnName = "ORG_ID", _
                 .Type = GetType(String), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Native, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Organization", _
                 .IsValueType = True, _
                 .IsRequired = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "ORG", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_Renamed, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .MinLength = 1, _
                 .MaxLength = 8 _
                 }
@@ -335,14 +335,14 @@ Namespace ProductInfo
                 With {.Name = "OrganizationUnitId", _
                 .ColumnName = "ORG_UNIT_ID", _
                 .Type = GetType(String), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Native, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Org Unit", _
                 .IsValueType = True, _
                 .IsRequired = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "ORG", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_Renamed, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .MinLength = 1, _
                 .MaxLength = 8 _
                 }
@@ -356,14 +356,14 @@ Namespace ProductInfo
                 With {.Name = "ParentProduct", _
                 .ColumnName = "PARENT_PRODUCT", _
                 .Type = GetType(String), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Native, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Parent Product", _
                 .IsValueType = True, _
                 .IsRequired = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "PRODUCT_CODE", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_Renamed, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .MaxLength = 24 _
                 }
             oSchema.Add(pParentProduct)
@@ -374,14 +374,14 @@ Namespace ProductInfo
                 With {.Name = "ProductCode", _
                 .ColumnName = "PRODUCT_CODE", _
                 .Type = GetType(String), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Native, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Product Code", _
                 .IsValueType = True, _
                 .IsRequired = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "PRODUCT_CODE", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_Renamed, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .MaxLength = 24 _
                 }
             oSchema.Add(pProductCode)
@@ -395,7 +395,7 @@ Namespace ProductInfo
                 .Name = "ProductDiscountDetailId"
                 .ColumnName = "PRODUCT_DISCOUNT_DETAIL_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Native
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Discount Detail ID"
                 ' The key is auto-numbered, is not generated upfront, and cannot change on update.
                 .IsAutoNumbered = True
@@ -406,7 +406,7 @@ Namespace ProductInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_Renamed
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' 999999999999 is twelve nines, which fits easily in a Long.
                 .MaxValue = 999999999999
@@ -420,14 +420,14 @@ Namespace ProductInfo
                 With {.Name = "ProductDiscountId", _
                 .ColumnName = "PRODUCT_DISCOUNT_ID", _
                 .Type = GetType(String), _
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Native, _
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                 .Caption = "Discount", _
                 .IsValueType = True, _
                 .IsRequired = True, _
                 .IsNumberGeneratedUpfront = False, _
                 .Unicode = False, _
                 .TypeRef = "varchar", _
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public_Renamed, _
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
                 .MaxLength = 12 _
                 }
             oSchema.Add(pProductDiscountId)

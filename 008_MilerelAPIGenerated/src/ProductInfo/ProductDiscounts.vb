@@ -255,7 +255,7 @@ Namespace ProductInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Active"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -274,7 +274,7 @@ Namespace ProductInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy and AddedOn are required, while ChangedBy and ChangedOn are not, so a
@@ -295,7 +295,7 @@ Namespace ProductInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsRequired = True
@@ -312,7 +312,7 @@ Namespace ProductInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -329,7 +329,7 @@ Namespace ProductInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -345,7 +345,7 @@ Namespace ProductInfo
                 .Name = "DRATATIXFinancialAssistanceFlag"
                 .ColumnName = "USR_Y_FINANCIAL_ASSISTANCE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "DRATATIX Financial Assistance Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -362,7 +362,7 @@ Namespace ProductInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -383,7 +383,7 @@ Namespace ProductInfo
                 .Name = "Description"
                 .ColumnName = "DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsRequired = True
@@ -402,7 +402,7 @@ Namespace ProductInfo
                 .Name = "DiscountPercentage"
                 .ColumnName = "DISCOUNT_PCT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Discount Percent"
                 .IsValueType = True
                 ' Only DiscountPercentage, ManualFlag, MasterCustomerId and ProductDiscountId are
@@ -426,7 +426,7 @@ Namespace ProductInfo
                 .Name = "EffectiveBeginDate"
                 .ColumnName = "EFFECTIVE_BEGIN_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Valid from"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -442,7 +442,7 @@ Namespace ProductInfo
                 .Name = "EffectiveEndDate"
                 .ColumnName = "EFFECTIVE_END_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Valid thru"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -458,7 +458,7 @@ Namespace ProductInfo
                 .Name = "FlatAmountFlag"
                 .ColumnName = "FLAT_AMOUNT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fixed Line Level"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -475,7 +475,7 @@ Namespace ProductInfo
                 .Name = "FlatDiscountAmount"
                 .ColumnName = "FLAT_DISCOUNT_AMOUNT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fixed Amount"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -496,7 +496,7 @@ Namespace ProductInfo
                 .Name = "ManualFlag"
                 .ColumnName = "MANUAL_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Manual Discount"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -514,7 +514,7 @@ Namespace ProductInfo
                 .Name = "ManualOverrideFlag"
                 .ColumnName = "MANUAL_OVERRIDE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Manual Override"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -531,7 +531,7 @@ Namespace ProductInfo
                 .Name = "MarketCode"
                 .ColumnName = "MARKET_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Market Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -547,7 +547,7 @@ Namespace ProductInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Customer ID"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -570,7 +570,7 @@ Namespace ProductInfo
                 .Name = "MemberOrganizationUnitId"
                 .ColumnName = "MEMBER_ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Member Org Unit"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -587,7 +587,7 @@ Namespace ProductInfo
                 .Name = "MemberParentProduct"
                 .ColumnName = "MEMBER_PARENT_PRODUCT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Parent Product"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -607,7 +607,7 @@ Namespace ProductInfo
                 .Name = "MemberProductCode"
                 .ColumnName = "MEMBER_PRODUCT_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -624,7 +624,7 @@ Namespace ProductInfo
                 .Name = "OrderLevelFlag"
                 .ColumnName = "ORDER_LEVEL_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Level"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -641,7 +641,7 @@ Namespace ProductInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -664,7 +664,7 @@ Namespace ProductInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -687,7 +687,7 @@ Namespace ProductInfo
                 .Name = "ParentProduct"
                 .ColumnName = "PARENT_PRODUCT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Parent Product"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -704,7 +704,7 @@ Namespace ProductInfo
                 .Name = "ProductCode"
                 .ColumnName = "PRODUCT_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -721,7 +721,7 @@ Namespace ProductInfo
                 .Name = "ProductDiscountId"
                 .ColumnName = "PRODUCT_DISCOUNT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Discount ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -744,7 +744,7 @@ Namespace ProductInfo
                 .Name = "ProductOrganizationUnitId"
                 .ColumnName = "PRODUCT_ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Member Org Unit"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -761,7 +761,7 @@ Namespace ProductInfo
                 .Name = "PurchasingGroup"
                 .ColumnName = "PURCHASING_GROUP"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Purchasing Group"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -778,7 +778,7 @@ Namespace ProductInfo
                 .Name = "QuantityDiscountDisplayForOnlineCustomersFlag"
                 .ColumnName = "QTY_DISCOUNT_DISPLAY_FOR_ONLINE_CUSTOMERS_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Display on Web/Mobile for All Customers"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -795,7 +795,7 @@ Namespace ProductInfo
                 .Name = "QuantityFrom"
                 .ColumnName = "QTY_FROM"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Quantity from"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -815,7 +815,7 @@ Namespace ProductInfo
                 .Name = "QuantityTo"
                 .ColumnName = "QTY_TO"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "To"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -833,7 +833,7 @@ Namespace ProductInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Int32)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -855,7 +855,7 @@ Namespace ProductInfo
                 .Name = "CustomerClassCode"
                 .ColumnName = "CUSTOMER_CLASS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Customer Class"
                 .IsValueType = True
                 .Unicode = False
@@ -876,7 +876,7 @@ Namespace ProductInfo
                 .Name = "CustomerStatusCode"
                 .ColumnName = "CUSTOMER_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Customer Status"
                 .IsValueType = True
                 .Unicode = False
@@ -895,7 +895,7 @@ Namespace ProductInfo
                 .Name = "DiscountCategoryCode"
                 .ColumnName = "DISCOUNT_CATEGORY_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Discount Category"
                 .IsValueType = True
                 .Unicode = False
@@ -914,7 +914,7 @@ Namespace ProductInfo
                 .Name = "OrderMethodCode"
                 .ColumnName = "ORDER_METHOD_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Order Method"
                 .IsValueType = True
                 .Unicode = False
@@ -933,7 +933,7 @@ Namespace ProductInfo
                 .Name = "ProductClassCode"
                 .ColumnName = "PRODUCT_CLASS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Product Class"
                 .IsValueType = True
                 .Unicode = False
@@ -956,7 +956,7 @@ Namespace ProductInfo
                 .Name = "PurchasingGroupBillShipCode"
                 .ColumnName = "PURCHASING_GROUP_BILL_SHIP_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Earned By"
                 .IsValueType = True
                 .Unicode = False
@@ -975,7 +975,7 @@ Namespace ProductInfo
                 .Name = "RateCode"
                 .ColumnName = "RATE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Rate Code"
                 .IsValueType = True
                 .Unicode = False
@@ -996,7 +996,7 @@ Namespace ProductInfo
                 .Name = "RateStructure"
                 .ColumnName = "RATE_STRUCTURE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Rate Structure"
                 .IsValueType = True
                 .Unicode = False
@@ -1019,7 +1019,7 @@ Namespace ProductInfo
                 .Name = "Subsystem"
                 .ColumnName = "SUBSYSTEM"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Subsystem"
                 .IsValueType = True
                 .Unicode = False
@@ -1036,7 +1036,7 @@ Namespace ProductInfo
             With objDetails
                 .Name = "Details"
                 .Type = GetType(ProductDiscountDetails)
-                .PropertyType = PropertyTypeEnum.ListProperty
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "Product Discount Details"
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Public
@@ -1046,7 +1046,7 @@ Namespace ProductInfo
                 .Relationship.RelationshipType = RelationshipTypeEnum.OneToMany
                 ' Only ProductDiscountId links the parent to the detail rows, with propagation set
                 ' ParentToChild.
-                .Relationship.Add(New RelationshipPair("ProductDiscountId", "ProductDiscountId", True, ValuePropogationFlags.ParentToChild))
+                .Relationship.Add(New RelationshipPair("ProductDiscountId", "ProductDiscountId", True, ValuePropogationFlags.Copy))
             End With
             objSchema.Add(objDetails)
 #End Region

@@ -49,7 +49,7 @@ Namespace ProductInfo
 
             If Me.Name.Length = 0 Then Me.Name = "ProductEducationList"
 
-            MyBase.MilerelNamespace = NamespaceEnum.Product
+            MyBase.MilerelNamespace = NamespaceEnum.ProductInfo
 
             _List = GetType(ProductEducationList)
             _ListType = App.GetAPITypeForInterface(_List)
@@ -154,7 +154,7 @@ Namespace ProductInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
@@ -171,7 +171,7 @@ Namespace ProductInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -186,7 +186,7 @@ Namespace ProductInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -202,7 +202,7 @@ Namespace ProductInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -217,7 +217,7 @@ Namespace ProductInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -234,7 +234,7 @@ Namespace ProductInfo
                 .Name = "CourseCode"
                 .ColumnName = "COURSE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Course Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -249,7 +249,7 @@ Namespace ProductInfo
                 .Name = "ExamCode"
                 .ColumnName = "EXAM_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Exam"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -266,7 +266,7 @@ Namespace ProductInfo
                 .Name = "GenerateExamIdFlag"
                 .ColumnName = "GENERATE_EXAM_ID_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Generate Exam ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -282,7 +282,7 @@ Namespace ProductInfo
                 .Name = "GeneratePasswordFlag"
                 .ColumnName = "GENERATE_PASSWORD_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Generate Password"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -298,7 +298,7 @@ Namespace ProductInfo
                 .Name = "JointSponsorMasterCustomer"
                 .ColumnName = "JOINT_SPONSOR_MAST_CUST"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Co-Sponsor ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -314,7 +314,7 @@ Namespace ProductInfo
                 .Name = "JointSponsorSubCustomer"
                 .ColumnName = "JOINT_SPONSOR_SUB_CUST"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -331,7 +331,7 @@ Namespace ProductInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -348,7 +348,7 @@ Namespace ProductInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -365,7 +365,7 @@ Namespace ProductInfo
                 .Name = "ProctorMasterCustomer"
                 .ColumnName = "PROCTOR_MAST_CUST"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Proctor ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -381,7 +381,7 @@ Namespace ProductInfo
                 .Name = "ProctorSubCustomer"
                 .ColumnName = "PROCTOR_SUB_CUST"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -398,7 +398,7 @@ Namespace ProductInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -417,7 +417,7 @@ Namespace ProductInfo
                 .Name = "ProgramId"
                 .ColumnName = "PROGRAM_ID"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Program"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -434,7 +434,7 @@ Namespace ProductInfo
                 .Name = "SponsorMasterCustomer"
                 .ColumnName = "SPONSOR_MAST_CUST"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sponsor ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -450,7 +450,7 @@ Namespace ProductInfo
                 .Name = "SponsorSubCustomer"
                 .ColumnName = "SPONSOR_SUB_CUST"
                 .Type = GetType(System.Int32)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -467,7 +467,7 @@ Namespace ProductInfo
                 .Name = "ValidUntilDate"
                 .ColumnName = "VALID_UNTIL_DATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Valid Thru"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -484,7 +484,7 @@ Namespace ProductInfo
                 .Name = "ActivityTypeCode"
                 .ColumnName = "ACTIVITY_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Activity Type"
                 .IsValueType = True
                 .Unicode = False
@@ -502,7 +502,7 @@ Namespace ProductInfo
                 .Name = "ContentTypeCode"
                 .ColumnName = "CONTENT_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Content Type"
                 .IsValueType = True
                 .Unicode = False
@@ -520,7 +520,7 @@ Namespace ProductInfo
                 .Name = "ExamTypeCode"
                 .ColumnName = "EXAM_TYPE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Exam Type"
                 .IsValueType = True
                 .Unicode = False
@@ -538,7 +538,7 @@ Namespace ProductInfo
                 .Name = "PassingGradeCode"
                 .ColumnName = "PASSING_GRADE_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Passing Grade"
                 .IsValueType = True
                 .Unicode = False
@@ -556,7 +556,7 @@ Namespace ProductInfo
                 .Name = "TranscriptLinkMethodCode"
                 .ColumnName = "TRN_LINK_METHOD_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = PropertyTypeEnum.CodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Transcript Link"
                 .IsValueType = True
                 .Unicode = False
@@ -571,15 +571,15 @@ Namespace ProductInfo
             With tempPropInfo_16
                 .Name = "EducationCEs"
                 .Type = GetType(ProductInfo.ProductEducationCEs)
-                .PropertyType = PropertyTypeEnum.ListValue
+                .PropertyType = PropertyTypeEnum.List
                 .Caption = "EducationCEs"
                 .IsValueType = False
                 .AccessModifier = AccessModifiers.Private
                 .Relationship.TargetCollectionInterface = GetType(ProductInfo.ProductEducationCEs)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Auto
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Insert))
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             tempSchema.Add(tempPropInfo_16)
 

@@ -207,7 +207,7 @@ Public Class ProductFiles
             .Name = "AbstractSubmissionFileId"
             .ColumnName = "ABS_SUBMISSION_FILE_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Abstract Submission FileId"
             .IsValueType = True
             ' Marked read-only on both insert and update.
@@ -216,7 +216,7 @@ Public Class ProductFiles
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.Protected_Friend
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             ' The range 0 to 999,999,999,999 allows up to 12 digits. ConcurrencyId and ProductId
             ' share the same limits.
@@ -230,13 +230,13 @@ Public Class ProductFiles
             .Name = "ActiveFlag"
             .ColumnName = "ACTIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Active"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.Protected_Friend
+            .AccessModifier = AccessModifiers.Public
             ' New entries start active unless set otherwise.
             .DefaultValue = True
         End With
@@ -248,7 +248,7 @@ Public Class ProductFiles
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
             ' AddedBy is required and ChangedBy is not. Both are limited to 20 characters.
@@ -256,7 +256,7 @@ Public Class ProductFiles
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Protected_Friend
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 20
         End With
         schema.Add(stPropInfo)
@@ -267,13 +267,13 @@ Public Class ProductFiles
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Protected_Friend
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(dtPropInfo)
 
@@ -282,13 +282,13 @@ Public Class ProductFiles
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Protected_Friend
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 20
         End With
         schema.Add(stPropInfo)
@@ -298,13 +298,13 @@ Public Class ProductFiles
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Protected_Friend
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(dtPropInfo)
 
@@ -313,13 +313,13 @@ Public Class ProductFiles
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.Protected_Friend
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
         End With
@@ -330,13 +330,13 @@ Public Class ProductFiles
             .Name = "Description"
             .ColumnName = "DESCRIPTION"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
-            .AccessModifier = AccessModifiers.Protected_Friend
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 255
         End With
         schema.Add(stPropInfo)
@@ -346,13 +346,13 @@ Public Class ProductFiles
             .Name = "DisplayName"
             .ColumnName = "DISPLAY_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Display Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Protected_Friend
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 40
         End With
         schema.Add(stPropInfo)
@@ -363,7 +363,7 @@ Public Class ProductFiles
             .Name = "FileSpec"
             .ColumnName = "FILE_SPEC"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "File Spec"
             .IsValueType = True
             .IsRequired = True
@@ -374,7 +374,7 @@ Public Class ProductFiles
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Protected_Friend
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' The longest value of any column here, up to 8000 characters.
             .MaxLength = 8000
@@ -386,7 +386,7 @@ Public Class ProductFiles
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product ID"
             .IsValueType = True
             .IsRequired = True
@@ -394,7 +394,7 @@ Public Class ProductFiles
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.Protected_Friend
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
         End With
@@ -406,13 +406,13 @@ Public Class ProductFiles
             .Name = "SortOrder"
             .ColumnName = "SORT_ORDER"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "int"
-            .AccessModifier = AccessModifiers.Protected_Friend
+            .AccessModifier = AccessModifiers.Public
             ' Defaults to 1. There is a maximum of 99999 but no minimum.
             .DefaultValue = 1
             .MaxValue = 99999
@@ -424,13 +424,13 @@ Public Class ProductFiles
             .Name = "UNCPath"
             .ColumnName = "UNC_PATH"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "UNC Path"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "FILE_PATH"
-            .AccessModifier = AccessModifiers.Protected_Friend
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 200
         End With
         schema.Add(stPropInfo)
@@ -441,13 +441,13 @@ Public Class ProductFiles
             .Name = "WebEnabledFlag"
             .ColumnName = "WEB_ENABLED_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataValue
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Web Enabled"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.Protected_Friend
+            .AccessModifier = AccessModifiers.Public
             ' Like ActiveFlag, this defaults to True.
             .DefaultValue = True
         End With
@@ -464,7 +464,7 @@ Public Class ProductFiles
             .Name = "FileTypeCode"
             .ColumnName = "FILE_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.SimpleLookupValue
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "File Type"
             .IsValueType = True
             .IsRequired = True
@@ -473,7 +473,7 @@ Public Class ProductFiles
             .KeyPosition = 2
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Protected_Friend
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
             .Parameters.Add(New CodeParameter("Type", "FILE_TYPE_CODE", False))
         End With

@@ -49,7 +49,7 @@ Public Class ProductImages
 			Me.Name = "ProductImages"
 		End If
 		'Set up a few base class members
-		Me.MilerelNamespace = NamespaceEnum.Product
+		Me.MilerelNamespace = NamespaceEnum.ProductInfo
 		' Set the list interface type.
 		Me._List = GetType(ProductImages)
 		' InitializeSchema falls back to _List.FullName for the schema name, so it relies on this
@@ -201,14 +201,14 @@ Public Class ProductImages
 			.Name = "AddedBy"
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added By"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.ApiReadWrite
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
 		End With
@@ -218,14 +218,14 @@ Public Class ProductImages
 			.Name = "AddedOn"
 			.ColumnName = "ADDDATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Added On"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.ApiReadWrite
+			.AccessModifier = AccessModifiers.Public
 			' This default is read once, when the schema is built, not for each new row. Its time
 			' part is always midnight.
 			.DefaultValue = Date.Today.Date
@@ -236,13 +236,13 @@ Public Class ProductImages
 			.Name = "ChangedBy"
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed By"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.ApiReadWrite
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
 		End With
@@ -252,13 +252,13 @@ Public Class ProductImages
 			.Name = "ChangedOn"
 			.ColumnName = "MODDATE"
 			.Type = GetType(Date)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Changed On"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "datetime"
-			.AccessModifier = AccessModifiers.ApiReadWrite
+			.AccessModifier = AccessModifiers.Public
 		End With
 		BOSchema.Add(pdChangedOn)
 		Dim pdConcurrencyId As New LongValuePropertyInfo()
@@ -266,14 +266,14 @@ Public Class ProductImages
 			.Name = "ConcurrencyId"
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Concurrency Id"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = AccessModifiers.ApiReadWrite
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = 0
 			' Twelve nines, so this range fits easily in a Long.
 			.MinValue = -999999999999
@@ -285,14 +285,14 @@ Public Class ProductImages
 			.Name = "DisplayOrder"
 			.ColumnName = "DISPLAY_ORDER"
 			.Type = GetType(Integer)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Display Order"
 			.IsValueType = True
 			.IsRequired = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
-			.AccessModifier = AccessModifiers.ApiReadWrite
+			.AccessModifier = AccessModifiers.Public
 			.DefaultValue = 0
 			.MinValue = 0
 			' Display order is limited to 0 through 999 and defaults to 0, so several images can
@@ -305,7 +305,7 @@ Public Class ProductImages
 			.Name = "ProductId"
 			.ColumnName = "PRODUCT_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Product Id"
 			.IsValueType = True
 			.IsRequired = True
@@ -318,7 +318,7 @@ Public Class ProductImages
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "NUMERIC_ID"
-			.AccessModifier = AccessModifiers.ApiReadWrite
+			.AccessModifier = AccessModifiers.Public
 			.MinValue = 0
 			.MaxValue = 999999999999
 		End With
@@ -328,7 +328,7 @@ Public Class ProductImages
 			.Name = "ResourceId"
 			.ColumnName = "RESOURCE_ID"
 			.Type = GetType(Long)
-			.PropertyType = PropertyTypeEnum.ValueType
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Resource Id"
 			.IsValueType = True
 			.IsRequired = True
@@ -337,7 +337,7 @@ Public Class ProductImages
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "NUMERIC_ID"
-			.AccessModifier = AccessModifiers.ApiReadWrite
+			.AccessModifier = AccessModifiers.Public
 			.MinValue = 0
 			.MaxValue = 999999999999
 		End With
@@ -349,13 +349,13 @@ Public Class ProductImages
 			.Name = "ProductImageTypeCode"
 			.ColumnName = "PRODUCT_IMAGE_TYPE_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.ValueLookup
+			.PropertyType = PropertyTypeEnum.Code
 			.Caption = "Image Type"
 			.IsValueType = True
 			.IsRequired = True
 			.Unicode = False
 			.TypeRef = "CODE_CODE"
-			.AccessModifier = AccessModifiers.ApiReadWrite
+			.AccessModifier = AccessModifiers.Public
 			' These two parameters restrict the image type to codes of type PRODUCT_IMAGE_TYPE in
 			' the APP subsystem.
 			.Parameters.Add(New CodeParameter("Subsystem", "APP", False))
@@ -366,10 +366,10 @@ Public Class ProductImages
 		With pdResourceInfo
 			.Name = "ResourceInfo"
 			.Type = GetType(Milerel.API.Generated.ApplicationInfo.ApplicationResource)
-			.PropertyType = PropertyTypeEnum.ObjectList
+			.PropertyType = PropertyTypeEnum.List
 			.Caption = "Resource Info"
 			.IsValueType = False
-			.AccessModifier = AccessModifiers.ApiReadWrite
+			.AccessModifier = AccessModifiers.Public
 			' Create the Relationship
 			.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ApplicationInfo.ApplicationResources)
 			' MinOccurs 0 and MaxOccurs 1 mean an image may have no linked resource, and never has
@@ -380,7 +380,7 @@ Public Class ProductImages
 			' ResourceId.
 			.Relationship.RelationshipType = RelationshipTypeEnum.OneToOne
 			' Create the Relationship Pairs
-			.Relationship.Add(New RelationshipPair("ResourceId", "ResourceId", True, ValuePropogationFlags.None))
+			.Relationship.Add(New RelationshipPair("ResourceId", "ResourceId", True, ValuePropogationFlags.DoNotCopy))
 		End With
 		BOSchema.Add(pdResourceInfo)
 

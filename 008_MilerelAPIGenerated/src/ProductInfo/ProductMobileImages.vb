@@ -43,7 +43,7 @@ Public Class ProductMobileImages
         ' The default name is applied only when none was given, so a Name passed to a constructor
         ' is kept.
         If Name.Length = 0 Then Name = "ProductMobileImages"
-        MilerelNamespace = NamespaceEnum.Products
+        MilerelNamespace = NamespaceEnum.ProductInfo
         _List = GetType(ProductMobileImages)
         ' The collection and item types are mapped to the API's types, so later code works with
         ' those types rather than these classes directly.
@@ -175,14 +175,14 @@ Public Class ProductMobileImages
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
             ' The audit columns (added and changed by and on) are read-only here.
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -193,14 +193,14 @@ Public Class ProductMobileImages
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             ' Today's date is taken when the schema is built, not when an entry is added, so a
             ' long-running process keeps the date the schema was created.
             .DefaultValue = CDate(Date.Today.Date)
@@ -212,7 +212,7 @@ Public Class ProductMobileImages
             .Name = "BitmapLargeImage"
             .ColumnName = "BITMAP_LARGE_IMAGE"
             .Type = GetType(System.Object)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Bitmap Large Image"
             .IsValueType = True
             ' Both image columns are required and typed only as Object, so no size or format is
@@ -221,7 +221,7 @@ Public Class ProductMobileImages
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "image"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
         End With
         objSchema.Add(property_BitmapLargeImage)
             
@@ -230,14 +230,14 @@ Public Class ProductMobileImages
             .Name = "BitmapSmallImage"
             .ColumnName = "BITMAP_SMALL_IMAGE"
             .Type = GetType(System.Object)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Bitmap Small Image"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "image"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
         End With
         objSchema.Add(property_BitmapSmallImage)
             
@@ -246,13 +246,13 @@ Public Class ProductMobileImages
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -263,13 +263,13 @@ Public Class ProductMobileImages
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
         End With
         objSchema.Add(property_ChangedOn)
             
@@ -278,14 +278,14 @@ Public Class ProductMobileImages
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             ' The bounds are 12 nines either way and fit easily in a Long.
             .MinValue = -999999999999
             .MaxValue = 999999999999
@@ -297,7 +297,7 @@ Public Class ProductMobileImages
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(System.Int64)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Id"
             .IsValueType = True
             .IsRequired = True
@@ -306,7 +306,7 @@ Public Class ProductMobileImages
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.ReadOnly
+            .AccessModifier = AccessModifiers.Public
             .MinValue = -999999999999
             .MaxValue = 999999999999
         End With

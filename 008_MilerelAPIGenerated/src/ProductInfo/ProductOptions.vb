@@ -226,7 +226,7 @@ Namespace ProductInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -244,7 +244,7 @@ Namespace ProductInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objAddedOn)
 
@@ -259,7 +259,7 @@ Namespace ProductInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -276,7 +276,7 @@ Namespace ProductInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             objSchema.Add(objChangedOn)
 
@@ -292,7 +292,7 @@ Namespace ProductInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The limits are ±999,999,999,999, well inside the Int64 range.
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
@@ -311,7 +311,7 @@ Namespace ProductInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
             End With
@@ -329,7 +329,7 @@ Namespace ProductInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -999999999999
                 .MaxValue = 999999999999
             End With
@@ -352,7 +352,7 @@ Namespace ProductInfo
                 .IsNumberGeneratedUpfront = True
                 .Unicode = False
                 .TypeRef = "numeric"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The bounds are eighteen nines either way, wider than the twelve-nine bounds on
                 ' the Int64 id columns below.
                 .MinValue = -999999999999999999D
@@ -373,7 +373,7 @@ Namespace ProductInfo
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("SUBSYSTEM", "ORD", False))
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("TYPE", "PRODUCT_OPTIONS", False))
@@ -393,7 +393,7 @@ Namespace ProductInfo
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 ' Unlike SUBSYSTEM and TYPE, this parameter names the ProductOption1Code property
                 ' and carries True. The subcode lookup therefore depends on the code chosen for
@@ -418,7 +418,7 @@ Namespace ProductInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("SUBSYSTEM", "ORD", False))
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("TYPE", "PRODUCT_OPTIONS", False))
             End With
@@ -436,7 +436,7 @@ Namespace ProductInfo
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
                 ' As with option 1, the subcode lookup is tied to the value of ProductOption2Code.
                 .Parameters.Add(New Milerel.API.Core.CodeParameter("CODE", "ProductOption2Code", True))
@@ -451,17 +451,17 @@ Namespace ProductInfo
             With objOptionProductInfo
                 .Name = "OptionProductInfo"
                 .Type = GetType(Product)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataObject
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Product Info"
                 .IsValueType = False
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Products)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Lookup
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
                 ' OptionProductId is matched to the ProductId of the Products collection. At most
                 ' one product is found, and none is allowed.
-                .Relationship.Add(New RelationshipPair("OptionProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.CopyUpdateOnlyIfParentDirty))
+                .Relationship.Add(New RelationshipPair("OptionProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             objSchema.Add(objOptionProductInfo)
 
@@ -469,17 +469,17 @@ Namespace ProductInfo
             With objProductInfo
                 .Name = "ProductInfo"
                 .Type = GetType(Product)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataObject
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Product Info"
                 .IsValueType = False
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Products)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Lookup
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
                 ' This link uses this row's own ProductId. The link above uses OptionProductId, so
                 ' the two properties can point to different products.
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.CopyUpdateOnlyIfParentDirty))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             objSchema.Add(objProductInfo)
 

@@ -207,14 +207,14 @@ Namespace ProductInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.PublicReadPrivateWrite
+                .AccessModifier = AccessModifiers.Public
                 ' Both user-id columns (AddedBy and ChangedBy) allow at most 20 characters, and
                 ' Unicode is off.
                 .MaxLength = 20
@@ -226,13 +226,13 @@ Namespace ProductInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.PublicReadPrivateWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             newSchema.Add(_AddedOn)
 
@@ -241,13 +241,13 @@ Namespace ProductInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.PublicReadPrivateWrite
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             newSchema.Add(_ChangedBy)
@@ -257,13 +257,13 @@ Namespace ProductInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.PublicReadPrivateWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             newSchema.Add(_ChangedOn)
 
@@ -272,13 +272,13 @@ Namespace ProductInfo
                 .Name = "DRATATIXMinimumAmount"
                 .ColumnName = "USR_Y_MINIMUM_AMOUNT"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Minimum Amount"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRICE"
-                .AccessModifier = AccessModifiers.PublicReadPrivateWrite
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 ' The range allows up to 10 integer digits and 2 decimals, for example
                 ' 9999999999.99, with a default of 0.
@@ -292,13 +292,13 @@ Namespace ProductInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.PublicReadPrivateWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' The upper bound is twelve nines, the same as ProductId's maximum.
                 .MaxValue = 999999999999
@@ -310,7 +310,7 @@ Namespace ProductInfo
                 .Name = "DueDate"
                 .ColumnName = "DUE_DATE"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Due Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -321,7 +321,7 @@ Namespace ProductInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.PublicReadPrivateWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             newSchema.Add(_DueDate)
 
@@ -330,14 +330,14 @@ Namespace ProductInfo
                 .Name = "PercentageDue"
                 .ColumnName = "PERCENTAGE_DUE"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Percent Due"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PERCENTAGE"
-                .AccessModifier = AccessModifiers.PublicReadPrivateWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0D
                 ' The bounds allow values from 0 up to 999.999, three decimals.
                 .MaxValue = 999.999D
@@ -349,7 +349,7 @@ Namespace ProductInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -358,7 +358,7 @@ Namespace ProductInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.PublicReadPrivateWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999999999999
             End With

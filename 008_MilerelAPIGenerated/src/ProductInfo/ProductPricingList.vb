@@ -243,7 +243,7 @@ Namespace ProductInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				' AddedBy is required and limited to 20 characters. AddedOn has no required
@@ -262,7 +262,7 @@ Namespace ProductInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -277,7 +277,7 @@ Namespace ProductInfo
 				.Name = "AdvertisingRateCardBeginYearCode"
 				.ColumnName = "ADV_RATE_CARD_BEGIN_YEAR_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Rate Card Begin Year"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -295,7 +295,7 @@ Namespace ProductInfo
 				.Name = "AdvertisingRateCardEndYearCode"
 				.ColumnName = "ADV_RATE_CARD_END_YEAR_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Rate Card End Year"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -312,7 +312,7 @@ Namespace ProductInfo
 				.Name = "AdvertisingScheduleId"
 				.ColumnName = "ADV_SCHEDULE_ID"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Advertising Schedule"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -331,7 +331,7 @@ Namespace ProductInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -347,7 +347,7 @@ Namespace ProductInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -362,7 +362,7 @@ Namespace ProductInfo
 				.Name = "ComparisonPrice"
 				.ColumnName = "COMPARISON_PRICE"
 				.Type = GetType(System.Decimal)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Strikethrough Price"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -382,7 +382,7 @@ Namespace ProductInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -400,7 +400,7 @@ Namespace ProductInfo
 				.Name = "DisplayEndDateFlag"
 				.ColumnName = "DISPLAY_END_DATE_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Show Price End Date on Web?"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -415,7 +415,7 @@ Namespace ProductInfo
 				.Name = "DisplaySalePriceFlag"
 				.ColumnName = "DISPLAY_SALE_PRICE_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Show as Web Sale Price?"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -431,7 +431,7 @@ Namespace ProductInfo
 				.Name = "FairMarketValue"
 				.ColumnName = "FAIR_MARKET_VALUE"
 				.Type = GetType(System.Decimal)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Fair Market Value"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -450,7 +450,7 @@ Namespace ProductInfo
 				.Name = "MaxPrice"
 				.ColumnName = "MAX_PRICE"
 				.Type = GetType(System.Decimal)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Max Adjusted Price"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -468,7 +468,7 @@ Namespace ProductInfo
 				.Name = "MinPrice"
 				.ColumnName = "MIN_PRICE"
 				.Type = GetType(System.Decimal)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Min Adjusted Price"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -486,7 +486,7 @@ Namespace ProductInfo
 				.Name = "PercentFeeAmount"
 				.ColumnName = "PCT_FEE_AMOUNT"
 				.Type = GetType(System.Decimal)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Percent Fee"
 				.IsValueType = True
 				' PercentFeeAmount is required even though its default is 0.
@@ -506,7 +506,7 @@ Namespace ProductInfo
 				.Name = "Price"
 				.ColumnName = "PRICE"
 				.Type = GetType(System.Decimal)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Price"
 				.IsValueType = True
 				.IsRequired = True
@@ -525,7 +525,7 @@ Namespace ProductInfo
 				.Name = "PriceBeginDate"
 				.ColumnName = "PRICE_BEGIN_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Valid from"
 				.IsValueType = True
 				.IsRequired = True
@@ -544,7 +544,7 @@ Namespace ProductInfo
 				.Name = "PriceEndDate"
 				.ColumnName = "PRICE_END_DATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Valid thru"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -559,7 +559,7 @@ Namespace ProductInfo
 				.Name = "PricePercent"
 				.ColumnName = "PRICE_PCT"
 				.Type = GetType(System.Decimal)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Price Percent"
 				.IsValueType = True
 				.IsRequired = True
@@ -580,7 +580,7 @@ Namespace ProductInfo
 				.Name = "ProductId"
 				.ColumnName = "PRODUCT_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Product ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -599,7 +599,7 @@ Namespace ProductInfo
 				.Name = "ScheduleId"
 				.ColumnName = "SCHEDULE_ID"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Schedule"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -616,7 +616,7 @@ Namespace ProductInfo
 				.Name = "UseAdvertisingRateCardPricingFlag"
 				.ColumnName = "USE_ADV_RATE_CARD_PRICING_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Price by Advertising Rate Card"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -632,7 +632,7 @@ Namespace ProductInfo
 				.Name = "UseAdvertisingScheduleFlag"
 				.ColumnName = "USE_ADV_SCHEDULE_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Price by Schedule"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -648,7 +648,7 @@ Namespace ProductInfo
 				.Name = "UseScheduleFlag"
 				.ColumnName = "USE_SCHEDULE_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Price Membership by Schedule"
 				.IsValueType = True
 				' UseScheduleFlag is read-only on update and has no default. The other YES_NO
@@ -666,7 +666,7 @@ Namespace ProductInfo
 				.Name = "WriteoffTolerance"
 				.ColumnName = "WRITEOFF_TOLERANCE"
 				.Type = GetType(System.Decimal)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Max Auto Write-off"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -687,7 +687,7 @@ Namespace ProductInfo
 				.Name = "CurrencyCode"
 				.ColumnName = "CURRENCY_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.CodeValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Currency"
 				.IsValueType = True
 				.IsRequired = True
@@ -706,7 +706,7 @@ Namespace ProductInfo
 				.Name = "PercentCalculationMethodCode"
 				.ColumnName = "PCT_CALCULATION_METHOD_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.CodeValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Percent Calculation Method"
 				.IsValueType = True
 				.Unicode = False
@@ -726,7 +726,7 @@ Namespace ProductInfo
 				.Name = "RateCode"
 				.ColumnName = "RATE_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.CodeValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Rate Code"
 				.IsValueType = True
 				.IsRequired = True
@@ -749,7 +749,7 @@ Namespace ProductInfo
 				.Name = "RateStructure"
 				.ColumnName = "RATE_STRUCTURE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.CodeValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Rate Structure"
 				.IsValueType = True
 				.IsRequired = True
@@ -772,7 +772,7 @@ Namespace ProductInfo
 				' SUBSYSTEM lookup parameter refers to this property by name.
 				.Name = "Subsystem"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Subsytem"
 				.IsValueType = True
 				.AccessModifier = AccessModifiers.Public
@@ -791,9 +791,9 @@ Namespace ProductInfo
 				.Relationship.TargetCollectionInterface = GetType(ProductInfo.Products)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = RelationshipTypeEnum.OwnedObjectValue
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 				' Zero or one Product per price row, joined on ProductId copied from the parent.
-				.Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.CopyFromParentDataValue))
+				.Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
 			End With
 			objSchema.Add(objProduct)
 
@@ -808,13 +808,13 @@ Namespace ProductInfo
 				.Relationship.TargetCollectionInterface = GetType(ProductInfo.ProductRateCodes)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = RelationshipTypeEnum.OwnedObjectValue
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 				' Only ProductRate sets AutoInsert. Its three pairs copy ProductId, RateStructure
 				' and RateCode from this row, the first three key parts.
 				.Relationship.AutoInsert = True
-				.Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.CopyFromParentDataValue))
-				.Relationship.Add(New RelationshipPair("RateStructure", "RateStructure", True, ValuePropogationFlags.CopyFromParentDataValue))
-				.Relationship.Add(New RelationshipPair("RateCode", "RateCode", True, ValuePropogationFlags.CopyFromParentDataValue))
+				.Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("RateStructure", "RateStructure", True, ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("RateCode", "RateCode", True, ValuePropogationFlags.Copy))
 			End With
 			objSchema.Add(objProductRate)
 
@@ -831,10 +831,10 @@ Namespace ProductInfo
 				' MaxOccurs is 0 here, while the owned Product and ProductRate links use 1. This
 				' is also a Reference link, not an owned one.
 				.Relationship.MaxOccurs = 0
-				.Relationship.RelationshipType = RelationshipTypeEnum.Reference
+				.Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
 				' ScheduleId is propagated toward the child, the opposite direction of the
 				' ProductId pairs on Product and ProductRate.
-				.Relationship.Add(New RelationshipPair("ScheduleId", "ScheduleId", True, ValuePropogationFlags.CopyToChildDataValue))
+				.Relationship.Add(New RelationshipPair("ScheduleId", "ScheduleId", True, ValuePropogationFlags.Copy))
 			End With
 			objSchema.Add(objSchedules)
 

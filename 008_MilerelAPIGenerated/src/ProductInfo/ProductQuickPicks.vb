@@ -166,7 +166,7 @@ Namespace ProductInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required, while AddedOn, ChangedBy and ChangedOn are not marked as
@@ -187,7 +187,7 @@ Namespace ProductInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpFront = False
@@ -202,7 +202,7 @@ Namespace ProductInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpFront = False
@@ -219,7 +219,7 @@ Namespace ProductInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpFront = False
@@ -235,7 +235,7 @@ Namespace ProductInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -258,7 +258,7 @@ Namespace ProductInfo
                 .Name = "ExpirationDate"
                 .ColumnName = "EXPIRATION_DATE"
                 .Type = GetType(Date)
-                .PropertyType = Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Valid thru"
                 .IsValueType = True 
                 .IsNumberGeneratedUpFront = False
@@ -275,7 +275,7 @@ Namespace ProductInfo
                 .Name = "FundRaisingFlag"
                 .ColumnName = "FND_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Fundraising"
                 .IsValueType = True
                 .IsNumberGeneratedUpFront = False
@@ -294,7 +294,7 @@ Namespace ProductInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -318,7 +318,7 @@ Namespace ProductInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -337,7 +337,7 @@ Namespace ProductInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -361,7 +361,7 @@ Namespace ProductInfo
                 .Name = "PublicFlag"
                 .ColumnName = "PUBLIC_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = Enumerations.PropertyTypeEnum.ValueType
+                .PropertyType = Enumerations.PropertyTypeEnum.Value
                 .Caption = "Public"
                 .IsValueType = True
                 .IsNumberGeneratedUpFront = False
@@ -381,7 +381,7 @@ Namespace ProductInfo
                 .Name = "UserId"
                 .ColumnName = "USER_ID"
                 .Type = GetType(String)
-                .PropertyType = Enumerations.PropertyTypeEnum.CodeType
+                .PropertyType = Enumerations.PropertyTypeEnum.Code
                 .Caption = "User ID"
                 .IsValueType = True
                 .IsRequired = True

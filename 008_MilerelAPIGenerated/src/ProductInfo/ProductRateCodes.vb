@@ -175,7 +175,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .DefaultValue = False
             End With
@@ -201,7 +201,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .MaxLength = 20
             End With
@@ -224,7 +224,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
             End With
             Schema.Add(AddedOnProperty)
@@ -246,7 +246,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .DefaultValue = False
             End With
@@ -270,7 +270,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "PERCENTAGE"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 ' Required with a default of 0, so a new row passes the required check without
                 ' being set. The value is limited to 0–100.
@@ -297,7 +297,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "PERCENTAGE"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 ' The agency discount accepts negatives from -999.999 to 999.999 and has no
                 ' default. This differs from the two commission percentages, which are required
@@ -324,7 +324,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .DefaultValue = False
             End With
@@ -347,7 +347,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .MaxLength = 20
             End With
@@ -370,7 +370,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
             End With
             Schema.Add(ChangedOnProperty)
@@ -395,7 +395,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "PERCENTAGE_MEDIUM"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .DefaultValue = 0
                 .MinValue = -999.9999D
@@ -420,13 +420,13 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 ' MinLength 0 accepts an empty string. MaxLength 24 matches the other CODE_CODE
                 ' strings.
                 .MinLength = 0
                 .MaxLength = 24
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             Schema.Add(DRATATIXGraceLengthCodeProperty)
                         
@@ -447,11 +447,11 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .MinLength = 0
                 .MaxLength = 24
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             Schema.Add(DRATATIXLengthCodeProperty)
                         
@@ -474,7 +474,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
             End With
             Schema.Add(ComponetPackageIdProperty)
@@ -496,7 +496,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .MinValue = 0
                 ' Twelve nines, 999,999,999,999, fit easily in a Long. ProductId uses the same
@@ -522,7 +522,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .DefaultValue = False
             End With
@@ -545,7 +545,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .DefaultValue = False
             End With
@@ -568,7 +568,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .DefaultValue = False
             End With
@@ -593,7 +593,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .MaxLength = 50
             End With
@@ -616,7 +616,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .DefaultValue = False
             End With
@@ -639,7 +639,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 ' Grace units may be negative, down to -999.
                 .MinValue = -999
@@ -664,7 +664,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .DefaultValue = False
             End With
@@ -687,7 +687,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "COUNT_SMALL"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .DefaultValue = 0
                 .MinValue = 0
@@ -713,7 +713,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "numeric"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .MinValue = 0
                 ' Unit count is limited to 0–999.
@@ -738,7 +738,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .DefaultValue = False
             End With
@@ -766,7 +766,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .MinValue = 0
                 .MaxValue = 999999999999
@@ -790,7 +790,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
             End With
             Schema.Add(ProrateAmountFlagProperty)
@@ -812,7 +812,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "PRODUCT_CODE"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 ' Holds a product code of at most 24 characters. It is a plain string, not a code
                 ' lookup.
@@ -837,7 +837,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 ' Plain string, not the RateStructure lookup, so no lookup constrains its value.
                 .MaxLength = 24
@@ -862,7 +862,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "PERCENTAGE"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 ' Required with a default of 0 and limited to 0–100, matching the agency
                 ' commission.
@@ -893,7 +893,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "SORT_ORDER"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .DefaultValue = 0
                 .MinValue = 0
@@ -918,7 +918,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .DefaultValue = False
             End With
@@ -941,7 +941,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .DefaultValue = False
             End With
@@ -958,7 +958,7 @@ Namespace ProductInfo
                 
                 .Type = GetType(String)
                     
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeRef
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 
                 .Caption = "Audit Type"
                 .IsValueType = True
@@ -966,7 +966,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .Parameters.Add(New CodeParameter("Subsystem", "SUB", False))
                 .Parameters.Add(New CodeParameter("Type", "AUDIT_TYPE", False))
@@ -985,7 +985,7 @@ Namespace ProductInfo
                 
                 .Type = GetType(String)
                     
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeRef
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 
                 .Caption = "Foreign Ship-Via"
                 .IsValueType = True
@@ -993,7 +993,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 ' Foreign and domestic ship-via read the same ORD / SHIP_VIA code list. Only the
                 ' column they are stored in differs.
@@ -1014,7 +1014,7 @@ Namespace ProductInfo
                 
                 .Type = GetType(String)
                     
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeRef
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 
                 .Caption = "Domestic Ship-Via"
                 .IsValueType = True
@@ -1022,7 +1022,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
                 .Parameters.Add(New CodeParameter("Type", "SHIP_VIA", False))
@@ -1041,7 +1041,7 @@ Namespace ProductInfo
                 
                 .Type = GetType(String)
                     
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeRef
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 
                 .Caption = "Pay Frequency"
                 .IsValueType = True
@@ -1049,7 +1049,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 ' The Subsystem parameter is passed with True, and its value names the Subsystem
                 ' property defined further down. The codes with a fixed subsystem pass a literal
@@ -1072,7 +1072,7 @@ Namespace ProductInfo
                 
                 .Type = GetType(String)
                     
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeRef
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 
                 .Caption = "Premium Type Code"
                 .IsValueType = True
@@ -1080,7 +1080,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
                 .Parameters.Add(New CodeParameter("Type", "PREMIUM_TYPE", False))
@@ -1099,7 +1099,7 @@ Namespace ProductInfo
                 
                 .Type = GetType(String)
                     
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeRef
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 
                 .Caption = "Rate Code"
                 .IsValueType = True
@@ -1115,7 +1115,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 ' The rate code list is keyed by the row's Subsystem and the fixed type "RATE".
                 ' RenewAsRateCode uses the same pair, so both draw from the same list of codes.
@@ -1136,7 +1136,7 @@ Namespace ProductInfo
                 
                 .Type = GetType(String)
                     
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeRef
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 
                 .Caption = "Rate Structure"
                 .IsValueType = True
@@ -1149,7 +1149,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 ' The rate structure list is a Reference lookup, not a configured code table. Its
                 ' ORG_ID and ORG_UNIT_ID parameters come from the OrganizationId and
@@ -1172,7 +1172,7 @@ Namespace ProductInfo
                 
                 .Type = GetType(String)
                     
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeRef
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 
                 .Caption = "Renew as Rate Code"
                 .IsValueType = True
@@ -1180,7 +1180,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .Parameters.Add(New CodeParameter("Subsystem", "Subsystem", True))
                 .Parameters.Add(New CodeParameter("Type", "RATE", False))
@@ -1199,7 +1199,7 @@ Namespace ProductInfo
                 
                 .Type = GetType(String)
                     
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeRef
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 
                 .Caption = "Short Pay"
                 .IsValueType = True
@@ -1210,7 +1210,7 @@ Namespace ProductInfo
                 .Unicode = False
                 
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
                 .Parameters.Add(New CodeParameter("Type", "SHORT_PAY_PROC", False))
@@ -1233,7 +1233,7 @@ Namespace ProductInfo
                 .Caption = "Current Price"
                 .IsValueType = True
                 
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
             End With
             Schema.Add(CurrentPriceProperty)
@@ -1251,7 +1251,7 @@ Namespace ProductInfo
                 .Caption = "Current Price"
                 .IsValueType = True
                 
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
             End With
             Schema.Add(EndDateProperty)
@@ -1269,7 +1269,7 @@ Namespace ProductInfo
                 .Caption = "OrganizationId"
                 .IsValueType = True
                 
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
             End With
             Schema.Add(OrganizationIdProperty)
@@ -1287,7 +1287,7 @@ Namespace ProductInfo
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
             End With
             Schema.Add(OrganizationUnitIdProperty)
@@ -1304,7 +1304,7 @@ Namespace ProductInfo
                 .Caption = "RateCodeDescription"
                 .IsValueType = True
                 
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
             End With
             Schema.Add(RateCodeDescriptionProperty)
@@ -1323,7 +1323,7 @@ Namespace ProductInfo
                 .Caption = "Subsystem"
                 .IsValueType = True
                 
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
             End With
             Schema.Add(SubsystemProperty)
@@ -1340,7 +1340,7 @@ Namespace ProductInfo
                 .Caption = "Zero Price Flag"
                 .IsValueType = True
                 
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
             End With
             Schema.Add(ZeroPriceFlagProperty)
@@ -1357,7 +1357,7 @@ Namespace ProductInfo
                 .Caption = "CancelFees"
                 .IsValueType = False
                 
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .Relationship.TargetCollectionInterface = GetType(ProductCancelFees)
                 ' MinOccurs 0 allows a rate code with no cancel fees.
@@ -1366,9 +1366,9 @@ Namespace ProductInfo
                 .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
                 ' The cancel fees are joined on all three key columns. Dropping any pair would
                 ' also match fees from other rate codes or rate structures of the same product.
-                .Relationship.Add(New RelationshipPair("RateCode", "RateCode", True, ValuePropogationFlags.Always))
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Always))
-                .Relationship.Add(New RelationshipPair("RateStructure", "RateStructure", True, ValuePropogationFlags.Always))
+                .Relationship.Add(New RelationshipPair("RateCode", "RateCode", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("RateStructure", "RateStructure", True, ValuePropogationFlags.Copy))
             End With
             Schema.Add(CancelFeesProperty)
                         
@@ -1384,7 +1384,7 @@ Namespace ProductInfo
                 .Caption = "PricingList"
                 .IsValueType = False
                 
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .Relationship.TargetCollectionInterface = GetType(ProductPricingList)
                 ' MinOccurs 0 allows a rate code with no prices.
@@ -1395,9 +1395,9 @@ Namespace ProductInfo
                 ' not. The two child lists are therefore handled differently when a rate code is
                 ' removed.
                 .Relationship.AutoDelete = True
-                .Relationship.Add(New RelationshipPair("RateCode", "RateCode", True, ValuePropogationFlags.Always))
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Always))
-                .Relationship.Add(New RelationshipPair("RateStructure", "RateStructure", True, ValuePropogationFlags.Always))
+                .Relationship.Add(New RelationshipPair("RateCode", "RateCode", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("RateStructure", "RateStructure", True, ValuePropogationFlags.Copy))
             End With
             Schema.Add(PricingListProperty)
                         
@@ -1415,7 +1415,7 @@ Namespace ProductInfo
                 .Caption = "Product"
                 .IsValueType = False
                 
-                .AccessModifier = AccessModifiers.Value
+                .AccessModifier = AccessModifiers.Public
                 
                 .Relationship.TargetCollectionInterface = GetType(Products)
                 .Relationship.MinOccurs = 0
@@ -1424,7 +1424,7 @@ Namespace ProductInfo
                 ' The product is joined on ProductId alone, so every rate code of one product
                 ' points to the same product row. MaxOccurs 1 with OneToOne allows at most one
                 ' match.
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Always))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             End With
             Schema.Add(ProductProperty)
                 

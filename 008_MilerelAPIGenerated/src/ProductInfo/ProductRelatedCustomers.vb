@@ -191,7 +191,7 @@ Namespace ProductInfo
 				.Name = "AbstractId"
 				.ColumnName = "ABSTRACT_ID"
 				.Type = GetType(Int64)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Abstract Id"
 				.IsValueType = True
 				.MinValue = 0
@@ -210,7 +210,7 @@ Namespace ProductInfo
 				.Name = "AbstractSubmissionAuthorId"
 				.ColumnName = "ABS_SUBMISSION_AUTHOR_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Abstract Submission Author Id"
 				.IsValueType = True
 				' Marked read-only on both insert and update, unlike AbstractId above, which stays
@@ -232,7 +232,7 @@ Namespace ProductInfo
 				.Name = "AbstractSubmissionId"
 				.ColumnName = "ABS_SUBMISSION_ID"
 				.Type = GetType(System.Int64)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Abstract Submission Id"
 				.IsValueType = True
 				.IsReadOnly.OnInsert = True
@@ -252,7 +252,7 @@ Namespace ProductInfo
 				.Name = "AbstractVersionCode"
 				.ColumnName = "ABSTRACT_VERSION_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Abstract Version"
 				.IsValueType = True
 				' A minimum length of 0 allows an empty version code.
@@ -271,7 +271,7 @@ Namespace ProductInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				' Only the adding user is required. ChangedBy below is left optional.
@@ -290,7 +290,7 @@ Namespace ProductInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -306,7 +306,7 @@ Namespace ProductInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.MaxLength = 20
@@ -323,7 +323,7 @@ Namespace ProductInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(System.DateTime)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -339,7 +339,7 @@ Namespace ProductInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Int64)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.MinValue = 0
@@ -357,7 +357,7 @@ Namespace ProductInfo
 				.Name = "Duration"
 				.ColumnName = "DURATION"
 				.Type = GetType(System.Int32)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Duration"
 				.IsValueType = True
 				' Signed three-digit range, from -999 to 999. StartTimeOffset uses the same range.
@@ -376,7 +376,7 @@ Namespace ProductInfo
 				.Name = "Evaluation"
 				.ColumnName = "EVALUATION"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Evaluation"
 				.IsValueType = True
 				.MaxLength = 50
@@ -393,7 +393,7 @@ Namespace ProductInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Customer ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -420,7 +420,7 @@ Namespace ProductInfo
 				.Name = "PresentingAuthorFlag"
 				.ColumnName = "PRESENTING_AUTHOR_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Presenting Author Flag"
 				.IsValueType = True
 				' A new row starts with this flag off unless it is set.
@@ -438,7 +438,7 @@ Namespace ProductInfo
 				.Name = "PresentingTitle"
 				.ColumnName = "PRESENTATION_TITLE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Presenting Title"
 				.IsValueType = True
 				.MinLength = 0
@@ -456,7 +456,7 @@ Namespace ProductInfo
 				.Name = "ProductId"
 				.ColumnName = "PRODUCT_ID"
 				.Type = GetType(Int64)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Product ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -477,7 +477,7 @@ Namespace ProductInfo
 				.Name = "StartTimeOffset"
 				.ColumnName = "START_TIME_OFFSET"
 				.Type = GetType(System.Int32)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Start Time Offset"
 				.IsValueType = True
 				.MinValue = -999
@@ -495,7 +495,7 @@ Namespace ProductInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(System.Int32)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 				.IsValueType = True
 				.IsRequired = True
@@ -518,7 +518,7 @@ Namespace ProductInfo
 				.Name = "Subsystem"
 				.ColumnName = "SUBSYSTEM"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Subsystem"
 				.IsValueType = True
 				.IsRequired = True
@@ -537,7 +537,7 @@ Namespace ProductInfo
 				.Name = "WebEnabled"
 				.ColumnName = "WEB_ENABLED_FLAG"
 				.Type = GetType(System.Boolean)
-				.PropertyType = PropertyTypeEnum.DataValue
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Web Enabled"
 				.IsValueType = True
 				.DefaultValue = False
@@ -556,7 +556,7 @@ Namespace ProductInfo
 				.LookupType = LookupEnums.LookupConfigType.Direct
 				.ColumnName = "CUSRELATION_CATEGORY_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.LookupValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Customer Relation Category"
 				.IsValueType = True
 				.Unicode = False
@@ -577,7 +577,7 @@ Namespace ProductInfo
 				.LookupType = LookupEnums.LookupConfigType.Direct
 				.ColumnName = "CUSRELATION_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.LookupValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Customer Relationship"
 				.IsValueType = True
 				.IsRequired = True
@@ -604,7 +604,7 @@ Namespace ProductInfo
 				.LookupType = LookupEnums.LookupConfigType.Direct
 				.ColumnName = "GRADE_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.LookupValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Grade"
 				.IsValueType = True
 				.Unicode = False
@@ -623,7 +623,7 @@ Namespace ProductInfo
 				.LookupType = LookupEnums.LookupConfigType.Direct
 				.ColumnName = "RELATION_STATUS_CODE"
 				.Type = GetType(System.String)
-				.PropertyType = PropertyTypeEnum.LookupValue
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Relation Status"
 				.IsValueType = True
 				.IsRequired = True
@@ -642,7 +642,7 @@ Namespace ProductInfo
 			With piCustomer
 				.Name = "Customer"
 				.Type = GetType(Global.Milerel.API.Generated.CustomerInfo.Customer)
-				.PropertyType = PropertyTypeEnum.ObjectReference
+				.PropertyType = PropertyTypeEnum.List
 				.Caption = "Customer"
 				.IsValueType = False
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
@@ -653,12 +653,12 @@ Namespace ProductInfo
 				' still allowed.
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Association
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' The two pairs together identify one customer. Both must be present for the link
 				' to resolve. On add-new, their values carry over between this row and the
 				' customer.
-				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.OnAddNew))
-				.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.OnAddNew))
+				.Relationship.Add(New RelationshipPair("MasterCustomerId", "MasterCustomerId", True, ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("SubCustomerId", "SubCustomerId", True, ValuePropogationFlags.Copy))
 			End With
 			s.Add(piCustomer)
 
@@ -667,7 +667,7 @@ Namespace ProductInfo
 			With piProduct
 				.Name = "Product"
 				.Type = GetType(Global.Milerel.API.Generated.ProductInfo.Product)
-				.PropertyType = PropertyTypeEnum.ObjectReference
+				.PropertyType = PropertyTypeEnum.List
 				.Caption = "Customer"
 				.IsValueType = False
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
@@ -676,10 +676,10 @@ Namespace ProductInfo
 				.Relationship.TargetCollectionInterface = GetType(Global.Milerel.API.Generated.ProductInfo.Products)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Association
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' A single pair links to the product. ProductId is both the link and the first key
 				' part.
-				.Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.OnAddNew))
+				.Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
 
 			End With
 			s.Add(piProduct)

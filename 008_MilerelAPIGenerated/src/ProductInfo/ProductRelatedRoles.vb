@@ -250,28 +250,28 @@ Public Class ProductRelatedRoles
         TypeSchema.DatabaseObjectType = DatabaseObjectTypeEnum.Table
 
         '*** P R O P E R T I E S *** 
-        Dim prop01 As New StringValuePropertyInfo With {.Name = "AddedBy", .ColumnName = "ADDOPER", .Type = GetType(String), .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty, .Caption = "Added By", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = TIMSS.Enumerations.AccessModifiers.READ_ONLY, .MinLength = 0, .MaxLength = 20}
+        Dim prop01 As New StringValuePropertyInfo With {.Name = "AddedBy", .ColumnName = "ADDOPER", .Type = GetType(String), .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, .Caption = "Added By", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, .MinLength = 0, .MaxLength = 20}
         TypeSchema.Add(prop01)
         ' Today is read once, when this schema is built, not when a record is added. A schema
         ' built before midnight keeps that day's date as the default.
-        Dim prop02 As New DateValuePropertyInfo With {.Name = "AddedOn", .ColumnName = "ADDDATE", .Type = GetType(Date), .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty, .Caption = "Added On", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = TIMSS.Enumerations.AccessModifiers.READ_ONLY, .DefaultValue = DateTime.Today.Date}
+        Dim prop02 As New DateValuePropertyInfo With {.Name = "AddedOn", .ColumnName = "ADDDATE", .Type = GetType(Date), .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, .Caption = "Added On", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, .DefaultValue = DateTime.Today.Date}
         TypeSchema.Add(prop02)
-        Dim prop03 As New StringValuePropertyInfo With {.Name = "ChangedBy", .ColumnName = "MODOPER", .Type = GetType(String), .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty, .Caption = "Changed By", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = TIMSS.Enumerations.AccessModifiers.READ_ONLY, .MinLength = 0, .MaxLength = 20}
+        Dim prop03 As New StringValuePropertyInfo With {.Name = "ChangedBy", .ColumnName = "MODOPER", .Type = GetType(String), .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, .Caption = "Changed By", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "USER_ID", .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, .MinLength = 0, .MaxLength = 20}
         TypeSchema.Add(prop03)
-        Dim prop04 As New DateValuePropertyInfo With {.Name = "ChangedOn", .ColumnName = "MODDATE", .Type = GetType(Date), .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty, .Caption = "Changed On", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = TIMSS.Enumerations.AccessModifiers.READ_ONLY}
+        Dim prop04 As New DateValuePropertyInfo With {.Name = "ChangedOn", .ColumnName = "MODDATE", .Type = GetType(Date), .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, .Caption = "Changed On", .IsValueType = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "datetime", .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public}
         TypeSchema.Add(prop04)
         ' The range allows up to twelve digits either side of zero, from -999999999999 to
         ' 999999999999.
-        Dim prop05 As New LongValuePropertyInfo With {.Name = "ConcurrencyId", .ColumnName = "CONCURRENCY_ID", .Type = GetType(Long), .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty, .Caption = "Concurrency Id", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CONCURRENCY_ID", .AccessModifier = TIMSS.Enumerations.AccessModifiers.READ_ONLY, .DefaultValue = 0, .MinValue = -999999999999L, .MaxValue = 999999999999L}
+        Dim prop05 As New LongValuePropertyInfo With {.Name = "ConcurrencyId", .ColumnName = "CONCURRENCY_ID", .Type = GetType(Long), .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, .Caption = "Concurrency Id", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CONCURRENCY_ID", .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, .DefaultValue = 0, .MinValue = -999999999999L, .MaxValue = 999999999999L}
         TypeSchema.Add(prop05)
-        Dim prop06 As New StringValuePropertyInfo With {.Name = "Description", .ColumnName = "DESCRIPTION", .Type = GetType(String), .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty, .Caption = "Description", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "COMMENTS_SHORT", .AccessModifier = TIMSS.Enumerations.AccessModifiers.READ_ONLY, .MinLength = 0, .MaxLength = 100}
+        Dim prop06 As New StringValuePropertyInfo With {.Name = "Description", .ColumnName = "DESCRIPTION", .Type = GetType(String), .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, .Caption = "Description", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "COMMENTS_SHORT", .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, .MinLength = 0, .MaxLength = 100}
         TypeSchema.Add(prop06)
         Dim prop07 As New LongValuePropertyInfo
         With prop07
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Product Id"
             .IsValueType = True
             .IsRequired = True
@@ -283,7 +283,7 @@ Public Class ProductRelatedRoles
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.READ_ONLY
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The range is 0 to 999999999999, so a negative product id is out of range.
             .MinValue = 0L
             .MaxValue = 999999999999L
@@ -294,7 +294,7 @@ Public Class ProductRelatedRoles
             .Name = "RoleCode"
             .ColumnName = "ROLE_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Role"
             .IsValueType = True
             .IsRequired = True
@@ -303,7 +303,7 @@ Public Class ProductRelatedRoles
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.READ_ONLY
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
         End With

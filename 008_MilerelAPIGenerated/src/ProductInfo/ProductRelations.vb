@@ -189,7 +189,7 @@ Public Class ProductRelations
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
             ' Only AddedBy among the audit columns is required. The other three audit columns
@@ -198,7 +198,7 @@ Public Class ProductRelations
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Readable
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 20
         End With			
         newSchema.Add(AddedBy_On_Property)
@@ -208,13 +208,13 @@ Public Class ProductRelations
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Readable
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With			
         newSchema.Add(AddedOn_On_Property)
 
@@ -223,13 +223,13 @@ Public Class ProductRelations
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Readable
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MaxLength = 20
         End With			
         newSchema.Add(ChangedBy_On_Property)
@@ -239,13 +239,13 @@ Public Class ProductRelations
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Readable
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With			
         newSchema.Add(ChangedOn_On_Property)
 
@@ -254,13 +254,13 @@ Public Class ProductRelations
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Readable
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Every Long column here is held to the range 0 to 999999999999, twelve nines, which
             ' fits well inside a Long.
             .MinValue = 0
@@ -273,13 +273,13 @@ Public Class ProductRelations
             .Name = "ExpirationDate"
             .ColumnName = "EXPIRATION_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Valid thru"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Readable
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With			
         newSchema.Add(ExpirationDate_On_Property)
 
@@ -288,7 +288,7 @@ Public Class ProductRelations
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Product ID"
             .IsValueType = True
             .IsRequired = True
@@ -298,7 +298,7 @@ Public Class ProductRelations
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Readable
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
         End With			
@@ -309,7 +309,7 @@ Public Class ProductRelations
             .Name = "RelatedProductId"
             .ColumnName = "RELATED_PRODUCT_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Related Product ID"
             .IsValueType = True
             .IsRequired = True
@@ -321,7 +321,7 @@ Public Class ProductRelations
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Readable
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
         End With			
@@ -332,7 +332,7 @@ Public Class ProductRelations
             .Name = "StartDate"
             .ColumnName = "START_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Valid from"
             .IsValueType = True
             .IsRequired = True
@@ -340,7 +340,7 @@ Public Class ProductRelations
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Readable
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' This default is read once, when the schema is built, so it holds the server date of
             ' that moment with the time cut to midnight, not the date on which each item is
             ' created.
@@ -353,13 +353,13 @@ Public Class ProductRelations
             .Name = "TextId"
             .ColumnName = "TEXT_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Text"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Readable
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
         End With			
@@ -374,7 +374,7 @@ Public Class ProductRelations
             .Name = "RelationTypeCode"
             .ColumnName = "RELATION_TYPE_CODE"
             .Type = GetType(System.String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Reference
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Relation Type"
             .IsValueType = True
             .IsRequired = True
@@ -382,7 +382,7 @@ Public Class ProductRelations
             .KeyPosition = 3
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Readable
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Lookup parameters narrowing the app code list to relation types.
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Subsystem", "ORD", False))
             .Parameters.Add(New Milerel.API.Core.CodeParameter("Type", "RELATION_TYPE", False))

@@ -171,14 +171,14 @@ Namespace ProductInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType (String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.WriteOnce
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 
@@ -191,14 +191,14 @@ Namespace ProductInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType (Date)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.WriteOnce
+				.AccessModifier = AccessModifiers.Public
 				' The default is only the date part of the server time, read once when the schema
 				' is built. For example, a server time of 14:35 gives midnight of that same day.
 				.DefaultValue = [Global].App.ServerDateTime.Date
@@ -211,13 +211,13 @@ Namespace ProductInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType (String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.WriteOnce
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 
@@ -230,13 +230,13 @@ Namespace ProductInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType (Date)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.WriteOnce
+				.AccessModifier = AccessModifiers.Public
 
 			End With
 			oSchema.Add(p4)
@@ -246,14 +246,14 @@ Namespace ProductInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType (Long)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = AccessModifiers.WriteOnce
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = 0
 				' Both bounds allow 12 digits, so the range is -999,999,999,999 to
 				' 999,999,999,999.
@@ -268,7 +268,7 @@ Namespace ProductInfo
 				.Name = "EffectiveBeginDate"
 				.ColumnName = "EFFECTIVE_BEGIN_DATE"
 				.Type = GetType (Date)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Begin Date"
 				.IsValueType = True
 				.IsRequired = True
@@ -279,7 +279,7 @@ Namespace ProductInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.WriteOnce
+				.AccessModifier = AccessModifiers.Public
 
 			End With
 			oSchema.Add(p6)
@@ -289,13 +289,13 @@ Namespace ProductInfo
 				.Name = "EffectiveEndDate"
 				.ColumnName = "EFFECTIVE_END_DATE"
 				.Type = GetType (Date)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "End Date"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.WriteOnce
+				.AccessModifier = AccessModifiers.Public
 
 			End With
 			oSchema.Add(p7)
@@ -305,7 +305,7 @@ Namespace ProductInfo
 				.Name = "LinkedProductId"
 				.ColumnName = "LINKED_PRODUCT_ID"
 				.Type = GetType (Long)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Linked Product Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -313,7 +313,7 @@ Namespace ProductInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = AccessModifiers.WriteOnce
+				.AccessModifier = AccessModifiers.Public
 				' Unlike ProductId, this key allows no negative values. Its range starts at 0,
 				' which is also the default.
 				.DefaultValue = 0
@@ -328,7 +328,7 @@ Namespace ProductInfo
 				.Name = "ProductId"
 				.ColumnName = "PRODUCT_ID"
 				.Type = GetType (Long)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Product Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -336,7 +336,7 @@ Namespace ProductInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = AccessModifiers.WriteOnce
+				.AccessModifier = AccessModifiers.Public
 				.MinValue = -999999999999
 				.MaxValue = 999999999999
 
@@ -350,13 +350,13 @@ Namespace ProductInfo
 				.Name = "DistributionMethodCode"
 				.ColumnName = "DISTRIBUTION_METHOD_CODE"
 				.Type = GetType (String)
-				.PropertyType = PropertyTypeEnum.CodeProperty
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Distribution Method Code"
 				.IsValueType = True
 				.IsRequired = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.WriteOnce
+				.AccessModifier = AccessModifiers.Public
 				' These two parameters restrict the code lookup to the ORD subsystem's
 				' DISTRIBUTION_METHOD codes.
 				.Parameters.Add (new CodeParameter ("Subsystem", "ORD", False))
@@ -369,25 +369,25 @@ Namespace ProductInfo
 			With p11
                 .Name = "RevenueAccounts"
 				.Type = GetType (ProductRevenueDistributions) 
-				.PropertyType = PropertyTypeEnum.ListProperty
+				.PropertyType = PropertyTypeEnum.List
 				.Caption = "Revenue Accounts"
 				.IsValueType = False
-				.AccessModifier = AccessModifiers.WriteOnce
+				.AccessModifier = AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = Gettype (ProductRevenueDistributions)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 0
 				' The master record owns and persists its RevenueAccounts rows through this
 				' relationship.
-				.Relationship.RelationshipType = RelationshipTypeEnum.OwningPersistent
+				.Relationship.RelationshipType = RelationshipTypeEnum.Cascading
 
 				' The three pairs flagged true are exactly the three key columns.
 				' DistributionMethodCode and EffectiveEndDate are paired with false, and all five
-				' pairs propagate values with ValuePropogationFlags.All.
-				.Relationship.Add(new RelationshipPair("ProductId","ProductId", true, ValuePropogationFlags.All))
-				.Relationship.Add(new RelationshipPair("DistributionMethodCode","DistributionMethodCode", false, ValuePropogationFlags.All))
-				.Relationship.Add(new RelationshipPair("LinkedProductId","LinkedProductId", true, ValuePropogationFlags.All))
-				.Relationship.Add(new RelationshipPair("EffectiveBeginDate","EffectiveBeginDate", true, ValuePropogationFlags.All))
-				.Relationship.Add(new RelationshipPair("EffectiveEndDate","EffectiveEndDate", false, ValuePropogationFlags.All))
+				' pairs propagate values with ValuePropogationFlags.Copy.
+				.Relationship.Add(new RelationshipPair("ProductId","ProductId", true, ValuePropogationFlags.Copy))
+				.Relationship.Add(new RelationshipPair("DistributionMethodCode","DistributionMethodCode", false, ValuePropogationFlags.Copy))
+				.Relationship.Add(new RelationshipPair("LinkedProductId","LinkedProductId", true, ValuePropogationFlags.Copy))
+				.Relationship.Add(new RelationshipPair("EffectiveBeginDate","EffectiveBeginDate", true, ValuePropogationFlags.Copy))
+				.Relationship.Add(new RelationshipPair("EffectiveEndDate","EffectiveEndDate", false, ValuePropogationFlags.Copy))
 
 
 			End With

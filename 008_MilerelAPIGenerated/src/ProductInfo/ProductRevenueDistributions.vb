@@ -235,7 +235,7 @@ Namespace ProductInfo
                   oingcl_GNER_AddedBy_838AddedBy.Name = "AddedBy"
                   oingcl_GNER_AddedBy_838AddedBy.ColumnName = "ADDOPER"
                   oingcl_GNER_AddedBy_838AddedBy.Type = GetType(System.String)
-                  oingcl_GNER_AddedBy_838AddedBy.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.LOCAL
+                  oingcl_GNER_AddedBy_838AddedBy.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                   oingcl_GNER_AddedBy_838AddedBy.Caption = "Added by"
                   oingcl_GNER_AddedBy_838AddedBy.IsValueType = TRUE
                   ' AddedBy is required, while ChangedBy is not. Both are limited to 20
@@ -244,7 +244,7 @@ Namespace ProductInfo
                   oingcl_GNER_AddedBy_838AddedBy.IsNumberGeneratedUpfront = FALSE
                   oingcl_GNER_AddedBy_838AddedBy.Unicode = FALSE
                   oingcl_GNER_AddedBy_838AddedBy.TypeRef = "USER_ID"
-                  oingcl_GNER_AddedBy_838AddedBy.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.INTERNAL_ONLY
+                  oingcl_GNER_AddedBy_838AddedBy.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   oingcl_GNER_AddedBy_838AddedBy.MaxLength = 20
                 oSchema.Add(oingcl_GNER_AddedBy_838AddedBy)
                 
@@ -252,26 +252,26 @@ Namespace ProductInfo
                   oingcl_GNER_AddedOn_839AddedOn.Name = "AddedOn"
                   oingcl_GNER_AddedOn_839AddedOn.ColumnName = "ADDDATE"
                   oingcl_GNER_AddedOn_839AddedOn.Type = GetType(System.DateTime)
-                  oingcl_GNER_AddedOn_839AddedOn.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.LOCAL
+                  oingcl_GNER_AddedOn_839AddedOn.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                   oingcl_GNER_AddedOn_839AddedOn.Caption = "Added on"
                   oingcl_GNER_AddedOn_839AddedOn.IsValueType = TRUE
                   oingcl_GNER_AddedOn_839AddedOn.IsNumberGeneratedUpfront = FALSE
                   oingcl_GNER_AddedOn_839AddedOn.Unicode = FALSE
                   oingcl_GNER_AddedOn_839AddedOn.TypeRef = "datetime"
-                  oingcl_GNER_AddedOn_839AddedOn.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.INTERNAL_ONLY
+                  oingcl_GNER_AddedOn_839AddedOn.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 oSchema.Add(oingcl_GNER_AddedOn_839AddedOn)
                 
             	Dim oingcl_GNER_ChangedBy_840ChangedBy As New Milerel.API.Core.StringValuePropertyInfo
                   oingcl_GNER_ChangedBy_840ChangedBy.Name = "ChangedBy"
                   oingcl_GNER_ChangedBy_840ChangedBy.ColumnName = "MODOPER"
                   oingcl_GNER_ChangedBy_840ChangedBy.Type = GetType(System.String)
-                  oingcl_GNER_ChangedBy_840ChangedBy.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.LOCAL
+                  oingcl_GNER_ChangedBy_840ChangedBy.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                   oingcl_GNER_ChangedBy_840ChangedBy.Caption = "Modified by"
                   oingcl_GNER_ChangedBy_840ChangedBy.IsValueType = TRUE
                   oingcl_GNER_ChangedBy_840ChangedBy.IsNumberGeneratedUpfront = FALSE
                   oingcl_GNER_ChangedBy_840ChangedBy.Unicode = FALSE
                   oingcl_GNER_ChangedBy_840ChangedBy.TypeRef = "USER_ID"
-                  oingcl_GNER_ChangedBy_840ChangedBy.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.INTERNAL_ONLY
+                  oingcl_GNER_ChangedBy_840ChangedBy.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   oingcl_GNER_ChangedBy_840ChangedBy.MaxLength = 20
                 oSchema.Add(oingcl_GNER_ChangedBy_840ChangedBy)
                 
@@ -279,26 +279,26 @@ Namespace ProductInfo
                   oingcl_GNER_ChangedOn_841ChangedOn.Name = "ChangedOn"
                   oingcl_GNER_ChangedOn_841ChangedOn.ColumnName = "MODDATE"
                   oingcl_GNER_ChangedOn_841ChangedOn.Type = GetType(System.DateTime)
-                  oingcl_GNER_ChangedOn_841ChangedOn.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.LOCAL
+                  oingcl_GNER_ChangedOn_841ChangedOn.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                   oingcl_GNER_ChangedOn_841ChangedOn.Caption = "Modified on"
                   oingcl_GNER_ChangedOn_841ChangedOn.IsValueType = TRUE
                   oingcl_GNER_ChangedOn_841ChangedOn.IsNumberGeneratedUpfront = FALSE
                   oingcl_GNER_ChangedOn_841ChangedOn.Unicode = FALSE
                   oingcl_GNER_ChangedOn_841ChangedOn.TypeRef = "datetime"
-                  oingcl_GNER_ChangedOn_841ChangedOn.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.INTERNAL_ONLY
+                  oingcl_GNER_ChangedOn_841ChangedOn.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 oSchema.Add(oingcl_GNER_ChangedOn_841ChangedOn)
                 
             	Dim oingcl_GNER_ConcurrencyId_842ConcurrencyId As New Milerel.API.Core.LongValuePropertyInfo
                   oingcl_GNER_ConcurrencyId_842ConcurrencyId.Name = "ConcurrencyId"
                   oingcl_GNER_ConcurrencyId_842ConcurrencyId.ColumnName = "CONCURRENCY_ID"
                   oingcl_GNER_ConcurrencyId_842ConcurrencyId.Type = GetType(System.Int64)
-                  oingcl_GNER_ConcurrencyId_842ConcurrencyId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.LOCAL
+                  oingcl_GNER_ConcurrencyId_842ConcurrencyId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                   oingcl_GNER_ConcurrencyId_842ConcurrencyId.Caption = "Concurrency ID"
                   oingcl_GNER_ConcurrencyId_842ConcurrencyId.IsValueType = TRUE
                   oingcl_GNER_ConcurrencyId_842ConcurrencyId.IsNumberGeneratedUpfront = FALSE
                   oingcl_GNER_ConcurrencyId_842ConcurrencyId.Unicode = FALSE
                   oingcl_GNER_ConcurrencyId_842ConcurrencyId.TypeRef = "CONCURRENCY_ID"
-                  oingcl_GNER_ConcurrencyId_842ConcurrencyId.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.INTERNAL_ONLY
+                  oingcl_GNER_ConcurrencyId_842ConcurrencyId.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   ' ConcurrencyId is bounded from 0 to 999999999999.
                   oingcl_GNER_ConcurrencyId_842ConcurrencyId.MinValue = 0L
                   oingcl_GNER_ConcurrencyId_842ConcurrencyId.MaxValue = 999999999999L
@@ -308,14 +308,14 @@ Namespace ProductInfo
                   oingcl_GNER_DeferredAccount_843DeferredAccount.Name = "DeferredAccount"
                   oingcl_GNER_DeferredAccount_843DeferredAccount.ColumnName = "DEFERRED_ACCOUNT"
                   oingcl_GNER_DeferredAccount_843DeferredAccount.Type = GetType(System.String)
-                  oingcl_GNER_DeferredAccount_843DeferredAccount.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.LOCAL
+                  oingcl_GNER_DeferredAccount_843DeferredAccount.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                   oingcl_GNER_DeferredAccount_843DeferredAccount.Caption = "Deferred Revenue Account"
                   oingcl_GNER_DeferredAccount_843DeferredAccount.IsValueType = TRUE
                   oingcl_GNER_DeferredAccount_843DeferredAccount.IsRequired = TRUE
                   oingcl_GNER_DeferredAccount_843DeferredAccount.IsNumberGeneratedUpfront = FALSE
                   oingcl_GNER_DeferredAccount_843DeferredAccount.Unicode = FALSE
                   oingcl_GNER_DeferredAccount_843DeferredAccount.TypeRef = "ACCOUNT_NO"
-                  oingcl_GNER_DeferredAccount_843DeferredAccount.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.INTERNAL_ONLY
+                  oingcl_GNER_DeferredAccount_843DeferredAccount.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   ' DeferredAccount is required and uses the same ACCOUNT_NO type and 32-character
                   ' limit as RevenueAccount.
                   oingcl_GNER_DeferredAccount_843DeferredAccount.MaxLength = 32
@@ -325,14 +325,14 @@ Namespace ProductInfo
                   oingcl_GNER_DistributionPct_852DistributionPct.Name = "DistributionPct"
                   oingcl_GNER_DistributionPct_852DistributionPct.ColumnName = "DISTRIBUTION_PCT"
                   oingcl_GNER_DistributionPct_852DistributionPct.Type = GetType(System.Decimal)
-                  oingcl_GNER_DistributionPct_852DistributionPct.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.LOCAL
+                  oingcl_GNER_DistributionPct_852DistributionPct.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                   oingcl_GNER_DistributionPct_852DistributionPct.Caption = "Distribution Percent"
                   oingcl_GNER_DistributionPct_852DistributionPct.IsValueType = TRUE
                   oingcl_GNER_DistributionPct_852DistributionPct.IsRequired = TRUE
                   oingcl_GNER_DistributionPct_852DistributionPct.IsNumberGeneratedUpfront = FALSE
                   oingcl_GNER_DistributionPct_852DistributionPct.Unicode = FALSE
                   oingcl_GNER_DistributionPct_852DistributionPct.TypeRef = "numeric"
-                  oingcl_GNER_DistributionPct_852DistributionPct.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.INTERNAL_ONLY
+                  oingcl_GNER_DistributionPct_852DistributionPct.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   ' The bounds 0 and 100 fit the "Distribution Percent" caption.
                   oingcl_GNER_DistributionPct_852DistributionPct.MinValue = 0D
                   oingcl_GNER_DistributionPct_852DistributionPct.MaxValue = 100D
@@ -342,7 +342,7 @@ Namespace ProductInfo
                   oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.Name = "EffectiveBeginDate"
                   oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.ColumnName = "EFFECTIVE_BEGIN_DATE"
                   oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.Type = GetType(System.DateTime)
-                  oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.LOCAL
+                  oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                   oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.Caption = "Begin Date"
                   oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.IsValueType = TRUE
                   oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.IsRequired = TRUE
@@ -352,14 +352,14 @@ Namespace ProductInfo
                   oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.IsNumberGeneratedUpfront = FALSE
                   oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.Unicode = FALSE
                   oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.TypeRef = "datetime"
-                  oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.INTERNAL_ONLY
+                  oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 oSchema.Add(oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate)
                 
             	Dim oingcl_GNER_EffectiveEndDate_833EffectiveEndDate As New Milerel.API.Core.DateValuePropertyInfo
                   oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.Name = "EffectiveEndDate"
                   oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.ColumnName = "EFFECTIVE_END_DATE"
                   oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.Type = GetType(System.DateTime)
-                  oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.LOCAL
+                  oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                   oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.Caption = "End Date"
                   oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.IsValueType = TRUE
                   ' End Date is read-only on both insert and update and is not required. It is the
@@ -369,14 +369,14 @@ Namespace ProductInfo
                   oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.IsNumberGeneratedUpfront = FALSE
                   oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.Unicode = FALSE
                   oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.TypeRef = "datetime"
-                  oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.INTERNAL_ONLY
+                  oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                 oSchema.Add(oingcl_GNER_EffectiveEndDate_833EffectiveEndDate)
                 
             	Dim oingcl_GNER_LinkedProductId_836LinkedProductId As New Milerel.API.Core.LongValuePropertyInfo
                   oingcl_GNER_LinkedProductId_836LinkedProductId.Name = "LinkedProductId"
                   oingcl_GNER_LinkedProductId_836LinkedProductId.ColumnName = "LINKED_PRODUCT_ID"
                   oingcl_GNER_LinkedProductId_836LinkedProductId.Type = GetType(System.Int64)
-                  oingcl_GNER_LinkedProductId_836LinkedProductId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.LOCAL
+                  oingcl_GNER_LinkedProductId_836LinkedProductId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                   oingcl_GNER_LinkedProductId_836LinkedProductId.Caption = "Linked Product ID"
                   oingcl_GNER_LinkedProductId_836LinkedProductId.IsValueType = TRUE
                   oingcl_GNER_LinkedProductId_836LinkedProductId.IsRequired = TRUE
@@ -386,7 +386,7 @@ Namespace ProductInfo
                   oingcl_GNER_LinkedProductId_836LinkedProductId.IsNumberGeneratedUpfront = FALSE
                   oingcl_GNER_LinkedProductId_836LinkedProductId.Unicode = FALSE
                   oingcl_GNER_LinkedProductId_836LinkedProductId.TypeRef = "NUMERIC_ID"
-                  oingcl_GNER_LinkedProductId_836LinkedProductId.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.INTERNAL_ONLY
+                  oingcl_GNER_LinkedProductId_836LinkedProductId.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   oingcl_GNER_LinkedProductId_836LinkedProductId.MinValue = 0L
                   oingcl_GNER_LinkedProductId_836LinkedProductId.MaxValue = 999999999999L
                 oSchema.Add(oingcl_GNER_LinkedProductId_836LinkedProductId)
@@ -395,13 +395,13 @@ Namespace ProductInfo
                   oingcl_GNER_MinimumAmount_853MinimumAmount.Name = "MinimumAmount"
                   oingcl_GNER_MinimumAmount_853MinimumAmount.ColumnName = "MINIMUM_AMOUNT"
                   oingcl_GNER_MinimumAmount_853MinimumAmount.Type = GetType(System.Decimal)
-                  oingcl_GNER_MinimumAmount_853MinimumAmount.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.LOCAL
+                  oingcl_GNER_MinimumAmount_853MinimumAmount.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                   oingcl_GNER_MinimumAmount_853MinimumAmount.Caption = "Min Amount"
                   oingcl_GNER_MinimumAmount_853MinimumAmount.IsValueType = TRUE
                   oingcl_GNER_MinimumAmount_853MinimumAmount.IsNumberGeneratedUpfront = FALSE
                   oingcl_GNER_MinimumAmount_853MinimumAmount.Unicode = FALSE
                   oingcl_GNER_MinimumAmount_853MinimumAmount.TypeRef = "PRICE"
-                  oingcl_GNER_MinimumAmount_853MinimumAmount.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.INTERNAL_ONLY
+                  oingcl_GNER_MinimumAmount_853MinimumAmount.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   ' The bounds allow negative amounts, with ten integer digits and two decimals.
                   ' For example, 9999999999.99 is the largest accepted value.
                   oingcl_GNER_MinimumAmount_853MinimumAmount.MinValue = -9999999999.99D
@@ -412,13 +412,13 @@ Namespace ProductInfo
                   oingcl_GNER_Priority_854Priority.Name = "Priority"
                   oingcl_GNER_Priority_854Priority.ColumnName = "PRIORITY"
                   oingcl_GNER_Priority_854Priority.Type = GetType(System.Int32)
-                  oingcl_GNER_Priority_854Priority.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.LOCAL
+                  oingcl_GNER_Priority_854Priority.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                   oingcl_GNER_Priority_854Priority.Caption = "Priority"
                   oingcl_GNER_Priority_854Priority.IsValueType = TRUE
                   oingcl_GNER_Priority_854Priority.IsNumberGeneratedUpfront = FALSE
                   oingcl_GNER_Priority_854Priority.Unicode = FALSE
                   oingcl_GNER_Priority_854Priority.TypeRef = "SORT_ORDER"
-                  oingcl_GNER_Priority_854Priority.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.INTERNAL_ONLY
+                  oingcl_GNER_Priority_854Priority.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   ' Priority is an Int32 but is held to -999 through 999.
                   oingcl_GNER_Priority_854Priority.MinValue = -999
                   oingcl_GNER_Priority_854Priority.MaxValue = 999
@@ -428,7 +428,7 @@ Namespace ProductInfo
                   oingcl_GNER_ProductId_834ProductId.Name = "ProductId"
                   oingcl_GNER_ProductId_834ProductId.ColumnName = "PRODUCT_ID"
                   oingcl_GNER_ProductId_834ProductId.Type = GetType(System.Int64)
-                  oingcl_GNER_ProductId_834ProductId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.LOCAL
+                  oingcl_GNER_ProductId_834ProductId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                   oingcl_GNER_ProductId_834ProductId.Caption = "Product ID"
                   oingcl_GNER_ProductId_834ProductId.IsValueType = TRUE
                   oingcl_GNER_ProductId_834ProductId.IsRequired = TRUE
@@ -438,7 +438,7 @@ Namespace ProductInfo
                   oingcl_GNER_ProductId_834ProductId.IsNumberGeneratedUpfront = FALSE
                   oingcl_GNER_ProductId_834ProductId.Unicode = FALSE
                   oingcl_GNER_ProductId_834ProductId.TypeRef = "NUMERIC_ID"
-                  oingcl_GNER_ProductId_834ProductId.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.INTERNAL_ONLY
+                  oingcl_GNER_ProductId_834ProductId.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   oingcl_GNER_ProductId_834ProductId.MinValue = 0L
                   oingcl_GNER_ProductId_834ProductId.MaxValue = 999999999999L
                 oSchema.Add(oingcl_GNER_ProductId_834ProductId)
@@ -447,7 +447,7 @@ Namespace ProductInfo
                   oingcl_GNER_RevenueAccount_835RevenueAccount.Name = "RevenueAccount"
                   oingcl_GNER_RevenueAccount_835RevenueAccount.ColumnName = "REVENUE_ACCOUNT"
                   oingcl_GNER_RevenueAccount_835RevenueAccount.Type = GetType(System.String)
-                  oingcl_GNER_RevenueAccount_835RevenueAccount.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.LOCAL
+                  oingcl_GNER_RevenueAccount_835RevenueAccount.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
                   oingcl_GNER_RevenueAccount_835RevenueAccount.Caption = "Revenue Account"
                   oingcl_GNER_RevenueAccount_835RevenueAccount.IsValueType = TRUE
                   oingcl_GNER_RevenueAccount_835RevenueAccount.IsRequired = TRUE
@@ -457,7 +457,7 @@ Namespace ProductInfo
                   oingcl_GNER_RevenueAccount_835RevenueAccount.IsNumberGeneratedUpfront = FALSE
                   oingcl_GNER_RevenueAccount_835RevenueAccount.Unicode = FALSE
                   oingcl_GNER_RevenueAccount_835RevenueAccount.TypeRef = "ACCOUNT_NO"
-                  oingcl_GNER_RevenueAccount_835RevenueAccount.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.INTERNAL_ONLY
+                  oingcl_GNER_RevenueAccount_835RevenueAccount.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   oingcl_GNER_RevenueAccount_835RevenueAccount.MaxLength = 32
                 oSchema.Add(oingcl_GNER_RevenueAccount_835RevenueAccount)
                 
@@ -469,13 +469,13 @@ Namespace ProductInfo
                   oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.Type = GetType(System.String)
                   ' Unlike the other properties, this one is typed CODE and is resolved through
                   ' the AppCodeLookup rather than stored as a plain local value.
-                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.CODE
+                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Code
                   oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.Caption = "Distribution Method"
                   oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.IsValueType = TRUE
                   oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.IsRequired = TRUE
                   oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.Unicode = FALSE
                   oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.TypeRef = "CODE_CODE"
-                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.INTERNAL_ONLY
+                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   ' The Subsystem and Type parameters narrow the code lookup. A
                   ' DistributionMethodCode value must come from the list they select.
                   oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.Parameters.Add(new Milerel.API.Core.CodeParameter("Subsystem", "ORD", False))

@@ -45,7 +45,7 @@ Namespace ProductInfo
             ' The default name is applied only when none was given. A name passed to the (Name,
             ' ParentObject) constructor is kept.
             If Me.Name.Length = 0 Then Me.Name = "ProductSeoList"
-            Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.PRODUCTINFO
+            Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.ProductInfo
             ' The interface types are set first because the concrete API types are looked up from
             ' them on the next lines.
             _List = GetType(ProductSeoList)
@@ -169,14 +169,14 @@ Namespace ProductInfo
                 .Name = "ProductId",
                 .ColumnName = "PRODUCT_ID",
                 .Type = GetType(Long),
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StoredValue,
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Product Id",
                 .IsValueType = True,
                 .KeyPosition = 1,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "NUMERIC_ID",
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite,
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
                 .MinValue = 0,
                 .MaxValue = 999999999999
             }
@@ -187,13 +187,13 @@ Namespace ProductInfo
                 .Name = "PageUrlMask",
                 .ColumnName = "PAGE_URL_MASK",
                 .Type = GetType(String),
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StoredValue,
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Page Url Mask",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite,
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 999999999
             }
@@ -202,13 +202,13 @@ Namespace ProductInfo
                 .Name = "TitleContent",
                 .ColumnName = "TITLE_CONTENT",
                 .Type = GetType(String),
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StoredValue,
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Title Content",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite,
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 999999999
             }
@@ -217,13 +217,13 @@ Namespace ProductInfo
                 .Name = "DescriptionContent",
                 .ColumnName = "DESCRIPTION_CONTENT",
                 .Type = GetType(String),
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StoredValue,
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Description Content",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite,
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 999999999
             }
@@ -232,13 +232,13 @@ Namespace ProductInfo
                 .Name = "KeywordsContent",
                 .ColumnName = "KEYWORDS_CONTENT",
                 .Type = GetType(String),
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StoredValue,
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Keywords Content",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite,
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 999999999
             }
@@ -247,13 +247,13 @@ Namespace ProductInfo
                 .Name = "TwitterUsername",
                 .ColumnName = "TWITTER_USERNAME",
                 .Type = GetType(String),
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StoredValue,
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Twitter Username",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "varchar",
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite,
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 999999999
             }
@@ -264,17 +264,17 @@ Namespace ProductInfo
                 .Name = "AddedBy",
                 .ColumnName = "ADDOPER",
                 .Type = GetType(String),
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StoredValue,
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Added By",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "USER_ID",
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite,
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
                 .DefaultValue = "user_name",
                 .MinLength = 0,
                 .MaxLength = 20,
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.InitCap
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.ProperCase
             }
             s.Add(AddedBy)
             ' The default is read once, when this schema is built, not each time an item is added.
@@ -283,13 +283,13 @@ Namespace ProductInfo
                 .Name = "AddedOn",
                 .ColumnName = "ADDDATE",
                 .Type = GetType(Date),
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StoredValue,
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Added On",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite,
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
                 .DefaultValue = [Global].App.ServerDateTime.Date
             }
             s.Add(AddedOn)
@@ -297,16 +297,16 @@ Namespace ProductInfo
                 .Name = "ChangedBy",
                 .ColumnName = "MODOPER",
                 .Type = GetType(String),
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StoredValue,
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Changed By",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "USER_ID",
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite,
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
                 .MinLength = 0,
                 .MaxLength = 20,
-                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.InitCap
+                .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.ProperCase
             }
             s.Add(ChangedBy)
             ' ChangedOn has no default, unlike AddedOn.
@@ -314,13 +314,13 @@ Namespace ProductInfo
                 .Name = "ChangedOn",
                 .ColumnName = "MODDATE",
                 .Type = GetType(Date),
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StoredValue,
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Changed On",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "datetime",
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             }
             s.Add(ChangedOn)
             ' ConcurrencyId starts at 0 and is capped at 999999999, which is 9 digits. ProductId
@@ -329,13 +329,13 @@ Namespace ProductInfo
                 .Name = "ConcurrencyId",
                 .ColumnName = "CONCURRENCY_ID",
                 .Type = GetType(Long),
-                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.StoredValue,
+                .PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value,
                 .Caption = "Concurrency Id",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
                 .Unicode = False,
                 .TypeRef = "CONCURRENCY_ID",
-                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.ReadWrite,
+                .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public,
                 .DefaultValue = 0,
                 .MinValue = 0,
                 .MaxValue = 999999999

@@ -37,7 +37,7 @@ Namespace ProductInfo
 			_logger.Debug("Entering InitializeClass()")
 			' An existing Name is kept. The default applies only when Name is empty.
 			If Name.Length = 0 Then Name = "ProductSeoMetadataList"
-			MilerelNamespace = NamespaceEnum.API
+			MilerelNamespace = NamespaceEnum.ApplicationInfo
 			_List = GetType(ProductSeoMetadataList)
 			' The list and item types are resolved from these declared types, so _List and _Item
 			' must be set before each lookup.
@@ -154,7 +154,7 @@ Namespace ProductInfo
 				.Name = "ProductId"
 				.ColumnName = "PRODUCT_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Product Id"
 				.IsValueType = True
 				.IsRequired = True
@@ -176,7 +176,7 @@ Namespace ProductInfo
 				.Name = "Name"
 				.ColumnName = "NAME"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Name"
 				.IsValueType = True
 				.IsRequired = True
@@ -196,7 +196,7 @@ Namespace ProductInfo
 				.Name = "Content"
 				.ColumnName = "CONTENT"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Content"
 				.IsValueType = True
 				.IsRequired = True
@@ -211,7 +211,7 @@ Namespace ProductInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -230,7 +230,7 @@ Namespace ProductInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -247,7 +247,7 @@ Namespace ProductInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed By"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -264,7 +264,7 @@ Namespace ProductInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Changed On"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -278,7 +278,7 @@ Namespace ProductInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.Standard
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False

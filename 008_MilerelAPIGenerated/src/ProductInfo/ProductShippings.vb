@@ -348,7 +348,7 @@ Namespace ProductInfo
              .Name = "DomesticOrForeign",
              .ColumnName = "DOMESTIC_FOREIGN_FLAG",
              .Type = Type.GetType("System.Boolean"),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.SingleCodeWithLookup,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code,
              .Caption = "Domestic or Foreign",
              .IsValueType = True,
              .KeyPosition = 4,
@@ -371,7 +371,7 @@ Namespace ProductInfo
              .Name = "ShippingCalculationCode",
              .ColumnName = "SHIPPING_CALCULATION_CODE",
              .Type = Type.GetType("System.String"),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.SingleCodeWithLookup,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code,
              .Caption = "Calculation Method",
              .IsValueType = True,
              .IsRequired = True,
@@ -391,7 +391,7 @@ Namespace ProductInfo
              .Name = "ShipViaCode",
              .ColumnName = "SHIP_VIA_CODE",
              .Type = Type.GetType("System.String"),
-             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.SingleCodeWithLookup,
+             .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code,
              .Caption = "Ship-Via",
              .IsValueType = True,
              .IsRequired = True,
@@ -420,7 +420,7 @@ Namespace ProductInfo
             listProp_ShippingScheduleInfo.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
 
             'Begin Code for adding RelationshipPair
-            listProp_ShippingScheduleInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("ShipViaCode", "ShipViaCode", True, TIMSS.Enumerations.ValuePropogationFlags.Both))
+            listProp_ShippingScheduleInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("ShipViaCode", "ShipViaCode", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             'End Code
 
             schema.Add(listProp_ShippingScheduleInfo)
@@ -440,10 +440,10 @@ Namespace ProductInfo
             listProp_ShippingSimpleDetailsInfo.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
 
             'Begin Code for adding RelationshipPair
-            listProp_ShippingSimpleDetailsInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("ShippingCalculationCode", "ShippingCalculationCode", True, TIMSS.Enumerations.ValuePropogationFlags.Both))
+            listProp_ShippingSimpleDetailsInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("ShippingCalculationCode", "ShippingCalculationCode", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             ' Detail rows must match on both ShippingCalculationCode and ShipViaCode. Dropping
             ' either pair widens the set of linked detail rows.
-            listProp_ShippingSimpleDetailsInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("ShipViaCode", "ShipViaCode", True, TIMSS.Enumerations.ValuePropogationFlags.Both))
+            listProp_ShippingSimpleDetailsInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("ShipViaCode", "ShipViaCode", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             'End Code
 
             schema.Add(listProp_ShippingSimpleDetailsInfo)

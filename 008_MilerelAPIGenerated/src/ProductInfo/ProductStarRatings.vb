@@ -182,7 +182,7 @@ Namespace ProductInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 ' IsValueType is set on every column, string ones included.
                 .IsValueType = True
@@ -204,7 +204,7 @@ Namespace ProductInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsRequired = True
@@ -225,7 +225,7 @@ Namespace ProductInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 ' ChangedBy and ChangedOn are not marked required, unlike AddedBy and AddedOn.
@@ -245,7 +245,7 @@ Namespace ProductInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -262,7 +262,7 @@ Namespace ProductInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsRequired = True
@@ -282,7 +282,7 @@ Namespace ProductInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -304,7 +304,7 @@ Namespace ProductInfo
                 .Name = "FlaggedByLastFirstName"
                 .ColumnName = "FLAGGED_BY_LAST_FIRST_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Submitted By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -321,7 +321,7 @@ Namespace ProductInfo
                 .Name = "FlaggedByMasterCustomerId"
                 .ColumnName = "FLAGGED_BY_MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Flagged By Master Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -343,7 +343,7 @@ Namespace ProductInfo
                 .Name = "FlaggedBySubCustomerId"
                 .ColumnName = "FLAGGED_BY_SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Flagged By Sub Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -363,7 +363,7 @@ Namespace ProductInfo
                 .Name = "InappropriateFlag"
                 .ColumnName = "INAPPROPRIATE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Inappropriate?"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -382,7 +382,7 @@ Namespace ProductInfo
                 .Name = "InappropriateFlagDate"
                 .ColumnName = "INAPPROPRIATE_FLAG_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Inappropriate Flag Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -399,7 +399,7 @@ Namespace ProductInfo
                 .Name = "OrderLineNumber"
                 .ColumnName = "ORDER_LINE_NO"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Line Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -419,7 +419,7 @@ Namespace ProductInfo
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -438,7 +438,7 @@ Namespace ProductInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -460,7 +460,7 @@ Namespace ProductInfo
                 .Name = "ProductStarRatingId"
                 .ColumnName = "PRODUCT_STAR_RATING_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product Star Rating Id"
                 ' The key is numbered automatically and not generated up front. A new row
                 ' therefore has no usable id until the number is assigned.
@@ -487,7 +487,7 @@ Namespace ProductInfo
                 .Name = "RatingTitle"
                 .ColumnName = "RATING_TITLE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Rating Title"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -507,7 +507,7 @@ Namespace ProductInfo
                 .Name = "ReviewDate"
                 .ColumnName = "REVIEW_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Review Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -528,7 +528,7 @@ Namespace ProductInfo
                 .Name = "ReviewerLastFirstName"
                 .ColumnName = "REVIEWER_LAST_FIRST_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Reviewer Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -545,7 +545,7 @@ Namespace ProductInfo
                 .Name = "ReviewerMasterCustomerId"
                 .ColumnName = "REVIEWER_MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Reviewer Master Customer Id"
                 .IsValueType = True
                 .IsRequired = True
@@ -567,7 +567,7 @@ Namespace ProductInfo
                 .Name = "ReviewerSubCustomerId"
                 .ColumnName = "REVIEWER_SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Reviewer Sub Customer Id"
                 .IsValueType = True
                 ' Required, while the flagged-by sub id is optional.
@@ -588,7 +588,7 @@ Namespace ProductInfo
                 .Name = "StarRating"
                 .ColumnName = "STAR_RATING"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Star Rating"
                 .IsValueType = True
                 .IsRequired = True

@@ -153,7 +153,7 @@ Namespace ProductInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Regular
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				' AddedBy is required, but ChangedBy is not, because it can be empty until the
@@ -171,7 +171,7 @@ Namespace ProductInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.Regular
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -185,7 +185,7 @@ Namespace ProductInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Regular
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -200,7 +200,7 @@ Namespace ProductInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.Regular
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -214,7 +214,7 @@ Namespace ProductInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.Regular
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -231,7 +231,7 @@ Namespace ProductInfo
 				.Name = "ProductCategoryId"
 				.ColumnName = "PRODUCT_CATEGORY_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.Regular
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Category"
 				.IsValueType = True
 				.IsRequired = True
@@ -250,7 +250,7 @@ Namespace ProductInfo
 				.Name = "ProductSubCategory"
 				.ColumnName = "SUB_CATEGORY"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Regular
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Sub Category"
 				.IsValueType = True
 				.IsRequired = True

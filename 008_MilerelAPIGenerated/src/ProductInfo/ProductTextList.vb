@@ -46,7 +46,7 @@ Namespace ProductInfo
          ' The name is only defaulted when it is empty, so a name passed to the named constructor
          ' is kept.
          If (Me.Name.Length = 0) Then Me.Name = "ProductTextList"
-         Me.MilerelNamespace = NamespaceEnum.BLL_ORD
+         Me.MilerelNamespace = NamespaceEnum.ProductInfo
          ' _List must be set here because InitializeSchema falls back to _List.FullName when no
          ' schema name is passed.
          _List = GetType(ProductTextList)
@@ -252,14 +252,14 @@ Namespace ProductInfo
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 20
          End With
          schemaInfo.Add(addedByInfo)
@@ -269,13 +269,13 @@ Namespace ProductInfo
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
          End With
          schemaInfo.Add(addedOnInfo)
 
@@ -284,13 +284,13 @@ Namespace ProductInfo
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 20
          End With
          schemaInfo.Add(changedByInfo)
@@ -300,13 +300,13 @@ Namespace ProductInfo
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
          End With
          schemaInfo.Add(changedOnInfo)
 
@@ -315,13 +315,13 @@ Namespace ProductInfo
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             ' The upper bound of 999999999999 allows up to 12 digits, which fits in a Long.
             .MaxValue = 999999999999
@@ -333,7 +333,7 @@ Namespace ProductInfo
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product ID"
             .IsValueType = True
             .IsRequired = True
@@ -342,7 +342,7 @@ Namespace ProductInfo
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
          End With
@@ -353,7 +353,7 @@ Namespace ProductInfo
             .Name = "ProductTextId"
             .ColumnName = "PRODUCT_TEXT_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Text ID"
             ' This is key part 1. Its number is generated before insert, so the id is known before
             ' the row is saved.
@@ -365,7 +365,7 @@ Namespace ProductInfo
             .IsNumberGeneratedUpfront = True
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
          End With
@@ -376,14 +376,14 @@ Namespace ProductInfo
             .Name = "Text"
             .ColumnName = "TEXT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Standard
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Text"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
          End With
          schemaInfo.Add(textInfo)
 
@@ -396,7 +396,7 @@ Namespace ProductInfo
             .Name = "Language"
             .ColumnName = "LANGUAGE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataCollection
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Language"
             .IsValueType = True
             .IsRequired = True
@@ -404,7 +404,7 @@ Namespace ProductInfo
             .KeyPosition = 2
             .Unicode = False
             .TypeRef = "LANGUAGE_CODE"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
          End With
          schemaInfo.Add(languageInfo)
 
@@ -415,14 +415,14 @@ Namespace ProductInfo
             .Name = "TextTypeCode"
             .ColumnName = "TEXT_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataCollection
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Text Type"
             .IsValueType = True
             .IsRequired = True
             .IsReadOnly.OnUpdate = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
             ' The text type list is limited to codes of subsystem ORD and type TEXT_TYPE.
             .Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
             .Parameters.Add(New CodeParameter("Type", "TEXT_TYPE", False))

@@ -58,7 +58,7 @@ Namespace ProductInfo
 				Name = "ProductWarehouses"
 			End If
 
-			MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.PlatformCoreMaintenance
+			MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ProductInfo
 			' InitializeSchema falls back to _List.FullName when no name is passed, so _List must
 			' be set for that fallback to work.
 			_List = GetType(Global.Milerel.API.Generated.ProductInfo.ProductWarehouses)
@@ -218,7 +218,7 @@ Namespace ProductInfo
 						.IsNumberGeneratedUpfront = False, _
 						.Unicode = False, _
 						.TypeRef = "YES_NO", _
-						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Standard, _
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
 						.DefaultValue = True}
 
 			objSchema.Add(ActiveFlag)
@@ -236,7 +236,7 @@ Namespace ProductInfo
 						.IsNumberGeneratedUpfront = False, _
 						.Unicode = False, _
 						.TypeRef = "USER_ID", _
-						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Standard, _
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
 						.MaxLength = 20}
 
 			objSchema.Add(AddedBy)
@@ -251,7 +251,7 @@ Namespace ProductInfo
 						.IsNumberGeneratedUpfront = False, _
 						.Unicode = False, _
 						.TypeRef = "datetime", _
-						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Standard}
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public}
 
 			objSchema.Add(AddedOn)
 
@@ -265,7 +265,7 @@ Namespace ProductInfo
 						.IsNumberGeneratedUpfront = False, _
 						.Unicode = False, _
 						.TypeRef = "USER_ID", _
-						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Standard, _
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
 						.MaxLength = 20}
 
 			objSchema.Add(ChangedBy)
@@ -280,7 +280,7 @@ Namespace ProductInfo
 						.IsNumberGeneratedUpfront = False, _
 						.Unicode = False, _
 						.TypeRef = "datetime", _
-						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Standard}
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public}
 
 			objSchema.Add(ChangedOn)
 
@@ -295,7 +295,7 @@ Namespace ProductInfo
 						.IsNumberGeneratedUpfront = False, _
 						.Unicode = False, _
 						.TypeRef = "CONCURRENCY_ID", _
-						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Standard, _
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
 						.MinValue = 0, _
 						.MaxValue = 999999999999}
 
@@ -315,7 +315,7 @@ Namespace ProductInfo
 						.IsNumberGeneratedUpfront = False, _
 						.Unicode = False, _
 						.TypeRef = "ORG", _
-						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Standard, _
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
 						.MaxLength = 8}
 
 			objSchema.Add(OrganizationId)
@@ -332,7 +332,7 @@ Namespace ProductInfo
 						.IsNumberGeneratedUpfront = False, _
 						.Unicode = False, _
 						.TypeRef = "ORG", _
-						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Standard, _
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
 						.MaxLength = 8}
 
 			objSchema.Add(OrganizationUnitId)
@@ -348,7 +348,7 @@ Namespace ProductInfo
 						.IsNumberGeneratedUpfront = False, _
 						.Unicode = False, _
 						.TypeRef = "YES_NO", _
-						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Standard, _
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
 						.DefaultValue = False}
 
 			objSchema.Add(PosFlag)
@@ -366,7 +366,7 @@ Namespace ProductInfo
 						.IsNumberGeneratedUpfront = False, _
 						.Unicode = False, _
 						.TypeRef = "POSTAL_CODE", _
-						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Standard, _
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
 						.MaxLength = 15}
 
 			objSchema.Add(PostalCode)
@@ -381,7 +381,7 @@ Namespace ProductInfo
 						.IsNumberGeneratedUpfront = False, _
 						.Unicode = False, _
 						.TypeRef = "YES_NO", _
-						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Standard, _
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
 						.DefaultValue = True}
 
 			objSchema.Add(ValidateBinsFlag)
@@ -397,7 +397,7 @@ Namespace ProductInfo
 						.IsNumberGeneratedUpfront = False, _
 						.Unicode = False, _
 						.TypeRef = "LONG_DESCRIPTION", _
-						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Standard, _
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
 						.MaxLength = 255}
 
 			objSchema.Add(WarehouseDescription)
@@ -417,7 +417,7 @@ Namespace ProductInfo
 						.IsNumberGeneratedUpfront = False, _
 						.Unicode = False, _
 						.TypeRef = "varchar", _
-						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Standard}
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public}
 
 			objSchema.Add(WarehouseId)
 
@@ -433,7 +433,7 @@ Namespace ProductInfo
 						.IsNumberGeneratedUpfront = False, _
 						.Unicode = False, _
 						.TypeRef = "MEDIUM_DESCRIPTION", _
-						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Standard, _
+						.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
 						.MaxLength = 50}
 
 			objSchema.Add(WarehouseName)
@@ -452,7 +452,7 @@ Namespace ProductInfo
 				 .IsAvailableforAdvancedSearch = True, _
 				 .Unicode = False, _
 				 .TypeRef = "CODE_CODE", _
-				 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Standard, _
+				 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public, _
 				 .DefaultValue = "USA"}
 
 			objSchema.Add(CountryCode)

@@ -1091,15 +1091,15 @@ Namespace ProductInfo
             With Product
                 .Name = "Product"
                 .Type = GetType(Milerel.API.Generated.ProductInfo.Product)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Link
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
                 .Caption = "Product"
                 .IsValueType = False
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.Products)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.LinkList
-                .Relationship.Add(New Milerel.API.Core.RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.InsertOnly))
+                .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+                .Relationship.Add(New Milerel.API.Core.RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
             End With
             ps.Add(Product)
 

@@ -212,7 +212,7 @@ Public Class Products
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
             ' AddedBy is required and limited to 20 characters. ChangedBy has the same limit but
@@ -221,7 +221,7 @@ Public Class Products
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 20
         End With
         schema.Add(AddedBy)
@@ -231,13 +231,13 @@ Public Class Products
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(AddedOn)
 
@@ -246,13 +246,13 @@ Public Class Products
             .Name = "AppealExclusiveFlag"
             .ColumnName = "APPEAL_EXCLUSIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Appeal Exclusive"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(AppealExclusiveFlag)
@@ -262,7 +262,7 @@ Public Class Products
             .Name = "AvailableDate"
             .ColumnName = "AVAILABLE_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Available from"
             .IsValueType = True
             .IsRequired = True
@@ -270,7 +270,7 @@ Public Class Products
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' The default is a value computed once, when this schema is built, not when each
             ' product is created. The time part is dropped, so a server time of 14:30 on a given
             ' day gives midnight of that day.
@@ -283,14 +283,14 @@ Public Class Products
             .Name = "AvailableToOrdersFlag"
             .ColumnName = "AVAILABLE_TO_ORDERS_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Available to Order"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(AvailableToOrdersFlag)
@@ -300,13 +300,13 @@ Public Class Products
             .Name = "CampaignExclusiveFlag"
             .ColumnName = "CAMPAIGN_EXCLUSIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Campaign Exclusive"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(CampaignExclusiveFlag)
@@ -316,13 +316,13 @@ Public Class Products
             .Name = "CCBillingDescription"
             .ColumnName = "CREDIT_CARD_BILLING_DESCR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Billing Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' MinLength 0 lets the billing descriptor be empty. Its 25-character limit, and the
             ' 35- and 13-character limits on the City, Phone and URL variants, are enforced from
             ' MaxLength.
@@ -336,13 +336,13 @@ Public Class Products
             .Name = "CCCityBillingDescription"
             .ColumnName = "CREDIT_CARD_CITY_BILLING_DESCR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "City"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 35
         End With
@@ -353,13 +353,13 @@ Public Class Products
             .Name = "CCPhoneBillingDescription"
             .ColumnName = "CREDIT_CARD_PHONE_BILLING_DESCR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Phone"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 13
         End With
@@ -370,13 +370,13 @@ Public Class Products
             .Name = "CCURLBillingDescription"
             .ColumnName = "CREDIT_CARD_URL_BILLING_DESCR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "URL"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 13
         End With
@@ -387,13 +387,13 @@ Public Class Products
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 20
         End With
         schema.Add(ChangedBy)
@@ -403,13 +403,13 @@ Public Class Products
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(ChangedOn)
 
@@ -418,13 +418,13 @@ Public Class Products
             .Name = "DRATATIXCccFlag"
             .ColumnName = "USR_Y_CCC_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Cmt Y Ccc Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(DRATATIXCccFlag)
@@ -434,17 +434,17 @@ Public Class Products
             .Name = "DRATATIXProductSubclassCode"
             .ColumnName = "USR_Y_PRODUCT_SUBCLASS_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Subclass Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
             ' Values are held upper-case, with at most 24 characters.
-            .Capitalization = CapitalizationRuleEnum.AllUpper
+            .Capitalization = CapitalizationRuleEnum.UpperCase
         End With
         schema.Add(DRATATIXProductSubclassCode)
 
@@ -453,13 +453,13 @@ Public Class Products
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             ' The range 0 to 999999999999 allows at most 12 digits. ProductId and
             ' DescriptionTextId use the same upper bound.
@@ -472,13 +472,13 @@ Public Class Products
             .Name = "CourseCode"
             .ColumnName = "COURSE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Course Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(CourseCode)
 
@@ -487,13 +487,13 @@ Public Class Products
             .Name = "CreateTransactionFlag"
             .ColumnName = "CREATE_TRANSACTION_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Create Transactions"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(CreateTransactionFlag)
@@ -503,13 +503,13 @@ Public Class Products
             .Name = "CumSoldQuantity"
             .ColumnName = "CUM_SOLD_QTY"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Total Sold Quantity"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "QUANTITY"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' Negative totals are accepted. The range -9999999999 to 9999999999 allows up to 10
             ' digits either side of zero.
             .MinValue = -9999999999
@@ -522,13 +522,13 @@ Public Class Products
             .Name = "DescriptionTextId"
             .ColumnName = "DESCRIPTION_TEXT_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description Text ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
         End With
@@ -539,13 +539,13 @@ Public Class Products
             .Name = "DirectPriceUpdateFlag"
             .ColumnName = "DIRECT_PRICE_UPDATE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Allow Price Update"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(DirectPriceUpdateFlag)
@@ -555,13 +555,13 @@ Public Class Products
             .Name = "EligibleForAgencyCommissionFlag"
             .ColumnName = "ELIGIBLE_FOR_AGENCY_COMMISSION_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Eligible For Agency Commission Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(EligibleForAgencyCommissionFlag)
@@ -571,13 +571,13 @@ Public Class Products
             .Name = "EligibleForCommissionFlag"
             .ColumnName = "ELIGIBLE_FOR_COMMISSION_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Eligible For Sales Commission"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(EligibleForCommissionFlag)
@@ -587,13 +587,13 @@ Public Class Products
             .Name = "EligibleForFreeShipping"
             .ColumnName = "ELIGIBLE_FOR_FREE_SHIPPING_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Eligible For Free Shipping"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(EligibleForFreeShipping)
@@ -603,13 +603,13 @@ Public Class Products
             .Name = "ExamCode"
             .ColumnName = "EXAM_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Exam Code"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(ExamCode)
 
@@ -618,13 +618,13 @@ Public Class Products
             .Name = "ExcludeFromDiscountFlag"
             .ColumnName = "EXCLUDE_FROM_DISCOUNT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Exclude from Discount"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(ExcludeFromDiscountFlag)
 
@@ -633,14 +633,14 @@ Public Class Products
             .Name = "ExpirationDate"
             .ColumnName = "EXPIRATION_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Available thru"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(ExpirationDate)
 
@@ -649,13 +649,13 @@ Public Class Products
             .Name = "FundExclusiveFlag"
             .ColumnName = "FUND_EXCLUSIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Fund Exclusive"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(FundExclusiveFlag)
@@ -665,13 +665,13 @@ Public Class Products
             .Name = "HasAssignedSalesRepFlag"
             .ColumnName = "HAS_ASSIGNED_SALES_REP_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Has Assigned Sales Rep"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(HasAssignedSalesRepFlag)
@@ -681,13 +681,13 @@ Public Class Products
             .Name = "IsDonationFlag"
             .ColumnName = "DONATION_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Is a Donation"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(IsDonationFlag)
 
@@ -696,13 +696,13 @@ Public Class Products
             .Name = "LastSoldDate"
             .ColumnName = "LAST_SOLD_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Last Sold"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(LastSoldDate)
 
@@ -711,7 +711,7 @@ Public Class Products
             .Name = "LongName"
             .ColumnName = "LONG_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Name"
             .IsValueType = True
             ' The product name is required and limited to 1000 characters. ShortName, captioned as
@@ -721,7 +721,7 @@ Public Class Products
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_LONG_DESCRIPTION"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 1000
         End With
         schema.Add(LongName)
@@ -731,14 +731,14 @@ Public Class Products
             .Name = "MasterProductFlag"
             .ColumnName = "MASTER_PRODUCT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Master Product"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(MasterProductFlag)
@@ -748,13 +748,13 @@ Public Class Products
             .Name = "MeetingBadgeConfigMasterId"
             .ColumnName = "MTG_BADGE_CONFIG_MASTER_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Meeting Badge Config Master Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' Unlike the other NUMERIC_ID columns, this one sets no MinValue, only the 12-digit
             ' MaxValue.
             .MaxValue = 999999999999
@@ -766,13 +766,13 @@ Public Class Products
             .Name = "MembersOnlyFlag"
             .ColumnName = "MEMBERS_ONLY_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Members Only"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(MembersOnlyFlag)
@@ -782,13 +782,13 @@ Public Class Products
             .Name = "OnePriceOnlyFlag"
             .ColumnName = "ONE_PRICE_ONLY_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "One Price Only Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(OnePriceOnlyFlag)
 
@@ -797,7 +797,7 @@ Public Class Products
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization"
             .IsValueType = True
             .IsRequired = True
@@ -805,7 +805,7 @@ Public Class Products
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' The organisation and org unit are both required and hold at most 8 characters each.
             ' They feed the Appeal, Campaign and Fund lookups and several relationship keys.
             .MaxLength = 8
@@ -817,7 +817,7 @@ Public Class Products
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Org Unit"
             .IsValueType = True
             .IsRequired = True
@@ -825,7 +825,7 @@ Public Class Products
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 8
         End With
         schema.Add(OrganizationUnitId)
@@ -835,13 +835,13 @@ Public Class Products
             .Name = "PackageDiscountPct"
             .ColumnName = "PACKAGE_DISCOUNT_PCT"
             .Type = GetType(Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Package Discount"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PERCENTAGE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' The discount is bounded from 0 to 100 by MinValue and MaxValue.
             .MinValue = 0
             .MaxValue = 100
@@ -853,7 +853,7 @@ Public Class Products
             .Name = "ParentProduct"
             .ColumnName = "PARENT_PRODUCT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Parent Product"
             .IsValueType = True
             .IsRequired = True
@@ -866,7 +866,7 @@ Public Class Products
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 24
         End With
         schema.Add(ParentProduct)
@@ -876,13 +876,13 @@ Public Class Products
             .Name = "PrimarySearchGroup"
             .ColumnName = "PRIMARY_SEARCH_GROUP"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Primary Search Group"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' The 12-character limit applies to the column that UsePrimarySearchGroup refers to on
             ' the schema.
@@ -895,7 +895,7 @@ Public Class Products
             .Name = "ProductCode"
             .ColumnName = "PRODUCT_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Code"
             .IsValueType = True
             .IsRequired = True
@@ -906,7 +906,7 @@ Public Class Products
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 24
         End With
         schema.Add(ProductCode)
@@ -916,7 +916,7 @@ Public Class Products
             .Name = "ProductId"
             .ColumnName = "PRODUCT_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product ID"
             .IsAutoNumbered = True
             .IsValueType = True
@@ -933,7 +933,7 @@ Public Class Products
             .IsNumberGeneratedUpfront = True
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinValue = 0
             .MaxValue = 999999999999
         End With
@@ -944,13 +944,13 @@ Public Class Products
             .Name = "ProductManagerEmail"
             .ColumnName = "PRODUCT_MGR_EMAIL"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Manager Email"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "EMAIL_ADDRESS"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(ProductManagerEmail)
 
@@ -959,14 +959,14 @@ Public Class Products
             .Name = "ProductStatusDate"
             .ColumnName = "PRODUCT_STATUS_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Status Date"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' Same rule as AvailableDate: the status date default is the server date taken when
             ' the schema is built, truncated to midnight.
             .DefaultValue = [Global].App.ServerDateTime.Date
@@ -978,13 +978,13 @@ Public Class Products
             .Name = "ProductSubLine"
             .ColumnName = "PRODUCT_SUB_LINE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product Sub-Title"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COMMENTS_SHORT"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 100
         End With
         schema.Add(ProductSubLine)
@@ -994,13 +994,13 @@ Public Class Products
             .Name = "ProductUrl"
             .ColumnName = "PRODUCT_URL"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Product URL"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "URL"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 150
         End With
         schema.Add(ProductUrl)
@@ -1010,14 +1010,14 @@ Public Class Products
             .Name = "QuantityPerUnit"
             .ColumnName = "QUANTITY_PER_UNIT"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Quantity"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' A new product starts with quantity 1. Values from -999999 to 999999 pass the range
             ' check, so zero and negatives are not rejected here.
             .DefaultValue = 1
@@ -1031,13 +1031,13 @@ Public Class Products
             .Name = "QuestionnaireActiveFlag"
             .ColumnName = "QUESTIONNAIRE_ACTIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Is Questionnaire Active"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(QuestionnaireActiveFlag)
 
@@ -1046,13 +1046,13 @@ Public Class Products
             .Name = "QuestionnaireTitle"
             .ColumnName = "QUESTIONNAIRE_TITLE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Questionnaire Title"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 500
         End With
         schema.Add(QuestionnaireTitle)
@@ -1062,13 +1062,13 @@ Public Class Products
             .Name = "RenewableFlag"
             .ColumnName = "RENEWABLE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Renewable"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(RenewableFlag)
@@ -1078,13 +1078,13 @@ Public Class Products
             .Name = "ReturnableFlag"
             .ColumnName = "RETURNABLE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Returnable"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(ReturnableFlag)
@@ -1094,13 +1094,13 @@ Public Class Products
             .Name = "SegmentControlFlag"
             .ColumnName = "SEGMENT_CONTROL_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Create Segment Member Records for Customers Purchasing this Product"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(SegmentControlFlag)
@@ -1110,7 +1110,7 @@ Public Class Products
             .Name = "SegmentDescription"
             .ColumnName = "SEGMENT_DESCR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1118,7 +1118,7 @@ Public Class Products
             ' Appeal, Campaign and Fund codes are filtered by both organisation and unit. A
             ' product moved to another unit may hold codes that are no longer in those lists.
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(SegmentDescription)
 
@@ -1127,13 +1127,13 @@ Public Class Products
             .Name = "SegmentQualifier1"
             .ColumnName = "SEGMENT_QUALIFIER1"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Qualifier1"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -1144,13 +1144,13 @@ Public Class Products
             .Name = "SegmentQualifier2"
             .ColumnName = "SEGMENT_QUALIFIER2"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Qualifier2"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -1161,7 +1161,7 @@ Public Class Products
             .Name = "ShortName"
             .ColumnName = "SHORT_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Invoice Description"
             .IsValueType = True
             .IsRequired = True
@@ -1169,7 +1169,7 @@ Public Class Products
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MaxLength = 500
         End With
         schema.Add(ShortName)
@@ -1179,13 +1179,13 @@ Public Class Products
             .Name = "StandingOrderBackissFlag"
             .ColumnName = "STANDING_ORDER_BACKISS_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Provide Standing Orders Back Issues"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(StandingOrderBackissFlag)
@@ -1195,14 +1195,14 @@ Public Class Products
             .Name = "ValidFlag"
             .ColumnName = "VALID_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Valid"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(ValidFlag)
@@ -1212,13 +1212,13 @@ Public Class Products
             .Name = "YtdSoldQuantity"
             .ColumnName = "YTD_SOLD_QTY"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "YTD Sold Quantity"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "QUANTITY"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' The year-to-date quantity starts at 0 and shares the signed 10-digit range of
             ' CumSoldQuantity.
             .DefaultValue = 0
@@ -1232,13 +1232,13 @@ Public Class Products
             .Name = "ZeroPriceFlag"
             .ColumnName = "ZEROPRICE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Zero Price"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(ZeroPriceFlag)
@@ -1248,13 +1248,13 @@ Public Class Products
             .Name = "UseProductClassConfTextFlag"
             .ColumnName = "USE_PRODUCT_CLASS_CONF_TEXT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Use Product Class Conf Text Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(UseProductClassConfTextFlag)
@@ -1264,7 +1264,7 @@ Public Class Products
             .Name = "OrderConfText"
             .ColumnName = "ORDER_CONF_TEXT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Order Conf Text"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -1272,7 +1272,7 @@ Public Class Products
             ' MaxLength.
             .Unicode = True
             .TypeRef = "nvarchar"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(OrderConfText)
 
@@ -1284,13 +1284,13 @@ Public Class Products
             .Name = "Appeal"
             .ColumnName = "APPEAL"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Appeal"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
             .Unicode = False
             .TypeRef = "APPEAL_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' Entries passed with True name another property of this product, here OrganizationId.
             ' Entries passed with False, such as "PCK" further down, are fixed values. Changing
             ' the organisation or unit therefore changes which appeal codes are valid.
@@ -1306,13 +1306,13 @@ Public Class Products
             .Name = "Campaign"
             .ColumnName = "CAMPAIGN"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Campaign"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
             .Unicode = False
             .TypeRef = "CAMPAIGN_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
             .Parameters.Add(New CodeParameter("ORG_UNIT_ID", "OrganizationUnitId", True))
         End With
@@ -1325,12 +1325,12 @@ Public Class Products
             .Name = "DRATATIXBranch"
             .ColumnName = "USR_BRANCH"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Branch"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' The branch lookup is driven by DRATATIXOrgId and DRATATIXOrgUnitId, not by OrganizationId
             ' and OrganizationUnitId. Those two properties are declared further down with no
             ' ColumnName. They must be set on the product before this lookup can return anything
@@ -1347,12 +1347,12 @@ Public Class Products
             .Name = "CurrencyLockCode"
             .ColumnName = "CURRENCY_LOCK_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Currency Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' Currency codes are filtered by organisation only. Unlike Appeal, Campaign and Fund,
             ' no org-unit parameter is passed.
             .Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
@@ -1366,13 +1366,13 @@ Public Class Products
             .Name = "Fund"
             .ColumnName = "FUND"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Fund"
             .IsValueType = True
             .IsAvailableforAdvancedSearch = True
             .Unicode = False
             .TypeRef = "FUND_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
             .Parameters.Add(New CodeParameter("ORG_UNIT_ID", "OrganizationUnitId", True))
         End With
@@ -1385,12 +1385,12 @@ Public Class Products
             .Name = "PackageSelectionTypeCode"
             .ColumnName = "PACKAGE_SELECTION_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Package Selection Type"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' Both parameters are fixed values, so this lookup never depends on other fields of
             ' the product.
             .Parameters.Add(New CodeParameter("Subsystem", "PCK", False))
@@ -1405,14 +1405,14 @@ Public Class Products
             .Name = "PricingMethodCode"
             .ColumnName = "PRICING_METHOD_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Pricing Method"
             .IsValueType = True
             ' Pricing method is required and starts as "PROD" for new products.
             .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
             .Parameters.Add(New CodeParameter("Type", "PRICING_METHOD", False))
             .DefaultValue = "PROD"
@@ -1426,14 +1426,14 @@ Public Class Products
             .Name = "ProductClassCode"
             .ColumnName = "PRODUCT_CLASS_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Product Class"
             .IsValueType = True
             .IsRequired = True
             .IsAvailableforAdvancedSearch = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' The product class list depends on this product's Subsystem value rather than on a
             ' fixed subsystem. Subsystem therefore has to be set before a class code is chosen.
             ' Changing Subsystem can leave the current class code outside the list.
@@ -1449,14 +1449,14 @@ Public Class Products
             .Name = "ProductStatusCode"
             .ColumnName = "PRODUCT_STATUS_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Product Status"
             .IsValueType = True
             .IsRequired = True
             .IsAvailableforAdvancedSearch = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
             .Parameters.Add(New CodeParameter("Type", "PRODUCT_STATUS", False))
             ' Product status is required and starts as "A" for new products.
@@ -1471,7 +1471,7 @@ Public Class Products
             .Name = "ProductTypeCode"
             .ColumnName = "PRODUCT_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Product Type"
             .IsValueType = True
             .IsRequired = True
@@ -1479,7 +1479,7 @@ Public Class Products
             .IsAvailableforAdvancedSearch = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' Like ProductClassCode, the type list is filtered by the product's own Subsystem.
             ' Both the type and the Subsystem become read-only once the row exists.
             .Parameters.Add(New CodeParameter("Subsystem", "Subsystem", True))
@@ -1494,12 +1494,12 @@ Public Class Products
             .Name = "SegmentRuleCode"
             .ColumnName = "SEGMENT_RULE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Segment Rule"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
             .Parameters.Add(New CodeParameter("Type", "SEGMENT_RULE", False))
         End With
@@ -1512,7 +1512,7 @@ Public Class Products
             .Name = "Subsystem"
             .ColumnName = "SUBSYSTEM"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Subsystem"
             .IsValueType = True
             .IsRequired = True
@@ -1523,7 +1523,7 @@ Public Class Products
             .IsAvailableforAdvancedSearch = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' The subsystem list is limited by the fixed PRODUCT_FLAG value "Y", not by any field
             ' of the product.
             .Parameters.Add(New CodeParameter("PRODUCT_FLAG", "Y", False))
@@ -1537,13 +1537,13 @@ Public Class Products
             .Name = "UnitOfMeasureCode"
             .ColumnName = "UNIT_OF_MEASURE_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Unit Measure"
             .IsValueType = True
             .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
             .Parameters.Add(New CodeParameter("Type", "UNIT_OF_MEASURE", False))
             ' Unit of measure is required and starts as "EACH" for new products.
@@ -1558,9 +1558,9 @@ Public Class Products
         With DRATATIXOrgId
             .Name = "DRATATIXOrgId"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(DRATATIXOrgId)
 
@@ -1568,9 +1568,9 @@ Public Class Products
         With DRATATIXOrgUnitId
             .Name = "DRATATIXOrgUnitId"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(DRATATIXOrgUnitId)
 
@@ -1580,10 +1580,10 @@ Public Class Products
         With IsAccountSetupRequiredForFNDProduct
             .Name = "IsAccountSetupRequiredForFNDProduct"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "IsAccountSetupRequiredForFNDProduct"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(IsAccountSetupRequiredForFNDProduct)
@@ -1594,9 +1594,9 @@ Public Class Products
         With IsAssociateProductType
             .Name = "IsAssociateProductType"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(IsAssociateProductType)
 
@@ -1604,10 +1604,10 @@ Public Class Products
         With IsComponentOnlyStandingProduct
             .Name = "IsComponentOnlyStandingProduct"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Component Only Standing Product"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(IsComponentOnlyStandingProduct)
@@ -1616,10 +1616,10 @@ Public Class Products
         With IsFACProduct
             .Name = "IsFACProduct"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "IsFACProduct"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(IsFACProduct)
@@ -1628,10 +1628,10 @@ Public Class Products
         With IsFNDProduct
             .Name = "IsFNDProduct"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "IsFNDProduct"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(IsFNDProduct)
@@ -1640,10 +1640,10 @@ Public Class Products
         With IsINVProduct
             .Name = "IsINVProduct"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "IsINVProduct"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(IsINVProduct)
@@ -1652,9 +1652,9 @@ Public Class Products
         With IsMBRProduct
             .Name = "IsMBRProduct"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(IsMBRProduct)
 
@@ -1662,10 +1662,10 @@ Public Class Products
         With IsMTGProduct
             .Name = "IsMTGProduct"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "IsMTGProduct"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(IsMTGProduct)
@@ -1674,10 +1674,10 @@ Public Class Products
         With IsPackageProduct
             .Name = "IsPackageProduct"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "IsPackageProduct"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(IsPackageProduct)
@@ -1686,10 +1686,10 @@ Public Class Products
         With IsParentProduct
             .Name = "IsParentProduct"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Is Parent Meeting Product"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(IsParentProduct)
 
@@ -1697,10 +1697,10 @@ Public Class Products
         With IsUmbrellaProduct
             .Name = "IsUmbrellaProduct"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "IsUmbrellaProduct"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = False
         End With
         schema.Add(IsUmbrellaProduct)
@@ -1711,10 +1711,10 @@ Public Class Products
             ' SubProducts is a data property of type Products with no relationship. It is not
             ' filled by key matching the way SubProductsWithParent is.
             .Type = GetType(Products)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub Products"
             .IsValueType = True
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(SubProducts)
 
@@ -1722,10 +1722,10 @@ Public Class Products
         With Accounts
             .Name = "Accounts"
             .Type = GetType(ProductAccounts)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Accounts"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(ProductAccounts)
                 .MinOccurs = 0
@@ -1735,7 +1735,7 @@ Public Class Products
                 ' ChildFetch children here are keyed by ProductId alone. MasterDetail children are
                 ' mostly keyed by other fields such as ParentProduct, the organisation or
                 ' Subsystem.
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -1745,21 +1745,21 @@ Public Class Products
         With AdvertisingMediaInfo
             .Name = "AdvertisingMediaInfo"
             .Type = GetType(AdvertisingMedia)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Advertising Media Info"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(AdvertisingInfo.AdvertisingMediaList)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.MasterDetail
+                .RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' The media record is found by matching ParentProduct to MediaCode within the same
-                ' organisation and unit. All three pairs use ValuePropogationFlags.None, unlike
+                ' organisation and unit. All three pairs use ValuePropogationFlags.DoNotCopy, unlike
                 ' the ProductId-keyed children, which use Overwrite.
-                .Add(New RelationshipPair("ParentProduct", "MediaCode", True, ValuePropogationFlags.None))
-                .Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.None))
-                .Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.None))
+                .Add(New RelationshipPair("ParentProduct", "MediaCode", True, ValuePropogationFlags.DoNotCopy))
+                .Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.DoNotCopy))
+                .Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.DoNotCopy))
             End With
         End With
         schema.Add(AdvertisingMediaInfo)
@@ -1768,15 +1768,15 @@ Public Class Products
         With AdvertisingProduct
             .Name = "AdvertisingProduct"
             .Type = GetType(AdvertisingProduct)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Advertising Product"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(AdvertisingProducts)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -1786,15 +1786,15 @@ Public Class Products
         With CancellationFees
             .Name = "CancellationFees"
             .Type = GetType(ProductCancelFees)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "ProductCancelFees"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(ProductCancelFees)
                 .MinOccurs = 0
                 .MaxOccurs = 0
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -1804,15 +1804,15 @@ Public Class Products
         With Certification
             .Name = "Certification"
             .Type = GetType(Certification)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Certification"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(Certifications)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.MasterDetail
+                .RelationshipType = RelationshipTypeEnum.Prerequisite
                 .Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Overwrite))
                 .Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Overwrite))
                 ' The certification is matched by using ParentProduct as its CertificationCode
@@ -1826,14 +1826,14 @@ Public Class Products
         With DRATATIXProductDetail
             .Name = "DRATATIXProductDetail"
             .Type = GetType(DRATATIXProductInfo)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(DRATATIXProductInfoList)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -1843,15 +1843,15 @@ Public Class Products
         With Components
             .Name = "Components"
             .Type = GetType(ProductComponents)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Components"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(ProductComponents)
                 .MinOccurs = 0
                 .MaxOccurs = 0
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -1861,15 +1861,15 @@ Public Class Products
         With DCDFiles
             .Name = "DCDFiles"
             .Type = GetType(DigitalContentDeliverySetupList)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "DCD Files"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(DigitalContentDeliverySetupList)
                 .MinOccurs = 0
                 .MaxOccurs = 0
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -1879,15 +1879,15 @@ Public Class Products
         With ExhibitionProduct
             .Name = "ExhibitionProduct"
             .Type = GetType(ExhibitionProduct)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Exhibition Product"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(ExhibitionProducts)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -1897,15 +1897,15 @@ Public Class Products
         With FundRaisingProduct
             .Name = "FundRaisingProduct"
             .Type = GetType(FundRaisingProduct)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Fundraising Product"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(FundRaisingProducts)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -1915,15 +1915,15 @@ Public Class Products
         With GLSubsystemAccountDefaults
             .Name = "GLSubsystemAccountDefaults"
             .Type = GetType(GLProductAccountDefault)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "GLSubsystemAccountDefaults"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(GLProductAccountDefaults)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.MasterDetail
+                .RelationshipType = RelationshipTypeEnum.Prerequisite
                 .Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Overwrite))
                 .Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Overwrite))
                 ' The key is organisation, unit and Subsystem only, with no product field. Every
@@ -1937,15 +1937,15 @@ Public Class Products
         With InventoryProduct
             .Name = "InventoryProduct"
             .Type = GetType(InventoryProduct)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Inventory Product"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(InventoryProducts)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -1955,15 +1955,15 @@ Public Class Products
         With MeetingProduct
             .Name = "MeetingProduct"
             .Type = GetType(MeetingProduct)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Meeting Product"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(MeetingProducts)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -1973,14 +1973,14 @@ Public Class Products
         With MeetingProductLocations
             .Name = "MeetingProductLocations"
             .Type = GetType(MeetingProductLocations)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(MeetingProductLocations)
                 .MinOccurs = 0
                 .MaxOccurs = 0
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -1990,15 +1990,15 @@ Public Class Products
         With MemberGroup
             .Name = "MemberGroup"
             .Type = GetType(MembershipGroup)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Member Group"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(MembershipGroups)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.MasterDetail
+                .RelationshipType = RelationshipTypeEnum.Prerequisite
                 .Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Overwrite))
                 .Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Overwrite))
                 ' The membership group is matched by using ParentProduct as its MemberGroup code
@@ -2012,15 +2012,15 @@ Public Class Products
         With MembershipProduct
             .Name = "MembershipProduct"
             .Type = GetType(MembershipProduct)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Membership Product"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(MembershipProducts)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
                 ' This is the only pair in the schema built with False as its third argument. The
                 ' ProductId pair above it uses True.
@@ -2033,20 +2033,20 @@ Public Class Products
         With ParentFundInfo
             .Name = "ParentFundInfo"
             .Type = GetType(FundRaisingFund)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "ParentFundInfo"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(FundRaisingFunds)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.MasterDetail
-                .Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.None))
-                .Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.None))
+                .RelationshipType = RelationshipTypeEnum.Prerequisite
+                .Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.DoNotCopy))
+                .Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.DoNotCopy))
                 ' The fund is looked up by treating ParentProduct as the fund code. As with
-                ' AdvertisingMediaInfo, every pair here uses ValuePropogationFlags.None.
-                .Add(New RelationshipPair("ParentProduct", "Fund", True, ValuePropogationFlags.None))
+                ' AdvertisingMediaInfo, every pair here uses ValuePropogationFlags.DoNotCopy.
+                .Add(New RelationshipPair("ParentProduct", "Fund", True, ValuePropogationFlags.DoNotCopy))
             End With
         End With
         schema.Add(ParentFundInfo)
@@ -2055,15 +2055,15 @@ Public Class Products
         With ParentProductInfo
             .Name = "ParentProductInfo"
             .Type = GetType(Product)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Parent Product Info"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(Products)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.MasterDetail
+                .RelationshipType = RelationshipTypeEnum.Prerequisite
                 .Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.Overwrite))
                 ' This pair and the next both take this product's ParentProduct. The parent found
                 ' is therefore the row whose ProductCode and ParentProduct both equal that value,
@@ -2079,15 +2079,15 @@ Public Class Products
         With PaymentSchedules
             .Name = "PaymentSchedules"
             .Type = GetType(ProductPaymentSchedules)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Payment Schedules"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(ProductPaymentSchedules)
                 .MinOccurs = 0
                 .MaxOccurs = 0
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -2097,15 +2097,15 @@ Public Class Products
         With PricingList
             .Name = "PricingList"
             .Type = GetType(ProductPricingList)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "PricingList"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(ProductPricingList)
                 .MinOccurs = 0
                 .MaxOccurs = 0
-                .RelationshipType = RelationshipTypeEnum.MasterDetail
+                .RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' PricingList is keyed by ProductId like the ChildFetch lists, but it is declared
                 ' as MasterDetail.
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
@@ -2117,15 +2117,15 @@ Public Class Products
         With ProductClassText
             .Name = "ProductClassText"
             .Type = GetType(ProductClassText)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Product Class Text"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(ProductClassTextList)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("Subsystem", "Subsystem", True, ValuePropogationFlags.Overwrite))
                 ' The class text is keyed by Subsystem and ProductClassCode, not by ProductId.
                 ' Products that share a class within a subsystem share the same text.
@@ -2138,14 +2138,14 @@ Public Class Products
         With ProductSeo
             .Name = "ProductSeo"
             .Type = GetType(ProductSeo)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(ProductSeoList)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -2155,15 +2155,15 @@ Public Class Products
         With RateCodes
             .Name = "RateCodes"
             .Type = GetType(ProductRateCodes)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "RateCodes"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(ProductRateCodes)
                 .MinOccurs = 0
                 .MaxOccurs = 0
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -2173,15 +2173,15 @@ Public Class Products
         With Relations
             .Name = "Relations"
             .Type = GetType(ProductRelations)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Product Relations"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(ProductRelations)
                 .MinOccurs = 0
                 .MaxOccurs = 0
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -2191,15 +2191,15 @@ Public Class Products
         With RevenueDistributionMasters
             .Name = "RevenueDistributionMasters"
             .Type = GetType(ProductRevenueDistributionMasters)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Revenue Distribution Masters"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(ProductRevenueDistributionMasters)
                 .MinOccurs = 0
                 .MaxOccurs = 0
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -2209,14 +2209,14 @@ Public Class Products
         With Shippings
             .Name = "Shippings"
             .Type = GetType(ProductShippings)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(ProductShippings)
                 .MinOccurs = 0
                 .MaxOccurs = 0
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -2226,15 +2226,15 @@ Public Class Products
         With SubProductsWithParent
             .Name = "SubProductsWithParent"
             .Type = GetType(Products)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Sub Products With Parent"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(Products)
                 .MinOccurs = 0
                 .MaxOccurs = 0
-                .RelationshipType = RelationshipTypeEnum.MasterDetail
+                .RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' Any product whose ParentProduct and Subsystem match this one's is included. That
                 ' means this product's own row is part of the result, because its values match
                 ' themselves. Callers that want only the children must filter it out.
@@ -2248,15 +2248,15 @@ Public Class Products
         With SubscriptionProduct
             .Name = "SubscriptionProduct"
             .Type = GetType(SubscriptionProduct)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Subscription Product"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(SubscriptionProducts)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.MasterDetail
+                .RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' SubscriptionProduct is keyed by ProductId and declared as MasterDetail, while
                 ' the other ProductId-keyed single children use ChildFetch.
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
@@ -2268,15 +2268,15 @@ Public Class Products
         With SubsystemRateDefaults
             .Name = "SubsystemRateDefaults"
             .Type = GetType(RateStructureDefaultRates)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Subsystem Rate Defaults"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(RateStructureDefaultRates)
                 .MinOccurs = 0
                 .MaxOccurs = 0
-                .RelationshipType = RelationshipTypeEnum.MasterDetail
+                .RelationshipType = RelationshipTypeEnum.Prerequisite
                 .Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Overwrite))
                 .Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Overwrite))
                 ' This uses the same key as GLSubsystemAccountDefaults: organisation, unit and
@@ -2291,15 +2291,15 @@ Public Class Products
         With TranscriptProduct
             .Name = "TranscriptProduct"
             .Type = GetType(TranscriptProduct)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .Caption = "Transcript Product"
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(TranscriptProducts)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With
@@ -2309,14 +2309,14 @@ Public Class Products
         With WebControl
             .Name = "WebControl"
             .Type = GetType(ProductWebControl)
-            .PropertyType = PropertyTypeEnum.ChildObject
+            .PropertyType = PropertyTypeEnum.List
             .IsValueType = False
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             With .Relationship
                 .TargetCollectionInterface = GetType(ProductWebControls)
                 .MinOccurs = 0
                 .MaxOccurs = 1
-                .RelationshipType = RelationshipTypeEnum.ChildFetch
+                .RelationshipType = RelationshipTypeEnum.Cascading
                 .Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Overwrite))
             End With
         End With

@@ -263,7 +263,7 @@ Namespace ProductInfo
 				.Name = "ActiveFlag"
 				.ColumnName = "ACTIVE_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Active"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -280,7 +280,7 @@ Namespace ProductInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				' AddedBy is required, while ChangedBy below is not.
@@ -298,7 +298,7 @@ Namespace ProductInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -313,7 +313,7 @@ Namespace ProductInfo
 				.Name = "AdvertisingCumAmount"
 				.ColumnName = "ADV_CUM_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Cumulative Amount"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -332,7 +332,7 @@ Namespace ProductInfo
 				.Name = "AdvertisingFytdAmount"
 				.ColumnName = "ADV_FYTD_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "FYTD Amount"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -349,7 +349,7 @@ Namespace ProductInfo
 				.Name = "AdvertisingParentProduct"
 				.ColumnName = "ADV_PARENT_PRODUCT"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Parent Product"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -366,7 +366,7 @@ Namespace ProductInfo
 				.Name = "AdvertisingProductCode"
 				.ColumnName = "ADV_PRODUCT_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Product Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -383,7 +383,7 @@ Namespace ProductInfo
 				.Name = "AdvertisingPurchaseSinceDate"
 				.ColumnName = "ADV_PURCHASE_SINCE_DATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Purchaser since"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -398,7 +398,7 @@ Namespace ProductInfo
 				.Name = "AdvertisingValue"
 				.ColumnName = "ADV_VALUE"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Advertising Value"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -415,7 +415,7 @@ Namespace ProductInfo
 				.Name = "AdvertisingYtdAmount"
 				.ColumnName = "ADV_YTD_AMOUNT"
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "YTD Amount"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -432,7 +432,7 @@ Namespace ProductInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -448,7 +448,7 @@ Namespace ProductInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -463,7 +463,7 @@ Namespace ProductInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Int64)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -481,7 +481,7 @@ Namespace ProductInfo
 				.Name = "Description"
 				.ColumnName = "DESCRIPTION"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Description"
 				.IsValueType = True
 				.IsRequired = True
@@ -499,7 +499,7 @@ Namespace ProductInfo
 				.Name = "ExhibitionConsecutiveShows"
 				.ColumnName = "XBT_CONSECUTIVE_SHOWS"
 				.Type = GetType(Int64)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Consecutive Shows"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -517,7 +517,7 @@ Namespace ProductInfo
 				.Name = "ExhibitionParentProduct"
 				.ColumnName = "XBT_PARENT_PRODUCT"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				' This caption is the same as AdvertisingParentProduct's, so Name, not Caption,
 				' tells the two apart.
 				.Caption = "Parent Product"
@@ -536,7 +536,7 @@ Namespace ProductInfo
 				.Name = "ExhibitionPriorityValue"
 				.ColumnName = "XBT_PRIORITY_VALUE"
 				.Type = GetType(Int64)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Priority Value"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -555,7 +555,7 @@ Namespace ProductInfo
 				.Name = "ExhibitionProductCode"
 				.ColumnName = "XBT_PRODUCT_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Product Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -572,7 +572,7 @@ Namespace ProductInfo
 				.Name = "ExhibitionSinceDate"
 				.ColumnName = "XBT_SINCE_DATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Exhibitor since"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -587,7 +587,7 @@ Namespace ProductInfo
 				.Name = "ExhibitionTotalShows"
 				.ColumnName = "XBT_TOTAL_SHOWS"
 				.Type = GetType(Int64)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Total Shows"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -605,7 +605,7 @@ Namespace ProductInfo
 				.Name = "FundRaisingCustomerTypeCode"
 				.ColumnName = "FND_CUSTOMER_TYPE_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Fundraising Customer Type"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -621,7 +621,7 @@ Namespace ProductInfo
 				.Name = "FundRaisingRecognitionSinceDate"
 				.ColumnName = "FND_RECOGNITION_SINCE_DATE"
 				.Type = GetType(DateTime)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Recognition since"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -636,7 +636,7 @@ Namespace ProductInfo
 				.Name = "FundRaisingRecognitionStructure"
 				.ColumnName = "FND_RECOGNITION_STRUCTURE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Fundraising Recognition Structure"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -652,7 +652,7 @@ Namespace ProductInfo
 				.Name = "IncludeSubsidiariesFlag"
 				.ColumnName = "INCLUDE_SUBSIDIARIES_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Include Subsidiaries"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -670,7 +670,7 @@ Namespace ProductInfo
 				.Name = "LimitAssociateMembersFlag"
 				.ColumnName = "LIMIT_ASSOCIATE_MEMBERS_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Limit to Associate Members"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -685,7 +685,7 @@ Namespace ProductInfo
 				.Name = "LimitEmployeeMembersFlag"
 				.ColumnName = "LIMIT_EMPLOYEE_MEMBERS_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Assign to Employees"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -700,7 +700,7 @@ Namespace ProductInfo
 				.Name = "MasterCustomerId"
 				.ColumnName = "MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Customer ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -720,7 +720,7 @@ Namespace ProductInfo
 				.Name = "MemberParentProduct"
 				.ColumnName = "MEMBER_PARENT_PRODUCT"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Member Parent Product"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -736,7 +736,7 @@ Namespace ProductInfo
 				.Name = "MemberProductCode"
 				.ColumnName = "MEMBER_PRODUCT_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Member Product Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -752,7 +752,7 @@ Namespace ProductInfo
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization"
 				.IsValueType = True
 				.IsRequired = True
@@ -773,7 +773,7 @@ Namespace ProductInfo
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Org Unit"
 				.IsValueType = True
 				.IsRequired = True
@@ -794,7 +794,7 @@ Namespace ProductInfo
 				.Name = "ParentMasterCustomerId"
 				.ColumnName = "PARENT_MASTER_CUSTOMER_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Parent Customer ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -812,7 +812,7 @@ Namespace ProductInfo
 				.Name = "ParentMemberParentProduct"
 				.ColumnName = "PARENT_MEMBER_PARENT_PRODUCT"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Parent Member Product"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -828,7 +828,7 @@ Namespace ProductInfo
 				.Name = "ParentMemberProductCode"
 				.ColumnName = "PARENT_MEMBER_PRODUCT_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Parent Member Product Code"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -844,7 +844,7 @@ Namespace ProductInfo
 				.Name = "ParentPurchasingGroup"
 				.ColumnName = "PARENT_PURCHASING_GROUP"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Parent Purchasing Group"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -859,7 +859,7 @@ Namespace ProductInfo
 				.Name = "ParentSubCustomerId"
 				.ColumnName = "PARENT_SUB_CUSTOMER_ID"
 				.Type = GetType(Int32)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -877,7 +877,7 @@ Namespace ProductInfo
 				.Name = "PurchasingGroup"
 				.ColumnName = "PURCHASING_GROUP"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Purchasing Group"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -892,7 +892,7 @@ Namespace ProductInfo
 				.Name = "RateStructureDefaultId"
 				.ColumnName = "RATE_STRUCTURE_DEFAULT_ID"
 				.Type = GetType(Int64)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Rate Structure Default ID"
 				' The key is auto-numbered and not generated upfront, so an unsaved item has no
 				' RateStructureDefaultId yet. That is why Find and FindAll take a predicate
@@ -916,7 +916,7 @@ Namespace ProductInfo
 				.Name = "SubCustomerId"
 				.ColumnName = "SUB_CUSTOMER_ID"
 				.Type = GetType(Int32)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = "Sub ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
@@ -937,7 +937,7 @@ Namespace ProductInfo
 				.Name = "BillShipCode"
 				.ColumnName = "BILL_SHIP_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Lookup
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Billing Method"
 				.IsValueType = True
 				' BillShipCode is required, unlike the other app-code lookups in this schema.
@@ -960,7 +960,7 @@ Namespace ProductInfo
 				.Name = "CustomerClassCode"
 				.ColumnName = "CUSTOMER_CLASS_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Lookup
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Customer Class"
 				.IsValueType = True
 				.Unicode = False
@@ -978,7 +978,7 @@ Namespace ProductInfo
 				.Name = "CustomerStatusCode"
 				.ColumnName = "CUSTOMER_STATUS_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Lookup
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Customer Status"
 				.IsValueType = True
 				.Unicode = False
@@ -996,7 +996,7 @@ Namespace ProductInfo
 				.Name = "FundRaisingAppeal"
 				.ColumnName = "FND_APPEAL"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Lookup
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Appeal"
 				.IsValueType = True
 				.Unicode = False
@@ -1016,7 +1016,7 @@ Namespace ProductInfo
 				.Name = "FundRaisingCampaign"
 				.ColumnName = "FND_CAMPAIGN"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Lookup
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Campaign"
 				.IsValueType = True
 				.Unicode = False
@@ -1034,7 +1034,7 @@ Namespace ProductInfo
 				.Name = "FundRaisingFund"
 				.ColumnName = "FND_FUND"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Lookup
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Fund"
 				.IsValueType = True
 				.Unicode = False
@@ -1052,7 +1052,7 @@ Namespace ProductInfo
 				.Name = "FundRaisingRecognitionLevel"
 				.ColumnName = "FND_RECOGNITION_LEVEL"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Lookup
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Recognition Level"
 				.IsValueType = True
 				.Unicode = False
@@ -1076,7 +1076,7 @@ Namespace ProductInfo
 				.Name = "MemberOrganizationUnitId"
 				.ColumnName = "MEMBER_ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Lookup
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				' The caption "Org Unit" is also used by OrganizationUnitId. Name is what
 				' separates them.
 				.Caption = "Org Unit"
@@ -1097,7 +1097,7 @@ Namespace ProductInfo
 				.Name = "ParentCustomerClassCode"
 				.ColumnName = "PARENT_CUSTOMER_CLASS_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Lookup
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Parent Customer Class"
 				.IsValueType = True
 				.Unicode = False
@@ -1115,7 +1115,7 @@ Namespace ProductInfo
 				.Name = "ParentCustomerStatusCode"
 				.ColumnName = "PARENT_CUSTOMER_STATUS_CODE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Lookup
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Parent Customer Status"
 				.IsValueType = True
 				.Unicode = False
@@ -1133,7 +1133,7 @@ Namespace ProductInfo
 				.Name = "ParentMemberOrganizationUnitId"
 				.ColumnName = "PARENT_MEMBER_ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Lookup
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Parent Org Unit"
 				.IsValueType = True
 				.Unicode = False
@@ -1150,7 +1150,7 @@ Namespace ProductInfo
 				.Name = "RateStructure"
 				.ColumnName = "RATE_STRUCTURE"
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Lookup
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = "Rate Structure"
 				.IsValueType = True
 				.IsRequired = True

@@ -47,7 +47,7 @@ Namespace ProductInfo
 
             ' Only an empty name is replaced, so a name passed through the constructor is kept.
             If Name.Length = 0 Then Name = "RateStructures"
-            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Product
+            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ProductInfo
             _List = GetType(RateStructures)
             ' The list and item types are resolved through App rather than used as declared, so
             ' the concrete types at run time can differ from RateStructures and RateStructure.
@@ -270,7 +270,7 @@ Namespace ProductInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required, while ChangedBy, AddedOn and ChangedOn are not. A new row
@@ -290,7 +290,7 @@ Namespace ProductInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -305,7 +305,7 @@ Namespace ProductInfo
                 .Name = "CanPurchaseMemberProductsFlag"
                 .ColumnName = "CAN_PURCHASE_MEMBER_PRODUCTS_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Can Purchase Member Products"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -320,7 +320,7 @@ Namespace ProductInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -336,7 +336,7 @@ Namespace ProductInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -351,7 +351,7 @@ Namespace ProductInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -370,7 +370,7 @@ Namespace ProductInfo
                 .Name = "DefaultStructureFlag"
                 .ColumnName = "DEFAULT_STRUCTURE_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Default Structure"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -385,7 +385,7 @@ Namespace ProductInfo
                 .Name = "Description"
                 .ColumnName = "DESCR"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 ' Description is required and capped at 50 characters.
@@ -403,7 +403,7 @@ Namespace ProductInfo
                 .Name = "MemberPriceFlag"
                 .ColumnName = "MEMBER_PRICE_FLAG"
                 .Type = GetType(System.Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Member Price"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -418,7 +418,7 @@ Namespace ProductInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization"
                 .IsValueType = True
                 .IsRequired = True
@@ -437,7 +437,7 @@ Namespace ProductInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Org Unit"
                 .IsValueType = True
                 .IsRequired = True
@@ -456,7 +456,7 @@ Namespace ProductInfo
                 .Name = "RateStructure"
                 .ColumnName = "RATE_STRUCTURE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Rate Structure"
                 .IsValueType = True
                 .IsRequired = True
@@ -476,7 +476,7 @@ Namespace ProductInfo
                 .Name = "SortOrder"
                 .ColumnName = "SORT_ORDER"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sort Order"
                 .IsValueType = True
                 .IsRequired = True

@@ -209,11 +209,11 @@ Namespace ReportingInfo
        .IsNumberGeneratedUpfront = False
        .Unicode = False
        .TypeRef = "APPLICATION_CODE_MEDIUM"
-       .AccessModifier = AccessModifiers.ReadWrite
+       .AccessModifier = AccessModifiers.Public
        .MinLength = 0
        .MaxLength = 120
        ' User IDs and application codes are held in upper case, per the Capitalization rule.
-       .Capitalization = CapitalizationRuleEnum.Uppercase
+       .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       objSchema.Add(objApplication)
 
@@ -230,7 +230,7 @@ Namespace ReportingInfo
        .IsNumberGeneratedUpfront = False
        .Unicode = False
        .TypeRef = "SUB_SEQUENCE"
-       .AccessModifier = AccessModifiers.ReadWrite
+       .AccessModifier = AccessModifiers.Public
        .MinValue = 0 
        .MaxValue = 999 
       End With
@@ -247,7 +247,7 @@ Namespace ReportingInfo
        .IsNumberGeneratedUpfront = False
        .Unicode = False
        .TypeRef = "FILE_NAME"
-       .AccessModifier = AccessModifiers.ReadWrite
+       .AccessModifier = AccessModifiers.Public
        .MinLength = 0
        .MaxLength = 40
       End With
@@ -264,10 +264,10 @@ Namespace ReportingInfo
        .IsNumberGeneratedUpfront = False
        .Unicode = False
        .TypeRef = "USER_ID"
-       .AccessModifier = AccessModifiers.ReadWrite
+       .AccessModifier = AccessModifiers.Public
        .MinLength = 0
        .MaxLength = 20
-       .Capitalization = CapitalizationRuleEnum.Uppercase
+       .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       objSchema.Add(objAddedBy)
 
@@ -282,7 +282,7 @@ Namespace ReportingInfo
        .IsNumberGeneratedUpfront = False
        .Unicode = False
        .TypeRef = "datetime"
-       .AccessModifier = AccessModifiers.ReadWrite
+       .AccessModifier = AccessModifiers.Public
        ' The default is read once, when this schema is built, and .Date drops the time part. A
        ' record created later in a long-running process still gets the date from that moment.
        .DefaultValue = App.ServerDateTime.Date 
@@ -300,10 +300,10 @@ Namespace ReportingInfo
        .IsNumberGeneratedUpfront = False
        .Unicode = False
        .TypeRef = "USER_ID"
-       .AccessModifier = AccessModifiers.ReadWrite
+       .AccessModifier = AccessModifiers.Public
        .MinLength = 0
        .MaxLength = 20
-       .Capitalization = CapitalizationRuleEnum.Uppercase
+       .Capitalization = CapitalizationRuleEnum.UpperCase
       End With
       objSchema.Add(objChangedBy)
 
@@ -318,7 +318,7 @@ Namespace ReportingInfo
        .IsNumberGeneratedUpfront = False
        .Unicode = False
        .TypeRef = "datetime"
-       .AccessModifier = AccessModifiers.ReadWrite
+       .AccessModifier = AccessModifiers.Public
       End With
       objSchema.Add(objChangedOn)
 
@@ -333,7 +333,7 @@ Namespace ReportingInfo
        .IsNumberGeneratedUpfront = False
        .Unicode = False
        .TypeRef = "CONCURRENCY_ID"
-       .AccessModifier = AccessModifiers.ReadWrite
+       .AccessModifier = AccessModifiers.Public
        .DefaultValue = 0 
        .MinValue = 0 
        ' The upper bound has 12 digits, so it needs Int64; Int32 stops at 2,147,483,647.
@@ -353,7 +353,7 @@ Namespace ReportingInfo
        .IsValueType = True
        .Unicode = False
        .TypeRef = "CODE_CODE"
-       .AccessModifier = AccessModifiers.ReadWrite
+       .AccessModifier = AccessModifiers.Public
        ' Valid codes come from the TRS subsystem's FILE_TYPE list. PrintStyleCode uses the same
        ' lookup with the PRINT_STYLE type.
        .Parameters.Add(New CodeParameter("Subsystem","TRS",False))
@@ -373,7 +373,7 @@ Namespace ReportingInfo
        .IsValueType = True
        .Unicode = False
        .TypeRef = "CODE_CODE"
-       .AccessModifier = AccessModifiers.ReadWrite
+       .AccessModifier = AccessModifiers.Public
        .Parameters.Add(New CodeParameter("Subsystem","TRS",False))
        .Parameters.Add(New CodeParameter("Type","PRINT_STYLE",False))
       End With
@@ -385,14 +385,14 @@ Namespace ReportingInfo
        .Type = GetType(ReportingApplication)
        .PropertyType = PropertyTypeEnum.List
        .IsValueType = False
-       .AccessModifier = AccessModifiers.ReadWrite
+       .AccessModifier = AccessModifiers.Public
        .Relationship.TargetCollectionInterface = GetType(ReportingApplications)
        .Relationship.MinOccurs = 0
        .Relationship.MaxOccurs = 1
        .Relationship.RelationshipType = RelationshipTypeEnum.OneToOne
        ' This joins on Application only. MinOccurs 0 lets a file exist with no matching parent,
        ' and MaxOccurs 1 allows at most one.
-       .Relationship.Add(New RelationshipPair("Application","Application",True,ValuePropogationFlags.Expansion))
+       .Relationship.Add(New RelationshipPair("Application","Application",True,ValuePropogationFlags.Copy))
       End With
       objSchema.Add(objApplicationInfo)
 

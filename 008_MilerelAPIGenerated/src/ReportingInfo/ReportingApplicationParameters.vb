@@ -222,7 +222,7 @@ Public Class ReportingApplicationParameters
             .Name = "Application"
             .ColumnName = "APPLICATION"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Application"
             .IsValueType = True
             ' First key column. Only this column and ParameterName carry a KeyPosition.
@@ -234,7 +234,7 @@ Public Class ReportingApplicationParameters
             ' MinLength 0 allows an empty string here even though this is a key column.
             .MinLength = 0
             .MaxLength = 120 'Defaults
-            .Capitalization = CapitalizationRuleEnum.NoRule 'Defaults
+            .Capitalization = CapitalizationRuleEnum.NoChange 'Defaults
             'End defaults
         End With
         mySchema.Add(applicationInfo)
@@ -245,7 +245,7 @@ Public Class ReportingApplicationParameters
             .Name = "ParameterName"
             .ColumnName = "PARAMETER_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Parameter Name"
             .IsValueType = True
             .KeyPosition = 2
@@ -266,7 +266,7 @@ Public Class ReportingApplicationParameters
             .Name = "ParamCaption"
             .ColumnName = "PARAM_CAPTION"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Param Caption"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -285,7 +285,7 @@ Public Class ReportingApplicationParameters
             .Name = "DisplayOrder"
             .ColumnName = "DISPLAY_ORDER"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Display Order"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -305,7 +305,7 @@ Public Class ReportingApplicationParameters
             .Name = "HelpText"
             .ColumnName = "HELP_TEXT"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Help Text"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -324,7 +324,7 @@ Public Class ReportingApplicationParameters
             .Name = "DefaultValue"
             .ColumnName = "DEFAULT_VALUE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Default Value"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -343,7 +343,7 @@ Public Class ReportingApplicationParameters
             .Name = "ParamLength"
             .ColumnName = "PARAM_LENGTH"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Param Length"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -364,7 +364,7 @@ Public Class ReportingApplicationParameters
             .Name = "RequiredFlag"
             .ColumnName = "REQUIRED_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Required Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -384,7 +384,7 @@ Public Class ReportingApplicationParameters
             .Name = "ListSql"
             .ColumnName = "LIST_SQL"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "List Sql"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -403,7 +403,7 @@ Public Class ReportingApplicationParameters
             .Name = "AdvancedParamFlag"
             .ColumnName = "ADVANCED_PARAM_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Advanced Param Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -421,7 +421,7 @@ Public Class ReportingApplicationParameters
             .Name = "SpellCheckFlag"
             .ColumnName = "SPELL_CHECK_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Spell Check Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -439,7 +439,7 @@ Public Class ReportingApplicationParameters
             .Name = "MultiSelectFlag"
             .ColumnName = "MULTI_SELECT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Multi Select Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -457,7 +457,7 @@ Public Class ReportingApplicationParameters
             .Name = "ReadOnlyFlag"
             .ColumnName = "READ_ONLY_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Read Only Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -475,7 +475,7 @@ Public Class ReportingApplicationParameters
             .Name = "DatafieldName"
             .ColumnName = "DATAFIELD_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Datafield Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -494,7 +494,7 @@ Public Class ReportingApplicationParameters
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -503,7 +503,7 @@ Public Class ReportingApplicationParameters
             .AccessModifier = 1
             .MinLength = 0
             .MaxLength = 20 'Defaults
-            .Capitalization = CapitalizationRuleEnum.NoRule 'Defaults
+            .Capitalization = CapitalizationRuleEnum.NoChange 'Defaults
             'End defaults
         End With
         mySchema.Add(addedByInfo)
@@ -514,7 +514,7 @@ Public Class ReportingApplicationParameters
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -535,7 +535,7 @@ Public Class ReportingApplicationParameters
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -544,7 +544,7 @@ Public Class ReportingApplicationParameters
             .AccessModifier = 1
             .MinLength = 0
             .MaxLength = 20 'Defaults
-            .Capitalization = CapitalizationRuleEnum.NoRule 'Defaults
+            .Capitalization = CapitalizationRuleEnum.NoChange 'Defaults
             'End defaults
         End With
         mySchema.Add(changedByInfo)
@@ -555,7 +555,7 @@ Public Class ReportingApplicationParameters
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -573,7 +573,7 @@ Public Class ReportingApplicationParameters
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
@@ -594,7 +594,7 @@ Public Class ReportingApplicationParameters
             .Name = "ApiPropertyName"
             .ColumnName = "API_PROPERTY_NAME"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Column
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Api Property Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False

@@ -234,7 +234,7 @@ Namespace ReportingInfo
 		        .Name = "Application"
 		        .ColumnName = "APPLICATION"
 		        .Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 		        
 		        .Caption = "Application"
 		        .IsValueType = true
@@ -250,7 +250,7 @@ Namespace ReportingInfo
 				.MaxLength = 120
 				' Application codes are stored upper-cased and limited to 120 characters. Lookups
 				' and child links compare against that stored form.
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 		    End With
 		    schema.Add(sp)
 		    
@@ -260,7 +260,7 @@ Namespace ReportingInfo
 		        .Name = "ProgramName"
 		        .ColumnName = "PROGRAM_NAME"
 		        .Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 		        
 		        .Caption = "Program Name"
 		        .IsValueType = true
@@ -280,7 +280,7 @@ Namespace ReportingInfo
 		        .Name = "HelpText"
 		        .ColumnName = "HELP_TEXT"
 		        .Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 		        
 		        .Caption = "Help Text"
 		        .IsValueType = true
@@ -300,7 +300,7 @@ Namespace ReportingInfo
 		        .Name = "JobPriority"
 		        .ColumnName = "JOB_PRIORITY"
 		        .Type = GetType(Decimal)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 		        
 		        .Caption = "Job Priority"
 		        .IsValueType = true
@@ -322,7 +322,7 @@ Namespace ReportingInfo
 		        .Name = "AllowKillFlag"
 		        .ColumnName = "ALLOW_KILL_FLAG"    
 		        .Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 		        
 		        .Caption = "Allow Kill Flag"
 		        .IsValueType = true
@@ -343,7 +343,7 @@ Namespace ReportingInfo
 		        .Name = "AddedBy"
 		        .ColumnName = "ADDOPER"
 		        .Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 		        
 		        .Caption = "Added By"
 		        .IsValueType = true
@@ -355,7 +355,7 @@ Namespace ReportingInfo
 		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 		    End With
 		    schema.Add(sp3)
 		    
@@ -365,7 +365,7 @@ Namespace ReportingInfo
 		        .Name = "AddedOn"
 		        .ColumnName = "ADDDATE"
 		        .Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 		        
 		        .Caption = "Added On"
 		        .IsValueType = true
@@ -387,7 +387,7 @@ Namespace ReportingInfo
 		        .Name = "ChangedBy"
 		        .ColumnName = "MODOPER"
 		        .Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 		        
 		        .Caption = "Changed By"
 		        .IsValueType = true
@@ -398,7 +398,7 @@ Namespace ReportingInfo
 		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 		    End With
 		    schema.Add(sp4)
 		    
@@ -408,7 +408,7 @@ Namespace ReportingInfo
 		        .Name = "ChangedOn"
 		        .ColumnName = "MODDATE"
 		        .Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 		        
 		        .Caption = "Changed On"
 		        .IsValueType = true
@@ -426,7 +426,7 @@ Namespace ReportingInfo
 		        .Name = "ConcurrencyId"
 		        .ColumnName = "CONCURRENCY_ID"    
 		        .Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 		        
 		        .Caption = "Concurrency Id"
 		        .IsValueType = true
@@ -449,7 +449,7 @@ Namespace ReportingInfo
 		        .Name = "AllowConcurrentRunsFlag"
 		        .ColumnName = "ALLOW_CONCURRENT_RUNS_FLAG"    
 		        .Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 		        
 		        .Caption = "Allow Concurrent Runs Flag"
 		        .IsValueType = true
@@ -468,7 +468,7 @@ Namespace ReportingInfo
 		        .Name = "IsOrganizationLevelReportFlag"
 		        .ColumnName = "IS_ORG_LEVEL_REPORT_FLAG"    
 		        .Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 		        
 		        .Caption = "Is Organization Level Report Flag"
 		        .IsValueType = true
@@ -532,7 +532,7 @@ Namespace ReportingInfo
 		        ' column. Unlike the two permission flags, this one sets no DefaultValue.
 		        .Name = "CanReportParameterBeRefreshed"    
 		        .Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 		        
 		        .Caption = "Can Report Parameter be Refreshed"
 		        .IsValueType = true
@@ -548,7 +548,7 @@ Namespace ReportingInfo
 		        
 		        .Name = "HasRunPermission"    
 		        .Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 		        
 		        .Caption = "Has RUN Permission?"
 		        .IsValueType = true
@@ -564,7 +564,7 @@ Namespace ReportingInfo
 		        
 		        .Name = "HasViewPermission"    
 		        .Type = GetType(Boolean)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 		        
 		        .Caption = "Has VIEW Permission?"
 		        .IsValueType = true
@@ -580,7 +580,7 @@ Namespace ReportingInfo
 		        
 		        .Name = "UserSetups"    
 		        .Type = GetType(ICodeItemList)
-				.PropertyType = PropertyTypeEnum.Normal
+				.PropertyType = PropertyTypeEnum.Value
 		        
 		        .IsValueType = true
 		        
@@ -594,7 +594,7 @@ Namespace ReportingInfo
 		        
 		        .Name = "ApplicationFiles"
 		        .Type = GetType(ReportingApplicationFiles)
-		        .PropertyType = PropertyTypeEnum.CollectionList
+		        .PropertyType = PropertyTypeEnum.List
 		        .IsValueType = False
 		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .Relationship.TargetCollectionInterface =GetType(ReportingApplicationFiles)
@@ -602,10 +602,10 @@ Namespace ReportingInfo
 		        ' differs from the two PersonaSecurity links, which set MaxOccurs to 1.
 		        .Relationship.MinOccurs =0
 				.Relationship.MaxOccurs =0
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneWay
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
 		        ' Each pair writes this Application value into the child, so children added
 		        ' through this list take the parent's code.
-		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Write))
+		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 
 		    End With
 		    schema.Add(lp1)
@@ -615,14 +615,14 @@ Namespace ReportingInfo
 		        
 		        .Name = "ApplicationParameters"
 		        .Type = GetType(ReportingApplicationParameters)
-		        .PropertyType = PropertyTypeEnum.CollectionList
+		        .PropertyType = PropertyTypeEnum.List
 		        .IsValueType = False
 		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .Relationship.TargetCollectionInterface =GetType(ReportingApplicationParameters)
 		        .Relationship.MinOccurs =0
 				.Relationship.MaxOccurs =0
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneWay
-		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Write))
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
+		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 
 		    End With
 		    schema.Add(lp2)
@@ -632,7 +632,7 @@ Namespace ReportingInfo
 		        
 		        .Name = "OnlineReportInfo"
 		        .Type = GetType(PersonaSecurityOnlineReport)
-		        .PropertyType = PropertyTypeEnum.CollectionList
+		        .PropertyType = PropertyTypeEnum.List
 				.Caption = "Online Report Information"
 		        
 		        .IsValueType = False
@@ -640,10 +640,10 @@ Namespace ReportingInfo
 		        .Relationship.TargetCollectionInterface =GetType(PersonaSecurityOnlineReports)
 		        .Relationship.MinOccurs =0
 				.Relationship.MaxOccurs =1
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneWay
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
 		        ' The child's ReportId is matched to this Application value, not a column named
 		        ' Application. This link allows at most one related record (MaxOccurs 1).
-		        .Relationship.Add(new RelationshipPair("Application","ReportId",true, TIMSS.Enumerations.ValuePropogationFlags.Write))
+		        .Relationship.Add(new RelationshipPair("Application","ReportId",true, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 
 		    End With
 		    schema.Add(lp3)
@@ -653,7 +653,7 @@ Namespace ReportingInfo
 		        
 		        .Name = "PSMApplicationInfo"
 		        .Type = GetType(PersonaSecurityApplication)
-		        .PropertyType = PropertyTypeEnum.CollectionList
+		        .PropertyType = PropertyTypeEnum.List
 				.Caption = "PSMApplication"
 		        
 		        .IsValueType = False
@@ -663,8 +663,8 @@ Namespace ReportingInfo
 				.Relationship.MaxOccurs =1
 				' This is the only link declared OneToOneInverse. The others are OneWay, so
 				' changing its type changes how this link is handled compared with its siblings.
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToOneInverse
-		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Write))
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 
 		    End With
 		    schema.Add(lp4)
@@ -674,14 +674,14 @@ Namespace ReportingInfo
 		        
 		        .Name = "RunDates"
 		        .Type = GetType(ReportingRunDates)
-		        .PropertyType = PropertyTypeEnum.CollectionList
+		        .PropertyType = PropertyTypeEnum.List
 		        .IsValueType = False
 		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .Relationship.TargetCollectionInterface =GetType(ReportingRunDates)
 		        .Relationship.MinOccurs =0
 				.Relationship.MaxOccurs =0
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneWay
-		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Write))
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
+		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 
 		    End With
 		    schema.Add(lp5)
@@ -691,14 +691,14 @@ Namespace ReportingInfo
 		        
 		        .Name = "UserSetupBases"
 		        .Type = GetType(ReportingUserSetupBases)
-		        .PropertyType = PropertyTypeEnum.CollectionList
+		        .PropertyType = PropertyTypeEnum.List
 		        .IsValueType = False
 		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .Relationship.TargetCollectionInterface =GetType(ReportingUserSetupBases)
 		        .Relationship.MinOccurs =0
 				.Relationship.MaxOccurs =0
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneWay
-		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Write))
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
+		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 
 		    End With
 		    schema.Add(lp6)
@@ -708,14 +708,14 @@ Namespace ReportingInfo
 		        
 		        .Name = "UserSetupList"
 		        .Type = GetType(ReportingUserSetupList)
-		        .PropertyType = PropertyTypeEnum.CollectionList
+		        .PropertyType = PropertyTypeEnum.List
 		        .IsValueType = False
 		        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 		        .Relationship.TargetCollectionInterface =GetType(ReportingUserSetupList)
 		        .Relationship.MinOccurs =0
 				.Relationship.MaxOccurs =0
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneWay
-		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Write))
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Cascading
+		        .Relationship.Add(new RelationshipPair("Application","Application",true, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 
 		    End With
 		    schema.Add(lp7)

@@ -226,7 +226,7 @@ Namespace ReportingInfo
                 .Name = "ReportId"
                 .ColumnName = "REPORT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Report Id"
                 .IsValueType = True
                 .KeyPosition = 1 ' Defines the location of the Key property in a composite key
@@ -237,7 +237,7 @@ Namespace ReportingInfo
                 ' A MinLength of 0 allows an empty value. Values are capped at 120 characters.
                 .MinLength = 0
                 .MaxLength = 120
-                .Capitalization = CapitalizationRuleEnum.Proper
+                .Capitalization = CapitalizationRuleEnum.ProperCase
 
             End With
 
@@ -249,7 +249,7 @@ Namespace ReportingInfo
                 .Name = "Description"
                 .ColumnName = "DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -270,7 +270,7 @@ Namespace ReportingInfo
                 .Name = "ActiveFlag"
                 .ColumnName = "ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Active Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -288,7 +288,7 @@ Namespace ReportingInfo
                 .Name = "HelpText"
                 .ColumnName = "HELP_TEXT"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Help Text"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -310,7 +310,7 @@ Namespace ReportingInfo
                 .Name = "UserId"
                 .ColumnName = "USER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Normal
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "User Id"
                 .IsValueType = True
                 .KeyPosition = 2 ' Defines the location of the Key property in a composite key
@@ -322,7 +322,7 @@ Namespace ReportingInfo
                 ' User ids are limited to 20 characters and use the same Proper capitalization
                 ' rule as ReportId.
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.Proper
+                .Capitalization = CapitalizationRuleEnum.ProperCase
 
             End With
 
@@ -338,7 +338,7 @@ Namespace ReportingInfo
                 .Name = "ReportCategoryCode"
                 .ColumnName = "REPORT_CATEGORY_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.LookUp
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Report Category Code"
                 .IsValueType = True
                 .Unicode = False

@@ -167,7 +167,7 @@ Namespace ReportingInfo
                 .Name = "FavoritesReportId"
                 .ColumnName = "FAVORITES_REPORT_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Favorites Report Id"
                 .IsValueType = True
                 ' This is the only column given a KeyPosition, so the favourites report id alone
@@ -176,7 +176,7 @@ Namespace ReportingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "int"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 ' Nine-digit bounds: values from -999999999 to 999999999 are accepted.
                 .MinValue = -999999999
                 .MaxValue = 999999999
@@ -187,13 +187,13 @@ Namespace ReportingInfo
                 .Name = "OnlineReportMasterId"
                 .ColumnName = "ONLINE_REPORT_MASTER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Online Report Master Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "int"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = -999999999
                 .MaxValue = 999999999
             End With
@@ -204,13 +204,13 @@ Namespace ReportingInfo
                 .Name = "ParameterName"
                 .ColumnName = "PARAMETER_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Parameter Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "TABLE_VIEW_NAME"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' Parameter names are limited to 30 characters.
                 .MaxLength = 30
@@ -222,13 +222,13 @@ Namespace ReportingInfo
                 .Name = "ParameterValue"
                 .ColumnName = "PARAMETER_VALUE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Parameter Value"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' Stored parameter values can be up to 2000 characters.
                 .MaxLength = 2000
@@ -240,17 +240,17 @@ Namespace ReportingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
                 ' User ids are stored exactly as entered, with no case change.
-                .Capitalization = CapitalizationRuleEnum.NoCapitalization
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             Schema.Add(strInfo)
 
@@ -259,13 +259,13 @@ Namespace ReportingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 ' The default is the server date with the time cut off. It is read once, when the
                 ' schema is built, not when each row is added.
                 .DefaultValue = App.ServerDateTime.Date
@@ -278,13 +278,13 @@ Namespace ReportingInfo
                 .ColumnName = "CONCURRENCY_ID"
                 ' Long is needed because the twelve-digit maximum exceeds the Integer range.
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Data
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 ' Concurrency ids range from 0 to 999999999999.
                 .MinValue = 0
                 .MaxValue = 999999999999

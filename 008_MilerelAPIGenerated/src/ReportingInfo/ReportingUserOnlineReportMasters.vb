@@ -172,11 +172,11 @@ Namespace ReportingInfo
             With propertyInfoOnlineReportMasterId
                 .Name = "OnlineReportMasterId"
                 .ColumnName = "ONLINE_REPORT_MASTER_ID"
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Type = GetType(Integer)
                 .Caption = "Online Report Master Id"
                 .TypeRef = "int"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .IsValueType = True
                 ' Key position 1 marks this as the key column.
                 .KeyPosition = 1
@@ -194,10 +194,10 @@ Namespace ReportingInfo
                 .Name = "ReportId"
                 .ColumnName = "REPORT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Report Id"
                 .TypeRef = "APPLICATION_CODE_MEDIUM"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 ' A minimum length of 0 allows empty strings.
@@ -205,7 +205,7 @@ Namespace ReportingInfo
                 .MaxLength = 120
                 .Unicode = False
                 ' The Uppercase rule applies to the report id, the user id and AddedBy.
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             sma.Add(propertyInfoReportId)
             
@@ -214,10 +214,10 @@ Namespace ReportingInfo
                 .Name = "ReportHelptext"
                 .ColumnName = "REPORT_HELPTEXT"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Report Helptext"
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .MinLength = 0
@@ -231,10 +231,10 @@ Namespace ReportingInfo
                 .Name = "ReportTitle"
                 .ColumnName = "REPORT_TITLE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Report Title"
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .MinLength = 0
@@ -248,10 +248,10 @@ Namespace ReportingInfo
                 .Name = "FavoriteFlag"
                 .ColumnName = "FAVORITE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Favorite Flag"
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
@@ -264,16 +264,16 @@ Namespace ReportingInfo
                 .Name = "Userid"
                 .ColumnName = "USERID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Userid"
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .MinLength = 0
                 .MaxLength = 20
                 .Unicode = False
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             sma.Add(propertyInfoUserid)
             
@@ -281,11 +281,11 @@ Namespace ReportingInfo
             With propertyInfoDisplayOrder
                 .Name = "DisplayOrder"
                 .ColumnName = "DISPLAY_ORDER"
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Type = GetType(Integer)
                 .Caption = "Display Order"
                 .TypeRef = "int"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .MinValue = -999999999
@@ -299,16 +299,16 @@ Namespace ReportingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .MinLength = 0
                 .MaxLength = 20
                 .Unicode = False
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             sma.Add(propertyInfoAddedBy)
             
@@ -317,10 +317,10 @@ Namespace ReportingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
@@ -336,10 +336,10 @@ Namespace ReportingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataBound
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.public
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .MinValue = 0

@@ -162,7 +162,7 @@ Public Class ReportingUserOrganizationalOnlineReportViewList
 			.Name = "ReportId"
 			.ColumnName = "REPORT_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Report Id"
 			.IsValueType = True
 			' ReportId is the only property given a key position, so it alone forms the key of
@@ -171,11 +171,11 @@ Public Class ReportingUserOrganizationalOnlineReportViewList
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "APPLICATION_CODE_MEDIUM"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 120
 			' Values are upper-cased, with at most 120 characters.
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
         schema.Add(oReportIdPropertyInfo)
 
@@ -184,13 +184,13 @@ Public Class ReportingUserOrganizationalOnlineReportViewList
 			.Name = "ReportDescription"
 			.ColumnName = "REPORT_DESCRIPTION"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Report Description"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "LONG_DESCRIPTION"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			' Free text of at most 255 characters, with no capitalization rule.
 			.MaxLength = 255
@@ -202,13 +202,13 @@ Public Class ReportingUserOrganizationalOnlineReportViewList
 			.Name = "ReportHelptext"
 			.ColumnName = "REPORT_HELPTEXT"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Report Helptext"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "COMMENTS_LONG"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			' Help text of at most 2000 characters.
 			.MaxLength = 2000
@@ -220,13 +220,13 @@ Public Class ReportingUserOrganizationalOnlineReportViewList
 			.Name = "IsOrganizationLevelReportFlag"
 			.ColumnName = "IS_ORG_LEVEL_REPORT_FLAG"
 			.Type = GetType(Boolean)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Is Organization Level Report Flag"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "YES_NO"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 		End With
         schema.Add(oIsOrganizationLevelReportFlagPropertyInfo)
 
@@ -235,18 +235,18 @@ Public Class ReportingUserOrganizationalOnlineReportViewList
 			.Name = "OrganizationId"
 			.ColumnName = "ORG_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "ORG"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 8
 			' Organization and unit ids share the ORG type reference, with at most 8 upper-cased
 			' characters each.
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
         schema.Add(oOrganizationIdPropertyInfo)
 
@@ -255,16 +255,16 @@ Public Class ReportingUserOrganizationalOnlineReportViewList
 			.Name = "OrganizationUnitId"
 			.ColumnName = "ORG_UNIT_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "Organization Unit Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "ORG"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 8
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
         schema.Add(oOrganizationUnitIdPropertyInfo)
 
@@ -273,17 +273,17 @@ Public Class ReportingUserOrganizationalOnlineReportViewList
 			.Name = "UserId"
 			.ColumnName = "USER_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.Persistent
+			.PropertyType = PropertyTypeEnum.Value
 			.Caption = "User Id"
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
 			.Unicode = False
 			.TypeRef = "USER_ID"
-			.AccessModifier = AccessModifiers.ReadOnly
+			.AccessModifier = AccessModifiers.Public
 			.MinLength = 0
 			.MaxLength = 20
 			' User ids allow at most 20 upper-cased characters.
-			.Capitalization = CapitalizationRuleEnum.Uppercase
+			.Capitalization = CapitalizationRuleEnum.UpperCase
 		End With
         schema.Add(oUserIdPropertyInfo)
 

@@ -69,7 +69,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 		If Me.Name.Length = 0 Then
 		Me.Name = "ReportingUserPersonaSecurityOnlineReportViewList"
 		End If
-        Me.MilerelNamespace = Enumerations.NamespaceEnum.Reporting
+        Me.MilerelNamespace = Enumerations.NamespaceEnum.ReportingInfo
 		' Set the list and item type
 		_List = GetType(ReportingUserPersonaSecurityOnlineReportViewList)
 		' The list and item types are resolved through App.GetAPITypeForInterface, so the concrete
@@ -250,7 +250,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				.Name = "OnlineReportMasterId"
 				.ColumnName = "ONLINE_REPORT_MASTER_ID"
 				.Type = GetType(Integer)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Online Report Master Id"
 				.IsValueType = True
 				' OnlineReportMasterId is the only column given a key position, so it is the sole
@@ -274,7 +274,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				.Name = "ReportId"
 				.ColumnName = "REPORT_ID"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Report Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
@@ -286,7 +286,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				currentIntegerProperty.MaxLength = 120
 				' Report ids are kept in upper case; Userid, OrganizationId and OrganizationUnitId
 				' follow the same rule.
-				currentIntegerProperty.Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase
+				currentIntegerProperty.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
             S.Add(currentStringProperty)
 		
@@ -296,7 +296,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				.Name = "ReportHelptext"
 				.ColumnName = "REPORT_HELPTEXT"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Report Helptext"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
@@ -315,7 +315,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				.Name = "ReportTitle"
 				.ColumnName = "REPORT_TITLE"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Report Title"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
@@ -334,7 +334,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				.Name = "FavoriteFlag"
 				.ColumnName = "FAVORITE_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Favorite Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
@@ -350,7 +350,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				.Name = "Userid"
 				.ColumnName = "USERID"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Userid"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
@@ -360,7 +360,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				Dim currentIntegerProperty As StringValuePropertyInfo = currentStringProperty
 				currentIntegerProperty.MinLength = 0
 				currentIntegerProperty.MaxLength = 20
-				currentIntegerProperty.Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase
+				currentIntegerProperty.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
             S.Add(currentStringProperty)
 		
@@ -370,7 +370,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				.Name = "FavoritesReportId"
 				.ColumnName = "FAVORITES_REPORT_ID"
 				.Type = GetType(Integer)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Favorites Report Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
@@ -389,7 +389,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				.Name = "ParameterName"
 				.ColumnName = "PARAMETER_NAME"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Parameter Name"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
@@ -408,7 +408,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				.Name = "ParameterValue"
 				.ColumnName = "PARAMETER_VALUE"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Parameter Value"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
@@ -429,7 +429,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				.Name = "OrganizationId"
 				.ColumnName = "ORG_ID"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
@@ -439,7 +439,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				Dim currentIntegerProperty As StringValuePropertyInfo = currentStringProperty
 				currentIntegerProperty.MinLength = 0
 				currentIntegerProperty.MaxLength = 8
-				currentIntegerProperty.Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase
+				currentIntegerProperty.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
             S.Add(currentStringProperty)
 		
@@ -449,7 +449,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				.Name = "OrganizationUnitId"
 				.ColumnName = "ORG_UNIT_ID"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Organization Unit Id"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
@@ -459,7 +459,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				Dim currentIntegerProperty As StringValuePropertyInfo = currentStringProperty
 				currentIntegerProperty.MinLength = 0
 				currentIntegerProperty.MaxLength = 8
-				currentIntegerProperty.Capitalization = Enumerations.CapitalizationRuleEnum.Uppercase
+				currentIntegerProperty.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
             S.Add(currentStringProperty)
 		
@@ -469,7 +469,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				.Name = "AdvancedParamFlag"
 				.ColumnName = "ADVANCED_PARAM_FLAG"
 				.Type = GetType(Boolean)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Advanced Param Flag"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
@@ -485,7 +485,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				.Name = "ParamCaption"
 				.ColumnName = "PARAM_CAPTION"
 				.Type = GetType(String)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Param Caption"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false
@@ -504,7 +504,7 @@ Public Class ReportingUserPersonaSecurityOnlineReportViewList
 				.Name = "DisplayOrder"
 				.ColumnName = "DISPLAY_ORDER"
 				.Type = GetType(Integer)
-				.PropertyType = Enumerations.PropertyTypeEnum.Normal
+				.PropertyType = Enumerations.PropertyTypeEnum.Value
 				.Caption = "Display Order"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = false

@@ -187,7 +187,7 @@ Namespace ReportingInfo
                 .Name = "OnlineReportMasterId"
                 .ColumnName = "ONLINE_REPORT_MASTER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Online Report Master Id"
                 .IsValueType = True
                 ' This is the only property given a key position, so the report master id is the
@@ -196,7 +196,7 @@ Namespace ReportingInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "int"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The range allows at most nine digits either way, from -999999999 to 999999999.
                 ' The same bounds apply to FavoritesReportId and DisplayOrder.
                 .MinValue = -999999999
@@ -212,18 +212,18 @@ Namespace ReportingInfo
                 .Name = "ReportId"
                 .ColumnName = "REPORT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Report Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "APPLICATION_CODE_MEDIUM"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 120
                 ' Report ids are uppercased. Comparisons in Find predicates should use uppercase
                 ' values.
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
 
             obs.Add(ReportIdPropertyInfo)
@@ -234,13 +234,13 @@ Namespace ReportingInfo
                 .Name = "ReportHelptext"
                 .ColumnName = "REPORT_HELPTEXT"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Report Helptext"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' Help text and title share the same 2000-character limit.
                 .MaxLength = 2000
@@ -254,13 +254,13 @@ Namespace ReportingInfo
                 .Name = "ReportTitle"
                 .ColumnName = "REPORT_TITLE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Report Title"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 2000
             End With
@@ -273,14 +273,14 @@ Namespace ReportingInfo
                 .Name = "FavoriteFlag"
                 .ColumnName = "FAVORITE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Favorite Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 ' Stored under the YES_NO type ref and exposed as Boolean.
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
 
             obs.Add(FavoriteFlagPropertyInfo)
@@ -291,17 +291,17 @@ Namespace ReportingInfo
                 .Name = "Userid"
                 .ColumnName = "USERID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Userid"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
                 ' User ids are uppercased and limited to 20 characters.
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
 
             obs.Add(UseridPropertyInfo)
@@ -312,13 +312,13 @@ Namespace ReportingInfo
                 .Name = "FavoritesReportId"
                 .ColumnName = "FAVORITES_REPORT_ID"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Favorites Report Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "int"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -999999999
                 .MaxValue = 999999999
 
@@ -332,13 +332,13 @@ Namespace ReportingInfo
                 .Name = "ParameterName"
                 .ColumnName = "PARAMETER_NAME"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Parameter Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "TABLE_VIEW_NAME"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' Parameter names are limited to 30 characters, while parameter values allow up to
                 ' 2000.
@@ -353,13 +353,13 @@ Namespace ReportingInfo
                 .Name = "ParameterValue"
                 .ColumnName = "PARAMETER_VALUE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Parameter Value"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 2000
             End With
@@ -372,18 +372,18 @@ Namespace ReportingInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' Organization and organization unit ids share the ORG type ref, an 8-character
                 ' limit and uppercasing.
                 .MaxLength = 8
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
 
             obs.Add(OrganizationIdPropertyInfo)
@@ -394,16 +394,16 @@ Namespace ReportingInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
 
             obs.Add(OrganizationUnitIdPropertyInfo)
@@ -414,13 +414,13 @@ Namespace ReportingInfo
                 .Name = "AdvancedParamFlag"
                 .ColumnName = "ADVANCED_PARAM_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Advanced Param Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
 
             obs.Add(AdvancedParamFlagPropertyInfo)
@@ -431,13 +431,13 @@ Namespace ReportingInfo
                 .Name = "ParamCaption"
                 .ColumnName = "PARAM_CAPTION"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Param Caption"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COLUMN_CAPTION_MEDIUM"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 60
             End With
@@ -450,13 +450,13 @@ Namespace ReportingInfo
                 .Name = "DisplayOrder"
                 .ColumnName = "DISPLAY_ORDER"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataValue
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Display Order"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "int"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -999999999
                 .MaxValue = 999999999
 

@@ -77,7 +77,7 @@ Namespace ReportingInfo
                 Me.Name = "ReportingUserSetupBases"
             End If
 
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.TRS_NAMESPACE
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ReportingInfo
 
             ' _List and _Item hold the declared types. _ListType and _ItemType hold what
             ' App.GetAPITypeForInterface maps them to, and other members read both pairs.
@@ -275,7 +275,7 @@ Namespace ReportingInfo
                 .Name = "Application"
                 .ColumnName = "APPLICATION"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Application"
                 .IsValueType = True
                 ' Application is the first key part and SetupCode at KeyPosition 2 is the second.
@@ -289,7 +289,7 @@ Namespace ReportingInfo
                 ' Allows 0 to 120 characters, stored uppercase. ParentApplication uses the same
                 ' TypeRef, limit and casing so the two can hold the same values.
                 .MaxLength = 120
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             objSchema.Add(pstrApplication)
 
@@ -298,7 +298,7 @@ Namespace ReportingInfo
                 .Name = "PrinterName"
                 .ColumnName = "PRINTER_NAME"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Printer Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -316,7 +316,7 @@ Namespace ReportingInfo
                 .Name = "Description"
                 .ColumnName = "DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -333,7 +333,7 @@ Namespace ReportingInfo
                 .Name = "HelpText"
                 .ColumnName = "HELP_TEXT"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Help Text"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -351,7 +351,7 @@ Namespace ReportingInfo
                 .Name = "JobPriority"
                 .ColumnName = "JOB_PRIORITY"
                 .Type = GetType(Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Job Priority"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -370,7 +370,7 @@ Namespace ReportingInfo
                 .Name = "ParentApplication"
                 .ColumnName = "PARENT_APPLICATION"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Parent Application"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -379,7 +379,7 @@ Namespace ReportingInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 120
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             objSchema.Add(pstrParentApplication)
 
@@ -388,7 +388,7 @@ Namespace ReportingInfo
                 .Name = "LinkActiveFlag"
                 .ColumnName = "LINK_ACTIVE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Link Active Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -406,7 +406,7 @@ Namespace ReportingInfo
                 .Name = "PublicFlag"
                 .ColumnName = "PUBLIC_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Public Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -422,7 +422,7 @@ Namespace ReportingInfo
                 .Name = "PurgeJobFlag"
                 .ColumnName = "PURGE_JOB_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Purge Job Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -438,7 +438,7 @@ Namespace ReportingInfo
                 .Name = "DefaultFlag"
                 .ColumnName = "DEFAULT_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Default Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -454,7 +454,7 @@ Namespace ReportingInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -465,7 +465,7 @@ Namespace ReportingInfo
                 .MaxLength = 20
                 ' Added By and Changed By share the USER_ID TypeRef, a 20-character limit and
                 ' uppercase casing.
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             objSchema.Add(pstrAddedBy)
 
@@ -474,7 +474,7 @@ Namespace ReportingInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -493,7 +493,7 @@ Namespace ReportingInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -502,7 +502,7 @@ Namespace ReportingInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+                .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             objSchema.Add(pstrChangedBy)
 
@@ -511,7 +511,7 @@ Namespace ReportingInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -526,7 +526,7 @@ Namespace ReportingInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -551,7 +551,7 @@ Namespace ReportingInfo
                 .Name = "SetupCode"
                 .ColumnName = "SETUP_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ClassificationCode
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Setup Code"
                 .IsValueType = True
                 ' Second key part after Application. Together they identify one setup record.
@@ -573,7 +573,7 @@ Namespace ReportingInfo
                 .Name = "JobQueue"
                 .ColumnName = "JOB_QUEUE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ClassificationCode
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Job Queue"
                 .IsValueType = True
                 .Unicode = False
@@ -593,7 +593,7 @@ Namespace ReportingInfo
                 .Name = "ParentSetupCode"
                 .ColumnName = "PARENT_SETUP_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ClassificationCode
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Parent Setup Code"
                 .IsValueType = True
                 .Unicode = False

@@ -227,7 +227,7 @@ Public Class ReportingUserSetupList
             .Name = "Application"
             .ColumnName = "APPLICATION"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Application"
             .IsValueType = True
             ' Application, OrganizationId, OrganizationUnitId and SetupCode form the key in that
@@ -237,12 +237,12 @@ Public Class ReportingUserSetupList
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "APPLICATION_CODE_MEDIUM"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 120
             ' Upper-case capitalization applies to the key columns and the user columns.
             ' Description and HelpText keep the case they are given.
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.utUPPERCASE
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         Call objSchema.Add(piApplication)
 
@@ -252,17 +252,17 @@ Public Class ReportingUserSetupList
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Id"
             .IsValueType = True
             .KeyPosition = 2
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.utUPPERCASE
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         Call objSchema.Add(piOrganizationId)
 
@@ -272,17 +272,17 @@ Public Class ReportingUserSetupList
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .KeyPosition = 3
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.utUPPERCASE
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         Call objSchema.Add(piOrganizationUnitId)
 
@@ -292,7 +292,7 @@ Public Class ReportingUserSetupList
             .Name = "SetupCode"
             .ColumnName = "SETUP_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Setup Code"
             .IsValueType = True
             .IsRequired = True
@@ -303,10 +303,10 @@ Public Class ReportingUserSetupList
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.utUPPERCASE
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         Call objSchema.Add(piSetupCode)
 
@@ -316,13 +316,13 @@ Public Class ReportingUserSetupList
             .Name = "Description"
             .ColumnName = "DESCRIPTION"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "LONG_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' Description is limited to 255 characters and HelpText to 2000, both with no minimum
             ' length, so empty text is allowed.
@@ -336,13 +336,13 @@ Public Class ReportingUserSetupList
             .Name = "HelpText"
             .ColumnName = "HELP_TEXT"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Help Text"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "COMMENTS_LONG"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 2000
         End With
@@ -354,13 +354,13 @@ Public Class ReportingUserSetupList
             .Name = "JobPriority"
             .ColumnName = "JOB_PRIORITY"
             .Type = GetType(Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Job Priority"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The range allows 18 digits either side of zero, for example 999999999999999999. The
             ' type is Decimal, so fractional priorities are not rejected by the type itself.
             .MinValue = -999999999999999999D
@@ -374,13 +374,13 @@ Public Class ReportingUserSetupList
             .Name = "LinkActiveFlag"
             .ColumnName = "LINK_ACTIVE_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Link Active Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = False
         End With
         Call objSchema.Add(piLinkActiveFlag)
@@ -391,13 +391,13 @@ Public Class ReportingUserSetupList
             .Name = "PublicFlag"
             .ColumnName = "PUBLIC_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Public Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' PublicFlag and PurgeJobFlag default to True, while the other flags in this schema
             ' default to False. A new setup is therefore public and purged unless changed.
             .DefaultValue = True
@@ -410,13 +410,13 @@ Public Class ReportingUserSetupList
             .Name = "PurgeJobFlag"
             .ColumnName = "PURGE_JOB_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Purge Job Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = True
         End With
         Call objSchema.Add(piPurgeJobFlag)
@@ -427,13 +427,13 @@ Public Class ReportingUserSetupList
             .Name = "DefaultFlag"
             .ColumnName = "DEFAULT_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Default Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = False
         End With
         Call objSchema.Add(piDefaultFlag)
@@ -444,16 +444,16 @@ Public Class ReportingUserSetupList
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.utUPPERCASE
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         Call objSchema.Add(piAddedBy)
 
@@ -463,13 +463,13 @@ Public Class ReportingUserSetupList
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' The default is taken once, when InitializeSchema runs, not when each record is
             ' added. The .Date call drops the time, so a schema built at 23:50 gives that day's
             ' date even to records added after midnight.
@@ -483,16 +483,16 @@ Public Class ReportingUserSetupList
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.utUPPERCASE
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         Call objSchema.Add(piChangedBy)
 
@@ -502,13 +502,13 @@ Public Class ReportingUserSetupList
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         Call objSchema.Add(piChangedOn)
 
@@ -518,13 +518,13 @@ Public Class ReportingUserSetupList
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
             .MinValue = 0L
             ' The range runs from 0 to 999999999999 (12 digits), and new records start at the
@@ -539,13 +539,13 @@ Public Class ReportingUserSetupList
             .Name = "OnFailureAllowNextJobFlag"
             .ColumnName = "ON_FAILURE_ALLOW_NEXT_JOB_FLAG"
             .Type = GetType(Boolean)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "On Failure Allow Next Job Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = False
         End With
         Call objSchema.Add(piOnFailureAllowNextJobFlag)
@@ -560,12 +560,12 @@ Public Class ReportingUserSetupList
             .Name = "PrinterName"
             .ColumnName = "PRINTER_NAME"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.LookupProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Printer Name"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "TABLE_VIEW_NAME"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         Call objSchema.Add(piPrinterName)
 
@@ -577,12 +577,12 @@ Public Class ReportingUserSetupList
             .Name = "JobQueue"
             .ColumnName = "JOB_QUEUE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.LookupProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Job Queue"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         Call objSchema.Add(piJobQueue)
 
@@ -594,12 +594,12 @@ Public Class ReportingUserSetupList
             .Name = "ParentApplication"
             .ColumnName = "PARENT_APPLICATION"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.LookupProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Parent Application"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "APPLICATION_CODE_MEDIUM"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         Call objSchema.Add(piParentApplication)
 
@@ -611,12 +611,12 @@ Public Class ReportingUserSetupList
             .Name = "ParentSetupCode"
             .ColumnName = "PARENT_SETUP_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.LookupProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Parent Setup Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Each parameter passes the current item's value for the named property as the given
             ' column. The parent setup code lookup therefore depends on Application,
             ' OrganizationId, OrganizationUnitId, ParentApplication and SetupCode being set first.
@@ -633,9 +633,9 @@ Public Class ReportingUserSetupList
         With piApplicationInfo
             .Name = "ApplicationInfo"
             .Type = GetType(ReportingApplication)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ChildProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
             .IsValueType = False
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.utPublic
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Relationship.TargetCollectionInterface = GetType(ReportingApplications)
             .Relationship.MinOccurs = 0
             ' MaxOccurs 1 limits this child to at most one ReportingApplication, matched on
@@ -643,7 +643,7 @@ Public Class ReportingUserSetupList
             ' setup with no matching application.
             .Relationship.MaxOccurs = 1
             .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToMany
-            .Relationship.Add(New Milerel.API.Core.RelationshipPair("Application", "Application", True, TIMSS.Enumerations.ValuePropogationFlags.ParentOnly))
+            .Relationship.Add(New Milerel.API.Core.RelationshipPair("Application", "Application", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
         End With
         ' The child relationship is added last, after all data and lookup columns.
         Call objSchema.Add(piApplicationInfo)

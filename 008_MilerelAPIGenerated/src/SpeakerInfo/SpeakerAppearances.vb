@@ -60,7 +60,7 @@ Namespace SpeakerInfo
 			If Me.Name.Length = 0 then
 				Me.Name = "SpeakerAppearances"
 			End If
-			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Speaker
+			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.SpeakerInfo
 			' _List/_ListType describe this collection and _Item/_ItemType its elements; each
 			' concrete type is looked up from the interface type, so a different registered
 			' implementation is used in place of these classes.
@@ -200,7 +200,7 @@ Namespace SpeakerInfo
 				.Name = "CustomerSpeakerEngagementId",
 				.ColumnName = "CUS_SPEAKER_ENGAGEMENT_ID",
 				.Type = GetType(System.Int64),
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty,
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 				.Caption = "Customer Speaker Engagement Id",
 				.IsAutoNumbered = True,
 				.IsValueType = True,
@@ -224,7 +224,7 @@ Namespace SpeakerInfo
 				.Name = "MasterCustomerId",
 				.ColumnName = "MASTER_CUSTOMER_ID",
 				.Type = GetType(System.String),
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty,
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 				.Caption = "Master Customer Id",
 				.IsValueType = True,
 				.IsRequired = True,
@@ -234,7 +234,7 @@ Namespace SpeakerInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 				.MinLength = 0,
 				.MaxLength = GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(),"CUS", "CUSTOMER_ID_LENGTH").ParameterValue,
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 				}
 			' The maximum length comes from the CUS / CUSTOMER_ID_LENGTH application parameter,
 			' read from the cache each time the schema is built, so a changed parameter only
@@ -247,7 +247,7 @@ Namespace SpeakerInfo
 				.Name = "SubCustomerId",
 				.ColumnName = "SUB_CUSTOMER_ID",
 				.Type = GetType(System.Int32),
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty,
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 				.Caption = "Sub Customer Id",
 				.IsValueType = True,
 				.IsRequired = True,
@@ -267,7 +267,7 @@ Namespace SpeakerInfo
 				.Name = "AppearanceDate",
 				.ColumnName = "APPEARANCE_DATE",
 				.Type = GetType(System.DateTime),
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty,
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 				.Caption = "Appearance Date",
 				.IsValueType = True,
 				.IsRequired = True,
@@ -284,7 +284,7 @@ Namespace SpeakerInfo
 				.Name = "GroupEvent",
 				.ColumnName = "GROUP_EVENT",
 				.Type = GetType(System.String),
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty,
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 				.Caption = "Group Event",
 				.IsValueType = True,
 				.IsRequired = True,
@@ -304,7 +304,7 @@ Namespace SpeakerInfo
 				.Name = "Location",
 				.ColumnName = "LOCATION",
 				.Type = GetType(System.String),
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty,
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 				.Caption = "Location",
 				.IsValueType = True,
 				.IsRequired = True,
@@ -323,7 +323,7 @@ Namespace SpeakerInfo
 				.Name = "Title",
 				.ColumnName = "TITLE",
 				.Type = GetType(System.String),
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty,
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 				.Caption = "Title",
 				.IsValueType = True,
 				.IsNumberGeneratedUpfront = False,
@@ -343,7 +343,7 @@ Namespace SpeakerInfo
 				.Name = "Comments",
 				.ColumnName = "COMMENTS",
 				.Type = GetType(System.String),
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty,
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 				.Caption = "Comments",
 				.IsValueType = True,
 				.IsNumberGeneratedUpfront = False,
@@ -361,7 +361,7 @@ Namespace SpeakerInfo
 				.Name = "AddedBy",
 				.ColumnName = "ADDOPER",
 				.Type = GetType(System.String),
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty,
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 				.Caption = "Added By",
 				.IsValueType = True,
 				.IsRequired = True,
@@ -371,7 +371,7 @@ Namespace SpeakerInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 				.MinLength = 0,
 				.MaxLength = 20,
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 				}
 			objSchema.Add(propInfo)
 	
@@ -381,7 +381,7 @@ Namespace SpeakerInfo
 				.Name = "AddedOn",
 				.ColumnName = "ADDDATE",
 				.Type = GetType(System.DateTime),
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty,
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 				.Caption = "Added On",
 				.IsValueType = True,
 				.IsNumberGeneratedUpfront = False,
@@ -400,7 +400,7 @@ Namespace SpeakerInfo
 				.Name = "ChangedBy",
 				.ColumnName = "MODOPER",
 				.Type = GetType(System.String),
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty,
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 				.Caption = "Changed By",
 				.IsValueType = True,
 				.IsNumberGeneratedUpfront = False,
@@ -409,7 +409,7 @@ Namespace SpeakerInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
 				.MinLength = 0,
 				.MaxLength = 20,
-				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+				.Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
 				}
 			objSchema.Add(propInfo)
 	
@@ -419,7 +419,7 @@ Namespace SpeakerInfo
 				.Name = "ChangedOn",
 				.ColumnName = "MODDATE",
 				.Type = GetType(System.DateTime),
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty,
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 				.Caption = "Changed On",
 				.IsValueType = True,
 				.IsNumberGeneratedUpfront = False,
@@ -435,7 +435,7 @@ Namespace SpeakerInfo
 				.Name = "ConcurrencyId",
 				.ColumnName = "CONCURRENCY_ID",
 				.Type = GetType(System.Int64),
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty,
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value,
 				.Caption = "Concurrency Id",
 				.IsValueType = True,
 				.IsNumberGeneratedUpfront = False,

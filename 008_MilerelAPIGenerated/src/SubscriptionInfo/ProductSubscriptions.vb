@@ -497,7 +497,7 @@ Namespace SubscriptionInfo
                 .MaxLength = 24
                 ' Subclass codes are upcased, so lower-case input is stored in capitals and
                 ' compared that way.
-                .Capitalization = Enumerations.CapitalizationRuleEnum.Upcase
+                .Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
             End With
             obj.Add(dratatixProductSubclassCodeProperty)
 
@@ -2136,10 +2136,10 @@ Namespace SubscriptionInfo
                 .Relationship.TargetCollectionInterface = GetType(SubscriptionIssues)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithForeignKey
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
                 ' Each issue is tied to this product by ProductId. The pair carries On_Add
                 ' propagation, which ties passing the value to adding an issue.
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             obj.Add(issuesProperty)
 
@@ -2154,8 +2154,8 @@ Namespace SubscriptionInfo
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductRelations)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithForeignKey
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             ' Relations are joined on ProductId and may be any number, including none.
             obj.Add(relationsProperty)
@@ -2171,8 +2171,8 @@ Namespace SubscriptionInfo
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductAccounts)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithForeignKey
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             ' Accounts are joined on ProductId and may be any number, including none.
             obj.Add(accountsProperty)
@@ -2188,8 +2188,8 @@ Namespace SubscriptionInfo
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductCancelFees)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithForeignKey
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             ' The caption here is the collection name as written, unlike the spaced captions
             ' elsewhere.
@@ -2206,8 +2206,8 @@ Namespace SubscriptionInfo
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductComponents)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithForeignKey
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             ' Components are joined on ProductId and may be any number, including none.
             obj.Add(componentsProperty)
@@ -2225,13 +2225,13 @@ Namespace SubscriptionInfo
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.MembershipInfo.MembershipProducts)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithForeignKey
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
                 ' Membership products join on ProductId like the other child lists, and at most
                 ' one may exist.
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
                 ' The second pair copies this product's ParentProduct into MemberGroup on the
                 ' membership product. It is flagged False, unlike the ProductId pair.
-                .Relationship.Add(New RelationshipPair("ParentProduct", "MemberGroup", False, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.Add(New RelationshipPair("ParentProduct", "MemberGroup", False, Enumerations.ValuePropogationFlags.Copy))
             End With
             obj.Add(membershipProductProperty)
 
@@ -2249,12 +2249,12 @@ Namespace SubscriptionInfo
                 .Relationship.MaxOccurs = 1
                 ' The parent is found by code, not by ProductId. Subsystem plus ParentProduct
                 ' equal to the other product's ProductCode identify it, and at most one may match.
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithCode
-                .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, Enumerations.ValuePropogationFlags.On_Add))
-                .Relationship.Add(New RelationshipPair("ParentProduct", "ProductCode", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Prerequisite
+                .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("ParentProduct", "ProductCode", True, Enumerations.ValuePropogationFlags.Copy))
                 ' The parent must also carry the same ParentProduct value, so both ends of the
                 ' link agree on the group code.
-                .Relationship.Add(New RelationshipPair("ParentProduct", "ParentProduct", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.Add(New RelationshipPair("ParentProduct", "ParentProduct", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             obj.Add(parentProductInfoProperty)
 
@@ -2269,8 +2269,8 @@ Namespace SubscriptionInfo
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductPaymentSchedules)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithForeignKey
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             ' Payment schedules are joined on ProductId and may be any number, including none.
             obj.Add(paymentSchedulesProperty)
@@ -2286,10 +2286,10 @@ Namespace SubscriptionInfo
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductPricingList)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithCode
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Prerequisite
                 ' Pricing rows are matched on ProductId alone, though the relationship is declared
                 ' by code.
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             obj.Add(pricingListProperty)
 
@@ -2304,11 +2304,11 @@ Namespace SubscriptionInfo
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductClassTextList)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithForeignKey
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
                 ' Class text is keyed by Subsystem and ProductClassCode, not by ProductId. All
                 ' products of the same subsystem and class share one record.
-                .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, Enumerations.ValuePropogationFlags.On_Add))
-                .Relationship.Add(New RelationshipPair("ProductClassCode", "ProductClassCode", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("ProductClassCode", "ProductClassCode", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             obj.Add(productClassTextProperty)
 
@@ -2322,9 +2322,9 @@ Namespace SubscriptionInfo
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductSeoList)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithForeignKey
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
                 ' At most one SEO record is related per product.
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             obj.Add(productSeoProperty)
 
@@ -2339,9 +2339,9 @@ Namespace SubscriptionInfo
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductRateCodes)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithForeignKey
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
                 ' Rate codes are joined on ProductId and may be any number, including none.
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             obj.Add(rateCodesProperty)
 
@@ -2356,8 +2356,8 @@ Namespace SubscriptionInfo
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.ProductRevenueDistributionMasters)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithForeignKey
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             ' Revenue distribution masters are joined on ProductId and may be any number,
             ' including none.
@@ -2375,11 +2375,11 @@ Namespace SubscriptionInfo
                 ' MinOccurs 0 means a product with no related rows in this list is valid.
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithCode
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Prerequisite
                 ' Sub products are every product sharing this ParentProduct and Subsystem. No
                 ' ProductId pair is given, so the match does not depend on the key.
-                .Relationship.Add(New RelationshipPair("ParentProduct", "ParentProduct", True, Enumerations.ValuePropogationFlags.On_Add))
-                .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.Add(New RelationshipPair("ParentProduct", "ParentProduct", True, Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             obj.Add(subProductsWithParentProperty)
 
@@ -2394,12 +2394,12 @@ Namespace SubscriptionInfo
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.RateStructureDefaultRates)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 0
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithCode
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Prerequisite
                 ' Rate defaults are keyed only on organization, org unit and subsystem, so every
                 ' product in the same combination sees the same list.
-                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, Enumerations.ValuePropogationFlags.On_Add))
-                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, Enumerations.ValuePropogationFlags.On_Add))
-                .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, Enumerations.ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("Subsystem", "Subsystem", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             obj.Add(subsystemRateDefaultsProperty)
 
@@ -2414,8 +2414,8 @@ Namespace SubscriptionInfo
                 .Relationship.MinOccurs = 0
                 ' At most one web control record is related per product.
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithForeignKey
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             obj.Add(webControlProperty)
 
@@ -2431,13 +2431,13 @@ Namespace SubscriptionInfo
                 .Relationship.MinOccurs = 0
                 ' At most one SubscriptionProduct exists per product, joined on ProductId.
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.RelationshipWithForeignKey
+                .Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.Cascading
                 ' AutoInsert and AutoDelete make the single SubscriptionProduct child follow the
                 ' product. Every column marked with ParentObject "SubscriptionProduct" is saved
                 ' and removed through it.
                 .Relationship.AutoInsert = True
                 .Relationship.AutoDelete = True
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.On_Add))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, Enumerations.ValuePropogationFlags.Copy))
             End With
             obj.Add(subscriptionProductProperty)
 

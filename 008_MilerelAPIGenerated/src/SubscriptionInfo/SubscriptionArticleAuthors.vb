@@ -58,7 +58,7 @@ Namespace SubscriptionInfo
                 Me.Name = "SubscriptionArticleAuthors"
             End If
 
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Subscription
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.SubscriptionInfo
             ' Both the list type and the item type go through App.GetAPITypeForInterface, so the
             ' concrete types used at runtime may differ from the declared ones.
             _List = GetType(SubscriptionArticleAuthors)
@@ -186,7 +186,7 @@ Namespace SubscriptionInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy, AuthorName, SubArticleAuthorId, SubArticleId and
@@ -204,7 +204,7 @@ Namespace SubscriptionInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -218,7 +218,7 @@ Namespace SubscriptionInfo
                 .Name = "AuthorMasterCustomer"
                 .ColumnName = "AUTHOR_MAST_CUST"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Author ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -236,7 +236,7 @@ Namespace SubscriptionInfo
                 .Name = "AuthorName"
                 .ColumnName = "AUTHOR_NAME"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Author"
                 .IsValueType = True
                 .IsRequired = True
@@ -252,7 +252,7 @@ Namespace SubscriptionInfo
                 .Name = "AuthorSubCustomer"
                 .ColumnName = "AUTHOR_SUB_CUST"
                 .Type = GetType(System.Int32)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -270,7 +270,7 @@ Namespace SubscriptionInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -285,7 +285,7 @@ Namespace SubscriptionInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(System.DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -299,7 +299,7 @@ Namespace SubscriptionInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -316,7 +316,7 @@ Namespace SubscriptionInfo
                 .Name = "SubArticleAuthorId"
                 .ColumnName = "SUB_ARTICLE_AUTHOR_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub Article Author ID"
                 ' The value is auto-numbered and not generated up front, so a new author has no
                 ' usable id until after it is saved.
@@ -339,7 +339,7 @@ Namespace SubscriptionInfo
                 .Name = "SubArticleId"
                 .ColumnName = "SUB_ARTICLE_ID"
                 .Type = GetType(System.Int64)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.value
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Article ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -358,7 +358,7 @@ Namespace SubscriptionInfo
                 .Name = "AuthorParticipationCode"
                 .ColumnName = "AUTHOR_PARTICIPATION_CODE"
                 .Type = GetType(System.String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.code
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Participation"
                 .IsValueType = True
                 .IsRequired = True

@@ -57,7 +57,7 @@ Namespace SubscriptionInfo
             If Name.Length = 0 Then
                 Name = "SubscriptionArticles"
             End If
-            MilerelNamespace = NamespaceEnum.SUB
+            MilerelNamespace = NamespaceEnum.SubscriptionInfo
             ' InitializeSchema falls back to _List.FullName for the schema name, so it relies on
             ' _List being set here. The declared list and item types are kept next to whatever
             ' App.GetAPITypeForInterface maps them to, so the two pairs can differ.
@@ -414,7 +414,7 @@ Namespace SubscriptionInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required, but ChangedBy is not, and neither date column is required.
@@ -434,7 +434,7 @@ Namespace SubscriptionInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -449,7 +449,7 @@ Namespace SubscriptionInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -465,7 +465,7 @@ Namespace SubscriptionInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -480,7 +480,7 @@ Namespace SubscriptionInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -499,7 +499,7 @@ Namespace SubscriptionInfo
                 .Name = "Description"
                 .ColumnName = "DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 .IsAvailableforAdvancedSearch = True
@@ -518,7 +518,7 @@ Namespace SubscriptionInfo
                 .Name = "IssueSeq"
                 .ColumnName = "ISSUE_SEQ"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Issue Sequence"
                 .IsValueType = True
                 .IsRequired = True
@@ -539,7 +539,7 @@ Namespace SubscriptionInfo
                 .Name = "PageNumber"
                 .ColumnName = "PAGE_NO"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Page Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -558,7 +558,7 @@ Namespace SubscriptionInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product ID"
                 .IsValueType = True
                 ' ProductId is required and searchable, but it is not part of the key.
@@ -578,7 +578,7 @@ Namespace SubscriptionInfo
                 .Name = "SubArticleId"
                 .ColumnName = "SUB_ARTICLE_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Article ID"
                 ' SubArticleId is the only column with a KeyPosition, so it alone forms the key.
                 ' It is auto-numbered and not generated up front, so a new item has no final id
@@ -601,7 +601,7 @@ Namespace SubscriptionInfo
                 .Name = "SupplementSeq"
                 .ColumnName = "SUPPLEMENT_SEQ"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Supp Sequence"
                 .IsValueType = True
                 .IsRequired = True
@@ -620,7 +620,7 @@ Namespace SubscriptionInfo
                 .Name = "Title"
                 .ColumnName = "TITLE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DatabaseProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Article Title"
                 .IsValueType = True
                 .IsRequired = True
@@ -643,7 +643,7 @@ Namespace SubscriptionInfo
                 .Name = "ArticleClassCode"
                 .ColumnName = "ARTICLE_CLASS_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Article Class"
                 .IsValueType = True
                 .IsRequired = True

@@ -51,7 +51,7 @@ Namespace SubscriptionInfo
             ' A name already given through the Name and ParentObject constructor is kept; the
             ' class name is used only when it is empty.
             If Me.Name.Length = 0 Then Me.Name = "SubscriptionAuditHistories" 'Name of class used during all processing
-            Me.MilerelNamespace = NamespaceEnum.SubInfo
+            Me.MilerelNamespace = NamespaceEnum.SubscriptionInfo
 
             _List = GetType(SubscriptionAuditHistories)
 
@@ -236,14 +236,14 @@ Namespace SubscriptionInfo
                         .Name = "AddedBy",
                         .ColumnName = "ADDOPER",
                         .Type = GetType(String),
-                        .PropertyType = PropertyTypeEnum.Persistent,
+                        .PropertyType = PropertyTypeEnum.Value,
                         .Caption = "Added by",
                         .IsValueType = True,
                         .IsRequired = True,
                         .IsNumberGeneratedUpfront = False,
                         .Unicode = False,
                         .TypeRef = "USER_ID",
-                        .AccessModifier = AccessModifiers.ReadOnly,
+                        .AccessModifier = AccessModifiers.Public,
                         .MinLength = 0,
                         .MaxLength = 20
                         }
@@ -253,14 +253,14 @@ Namespace SubscriptionInfo
                         .Name = "AddedOn",
                         .ColumnName = "ADDDATE",
                         .Type = GetType(Date),
-                        .PropertyType = PropertyTypeEnum.Persistent,
+                        .PropertyType = PropertyTypeEnum.Value,
                         .Caption = "Added on",
                         .IsValueType = True,
                         .IsRequired = True,
                         .IsNumberGeneratedUpfront = False,
                         .Unicode = False,
                         .TypeRef = "datetime",
-                        .AccessModifier = AccessModifiers.ReadOnly
+                        .AccessModifier = AccessModifiers.Public
                         }
             objSchema.Add(addedOn_PropertyInfo)
             ' The bounds allow ten integer digits and two decimals, for example 9999999999.99.
@@ -269,14 +269,14 @@ Namespace SubscriptionInfo
                         .Name = "AverageAnnualPrice",
                         .ColumnName = "AVERAGE_ANNUAL_PRICE",
                         .Type = GetType(Decimal),
-                        .PropertyType = PropertyTypeEnum.Persistent,
+                        .PropertyType = PropertyTypeEnum.Value,
                         .Caption = "Average Annual Price",
                         .IsValueType = True,
                         .IsRequired = True,
                         .IsNumberGeneratedUpfront = False,
                         .Unicode = False,
                         .TypeRef = "PRICE",
-                        .AccessModifier = AccessModifiers.ReadOnly,
+                        .AccessModifier = AccessModifiers.Public,
                         .MinValue = -9999999999.99D,
                         .MaxValue = 9999999999.99D
                         }
@@ -287,13 +287,13 @@ Namespace SubscriptionInfo
                         .Name = "ChangedBy",
                         .ColumnName = "MODOPER",
                         .Type = GetType(String),
-                        .PropertyType = PropertyTypeEnum.Persistent,
+                        .PropertyType = PropertyTypeEnum.Value,
                         .Caption = "Modified by",
                         .IsValueType = True,
                         .IsNumberGeneratedUpfront = False,
                         .Unicode = False,
                         .TypeRef = "USER_ID",
-                        .AccessModifier = AccessModifiers.ReadOnly,
+                        .AccessModifier = AccessModifiers.Public,
                         .MinLength = 0,
                         .MaxLength = 20
                         }
@@ -303,13 +303,13 @@ Namespace SubscriptionInfo
                         .Name = "ChangedOn",
                         .ColumnName = "MODDATE",
                         .Type = GetType(Date),
-                        .PropertyType = PropertyTypeEnum.Persistent,
+                        .PropertyType = PropertyTypeEnum.Value,
                         .Caption = "Modified on",
                         .IsValueType = True,
                         .IsNumberGeneratedUpfront = False,
                         .Unicode = False,
                         .TypeRef = "datetime",
-                        .AccessModifier = AccessModifiers.ReadOnly
+                        .AccessModifier = AccessModifiers.Public
                         }
             objSchema.Add(changedOn_PropertyInfo)
             ' The year is stored as Decimal but limited to whole years from 1900 to 9999.
@@ -318,14 +318,14 @@ Namespace SubscriptionInfo
                         .Name = "CirculationClaimYear",
                         .ColumnName = "CIRCULATION_CLAIM_YEAR",
                         .Type = GetType(Decimal),
-                        .PropertyType = PropertyTypeEnum.Persistent,
+                        .PropertyType = PropertyTypeEnum.Value,
                         .Caption = "Circulation Claim Year",
                         .IsValueType = True,
                         .IsRequired = True,
                         .IsNumberGeneratedUpfront = False,
                         .Unicode = False,
                         .TypeRef = "numeric",
-                        .AccessModifier = AccessModifiers.ReadOnly,
+                        .AccessModifier = AccessModifiers.Public,
                         .MinValue = 1900D,
                         .MaxValue = 9999D
                         }
@@ -336,14 +336,14 @@ Namespace SubscriptionInfo
                         .Name = "ConcurrencyId",
                         .ColumnName = "CONCURRENCY_ID",
                         .Type = GetType(Long),
-                        .PropertyType = PropertyTypeEnum.Persistent,
+                        .PropertyType = PropertyTypeEnum.Value,
                         .Caption = "Concurrency ID",
                         .IsValueType = True,
                         .IsRequired = True,
                         .IsNumberGeneratedUpfront = False,
                         .Unicode = False,
                         .TypeRef = "CONCURRENCY_ID",
-                        .AccessModifier = AccessModifiers.ReadOnly,
+                        .AccessModifier = AccessModifiers.Public,
                         .DefaultValue = 0,
                         .MinValue = -999999999999L,
                         .MaxValue = 999999999999L
@@ -356,7 +356,7 @@ Namespace SubscriptionInfo
                         .Name = "OrganizationId",
                         .ColumnName = "ORG_ID",
                         .Type = GetType(String),
-                        .PropertyType = PropertyTypeEnum.Persistent,
+                        .PropertyType = PropertyTypeEnum.Value,
                         .Caption = "Organization",
                         .IsValueType = True,
                         .IsRequired = True,
@@ -364,7 +364,7 @@ Namespace SubscriptionInfo
                         .IsNumberGeneratedUpfront = False,
                         .Unicode = False,
                         .TypeRef = "ORG",
-                        .AccessModifier = AccessModifiers.ReadOnly,
+                        .AccessModifier = AccessModifiers.Public,
                         .MinLength = 0,
                         .MaxLength = 8
                         }
@@ -375,7 +375,7 @@ Namespace SubscriptionInfo
                         .Name = "OrganizationUnitId",
                         .ColumnName = "ORG_UNIT_ID",
                         .Type = GetType(String),
-                        .PropertyType = PropertyTypeEnum.Persistent,
+                        .PropertyType = PropertyTypeEnum.Value,
                         .Caption = "Org Unit",
                         .IsValueType = True,
                         .IsRequired = True,
@@ -383,7 +383,7 @@ Namespace SubscriptionInfo
                         .IsNumberGeneratedUpfront = False,
                         .Unicode = False,
                         .TypeRef = "ORG",
-                        .AccessModifier = AccessModifiers.ReadOnly,
+                        .AccessModifier = AccessModifiers.Public,
                         .MinLength = 0,
                         .MaxLength = 8
                         }
@@ -394,7 +394,7 @@ Namespace SubscriptionInfo
                         .Name = "ParentProduct",
                         .ColumnName = "PARENT_PRODUCT",
                         .Type = GetType(String),
-                        .PropertyType = PropertyTypeEnum.Persistent,
+                        .PropertyType = PropertyTypeEnum.Value,
                         .Caption = "Parent Product",
                         .IsValueType = True,
                         .IsRequired = True,
@@ -402,7 +402,7 @@ Namespace SubscriptionInfo
                         .IsNumberGeneratedUpfront = False,
                         .Unicode = False,
                         .TypeRef = "PRODUCT_CODE",
-                        .AccessModifier = AccessModifiers.ReadOnly,
+                        .AccessModifier = AccessModifiers.Public,
                         .MinLength = 0,
                         .MaxLength = 24
                         }
@@ -414,14 +414,14 @@ Namespace SubscriptionInfo
                         .Name = "PostExpire",
                         .ColumnName = "POST_EXPIRE",
                         .Type = GetType(Decimal),
-                        .PropertyType = PropertyTypeEnum.Persistent,
+                        .PropertyType = PropertyTypeEnum.Value,
                         .Caption = "Post Expire",
                         .IsValueType = True,
                         .IsRequired = True,
                         .IsNumberGeneratedUpfront = False,
                         .Unicode = False,
                         .TypeRef = "numeric",
-                        .AccessModifier = AccessModifiers.ReadOnly,
+                        .AccessModifier = AccessModifiers.Public,
                         .MinValue = -9999999999D,
                         .MaxValue = 9999999999D
                         }
@@ -431,14 +431,14 @@ Namespace SubscriptionInfo
                         .Name = "QualifiedNonPaid",
                         .ColumnName = "QUALIFIED_NON_PAID",
                         .Type = GetType(Decimal),
-                        .PropertyType = PropertyTypeEnum.Persistent,
+                        .PropertyType = PropertyTypeEnum.Value,
                         .Caption = "Qualified Non Paid",
                         .IsValueType = True,
                         .IsRequired = True,
                         .IsNumberGeneratedUpfront = False,
                         .Unicode = False,
                         .TypeRef = "numeric",
-                        .AccessModifier = AccessModifiers.ReadOnly,
+                        .AccessModifier = AccessModifiers.Public,
                         .MinValue = -9999999999D,
                         .MaxValue = 9999999999D
                         }
@@ -448,14 +448,14 @@ Namespace SubscriptionInfo
                         .Name = "QualifiedPaid",
                         .ColumnName = "QUALIFIED_PAID",
                         .Type = GetType(Decimal),
-                        .PropertyType = PropertyTypeEnum.Persistent,
+                        .PropertyType = PropertyTypeEnum.Value,
                         .Caption = "Qualified Paid",
                         .IsValueType = True,
                         .IsRequired = True,
                         .IsNumberGeneratedUpfront = False,
                         .Unicode = False,
                         .TypeRef = "numeric",
-                        .AccessModifier = AccessModifiers.ReadOnly,
+                        .AccessModifier = AccessModifiers.Public,
                         .MinValue = -9999999999D,
                         .MaxValue = 9999999999D
                         }
@@ -467,7 +467,7 @@ Namespace SubscriptionInfo
                         .Name = "StatementDate",
                         .ColumnName = "STATEMENT_DATE",
                         .Type = GetType(Date),
-                        .PropertyType = PropertyTypeEnum.Persistent,
+                        .PropertyType = PropertyTypeEnum.Value,
                         .Caption = "Statement Date",
                         .IsValueType = True,
                         .IsRequired = True,
@@ -475,7 +475,7 @@ Namespace SubscriptionInfo
                         .IsNumberGeneratedUpfront = False,
                         .Unicode = False,
                         .TypeRef = "datetime",
-                        .AccessModifier = AccessModifiers.ReadOnly
+                        .AccessModifier = AccessModifiers.Public
                         }
             objSchema.Add(statementDate_PropertyInfo)
 

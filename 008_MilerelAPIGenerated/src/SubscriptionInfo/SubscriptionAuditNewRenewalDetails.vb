@@ -58,7 +58,7 @@ Namespace SubscriptionInfo
 			' is empty.
 			If Me.Name.Length = 0 Then	Me.Name = "SubscriptionAuditNewRenewalDetails"
 			
-			Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.Subscription
+			Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.SubscriptionInfo
 
 			' _List and _Item hold the declared types. The matching runtime types are looked up
 			' from them on the following lines.
@@ -201,7 +201,7 @@ Namespace SubscriptionInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER" 
                 .Type = GetType(String)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Original,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
                 .Caption = "Added by"
                 .IsValueType = True
                 ' Required, while ChangedBy and ChangedOn further down are not marked required.
@@ -209,7 +209,7 @@ Namespace SubscriptionInfo
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "USER_ID"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Implicit,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
                 .MinLength = 0
                 ' User IDs are capped at 20 characters, the same as ChangedBy.
                 .MaxLength = 20
@@ -221,14 +221,14 @@ Namespace SubscriptionInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE" 
                 .Type = GetType(Date)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Original,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsRequired = True 
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "datetime"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Implicit,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
 
             End With
             objSchema.PropertyInfos.Add(objAddedOn)
@@ -238,14 +238,14 @@ Namespace SubscriptionInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER" 
                 .Type = GetType(String)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Original,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
                 .Caption = "Modified by"
                 .IsValueType = True
                 ' Unlike AddedBy, this property sets no IsRequired.
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "USER_ID"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Implicit,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -256,13 +256,13 @@ Namespace SubscriptionInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE" 
                 .Type = GetType(Date)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Original,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "datetime"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Implicit,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
 
             End With
             objSchema.PropertyInfos.Add(objChangedOn)
@@ -272,14 +272,14 @@ Namespace SubscriptionInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID" 
                 .Type = GetType(Long)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Original,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsRequired = True 
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Implicit,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
                 ' New rows start at 0. The allowed range is ±999,999,999,999 (12 digits).
                 .DefaultValue = 0 
                 ' Same 12-digit bound as the two ID columns.
@@ -293,14 +293,14 @@ Namespace SubscriptionInfo
                 .Name = "Detail1"
                 .ColumnName = "DETAIL1" 
                 .Type = GetType(String)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Original,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
                 .Caption = "Detail"
                 .IsValueType = True
                 .IsRequired = True 
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Implicit,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
                 .MinLength = 0
                 ' Detail text is capped at 50 characters.
                 .MaxLength = 50
@@ -312,14 +312,14 @@ Namespace SubscriptionInfo
                 .Name = "Paragraph"
                 .ColumnName = "PARAGRAPH" 
                 .Type = GetType(String)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Original,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
                 .Caption = "Paragraph"
                 .IsValueType = True
                 .IsRequired = True 
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "PARAGRAPH"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Implicit,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
                 .MinLength = 0
                 ' Values longer than 5 characters fail the length rule.
                 .MaxLength = 5
@@ -331,14 +331,14 @@ Namespace SubscriptionInfo
                 .Name = "StatementDate"
                 .ColumnName = "STATEMENT_DATE" 
                 .Type = GetType(Date)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Original,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
                 .Caption = "Statement Date"
                 .IsValueType = True
                 .IsRequired = True 
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "datetime"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Implicit,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
 
             End With
             objSchema.PropertyInfos.Add(objStatementDate)
@@ -348,7 +348,7 @@ Namespace SubscriptionInfo
                 .Name = "SubAuditNewRenewalDetailId"
                 .ColumnName = "SUB_AUDIT_NEW_RENEW_DETAIL_ID" 
                 .Type = GetType(Long)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Original,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
                 .Caption = "Audit New Renewal Detail ID"
                 .IsValueType = True
                 .IsRequired = True 
@@ -357,7 +357,7 @@ Namespace SubscriptionInfo
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Implicit,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
                 .MinValue = -999999999999L
                 .MaxValue = 999999999999L
             End With
@@ -369,13 +369,13 @@ Namespace SubscriptionInfo
                 .Name = "SubAuditNewRenewalId"
                 .ColumnName = "SUB_AUDIT_NEW_RENEW_ID" 
                 .Type = GetType(Long)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Original,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
                 .Caption = "Audit New Renewal ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Implicit,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
                 .MinValue = -999999999999L
                 .MaxValue = 999999999999L
             End With

@@ -206,7 +206,7 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "AddedBy"
          .ColumnName = "ADDOPER"
          .Type = GetType(String)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Added by"
          .IsValueType = True
          .IsRequired = True
@@ -215,7 +215,7 @@ Public Class SubscriptionAuditNewRenewals
          .TypeRef = "USER_ID"
          ' Every property in this schema is ReadOnly, in keeping with a collection used for lookup
          ' and filtering.
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          ' With MinLength 0 an empty string is within limits. Anything longer than MaxLength (20
          ' here) is not.
          .MinLength = 0
@@ -228,14 +228,14 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "AddedOn"
          .ColumnName = "ADDDATE"
          .Type = GetType(Date)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Added on"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "datetime"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
       End With
       objSchema.Add(AddedOnPropertyInfo)
 
@@ -246,13 +246,13 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "ChangedBy"
          .ColumnName = "MODOPER"
          .Type = GetType(String)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Modified by"
          .IsValueType = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "USER_ID"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .MinLength = 0
          .MaxLength = 20
       End With
@@ -263,13 +263,13 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "ChangedOn"
          .ColumnName = "MODDATE"
          .Type = GetType(Date)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Modified on"
          .IsValueType = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "datetime"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
       End With
       objSchema.Add(ChangedOnPropertyInfo)
 
@@ -278,14 +278,14 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "ConcurrencyId"
          .ColumnName = "CONCURRENCY_ID"
          .Type = GetType(Long)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Concurrency ID"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "CONCURRENCY_ID"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .DefaultValue = 0
          ' The bounds are twelve digits, plus or minus 999,999,999,999, which is well inside Long.
          ' The default set just above is 0.
@@ -299,13 +299,13 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "CycleBeginDate"
          .ColumnName = "CYCLE_BEGIN_DATE"
          .Type = GetType(Date)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Begin Date"
          .IsValueType = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "datetime"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
       End With
       objSchema.Add(CycleBeginDatePropertyInfo)
 
@@ -315,13 +315,13 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "CycleEndDate"
          .ColumnName = "CYCLE_END_DATE"
          .Type = GetType(Date)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "End Date"
          .IsValueType = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "datetime"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
       End With
       objSchema.Add(CycleEndDatePropertyInfo)
 
@@ -331,14 +331,14 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "IssueDate"
          .ColumnName = "ISSUE_DATE"
          .Type = GetType(Date)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Issue Date"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "datetime"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
       End With
       objSchema.Add(IssueDatePropertyInfo)
 
@@ -347,14 +347,14 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "Issues"
          .ColumnName = "ISSUES"
          .Type = GetType(Decimal)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Issues"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "numeric"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          ' The bounds -999 to 999 limit only the range. No scale is set here, so fraction digits
          ' are not limited by these lines.
          .MinValue = -999
@@ -367,14 +367,14 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "Length"
          .ColumnName = "LENGTH"
          .Type = GetType(Decimal)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Length"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "numeric"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .MinValue = -999
          .MaxValue = 999
       End With
@@ -386,13 +386,13 @@ Public Class SubscriptionAuditNewRenewals
          ' The Boolean property is tied to the YES_NO type reference rather than a bit type.
          .ColumnName = "NEW_RENEW_FLAG"
          .Type = GetType(Boolean)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "New Renewal"
          .IsValueType = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "YES_NO"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
       End With
       objSchema.Add(NewRenewalFlagPropertyInfo)
 
@@ -401,14 +401,14 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "OrderDate"
          .ColumnName = "ORDER_DATE"
          .Type = GetType(Date)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Order Date"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "datetime"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
       End With
       objSchema.Add(OrderDatePropertyInfo)
 
@@ -417,14 +417,14 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "OrderLineNumber"
          .ColumnName = "ORDER_LINE_NO"
          .Type = GetType(Decimal)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Line"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "numeric"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .MinValue = -999
          .MaxValue = 999
       End With
@@ -435,14 +435,14 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "OrderNumber"
          .ColumnName = "ORDER_NO"
          .Type = GetType(String)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Order Number"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "ORDER_NO"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .MinLength = 0
          .MaxLength = 10
       End With
@@ -453,14 +453,14 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "OrderQuantity"
          .ColumnName = "ORDER_QTY"
          .Type = GetType(Long)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Quantity"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "QUANTITY"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          ' The bound of 9,999,999,999 has ten digits, which is beyond Integer.MaxValue of
          ' 2,147,483,647, so the quantity needs Long.
          .MinValue = -9999999999
@@ -473,14 +473,14 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "OrganizationId"
          .ColumnName = "ORG_ID"
          .Type = GetType(String)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Organization"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "ORG"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .MinLength = 0
          .MaxLength = 8
       End With
@@ -491,14 +491,14 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "OrganizationUnitId"
          .ColumnName = "ORG_UNIT_ID"
          .Type = GetType(String)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Org Unit"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "ORG"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .MinLength = 0
          .MaxLength = 8
       End With
@@ -509,14 +509,14 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "ParentProduct"
          .ColumnName = "PARENT_PRODUCT"
          .Type = GetType(String)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Parent Product"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "PRODUCT_CODE"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .MinLength = 0
          .MaxLength = 24
       End With
@@ -527,14 +527,14 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "Price"
          .ColumnName = "PRICE"
          .Type = GetType(Decimal)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Price"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "PRICE"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          ' The D suffix keeps these literals Decimal. Without it they would be Double, where
          ' 9999999999.99 is not held exactly. The range allows ten whole digits and two fraction
          ' digits, e.g. 1234567890.12.
@@ -548,14 +548,14 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "ProductCode"
          .ColumnName = "PRODUCT_CODE"
          .Type = GetType(String)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Product Code"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "PRODUCT_CODE"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .MinLength = 0
          .MaxLength = 24
       End With
@@ -566,14 +566,14 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "RateStructure"
          .ColumnName = "RATE_STRUCTURE"
          .Type = GetType(String)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Rate Structure"
          .IsValueType = True
          .IsRequired = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "CODE_TYPE"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .MinLength = 0
          .MaxLength = 24
       End With
@@ -584,13 +584,13 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "RenewalDate"
          .ColumnName = "RENEWAL_DATE"
          .Type = GetType(Date)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Renewal Date"
          .IsValueType = True
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "datetime"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
       End With
       objSchema.Add(RenewalDatePropertyInfo)
 
@@ -599,7 +599,7 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "SubAuditNewRenewalId"
          .ColumnName = "SUB_AUDIT_NEW_RENEW_ID"
          .Type = GetType(Long)
-         .PropertyType = PropertyTypeEnum.DataProperty
+         .PropertyType = PropertyTypeEnum.Value
          .Caption = "Audit New Renewal ID"
          .IsValueType = True
          .IsRequired = True
@@ -609,7 +609,7 @@ Public Class SubscriptionAuditNewRenewals
          .IsNumberGeneratedUpfront = False
          .Unicode = False
          .TypeRef = "NUMERIC_ID"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .MinValue = -999999999999
          .MaxValue = 999999999999
       End With
@@ -625,13 +625,13 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "AuditAgencyCode"
          .ColumnName = "AUDIT_AGENCY_CODE"
          .Type = GetType(String)
-         .PropertyType = PropertyTypeEnum.CodeProperty
+         .PropertyType = PropertyTypeEnum.Code
          .Caption = "Audit Agency"
          .IsValueType = True
          .IsRequired = True
          .Unicode = False
          .TypeRef = "CODE_CODE"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .Parameters.Add(New CodeParameter("Subsystem", "SUB", False))
          .Parameters.Add(New CodeParameter("Type", "AUDIT_AGENCY", False))
       End With
@@ -644,13 +644,13 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "HowOrderedCode"
          .ColumnName = "HOW_ORDERED_CODE"
          .Type = GetType(String)
-         .PropertyType = PropertyTypeEnum.CodeProperty
+         .PropertyType = PropertyTypeEnum.Code
          .Caption = "How Ordered"
          .IsValueType = True
          .IsRequired = True
          .Unicode = False
          .TypeRef = "CODE_CODE"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .Parameters.Add(New CodeParameter("Subsystem", "SUB", False))
          .Parameters.Add(New CodeParameter("Type", "HOW_ORDERED", False))
       End With
@@ -663,13 +663,13 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "IncentiveCode"
          .ColumnName = "INCENTIVE_CODE"
          .Type = GetType(String)
-         .PropertyType = PropertyTypeEnum.CodeProperty
+         .PropertyType = PropertyTypeEnum.Code
          .Caption = "Incentive"
          .IsValueType = True
          .IsRequired = True
          .Unicode = False
          .TypeRef = "CODE_CODE"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .Parameters.Add(New CodeParameter("Subsystem", "SUB", False))
          .Parameters.Add(New CodeParameter("Type", "INCENTIVE", False))
       End With
@@ -682,13 +682,13 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "MembershipSubCode"
          .ColumnName = "MBR_SUB_CODE"
          .Type = GetType(String)
-         .PropertyType = PropertyTypeEnum.CodeProperty
+         .PropertyType = PropertyTypeEnum.Code
          .Caption = "Member Subscription Product"
          .IsValueType = True
          .IsRequired = True
          .Unicode = False
          .TypeRef = "CODE_CODE"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .Parameters.Add(New CodeParameter("Subsystem", "SUB", False))
          .Parameters.Add(New CodeParameter("Type", "MBR_SUB", False))
       End With
@@ -701,13 +701,13 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "QualificationCode"
          .ColumnName = "QUALIFICATION_CODE"
          .Type = GetType(String)
-         .PropertyType = PropertyTypeEnum.CodeProperty
+         .PropertyType = PropertyTypeEnum.Code
          .Caption = "Qualification Type"
          .IsValueType = True
          .IsRequired = True
          .Unicode = False
          .TypeRef = "CODE_CODE"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .Parameters.Add(New CodeParameter("Subsystem", "SUB", False))
          .Parameters.Add(New CodeParameter("Type", "QUALIFICATION", False))
       End With
@@ -720,13 +720,13 @@ Public Class SubscriptionAuditNewRenewals
          .Name = "RateCode"
          .ColumnName = "RATE_CODE"
          .Type = GetType(String)
-         .PropertyType = PropertyTypeEnum.CodeProperty
+         .PropertyType = PropertyTypeEnum.Code
          .Caption = "Rate Code"
          .IsValueType = True
          .IsRequired = True
          .Unicode = False
          .TypeRef = "CODE_CODE"
-         .AccessModifier = AccessModifiers.ReadOnly
+         .AccessModifier = AccessModifiers.Public
          .Parameters.Add(New CodeParameter("Subsystem", "SUB", False))
          .Parameters.Add(New CodeParameter("Type", "RATE", False))
       End With

@@ -38,7 +38,7 @@ Public Class SubscriptionAuditRegionDetails
         'Gives a good default for this object's Name 
         If Me.Name.Length = 0 Then Me.Name = "SubscriptionAuditRegionDetails"
 
-        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Subscription
+        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.SubscriptionInfo
         ' Both the list and item types are resolved through App, so the runtime types may differ
         ' from the declared ones.
         _List = GetType(SubscriptionAuditRegionDetails)
@@ -176,14 +176,14 @@ Public Class SubscriptionAuditRegionDetails
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Field
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = true
             .IsRequired = true
             .IsNumberGeneratedUpfront = false
             .Unicode = false
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -193,14 +193,14 @@ Public Class SubscriptionAuditRegionDetails
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Field
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = true
             .IsRequired = true
             .IsNumberGeneratedUpfront = false
             .Unicode = false
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         End With
         oSch.Add(AddedOnPI)
         Dim AuditRegionCodePI As StringValuePropertyInfo = New StringValuePropertyInfo()
@@ -208,7 +208,7 @@ Public Class SubscriptionAuditRegionDetails
             .Name = "AuditRegionCode"
             .ColumnName = "AUDIT_REGION_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Field
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Audit Region"
             .IsValueType = true
             .IsRequired = true
@@ -218,7 +218,7 @@ Public Class SubscriptionAuditRegionDetails
             .IsNumberGeneratedUpfront = false
             .Unicode = false
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         End With
         oSch.Add(AuditRegionCodePI)
         Dim ChangedByPI As StringValuePropertyInfo = New StringValuePropertyInfo()
@@ -226,7 +226,7 @@ Public Class SubscriptionAuditRegionDetails
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Field
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = true
             ' Unlike AddedBy and AddedOn, the modified fields are not required, since a row that
@@ -234,7 +234,7 @@ Public Class SubscriptionAuditRegionDetails
             .IsNumberGeneratedUpfront = false
             .Unicode = false
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -244,13 +244,13 @@ Public Class SubscriptionAuditRegionDetails
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.Field
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = true
             .IsNumberGeneratedUpfront = false
             .Unicode = false
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         End With
         oSch.Add(ChangedOnPI)
         Dim ConcurrencyIdPI As LongValuePropertyInfo = New LongValuePropertyInfo()
@@ -258,14 +258,14 @@ Public Class SubscriptionAuditRegionDetails
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.Field
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = true
             .IsRequired = true
             .IsNumberGeneratedUpfront = false
             .Unicode = false
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
             .DefaultValue = 0
             ' Allows twelve digits each way, from -999999999999 to 999999999999. A new row starts
             ' at 0.
@@ -278,14 +278,14 @@ Public Class SubscriptionAuditRegionDetails
             .Name = "Description"
             .ColumnName = "DESCR"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.Field
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Description"
             .IsValueType = true
             .IsRequired = true
             .IsNumberGeneratedUpfront = false
             .Unicode = false
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
         End With
@@ -295,7 +295,7 @@ Public Class SubscriptionAuditRegionDetails
             .Name = "SortOrder"
             .ColumnName = "SORT_ORDER"
             .Type = GetType(Integer)
-            .PropertyType = PropertyTypeEnum.Field
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sort Order"
             .IsValueType = true
             .IsRequired = true
@@ -303,7 +303,7 @@ Public Class SubscriptionAuditRegionDetails
             .IsNumberGeneratedUpfront = false
             .Unicode = false
             .TypeRef = "SORT_ORDER"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
             ' Three digits each way. This is the only column offered to advanced search.
             .MinValue = -999
             .MaxValue = 999
@@ -323,7 +323,7 @@ Public Class SubscriptionAuditRegionDetails
             .KeyPosition = 1
             .Unicode = false
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
             ' The agency lookup is fixed to the SUB subsystem and AUDIT_AGENCY code type, so only
             ' those codes are offered.
             .Parameters.Add(New CodeParameter("Subsystem", "SUB", false))
@@ -344,7 +344,7 @@ Public Class SubscriptionAuditRegionDetails
             .KeyPosition = 3
             .Unicode = false
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
         End With
         oSch.Add(CountryCodePI)
         Dim StateCodePI As CodePropertyInfo = New CodePropertyInfo()
@@ -361,7 +361,7 @@ Public Class SubscriptionAuditRegionDetails
             .KeyPosition = 4
             .Unicode = false
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.Read
+            .AccessModifier = AccessModifiers.Public
             ' Unlike the fixed agency parameters, this one is flagged true and names the
             ' CountryCode property instead of a literal code, so the state lookup is tied to the
             ' row's country.

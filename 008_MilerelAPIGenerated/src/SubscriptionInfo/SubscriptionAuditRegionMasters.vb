@@ -63,7 +63,7 @@ Namespace SubscriptionInfo
 			If Name.Length = 0 Then
 				Name = "SubscriptionAuditRegionMasters"
 			End If
-			MilerelNamespace = NamespaceEnum.Subscription
+			MilerelNamespace = NamespaceEnum.SubscriptionInfo
 			_List = GetType(SubscriptionAuditRegionMasters)
 			' The concrete list and item types come from GetAPITypeForInterface, so they may
 			' differ from the declared types.
@@ -194,14 +194,14 @@ Namespace SubscriptionInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.None
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 			end with
@@ -211,14 +211,14 @@ Namespace SubscriptionInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.None
+				.AccessModifier = AccessModifiers.Public
 			end with
 			schema.Add(addedOnProperty)
 			Dim auditRegionBreakCodeProperty As New StringValuePropertyInfo
@@ -226,14 +226,14 @@ Namespace SubscriptionInfo
 				.Name = "AuditRegionBreakCode"
 				.ColumnName = "AUDIT_REGION_BREAK_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Audit Region Break"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "char"
-				.AccessModifier = AccessModifiers.None
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				' The break code is a single character.
 				.MaxLength = 1
@@ -244,7 +244,7 @@ Namespace SubscriptionInfo
 				.Name = "AuditRegionCode"
 				.ColumnName = "AUDIT_REGION_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Audit Region"
 				.IsValueType = True
 				.IsRequired = True
@@ -253,7 +253,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.None
+				.AccessModifier = AccessModifiers.Public
 				.MaxLength = 24
 			end with
 			schema.Add(auditRegionCodeProperty)
@@ -262,14 +262,14 @@ Namespace SubscriptionInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				' ChangedBy and ChangedOn are not marked required, unlike AddedBy and AddedOn.
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.None
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 20
 			end with
@@ -279,13 +279,13 @@ Namespace SubscriptionInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(DateTime)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.None
+				.AccessModifier = AccessModifiers.Public
 			end with
 			schema.Add(changedOnProperty)
 			Dim concurrencyIdProperty As New LongValuePropertyInfo
@@ -293,14 +293,14 @@ Namespace SubscriptionInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = AccessModifiers.None
+				.AccessModifier = AccessModifiers.Public
 				.DefaultValue = 0
 				' This allows up to 12 digits either way, from -999,999,999,999 to
 				' 999,999,999,999, and the value starts at 0.
@@ -313,14 +313,14 @@ Namespace SubscriptionInfo
 				.Name = "Description"
 				.ColumnName = "DESCR"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Description"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "MEDIUM_DESCRIPTION"
-				.AccessModifier = AccessModifiers.None
+				.AccessModifier = AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 50
 			end with
@@ -330,14 +330,14 @@ Namespace SubscriptionInfo
 				.Name = "SortOrder"
 				.ColumnName = "SORT_ORDER"
 				.Type = GetType(Integer)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Sort Order"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SORT_ORDER"
-				.AccessModifier = AccessModifiers.None
+				.AccessModifier = AccessModifiers.Public
 				' Sort order is limited to three digits, -999 to 999.
 				.MinValue = -999
 				.MaxValue = 999
@@ -350,7 +350,7 @@ Namespace SubscriptionInfo
 				.Name = "AuditAgencyCode"
 				.ColumnName = "AUDIT_AGENCY_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.LookupProperty
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Audit Agency"
 				.IsValueType = True
 				.IsRequired = True
@@ -360,7 +360,7 @@ Namespace SubscriptionInfo
 				.KeyPosition = 1
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.None
+				.AccessModifier = AccessModifiers.Public
 				' These parameters limit the lookup to codes of type AUDIT_AGENCY in the SUB
 				' subsystem.
 				.Parameters.Add(New CodeParameter("Subsystem", "SUB", False))

@@ -44,7 +44,7 @@ Namespace SubscriptionInfo
         If(Me.Name.Length = 0) Then
             Me.Name = "SubscriptionAuditStatsDetails"
         End If
-        Me.MilerelNamespace = NamespaceEnum.Subscription
+        Me.MilerelNamespace = NamespaceEnum.SubscriptionInfo
         _List = GetType(SubscriptionAuditStatsDetails)
         ' The registered interface types are mapped to their concrete API types, and the
         ' cast-based members of this class depend on that mapping.
@@ -166,14 +166,14 @@ Namespace SubscriptionInfo
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataField
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added by"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -184,14 +184,14 @@ Namespace SubscriptionInfo
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataField
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added on"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         objSchema.Add(propAddedOn)
 
@@ -200,7 +200,7 @@ Namespace SubscriptionInfo
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataField
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Modified by"
             .IsValueType = True
             ' Unlike AddedBy and AddedOn, the modified fields are not required, so a record that
@@ -208,7 +208,7 @@ Namespace SubscriptionInfo
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
         End With
@@ -219,13 +219,13 @@ Namespace SubscriptionInfo
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataField
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Modified on"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         objSchema.Add(propChangedOn)
 
@@ -234,14 +234,14 @@ Namespace SubscriptionInfo
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataField
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency ID"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' A new record starts at concurrency 0 until a stored value is loaded.
             .DefaultValue = 0
             .MinValue = -999999999999
@@ -254,13 +254,13 @@ Namespace SubscriptionInfo
             .Name = "Detail1"
             .ColumnName = "DETAIL1"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataField
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Detail 1"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
         End With
@@ -271,13 +271,13 @@ Namespace SubscriptionInfo
             .Name = "Detail2"
             .ColumnName = "DETAIL2"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataField
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Detail 2"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
         End With
@@ -288,14 +288,14 @@ Namespace SubscriptionInfo
             .Name = "Paragraph"
             .ColumnName = "PARAGRAPH"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataField
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Paragraph"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "PARAGRAPH"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' Paragraph is required but limited to 5 characters, and MinLength 0 still allows an
             ' empty string.
@@ -308,14 +308,14 @@ Namespace SubscriptionInfo
             .Name = "StatementDate"
             .ColumnName = "STATEMENT_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataField
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Statement Date"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
         End With
         objSchema.Add(propStatementDate)
 
@@ -324,7 +324,7 @@ Namespace SubscriptionInfo
             .Name = "SubAuditStatsDetailId"
             .ColumnName = "SUB_AUDIT_STATS_DETAIL_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataField
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Audit Stats Detail ID"
             .IsValueType = True
             .IsRequired = True
@@ -334,7 +334,7 @@ Namespace SubscriptionInfo
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             ' The bounds allow up to 12 digits either way, so 999999999999 is accepted and
             ' 1000000000000 is outside the range.
             .MinValue = -999999999999
@@ -347,13 +347,13 @@ Namespace SubscriptionInfo
             .Name = "SubAuditStatsId"
             .ColumnName = "SUB_AUDIT_STATS_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.DataField
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Audit Stats ID"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "NUMERIC_ID"
-            .AccessModifier = AccessModifiers.ReadWrite
+            .AccessModifier = AccessModifiers.Public
             .MinValue = -999999999999
             .MaxValue = 999999999999
         End With

@@ -48,7 +48,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
         If Me.Name.Length = 0 Then
             Me.Name = "SubscriptionAuditStatsList"
         End If
-        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Subscriptioninfo
+        Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.SubscriptionInfo
 
         _List = GetType(SubscriptionAuditStatsList)
         _ListType = GetAPITypeForInterface(_List)

@@ -56,7 +56,7 @@ Namespace SubscriptionInfo
                 Me.Name = "SubscriptionAuditViewList"
             End If
 
-            Me.MilerelNamespace = NamespaceEnum.Subinfo
+            Me.MilerelNamespace = NamespaceEnum.SubscriptionInfo
 
             'Initialize List class type and Item type
             Me._List = GetType(SubscriptionAuditViewList)
@@ -207,13 +207,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "Address1"
             .ColumnName = "ADDRESS_1"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Address 1"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ADDRESS_LINE"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 80
         End With
@@ -224,13 +224,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "Address2"
             .ColumnName = "ADDRESS_2"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Address 2"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ADDRESS_LINE"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 80
         End With
@@ -241,13 +241,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "Address3"
             .ColumnName = "ADDRESS_3"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Address 3"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ADDRESS_LINE"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 80
         End With
@@ -258,13 +258,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "Address4"
             .ColumnName = "ADDRESS_4"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Address 4"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ADDRESS_LINE"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 80
         End With
@@ -276,13 +276,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "AuditedIssueDate"
             .ColumnName = "Audited_Issue_Date"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Audited Issue Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
         End With
         oSchema.Add(oAudited_Issue_Date)
 
@@ -291,13 +291,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "AuditedIssueNumber"
             .ColumnName = "Audited_Issue_Number"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Audited Issue Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' Plain varchar columns in this schema all use MinLength 0 and MaxLength 8000, so an
             ' empty value passes the length check.
@@ -311,13 +311,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "City"
             .ColumnName = "City"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "City"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ADDRESS_CITY"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 40
         End With
@@ -331,13 +331,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "Copies"
             .ColumnName = "Copies"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Copies"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -348,13 +348,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "Country"
             .ColumnName = "Country"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Country"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -365,13 +365,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "CustomerName"
             .ColumnName = "Customer_Name"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Customer Name"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -382,13 +382,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "CustomerType"
             .ColumnName = "Customer_Type"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Customer Type"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -399,13 +399,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "JobTitle"
             .ColumnName = "Job_Title"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Job Title"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -416,14 +416,14 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "MasterCustomerId"
             .ColumnName = "Master_Customer_ID"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Master Customer Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CUSTOMER_ID"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             ' MaxLength is not fixed here. It is read from the cached CUS application parameter
             ' CUSTOMER_ID_LENGTH every time this schema is built, using a new BusinessContext
@@ -438,13 +438,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "NoOfIssues"
             .ColumnName = "NO_OF_ISSUES"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "No Of Issues"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -455,13 +455,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "OrderEndIssueDate"
             .ColumnName = "ORDER_END_ISSUE_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Order End Issue Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
         End With
         oSchema.Add(oOrder_End_Issue_Date)
 
@@ -470,13 +470,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "OrderEndIssueNumber"
             .ColumnName = "Order_End_Issue_Number"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Order End Issue Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -489,14 +489,14 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "OrderLineNumber"
             .ColumnName = "Order_Line_No"
             .Type = GetType(System.Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Order Line Number"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinValue = -999
             .MaxValue = 999
         End With
@@ -508,14 +508,14 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "OrderNumber"
             .ColumnName = "Order_No"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Order Number"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORDER_NO"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 10
         End With
@@ -526,13 +526,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "OrderPrice"
             .ColumnName = "Order_Price"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Order Price"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -543,13 +543,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "OrderStartIssueDate"
             .ColumnName = "ORDER_START_ISSUE_DATE"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Order Start Issue Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
         End With
         oSchema.Add(oOrder_Start_Issue_Date)
 
@@ -558,13 +558,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "OrderStartIssueNumber"
             .ColumnName = "Order_Start_Issue_Number"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Order Start Issue Number"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -576,13 +576,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "PaidFlag"
             .ColumnName = "PAID_FLAG"
             .Type = GetType(System.Boolean)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Paid Flag"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
         End With
         oSchema.Add(oPAID_FLAG)
 
@@ -591,13 +591,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "ProcessDate"
             .ColumnName = "Process_Date"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Process Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
         End With
         oSchema.Add(oProcess_Date)
 
@@ -606,13 +606,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "Publication"
             .ColumnName = "Publication"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Publication"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -623,13 +623,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "QualificationDate"
             .ColumnName = "Qualification_Date"
             .Type = GetType(System.DateTime)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Qualification Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
         End With
         oSchema.Add(oQualification_Date)
 
@@ -638,13 +638,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "QualificationStatus"
             .ColumnName = "QUALIFICATION_STATUS"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Qualification Status"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -655,13 +655,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "QualificationType"
             .ColumnName = "QUALIFICATION_TYPE"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Qualification Type"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -672,13 +672,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "State"
             .ColumnName = "State"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "State"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "STATE_CODE"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 40
         End With
@@ -689,13 +689,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "Subcompsize"
             .ColumnName = "SUBCOMPSIZE"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subcompsize"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -707,14 +707,14 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "SubCustomerId"
             .ColumnName = "Sub_Customer_ID"
             .Type = GetType(System.Int32)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sub Customer Id"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinValue = -999
             .MaxValue = 999
         End With
@@ -725,13 +725,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "Subindustry"
             .ColumnName = "SUBINDUSTRY"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subindustry"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -742,13 +742,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "Subjobfun"
             .ColumnName = "SUBJOBFUN"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subjobfun"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -759,13 +759,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "Subqualmeth"
             .ColumnName = "SUBQUALMETH"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subqualmeth"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -778,14 +778,14 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "SubscriptionLength"
             .ColumnName = "SUBSCRIPTION_LENGTH"
             .Type = GetType(System.Decimal)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subscription Length"
             .IsValueType = True
             .IsRequired = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "numeric"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinValue = -999
             .MaxValue = 999
         End With
@@ -796,13 +796,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "Subsiccode"
             .ColumnName = "SUBSICCODE"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Subsiccode"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -813,13 +813,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "Sunjobtitle"
             .ColumnName = "SUNJOBTITLE"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Sunjobtitle"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -830,13 +830,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "Zip"
             .ColumnName = "Zip"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.DataProperty
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Zip"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8000
         End With
@@ -852,13 +852,13 @@ Public Shadows Function Expand() As SubscriptionAuditViewList
             .Name = "AddressAnalysisCode"
             .ColumnName = "Address_Analysis_Code"
             .Type = GetType(System.String)
-            .PropertyType = PropertyTypeEnum.CodeProperty
+            .PropertyType = PropertyTypeEnum.Code
             .Caption = "Address Analysis Code"
             .IsValueType = True
             .IsRequired = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = AccessModifiers.FullAccess
+            .AccessModifier = AccessModifiers.Public
             ' The False passed with each parameter is the same for both parameters. Keep them
             ' consistent if more are added.
             .Parameters.Add(New CodeParameter("Subsystem", "SUB", False))

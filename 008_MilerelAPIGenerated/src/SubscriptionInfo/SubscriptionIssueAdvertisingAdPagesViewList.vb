@@ -57,7 +57,7 @@ Public Class SubscriptionIssueAdvertisingAdPagesViewList
             ' The default list name is used only when no name was supplied, for example through
             ' the Name/ParentObject constructor.
             If Name.Length = 0 Then Name = "SubscriptionIssueAdvertisingAdPagesViewList"
-            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Access
+            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.SubscriptionInfo
             _List = GetType(SubscriptionIssueAdvertisingAdPagesViewList)
             ' The concrete list and item types are resolved through App from the interface types
             ' set just above. _List and _Item must therefore be assigned before these lookups.
@@ -235,7 +235,7 @@ Public Class SubscriptionIssueAdvertisingAdPagesViewList
                                   .Name = "ClassifiedAdPages", _
                                   .ColumnName = "CLASSIFIED_AD_PAGES", _
                                   .Type = GetType(Decimal), _
-                                  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty, _
+                                  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                                   .Caption = "Classified Ad Pages", _
                                   .IsValueType = True, _
                                   .KeyPosition = 7, _
@@ -248,7 +248,7 @@ Public Class SubscriptionIssueAdvertisingAdPagesViewList
                                   .Name = "DisplayAdPages", _
                                   .ColumnName = "DISPLAY_AD_PAGES", _
                                   .Type = GetType(Decimal), _
-                                  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty, _
+                                  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                                   .Caption = "Display Ad Pages", _
                                   .IsValueType = True, _
                                   .KeyPosition = 8, _
@@ -261,7 +261,7 @@ Public Class SubscriptionIssueAdvertisingAdPagesViewList
                                   .Name = "IssueSeq", _
                                   .ColumnName = "ISSUE_SEQ", _
                                   .Type = GetType(Long), _
-                                  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty, _
+                                  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                                   .Caption = "Issue Seq", _
                                   .IsValueType = True, _
                                   .KeyPosition = 5, _
@@ -276,7 +276,7 @@ Public Class SubscriptionIssueAdvertisingAdPagesViewList
                                   .Name = "OrganizationId", _
                                   .ColumnName = "ORG_ID", _
                                   .Type = GetType(String), _
-                                  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty, _
+                                  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                                   .Caption = "Organization Id", _
                                   .IsValueType = True, _
                                   .IsRequired = True, _
@@ -292,7 +292,7 @@ Public Class SubscriptionIssueAdvertisingAdPagesViewList
                                   .Name = "OrganizationUnitId", _
                                   .ColumnName = "ORG_UNIT_ID", _
                                   .Type = GetType(String), _
-                                  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty, _
+                                  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                                   .Caption = "Organization Unit Id", _
                                   .IsValueType = True, _
                                   .IsRequired = True, _
@@ -308,7 +308,7 @@ Public Class SubscriptionIssueAdvertisingAdPagesViewList
                                   .Name = "ProductId", _
                                   .ColumnName = "PRODUCT_ID", _
                                   .Type = GetType(Long), _
-                                  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty, _
+                                  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                                   .Caption = "Product Id", _
                                   .IsValueType = True, _
                                   .IsRequired = True, _
@@ -324,7 +324,7 @@ Public Class SubscriptionIssueAdvertisingAdPagesViewList
                                   .Name = "SupplementSeq", _
                                   .ColumnName = "SUPPLEMENT_SEQ", _
                                   .Type = GetType(Long), _
-                                  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty, _
+                                  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value, _
                                   .Caption = "Supplement Seq", _
                                   .IsValueType = True, _
                                   .KeyPosition = 6, _
@@ -343,7 +343,7 @@ Public Class SubscriptionIssueAdvertisingAdPagesViewList
                                   .Name = "MediaCode", _
                                   .ColumnName = "MEDIA_CODE", _
                                   .Type = GetType(String), _
-                                  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty, _
+                                  .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code, _
                                   .Caption = "Media Code", _
                                   .IsValueType = True, _
                                   .IsRequired = True, _

@@ -66,7 +66,7 @@ Namespace SubscriptionInfo
 			End If
 
 			' Milerel Specific Properties  
-			MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Subscription
+			MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.SubscriptionInfo
 
 			' The list and item types are stored as the interface types, and each is resolved
 			' through App.GetAPITypeForInterface into the type used at run time.
@@ -235,7 +235,7 @@ Namespace SubscriptionInfo
         .Name = "AddedBy"
         .ColumnName = "ADDOPER"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Added by"
         ' Every property in this schema sets IsValueType to True, the string and date properties
         ' as well as the numeric ones.
@@ -254,7 +254,7 @@ Namespace SubscriptionInfo
         .Name = "AddedOn"
         .ColumnName = "ADDDATE"
         .Type = GetType(DateTime)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Added on"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -269,7 +269,7 @@ Namespace SubscriptionInfo
         .Name = "CustomerAddressId"
         .ColumnName = "CUS_ADDRESS_ID"
         .Type = GetType(long)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Address ID"
         .IsValueType = True
         .IsRequired = True
@@ -287,7 +287,7 @@ Namespace SubscriptionInfo
         .Name = "DigitalEditionFlag"
         .ColumnName = "DIGITAL_EDITION_FLAG"
         .Type = GetType(Boolean)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Digital Edition"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -302,7 +302,7 @@ Namespace SubscriptionInfo
         .Name = "DigitalSubscriberEmailAddress"
         .ColumnName = "DIGITAL_SUBSCRIBER_EMAIL_ADDRESS"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Digital Subscriber Email Address"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -317,7 +317,7 @@ Namespace SubscriptionInfo
         .Name = "FulfillDate"
         .ColumnName = "FULFILL_DATE"
         .Type = GetType(DateTime)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Fulfill Date"
         .IsValueType = True
         .IsRequired = True
@@ -333,7 +333,7 @@ Namespace SubscriptionInfo
         .Name = "FulfilledQuantity"
         .ColumnName = "FULFILLED_QTY"
         .Type = GetType(long)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Fulfilled Quantity"
         .IsValueType = True
         .IsRequired = True
@@ -352,7 +352,7 @@ Namespace SubscriptionInfo
         .Name = "IssueDate"
         .ColumnName = "ISSUE_DATE"
         .Type = GetType(DateTime)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Issue Date"
         .IsValueType = True
         .IsRequired = True
@@ -368,7 +368,7 @@ Namespace SubscriptionInfo
         .Name = "IssueSeq"
         .ColumnName = "ISSUE_SEQ"
         .Type = GetType(long)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Issue Sequence"
         .IsValueType = True
         .IsRequired = True
@@ -387,7 +387,7 @@ Namespace SubscriptionInfo
         .Name = "MasterCustomerId"
         .ColumnName = "MASTER_CUSTOMER_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Customer ID"
         .IsValueType = True
         .IsRequired = True
@@ -409,7 +409,7 @@ Namespace SubscriptionInfo
         .Name = "OrderAddressHistoryId"
         .ColumnName = "ORDER_ADDRESS_HISTORY_ID"
         .Type = GetType(long)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Address History ID"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -425,7 +425,7 @@ Namespace SubscriptionInfo
         .Name = "OrderLineNumber"
         .ColumnName = "ORDER_LINE_NO"
         .Type = GetType(integer)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Line"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -442,7 +442,7 @@ Namespace SubscriptionInfo
         .Name = "OrderNumber"
         .ColumnName = "ORDER_NO"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Order Number"
         .IsValueType = True
         .IsAvailableforAdvancedSearch = True
@@ -458,7 +458,7 @@ Namespace SubscriptionInfo
         .Name = "OrganizationId"
         .ColumnName = "ORG_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Organization"
         .IsValueType = True
         .IsRequired = True
@@ -476,7 +476,7 @@ Namespace SubscriptionInfo
         .Name = "OrganizationUnitId"
         .ColumnName = "ORG_UNIT_ID"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Org Unit"
         .IsValueType = True
         .IsRequired = True
@@ -492,7 +492,7 @@ Namespace SubscriptionInfo
         .Name = "ParentProduct"
         .ColumnName = "PARENT_PRODUCT"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Parent Product"
         .IsValueType = True
         .IsRequired = True
@@ -509,7 +509,7 @@ Namespace SubscriptionInfo
         .Name = "PrintEditionFlag"
         .ColumnName = "PRINT_EDITION_FLAG"
         .Type = GetType(Boolean)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Print Edition"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -524,7 +524,7 @@ Namespace SubscriptionInfo
         .Name = "ProductCode"
         .ColumnName = "PRODUCT_CODE"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Product Code"
         .IsValueType = True
         .IsRequired = True
@@ -541,7 +541,7 @@ Namespace SubscriptionInfo
         .Name = "ProductId"
         .ColumnName = "PRODUCT_ID"
         .Type = GetType(long)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Product ID"
         .IsValueType = True
         .IsRequired = True
@@ -558,7 +558,7 @@ Namespace SubscriptionInfo
         .Name = "ReportingJobId"
         .ColumnName = "TRS_JOB_ID"
         .Type = GetType(long)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Job"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -574,7 +574,7 @@ Namespace SubscriptionInfo
         .Name = "RevenueAmount"
         .ColumnName = "REVENUE_AMOUNT"
         .Type = GetType(decimal)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Revenue Amount"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -592,7 +592,7 @@ Namespace SubscriptionInfo
         .Name = "RevenueRecogTransaction"
         .ColumnName = "REVENUE_RECOG_TXN"
         .Type = GetType(long)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Revenue Recog Txn"
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
@@ -608,7 +608,7 @@ Namespace SubscriptionInfo
         .Name = "SubCustomerId"
         .ColumnName = "SUB_CUSTOMER_ID"
         .Type = GetType(integer)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Sub ID"
         .IsValueType = True
         .IsRequired = True
@@ -627,7 +627,7 @@ Namespace SubscriptionInfo
         .Name = "SubIssueFulfillmentId"
         .ColumnName = "SUB_ISSUE_FULFILLMENT_ID"
         .Type = GetType(long)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Issue Fulfillment ID"
         .IsValueType = True
         .IsRequired = True
@@ -647,7 +647,7 @@ Namespace SubscriptionInfo
         .Name = "Subsystem"
         .ColumnName = "SUBSYSTEM"
         .Type = GetType(String)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Subsystem"
         .IsValueType = True
         .IsRequired = True
@@ -663,7 +663,7 @@ Namespace SubscriptionInfo
         .Name = "SupplementSeq"
         .ColumnName = "SUPPLEMENT_SEQ"
         .Type = GetType(long)
-        .PropertyType = PropertyTypeEnum.Standard
+        .PropertyType = PropertyTypeEnum.Value
         .Caption = "Supp Sequence"
         .IsValueType = True
         .IsRequired = True

@@ -279,7 +279,7 @@ Namespace SubscriptionInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' AddedBy is required and holds at most 20 characters. ChangedBy has the same
@@ -298,7 +298,7 @@ Namespace SubscriptionInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -314,7 +314,7 @@ Namespace SubscriptionInfo
                 .Name = "AdSpaceCloseDate"
                 .ColumnName = "AD_SPACE_CLOSE_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Ad Space Close Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -329,7 +329,7 @@ Namespace SubscriptionInfo
                 .Name = "AdvertisingClassifiedAdPages"
                 .ColumnName = "ADV_CLASSIFIED_AD_PAGES"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Classified Ad Pages"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -348,7 +348,7 @@ Namespace SubscriptionInfo
                 .Name = "AdvertisingDisplayAdPages"
                 .ColumnName = "ADV_DISPLAY_AD_PAGES"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Display Ad Pages"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -366,7 +366,7 @@ Namespace SubscriptionInfo
                 .Name = "AdvertisingPages"
                 .ColumnName = "ADV_PAGES"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -384,7 +384,7 @@ Namespace SubscriptionInfo
                 .Name = "ArtDueDate"
                 .ColumnName = "ART_DUE_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Art Due Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -399,7 +399,7 @@ Namespace SubscriptionInfo
                 .Name = "AvailableQuantity"
                 .ColumnName = "AVAILABLE_QTY"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Available Quantity"
                 .IsValueType = True
                 .IsRequired = True
@@ -420,7 +420,7 @@ Namespace SubscriptionInfo
                 .Name = "BackIssuesQuantity"
                 .ColumnName = "BACK_ISSUES_QTY"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Back Issues Quantity"
                 .IsValueType = True
                 .IsRequired = True
@@ -439,7 +439,7 @@ Namespace SubscriptionInfo
                 .Name = "CameraReadyDueDate"
                 .ColumnName = "CAMERA_READY_DUE_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Camera Ready Due Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -454,7 +454,7 @@ Namespace SubscriptionInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -470,7 +470,7 @@ Namespace SubscriptionInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -485,7 +485,7 @@ Namespace SubscriptionInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -504,7 +504,7 @@ Namespace SubscriptionInfo
                 .Name = "CopyDueDate"
                 .ColumnName = "COPY_DUE_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Copy Due Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -519,7 +519,7 @@ Namespace SubscriptionInfo
                 .Name = "DamagedQuantity"
                 .ColumnName = "DAMAGED_QTY"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Damaged Quantity"
                 .IsValueType = True
                 .IsRequired = True
@@ -538,7 +538,7 @@ Namespace SubscriptionInfo
                 .Name = "Description"
                 .ColumnName = "DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Description"
                 .IsValueType = True
                 ' Description is required and holds at most 50 non-Unicode characters.
@@ -556,7 +556,7 @@ Namespace SubscriptionInfo
                 .Name = "DigitalFileDueDate"
                 .ColumnName = "DIGITAL_FILE_DUE_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Digital File Due Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -571,7 +571,7 @@ Namespace SubscriptionInfo
                 .Name = "FulfillDate"
                 .ColumnName = "FULFILL_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fulfill Date"
                 .IsValueType = True
                 ' FulfillDate is read-only on both insert and update. This object never writes it,
@@ -590,7 +590,7 @@ Namespace SubscriptionInfo
                 .Name = "FulfilledQuantity"
                 .ColumnName = "FULFILLED_QTY"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Fulfilled Quantity"
                 .IsValueType = True
                 .IsRequired = True
@@ -609,7 +609,7 @@ Namespace SubscriptionInfo
                 .Name = "Issue"
                 .ColumnName = "ISSUE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Issue"
                 .IsValueType = True
                 .IsRequired = True
@@ -628,7 +628,7 @@ Namespace SubscriptionInfo
                 .Name = "IssueDate"
                 .ColumnName = "ISSUE_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Issue Date"
                 .IsValueType = True
                 .IsRequired = True
@@ -647,7 +647,7 @@ Namespace SubscriptionInfo
                 .Name = "IssueSeq"
                 .ColumnName = "ISSUE_SEQ"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Issue Sequence"
                 .IsValueType = True
                 .IsRequired = True
@@ -669,7 +669,7 @@ Namespace SubscriptionInfo
                 .Name = "MailDate"
                 .ColumnName = "MAIL_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Mail Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -684,7 +684,7 @@ Namespace SubscriptionInfo
                 .Name = "OrderedQuantity"
                 .ColumnName = "ORDERED_QTY"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Quantity"
                 .IsValueType = True
                 .IsRequired = True
@@ -703,7 +703,7 @@ Namespace SubscriptionInfo
                 .Name = "Pages"
                 .ColumnName = "PAGES"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Total Pages"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -721,7 +721,7 @@ Namespace SubscriptionInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -742,7 +742,7 @@ Namespace SubscriptionInfo
                 .Name = "ReplacementQTY"
                 .ColumnName = "REPLACEMENT_QTY"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Replacement Quantity"
                 .IsValueType = True
                 .IsRequired = True
@@ -763,7 +763,7 @@ Namespace SubscriptionInfo
                 .Name = "SingleCopyQuantity"
                 .ColumnName = "SINGLE_COPY_QTY"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Single Copy Quantity"
                 .IsValueType = True
                 .IsRequired = True
@@ -782,7 +782,7 @@ Namespace SubscriptionInfo
                 .Name = "StartPage"
                 .ColumnName = "START_PAGE"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Start Page"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -800,7 +800,7 @@ Namespace SubscriptionInfo
                 .Name = "SupplementSeq"
                 .ColumnName = "SUPPLEMENT_SEQ"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Supp Sequence"
                 .IsValueType = True
                 .IsRequired = True
@@ -824,7 +824,7 @@ Namespace SubscriptionInfo
                 .Name = "Volume"
                 .ColumnName = "VOLUME"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Volume"
                 .IsValueType = True
                 .IsRequired = True
@@ -849,7 +849,7 @@ Namespace SubscriptionInfo
             With iEndDatePropertyInfo
                 .Name = "IssueEndDate"
                 .Type = GetType(Date)
-                .PropertyType = PropertyTypeEnum.DataValue
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Issue End Date"
                 .IsValueType = True
                 .AccessModifier = AccessModifiers.Public
@@ -873,10 +873,10 @@ Namespace SubscriptionInfo
                 ' MinOccurs 0 and MaxOccurs 1 let an issue have no product or exactly one.
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.Association
+                .Relationship.RelationshipType = RelationshipTypeEnum.Prerequisite
                 ' The issue's ProductId is paired with the product's ProductId.
                 ' ValuePropogateNever stops values being pushed across the pair.
-                iProductRef = New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.ValuePropogateNever)
+                iProductRef = New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.DoNotCopy)
                 .Relationship.Add(iProductRef)
             End With
             objSchema.Add(CType(iProductReference, PropertyInfo))

@@ -67,7 +67,7 @@ Namespace SubscriptionInfo
 
             'setting up referencing information
             If Name.Length = 0 Then Name = "SubscriptionPostalZoneDetails"
-            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Subscriptions
+            MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.SubscriptionInfo
 
             'list and item class
             _List = GetType(SubscriptionPostalZoneDetails)
@@ -252,7 +252,7 @@ Namespace SubscriptionInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' The creating user is required, while the modifying user is not.
@@ -260,7 +260,7 @@ Namespace SubscriptionInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Review
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             schema.Add(strvpiAddedBy)
@@ -271,13 +271,13 @@ Namespace SubscriptionInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Review
+                .AccessModifier = AccessModifiers.Public
             End With
             schema.Add(dtiAddedOn)
 
@@ -287,13 +287,13 @@ Namespace SubscriptionInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Review
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 20
             End With
             schema.Add(strvpiChangedBy)
@@ -304,13 +304,13 @@ Namespace SubscriptionInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Review
+                .AccessModifier = AccessModifiers.Public
             End With
             schema.Add(dtiChangedOn)
 
@@ -320,13 +320,13 @@ Namespace SubscriptionInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Review
+                .AccessModifier = AccessModifiers.Public
                 ' The range allows 0 up to 999999999999, a twelve-digit value.
                 .MinValue = Convert.ToInt64(0)
                 .MaxValue = Convert.ToInt64(999999999999)
@@ -339,13 +339,13 @@ Namespace SubscriptionInfo
                 .Name = "Cost"
                 .ColumnName = "COST"
                 .Type = GetType(Decimal)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Cost"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRICE"
-                .AccessModifier = AccessModifiers.Review
+                .AccessModifier = AccessModifiers.Public
                 ' Cost may be negative. The bounds allow ten integer digits and two decimals, from
                 ' -9999999999.99 to 9999999999.99.
                 .MinValue = -9999999999.99D
@@ -359,13 +359,13 @@ Namespace SubscriptionInfo
                 .Name = "DestPostalHigh"
                 .ColumnName = "DEST_POSTAL_HIGH"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Postal Code High"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "POSTAL_CODE"
-                .AccessModifier = AccessModifiers.Review
+                .AccessModifier = AccessModifiers.Public
                 ' The high and low postal codes share the POSTAL_CODE type and the 15-character
                 ' limit, so changing one without the other would let the two ends of a range
                 ' differ in length rules.
@@ -379,13 +379,13 @@ Namespace SubscriptionInfo
                 .Name = "DestPostalLow"
                 .ColumnName = "DEST_POSTAL_LOW"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Postal Code Low"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "POSTAL_CODE"
-                .AccessModifier = AccessModifiers.Review
+                .AccessModifier = AccessModifiers.Public
                 .MaxLength = 15
             End With
             schema.Add(strvpiDestPostalLow)
@@ -396,7 +396,7 @@ Namespace SubscriptionInfo
                 .Name = "SubPostalZoneDetailId"
                 .ColumnName = "SUB_POSTAL_ZONE_DETAIL_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Postal Zone Detail ID"
                 ' The id is auto-numbered, is the first key part, and is required. Fill(Long)
                 ' filters on this property's Name.
@@ -407,7 +407,7 @@ Namespace SubscriptionInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Review
+                .AccessModifier = AccessModifiers.Public
                 ' The same 0 to 999999999999 range as the concurrency id.
                 .MinValue = Convert.ToInt64(0)
                 .MaxValue = Convert.ToInt64(999999999999)
@@ -420,13 +420,13 @@ Namespace SubscriptionInfo
                 .Name = "ZoneId"
                 .ColumnName = "ZONE_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Persistent
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Zone"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Review
+                .AccessModifier = AccessModifiers.Public
             End With
             schema.Add(strvpiZoneId)
 
@@ -441,12 +441,12 @@ Namespace SubscriptionInfo
                 .Name = "DestCountryCode"
                 .ColumnName = "DEST_COUNTRY_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CheckList
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Dest Country"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Review
+                .AccessModifier = AccessModifiers.Public
             End With
             schema.Add(cpiAppCountryLookup)
 
@@ -459,14 +459,14 @@ Namespace SubscriptionInfo
                 .Name = "ShipCountryCode"
                 .ColumnName = "SHIP_COUNTRY_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CheckList
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Ship Country"
                 .IsValueType = True
                 ' Ship country is offered in advanced search, while destination country is not.
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Review
+                .AccessModifier = AccessModifiers.Public
             End With
             schema.Add(cpiAppCountryLookup1)
 
@@ -479,7 +479,7 @@ Namespace SubscriptionInfo
                 .Name = "ShipLocationCode"
                 .ColumnName = "SHIP_LOCATION_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CheckList
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Ship Location"
                 .IsValueType = True
                 ' Ship location and ship-via are required, while state and both countries are not.
@@ -487,7 +487,7 @@ Namespace SubscriptionInfo
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Review
+                .AccessModifier = AccessModifiers.Public
 
                 ' Ship location codes come from the SUB subsystem's SHIP_LOCATION type.
                 .Parameters.Add(New CodeParameter("Subsystem", "SUB", False))
@@ -504,14 +504,14 @@ Namespace SubscriptionInfo
                 .Name = "ShipViaCode"
                 .ColumnName = "SHIP_VIA_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CheckList
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "Ship-Via"
                 .IsValueType = True
                 .IsRequired = True
                 .IsAvailableforAdvancedSearch = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Review
+                .AccessModifier = AccessModifiers.Public
 
                 ' Ship-via codes come from the ORD subsystem's SHIP_VIA type, not from SUB as ship
                 ' location does.
@@ -529,12 +529,12 @@ Namespace SubscriptionInfo
                 .Name = "StateCode"
                 .ColumnName = "STATE_CODE"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CheckList
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
                 .Caption = "State"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Review
+                .AccessModifier = AccessModifiers.Public
             End With
             schema.Add(cpiAppStateLookup)
 

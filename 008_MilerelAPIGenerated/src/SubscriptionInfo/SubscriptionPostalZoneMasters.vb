@@ -30,7 +30,7 @@ Namespace SubscriptionInfo
 			' Keeps a name already supplied through the constructor and only defaults it when
 			' empty.
 			If Me.Name.Length = 0 Then Me.Name = "SubscriptionPostalZoneMasters"
-			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Subscription
+			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.SubscriptionInfo
 
 			' InitializeSchema reads _List.FullName when no schema name is passed, so _List needs
 			' to be set here.
@@ -157,14 +157,14 @@ Namespace SubscriptionInfo
 				.Name = "AddedBy"
 				.ColumnName = "ADDOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added by"
 				.IsValueType = True
 				.IsRequired = True
 				.IsNumberGeneratedUpFront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.NoAccess
+				.AccessModifier = AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			oSchema.Add(oProperty)
@@ -174,13 +174,13 @@ Namespace SubscriptionInfo
 				.Name = "AddedOn"
 				.ColumnName = "ADDDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Added on"
 				.IsValueType = True
 				.IsNumberGeneratedUpFront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.NoAccess
+				.AccessModifier = AccessModifiers.Public
 			End With
 			oSchema.Add(oValueProp)
 
@@ -189,13 +189,13 @@ Namespace SubscriptionInfo
 				.Name = "ChangedBy"
 				.ColumnName = "MODOPER"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified by"
 				.IsValueType = True
 				.IsNumberGeneratedUpFront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = AccessModifiers.NoAccess
+				.AccessModifier = AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			oSchema.Add(oStringValueProp)
@@ -205,13 +205,13 @@ Namespace SubscriptionInfo
 				.Name = "ChangedOn"
 				.ColumnName = "MODDATE"
 				.Type = GetType(Date)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Modified on"
 				.IsValueType = True
 				.IsNumberGeneratedUpFront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = AccessModifiers.NoAccess
+				.AccessModifier = AccessModifiers.Public
 			End With
 			oSchema.Add(oValueProp)
 
@@ -220,13 +220,13 @@ Namespace SubscriptionInfo
 				.Name = "ConcurrencyId"
 				.ColumnName = "CONCURRENCY_ID"
 				.Type = GetType(Long)
-				.PropertyType = PropertyTypeEnum.DataProperty
+				.PropertyType = PropertyTypeEnum.Value
 				.Caption = "Concurrency ID"
 				.IsValueType = True
 				.IsNumberGeneratedUpFront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = AccessModifiers.NoAccess
+				.AccessModifier = AccessModifiers.Public
 				' Allows at most 12 digits; 999999999999 is the largest stored value.
 				.MinValue = 0
 				.MaxValue = 999999999999
@@ -245,14 +245,14 @@ Namespace SubscriptionInfo
 				.Name = "ShipCountryCode"
 				.ColumnName = "SHIP_COUNTRY_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.KeyProperty
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Ship Country"
 				.IsValueType = True
 				.IsRequired = True
 				.KeyPosition = 2
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.NoAccess
+				.AccessModifier = AccessModifiers.Public
 			End With
 			oSchema.Add(oCodeProp)
 
@@ -263,14 +263,14 @@ Namespace SubscriptionInfo
 				.Name = "ShipLocationCode"
 				.ColumnName = "SHIP_LOCATION_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.KeyProperty
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Ship Location"
 				.IsValueType = True
 				.IsRequired = True
 				.KeyPosition = 3
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.NoAccess
+				.AccessModifier = AccessModifiers.Public
 				' Ship location codes are drawn from the SUB subsystem, while ship-via codes below
 				' come from ORD; changing either parameter changes which codes validate.
 				.Parameters.Add(New CodeParameter("Subsystem", "SUB", False))
@@ -285,14 +285,14 @@ Namespace SubscriptionInfo
 				.Name = "ShipViaCode"
 				.ColumnName = "SHIP_VIA_CODE"
 				.Type = GetType(String)
-				.PropertyType = PropertyTypeEnum.KeyProperty
+				.PropertyType = PropertyTypeEnum.Code
 				.Caption = "Ship-Via"
 				.IsValueType = True
 				.IsRequired = True
 				.KeyPosition = 1
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = AccessModifiers.NoAccess
+				.AccessModifier = AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Subsystem", "ORD", False))
 				.Parameters.Add(New CodeParameter("Type", "SHIP_VIA", False))
 			End With

@@ -54,7 +54,7 @@ Public Class SubscriptionProducts
 		'Placing the RelationshipType attribute on the SubscriptionProducts class has a chicken-or-the-egg problem,
 		'   it maybe the best option in this case is to not place the MinOccurs and MaxOccurs on the relationship at all,
 		'   in the hope it can be picked up here
-		Me.MilerelNamespace = NamespaceEnum.Products
+		Me.MilerelNamespace = NamespaceEnum.ProductInfo
 		' _List must be set here, because InitializeSchema falls back to _List.FullName when no
 		' schema name is given.
 		_List = GetType(SubscriptionProducts)
@@ -240,7 +240,7 @@ Public Class SubscriptionProducts
 				.Name ="AddedBy"
 				.ColumnName ="ADDOPER"
 				.Type =GetType(String)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Added by"
 			.IsValueType = True
 				' AddedBy is required yet read-only. It is the only audit field marked required;
@@ -249,7 +249,7 @@ Public Class SubscriptionProducts
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "USER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The length of 20 applies to the USER_ID type reference. ChangedBy carries the
 				' same limit.
 				.MaxLength = 20
@@ -261,13 +261,13 @@ Public Class SubscriptionProducts
 				.Name ="AddedOn"
 				.ColumnName ="ADDDATE"
 				.Type =GetType(DateTime)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Added on"
 			.IsValueType = True
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "datetime"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pAddedOn)
 
@@ -276,13 +276,13 @@ Public Class SubscriptionProducts
 				.Name ="ChangedBy"
 				.ColumnName ="MODOPER"
 				.Type =GetType(String)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Modified by"
 			.IsValueType = True
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "USER_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 			End With
 			mySchema.Add(pChangedBy)
@@ -292,13 +292,13 @@ Public Class SubscriptionProducts
 				.Name ="ChangedOn"
 				.ColumnName ="MODDATE"
 				.Type =GetType(DateTime)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Modified on"
 			.IsValueType = True
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "datetime"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pChangedOn)
 
@@ -307,13 +307,13 @@ Public Class SubscriptionProducts
 				.Name ="CompanySizeFlag"
 				.ColumnName ="COMPANY_SIZE_FLAG"
 				.Type =GetType(Boolean)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Company Size"
 			.IsValueType = True
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "YES_NO"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pCompanySizeFlag)
 
@@ -322,7 +322,7 @@ Public Class SubscriptionProducts
 				.Name ="ConcurrencyId"
 				.ColumnName ="CONCURRENCY_ID"
 				.Type =GetType(Long)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Concurrency ID"
 			.IsValueType = True
 			  Dim pMinValue As Long = 0
@@ -334,7 +334,7 @@ Public Class SubscriptionProducts
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "CONCURRENCY_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pConcurrencyId)
 
@@ -343,7 +343,7 @@ Public Class SubscriptionProducts
 				.Name ="CutoffWindowNumber"
 				.ColumnName ="CUTOFF_WINDOW_NUMBER"
 				.Type =GetType(Integer)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Cut-off Number"
 			.IsValueType = True
 			  Dim pDefaultValue As Integer = 0
@@ -356,7 +356,7 @@ Public Class SubscriptionProducts
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "numeric"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pCutoffWindowNumber)
 
@@ -365,7 +365,7 @@ Public Class SubscriptionProducts
 				.Name ="DefaultGraceUnits"
 				.ColumnName ="DEFAULT_GRACE_UNITS"
 				.Type =GetType(Integer)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Default Grace Issues"
 			.IsValueType = True
 			.IsRequired = True
@@ -380,7 +380,7 @@ Public Class SubscriptionProducts
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "numeric"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pDefaultGraceUnits)
 
@@ -389,7 +389,7 @@ Public Class SubscriptionProducts
 				.Name ="DigitalEditionFlag"
 				.ColumnName ="DIGITAL_EDITION_FLAG"
 				.Type =GetType(Boolean)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Digital Edition"
 			.IsValueType = True
 			  Dim pDefaultValue As Boolean = False
@@ -397,7 +397,7 @@ Public Class SubscriptionProducts
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "YES_NO"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pDigitalEditionFlag)
 
@@ -406,7 +406,7 @@ Public Class SubscriptionProducts
 				.Name ="EndDateChngFlag"
 				.ColumnName ="END_DATE_CHNG_FLAG"
 				.Type =GetType(Boolean)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Can Change End Date"
 			.IsValueType = True
 			  Dim pDefaultValue As Boolean = True
@@ -414,7 +414,7 @@ Public Class SubscriptionProducts
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "YES_NO"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pEndDateChngFlag)
 
@@ -423,13 +423,13 @@ Public Class SubscriptionProducts
 				.Name ="FieldServed"
 				.ColumnName ="FIELD_SERVED"
 				.Type =GetType(String)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Field Served"
 			.IsValueType = True
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "COMMENTS_MEDIUM"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pFieldServed)
 
@@ -438,7 +438,7 @@ Public Class SubscriptionProducts
 				.Name ="ICNCode"
 				.ColumnName ="ICN_CODE"
 				.Type =GetType(String)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="ICN Code"
 			.IsValueType = True
 			' The minimum length of 0 allows an empty code. Values longer than 24 characters
@@ -448,7 +448,7 @@ Public Class SubscriptionProducts
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "CODE_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pICNCode)
 
@@ -457,13 +457,13 @@ Public Class SubscriptionProducts
 				.Name ="IndustryFlag"
 				.ColumnName ="INDUSTRY_FLAG"
 				.Type =GetType(Boolean)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Industry"
 			.IsValueType = True
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "YES_NO"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pIndustryFlag)
 
@@ -472,13 +472,13 @@ Public Class SubscriptionProducts
 				.Name ="JobFunctionFlag"
 				.ColumnName ="JOB_FUNCTION_FLAG"
 				.Type =GetType(Boolean)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Job Function"
 			.IsValueType = True
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "YES_NO"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pJobFunctionFlag)
 
@@ -487,13 +487,13 @@ Public Class SubscriptionProducts
 				.Name ="JobTitleFlag"
 				.ColumnName ="JOB_TITLE_FLAG"
 				.Type =GetType(Boolean)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Job Title"
 			.IsValueType = True
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "YES_NO"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pJobTitleFlag)
 
@@ -502,7 +502,7 @@ Public Class SubscriptionProducts
 				.Name ="PrintEditionFlag"
 				.ColumnName ="PRINT_EDITION_FLAG"
 				.Type =GetType(Boolean)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Print Edition"
 			.IsValueType = True
 			  Dim pDefaultValue As Boolean = True
@@ -510,7 +510,7 @@ Public Class SubscriptionProducts
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "YES_NO"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pPrintEditionFlag)
 
@@ -519,7 +519,7 @@ Public Class SubscriptionProducts
 				.Name ="ProductId"
 				.ColumnName ="PRODUCT_ID"
 				.Type =GetType(Long)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Product ID"
 			.IsValueType = True
 			.IsRequired = True
@@ -534,7 +534,7 @@ Public Class SubscriptionProducts
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "NUMERIC_ID"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pProductId)
 
@@ -545,13 +545,13 @@ Public Class SubscriptionProducts
 				' other breaks the mapping.
 				.ColumnName ="PROVIDE_DIGITAL_ALERT_OPT_OUT_FLAG"
 				.Type =GetType(Boolean)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Provide Opt-Out of Digital Email Alert"
 			.IsValueType = True
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "YES_NO"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pProvideEmailAlertOptOut)
 
@@ -560,7 +560,7 @@ Public Class SubscriptionProducts
 				.Name ="RenewWindowNumber"
 				.ColumnName ="RENEW_WINDOW_NUMBER"
 				.Type =GetType(Integer)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Renew Window"
 			.IsValueType = True
 			.IsRequired = True
@@ -576,7 +576,7 @@ Public Class SubscriptionProducts
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "numeric"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pRenewWindowNumber)
 
@@ -585,13 +585,13 @@ Public Class SubscriptionProducts
 				.Name ="SicCodeFlag"
 				.ColumnName ="SIC_CODE_FLAG"
 				.Type =GetType(Boolean)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="SIC Code"
 			.IsValueType = True
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "YES_NO"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pSicCodeFlag)
 
@@ -600,13 +600,13 @@ Public Class SubscriptionProducts
 				.Name ="SpecialShippingFlag"
 				.ColumnName ="SPECIAL_SHIPPING_FLAG"
 				.Type =GetType(Boolean)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Special Shipping"
 			.IsValueType = True
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "YES_NO"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pSpecialShippingFlag)
 
@@ -615,7 +615,7 @@ Public Class SubscriptionProducts
 				.Name ="StartDateChngFlag"
 				.ColumnName ="START_DATE_CHNG_FLAG"
 				.Type =GetType(Boolean)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Can Change Start Date"
 			.IsValueType = True
 			  Dim pDefaultValue As Boolean = True
@@ -623,7 +623,7 @@ Public Class SubscriptionProducts
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "YES_NO"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pStartDateChngFlag)
 
@@ -632,13 +632,13 @@ Public Class SubscriptionProducts
 				.Name ="UpdateTranscriptServiceDateFlag"
 				.ColumnName ="UPDATE_TRN_SERVICE_DATE_FLAG"
 				.Type =GetType(Boolean)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Update Transcript Service Date"
 			.IsValueType = True
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "YES_NO"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pUpdateTranscriptServiceDateFlag)
 
@@ -649,7 +649,7 @@ Public Class SubscriptionProducts
 				' only by ColumnName.
 				.ColumnName ="AUTOMATE_QUALIFICATION_DATA_FLAG"
 				.Type =GetType(Boolean)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Use Central Qualification Data"
 			.IsValueType = True
 			  Dim pDefaultValue As Boolean = True
@@ -657,7 +657,7 @@ Public Class SubscriptionProducts
 				.IsNumberGeneratedUpfront  = False
 			.Unicode  = False
 				.TypeRef = "YES_NO"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pUseCentralQualificationDataFlag)
 
@@ -674,7 +674,7 @@ Public Class SubscriptionProducts
 			.IsAvailableForAdvancedSearch = True
 			.Unicode  = False
 				.TypeRef = "CODE_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' Subsystem SUB and Type AUDIT_AGENCY pick which code list AppCodeLookup uses.
 				' Every other code property except ShippingCountry follows the same pattern with
 				' its own Type.
@@ -697,7 +697,7 @@ Public Class SubscriptionProducts
 			.IsValueType = True
 			.Unicode  = False
 				.TypeRef = "CODE_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				Dim pSubsystemParam AS New CodeParameter("Subsystem","SUB",False)
 				.Parameters.Add(pSubsystemParam)
 				Dim pTypeParam AS New CodeParameter("Type","CUTOFF_WINDOW",False)
@@ -717,7 +717,7 @@ Public Class SubscriptionProducts
 			.IsValueType = True
 			.Unicode  = False
 				.TypeRef = "CODE_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				Dim pSubsystemParam AS New CodeParameter("Subsystem","SUB",False)
 				.Parameters.Add(pSubsystemParam)
 				Dim pTypeParam AS New CodeParameter("Type","FREQUENCY",False)
@@ -739,7 +739,7 @@ Public Class SubscriptionProducts
 			.IsAvailableForAdvancedSearch = True
 			.Unicode  = False
 				.TypeRef = "CODE_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				Dim pSubsystemParam AS New CodeParameter("Subsystem","SUB",False)
 				.Parameters.Add(pSubsystemParam)
 				Dim pTypeParam AS New CodeParameter("Type","FULFILLMENT_TYPE",False)
@@ -763,7 +763,7 @@ Public Class SubscriptionProducts
 			.IsRequired = True
 			.Unicode  = False
 				.TypeRef = "CODE_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				Dim pSubsystemParam AS New CodeParameter("Subsystem","SUB",False)
 				.Parameters.Add(pSubsystemParam)
 				Dim pTypeParam AS New CodeParameter("Type","RENEW_WINDOW",False)
@@ -789,7 +789,7 @@ Public Class SubscriptionProducts
 			.IsRequired = True
 			.Unicode  = False
 				.TypeRef = "COUNTRY_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pShippingCountry)
 
@@ -805,7 +805,7 @@ Public Class SubscriptionProducts
 			.IsValueType = True
 			.Unicode  = False
 				.TypeRef = "CODE_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				Dim pSubsystemParam AS New CodeParameter("Subsystem","SUB",False)
 				.Parameters.Add(pSubsystemParam)
 				Dim pTypeParam AS New CodeParameter("Type","SHIP_LOCATION",False)
@@ -825,7 +825,7 @@ Public Class SubscriptionProducts
 			.IsValueType = True
 			.Unicode  = False
 				.TypeRef = "CODE_CODE"
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				Dim pSubsystemParam AS New CodeParameter("Subsystem","SUB",False)
 				.Parameters.Add(pSubsystemParam)
 				Dim pTypeParam AS New CodeParameter("Type","START_ISSUE",False)
@@ -839,10 +839,10 @@ Public Class SubscriptionProducts
 				' No ColumnName or TypeRef is set, so this property is not mapped to a SUB_PRODUCT
 				' column.
 				.Type =GetType(Boolean)
-				.PropertyType =PropertyTypeEnum.DataValue
+				.PropertyType =PropertyTypeEnum.Value
 				.Caption ="Is Volume Based"
 			.IsValueType = True
-			.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			End With
 			mySchema.Add(pIsVolumeBased)
 
@@ -853,17 +853,17 @@ Public Class SubscriptionProducts
 				.PropertyType =PropertyTypeEnum.List
 				.Caption ="Issues"
 				.IsValueType = False
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface =GetType(SubscriptionIssues)
 				.Relationship.MinOccurs =0
 				.Relationship.MaxOccurs =0
 				' Issues belong to their product as a composite relationship, linked from this
 				' ProductId to the issue's ProductId.
-				.Relationship.RelationshipType = RelationshipTypeEnum.Composite
-				' ValuePropogationFlags.All is passed for the ProductId pair, so the link value is
+				.Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+				' ValuePropogationFlags.Copy is passed for the ProductId pair, so the link value is
 				' propagated to the issues under all flags.
 				Dim pSubscriptionProductsLink1 = New Milerel.API.Core.RelationshipPair("ProductId", "ProductId", True,
-					ValuePropogationFlags.All _
+					ValuePropogationFlags.Copy _
 					)
 				.Relationship.Add(pSubscriptionProductsLink1)
 			End With

@@ -52,7 +52,7 @@ Namespace SubscriptionInfo
 			If Me.Name.Length = 0 Then
 				Me.Name = "SubscriptionQualDetails"
 			End If
-			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.Subscription
+			Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.SubscriptionInfo
 
 			' The list and item types are resolved through App. This allows a type mapped to each
 			' interface to be used in place of these classes.
@@ -195,14 +195,14 @@ Namespace SubscriptionInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 .IsRequired = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             newSchema.Add(newProperty)
@@ -212,13 +212,13 @@ Namespace SubscriptionInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             newSchema.Add(newDateProperty)
 
@@ -227,13 +227,13 @@ Namespace SubscriptionInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 20
             End With
             newSchema.Add(newChangedByProperty)
@@ -243,13 +243,13 @@ Namespace SubscriptionInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             newSchema.Add(newChangedOnProperty)
 
@@ -258,13 +258,13 @@ Namespace SubscriptionInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' Twelve nines, so any value from 0 to 999,999,999,999 is accepted.
                 .MaxValue = 999999999999
@@ -276,7 +276,7 @@ Namespace SubscriptionInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Customer ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -287,7 +287,7 @@ Namespace SubscriptionInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' The limit is read from the CUS application parameter CUSTOMER_ID_LENGTH each
                 ' time the schema is built, using a new BusinessContext rather than this
                 ' collection's context.
@@ -300,7 +300,7 @@ Namespace SubscriptionInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Product ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -308,7 +308,7 @@ Namespace SubscriptionInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999999999999
             End With
@@ -319,13 +319,13 @@ Namespace SubscriptionInfo
                 .Name = "QualificationBatch"
                 .ColumnName = "QUALIFICATION_BATCH"
                 .Type = GetType(String)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Qualification Batch"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "BATCH_ID"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 10
             End With
@@ -336,14 +336,14 @@ Namespace SubscriptionInfo
                 .Name = "QualificationDate"
                 .ColumnName = "QUALIFICATION_DATE"
                 .Type = GetType(Date)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Qualification Date"
                 .IsValueType = True
                 .KeyPosition = 4
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             End With
             newSchema.Add(newQualificationDateProperty)
 
@@ -352,7 +352,7 @@ Namespace SubscriptionInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Data
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Sub ID"
                 .IsValueType = True
                 .IsRequired = True
@@ -360,7 +360,7 @@ Namespace SubscriptionInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' Sub customer IDs are limited to three digits, 0 to 999.
                 .MaxValue = 999
@@ -381,7 +381,7 @@ Namespace SubscriptionInfo
                 .KeyPosition = 5
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Type", "QUALIFICATION", False))
             End With
             newSchema.Add(newQualificationSectionProperty)
@@ -400,7 +400,7 @@ Namespace SubscriptionInfo
                 .KeyPosition = 6
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' This uses the same lookup as QualificationSection, separated only by the Type
                 ' parameter: QUALIFICATION_SECTION here, QUALIFICATION there.
                 .Parameters.Add(New CodeParameter("Type", "QUALIFICATION_SECTION", False))
@@ -423,7 +423,7 @@ Namespace SubscriptionInfo
                 .KeyPosition = 7
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadWrite
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Code and Type are given as the Name values of the question and section
                 ' properties, flagged True, while Subsystem is the literal SUB, flagged False.
                 ' These strings must stay in step with those Name values.

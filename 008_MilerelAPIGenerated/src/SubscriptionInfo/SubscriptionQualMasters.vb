@@ -168,7 +168,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "USER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 
 			End With
@@ -185,7 +185,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 			End With
 			oSchema.Add(property_AddedOn)
@@ -201,7 +201,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "USER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 20
 
 			End With
@@ -218,7 +218,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 			End With
 			oSchema.Add(property_ChangedOn)
@@ -234,7 +234,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' The range allows 0 up to 999999999999, which is twelve digits and fits in a
 				' Long.
@@ -256,7 +256,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The length comes from the cached CUS / CUSTOMER_ID_LENGTH application parameter
 				' and is not fixed. CInt throws if that parameter is not numeric, which stops the
 				' whole schema from being built.
@@ -277,7 +277,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 
@@ -296,7 +296,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "ORG"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 8
 
@@ -315,7 +315,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "PRODUCT_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 
@@ -333,7 +333,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "varchar"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 100
 
 			End With
@@ -351,7 +351,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "PRODUCT_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 24
 
@@ -371,7 +371,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' The same twelve-digit limit as ConcurrencyId applies to ProductId.
 				.MaxValue = 999999999999
@@ -391,7 +391,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "BATCH_ID"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinLength = 0
 				.MaxLength = 10
 
@@ -414,7 +414,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "datetime"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' This default is read once, when the schema is built, and keeps only the date
 				' part of the server time. A schema built late on one day still defaults to that
 				' day after midnight.
@@ -434,7 +434,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "FULL_NAME"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MaxLength = 80
 
 			End With
@@ -453,7 +453,7 @@ Namespace SubscriptionInfo
 				.IsNumberGeneratedUpfront = false
 				.Unicode = false
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.MinValue = 0
 				' SubCustomerId is limited to 0 through 999.
 				.MaxValue = 999
@@ -475,7 +475,7 @@ Namespace SubscriptionInfo
 				.IsValueType = true
 				.Unicode = false
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Subsystem", "SUB", false))
 				.Parameters.Add(New CodeParameter("Type", "AUDIT_AGENCY", false))
 			End With
@@ -493,7 +493,7 @@ Namespace SubscriptionInfo
 				.IsValueType = true
 				.Unicode = false
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Type", "COMPANY_SIZE", false))
 			End With
 			oSchema.Add(property_CompanySizeCode)
@@ -510,7 +510,7 @@ Namespace SubscriptionInfo
 				.IsValueType = true
 				.Unicode = false
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Type", "INDUSTRY", false))
 			End With
 			oSchema.Add(property_IndustryCode)
@@ -527,7 +527,7 @@ Namespace SubscriptionInfo
 				.IsValueType = true
 				.Unicode = false
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Type", "JOB_FUNCTION", false))
 			End With
 			oSchema.Add(property_JobFunctionCode)
@@ -544,7 +544,7 @@ Namespace SubscriptionInfo
 				.IsValueType = true
 				.Unicode = false
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Type", "JOB_TITLE", false))
 			End With
 			oSchema.Add(property_JobTitleCode)
@@ -562,7 +562,7 @@ Namespace SubscriptionInfo
 				.IsRequired = true
 				.Unicode = false
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				' The value of OPTION_2 is the property name QualificationSourceCode. It is the
 				' only parameter flagged true. Renaming that property means changing this string
 				' as well.
@@ -584,7 +584,7 @@ Namespace SubscriptionInfo
 				.IsRequired = true
 				.Unicode = false
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Type", "QUALIFICATION_SOURCE", false))
 			End With
 			oSchema.Add(property_QualificationSourceCode)
@@ -601,7 +601,7 @@ Namespace SubscriptionInfo
 				.IsValueType = true
 				.Unicode = false
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 				.Parameters.Add(New CodeParameter("Type", "SIC", false))
 			End With
 			oSchema.Add(property_SicCode)
@@ -613,17 +613,17 @@ Namespace SubscriptionInfo
 				.PropertyType = PropertyTypeEnum.List
 				.Caption = "Product Info"
 				.IsValueType = False
-				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Normal
+				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
 				.Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.Products)
 				.Relationship.MinOccurs = 0
 				' MinOccurs 0 and MaxOccurs 1 mean a record has at most one linked product, and
 				' may have none.
 				.Relationship.MaxOccurs = 1
-				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.MasterDetail
+				.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
 				' ProductInfo is joined on ProductId alone. KeysOnly propagates only the key value
 				' to the product side.
-				.Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.KeysOnly))
+				.Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
 			End With
 			oSchema.Add(property_ProductInfo)
 

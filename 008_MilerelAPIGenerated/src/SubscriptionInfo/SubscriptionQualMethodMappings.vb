@@ -218,7 +218,7 @@ Namespace SubscriptionInfo
 			.Name = "AddedBy" 
 			.ColumnName = "ADDOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty 
+			.PropertyType = PropertyTypeEnum.Value 
 			.Caption = "Added By" 
 			.IsValueType = True
 			.IsRequired = True
@@ -238,7 +238,7 @@ Namespace SubscriptionInfo
 			.Name = "AddedOn" 
 			.ColumnName = "ADDDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataProperty 
+			.PropertyType = PropertyTypeEnum.Value 
 			.Caption = "Added On" 
 			.IsValueType = True
 			.IsRequired = True
@@ -257,7 +257,7 @@ Namespace SubscriptionInfo
 			.Name = "ChangedBy" 
 			.ColumnName = "MODOPER"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty 
+			.PropertyType = PropertyTypeEnum.Value 
 			.Caption = "Changed By" 
 			.IsValueType = True
 			' ChangedBy and ChangedOn are not required and have no default, unlike AddedBy and
@@ -276,7 +276,7 @@ Namespace SubscriptionInfo
 			.Name = "ChangedOn" 
 			.ColumnName = "MODDATE"
 			.Type = GetType(System.DateTime)
-			.PropertyType = PropertyTypeEnum.DataProperty 
+			.PropertyType = PropertyTypeEnum.Value 
 			.Caption = "Changed On" 
 			.IsValueType = True
 			.IsNumberGeneratedUpfront = False
@@ -291,7 +291,7 @@ Namespace SubscriptionInfo
 			.Name = "ConcurrencyId" 
 			.ColumnName = "CONCURRENCY_ID"
 			.Type = GetType(System.Int64)
-			.PropertyType = PropertyTypeEnum.DataProperty 
+			.PropertyType = PropertyTypeEnum.Value 
 			.Caption = "Concurrency Id" 
 			.IsValueType = True
 			.IsRequired = True
@@ -312,7 +312,7 @@ Namespace SubscriptionInfo
 			.Name = "OrganizationId" 
 			.ColumnName = "ORG_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty 
+			.PropertyType = PropertyTypeEnum.Value 
 			.Caption = "Organization Id" 
 			.IsValueType = True
 			.IsRequired = True
@@ -333,7 +333,7 @@ Namespace SubscriptionInfo
 			.Name = "OrganizationUnitId" 
 			.ColumnName = "ORG_UNIT_ID"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.DataProperty 
+			.PropertyType = PropertyTypeEnum.Value 
 			.Caption = "Organization Unit Id" 
 			.IsValueType = True
 			.IsRequired = True
@@ -356,7 +356,7 @@ Namespace SubscriptionInfo
 			.Name = "OrderMethodCode" 
 			.ColumnName = "ORDER_METHOD_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.CodeProperty 
+			.PropertyType = PropertyTypeEnum.Code 
 			.Caption = "Order Method" 
 			.IsValueType = True
 			.IsRequired = True
@@ -379,7 +379,7 @@ Namespace SubscriptionInfo
 			.Name = "QualificationMethodCode" 
 			.ColumnName = "QUALIFICATION_METHOD_CODE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.CodeProperty 
+			.PropertyType = PropertyTypeEnum.Code 
 			.Caption = "Qualification Method" 
 			.IsValueType = True
 			' Required, but it has no default and no key position, so it must be set explicitly on
@@ -400,7 +400,7 @@ Namespace SubscriptionInfo
 			.Name = "RecordType" 
 			.ColumnName = "RECORD_TYPE"
 			.Type = GetType(String)
-			.PropertyType = PropertyTypeEnum.CodeProperty 
+			.PropertyType = PropertyTypeEnum.Code 
 			.Caption = "Record Type" 
 			.IsValueType = True
 			.IsRequired = True

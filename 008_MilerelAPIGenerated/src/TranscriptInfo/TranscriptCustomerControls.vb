@@ -191,7 +191,7 @@ Namespace TranscriptInfo
                 .Name = "OrganizationId",
                 .ColumnName = "ORG_ID",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.Normal,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Organization Id",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -210,7 +210,7 @@ Namespace TranscriptInfo
                 .Name = "OrganizationUnitId",
                 .ColumnName = "ORG_UNIT_ID",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.Normal,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Organization Unit Id",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -232,7 +232,7 @@ Namespace TranscriptInfo
                 .Name = "MasterCustomerId",
                 .ColumnName = "MASTER_CUSTOMER_ID",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.Normal,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Master Customer Id",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -243,7 +243,7 @@ Namespace TranscriptInfo
                 .AccessModifier = AccessModifiers.Private,
                 .MinLength = 0,
                 .MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue),
-                .Capitalization = CapitalizationRuleEnum.ToUpper
+                .Capitalization = CapitalizationRuleEnum.UpperCase
                 }
             objSchema.Add(objMasterCustomerId)
 
@@ -253,7 +253,7 @@ Namespace TranscriptInfo
                 .Name = "SubcustomerId",
                 .ColumnName = "SUB_CUSTOMER_ID",
                 .Type = GetType(Integer),
-                .PropertyType = PropertyTypeEnum.Normal,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Subcustomer Id",
                 .IsValueType = True,
                 .IsRequired = True,
@@ -273,7 +273,7 @@ Namespace TranscriptInfo
                 .Name = "OfficialTranscriptsPurchased",
                 .ColumnName = "OFFICIAL_TRANSCRIPTS_PURCHASED",
                 .Type = GetType(Integer),
-                .PropertyType = PropertyTypeEnum.Normal,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Official Transcripts Purchased",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -291,7 +291,7 @@ Namespace TranscriptInfo
                 .Name = "OfficialTranscriptsPrinted",
                 .ColumnName = "OFFICIAL_TRANSCRIPTS_PRINTED",
                 .Type = GetType(Integer),
-                .PropertyType = PropertyTypeEnum.Normal,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Official Transcripts Printed",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -309,7 +309,7 @@ Namespace TranscriptInfo
                 .Name = "TotalTranscriptsPrinted",
                 .ColumnName = "TOTAL_TRANSCRIPTS_PRINTED",
                 .Type = GetType(Integer),
-                .PropertyType = PropertyTypeEnum.Normal,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Total Transcripts Printed",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -328,7 +328,7 @@ Namespace TranscriptInfo
                 .Name = "SubscriptionServiceUntilDate",
                 .ColumnName = "SUB_SERVICE_UNTIL_DATE",
                 .Type = GetType(Date),
-                .PropertyType = PropertyTypeEnum.Normal,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Subscription Service Until Date",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -343,7 +343,7 @@ Namespace TranscriptInfo
                 .Name = "LastPrintDate",
                 .ColumnName = "LAST_PRINT_DATE",
                 .Type = GetType(Date),
-                .PropertyType = PropertyTypeEnum.Normal,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Last Print Date",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -359,7 +359,7 @@ Namespace TranscriptInfo
                 .Name = "AddedBy",
                 .ColumnName = "ADDOPER",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.Normal,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Added By",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -368,7 +368,7 @@ Namespace TranscriptInfo
                 .AccessModifier = AccessModifiers.Private,
                 .MinLength = 0,
                 .MaxLength = 20,
-                .Capitalization = CapitalizationRuleEnum.ToUpper
+                .Capitalization = CapitalizationRuleEnum.UpperCase
                 }
             objSchema.Add(objAddedBy)
 
@@ -379,7 +379,7 @@ Namespace TranscriptInfo
                 .Name = "AddedOn",
                 .ColumnName = "ADDDATE",
                 .Type = GetType(Date),
-                .PropertyType = PropertyTypeEnum.Normal,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Added On",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -395,7 +395,7 @@ Namespace TranscriptInfo
                 .Name = "ChangedBy",
                 .ColumnName = "MODOPER",
                 .Type = GetType(String),
-                .PropertyType = PropertyTypeEnum.Normal,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Changed By",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -404,7 +404,7 @@ Namespace TranscriptInfo
                 .AccessModifier = AccessModifiers.Private,
                 .MinLength = 0,
                 .MaxLength = 20,
-                .Capitalization = CapitalizationRuleEnum.ToUpper
+                .Capitalization = CapitalizationRuleEnum.UpperCase
                 }
             objSchema.Add(objChangedBy)
 
@@ -413,7 +413,7 @@ Namespace TranscriptInfo
                 .Name = "ChangedOn",
                 .ColumnName = "MODDATE",
                 .Type = GetType(Date),
-                .PropertyType = PropertyTypeEnum.Normal,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Changed On",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,
@@ -430,7 +430,7 @@ Namespace TranscriptInfo
                 .Name = "ConcurrencyId",
                 .ColumnName = "CONCURRENCY_ID",
                 .Type = GetType(Long),
-                .PropertyType = PropertyTypeEnum.Normal,
+                .PropertyType = PropertyTypeEnum.Value,
                 .Caption = "Concurrency Id",
                 .IsValueType = True,
                 .IsNumberGeneratedUpfront = False,

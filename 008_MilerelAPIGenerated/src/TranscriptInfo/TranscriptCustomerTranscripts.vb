@@ -70,7 +70,7 @@ Namespace TranscriptInfo
                 Me.Name = "TranscriptCustomerTranscripts"
             End If
 
-            Me.MilerelNamespace = NamespaceEnum.Transcript
+            Me.MilerelNamespace = NamespaceEnum.TranscriptInfo
             ' InitializeSchema reads _List.FullName for the default schema name, so _List must be
             ' set here before the schema is built.
             _List = GetType(TranscriptCustomerTranscripts)
@@ -227,7 +227,7 @@ Namespace TranscriptInfo
                 .Name = "TranscriptCustomerTranscriptId"
                 .ColumnName = "TRN_CUS_TRANSCRIPT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Transcript Customer Transcript Id"
                 .IsValueType = True
                 ' This is the only property with a KeyPosition, so TranscriptCustomerTranscriptId
@@ -236,7 +236,7 @@ Namespace TranscriptInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' Twelve nines, so ids of up to 12 digits are allowed. This fits well within Long.
                 .MaxValue = 999999999999
@@ -248,18 +248,18 @@ Namespace TranscriptInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
                 ' Values are stored in upper case, so codes compare the same whatever case they
                 ' were typed in.
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.PropertyInfos.Add(pi1)
 
@@ -268,16 +268,16 @@ Namespace TranscriptInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.PropertyInfos.Add(pi2)
 
@@ -286,20 +286,20 @@ Namespace TranscriptInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' The length limit is read from the cached application parameter CUS /
                 ' CUSTOMER_ID_LENGTH each time this schema is built, not fixed in code. CType to
                 ' Integer throws if that parameter value is not numeric, which stops the whole
                 ' schema from being built. A value of "12" gives a limit of 12 characters.
                 .MaxLength = CType(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.PropertyInfos.Add(pi3)
 
@@ -308,13 +308,13 @@ Namespace TranscriptInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 ' Three digits, 0 to 999. The same range applies to the sponsor and joint sponsor
                 ' sub customer columns.
@@ -327,16 +327,16 @@ Namespace TranscriptInfo
                 .Name = "ProgramId"
                 .ColumnName = "PROGRAM_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Program Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.PropertyInfos.Add(pi5)
 
@@ -345,13 +345,13 @@ Namespace TranscriptInfo
                 .Name = "ProgramTitle"
                 .ColumnName = "PROGRAM_TITLE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Program Title"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 500
             End With
@@ -362,13 +362,13 @@ Namespace TranscriptInfo
                 .Name = "ProductId"
                 .ColumnName = "PRODUCT_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Product Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999999999999
             End With
@@ -379,16 +379,16 @@ Namespace TranscriptInfo
                 .Name = "CourseCode"
                 .ColumnName = "COURSE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Course Code"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.PropertyInfos.Add(pi8)
 
@@ -397,16 +397,16 @@ Namespace TranscriptInfo
                 .Name = "ExamCode"
                 .ColumnName = "EXAM_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Exam"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.PropertyInfos.Add(pi9)
 
@@ -415,16 +415,16 @@ Namespace TranscriptInfo
                 .Name = "ExamFormId"
                 .ColumnName = "EXAM_FORM_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Exam Form Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.PropertyInfos.Add(pi10)
 
@@ -433,16 +433,16 @@ Namespace TranscriptInfo
                 .Name = "UploadBatchId"
                 .ColumnName = "UPLOAD_BATCH_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Upload Batch Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "BATCH_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 10
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.PropertyInfos.Add(pi11)
 
@@ -451,18 +451,18 @@ Namespace TranscriptInfo
                 .Name = "SponsorMasterCustomer"
                 .ColumnName = "SPONSOR_MAST_CUST"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sponsor Master Customer"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' Same CUSTOMER_ID_LENGTH lookup as MasterCustomerId, so a sponsor's customer id
                 ' always has the same length limit as the member's own id.
                 .MaxLength = CType(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.PropertyInfos.Add(pi12)
 
@@ -471,13 +471,13 @@ Namespace TranscriptInfo
                 .Name = "SponsorSubCustomer"
                 .ColumnName = "SPONSOR_SUB_CUST"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sponsor Sub Customer"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999
             End With
@@ -488,13 +488,13 @@ Namespace TranscriptInfo
                 .Name = "SponsorName"
                 .ColumnName = "SPONSOR_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sponsor"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 80
             End With
@@ -505,18 +505,18 @@ Namespace TranscriptInfo
                 .Name = "JointSponsorMasterCustomer"
                 .ColumnName = "JOINT_SPONSOR_MAST_CUST"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Joint Sponsor Master Customer"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' Third use of the CUSTOMER_ID_LENGTH lookup. Changing that parameter changes all
                 ' three customer id columns together.
                 .MaxLength = CType(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.PropertyInfos.Add(pi15)
 
@@ -525,13 +525,13 @@ Namespace TranscriptInfo
                 .Name = "JointSponsorSubCustomer"
                 .ColumnName = "JOINT_SPONSOR_SUB_CUST"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Joint Sponsor Sub Customer"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinValue = 0
                 .MaxValue = 999
             End With
@@ -542,13 +542,13 @@ Namespace TranscriptInfo
                 .Name = "JointSponsorName"
                 .ColumnName = "JOINT_SPONSOR_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Joint Sponsor Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 80
             End With
@@ -559,13 +559,13 @@ Namespace TranscriptInfo
                 .Name = "LocationName"
                 .ColumnName = "LOCATION_NAME"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Location Name"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "FULL_NAME"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 80
             End With
@@ -576,13 +576,13 @@ Namespace TranscriptInfo
                 .Name = "CECredits"
                 .ColumnName = "CE_CREDITS"
                 .Type = GetType(Decimal)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Credits"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CE_CREDIT"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 ' Eight integer digits and two decimals are allowed. Negative credits are accepted
                 ' down to -99999999.99, and a new record starts at 0.
@@ -596,13 +596,13 @@ Namespace TranscriptInfo
                 .Name = "RelatedProductDescription"
                 .ColumnName = "RELATED_PRODUCT_DESCRIPTION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Related Product Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 500
             End With
@@ -615,13 +615,13 @@ Namespace TranscriptInfo
                 .Name = "StartDate"
                 .ColumnName = "START_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Program Date From"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.PropertyInfos.Add(pi21)
 
@@ -630,13 +630,13 @@ Namespace TranscriptInfo
                 .Name = "EndDate"
                 .ColumnName = "END_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Program Date To"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.PropertyInfos.Add(pi22)
 
@@ -645,13 +645,13 @@ Namespace TranscriptInfo
                 .Name = "OrderNumber"
                 .ColumnName = "ORDER_NO"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order No."
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORDER_NO"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 10
             End With
@@ -662,13 +662,13 @@ Namespace TranscriptInfo
                 .Name = "OrderLineNumber"
                 .ColumnName = "ORDER_LINE_NO"
                 .Type = GetType(Integer)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Order Line Number"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "int"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 ' Nine digits either way. This stays inside Integer, whose limit is 2147483647.
                 .MinValue = -999999999
                 .MaxValue = 999999999
@@ -680,13 +680,13 @@ Namespace TranscriptInfo
                 .Name = "TranscriptVerifyFlag"
                 .ColumnName = "TRN_VERIFY_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Verify"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 ' A new record is marked for verification unless the caller clears this flag.
                 ' AttendanceFlag has no such default.
                 .DefaultValue = True
@@ -698,13 +698,13 @@ Namespace TranscriptInfo
                 .Name = "CertificateDate"
                 .ColumnName = "CERTIFICATE_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Credit Date"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.PropertyInfos.Add(pi26)
 
@@ -713,16 +713,16 @@ Namespace TranscriptInfo
                 .Name = "CertificatePrintedByUser"
                 .ColumnName = "CERTIFICATE_PRINTED_BY_USER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Certificate Printed By User"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.PropertyInfos.Add(pi27)
 
@@ -731,13 +731,13 @@ Namespace TranscriptInfo
                 .Name = "Comments"
                 .ColumnName = "COMMENTS"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Comments"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_SHORT"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
             End With
@@ -748,16 +748,16 @@ Namespace TranscriptInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.PropertyInfos.Add(pi29)
 
@@ -766,13 +766,13 @@ Namespace TranscriptInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 ' This default is computed once, when the schema is built, not when a record is
                 ' added. .Date drops the time of day, so a server time of 14:35 gives midnight of
                 ' that day.
@@ -785,16 +785,16 @@ Namespace TranscriptInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.PropertyInfos.Add(pi31)
 
@@ -803,13 +803,13 @@ Namespace TranscriptInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.PropertyInfos.Add(pi32)
 
@@ -818,13 +818,13 @@ Namespace TranscriptInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Long)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 ' A new record starts at 0. The range allows up to 12 digits, the same as the id
                 ' columns.
                 .DefaultValue = 0
@@ -838,7 +838,7 @@ Namespace TranscriptInfo
                 .Name = "CECreditDate"
                 .ColumnName = "CE_CREDIT_DATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 ' This shares the caption "Credit Date" with CertificateDate, so the caption alone
                 ' does not tell the two columns apart.
                 .Caption = "Credit Date"
@@ -846,7 +846,7 @@ Namespace TranscriptInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.PropertyInfos.Add(pi34)
 
@@ -855,16 +855,16 @@ Namespace TranscriptInfo
                 .Name = "RequirementId"
                 .ColumnName = "REQUIREMENT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Requirement Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
-                .Capitalization = CapitalizationRuleEnum.Uppercase
+                .Capitalization = CapitalizationRuleEnum.UpperCase
             End With
             objSchema.PropertyInfos.Add(pi35)
 
@@ -873,13 +873,13 @@ Namespace TranscriptInfo
                 .Name = "SubProgram"
                 .ColumnName = "SUB_PROGRAM"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub Program"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
             End With
@@ -890,13 +890,13 @@ Namespace TranscriptInfo
                 .Name = "TestVersion"
                 .ColumnName = "TEST_VERSION"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Test Version"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "varchar"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 24
             End With
@@ -907,13 +907,13 @@ Namespace TranscriptInfo
                 .Name = "AttendanceFlag"
                 .ColumnName = "ATTENDANCE_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Attendance Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
             End With
             objSchema.PropertyInfos.Add(pi38)
 
@@ -922,13 +922,13 @@ Namespace TranscriptInfo
                 .Name = "AdHocActivityDescription"
                 .ColumnName = "AD_HOC_ACTIVITY_DESCR"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.Persistent
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Activity Description"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "COMMENTS_LONG"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 2000
             End With
@@ -947,12 +947,12 @@ Namespace TranscriptInfo
                 .Name = "CourseTypeCode"
                 .ColumnName = "COURSE_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeLookupCodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Course Type Code"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
 
                 .Parameters.Add(New CodeParameter("Subsystem", "TRN", False))
                 .Parameters.Add(New CodeParameter("Type", "COURSE_TYPE", False))
@@ -966,12 +966,12 @@ Namespace TranscriptInfo
                 .Name = "CECreditTypeCode"
                 .ColumnName = "CE_CREDIT_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeLookupCodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "CE Type"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
 
                 ' Unlike the standard lookups, the parameter values here name properties of this
                 ' record. The list of CE credit types therefore depends on the record's
@@ -989,12 +989,12 @@ Namespace TranscriptInfo
                 .Name = "GradeCode"
                 .ColumnName = "GRADE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeLookupCodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Grade Code"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
 
                 .Parameters.Add(New CodeParameter("Subsystem", "TRN", False))
                 .Parameters.Add(New CodeParameter("Type", "GRADE", False))
@@ -1008,12 +1008,12 @@ Namespace TranscriptInfo
                 .Name = "ActivityTypeCode"
                 .ColumnName = "ACTIVITY_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeLookupCodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Activity"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
 
                 .Parameters.Add(New CodeParameter("Subsystem", "TRN", False))
                 .Parameters.Add(New CodeParameter("Type", "ACTIVITY_TYPE", False))
@@ -1027,12 +1027,12 @@ Namespace TranscriptInfo
                 .Name = "ContentTypeCode"
                 .ColumnName = "CONTENT_TYPE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeLookupCodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Content"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
 
                 .Parameters.Add(New CodeParameter("Subsystem", "TRN", False))
                 .Parameters.Add(New CodeParameter("Type", "CONTENT_TYPE", False))
@@ -1046,12 +1046,12 @@ Namespace TranscriptInfo
                 .Name = "CertificationCode"
                 .ColumnName = "CERTIFICATION_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeLookupCodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Certification Code"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
 
                 .Parameters.Add(New CodeParameter("Subsystem", "TRN", False))
                 .Parameters.Add(New CodeParameter("Type", "CERTIFICATION", False))
@@ -1065,12 +1065,12 @@ Namespace TranscriptInfo
                 .Name = "PassFailCode"
                 .ColumnName = "PASS_FAIL_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeLookupCodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Pass/Fail"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
 
                 .Parameters.Add(New CodeParameter("Subsystem", "TRN", False))
                 .Parameters.Add(New CodeParameter("Type", "PASS_FAIL", False))
@@ -1084,12 +1084,12 @@ Namespace TranscriptInfo
                 .Name = "TranscriptStatusCode"
                 .ColumnName = "TRANSCRIPT_STATUS_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeLookupCodeValue
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Status"
                 .IsValueType = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
 
                 .Parameters.Add(New CodeParameter("Subsystem", "TRN", False))
                 .Parameters.Add(New CodeParameter("Type", "TRANSCRIPT_STATUS", False))
@@ -1105,16 +1105,16 @@ Namespace TranscriptInfo
                 .PropertyType = PropertyTypeEnum.List
                 .Caption = "Exam"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 ' At most one exam is linked. The link matches organization, organization unit and
                 ' exam code on both sides, so all three must be set to find the exam.
                 .Relationship.TargetCollectionInterface = GetType(TranscriptExams)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Always))
-                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Always))
-                .Relationship.Add(New RelationshipPair("ExamCode", "ExamCode", True, ValuePropogationFlags.Always))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("ExamCode", "ExamCode", True, ValuePropogationFlags.Copy))
             End With
             objSchema.PropertyInfos.Add(pi48)
 
@@ -1125,18 +1125,18 @@ Namespace TranscriptInfo
                 .PropertyType = PropertyTypeEnum.List
                 .Caption = "Order"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 ' The order detail is matched on organization, organization unit, order number and
                 ' order line number. A record whose OrderNumber is set but whose line number is
                 ' not matches no detail line.
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.OrderInfo.OrderDetails)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
-                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Always))
-                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Always))
-                .Relationship.Add(New RelationshipPair("OrderNumber", "OrderNumber", True, ValuePropogationFlags.Always))
-                .Relationship.Add(New RelationshipPair("OrderLineNumber", "OrderLineNumber", True, ValuePropogationFlags.Always))
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
+                .Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("OrderNumber", "OrderNumber", True, ValuePropogationFlags.Copy))
+                .Relationship.Add(New RelationshipPair("OrderLineNumber", "OrderLineNumber", True, ValuePropogationFlags.Copy))
             End With
             objSchema.PropertyInfos.Add(pi49)
 
@@ -1147,14 +1147,14 @@ Namespace TranscriptInfo
                 .PropertyType = PropertyTypeEnum.List
                 .Caption = "Product"
                 .IsValueType = False
-                .AccessModifier = AccessModifiers.Internal
+                .AccessModifier = AccessModifiers.Public
                 .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.Products)
                 .Relationship.MinOccurs = 0
                 .Relationship.MaxOccurs = 1
-                .Relationship.RelationshipType = RelationshipTypeEnum.Composition
+                .Relationship.RelationshipType = RelationshipTypeEnum.Cascading
                 ' Products are matched on ProductId alone, with no organization keys, unlike the
                 ' exam and order links.
-                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Always))
+                .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, ValuePropogationFlags.Copy))
             End With
             objSchema.PropertyInfos.Add(pi50)
 

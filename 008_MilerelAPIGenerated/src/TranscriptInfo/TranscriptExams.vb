@@ -181,14 +181,14 @@ Public Class TranscriptExams
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization Id"
             .IsValueType = True
             .KeyPosition = 1
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Visible
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
         End With
@@ -198,14 +198,14 @@ Public Class TranscriptExams
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .KeyPosition = 2
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "varchar"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Visible
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
         End With
@@ -215,18 +215,18 @@ Public Class TranscriptExams
             .Name = "ExamCode"
             .ColumnName = "EXAM_CODE"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Exam Code"
             .IsValueType = True
             .KeyPosition = 3
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Visible
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 24
             ' Exam codes are stored in upper case, so "abc" is kept as "ABC".
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         oSchema.Add(oExamCode)
         Dim oDescription As StringValuePropertyInfo = New StringValuePropertyInfo()
@@ -234,13 +234,13 @@ Public Class TranscriptExams
             .Name = "Description"
             .ColumnName = "DESCRIPTION"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Exam"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "MEDIUM_DESCRIPTION"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Visible
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 50
         End With
@@ -250,16 +250,16 @@ Public Class TranscriptExams
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Visible
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         oSchema.Add(oAddedBy)
         Dim oAddedOn As New DateValuePropertyInfo()
@@ -267,13 +267,13 @@ Public Class TranscriptExams
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Visible
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' ServerDateTime.Date drops the time part, so a server time of 14:30 gives midnight of
             ' that day. The value is fixed when this schema is built.
             .DefaultValue = [Global].App.ServerDateTime.Date
@@ -284,16 +284,16 @@ Public Class TranscriptExams
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Visible
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         oSchema.Add(oChangedBy)
         Dim oChangedOn As New DateValuePropertyInfo()
@@ -301,13 +301,13 @@ Public Class TranscriptExams
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Visible
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         oSchema.Add(oChangedOn)
         Dim oConcurrencyId As New LongValuePropertyInfo()
@@ -315,13 +315,13 @@ Public Class TranscriptExams
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Visible
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
             .MinValue = 0
             ' Twelve nines, the largest value allowed; the range starts at the default of 0.
@@ -333,13 +333,13 @@ Public Class TranscriptExams
             .Name = "ExpirationDate"
             .ColumnName = "EXPIRATION_DATE"
             .Type = GetType(Date)
-            .PropertyType = PropertyTypeEnum.None
+            .PropertyType = PropertyTypeEnum.Value
             .Caption = "Expiration Date"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Visible
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         oSchema.Add(oExpirationDate)
         Dim oExamTypeCode As CodePropertyInfo = New CodePropertyInfo()
@@ -354,7 +354,7 @@ Public Class TranscriptExams
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Visible
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Subsystem TRN and Type EXAM_TYPE restrict the lookup to exam type codes; EXAM_STATUS
             ' below does the same for status codes.
             .Parameters.Add(New CodeParameter("Subsystem", "TRN", False))
@@ -373,7 +373,7 @@ Public Class TranscriptExams
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Visible
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "TRN", False))
             .Parameters.Add(New CodeParameter("Type", "EXAM_STATUS", False))
         End With

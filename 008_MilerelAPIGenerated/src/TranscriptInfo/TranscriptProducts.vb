@@ -46,7 +46,7 @@ Namespace TranscriptInfo
         Me.Name = "TranscriptProducts"
       End If
 
-      Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.TranscriptsInfo
+      Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.TranscriptInfo
 
       ' _List and _Item hold the interface types; the concrete API types are resolved from them.
       _List = GetType(TranscriptProducts)
@@ -165,7 +165,7 @@ Namespace TranscriptInfo
         .Name = "ProductId"
         .ColumnName = "PRODUCT_ID"
         .Type = GetType(System.Int64)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Product Id"
         .IsValueType = True
         .IsRequired = True
@@ -175,7 +175,7 @@ Namespace TranscriptInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "NUMERIC_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         .MinValue = 0
         ' Twelve nines, which is beyond Int32 and needs the Int64 type.
@@ -188,7 +188,7 @@ Namespace TranscriptInfo
         .Name = "OfficialTranscriptLimit"
         .ColumnName = "OFFICIAL_TRANSCRIPT_LIMIT"
         .Type = GetType(System.Int32)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Official Transcript Limit"
         .IsValueType = True
         .IsRequired = True
@@ -196,7 +196,7 @@ Namespace TranscriptInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "COUNT_SMALL"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         ' Both limits share this shape: required, 0 to 99999, and 0 when not set.
         .DefaultValue = 0
@@ -210,7 +210,7 @@ Namespace TranscriptInfo
         .Name = "TimeLimitOnService"
         .ColumnName = "TIME_LIMIT_ON_SERVICE"
         .Type = GetType(System.Int32)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Time Limit On Service"
         .IsValueType = True
         .IsRequired = True
@@ -218,7 +218,7 @@ Namespace TranscriptInfo
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "COUNT_SMALL"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         .DefaultValue = 0
         .MinValue = 0
@@ -231,19 +231,19 @@ Namespace TranscriptInfo
         .Name = "AddedBy"
         .ColumnName = "ADDOPER"
         .Type = GetType(System.String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Added By"
         .IsValueType = True
 
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "USER_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         .MinLength = 0
         ' Twenty characters is the limit for both audit user columns.
         .MaxLength = 20
-        .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+        .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
       End With
       schema.Add(propAddedBy)
 
@@ -252,14 +252,14 @@ Namespace TranscriptInfo
         .Name = "AddedOn"
         .ColumnName = "ADDDATE"
         .Type = GetType(System.DateTime)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Added On"
         .IsValueType = True
 
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         ' The default is read once, when this schema is built, and keeps only the date part, so
         ' every later new entry gets that same midnight value rather than the time it was added.
@@ -272,18 +272,18 @@ Namespace TranscriptInfo
         .Name = "ChangedBy"
         .ColumnName = "MODOPER"
         .Type = GetType(System.String)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Changed By"
         .IsValueType = True
 
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "USER_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         .MinLength = 0
         .MaxLength = 20
-        .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.None
+        .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
       End With
       schema.Add(propChangedBy)
 
@@ -293,14 +293,14 @@ Namespace TranscriptInfo
         .Name = "ChangedOn"
         .ColumnName = "MODDATE"
         .Type = GetType(System.DateTime)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Changed On"
         .IsValueType = True
 
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "datetime"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
       End With
       schema.Add(propChangedOn)
@@ -310,14 +310,14 @@ Namespace TranscriptInfo
         .Name = "ConcurrencyId"
         .ColumnName = "CONCURRENCY_ID"
         .Type = GetType(System.Int64)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Normal
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
         .Caption = "Concurrency Id"
         .IsValueType = True
 
         .IsNumberGeneratedUpfront = False
         .Unicode = False
         .TypeRef = "CONCURRENCY_ID"
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         ' A new entry starts its concurrency value at 0.
         .DefaultValue = 0
@@ -330,10 +330,10 @@ Namespace TranscriptInfo
       With propProduct
         .Name = "Product"
         .Type = GetType(Milerel.API.Generated.ProductInfo.Product)
-        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.ToManyRelationship
+        .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.List
         .Caption = "Product"
         .IsValueType = False
-        .AccessModifier = TIMSS.Enumerations.AccessModifiers._Public
+        .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         .Relationship.TargetCollectionInterface = GetType(Milerel.API.Generated.ProductInfo.Products)
         ' MinOccurs 0 allows an entry whose ProductId has no matching product; MaxOccurs 1 allows
@@ -342,7 +342,7 @@ Namespace TranscriptInfo
         .Relationship.MaxOccurs = 1
         .Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.OneToOne
         ' The link matches this entry's ProductId to the product's ProductId.
-        .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Default))
+        .Relationship.Add(New RelationshipPair("ProductId", "ProductId", True, TIMSS.Enumerations.ValuePropogationFlags.Copy))
       End With
       schema.Add(propProduct)
 

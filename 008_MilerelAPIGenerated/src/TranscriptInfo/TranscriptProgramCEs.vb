@@ -274,7 +274,7 @@ Public Class TranscriptProgramCEs
             .Name = "OrganizationId"
             .ColumnName = "ORG_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Id"
             .IsValueType = True
             ' The key is composite. OrganizationId, OrganizationUnitId, ProgramId and
@@ -283,12 +283,12 @@ Public Class TranscriptProgramCEs
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG" '-- Cannot find Type Definition in other assemblies, so hardcoding for now...
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             ' Up to 8 characters, stored in upper case. The same rule applies to
             ' OrganizationUnitId.
             .MaxLength = 8
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         oListSchema.Add(oProgramPropOrganizationId)
         Dim oProgramPropOrganizationUnitId As New StringValuePropertyInfo
@@ -296,17 +296,17 @@ Public Class TranscriptProgramCEs
             .Name = "OrganizationUnitId"
             .ColumnName = "ORG_UNIT_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Organization Unit Id"
             .IsValueType = True
             .KeyPosition = 2
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG" '-- Cannot find Type Definition in other assemblies, so hardcoding for now...
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         oListSchema.Add(oProgramPropOrganizationUnitId)
         Dim oProgramPropCECreditsAllowed As New DecimalValuePropertyInfo
@@ -314,13 +314,13 @@ Public Class TranscriptProgramCEs
             .Name = "CECreditsAllowed"
             .ColumnName = "CE_CREDITS_ALLOWED"
             .Type = GetType(Decimal)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "CE Credits Allowed"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CE_CREDIT" '-- Cannot find Type Definition in other assemblies, so hardcoding for now...
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
             ' The range allows 8 integer digits and 2 decimals, e.g. 12345678.99 is accepted but
             ' 123456789.00 is not. The default of 0 means a new rule allows no credits until it is
@@ -334,16 +334,16 @@ Public Class TranscriptProgramCEs
             .Name = "AddedBy"
             .ColumnName = "ADDOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID" '-- Cannot find Type Definition in other assemblies, so hardcoding for now...
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         oListSchema.Add(oProgramPropAddedBy)
         Dim oProgramPropAddedOn As New DateValuePropertyInfo
@@ -351,13 +351,13 @@ Public Class TranscriptProgramCEs
             .Name = "AddedOn"
             .ColumnName = "ADDDATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Added On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime" '-- Cannot find Type Definition in other assemblies, so hardcoding for now...
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' This default is computed once, when the schema is built, and is the server date with
             ' the time cut off. New items get the date of schema set-up, not their own creation
             ' date.
@@ -369,16 +369,16 @@ Public Class TranscriptProgramCEs
             .Name = "ChangedBy"
             .ColumnName = "MODOPER"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed By"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID" '-- Cannot find Type Definition in other assemblies, so hardcoding for now...
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
-            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.Uppercase
+            .Capitalization = TIMSS.Enumerations.CapitalizationRuleEnum.UpperCase
         End With
         oListSchema.Add(oProgramPropChangedBy)
         Dim oProgramPropChangedOn As New DateValuePropertyInfo
@@ -386,13 +386,13 @@ Public Class TranscriptProgramCEs
             .Name = "ChangedOn"
             .ColumnName = "MODDATE"
             .Type = GetType(Date)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Changed On"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime" '-- Cannot find Type Definition in other assemblies, so hardcoding for now...
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         End With
         oListSchema.Add(oProgramPropChangedOn)
         Dim oProgramPropConcurrencyId As New LongValuePropertyInfo
@@ -400,13 +400,13 @@ Public Class TranscriptProgramCEs
             .Name = "ConcurrencyId"
             .ColumnName = "CONCURRENCY_ID"
             .Type = GetType(Long)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NormalProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
             .Caption = "Concurrency Id"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID" '-- Cannot find Type Definition in other assemblies, so hardcoding for now...
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
             .MinValue = 0L
             ' The range allows up to 12 digits and no negatives, starting from 0 on a new item.
@@ -420,13 +420,13 @@ Public Class TranscriptProgramCEs
             .Name = "ProgramId"
             .ColumnName = "PROGRAM_ID"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Program Id"
             .IsValueType = True
             .KeyPosition = 3
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             ' Valid program ids are limited to the code table entries for subsystem TRN and type
             ' PROGRAM_ID.
             .Parameters.Add(New CodeParameter("Subsystem", "TRN", False))
@@ -440,13 +440,13 @@ Public Class TranscriptProgramCEs
             .Name = "CECreditTypeCode"
             .ColumnName = "CE_CREDIT_TYPE_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "CE Credit Type Code"
             .IsValueType = True
             .KeyPosition = 4
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "TRN", False))
             ' Credit type codes come from subsystem TRN, type CE_CREDIT_TYPE.
             .Parameters.Add(New CodeParameter("Type", "CE_CREDIT_TYPE", False))
@@ -461,12 +461,12 @@ Public Class TranscriptProgramCEs
             .Name = "CreditMethodCode"
             .ColumnName = "CREDIT_METHOD_CODE"
             .Type = GetType(String)
-            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+            .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
             .Caption = "Credit Method Code"
             .IsValueType = True
             .Unicode = False
             .TypeRef = "CODE_CODE"
-            .AccessModifier = TIMSS.Enumerations.AccessModifiers.ReadOnly
+            .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .Parameters.Add(New CodeParameter("Subsystem", "TRN", False))
             .Parameters.Add(New CodeParameter("Type", "CREDIT_METHOD", False))
         End With

@@ -75,7 +75,7 @@ Namespace TranscriptInfo
 			If Name.Length = 0 Then
 				Name = "TranscriptPrograms"
 			End If
-			Me.MilerelNamespace = Enumerations.NamespaceEnum.Transcript
+			Me.MilerelNamespace = Enumerations.NamespaceEnum.TranscriptInfo
 			' InitializeSchema reads _List.FullName when no full name is passed, so _List must be
 			' set before the schema is built.
 			_List = GetType(TranscriptPrograms)
@@ -293,12 +293,12 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				.MaxLength = CType(8, Integer)
 				' Capitalization Upper applies to identifier and code columns. Title, name and
 				' description columns have no rule and keep the case they were entered in.
-				.Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(NewProperty_OrganizationId)
 
@@ -314,10 +314,10 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "ORG"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				.MaxLength = CType(8, Integer)
-				.Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(NewProperty_OrganizationUnitId)
 
@@ -333,12 +333,12 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				' ProgramId allows up to 24 characters, three times the 8 allowed for the
 				' organization ids.
 				.MaxLength = CType(24, Integer)
-				.Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(NewProperty_ProgramId)
 
@@ -355,7 +355,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				.MaxLength = CType(500, Integer)
 			End With
@@ -372,7 +372,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			newSchema.Add(newProperty_StartDate)
 
@@ -387,7 +387,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			newSchema.Add(newProperty_EndDate)
 
@@ -402,7 +402,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			newSchema.Add(newProperty_ValidUntilDate)
 
@@ -417,7 +417,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinValue = CType(0, Long)
 				' The upper limit has twelve nines, so ProductId holds at most 12 digits. It fits
 				' easily in Int64.
@@ -436,7 +436,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUBSYSTEM_CODE"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				.MaxLength = CType(4, Integer)
 			End With
@@ -453,7 +453,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "PRODUCT_CODE"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				.MaxLength = CType(24, Integer)
 			End With
@@ -470,7 +470,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "PRODUCT_CODE"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				.MaxLength = CType(24, Integer)
 			End With
@@ -487,10 +487,10 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				.MaxLength = CType(24, Integer)
-				.Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(newProperty_ExamCode)
 
@@ -505,10 +505,10 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				.MaxLength = CType(24, Integer)
-				.Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(newProperty_CourseCode)
 
@@ -523,7 +523,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' A new program is approved by default.
 				.DefaultValue = True
 			End With
@@ -540,7 +540,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				.MaxLength = CType(500, Integer)
 			End With
@@ -557,14 +557,14 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				' The maximum length comes from the CUS application parameter CUSTOMER_ID_LENGTH
 				' and is read once, each time this schema is built. A schema that is already built
 				' keeps the old limit after the parameter changes. A value that CType cannot turn
 				' into an Integer throws, and the schema is then not built.
 				.MaxLength = CType(CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
-				.Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(newProperty_SponsorMasterCustomer)
 
@@ -579,7 +579,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinValue = CType(0, Integer)
 				' A sub-customer number from 0 to 999, so it has at most three digits.
 				.MaxValue = CType(999, Integer)
@@ -597,7 +597,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "FULL_NAME"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				.MaxLength = CType(80, Integer)
 			End With
@@ -614,12 +614,12 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				' Same parameter as SponsorMasterCustomer, so all three customer-id columns share
 				' one length limit.
 				.MaxLength = CType(CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
-				.Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(newProperty_JointSponsorMasterCustomer)
 
@@ -634,7 +634,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinValue = CType(0, Integer)
 				' Same 0 to 999 range as SponsorSubCustomer.
 				.MaxValue = CType(999, Integer)
@@ -652,7 +652,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "FULL_NAME"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				.MaxLength = CType(80, Integer)
 			End With
@@ -669,11 +669,11 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				' Reads the same CUSTOMER_ID_LENGTH value as the two sponsor customer columns.
 				.MaxLength = CType(CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
-				.Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(newProperty_LocationMasterCustomer)
 
@@ -688,7 +688,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinValue = CType(0, Integer)
 				' Same 0 to 999 range as the sponsor sub-customer numbers.
 				.MaxValue = CType(999, Integer)
@@ -706,7 +706,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "FULL_NAME"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				.MaxLength = CType(80, Integer)
 			End With
@@ -723,7 +723,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			newSchema.Add(newProperty_SubIssueDate)
 
@@ -738,7 +738,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "NUMERIC_ID"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinValue = CType(0, Long)
 				' Same 12-digit range as ProductId.
 				.MaxValue = CType(999999999999, Long)
@@ -756,7 +756,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' Recording CE on purchase is on by default.
 				.DefaultValue = True
 			End With
@@ -773,10 +773,10 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				.MaxLength = CType(20, Integer)
-				.Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(newProperty_AddedBy)
 
@@ -791,7 +791,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' Evaluated once, when the schema is built, not when each record is created. .Date
 				' drops the time of day, so a server time of 14:30 gives 00:00 of the same day.
 				.DefaultValue = [Global].App.ServerDateTime.Date
@@ -809,10 +809,10 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "USER_ID"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinLength = CType(0, Integer)
 				.MaxLength = CType(20, Integer)
-				.Capitalization = Enumerations.CapitalizationRuleEnum.Upper
+				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(newProperty_ChangedBy)
 
@@ -827,7 +827,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "datetime"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 			End With
 			newSchema.Add(newProperty_ChangedOn)
 
@@ -842,7 +842,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "CONCURRENCY_ID"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' A new record starts with ConcurrencyId 0.
 				.DefaultValue = 0
 				.MinValue = CType(0, Long)
@@ -862,7 +862,7 @@ Namespace TranscriptInfo
 				.IsNumberGeneratedUpfront = False
 				.Unicode = False
 				.TypeRef = "YES_NO"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' Sub-products are excluded by default.
 				.DefaultValue = False
 			End With
@@ -880,7 +880,7 @@ Namespace TranscriptInfo
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' The two fixed parameters select the TRN subsystem's ACTIVITY_TYPE codes from the
 				' shared AppCodeLookup.
 				.Parameters.Add(New CodeParameter("Subsystem", "TRN", False))
@@ -900,7 +900,7 @@ Namespace TranscriptInfo
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' Same lookup as ActivityTypeCode, limited to the CONTENT_TYPE codes.
 				.Parameters.Add(New CodeParameter("Subsystem", "TRN", False))
 				.Parameters.Add(New CodeParameter("Type", "CONTENT_TYPE", False))
@@ -919,7 +919,7 @@ Namespace TranscriptInfo
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' Only TRN codes of type GRADE are valid passing grades.
 				.Parameters.Add(New CodeParameter("Subsystem", "TRN", False))
 				.Parameters.Add(New CodeParameter("Type", "GRADE", False))
@@ -938,7 +938,7 @@ Namespace TranscriptInfo
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' Same lookup pattern, limited to RELATED_PRODUCT_TYPE codes.
 				.Parameters.Add(New CodeParameter("Subsystem", "TRN", False))
 				.Parameters.Add(New CodeParameter("Type", "RELATED_PRODUCT_TYPE", False))
@@ -959,7 +959,7 @@ Namespace TranscriptInfo
 				.IsValueType = True
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				' Unlike the AppCodeLookup codes, whose second arguments are fixed values such as
 				' "TRN", these second arguments are property names of this schema. Test codes are
 				' therefore looked up from the same record's ExamCode, OrganizationId and
@@ -977,7 +977,7 @@ Namespace TranscriptInfo
 				.PropertyType = Enumerations.PropertyTypeEnum.List
 				.Caption = "Customer Transcript"
 				.IsValueType = False
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(TranscriptCustomerTranscripts)
 				.Relationship.MinOccurs = 0
 				.Relationship.MaxOccurs = 1
@@ -987,9 +987,9 @@ Namespace TranscriptInfo
 				' Each pair maps a parent key to the child property with the same name and pushes
 				' the parent value down to the child. The three pairs must stay in step with the
 				' key properties.
-				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, Enumerations.ValuePropogationFlags.PropogateToChild))
-				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, Enumerations.ValuePropogationFlags.PropogateToChild))
-				.Relationship.Add(New RelationshipPair("ProgramId", "ProgramId", True, Enumerations.ValuePropogationFlags.PropogateToChild))
+				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("ProgramId", "ProgramId", True, Enumerations.ValuePropogationFlags.Copy))
 			End With
 			newSchema.Add(newProperty_CustomerTranscript)
 
@@ -1000,16 +1000,16 @@ Namespace TranscriptInfo
 				.PropertyType = Enumerations.PropertyTypeEnum.List
 				.Caption = "ProgramCE"
 				.IsValueType = False
-				.AccessModifier = Enumerations.AccessModifiers.Developer
+				.AccessModifier = Enumerations.AccessModifiers.Public
 				.Relationship.TargetCollectionInterface = GetType(TranscriptProgramCEs)
 				.Relationship.MinOccurs = 0
 				' Same at-most-one limit as CustomerTranscript, keyed by the same three
 				' properties.
 				.Relationship.MaxOccurs = 1
 				.Relationship.RelationshipType = Enumerations.RelationshipTypeEnum.OneToOne
-				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, Enumerations.ValuePropogationFlags.PropogateToChild))
-				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, Enumerations.ValuePropogationFlags.PropogateToChild))
-				.Relationship.Add(New RelationshipPair("ProgramId", "ProgramId", True, Enumerations.ValuePropogationFlags.PropogateToChild))
+				.Relationship.Add(New RelationshipPair("OrganizationId", "OrganizationId", True, Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("OrganizationUnitId", "OrganizationUnitId", True, Enumerations.ValuePropogationFlags.Copy))
+				.Relationship.Add(New RelationshipPair("ProgramId", "ProgramId", True, Enumerations.ValuePropogationFlags.Copy))
 			End With
 			newSchema.Add(newProperty_ProgramCE)
 

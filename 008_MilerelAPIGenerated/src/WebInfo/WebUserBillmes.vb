@@ -150,13 +150,13 @@ Namespace WebInfo
                 .Name = "UserId"
                 .ColumnName = "USER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "User Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "EMAIL_ADDRESS"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
                 .ValidationExpression = "^.+@\w+.\w+"
@@ -167,7 +167,7 @@ Namespace WebInfo
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Id"
                 .IsValueType = True
                 ' OrganizationId, OrganizationUnitId, MasterCustomerId and SubCustomerId form the
@@ -176,10 +176,10 @@ Namespace WebInfo
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             oSchema.Add(oprInfo2)
             Dim oprInfo3 = New StringValuePropertyInfo()
@@ -187,17 +187,17 @@ Namespace WebInfo
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Organization Unit Id"
                 .IsValueType = True
                 .KeyPosition = 2
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "ORG"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 8
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             oSchema.Add(oprInfo3)
             Dim oprInfo4 = New StringValuePropertyInfo()
@@ -205,20 +205,20 @@ Namespace WebInfo
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Master Customer Id"
                 .IsValueType = True
                 .KeyPosition = 3
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 ' The maximum length comes from the cached CUS/CUSTOMER_ID_LENGTH application
                 ' parameter. Building the schema therefore needs that parameter to exist and hold
                 ' a whole number, because CInt throws on a value it cannot convert.
                 .MaxLength = CInt(Milerel.API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue)
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             oSchema.Add(oprInfo4)
             Dim oprInfo5 = New IntegerValuePropertyInfo()
@@ -226,14 +226,14 @@ Namespace WebInfo
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Int32)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Sub Customer Id"
                 .IsValueType = True
                 .KeyPosition = 4
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' Sub-customer numbers run from 0 to 999.
                 .MinValue = 0
                 .MaxValue = 999
@@ -244,13 +244,13 @@ Namespace WebInfo
                 .Name = "AllowBillmeFlag"
                 .ColumnName = "ALLOW_BILLME_FLAG"
                 .Type = GetType(Boolean)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Allow Billme Flag"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "YES_NO"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' A new record does not allow bill me later until the flag is set.
                 .DefaultValue = False
             End With
@@ -260,17 +260,17 @@ Namespace WebInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = "user_name"
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             oSchema.Add(oprInfo7)
             Dim oprInfo8 = New DateValuePropertyInfo()
@@ -278,13 +278,13 @@ Namespace WebInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Added On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 ' This default is taken once, when the schema is built, and the time of day is
                 ' dropped. It does not follow the moment a record is added.
                 .DefaultValue = [Global].App.ServerDateTime.Date
@@ -295,16 +295,16 @@ Namespace WebInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "USER_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
-                .Capitalization = CapitalizationRuleEnum.None
+                .Capitalization = CapitalizationRuleEnum.NoChange
             End With
             oSchema.Add(oprInfo9)
             Dim oprInfo10 = New DateValuePropertyInfo()
@@ -312,13 +312,13 @@ Namespace WebInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE"
                 .Type = GetType(DateTime)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Changed On"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "datetime"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
             End With
             oSchema.Add(oprInfo10)
             Dim oprInfo11 = New LongValuePropertyInfo()
@@ -326,13 +326,13 @@ Namespace WebInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID"
                 .Type = GetType(Int64)
-                .PropertyType = PropertyTypeEnum.DataProperty
+                .PropertyType = PropertyTypeEnum.Value
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
                 .MinValue = 0
                 ' This limit is twelve nines, which fits within Int64.
@@ -346,7 +346,7 @@ Namespace WebInfo
                 .Name = "BillmeOverrideCode"
                 .ColumnName = "BILLME_OVERRIDE_CODE"
                 .Type = GetType(String)
-                .PropertyType = PropertyTypeEnum.CodeProperty
+                .PropertyType = PropertyTypeEnum.Code
                 .Caption = "Override"
                 .IsValueType = True
                 ' The override code is required and comes from the APP subsystem's BILLME_OVERRIDE
@@ -354,7 +354,7 @@ Namespace WebInfo
                 .IsRequired = True
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
-                .AccessModifier = AccessModifiers.ReadWrite
+                .AccessModifier = AccessModifiers.Public
                 .Parameters.Add(New CodeParameter("Subsystem", "APP", False))
                 .Parameters.Add(New CodeParameter("Type", "BILLME_OVERRIDE", False))
                 .DefaultValue = "NONE"

@@ -192,7 +192,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 
 
 			
-			var boarchs = (API.Generated.AccountingInfo.ARBatches)Milerel.Global.GetCollection(new BusinessContext(Web.Common.Utils.LoggedInUserId, Web.Common.Utils.CurrentOrgId, Web.Common.Utils.CurrentOrgUnitId), NamespaceEnum.ActionField, "ARBatches");
+			var boarchs = (API.Generated.AccountingInfo.ARBatches)Milerel.Global.GetCollection(new BusinessContext(Web.Common.Utils.LoggedInUserId, Web.Common.Utils.CurrentOrgId, Web.Common.Utils.CurrentOrgUnitId), NamespaceEnum.AccountingInfo, "ARBatches");
 			boarchs.Filter.Add("Batch", contextData.Batch); 
 			boarchs.Fill();
 			
@@ -268,7 +268,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 				boarchs = FetchCollection<API.Generated.AccountingInfo.ARBatches>(persistState,
 					$"{dataKey}_APIObj",
 					new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID),
-					NamespaceEnum.ActionField,
+					NamespaceEnum.AccountingInfo,
 					validationParams);
 
 			viewModel.CopyValuesFrom(contextData);
@@ -382,7 +382,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 				boarchs = FetchCollection<API.Generated.AccountingInfo.ARBatches>(persistState,
 					vmSessionKey + "_APIObj",
 					new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID),
-					NamespaceEnum.ActionField,
+					NamespaceEnum.AccountingInfo,
 					validationParams);
 			}
 
@@ -458,7 +458,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 				boarchs = FetchCollection<API.Generated.AccountingInfo.ARBatches>(true,
 					$"{vmSessionKey}_APIObj",
 					new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID),
-					NamespaceEnum.ActionField,
+					NamespaceEnum.AccountingInfo,
 					validationParams);
 			string val = "";
 			if (boarchs.Count == 1)
@@ -497,7 +497,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 				boarchs = FetchCollection<API.Generated.AccountingInfo.ARBatches>(persistState,
 					$"{vmSessionKey}_APIObj",
 					new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID),
-					NamespaceEnum.ActionField,
+					NamespaceEnum.AccountingInfo,
 					validationParams);
 			}
 
@@ -599,7 +599,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 
 		public List<string> BatchActions(string Batch)
 		{
-			var boarchs = (API.Generated.AccountingInfo.ARBatches)Milerel.Global.GetCollection(new BusinessContext(Web.Common.Utils.LoggedInUserId, Web.Common.Utils.CurrentOrgId, Web.Common.Utils.CurrentOrgUnitId), NamespaceEnum.ActionField, "ARBatches");
+			var boarchs = (API.Generated.AccountingInfo.ARBatches)Milerel.Global.GetCollection(new BusinessContext(Web.Common.Utils.LoggedInUserId, Web.Common.Utils.CurrentOrgId, Web.Common.Utils.CurrentOrgUnitId), NamespaceEnum.AccountingInfo, "ARBatches");
 			boarchs.Filter.Add("Batch", Batch);
 			boarchs.Fill();
 
@@ -634,7 +634,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 			var boarchs = FetchCollection<API.Generated.AccountingInfo.ARBatches>(persistState,
 				$"{vmSessionKey}_API",
 				new BusinessContext(Web.Common.Utils.LoggedInUserId, Web.Common.Utils.CurrentOrgId, Web.Common.Utils.CurrentOrgUnitId),
-				NamespaceEnum.ActionField,
+				NamespaceEnum.AccountingInfo,
 				validationParams);
 
 			if (boarchs.Count == 1)
@@ -653,7 +653,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 							var currentOpenBoarch = FetchCollection<API.Generated.AccountingInfo.ARBatches>(persistState,
 								$"{vmSessionKey}_API2",
 								new BusinessContext(Web.Common.Utils.LoggedInUserId, Web.Common.Utils.CurrentOrgId, Web.Common.Utils.CurrentOrgUnitId),
-								NamespaceEnum.ActionField,
+								NamespaceEnum.AccountingInfo,
 								validationParams);
 
 							if (currentOpenBoarch.Count == 1)
@@ -706,7 +706,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 			var boarchs = FetchCollection<API.Generated.AccountingInfo.ARBatches>(persistState,
 				$"{dataKey}_APIObj",
 				new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID),
-				NamespaceEnum.ActionField,
+				NamespaceEnum.AccountingInfo,
 				validationParams);
 
 			API.Generated.AccountingInfo.ARBatch boarch;
@@ -795,7 +795,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 			var boarchs = FetchCollection<API.Generated.AccountingInfo.ARBatches>(persistState,
 				$"{dataKey}_APIObj",
 				new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID),
-				NamespaceEnum.ActionField,
+				NamespaceEnum.AccountingInfo,
 				validationParams);
 
 			contextData.IsEditMode = viewModel.IsEditMode;
@@ -868,7 +868,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 			var boarchs = FetchCollection<API.Generated.AccountingInfo.ARBatches>(persistState,
 				$"{vmSessionKey}_APIObj",
 				new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID),
-				NamespaceEnum.ActionField,
+				NamespaceEnum.AccountingInfo,
 				validationParams);
 
 			// Responded keys are kept between save attempts, so a question that has been answered
@@ -944,7 +944,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 			var boarchs = FetchCollection<API.Generated.AccountingInfo.ARBatches>(persistState,
 				vmSessionKey + "_APIObj",
 				new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID),
-				NamespaceEnum.ActionField,
+				NamespaceEnum.AccountingInfo,
 				validationParams);
 
 			if (boarchs.Count == 1)

@@ -90,7 +90,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 
             ContactTrackingActivity contactTrackingActivity = null;
             long retVal = 0;
-            objCollection = (ContactTrackingActivities)Global.GetCollection(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), NamespaceEnum.TMCustomerInfo, "ContactTrackingActivities");
+            objCollection = (ContactTrackingActivities)Global.GetCollection(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
 
             if (objCollection != null)
             {
@@ -126,7 +126,7 @@ namespace Milerel.Web.Repositories.Generated.Base
         {
             ContactTrackingActivities objCollection = null;
             long retVal = 0;
-            objCollection = (ContactTrackingActivities)Global.GetCollection(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), NamespaceEnum.TMCustomerInfo, "ContactTrackingActivities");
+            objCollection = (ContactTrackingActivities)Global.GetCollection(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
 
             if (objCollection != null)
             {

@@ -60,7 +60,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 
             // The business context is taken from the model after the copy, so it uses the caller's
             // user and organization.
-            var activities = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Global.GetCollection(new BusinessContext(model.UserID, model.ORGID, model.ORGUNITID), NamespaceEnum.ContactTracking, "ContactTrackingActivities");
+            var activities = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Global.GetCollection(new BusinessContext(model.UserID, model.ORGID, model.ORGUNITID), NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
 
             activities.Filter.Add("MasterCustomerId", model.MasterCustomerId);
             activities.Filter.Add("SubCustomerId", model.SubCustomerId.ToString());
@@ -174,7 +174,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             // session.
             model.ContactTrackingList = new List<ContactTrackingVM>();
 
-            CustomerActivityViewList activities = (CustomerActivityViewList)Global.GetCollection(new BusinessContext(model.UserID, model.ORGID, model.ORGUNITID), NamespaceEnum.ContactTracking, "CustomerActivityViewList");
+            CustomerActivityViewList activities = (CustomerActivityViewList)Global.GetCollection(new BusinessContext(model.UserID, model.ORGID, model.ORGUNITID), NamespaceEnum.CustomerInfo, "CustomerActivityViewList");
 
             if (activities != null)
             {

@@ -271,7 +271,7 @@ namespace Milerel.Web.Repositories.Generated.Base
      OrderMaster ordermaster = null;
      OrderMaster ordermasterClone = null;
      List<string> respondedIssueKeys = new List<string>();
-     CancellationHelper helper = Global.GetHelperObject<CancellationHelper>(TIMSS.Enumerations.NamespaceEnum.Orders, "CancellationHelper");
+     CancellationHelper helper = Global.GetHelperObject<CancellationHelper>(TIMSS.Enumerations.NamespaceEnum.OrderInfo, "CancellationHelper");
      
      if (persistState)
      {

@@ -301,7 +301,7 @@ string viewModelKey = SessionKey + "." + contextData.ViewModelGuid;
 RefundOrderVM storeObj = null;
 API.Base.OrderInfo.OrderMasters cachedOrderObj = null;
 API.Base.OrderInfo.OrderMaster orderMaster = null;
-Milerel.API.Base.OrderInfo.RefundHelper helper = Global.GetHelperObject<Milerel.API.Base.OrderInfo.RefundHelper>(TIMSS.Enumerations.NamespaceEnum.RefundInfo, "RefundHelper");
+Milerel.API.Base.OrderInfo.RefundHelper helper = Global.GetHelperObject<Milerel.API.Base.OrderInfo.RefundHelper>(TIMSS.Enumerations.NamespaceEnum.OrderInfo, "RefundHelper");
 Milerel.API.Base.OrderInfo.RefundDTO refundDTO = null;
 if (persistState)
 {
@@ -319,7 +319,7 @@ if(storeObj == null)
 // cached order exists.
 if (cachedOrderObj == null)
 {
-cachedOrderObj = (API.Base.OrderInfo.OrderMasters)Global.GetCollection(new Milerel.API.Core.BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.RefundInfo, "OrderMasters");
+cachedOrderObj = (API.Base.OrderInfo.OrderMasters)Global.GetCollection(new Milerel.API.Core.BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.OrderInfo, "OrderMasters");
 cachedOrderObj.Filter.Add("OrderNumber", contextData.OrderNumber);
 cachedOrderObj.Fill();
 if (cachedOrderObj != null && cachedOrderObj.Count > 0)

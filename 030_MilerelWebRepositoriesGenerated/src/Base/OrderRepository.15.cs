@@ -64,7 +64,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                 {
                     orderMasterColl = (Milerel.API.Base.OrderInfo.OrderMasters)Global.GetCollection(
                         new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID),
-                        NamespaceEnum.OrderMaster,
+                        NamespaceEnum.OrderInfo,
                         "OrderMasters");
                     // The filter selects a single order by number, and only the first match is
                     // used as the order master.

@@ -57,7 +57,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                 // The detail is filtered to exactly one order and line, so only the first row is
                 // used. If nothing matches, no transfer input or helper is built and the later
                 // steps run on null references.
-                aPIOrderDetail = ((OrderDetails)(Global.GetCollection(businessContext, NamespaceEnum.Order, "OrderDetails"))); aPIOrderDetail.Filter.Add("OrderNumber", contextData.OrderNumber.ToString()); aPIOrderDetail.Filter.Add("OrderLineNumber", contextData.OrderLineNumber.ToString()); aPIOrderDetail.Fill(); if (aPIOrderDetail != null && aPIOrderDetail.Count > 0){
+                aPIOrderDetail = ((OrderDetails)(Global.GetCollection(businessContext, NamespaceEnum.OrderInfo, "OrderDetails"))); aPIOrderDetail.Filter.Add("OrderNumber", contextData.OrderNumber.ToString()); aPIOrderDetail.Filter.Add("OrderLineNumber", contextData.OrderLineNumber.ToString()); aPIOrderDetail.Fill(); if (aPIOrderDetail != null && aPIOrderDetail.Count > 0){
 
                 Milerel.API.Generated.OrderInfo.OrderDetail oRederRetVal = ((Milerel.API.Generated.OrderInfo.OrderDetail)(aPIOrderDetail[0]));
                 retVal.BeginDate = oRederRetVal.CycleBeginDate.ToShortDateString();
@@ -66,7 +66,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                 // Copy values from the OrderDetail object to the OrderTransferModel.
                 CommonHelper.UpdateViewModel((BusinessObject)oRederRetVal, (BaseViewModel)retVal, true);
 
-                transferHelper = Global.GetHelperObject<TransferHelper>(NamespaceEnum.Order, "TransferHelper");
+                transferHelper = Global.GetHelperObject<TransferHelper>(NamespaceEnum.OrderInfo, "TransferHelper");
                 // The helper works out the recognized, remaining and paid amounts and the default
                 // options for this line. The model below mirrors those values for display and
                 // editing.

@@ -137,7 +137,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             storeObj.OrderNumber = contextData.OrderNumber;
 
             //Badge configuration
-            var meetingBadgeConfigDetails =  (API.Generated.MeetingInfo.MeetingBadgeConfigDetails)Global.GetCollection(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.Meeting, "MeetingBadgeConfigDetails");
+            var meetingBadgeConfigDetails =  (API.Generated.MeetingInfo.MeetingBadgeConfigDetails)Global.GetCollection(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.MeetingInfo, "MeetingBadgeConfigDetails");
             meetingBadgeConfigDetails.Filter.Add("MeetingBadgeConfigMasterId", storeObj.MeetingBadgeConfigMasterId.ToString());
             meetingBadgeConfigDetails.Fill();
 
@@ -261,7 +261,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             }
 
 
-            badgeOrderMasters = (API.Base.OrderInfo.OrderMasters)Global.GetCollection(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.Order, "OrderMasters");
+            badgeOrderMasters = (API.Base.OrderInfo.OrderMasters)Global.GetCollection(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.OrderInfo, "OrderMasters");
             badgeOrderMasters.Filter.Add("OrderNumber", contextData.OrderNumber);
             badgeOrderMasters.Fill();
 

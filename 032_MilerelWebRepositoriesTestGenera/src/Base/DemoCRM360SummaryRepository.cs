@@ -48,7 +48,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
 				// Populate ViewFields/ApiAttributes here
 
 				viewModel.CustomerViewModel = new CustomerViewModel();
-				IndividualCustomers customers = (IndividualCustomers)Global.GetCollection(new BusinessContext(),NamespaceEnum.Base, "IndividualCustomers");
+				IndividualCustomers customers = (IndividualCustomers)Global.GetCollection(new BusinessContext(),NamespaceEnum.CustomerInfo, "IndividualCustomers");
 				if (customers != null)
 				{
 					customers.Filter.Add("MasterCustomerId", moduleContext.MasterCustomerId);
@@ -61,7 +61,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
 				}
 
 				viewModel.CustomerViewModel.CustomerActivities = new List<CustomerActivityViewModel>();
-				ContactTrackingActivities CTracking = (ContactTrackingActivities)Global.GetCollection(new BusinessContext(),NamespaceEnum.Base, "ContactTrackingActivities");
+				ContactTrackingActivities CTracking = (ContactTrackingActivities)Global.GetCollection(new BusinessContext(),NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
 				if (CTracking != null)
 				{
 					CTracking.Filter.Add("MasterCustomerId", moduleContext.MasterCustomerId);

@@ -112,7 +112,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
                 viewModel = new HomeViewModel();
                 viewModel.VmPath = vmPath;
                 //Intentionally very naive implementation
-                IndividualCustomers customers = (IndividualCustomers)Global.GetCollection(new BusinessContext(), NamespaceEnum.Staff, "IndividualCustomers");
+                IndividualCustomers customers = (IndividualCustomers)Global.GetCollection(new BusinessContext(), NamespaceEnum.CustomerInfo, "IndividualCustomers");
                 if (customers != null)
                 {
                     //Create a new Object Search Expression
@@ -221,7 +221,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
             if (viewModel == null)
             {
                 viewModel = new DetailViewModel();
-                IndividualCustomers customers = (IndividualCustomers)Global.GetCollection(new BusinessContext(), NamespaceEnum.Staff, "IndividualCustomers");
+                IndividualCustomers customers = (IndividualCustomers)Global.GetCollection(new BusinessContext(), NamespaceEnum.CustomerInfo, "IndividualCustomers");
                 if (customers != null)
                 {
                     //Create a new Object Search Expression
@@ -341,7 +341,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
             {
                 viewModel = new ConstituentNameInfoViewModel();
                 viewModel.VmPath = vmPath;
-                IndividualCustomers customers = (IndividualCustomers)Global.GetCollection(new BusinessContext(), NamespaceEnum.Staff, "IndividualCustomers");
+                IndividualCustomers customers = (IndividualCustomers)Global.GetCollection(new BusinessContext(), NamespaceEnum.CustomerInfo, "IndividualCustomers");
                 if (customers != null)
                 {
                     //Create a new Object Search Expression
@@ -382,7 +382,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
             {
                 viewModel = new ConstituentAddressInfoViewModel();
                 viewModel.VmPath = vmPath;
-                IndividualCustomers customers = (IndividualCustomers)Global.GetCollection(new BusinessContext(), NamespaceEnum.Staff, "IndividualCustomers");
+                IndividualCustomers customers = (IndividualCustomers)Global.GetCollection(new BusinessContext(), NamespaceEnum.CustomerInfo, "IndividualCustomers");
                 if (customers != null)
                 {
                     //Create a new Object Search Expression
@@ -415,7 +415,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
                 viewModel.VmPath = vmPath;
                 // Uses the Generated CustomerInfo collection type instead of the Base one imported
                 // above; the cast must match what GetCollection returns for "IndividualCustomers".
-                Milerel.API.Generated.CustomerInfo.IndividualCustomers customers = (Milerel.API.Generated.CustomerInfo.IndividualCustomers)Global.GetCollection(new BusinessContext(), NamespaceEnum.Staff, "IndividualCustomers");
+                Milerel.API.Generated.CustomerInfo.IndividualCustomers customers = (Milerel.API.Generated.CustomerInfo.IndividualCustomers)Global.GetCollection(new BusinessContext(), NamespaceEnum.CustomerInfo, "IndividualCustomers");
                 if (customers != null)
                 {
                     //Create a new Object Search Expression
@@ -483,7 +483,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
             {
                 viewModel = new SummaryOverviewViewModel();
                 viewModel.VmPath = vmPath;
-                Milerel.API.Generated.CustomerInfo.IndividualCustomers customers = (Milerel.API.Generated.CustomerInfo.IndividualCustomers)Global.GetCollection(new BusinessContext(), NamespaceEnum.Staff, "IndividualCustomers");
+                Milerel.API.Generated.CustomerInfo.IndividualCustomers customers = (Milerel.API.Generated.CustomerInfo.IndividualCustomers)Global.GetCollection(new BusinessContext(), NamespaceEnum.CustomerInfo, "IndividualCustomers");
                 if (customers != null)
                 {
                     //Create a new Object Search Expression

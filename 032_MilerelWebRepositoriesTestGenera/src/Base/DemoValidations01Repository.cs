@@ -115,7 +115,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
 		/// <returns>Returns Customer object</returns>
 		public Customer getCustomer(string MasterCustomerId, string SubCustomerId)
 		{
-			Milerel.API.Base.CustomerInfo.IndividualCustomers customerCollection = (Milerel.API.Base.CustomerInfo.IndividualCustomers)Milerel.Global.GetCollection(new BusinessContext(), NamespaceEnum.Base, "IndividualCustomers");
+			Milerel.API.Base.CustomerInfo.IndividualCustomers customerCollection = (Milerel.API.Base.CustomerInfo.IndividualCustomers)Milerel.Global.GetCollection(new BusinessContext(), NamespaceEnum.CustomerInfo, "IndividualCustomers");
 
 			if (customerCollection != null)
 			//if statement to check if the above call actually returned an item. 

@@ -144,7 +144,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
 			{
 				#region Retrieve From API
 				viewModel = new EditContactTrackingViewModel();
-				contactTrackingAPICollObj = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(new BusinessContext("admin","demoorg","demoorg"), NamespaceEnum.Base, "ContactTrackingActivities");
+				contactTrackingAPICollObj = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(new BusinessContext("admin","demoorg","demoorg"), NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
 
 				if (contactTrackingAPICollObj != null) 
 				{
@@ -351,7 +351,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
 
 		public ContactTrackingActivities getContactTrackingList(string MasterCustomerId, string SubCustomerId)
 		{
-				Milerel.API.Base.CustomerInfo.ContactTrackingActivities ContactTrackingCollection = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(new BusinessContext("admin","demoorg","demoorg"), NamespaceEnum.Base, "ContactTrackingActivities");
+				Milerel.API.Base.CustomerInfo.ContactTrackingActivities ContactTrackingCollection = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(new BusinessContext("admin","demoorg","demoorg"), NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
 				if (ContactTrackingCollection != null) 
 				{
 					ContactTrackingCollection.Filter.Add("MasterCustomerId", MasterCustomerId);

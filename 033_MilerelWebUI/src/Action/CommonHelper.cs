@@ -682,7 +682,7 @@ namespace Milerel.Web.UI.Action
             {
                 // ServerCall propagation is passed for every view-model write, so such writes are
                 // applied as server-side changes.
-                businessObject.SetPropertyValue(valueProperty, vmPropValue, ValuePropogationFlags.ServerCall);
+                businessObject.SetPropertyValue(valueProperty, vmPropValue, ValuePropogationFlags.Copy);
             }
             else
             {
@@ -858,7 +858,7 @@ namespace Milerel.Web.UI.Action
                         // without schema info are guarded by Contains, and GetPropertyInfo never
                         // returns such a tuple.
                         dt.Columns.Add(columnName, pInfo.Type);
-                        if (pInfo.PropertyType == PropertyTypeEnum.CodeValue)
+                        if (pInfo.PropertyType == PropertyTypeEnum.Code)
                         {
                             dt.Columns.Add(columnName + "_Code", pInfo.Type);
                         }
@@ -901,7 +901,7 @@ namespace Milerel.Web.UI.Action
 
                         // Code fields put the description in the main column and the stored code
                         // in "<column>_Code", so the grid can show text while keeping the value.
-                        if (pInfo.PropertyType == PropertyTypeEnum.CodeValue)
+                        if (pInfo.PropertyType == PropertyTypeEnum.Code)
                         {
                             row.SetField<string>(columnName, boItem.GetCodeDetail(pInfo.Name).Description);
                             row.SetField<object>(columnName + "_Code", boItem.GetPropertyValue(pInfo.Name));

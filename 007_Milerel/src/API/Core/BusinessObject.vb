@@ -737,21 +737,21 @@ Namespace API.Core
         ''' </summary>
         Private Sub ApplyCapitalization(ByRef Value As String, ByVal Rule As Enumerations.CapitalizationRuleEnum, Optional ByVal OldValue As Object = Nothing)
             Select Case Rule
-                Case Enumerations.CapitalizationRuleEnum.Lower
+                Case Enumerations.CapitalizationRuleEnum.LowerCase
                     Value = Value.ToLower
-                Case Enumerations.CapitalizationRuleEnum.Upper
+                Case Enumerations.CapitalizationRuleEnum.UpperCase
                     Value = Value.ToUpper
-                Case Enumerations.CapitalizationRuleEnum.Proper
+                Case Enumerations.CapitalizationRuleEnum.ProperCase
                     Value = ProperCase(Value)
-                Case Enumerations.CapitalizationRuleEnum.UponCreationLower
+                Case Enumerations.CapitalizationRuleEnum.LowerCaseIfChanged
                     If OldValue Is Nothing OrElse OldValue Is DBNull.Value OrElse CStr(OldValue).ToUpper <> Value.ToUpper Then
                         Value = Value.ToLower
                     End If
-                Case Enumerations.CapitalizationRuleEnum.UponCreationUpper
+                Case Enumerations.CapitalizationRuleEnum.UpperCaseIfChanged
                     If OldValue Is Nothing OrElse OldValue Is DBNull.Value OrElse CStr(OldValue).ToUpper <> Value.ToUpper Then
                         Value = Value.ToUpper
                     End If
-                Case Enumerations.CapitalizationRuleEnum.UponCreationProper
+                Case Enumerations.CapitalizationRuleEnum.ProperCaseIfChanged
                     If OldValue Is Nothing OrElse OldValue Is DBNull.Value OrElse CStr(OldValue).ToUpper <> Value.ToUpper Then
                         Value = ProperCase(Value)
                     End If

@@ -541,12 +541,12 @@ Namespace API.Core
                         If (TheProperty.IsRequired AndAlso PropertyHasAValue(TheProperty, TheValue)) OrElse Not TheProperty.IsRequired Then
                             If BOItem.IsNewObjectFlag Then
                                 If schemaProperty.IsReadOnly.OnInsert() = False AndAlso PropertyHasAValue(TheProperty, TheValue) Then
-                                    BOItem.SetPropertyValue(schemaProperty, TheValue, TIMSS.Enumerations.ValuePropogationFlags.DoNotHandle)
+                                    BOItem.SetPropertyValue(schemaProperty, TheValue, TIMSS.Enumerations.ValuePropogationFlags.Copy)
                                 End If
                             Else
                                 If TypeOf schemaProperty Is ValuePropertyInfo AndAlso (Not BOItem.Schema.PrimaryKey.Contains(schemaProperty.Name)) Then
                                     If schemaProperty.IsReadOnly.OnUpdate() = False Then
-                                        BOItem.SetPropertyValue(schemaProperty, TheValue, TIMSS.Enumerations.ValuePropogationFlags.DoNotHandle)
+                                        BOItem.SetPropertyValue(schemaProperty, TheValue, TIMSS.Enumerations.ValuePropogationFlags.Copy)
                                     End If
                                 End If
                             End If

@@ -524,7 +524,7 @@ Partial Public MustInherit Class BusinessObjectCollection
     Protected Friend Sub CopyProperties(ByVal currentObject As BusinessObject, ByVal objectProperties As Dictionary(Of String, String))
         For Each vpi As ValuePropertyInfo In currentObject.Schema.ValueProperties
             If objectProperties.ContainsKey(vpi.Name) AndAlso Not String.IsNullOrEmpty(objectProperties(vpi.Name)) Then
-                currentObject.SetPropertyValue(vpi, CType(objectProperties(vpi.Name), Object), ValuePropogationFlags.UserOverridable)
+                currentObject.SetPropertyValue(vpi, CType(objectProperties(vpi.Name), Object), ValuePropogationFlags.Copy)
             End If
         Next
     End Sub

@@ -92,7 +92,7 @@ Namespace API.Core
                             ' Auto-numbered values, properties without a column, and values empty
                             ' under the insert rules are left for the new object to fill.
                             If Not vProp.IsAutoNumbered AndAlso Not String.IsNullOrEmpty(vProp.ColumnName) AndAlso HasAValue(oItem, vProp, False) Then
-                                nbo.SetPropertyValue(oProp, oItem.GetPropertyValue(oProp.Name), ValuePropogationFlags.Default)
+                                nbo.SetPropertyValue(oProp, oItem.GetPropertyValue(oProp.Name), ValuePropogationFlags.Copy)
                             End If
                         End If
                     End If
@@ -144,7 +144,7 @@ Namespace API.Core
                         ' On update, any non-null value counts, so zero, empty or False values are
                         ' still written when they differ.
                         If HasAValue(oItem, vProp, True) AndAlso oComparer.Compare(ObjValue, uBO.GetPropertyValue(oProp.Name)) <> 0 Then
-                            uBO.SetPropertyValue(oProp, ObjValue, ValuePropogationFlags.Default)
+                            uBO.SetPropertyValue(oProp, ObjValue, ValuePropogationFlags.Copy)
                         End If
                     End If
                 Next

@@ -61,7 +61,7 @@ Namespace API.Core
             Dim voucher As String = AuthReference
             Message = String.Empty
 
-            CCPReqAnsrs = [Global].GetCollection(FARReceipt.Container.BusinessContext, Enumerations.NamespaceEnum.Receivables, "CreditCardReqAnswers")
+            CCPReqAnsrs = [Global].GetCollection(FARReceipt.Container.BusinessContext, Enumerations.NamespaceEnum.CreditCardInfo, "CreditCardReqAnswers")
             CCPReqAnsrs.AddModOperatorAlias = FARReceipt.AddModOperatorAlias
 
             CreditCardReqAnswer = CCPReqAnsrs.Add()
@@ -122,7 +122,7 @@ Namespace API.Core
                     If Utilities.StringsEqual(PaymentHandler, "JETPAY", True) AndAlso (Not String.IsNullOrWhiteSpace(voucher)) AndAlso (RequestType = Enumerations.CreditCardInfo.RequestType.PreAuth OrElse RequestType = Enumerations.CreditCardInfo.RequestType.PreSale) Then
                         If (CreditCardReqAnswer IsNot Nothing) Then
                             If (String.IsNullOrWhiteSpace(CreditCardReqAnswer.GetPropertyValue("RequestToken"))) Then
-                                CreditCardReqAnswer.SetPropertyValue(CreditCardReqAnswer.Schema("RequestToken"), voucher, Enumerations.ValuePropogationFlags.Initialization)
+                                CreditCardReqAnswer.SetPropertyValue(CreditCardReqAnswer.Schema("RequestToken"), voucher, Enumerations.ValuePropogationFlags.Copy)
                             End If
                         End If
                     End If
@@ -172,13 +172,13 @@ Namespace API.Core
             token = Message
             Message = String.Empty
 
-            CCPReqAnsrs = [Global].GetCollection(Voucher.Container.BusinessContext, Enumerations.NamespaceEnum.Receivables, "CreditCardReqAnswers")
+            CCPReqAnsrs = [Global].GetCollection(Voucher.Container.BusinessContext, Enumerations.NamespaceEnum.CreditCardInfo, "CreditCardReqAnswers")
             CreditCardReqAnswer = CCPReqAnsrs.Add()
 
             Dim PreSettledFlag As Boolean = CBool(Voucher.GetPropertyValue("PreSettled"))
 
             If (Not (PreSettledFlag)) AndAlso (PaymentHandler = "VANTIV") Then
-                CCAnswers = [Global].GetCollection(Voucher.Container.BusinessContext, Enumerations.NamespaceEnum.AccountsReceivable, "ARReceipts")
+                CCAnswers = [Global].GetCollection(Voucher.Container.BusinessContext, Enumerations.NamespaceEnum.AccountingInfo, "ARReceipts")
                 CCAnswers.Filter.Add("ReceiptNumber", CStr(ReceiptNumber))
                 CCAnswers.Fill()
                 ' The billing description is copied only when exactly one receipt matches; zero or
@@ -294,7 +294,7 @@ Namespace API.Core
                 ' column itself receives "COMPLETE".
                 Dim ReqStatusCode As String = "Request Completed"
 
-                CCPReqAnsrs = [Global].GetCollection(Voucher.Container.BusinessContext, Enumerations.NamespaceEnum.Receivables, "CreditCardReqAnswers")
+                CCPReqAnsrs = [Global].GetCollection(Voucher.Container.BusinessContext, Enumerations.NamespaceEnum.CreditCardInfo, "CreditCardReqAnswers")
                 CreditCardReqAnswer = CCPReqAnsrs.Add()
 
                 FillCreditCardRequestRecord(CreditCardReqAnswer, CType(Voucher.GetPropertyValue("OrganizationId"), String), CType(Voucher.GetPropertyValue("OrganizationUnitId"), String), CType(Voucher.GetPropertyValue("MasterCustomerId"), String), _
@@ -381,7 +381,7 @@ Namespace API.Core
             Dim CustomerCreditCardProfileResponse As Response = Nothing
             Dim ReqTypeCode As String = String.Empty
 
-            CCPReqAnsrs = [Global].GetCollection(BizContext, Enumerations.NamespaceEnum.Receivables, "CreditCardReqAnswers")
+            CCPReqAnsrs = [Global].GetCollection(BizContext, Enumerations.NamespaceEnum.CreditCardInfo, "CreditCardReqAnswers")
             CreditCardReqAnswer = CCPReqAnsrs.Add()
 
             ' A request counts as an update only when an OriginalToken is given; without one it is
@@ -522,7 +522,7 @@ Namespace API.Core
 
             eCheckRequest = New Milerel.ThirdPartyInterfaces.PaymentHandlerInterface.eCheckAuthorization
 
-            eCheckReqAnsrs = [Global].GetCollection(FARReceipt.Container.BusinessContext, Enumerations.NamespaceEnum.AccountsReceivable, "AREcheckReqAnswers")
+            eCheckReqAnsrs = [Global].GetCollection(FARReceipt.Container.BusinessContext, Enumerations.NamespaceEnum.AccountingInfo, "AREcheckReqAnswers")
             eCheckReqAnswer = eCheckReqAnsrs.Add()
             RecordEcheckRequest(eCheckReqAnswer, Application, FARReceipt, PaymentHandler, MerchantId, AuthReference)
 
@@ -880,7 +880,7 @@ Namespace API.Core
             Dim CustomerProfileReference As String = String.Empty
 
 
-            CCPReqAnsrs = [Global].GetCollection(BizContext, Enumerations.NamespaceEnum.Receivables, "CreditCardReqAnswers")
+            CCPReqAnsrs = [Global].GetCollection(BizContext, Enumerations.NamespaceEnum.CreditCardInfo, "CreditCardReqAnswers")
             'Ensure information provided in the original credit card request answer record is accessible
             OriginalCreditCardReqAnswer = Me.GetCreditCardRequestAnswer(BizContext, OriginalCreditCardReqAnswerId, 0, String.Empty, String.Empty, "Y", String.Empty, String.Empty, 0)
 
@@ -1189,7 +1189,7 @@ Namespace API.Core
                     Dim ISO2Code As String = String.Empty
                     Dim ApplicationCountries As BusinessObjectCollection
 
-                    ApplicationCountries = [Global].GetCollection(BizContext, Enumerations.NamespaceEnum.Common, "ApplicationCountries")
+                    ApplicationCountries = [Global].GetCollection(BizContext, Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationCountries")
                     If countryCode.Length > 0 Then
                         With ApplicationCountries
                             .Filter.Add("CountryCode", countryCode)
@@ -1212,7 +1212,7 @@ Namespace API.Core
             Dim CountryDescription As String
             Dim ApplicationCountries As BusinessObjectCollection
 
-            ApplicationCountries = [Global].GetCollection(BizContext, Enumerations.NamespaceEnum.Common, "ApplicationCountries")
+            ApplicationCountries = [Global].GetCollection(BizContext, Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationCountries")
             ' Falls back to the code itself when no country row matches.
             If countryCode.Length > 0 Then
                 With ApplicationCountries
@@ -1229,7 +1229,7 @@ Namespace API.Core
 
         Public Function GetCreditCardRequestAnswer(ByVal BizContext As BusinessContext, ByVal creditCardReqAnswerId As Long, ByVal receiptNumber As Long, ByVal requestType As String, ByVal settlementNumber As String, ByVal approvedFlag As String, ByVal SessionID As String, ByVal CCBatch As String, ByVal maxCreditCardReqAnswerId As Long) As BusinessObject Implements ICCProcessingInterface.GetCreditCardRequestAnswer
 
-            Dim objMainCollection As BusinessObjectCollection = [Global].GetCollectionReadOnly(BizContext, Enumerations.NamespaceEnum.Receivables, "CreditCardReqAnswers")
+            Dim objMainCollection As BusinessObjectCollection = [Global].GetCollectionReadOnly(BizContext, Enumerations.NamespaceEnum.CreditCardInfo, "CreditCardReqAnswers")
 
             With objMainCollection
                 ' An explicit id takes precedence over maxCreditCardReqAnswerId, which selects ids
@@ -1295,7 +1295,7 @@ Namespace API.Core
 
         Public Function GetCustomerCreditCardProfile(ByVal BizContext As BusinessContext, ByVal CustomerCreditCardProfileId As Long) As BusinessObject
             Dim customerCreditCardProfileBC As BusinessObjectCollection
-            customerCreditCardProfileBC = [Global].GetCollection(BizContext, Enumerations.NamespaceEnum.CustomerManagement, "CustomerCreditCardProfiles")
+            customerCreditCardProfileBC = [Global].GetCollection(BizContext, Enumerations.NamespaceEnum.CustomerInfo, "CustomerCreditCardProfiles")
             customerCreditCardProfileBC.Filter.Add("CustomerCreditCardProfileId", CStr(CustomerCreditCardProfileId))
             customerCreditCardProfileBC.Fill()
             If (customerCreditCardProfileBC.Count > 0) Then
@@ -1308,7 +1308,7 @@ Namespace API.Core
         Private ReadOnly Property Payor(ByVal BizContext As BusinessContext, ByVal masterCustomerId As String, ByVal subCustomerId As Integer) As BusinessObject
             Get
                 ' Returns the first customer matching both ids, or Nothing.
-                Dim objMainCollection As BusinessObjectCollection = [Global].GetCollectionReadOnly(BizContext, Enumerations.NamespaceEnum.CustomerManagement, "Customers")
+                Dim objMainCollection As BusinessObjectCollection = [Global].GetCollectionReadOnly(BizContext, Enumerations.NamespaceEnum.CustomerInfo, "Customers")
                 With objMainCollection
                     .Filter.Add("MasterCustomerId", masterCustomerId)
                     .Filter.Add("SubCustomerId", CStr(subCustomerId))
@@ -1372,7 +1372,7 @@ Namespace API.Core
                 ' The context takes the current user but the original record's organization and
                 ' unit. The new row therefore lands in the same organization as the original, even
                 ' when the caller's context differs.
-                Dim SecondaryCollection As BusinessObjectCollection = [Global].GetCollection(New BusinessContext(OriginalCreditCardReqAnswer.Container.BusinessContext.UserId, CType(OriginalCreditCardReqAnswer.GetPropertyValue("OrganizationId"), String), CType(OriginalCreditCardReqAnswer.GetPropertyValue("OrganizationUnitId"), String)), Enumerations.NamespaceEnum.Receivables, "CreditCardReqAnswers")
+                Dim SecondaryCollection As BusinessObjectCollection = [Global].GetCollection(New BusinessContext(OriginalCreditCardReqAnswer.Container.BusinessContext.UserId, CType(OriginalCreditCardReqAnswer.GetPropertyValue("OrganizationId"), String), CType(OriginalCreditCardReqAnswer.GetPropertyValue("OrganizationUnitId"), String)), Enumerations.NamespaceEnum.CreditCardInfo, "CreditCardReqAnswers")
                 Dim SecondaryObject As BusinessObject
 
                 If (OriginalCreditCardReqAnswer IsNot Nothing) Then
@@ -1392,68 +1392,68 @@ Namespace API.Core
                         Select Case VP.ColumnName.ToUpper()
                             Case "BATCH"
                                 If Not String.IsNullOrEmpty(Batch) Then
-                                    SecondaryObject.SetPropertyValue(VP, Batch, Enumerations.ValuePropogationFlags.Initialization)
+                                    SecondaryObject.SetPropertyValue(VP, Batch, Enumerations.ValuePropogationFlags.Copy)
                                 End If
                             Case "RECEIPT_NO"
                                 If ReceiptNumber > 0 Then
-                                    SecondaryObject.SetPropertyValue(VP, ReceiptNumber, Enumerations.ValuePropogationFlags.Initialization)
+                                    SecondaryObject.SetPropertyValue(VP, ReceiptNumber, Enumerations.ValuePropogationFlags.Copy)
                                 End If
                             Case "VOUCHER_NO"
                                 If VoucherNumber > 0 Then
-                                    SecondaryObject.SetPropertyValue(VP, VoucherNumber, Enumerations.ValuePropogationFlags.Initialization)
+                                    SecondaryObject.SetPropertyValue(VP, VoucherNumber, Enumerations.ValuePropogationFlags.Copy)
                                 End If
                             Case "ACTUAL_AMOUNT"
-                                SecondaryObject.SetPropertyValue(VP, ActualAmount, Enumerations.ValuePropogationFlags.Initialization)
+                                SecondaryObject.SetPropertyValue(VP, ActualAmount, Enumerations.ValuePropogationFlags.Copy)
                             Case "BASE_AMOUNT"
-                                SecondaryObject.SetPropertyValue(VP, BaseAmount, Enumerations.ValuePropogationFlags.Initialization)
+                                SecondaryObject.SetPropertyValue(VP, BaseAmount, Enumerations.ValuePropogationFlags.Copy)
                             Case "REQ_TYPE_CODE"
                                 'Required field
-                                SecondaryObject.SetPropertyValue(VP, GetRequestTypeString(NewRequestType), Enumerations.ValuePropogationFlags.Initialization)
+                                SecondaryObject.SetPropertyValue(VP, GetRequestTypeString(NewRequestType), Enumerations.ValuePropogationFlags.Copy)
                             Case "REQUESTER"
                                 'Audit Field
                                 If Not OriginalCreditCardReqAnswer Is Nothing Then
-                                    SecondaryObject.SetPropertyValue(VP, OriginalCreditCardReqAnswer.AddModOperatorAlias, Enumerations.ValuePropogationFlags.Initialization)
+                                    SecondaryObject.SetPropertyValue(VP, OriginalCreditCardReqAnswer.AddModOperatorAlias, Enumerations.ValuePropogationFlags.Copy)
                                 Else
-                                    SecondaryObject.SetPropertyValue(VP, OriginalCreditCardReqAnswer.Container.BusinessContext.UserId, Enumerations.ValuePropogationFlags.Initialization)
+                                    SecondaryObject.SetPropertyValue(VP, OriginalCreditCardReqAnswer.Container.BusinessContext.UserId, Enumerations.ValuePropogationFlags.Copy)
                                 End If
 
                             Case "APPLICATION"
                                 If Not String.IsNullOrEmpty(Application) Then
-                                    SecondaryObject.SetPropertyValue(VP, Application, Enumerations.ValuePropogationFlags.Initialization)
+                                    SecondaryObject.SetPropertyValue(VP, Application, Enumerations.ValuePropogationFlags.Copy)
                                 End If
                             Case "COMMENTS"
-                                SecondaryObject.SetPropertyValue(VP, SecondaryObject.GetPropertyValue("CreditCardReqAnswerId"), Enumerations.ValuePropogationFlags.Initialization)
+                                SecondaryObject.SetPropertyValue(VP, SecondaryObject.GetPropertyValue("CreditCardReqAnswerId"), Enumerations.ValuePropogationFlags.Copy)
                             Case "REQ_TIMESTAMP", "REQ_STATUS_DATE"
                                 'Audit Field
                                 SecondaryObject.SourceRow(VP.ColumnName) = [Global].App.ServerDateTime
                             Case "REQ_STATUS_CODE"
                                 'Optional field
-                                SecondaryObject.SetPropertyValue(VP, "NEW-REQUEST", Enumerations.ValuePropogationFlags.Initialization)
+                                SecondaryObject.SetPropertyValue(VP, "NEW-REQUEST", Enumerations.ValuePropogationFlags.Copy)
                             Case "LOG_MESSAGE"
                                 'Optional field
-                                SecondaryObject.SetPropertyValue(VP, "New Request Submitted.", Enumerations.ValuePropogationFlags.Initialization)
+                                SecondaryObject.SetPropertyValue(VP, "New Request Submitted.", Enumerations.ValuePropogationFlags.Copy)
                             ' Carries the profile or authorization reference chosen by
                             ' PerformSecondaryTransaction; the Process helpers read it back as
                             ' OriginalAuthReference.
                             Case "ORIGINAL_AUTH_REFERENCE"
-                                SecondaryObject.SetPropertyValue(VP, AuthReference, Enumerations.ValuePropogationFlags.Initialization)
+                                SecondaryObject.SetPropertyValue(VP, AuthReference, Enumerations.ValuePropogationFlags.Copy)
                             Case "ORIGINAL_REQUEST_TOKEN"
                                 'Optional
-                                SecondaryObject.SetPropertyValue(VP, OriginalCreditCardReqAnswer.GetPropertyValue("RequestToken"), Enumerations.ValuePropogationFlags.Initialization)
+                                SecondaryObject.SetPropertyValue(VP, OriginalCreditCardReqAnswer.GetPropertyValue("RequestToken"), Enumerations.ValuePropogationFlags.Copy)
                             Case "ORIGINAL_REQ_TYPE_CODE"
                                 'Optional
-                                SecondaryObject.SetPropertyValue(VP, OriginalCreditCardReqAnswer.GetPropertyValue("ReqTypeCode"), Enumerations.ValuePropogationFlags.Initialization)
+                                SecondaryObject.SetPropertyValue(VP, OriginalCreditCardReqAnswer.GetPropertyValue("ReqTypeCode"), Enumerations.ValuePropogationFlags.Copy)
                             ' A secondary transaction has no customer connection, so the server's
                             ' own first DNS address is stored here.
                             Case "CUSTOMER_IP_ADDRESS"
                                 'Load up the local IP address
-                                SecondaryObject.SetPropertyValue(VP, Dns.GetHostEntry(Dns.GetHostName).AddressList(0).ToString(), Enumerations.ValuePropogationFlags.Initialization)
+                                SecondaryObject.SetPropertyValue(VP, Dns.GetHostEntry(Dns.GetHostName).AddressList(0).ToString(), Enumerations.ValuePropogationFlags.Copy)
                             ' Left unset so the new record does not inherit the original's
                             ' approval, authorization code or settlement number.
                             Case "APPROVED_FLAG", "CC_AUTHORIZATION", "SETTLEMENT_NO"
                                 'Nullify all special fields
                             Case Else
-                                SecondaryObject.SetPropertyValue(VP, OriginalCreditCardReqAnswer.GetPropertyValue(VP.Name), Enumerations.ValuePropogationFlags.Initialization)
+                                SecondaryObject.SetPropertyValue(VP, OriginalCreditCardReqAnswer.GetPropertyValue(VP.Name), Enumerations.ValuePropogationFlags.Copy)
                         End Select
                     End If
                 Next
@@ -1747,7 +1747,7 @@ Namespace API.Core
             Dim PhoneNumber As String = String.Empty
             ' Only the primary, active phone is used. A USA number must be exactly 10 characters
             ' and any other at least 12; otherwise no phone is recorded.
-            Dim CommCollection As BusinessObjectCollection = [Global].GetCollectionReadOnly(CreditCardReqAnswer.BusinessContext, Enumerations.NamespaceEnum.CustomerManagement, "CustomerCommunications")
+            Dim CommCollection As BusinessObjectCollection = [Global].GetCollectionReadOnly(CreditCardReqAnswer.BusinessContext, Enumerations.NamespaceEnum.CustomerInfo, "CustomerCommunications")
             CommCollection.Filter.Add("MasterCustomerId", PayorMasterCustomerId)
             CommCollection.Filter.Add("SubCustomerId", CStr(PayorSubCustomerId))
             CommCollection.Filter.Add("PrimaryFlag", "Y")
@@ -1994,8 +1994,8 @@ Namespace API.Core
                 payment_handler = .GetPropertyValue("PaymentHandler")
 
                 ' The status becomes COMPLETE for every outcome, including no response.
-                .SetPropertyValue(.Schema("ReqStatusCode"), "COMPLETE", Enumerations.ValuePropogationFlags.Initialization)
-                .SetPropertyValue(.Schema("ReqStatusDate"), [Global].App.ServerDateTime, Enumerations.ValuePropogationFlags.Initialization)
+                .SetPropertyValue(.Schema("ReqStatusCode"), "COMPLETE", Enumerations.ValuePropogationFlags.Copy)
+                .SetPropertyValue(.Schema("ReqStatusDate"), [Global].App.ServerDateTime, Enumerations.ValuePropogationFlags.Copy)
 
                 If Not response Is Nothing Then
                     ' This runs first for two reasons. For Vantiv it can fill the "<country>"
@@ -2025,17 +2025,17 @@ Namespace API.Core
                     End If
 
 
-                    .SetPropertyValue(.Schema("LogMessage"), DetailMessage, Enumerations.ValuePropogationFlags.Initialization)
-                    .SetPropertyValue(.Schema("RequestToken"), response.RequestToken, Enumerations.ValuePropogationFlags.Initialization)
-                    .SetPropertyValue(.Schema("ResponseCode"), response.ResponseCode, Enumerations.ValuePropogationFlags.Initialization)
+                    .SetPropertyValue(.Schema("LogMessage"), DetailMessage, Enumerations.ValuePropogationFlags.Copy)
+                    .SetPropertyValue(.Schema("RequestToken"), response.RequestToken, Enumerations.ValuePropogationFlags.Copy)
+                    .SetPropertyValue(.Schema("ResponseCode"), response.ResponseCode, Enumerations.ValuePropogationFlags.Copy)
 
-                    .SetPropertyValue(.Schema("ResponseMessage"), response.ResponseMessage, Enumerations.ValuePropogationFlags.Initialization)
+                    .SetPropertyValue(.Schema("ResponseMessage"), response.ResponseMessage, Enumerations.ValuePropogationFlags.Copy)
 
-                    .SetPropertyValue(.Schema("ProcessorResponseCode"), response.ProcessorResponseCode, Enumerations.ValuePropogationFlags.Initialization)
+                    .SetPropertyValue(.Schema("ProcessorResponseCode"), response.ProcessorResponseCode, Enumerations.ValuePropogationFlags.Copy)
                     If String.IsNullOrEmpty(response.ProcessorResponseMessage) AndAlso Not String.IsNullOrEmpty(response.ProcessorReconciliationID) Then
-                        .SetPropertyValue(.Schema("ProcessorResponseMessage"), "Reconciliation Id: " & response.ProcessorReconciliationID, Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("ProcessorResponseMessage"), "Reconciliation Id: " & response.ProcessorReconciliationID, Enumerations.ValuePropogationFlags.Copy)
                     Else
-                        .SetPropertyValue(.Schema("ProcessorResponseMessage"), response.ProcessorResponseMessage, Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("ProcessorResponseMessage"), response.ProcessorResponseMessage, Enumerations.ValuePropogationFlags.Copy)
                     End If
 
                     ' Approval requires exactly "SUCCESS", and the match is case-sensitive here.
@@ -2043,46 +2043,46 @@ Namespace API.Core
                     ' reject reason, and ApprovedFlag keeps its inserted value.
                     If Not String.IsNullOrEmpty(response.TransactionStatus) AndAlso _
                         response.TransactionStatus = "SUCCESS" Then
-                        .SetPropertyValue(.Schema("ApprovedFlag"), "Y", Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("ApprovedFlag"), "Y", Enumerations.ValuePropogationFlags.Copy)
                     Else
-                        .SetPropertyValue(.Schema("ErrorCode"), response.ResponseCode, Enumerations.ValuePropogationFlags.Initialization)
-                        .SetPropertyValue(.Schema("RejectReason"), response.ResponseMessage, Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("ErrorCode"), response.ResponseCode, Enumerations.ValuePropogationFlags.Copy)
+                        .SetPropertyValue(.Schema("RejectReason"), response.ResponseMessage, Enumerations.ValuePropogationFlags.Copy)
                     End If
 
-                    .SetPropertyValue(.Schema("AuthReference"), response.TransactionReference, Enumerations.ValuePropogationFlags.Initialization)
+                    .SetPropertyValue(.Schema("AuthReference"), response.TransactionReference, Enumerations.ValuePropogationFlags.Copy)
 
-                    .SetPropertyValue(.Schema("CCAuthorization"), response.AuthorizationCode, Enumerations.ValuePropogationFlags.Initialization)
+                    .SetPropertyValue(.Schema("CCAuthorization"), response.AuthorizationCode, Enumerations.ValuePropogationFlags.Copy)
 
                     ' Falls back to server time when the gateway gives no authorization time.
                     If response.AuthorizationTime > DateTime.MinValue Then
-                        .SetPropertyValue(.Schema("AnswerTimestamp"), response.AuthorizationTime, Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("AnswerTimestamp"), response.AuthorizationTime, Enumerations.ValuePropogationFlags.Copy)
                     Else
-                        .SetPropertyValue(.Schema("AnswerTimestamp"), [Global].App.ServerDateTime, Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("AnswerTimestamp"), [Global].App.ServerDateTime, Enumerations.ValuePropogationFlags.Copy)
                     End If
 
-                    .SetPropertyValue(.Schema("AVSResult"), response.AVSResponseCode, Enumerations.ValuePropogationFlags.Initialization)
-                    .SetPropertyValue(.Schema("CvvResult"), response.CVVResponseCode, Enumerations.ValuePropogationFlags.Initialization)
-                    .SetPropertyValue(.Schema("ZipResult"), response.ZIPResponseCode, Enumerations.ValuePropogationFlags.Initialization)
+                    .SetPropertyValue(.Schema("AVSResult"), response.AVSResponseCode, Enumerations.ValuePropogationFlags.Copy)
+                    .SetPropertyValue(.Schema("CvvResult"), response.CVVResponseCode, Enumerations.ValuePropogationFlags.Copy)
+                    .SetPropertyValue(.Schema("ZipResult"), response.ZIPResponseCode, Enumerations.ValuePropogationFlags.Copy)
                 Else
                     ' With no response, the caller's status text becomes the reject reason.
-                    .SetPropertyValue(.Schema("RejectReason"), status, Enumerations.ValuePropogationFlags.Initialization)
-                    .SetPropertyValue(.Schema("AnswerTimestamp"), [Global].App.ServerDateTime, Enumerations.ValuePropogationFlags.Initialization)
+                    .SetPropertyValue(.Schema("RejectReason"), status, Enumerations.ValuePropogationFlags.Copy)
+                    .SetPropertyValue(.Schema("AnswerTimestamp"), [Global].App.ServerDateTime, Enumerations.ValuePropogationFlags.Copy)
                 End If
 
                 If req_type_code = "PRE-AUTH" Then
                     ' The authorization is tracked as expiring AuthorizationHoldPeriod days after
                     ' now, e.g. server time plus 8 days with the default.
-                    .SetPropertyValue(.Schema("DeferredCCAuthExpDate"), [Global].App.ServerDateTime.AddDays(AuthorizationHoldPeriod(CType(.GetPropertyValue("PaymentHandler"), String), CType(.GetPropertyValue("MerchantId"), String))), Enumerations.ValuePropogationFlags.Initialization)
+                    .SetPropertyValue(.Schema("DeferredCCAuthExpDate"), [Global].App.ServerDateTime.AddDays(AuthorizationHoldPeriod(CType(.GetPropertyValue("PaymentHandler"), String), CType(.GetPropertyValue("MerchantId"), String))), Enumerations.ValuePropogationFlags.Copy)
                     'Set the customer credit card profile id - if it is the first time credit card transaction and profile is pending creation
                     If CacheStore.Proxy.CachedApplicationParameter.GetParameterValue(Of Boolean)("CCP", "ALLOW_MULTIPLE_CREDIT_CARD_PROFILES") Then
                         ' With ALLOW_MULTIPLE_CREDIT_CARD_PROFILES set, every pre-auth reserves a
                         ' new profile id whether or not it was approved.
-                        .SetPropertyValue(.Schema("CustomerCreditCardProfileId"), [Global].NextNumber(creditCardReqAnswer.BusinessContext, "CUS_CREDIT_CARD_PROFILE", "CUS_CREDIT_CARD_PROFILE_ID"), Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("CustomerCreditCardProfileId"), [Global].NextNumber(creditCardReqAnswer.BusinessContext, "CUS_CREDIT_CARD_PROFILE", "CUS_CREDIT_CARD_PROFILE_ID"), Enumerations.ValuePropogationFlags.Copy)
                     End If
                 ElseIf req_type_code = "NEW-CUSTOMER-PROFILE" AndAlso CBool(.GetPropertyValue("ApprovedFlag")) AndAlso .GetPropertyValue("CustomerCreditCardProfileId") = 0 Then
                     ' This relies on ApprovedFlag having been set above. An id already present,
                     ' from the caller or from a matched Vantiv profile, is kept.
-                    .SetPropertyValue(.Schema("CustomerCreditCardProfileId"), [Global].NextNumber(creditCardReqAnswer.BusinessContext, "CUS_CREDIT_CARD_PROFILE", "CUS_CREDIT_CARD_PROFILE_ID"), Enumerations.ValuePropogationFlags.Initialization)
+                    .SetPropertyValue(.Schema("CustomerCreditCardProfileId"), [Global].NextNumber(creditCardReqAnswer.BusinessContext, "CUS_CREDIT_CARD_PROFILE", "CUS_CREDIT_CARD_PROFILE_ID"), Enumerations.ValuePropogationFlags.Copy)
                 End If
 
             End With
@@ -2092,22 +2092,22 @@ Namespace API.Core
             If (PaymentHandler = "VANTIV") Then
                 With creditCardReqAnswer
                     If Not String.IsNullOrEmpty(response.GetAdditionalResponse("AFFLUENCE")) Then
-                        .SetPropertyValue(.Schema("AffluenceIndicator"), response.GetAdditionalResponse("AFFLUENCE"), Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("AffluenceIndicator"), response.GetAdditionalResponse("AFFLUENCE"), Enumerations.ValuePropogationFlags.Copy)
                     End If
 
                     If Not String.IsNullOrEmpty(response.GetAdditionalResponse("PREPAID")) Then
-                        .SetPropertyValue(.Schema("PrepaidCardFlag"), response.GetAdditionalResponse("PREPAID"), Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("PrepaidCardFlag"), response.GetAdditionalResponse("PREPAID"), Enumerations.ValuePropogationFlags.Copy)
                     End If
 
                     If Not String.IsNullOrEmpty(response.GetAdditionalResponse("ISSUER_COUNTRY")) Then
-                        .SetPropertyValue(.Schema("SourceCountry"), response.GetAdditionalResponse("ISSUER_COUNTRY"), Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("SourceCountry"), response.GetAdditionalResponse("ISSUER_COUNTRY"), Enumerations.ValuePropogationFlags.Copy)
                         If Not String.IsNullOrEmpty(response.ResponseMessage) AndAlso response.ResponseMessage.Contains("<country>") Then
                             response.ResponseMessage = response.ResponseMessage.Replace("<country>", GetCountryDescription(creditCardReqAnswer.Container.BusinessContext, response.GetAdditionalResponse("ISSUER_COUNTRY")))
                         End If
                     End If
 
                     If Not String.IsNullOrEmpty(response.GetAdditionalResponse("CARDHOLDER_TYPE")) Then
-                        .SetPropertyValue(.Schema("CardHolderType"), response.GetAdditionalResponse("CARDHOLDER_TYPE"), Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("CardHolderType"), response.GetAdditionalResponse("CARDHOLDER_TYPE"), Enumerations.ValuePropogationFlags.Copy)
                     End If
                     If Not String.IsNullOrEmpty(response.GetAdditionalResponse("NEW_TOKEN")) Then
                         Dim CCNumber As String = .GetPropertyValue("CCAcctNumber")
@@ -2115,8 +2115,8 @@ Namespace API.Core
                         Dim NewCardNumber As String = response.GetAdditionalResponse("NEW_CARD_NUMBER") ' Set only if a vantiv account updater new number is passed
                         Dim NewCardExpirationDate As String = response.GetAdditionalResponse("NEW_EXPIRATION_DATE") ' Set only if a vantiv account updater new number is passed
 
-                        .SetPropertyValue(.Schema("NewCardType"), response.GetAdditionalResponse("NEW_CARD_TYPE"), Enumerations.ValuePropogationFlags.Initialization)
-                        .SetPropertyValue(.Schema("NewRequestToken"), NewToken, Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("NewCardType"), response.GetAdditionalResponse("NEW_CARD_TYPE"), Enumerations.ValuePropogationFlags.Copy)
+                        .SetPropertyValue(.Schema("NewRequestToken"), NewToken, Enumerations.ValuePropogationFlags.Copy)
 
                         If (NewCardNumber.Length > 0) Then
                             ' The new masked number keeps the new leading digits, the middle of
@@ -2125,7 +2125,7 @@ Namespace API.Core
                             ' NEW_CARD_NUMBER, characters 7 to 12 come from the stored number. The
                             ' stored number must be longer than the new prefix plus four.
                             NewCardNumber = NewCardNumber & CCNumber.Substring(NewCardNumber.Length, CCNumber.Length - NewCardNumber.Length - 4) & NewToken.Substring(NewToken.Length - 4, 4)
-                            .SetPropertyValue(.Schema("NewCCAcctNumber"), NewCardNumber, Enumerations.ValuePropogationFlags.Initialization)
+                            .SetPropertyValue(.Schema("NewCCAcctNumber"), NewCardNumber, Enumerations.ValuePropogationFlags.Copy)
                         End If
                         Dim CCDate As Integer
                         If (NewCardExpirationDate.Length = 4 AndAlso Integer.TryParse(NewCardExpirationDate, CCDate)) Then
@@ -2135,7 +2135,7 @@ Namespace API.Core
                             Dim Exp_date As New Date(CInt([Global].ServerDateTime.Year.ToString().Substring(0, 2) & NewCardExpirationDate.Substring(2, 2)), CInt(NewCardExpirationDate.Substring(0, 2)), 1)
                             Exp_date = Exp_date.AddMonths(1)
                             Exp_date = Exp_date.AddDays(-1)
-                            .SetPropertyValue(.Schema("NewCCExpirationDate"), Exp_date, Enumerations.ValuePropogationFlags.Initialization)
+                            .SetPropertyValue(.Schema("NewCCExpirationDate"), Exp_date, Enumerations.ValuePropogationFlags.Copy)
                         End If
                         If (ReqTypeCode = "NEW-CUSTOMER-PROFILE") Then
                             ' This looks up an existing profile under the new masked number, so a
@@ -2143,7 +2143,7 @@ Namespace API.Core
                             ' drawing a new id.
                             Dim profId As Long = GetCustomerCreditcardProfileIdIfExists(creditCardReqAnswer.Container.BusinessContext, .GetPropertyValue("MasterCustomerId"), .GetPropertyValue("SubCustomerId"), .GetPropertyValue("PaymentHandler"), .GetPropertyValue("MerchantId"), NewCardNumber)
                             If (profId > 0) Then
-                                .SetPropertyValue(.Schema("CustomerCreditCardProfileId"), profId, Enumerations.ValuePropogationFlags.Initialization)
+                                .SetPropertyValue(.Schema("CustomerCreditCardProfileId"), profId, Enumerations.ValuePropogationFlags.Copy)
                             End If
                         End If
                     End If
@@ -2153,7 +2153,7 @@ Namespace API.Core
         End Sub
 
         Private Function GetCustomerCreditcardProfileIdIfExists(BizContext As BusinessContext, MasterCustomerId As String, SubCustomerId As Integer, PaymentHandler As String, MerchantId As String, CCReference As String) As Long
-            Dim CustomerCreditCardProfileBC As BusinessObjectCollection = [Global].GetCollection(BizContext, Enumerations.NamespaceEnum.CustomerManagement, "CustomerCreditCardProfiles")
+            Dim CustomerCreditCardProfileBC As BusinessObjectCollection = [Global].GetCollection(BizContext, Enumerations.NamespaceEnum.CustomerInfo, "CustomerCreditCardProfiles")
             CustomerCreditCardProfileBC.Filter.Add("MasterCustomerId", MasterCustomerId)
             CustomerCreditCardProfileBC.Filter.Add("SubCustomerId", CStr(SubCustomerId))
             CustomerCreditCardProfileBC.Filter.Add("PaymentHandler", PaymentHandler)
@@ -2171,7 +2171,7 @@ Namespace API.Core
 #Region "UpdateEcheckRequestAnswer"
         Private Sub UpdateEcheckRequestAnswer(ByVal response As Response, ByRef eCheckReqAnswer As BusinessObject, ByVal status As String)
             With eCheckReqAnswer
-                .SetPropertyValue(.Schema("ReqStatusCode"), "COMPLETE", Enumerations.ValuePropogationFlags.Initialization)
+                .SetPropertyValue(.Schema("ReqStatusCode"), "COMPLETE", Enumerations.ValuePropogationFlags.Copy)
                 If Not response Is Nothing Then
                     Dim paramValues As Hashtable = CacheStore.Proxy.CachedApplicationInterfaceParameter.GetParamValues(CType(.GetPropertyValue("PaymentHandler"), String), Nothing)
                     Dim currentServer As String = CType(paramValues("PAYMENT HANDLER SERVER"), String)
@@ -2192,35 +2192,35 @@ Namespace API.Core
                         DetailMessage &= response.ResponseCode
                     End If
 
-                    .SetPropertyValue(.Schema("LogMessage"), DetailMessage & response.AuthorizationLog, Enumerations.ValuePropogationFlags.Initialization)
+                    .SetPropertyValue(.Schema("LogMessage"), DetailMessage & response.AuthorizationLog, Enumerations.ValuePropogationFlags.Copy)
 
                     If (Not response.TransactionStatus Is Nothing) AndAlso (String.Compare(response.TransactionStatus, "SUCCESS", True) = 0) Then
-                        .SetPropertyValue(.Schema("ApprovedFlag"), "Y", Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("ApprovedFlag"), "Y", Enumerations.ValuePropogationFlags.Copy)
                     Else
                         If (Not response.ResponseCode Is Nothing) Then
-                            .SetPropertyValue(.Schema("ErrorCode"), response.ResponseCode, Enumerations.ValuePropogationFlags.Initialization)
+                            .SetPropertyValue(.Schema("ErrorCode"), response.ResponseCode, Enumerations.ValuePropogationFlags.Copy)
                         End If
                         If (Not response.TransactionReference Is Nothing) Then
-                            .SetPropertyValue(.Schema("RejectReason"), response.ResponseMessage, Enumerations.ValuePropogationFlags.Initialization)
+                            .SetPropertyValue(.Schema("RejectReason"), response.ResponseMessage, Enumerations.ValuePropogationFlags.Copy)
                         End If
                     End If
                     If (Not response.TransactionReference Is Nothing) Then
-                        .SetPropertyValue(.Schema("AuthReference"), response.TransactionReference, Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("AuthReference"), response.TransactionReference, Enumerations.ValuePropogationFlags.Copy)
                     End If
                     If (Not response.AuthorizationCode Is Nothing) Then
-                        .SetPropertyValue(.Schema("ResponseCode"), response.AuthorizationCode, Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("ResponseCode"), response.AuthorizationCode, Enumerations.ValuePropogationFlags.Copy)
                     End If
                     If (Not response.ResponseMessage Is Nothing) Then
-                        .SetPropertyValue(.Schema("ResponseMessage"), response.ResponseMessage, Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("ResponseMessage"), response.ResponseMessage, Enumerations.ValuePropogationFlags.Copy)
                     End If
 
                     If response.AuthorizationTime > DateTime.MinValue Then
-                        .SetPropertyValue(.Schema("AnswerTimestamp"), response.AuthorizationTime, Enumerations.ValuePropogationFlags.Initialization)
+                        .SetPropertyValue(.Schema("AnswerTimestamp"), response.AuthorizationTime, Enumerations.ValuePropogationFlags.Copy)
                     End If
 
                 Else
-                    .SetPropertyValue(.Schema("RejectReason"), status, Enumerations.ValuePropogationFlags.Initialization)
-                    .SetPropertyValue(.Schema("AnswerTimestamp"), [Global].App.ServerDateTime, Enumerations.ValuePropogationFlags.Initialization)
+                    .SetPropertyValue(.Schema("RejectReason"), status, Enumerations.ValuePropogationFlags.Copy)
+                    .SetPropertyValue(.Schema("AnswerTimestamp"), [Global].App.ServerDateTime, Enumerations.ValuePropogationFlags.Copy)
 
                 End If
             End With
@@ -2467,7 +2467,7 @@ Namespace API.Core
                 If IsZDAError(response.ResponseCode, CacheStore.Proxy.CachedApplicationInterfaceParameter.GetParamValue(PaymentHandler, "ACCOUNT_VERIFICATION_ERROR", Nothing)) Then
                     UpdateCCPRequestAnswer(response, CreditCardReqAnswer, Message)
                     CreditCardReqAnswers.Save()
-                    CreditCardReqAnswers = [Global].GetCollection(FARReceipt.Container.BusinessContext, Enumerations.NamespaceEnum.Receivables, "CreditCardReqAnswers")
+                    CreditCardReqAnswers = [Global].GetCollection(FARReceipt.Container.BusinessContext, Enumerations.NamespaceEnum.CreditCardInfo, "CreditCardReqAnswers")
                     CreditCardReqAnswer = CreditCardReqAnswers.Add()
                     RecordCreditCardRequest(CreditCardReqAnswer, RequestType, PreSettledFlag, Application, FARReceipt, PaymentHandler, MerchantId, AuthReference, String.Empty)
                     If CreditCardReqAnswers.Save() Then
@@ -2525,7 +2525,7 @@ Namespace API.Core
                 If IsZDAError(response.ResponseCode, CacheStore.Proxy.CachedApplicationInterfaceParameter.GetParamValue(PaymentHandler, "ACCOUNT_VERIFICATION_ERROR", Nothing)) Then
                     UpdateCCPRequestAnswer(response, CreditCardReqAnswer, Message)
                     CreditCardReqAnswers.Save()
-                    CreditCardReqAnswers = [Global].GetCollection(CreditCardReqAnswers.BusinessContext, Enumerations.NamespaceEnum.Receivables, "CreditCardReqAnswers")
+                    CreditCardReqAnswers = [Global].GetCollection(CreditCardReqAnswers.BusinessContext, Enumerations.NamespaceEnum.CreditCardInfo, "CreditCardReqAnswers")
                     CreditCardReqAnswer = CreditCardReqAnswers.Add()
                     ' The replacement row is filled from the arguments rather than copied, with
                     ' amounts of 1 where the first row had 0.
@@ -2631,7 +2631,7 @@ Namespace API.Core
                     OrgID = CreditCardReqAnswer.Container.BusinessContext.OrgId
                     OrgUnitID = CreditCardReqAnswer.Container.BusinessContext.OrgUnitId
                     Dim ARReceipt As BusinessObjectCollection
-                    ARReceipt = [Global].GetCollectionReadOnly(CreditCardReqAnswer.BusinessContext, Enumerations.NamespaceEnum.AccountsReceivable, "ARReceipts")
+                    ARReceipt = [Global].GetCollectionReadOnly(CreditCardReqAnswer.BusinessContext, Enumerations.NamespaceEnum.AccountingInfo, "ARReceipts")
 
                     ReceiptNumber = CreditCardReqAnswer.GetPropertyValue("ReceiptNumber")
                     With ARReceipt
@@ -2775,7 +2775,7 @@ Namespace API.Core
                     ValidateLevel2 = False
                 End If
                 If ValidateLevel2 Then
-                    CCL2InfoList = [Global].GetCollection(FARReceipt.Container.BusinessContext, Enumerations.NamespaceEnum.Receivables, "CreditCardLevel2InfoList")
+                    CCL2InfoList = [Global].GetCollection(FARReceipt.Container.BusinessContext, Enumerations.NamespaceEnum.CreditCardInfo, "CreditCardLevel2InfoList")
                     If Not CCL2InfoList Is Nothing Then
                         CCL2InfoList.AddModOperatorAlias = FARReceipt.AddModOperatorAlias
                         CCL2Info = CCL2InfoList.Add()
@@ -2802,14 +2802,14 @@ Namespace API.Core
             Dim cardAcceptorTaxId As String = String.Empty
             Dim customer As BusinessObject
             Dim appOrgUnits, customers As BusinessObjectCollection
-            appOrgUnits = [Global].GetCollectionReadOnly(bizContext, Enumerations.NamespaceEnum.Common, "ApplicationOrganizationUnits")
+            appOrgUnits = [Global].GetCollectionReadOnly(bizContext, Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationOrganizationUnits")
             appOrgUnits.Filter.Add("OrganizationID", bizContext.OrgId)
             appOrgUnits.Filter.Add("OrganizationUnitID", bizContext.OrgUnitId)
             appOrgUnits.Fill()
             ' Requires exactly one org unit row and exactly one matching customer; otherwise the
             ' result is empty. VATId is used when FederalTaxId is empty.
             If appOrgUnits.Count = 1 Then
-                customers = [Global].GetCollectionReadOnly(bizContext, Enumerations.NamespaceEnum.CustomerManagement, "Customers")
+                customers = [Global].GetCollectionReadOnly(bizContext, Enumerations.NamespaceEnum.CustomerInfo, "Customers")
                 customers.Filter.Add("MasterCustomerId", CType(CObj(appOrgUnits.Item(0)).MasterCustomerId, String))
                 customers.Filter.Add("SubCustomerId", CType(CObj(appOrgUnits.Item(0)).SubCustomerId, String))
                 customers.Fill()

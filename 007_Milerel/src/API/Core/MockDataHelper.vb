@@ -67,7 +67,7 @@ Public Class MockDataHelper
                                                              propInfo.Caption = propElement.Attribute("Caption").Value
                                                              propInfo.IsValueType = True
                                                              propInfo.IsCustom = True
-                                                             propInfo.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CUSTOM
+                                                             propInfo.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 
                                                              SyncLock thisLock
                                                                  properties(tableName).Add(propInfo)

@@ -336,12 +336,12 @@ Public Class PropertyInfoList
 			With propInfo
 				.Name = Name
 				.Type = GetType(Boolean)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NonCalculatedProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = Caption
 				' The caption doubles as the description in every AddNew method.
 				.Description = Caption
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.TypeRef = "YES_NO"
 				' An empty or Nothing column name leaves ColumnName untouched.
 				If Not String.IsNullOrEmpty(ColumnName) Then
@@ -403,11 +403,11 @@ Public Class PropertyInfoList
 				.Type = GetType(String)
 				' Unlike the other shortcuts, this one is marked CodeProperty rather than
 				' NonCalculatedProperty.
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.CodeProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Code
 				.Caption = Caption
 				.Description = Caption
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.TypeRef = "CODE_CODE"
 				If Not String.IsNullOrEmpty(ColumnName) Then
 					.ColumnName = ColumnName
@@ -463,11 +463,11 @@ Public Class PropertyInfoList
 			With propInfo
 				.Name = Name
 				.Type = GetType(Date)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NonCalculatedProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = Caption
 				.Description = Caption
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.TypeRef = "datetime"
 				If Not String.IsNullOrEmpty(ColumnName) Then
 					.ColumnName = ColumnName
@@ -523,11 +523,11 @@ Public Class PropertyInfoList
 			With propInfo
 				.Name = Name
 				.Type = GetType(Decimal)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NonCalculatedProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = Caption
 				.Description = Caption
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.TypeRef = "float"
 				If Not String.IsNullOrEmpty(ColumnName) Then
 					.ColumnName = ColumnName
@@ -610,11 +610,11 @@ Public Class PropertyInfoList
 			With propInfo
 				.Name = Name
 				.Type = GetType(Integer)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NonCalculatedProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = Caption
 				.Description = Caption
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.TypeRef = "NUMERIC_ID"
 				If Not String.IsNullOrEmpty(ColumnName) Then
 					.ColumnName = ColumnName
@@ -671,11 +671,11 @@ Public Class PropertyInfoList
 			With propInfo
 				.Name = Name
 				.Type = GetType(Long)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NonCalculatedProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = Caption
 				.Description = Caption
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				.TypeRef = "NUMERIC_ID"
 				If Not String.IsNullOrEmpty(ColumnName) Then
 					.ColumnName = ColumnName
@@ -729,12 +729,12 @@ Public Class PropertyInfoList
 			With propInfo
 				.Name = Name
 				.Type = ObjectType
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NonCalculatedProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = Caption
 				.Description = Caption
 				' No TypeRef or ColumnName is set for object properties.
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 			End With
 			Me.Schema.Add(propInfo)
 
@@ -804,11 +804,11 @@ Public Class PropertyInfoList
 			With propInfo
 				.Name = Name
 				.Type = GetType(String)
-				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.NonCalculatedProperty
+				.PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
 				.Caption = Caption
 				.Description = Caption
 				.IsValueType = True
-				.AccessModifier = AccessModifiers.ReadWrite
+				.AccessModifier = AccessModifiers.Public
 				If Not String.IsNullOrEmpty(ColumnName) Then
 					.ColumnName = ColumnName
 				End If

@@ -29,7 +29,7 @@ Namespace ThirdPartyInterfaces.HotelReservation
             ' an exception from the last overload.
             _logger.Debug(BizContext, "Executing CreateBridge")
             'Get Order Details
-            Dim oOrderDetails As Milerel.API.Core.BusinessObjectCollection = GetCollection(BizContext, TIMSS.Enumerations.NamespaceEnum.OrderProcessing, "OrderDetails")
+            Dim oOrderDetails As Milerel.API.Core.BusinessObjectCollection = GetCollection(BizContext, TIMSS.Enumerations.NamespaceEnum.OrderInfo, "OrderDetails")
             oOrderDetails.Filter.Add("OrderNumber", OrderNumber)
             ' The filter takes the line number as text, so it is converted here.
             oOrderDetails.Filter.Add("OrderLineNumber", OrderLineNumber.ToString())
@@ -43,7 +43,7 @@ Namespace ThirdPartyInterfaces.HotelReservation
             Dim oOrderDetail As Milerel.API.Core.BusinessObject = oOrderDetails(0)
 
             'Fetch the meeting product to get the hotel reservation event id.
-            Dim oMeetingProducts As Milerel.API.Core.BusinessObjectCollection = GetCollection(BizContext, TIMSS.Enumerations.NamespaceEnum.EventManagement, "MeetingProducts")
+            Dim oMeetingProducts As Milerel.API.Core.BusinessObjectCollection = GetCollection(BizContext, TIMSS.Enumerations.NamespaceEnum.MeetingInfo, "MeetingProducts")
             ' The meeting product is found through the order line's product. If several match,
             ' only the first is used, both for the event id and for the registrant type.
             oMeetingProducts.Filter.Add("ProductId", oOrderDetail.GetPropertyValue("ProductId"))
@@ -80,9 +80,9 @@ Namespace ThirdPartyInterfaces.HotelReservation
             ' Stays empty unless the customer has a primary employer.
             Dim sEmployer As String = String.Empty
 
-            Dim oCustomers As Milerel.API.Core.BusinessObjectCollection = GetCollection(BizContext, TIMSS.Enumerations.NamespaceEnum.Customer, "Customers")
-            Dim oCustomerAddressDetails As Milerel.API.Core.BusinessObjectCollection = GetCollection(BizContext, TIMSS.Enumerations.NamespaceEnum.Customer, "CustomerAddressDetails")
-            Dim oCustomerAddresses As Milerel.API.Core.BusinessObjectCollection = GetCollection(BizContext, TIMSS.Enumerations.NamespaceEnum.Customer, "CustomerAddresses")
+            Dim oCustomers As Milerel.API.Core.BusinessObjectCollection = GetCollection(BizContext, TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "Customers")
+            Dim oCustomerAddressDetails As Milerel.API.Core.BusinessObjectCollection = GetCollection(BizContext, TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "CustomerAddressDetails")
+            Dim oCustomerAddresses As Milerel.API.Core.BusinessObjectCollection = GetCollection(BizContext, TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "CustomerAddresses")
 
             oCustomers.Filter.Add("MasterCustomerId", MasterCustomerId)
             oCustomers.Filter.Add("SubCustomerId", SubCustomerId)
@@ -219,7 +219,7 @@ Namespace ThirdPartyInterfaces.HotelReservation
         Private Function GetISO2CountryCode(ByVal BizContext As Milerel.API.Core.BusinessContext, ByVal CountryCode As String) As String
             Dim _ISO2CountryCode As String = String.Empty
             If CountryCode.Length > 2 Then
-                Dim oCountries As Milerel.API.Core.BusinessObjectCollection = GetCollection(BizContext, TIMSS.Enumerations.NamespaceEnum.BusinessOrg, "ApplicationCountries")
+                Dim oCountries As Milerel.API.Core.BusinessObjectCollection = GetCollection(BizContext, TIMSS.Enumerations.NamespaceEnum.ApplicationInfo, "ApplicationCountries")
                 oCountries.Filter.Add("CountryCode", CountryCode)
                 oCountries.Fill()
                 If oCountries.Count = 1 Then
@@ -285,7 +285,7 @@ Namespace ThirdPartyInterfaces.HotelReservation
         Private Function AddBridgeRecordToOrderDetailHotels(ByVal RegistrantDetails As TIMSS.ThirdPartyInterfaces.HotelReservation.RegistrantDetails, ByVal BridegeID As String) As Boolean
             ' The record is saved under a new ADMIN context built from the registrant's org and
             ' org unit, not under the caller's context.
-            Dim oOrderDetailHotels As Milerel.API.Core.BusinessObjectCollection = GetCollection(New Milerel.API.Core.BusinessContext("ADMIN", RegistrantDetails.OrgID, RegistrantDetails.OrgUnitID), TIMSS.Enumerations.NamespaceEnum.OrderProcessing, "OrderDetailHotels")
+            Dim oOrderDetailHotels As Milerel.API.Core.BusinessObjectCollection = GetCollection(New Milerel.API.Core.BusinessContext("ADMIN", RegistrantDetails.OrgID, RegistrantDetails.OrgUnitID), TIMSS.Enumerations.NamespaceEnum.OrderInfo, "OrderDetailHotels")
             ' Each call adds a new row. No check is made for an existing bridge on the same order
             ' line, so repeated calls store additional rows.
             With CObj(oOrderDetailHotels.Add())

@@ -55,7 +55,7 @@ Namespace API.Core.Validation
       Try
         'Call SetPropertyValue as with all other routines that don't raise an exception when the value 
         'is valid. We should check for reference equality with OR constructions. 
-        Me.BusinessObject.SetPropertyValue(Me.PropertyInfo, Value, TIMSS.Enumerations.ValuePropogationFlags.[Default])
+        Me.BusinessObject.SetPropertyValue(Me.PropertyInfo, Value, TIMSS.Enumerations.ValuePropogationFlags.Copy)
         Return True
       Catch ex As Exception
         Try
