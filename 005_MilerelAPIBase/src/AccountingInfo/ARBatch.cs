@@ -29,7 +29,7 @@ namespace Milerel.API.Base.AccountingInfo
         public ARBatch(SerializationInfo info, StreamingContext context) : base(info, context) { }
 
         /// <summary>
-        /// rev 10.5, SI51161, Performance Issue----Calling AvailableActions ( ) calling Method HasPolicyGroup ( ) & querying database to fetch PolicyGroup in loop
+        /// Performance Issue----Calling AvailableActions ( ) calling Method HasPolicyGroup ( ) & querying database to fetch PolicyGroup in loop
         /// </summary>
         private bool _PermissionRetrieved = false;
 
@@ -238,7 +238,7 @@ namespace Milerel.API.Base.AccountingInfo
                 CCSettledFlag = (BatchType == BatchType.LockBox);
                 set_ReadOnly("CCSettledFlag", (BatchType == BatchType.LockBox));
 
-                //rev SI45787 89421 -  Create batch Detail by changing batch type in lock box batch
+                //Create batch Detail by changing batch type in lock box batch
                 //and get count column in batch detail shows error or as zero
                 Details.Expand().RemoveAll();
 
@@ -711,7 +711,7 @@ namespace Milerel.API.Base.AccountingInfo
         /// </summary>
         public override bool MarkUnmarkDeferredBatchForPosting(bool Mark)
         {
-            //Rev SI142. Saving the Batch when Deferred Batch is mark for Posting 
+            //Saving the Batch when Deferred Batch is mark for Posting 
             //If there is no change in the Marked for Posting flag on Batch table, we're not supposed to add anything here!
             ValidationIssues.Assert(false, new IssueBase("PAYMENT_INVALID_BATCH_ISSUE", this, null, new string[] { "Cannot access this batch." }));
             if (!HelperObject.CanAccessCurrentBatch(BusinessContext, "EDITBATCH", EditingOperator, EditingUserGroup))
@@ -822,7 +822,7 @@ namespace Milerel.API.Base.AccountingInfo
                     break;
             }
 
-            //Rev SI142, displaying Unmark Deferred Batch button when Batch is in "Marked_For_Posting" Status
+            //Displaying Unmark Deferred Batch button when Batch is in "Marked_For_Posting" Status
             if (batchStatus == BatchStatus.Marked_For_Posting)
             {
                 orders.Add("UnmarkDeferredBatch");

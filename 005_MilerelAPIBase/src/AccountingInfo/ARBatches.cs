@@ -34,7 +34,6 @@ namespace Milerel.API.Base.AccountingInfo
 
         #region "TIMSS Methods"
 
-        //New Method for WI 347907
         public override bool OpenDirectBatchForEdit() 
         {
             return OpenDirectBatchForEdit("");

@@ -44,7 +44,7 @@ namespace Milerel.API.Base.CustomerInfo
         {
             foreach (ContactTrackingActivity oActivity in this.Where(o=>o.ObjectState != TIMSS.Enumerations.BusinessObjectState.Deleted))
             {
-                // Context: APP-884805 Support file upload in restful resource takes shared area path and we need to add them into activity docs for processing
+                // Support file upload in restful resource takes shared area path and we need to add them into activity docs for processing
                 if (!string.IsNullOrEmpty(oActivity.ActivityDocsTempUploadSharedFilePath))
                 {
                     var filesList = oActivity.ActivityDocsTempUploadSharedFilePath.Split(new string[] { "," }, StringSplitOptions.RemoveEmptyEntries);

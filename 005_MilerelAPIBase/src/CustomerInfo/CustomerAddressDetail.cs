@@ -385,7 +385,6 @@ namespace Milerel.API.Base.CustomerInfo
                             if (TIMSS.Common.Utilities.StringsEqual(strOutsideJobTitle, oOutsideCustomer.PrimaryJobTitle))
                             {
                                 oOutsideCustomer.PrimaryJobTitle = JobTitle;
-                                //26-Aug-2010 defect# 109619
                                 oOutsideCustomer.IsPrimaryJobTitleChangedByAddress = true;
                             }
                         }
@@ -1168,7 +1167,7 @@ namespace Milerel.API.Base.CustomerInfo
 
             if (this.ObjectState == TIMSS.Enumerations.BusinessObjectState.Modified)
             {
-                //NOTE: ATTENTION_CUSTOMER_ID and ATTENTION_SUB_CUST have been pulled from this...defect: 103530
+                //NOTE: ATTENTION_CUSTOMER_ID and ATTENTION_SUB_CUST have been pulled from this...
                 if (this.HaveFieldsChanged(this.SourceRow, "label_name,company_name,attention_line,personal_line,job_title,mail_stop,address_status_code"))
                     blnAddressDetailChanged = true;
             }

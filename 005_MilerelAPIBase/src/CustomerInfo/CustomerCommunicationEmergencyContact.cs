@@ -85,7 +85,6 @@ namespace Milerel.API.Base.CustomerInfo
             }
             else
             {
-               //Condition added for bug 67133
                 int priority = Convert.ToInt32(this.get_GetOriginalPropertyValue("Priority"));
                 // Only a changed priority needs a swap, and only a record inside a container has
                 // siblings to swap with.

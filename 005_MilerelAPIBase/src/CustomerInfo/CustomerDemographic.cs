@@ -85,7 +85,7 @@ namespace Milerel.API.Base.CustomerInfo
 
             this.ValidationIssues.Remove(IssueBase.GetIssueKey("VALUE_SHOULD_BE_GREATER_OR_EQUAL_ISSUE", this, null));
 
-            //Bug 68208, has changed to UserD2 to be >= UserD1
+            //Changed to UserD2 to be >= UserD1
 
             if (base.SourceRow["USER_D2"] != DBNull.Value)
             {

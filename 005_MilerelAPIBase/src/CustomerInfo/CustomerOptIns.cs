@@ -81,7 +81,7 @@ namespace Milerel.API.Base.CustomerInfo
                 }
             }
 
-            //DCH-1170322-21 Communication Method Defaulting to be set for the customer
+            //Communication Method Defaulting to be set for the customer
             if (sDefaultCommunicationMethod.Length == 0)
             {
                sDefaultCommunicationMethod = DefaultCommunicationMethod;

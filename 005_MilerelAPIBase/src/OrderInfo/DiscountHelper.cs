@@ -329,19 +329,17 @@ namespace Milerel.API.Base.OrderInfo
             if ((Boolean)(oDetail.Product.ExcludeFromDiscountFlag) == (Boolean)(true))
             return false;
 
-            //BL-1159: Set discount of component item to blank/0 when package discount 
+            //Set discount of component item to blank/0 when package discount 
             if(Utilities.StringsEqual(oDetail.LineTypeCode, "PK")) 
         {
             return false;
         }
-            //BL-1159
             if (Utilities.StringsEqual(oDetail.Product.ProductTypeCode, "CAC"))
         {
             return false;
         }
 
 
-            //BL-1269
             if (Utilities.StringsEqual(oDetail.LineTypeCode, "PC") && !Utilities.StringsEqual(oDetail.Subsystem, "FND") && oDetail.PackageDiscount > 0 && (Boolean)(oDetail.ManualDiscountFlag) == (Boolean)(false))
         {
             return false;
@@ -499,7 +497,6 @@ namespace Milerel.API.Base.OrderInfo
                     {
                         if (oDetail.OrderQuantity > 0)
                         {
-                            //BL-36540
                             //discount, which is not associated with gd event record 
                             TempAmt = (oDetail.BaseUnitPrice + (oDetail.BaseAdjustment - oDetail.BaseTradeForServiceAmount) / oDetail.OrderQuantity) * (DiscountPct / 100);
                             TempAmountActual = (oDetail.ActualUnitPrice + (oDetail.ActualAdjustment - oDetail.ActualTradeForServiceAmount) / oDetail.OrderQuantity) * (DiscountPct / 100);
@@ -544,7 +541,6 @@ namespace Milerel.API.Base.OrderInfo
                         if (oDetail.AgencyDiscountPercent > 0 && oDetail.OrderQuantity > 0)
                         {
 
-                            //BL-36540
                             //discount, which is not associated with gd event record 
                                 oDetail.AgencyUnitDiscount = (oDetail.BaseUnitPrice - oDetail.BaseUnitDiscount + (oDetail.BaseAdjustment - oDetail.BaseTradeForServiceAmount) / oDetail.OrderQuantity) * oDetail.AgencyDiscountPercent / 100;
                                 oDetail.AgencyUnitDiscount = TIMSS.Common.Currency.Round(oDetail.AgencyUnitDiscount, DiscountOrderMaster.BaseCurrency);

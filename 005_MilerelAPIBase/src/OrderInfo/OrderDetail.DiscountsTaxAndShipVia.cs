@@ -20,8 +20,8 @@ namespace Milerel.API.Base.OrderInfo
     public partial class OrderDetail : Milerel.API.Generated.OrderInfo.OrderDetail
     {
 
-        //Issue 29366. It calls UpdateChangesToChildren for CouponCode.
-        //As part of Issue 29366, when user selects coupon code then it updates only selected line. If line is a package then it updates child line also.
+        // It calls UpdateChangesToChildren for CouponCode.
+        // When user selects coupon code then it updates only selected line. If line is a package then it updates child line also.
         public override bool SetCouponCode(string pCouponCode)
         {
             // A non-empty code is looked up in the coupon cache. A LINE-scoped coupon is applied
@@ -75,9 +75,6 @@ namespace Milerel.API.Base.OrderInfo
 
             return true;
         }
-
-        // Issue 25558   
-        // Issuer:    XChange: Developmental Concern #82728
 
         //In this method,, the ValidationIssues are adding just to display the errors at the edit issue view and on modify summary view/create order view.
         //If customer wants to pay online, then even if these validations fail there is no impact to online payment.
@@ -260,10 +257,8 @@ namespace Milerel.API.Base.OrderInfo
                 //in Create Orders, and Advertising Transaction, Transaction Detail
                 if (Utilities.StringsEqual(Subsystem, "ADV") && IsAgencyUnitDiscountReadOnly)
                 {
-                    //Issue_32033
                     if (BaseUnitPrice > 0)
                     {
-                        //Issue_32033
                         AgencyDiscountPercent = AgencyUnitDiscount / (BaseUnitPrice - BaseUnitDiscount
                                     + (BaseAdjustment - BaseTradeForServiceAmount) / OrderQuantity) * 100;
                         if (AgencyDiscountPercent > 0)
@@ -460,7 +455,7 @@ namespace Milerel.API.Base.OrderInfo
         }
 
         /// <summary>
-        /// Issue #31493, XC Issue #Multiple ShipTo
+        /// Multiple ShipTo
         /// </summary>
         public virtual string GetShipViaCode()
         {
@@ -485,7 +480,7 @@ namespace Milerel.API.Base.OrderInfo
                     strStorePickup = CustShipViaPair.Item2;
                 }
 
-                // Issue #32225, shipping calculations for INVOrder - rate code ship surcharges/free shipping/
+                // Shipping calculations for INVOrder - rate code ship surcharges/free shipping/
                 // ship over quantity
                 if (!string.IsNullOrWhiteSpace(strShipViaCode))
                 {
@@ -593,7 +588,7 @@ namespace Milerel.API.Base.OrderInfo
                     // ship via was found. A fallback to the default ship via leaves it false.
                     LineQualifiedForFreeShipping = strShipViaCode.Length > 0;
 
-                    // Issue #32225, shipping calculations for INVOrder - rate code ship surcharges/free shipping/
+                    // Shipping calculations for INVOrder - rate code ship surcharges/free shipping/
                     // ship over quantity
                     if (strShipViaCode.Length == 0)
                     {
@@ -612,7 +607,7 @@ namespace Milerel.API.Base.OrderInfo
 
                     LineQualifiedForFreeShipping = strShipViaCode.Length > 0;
 
-                    // Issue #32225, shipping calculations for INVOrder - rate code ship surcharges/free shipping/
+                    // Shipping calculations for INVOrder - rate code ship surcharges/free shipping/
                     // ship over quantity
                     if (strShipViaCode.Length == 0)
                     {
@@ -632,7 +627,7 @@ namespace Milerel.API.Base.OrderInfo
 
                 LineQualifiedForFreeShipping = strShipViaCode.Length > 0;
 
-                // Issue #32225, shipping calculations for INVOrder - rate code ship surcharges/free shipping/
+                // Shipping calculations for INVOrder - rate code ship surcharges/free shipping/
                 // ship over quantity
                 if (strShipViaCode.Length == 0)
                 {
@@ -687,7 +682,7 @@ namespace Milerel.API.Base.OrderInfo
         }
 
 
-        //Issue_32800 - Set Calculations of tax as a part of this class
+        //Set Calculations of tax as a part of this class
         //moved from object model
         public override bool CalculateTaxForLine()
         {
@@ -712,7 +707,7 @@ namespace Milerel.API.Base.OrderInfo
 
             if (this.IsLineValid)
             {
-                // Issue 26386.It performs all the tax related calculatins(like ship/product) for the package parent and its components.
+                // It performs all the tax related calculatins(like ship/product) for the package parent and its components.
 
                 bool taxable = IsLineTaxable;
 
@@ -736,7 +731,7 @@ namespace Milerel.API.Base.OrderInfo
                             bBaseAmount = (this.BaseUnitPrice - this.BaseUnitDiscount - this.AgencyUnitDiscount) * OrderQuantity + this.BaseAdjustment - this.BaseTradeForServiceAmount - this.BaseCouponAmount;
                             bActualAmount = (this.ActualUnitPrice - this.ActualUnitDiscount - this.ActualAgencyUnitDiscount) * OrderQuantity + this.ActualAdjustment - this.ActualTradeForServiceAmount - this.ActualCouponAmount;
 
-                            //XC issue #85512.The below logic is to check if BaseUnitPriceTaxable is intialized or not.If it is not initialized it assigns the Baseunitprice to BaseUnitPriceTaxable.It happens when auto renew flag is false.
+                            //The below logic is to check if BaseUnitPriceTaxable is intialized or not.If it is not initialized it assigns the Baseunitprice to BaseUnitPriceTaxable.It happens when auto renew flag is false.
                             //If user sets the auto renew flag is true then BaseUnitPrice will be split and only the Nonrefundablecomponent(amount specified in the renew billing frequency) will be considered. 
                             //So, BaseUnitPriceTaxable is initialized only when auto renew flag is true or add unpaidrenewalcomponent is check in the edit issue or entitlment renewal maintenance is enabled.
                             //Apart from these three conditions, BaseUnitPriceTaxable will not be initialized. In such cases this logic is needed to assign BaseUnitprice to basetaxableprice
@@ -909,7 +904,7 @@ namespace Milerel.API.Base.OrderInfo
                 string shipToCountry = CachedApplicationOrganization.GetCachedData(this.BusinessContext, this.BusinessContext.OrgId).DefaultCountryCode;
                 bool found = false;
 
-                // Issue 32011. The below code will check if the ShippingCalculationCode is by schedule only for INV product. 
+                // The below code will check if the ShippingCalculationCode is by schedule only for INV product. 
                 // Hence we will not be distributing the shipping charge related attributes to orderdetails
                 if (Utilities.StringsEqual(Subsystem, "INV") && !string.IsNullOrEmpty(this.ShipViaCode) && !Utilities.StringsEqual(OrderMaster.OrderStatusCode, "C"))
                 {

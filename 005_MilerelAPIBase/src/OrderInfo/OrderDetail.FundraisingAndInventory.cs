@@ -22,7 +22,7 @@ namespace Milerel.API.Base.OrderInfo {
 		public virtual void AddOrderFundRaisingDetail( OrderDetail oNewDetail ) {
 			if(oNewDetail.OrderFundRaisingDetail!=null)
 		   	{
-				//Fix ID 165847, remove existing child fund raising 
+				//Remove existing child fund raising 
 				//first before adding a new one
 				((Y.OrderFundRaisingDetails)oNewDetail.Children["OrderFundRaisingDetail"]).RemoveAll();
 			}
@@ -172,7 +172,7 @@ namespace Milerel.API.Base.OrderInfo {
 					if(!(AvailableQuantity < OrderQuantity)) {
 						WarehouseId = oInvProdDetails[0].WarehouseId;
 						BinLocation = oInvProdDetails[0].BinLocation;
-						// #118859 Call the SetShippedOrPreshipped() if the Inventory POS Available Quantity is more than Order Qty.
+						// Call the SetShippedOrPreshipped() if the Inventory POS Available Quantity is more than Order Qty.
 						SetShippedOrPreshipped(this.OrderMaster.PosFlag);
 						InvoicePostedFlag = true;
 						return true;
@@ -330,7 +330,7 @@ namespace Milerel.API.Base.OrderInfo {
 			var bEnableInsufficientQtyButton=false;
 			
 			intQtyForProductInOrder = GetQtyForProductInOrder(0);
-			//16Jul2010 158559 non-inventoried product, sets the warehouse and bin location
+			//Non-inventoried product, sets the warehouse and bin location
 			if (!Product.InventoryProduct.InventoriedFlag && oInvProdDetails.Count > 0) { 
 				WarehouseId = oInvProdDetails[0].WarehouseId;
 				BinLocation = oInvProdDetails[0].BinLocation;
@@ -383,7 +383,7 @@ namespace Milerel.API.Base.OrderInfo {
 					if(!string.IsNullOrEmpty(WarehouseId)) {
 						oInvProdDetails.Filter.Add("WarehouseId", WarehouseId);
 					}
-					//193619, applicable for inventoried produts, to fetch non pos warehouse.
+					//Applicable for inventoried produts, to fetch non pos warehouse.
 					if (ExcludePOSWarehouse) {
 						// Excluding the POS warehouse relies on non-POS rows having a PrioritySeq
 						// greater than 0.
@@ -701,7 +701,7 @@ namespace Milerel.API.Base.OrderInfo {
 					iOrderQty = (int)GetQtyForProductInOrder(OrderLineNumber);
 				}
 				if(!Product.InventoryProduct.InventoriedFlag) {
-					//17Jul2010 Logged 158554,if non-inventoried product, set bin to the one retrieved.
+					//If non-inventoried product, set bin to the one retrieved.
 					if(!S.Utilities.StringsEqual(BinLocation, oInvProdDetails[0].BinLocation)) {
 						BinLocation=oInvProdDetails[0].BinLocation;
 					}

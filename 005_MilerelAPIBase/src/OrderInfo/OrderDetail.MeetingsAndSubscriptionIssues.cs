@@ -168,7 +168,7 @@ namespace Milerel.API.Base.OrderInfo
             bool result = true; //--- flag indicating the result of this function
             decimal quantity = 0; //--- total quantity for this event in this order
 
-            // Clearing the issue first introduced to fix PER-15320 issue.. ideally we shouldnt have got into this method if the issue already exists.
+            // Clearing the issue first. Ideally we shouldnt have got into this method if the issue already exists.
             // This sort of issue also occured in case of IsMeetingQuantityValid method. So this same fix is done over there.
             // Till time we do not have the root cause for this issue, using this fix.
             this.ValidationIssues.Remove(Milerel.API.Core.Validation.IssueBase.GetIssueKey("ORD_MEETING_REGISTRATION_ISSUE_CAPACITY_FILLED", this, null));
@@ -236,7 +236,7 @@ namespace Milerel.API.Base.OrderInfo
 
                                 if (!IsMasterChange)
                                 {
-                                    // PME-15730 Adding waitlisting issue here while changing the line status and when registrations occupies the waitlist
+                                    // Adding waitlisting issue here while changing the line status and when registrations occupies the waitlist
                                     AddWaitlistingIssue();
                                     result = true;
                                     // The first check already requires LineStatusCode to be "A",
@@ -301,7 +301,7 @@ namespace Milerel.API.Base.OrderInfo
                 bool result = true;
                 decimal quantity = 0;
 
-                // Clearing the issue first introduced to fix PER-15320
+                // Clearing the issue first
                 // Till time we do not have the root cause for that issue, using this fix.
                 this.ValidationIssues.Remove(Milerel.API.Core.Validation.IssueBase.GetIssueKey("ORD_MEETING_REGISTRATION_ISSUE_CAPACITY_FILLED", this, null));
 

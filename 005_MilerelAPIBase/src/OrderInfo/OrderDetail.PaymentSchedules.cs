@@ -273,7 +273,6 @@ namespace Milerel.API.Base.OrderInfo
                     else
                     {
                         iScheduleCount = scheduleInfo.Count;
-                        //issue 1622448 resolved here for Payment Schedule issue
                         if (PayFrequency.Quarterly.EqualsIgnoreCase(PayFrequencyCode))
                         {
                             // The old installment count is divided by 4 and rounded up. For

@@ -172,7 +172,7 @@ namespace Milerel.API.Base.OrderInfo
         }
 
         /// <summary>
-        /// PET# 203660 - Refactored code for Agency Discount caluclation
+        /// Refactored code for Agency Discount caluclation
         /// added new mthod for SetPricing and CopyRelatedChanges (AddToCart)
         /// </summary>
         protected virtual void SetAgencyDiscount()
@@ -214,7 +214,7 @@ namespace Milerel.API.Base.OrderInfo
 
                 if (_PriceItem == null)
                 {
-                    //Bug 134829 - When subproduct rate is not available, price the component with master product rate
+                    //When subproduct rate is not available, price the component with master product rate
                     if (ShipMasterCustomerId.Length > 0)
                     {
                         // When the line's rate has no price and the line ships to a customer, the
@@ -519,7 +519,7 @@ namespace Milerel.API.Base.OrderInfo
         public virtual string GetCurrencyToConvert()
         {
             string currencyToConvert = null;
-            //Bug 109299 : retrieve the Master product to check currency overrides, this logic has been moved to overriden method in OrderDetailProduct object.
+            //Retrieve the Master product to check currency overrides, this logic has been moved to overriden method in OrderDetailProduct object.
             currencyToConvert = OrderMaster.CurrencyCode;
 
             return currencyToConvert;
@@ -596,8 +596,8 @@ namespace Milerel.API.Base.OrderInfo
             sched = PriceItem.Schedules[0];
 
             //get basis history qualifying for the cycle begin date
-            //As per PPO-289, removed check for enddate is today's date
-            //BUG# 185789: Check values active at the Cycle Begin Date.
+            //Removed check for enddate is today's date
+            //Check values active at the Cycle Begin Date.
             obh = GetCustomerBasisHistory();
 
             // A null here means no basis history covered the cycle, and the issue has already been
@@ -689,7 +689,7 @@ namespace Milerel.API.Base.OrderInfo
         }
 
         /// <summary>
-        /// PET# 203423 – Can't update the quantity on the shopping cart without having to re-price the membership.
+        /// Can't update the quantity on the shopping cart without having to re-price the membership.
         /// </summary>
         public override bool CanRecalculatePrice
         {
@@ -711,7 +711,7 @@ namespace Milerel.API.Base.OrderInfo
         }
 
         /// <summary>
-        /// BUG #80339 - Moved to a separate function for reusability.
+        /// Moved to a separate function for reusability.
         /// </summary>
         /// <returns></returns>
         protected virtual bool IsLineValidForRecalculation()
@@ -719,7 +719,7 @@ namespace Milerel.API.Base.OrderInfo
             // Lines on an order being transferred are never recalculated.
             if (!((OrderMaster)this.OrderMaster).IsTransferringOrder)
             {
-                if (IsNewObjectFlag)  //Bug 67573
+                if (IsNewObjectFlag)
                     return true;
 
                 //Allow cart recompute from return for all cancel/return lines
@@ -738,7 +738,7 @@ namespace Milerel.API.Base.OrderInfo
                 {
                     return true;
                 }
-                //Bug 158870: Here we are allowing the recalcualtion of Invoiced lines
+                //Here we are allowing the recalcualtion of Invoiced lines
                 //because some functionality exists in DetailPriceNodes.cs file (recompute method) where lines 
                 //are getting transferred to another shipp master forcing system to recompute the pricing from un-invoiced detail line.
                 //We can't suppress this recompute method as well since this method is also caping various other apsects of order reacalculation.
@@ -823,7 +823,7 @@ namespace Milerel.API.Base.OrderInfo
 
                 if (TIMSS.Common.Utilities.StringsEqual(LineTypeCode, "PC"))
                 {
-                    //BUG:91404 -To make sure the package component is formed when may override flag for package is enabled and 
+                    //To make sure the package component is formed when may override flag for package is enabled and 
                     //also the master prodduct (KIT) also has master component flag set to True for the corresponding package component.
                     if (OrderMaster.Details.Find(delegate(Milerel.API.Generated.OrderInfo.OrderDetail o) { return o.PackageProductId == PackageProductId; }) != null)
                     {
@@ -866,7 +866,7 @@ namespace Milerel.API.Base.OrderInfo
             {
                 BaseUnitPriceTaxable = 0;
 
-                //Bug#46526 - if it's not the cash collections process then make the line accounted for
+                //If it's not the cash collections process then make the line accounted for
                 if (Subsystem != "FND" && ProductTypeCode != "CASH")
                 {
                     LineStatusCode = "A";
@@ -894,7 +894,6 @@ namespace Milerel.API.Base.OrderInfo
                 }
             }
 
-            //PET# 189319, 195252
             //Since, we are allowing the Zero price items in shopping cart it is required to re-calculate agency discount
             //if it is not manually modified.
             if (AgencyDiscountPercent > 0m && !ManualAgencyDiscountFlag)
@@ -955,7 +954,7 @@ namespace Milerel.API.Base.OrderInfo
         }
 
         /// <summary>
-        /// PET# 192877, 195252 – Unable to edit manually entered agency discount after reset from a cancelled product line
+        /// Unable to edit manually entered agency discount after reset from a cancelled product line
         ///</summary>
         public override bool IsAgencyUnitDiscountReadOnly
         {
@@ -970,7 +969,7 @@ namespace Milerel.API.Base.OrderInfo
             }
         }
 
-        //Bug 139145 - Web:The subscription no longer works when adding to cart
+        //Web:The subscription no longer works when adding to cart
         protected virtual bool IsSchedulesDefined()
         {
             MembershipDuesSchedules schedules = null;
@@ -987,7 +986,7 @@ namespace Milerel.API.Base.OrderInfo
             {
                 sched = schedules[0];
                 schedDetailsList = sched.Details.Expand();
-                //Bug 142168 - When there is no Schedule Defined.
+                //When there is no Schedule Defined.
                 hasDetail = (schedDetailsList != null && schedDetailsList.Count > 0);
             }
 
@@ -1002,7 +1001,7 @@ namespace Milerel.API.Base.OrderInfo
             bool found = false;
             MembershipDuesSchedule sched = null;
 
-            //Bug 142168 - When there is no Schedule Defined.
+            //When there is no Schedule Defined.
             if (PriceItem == null || PriceItem.ScheduleId.Length == 0)
                 return null;
 
@@ -1119,7 +1118,7 @@ namespace Milerel.API.Base.OrderInfo
             }
             else
             {
-                //Bug 145108 && 145221 - Structure zizes and multiple adding the same Non-Publication product causes error message.
+                //Structure zizes and multiple adding the same Non-Publication product causes error message.
                 //Refreshes the Dues Schedule Details for this newly added Dues Schedule.
                 DuesScheduleBasisFrom = detail.BasisFrom;
                 // The matched tier is recorded on the line so that the chosen schedule row can be

@@ -398,7 +398,7 @@ public override bool IsQuantityChangeValid
                 // Only their inventory increases and meeting quantities are checked again.
                 if (!TIMSS.Common.Utilities.StringsEqual(this.LineStatusCode, "P"))
                 {
-                    //PT-5394 Increasing quantities of Inventory products in process subsystem subject to PROCESS limitation
+                    //Increasing quantities of Inventory products in process subsystem subject to PROCESS limitation
                     if (this.Subsystem != "INV" && this.Subsystem != "MTG" && (!TIMSS.Common.Utilities.StringsEqual(this.Subsystem, "ADV")) && this.Subsystem != "MISC" )
                     {
                         if (InvoiceNumber.Length > 0)
@@ -486,7 +486,7 @@ public override bool IsQuantityChangeValid
                 }
                 else
                 {
-                    //PT-5394 Increasing quantities of Inventory products in process subsystem subject to PROCESS limitation
+                    //Increasing quantities of Inventory products in process subsystem subject to PROCESS limitation
                     if (this.Subsystem == "INV" && !TIMSS.Common.Utilities.StringsEqual(this.ProductTypeCode, "S"))
                     {
                         if (Convert.ToInt32(this.GetOriginalValue("OrderQuantity")) < this.OrderQuantity)
@@ -635,7 +635,7 @@ public override bool SetCurrencyCode(string pCurrencyCode)
 public override bool ValidateOrderQuantity()
 {
     string strKey = null;
-    //PT-5394 Increasing quantities of Inventory products in process subsystem subject to PROCESS limitation
+    //Increasing quantities of Inventory products in process subsystem subject to PROCESS limitation
     if (this.OrderQuantity == Convert.ToInt32(this.get_GetOriginalPropertyValue("OrderQuantity")))
         return true;
     else if (this.IsReturnMode)

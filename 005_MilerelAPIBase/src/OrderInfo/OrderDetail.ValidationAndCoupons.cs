@@ -122,7 +122,6 @@ namespace Milerel.API.Base.OrderInfo
             {
                 CreateTranscriptRelatedTransactions();
             }
-            //SFDC 12327
             ClearResponseNotRequiredValidationIssues();
             
             // Check if Line is related to Digital Subscription product
@@ -136,7 +135,7 @@ namespace Milerel.API.Base.OrderInfo
                 ValidationIssues.Assert(true, new IssueBase("ORD_EMAIL_NOT_FOUND_FOR_DIGITAL_SUBSCRIPTION", this, null));
             }
 
-            // SFDC CASE 14868 - Changed the behavior of IsAutoRenew and RenewToCCFlag to fix bug in Retail Requests.
+            // Changed the behavior of IsAutoRenew and RenewToCCFlag to fix bug in Retail Requests.
             if (AutoPayMethodCode == "NONE" && RenewToCCFlag == true)
             {
                 // Renewing to a credit card needs an automatic payment method, so the flag is
@@ -249,7 +248,6 @@ namespace Milerel.API.Base.OrderInfo
             }
         }
 
-        //SFDC CR 12327
         /// <summary>
         /// Checks for validations which is no more required and clear those validations
         /// </summary>
@@ -369,7 +367,6 @@ namespace Milerel.API.Base.OrderInfo
             bool success = true;
 
             //Starting that as checking coupon validation as true by default
-            //Bug id = TI 5803
             bool checkCouponValidtyMsg = (!this.OrderMaster.SupressCouponValidationMsg);
 
             //Remove any pre-existing invalid-coupon issues
@@ -396,7 +393,6 @@ namespace Milerel.API.Base.OrderInfo
                 return false;
             }
 
-            //Bug id - SFDC 1785099 (TI 6207)
             if (success && Utilities.StringsEqual(oCachedOrderCoupon.StatusCode, "E"))
             {
                 if (checkCouponValidtyMsg)
@@ -407,7 +403,6 @@ namespace Milerel.API.Base.OrderInfo
                 success = false;
             }
 
-            //Production bug #TI 7176
             if (success && ( OrderDate.Date < oCachedOrderCoupon.EffectiveBeginDate.Date || 
                               (oCachedOrderCoupon.EffectiveEndDate.Date != DateTime.MinValue && oCachedOrderCoupon.EffectiveEndDate.Date < OrderDate.Date) ) )  
             {
@@ -430,7 +425,6 @@ namespace Milerel.API.Base.OrderInfo
                 success = false;
             }
 
-            //Bug id - TI 5803
             if (success)
             {
                 switch (oCachedOrderCoupon.CouponTypeCode)
@@ -447,7 +441,7 @@ namespace Milerel.API.Base.OrderInfo
 
                             success = false;
                         }
-                        break; //SFDC Bug 2161429 TI(7178), TI(7150))
+                        break;
                     case "CUSTOMER_SPECIFIC":
                         // CUSTOMER_SPECIFIC coupons fail when the ship customer has no coupons at
                         // all. The customer's coupon list is not searched for this code.
@@ -503,7 +497,6 @@ namespace Milerel.API.Base.OrderInfo
                             success = false;
                         }
 
-                        //bug id - 7422
                         if (oCachedOrderCoupon.MembersOnlyFlag
                             && !ShipCustomer.IsMemberFlag
                             && Utilities.StringsEqual(oCachedOrderCoupon.Subsystem, Subsystem))
@@ -539,7 +532,6 @@ namespace Milerel.API.Base.OrderInfo
                         }
                         break;
 
-                    //bug 7278
                     case "PRODUCT":
                         if (!Utilities.StringsEqual(oCachedOrderCoupon.ParentProduct, this.ParentProduct)
                             || !Utilities.StringsEqual(oCachedOrderCoupon.ProductCode, this.ProductCode))
@@ -552,7 +544,7 @@ namespace Milerel.API.Base.OrderInfo
                             success = false;
                         }
                         break;
-                        //TI SFDC CASE 955529 - To make CouponScopeRuleCode recognised as per date
+                        //To make CouponScopeRuleCode recognised as per date
                         default:
                         success = true;
                         break;
@@ -625,7 +617,6 @@ namespace Milerel.API.Base.OrderInfo
                     }
                     break;
 
-            //SFDC Bug2161429 (TI 7150) //EG - TI7414
             }
             ValidationIssues.Assert(true, new IssueBase("ORD_INVALID_COUPON_ISSUE", this, null, new string[] { s }));
         }
@@ -903,7 +894,7 @@ namespace Milerel.API.Base.OrderInfo
         /// Indicate if we will skip discount when coupon applied for extra qty item
         /// This function is only applicast when we are calculate discount for PRICE_SET
         /// </summary>
-        public override bool IsSkipDiscountWhenCouponApplied //Bug fix for CS 1-WWSG3
+        public override bool IsSkipDiscountWhenCouponApplied
         {
             // Computed on every read. It is true only when the line has a coupon that cannot be
             // combined with discounts and a positive unit price, so zero-priced lines such as

@@ -473,13 +473,11 @@ namespace Milerel.API.Base.OrderInfo
             //Get the system date as the cancellation date.
             cancellationDate = Global.App.ServerDateTime.Date;
 
-            //Issue-20299
             //Fix for FND the orderdate and sales date is same for all lines issue
             //if sourcesystem is Launchpad then exclude fundraising lines from this check as the the cancellation dates is same 
             //as order date
             if ((TIMSS.Common.Utilities.StringsEqual(this.Subsystem, "FND") || this.OrderMaster.OverrideTransactionDateWithSaleDate) && 
                 cancellationDate < orderSaleDate) cancellationDate = orderSaleDate;
-            //end Issue-20299
 
             //If OpenBatch is Adjustment, take batch date to showin cancellation date.
             if (null != this.CurrentOpenBatchInfo)

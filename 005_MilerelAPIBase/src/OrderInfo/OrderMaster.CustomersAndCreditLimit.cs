@@ -607,7 +607,7 @@ namespace Milerel.API.Base.OrderInfo
                     }
                     else //proform order
                     {
-                        if (OrderStatusCode == "A") // #23137
+                        if (OrderStatusCode == "A")
                         {
                             SetOrderStatusCode("P");
                         }

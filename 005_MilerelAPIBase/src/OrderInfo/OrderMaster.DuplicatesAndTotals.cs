@@ -739,7 +739,7 @@ namespace Milerel.API.Base.OrderInfo
 					(Details[x].BaseUnitPrice - Details[x].BaseUnitDiscount - Details[x].AgencyUnitDiscount) *
 					Details[x].OrderQuantity - Details[x].BaseCouponAmount;
 
-				//'[0051729] - update to include coupon
+				//Update to include coupon
 				Details[x].ActualExtendedAmount =
 					(Details[x].ActualUnitPrice - Details[x].ActualUnitDiscount - Details[x].ActualAgencyUnitDiscount) *
 					Details[x].OrderQuantity - Details[x].ActualCouponAmount;

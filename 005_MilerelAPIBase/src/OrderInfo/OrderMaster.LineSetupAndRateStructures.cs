@@ -141,7 +141,7 @@ namespace Milerel.API.Base.OrderInfo
                     return lstOrderLineNumbers;
                 }
 
-                //Bug 78131: Rate Structure not updated in ZipLinked components                
+                //Rate Structure not updated in ZipLinked components                
                 if (ParentDetail.LineTypeCode != "IC")
                 {
                     if (!oDetail.SetPricing())
@@ -153,12 +153,12 @@ namespace Milerel.API.Base.OrderInfo
                     oDetail.InitialBeginDate = ParentDetail.InitialBeginDate;
                     oDetail.CycleBeginDate = ParentDetail.CycleBeginDate;
                     oDetail.CycleEndDate = ParentDetail.CycleEndDate;
-                    //BUG#98432 - On Cancellatin date, calculating End date missed out
+                    //On Cancellatin date, calculating End date missed out
                     oDetail.Xrate = ParentDetail.Xrate;
                     oDetail.XrateDate = ParentDetail.XrateDate;
                 }else
                 {
-                    //BUG#98078 On Cancellation ZipLinked Subscription extends its End date
+                    //On Cancellation ZipLinked Subscription extends its End date
                     //Populate the begin and end dates from the parent when they are not set.
                     if (oDetail.InitialBeginDate == DateTime.MinValue)
                     {                        
@@ -184,7 +184,7 @@ namespace Milerel.API.Base.OrderInfo
                     this.IsDetailErrorExists = true;
                     return lstOrderLineNumbers;
                 }
-                //176493, Ziplinked parent products need to show description in Order Details Grid
+                //Ziplinked parent products need to show description in Order Details Grid
                 oDetail.Description = oDetail.ParentProduct + " - " + oDetail.Product.ShortName + " " + oDetail.CycleBeginDate.ToString("dd-MMM-yyyy", System.Globalization.DateTimeFormatInfo.InvariantInfo) + " to " + oDetail.CycleEndDate.ToString("dd-MMM-yyyy", System.Globalization.DateTimeFormatInfo.InvariantInfo);
 
 
@@ -557,7 +557,6 @@ namespace Milerel.API.Base.OrderInfo
 
         public override bool SetOrderMethodCode(string pOrderMethodCode)
         {
-            //BUG42185
             this.OrderMethodCode = pOrderMethodCode;
 
             // The order method can change free-shipping eligibility; qualifications for the market
@@ -610,7 +609,7 @@ namespace Milerel.API.Base.OrderInfo
                     if (!Utilities.StringsEqual(orderDetail.LineStatusCode, "B"))
                     {
                         string oldLineStatusCode = orderDetail.LineStatusCode;
-                        //Bug 101709 Called SetLineStatusCode of detail line from OrderMaster
+                        //Called SetLineStatusCode of detail line from OrderMaster
                         //this is to avoid validation message repetition for plans under the Package
                         ((OrderDetail)orderDetail).SupressLineStatusValidationMsg = true;
                         if (!orderDetail.SetLineStatusCode(this.OrderStatusCode))
@@ -626,7 +625,7 @@ namespace Milerel.API.Base.OrderInfo
                             orderDetail.LineStatusDate = Global.App.ServerDateTime.Date;
                         }
 
-                        //Bug 75025: ADV and INV fulfillment status is reset when the line becomes pending.
+                        //ADV and INV fulfillment status is reset when the line becomes pending.
                         if (Utilities.StringInArr(orderDetail.Subsystem, new string[] { "ADV", "INV" }) && Utilities.StringsEqual(orderDetail.LineStatusCode, "P") && Utilities.StringInArr(orderDetail.FulfillStatusCode, new string[] { "A", "P" }))
                         {
                             orderDetail.SetFulfillStatusCode("N");
@@ -774,7 +773,7 @@ namespace Milerel.API.Base.OrderInfo
             }
             else
             {
-                //Was a rate structure Prospect - Check #128785 where the rate structure was erroring out for Prospect customer. 
+                //Was a rate structure Prospect - Check where the rate structure was erroring out for Prospect customer. 
                 if (this.QualifiedRateStructures.Contains(RateStructure))
                 {
                     int qualifiedPriority = OrderRateStructure.HelperObject.GetRateStructureSortOrder(this.BusinessContext, qualifiedRateStructure);
@@ -858,10 +857,10 @@ namespace Milerel.API.Base.OrderInfo
                 return false;
             }
 
-            //87311: set any related components as well. passing the AutoChanged flag so that validation can ignore not updating
+            //Set any related components as well. passing the AutoChanged flag so that validation can ignore not updating
             //as that is okay and defaulting will take care
 
-            //90708: Consider only applicable lines which are not invoiced        
+            //Consider only applicable lines which are not invoiced        
             string lineToRecompute = GetLinesToRecompute();
             string[] lineArr = null;
 

@@ -132,7 +132,7 @@ namespace Milerel.API.Base.OrderInfo
                 }
                 // Market code changes can alter detail discounts, so order calculations are
                 // flagged to run again.
-                OrderCalculationsRequired = true; //28234, to recalculate discount, for order detail level.
+                OrderCalculationsRequired = true; //to recalculate discount, for order detail level.
             }
             return true;
         }
@@ -482,8 +482,8 @@ namespace Milerel.API.Base.OrderInfo
                     {
                         // If the line is advertising and is either status new 
                         // and has not been invoiced or the line is pending and has been invoiced then check if invoice should be created
-                        // 30372 -- invoice is being created for advertising order after contract expiration date even though due date was
-                        // 81347 -- change to include orig fulfill status code check, fixes group invoicing - could move this check to single line invoice generation. 
+                        // invoice is being created for advertising order after contract expiration date even though due date was
+                        // change to include orig fulfill status code check, fixes group invoicing - could move this check to single line invoice generation. 
                         if ((string.Equals(Details[h].Subsystem, "ADV") && (!string.Equals(Details[h].FulfillStatusCode, "A") || !string.Equals(Convert.ToString(Details[h].get_GetOriginalPropertyValue("FulfillStatusCode")), "N")))
                             && !CanGenerateInvoiceForAdvertisingOrder((OrderDetail)Details[h]))
                             continue;
@@ -567,7 +567,7 @@ namespace Milerel.API.Base.OrderInfo
                             Details[h].FulfillStatusCode = "A";
 
                         if ((Utilities.StringsEqual(Details[h].Subsystem, "INV") && (Details[h].FulfillStatusCode == "P" || Details[h].FulfillStatusCode == "S"))
-                            || (Utilities.StringsEqual(Details[h].Subsystem, "MTG") && Details[h].LineStatusCode == "A") //47707
+                            || (Utilities.StringsEqual(Details[h].Subsystem, "MTG") && Details[h].LineStatusCode == "A")
                             || (!Utilities.StringsEqual(Details[h].Subsystem, "MTG") && !Utilities.StringsEqual(Details[h].Subsystem, "INV"))
                             )
                         {

@@ -99,7 +99,6 @@ namespace Milerel.API.Base.OrderInfo {
             // This fixed 0 always takes the eighth argument position.
             oStrBld.Append("0");
 
-            //#27300
             if (InvoiceNo.Length > 0)
             {
                 oStrBld.Append(separator);
@@ -562,7 +561,6 @@ namespace Milerel.API.Base.OrderInfo {
         /// </summary>
         protected virtual bool UpdateReceiptBillTo(ARReceipt receipt)
         {
-            //26938
             bool blnRet = false;
             bool blnProcess = false;
 
@@ -676,7 +674,7 @@ namespace Milerel.API.Base.OrderInfo {
                         || String.IsNullOrEmpty(Convert.ToString(oDetailItem.SourceRow["INVOICE_NO", DataRowVersion.Original]))
                         || (Convert.ToString(oDetailItem.SourceRow["fulfill_status_code", DataRowVersion.Original])
                                 != oDetailItem.FulfillStatusCode
-                            && oDetailItem.FulfillStatusCode == "S")//#tech#Bug#24820
+                            && oDetailItem.FulfillStatusCode == "S")
                         )
                     {
                         txnDate = CurrentOpenBatchInfo.BatchDate;
@@ -699,7 +697,6 @@ namespace Milerel.API.Base.OrderInfo {
                 }
                 else// if new order and transfer order
                 {
-                    //25588
                     //if status is queue then also considered as new transaction
                     if ((oDetailItem.ObjectState == BusinessObjectState.Modified
                     || oDetailItem.TransferFromOrder.Length > 0))
@@ -715,7 +712,6 @@ namespace Milerel.API.Base.OrderInfo {
                         }
                         else
                         {
-                            //#8264
                             if (txnDate < Global.App.ServerDateTime.Date)
                             {
                                 txnDate = DateTime.MinValue;
@@ -723,7 +719,7 @@ namespace Milerel.API.Base.OrderInfo {
                         }
 
 
-                        //#6090-Adjusted balance is not displayed in order(adjusted in future batch)
+                        //Adjusted balance is not displayed in order(adjusted in future batch)
                         if (CurrentOpenBatchInfo.BatchTypeCode.ToUpper() == "ADJUSTMENT")
                         {
                             // An adjustment batch always keeps the batch here. txnDate may still
@@ -793,7 +789,7 @@ namespace Milerel.API.Base.OrderInfo {
             return DateTime.MinValue;
         }
 
-        // Booth to Share - #13066
+        // Booth to Share
         /// <summary>
         /// Updates a booth type product to share type product
         /// Logic : If dependent SHARES order detail lines are available then it will
@@ -802,7 +798,6 @@ namespace Milerel.API.Base.OrderInfo {
         ///
         /// <param name="OrderLineNumber"></param>
         /// <returns>None</returns>        
-        //#17699
         public virtual void UpdateBoothProductToShareProduct(int OrderLineNumber)
         {
             List<API.Generated.OrderInfo.OrderDetail> DepShareoDetails = null;
@@ -871,7 +866,7 @@ namespace Milerel.API.Base.OrderInfo {
 
         #region Protected Methods
             /// <summary>
-        ///#32686. Timss renwal fails.
+        /// Timss renwal fails.
         /// </summary>
         /// <returns></returns>
         protected virtual bool IsExpiriedOrderIssueConfirmed() {

@@ -451,7 +451,6 @@ namespace Milerel.API.Base.OrderInfo
                                     }
                                 }
 
-                                  //SI00451646
                                 if (string.Equals(Details[i].LineStatusCode, "P")
                                                 && Details[i].ProductBooth != null && Details[i].ProductBooth.BoothNumber.Length > 0
                                                 && Details[i].ParentDetail.LineStatusCode == "A")
@@ -459,7 +458,7 @@ namespace Milerel.API.Base.OrderInfo
                                         Details[i].LineStatusCode = "A";
                                 }
 
-                                //SI00428708  - an approved booth line with a rejected short pay goes back to pending
+                                //An approved booth line with a rejected short pay goes back to pending
 
                                 if (string.Equals(Details[i].LineStatusCode, "A") && Details[i].ProductBooth != null)
                                 {

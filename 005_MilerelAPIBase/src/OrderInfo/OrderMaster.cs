@@ -21,9 +21,9 @@ namespace Milerel.API.Base.OrderInfo
 	[Serializable()]
 	public partial class OrderMaster : Generated.OrderInfo.OrderMaster
 	{
-        //33699: Excluded Product handling
+        //Excluded Product handling
         private bool IsDetailErrorExists = false;
-        //33699: Excluded Product handling
+        //Excluded Product handling
         private OrderDetail _ParentDetail = null;
         private OrderDetail _SubProductDetail = null;
         private Enumerations.OrderInfo.AddType _TypeOfLineAdded = Enumerations.OrderInfo.AddType.Packge;
@@ -38,7 +38,7 @@ namespace Milerel.API.Base.OrderInfo
         private System.Collections.ArrayList _QualifiedRateStructures = null;
         private bool _IsOrderCurrencyLocked = false; 
         private Hashtable _PreviousShipAmounts = null;
-        //57445: USPS Ground Advantage 
+        //USPS Ground Advantage 
         private Hashtable _ProductComponentWaiveShipping;
 		private Generated.DatabaseInfo.Functions.TableValued.GetCustomerInfoForOrderOutput _customerInfoForOrder = null;
 		private List<Generated.GlobalDataCacheInfo.CachedOrderFreeShipping> _freeShippingQualifications;
@@ -108,7 +108,6 @@ namespace Milerel.API.Base.OrderInfo
         }
 
 
-        //overload added for 26574
         public override int AddProduct(long productId, string shipMasterCustomerId, int shipSubCustomerId)
         {
             return AddProduct(productId, shipMasterCustomerId, shipSubCustomerId, 1);
@@ -161,14 +160,12 @@ namespace Milerel.API.Base.OrderInfo
 
         }
 
-        //issue 39171
         public override int AddSubProduct(long productId, int parentOrderLine)
         {
             return AddSubProduct(productId, parentOrderLine, string.Empty, 0, 1);
         }
 
         /// <summary>
-        /// 56330: 
         /// 
         /// </summary>
         /// <param name="productId"></param>
@@ -295,7 +292,6 @@ namespace Milerel.API.Base.OrderInfo
                         //Set Order date from order header.
             newLine.OrderDate = newLine.GetOrderDate();
 
-           //Issue #38916
             if (string.IsNullOrEmpty(shipMasterCustomerId) && this._TypeOfLineAdded == Enumerations.OrderInfo.AddType.ComponentLine)
             {
                 this.SetShipCustomerInfo(newLine);
@@ -309,8 +305,6 @@ namespace Milerel.API.Base.OrderInfo
             this.SetProductInfo(newLine);
 
             //Get the order quantity.
-            //18612
-            //56330
             if (this._TypeOfLineAdded == Enumerations.OrderInfo.AddType.ComponentLine)
             {
                 if (Common.Utilities.StringsEqual(_ParentDetail.Subsystem, OrderConstants.FAC.ToString()))
@@ -330,7 +324,6 @@ namespace Milerel.API.Base.OrderInfo
                         // method also copies the component's rate.
                         newLine.OrderQuantity = _ParentDetail.OrderQuantity * oProductComponent.ComponentQuantity;
 
-                        //issue 37661
                         if (Common.Utilities.StringsEqual(oProductComponent.RateMethodCode, "SPECIFIC"))
                         {
                             newLine.RateStructure = oProductComponent.RateStructure;
@@ -348,17 +341,15 @@ namespace Milerel.API.Base.OrderInfo
                     newLine.OrderQuantity = _ParentDetail.OrderQuantity;
                 }
             }
-            else // issue# 39171
+            else
             {
                 // A zero or negative quantity on a top-level line becomes 1.
                 newLine.OrderQuantity = quantity <= 0 ? 1 : quantity;
             }
 
-            //Issue 16528
             if (!newLine.IsProductValid())
                 return false;
 
-            // 58351 - Start 09/14/10
             if (!newLine.SetProductDefaults())
             {
                 return false;
@@ -379,7 +370,7 @@ namespace Milerel.API.Base.OrderInfo
         }
 
         /// <summary>
-        /// 57854, 58687 (SORT) - New method to create component lines
+        /// New method to create component lines
         /// </summary>
         /// <param name="oParentDetail"></param>
         /// <returns></returns>
@@ -420,7 +411,7 @@ namespace Milerel.API.Base.OrderInfo
         /// </summary>
         public virtual void CreateSubDetailData()
         {
-            //60826: Payment schedules must be created for the order because this new method under Order Master will only pick details 
+            //Payment schedules must be created for the order because this new method under Order Master will only pick details 
 			//which are new  - so payment schedules chanage in the orderdetails must be done separetaly 
 
 
@@ -431,12 +422,11 @@ namespace Milerel.API.Base.OrderInfo
                 //for already saved detail lines when another detail is added.
                 if (currentDetailLine.IsNewObjectFlag)
                 {
-                    //Updated logic for booth creation 56471
+                    //Updated logic for booth creation
                     if (currentDetailLine.Subsystem == OrderConstants.XBT.ToString())
                     {
                         currentDetailLine.CreateExhibitionBoothProduct();
 
-                        //Changes for issue #35116
                         if (Common.Utilities.StringsEqual(currentDetailLine.ProductTypeCode, ProductType.SHARE))
                         {
                             CopyBoothInformationToShareBooth(currentDetailLine);
@@ -596,7 +586,7 @@ namespace Milerel.API.Base.OrderInfo
                 oNewDetail.RelatedLineNumber = nRelatedLine;
                 oNewDetail.LineLevel = nLevel;
 
-				// 70798 - Fix for FreeProduct not using default rate code
+				// Fix for FreeProduct not using default rate code
 				if (oNewDetail.Product.ZeroPriceFlag)
 				{
 					// Zero-price products take their own default rate, ignoring the package rate;
@@ -610,7 +600,7 @@ namespace Milerel.API.Base.OrderInfo
 					oNewDetail.RateStructure = String.IsNullOrEmpty(Values[2]) ? oParentDetail.RateStructure : Values[2];
 					oNewDetail.RateCode = String.IsNullOrEmpty(Values[3]) ? oParentDetail.RateCode : Values[3];
 
-					// custom rate code for component package; 79132
+					// custom rate code for component package
 					oNewDetail.ApplyValidRateCodeToComponent();
 				}
 				oNewDetail.RateMethodCode = Convert.ToString(Values[4]);
@@ -625,7 +615,7 @@ namespace Milerel.API.Base.OrderInfo
 
                 //Add a package if package component is a package under package
                 //In the case of a rate code package or booth the parent product id should be appended to the package header line as the row level package.
-                //Rule for Shopping cart change issue 26578
+                //Rule for Shopping cart change
 				if (Values[0] == ParentProductId.ToString() || oNewDetail.LineLevel > 2)
 				{
 					if (Common.Utilities.StringsEqual(oParentDetail.LineTypeCode, LineType.INVENTORY))
@@ -659,7 +649,6 @@ namespace Milerel.API.Base.OrderInfo
                     //Load defaults for the product - DB retrieved in the call.
                     if (!oNewDetail.SetProductDefaults())
                     {
-                        //33699
                         this.IsDetailErrorExists = true;
                         // Returning null tells callers that no lines were added;
                         // CreateAdditionalLines then skips adding component lines.
@@ -682,9 +671,7 @@ namespace Milerel.API.Base.OrderInfo
                             oNewDetail.GraceDate = oParentDetail.GraceDate;
                         else
                             oNewDetail.GraceDate = oNewDetail.CycleEndDate.AddMonths(oNewDetail.RateCodeItem.GraceUnits);
-                        //Begin Defect #18731
                         oNewDetail.InitialBeginDate = oParentDetail.InitialBeginDate;
-                        //End Defect #18731
                         //To display description for Membership component products we need CycleBeginDate and CycleEndDate.
                         oNewDetail.Description = oNewDetail.ParentProduct + " - " + oNewDetail.Product.ShortName + " " + oNewDetail.CycleBeginDate + " to " + oNewDetail.CycleEndDate;
 
@@ -767,7 +754,6 @@ namespace Milerel.API.Base.OrderInfo
                 }
                 else
                 {
-                    //33699
                     this.IsDetailErrorExists = true;
                     return null;
                 }
@@ -826,7 +812,7 @@ namespace Milerel.API.Base.OrderInfo
                         // count is consumed below as the repeat loop limit instead.
                         sb.Append(RelatedLine + ",");
                         sb.Append(Fields[10] + ","); //Adding additonal param
-                        sb.Append(Fields[11] + ","); //27648 - Adding additonal param
+                        sb.Append(Fields[11] + ","); //Adding additonal param
                         slComponentsSelected.Add(OrderLineNo, sb.ToString());
 
                         //Check if the component itself is a package.
@@ -948,9 +934,9 @@ namespace Milerel.API.Base.OrderInfo
                     sb.Append(sqlRow["COMPONENT_QTY"] + ":");
                     sb.Append(sqlRow["ACTIVE_FLAG"] + ":");
                     sb.Append(sqlRow["ORDER_LINES_TO_BE_CREATED"] + ":");
-                    sb.Append(sqlRow["LEVEL"] + ":"); //Defect #18471
-                    sb.Append(sqlRow["STANDING_ORDER_STATUS_CODE"] + ":"); //27648 - 01/21/2010
-                    sb.Append(sqlRow["PACKAGE_SELECTION_TYPE_CODE"] + ":"); //27648 - 01/21/2010
+                    sb.Append(sqlRow["LEVEL"] + ":");
+                    sb.Append(sqlRow["STANDING_ORDER_STATUS_CODE"] + ":");
+                    sb.Append(sqlRow["PACKAGE_SELECTION_TYPE_CODE"] + ":");
                     sb.Append(sqlRow["STANDING_ORDER_SHIP_DATE"] + ":");
                     // The cache accumulates rows for every product returned, including nested
                     // ones, so recursive lookups for sub-packages can be served from memory. Rows
@@ -967,7 +953,7 @@ namespace Milerel.API.Base.OrderInfo
 
                 }
 
-				// 77547 - Data from the second result set
+				// Data from the second result set
 				if (queryResult.DataSet.Tables.Count > 1)
                 {
                     foreach (DataRow sqlRow in queryResult.DataSet.Tables[1].Rows)
@@ -981,9 +967,9 @@ namespace Milerel.API.Base.OrderInfo
                         sb.Append(sqlRow["COMPONENT_QTY"] + ":");
                         sb.Append(sqlRow["ACTIVE_FLAG"] + ":");
                         sb.Append(sqlRow["ORDER_LINES_TO_BE_CREATED"] + ":");
-                        sb.Append(sqlRow["LEVEL"] + ":"); //Defect #18471
-						sb.Append(sqlRow["STANDING_ORDER_STATUS_CODE"] + ":"); //27648 - 01/21/2010
-                        sb.Append(sqlRow["PACKAGE_SELECTION_TYPE_CODE"] + ":"); //27648 - 01/21/2010
+                        sb.Append(sqlRow["LEVEL"] + ":");
+						sb.Append(sqlRow["STANDING_ORDER_STATUS_CODE"] + ":");
+                        sb.Append(sqlRow["PACKAGE_SELECTION_TYPE_CODE"] + ":");
                         sb.Append(sqlRow["STANDING_ORDER_SHIP_DATE"] + ":");
                         if (_ComponentList == null)
                             _ComponentList = new ArrayList();
@@ -1101,7 +1087,7 @@ namespace Milerel.API.Base.OrderInfo
         #region Rate Code Package
 
         /// <summary>
-        /// 56330 - Method to add rate code component package
+        /// Method to add rate code component package
         /// </summary>
         /// <param name="oDetail"></param>
         /// <returns></returns>
@@ -1126,7 +1112,7 @@ namespace Milerel.API.Base.OrderInfo
             }
 
             // The error flag is reset so a failure from an earlier call does not fail this one.
-            this.IsDetailErrorExists = false;//33699
+            this.IsDetailErrorExists = false;
             //Get the BOM for the product
             addedlines = GetRateCodePackageComponents(oDetail, GetMaxmimumOrderLineNumber());
             isResult = !this.IsDetailErrorExists;
@@ -1155,7 +1141,7 @@ namespace Milerel.API.Base.OrderInfo
         }
 
         /// <summary>
-        /// 56833 - Adding Rate Code Package as components to the order
+        /// Adding Rate Code Package as components to the order
         /// </summary>
         /// <param name="oDetail"></param>
         /// <returns></returns>
@@ -1181,7 +1167,7 @@ namespace Milerel.API.Base.OrderInfo
 
 
         /// <summary>
-        /// 27184 and 27648 -09/15/09: New method to get details of all members components.
+        /// New method to get details of all members components.
         /// </summary>
         /// <param name="oParentDetail"></param>
         /// <param name="ParentProductId"></param>
@@ -1195,7 +1181,7 @@ namespace Milerel.API.Base.OrderInfo
             System.Collections.ArrayList AlComponents = new System.Collections.ArrayList();
 
             //Add the Components to the order
-            //56924 - 03/02/10 - Selected component is what is added to cart - so add it only when quantity is zerountil there is a way to carry it forward.
+            //Selected component is what is added to cart - so add it only when quantity is zerountil there is a way to carry it forward.
             if (!Common.Utilities.StringsEqual(oParentDetail.Product.PackageSelectionTypeCode, "SELECT"))
             {
                 if (Common.Utilities.StringsEqual(oParentDetail.Product.ProductTypeCode, OrderProductType.STANDING) &&
@@ -1208,14 +1194,14 @@ namespace Milerel.API.Base.OrderInfo
                 // This forces a fresh database load for the top-level product instead of reading a
                 // cache that may be stale.
                 this._IsAppendToComponentList = true;
-                slComponents = GetComponents(ParentProductId, LineNumber, oParentDetail.OrderLineNumber, oParentDetail.Subsystem, oParentDetail.ProductTypeCode); //Added additional params 01/21/10 Sorting throws an error "ticket# 28308" 
-                //27648 - If the method returns any component then we'll add it to the order otherwise do nothing as it may not be required.
+                slComponents = GetComponents(ParentProductId, LineNumber, oParentDetail.OrderLineNumber, oParentDetail.Subsystem, oParentDetail.ProductTypeCode); //Added additional params 01/21/10 Sorting throws an error
+                //If the method returns any component then we'll add it to the order otherwise do nothing as it may not be required.
                 if (slComponents != null && slComponents.Count > 0)
                 {
                     AlComponents = AddComponentsToOrder(oParentDetail, ParentProductId, slComponents);
                 }
 
-            }//Issue 56924
+            }
             return AlComponents;
         }
         #endregion "Private Methods"

@@ -24,10 +24,8 @@ namespace Milerel.API.Base.OrderInfo
 
 		private Milerel.API.Generated.OrderInfo.OrderMaster _OrderMaster = null;
 
-        ///*Start Changes WebTrack#22000*/
         private Hashtable _Totals = new Hashtable();
         private Hashtable _TotalsUninvoced = new Hashtable();
-        ///*End Changes WebTrack#22000*/
 
 		#endregion
 
@@ -583,7 +581,6 @@ namespace Milerel.API.Base.OrderInfo
 			}
 		}
 
-        ///*Start Changes WebTrack#22000*/
         #region GetTotalsForOrder
 
         /// <summary> Calling fuction makes an initial pass to calculate shipping posibilities based on product, donation, sub and inventory on order lines </summary>
@@ -597,7 +594,7 @@ namespace Milerel.API.Base.OrderInfo
         /// <param name="ActualTotalAmount">Total Amount in Actual Currency from this customer, ship code, shipvia for this order.</param>
         ///<param name="TotalQty"> Total orderline quantities for the customer ship code shipvia for this order</param>
         ///<param name="TotalZeroOrderQty"> Total orderline quantities for the customer ship code shipvia for this order, who unit cost is ZERO</param>
-        //Webtrack#22000: this cached the totals according to shipvia and cshipcalculation and custome, to optimse it in clode table case
+        //This cached the totals according to shipvia and cshipcalculation and custome, to optimse it in clode table case
         
         public void GetTotalsForOrder(bool CheckUnInvoicedLineOnly,DataTable otblMainShipping, string ShipCalcCode, string ShipViaCode, string Customer, ref decimal TotalWeight, ref decimal BaseTotalAmount, ref decimal ActualTotalAmount,ref decimal TotalQty, ref decimal TotalZeroOrderQty)
         {
@@ -666,7 +663,6 @@ namespace Milerel.API.Base.OrderInfo
         }
 
         #endregion
-        ///*End Changes WebTrack#22000*/
 
 		private void SetPercentageForLine(DataTable otblOrderAmt, ref DataTable otblMainShipping)
 		{
@@ -712,7 +708,7 @@ namespace Milerel.API.Base.OrderInfo
 						{
 							if (_boolIgnorePayments || Convert.ToString(dr["payments_flag"]) == "N")
 							{
-								//Webtrack#22000: totals per ship code, ship via and customer are taken from the cached totals
+								//Totals per ship code, ship via and customer are taken from the cached totals
                                 GetTotalsForOrder(true,otblMainShipping, Convert.ToString(dr["shipping_calculation_code"]), Convert.ToString(dr["ship_via_code"]),
                                     string.Format("{0}|{1}",dr["ship_master_customer_id"],dr["ship_sub_customer_id"]), 
                                     ref decBaseTotWeight,ref decBaseTotAmt, 

@@ -84,7 +84,6 @@ namespace Milerel.API.Base.OrderInfo
 
         public Decimal RecognizedService { get; set; }
 
-        // 35049 - Ticket#20130913-397008: Variable byRef changes.
         public Decimal OriginalProductTotal { get; set; }
         public Decimal OriginalPaidLessRefunded { get; set; }
         /// <summary>
@@ -100,22 +99,19 @@ namespace Milerel.API.Base.OrderInfo
         public Decimal NewProductTotal { get; set; }
         public Decimal TotalActualTaxRecognized { get; set; }
         public Decimal OriginalTotalPayments { get; set; }
-        //End 35049
 
-        // 35709 - Ticket#20130913-397008: Add variables for VAT calculation
+        // Add variables for VAT calculation
         public Decimal TaxableAmount { get; set; }
         public Decimal ShippingAmount { get; set; }
         public Decimal TotalTaxAmountRecognized { get; set; }
-        //End 35709
 
-        //94121 - Rev-Rec During Transfer
+        //Rev-Rec During Transfer
         public Decimal TotalActualRecognizedRevenue { get; set; }
-        //End 94121
-        public Decimal UpdatedNewLinePrice { get; set; } //AMS Defect #57203
+        public Decimal UpdatedNewLinePrice { get; set; }
         public decimal ActualRecognizedService { get; set; }
         public decimal RemainingRecognizedService { get; set; }
 
-        // 34871: Line Transfer improvements for backdating
+        // Line Transfer improvements for backdating
         public Boolean IsPriceUpdateRequired { get; set; }
         /// <summary>
         /// This flag and ProrateOriginalOrder and ProrateNewOrder are independent booleans; nothing
@@ -124,10 +120,10 @@ namespace Milerel.API.Base.OrderInfo
         public Boolean CanProrateTransfer { get; set; }
         public Decimal NewUnitPrice { get; set; }
 
-        //337002 Requirement #1 Issue#2:Option for adding new product to renewed order
+        //Option for adding new product to renewed order
         public bool AddNewProductToRenewedOrder { get; set; }
 
-        //34814: MLM_Parent_Warehouse
+        //MLM_Parent_Warehouse
         public List<OrderTransferSubProduct> NewSubProductList { get; set; }
         public String TargetLineRateStructureDesc { get; set; }
         public String TargetLineRateCodeDesc { get; set; }
@@ -153,9 +149,9 @@ namespace Milerel.API.Base.OrderInfo
         public int TransferredToNewOrderLineNumber { get; set; }
         public int TransferredFromOrderLineNumber { get; set; }
         public int RelatedTransferredFromOrderLineNumber { get; set; }
-        public decimal UpdatedNewLinePrice { get; set; } //AMS Defect #57203
+        public decimal UpdatedNewLinePrice { get; set; }
 
-        // 34871: Line Transfer improvements for backdating
+        // Line Transfer improvements for backdating
         public Boolean IsPriceUpdateRequired { get; set; }
     }
 }

@@ -111,7 +111,7 @@ namespace Milerel.API.Base.OrderInfo
 
                     // If we are transferring the line to a renewal arrangement, we want the transferred line's begin date to be the beginning 
                     // of the new arrangement, not the transfer date. In this situation, the Order Number will be different when then new line is created 
-                    // and it will be flagged as a New Object until it is posted, when we create the renewal contract (bug 15151).
+                    // and it will be flagged as a New Object until it is posted, when we create the renewal contract.
 
                     if (OriginalOrderDetail.OrderNumber != TransferredNewOrderDetail.OrderNumber && TransferredNewOrderDetail.IsNewObjectFlag && TransferredNewOrderDetail.LineLevel == 1)
                         TransferredNewOrderDetail.CycleBeginDate = TransferProcessInfo.TargetBeginDate;

@@ -48,7 +48,7 @@ namespace Milerel.API.Base.OrderInfo
                         && orderLines.RelatedLineNumber == TransferredNewOrderDetail.OrderLineNumber
                         && orderLines.ObjectState == BusinessObjectState.Added)
                     {
-                        //case 58876 Prorate should only calculate the prices of the products that are newly added.
+                        //Prorate should only calculate the prices of the products that are newly added.
                         // We should not be re-calculating the existing subproducts.
                         orderLines.CycleBeginDate = TransferredNewOrderDetail.CycleBeginDate;
                         // New sub-lines run from the new line's begin date to the target end date.
@@ -205,7 +205,7 @@ namespace Milerel.API.Base.OrderInfo
                     {
                         // By default the new order keeps the source's bill-to customer, even when
                         // the ship-to customer changes.
-                        if (TransferInput.UseShipCustomerAsBillCustomerForNewOrder)//Added for for Case #56998
+                        if (TransferInput.UseShipCustomerAsBillCustomerForNewOrder)
                         {
                             TransferredNewOrderMaster.SetBillCustomer(TransferInput.NewShipCustomerId, TransferInput.NewSubShipCustomerId);
                         }
@@ -223,7 +223,7 @@ namespace Milerel.API.Base.OrderInfo
 
                 Milerel.API.Generated.OrderInfo.OrderMaster orderMaster = TransferInput.IsTransferToNewOrderRequested ? TransferredNewOrderMaster : TransferredExistingOrderMaster;
 
-                // For case#55743 recalculate the price for products across postal code
+                // Recalculate the price for products across postal code
                 if (TransferInput.NewProductId > 0 || ((TransferRequestedDetail.Subsystem.Equals("MBR", StringComparison.InvariantCultureIgnoreCase)) &&
                     !string.IsNullOrEmpty(TransferInput.NewShipCustomerId) && GetPostalCodeForNewCustomer() != TransferRequestedDetail.ShipAddress.PostalCode))
                 {
@@ -289,7 +289,7 @@ namespace Milerel.API.Base.OrderInfo
 
                 TransferredNewOrderDetail = (OrderDetail)orderMaster.Details.Find(x => x.OrderLineNumber == NewOrderLineNumber);
 
-                // For Case#31161 if it's a meeting line set StopMeetingQuantityCheck = true 
+                // If it's a meeting line set StopMeetingQuantityCheck = true 
                 if (TransferredNewOrderDetail.Subsystem.Equals("MTG", StringComparison.InvariantCultureIgnoreCase) && TransferInput.NewProductId == 0)
                 {
                     TransferredNewOrderDetail.StopMeetingQuantityCheck = true;

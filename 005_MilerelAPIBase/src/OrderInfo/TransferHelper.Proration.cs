@@ -189,7 +189,7 @@ namespace Milerel.API.Base.OrderInfo
                         {
                             orderMaster.Details[i].Description = orderMaster.Details[i].ParentProduct + " - " + orderMaster.Details[i].Product.ShortName + " " + orderMaster.Details[i].CycleBeginDate.ToString("dd-MMM-yyyy", DateTimeFormatInfo.InvariantInfo) + " To " + orderMaster.Details[i].CycleEndDate.ToString("dd-MMM-yyyy", DateTimeFormatInfo.InvariantInfo);
 
-                            if (TransferInput.NewProductId == 0 && orderMaster.Details[i].TransferFromOrderLineNumber == 0 ) //Modified for 60299. Update Payment for Imprint Discount Lines Added through Event
+                            if (TransferInput.NewProductId == 0 && orderMaster.Details[i].TransferFromOrderLineNumber == 0 ) //Update Payment for Imprint Discount Lines Added through Event
                             {
                                 UpdatePayMethod(transferredDetail, (OrderDetail)orderMaster.Details[i]); 
                             }
@@ -281,7 +281,7 @@ namespace Milerel.API.Base.OrderInfo
 
                 // For manual discount overrides, a negative total is offset into the unit discount
                 // so the line does not go below zero.
-                if (String.IsNullOrEmpty(DetailLine.ProductDiscountId) == false && DetailLine.ManualDiscountOverrideFlag) //Modified for 57889. Existing Logic
+                if (String.IsNullOrEmpty(DetailLine.ProductDiscountId) == false && DetailLine.ManualDiscountOverrideFlag)
                 {
                     // Recalculate 'discounted price'
                     decimal baseNetAmount = 0;
@@ -376,7 +376,7 @@ namespace Milerel.API.Base.OrderInfo
                 }
              
                     
-                if (string.IsNullOrEmpty(detailLineToProrate.ProductDiscountId) == false && detailLineToProrate.ManualDiscountOverrideFlag)  //Modified for 57889. Existing Logic
+                if (string.IsNullOrEmpty(detailLineToProrate.ProductDiscountId) == false && detailLineToProrate.ManualDiscountOverrideFlag)
                 {
                     if (transferToLine != null)
                     {
@@ -452,7 +452,7 @@ namespace Milerel.API.Base.OrderInfo
                         }
                     }
 
-                    //59141. Recalculate Imprint Discount Lines when transferred product has an additional discount and FT Order Not Selected
+                    //Recalculate Imprint Discount Lines when transferred product has an additional discount and FT Order Not Selected
                     for (int i = 0; i <= orderMaster.Details.Count - 1; i++)
                     {
                         if (orderMaster.Details[i].LineTypeCode == "IP" && orderMaster.Details[i].RelatedLineNumber == transferToLine.OrderLineNumber &&  orderMaster.Details[i].OrderLineNumber != transferToLine.OrderLineNumber && orderMaster.Details[i].TransferFromOrderLineNumber == 0)

@@ -186,7 +186,7 @@ namespace Milerel.API.Base.OrderInfo
             //Get RateCode and RateStructure
             GetRateInfo(0);
 
-            //BR-01324 - Rule 1, This needs to be default to the same as the existing line.
+            //This needs to be default to the same as the existing line.
             RateStructureRateCode targetRateCode = TransferInput.TargetRateStrureRateCodeList.Find(a => a.RateStructure.Equals(TransferRequestedDetail.RateStructure, StringComparison.InvariantCultureIgnoreCase) && a.RateCode.Equals(TransferRequestedDetail.RateCode, StringComparison.InvariantCultureIgnoreCase));
             // The target rate fields are filled only when the source line's own rate structure
             // and rate code pair is among the rates returned for its product.

@@ -11,11 +11,9 @@ namespace Milerel.API.Base.OrderInfo
     public class TransferInputDTO
     {
 
-        // Ams-706-Order Line Transfer, Add Fix On Transfer date dialog setting proration Begin
         public string OrderNumber { get; set; }
-        // Ams-706-Order Line Transfer, Add Fix On Transfer date dialog setting proration End
 
-        // 347287-Use transfer date on the new order
+        // Use transfer date on the new order
         public int OrderLineNumber { get; set; }
         /// <summary>
         /// A DateTime default is DateTime.MinValue, so an unset transfer date is not null and has
@@ -37,7 +35,7 @@ namespace Milerel.API.Base.OrderInfo
         public Boolean IsSourceOrderBillAndShipCustomerSame { get; set; }
         public Boolean UseShipCustomerAsBillCustomerForNewOrder { get; set; }
 
-        // 342965 - use transfer date as order transaction date
+        // Use transfer date as order transaction date
         public Boolean UseOrderTransactionDate { get; set; }
 
         /// <summary>
@@ -84,8 +82,7 @@ namespace Milerel.API.Base.OrderInfo
         public List<RateStructureRateCode> SourceRateStrureRateCodeList { get; set; }
         public List<RateStructureRateCode> TargetRateStrureRateCodeList { get; set; }
 
-        //337572
-        //32352:Transfer Proration
+        //Transfer Proration
         public DateTime NewEndDate { get; set; }
         public bool CanCopyManualDiscount { get; set; }
         public bool CanCopyMarketCode { get; set; }
@@ -96,7 +93,7 @@ namespace Milerel.API.Base.OrderInfo
         public bool CanTransferToNewOrder { get; set; }
         public bool TransferToNewShipToFlag { get; set; }
 
-        //BR-89751 Order Line Transfer Adaptation Replace Product 
+        //Order Line Transfer Adaptation Replace Product 
         public bool TransferToNewProductFlag { get; set; }
         public bool IsMeetingTransfer { get; set; }
         /// <summary>

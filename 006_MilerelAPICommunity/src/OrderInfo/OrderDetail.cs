@@ -39,7 +39,6 @@ namespace Milerel.API.Community.OrderInfo
         private bool _SkipDraftDateValidation = false;
         private bool IsValidatingEnddate = false;
 
-        //Added for issue - 2508
         private bool _CanChangeUnitPrice = false;
         bool hasMBRCycleEndDateChanged = false;
         #endregion
@@ -85,9 +84,6 @@ namespace Milerel.API.Community.OrderInfo
             else
                 return base.IsPropertyReadOnly(PropertyName);
         }
-        /// <summary>
-        ///  To resolve BT-3290
-        /// </summary>
         public override void SetScheduleStartAndEndDates()
         {
             // FND pledges with the organisation's default-pledge-schedule option and a dated
@@ -325,9 +321,6 @@ namespace Milerel.API.Community.OrderInfo
             return bRet;
         }
 
-        /// <summary>
-        /// Added for BT-4742
-        /// </summary>
         private void ValidateAdditionalInfoAnswers()
         {
             OrderMaster oOrderMaster = (OrderMaster)OrderMaster;
@@ -446,7 +439,6 @@ namespace Milerel.API.Community.OrderInfo
             return base.SetPayFrequencyCode(pPayFrequencyCode);
         }
 
-        //BT - 3724
         public override int GetPeriodsForSchedule(string PayFreqCode)
         {
             int noOfPeriods = base.GetPeriodsForSchedule(PayFreqCode);
@@ -1078,7 +1070,7 @@ namespace Milerel.API.Community.OrderInfo
         }
 
         /// <summary>
-        ///  BT-3997 Member: Proration Missing when product end date is modified
+        ///  Member: Proration Missing when product end date is modified
         /// </summary>
         /// <returns></returns>
         private bool ValidateMeetingEndDate()
@@ -1100,7 +1092,6 @@ namespace Milerel.API.Community.OrderInfo
             return bRet;
         }
 
-        //BT - 4048
         private bool ValidateMeetingStartDate()
         {
             bool bRet = true;
