@@ -274,7 +274,7 @@ namespace Milerel.API.Base.OrderInfo
                     {
                         if (!(DiscountOrderMaster.IsNewObjectFlag))
                         {
-                            if (CurrentOrderDetail.ProductDiscountId.Length > 0 && ((Boolean)(CurrentOrderDetail.ManualDiscountFlag) == (Boolean)(false)))
+                            if (CurrentOrderDetail.ProductDiscountId.Length > 0 && (CurrentOrderDetail.ManualDiscountFlag == false))
                             {
                                 if (!(CurrentOrderDetail.IsDirty))
                                 {
@@ -315,7 +315,7 @@ namespace Milerel.API.Base.OrderInfo
             //hence RequiresDiscountCalculation property was set to true
             if (!(oDetail.IsNewObjectFlag))
             {
-                if ((Boolean)(oDetail.RequiresDiscountCalculation) == (Boolean)(false))
+                if (oDetail.RequiresDiscountCalculation == false)
                 {
                     return false;
                 }
@@ -326,7 +326,7 @@ namespace Milerel.API.Base.OrderInfo
                 return false;
             }
 
-            if ((Boolean)(oDetail.Product.ExcludeFromDiscountFlag) == (Boolean)(true))
+            if (oDetail.Product.ExcludeFromDiscountFlag == true)
             return false;
 
             //Set discount of component item to blank/0 when package discount 
@@ -340,7 +340,7 @@ namespace Milerel.API.Base.OrderInfo
         }
 
 
-            if (Utilities.StringsEqual(oDetail.LineTypeCode, "PC") && !Utilities.StringsEqual(oDetail.Subsystem, "FND") && oDetail.PackageDiscount > 0 && (Boolean)(oDetail.ManualDiscountFlag) == (Boolean)(false))
+            if (Utilities.StringsEqual(oDetail.LineTypeCode, "PC") && !Utilities.StringsEqual(oDetail.Subsystem, "FND") && oDetail.PackageDiscount > 0 && oDetail.ManualDiscountFlag == false)
         {
             return false;
         }
@@ -354,7 +354,7 @@ namespace Milerel.API.Base.OrderInfo
         {
             return false;
         }
-        if ((Boolean)(oDetail.ManualDiscountFlag) == (Boolean)(true))
+        if (oDetail.ManualDiscountFlag == true)
         {
             return false;
         }
@@ -403,16 +403,16 @@ namespace Milerel.API.Base.OrderInfo
                         boolApplyAlreadyAppliedDiscount = DiscountOrderMaster.IgnoreRefetchOfDiscount;
                         if (!boolApplyAlreadyAppliedDiscount)
                         {
-                            if ((Boolean)(oDiscount.OrderLevelFlag) == (Boolean)(true))
+                            if (oDiscount.OrderLevelFlag == true)
                             {
-                                boolApplyAlreadyAppliedDiscount = (Boolean)(DiscountOrderMaster.IsOrderMasterChange) == (Boolean)(false) && (Boolean)(CurrentOrderDetail.IsDirty) == (Boolean)(false);
+                                boolApplyAlreadyAppliedDiscount = DiscountOrderMaster.IsOrderMasterChange == false && CurrentOrderDetail.IsDirty == false;
                             }
                             else
                             {
                                 boolApplyAlreadyAppliedDiscount = true;
                             }
                         }
-                        if ((Boolean)(boolApplyAlreadyAppliedDiscount) == (Boolean)(true))
+                        if (boolApplyAlreadyAppliedDiscount == true)
                         {
                             QualifiedDiscount oQualifiedDiscount = new QualifiedDiscount(CurrentOrderDetail, oDiscount);
                             oReturnLineDiscounts.Add(oQualifiedDiscount);
@@ -601,7 +601,7 @@ namespace Milerel.API.Base.OrderInfo
             {
                 foreach (QualifiedDiscount oDiscount in OrderDiscounts.Where(odis => odis.LineNumber == oDetail.OrderLineNumber).ToList())
                 {
-                    if ((Boolean)(oDiscount.IsOrderLevelDiscount) == (Boolean)(true))
+                    if (oDiscount.IsOrderLevelDiscount == true)
                     {
                         Int32 QuantityTo;
                         Int32 QuantityFrom = 0;
@@ -623,7 +623,7 @@ namespace Milerel.API.Base.OrderInfo
                         // Lines that disallow a refetch keep their order-level discount whatever
                         // the total quantity. Other lines start unqualified and pass only if the
                         // quantity falls in the tier.
-                        if ((Boolean)(oDetail.DisallowOrderLevelDiscountRefetch) == (Boolean)(true))
+                        if (oDetail.DisallowOrderLevelDiscountRefetch == true)
                         {
                             oDiscount.IsQualified = true;
                         }
@@ -653,7 +653,7 @@ namespace Milerel.API.Base.OrderInfo
                               
                               DiscountOrderMaster.IsOrderMasterChange == false &&
                               
-                              oDetail.InvoiceNumber.Length > 0 && (Boolean)(oDetail.IsDirty) == (Boolean)(false) &&
+                              oDetail.InvoiceNumber.Length > 0 && oDetail.IsDirty == false &&
                               !(oDetail.InvoiceNumber.Length > 0 && RefetchDiscountOnInvoicedLine))
                         {
                             //product level discount & is different to what exists in the order detail. Then it cannot qualify
@@ -682,7 +682,7 @@ namespace Milerel.API.Base.OrderInfo
             // to be visited.
             for (i = OrderDiscounts.Count - 1; i >= 0; i += -1)
             {
-                if ((Boolean)(OrderDiscounts[i].IsQualified) == (Boolean)(false))
+                if (OrderDiscounts[i].IsQualified == false)
                 {
                     OrderDiscounts.RemoveAt(i);
                 }
@@ -706,11 +706,11 @@ namespace Milerel.API.Base.OrderInfo
             {
 
                 //Set package discount to the component line 
-                if (Utilities.StringsEqual(oDetail.LineTypeCode, "PC") && !Utilities.StringsEqual(oDetail.Subsystem, "FND") && oDetail.PackageDiscount > 0 && (Boolean)(oDetail.ManualDiscountFlag) == (Boolean)(false) && oDetail.IsDiscountForSubsystemRequired("PCK"))
+                if (Utilities.StringsEqual(oDetail.LineTypeCode, "PC") && !Utilities.StringsEqual(oDetail.Subsystem, "FND") && oDetail.PackageDiscount > 0 && oDetail.ManualDiscountFlag == false && oDetail.IsDiscountForSubsystemRequired("PCK"))
                 {
                     SetDetailValues(oDetail, "SYS_PCK_DISC", oDetail.PackageDiscount, false);
                 }
-                else if ((Boolean)(oDetail.IsDiscountManuallyChanged) == (Boolean)(true))
+                else if (oDetail.IsDiscountManuallyChanged == true)
                 {
                     if (oDetail.AgencyDiscountPercent > 0)
                     {
@@ -726,7 +726,7 @@ namespace Milerel.API.Base.OrderInfo
                     oDetail.BaseExtendedAmount = TIMSS.Common.Currency.Round((oDetail.BaseUnitPrice - oDetail.BaseUnitDiscount - oDetail.AgencyUnitDiscount) * oDetail.OrderQuantity, DiscountOrderMaster.BaseCurrency) - oDetail.BaseCouponAmount;
                     oDetail.ActualExtendedAmount = TIMSS.Common.Currency.Round((oDetail.ActualUnitPrice - oDetail.ActualUnitDiscount - oDetail.ActualAgencyUnitDiscount) * oDetail.OrderQuantity, DiscountOrderMaster.CurrencyCode) - oDetail.ActualCouponAmount;
                 }
-                else if ((Boolean)(oDetail.ManualDiscountFlag) == (Boolean)(true) || (Boolean)(oDetail.ManualDiscountOverrideFlag) == (Boolean)(true))
+                else if (oDetail.ManualDiscountFlag == true || oDetail.ManualDiscountOverrideFlag == true)
                 {
                     // A manual discount is re-evaluated unless the line is part of a transfer. A
                     // transferred line is still re-evaluated when its discount ID has changed
@@ -744,7 +744,7 @@ namespace Milerel.API.Base.OrderInfo
                             oDiscount = CachedProductDiscount.GetCachedData(BusinessContext, oDetail.OrganizationId, oDetail.OrganizationUnitId, oDetail.ProductDiscountId);
                             if (oDiscount != null)
                             {
-                                if ((Boolean)(oDiscount.FlatAmountFlag) == (Boolean)(true))
+                                if (oDiscount.FlatAmountFlag == true)
                                 {
                                     // A flat amount above the price is capped at the full price,
                                     // which is 100%. This keeps the extended amount from going

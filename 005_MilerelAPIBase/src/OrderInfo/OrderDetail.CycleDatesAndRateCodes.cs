@@ -402,7 +402,7 @@ namespace Milerel.API.Base.OrderInfo
             // using empty customer ids.
             if (ShipCustomer == null || this.OrderMaster.BillToCustomer == null)
             {
-                ((OrderMaster)(object)this.OrderMaster).QualifiedRateStructures = OrderRateStructure.HelperObject.GetRateStructuresForCustomer(base.BusinessContext, string.Empty, 0, string.Empty, 0, this.OrderDate);
+                ((OrderMaster)this.OrderMaster).QualifiedRateStructures = OrderRateStructure.HelperObject.GetRateStructuresForCustomer(base.BusinessContext, string.Empty, 0, string.Empty, 0, this.OrderDate);
             }
             else if (this.ProductCode.Length == 0 || ParentProduct.Length == 0)
             {
@@ -432,15 +432,15 @@ namespace Milerel.API.Base.OrderInfo
 
             // The order-level list is built once and reused by every line; it uses both customers
             // when both are set, otherwise empty customer ids.
-            if (((OrderMaster)(object)this.OrderMaster).QualifiedRateStructures == null)
+            if (((OrderMaster)this.OrderMaster).QualifiedRateStructures == null)
             {
                 if (this.OrderMaster.ShipToCustomer != null && this.OrderMaster.BillToCustomer != null)
                 {
-                    ((OrderMaster)(object)this.OrderMaster).QualifiedRateStructures = OrderRateStructure.HelperObject.GetRateStructuresForCustomer(base.BusinessContext, this.OrderMaster.ShipToCustomer.MasterCustomerId, this.OrderMaster.ShipToCustomer.SubCustomerId, this.OrderMaster.BillToCustomer.MasterCustomerId, this.OrderMaster.BillToCustomer.SubCustomerId, this.OrderDate);
+                    ((OrderMaster)this.OrderMaster).QualifiedRateStructures = OrderRateStructure.HelperObject.GetRateStructuresForCustomer(base.BusinessContext, this.OrderMaster.ShipToCustomer.MasterCustomerId, this.OrderMaster.ShipToCustomer.SubCustomerId, this.OrderMaster.BillToCustomer.MasterCustomerId, this.OrderMaster.BillToCustomer.SubCustomerId, this.OrderDate);
                 }
                 else
                 {
-                    ((OrderMaster)(object)this.OrderMaster).QualifiedRateStructures = OrderRateStructure.HelperObject.GetRateStructuresForCustomer(base.BusinessContext, string.Empty, 0, string.Empty, 0, this.OrderDate);
+                    ((OrderMaster)this.OrderMaster).QualifiedRateStructures = OrderRateStructure.HelperObject.GetRateStructuresForCustomer(base.BusinessContext, string.Empty, 0, string.Empty, 0, this.OrderDate);
                 }
             }
 
@@ -458,7 +458,7 @@ namespace Milerel.API.Base.OrderInfo
             // structures.
             if (DetailQualifiedRateStructures == null || DetailQualifiedRateStructures.Count == 0)
             {
-                DetailQualifiedRateStructures = ((OrderMaster)(object)this.OrderMaster).QualifiedRateStructures;
+                DetailQualifiedRateStructures = ((OrderMaster)this.OrderMaster).QualifiedRateStructures;
             }
                                  
 
@@ -466,7 +466,7 @@ namespace Milerel.API.Base.OrderInfo
             // line qualifies for at least as many structures as the order, or when the line's best
             // structure sorts before the order's current one.
             if (this.RateStructureQualificationMode == "SHIP"
-                    || ((DetailQualifiedRateStructures.Count >= ((OrderMaster)(object)this.OrderMaster).QualifiedRateStructures.Count
+                    || ((DetailQualifiedRateStructures.Count >= ((OrderMaster)this.OrderMaster).QualifiedRateStructures.Count
                             || this.SortPriority(BestRateStructure) < this.SortPriority(this.OrderMaster.RateStructure))))
             {
 
@@ -474,7 +474,7 @@ namespace Milerel.API.Base.OrderInfo
                 // structures with the same priority would make Add throw.
                 SortedList orderRateStructures = new SortedList();
 
-                foreach (String rateStructure in ((OrderMaster)(object)this.OrderMaster).QualifiedRateStructures)
+                foreach (String rateStructure in ((OrderMaster)this.OrderMaster).QualifiedRateStructures)
                 {
                     orderRateStructures.Add(this.SortPriority(rateStructure), rateStructure);
                 }
@@ -498,7 +498,7 @@ namespace Milerel.API.Base.OrderInfo
 
                 // The first entry after sorting is the best-ranked structure for the whole order.
                 _QualifiedRateStructure = selectedRateStructure[0].ToString();
-                ((OrderMaster)(object)this.OrderMaster).QualifiedRateStructures = selectedRateStructure;
+                ((OrderMaster)this.OrderMaster).QualifiedRateStructures = selectedRateStructure;
                 return true;
             }
 
@@ -826,7 +826,7 @@ namespace Milerel.API.Base.OrderInfo
             Milerel.API.Generated.ProductInfo.ProductPricing oProductPricing = null;
 
             // Related line numbers come back as a comma-separated list; empty means no sub-lines.
-            sMonthCodesList = ((OrderMaster)(object)this.OrderMaster).GetRelatedLineNos(OrderLineNumber);
+            sMonthCodesList = ((OrderMaster)this.OrderMaster).GetRelatedLineNos(OrderLineNumber);
 
             if (sMonthCodesList.Length == 0)
             {

@@ -448,7 +448,7 @@ namespace Milerel.API.Base.OrderInfo
             oBooth = ProductBooth;
             if (oBooth == null)
             {
-                oBooth = ((ExhibitionProductBooths)(object)Children["ProductBooth"]).Add();
+                oBooth = ((ExhibitionProductBooths)Children["ProductBooth"]).Add();
             }
 
             oBooth.ProductId = Product.ParentProductInfo.ExhibitionProduct.ProductId;

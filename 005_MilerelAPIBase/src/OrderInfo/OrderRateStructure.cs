@@ -27,7 +27,7 @@ namespace Milerel.API.Base.OrderInfo
         {
             get
             {
-                return Milerel.Global.GetHelperSingleton<OrderRateStructure>(((TIMSS.Enumerations.NamespaceEnum)TIMSS.Enumerations.NamespaceEnum.TIMSSAPIBase), "OrderRateStructure");
+                return Milerel.Global.GetHelperSingleton<OrderRateStructure>(TIMSS.Enumerations.NamespaceEnum.TIMSSAPIBase, "OrderRateStructure");
             }
         }
 
@@ -126,7 +126,7 @@ namespace Milerel.API.Base.OrderInfo
                 // rows A, A, B, A give the list A, B, A.
                 foreach (DataRow dr in _ds.Tables[0].Rows)
                 {
-                    if (!string.Equals((string)(dr["RATE_STRUCTURE"].ToString()), _RateStructureID, StringComparison.InvariantCultureIgnoreCase))
+                    if (!string.Equals(dr["RATE_STRUCTURE"].ToString(), _RateStructureID, StringComparison.InvariantCultureIgnoreCase))
                     {
                         _RateStructureID = dr["RATE_STRUCTURE"].ToString();
                         RateStructureList.Add(_RateStructureID);

@@ -1373,7 +1373,7 @@ namespace Milerel.API.Base.OrderInfo
 						if (oDetail.IsNewObjectFlag || oDetail.get_IsPropertyValueChanged("RateStructure") || oDetail.get_IsPropertyValueChanged("RateCode"))
 						{
 							ProductRateCode oRateStructureItem =
-								((OrderDetail)(object)(oDetail)).RateCodeItem;
+								((OrderDetail)oDetail).RateCodeItem;
 							if (TIMSS.Common.Utilities.StringsEqual(oDetail.Subsystem, "INV") && !CanParticipateInShipping(oDetail) || ((oRateStructureItem != null) && (oRateStructureItem.WaiveShippingFlag || oDetail.Product.ZeroPriceFlag)))
 								dr["waive_shipping_flag"] = "Y";
 							else
@@ -1394,7 +1394,7 @@ namespace Milerel.API.Base.OrderInfo
 								if (TIMSS.Common.Utilities.StringsEqual(oDetail.Subsystem, "INV") && !CanParticipateInShipping(oDetail))
 									dr["waive_shipping_flag"] = "Y";
 								else
-									dr["waive_shipping_flag"] = ((OrderMaster)(object)_OrderMaster).GetProductComponentsWaiveShipping(oDetail.PackageProductId,oDetail.ProductId);
+									dr["waive_shipping_flag"] = ((OrderMaster)_OrderMaster).GetProductComponentsWaiveShipping(oDetail.PackageProductId,oDetail.ProductId);
 							}
 							else if (oDetail.PackageProductId != 0 && drTemp != null && drTemp.Length == 1)
 							{

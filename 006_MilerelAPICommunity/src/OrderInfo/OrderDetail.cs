@@ -481,21 +481,21 @@ namespace Milerel.API.Community.OrderInfo
                             break;
 
                         case "WEEKLY":
-                            noOfPeriods = (int)Math.Ceiling((double)(Math.Abs((initialDate - actScheduleSDate).Days) / 7.0));
+                            noOfPeriods = (int)Math.Ceiling(Math.Abs((initialDate - actScheduleSDate).Days) / 7.0);
                             if (noOfPeriods == 0 || actScheduleSDate.AddDays(noOfPeriods * 7) < initialDate)
                             {
                                 noOfPeriods += 1;
                             }
                             break;
                         case "QUARTERLY":
-                            noOfPeriods = (int)Math.Ceiling((double)(MonthsBetween(actScheduleSDate, initialDate) / 3.0));
+                            noOfPeriods = (int)Math.Ceiling(MonthsBetween(actScheduleSDate, initialDate) / 3.0);
                             if (noOfPeriods == 0 || actScheduleSDate.AddMonths(noOfPeriods * 3) < initialDate)
                             {
                                 noOfPeriods += 1;
                             }
                             break;
                         case "SEMI_ANNUAL":
-                            noOfPeriods = (int)Math.Ceiling((double)(MonthsBetween(actScheduleSDate, initialDate) / 6.0));
+                            noOfPeriods = (int)Math.Ceiling(MonthsBetween(actScheduleSDate, initialDate) / 6.0);
                             if (noOfPeriods == 0 || actScheduleSDate.AddMonths(noOfPeriods * 6) < initialDate)
                             {
                                 noOfPeriods += 1;
