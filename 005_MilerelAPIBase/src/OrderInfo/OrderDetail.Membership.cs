@@ -615,7 +615,7 @@ namespace Milerel.API.Base.OrderInfo
         }
         public virtual bool IsMemberShipAlreadyPurchased()
         {
-            // This check should not apply for CAC products (Artf960319)
+            // This check should not apply for CAC products
             if (!TIMSS.Common.Utilities.StringsEqual(Product.ProductTypeCode, BusinessCommon.ProductType.CAC)
                     && !string.IsNullOrEmpty(ShipMasterCustomerId) && !_IsMembershipAlreadyPurchased.HasValue)
             {

@@ -89,7 +89,6 @@ namespace Milerel.API.Base.OrderInfo
         public bool IsDirectPriceUpdateFlag { get; set; }
         public decimal BaseUnitPrice { get; set; }
 
-        //18.0 Features Start
         public bool CanTransferToNewOrder { get; set; }
         public bool TransferToNewShipToFlag { get; set; }
 

@@ -728,7 +728,7 @@ namespace Milerel.API.Community.OrderInfo
         }
 
         /// <summary>
-        /// Overriden the method to add the implementation for the Phase2- Extending order for monthly membership using EFT
+        /// Overriden the method to add the implementation for extending order for monthly membership using EFT
         /// </summary>
         /// <returns></returns>
         public override bool ComputePricing()
