@@ -949,9 +949,9 @@ namespace Milerel.API.Base.OrderInfo
                 }
                 else
                 {
-                    foreach (SubscriptionIssueFulfillment ifterator in this.SubscriptionIssueFulfillments.Expand())
+                    foreach (SubscriptionIssueFulfillment oFulfillment in this.SubscriptionIssueFulfillments.Expand())
                     {
-                        if (ifterator.IssueDate <= cancellationDate)
+                        if (oFulfillment.IssueDate <= cancellationDate)
                         {
                             intFulfilledIssues = intFulfilledIssues + 1;
                         }

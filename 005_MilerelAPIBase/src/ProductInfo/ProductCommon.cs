@@ -530,15 +530,15 @@ namespace Milerel.API.Base.ProductInfo
         /// <returns>True/False</returns>
         public static bool IsDefaultStructureAvailable(Milerel.API.Generated.ProductInfo.Product oProduct)
         {
-            CachedRateStructure oDolist = null;
+            CachedRateStructure oDefaultStructure = null;
 
-            oDolist = CachedRateStructure.GetCachedData(oProduct.BusinessContext, oProduct.BusinessContext.OrgId, oProduct.BusinessContext.OrgUnitId).Find(x => x.DefaultStructureFlag);
-            if (oDolist == null)
+            oDefaultStructure = CachedRateStructure.GetCachedData(oProduct.BusinessContext, oProduct.BusinessContext.OrgId, oProduct.BusinessContext.OrgUnitId).Find(x => x.DefaultStructureFlag);
+            if (oDefaultStructure == null)
             {
                 return false;
             }
 
-            return (oDolist.RateStructure != null);
+            return (oDefaultStructure.RateStructure != null);
         }
 
         /// <summary>
