@@ -560,8 +560,7 @@ public class CustomerActivityViewList : Milerel.API.Generated.CustomerInfo.Custo
             sfilter.Append(sfilterElements);
             sfilter.Append(")) AND ACTIVITY_CODE='CONTACTTRACKING'))");
         }
-        String strResult = sfilter.ToString();
-        return strResult;
+        return sfilter.ToString();
     }
     #endregion
 }

@@ -661,8 +661,7 @@ namespace Milerel.API.Base.OrderInfo
 				// Unlike ValidateShipAddress, this matches on id only. It throws when no detail
 				// has that id.
 				Milerel.API.Generated.CustomerInfo.CustomerAddressDetail addrDetail = this.ShipCustomer.AddressDetails.Expand().Find(x => x.CustomerAddressId == ShipAddressId);
-				Milerel.API.Generated.CustomerInfo.CustomerAddress returnAddr = addrDetail.Addresses.Expand().Find(x => x.CustomerAddressId == ShipAddressId);
-				return returnAddr;
+				return addrDetail.Addresses.Expand().Find(x => x.CustomerAddressId == ShipAddressId);
 			}
 
 			/// <summary>

@@ -723,8 +723,7 @@ namespace Milerel.API.Base.OrderInfo
         /// </summary>
         public virtual bool IsRevenueRecognized()
         {
-            bool isRevenueRecognized = false;
-            return isRevenueRecognized;
+            return false;
         }
 
 

@@ -1013,8 +1013,7 @@ namespace Milerel.API.Base.OrderInfo
 
         protected virtual bool SetADVValuesAfterLineStatusChange()
         {
-            bool ret = true;
-            return ret;
+            return true;
         }
 
         public override void SetRateCodeForAdvertising()

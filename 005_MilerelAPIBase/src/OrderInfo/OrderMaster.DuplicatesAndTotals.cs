@@ -497,8 +497,7 @@ namespace Milerel.API.Base.OrderInfo
 				// Paid and refund amounts are added, not subtracted, so the balance is right only
 				// when payments carry the opposite sign to the order total. Example: total 100 and
 				// paid -40 give a balance of 60.
-				decimal _BaseBalance = BaseTotalOrderAmount + BaseTotalOrderPaid + BaseTotalRefundAmount;
-				return _BaseBalance;
+				return BaseTotalOrderAmount + BaseTotalOrderPaid + BaseTotalRefundAmount;
 			}
 		}
 
@@ -506,8 +505,7 @@ namespace Milerel.API.Base.OrderInfo
 		{
 			get
 			{
-				decimal _ActualBalance = ActualTotalOrderAmount + ActualTotalOrderPaid + ActualTotalRefundAmount;
-				return _ActualBalance;
+				return ActualTotalOrderAmount + ActualTotalOrderPaid + ActualTotalRefundAmount;
 			}
 		}
 

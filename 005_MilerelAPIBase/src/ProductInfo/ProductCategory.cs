@@ -63,8 +63,7 @@ namespace Milerel.API.Base.ProductInfo
                         if (collectPar.Count > 0)
                         {
                             String rootUrl = collectPar[0].ParameterValue;
-                            String url = rootUrl + acollection[0].UploadRoot + "/" + acollection[0].Subfolder + "/" + acollection[0].FileName + "?v=" + acollection[0].ConcurrencyId;
-                            return url;
+                            return rootUrl + acollection[0].UploadRoot + "/" + acollection[0].Subfolder + "/" + acollection[0].FileName + "?v=" + acollection[0].ConcurrencyId;
                         }
                     }
                 }

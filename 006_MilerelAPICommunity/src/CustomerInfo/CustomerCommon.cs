@@ -118,8 +118,7 @@ namespace Milerel.API.Community.CustomerInfo
         private static string FitName(Customer oCustomer, string propertyName, params string[] names)
         {
             int width = ((StringValuePropertyInfo)oCustomer.Schema.ValueProperties[propertyName]).MaxLength;
-            string name = names.FirstOrDefault(n => width <= 0 || n.Length <= width) ?? names[names.Length - 1].Substring(0, width);
-            return name;
+            return names.FirstOrDefault(n => width <= 0 || n.Length <= width) ?? names[names.Length - 1].Substring(0, width);
         }
 
         /// <summary>

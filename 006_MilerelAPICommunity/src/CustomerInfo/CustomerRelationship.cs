@@ -66,8 +66,7 @@ namespace Milerel.API.Community.CustomerInfo
             {
                 // Assumes RelatedCustomer and its individual info are loaded. If either is null,
                 // an exception is thrown.
-                string relatedCustAge = this.RelatedCustomer.IndividualCustomerInfo.DRATATIXAge;
-                return relatedCustAge;
+                return this.RelatedCustomer.IndividualCustomerInfo.DRATATIXAge;
             }
         }
 
