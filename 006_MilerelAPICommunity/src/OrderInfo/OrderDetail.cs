@@ -39,7 +39,6 @@ namespace Milerel.API.Community.OrderInfo
         private bool _SkipDraftDateValidation = false;
         private bool IsValidatingEnddate = false;
 
-        //Added for issue - 2508
         private bool _CanChangeUnitPrice = false;
         bool hasMBRCycleEndDateChanged = false;
         #endregion
@@ -85,9 +84,6 @@ namespace Milerel.API.Community.OrderInfo
             else
                 return base.IsPropertyReadOnly(PropertyName);
         }
-        /// <summary>
-        ///  To resolve BT-3290
-        /// </summary>
         public override void SetScheduleStartAndEndDates()
         {
             // FND pledges with the organisation's default-pledge-schedule option and a dated
@@ -325,9 +321,6 @@ namespace Milerel.API.Community.OrderInfo
             return bRet;
         }
 
-        /// <summary>
-        /// Added for BT-4742
-        /// </summary>
         private void ValidateAdditionalInfoAnswers()
         {
             OrderMaster oOrderMaster = (OrderMaster)OrderMaster;
@@ -446,7 +439,6 @@ namespace Milerel.API.Community.OrderInfo
             return base.SetPayFrequencyCode(pPayFrequencyCode);
         }
 
-        //BT - 3724
         public override int GetPeriodsForSchedule(string PayFreqCode)
         {
             int noOfPeriods = base.GetPeriodsForSchedule(PayFreqCode);
@@ -489,21 +481,21 @@ namespace Milerel.API.Community.OrderInfo
                             break;
 
                         case "WEEKLY":
-                            noOfPeriods = (int)Math.Ceiling((double)(Math.Abs((initialDate - actScheduleSDate).Days) / 7.0));
+                            noOfPeriods = (int)Math.Ceiling(Math.Abs((initialDate - actScheduleSDate).Days) / 7.0);
                             if (noOfPeriods == 0 || actScheduleSDate.AddDays(noOfPeriods * 7) < initialDate)
                             {
                                 noOfPeriods += 1;
                             }
                             break;
                         case "QUARTERLY":
-                            noOfPeriods = (int)Math.Ceiling((double)(MonthsBetween(actScheduleSDate, initialDate) / 3.0));
+                            noOfPeriods = (int)Math.Ceiling(MonthsBetween(actScheduleSDate, initialDate) / 3.0);
                             if (noOfPeriods == 0 || actScheduleSDate.AddMonths(noOfPeriods * 3) < initialDate)
                             {
                                 noOfPeriods += 1;
                             }
                             break;
                         case "SEMI_ANNUAL":
-                            noOfPeriods = (int)Math.Ceiling((double)(MonthsBetween(actScheduleSDate, initialDate) / 6.0));
+                            noOfPeriods = (int)Math.Ceiling(MonthsBetween(actScheduleSDate, initialDate) / 6.0);
                             if (noOfPeriods == 0 || actScheduleSDate.AddMonths(noOfPeriods * 6) < initialDate)
                             {
                                 noOfPeriods += 1;
@@ -736,7 +728,7 @@ namespace Milerel.API.Community.OrderInfo
         }
 
         /// <summary>
-        /// Overriden the method to add the implementation for the Phase2- Extending order for monthly membership using EFT
+        /// Overriden the method to add the implementation for extending order for monthly membership using EFT
         /// </summary>
         /// <returns></returns>
         public override bool ComputePricing()
@@ -1078,7 +1070,7 @@ namespace Milerel.API.Community.OrderInfo
         }
 
         /// <summary>
-        ///  BT-3997 Member: Proration Missing when product end date is modified
+        ///  Member: Proration Missing when product end date is modified
         /// </summary>
         /// <returns></returns>
         private bool ValidateMeetingEndDate()
@@ -1100,7 +1092,6 @@ namespace Milerel.API.Community.OrderInfo
             return bRet;
         }
 
-        //BT - 4048
         private bool ValidateMeetingStartDate()
         {
             bool bRet = true;

@@ -497,8 +497,7 @@ namespace Milerel.API.Base.OrderInfo
 				// Paid and refund amounts are added, not subtracted, so the balance is right only
 				// when payments carry the opposite sign to the order total. Example: total 100 and
 				// paid -40 give a balance of 60.
-				decimal _BaseBalance = BaseTotalOrderAmount + BaseTotalOrderPaid + BaseTotalRefundAmount;
-				return _BaseBalance;
+				return BaseTotalOrderAmount + BaseTotalOrderPaid + BaseTotalRefundAmount;
 			}
 		}
 
@@ -506,8 +505,7 @@ namespace Milerel.API.Base.OrderInfo
 		{
 			get
 			{
-				decimal _ActualBalance = ActualTotalOrderAmount + ActualTotalOrderPaid + ActualTotalRefundAmount;
-				return _ActualBalance;
+				return ActualTotalOrderAmount + ActualTotalOrderPaid + ActualTotalRefundAmount;
 			}
 		}
 
@@ -739,7 +737,7 @@ namespace Milerel.API.Base.OrderInfo
 					(Details[x].BaseUnitPrice - Details[x].BaseUnitDiscount - Details[x].AgencyUnitDiscount) *
 					Details[x].OrderQuantity - Details[x].BaseCouponAmount;
 
-				//'[0051729] - update to include coupon
+				//Update to include coupon
 				Details[x].ActualExtendedAmount =
 					(Details[x].ActualUnitPrice - Details[x].ActualUnitDiscount - Details[x].ActualAgencyUnitDiscount) *
 					Details[x].OrderQuantity - Details[x].ActualCouponAmount;
