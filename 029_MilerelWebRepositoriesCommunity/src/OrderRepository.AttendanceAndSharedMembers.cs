@@ -124,7 +124,7 @@ namespace Milerel.Web.Repositories.Community
                     }
                     else
                     {
-                        //Bug#60613:SQA: Data not refresh in Child Care Attendance after update Attended in edit mode 
+                        //Data not refresh in Child Care Attendance after update Attended in edit mode 
                         orderAttendance.MoveToDetailPage = true;
                     }
                 }

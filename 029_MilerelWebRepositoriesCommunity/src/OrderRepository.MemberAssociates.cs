@@ -385,7 +385,7 @@ namespace Milerel.Web.Repositories.Community
         {
             bool savedOk;
 
-            // PF11903 - Order Header Validation  : Check The VI on Dues Lines
+            // Order Header Validation  : Check The VI on Dues Lines
             if (!KeepDraftValidation)
             {
                 foreach (API.Generated.OrderInfo.OrderDetail line in collection[0].Details.Expand())

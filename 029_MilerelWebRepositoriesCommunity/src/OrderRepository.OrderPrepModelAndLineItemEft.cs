@@ -20,7 +20,7 @@ namespace Milerel.Web.Repositories.Community
 {
     public partial class OrderRepository : Milerel.Web.Repositories.Generated.OrderRepository, Repositories.Community.Interfaces.IOrderRepository
     {
-        #region // NOTE : Request 53761 - Issues found with mobile order entry that needed addressed for EU
+        #region // NOTE : Issues found with mobile order entry that needed addressed for EU
         /// <summary>
         /// Method to Update Order Prep Model
         /// </summary>
@@ -137,7 +137,7 @@ namespace Milerel.Web.Repositories.Community
         }
         #endregion
 
-        #region // NOTE : Request 53761 - Issues found with mobile order entry that needed addressed for EU
+        #region // NOTE : Issues found with mobile order entry that needed addressed for EU
         /// <summary>
         /// To update Order Prep VM
         /// </summary>
@@ -165,7 +165,7 @@ namespace Milerel.Web.Repositories.Community
         }
         #endregion
 
-        #region // NOTE : Request 53761 - Issues found with mobile order entry that needed addressed for EU
+        #region // NOTE : Issues found with mobile order entry that needed addressed for EU
         private void OrderPrepUpdateOrderPrepVMFLineItemsFromOrderApi(Milerel.API.Generated.OrderInfo.OrderMaster order, Milerel.Web.Models.Community.Order.OrderPrepVM viewModel)
         {
             // The loop runs backwards so removing an item does not shift the positions still to be
@@ -212,7 +212,7 @@ namespace Milerel.Web.Repositories.Community
         }
         #endregion
 
-        #region // NOTE : Request 53761 - Issues found with mobile order entry that needed addressed for EU
+        #region // NOTE : Issues found with mobile order entry that needed addressed for EU
         /// <summary>
         /// Repository Method to handle the Event of SaveOrderPrepAndLoadAddProduct
         /// </summary>        
@@ -460,7 +460,7 @@ namespace Milerel.Web.Repositories.Community
             return returnModel;
         }
 
-        #region // NOTE : REQUEST ID: 68221 March 2019 Release changes - EU Ticket - paypal modifications
+        #region // NOTE : paypal modifications
         public Milerel.Web.Models.Shared.CustomerCreditCard.CustomerCreditCardVM SaveMtgOrderLineItemAndViewEditCard(
             string vmPath, bool persistState, Milerel.Web.Models.Generated.Order.MTGOrderEntryLineItem contextData)
         {

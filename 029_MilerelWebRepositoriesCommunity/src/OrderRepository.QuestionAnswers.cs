@@ -175,7 +175,7 @@ namespace Milerel.Web.Repositories.Community
                 // Otherwise only the question matching QuestionAnswerID is loaded.
                 if (contextData.IsAllQuestionAnswerWorkFlow)
                 {
-                    //Added order by for  category as part of Defect#9001376
+                    //Added order by for  category
                     oApplicationQuestionAnswers = oOrderDetail.OrderQuestions.Expand();
                     // OrderBy is a stable sort, so questions that share a category description
                     // keep their stored order.
@@ -450,7 +450,6 @@ namespace Milerel.Web.Repositories.Community
             return Description;
         }
 
-        //#61139 
         private string GetAnswerPhoneCountryCode(Question viewModel)
         {
             BusinessContext oContext = new BusinessContext(viewModel.UserID, viewModel.ORGID, viewModel.ORGUNITID);
