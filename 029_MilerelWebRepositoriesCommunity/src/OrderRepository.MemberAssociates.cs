@@ -188,7 +188,7 @@ namespace Milerel.Web.Repositories.Community
 
             string orderNumber = string.Empty;
             int intOrderLineNumber = 0;
-            string APIObjectSessionKeyVindicateAssocia = this.SessionKey + AssociatesContextData.ViewModelGuid;
+            string linkedAssociatesSessionKey = this.SessionKey + AssociatesContextData.ViewModelGuid;
 
             if (AssociatesContextData != null)
             {
@@ -358,11 +358,11 @@ namespace Milerel.Web.Repositories.Community
 
             if (bOldIsNonLinkedCustomer == false && AssociatesContextData.MemberAssociateItems != null && AssociatesContextData.MemberAssociateItems.Count > 0)
             {
-                LinkedNonLinkedMemberAssociatesViewModel AssociatesContextDataVindicate = base.State.Session.Get<LinkedNonLinkedMemberAssociatesViewModel>(APIObjectSessionKeyVindicateAssocia);
-                if (AssociatesContextDataVindicate != null)
+                LinkedNonLinkedMemberAssociatesViewModel AssociatesContextDataLinked = base.State.Session.Get<LinkedNonLinkedMemberAssociatesViewModel>(linkedAssociatesSessionKey);
+                if (AssociatesContextDataLinked != null)
                 {
-                    AssociatesContextData.MemberAssociateItems = AssociatesContextDataVindicate.MemberAssociateItems;
-                    base.State.Session.Remove(APIObjectSessionKeyVindicateAssocia);
+                    AssociatesContextData.MemberAssociateItems = AssociatesContextDataLinked.MemberAssociateItems;
+                    base.State.Session.Remove(linkedAssociatesSessionKey);
                 }
             }
 
@@ -422,7 +422,7 @@ namespace Milerel.Web.Repositories.Community
             string maxSchoolGrade = string.Empty;
 
             List<CachedApplicationCode> listSchoolGrade = null;
-            CachedApplicationCode orgAddressType = null;
+            CachedApplicationCode schoolGrade = null;
 
             var gradeAdditionalInfoVM = new PreferencesVM();
 
@@ -452,19 +452,19 @@ namespace Milerel.Web.Repositories.Community
 
                     if (!string.IsNullOrWhiteSpace(minSchoolGrade))
                     {
-                        orgAddressType = listSchoolGrade.Where(x => x.Code == minSchoolGrade).FirstOrDefault();
-                        if (orgAddressType != null)
+                        schoolGrade = listSchoolGrade.Where(x => x.Code == minSchoolGrade).FirstOrDefault();
+                        if (schoolGrade != null)
                         {
-                            Int32.TryParse(orgAddressType.Option1, out MinNo);
+                            Int32.TryParse(schoolGrade.Option1, out MinNo);
                         }
                     }
-                    orgAddressType = null;
+                    schoolGrade = null;
                     if (!string.IsNullOrWhiteSpace(maxSchoolGrade))
                     {
-                        orgAddressType = listSchoolGrade.Where(x => x.Code == maxSchoolGrade).FirstOrDefault();
-                        if (orgAddressType != null)
+                        schoolGrade = listSchoolGrade.Where(x => x.Code == maxSchoolGrade).FirstOrDefault();
+                        if (schoolGrade != null)
                         {
-                            Int32.TryParse(orgAddressType.Option1, out MaxNo);
+                            Int32.TryParse(schoolGrade.Option1, out MaxNo);
                         }
                     }
                     gradeAdditionalInfoVM.GradeList = new List<LookUpTypeViewModel>();

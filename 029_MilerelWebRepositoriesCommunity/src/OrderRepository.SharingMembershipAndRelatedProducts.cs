@@ -63,32 +63,32 @@ namespace Milerel.Web.Repositories.Community
                         , new int[]{lineNo});
                 }
                
-                var o = oOrders[0].Details.Find(delegate (OrderDetail od) { return od.OrderLineNumber == lineNo; });
-                if (o != null)
+                var oOrderLine = oOrders[0].Details.Find(delegate (OrderDetail od) { return od.OrderLineNumber == lineNo; });
+                if (oOrderLine != null)
                 {
-                    o.ValidationIssues.Assert(false, 
+                    oOrderLine.ValidationIssues.Assert(false, 
                         new IssueBase("SELL_MEMBERSHIP_VALIDATION_ISSUE",
-                            o,
-                            o.OrderLineNumber.ToString(),
+                            oOrderLine,
+                            oOrderLine.OrderLineNumber.ToString(),
                             null
                             )
                     );
-                    o.RenewToCCFlag = o.AutoPayMethodCode.StringsEqual("DD")
-	                                      || o.AutoPayMethodCode.StringsEqual("CC");
+                    oOrderLine.RenewToCCFlag = oOrderLine.AutoPayMethodCode.StringsEqual("DD")
+	                                      || oOrderLine.AutoPayMethodCode.StringsEqual("CC");
                     if(draftDate > DateTime.MinValue)
                       {
-						if(o.IsMonthlyMembership())
+						if(oOrderLine.IsMonthlyMembership())
                               {
-				                  o.SetCycleEndDate(draftDate);
+				                  oOrderLine.SetCycleEndDate(draftDate);
 				                  oOrders[0].OrderCalculationsRequired = true;
                               }
 						else
                               {
-                                  o.ValidationIssues.Assert(true, 
+                                  oOrderLine.ValidationIssues.Assert(true, 
                                     new IssueBase("SELL_MEMBERSHIP_VALIDATION_ISSUE",
-                                        o,
-                                        o.OrderLineNumber.ToString(),
-                                        (o.GetCodeDetail("RateCode").Description + " rate code of the membership product is not defined for Draft Dates Validation. Selected Draft Date will not be set.")
+                                        oOrderLine,
+                                        oOrderLine.OrderLineNumber.ToString(),
+                                        (oOrderLine.GetCodeDetail("RateCode").Description + " rate code of the membership product is not defined for Draft Dates Validation. Selected Draft Date will not be set.")
                                     )
                                 );
                               }

@@ -186,10 +186,10 @@ namespace Milerel.Web.Repositories.Shared
                                 Milerel.API.Core.PropertyInfo apiProperty = PropertyInfoWithObject.Item2;
 
                                 // Holds the apiobject which is responsible for setting value
-                                BusinessObject setterSP02Object = PropertyInfoWithObject.Item3;
+                                BusinessObject setterObject = PropertyInfoWithObject.Item3;
 
                                 // Final value assign
-                                string apiFinalAssignedValue = setterSP02Object.GetPropertyValue(apiProperty.Name)?.ToString();
+                                string apiFinalAssignedValue = setterObject.GetPropertyValue(apiProperty.Name)?.ToString();
 
                                 if (!string.IsNullOrEmpty(apiFinalAssignedValue))
                                 {
@@ -200,7 +200,7 @@ namespace Milerel.Web.Repositories.Shared
                                         apiFinaValue = apiFinaValue.Where(s => !s.Equals(tobeDeletefilePath)).ToArray();
                                     }
 
-                                    setterSP02Object.SetPropertyValue(apiProperty, string.Join(",", apiFinaValue), ValuePropogationFlags.Copy);
+                                    setterObject.SetPropertyValue(apiProperty, string.Join(",", apiFinaValue), ValuePropogationFlags.Copy);
                                 }
                             }
 
@@ -300,14 +300,14 @@ namespace Milerel.Web.Repositories.Shared
                                         Milerel.API.Core.PropertyInfo apiProperty = PropertyInfoWithObject.Item2;
 
                                         // Holds the apiobject which is responsible for setting value
-                                        BusinessObject setterSP02Object = PropertyInfoWithObject.Item3;
+                                        BusinessObject setterObject = PropertyInfoWithObject.Item3;
 
                                         // Final value assign
-                                        string apiFinalAssignedValue = setterSP02Object.GetPropertyValue(apiProperty.Name)?.ToString();
+                                        string apiFinalAssignedValue = setterObject.GetPropertyValue(apiProperty.Name)?.ToString();
                                         if (!string.IsNullOrEmpty(apiFinalAssignedValue))
-                                            setterSP02Object.SetPropertyValue(apiProperty, string.Join(",", new[] { apiFinalAssignedValue, retVal.FilePath }), ValuePropogationFlags.Copy);
+                                            setterObject.SetPropertyValue(apiProperty, string.Join(",", new[] { apiFinalAssignedValue, retVal.FilePath }), ValuePropogationFlags.Copy);
                                         else
-                                            setterSP02Object.SetPropertyValue(apiProperty, retVal.FilePath, ValuePropogationFlags.Copy);
+                                            setterObject.SetPropertyValue(apiProperty, retVal.FilePath, ValuePropogationFlags.Copy);
                                     }
 
                                     this.State.Session.Set(key + "_APIObj", businessObjectCollection);
