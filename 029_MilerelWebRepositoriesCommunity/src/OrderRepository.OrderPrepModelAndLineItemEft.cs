@@ -295,7 +295,7 @@ namespace Milerel.Web.Repositories.Community
                 customerEftInfoList.Fill();
                 if (customerEftInfoList != null && customerEftInfoList.Count > 0)
                 {
-                    customerEftInfo = (Milerel.API.Generated.CustomerInfo.CustomerEftInfo)customerEftInfoList[0];
+                    customerEftInfo = customerEftInfoList[0];
                 }
             }
             // Values from the stored record are applied first and the posted context values copied

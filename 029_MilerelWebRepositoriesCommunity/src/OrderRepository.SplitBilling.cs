@@ -124,7 +124,7 @@ namespace Milerel.Web.Repositories.Community
             contextData.SplitBillingOrderInformationListItems = new List<SplitBillingOrderInformationListVM>();
             if (orderMasters != null && orderMasters.Count == 1)
             {
-                oOrderMaster = (OrderMaster)orderMasters[0];
+                oOrderMaster = orderMasters[0];
                 contextData.PrimaryBillMasterCustomerId = oOrderMaster.BillMasterCustomerId;
                 contextData.PrimaryBillSubCustomerId = oOrderMaster.BillSubCustomerId;
                 contextData.PrimaryBillCustomerName = oOrderMaster.BillToCustomer.LabelName;

@@ -354,7 +354,7 @@ namespace Milerel.Web.Repositories.Shared
                                 PropertyInfo apiProp = result.Item2;
                                 BusinessObject obj = result.Item3;
 
-                                var v = obj.GetPropertyValue(apiProp.Name) as object;
+                                var v = obj.GetPropertyValue(apiProp.Name);
                                 retVal.RecordDetail.Values[viewModelPropName] = new string[] { apiProp.Type.ToString(), v == null ? null : v.ToString() };
 
                                 if (apiProp.PropertyType == PropertyTypeEnum.Code)
@@ -1003,7 +1003,7 @@ namespace Milerel.Web.Repositories.Shared
                         PropertyInfo apiProp = result.Item2;
                         BusinessObject obj = result.Item3;
 
-                        var v = obj.GetPropertyValue(apiProp.Name) as object;
+                        var v = obj.GetPropertyValue(apiProp.Name);
                         retVal.ApiAttributes.Add(viewModelPropName, CommonHelper.GetApiAttributes(obj, apiProp));
 
                         if (formValues.ContainsKey(viewModelPropName) && !string.IsNullOrEmpty(formValues[viewModelPropName]))
