@@ -521,8 +521,7 @@ namespace Milerel.Web.Repositories.Community
             }
 
             // Get fresh list of purchasing groups after deletion
-            var returnval = GetPurchasingGroupViewModel(contextData, true);
-            return returnval;
+            return GetPurchasingGroupViewModel(contextData, true);
         }
 
         /// <summary>
@@ -1439,8 +1438,7 @@ namespace Milerel.Web.Repositories.Community
         public CustomerCreditCardVM LoadViewEditCreditCard(string vmPath, bool persistState, CustomerCreditCardVM contextData)
         {
             (this.sharedRepository as SharedRepository).State = this.State;
-            CustomerCreditCardVM returnValue = sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath, persistState, contextData);
-            return returnValue;
+            return sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath, persistState, contextData);
         }
 
         public DetailViewModel GetIndividualCustomerDetail(string vmPath, bool persistState, ModuleContext contextData)

@@ -147,8 +147,7 @@ namespace Milerel.Web.Repositories.Community
             contextData.AddCustomerEftVM.CallerViewModelGuid = contextData.ViewModelGuid;
             contextData.AddCustomerEftVM.MasterCustomerId = _orderLinePayementSchedule.MasterCustomerId;
             contextData.AddCustomerEftVM.SubCustomerId = _orderLinePayementSchedule.SubCustomerId;
-            var viewModel = sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.AddCustomerEftVM);
-            return viewModel;
+            return sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.AddCustomerEftVM);
         }
         #endregion CustomerEft
 
@@ -290,11 +289,10 @@ namespace Milerel.Web.Repositories.Community
                     ExtraInfo = product.ProductTypeCode
                 });
             }
-            var abc = new LookUpTypeViewModelColl
+            return new LookUpTypeViewModelColl
             {
                 Collection = coll.Collection
             };
-            return abc;
         }
         #endregion Make Me Member
 
@@ -316,8 +314,7 @@ namespace Milerel.Web.Repositories.Community
             contextData.CustomerCreditCardVM.MasterCustomerId = contextData.BillToMasterCustomerId;
             contextData.CustomerCreditCardVM.SubCustomerId = contextData.BillToSubCustomerId;
             contextData.CustomerCreditCardVM.IsMBRworkflow = true;
-            var viewModel = sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
-            return viewModel;
+            return sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
         }
 
         /// <summary>
@@ -337,8 +334,7 @@ namespace Milerel.Web.Repositories.Community
             contextData.CustomerCreditCardVM.MasterCustomerId = contextData.BillToMasterCustomerId;
             contextData.CustomerCreditCardVM.SubCustomerId = contextData.BillToSubCustomerId;
             contextData.CustomerCreditCardVM.CallerViewModelGuid = contextData.ViewModelGuid;
-            var viewModel = sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath, persistState, contextData.CustomerCreditCardVM);
-            return viewModel;
+            return sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath, persistState, contextData.CustomerCreditCardVM);
         }
         #endregion Credit Card
 
@@ -361,8 +357,7 @@ namespace Milerel.Web.Repositories.Community
             contextData.CustomerEftVM.CallerViewModelGuid = contextData.ViewModelGuid;
             contextData.CustomerEftVM.MasterCustomerId = contextData.BillToMasterCustomerId;
             contextData.CustomerEftVM.SubCustomerId = contextData.BillToSubCustomerId;
-            var viewModel = sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
-            return viewModel;
+            return sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
         }
 
 

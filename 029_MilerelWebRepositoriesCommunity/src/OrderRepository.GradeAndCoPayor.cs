@@ -43,9 +43,7 @@ namespace Milerel.Web.Repositories.Community
             // Getting Order Master
             Milerel.API.Generated.OrderInfo.OrderMaster OrderMasterAPIObj = OrderMasterCollection[0];
             // Getting Order Detail
-            Milerel.API.Generated.OrderInfo.OrderDetail OrderDetailAPIObj = OrderMasterAPIObj.Details.Expand().Cast<Milerel.API.Generated.OrderInfo.OrderDetail>().Where(d => d.OrderLineNumber == contextData.OrderLineNumber).FirstOrDefault();
-
-            return OrderDetailAPIObj;
+            return OrderMasterAPIObj.Details.Expand().Cast<Milerel.API.Generated.OrderInfo.OrderDetail>().Where(d => d.OrderLineNumber == contextData.OrderLineNumber).FirstOrDefault();
         }
 
         private void InitGrade(Milerel.API.Generated.OrderInfo.OrderDetail OrderDetailAPIObj, Milerel.Web.Models.Community.Order.PreferencesVM viewModel)

@@ -457,8 +457,7 @@ namespace Milerel.Web.Repositories.Community
             preferencesVM.OrderLineNumber = orderPrepVM.SelectedOrderLineNum;
             preferencesVM.RetrunToOrderPrep = true;
             // A null path is passed here, unlike the other order prep loaders, which pass vmPath.
-            PreferencesVM updatedPreferencesVM=GradeAdditionalInfo(null, preferencesVM);
-            return updatedPreferencesVM;
+            return GradeAdditionalInfo(null, preferencesVM);
 
 
 
@@ -475,8 +474,7 @@ namespace Milerel.Web.Repositories.Community
             participantVM.OrderLineNo = orderPrepVM.SelectedOrderLineNum;
             participantVM.RetrunToOrderPrep = true;
             // A fixed view model path is used instead of vmPath, and persistence is turned off.
-            ChildCareParticipationInfo updatedParticipantVM = GetChildCareParticipationInfo("Order.ChildCareOrdParticipation", participantVM, false);
-            return updatedParticipantVM;
+            return GetChildCareParticipationInfo("Order.ChildCareOrdParticipation", participantVM, false);
         }
 
 
@@ -533,8 +531,7 @@ namespace Milerel.Web.Repositories.Community
             // order entry model is passed separately as the context.
             var orderEntryModel = new OrderEntryModel();
             orderEntryModel.SelectedOrderLineNum = contextData.SelectedOrderLineNum;
-            AddProductToOrder addProductsToOrderVM = SaveOrderEntryAndLoadAddProductToOrder(vmPath, true, orderEntryModel, orderContext);
-            return addProductsToOrderVM;
+            return SaveOrderEntryAndLoadAddProductToOrder(vmPath, true, orderEntryModel, orderContext);
         }
         #endregion
 

@@ -159,8 +159,7 @@ namespace Milerel.Web.Repositories.Community
             // edits line 3 and the button reads "Save and Continue (2)".
             inputVM.SaveAndContinueBtnTxt = string.Format("Save and Continue ({0})", orderLinesToChange.Count);
 
-            var vm = GetChildCareParticipationInfo(vmpath, inputVM, true);
-            return vm;
+            return GetChildCareParticipationInfo(vmpath, inputVM, true);
         }
 
         private object OrderPrepInitQuestionare(string vmpath, OrderPrepVM orderPrepVm, out string viewName)
@@ -195,8 +194,7 @@ namespace Milerel.Web.Repositories.Community
             // questions.
             inputVm.DsiplayQuesNotAvailableForAllMsg = orderPrepVm.AllOrderPrepLines.Count(x => x.IsSelected) - orderLinesToChange.ToString().Split(',').ToList().Count > 0;
 
-            var result = OrderPrepGetQuestionare(vmpath, inputVm);
-            return result;
+            return OrderPrepGetQuestionare(vmpath, inputVm);
         }
 
         public PreferencesVM OrderPrepGetQuestionare(string vmpath, PreferencesVM inputVM)
@@ -218,8 +216,7 @@ namespace Milerel.Web.Repositories.Community
             // Remaining pages are the list length minus the pages already reached. For 3 lines at
             // index 0 the button reads "Save and Continue (2)".
             inputVM.SaveAndContinueBtnTxt = string.Format("Save and Continue ({0})", orderLinesToChange.Count - (inputVM.CurrentQuesPageIndex + 1));
-            var result = GradeAdditionalInfo(null, inputVM);
-            return result;
+            return GradeAdditionalInfo(null, inputVM);
         }
 
         private GenericLookUpViewModel OrderPrepGetParticipantChooser(string vmPath, OrderPrepVM orderPrepVm, OrderPrepVM context)

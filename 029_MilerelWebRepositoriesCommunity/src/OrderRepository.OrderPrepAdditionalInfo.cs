@@ -105,8 +105,7 @@ namespace Milerel.Web.Repositories.Community
 
             (sharedRepository as SharedRepository).State = this.State;
             contextData.CustomerEftVM.CallerViewModelGuid = contextData.ViewModelGuid;
-            var sharedResult = sharedRepository.GetAddCustomerEftVM(vmPath + "-CustomerEFTAddOrEdit", persistState, contextData.CustomerEftVM);
-            return sharedResult;
+            return sharedRepository.GetAddCustomerEftVM(vmPath + "-CustomerEFTAddOrEdit", persistState, contextData.CustomerEftVM);
         }
 
         /// <summary>
@@ -125,8 +124,7 @@ namespace Milerel.Web.Repositories.Community
 
             (sharedRepository as SharedRepository).State = this.State;
             contextData.CustomerCreditCardVM.CallerViewModelGuid = contextData.ViewModelGuid;
-            var sharedResult = sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
-            return sharedResult;
+            return sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
         }
 
         /// <summary>

@@ -392,8 +392,7 @@ namespace Milerel.Web.Repositories.Community
             // Customer ids come from the saved line item, so the save must run before these
             // assignments.
             contextData.CustomerEftVM.SubCustomerId = lineItem.SubCustomerId;
-            Milerel.Web.Models.Shared.CustomerEft.CustomerEftVM returnModel = GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
-            return returnModel;
+            return GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
         }
 
         // Added for Customer EFT
@@ -408,8 +407,7 @@ namespace Milerel.Web.Repositories.Community
             // Fill the MC and SC values after the SaveOrderLineItemModel method has been run
             contextData.CustomerEftVM.MasterCustomerId = lineItem.MasterCustomerId;
             contextData.CustomerEftVM.SubCustomerId = lineItem.SubCustomerId;
-            Milerel.Web.Models.Shared.CustomerEft.CustomerEftVM returnModel = GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
-            return returnModel;
+            return GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
         }
 
         // Added for Customer EFT
@@ -424,8 +422,7 @@ namespace Milerel.Web.Repositories.Community
             // Fill the MC and SC values after the SaveOrderLineItemModel method has been run
             contextData.CustomerEftVM.MasterCustomerId = lineItem.MasterCustomerId;
             contextData.CustomerEftVM.SubCustomerId = lineItem.SubCustomerId;
-            Milerel.Web.Models.Shared.CustomerEft.CustomerEftVM returnModel = GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
-            return returnModel;
+            return GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
         }
 
         // Added for Customer EFT
@@ -440,8 +437,7 @@ namespace Milerel.Web.Repositories.Community
             // Fill the MC and SC values after the SaveOrderLineItemModel method has been run
             contextData.CustomerEftVM.MasterCustomerId = lineItem.MasterCustomerId;
             contextData.CustomerEftVM.SubCustomerId = lineItem.SubCustomerId;
-            Milerel.Web.Models.Shared.CustomerEft.CustomerEftVM returnModel = GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
-            return returnModel;
+            return GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
         }
 
         // Added for Customer EFT
@@ -456,8 +452,7 @@ namespace Milerel.Web.Repositories.Community
             // Fill the MC and SC values after the SaveOrderLineItemModel method has been run
             contextData.CustomerEftVM.MasterCustomerId = lineItem.MasterCustomerId;
             contextData.CustomerEftVM.SubCustomerId = lineItem.SubCustomerId;
-            Milerel.Web.Models.Shared.CustomerEft.CustomerEftVM returnModel = GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
-            return returnModel;
+            return GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
         }
 
         #region // NOTE : paypal modifications

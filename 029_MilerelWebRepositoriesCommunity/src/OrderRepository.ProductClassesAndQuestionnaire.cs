@@ -84,8 +84,7 @@ namespace Milerel.Web.Repositories.Community
             // -1 means no question page has been shown yet, so the first page that
             // OrderPrepGetQuestionare moves to is index 0.
             prefVM.CurrentQuesPageIndex = -1;
-            var preferencesVm = OrderPrepGetQuestionare(vmpath, prefVM);
-            return preferencesVm;
+            return OrderPrepGetQuestionare(vmpath, prefVM);
         }
     }
 }

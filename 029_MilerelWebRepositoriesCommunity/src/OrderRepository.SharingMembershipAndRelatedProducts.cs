@@ -449,8 +449,7 @@ namespace Milerel.Web.Repositories.Community
             contextData.CustomerCreditCardVM.SubCustomerId = oOrderLinePayementSchedule.SubCustomerId;          
             contextData.CustomerCreditCardVM.CallerViewModelGuid = oOrderLinePayementSchedule.ViewModelGuid;
 
-            var oViewModel = sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
-            return oViewModel;
+            return sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
         }
 
         #region "Private Helper Methods"

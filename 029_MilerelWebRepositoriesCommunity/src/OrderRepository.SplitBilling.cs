@@ -336,8 +336,7 @@ namespace Milerel.Web.Repositories.Community
             contextData.CustomerCreditCardVM.CallerViewModelGuid = contextData.ViewModelGuid;
             contextData.CustomerCreditCardVM.MasterCustomerId = contextData.CoPayorMCID;
             contextData.CustomerCreditCardVM.SubCustomerId = contextData.CoPayorSCID;
-            CustomerCreditCardVM customerCreditCardVM = sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
-            return customerCreditCardVM;
+            return sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
         }
 
         public CustomerCreditCardVM SplitBillAddEditCoPayorEditCreditCard(string vmPath, bool persistState, SplitBillCoPayorVM contextData)
@@ -361,8 +360,7 @@ namespace Milerel.Web.Repositories.Community
             contextData.CustomerEftVM.MasterCustomerId = contextData.CoPayorMCID;
             contextData.CustomerEftVM.SubCustomerId = contextData.CoPayorSCID;
 
-            CustomerEftVM customerEftVM = sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
-            return customerEftVM;
+            return sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
         }
     }
 }

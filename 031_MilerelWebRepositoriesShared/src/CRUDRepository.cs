@@ -1069,9 +1069,7 @@ namespace Milerel.Web.Repositories.Shared
         {
             var vmPathArr = vmPath.Split(new[] { "-" }, StringSplitOptions.RemoveEmptyEntries);
             var name = vmPathArr[0];
-            var securityApp = name + "." + formId;
-
-            return securityApp;
+            return name + "." + formId;
         }  
     }
 }

@@ -751,8 +751,7 @@ namespace Milerel.Web.Repositories.Shared
 
             }
 
-            List<LookUpTypeViewModel> colTosort = sortedCollection.ToList();
-            return colTosort;
+            return sortedCollection.ToList();
         }
 
         private static void SetModelResultGridColumnProps(Column col, GenericLookUpViewModel model)

@@ -119,9 +119,7 @@ namespace Milerel.Web.Repositories.Shared
 			// Results cached under the same vmPath are dropped, so the enlarged page is fetched.
 			if (persistState)
 				base.State.Session.Remove(base.SessionKey + "." + vmPath);
-			var model = GetSearchResultsViewModel(vmPath, persistState, searchContext, searchVMPath);
-
-			return model;
+			return GetSearchResultsViewModel(vmPath, persistState, searchContext, searchVMPath);
 		}
 
 		public virtual SearchResults<CommitteeSearchResultVM> PopulateSearchResultsViewModel(CommitteeSearchVM searchContext)

@@ -2409,9 +2409,7 @@ namespace Milerel.Web.Repositories.Shared
         {
             var paths = vmPath.Split(new[] { "-" }, StringSplitOptions.RemoveEmptyEntries);
             var subSystem = paths[0];
-            var moduleLocation = subSystem + "." + formId;
-
-            return moduleLocation;
+            return subSystem + "." + formId;
         }
 
         public FavoritesVM GetFavoriteDetails(string vmPath, bool persistState, FavoritesVM contextData)

@@ -265,8 +265,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
 
         public virtual ConstituentSummaryViewModel PopulateConstituentSummaryViewModel(ModuleContext contextData)
         {
-            var viewModel = new ConstituentSummaryViewModel();
-            return viewModel;
+            return new ConstituentSummaryViewModel();
         }
         #endregion
 
