@@ -320,7 +320,7 @@ namespace Milerel.Web.Repositories.Community
         {
             OrderLinePayementScheduleVM customOrderLinePayementScheduleVM = base.GetOrderLinePayementSchedule(vmPath, persistState, contextData);
             vmPath = vmPath + "-AddCustomerCreditCardView";
-            ((sharedRepository as SharedRepository) as Controllers.Core.BaseControllerRepository).State = base.State;
+            (sharedRepository as SharedRepository).State = base.State;
             contextData.ViewEditCustomerCreditCardVM.MasterCustomerId = customOrderLinePayementScheduleVM.MasterCustomerId;
             contextData.ViewEditCustomerCreditCardVM.SubCustomerId = customOrderLinePayementScheduleVM.SubCustomerId;
             contextData.ViewEditCustomerCreditCardVM.CallerViewModelGuid = customOrderLinePayementScheduleVM.ViewModelGuid;
@@ -332,7 +332,7 @@ namespace Milerel.Web.Repositories.Community
             SaveSplitBillInSession(contextData);
             if (string.IsNullOrEmpty(vmPath))
                 vmPath = "Order.SplitBillCoPayor";
-            ((sharedRepository as SharedRepository) as Controllers.Core.BaseControllerRepository).State = base.State;
+            (sharedRepository as SharedRepository).State = base.State;
             contextData.CustomerCreditCardVM.CallerViewModelGuid = contextData.ViewModelGuid;
             contextData.CustomerCreditCardVM.MasterCustomerId = contextData.CoPayorMCID;
             contextData.CustomerCreditCardVM.SubCustomerId = contextData.CoPayorSCID;
@@ -343,7 +343,7 @@ namespace Milerel.Web.Repositories.Community
         {
             SaveSplitBillInSession(contextData);
             vmPath = vmPath + "-AddCustomerCreditCardView";
-            ((sharedRepository as SharedRepository) as Controllers.Core.BaseControllerRepository).State = base.State;
+            (sharedRepository as SharedRepository).State = base.State;
             contextData.ViewEditCustomerCreditCardVM.MasterCustomerId = contextData.CoPayorMCID;
             contextData.ViewEditCustomerCreditCardVM.SubCustomerId = contextData.CoPayorSCID;
             contextData.ViewEditCustomerCreditCardVM.CallerViewModelGuid = contextData.ViewModelGuid;
@@ -355,7 +355,7 @@ namespace Milerel.Web.Repositories.Community
             SaveSplitBillInSession(contextData);
             if (string.IsNullOrEmpty(vmPath))
                 vmPath = "Order.SplitBillCoPayor";
-            ((sharedRepository as SharedRepository) as Controllers.Core.BaseControllerRepository).State = base.State;
+            (sharedRepository as SharedRepository).State = base.State;
             contextData.CustomerEftVM.CallerViewModelGuid = contextData.ViewModelGuid;
             contextData.CustomerEftVM.MasterCustomerId = contextData.CoPayorMCID;
             contextData.CustomerEftVM.SubCustomerId = contextData.CoPayorSCID;

@@ -110,7 +110,7 @@ namespace Milerel.Web.Repositories.Shared
             // Load-more does not move to the next page; it widens the page by 20 rows so the same
             // page is fetched again with more rows. For example, a page size of 20 becomes 40,
             // then 60.
-            meetingSearchVM.PageSize = (int)meetingSearchVM.PageSize + 20;
+            meetingSearchVM.PageSize = meetingSearchVM.PageSize + 20;
             // Results cached under vmPath are dropped, so the larger page is fetched.
             if (persistState)
                 this.State.Session.Remove(this.SessionKey + "." + vmPath);
