@@ -389,7 +389,7 @@ namespace Milerel.Web.Repositories.Community
 
                 if (participationEdit)
                 {
-                    //Par-138379. Goes into the participatin edit blind after clicking on sessions count field
+                    //Goes into the participatin edit blind after clicking on sessions count field
                     if (contextData.IsEditMode)
                     {
                         participationInfo.MoveToDetailPage = false;
