@@ -124,7 +124,7 @@ namespace Milerel.Web.Repositories.Community
             contextData.SplitBillingOrderInformationListItems = new List<SplitBillingOrderInformationListVM>();
             if (orderMasters != null && orderMasters.Count == 1)
             {
-                oOrderMaster = (OrderMaster)orderMasters[0];
+                oOrderMaster = orderMasters[0];
                 contextData.PrimaryBillMasterCustomerId = oOrderMaster.BillMasterCustomerId;
                 contextData.PrimaryBillSubCustomerId = oOrderMaster.BillSubCustomerId;
                 contextData.PrimaryBillCustomerName = oOrderMaster.BillToCustomer.LabelName;
@@ -320,7 +320,7 @@ namespace Milerel.Web.Repositories.Community
         {
             OrderLinePayementScheduleVM customOrderLinePayementScheduleVM = base.GetOrderLinePayementSchedule(vmPath, persistState, contextData);
             vmPath = vmPath + "-AddCustomerCreditCardView";
-            ((sharedRepository as SharedRepository) as Controllers.Core.BaseControllerRepository).State = base.State;
+            (sharedRepository as SharedRepository).State = base.State;
             contextData.ViewEditCustomerCreditCardVM.MasterCustomerId = customOrderLinePayementScheduleVM.MasterCustomerId;
             contextData.ViewEditCustomerCreditCardVM.SubCustomerId = customOrderLinePayementScheduleVM.SubCustomerId;
             contextData.ViewEditCustomerCreditCardVM.CallerViewModelGuid = customOrderLinePayementScheduleVM.ViewModelGuid;
@@ -332,19 +332,18 @@ namespace Milerel.Web.Repositories.Community
             SaveSplitBillInSession(contextData);
             if (string.IsNullOrEmpty(vmPath))
                 vmPath = "Order.SplitBillCoPayor";
-            ((sharedRepository as SharedRepository) as Controllers.Core.BaseControllerRepository).State = base.State;
+            (sharedRepository as SharedRepository).State = base.State;
             contextData.CustomerCreditCardVM.CallerViewModelGuid = contextData.ViewModelGuid;
             contextData.CustomerCreditCardVM.MasterCustomerId = contextData.CoPayorMCID;
             contextData.CustomerCreditCardVM.SubCustomerId = contextData.CoPayorSCID;
-            CustomerCreditCardVM customerCreditCardVM = sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
-            return customerCreditCardVM;
+            return sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
         }
 
         public CustomerCreditCardVM SplitBillAddEditCoPayorEditCreditCard(string vmPath, bool persistState, SplitBillCoPayorVM contextData)
         {
             SaveSplitBillInSession(contextData);
             vmPath = vmPath + "-AddCustomerCreditCardView";
-            ((sharedRepository as SharedRepository) as Controllers.Core.BaseControllerRepository).State = base.State;
+            (sharedRepository as SharedRepository).State = base.State;
             contextData.ViewEditCustomerCreditCardVM.MasterCustomerId = contextData.CoPayorMCID;
             contextData.ViewEditCustomerCreditCardVM.SubCustomerId = contextData.CoPayorSCID;
             contextData.ViewEditCustomerCreditCardVM.CallerViewModelGuid = contextData.ViewModelGuid;
@@ -356,13 +355,12 @@ namespace Milerel.Web.Repositories.Community
             SaveSplitBillInSession(contextData);
             if (string.IsNullOrEmpty(vmPath))
                 vmPath = "Order.SplitBillCoPayor";
-            ((sharedRepository as SharedRepository) as Controllers.Core.BaseControllerRepository).State = base.State;
+            (sharedRepository as SharedRepository).State = base.State;
             contextData.CustomerEftVM.CallerViewModelGuid = contextData.ViewModelGuid;
             contextData.CustomerEftVM.MasterCustomerId = contextData.CoPayorMCID;
             contextData.CustomerEftVM.SubCustomerId = contextData.CoPayorSCID;
 
-            CustomerEftVM customerEftVM = sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
-            return customerEftVM;
+            return sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
         }
     }
 }

@@ -20,7 +20,7 @@ namespace Milerel.Web.Repositories.Community
 {
     public partial class OrderRepository : Milerel.Web.Repositories.Generated.OrderRepository, Repositories.Community.Interfaces.IOrderRepository
     {
-        #region // NOTE : Request 53761 - Issues found with mobile order entry that needed addressed for EU
+        #region // NOTE : Issues found with mobile order entry that needed addressed for EU
         /// <summary>
         /// Method to Update Order Prep Model
         /// </summary>
@@ -137,7 +137,7 @@ namespace Milerel.Web.Repositories.Community
         }
         #endregion
 
-        #region // NOTE : Request 53761 - Issues found with mobile order entry that needed addressed for EU
+        #region // NOTE : Issues found with mobile order entry that needed addressed for EU
         /// <summary>
         /// To update Order Prep VM
         /// </summary>
@@ -165,7 +165,7 @@ namespace Milerel.Web.Repositories.Community
         }
         #endregion
 
-        #region // NOTE : Request 53761 - Issues found with mobile order entry that needed addressed for EU
+        #region // NOTE : Issues found with mobile order entry that needed addressed for EU
         private void OrderPrepUpdateOrderPrepVMFLineItemsFromOrderApi(Milerel.API.Generated.OrderInfo.OrderMaster order, Milerel.Web.Models.Community.Order.OrderPrepVM viewModel)
         {
             // The loop runs backwards so removing an item does not shift the positions still to be
@@ -212,7 +212,7 @@ namespace Milerel.Web.Repositories.Community
         }
         #endregion
 
-        #region // NOTE : Request 53761 - Issues found with mobile order entry that needed addressed for EU
+        #region // NOTE : Issues found with mobile order entry that needed addressed for EU
         /// <summary>
         /// Repository Method to handle the Event of SaveOrderPrepAndLoadAddProduct
         /// </summary>        
@@ -295,7 +295,7 @@ namespace Milerel.Web.Repositories.Community
                 customerEftInfoList.Fill();
                 if (customerEftInfoList != null && customerEftInfoList.Count > 0)
                 {
-                    customerEftInfo = (Milerel.API.Generated.CustomerInfo.CustomerEftInfo)customerEftInfoList[0];
+                    customerEftInfo = customerEftInfoList[0];
                 }
             }
             // Values from the stored record are applied first and the posted context values copied
@@ -392,8 +392,7 @@ namespace Milerel.Web.Repositories.Community
             // Customer ids come from the saved line item, so the save must run before these
             // assignments.
             contextData.CustomerEftVM.SubCustomerId = lineItem.SubCustomerId;
-            Milerel.Web.Models.Shared.CustomerEft.CustomerEftVM returnModel = GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
-            return returnModel;
+            return GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
         }
 
         // Added for Customer EFT
@@ -408,8 +407,7 @@ namespace Milerel.Web.Repositories.Community
             // Fill the MC and SC values after the SaveOrderLineItemModel method has been run
             contextData.CustomerEftVM.MasterCustomerId = lineItem.MasterCustomerId;
             contextData.CustomerEftVM.SubCustomerId = lineItem.SubCustomerId;
-            Milerel.Web.Models.Shared.CustomerEft.CustomerEftVM returnModel = GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
-            return returnModel;
+            return GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
         }
 
         // Added for Customer EFT
@@ -424,8 +422,7 @@ namespace Milerel.Web.Repositories.Community
             // Fill the MC and SC values after the SaveOrderLineItemModel method has been run
             contextData.CustomerEftVM.MasterCustomerId = lineItem.MasterCustomerId;
             contextData.CustomerEftVM.SubCustomerId = lineItem.SubCustomerId;
-            Milerel.Web.Models.Shared.CustomerEft.CustomerEftVM returnModel = GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
-            return returnModel;
+            return GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
         }
 
         // Added for Customer EFT
@@ -440,8 +437,7 @@ namespace Milerel.Web.Repositories.Community
             // Fill the MC and SC values after the SaveOrderLineItemModel method has been run
             contextData.CustomerEftVM.MasterCustomerId = lineItem.MasterCustomerId;
             contextData.CustomerEftVM.SubCustomerId = lineItem.SubCustomerId;
-            Milerel.Web.Models.Shared.CustomerEft.CustomerEftVM returnModel = GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
-            return returnModel;
+            return GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
         }
 
         // Added for Customer EFT
@@ -456,11 +452,10 @@ namespace Milerel.Web.Repositories.Community
             // Fill the MC and SC values after the SaveOrderLineItemModel method has been run
             contextData.CustomerEftVM.MasterCustomerId = lineItem.MasterCustomerId;
             contextData.CustomerEftVM.SubCustomerId = lineItem.SubCustomerId;
-            Milerel.Web.Models.Shared.CustomerEft.CustomerEftVM returnModel = GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
-            return returnModel;
+            return GetCustomerEftEditVM(vmPath, persistState, contextData.CustomerEftVM);
         }
 
-        #region // NOTE : REQUEST ID: 68221 March 2019 Release changes - EU Ticket - paypal modifications
+        #region // NOTE : paypal modifications
         public Milerel.Web.Models.Shared.CustomerCreditCard.CustomerCreditCardVM SaveMtgOrderLineItemAndViewEditCard(
             string vmPath, bool persistState, Milerel.Web.Models.Generated.Order.MTGOrderEntryLineItem contextData)
         {
