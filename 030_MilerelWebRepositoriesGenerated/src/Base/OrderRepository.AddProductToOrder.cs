@@ -95,7 +95,7 @@ namespace Milerel.Web.Repositories.Generated.Base {
 					_SubscriptionIssuesList.IsEndDate = contextData.IsEndDate;
 					_SubscriptionIssuesList.ViewModelGuid = contextData.ViewModelGuid;
 					_SubscriptionIssuesList.CallerViewModelGuid = contextData.CallerViewModelGuid;
-                    _SubscriptionIssuesList.TargetEventName = contextData.TargetEventName;  // PER-13431
+                    _SubscriptionIssuesList.TargetEventName = contextData.TargetEventName;
 					_SubscriptionIssuesList.SourceGridColNames = contextData.SourceGridColNames;
 					_SubscriptionIssuesList.TargetFieldNames = contextData.TargetFieldNames;
 				}
@@ -104,7 +104,7 @@ namespace Milerel.Web.Repositories.Generated.Base {
 
 			#region Process and Return
 			//Prepare return data
-			_SubscriptionIssuesList.VmPath = vmPath.Replace("-", "."); //PER-12849
+			_SubscriptionIssuesList.VmPath = vmPath.Replace("-", ".");
 			// This is set again here so the flag is returned even when no order or line was found
 			// and the mapper block was skipped.
 			_SubscriptionIssuesList.IsEndDate = contextData.IsEndDate;
@@ -112,7 +112,7 @@ namespace Milerel.Web.Repositories.Generated.Base {
 			#endregion Process and Return
 		}
 
-        #region PER-13755 Save and Calculate methods for Line Item (used when this is invoked via BackToOrderEntry action and when the record was not already loaded to session when Order Entry main logic executed.)
+        #region Save and Calculate methods for Line Item (used when this is invoked via BackToOrderEntry action and when the record was not already loaded to session when Order Entry main logic executed.)
         /// <summary>
         /// This saves an edited line back into the cached order and recalculates prices. It also
         /// works when the line was never loaded into session for this view, for example on a return
@@ -147,7 +147,7 @@ namespace Milerel.Web.Repositories.Generated.Base {
                 // view's key and not the caller's.
                 storeObj.ViewModelGuid = contextData.ViewModelGuid;
             }
-            storeObj.VmPath = vmPath.Replace("-", ".");  // PER-12849
+            storeObj.VmPath = vmPath.Replace("-", ".");
 
             // The order business object is read from the caller's (order entry) session key, not
             // from this view's key.
@@ -175,7 +175,7 @@ namespace Milerel.Web.Repositories.Generated.Base {
             // Line details are copied from the request before chooser details are filled, and the
             // chooser step works on the updated line.
             CopyLineDetailsFromContext(ref contextData, ref storeObj, vmPath);
-            PopulateChooserDetails(ref contextData, ref storeObj, vmPath); // PER-12438 Need to populate child LineItem Chooser details.
+            PopulateChooserDetails(ref contextData, ref storeObj, vmPath); // Need to populate child LineItem Chooser details.
             //Save to session
             if (persistState)
             {
@@ -187,9 +187,8 @@ namespace Milerel.Web.Repositories.Generated.Base {
             return storeObj;
             #endregion Process and Return
         }
-        #endregion PER-13755
+        #endregion
 
-        #region PER-20010
         /// <summary>
 		/// Gets the add product to order.
 		/// </summary>
@@ -218,7 +217,7 @@ namespace Milerel.Web.Repositories.Generated.Base {
 				// The key follows the guid of the new model, so a fresh screen is persisted under
 				// its own guid.
 				SessionKey = base.SessionKey + "." + viewModel.ViewModelGuid;
-				//PER-13902 Display Or Hide Quick Add Section base on application parameter 
+				//Display Or Hide Quick Add Section base on application parameter 
 				viewModel.ShowQuickAddSectionFlag = string.Equals(DRATATIXCachedApplicationParameter.GetCachedData(new Milerel.API.Core.BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), contextData.ORGID, contextData.ORGUNITID, "USR", "NOVUS_APS_SHOW_QUICK_ADD_SECTION")?.ParameterValue, "Y", StringComparison.InvariantCultureIgnoreCase);
                 // The user's current branch is used as the branch filter only on a new screen when
                 // this parameter is "Y".
@@ -417,7 +416,7 @@ namespace Milerel.Web.Repositories.Generated.Base {
 					// OrderBy keeps the original order among equal parent ids, so the same data
 					// always fills the page in the same order.
 					List<Milerel.API.Generated.DatabaseInfo.Functions.TableValued.DRATATIXSearchProductInfoOutput> sortedSearchResults = _SearchResults.OrderBy(sort => sort.ParentProductId).ToList();
-					// sort results based on parent product Id. So that we will get same result set after ordering the same. PER-8989
+					// sort results based on parent product Id. So that we will get same result set after ordering the same.
 					foreach (var _SearchResult in sortedSearchResults)
 					{
 						{
@@ -441,7 +440,7 @@ namespace Milerel.Web.Repositories.Generated.Base {
 
 			#region Process and Return
 			//Prepare return data
-			viewModel.VmPath = vmPath.Replace("-", "."); //PER-12849
+			viewModel.VmPath = vmPath.Replace("-", ".");
 			//Save to session
 			if (persistState)
 			{
@@ -452,6 +451,5 @@ namespace Milerel.Web.Repositories.Generated.Base {
 			return viewModel;
 			#endregion Process and Return
 		}
-        #endregion PER-20010
     }
 }

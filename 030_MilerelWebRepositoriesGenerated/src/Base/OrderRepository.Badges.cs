@@ -48,7 +48,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             foreach (API.Generated.OrderInfo.OrderDetailBadge orderItemBadge in orderDetail.Badges.Expand())
             {
                 badgeInfo = new BadgeInfo();
-                CommonHelper.UpdateViewModel(orderItemBadge, badgeInfo); //do not try to assign model class to API obj; Refer to issue - The order fails to load when e-ticket field type is set as memo
+                CommonHelper.UpdateViewModel(orderItemBadge, badgeInfo); //do not try to assign model class to API obj; the order fails to load when e-ticket field type is set as memo
                 badgeInfo.BadgeProduct = orderDetail.Product.ProductCode + " - " + orderDetail.Product.LongName;
                 var cultureInfo = new CultureInfo("en-US", false);
                 var textInfo = cultureInfo.TextInfo;

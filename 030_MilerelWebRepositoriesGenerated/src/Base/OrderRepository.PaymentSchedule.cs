@@ -294,7 +294,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                 .Select(i => orderDetail.ValidationIssues[i])
                 .Where(t => t.ResponseRequired && t.Responded && t.Response.StandardResponseValue == StandardResponseEnum.Cancel).Count();
 
-                //Important to not to add a new issue to the model for DCR8
+                //Important to not to add a new issue to the model
                 if (orderMasterColl.ValidationIssues.Count > 0 && !(storeObj.IsResponseCancel ?? false))
                 {
                     // No required responses yet means this is the first pass, so every order-level
@@ -388,7 +388,6 @@ namespace Milerel.Web.Repositories.Generated.Base
 
                 // If AutoPayMethodCode is ever cleared while stepping through payment schedule (e.g. due to
                 // ValidateAndUpdatePaymentSchedule), then we need to reset the AutoPayMethodCode to the right value. 
-                // This caused an enhancement. DB 102764
                 orderDetail.AutoPayMethodCode = autoPayMethodCode;
 
                 ((Milerel.API.Base.OrderInfo.OrderDetail)orderDetail).IsScheduleForced = true;

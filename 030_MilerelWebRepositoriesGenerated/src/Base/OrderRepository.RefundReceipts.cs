@@ -117,7 +117,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                 retVal = checkReceipt;      
             }
 
-            // Fill receipts for common properties GCR-Order - Refund
+            // Fill receipts for common properties
             retVal.Index = index;
 
             // OrderDate is replaced here with the receipt's CCStartDate. This overwrites nothing,
