@@ -422,9 +422,7 @@ namespace Milerel.Web.Repositories.Generated.Base
         public virtual ConstituentNameInfoViewModel PopulateConstituentNameInfoViewModel(ModuleContext contextData)
         {
             // Returns an empty model; nothing from contextData is read.
-            ConstituentNameInfoViewModel returnVal = new ConstituentNameInfoViewModel();
-
-            return returnVal;
+            return new ConstituentNameInfoViewModel();
         }
     }
     #endregion

@@ -31,7 +31,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 		    // together.
 		    var vmGuid = contextData.ViewModelGuid;
 		    IndividualContactInformationViewModel viewModel = null;
-		    var apiObj = (CustomerCommunications) null;
+		    CustomerCommunications apiObj = null;
 		    if (vmGuid != null)
 		    {
 				// Get view model and API object from session using view model GUID.

@@ -130,13 +130,12 @@ namespace Milerel.Web.Repositories.Generated.Base
 
 
                 // Delete contact tracking document
-                var acts = storeObj.Attachments;
                 // Attachments are matched to stored documents by file name against
                 // DocumentDescription, so every stored document with that description is deleted,
                 // not just one.
-                if (acts.Any(a => a.IsDeleted == true == true))
+                if (storeObj.Attachments.Any(a => a.IsDeleted == true))
                 {
-                    foreach (FileDetailViewModel item in storeObj.Attachments.Where(a => a.IsDeleted == true == true))
+                    foreach (FileDetailViewModel item in storeObj.Attachments.Where(a => a.IsDeleted == true))
                     {
                         var matchedItems = contactTrackingActivity.ActivityDocs.FindAll(d => d.DocumentDescription.Equals(item.FileName));
                         

@@ -90,7 +90,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 		private void UpdateWithAddress(Milerel.Web.Models.Generated.CRM360.ConstituentNameAndAddressViewModel viewModel, Milerel.Web.Models.Generated.CRM360.Contexts.IndividualParentSearchContext searchContext)
 		{
 			//Get all addresses for customer
-			Milerel.API.Generated.CustomerInfo.CustomerAddressDetails addressDetails = (Milerel.API.Generated.CustomerInfo.CustomerAddressDetails)(object)Global.GetCollection(new Milerel.API.Core.BusinessContext(searchContext.UserID, searchContext.ORGID, searchContext.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "CustomerAddressDetails");
+			Milerel.API.Generated.CustomerInfo.CustomerAddressDetails addressDetails = (Milerel.API.Generated.CustomerInfo.CustomerAddressDetails)Global.GetCollection(new Milerel.API.Core.BusinessContext(searchContext.UserID, searchContext.ORGID, searchContext.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "CustomerAddressDetails");
 			
 			addressDetails.Filter.Add("MasterCustomerId", searchContext.ParentConstituentId);
 			addressDetails.Filter.Add("SubCustomerId", searchContext.SubCustomerId.ToString());
@@ -111,7 +111,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 		private void UpdateWithParentPrimaryAddress(Milerel.Web.Models.Generated.CRM360.ConstituentNameAndAddressViewModel viewModel, Milerel.Web.Models.Generated.CRM360.Contexts.IndividualParentSearchContext searchContext)
 		{
 			//Get all addresses for customer
-			Milerel.API.Generated.CustomerInfo.CustomerAddressDetails addressDetails = (Milerel.API.Generated.CustomerInfo.CustomerAddressDetails)(object)Global.GetCollection(new Milerel.API.Core.BusinessContext(searchContext.UserID, searchContext.ORGID, searchContext.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "CustomerAddressDetails");
+			Milerel.API.Generated.CustomerInfo.CustomerAddressDetails addressDetails = (Milerel.API.Generated.CustomerInfo.CustomerAddressDetails)Global.GetCollection(new Milerel.API.Core.BusinessContext(searchContext.UserID, searchContext.ORGID, searchContext.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "CustomerAddressDetails");
 			
 			addressDetails.Filter.Add("MasterCustomerId", searchContext.ParentConstituentId);
 			addressDetails.Filter.Add("SubCustomerId", searchContext.SubCustomerId.ToString());
@@ -202,7 +202,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 			}
 
 			//Get all addresses for customer
-			Milerel.API.Generated.CustomerInfo.CustomerAddressDetails addressDetails = (Milerel.API.Generated.CustomerInfo.CustomerAddressDetails)(object)Global.GetCollection(new Milerel.API.Core.BusinessContext(viewModel.UserID, viewModel.ORGID, viewModel.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "CustomerAddressDetails");
+			Milerel.API.Generated.CustomerInfo.CustomerAddressDetails addressDetails = (Milerel.API.Generated.CustomerInfo.CustomerAddressDetails)Global.GetCollection(new Milerel.API.Core.BusinessContext(viewModel.UserID, viewModel.ORGID, viewModel.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "CustomerAddressDetails");
 			
 			addressDetails.Filter.Add("MasterCustomerId", viewModel.ParentSearchContext.ParentConstituentId);
 			addressDetails.Filter.Add("SubCustomerId", viewModel.ParentSearchContext.SubCustomerId.ToString());
@@ -299,7 +299,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 				Milerel.Web.Models.Core.Utility.CopyValues(viewModel, storeObj, false);
 
 			//Get all addresses for customer
-			Milerel.API.Generated.CustomerInfo.CustomerAddressDetails addressDetails = (Milerel.API.Generated.CustomerInfo.CustomerAddressDetails)(object)Global.GetCollection(new Milerel.API.Core.BusinessContext(viewModel.UserID, viewModel.ORGID, viewModel.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "CustomerAddressDetails");
+			Milerel.API.Generated.CustomerInfo.CustomerAddressDetails addressDetails = (Milerel.API.Generated.CustomerInfo.CustomerAddressDetails)Global.GetCollection(new Milerel.API.Core.BusinessContext(viewModel.UserID, viewModel.ORGID, viewModel.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "CustomerAddressDetails");
 			
 			addressDetails.Filter.Add("MasterCustomerId", viewModel.ParentSearchContext.ParentConstituentId);
 			addressDetails.Filter.Add("SubCustomerId", viewModel.ParentSearchContext.SubCustomerId.ToString());
@@ -383,7 +383,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 			Milerel.API.Generated.CustomerInfo.ContactTrackingActivity contactTrackingActivity = null;
 			Milerel.Web.Models.Core.Utility.CopyValues(contextData, model, false);
 			
-			 contactTrackingActivities = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)(object)Global.GetCollection(new Milerel.API.Core.BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
+			 contactTrackingActivities = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Global.GetCollection(new Milerel.API.Core.BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
 			if(contactTrackingActivities != null)
 			{
 				contactTrackingActivities.Filter.Add("MasterCustomerId", contextData.MasterCustomerId);

@@ -164,7 +164,7 @@ Milerel.API.Base.OrderInfo.OrderMasters cachedOrderObj = State.Session.Get<Miler
 if (cachedOrderObj != null && cachedOrderObj.Count > 0)
 {
 Milerel.API.Generated.OrderInfo.OrderMaster orderMaster = cachedOrderObj[0] as Milerel.API.Generated.OrderInfo.OrderMaster;
-Milerel.API.Generated.OrderInfo.OrderDetail orderLineItem = ((List<Milerel.API.Core.BusinessObject>)orderMaster.Details).Cast<Milerel.API.Generated.OrderInfo.OrderDetail>().Where(od => od.OrderLineNumber == item.LineNumber).FirstOrDefault() as Milerel.API.Generated.OrderInfo.OrderDetail;
+Milerel.API.Generated.OrderInfo.OrderDetail orderLineItem = ((List<Milerel.API.Core.BusinessObject>)orderMaster.Details).Cast<Milerel.API.Generated.OrderInfo.OrderDetail>().Where(od => od.OrderLineNumber == item.LineNumber).FirstOrDefault();
 if (orderLineItem != null)
 {
 if (!TIMSS.Common.Utilities.StringsEqual(orderLineItem.DRATATIXDiscountReasonCode, item.DRATATIXDiscountReasonCode)) orderLineItem.DRATATIXDiscountReasonCode = item.DRATATIXDiscountReasonCode;
@@ -208,8 +208,7 @@ customers.Filter.Add("SubCustomerId", subCustomerId.ToString());
 customers.Fill();
 if (customers.Count > 0)
 {
-Milerel.API.Generated.CustomerInfo.Customer customer = customers[0];
-return customer;
+return customers[0];
 }
 }
 return null;

@@ -117,11 +117,11 @@ namespace Milerel.Web.Repositories.Generated.Base
             storeObj.RateCodes = lookUpTypeViewModelColl.Collection;
             storeObj.RateCode = lookUpTypeViewModelColl.DefaultCode;
 
-            var orderDetail = badgeOrderMaster.Details.Expand().Cast<API.Generated.OrderInfo.OrderDetail>().Where(line => line.OrderLineNumber == storeObj.OrderLineNumber).FirstOrDefault() as API.Generated.OrderInfo.OrderDetail;
+            var orderDetail = badgeOrderMaster.Details.Expand().Cast<API.Generated.OrderInfo.OrderDetail>().Where(line => line.OrderLineNumber == storeObj.OrderLineNumber).FirstOrDefault();
             API.Generated.OrderInfo.OrderDetailBadge orderBadge = null;
 
             if (isUpdate)
-                orderBadge = orderDetail.Badges.Expand().Cast<API.Generated.OrderInfo.OrderDetailBadge>().Where(b => b.BadgeSeq == storeObj.BadgeSeq).FirstOrDefault() as API.Generated.OrderInfo.OrderDetailBadge;
+                orderBadge = orderDetail.Badges.Expand().Cast<API.Generated.OrderInfo.OrderDetailBadge>().Where(b => b.BadgeSeq == storeObj.BadgeSeq).FirstOrDefault();
             else
                 orderBadge = orderDetail.Badges.Expand().Add();
 
@@ -198,8 +198,8 @@ namespace Milerel.Web.Repositories.Generated.Base
                     else
                         orderItems = orderMaster.Details;
 
-                    var orderDetail = orderMaster.Details.Expand().Cast<API.Generated.OrderInfo.OrderDetail>().Where(line => line.OrderLineNumber == storeObj.OrderLineNumber).FirstOrDefault() as API.Generated.OrderInfo.OrderDetail;
-                    var orderBageObj = orderDetail.Badges.Cast<API.Generated.OrderInfo.OrderDetailBadge>().Where(b => b.BadgeSeq == storeObj.BadgeSeq).FirstOrDefault() as API.Generated.OrderInfo.OrderDetailBadge;
+                    var orderDetail = orderMaster.Details.Expand().Cast<API.Generated.OrderInfo.OrderDetail>().Where(line => line.OrderLineNumber == storeObj.OrderLineNumber).FirstOrDefault();
+                    var orderBageObj = orderDetail.Badges.Cast<API.Generated.OrderInfo.OrderDetailBadge>().Where(b => b.BadgeSeq == storeObj.BadgeSeq).FirstOrDefault();
 
                     CommonHelper.UpdateBusinessObject(storeObj, orderBageObj);
                     
@@ -234,8 +234,8 @@ namespace Milerel.Web.Repositories.Generated.Base
             var badgeOrderMasters = State.Session.Get<API.Generated.OrderInfo.OrderMasters>(StoreObjSessionKey+"_APIObj");
            
             var badgeOrderMaster = (badgeOrderMasters[0] as API.Base.OrderInfo.OrderMaster);
-            var orderDetail = badgeOrderMaster.Details.Expand().Cast<API.Generated.OrderInfo.OrderDetail>().Where(line => line.OrderLineNumber == contextData.OrderLineNumber).FirstOrDefault() as API.Generated.OrderInfo.OrderDetail;
-            var orderBadge = orderDetail.Badges.Expand().Cast<API.Generated.OrderInfo.OrderDetailBadge>().Where(b => b.BadgeSeq == contextData.BadgeSeq).FirstOrDefault() as API.Generated.OrderInfo.OrderDetailBadge;
+            var orderDetail = badgeOrderMaster.Details.Expand().Cast<API.Generated.OrderInfo.OrderDetail>().Where(line => line.OrderLineNumber == contextData.OrderLineNumber).FirstOrDefault();
+            var orderBadge = orderDetail.Badges.Expand().Cast<API.Generated.OrderInfo.OrderDetailBadge>().Where(b => b.BadgeSeq == contextData.BadgeSeq).FirstOrDefault();
 
             orderDetail.Badges.Expand().Remove(orderBadge);
             badgeOrderMasters.Save();
@@ -271,7 +271,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                 storeObj.BadgeDescriptionResults.Clear();
                 storeObj.BadgeSearchResults.Clear();
                 //Get the order item of the requested line
-                API.Generated.OrderInfo.OrderDetail orderLine = badgeOrderMaster.Details.Expand().Cast<API.Generated.OrderInfo.OrderDetail>().Where(line => line.OrderLineNumber == contextData.OrderLineNumber).FirstOrDefault() as API.Generated.OrderInfo.OrderDetail;
+                API.Generated.OrderInfo.OrderDetail orderLine = badgeOrderMaster.Details.Expand().Cast<API.Generated.OrderInfo.OrderDetail>().Where(line => line.OrderLineNumber == contextData.OrderLineNumber).FirstOrDefault();
                 storeObj.ProductName = orderLine.Product.LongName;
                 AddingBadgeInfo(orderLine, storeObj);
 
@@ -324,12 +324,10 @@ namespace Milerel.Web.Repositories.Generated.Base
 
             if (storeObj == null)
             {
-                var vmPrime = "OrderEntryView";
-
                 var tmpConextData = new OrderEntryModel();
                 tmpConextData.ViewModelGuid = contextData.CallerViewModelGuid;
 
-                var controllerResult = this.GetOrderEntryModel(vmPrime, tmpConextData);
+                var controllerResult = this.GetOrderEntryModel("OrderEntryView", tmpConextData);
                 if (controllerResult != null)
                 {
                     if (controllerResult.LineItems.Any(line => line.LineNumber.Equals(contextData.LineNumber)))

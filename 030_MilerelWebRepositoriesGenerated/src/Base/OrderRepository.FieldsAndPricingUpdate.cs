@@ -68,8 +68,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 
       // The EFT view path is derived from the caller's path, e.g. "order1" becomes
       // "order1-AddCustomerEftView".
-      var customerEftVM = sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
-      return customerEftVM;
+      return sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
     }
     #endregion
 

@@ -468,7 +468,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                     this.chooserRepostiory.State = this.State;
                 }
 
-                chooserModel = this.chooserRepostiory.GetGenericLookUpViewModel(vmPath, true, true, (GenericLookUpViewModel)contextData);
+                chooserModel = this.chooserRepostiory.GetGenericLookUpViewModel(vmPath, true, true, contextData);
                 chooserModel.ViewModelGuid = contextData.ViewModelGuid;
                 chooserModel.VmPath = contextData.VmPath;
             }

@@ -163,10 +163,8 @@ namespace Milerel.Web.Repositories.Generated.Base
         /// </summary>
         private string GetFormattedAddress(RefundCreditCardReceiptOrderLineDetail ccReceipt)
         {
-            string retVal = string.Empty;
-            retVal = string.Format("{0}\n{1}\n{2} {3}", ccReceipt.AddressLine1, ccReceipt.City, ccReceipt.State,
+            return string.Format("{0}\n{1}\n{2} {3}", ccReceipt.AddressLine1, ccReceipt.City, ccReceipt.State,
                                 ccReceipt.PostalCode);
-            return retVal;
         }
 
         /// <summary>

@@ -286,9 +286,6 @@ namespace Milerel.Web.Repositories.Generated.Base
         if (currentLineItemModel != null)
         {
           //To remove AddProductToOrderView's hard depedancy on Product Module
-          string vmPath2 = "AddProductToOrderView";
-          bool persistState2 = true;
-          
           var context = new AddProductToOrder
           {
             LoadResults = false,
@@ -311,7 +308,7 @@ namespace Milerel.Web.Repositories.Generated.Base
           context.ProductId = currentLineItemModel.ProductId;
           context.OrderNumber = currentLineItemModel.OrderNumber;
           context.OrderDate = currentLineItemModel.OrderDate;
-          addProductToOrder = GetAddProductToOrder(vmPath2, persistState2, context);
+          addProductToOrder = GetAddProductToOrder("AddProductToOrderView", true, context);
           // Sub-product search is the reverse of package search; a missing package flag counts as
           // false, which turns sub-product search on.
           addProductToOrder.IsSearchForSubProduct = !addProductToOrder.IsSearchForPackageProduct.GetValueOrDefault();
@@ -320,8 +317,6 @@ namespace Milerel.Web.Repositories.Generated.Base
       else
       {
         //To remove AddProductToOrderView's hard depedancy on Product Module
-        string vmPath2 = "AddProductToOrderView";
-        bool persistState2 = true;
         var context = new AddProductToOrder
         {
           LoadResults = false,
@@ -331,7 +326,7 @@ namespace Milerel.Web.Repositories.Generated.Base
         context.MaxRecordsReturn = 20;
         context.OrderNumber = storeOrderEntryModelObj.OrderNumber;
         context.OrderDate = storeOrderEntryModelObj.OrderDate;
-        addProductToOrder = GetAddProductToOrder(vmPath2, persistState2, context);
+        addProductToOrder = GetAddProductToOrder("AddProductToOrderView", true, context);
       }
       return addProductToOrder;
     }

@@ -325,7 +325,6 @@ namespace Milerel.Web.Repositories.Generated.Base
                     // model, so they survive the rebuild unchanged.
                     retVal = CreateTransferReviewModel(retVal, transferProcessResult, retVal.CreateFullTermFlag, retVal.OriginalOrderRateStructure, retVal.OriginalOrderRateCode, contextData.CallerViewModelGuid);
 
-                    SessionName2 = string.Empty;
                     // The rebuilt review model has its own guid, so it is saved under that key.
                     // Later calls find it through the first lookup above.
                     SessionName2 = base.SessionKey + "." + (retVal).ViewModelGuid;
@@ -380,7 +379,6 @@ namespace Milerel.Web.Repositories.Generated.Base
                         // null.
                         retVal = CreateTransferReviewModel(retVal, transferProcessResult, orderTransferModel.CreateFullTermOrderFlag, orderTransferModel.RateStructure, orderTransferModel.RateCode, contextData.CallerViewModelGuid);
 
-                        SessionName2 = string.Empty;
                         SessionName2 = base.SessionKey + "." + (retVal).ViewModelGuid;
                     }
                 }

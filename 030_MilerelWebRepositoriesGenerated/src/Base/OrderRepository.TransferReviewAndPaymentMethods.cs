@@ -262,9 +262,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 
             // The card view path is the caller path plus "-AddCustomerCreditCardView". For
             // example, "Order" becomes "Order-AddCustomerCreditCardView".
-            var addCreditCardVm = this.sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
-
-            return addCreditCardVm;
+            return this.sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
         }
 
         /// <summary>
@@ -280,9 +278,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             contextData.CustomerCreditCardVM.MasterCustomerId = storeObj.MasterCustomerId;
             contextData.CustomerCreditCardVM.SubCustomerId = storeObj.SubCustomerId;
 
-            var addCreditCardVm = this.sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
-
-            return addCreditCardVm;
+            return this.sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
         }
 
         public Milerel.Web.Models.Shared.CustomerCreditCard.CustomerCreditCardVM SaveMbrOrderLineItemAndCreditCard(string vmPath, bool persistState, Milerel.Web.Models.Generated.Order.MBROrderEntryLineItem contextData)
@@ -294,9 +290,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             contextData.CustomerCreditCardVM.MasterCustomerId = storeObj.MasterCustomerId;
             contextData.CustomerCreditCardVM.SubCustomerId = storeObj.SubCustomerId;
 
-            var addCreditCardVm = this.sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
-
-            return addCreditCardVm;
+            return this.sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
         }
 
         public Milerel.Web.Models.Shared.CustomerCreditCard.CustomerCreditCardVM SaveMiscOrderLineItemAndCreditCard(string vmPath, bool persistState, Milerel.Web.Models.Generated.Order.MISCOrderEntryLineItem contextData)
@@ -308,9 +302,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             contextData.CustomerCreditCardVM.MasterCustomerId = storeObj.MasterCustomerId;
             contextData.CustomerCreditCardVM.SubCustomerId = storeObj.SubCustomerId;
 
-            var addCreditCardVm = this.sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
-
-            return addCreditCardVm;
+            return this.sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
         }
 
         public Milerel.Web.Models.Shared.CustomerCreditCard.CustomerCreditCardVM SaveMtgOrderLineItemAndCreditCard(string vmPath, bool persistState, Milerel.Web.Models.Generated.Order.MTGOrderEntryLineItem contextData)
@@ -322,9 +314,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             contextData.CustomerCreditCardVM.MasterCustomerId = storeObj.MasterCustomerId;
             contextData.CustomerCreditCardVM.SubCustomerId = storeObj.SubCustomerId;
 
-            var addCreditCardVm = this.sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
-
-            return addCreditCardVm;
+            return this.sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
         }
 
         public Milerel.Web.Models.Shared.CustomerCreditCard.CustomerCreditCardVM SaveSubOrderLineItemAndCreditCard(string vmPath, bool persistState, Milerel.Web.Models.Generated.Order.SUBOrderEntryLineItem contextData)
@@ -336,9 +326,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             contextData.CustomerCreditCardVM.MasterCustomerId = storeObj.MasterCustomerId;
             contextData.CustomerCreditCardVM.SubCustomerId = storeObj.SubCustomerId;
 
-            var addCreditCardVm = this.sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
-
-            return addCreditCardVm;
+            return this.sharedRepository.GetAddOrEditCustomerCreditCardVM(vmPath + "-AddCustomerCreditCardView", persistState, contextData.CustomerCreditCardVM);
         }
 
         /// <summary>
@@ -388,9 +376,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             contextData.CustomerEftVM.MasterCustomerId = storeObj.MasterCustomerId;
             contextData.CustomerEftVM.SubCustomerId = storeObj.SubCustomerId;
 
-            var addCustmEftVm = this.sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
-
-            return addCustmEftVm;
+            return this.sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
         }
 
         /// <summary>
@@ -405,9 +391,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             contextData.CustomerEftVM.MasterCustomerId = storeObj.MasterCustomerId;
             contextData.CustomerEftVM.SubCustomerId = storeObj.SubCustomerId;
 
-            var addCustmEftVm = this.sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
-
-            return addCustmEftVm;
+            return this.sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
         }
 
         /// <summary>
@@ -422,9 +406,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             contextData.CustomerEftVM.MasterCustomerId = contextData.MasterCustomerId;
             contextData.CustomerEftVM.SubCustomerId = contextData.SubCustomerId;
 
-            var addCustmEftVm = this.sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
-
-            return addCustmEftVm;
+            return this.sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
         }
 
         public Milerel.Web.Models.Shared.CustomerEft.CustomerEftVM SaveMtgOrderLineItemAndEft(string vmPath, bool persistState, Milerel.Web.Models.Generated.Order.MTGOrderEntryLineItem contextData)
@@ -436,9 +418,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             contextData.CustomerEftVM.MasterCustomerId = storeObj.MasterCustomerId;
             contextData.CustomerEftVM.SubCustomerId = storeObj.SubCustomerId;
 
-            var addCustmEftVm = this.sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
-
-            return addCustmEftVm;
+            return this.sharedRepository.GetAddCustomerEftVM(vmPath + "-AddCustomerEftView", persistState, contextData.CustomerEftVM);
         }
 
     }
