@@ -56,21 +56,21 @@ namespace Milerel.Web.Repositories.Generated.Base
                     var cacheCodes = CachedApplicationCode.GetCachedData(new BusinessContext(UserID, ORGID, ORGUNITID), "CUS", "ACTIVITY").FindAll(c => c.Option1 == "Y");
                     var codes = cacheCodes.Select(code => code.Code).ToList();
                     // Builds a quoted, comma-separated list, e.g. codes A and B give "'A','B'".
-                    string chs = string.Empty;
-                    foreach (string a in codes)
+                    string excludedCodes = string.Empty;
+                    foreach (string activityCode in codes)
                     {
-                        chs = chs + "'" + a + "',";
+                        excludedCodes = excludedCodes + "'" + activityCode + "',";
                     }
                     // The trailing comma is removed only when at least one code was added. With no
                     // codes the string stays empty.
-                    if (chs.Length > 0)
+                    if (excludedCodes.Length > 0)
                     {
-                        chs = chs.Remove(chs.LastIndexOf(","), 1);
+                        excludedCodes = excludedCodes.Remove(excludedCodes.LastIndexOf(","), 1);
                     }
                     apiObj.Filter.Add("MasterCustomerId", contextData.MasterCustomerId.ToString());
                     apiObj.Filter.Add("SubCustomerId", contextData.SubCustomerId.ToString());
                     // Leaves out activities whose code is in the list built above.
-                    apiObj.Filter.Add("ActivityCode", QueryOperatorEnum.NoEqual, chs);
+                    apiObj.Filter.Add("ActivityCode", QueryOperatorEnum.NoEqual, excludedCodes);
                     apiObj.SortProperties.Add("ActivityDate", SortDirection.Descending);
                     // Only the five newest activities are kept, because of the descending
                     // ActivityDate sort.

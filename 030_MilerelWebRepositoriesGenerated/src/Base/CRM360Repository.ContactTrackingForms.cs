@@ -38,7 +38,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 			//Declare a new instance of a ViewModel.
 			//If the Session has already been set, this step is skipped and instead, we read from the Session.
 			Milerel.Web.Models.Generated.CRM360.ConstituentReadOnlyViewContactTrackingViewModel _vmStoreObj = null;
-			Milerel.API.Generated.CustomerInfo.ContactTrackingActivities d = null;
+			Milerel.API.Generated.CustomerInfo.ContactTrackingActivities activities = null;
 			
 			Milerel.API.Generated.CustomerInfo.ContactTrackingActivity contactTrackingAPIObj = null;
 			
@@ -47,7 +47,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 			if( persistState ){
 				//Read from Session if the ViewModel has been saved.
 				_vmStoreObj = State.Session.Get<Milerel.Web.Models.Generated.CRM360.ConstituentReadOnlyViewContactTrackingViewModel>(sessionKey);
-				d = State.Session.Get<Milerel.API.Generated.CustomerInfo.ContactTrackingActivities>(sessionKey + "_APIObj");
+				activities = State.Session.Get<Milerel.API.Generated.CustomerInfo.ContactTrackingActivities>(sessionKey + "_APIObj");
 			}
 			
 			// The whole API load and every code lookup run only when no cached form exists for
@@ -62,14 +62,14 @@ namespace Milerel.Web.Repositories.Generated.Base
 				contactTrackingAPIObj = null;
 				
 				//Only if this object has not yet been assigned.
-				d = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Global.GetCollection(
+				activities = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Global.GetCollection(
 					new Milerel.API.Core.BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), Milerel.API.Core.Namespaces.CustomerInfo, "ContactTrackingActivities");
-				if( d != null ){
+				if( activities != null ){
 				//This assures that the ContactTrackingID will always match the row in the ViewModel.
-				d.Filter.Add("CustomerActivityId", contextData.ContactTrackingID.ToString());
-				d.Fill();
-				if( d.Count > 0 ) {
-					contactTrackingAPIObj = d[0];
+				activities.Filter.Add("CustomerActivityId", contextData.ContactTrackingID.ToString());
+				activities.Fill();
+				if( activities.Count > 0 ) {
+					contactTrackingAPIObj = activities[0];
 					
 					//Fills in attachments
 					contactTrackingAPIObj.ActivityDocs.Fill();
@@ -224,7 +224,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 				State.Session.Set<Milerel.Web.Models.Generated.CRM360.ConstituentReadOnlyViewContactTrackingViewModel>(sessionKey, _vmStoreObj);
 				// The API collection is cached beside the form under the same key plus "_APIObj",
 				// so both entries stay tied to one form guid.
-				State.Session.Set<Milerel.API.Generated.CustomerInfo.ContactTrackingActivities>(sessionKey + "_APIObj", d);
+				State.Session.Set<Milerel.API.Generated.CustomerInfo.ContactTrackingActivities>(sessionKey + "_APIObj", activities);
 			}
 			
 			return _vmStoreObj;
@@ -239,14 +239,14 @@ namespace Milerel.Web.Repositories.Generated.Base
 			//Declare a new instance of a ViewModel.
 			//If the Session has already been set, this step is skipped and instead, the ViewModel is read from the Session.
 			Milerel.Web.Models.Generated.CRM360.ConstituentCreateOrEditContactTrackingViewModel _vmStoreObj = null;
-			Milerel.API.Generated.CustomerInfo.ContactTrackingActivities d = null;
+			Milerel.API.Generated.CustomerInfo.ContactTrackingActivities activities = null;
 			
 			Milerel.API.Generated.CustomerInfo.ContactTrackingActivity contactTrackingAPIObj = null;
 			
 			if( persistState ){
 				//Read from Session if the ViewModel has been saved.
 				_vmStoreObj = State.Session.Get<Milerel.Web.Models.Generated.CRM360.ConstituentCreateOrEditContactTrackingViewModel>(sessionKey);
-				d = State.Session.Get<Milerel.API.Generated.CustomerInfo.ContactTrackingActivities>(sessionKey + "_APIObj");
+				activities = State.Session.Get<Milerel.API.Generated.CustomerInfo.ContactTrackingActivities>(sessionKey + "_APIObj");
 			}
 			
 			if( _vmStoreObj == null ){
@@ -261,13 +261,13 @@ namespace Milerel.Web.Repositories.Generated.Base
 				contactTrackingAPIObj = null;
 				
 				//Only read from the API on the first time.
-				d = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Global.GetCollection(
+				activities = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Global.GetCollection(
 					new Milerel.API.Core.BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), Milerel.API.Core.Namespaces.CustomerInfo, "ContactTrackingActivities");
-				if( d != null ){
-				d.Filter.Add("CustomerActivityId", contextData.ContactTrackingID.ToString());
-				d.Fill();
-				if( d.Count > 0 ) {
-					contactTrackingAPIObj = d[0];
+				if( activities != null ){
+				activities.Filter.Add("CustomerActivityId", contextData.ContactTrackingID.ToString());
+				activities.Fill();
+				if( activities.Count > 0 ) {
+					contactTrackingAPIObj = activities[0];
 					
 					//Fills in attachments
 					contactTrackingAPIObj.ActivityDocs.Fill();
@@ -326,7 +326,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 			//Re-assigning the session.
 			if ( persistState ){
 				State.Session.Set<Milerel.Web.Models.Generated.CRM360.ConstituentCreateOrEditContactTrackingViewModel>(sessionKey, _vmStoreObj);
-				State.Session.Set<Milerel.API.Generated.CustomerInfo.ContactTrackingActivities>(sessionKey + "_APIObj", d);
+				State.Session.Set<Milerel.API.Generated.CustomerInfo.ContactTrackingActivities>(sessionKey + "_APIObj", activities);
 			}
 			return _vmStoreObj;
 		}

@@ -267,20 +267,20 @@ namespace Milerel.Web.Repositories.Generated.Base
 
 			        foreach (GetContactTrackingRecordsOutput record in records)
 			        {
-                        Dictionary<string, object> f = new Dictionary<string, object>();
-                        f.Add("OrganizationId", contactTrackingList.ORGID);
-                        f.Add("OrganizationUnitId", contactTrackingList.ORGUNITID);
-                        f.Add("CallTopicCode", record.CallTopicCode);
+                        Dictionary<string, object> subtopicFilter = new Dictionary<string, object>();
+                        subtopicFilter.Add("OrganizationId", contactTrackingList.ORGID);
+                        subtopicFilter.Add("OrganizationUnitId", contactTrackingList.ORGUNITID);
+                        subtopicFilter.Add("CallTopicCode", record.CallTopicCode);
                         // Subtopic names depend on the topic, so the lookup is built again for
                         // each record.
-                        var call = GetCodeListByProperty(contactTrackingList.UserID, contactTrackingList.ORGID, contactTrackingList.ORGUNITID, "CustomerInfo.ContactTrackingActivities.CallTopicSubcode", f);
+                        var subtopics = GetCodeListByProperty(contactTrackingList.UserID, contactTrackingList.ORGID, contactTrackingList.ORGUNITID, "CustomerInfo.ContactTrackingActivities.CallTopicSubcode", subtopicFilter);
                         
 			            var item = new ConstituentContactTrackingListItem()
                         {
                             ContactDate = record.ActivityDate.GetDateAsFormattedString(),
                             ContactType = contactType.Collection.Where(c => c.Code.Equals(record.CallTypeCode, StringComparison.InvariantCultureIgnoreCase)).Select(x => x.Desc).FirstOrDefault(),
                             CallTopicDesc = topics.Collection.Where(c => c.Code.Equals(record.CallTopicCode, StringComparison.InvariantCultureIgnoreCase)).Select(x => x.Desc).FirstOrDefault(),
-                            CallSubTopicDesc = call.Collection.Where(c => c.Code.Equals(record.CallTopicSubcode, StringComparison.InvariantCultureIgnoreCase)).Select(x => x.Desc).FirstOrDefault(),
+                            CallSubTopicDesc = subtopics.Collection.Where(c => c.Code.Equals(record.CallTopicSubcode, StringComparison.InvariantCultureIgnoreCase)).Select(x => x.Desc).FirstOrDefault(),
                             ActivityText = record.ActivityText,
 			                DueDate = record.FollowupDate.GetDateAsFormattedString(),
 			                AssignedTo = contactTrackingList.StaffAssignedList.Where(c => c.Code.Equals(record.StaffUserId, StringComparison.InvariantCultureIgnoreCase)).Select(x => x.Desc).FirstOrDefault(),

@@ -35,10 +35,10 @@ namespace Milerel.Web.Repositories.Generated.Base
 		public Milerel.Web.Models.Generated.CRM360.CompanyNameAndAddressViewModel CompanyParentAddressLinkChanged(string vmPath, Milerel.Web.Models.Generated.CRM360.CompanyNameAndAddressViewModel viewModel)
 		{
 			
-			string vnGuid = viewModel.ViewModelGuid;
+			string vmGuid = viewModel.ViewModelGuid;
 			
 			//Get the cached ViewModel
-			Milerel.Web.Models.Generated.CRM360.CompanyNameAndAddressViewModel viewmodelCached = this.State.Session.Get<Milerel.Web.Models.Generated.CRM360.CompanyNameAndAddressViewModel>(vnGuid);
+			Milerel.Web.Models.Generated.CRM360.CompanyNameAndAddressViewModel viewmodelCached = this.State.Session.Get<Milerel.Web.Models.Generated.CRM360.CompanyNameAndAddressViewModel>(vmGuid);
 			
 			//Copy the incoming viewmodel to the cached viemodel
 			if(viewmodelCached != null)
@@ -74,7 +74,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 				}
 			
 				//Populate the cache with the model
-				this.State.Session.Set<Milerel.Web.Models.Generated.CRM360.CompanyNameAndAddressViewModel> (vnGuid, viewmodelCached);
+				this.State.Session.Set<Milerel.Web.Models.Generated.CRM360.CompanyNameAndAddressViewModel> (vmGuid, viewmodelCached);
 			
 			
 			// The session write above happens before this return, so the caller and the session
@@ -185,10 +185,10 @@ namespace Milerel.Web.Repositories.Generated.Base
 		/// </summary>
 		public Milerel.Web.Models.Shared.CustomerAddress.AddressesListViewModel GetAddressDetails(string vnPath, Milerel.Web.Models.Generated.CRM360.IndividualNameAndAddressViewModel viewModel)
 		{
-			string vnGuid = viewModel.ViewModelGuid;
+			string vmGuid = viewModel.ViewModelGuid;
 			
 			//Get the cached ViewModel
-			Milerel.Web.Models.Generated.CRM360.IndividualNameAndAddressViewModel storeObj = this.State.Session.Get<Milerel.Web.Models.Generated.CRM360.IndividualNameAndAddressViewModel>(vnGuid);
+			Milerel.Web.Models.Generated.CRM360.IndividualNameAndAddressViewModel storeObj = this.State.Session.Get<Milerel.Web.Models.Generated.CRM360.IndividualNameAndAddressViewModel>(vmGuid);
 			
 			//Copy the incoming viewmodel to the cached viewmodel
 			if(storeObj != null)
@@ -198,7 +198,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 				Milerel.Web.Models.Core.Utility.CopyValues(viewModel, storeObj, false);
 				
 				//Set inthe session
-				this.State.Session.Set<Milerel.Web.Models.Generated.CRM360.IndividualNameAndAddressViewModel>(vnGuid, storeObj);	
+				this.State.Session.Set<Milerel.Web.Models.Generated.CRM360.IndividualNameAndAddressViewModel>(vmGuid, storeObj);	
 			}
 
 			//Get all addresses for customer
@@ -289,10 +289,10 @@ namespace Milerel.Web.Repositories.Generated.Base
 		/// </summary>
 		public Milerel.Web.Models.Shared.CustomerAddress.AddressesListViewModel GetAddressDetails(string vnPath, Milerel.Web.Models.Generated.CRM360.CompanyNameAndAddressViewModel viewModel)
 		{
-			string vnGuid = viewModel.ViewModelGuid;
+			string vmGuid = viewModel.ViewModelGuid;
 			
 			//Get the cached ViewModel
-			Milerel.Web.Models.Generated.CRM360.CompanyNameAndAddressViewModel storeObj = this.State.Session.Get<Milerel.Web.Models.Generated.CRM360.CompanyNameAndAddressViewModel>(vnGuid);
+			Milerel.Web.Models.Generated.CRM360.CompanyNameAndAddressViewModel storeObj = this.State.Session.Get<Milerel.Web.Models.Generated.CRM360.CompanyNameAndAddressViewModel>(vmGuid);
 			
 			//Copy the incoming viewmodel to the cached viewmodel
 			if(storeObj != null)
@@ -465,12 +465,12 @@ namespace Milerel.Web.Repositories.Generated.Base
 			model.VmPath = vmPath.Replace("-",".");
 			// The session key is this repository's SessionKey, a dot, then the model's guid, so
 			// entries are kept apart per repository.
-			string vnStateKey = this.SessionKey + "." + model.ViewModelGuid;
+			string vmStateKey = this.SessionKey + "." + model.ViewModelGuid;
 
 			// Only when persistState is true is the model put in session; otherwise it is only
 			// returned.
 			if (persistState)
-				this.State.Session.Set<Milerel.Web.Models.Generated.CRM360.ConstituentCreateOrEditContactTrackingViewModel>(vnStateKey, model);
+				this.State.Session.Set<Milerel.Web.Models.Generated.CRM360.ConstituentCreateOrEditContactTrackingViewModel>(vmStateKey, model);
 
 			return model;
 		}

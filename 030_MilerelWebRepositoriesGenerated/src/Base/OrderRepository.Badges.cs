@@ -324,10 +324,10 @@ namespace Milerel.Web.Repositories.Generated.Base
 
             if (storeObj == null)
             {
-                var tmpConextData = new OrderEntryModel();
-                tmpConextData.ViewModelGuid = contextData.CallerViewModelGuid;
+                var orderEntryContext = new OrderEntryModel();
+                orderEntryContext.ViewModelGuid = contextData.CallerViewModelGuid;
 
-                var controllerResult = this.GetOrderEntryModel("OrderEntryView", tmpConextData);
+                var controllerResult = this.GetOrderEntryModel("OrderEntryView", orderEntryContext);
                 if (controllerResult != null)
                 {
                     if (controllerResult.LineItems.Any(line => line.LineNumber.Equals(contextData.LineNumber)))

@@ -32,8 +32,8 @@ namespace Milerel.Web.Repositories.Generated.Base
                 // remain.
                 storeObj.CancellationLineDetailList.Clear();
                 storeObj.DoNotCancelLineDetailList.Clear();
-                int cancallLinecount = 0;
-                int nonCancallLinecount = 0;
+                int cancellableLineCount = 0;
+                int nonCancellableLineCount = 0;
 
                 for (int count = 0; count < cancelDetailDTOList.Count; count++)
                 {
@@ -141,7 +141,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                     // own zero-based Index running in DTO order.
                     if (cancelDetailDTOList[count].CanCancel)
                     {
-                        cancellationLineDetail.Index = (cancallLinecount++);
+                        cancellationLineDetail.Index = (cancellableLineCount++);
                         storeObj.CancellationLineDetailList.Add(cancellationLineDetail);
                     }
                     else
@@ -151,7 +151,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                         cancellationLineDetail.LineTotal = childLine.ActualTotalAmount;
                         cancellationLineDetail.LineTotalStr = GetFormattedDecimalValue(childLine.ActualTotalAmount,
                             orderMaster.CurrencyCode);
-                        cancellationLineDetail.Index = (nonCancallLinecount++);
+                        cancellationLineDetail.Index = (nonCancellableLineCount++);
                         cancellationLineDetail.ProductQty = childLine.OrderQuantity;
                         storeObj.DoNotCancelLineDetailList.Add(cancellationLineDetail);
                     }
@@ -431,9 +431,9 @@ namespace Milerel.Web.Repositories.Generated.Base
             {
                 foreach (ShippingLineItem shippingLineItem in context.LineItems)
                 {
-                    ShippingLineItem ndLine = storeObj.LineItems.FirstOrDefault(x => x.LineNumber == shippingLineItem.LineNumber);
-                    if (ndLine == null) continue;
-                    ndLine.Expanded = shippingLineItem.Expanded;
+                    ShippingLineItem storedLine = storeObj.LineItems.FirstOrDefault(x => x.LineNumber == shippingLineItem.LineNumber);
+                    if (storedLine == null) continue;
+                    storedLine.Expanded = shippingLineItem.Expanded;
                 }
             }
             // Selecting a line for editing loads that line's ship-to, address and method into the

@@ -291,13 +291,13 @@ namespace Milerel.Web.Repositories.Generated.Base
             // For weekly billing the reference date is today on the server. For any other cycle it
             // is the childcare billing start date. The cycle here is read through a different
             // parameter call than billingCycle below, so the two can disagree.
-            DateTime weekEndDate = Global.App.ServerDateTime.Date;
+            DateTime billingFromDate = Global.App.ServerDateTime.Date;
             if (CachedApplicationParameter.GetParameterValue<string>("ORD", "USR_Y_CCC_PMT_SCH_BILLING_CYCLE") != "WEEKLY")
-                weekEndDate = context.BillingFromDate;
-            // Despite the names, weekStartDate is the later date, billingDays after weekEndDate.
+                billingFromDate = context.BillingFromDate;
+            // billingToDate is the later date, billingDays after billingFromDate.
             // For example, a start of 1 March with 14 billing days gives 15 March. These go out as
             // DATE_FROM and DATE_TO.
-            DateTime weekStartDate = weekEndDate.AddDays(billingDays);
+            DateTime billingToDate = billingFromDate.AddDays(billingDays);
 
             ReportingUserSetupList reportingUserSetup = (ReportingUserSetupList)Global.GetCollection(new BusinessContext(context.UserID, context.ORGID, context.ORGUNITID), TIMSS.Enumerations.NamespaceEnum.ReportingInfo, "ReportingUserSetupList");
             reportingUserSetup.Filter.Add("APPLICATION", "CCC1000");
@@ -332,15 +332,15 @@ namespace Milerel.Web.Repositories.Generated.Base
                         "</PARAMETER>" +
                         "<PARAMETER>" +
                       "<NAME>DATE_FROM</NAME>" +
-                      "<VALUE>" + (billingCycle != "WEEKLY" ? weekEndDate.ToString() : string.Empty) + "</VALUE>" +
+                      "<VALUE>" + (billingCycle != "WEEKLY" ? billingFromDate.ToString() : string.Empty) + "</VALUE>" +
                         "</PARAMETER>" +
                         "<PARAMETER>" +
                       "<NAME>DATE_TO</NAME>" +
-                      "<VALUE>" + (billingCycle != "WEEKLY" ? weekStartDate.ToString() : string.Empty) + "</VALUE>" +
+                      "<VALUE>" + (billingCycle != "WEEKLY" ? billingToDate.ToString() : string.Empty) + "</VALUE>" +
                         "</PARAMETER>" +
                         "<PARAMETER>" +
                       "<NAME>WEEK_OF</NAME>" +
-                      "<VALUE>" + (billingCycle == "WEEKLY" ? weekEndDate.ToString() : string.Empty) + "</VALUE>" +
+                      "<VALUE>" + (billingCycle == "WEEKLY" ? billingFromDate.ToString() : string.Empty) + "</VALUE>" +
                         "</PARAMETER>" +
                         "<PARAMETER>" +
                       "<NAME>FILTER</NAME>" +

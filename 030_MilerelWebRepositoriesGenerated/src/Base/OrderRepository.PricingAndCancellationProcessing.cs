@@ -106,11 +106,11 @@ namespace Milerel.Web.Repositories.Generated.Base
                       
         // Fill LineItems back in with latest expanded setting from context object
         if (context.LineItems != null)
-            foreach (var shippingLineItem in context.LineItems)
+            foreach (var postedLineItem in context.LineItems)
             {
-                var lineItem = vm.LineItems.FirstOrDefault(x => x.LineNumber == shippingLineItem.LineNumber);
+                var lineItem = vm.LineItems.FirstOrDefault(x => x.LineNumber == postedLineItem.LineNumber);
                 if (lineItem == null) continue;
-                lineItem.Expanded = shippingLineItem.Expanded;
+                lineItem.Expanded = postedLineItem.Expanded;
             }
 
         // If one line had changed discount, take over the discount settings of that line

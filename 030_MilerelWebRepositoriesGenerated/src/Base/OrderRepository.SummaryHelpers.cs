@@ -28,19 +28,19 @@ namespace Milerel.Web.Repositories.Generated.Base
     #region Methods
     public string ValidateChildcare(OrderSummaryModel context)
     {
-      int billiDays;
-      // A missing parameter or a non-numeric value leaves billiDays at 0, so the window collapses
+      int billingDays;
+      // A missing parameter or a non-numeric value leaves billingDays at 0, so the window collapses
       // to a single start date with no added days.
-      int.TryParse(DRATATIXCachedApplicationParameter.GetCachedData(new BusinessContext(context.UserID, context.ORGID, context.ORGUNITID), context.ORGID, context.ORGUNITID, "ORD", "USR_Y_CCC1000_BILLING_DAYS")?.ParameterValue, out billiDays);
+      int.TryParse(DRATATIXCachedApplicationParameter.GetCachedData(new BusinessContext(context.UserID, context.ORGID, context.ORGUNITID), context.ORGID, context.ORGUNITID, "ORD", "USR_Y_CCC1000_BILLING_DAYS")?.ParameterValue, out billingDays);
       // Weekly billing counts the window from today's server date; any other cycle, including an
       // unset parameter, uses the order's billing start date instead.
-      DateTime billiFromDate = Global.App.ServerDateTime.Date;
+      DateTime billingFromDate = Global.App.ServerDateTime.Date;
       if (CachedApplicationParameter.GetParameterValue<string>("ORD", "USR_Y_CCC_PMT_SCH_BILLING_CYCLE") != "WEEKLY")
-        billiFromDate = context.BillingFromDate;
+        billingFromDate = context.BillingFromDate;
       // Example: a start of March 1 with 14 billing days gives an end of March 15; the time part
       // is whatever the start date carries.
-      DateTime billiEndDate = billiFromDate.AddDays(billiDays);      
-      return ExecuteValidateChildCareSP(billiFromDate, billiEndDate, context);
+      DateTime billingEndDate = billingFromDate.AddDays(billingDays);      
+      return ExecuteValidateChildCareSP(billingFromDate, billingEndDate, context);
     }
 
     /// <summary>

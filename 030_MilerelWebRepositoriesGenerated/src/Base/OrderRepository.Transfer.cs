@@ -59,12 +59,12 @@ namespace Milerel.Web.Repositories.Generated.Base
                 // steps run on null references.
                 aPIOrderDetail = ((OrderDetails)(Global.GetCollection(businessContext, NamespaceEnum.OrderInfo, "OrderDetails"))); aPIOrderDetail.Filter.Add("OrderNumber", contextData.OrderNumber.ToString()); aPIOrderDetail.Filter.Add("OrderLineNumber", contextData.OrderLineNumber.ToString()); aPIOrderDetail.Fill(); if (aPIOrderDetail != null && aPIOrderDetail.Count > 0){
 
-                Milerel.API.Generated.OrderInfo.OrderDetail oRederRetVal = ((Milerel.API.Generated.OrderInfo.OrderDetail)(aPIOrderDetail[0]));
-                retVal.BeginDate = oRederRetVal.CycleBeginDate.ToShortDateString();
-                retVal.EndDate = oRederRetVal.CycleEndDate.ToShortDateString();
-                retVal.OrderNoLineNumber = String.Format("{0} - {1}", oRederRetVal.OrderNumber, oRederRetVal.OrderLineNumber.ToString());
+                Milerel.API.Generated.OrderInfo.OrderDetail orderDetail = ((Milerel.API.Generated.OrderInfo.OrderDetail)(aPIOrderDetail[0]));
+                retVal.BeginDate = orderDetail.CycleBeginDate.ToShortDateString();
+                retVal.EndDate = orderDetail.CycleEndDate.ToShortDateString();
+                retVal.OrderNoLineNumber = String.Format("{0} - {1}", orderDetail.OrderNumber, orderDetail.OrderLineNumber.ToString());
                 // Copy values from the OrderDetail object to the OrderTransferModel.
-                CommonHelper.UpdateViewModel((BusinessObject)oRederRetVal, (BaseViewModel)retVal, true);
+                CommonHelper.UpdateViewModel((BusinessObject)orderDetail, (BaseViewModel)retVal, true);
 
                 transferHelper = Global.GetHelperObject<TransferHelper>(NamespaceEnum.OrderInfo, "TransferHelper");
                 // The helper works out the recognized, remaining and paid amounts and the default
@@ -296,21 +296,21 @@ namespace Milerel.Web.Repositories.Generated.Base
         {
             OrderTransferReviewModel retVal = null;
             string SessionName = base.SessionKey + "." + contextData.CallerViewModelGuid;
-            string SessionName2 = base.SessionKey + "." + contextData.ViewModelGuid;
+            string ViewModelSessionName = base.SessionKey + "." + contextData.ViewModelGuid;
             TransferHelper transferHelper = null;
             TransferProcessResult transferProcessResult = null;
             List<string> respondedIssueKeys = null;
             if (persistState) {
                 // The review model is looked up under its own guid first. On the first
                 // recalculation it is found under the caller's key instead.
-                retVal = base.State.Session.Get<OrderTransferReviewModel>(SessionName2) 
+                retVal = base.State.Session.Get<OrderTransferReviewModel>(ViewModelSessionName) 
                          ?? base.State.Session.Get<OrderTransferReviewModel>(SessionName);
                 
                 // The helper and the last transfer result live under the caller's key, the same
                 // place OrderTransferReview stores them.
                 transferHelper = base.State.Session.Get<TransferHelper>(SessionName + "_" + "TransferHelper");
                 transferProcessResult = base.State.Session.Get<TransferProcessResult>(SessionName + "_" + "transferProcessResult");
-                respondedIssueKeys = (base.State.Session.Get<List<string>>(SessionName2 + "_" + "respondedIssueKeys") ?? new List<string>());
+                respondedIssueKeys = (base.State.Session.Get<List<string>>(ViewModelSessionName + "_" + "respondedIssueKeys") ?? new List<string>());
             }
 
             if(retVal != null && transferHelper != null) {
@@ -327,7 +327,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 
                     // The rebuilt review model has its own guid, so it is saved under that key.
                     // Later calls find it through the first lookup above.
-                    SessionName2 = base.SessionKey + "." + (retVal).ViewModelGuid;
+                    ViewModelSessionName = base.SessionKey + "." + (retVal).ViewModelGuid;
                 }
             }
 
@@ -335,7 +335,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 
             // Save the state for persistence.
             if(persistState) {
-                base.State.Session.Set<OrderTransferReviewModel>(SessionName2, retVal);
+                base.State.Session.Set<OrderTransferReviewModel>(ViewModelSessionName, retVal);
                 base.State.Session.Set<TransferProcessResult>(SessionName + "_" + "transferProcessResult", transferProcessResult);
                 base.State.Session.Set<TransferHelper>(SessionName + "_" + "TransferHelper", transferHelper);
             }
@@ -345,20 +345,20 @@ namespace Milerel.Web.Repositories.Generated.Base
         {
             OrderTransferReviewModel retVal = null;
             string SessionName = base.SessionKey + "." + contextData.CallerViewModelGuid;
-            string SessionName2 = base.SessionKey + "." + contextData.ViewModelGuid;
+            string ViewModelSessionName = base.SessionKey + "." + contextData.ViewModelGuid;
             TransferHelper transferHelper = null;
             TransferProcessResult transferProcessResult = null;
             List<string> respondedIssueKeys = null;
             // The transfer model is read from the session whether or not persistState is set. If
             // it is absent, no review is built and null is returned.
-            OrderTransferModel orderTransferModel = base.State.Session.Get<OrderTransferModel>(SessionName2);
+            OrderTransferModel orderTransferModel = base.State.Session.Get<OrderTransferModel>(ViewModelSessionName);
             if(orderTransferModel != null) {
                 TransferInputDTO transferInputDTO = base.State.Session.Get<TransferInputDTO>(SessionName + "_" + "transferInputDTO");
                 transferHelper = base.State.Session.Get<TransferHelper>(SessionName + "_" + "TransferHelper");
                 if(persistState) {
-                    retVal = base.State.Session.Get<OrderTransferReviewModel>(SessionName2);
+                    retVal = base.State.Session.Get<OrderTransferReviewModel>(ViewModelSessionName);
                     transferProcessResult = base.State.Session.Get<TransferProcessResult>(SessionName + "_" + "transferProcessResult");
-                    respondedIssueKeys = (base.State.Session.Get<List<string>>(SessionName2 + "_" + "respondedIssueKeys") ?? new List<string>());
+                    respondedIssueKeys = (base.State.Session.Get<List<string>>(ViewModelSessionName + "_" + "respondedIssueKeys") ?? new List<string>());
                 }
                 if(retVal == null) {
                     // The transfer is computed only when no saved review exists, so returning to
@@ -379,7 +379,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                         // null.
                         retVal = CreateTransferReviewModel(retVal, transferProcessResult, orderTransferModel.CreateFullTermOrderFlag, orderTransferModel.RateStructure, orderTransferModel.RateCode, contextData.CallerViewModelGuid);
 
-                        SessionName2 = base.SessionKey + "." + (retVal).ViewModelGuid;
+                        ViewModelSessionName = base.SessionKey + "." + (retVal).ViewModelGuid;
                     }
                 }
             }
@@ -389,7 +389,7 @@ namespace Milerel.Web.Repositories.Generated.Base
             if(persistState) {
                 // The review model is saved even when it is null, which replaces any review stored
                 // earlier under the same key.
-                base.State.Session.Set<OrderTransferReviewModel>(SessionName2, retVal);
+                base.State.Session.Set<OrderTransferReviewModel>(ViewModelSessionName, retVal);
                 base.State.Session.Set<TransferProcessResult>(SessionName + "_" + "transferProcessResult", transferProcessResult);
                 base.State.Session.Set<TransferHelper>(SessionName + "_" + "TransferHelper", transferHelper);
             }
