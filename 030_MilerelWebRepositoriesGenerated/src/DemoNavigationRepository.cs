@@ -60,8 +60,7 @@ namespace Milerel.Web.Repositories.Generated
 
             if (context != null)
             {
-                DetailModel recordToRender = context;
-                return recordToRender;
+                return context;
             }
             else
             {
@@ -79,8 +78,7 @@ namespace Milerel.Web.Repositories.Generated
 
             if (context != null)
             {
-                SummaryModel recordToRender = context;
-                return recordToRender;
+                return context;
             }
             else
             {
@@ -98,8 +96,7 @@ namespace Milerel.Web.Repositories.Generated
 
             if (context != null)
             {
-                ContactTrackingModel recordToRender = context;
-                return recordToRender;
+                return context;
             }
             else
             {

@@ -364,8 +364,8 @@ namespace Milerel.Web.Repositories.Generated.Base
 			}
 			// The staff list is filtered by the staff branch, so it must be loaded after the
 			// branch default above is applied.
-			var parameters1 = new Dictionary<string, object>() { { "OrganizationId", orgId }, { "OrganizationUnitId", orgUnitId }, { "DRATATIXStaffBranchCode", storeObj.DRATATIXStaffBranchCode } };
-			codeList = this.GetCodeListByProperty(userID, orgId, orgUnitId, "CustomerInfo.CustomerActivities.StaffUserId", parameters1);
+			var staffParameters = new Dictionary<string, object>() { { "OrganizationId", orgId }, { "OrganizationUnitId", orgUnitId }, { "DRATATIXStaffBranchCode", storeObj.DRATATIXStaffBranchCode } };
+			codeList = this.GetCodeListByProperty(userID, orgId, orgUnitId, "CustomerInfo.CustomerActivities.StaffUserId", staffParameters);
 			storeObj.StaffAssignedList = codeList.Collection;
 			// A default staff user is only applied when the code list supplies a non-empty one, so
 			// an existing choice is not cleared.

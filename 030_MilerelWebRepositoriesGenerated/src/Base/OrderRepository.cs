@@ -226,9 +226,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 			, ModuleContext contextData)
 		{
 			string sessionKey = this.SessionKey + "." + contextData.ViewModelGuid;
-			var viewModel = new DetailViewModel();
-
-			return viewModel;
+			return new DetailViewModel();
 		}
 
 		public void UpdateQties(OrderEntryModel context)

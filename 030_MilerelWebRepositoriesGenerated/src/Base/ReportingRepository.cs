@@ -865,8 +865,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 
         public bool AddToFavorite(ReportDetail contextData)
         {
-            bool status = ReportingCommon.HelperObject.ExecuteOnlineReportFavoriteRecentlyRunStoredProcedure(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), contextData.ReportID, contextData.ReportHelperText, contextData.ReportTitle, null, true, Utils.LoggedInUserId, 0);
-            return status;
+            return ReportingCommon.HelperObject.ExecuteOnlineReportFavoriteRecentlyRunStoredProcedure(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), contextData.ReportID, contextData.ReportHelperText, contextData.ReportTitle, null, true, Utils.LoggedInUserId, 0);
         }
 
        
@@ -987,7 +986,7 @@ namespace Milerel.Web.Repositories.Generated.Base
 
         private SearchProperty GetSearchProperty(string propertyName, string caption, TIMSS.Enumerations.QueryOperatorEnum queryOperator, bool useInQuery, bool showInQuery, bool showInResults, int sortOrder, TIMSS.Enumerations.SortDirection sortDirection, string searchValue)
         {
-            SearchProperty prop = new SearchProperty()
+            return new SearchProperty()
             {
                 PropertyName = propertyName,
                 Caption = caption,
@@ -999,7 +998,6 @@ namespace Milerel.Web.Repositories.Generated.Base
                 SortDirection = sortDirection,
                 Value = searchValue
             };
-            return prop;
         }
 
         private void GetReportCategoryList(AllReportVM allReportVM)
