@@ -117,7 +117,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                 retVal = checkReceipt;      
             }
 
-            // Fill receipts for common properties GCR-Order - Refund
+            // Fill receipts for common properties
             retVal.Index = index;
 
             // OrderDate is replaced here with the receipt's CCStartDate. This overwrites nothing,
@@ -163,10 +163,8 @@ namespace Milerel.Web.Repositories.Generated.Base
         /// </summary>
         private string GetFormattedAddress(RefundCreditCardReceiptOrderLineDetail ccReceipt)
         {
-            string retVal = string.Empty;
-            retVal = string.Format("{0}\n{1}\n{2} {3}", ccReceipt.AddressLine1, ccReceipt.City, ccReceipt.State,
+            return string.Format("{0}\n{1}\n{2} {3}", ccReceipt.AddressLine1, ccReceipt.City, ccReceipt.State,
                                 ccReceipt.PostalCode);
-            return retVal;
         }
 
         /// <summary>
