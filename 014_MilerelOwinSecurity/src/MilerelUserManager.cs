@@ -19,8 +19,7 @@ namespace Milerel.Owin.Security
         /// </summary>
         public static MilerelUserManager Create()
         {
-            var manager = new MilerelUserManager(new MilerelUserStore());
-            return manager;
+            return new MilerelUserManager(new MilerelUserStore());
         }
 
         /// <summary>
@@ -30,8 +29,7 @@ namespace Milerel.Owin.Security
         public override async Task<MilerelUser> FindAsync(string userName, string password)
         {
             MilerelRepository milerelRepo = new MilerelRepository();
-            MilerelUser user = await milerelRepo.FindUserAsync(userName, password);
-            return user;
+            return await milerelRepo.FindUserAsync(userName, password);
         }
 
         /// <summary>
@@ -40,8 +38,7 @@ namespace Milerel.Owin.Security
         public override async Task<MilerelUser> FindByNameAsync(string userName)
         {
             MilerelRepository milerelRepo = new MilerelRepository();
-            MilerelUser user = await milerelRepo.FindByNameAsync(userName);
-            return user;
+            return await milerelRepo.FindByNameAsync(userName);
         }
     }
 }

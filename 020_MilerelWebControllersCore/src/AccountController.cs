@@ -311,8 +311,7 @@ namespace Milerel.Web.Controllers.Core
         {
             var routeValues = new System.Web.Routing.RouteValueDictionary(model);
             routeValues["returnUrl"] = returnUrl;
-            var challengeResult = new ChallengeResult("Windows", Url.Action("ExternalLoginCallback", "Account", routeValues));
-            return challengeResult;
+            return new ChallengeResult("Windows", Url.Action("ExternalLoginCallback", "Account", routeValues));
         }
 
         //

@@ -2416,8 +2416,7 @@ namespace Milerel.Web.Controllers.Community.Base
             OrderRepository repository = Repository as OrderRepository;
             var viewModel = repository.SaveOrderPrepAndLoadAddSubProductToOrder(vmPath, contextData);
 
-            ActionResult result = PartialView("AddProductToOrder", viewModel);
-            return result;
+            return PartialView("AddProductToOrder", viewModel);
         }
 
         [Route("GetDRATATIXProductClassCode")]

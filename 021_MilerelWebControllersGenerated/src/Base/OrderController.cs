@@ -183,8 +183,7 @@ namespace Milerel.Web.Controllers.Generated.Base
 		{
 			IOrderRepository repo = Repository as IOrderRepository;
 			BadgeMaintenance viewModel = repo.RefreshBadgeMaintenance(vmPath, true, contextData);
-			ActionResult result = PartialView("BadgeMaintenance", viewModel);
-			return result;
+			return PartialView("BadgeMaintenance", viewModel);
 		}
 
 		[AuthorizedAction("LineItemDetails", PermissionType.Delete)]

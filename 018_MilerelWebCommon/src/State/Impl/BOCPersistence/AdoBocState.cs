@@ -322,8 +322,7 @@ namespace Milerel.Web.Common.State.Impl.BOCPersistence
             {
                 if (cmd.Connection.State != ConnectionState.Open)
                     cmd.Connection.Open();
-                SqlDataReader result = cmd.ExecuteReader(cmdBehavior);
-                return result;
+                return cmd.ExecuteReader(cmdBehavior);
             }
             catch (SqlException sqlex)
             {
