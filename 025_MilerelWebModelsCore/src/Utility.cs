@@ -53,12 +53,12 @@ namespace Milerel.Web.Models.Core
                         if (sSource != null && sSource.Count > 0)
                         {
                             var old = prop.GetValue(target, null);
-                            var sEntitiesOrDefault = old as Dictionary<string, string>;
+                            var sTarget = old as Dictionary<string, string>;
 
-                            if (sEntitiesOrDefault != null)
+                            if (sTarget != null)
                             {
-                                sEntitiesOrDefault.Merge(sSource, allowOverwrite: true);
-                                prop.SetValue(target, sEntitiesOrDefault, null);
+                                sTarget.Merge(sSource, allowOverwrite: true);
+                                prop.SetValue(target, sTarget, null);
                             }
                             else
                             {
@@ -71,12 +71,12 @@ namespace Milerel.Web.Models.Core
                             if (sSource1 != null && sSource1.Count > 0)
                             {
                                 var old = prop.GetValue(target, null);
-                                var sEntitiesOrDefault = old as Dictionary<long, int>;
+                                var sTarget = old as Dictionary<long, int>;
 
-                                if (sEntitiesOrDefault != null)
+                                if (sTarget != null)
                                 {
-                                    sEntitiesOrDefault.Merge(sSource1, allowOverwrite: true);
-                                    prop.SetValue(target, sEntitiesOrDefault, null);
+                                    sTarget.Merge(sSource1, allowOverwrite: true);
+                                    prop.SetValue(target, sTarget, null);
                                 }
                                 else
                                 {
@@ -167,12 +167,12 @@ namespace Milerel.Web.Models.Core
             if (sSource != null && sSource.Count > 0)
             {
                 var old = prop.GetValue(target, null);
-                var sEntitiesOrDefault = old as List<string>;
+                var sTarget = old as List<string>;
 
-                if (sEntitiesOrDefault != null && sEntitiesOrDefault.Count > 0)
+                if (sTarget != null && sTarget.Count > 0)
                 {
-                    sEntitiesOrDefault.Merge(sSource);
-                    prop.SetValue(target, sEntitiesOrDefault, null);
+                    sTarget.Merge(sSource);
+                    prop.SetValue(target, sTarget, null);
                 }
                 else
                 {

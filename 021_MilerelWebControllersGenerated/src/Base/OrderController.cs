@@ -546,8 +546,8 @@ namespace Milerel.Web.Controllers.Generated.Base
 			{
 				if (cancellationOrderVM.IsOrderCancelledSucessfully)
 				{
-					var osmOrderSummch = repo.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = cancellationOrderVM.OrderNumber });
-					return PartialView("OrderSummary", osmOrderSummch);
+					var osmOrderSummary = repo.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = cancellationOrderVM.OrderNumber });
+					return PartialView("OrderSummary", osmOrderSummary);
 				}
 			}
 			return PartialView("CancellationOrder", cancellationOrderVM);
@@ -833,8 +833,8 @@ namespace Milerel.Web.Controllers.Generated.Base
 			{
 				if (refundOrderVM.IsRefundSucessfully ?? false)
 				{
-					var osmOrderSummch = repo.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = refundOrderVM.OrderNumber });
-					return PartialView("OrderSummary", osmOrderSummch);
+					var osmOrderSummary = repo.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = refundOrderVM.OrderNumber });
+					return PartialView("OrderSummary", osmOrderSummary);
 				}
 
 			}
@@ -990,23 +990,23 @@ namespace Milerel.Web.Controllers.Generated.Base
         public virtual ActionResult RenewOrder(string vmPath, OrderSummaryModel contextData)
         {
             IOrderRepository repo = Repository as IOrderRepository;
-            var osmOrderSummch = repo.RenewOrder(vmPath, contextData);
-            if (osmOrderSummch.ErrorIssues.Any())
+            var osmOrderSummary = repo.RenewOrder(vmPath, contextData);
+            if (osmOrderSummary.ErrorIssues.Any())
             {
-                osmOrderSummch.VmPath = osmOrderSummch.VmPath.Replace("-", ".");
-                return PartialView("OrderSummary", osmOrderSummch);
+                osmOrderSummary.VmPath = osmOrderSummary.VmPath.Replace("-", ".");
+                return PartialView("OrderSummary", osmOrderSummary);
             }
-            else if (osmOrderSummch.QuestionIssues.Any())
+            else if (osmOrderSummary.QuestionIssues.Any())
             {
                 var model = new ResponsesContainerViewModel { VmPath = vmPath.Replace("-", ".") + ".ResponsesContainer" };
-                model.Issues = osmOrderSummch.Issues;
+                model.Issues = osmOrderSummary.Issues;
                 model.SaveEventName = model.VmPath + ".RenewOrder";
                 model.CancelEventName = model.VmPath + ".OrderSummary";
                 model.BusinessViewModelGuid = contextData.ViewModelGuid;
-                model.Issues = osmOrderSummch.Issues;
+                model.Issues = osmOrderSummary.Issues;
                 return PartialView("ValidationIssues/ResponsesContainer", model);
             }
-			var myshmSummary = repo.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = osmOrderSummch.OrderNumber });
+			var myshmSummary = repo.GetOrderSummaryModel("OrderSummaryView", false, new OrderSummaryModel { OrderNumber = osmOrderSummary.OrderNumber });
 			return PartialView("OrderSummary", myshmSummary);
 		}
 
