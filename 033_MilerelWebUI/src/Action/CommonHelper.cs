@@ -216,29 +216,29 @@ namespace Milerel.Web.UI.Action
                     var propertyMapPath = GetFieldValue(apiMap, "path");
                     if (!string.IsNullOrEmpty(propertyMapPath))
                     {
-                        var getMethod = prop.GetValue(viewModel);
+                        var vmPropValue = prop.GetValue(viewModel);
                         if (propertyMapPath.Contains("."))
                         {
                             var boList = GetApiListProperty(businessObject, propertyMapPath);
-                            var boListItem = GetApiPropertyName(propertyMapPath);
+                            var boPropertyName = GetApiPropertyName(propertyMapPath);
                             // On a dotted path, only the first item of the resolved collection is
                             // written. If the child or collection is missing, the value is dropped
                             // without an error.
                             if (boList != null && boList.Count > 0)
                             {
-                                _logger.Debug(businessObject.BusinessContext, $"Setting BO property : {boListItem} with value : {getMethod}");
+                                _logger.Debug(businessObject.BusinessContext, $"Setting BO property : {boPropertyName} with value : {vmPropValue}");
 
-                                SetBoPropertyValue(boList[0], boListItem, getMethod);
+                                SetBoPropertyValue(boList[0], boPropertyName, vmPropValue);
                             }
 
                         }
                         else
                         {
-                            _logger.Debug(businessObject.BusinessContext, $"Setting BO property : {propertyMapPath} with value : {getMethod}");
+                            _logger.Debug(businessObject.BusinessContext, $"Setting BO property : {propertyMapPath} with value : {vmPropValue}");
                             // A single-segment path writes straight to the root object. The name
                             // lookup in SetBoPropertyValue ignores case, unlike the read side in
                             // UpdateViewModel.
-                            SetBoPropertyValue(businessObject, propertyMapPath, getMethod);
+                            SetBoPropertyValue(businessObject, propertyMapPath, vmPropValue);
                         }
                     }
                 }
