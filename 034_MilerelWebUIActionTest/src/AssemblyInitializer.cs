@@ -35,7 +35,7 @@ namespace Milerel.Web.UI.Action.Test
 				// The constructor stores the context in a static field, which is how tests reach
 				// it; when AppPath is set to any other value this never runs and Context stays
 				// null.
-				UnitTestContext context2 = new UnitTestContext(seatInfoLogin, orgId, orgUnitId);
+				new UnitTestContext(seatInfoLogin, orgId, orgUnitId);
 				}
 
 			// Any initialization failure is logged and rethrown so the whole test run fails
