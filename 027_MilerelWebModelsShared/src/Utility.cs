@@ -67,14 +67,14 @@ namespace Milerel.Web.Models.Shared
                         {
                             if (obj is GenericLookUpCheckBoxControlInfoViewModel)
                             {
-                                var obj1 = obj as GenericLookUpCheckBoxControlInfoViewModel;
-                                if (obj1 != null) obj1.ControlValue = bVal;
+                                var checkBox = obj as GenericLookUpCheckBoxControlInfoViewModel;
+                                if (checkBox != null) checkBox.ControlValue = bVal;
                             }
                         }
                         break;
                     case "ComboBox":
-                        var obj2 = obj as GenericLookUpComboBoxControlInfoViewModel;
-                        if (obj2 != null) obj2.ControlValue = val;
+                        var comboBox = obj as GenericLookUpComboBoxControlInfoViewModel;
+                        if (comboBox != null) comboBox.ControlValue = val;
                         break;
                     case "DatePicker":
                         if (DateTime.TryParse(val, out DateTime dVal))
@@ -86,16 +86,16 @@ namespace Milerel.Web.Models.Shared
                     case "Radio":
                         // Reads contextData's form again, which holds the value written back above
                         // when a search-button search ran.
-                        var objValue = bool.TryParse(Milerel.Web.Models.Core.Utility.GetValueOrDefault<string, string>(contextData.FormCollection, valueFrom, string.Empty), out boolValue);
-                        if (objValue)
+                        var parsed = bool.TryParse(Milerel.Web.Models.Core.Utility.GetValueOrDefault<string, string>(contextData.FormCollection, valueFrom, string.Empty), out boolValue);
+                        if (parsed)
                         {
-                            var obj3 = obj as GenericLookUpRadioControlInfoViewModel;
-                            if (obj3 != null) obj3.ControlValue = boolValue;
+                            var radio = obj as GenericLookUpRadioControlInfoViewModel;
+                            if (radio != null) radio.ControlValue = boolValue;
                         }
                         break;
                     case "TextBox":
-                        var obj4 = obj as GenericLookUpTextBoxControlInfoViewModel;
-                        if (obj4 != null) obj4.ControlValue = val;
+                        var textBox = obj as GenericLookUpTextBoxControlInfoViewModel;
+                        if (textBox != null) textBox.ControlValue = val;
                         break;
                 }
             }
