@@ -529,7 +529,7 @@ SELECT (jsonb_populate_record(NULL::CUS_SCORE_INFO, (SELECT jsonb_object_agg(col
  WHERE table_schema = 'dbo' AND table_name = 'cus_score_info' AND data_type = 'numeric') || jsonb_build_object('master_customer_id', c.MASTER_CUSTOMER_ID,
  'sub_customer_id', c.SUB_CUSTOMER_ID, 'cus_score_info_id', row_number() OVER (ORDER BY c.MASTER_CUSTOMER_ID, c.SUB_CUSTOMER_ID), 'adddate', localtimestamp))).*
 FROM CUSTOMER c;
--- Community order screens (issue 24): childcare product 241 with its days, sessions and grades, product questions, products by branch, a product relation, a deferred-posting batch.
+-- Community order screens: childcare product 241 with its days, sessions and grades, product questions, products by branch, a product relation, a deferred-posting batch.
 INSERT INTO APP_TYPE (SUBSYSTEM, TYPE, DESCR, CODE_LENGTH, ACTIVE_FLAG, ADDOPER, ADDDATE) VALUES
  ('USR', 'USR_SESSION_TYPE', 'Childcare session', 24, 'Y', 'SYSTEM', localtimestamp), ('ORD', 'USR_BILLING_CYCLE', 'Childcare billing cycle', 24, 'Y', 'SYSTEM', localtimestamp),
  ('MTG', 'USR_SCHOOLGRADE', 'School grade', 24, 'Y', 'SYSTEM', localtimestamp);
@@ -634,12 +634,12 @@ INSERT INTO CUSTOMER (MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, ORG_ID, ORG_UNIT_ID, 
 -- A new constituent is active and of the individual class by default (the code lists' primary codes).
 UPDATE APP_TYPE SET PRIMARY_CODE = 'ACTIVE' WHERE SUBSYSTEM = 'CUS' AND TYPE = 'CUSTOMER_STATUS';
 UPDATE APP_TYPE SET PRIMARY_CODE = 'INDIV' WHERE SUBSYSTEM = 'CUS' AND TYPE = 'CUSTOMER_CLASS';
--- Payment schedules (issue 34): an order line's pay frequencies (ORD PAY_FREQUENCY).
+-- Payment schedules: an order line's pay frequencies (ORD PAY_FREQUENCY).
 INSERT INTO APP_TYPE (SUBSYSTEM, TYPE, DESCR, CODE_LENGTH, ACTIVE_FLAG, ADDOPER, ADDDATE) VALUES ('ORD', 'PAY_FREQUENCY', 'Pay frequency', 24, 'Y', 'SYSTEM', localtimestamp);
 INSERT INTO APP_CODE (SUBSYSTEM, TYPE, CODE, DESCR, DISPLAY_ORDER, ACTIVE_FLAG, AVAILABLE_TO_WEB_FLAG, ADDOPER, ADDDATE)
 SELECT 'ORD', 'PAY_FREQUENCY', c, d, o, 'Y', 'Y', 'SYSTEM', localtimestamp FROM (VALUES ('IMMEDIATE', 'Immediate', 1), ('MANUAL', 'Manual', 2),
  ('MONTHLY', 'Monthly', 3), ('QUARTERLY', 'Quarterly', 4), ('YEARLY', 'Yearly', 5)) v(c, d, o);
--- Subscriptions (issue 34): product 341, a monthly newsletter sold under rate LIST/STD (30.00 USD for two issues) with the
+-- Subscriptions: product 341, a monthly newsletter sold under rate LIST/STD (30.00 USD for two issues) with the
 -- accounts of the other products, fulfilled by issue from the next one, and its first three issues.
 INSERT INTO PRODUCT (PRODUCT_ID, ORG_ID, ORG_UNIT_ID, SUBSYSTEM, PRODUCT_CODE, PARENT_PRODUCT, SHORT_NAME, LONG_NAME, PRODUCT_TYPE_CODE, PRODUCT_CLASS_CODE,
  PRODUCT_STATUS_CODE, PRODUCT_STATUS_DATE, AVAILABLE_DATE, AVAILABLE_TO_ORDERS_FLAG, ZEROPRICE_FLAG, MEMBERS_ONLY_FLAG, RETURNABLE_FLAG, RENEWABLE_FLAG,
@@ -664,7 +664,7 @@ INSERT INTO PRODUCT_REVENUE_DISTRIBUTION_MASTER (PRODUCT_ID, LINKED_PRODUCT_ID, 
 INSERT INTO PRODUCT_REVENUE_DISTRIBUTION (PRODUCT_ID, LINKED_PRODUCT_ID, EFFECTIVE_BEGIN_DATE, REVENUE_ACCOUNT, DEFERRED_ACCOUNT, DISTRIBUTION_PCT, PRIORITY,
  DISTRIBUTION_METHOD_CODE, ADDOPER, ADDDATE, CONCURRENCY_ID)
  VALUES (341, 341, '2020-01-01', '4000', '2400', 100, 1, 'PERCENT', 'SYSTEM', localtimestamp, 0);
--- Meeting badges (issue 34): the conference's rate gives three free badges, printed with badge configuration 1 (the
+-- Meeting badges: the conference's rate gives three free badges, printed with badge configuration 1 (the
 -- full name, required, and the company); badge types (MTG BADGE_TYPE), ATTENDEE by default.
 UPDATE PRODUCT_RATE_CODE SET MAX_BADGES = 3 WHERE PRODUCT_ID = 2;
 INSERT INTO MTG_BADGE_CONFIG_MASTER (MTG_BADGE_CONFIG_MASTER_ID, ORG_ID, ORG_UNIT_ID, BADGE_CONFIGURATION_CODE, BADGE_DESCR, BADGE_SIZE_CODE, DEFAULT_FLAG,
@@ -677,7 +677,7 @@ INSERT INTO APP_TYPE (SUBSYSTEM, TYPE, DESCR, CODE_LENGTH, ACTIVE_FLAG, PRIMARY_
  VALUES ('MTG', 'BADGE_TYPE', 'Badge type', 24, 'Y', 'ATTENDEE', 'SYSTEM', localtimestamp);
 INSERT INTO APP_CODE (SUBSYSTEM, TYPE, CODE, DESCR, DISPLAY_ORDER, ACTIVE_FLAG, AVAILABLE_TO_WEB_FLAG, ADDOPER, ADDDATE)
  VALUES ('MTG', 'BADGE_TYPE', 'ATTENDEE', 'Attendee', 1, 'Y', 'Y', 'SYSTEM', localtimestamp), ('MTG', 'BADGE_TYPE', 'GUEST', 'Guest', 2, 'Y', 'Y', 'SYSTEM', localtimestamp);
--- Renewal, transfer and refund (issue 31): the family membership's line carries its order date, is its own top line and has
+-- Renewal, transfer and refund: the family membership's line carries its order date, is its own top line and has
 -- no adjustment, as order entry writes lines; a transferred line's fulfil status X; T-shirt orders 9000000311 and 9000000312 of Robert Smith
 -- paid by check in batch B0001 (25.00 of 25.00 and 10.00 of 25.00; each check's reference is its order), the payments posted.
 UPDATE ORDER_DETAIL SET ORDER_DATE = '2024-01-01', XRATE = 1, XRATE_DATE = '2024-01-01', RELATED_LINE_NO = 1, LINE_LEVEL = 1, ACTUAL_ADJUSTMENT = 0, BASE_ADJUSTMENT = 0 WHERE ORDER_NO = '1000000000';
