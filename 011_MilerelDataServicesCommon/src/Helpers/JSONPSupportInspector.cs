@@ -124,7 +124,7 @@ namespace Milerel.DataServices.Common.Helpers
                             }
                             else if (contentType.StartsWith("application/json", StringComparison.InvariantCultureIgnoreCase))
                             {
-                                //  be fully JSONP compliant, change Content-Type to text/javascript.  PST.  002459.
+                                //  be fully JSONP compliant, change Content-Type to text/javascript.
                                 httpResponse.Headers["Content-Type"] = contentType.Replace("application/json", "text/javascript");
                             }
                         }

@@ -152,7 +152,6 @@ namespace Milerel.DataServices.Common.Helpers
 							if (type.BaseType != null && !string.IsNullOrEmpty(type.BaseType.FullName) && type.BaseType.FullName.StartsWith("System.Data.Services.DataService"))
 							{
 								// we only want to add items to ServiceNamespace dictionary if we see a Data Service With a BaseType
-								// ------- PST.  002459  -------------
 								ServiceNamespaces.Add(type.Name.ToLower() + ".svc", type.BaseType.GetGenericArguments()[0].Module.Assembly.GetName().Name);
 							}
 						}
