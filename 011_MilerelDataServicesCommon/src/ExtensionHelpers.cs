@@ -38,7 +38,7 @@ namespace Milerel.DataServices.Common
             finally
             {
                 if (textWriter != null)
-                    ((IDisposable)textWriter).Dispose();
+                    textWriter.Dispose();
             }
         }
     }

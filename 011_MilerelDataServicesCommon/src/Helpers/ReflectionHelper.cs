@@ -101,8 +101,7 @@ namespace Milerel.DataServices.Common.Helpers
 					_logger.Debug("Actual assembly location: {0}",entryBusinessAssembly.Location);
 					foreach (Type modelType in entryBusinessAssembly.GetTypes())
 					{
-						Type t = modelType;
-						_logger.Trace(t.Name+t.Namespace, Environment.NewLine);
+						_logger.Trace(modelType.Name+modelType.Namespace, Environment.NewLine);
 					}
 					_logger.Trace("end of types list");
 
@@ -145,8 +144,6 @@ namespace Milerel.DataServices.Common.Helpers
 
 					try
 					{
-						var x = assembly.GetTypes();
-
 						foreach (Type type in assembly.GetTypes())
 						{
 							if (type.BaseType != null && !string.IsNullOrEmpty(type.BaseType.FullName) && type.BaseType.FullName.StartsWith("System.Data.Services.DataService"))
@@ -438,8 +435,7 @@ namespace Milerel.DataServices.Common.Helpers
 			if (null == tempAssembly)
 				throw new Exception("Milerel.Persistence.dll is not found");
 
-			Object activeClass = tempAssembly.CreateInstance(ProvName);
-			return activeClass;
+			return tempAssembly.CreateInstance(ProvName);
 		}
 
 		#endregion
