@@ -178,8 +178,7 @@ namespace Milerel.AddressValidator.Plugin
             _requestMessage.Country = Country;
 
             var _response = (TIMSS.Server.CDQP.Messages.ValidateAddressResponse)((ISynchronousMessageProcessor)Global.App.CurrentDeliveryStrategy).ProcessSync(_requestMessage);
-            var al = ConvertResponseMessages(_response);
-            return al;
+            return ConvertResponseMessages(_response);
         }
         /// <summary>
         /// Every setting is read from the universal-address interface parameters on each call, with
@@ -188,22 +187,22 @@ namespace Milerel.AddressValidator.Plugin
         private static TIMSS.ThirdPartyInterfaces.CDQP.CDQPSetup GetCDQPSetupInfo()
         {
             TIMSS.ThirdPartyInterfaces.CDQP.CDQPSetup _CDQPSetupInfo = new TIMSS.ThirdPartyInterfaces.CDQP.CDQPSetup();
-            _CDQPSetupInfo.Host = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "HOST", (BusinessContext)null);
-            _CDQPSetupInfo.Port = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "PORT", (BusinessContext)null);
-            _CDQPSetupInfo.ConnectionType = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "CONNECTION_TYPE", (BusinessContext)null);
-            _CDQPSetupInfo.ConnectionTimeout = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "CONNECTION_TIMEOUT", (BusinessContext)null);
-            _CDQPSetupInfo.AccountId = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "ACCOUNT_ID", (BusinessContext)null);
-            _CDQPSetupInfo.AccountPassword = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "ACCOUNT_PASSWORD", (BusinessContext)null);
-            _CDQPSetupInfo.OutputCasing = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "OUTPUTCASING", (BusinessContext)null);
+            _CDQPSetupInfo.Host = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "HOST", null);
+            _CDQPSetupInfo.Port = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "PORT", null);
+            _CDQPSetupInfo.ConnectionType = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "CONNECTION_TYPE", null);
+            _CDQPSetupInfo.ConnectionTimeout = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "CONNECTION_TIMEOUT", null);
+            _CDQPSetupInfo.AccountId = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "ACCOUNT_ID", null);
+            _CDQPSetupInfo.AccountPassword = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "ACCOUNT_PASSWORD", null);
+            _CDQPSetupInfo.OutputCasing = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "OUTPUTCASING", null);
 
-            _CDQPSetupInfo.USA_DirectionalMatchStrictness = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "USA_DIRECTIONAL_MATCH_STRICTNESS", (BusinessContext)null);
-            _CDQPSetupInfo.USA_StreeMatchStrictness = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "USA_STREET_MATCH_STRICTNESS", (BusinessContext)null);
-            _CDQPSetupInfo.USA_FirmMatchStrictness = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "USA_FIRM_MATCH_STRICTNESS", (BusinessContext)null);
-            _CDQPSetupInfo.USA_DPVSuccessfulStatusCondition = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "USA_DPV_SUCCESSFUL_STATUS_CONDITION", (BusinessContext)null);
-            _CDQPSetupInfo.USA_PERFORMDPV = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "USA_PERFORMDPV", (BusinessContext)null);
-            _CDQPSetupInfo.USA_PERFORMESM = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "USA_PERFORMESM", (BusinessContext)null);
-            _CDQPSetupInfo.USA_PERFORMEWS = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "USA_PERFORMEWS", (BusinessContext)null);
-            _CDQPSetupInfo.USA_PERFORMRDI = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "USA_PERFORMRDI", (BusinessContext)null);
+            _CDQPSetupInfo.USA_DirectionalMatchStrictness = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "USA_DIRECTIONAL_MATCH_STRICTNESS", null);
+            _CDQPSetupInfo.USA_StreeMatchStrictness = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "USA_STREET_MATCH_STRICTNESS", null);
+            _CDQPSetupInfo.USA_FirmMatchStrictness = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "USA_FIRM_MATCH_STRICTNESS", null);
+            _CDQPSetupInfo.USA_DPVSuccessfulStatusCondition = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "USA_DPV_SUCCESSFUL_STATUS_CONDITION", null);
+            _CDQPSetupInfo.USA_PERFORMDPV = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "USA_PERFORMDPV", null);
+            _CDQPSetupInfo.USA_PERFORMESM = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "USA_PERFORMESM", null);
+            _CDQPSetupInfo.USA_PERFORMEWS = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "USA_PERFORMEWS", null);
+            _CDQPSetupInfo.USA_PERFORMRDI = CachedApplicationInterfaceParameter.GetParamValue(Const_CDQP_UniversalAddress_Interface_Code, "USA_PERFORMRDI", null);
 
             return _CDQPSetupInfo;
         }

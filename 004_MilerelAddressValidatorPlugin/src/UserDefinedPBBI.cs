@@ -202,8 +202,7 @@ namespace Milerel.AddressValidator.Plugin
                 TIMSS.Server.CDQP.Messages.ValidateAddressResponse OldResponse = (TIMSS.Server.CDQP.Messages.ValidateAddressResponse)(Global.App.CurrentDeliveryStrategy.ProcessSync(req));
                 // A null reply makes ConvertResponseMessages throw NullReferenceException, which
                 // the catch below also reports as "F".
-                ValidateAddressResponse fr = ConvertResponseMessages(OldResponse);
-                return fr;
+                return ConvertResponseMessages(OldResponse);
             }
             catch (Exception ex)
             {
