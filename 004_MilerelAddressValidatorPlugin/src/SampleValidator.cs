@@ -51,12 +51,12 @@ namespace Milerel.AddressValidator.Plugin
             string PostalCode = input.PostalCode;
             string CountryCode = input.CountryCode;
             //-->>Response format is defined by the ValidateAddressResponse (project -> Milerel.Contract)
-            ValidateAddressResponse RESPONCE = ValidateAddressMethod(BaseCountryCode, CompanyName, Address1, Address2, Address3, Address4, City, State, PostalCode, CountryCode);
+            ValidateAddressResponse response = ValidateAddressMethod(BaseCountryCode, CompanyName, Address1, Address2, Address3, Address4, City, State, PostalCode, CountryCode);
 
             //Return the response back with it's execution status, SystemResponse.AddressResponse "Status" property is used to identify the 
             //execution status of the validators. Status with empty or null value represent success scenario. INV will be 
             //treated as invalid and NEW will be treated as New otherwise F will be treated as a fatal (exception arise during the service call)
-            return RESPONCE;
+            return response;
         }
         #endregion
 

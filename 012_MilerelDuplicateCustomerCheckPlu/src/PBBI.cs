@@ -107,7 +107,7 @@ namespace Milerel.DuplicateCustomerCheck.Plugin
             DuplicateMatchingResponse response = new DuplicateMatchingResponse();
             DuplicateRecord record = new DuplicateRecord();
             record.MatchScore = "0";
-            record.MatchRecordType = Convert.ToString(message);
+            record.MatchRecordType = message;
             response.DuplicateRecords.Add(record);
             return response;
         }
@@ -150,7 +150,6 @@ namespace Milerel.DuplicateCustomerCheck.Plugin
         string Option3, string Option4, string Option5)
         {
             DuplicateMatchingRequest _cdqp_request = new DuplicateMatchingRequest();
-            DuplicateMatchingResponse responsonsefromCDQP = null;
             //Assign input values to the request object.
 
             _cdqp_request.CDQPSetupInfo = GetCDQPSetupInfo();
@@ -184,8 +183,7 @@ namespace Milerel.DuplicateCustomerCheck.Plugin
             // until the matching service answers; an InvalidCastException here, or any service
             // failure, surfaces as an exception that the caller turns into a zero-score record.
             TIMSS.Server.CDQP.Messages.DuplicateMatchingResponse _cdqp_response = (TIMSS.Server.CDQP.Messages.DuplicateMatchingResponse)((TIMSS.Messaging.ISynchronousMessageProcessor)Global.App.CurrentDeliveryStrategy).ProcessSync(_cdqp_request);
-            responsonsefromCDQP = ConvertResponseMessages(_cdqp_response);
-            return responsonsefromCDQP;
+            return ConvertResponseMessages(_cdqp_response);
         }
 
         /// <summary>
