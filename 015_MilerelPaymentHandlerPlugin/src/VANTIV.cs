@@ -396,7 +396,6 @@ namespace Milerel.PaymentHandler.Plugin
             try
             {
 
-                DateTime tempDateTime = DateTime.Now;
                 authorizationResponse AuthResponse = GetConnection().Authorize(AuthRequest);
                 // Response code "000" is the only approval.
                 Output.Approved = AuthResponse.response == "000";

@@ -597,12 +597,12 @@ namespace Milerel.PaymentHandler.Plugin
             // The rejection lists are matched as plain substrings, so a code counts as rejected
             // whenever it appears anywhere in the configured text. A rejection happens only when
             // the ignore flag is exactly "N"; any other value, including empty, skips the check.
-            if (IgnoreZIP == "N" && !String.IsNullOrEmpty(TrxnResponse.AVSZip) && RejectedZipErrorCodes.Contains(TrxnResponse.AVSZip.ToString()))
+            if (IgnoreZIP == "N" && !String.IsNullOrEmpty(TrxnResponse.AVSZip) && RejectedZipErrorCodes.Contains(TrxnResponse.AVSZip))
             {
                 ValidateErrRaised += "ZIP";
             }
 
-            if (IgnoreAVS == "N" && !String.IsNullOrEmpty(TrxnResponse.AVSAddr) && RejectedAVSCodes.Contains(TrxnResponse.AVSAddr.ToString()))
+            if (IgnoreAVS == "N" && !String.IsNullOrEmpty(TrxnResponse.AVSAddr) && RejectedAVSCodes.Contains(TrxnResponse.AVSAddr))
             {
                 ValidateErrRaised += "ADDR";
             }
