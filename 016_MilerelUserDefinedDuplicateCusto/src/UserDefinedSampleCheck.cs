@@ -178,7 +178,7 @@ namespace Milerel.UserDefinedDuplicateCustomerCheck.Plugin
                                                     bool SegmentControlFlag)
         {
             SelectRequest sr = new SelectRequest();
-            SelectRequest sr1 = new SelectRequest();
+            SelectRequest columnsRequest = new SelectRequest();
 
             bool fieldFound = false;
             bool whereClauseIsFilled = false;
@@ -187,7 +187,7 @@ namespace Milerel.UserDefinedDuplicateCustomerCheck.Plugin
             string reqDetails = string.Empty;
             string sqlParameterValue = string.Empty;
 
-            sr1.AddTable("cus_address_alias_vw", "");
+            columnsRequest.AddTable("cus_address_alias_vw", "");
             DataSet ds = null;
             DataTable dt = null;
             string[] DoNotRequireLikeConditions = { "PRIMARY_EMAIL_ADDRESS", 
@@ -200,27 +200,27 @@ namespace Milerel.UserDefinedDuplicateCustomerCheck.Plugin
 
             if (RecordType.Equals("I"))
             {
-                sr1.AddColumn("LAST_NAME");
-                sr1.AddColumn("FIRST_NAME");
-                sr1.AddColumn("STATE");
+                columnsRequest.AddColumn("LAST_NAME");
+                columnsRequest.AddColumn("FIRST_NAME");
+                columnsRequest.AddColumn("STATE");
             }
             else if (RecordType.Equals("C") || RecordType.Equals("S") || RecordType.Equals("T"))
             {
-                sr1.AddColumn("LAST_NAME");
-                sr1.AddColumn("CITY");
-                sr1.AddColumn("STATE");
-                sr1.AddColumn("POSTAL_CODE");
+                columnsRequest.AddColumn("LAST_NAME");
+                columnsRequest.AddColumn("CITY");
+                columnsRequest.AddColumn("STATE");
+                columnsRequest.AddColumn("POSTAL_CODE");
             }
 
-            sr1.AddCondition("1=2");
+            columnsRequest.AddCondition("1=2");
 
             //To Just get the Columns in the query.
             //Was throwing timeout when just getting the columns
             //Other Conditions were used
-            if (sr1.SQL.IndexOf("select *") != -1)
+            if (columnsRequest.SQL.IndexOf("select *") != -1)
                 return null;
 
-            ds = ProcessSelectRequest(businessContext, sr1);
+            ds = ProcessSelectRequest(businessContext, columnsRequest);
 
             if (ds != null && ds.Tables.Count == 1)
             {
