@@ -68,7 +68,7 @@ namespace Milerel.Logging
 			//Get 128 bits random data.
 			GetNext(bytes);
 
-			byte[] tmp = new byte[16];
+			byte[] tmp = new byte[arrayLength];
 			// The basis goes at the high end of the 16 bytes and the random bytes fill the bytes
 			// before it.
 			Array.Copy(basis,0,tmp,arrayLength - basis.Length,basis.Length);
@@ -102,9 +102,7 @@ namespace Milerel.Logging
 
 			// Keeps the rightmost numDigits characters, the lowest-order digits; numDigits outside
 			// 0-26 throws.
-			string hash = new String(buffer, 26 - numDigits, numDigits);
-
-			return hash;
+			return new String(buffer, 26 - numDigits, numDigits);
 		}
 
 	}
