@@ -48,14 +48,14 @@ namespace Milerel.Web.UI.Action.Test
 			string saveMessage = string.Empty;
 			//Create a new contact tracking activity
 			// Get a BOC for Contact Authorized Person 
-			var individualCustomersBOC = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(UnitTestContext.Context, NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
+			var contactTrackingActivitiesBOC = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(UnitTestContext.Context, NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
 
-			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(individualCustomersBOC != null, "ContactTrackingActivities collection is empty");
+			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(contactTrackingActivitiesBOC != null, "ContactTrackingActivities collection is empty");
 
 
 			// The new activity is added to the collection but not saved, so this test only checks
 			// in-memory state and session round-tripping.
-			ContactTrackingActivity newContactTracking = (ContactTrackingActivity)individualCustomersBOC.Add();
+			ContactTrackingActivity newContactTracking = (ContactTrackingActivity)contactTrackingActivitiesBOC.Add();
             newContactTracking.MasterCustomerId = "COTTONWOOD";
             newContactTracking.SubCustomerId = 0;
             newContactTracking.CallTopicCode = "EXHIBIT";
@@ -73,9 +73,9 @@ namespace Milerel.Web.UI.Action.Test
 
 			//Save it to sessiong and get it back
 			string sessionKey = "SessionKey" + newContactTracking.CustomerActivityId;
-			ActionHandler.SetBOCToSession<ContactTrackingActivities>(sessionKey, individualCustomersBOC);
-            individualCustomersBOC = ActionHandler.GetBOCFromSession<ContactTrackingActivities>(sessionKey);
-			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(individualCustomersBOC[0].ActivityDocs[0].IsFileUploadRequired, "The FileUploadRequired is not set to true;");
+			ActionHandler.SetBOCToSession<ContactTrackingActivities>(sessionKey, contactTrackingActivitiesBOC);
+            contactTrackingActivitiesBOC = ActionHandler.GetBOCFromSession<ContactTrackingActivities>(sessionKey);
+			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(contactTrackingActivitiesBOC[0].ActivityDocs[0].IsFileUploadRequired, "The FileUploadRequired is not set to true;");
 
 
 			//End
@@ -93,11 +93,11 @@ namespace Milerel.Web.UI.Action.Test
 
 			//Create a new contact tracking activity
 			// Get a BOC for Contact Authorized Person 
-			var individualCustomersBOC = (Milerel.API.Generated.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(UnitTestContext.Context, NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
-			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(individualCustomersBOC != null, "ContactTrackingActivities collection is empty");
+			var contactTrackingActivitiesBOC = (Milerel.API.Generated.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(UnitTestContext.Context, NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
+			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(contactTrackingActivitiesBOC != null, "ContactTrackingActivities collection is empty");
 			// This test uses the generated collection type, while the session reads back the base
 			// type; the round trip must preserve the object across both.
-			var newContactTracking = individualCustomersBOC.Add();
+			var newContactTracking = contactTrackingActivitiesBOC.Add();
 			newContactTracking.MasterCustomerId = "COTTONWOOD";
 			newContactTracking.SubCustomerId = 0;
 			newContactTracking.CallTopicCode = "EXHIBIT";
@@ -110,11 +110,11 @@ namespace Milerel.Web.UI.Action.Test
 			Milerel.API.Generated.CustomerInfo.CustomerActivityDocument newActivityDocument = newContactTracking.CreateActivityDocument(newFile, uploadNewFilename);
 			//Save it to session and get it back
 			string sessionKey = "SessionKey" + newContactTracking.CustomerActivityId;
-			ActionHandler.SetBOCToSession<Milerel.API.Generated.CustomerInfo.ContactTrackingActivities>(sessionKey, individualCustomersBOC);
-			individualCustomersBOC = ActionHandler.GetBOCFromSession<ContactTrackingActivities>(sessionKey);
+			ActionHandler.SetBOCToSession<Milerel.API.Generated.CustomerInfo.ContactTrackingActivities>(sessionKey, contactTrackingActivitiesBOC);
+			contactTrackingActivitiesBOC = ActionHandler.GetBOCFromSession<ContactTrackingActivities>(sessionKey);
 
 			//Save
-			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(individualCustomersBOC.Save(), "Could not save Contact Tracking Activity after adding new contact tracking record.");
+			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(contactTrackingActivitiesBOC.Save(), "Could not save Contact Tracking Activity after adding new contact tracking record.");
 
 			//Check if the Resource File is created on the server
 			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(ThirdPartyInterfaces.FileOperation.ResourceFileExist(TIMSS.Server.BusinessMessages.FileUploadDownload.UploadResourceType.CustomerActivityDocument, newActivityDocument.DocumentDescription, ref saveMessage, newActivityDocument.CustomerActivityId.ToString(CultureInfo.InvariantCulture)), "Resource file is not uploaded to server after adding the new contract tracking record.");
@@ -130,44 +130,44 @@ namespace Milerel.Web.UI.Action.Test
 
 			// Reloading discards the session copy, proving the second document is added to a
 			// persisted activity rather than an in-memory one.
-			individualCustomersBOC = (Milerel.API.Generated.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(UnitTestContext.Context, NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
-			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(individualCustomersBOC != null, "ContactTrackingActivities collection is empty");
-			individualCustomersBOC.Filter.Add("CustomerActivityId", newActivityId.ToString(CultureInfo.InvariantCulture));
-			individualCustomersBOC.Fill();
-			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(individualCustomersBOC.Count == 1, "Failed to fill the CustomerCommunications collection.");
-			newContactTracking = individualCustomersBOC[0];
+			contactTrackingActivitiesBOC = (Milerel.API.Generated.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(UnitTestContext.Context, NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
+			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(contactTrackingActivitiesBOC != null, "ContactTrackingActivities collection is empty");
+			contactTrackingActivitiesBOC.Filter.Add("CustomerActivityId", newActivityId.ToString(CultureInfo.InvariantCulture));
+			contactTrackingActivitiesBOC.Fill();
+			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(contactTrackingActivitiesBOC.Count == 1, "Failed to fill the CustomerCommunications collection.");
+			newContactTracking = contactTrackingActivitiesBOC[0];
 
 			//Add another document to the activity
 			newActivityDocument = newContactTracking.CreateActivityDocument(newFile, uploadNewFilename);
 
 			//Save it to session and get it back
-			ActionHandler.SetBOCToSession<Milerel.API.Generated.CustomerInfo.ContactTrackingActivities>(sessionKey, individualCustomersBOC);
-			individualCustomersBOC = ActionHandler.GetBOCFromSession<ContactTrackingActivities>(sessionKey);
+			ActionHandler.SetBOCToSession<Milerel.API.Generated.CustomerInfo.ContactTrackingActivities>(sessionKey, contactTrackingActivitiesBOC);
+			contactTrackingActivitiesBOC = ActionHandler.GetBOCFromSession<ContactTrackingActivities>(sessionKey);
 
 			//Save
-			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(individualCustomersBOC.Save(), "Could not save Contact Tracking Activity after deleting document record.");
+			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(contactTrackingActivitiesBOC.Save(), "Could not save Contact Tracking Activity after deleting document record.");
 
 			//Reload the ontact tracking collection
-			individualCustomersBOC = (Milerel.API.Generated.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(UnitTestContext.Context, NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
-			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(individualCustomersBOC != null, "ContactTrackingActivities collection is empty");
-			individualCustomersBOC.Filter.Add("CustomerActivityId", newActivityId.ToString(CultureInfo.InvariantCulture));
-			individualCustomersBOC.Fill();
-			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(individualCustomersBOC.Count == 1, "Failed to fill the CustomerCommunications collection.");
-			newContactTracking = individualCustomersBOC[0];
+			contactTrackingActivitiesBOC = (Milerel.API.Generated.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(UnitTestContext.Context, NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
+			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(contactTrackingActivitiesBOC != null, "ContactTrackingActivities collection is empty");
+			contactTrackingActivitiesBOC.Filter.Add("CustomerActivityId", newActivityId.ToString(CultureInfo.InvariantCulture));
+			contactTrackingActivitiesBOC.Fill();
+			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(contactTrackingActivitiesBOC.Count == 1, "Failed to fill the CustomerCommunications collection.");
+			newContactTracking = contactTrackingActivitiesBOC[0];
 
 			// Expand()[0] takes the first stored document, which may be either of the two added,
 			// and deletes it; the final check looks for that document's resource.
-			newActivityDocument = individualCustomersBOC[0].ActivityDocs.Expand()[0];
+			newActivityDocument = contactTrackingActivitiesBOC[0].ActivityDocs.Expand()[0];
 			long actvityDocumntId = newActivityDocument.CustomerActivityDocumentId;
 			newContactTracking.DeleteActivityDocument(actvityDocumntId);
 
 
 			//Save it to session and get it back
-			ActionHandler.SetBOCToSession<Milerel.API.Generated.CustomerInfo.ContactTrackingActivities>(sessionKey, individualCustomersBOC);
-			individualCustomersBOC = ActionHandler.GetBOCFromSession<Milerel.API.Base.CustomerInfo.ContactTrackingActivities>(sessionKey);
+			ActionHandler.SetBOCToSession<Milerel.API.Generated.CustomerInfo.ContactTrackingActivities>(sessionKey, contactTrackingActivitiesBOC);
+			contactTrackingActivitiesBOC = ActionHandler.GetBOCFromSession<Milerel.API.Base.CustomerInfo.ContactTrackingActivities>(sessionKey);
 
 			//Save
-			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(individualCustomersBOC.Save(), "Could not save Contact Tracking Activity after deleting document record.");
+			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(contactTrackingActivitiesBOC.Save(), "Could not save Contact Tracking Activity after deleting document record.");
 
 			//Check if the Resource File is deleted from the server
 			Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(!ThirdPartyInterfaces.FileOperation.ResourceFileExist(TIMSS.Server.BusinessMessages.FileUploadDownload.UploadResourceType.CustomerActivityDocument, newActivityDocument.DocumentDescription, ref saveMessage, newActivityDocument.CustomerActivityId.ToString(CultureInfo.InvariantCulture)), "Resource file is not deleted from server after deleting document record.");
