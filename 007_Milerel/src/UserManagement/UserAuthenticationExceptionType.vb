@@ -55,10 +55,10 @@ Public Enum UserAuthenticationExceptionType
     ''' <summary>
     ''' Returned when check password is repeated since user change password
     ''' </summary>
-    ChangePasswordHistoryRepeatMismatch = 10 ' PT 23831
+    ChangePasswordHistoryRepeatMismatch = 10
     ''' <summary>
     ''' Returned when new changed password not a secure password
     ''' </summary>
-    ChangePasswordPasswordNotSecure = 11 ' PT 23831
+    ChangePasswordPasswordNotSecure = 11
 End Enum
 End Namespace

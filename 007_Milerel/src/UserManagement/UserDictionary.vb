@@ -9,9 +9,7 @@ Namespace UserManagement
 Public Class UserDictionary
     Private Const KeyPrefix As String = "Milerel.UserManagement.UserDictionary"
 
-    'Start PT 25512
     Private Shared _logger As Logger = LogManager.GetLogger(KeyPrefix)
-    'End PT 25512
 
     Private Shared _syncLock As New Object
 

@@ -50,26 +50,23 @@ Namespace OrderInfo
 #Region "Methods"
 
         Protected Overrides Sub InitializeClass()
-            ' Start TASK:20175 10/09/07 Initialize BO name to something unique
+            ' Initialize BO name to something unique
             _logger.Debug("Entering InitializeClass()")
             ' The name is defaulted only when it is empty, so a name passed through the (Name,
             ' ParentObject) constructor is kept. Name must not be Nothing here, or .Length throws.
             If Me.Name.Length = 0 Then Me.Name = "OrderDetailEftRejectedPayments"
-            ' Stop TASK:20175 10/09/07
 
             Me.MilerelNamespace = Global.TIMSS.Enumerations.NamespaceEnum.OrderInfo
             ' _List and _Item hold the interface types. _ListType and _ItemType hold the concrete
             ' API types resolved from them, and both pairs must be set before items or schema are
             ' built.
             _List = GetType(OrderDetailEftRejectedPayments)
-            ' Start TASK:18248 10/09/07 Get API Collection Type.
+            ' Get API Collection Type.
             _ListType = [Global].App.GetAPITypeForInterface(_List)
-            ' Stop TASK:18248 10/09/07
 
-            ' Start TASK:18248 10/09/07 Get API Item Type
+            ' Get API Item Type
             _Item = GetType(OrderDetailEftRejectedPayment)
             _ItemType = [Global].App.GetAPITypeForInterface(_Item)
-            ' Stop TASK:18248 10/09/07
             _logger.Debug("Exiting InitializeClass()")
         End Sub
 

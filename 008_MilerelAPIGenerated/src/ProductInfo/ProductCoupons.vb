@@ -369,7 +369,7 @@ Namespace ProductInfo
             propInfo = New StringValuePropertyInfo
             With propInfo
                 .Name = "CouponCode"
-                'code changes as suggested by tester for 'defect 2489: Coupon Management: The Coupon code textbox is still enabled in edit mode'. 
+                'code changes as suggested by tester for 'Coupon Management: The Coupon code textbox is still enabled in edit mode'. 
                 .ColumnName = "COUPON_CODE"
                 .Type = GetType(String)
                 .PropertyType = PropertyTypeEnum.Value
@@ -382,12 +382,12 @@ Namespace ProductInfo
                 ' OrganizationId (1), OrganizationUnitId (2), CouponCode (3) and ProductId (4)
                 ' together form the key. The same coupon code may appear once per organization,
                 ' unit and product, and the Fill overload filters on exactly these four.
-                .KeyPosition = 3  'defect #4151 to handle for Organaization wise uniqueness and going to combo box from text box 
+                .KeyPosition = 3  'to handle for Organaization wise uniqueness and going to combo box from text box 
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
                 .AccessModifier = AccessModifiers.Private
-                .MinLength = 0 ' defect #5256 - Blank coupon can be saved/created even though coupon textbox was empty/contained wight spaces.
+                .MinLength = 0 ' Blank coupon can be saved/created even though coupon textbox was empty/contained wight spaces.
                 ' Up to 8000 characters are allowed.
                 .MaxLength = 8000
             End With

@@ -3,14 +3,13 @@ Imports System.Runtime.Serialization
 Imports TIMSS.Enumerations
 Imports Milerel.API.Core
 Imports Milerel.API.Core.LookupEnums
-Imports Milerel.Logging ' added as part of PN-61758
+Imports Milerel.Logging
 Imports Milerel.API.Generated.GlobalDataCacheInfo ' Milerel 8.2.5/8.3 Increase the customer Id to 22 characters changes START
 
 Namespace ProductInfo
 
     ''' <summary>
     ''' Milerel 8.2.5/8.3 Increase the customer Id to 22 characters changes - changed the MasterCustomerId field length
-    ''' PN-61758 Added logger code
     ''' </summary>
     <Serializable()> _
     <Description("ProductDiscounts")> _
@@ -224,7 +223,7 @@ Namespace ProductInfo
 #Region " InitializeSchema() "
 
 
-        'TRM-25564-Following code is added to resolve validation error for field length isssue
+        'Following code is added to resolve validation error for field length isssue
         Protected Overrides Sub InitializeSchema(Optional ByVal strFullName As String = "", Optional ByVal strItemCaption As String = "")
             _logger.Debug("Entering InitializeSchema")
             Dim objSchema As Schema

@@ -857,7 +857,7 @@ Namespace SubscriptionInfo
             objSchema.Add(CType(iEndDatePropertyInfo, PropertyInfo))
 
 
-            'BT-926 - Add the missing Product relationship between the two objects
+            'Add the missing Product relationship between the two objects
             Dim iProductReference As ListPropertyInfo
             Dim iProductRef As RelationshipPair
             iProductReference = New ListPropertyInfo

@@ -191,7 +191,7 @@ Namespace API.Core
             'However, DB2 doesn't like the set options, plus the predictive nature of the sets, don't make sense for non-killer objects
             If FillControl.Count > 0 AndAlso Not oFilter Is Nothing AndAlso oFilter.IsCacheable Then
 
-                'PRB29584, PRB24794 - Restricted the number of fill controls to 25 , in Dataservices config file
+                'Restricted the number of fill controls to 25 , in Dataservices config file
                 Dim qrc As New QueryRequestCollection
                 ' This gathers the outstanding fill requests so they can be sent to the server in
                 ' one batch.

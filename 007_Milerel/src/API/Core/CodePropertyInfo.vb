@@ -28,7 +28,7 @@ Public Class CodePropertyInfo
     End Function
 
     Public Overrides Function UnicodeQuotedValue(ByVal Value As Object) As String
-        'TT 23224 fix to escape single quote in codes
+        'Escape single quote in codes
         If TypeOf Value Is String Then
             Value = Value.ToString.Replace("'", "''")
         End If

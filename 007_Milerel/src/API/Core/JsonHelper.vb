@@ -38,7 +38,7 @@ Public Class JsonHelper
 
 	End Function
 
-    ' Fix for TFS 71436 - Need to Modify API to allow edit of Custom Property on Attendee for select registrants
+    ' Need to Modify API to allow edit of Custom Property on Attendee for select registrants
     Public Shared Function JsonDeserializeXNode(ByVal jsonString As String) As XDocument
         Return Newtonsoft.Json.JsonConvert.DeserializeXNode(jsonString)
     End Function
