@@ -150,7 +150,7 @@ Namespace OrderInfo
             schema.DatabaseObjectType = DatabaseObjectTypeEnum.Table
 
             ' ActiveFlag is optional, unlike the key columns.
-            Dim prop1c85a4683e48481283b45374a94bd34d As New BooleanValuePropertyInfo With _
+            Dim propertyActiveFlag As New BooleanValuePropertyInfo With _
                 {
                 .Name = "ActiveFlag",
                 .ColumnName = "ACTIVE_FLAG",
@@ -163,9 +163,9 @@ Namespace OrderInfo
                 .TypeRef = "YES_NO",
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
-            schema.Add(prop1c85a4683e48481283b45374a94bd34d)
+            schema.Add(propertyActiveFlag)
 
-            Dim property3686c6dc3ae141f5b2a392ecd2c71f1f As New StringValuePropertyInfo With _
+            Dim propertyAddedBy As New StringValuePropertyInfo With _
                 {
                 .Name = "AddedBy",
                 .ColumnName = "ADDOPER",
@@ -180,10 +180,10 @@ Namespace OrderInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
             ' User IDs are limited to 20 characters.
-            property3686c6dc3ae141f5b2a392ecd2c71f1f.MaxLength = 20
-            schema.Add(property3686c6dc3ae141f5b2a392ecd2c71f1f)
+            propertyAddedBy.MaxLength = 20
+            schema.Add(propertyAddedBy)
 
-            Dim property1d5ad23a3277423c9ef0c7c377590bed As New DateValuePropertyInfo With _
+            Dim propertyAddedOn As New DateValuePropertyInfo With _
                 {
                 .Name = "AddedOn",
                 .ColumnName = "ADDDATE",
@@ -196,9 +196,9 @@ Namespace OrderInfo
                 .TypeRef = "datetime",
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
-            schema.Add(property1d5ad23a3277423c9ef0c7c377590bed)
+            schema.Add(propertyAddedOn)
 
-            Dim property8705ce2f3c924e6da1d87f759f279df6 As New StringValuePropertyInfo With _
+            Dim propertyChangedBy As New StringValuePropertyInfo With _
                 {
                 .Name = "ChangedBy",
                 .ColumnName = "MODOPER",
@@ -211,10 +211,10 @@ Namespace OrderInfo
                 .TypeRef = "USER_ID",
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
-            property8705ce2f3c924e6da1d87f759f279df6.MaxLength = 20
-            schema.Add(property8705ce2f3c924e6da1d87f759f279df6)
+            propertyChangedBy.MaxLength = 20
+            schema.Add(propertyChangedBy)
 
-            Dim propertyf5ea6f2aeb994e7fa858b688bc406a54 As New DateValuePropertyInfo With _
+            Dim propertyChangedOn As New DateValuePropertyInfo With _
                 {
                 .Name = "ChangedOn",
                 .ColumnName = "MODDATE",
@@ -227,9 +227,9 @@ Namespace OrderInfo
                 .TypeRef = "datetime",
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
-            schema.Add(propertyf5ea6f2aeb994e7fa858b688bc406a54)
+            schema.Add(propertyChangedOn)
 
-            Dim property15008545ee0640e18b83d9aad0fb3e02 As New LongValuePropertyInfo With _
+            Dim propertyConcurrencyId As New LongValuePropertyInfo With _
                 {
                 .Name = "ConcurrencyId",
                 .ColumnName = "CONCURRENCY_ID",
@@ -244,13 +244,13 @@ Namespace OrderInfo
             }
             ' Concurrency values are bounded to 0 through 999999999999 (twelve digits), which fits
             ' in Int64.
-            property15008545ee0640e18b83d9aad0fb3e02.MinValue = 0
-            property15008545ee0640e18b83d9aad0fb3e02.MaxValue = 999999999999
-            schema.Add(property15008545ee0640e18b83d9aad0fb3e02)
+            propertyConcurrencyId.MinValue = 0
+            propertyConcurrencyId.MaxValue = 999999999999
+            schema.Add(propertyConcurrencyId)
 
             ' Effective begin date is the sixth and last key part, so records for the same
             ' customer and group are told apart by start date.
-            Dim propertyec8473f0387d4ca9924c8c6aa0af2c98 As New DateValuePropertyInfo With _
+            Dim propertyEffectiveBeginDate As New DateValuePropertyInfo With _
                 {
                 .Name = "EffectiveBeginDate",
                 .ColumnName = "EFFECTIVE_BEGIN_DATE",
@@ -267,9 +267,9 @@ Namespace OrderInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public,
                 .DefaultValue = [Global].App.ServerDateTime.Date
             }
-            schema.Add(propertyec8473f0387d4ca9924c8c6aa0af2c98)
+            schema.Add(propertyEffectiveBeginDate)
 
-            Dim property1164f111a8d144539d067551089f0ea5 As New DateValuePropertyInfo With _
+            Dim propertyEffectiveEndDate As New DateValuePropertyInfo With _
                 {
                 .Name = "EffectiveEndDate",
                 .ColumnName = "EFFECTIVE_END_DATE",
@@ -283,9 +283,9 @@ Namespace OrderInfo
                 .TypeRef = "datetime",
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
-            schema.Add(property1164f111a8d144539d067551089f0ea5)
+            schema.Add(propertyEffectiveEndDate)
 
-            Dim property58278d9a7e534974ac61d3c2aab7c469 As New StringValuePropertyInfo With _
+            Dim propertyLastFirstName As New StringValuePropertyInfo With _
                 {
                 .Name = "LastFirstName",
                 .ColumnName = "LAST_FIRST_NAME",
@@ -299,13 +299,13 @@ Namespace OrderInfo
                 .TypeRef = "FULL_NAME",
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
-            schema.Add(property58278d9a7e534974ac61d3c2aab7c469)
+            schema.Add(propertyLastFirstName)
 
             ' Customer ID, purchasing group and sub ID are key parts that can be set on insert.
             ' Once saved they are read-only, so moving a record to another key means removing it
             ' and adding a new one.
-            Dim propertycabe2592e2894e0eacaeaec804442e78 As New StringValuePropertyInfo
-            With propertycabe2592e2894e0eacaeaec804442e78
+            Dim propertyMasterCustomerId As New StringValuePropertyInfo
+            With propertyMasterCustomerId
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
                 .Type = GetType(String)
@@ -325,10 +325,10 @@ Namespace OrderInfo
                 ' Changing that parameter changes the validation.
                 .MaxLength = CType(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
             End With
-            schema.Add(propertycabe2592e2894e0eacaeaec804442e78)
+            schema.Add(propertyMasterCustomerId)
 
-            Dim property47b2bfe5c7fd470f9820f8ce9a272ada As New StringValuePropertyInfo
-            With property47b2bfe5c7fd470f9820f8ce9a272ada
+            Dim propertyOrganizationId As New StringValuePropertyInfo
+            With propertyOrganizationId
                 .Name = "OrganizationId"
                 .ColumnName = "ORG_ID"
                 .Type = GetType(String)
@@ -347,10 +347,10 @@ Namespace OrderInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 8
             End With
-            schema.Add(property47b2bfe5c7fd470f9820f8ce9a272ada)
+            schema.Add(propertyOrganizationId)
 
-            Dim property0522bfa5f383490ca70fcbaccbfe0dd8 As New StringValuePropertyInfo
-            With property0522bfa5f383490ca70fcbaccbfe0dd8
+            Dim propertyOrganizationUnitId As New StringValuePropertyInfo
+            With propertyOrganizationUnitId
                 .Name = "OrganizationUnitId"
                 .ColumnName = "ORG_UNIT_ID"
                 .Type = GetType(String)
@@ -367,10 +367,10 @@ Namespace OrderInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MaxLength = 8
             End With
-            schema.Add(property0522bfa5f383490ca70fcbaccbfe0dd8)
+            schema.Add(propertyOrganizationUnitId)
 
-            Dim property9b465a3b763246f6a04908527bd5bc0a As New StringValuePropertyInfo
-            With property9b465a3b763246f6a04908527bd5bc0a
+            Dim propertyPurchasingGroup As New StringValuePropertyInfo
+            With propertyPurchasingGroup
                 .Name = "PurchasingGroup"
                 .ColumnName = "PURCHASING_GROUP"
                 .Type = GetType(String)
@@ -388,10 +388,10 @@ Namespace OrderInfo
                 .MinLength = 0
                 .MaxLength = 24
             End With
-            schema.Add(property9b465a3b763246f6a04908527bd5bc0a)
+            schema.Add(propertyPurchasingGroup)
 
-            Dim property247097eb4dc048878776c4738f43fc91 As New IntegerValuePropertyInfo
-            With property247097eb4dc048878776c4738f43fc91
+            Dim propertySubCustomerId As New IntegerValuePropertyInfo
+            With propertySubCustomerId
                 .Name = "SubCustomerId"
                 .ColumnName = "SUB_CUSTOMER_ID"
                 .Type = GetType(Integer)
@@ -410,9 +410,9 @@ Namespace OrderInfo
                 .MinValue = 0
                 .MaxValue = 999
             End With
-            schema.Add(property247097eb4dc048878776c4738f43fc91)
+            schema.Add(propertySubCustomerId)
 
-            Dim propertyd5735445f57e4c439f1220cbf2012cdf As New ListPropertyInfo With _
+            Dim propertyPurchasingGroupInfo As New ListPropertyInfo With _
                 {
                 .Name = "PurchasingGroupInfo",
                 .Type = GetType(OrderInfo.OrderPurchasingGroup),
@@ -420,16 +420,16 @@ Namespace OrderInfo
                 .IsValueType = False,
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             }
-            propertyd5735445f57e4c439f1220cbf2012cdf.Relationship.TargetCollectionInterface = GetType(OrderInfo.OrderPurchasingGroups)
+            propertyPurchasingGroupInfo.Relationship.TargetCollectionInterface = GetType(OrderInfo.OrderPurchasingGroups)
             ' MinOccurs 0 allows a detail with no matching purchasing group. MaxOccurs 1 allows at
             ' most one. The group is looked up, not owned: removing a member keeps it.
-            propertyd5735445f57e4c439f1220cbf2012cdf.Relationship.MinOccurs = 0
-            propertyd5735445f57e4c439f1220cbf2012cdf.Relationship.MaxOccurs = 1
-            propertyd5735445f57e4c439f1220cbf2012cdf.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
+            propertyPurchasingGroupInfo.Relationship.MinOccurs = 0
+            propertyPurchasingGroupInfo.Relationship.MaxOccurs = 1
+            propertyPurchasingGroupInfo.Relationship.RelationshipType = TIMSS.Enumerations.RelationshipTypeEnum.Prerequisite
             ' The link joins this record's PurchasingGroup to the group's PurchasingGroup. With
             ' ValuePropogationFlags.DoNotCopy, no values are copied along the link.
-            propertyd5735445f57e4c439f1220cbf2012cdf.Relationship.Add(New Milerel.API.Core.RelationshipPair("PurchasingGroup", "PurchasingGroup", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
-            schema.Add(propertyd5735445f57e4c439f1220cbf2012cdf)
+            propertyPurchasingGroupInfo.Relationship.Add(New Milerel.API.Core.RelationshipPair("PurchasingGroup", "PurchasingGroup", True, TIMSS.Enumerations.ValuePropogationFlags.DoNotCopy))
+            schema.Add(propertyPurchasingGroupInfo)
 
             Me.Schemas.Add(schema)
             _logger.Debug("Exiting InitializeSchema")

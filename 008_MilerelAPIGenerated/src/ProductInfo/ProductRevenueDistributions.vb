@@ -231,256 +231,256 @@ Namespace ProductInfo
 
                 'Add model property infos to schema
                 
-            	Dim oingcl_GNER_AddedBy_838AddedBy As New Milerel.API.Core.StringValuePropertyInfo
-                  oingcl_GNER_AddedBy_838AddedBy.Name = "AddedBy"
-                  oingcl_GNER_AddedBy_838AddedBy.ColumnName = "ADDOPER"
-                  oingcl_GNER_AddedBy_838AddedBy.Type = GetType(System.String)
-                  oingcl_GNER_AddedBy_838AddedBy.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
-                  oingcl_GNER_AddedBy_838AddedBy.Caption = "Added by"
-                  oingcl_GNER_AddedBy_838AddedBy.IsValueType = TRUE
+            	Dim oPropertyInfoAddedBy As New Milerel.API.Core.StringValuePropertyInfo
+                  oPropertyInfoAddedBy.Name = "AddedBy"
+                  oPropertyInfoAddedBy.ColumnName = "ADDOPER"
+                  oPropertyInfoAddedBy.Type = GetType(System.String)
+                  oPropertyInfoAddedBy.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
+                  oPropertyInfoAddedBy.Caption = "Added by"
+                  oPropertyInfoAddedBy.IsValueType = TRUE
                   ' AddedBy is required, while ChangedBy is not. Both are limited to 20
                   ' characters.
-                  oingcl_GNER_AddedBy_838AddedBy.IsRequired = TRUE
-                  oingcl_GNER_AddedBy_838AddedBy.IsNumberGeneratedUpfront = FALSE
-                  oingcl_GNER_AddedBy_838AddedBy.Unicode = FALSE
-                  oingcl_GNER_AddedBy_838AddedBy.TypeRef = "USER_ID"
-                  oingcl_GNER_AddedBy_838AddedBy.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
-                  oingcl_GNER_AddedBy_838AddedBy.MaxLength = 20
-                oSchema.Add(oingcl_GNER_AddedBy_838AddedBy)
+                  oPropertyInfoAddedBy.IsRequired = TRUE
+                  oPropertyInfoAddedBy.IsNumberGeneratedUpfront = FALSE
+                  oPropertyInfoAddedBy.Unicode = FALSE
+                  oPropertyInfoAddedBy.TypeRef = "USER_ID"
+                  oPropertyInfoAddedBy.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
+                  oPropertyInfoAddedBy.MaxLength = 20
+                oSchema.Add(oPropertyInfoAddedBy)
                 
-            	Dim oingcl_GNER_AddedOn_839AddedOn As New Milerel.API.Core.DateValuePropertyInfo
-                  oingcl_GNER_AddedOn_839AddedOn.Name = "AddedOn"
-                  oingcl_GNER_AddedOn_839AddedOn.ColumnName = "ADDDATE"
-                  oingcl_GNER_AddedOn_839AddedOn.Type = GetType(System.DateTime)
-                  oingcl_GNER_AddedOn_839AddedOn.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
-                  oingcl_GNER_AddedOn_839AddedOn.Caption = "Added on"
-                  oingcl_GNER_AddedOn_839AddedOn.IsValueType = TRUE
-                  oingcl_GNER_AddedOn_839AddedOn.IsNumberGeneratedUpfront = FALSE
-                  oingcl_GNER_AddedOn_839AddedOn.Unicode = FALSE
-                  oingcl_GNER_AddedOn_839AddedOn.TypeRef = "datetime"
-                  oingcl_GNER_AddedOn_839AddedOn.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
-                oSchema.Add(oingcl_GNER_AddedOn_839AddedOn)
+            	Dim oPropertyInfoAddedOn As New Milerel.API.Core.DateValuePropertyInfo
+                  oPropertyInfoAddedOn.Name = "AddedOn"
+                  oPropertyInfoAddedOn.ColumnName = "ADDDATE"
+                  oPropertyInfoAddedOn.Type = GetType(System.DateTime)
+                  oPropertyInfoAddedOn.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
+                  oPropertyInfoAddedOn.Caption = "Added on"
+                  oPropertyInfoAddedOn.IsValueType = TRUE
+                  oPropertyInfoAddedOn.IsNumberGeneratedUpfront = FALSE
+                  oPropertyInfoAddedOn.Unicode = FALSE
+                  oPropertyInfoAddedOn.TypeRef = "datetime"
+                  oPropertyInfoAddedOn.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
+                oSchema.Add(oPropertyInfoAddedOn)
                 
-            	Dim oingcl_GNER_ChangedBy_840ChangedBy As New Milerel.API.Core.StringValuePropertyInfo
-                  oingcl_GNER_ChangedBy_840ChangedBy.Name = "ChangedBy"
-                  oingcl_GNER_ChangedBy_840ChangedBy.ColumnName = "MODOPER"
-                  oingcl_GNER_ChangedBy_840ChangedBy.Type = GetType(System.String)
-                  oingcl_GNER_ChangedBy_840ChangedBy.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
-                  oingcl_GNER_ChangedBy_840ChangedBy.Caption = "Modified by"
-                  oingcl_GNER_ChangedBy_840ChangedBy.IsValueType = TRUE
-                  oingcl_GNER_ChangedBy_840ChangedBy.IsNumberGeneratedUpfront = FALSE
-                  oingcl_GNER_ChangedBy_840ChangedBy.Unicode = FALSE
-                  oingcl_GNER_ChangedBy_840ChangedBy.TypeRef = "USER_ID"
-                  oingcl_GNER_ChangedBy_840ChangedBy.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
-                  oingcl_GNER_ChangedBy_840ChangedBy.MaxLength = 20
-                oSchema.Add(oingcl_GNER_ChangedBy_840ChangedBy)
+            	Dim oPropertyInfoChangedBy As New Milerel.API.Core.StringValuePropertyInfo
+                  oPropertyInfoChangedBy.Name = "ChangedBy"
+                  oPropertyInfoChangedBy.ColumnName = "MODOPER"
+                  oPropertyInfoChangedBy.Type = GetType(System.String)
+                  oPropertyInfoChangedBy.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
+                  oPropertyInfoChangedBy.Caption = "Modified by"
+                  oPropertyInfoChangedBy.IsValueType = TRUE
+                  oPropertyInfoChangedBy.IsNumberGeneratedUpfront = FALSE
+                  oPropertyInfoChangedBy.Unicode = FALSE
+                  oPropertyInfoChangedBy.TypeRef = "USER_ID"
+                  oPropertyInfoChangedBy.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
+                  oPropertyInfoChangedBy.MaxLength = 20
+                oSchema.Add(oPropertyInfoChangedBy)
                 
-            	Dim oingcl_GNER_ChangedOn_841ChangedOn As New Milerel.API.Core.DateValuePropertyInfo
-                  oingcl_GNER_ChangedOn_841ChangedOn.Name = "ChangedOn"
-                  oingcl_GNER_ChangedOn_841ChangedOn.ColumnName = "MODDATE"
-                  oingcl_GNER_ChangedOn_841ChangedOn.Type = GetType(System.DateTime)
-                  oingcl_GNER_ChangedOn_841ChangedOn.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
-                  oingcl_GNER_ChangedOn_841ChangedOn.Caption = "Modified on"
-                  oingcl_GNER_ChangedOn_841ChangedOn.IsValueType = TRUE
-                  oingcl_GNER_ChangedOn_841ChangedOn.IsNumberGeneratedUpfront = FALSE
-                  oingcl_GNER_ChangedOn_841ChangedOn.Unicode = FALSE
-                  oingcl_GNER_ChangedOn_841ChangedOn.TypeRef = "datetime"
-                  oingcl_GNER_ChangedOn_841ChangedOn.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
-                oSchema.Add(oingcl_GNER_ChangedOn_841ChangedOn)
+            	Dim oPropertyInfoChangedOn As New Milerel.API.Core.DateValuePropertyInfo
+                  oPropertyInfoChangedOn.Name = "ChangedOn"
+                  oPropertyInfoChangedOn.ColumnName = "MODDATE"
+                  oPropertyInfoChangedOn.Type = GetType(System.DateTime)
+                  oPropertyInfoChangedOn.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
+                  oPropertyInfoChangedOn.Caption = "Modified on"
+                  oPropertyInfoChangedOn.IsValueType = TRUE
+                  oPropertyInfoChangedOn.IsNumberGeneratedUpfront = FALSE
+                  oPropertyInfoChangedOn.Unicode = FALSE
+                  oPropertyInfoChangedOn.TypeRef = "datetime"
+                  oPropertyInfoChangedOn.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
+                oSchema.Add(oPropertyInfoChangedOn)
                 
-            	Dim oingcl_GNER_ConcurrencyId_842ConcurrencyId As New Milerel.API.Core.LongValuePropertyInfo
-                  oingcl_GNER_ConcurrencyId_842ConcurrencyId.Name = "ConcurrencyId"
-                  oingcl_GNER_ConcurrencyId_842ConcurrencyId.ColumnName = "CONCURRENCY_ID"
-                  oingcl_GNER_ConcurrencyId_842ConcurrencyId.Type = GetType(System.Int64)
-                  oingcl_GNER_ConcurrencyId_842ConcurrencyId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
-                  oingcl_GNER_ConcurrencyId_842ConcurrencyId.Caption = "Concurrency ID"
-                  oingcl_GNER_ConcurrencyId_842ConcurrencyId.IsValueType = TRUE
-                  oingcl_GNER_ConcurrencyId_842ConcurrencyId.IsNumberGeneratedUpfront = FALSE
-                  oingcl_GNER_ConcurrencyId_842ConcurrencyId.Unicode = FALSE
-                  oingcl_GNER_ConcurrencyId_842ConcurrencyId.TypeRef = "CONCURRENCY_ID"
-                  oingcl_GNER_ConcurrencyId_842ConcurrencyId.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
+            	Dim oPropertyInfoConcurrencyId As New Milerel.API.Core.LongValuePropertyInfo
+                  oPropertyInfoConcurrencyId.Name = "ConcurrencyId"
+                  oPropertyInfoConcurrencyId.ColumnName = "CONCURRENCY_ID"
+                  oPropertyInfoConcurrencyId.Type = GetType(System.Int64)
+                  oPropertyInfoConcurrencyId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
+                  oPropertyInfoConcurrencyId.Caption = "Concurrency ID"
+                  oPropertyInfoConcurrencyId.IsValueType = TRUE
+                  oPropertyInfoConcurrencyId.IsNumberGeneratedUpfront = FALSE
+                  oPropertyInfoConcurrencyId.Unicode = FALSE
+                  oPropertyInfoConcurrencyId.TypeRef = "CONCURRENCY_ID"
+                  oPropertyInfoConcurrencyId.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   ' ConcurrencyId is bounded from 0 to 999999999999.
-                  oingcl_GNER_ConcurrencyId_842ConcurrencyId.MinValue = 0L
-                  oingcl_GNER_ConcurrencyId_842ConcurrencyId.MaxValue = 999999999999L
-                oSchema.Add(oingcl_GNER_ConcurrencyId_842ConcurrencyId)
+                  oPropertyInfoConcurrencyId.MinValue = 0L
+                  oPropertyInfoConcurrencyId.MaxValue = 999999999999L
+                oSchema.Add(oPropertyInfoConcurrencyId)
                 
-            	Dim oingcl_GNER_DeferredAccount_843DeferredAccount As New Milerel.API.Core.StringValuePropertyInfo
-                  oingcl_GNER_DeferredAccount_843DeferredAccount.Name = "DeferredAccount"
-                  oingcl_GNER_DeferredAccount_843DeferredAccount.ColumnName = "DEFERRED_ACCOUNT"
-                  oingcl_GNER_DeferredAccount_843DeferredAccount.Type = GetType(System.String)
-                  oingcl_GNER_DeferredAccount_843DeferredAccount.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
-                  oingcl_GNER_DeferredAccount_843DeferredAccount.Caption = "Deferred Revenue Account"
-                  oingcl_GNER_DeferredAccount_843DeferredAccount.IsValueType = TRUE
-                  oingcl_GNER_DeferredAccount_843DeferredAccount.IsRequired = TRUE
-                  oingcl_GNER_DeferredAccount_843DeferredAccount.IsNumberGeneratedUpfront = FALSE
-                  oingcl_GNER_DeferredAccount_843DeferredAccount.Unicode = FALSE
-                  oingcl_GNER_DeferredAccount_843DeferredAccount.TypeRef = "ACCOUNT_NO"
-                  oingcl_GNER_DeferredAccount_843DeferredAccount.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
+            	Dim oPropertyInfoDeferredAccount As New Milerel.API.Core.StringValuePropertyInfo
+                  oPropertyInfoDeferredAccount.Name = "DeferredAccount"
+                  oPropertyInfoDeferredAccount.ColumnName = "DEFERRED_ACCOUNT"
+                  oPropertyInfoDeferredAccount.Type = GetType(System.String)
+                  oPropertyInfoDeferredAccount.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
+                  oPropertyInfoDeferredAccount.Caption = "Deferred Revenue Account"
+                  oPropertyInfoDeferredAccount.IsValueType = TRUE
+                  oPropertyInfoDeferredAccount.IsRequired = TRUE
+                  oPropertyInfoDeferredAccount.IsNumberGeneratedUpfront = FALSE
+                  oPropertyInfoDeferredAccount.Unicode = FALSE
+                  oPropertyInfoDeferredAccount.TypeRef = "ACCOUNT_NO"
+                  oPropertyInfoDeferredAccount.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   ' DeferredAccount is required and uses the same ACCOUNT_NO type and 32-character
                   ' limit as RevenueAccount.
-                  oingcl_GNER_DeferredAccount_843DeferredAccount.MaxLength = 32
-                oSchema.Add(oingcl_GNER_DeferredAccount_843DeferredAccount)
+                  oPropertyInfoDeferredAccount.MaxLength = 32
+                oSchema.Add(oPropertyInfoDeferredAccount)
                 
-            	Dim oingcl_GNER_DistributionPct_852DistributionPct As New Milerel.API.Core.DecimalValuePropertyInfo
-                  oingcl_GNER_DistributionPct_852DistributionPct.Name = "DistributionPct"
-                  oingcl_GNER_DistributionPct_852DistributionPct.ColumnName = "DISTRIBUTION_PCT"
-                  oingcl_GNER_DistributionPct_852DistributionPct.Type = GetType(System.Decimal)
-                  oingcl_GNER_DistributionPct_852DistributionPct.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
-                  oingcl_GNER_DistributionPct_852DistributionPct.Caption = "Distribution Percent"
-                  oingcl_GNER_DistributionPct_852DistributionPct.IsValueType = TRUE
-                  oingcl_GNER_DistributionPct_852DistributionPct.IsRequired = TRUE
-                  oingcl_GNER_DistributionPct_852DistributionPct.IsNumberGeneratedUpfront = FALSE
-                  oingcl_GNER_DistributionPct_852DistributionPct.Unicode = FALSE
-                  oingcl_GNER_DistributionPct_852DistributionPct.TypeRef = "numeric"
-                  oingcl_GNER_DistributionPct_852DistributionPct.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
+            	Dim oPropertyInfoDistributionPct As New Milerel.API.Core.DecimalValuePropertyInfo
+                  oPropertyInfoDistributionPct.Name = "DistributionPct"
+                  oPropertyInfoDistributionPct.ColumnName = "DISTRIBUTION_PCT"
+                  oPropertyInfoDistributionPct.Type = GetType(System.Decimal)
+                  oPropertyInfoDistributionPct.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
+                  oPropertyInfoDistributionPct.Caption = "Distribution Percent"
+                  oPropertyInfoDistributionPct.IsValueType = TRUE
+                  oPropertyInfoDistributionPct.IsRequired = TRUE
+                  oPropertyInfoDistributionPct.IsNumberGeneratedUpfront = FALSE
+                  oPropertyInfoDistributionPct.Unicode = FALSE
+                  oPropertyInfoDistributionPct.TypeRef = "numeric"
+                  oPropertyInfoDistributionPct.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   ' The bounds 0 and 100 fit the "Distribution Percent" caption.
-                  oingcl_GNER_DistributionPct_852DistributionPct.MinValue = 0D
-                  oingcl_GNER_DistributionPct_852DistributionPct.MaxValue = 100D
-                oSchema.Add(oingcl_GNER_DistributionPct_852DistributionPct)
+                  oPropertyInfoDistributionPct.MinValue = 0D
+                  oPropertyInfoDistributionPct.MaxValue = 100D
+                oSchema.Add(oPropertyInfoDistributionPct)
                 
-            	Dim oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate As New Milerel.API.Core.DateValuePropertyInfo
-                  oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.Name = "EffectiveBeginDate"
-                  oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.ColumnName = "EFFECTIVE_BEGIN_DATE"
-                  oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.Type = GetType(System.DateTime)
-                  oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
-                  oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.Caption = "Begin Date"
-                  oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.IsValueType = TRUE
-                  oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.IsRequired = TRUE
+            	Dim oPropertyInfoEffectiveBeginDate As New Milerel.API.Core.DateValuePropertyInfo
+                  oPropertyInfoEffectiveBeginDate.Name = "EffectiveBeginDate"
+                  oPropertyInfoEffectiveBeginDate.ColumnName = "EFFECTIVE_BEGIN_DATE"
+                  oPropertyInfoEffectiveBeginDate.Type = GetType(System.DateTime)
+                  oPropertyInfoEffectiveBeginDate.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
+                  oPropertyInfoEffectiveBeginDate.Caption = "Begin Date"
+                  oPropertyInfoEffectiveBeginDate.IsValueType = TRUE
+                  oPropertyInfoEffectiveBeginDate.IsRequired = TRUE
                   ' EffectiveBeginDate is key position 2. Two distributions for the same product,
                   ' account and linked product differ only by this date.
-                  oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.KeyPosition = 2
-                  oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.IsNumberGeneratedUpfront = FALSE
-                  oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.Unicode = FALSE
-                  oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.TypeRef = "datetime"
-                  oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
-                oSchema.Add(oingcl_GNER_EffectiveBeginDate_832EffectiveBeginDate)
+                  oPropertyInfoEffectiveBeginDate.KeyPosition = 2
+                  oPropertyInfoEffectiveBeginDate.IsNumberGeneratedUpfront = FALSE
+                  oPropertyInfoEffectiveBeginDate.Unicode = FALSE
+                  oPropertyInfoEffectiveBeginDate.TypeRef = "datetime"
+                  oPropertyInfoEffectiveBeginDate.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
+                oSchema.Add(oPropertyInfoEffectiveBeginDate)
                 
-            	Dim oingcl_GNER_EffectiveEndDate_833EffectiveEndDate As New Milerel.API.Core.DateValuePropertyInfo
-                  oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.Name = "EffectiveEndDate"
-                  oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.ColumnName = "EFFECTIVE_END_DATE"
-                  oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.Type = GetType(System.DateTime)
-                  oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
-                  oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.Caption = "End Date"
-                  oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.IsValueType = TRUE
+            	Dim oPropertyInfoEffectiveEndDate As New Milerel.API.Core.DateValuePropertyInfo
+                  oPropertyInfoEffectiveEndDate.Name = "EffectiveEndDate"
+                  oPropertyInfoEffectiveEndDate.ColumnName = "EFFECTIVE_END_DATE"
+                  oPropertyInfoEffectiveEndDate.Type = GetType(System.DateTime)
+                  oPropertyInfoEffectiveEndDate.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
+                  oPropertyInfoEffectiveEndDate.Caption = "End Date"
+                  oPropertyInfoEffectiveEndDate.IsValueType = TRUE
                   ' End Date is read-only on both insert and update and is not required. It is the
                   ' only date column that callers cannot set through this object.
-                  oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.IsReadOnly.OnInsert = TRUE
-                  oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.IsReadOnly.OnUpdate = TRUE
-                  oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.IsNumberGeneratedUpfront = FALSE
-                  oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.Unicode = FALSE
-                  oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.TypeRef = "datetime"
-                  oingcl_GNER_EffectiveEndDate_833EffectiveEndDate.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
-                oSchema.Add(oingcl_GNER_EffectiveEndDate_833EffectiveEndDate)
+                  oPropertyInfoEffectiveEndDate.IsReadOnly.OnInsert = TRUE
+                  oPropertyInfoEffectiveEndDate.IsReadOnly.OnUpdate = TRUE
+                  oPropertyInfoEffectiveEndDate.IsNumberGeneratedUpfront = FALSE
+                  oPropertyInfoEffectiveEndDate.Unicode = FALSE
+                  oPropertyInfoEffectiveEndDate.TypeRef = "datetime"
+                  oPropertyInfoEffectiveEndDate.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
+                oSchema.Add(oPropertyInfoEffectiveEndDate)
                 
-            	Dim oingcl_GNER_LinkedProductId_836LinkedProductId As New Milerel.API.Core.LongValuePropertyInfo
-                  oingcl_GNER_LinkedProductId_836LinkedProductId.Name = "LinkedProductId"
-                  oingcl_GNER_LinkedProductId_836LinkedProductId.ColumnName = "LINKED_PRODUCT_ID"
-                  oingcl_GNER_LinkedProductId_836LinkedProductId.Type = GetType(System.Int64)
-                  oingcl_GNER_LinkedProductId_836LinkedProductId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
-                  oingcl_GNER_LinkedProductId_836LinkedProductId.Caption = "Linked Product ID"
-                  oingcl_GNER_LinkedProductId_836LinkedProductId.IsValueType = TRUE
-                  oingcl_GNER_LinkedProductId_836LinkedProductId.IsRequired = TRUE
+            	Dim oPropertyInfoLinkedProductId As New Milerel.API.Core.LongValuePropertyInfo
+                  oPropertyInfoLinkedProductId.Name = "LinkedProductId"
+                  oPropertyInfoLinkedProductId.ColumnName = "LINKED_PRODUCT_ID"
+                  oPropertyInfoLinkedProductId.Type = GetType(System.Int64)
+                  oPropertyInfoLinkedProductId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
+                  oPropertyInfoLinkedProductId.Caption = "Linked Product ID"
+                  oPropertyInfoLinkedProductId.IsValueType = TRUE
+                  oPropertyInfoLinkedProductId.IsRequired = TRUE
                   ' LinkedProductId is key position 4, is required, and has the same 0 to
                   ' 999999999999 bounds as ProductId.
-                  oingcl_GNER_LinkedProductId_836LinkedProductId.KeyPosition = 4
-                  oingcl_GNER_LinkedProductId_836LinkedProductId.IsNumberGeneratedUpfront = FALSE
-                  oingcl_GNER_LinkedProductId_836LinkedProductId.Unicode = FALSE
-                  oingcl_GNER_LinkedProductId_836LinkedProductId.TypeRef = "NUMERIC_ID"
-                  oingcl_GNER_LinkedProductId_836LinkedProductId.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
-                  oingcl_GNER_LinkedProductId_836LinkedProductId.MinValue = 0L
-                  oingcl_GNER_LinkedProductId_836LinkedProductId.MaxValue = 999999999999L
-                oSchema.Add(oingcl_GNER_LinkedProductId_836LinkedProductId)
+                  oPropertyInfoLinkedProductId.KeyPosition = 4
+                  oPropertyInfoLinkedProductId.IsNumberGeneratedUpfront = FALSE
+                  oPropertyInfoLinkedProductId.Unicode = FALSE
+                  oPropertyInfoLinkedProductId.TypeRef = "NUMERIC_ID"
+                  oPropertyInfoLinkedProductId.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
+                  oPropertyInfoLinkedProductId.MinValue = 0L
+                  oPropertyInfoLinkedProductId.MaxValue = 999999999999L
+                oSchema.Add(oPropertyInfoLinkedProductId)
                 
-            	Dim oingcl_GNER_MinimumAmount_853MinimumAmount As New Milerel.API.Core.DecimalValuePropertyInfo
-                  oingcl_GNER_MinimumAmount_853MinimumAmount.Name = "MinimumAmount"
-                  oingcl_GNER_MinimumAmount_853MinimumAmount.ColumnName = "MINIMUM_AMOUNT"
-                  oingcl_GNER_MinimumAmount_853MinimumAmount.Type = GetType(System.Decimal)
-                  oingcl_GNER_MinimumAmount_853MinimumAmount.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
-                  oingcl_GNER_MinimumAmount_853MinimumAmount.Caption = "Min Amount"
-                  oingcl_GNER_MinimumAmount_853MinimumAmount.IsValueType = TRUE
-                  oingcl_GNER_MinimumAmount_853MinimumAmount.IsNumberGeneratedUpfront = FALSE
-                  oingcl_GNER_MinimumAmount_853MinimumAmount.Unicode = FALSE
-                  oingcl_GNER_MinimumAmount_853MinimumAmount.TypeRef = "PRICE"
-                  oingcl_GNER_MinimumAmount_853MinimumAmount.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
+            	Dim oPropertyInfoMinimumAmount As New Milerel.API.Core.DecimalValuePropertyInfo
+                  oPropertyInfoMinimumAmount.Name = "MinimumAmount"
+                  oPropertyInfoMinimumAmount.ColumnName = "MINIMUM_AMOUNT"
+                  oPropertyInfoMinimumAmount.Type = GetType(System.Decimal)
+                  oPropertyInfoMinimumAmount.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
+                  oPropertyInfoMinimumAmount.Caption = "Min Amount"
+                  oPropertyInfoMinimumAmount.IsValueType = TRUE
+                  oPropertyInfoMinimumAmount.IsNumberGeneratedUpfront = FALSE
+                  oPropertyInfoMinimumAmount.Unicode = FALSE
+                  oPropertyInfoMinimumAmount.TypeRef = "PRICE"
+                  oPropertyInfoMinimumAmount.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   ' The bounds allow negative amounts, with ten integer digits and two decimals.
                   ' For example, 9999999999.99 is the largest accepted value.
-                  oingcl_GNER_MinimumAmount_853MinimumAmount.MinValue = -9999999999.99D
-                  oingcl_GNER_MinimumAmount_853MinimumAmount.MaxValue = 9999999999.99D
-                oSchema.Add(oingcl_GNER_MinimumAmount_853MinimumAmount)
+                  oPropertyInfoMinimumAmount.MinValue = -9999999999.99D
+                  oPropertyInfoMinimumAmount.MaxValue = 9999999999.99D
+                oSchema.Add(oPropertyInfoMinimumAmount)
                 
-            	Dim oingcl_GNER_Priority_854Priority As New Milerel.API.Core.IntegerValuePropertyInfo
-                  oingcl_GNER_Priority_854Priority.Name = "Priority"
-                  oingcl_GNER_Priority_854Priority.ColumnName = "PRIORITY"
-                  oingcl_GNER_Priority_854Priority.Type = GetType(System.Int32)
-                  oingcl_GNER_Priority_854Priority.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
-                  oingcl_GNER_Priority_854Priority.Caption = "Priority"
-                  oingcl_GNER_Priority_854Priority.IsValueType = TRUE
-                  oingcl_GNER_Priority_854Priority.IsNumberGeneratedUpfront = FALSE
-                  oingcl_GNER_Priority_854Priority.Unicode = FALSE
-                  oingcl_GNER_Priority_854Priority.TypeRef = "SORT_ORDER"
-                  oingcl_GNER_Priority_854Priority.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
+            	Dim oPropertyInfoPriority As New Milerel.API.Core.IntegerValuePropertyInfo
+                  oPropertyInfoPriority.Name = "Priority"
+                  oPropertyInfoPriority.ColumnName = "PRIORITY"
+                  oPropertyInfoPriority.Type = GetType(System.Int32)
+                  oPropertyInfoPriority.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
+                  oPropertyInfoPriority.Caption = "Priority"
+                  oPropertyInfoPriority.IsValueType = TRUE
+                  oPropertyInfoPriority.IsNumberGeneratedUpfront = FALSE
+                  oPropertyInfoPriority.Unicode = FALSE
+                  oPropertyInfoPriority.TypeRef = "SORT_ORDER"
+                  oPropertyInfoPriority.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   ' Priority is an Int32 but is held to -999 through 999.
-                  oingcl_GNER_Priority_854Priority.MinValue = -999
-                  oingcl_GNER_Priority_854Priority.MaxValue = 999
-                oSchema.Add(oingcl_GNER_Priority_854Priority)
+                  oPropertyInfoPriority.MinValue = -999
+                  oPropertyInfoPriority.MaxValue = 999
+                oSchema.Add(oPropertyInfoPriority)
                 
-            	Dim oingcl_GNER_ProductId_834ProductId As New Milerel.API.Core.LongValuePropertyInfo
-                  oingcl_GNER_ProductId_834ProductId.Name = "ProductId"
-                  oingcl_GNER_ProductId_834ProductId.ColumnName = "PRODUCT_ID"
-                  oingcl_GNER_ProductId_834ProductId.Type = GetType(System.Int64)
-                  oingcl_GNER_ProductId_834ProductId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
-                  oingcl_GNER_ProductId_834ProductId.Caption = "Product ID"
-                  oingcl_GNER_ProductId_834ProductId.IsValueType = TRUE
-                  oingcl_GNER_ProductId_834ProductId.IsRequired = TRUE
+            	Dim oPropertyInfoProductId As New Milerel.API.Core.LongValuePropertyInfo
+                  oPropertyInfoProductId.Name = "ProductId"
+                  oPropertyInfoProductId.ColumnName = "PRODUCT_ID"
+                  oPropertyInfoProductId.Type = GetType(System.Int64)
+                  oPropertyInfoProductId.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
+                  oPropertyInfoProductId.Caption = "Product ID"
+                  oPropertyInfoProductId.IsValueType = TRUE
+                  oPropertyInfoProductId.IsRequired = TRUE
                   ' ProductId is key position 1 and is bounded from 0 to 999999999999, twelve
                   ' nines.
-                  oingcl_GNER_ProductId_834ProductId.KeyPosition = 1
-                  oingcl_GNER_ProductId_834ProductId.IsNumberGeneratedUpfront = FALSE
-                  oingcl_GNER_ProductId_834ProductId.Unicode = FALSE
-                  oingcl_GNER_ProductId_834ProductId.TypeRef = "NUMERIC_ID"
-                  oingcl_GNER_ProductId_834ProductId.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
-                  oingcl_GNER_ProductId_834ProductId.MinValue = 0L
-                  oingcl_GNER_ProductId_834ProductId.MaxValue = 999999999999L
-                oSchema.Add(oingcl_GNER_ProductId_834ProductId)
+                  oPropertyInfoProductId.KeyPosition = 1
+                  oPropertyInfoProductId.IsNumberGeneratedUpfront = FALSE
+                  oPropertyInfoProductId.Unicode = FALSE
+                  oPropertyInfoProductId.TypeRef = "NUMERIC_ID"
+                  oPropertyInfoProductId.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
+                  oPropertyInfoProductId.MinValue = 0L
+                  oPropertyInfoProductId.MaxValue = 999999999999L
+                oSchema.Add(oPropertyInfoProductId)
                 
-            	Dim oingcl_GNER_RevenueAccount_835RevenueAccount As New Milerel.API.Core.StringValuePropertyInfo
-                  oingcl_GNER_RevenueAccount_835RevenueAccount.Name = "RevenueAccount"
-                  oingcl_GNER_RevenueAccount_835RevenueAccount.ColumnName = "REVENUE_ACCOUNT"
-                  oingcl_GNER_RevenueAccount_835RevenueAccount.Type = GetType(System.String)
-                  oingcl_GNER_RevenueAccount_835RevenueAccount.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
-                  oingcl_GNER_RevenueAccount_835RevenueAccount.Caption = "Revenue Account"
-                  oingcl_GNER_RevenueAccount_835RevenueAccount.IsValueType = TRUE
-                  oingcl_GNER_RevenueAccount_835RevenueAccount.IsRequired = TRUE
+            	Dim oPropertyInfoRevenueAccount As New Milerel.API.Core.StringValuePropertyInfo
+                  oPropertyInfoRevenueAccount.Name = "RevenueAccount"
+                  oPropertyInfoRevenueAccount.ColumnName = "REVENUE_ACCOUNT"
+                  oPropertyInfoRevenueAccount.Type = GetType(System.String)
+                  oPropertyInfoRevenueAccount.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Value
+                  oPropertyInfoRevenueAccount.Caption = "Revenue Account"
+                  oPropertyInfoRevenueAccount.IsValueType = TRUE
+                  oPropertyInfoRevenueAccount.IsRequired = TRUE
                   ' RevenueAccount is key position 3. Its limit of 32 characters matches
                   ' DeferredAccount.
-                  oingcl_GNER_RevenueAccount_835RevenueAccount.KeyPosition = 3
-                  oingcl_GNER_RevenueAccount_835RevenueAccount.IsNumberGeneratedUpfront = FALSE
-                  oingcl_GNER_RevenueAccount_835RevenueAccount.Unicode = FALSE
-                  oingcl_GNER_RevenueAccount_835RevenueAccount.TypeRef = "ACCOUNT_NO"
-                  oingcl_GNER_RevenueAccount_835RevenueAccount.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
-                  oingcl_GNER_RevenueAccount_835RevenueAccount.MaxLength = 32
-                oSchema.Add(oingcl_GNER_RevenueAccount_835RevenueAccount)
+                  oPropertyInfoRevenueAccount.KeyPosition = 3
+                  oPropertyInfoRevenueAccount.IsNumberGeneratedUpfront = FALSE
+                  oPropertyInfoRevenueAccount.Unicode = FALSE
+                  oPropertyInfoRevenueAccount.TypeRef = "ACCOUNT_NO"
+                  oPropertyInfoRevenueAccount.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
+                  oPropertyInfoRevenueAccount.MaxLength = 32
+                oSchema.Add(oPropertyInfoRevenueAccount)
                 
-            	Dim oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode as new Milerel.API.Core.CodePropertyInfo    
-                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.LookupType = Milerel.API.Core.LookupEnums.LookupConfigType.AppCodeLookup
-                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.LookupName = "AppCodeLookup"
-                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.Name = "DistributionMethodCode"
-                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.ColumnName = "DISTRIBUTION_METHOD_CODE"
-                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.Type = GetType(System.String)
+            	Dim oPropertyInfoDistributionMethodCode as new Milerel.API.Core.CodePropertyInfo    
+                  oPropertyInfoDistributionMethodCode.LookupType = Milerel.API.Core.LookupEnums.LookupConfigType.AppCodeLookup
+                  oPropertyInfoDistributionMethodCode.LookupName = "AppCodeLookup"
+                  oPropertyInfoDistributionMethodCode.Name = "DistributionMethodCode"
+                  oPropertyInfoDistributionMethodCode.ColumnName = "DISTRIBUTION_METHOD_CODE"
+                  oPropertyInfoDistributionMethodCode.Type = GetType(System.String)
                   ' Unlike the other properties, this one is typed CODE and is resolved through
                   ' the AppCodeLookup rather than stored as a plain local value.
-                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Code
-                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.Caption = "Distribution Method"
-                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.IsValueType = TRUE
-                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.IsRequired = TRUE
-                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.Unicode = FALSE
-                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.TypeRef = "CODE_CODE"
-                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
+                  oPropertyInfoDistributionMethodCode.PropertyType = Global.TIMSS.Enumerations.PropertyTypeEnum.Code
+                  oPropertyInfoDistributionMethodCode.Caption = "Distribution Method"
+                  oPropertyInfoDistributionMethodCode.IsValueType = TRUE
+                  oPropertyInfoDistributionMethodCode.IsRequired = TRUE
+                  oPropertyInfoDistributionMethodCode.Unicode = FALSE
+                  oPropertyInfoDistributionMethodCode.TypeRef = "CODE_CODE"
+                  oPropertyInfoDistributionMethodCode.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
                   ' The Subsystem and Type parameters narrow the code lookup. A
                   ' DistributionMethodCode value must come from the list they select.
-                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.Parameters.Add(new Milerel.API.Core.CodeParameter("Subsystem", "ORD", False))
-                  oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode.Parameters.Add(new Milerel.API.Core.CodeParameter("Type", "DISTRIBUTION_METHOD", False))
-                oSchema.Add(oInclSch_GNER_DistributionMethodCode_855DistributionMethodCode)
+                  oPropertyInfoDistributionMethodCode.Parameters.Add(new Milerel.API.Core.CodeParameter("Subsystem", "ORD", False))
+                  oPropertyInfoDistributionMethodCode.Parameters.Add(new Milerel.API.Core.CodeParameter("Type", "DISTRIBUTION_METHOD", False))
+                oSchema.Add(oPropertyInfoDistributionMethodCode)
                 
 
                 ' The schema is registered only after every property has been added. Properties
