@@ -801,13 +801,13 @@ Public NotInheritable Class [Global]
         Dim properties As PropertyInfo() = sourceType.GetProperties()
         propertyName = propertyName.ToUpper()
         Dim returnValue As PropertyInfo = Nothing
-        For Each property1 As PropertyInfo In properties
-            If property1.Name.ToUpper() = propertyName Then
-                If property1.PropertyType IsNot GetType(BusinessObject) Then
-                    Return property1
+        For Each candidate As PropertyInfo In properties
+            If candidate.Name.ToUpper() = propertyName Then
+                If candidate.PropertyType IsNot GetType(BusinessObject) Then
+                    Return candidate
                 Else
                     ' If the propertytype is BusinnesObject, keep looking in case a descendants exists.
-                    returnValue = property1
+                    returnValue = candidate
                 End If
             End If
         Next

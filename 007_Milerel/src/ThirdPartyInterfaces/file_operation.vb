@@ -63,13 +63,13 @@ Namespace ThirdPartyInterfaces
                 Request.QueryParameters.Add("APP_PARAMETER", "SUBSYSTEM", "SUBSYSTEM", "APP")
                 Request.QueryParameters.Add("APP_PARAMETER", "PARAMETER_NAME", "PARAMETER_NAME", "MAXFILEUPLOADSIZE")
 
-                Dim result1 = [Global].App.Execute(businessContext, Request)
+                Dim parameterResult = [Global].App.Execute(businessContext, Request)
 
                 ' The configured limit applies only when exactly one matching row comes back. A
                 ' value that fails CInt falls back to 100 MB.
-                If result1.Success AndAlso result1.DataSet IsNot Nothing AndAlso result1.DataSet.Tables.Count = 1 AndAlso result1.DataSet.Tables(0).Rows.Count = 1 Then
+                If parameterResult.Success AndAlso parameterResult.DataSet IsNot Nothing AndAlso parameterResult.DataSet.Tables.Count = 1 AndAlso parameterResult.DataSet.Tables(0).Rows.Count = 1 Then
                     Try
-                        MaxFileUploadSize = CInt(result1.DataSet.Tables(0).Rows(0)("PARAMETER_VALUE"))
+                        MaxFileUploadSize = CInt(parameterResult.DataSet.Tables(0).Rows(0)("PARAMETER_VALUE"))
                     Catch ex As Exception
                         'just use a default
                         MaxFileUploadSize = 100
@@ -548,27 +548,27 @@ Namespace ThirdPartyInterfaces
 
         End Function
         Public Shared Function ResourceFileExist(ByVal FileType As UploadResourceType, ByVal FileName As String, ByRef outErrorMessage As String, Optional ByVal AdditionalPathExtension As String = "") As Boolean
-            Dim refequest As New ResourceExistRequest()
-            Dim reponse As ResourceExistResponse = Nothing
+            Dim existRequest As New ResourceExistRequest()
+            Dim existResponse As ResourceExistResponse = Nothing
 
-            refequest.ResourceType = FileType
+            existRequest.ResourceType = FileType
             ' This request carries the folder and the file name in separate fields, unlike the
             ' other requests, which put both into FullRelativeName.
-            refequest.FullRelativeName = AdditionalPathExtension
-            refequest.ResourceName = Path.GetFileName(FileName)
+            existRequest.FullRelativeName = AdditionalPathExtension
+            existRequest.ResourceName = Path.GetFileName(FileName)
             Try
-                reponse = [Global].App.CurrentDeliveryStrategy.ProcessSync(refequest)
+                existResponse = [Global].App.CurrentDeliveryStrategy.ProcessSync(existRequest)
             Catch ex As Exception
                 outErrorMessage = ex.Message
             End Try
             ' outErrorMessage is only written on a failed request or a missing file, never
             ' cleared. If the request threw, the response stays Nothing and the method reports
             ' True.
-            If Not reponse Is Nothing Then
-                If reponse.resourceExist = False Then
+            If Not existResponse Is Nothing Then
+                If existResponse.resourceExist = False Then
                     outErrorMessage = "File " & AdditionalPathExtension & "\" & FileName & " does not exist !"
                 End If
-                Return reponse.resourceExist
+                Return existResponse.resourceExist
             Else
                 Return True ' assume file exists if there is any problem
             End If

@@ -697,7 +697,7 @@ Namespace API.Core
             lc_Dt = Me._Dataset.Tables(strTableName)
             Dim hasObjectState As Boolean = lc_Dt.Columns.Contains("_ObjectState")
 
-            Dim table__ As System.Data.DataRow() = Nothing
+            Dim lc_Rows As System.Data.DataRow() = Nothing
             Dim lc_filter As Filter = Nothing
             lc_filter = New Filter(boc.Schema, Me.BusinessContext)
             Dim lc_WhereClause As String = String.Empty
@@ -758,12 +758,12 @@ Namespace API.Core
                 ' Deleted rows are selected too, so a record removed before serialization is
                 ' queued for deletion again instead of coming back as a live item. ModifiedCurrent
                 ' returns the edited values rather than the original ones.
-                table__ = lc_Dt.Select(Nothing, Nothing, DataViewRowState.Unchanged Or DataViewRowState.Added Or DataViewRowState.Deleted Or DataViewRowState.ModifiedCurrent)
+                lc_Rows = lc_Dt.Select(Nothing, Nothing, DataViewRowState.Unchanged Or DataViewRowState.Added Or DataViewRowState.Deleted Or DataViewRowState.ModifiedCurrent)
             Else
-                table__ = lc_Dt.Select(lc_WhereClause, Nothing, DataViewRowState.Unchanged Or DataViewRowState.Added Or DataViewRowState.Deleted Or DataViewRowState.ModifiedCurrent)
+                lc_Rows = lc_Dt.Select(lc_WhereClause, Nothing, DataViewRowState.Unchanged Or DataViewRowState.Added Or DataViewRowState.Deleted Or DataViewRowState.ModifiedCurrent)
             End If
 
-            For Each Rw As DataRow In table__
+            For Each Rw As DataRow In lc_Rows
                 lc_Bo = [Global].GetItem(boc.ItemType, boc, Rw)
                 ' A deleted row never enters the collection. It goes through
                 ' OnRemoveBusinessObject, which records it in the deleted-object table and adds a
@@ -857,14 +857,14 @@ Namespace API.Core
             Dim lc_Key As String
 
             For Each bo As BusinessObject In boc
-                For Each bodcs As BusinessObjectCollection In bo.Children.Values
-                    lc_Key = String.Format("{0}~{1}~{2}", boc.Name, bodcs.Name, bo.UniqueKey)
+                For Each childCollection As BusinessObjectCollection In bo.Children.Values
+                    lc_Key = String.Format("{0}~{1}~{2}", boc.Name, childCollection.Name, bo.UniqueKey)
                     ' If the same key occurs twice, the first entry is kept. The walk is
                     ' depth-first through every child collection.
                     If Not Me._ObjectChildrenUniqueIDs.ContainsKey(lc_Key) Then
                         Me._ObjectChildrenUniqueIDs.Add(lc_Key, "NO")
                     End If
-                    Me.FillObjectChildrenUniqueIDs(bodcs)
+                    Me.FillObjectChildrenUniqueIDs(childCollection)
                 Next
             Next
             Return Me._ObjectChildrenUniqueIDs

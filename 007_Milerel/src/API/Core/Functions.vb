@@ -62,11 +62,11 @@ Namespace API.Core
 
         Private Shared Function GetEmailRegex(businessContext As BusinessContext) As String
 
-            Dim select1 As TIMSS.SqlObjects.SelectRequest = Nothing
-            Dim selectQueryResults1 As TIMSS.SqlObjects.IQueryResult = Nothing
+            Dim parameterSelect As TIMSS.SqlObjects.SelectRequest = Nothing
+            Dim queryResults As TIMSS.SqlObjects.IQueryResult = Nothing
 
-            select1 = New TIMSS.SqlObjects.SelectRequest("APP_PARAMETER")
-            With select1
+            parameterSelect = New TIMSS.SqlObjects.SelectRequest("APP_PARAMETER")
+            With parameterSelect
                 .Tables.Add("APP_PARAMETER")
                 With .Tables("APP_PARAMETER").ResultColumns
                     .Add("PARAMETER_VALUE")
@@ -77,15 +77,15 @@ Namespace API.Core
                 .QueryParameters.Add(New TIMSS.SqlObjects.ParameterItem("APP_PARAMETER", "SUBSYSTEM", "SUBSYSTEM", "CUS", ParameterDirection.Input, TIMSS.SqlObjects.QueryOperatorType.Equal))
             End With
 
-            selectQueryResults1 = [Global].App.Execute(businessContext, select1)
+            queryResults = [Global].App.Execute(businessContext, parameterSelect)
 
-            If selectQueryResults1.Success Then
+            If queryResults.Success Then
 
-                If selectQueryResults1.DataSet.Tables(0).Rows.Count > 0 Then
+                If queryResults.DataSet.Tables(0).Rows.Count > 0 Then
 
-                    If selectQueryResults1.DataSet.Tables(0).Rows(0).Item(0).ToString.Length > 0 Then
+                    If queryResults.DataSet.Tables(0).Rows(0).Item(0).ToString.Length > 0 Then
 
-                        Return selectQueryResults1.DataSet.Tables(0).Rows(0).Item(0).ToString
+                        Return queryResults.DataSet.Tables(0).Rows(0).Item(0).ToString
                     End If
                 End If
             End If
