@@ -360,7 +360,7 @@ Namespace AdvertisingInfo
             .MinValue = 0
             ' The upper bound is twelve nines. CType makes the literal a Long so it matches the
             ' Int64 property type.
-            .MaxValue = CType(999999999999, Long)
+            .MaxValue = 999999999999
          End With
          oSchema.Add(oConcurrencyId)
          Dim oIncludeInDisplayAdPageCountFlag As New BooleanValuePropertyInfo

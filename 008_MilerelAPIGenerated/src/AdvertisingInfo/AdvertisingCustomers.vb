@@ -229,11 +229,11 @@ Public Class AdvertisingCustomers
 			.TypeRef = "SUB_SEQUENCE"
 			.AccessModifier = AccessModifiers.Public
 			' The default sub id of 0 matches the lower bound of its range.
-			.DefaultValue = CType(0, Integer)
-			.MinValue = CType(0, Integer)
+			.DefaultValue = 0
+			.MinValue = 0
 			' Sub ids are limited to 0 through 999. This matches the range on every other
 			' SUB_SEQUENCE column here.
-			.MaxValue = CType(999, Integer)
+			.MaxValue = 999
 		End With
 		oSchema.Add(piSubCustomerId)
 		Dim piAdvertiserStatusDate As New DateValuePropertyInfo
@@ -319,8 +319,8 @@ Public Class AdvertisingCustomers
 			.TypeRef = "SUB_SEQUENCE"
 			.AccessModifier = AccessModifiers.Public
 			' Unlike the other sub id columns, this one sets no DefaultValue.
-			.MinValue = CType(0, Integer)
-			.MaxValue = CType(999, Integer)
+			.MinValue = 0
+			.MaxValue = 999
 		End With
 		oSchema.Add(piPrimaryAgencySubCustomerId)
 		Dim piGiveAgencyDiscountFlag As New BooleanValuePropertyInfo
@@ -416,7 +416,7 @@ Public Class AdvertisingCustomers
 			.DefaultValue = 0
 			.MinValue = CType(0, Long)
 			' The concurrency id is limited to 0 through 999999999999 (twelve nines).
-			.MaxValue = CType(999999999999, Long)
+			.MaxValue = 999999999999
 		End With
 		oSchema.Add(piConcurrencyId)
 		Dim piCustomerAddressId As New LongValuePropertyInfo
@@ -434,7 +434,7 @@ Public Class AdvertisingCustomers
 			' The range of eighteen nines either way fits inside Long, whose maximum is about 9.22
 			' × 10^18.
 			.MinValue = CType(-999999999999999999, Long)
-			.MaxValue = CType(999999999999999999, Long)
+			.MaxValue = 999999999999999999
 		End With
 		oSchema.Add(piCustomerAddressId)
 		Dim piComments As New StringValuePropertyInfo
@@ -483,9 +483,9 @@ Public Class AdvertisingCustomers
 			.Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
 			.AccessModifier = AccessModifiers.Public
-			.DefaultValue = CType(0, Integer)
-			.MinValue = CType(0, Integer)
-			.MaxValue = CType(999, Integer)
+			.DefaultValue = 0
+			.MinValue = 0
+			.MaxValue = 999
 		End With
 		oSchema.Add(piPrimaryAdvertisingContactSubCustomerId)
 		Dim piPrimaryAgencyContactMasterCustomerId As New StringValuePropertyInfo
@@ -517,9 +517,9 @@ Public Class AdvertisingCustomers
 			.Unicode = False
 			.TypeRef = "SUB_SEQUENCE"
 			.AccessModifier = AccessModifiers.Public
-			.DefaultValue = CType(0, Integer)
-			.MinValue = CType(0, Integer)
-			.MaxValue = CType(999, Integer)
+			.DefaultValue = 0
+			.MinValue = 0
+			.MaxValue = 999
 		End With
 		oSchema.Add(piPrimaryAgencyContactSubCustomerId)
 		Dim piAdvertiserClassCode As New CodePropertyInfo

@@ -210,7 +210,7 @@ Public Class DrataTixEftBankDraftSchedules
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
             .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
@@ -229,7 +229,7 @@ Public Class DrataTixEftBankDraftSchedules
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "ORG"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 8
             .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
@@ -248,7 +248,7 @@ Public Class DrataTixEftBankDraftSchedules
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "date"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
         End With
         objSchema.Add(pi2)
@@ -265,7 +265,7 @@ Public Class DrataTixEftBankDraftSchedules
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "date"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
         End With
         objSchema.Add(pi3)
@@ -280,7 +280,7 @@ Public Class DrataTixEftBankDraftSchedules
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
             .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
@@ -298,7 +298,7 @@ Public Class DrataTixEftBankDraftSchedules
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             ' The default is read once, when the schema is built, and the time is removed. Every
             ' later default therefore carries the server date from that moment, even though the
             ' column is typed datetime.
@@ -316,7 +316,7 @@ Public Class DrataTixEftBankDraftSchedules
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "USER_ID"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .MinLength = 0
             .MaxLength = 20
             .Capitalization = Global.TIMSS.Enumerations.CapitalizationRuleEnum.NoChange
@@ -334,7 +334,7 @@ Public Class DrataTixEftBankDraftSchedules
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "datetime"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
 
         End With
         objSchema.Add(pi7)
@@ -349,7 +349,7 @@ Public Class DrataTixEftBankDraftSchedules
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "CONCURRENCY_ID"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
             .MinValue = 0
             ' The allowed range is 0 to 999,999,999,999, which is twelve digits and fits in a
@@ -368,7 +368,7 @@ Public Class DrataTixEftBankDraftSchedules
             .IsNumberGeneratedUpfront = False
             .Unicode = False
             .TypeRef = "YES_NO"
-            .AccessModifier = DirectCast(Global.TIMSS.Enumerations.AccessModifiers.Public, AccessModifiers)
+            .AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             ' A new row defaults to not being used with payment calculation.
             .DefaultValue = False
 

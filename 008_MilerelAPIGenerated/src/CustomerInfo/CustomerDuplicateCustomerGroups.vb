@@ -226,7 +226,7 @@ Namespace CustomerInfo
 					.MinValue = CType(0,Long)
 					' Twelve nines, so the range is 0 to 999,999,999,999. That exceeds Int32,
 					' which is why the value is Int64.
-					.MaxValue = CType(999999999999,Long)
+					.MaxValue = 999999999999
 				End With
 				s.Add(p)
 			p = New IntegerValuePropertyInfo
@@ -248,7 +248,7 @@ Namespace CustomerInfo
 					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					' Allows -99,999 to 99,999, even though it is a count.
 					.MinValue = CType(-99999,Integer)
-					.MaxValue = CType(99999,Integer)
+					.MaxValue = 99999
 				End With
 				s.Add(p)
 			p = New StringValuePropertyInfo
@@ -291,7 +291,7 @@ Namespace CustomerInfo
 					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					' Limited to -999 to 999.
 					.MinValue = CType(-999,Integer)
-					.MaxValue = CType(999,Integer)
+					.MaxValue = 999
 				End With
 				s.Add(p)
 			p = New BooleanValuePropertyInfo
@@ -429,7 +429,7 @@ Namespace CustomerInfo
 					.TypeRef = "CONCURRENCY_ID"
 					.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 					.MinValue = CType(0,Long)
-					.MaxValue = CType(999999999999,Long)
+					.MaxValue = 999999999999
 				End With
 				s.Add(p)
 			p = New CodePropertyInfo

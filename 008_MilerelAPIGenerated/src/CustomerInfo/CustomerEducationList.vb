@@ -269,7 +269,7 @@ Namespace CustomerInfo
 				.MinValue = CType(0, Long)
 				' The allowed range is 0 to 999,999,999,999 (twelve nines), which is larger than
 				' Integer can hold. This is why the value is a Long.
-				.MaxValue = CType(999999999999, Long)
+				.MaxValue = 999999999999
             End With
             objSchema.PropertyInfoList.Add(piCustomerEducationId)
 
@@ -306,9 +306,9 @@ Namespace CustomerInfo
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
                 .AccessModifier = AccessModifiers.Public
-                .MinValue = CType(0, Integer)
+                .MinValue = 0
                 ' Sub customer ids are limited to the range 0 to 999.
-                .MaxValue = CType(999, Integer)
+                .MaxValue = 999
             End With
             objSchema.PropertyInfoList.Add(piSubCustomerId)
 

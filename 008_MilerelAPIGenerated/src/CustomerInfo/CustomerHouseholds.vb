@@ -218,7 +218,7 @@ Namespace CustomerInfo
             .MinValue = CType(0, Long)
             ' The maximum is 999,999,999,999, far above Integer.MaxValue (2,147,483,647), which is
             ' why the column is a Long.
-            .MaxValue = CType(999999999999, Long)
+            .MaxValue = 999999999999
             End With
          
          oSchema.PropertyInfos.Add(oAddressIdPropertyInfo)
@@ -328,9 +328,9 @@ Namespace CustomerInfo
             .Unicode = False
             .TypeRef = "SUB_SEQUENCE"
             .AccessModifier = AccessModifiers.Public
-            .MinValue = CType(0, Integer)
+            .MinValue = 0
             ' The range 0 to 999 allows at most three digits for the sub customer id.
-            .MaxValue = CType(999, Integer)
+            .MaxValue = 999
             End With
          
          oSchema.PropertyInfos.Add(oSubCustomerIdPropertyInfo)
@@ -433,7 +433,7 @@ Namespace CustomerInfo
             ' as AddressId.
             .DefaultValue = 0
             .MinValue = CType(0, Long)
-            .MaxValue = CType(999999999999, Long)
+            .MaxValue = 999999999999
             End With
          
          oSchema.PropertyInfos.Add(oConcurrencyIdPropertyInfo)
@@ -767,7 +767,7 @@ Namespace CustomerInfo
             .Caption = "Relationship Count"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Public
-            .DefaultValue = CType(0, Integer)
+            .DefaultValue = 0
             End With
          
             oSchema.PropertyInfos.Add(oRelationshipCountPropertyInfo)

@@ -200,7 +200,7 @@ Namespace DigitalContentDeliveryInfo
                 .MinValue = CType(0&, Long)
                 ' The range is 0 to 999999999999999999, eighteen nines, which stays below
                 ' Long.MaxValue of 9223372036854775807.
-                .MaxValue = CType(999999999999999999, Long)
+                .MaxValue = 999999999999999999
                 .Caption = "Product Id"
                 .IsValueType = True
                 ' ProductId is the only property here with a key position, so it alone forms the
@@ -218,10 +218,10 @@ Namespace DigitalContentDeliveryInfo
                 .ColumnName = "ISBN"
                 .Type = GetType(String)
                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
-                .MinLength = CType(0, Integer)
+                .MinLength = 0
                 ' At most 20 characters are allowed; a hyphenated ISBN-13 has 13 digits plus 4
                 ' hyphens, which is 17.
-                .MaxLength = CType(20, Integer)
+                .MaxLength = 20
                 .Caption = "ISBN"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -239,10 +239,10 @@ Namespace DigitalContentDeliveryInfo
                 .ColumnName = "ADDOPER"
                 .Type = GetType(String)
                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
-                .MinLength = CType(0, Integer)
+                .MinLength = 0
                 ' User ids are limited to 20 characters and stored in upper case, and ChangedBy
                 ' follows the same rule.
-                .MaxLength = CType(20, Integer)
+                .MaxLength = 20
                 .Caption = "Added By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -275,8 +275,8 @@ Namespace DigitalContentDeliveryInfo
                 .ColumnName = "MODOPER"
                 .Type = GetType(String)
                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
-                .MinLength = CType(0, Integer)
-                .MaxLength = CType(20, Integer)
+                .MinLength = 0
+                .MaxLength = 20
                 .Caption = "Changed By"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
@@ -311,7 +311,7 @@ Namespace DigitalContentDeliveryInfo
                 .MinValue = CType(0&, Long)
                 ' ConcurrencyId starts at 0 and is bounded to 0 through 999999999999, twelve
                 ' nines.
-                .MaxValue = CType(999999999999, Long)
+                .MaxValue = 999999999999
                 .Caption = "Concurrency Id"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False

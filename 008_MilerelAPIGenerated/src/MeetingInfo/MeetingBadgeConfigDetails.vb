@@ -313,7 +313,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             ' digits is accepted. Both id properties use the same bounds. The literal already
             ' exceeds Integer, so it is a Long even without CType.
             propertyConcurrencyId.MinValue = CType(0, Long)
-            propertyConcurrencyId.MaxValue = CType(999999999999, Long)
+            propertyConcurrencyId.MaxValue = 999999999999
         End With
         schema.Add(propertyConcurrencyId)
 
@@ -430,7 +430,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             propertyMeetingBadgeConfigDetailId.TypeRef = "NUMERIC_ID"
             propertyMeetingBadgeConfigDetailId.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             propertyMeetingBadgeConfigDetailId.MinValue = CType(0, Long)
-            propertyMeetingBadgeConfigDetailId.MaxValue = CType(999999999999, Long)
+            propertyMeetingBadgeConfigDetailId.MaxValue = 999999999999
         End With
         schema.Add(propertyMeetingBadgeConfigDetailId)
 
@@ -451,7 +451,7 @@ Inherits Milerel.API.Core.BusinessObjectCollection
             propertyMeetingBadgeConfigMasterId.TypeRef = "NUMERIC_ID"
             propertyMeetingBadgeConfigMasterId.AccessModifier = Global.TIMSS.Enumerations.AccessModifiers.Public
             propertyMeetingBadgeConfigMasterId.MinValue = CType(0, Long)
-            propertyMeetingBadgeConfigMasterId.MaxValue = CType(999999999999, Long)
+            propertyMeetingBadgeConfigMasterId.MaxValue = 999999999999
         End With
         schema.Add(propertyMeetingBadgeConfigMasterId)
 

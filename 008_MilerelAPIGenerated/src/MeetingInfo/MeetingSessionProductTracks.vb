@@ -222,8 +222,8 @@ Namespace MeetingInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' Stored as non-Unicode text of at most 20 characters; the minimum of zero lets an
                 ' empty string through the length check.
-                .MinLength = CType(0, Integer)
-                .MaxLength = CType(20, Integer)
+                .MinLength = 0
+                .MaxLength = 20
             End With
             newSchema.Add(piStringAddedBy)
             Dim piDateAddedOn As New DateValuePropertyInfo()
@@ -257,8 +257,8 @@ Namespace MeetingInfo
                 .Unicode = False
                 .TypeRef = "USER_ID"
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
-                .MinLength = CType(0, Integer)
-                .MaxLength = CType(20, Integer)
+                .MinLength = 0
+                .MaxLength = 20
             End With
             newSchema.Add(piStringChangedBy)
             Dim piDateChangedOn As New DateValuePropertyInfo()

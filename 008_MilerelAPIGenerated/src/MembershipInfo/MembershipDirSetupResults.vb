@@ -335,7 +335,7 @@ Namespace MembershipInfo
                 .MinValue = CType(0,Long)
                 ' 999999999999 has 12 digits and is larger than Integer.MaxValue (2147483647), so
                 ' the bounds and the type must be Long.
-                .MaxValue = CType(999999999999,Long)
+                .MaxValue = 999999999999
             End With
             oSchema.add(oMembershipDirSetupIdPropertyInfo)
             Dim oMembershipDirSetupResultIdPropertyInfo As LongValuePropertyInfo
@@ -359,7 +359,7 @@ Namespace MembershipInfo
                 .TypeRef = "NUMERIC_ID"
                 .AccessModifier = AccessModifiers.Public
                 .MinValue = CType(0,Long)
-                .MaxValue = CType(999999999999,Long)
+                .MaxValue = 999999999999
             End With
             oSchema.add(oMembershipDirSetupResultIdPropertyInfo)
             Dim oQueryStringParameterNamePropertyInfo As StringValuePropertyInfo
@@ -393,9 +393,9 @@ Namespace MembershipInfo
                 .TypeRef = "SORT_ORDER"
                 .AccessModifier = AccessModifiers.Public
                 .DefaultValue = 0
-                .MinValue = CType(0,Integer)
+                .MinValue = 0
                 ' The range 0 to 255 allows 256 distinct sort positions.
-                .MaxValue = CType(255,Integer)
+                .MaxValue = 255
             End With
             oSchema.add(oSortOrderPropertyInfo)
             ' The schema is registered only after all of its columns have been added.

@@ -312,7 +312,7 @@ Namespace MembershipInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = CType(0, Long)
                 ' The concurrency value must stay between 0 and 999999999999, which is 12 digits.
-                .MaxValue = CType(999999999999, Long)
+                .MaxValue = 999999999999
             End With
             schema.Add(pid_ConcurrencyId)
             Dim pid_DefaultAssociatesAllowed As New IntegerValuePropertyInfo

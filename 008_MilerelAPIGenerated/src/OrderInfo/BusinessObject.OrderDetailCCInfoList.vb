@@ -189,14 +189,14 @@ Namespace OrderInfo
 
             sch.TableName = "ORDER_DETAIL_CC_INFO"
             sch.UsePrimarySearchGroup = True
-            sch.DatabaseObjectType = CType(0, DatabaseObjectTypeEnum)
+            sch.DatabaseObjectType = DatabaseObjectTypeEnum.Table
 
             ' AddedBy is required and capped at 20 characters. ChangedBy has the same cap but is
             ' optional.
             Dim pi As New StringValuePropertyInfo With {.Name = "AddedBy", _
                                                                .ColumnName = "ADDOPER", _
                                                                .Type = GetType(String), _
-                                                               .PropertyType = CType(0, PropertyTypeEnum), _
+                                                               .PropertyType = PropertyTypeEnum.Value, _
                                                                .Caption = "Added by", _
                                                                .IsValueType = True, _
                                                                .IsRequired = True, _
@@ -210,7 +210,7 @@ Namespace OrderInfo
             Dim pi2 As New DateValuePropertyInfo With {.Name = "AddedOn", _
                                                                .ColumnName = "ADDDATE", _
                                                                .Type = GetType(DateTime), _
-                                                               .PropertyType = CType(0, PropertyTypeEnum), _
+                                                               .PropertyType = PropertyTypeEnum.Value, _
                                                                .Caption = "Added on", _
                                                                .IsValueType = True, _
                                                                .IsNumberGeneratedUpfront = False, _
@@ -222,7 +222,7 @@ Namespace OrderInfo
             Dim pi3 As New StringValuePropertyInfo With {.Name = "ChangedBy", _
                                                                .ColumnName = "MODOPER", _
                                                                .Type = GetType(String), _
-                                                               .PropertyType = CType(0, PropertyTypeEnum), _
+                                                               .PropertyType = PropertyTypeEnum.Value, _
                                                                .Caption = "Modified by", _
                                                                .IsValueType = True, _
                                                                .IsNumberGeneratedUpfront = False, _
@@ -235,7 +235,7 @@ Namespace OrderInfo
             Dim pi4 As New DateValuePropertyInfo With {.Name = "ChangedOn", _
                                                                .ColumnName = "MODDATE", _
                                                                .Type = GetType(DateTime), _
-                                                               .PropertyType = CType(0, PropertyTypeEnum), _
+                                                               .PropertyType = PropertyTypeEnum.Value, _
                                                                .Caption = "Modified on", _
                                                                .IsValueType = True, _
                                                                .IsNumberGeneratedUpfront = False, _
@@ -247,7 +247,7 @@ Namespace OrderInfo
             Dim pi5 As New LongValuePropertyInfo With {.Name = "ConcurrencyId", _
                                                                .ColumnName = "CONCURRENCY_ID", _
                                                                .Type = GetType(Long), _
-                                                               .PropertyType = CType(0, PropertyTypeEnum), _
+                                                               .PropertyType = PropertyTypeEnum.Value, _
                                                                .Caption = "Concurrency ID", _
                                                                .IsValueType = True, _
                                                                .IsNumberGeneratedUpfront = False, _
@@ -261,7 +261,7 @@ Namespace OrderInfo
             Dim pi6 As New LongValuePropertyInfo With {.Name = "CustomerCreditCardProfileId", _
                                                                .ColumnName = "CUS_CREDIT_CARD_PROFILE_ID", _
                                                                .Type = GetType(Long), _
-                                                               .PropertyType = CType(0, PropertyTypeEnum), _
+                                                               .PropertyType = PropertyTypeEnum.Value, _
                                                                .Caption = "Customer Credit Card Profile Id", _
                                                                .IsValueType = True, _
                                                                .IsRequired = True, _
@@ -279,7 +279,7 @@ Namespace OrderInfo
             Dim pi7 As New IntegerValuePropertyInfo With {.Name = "OrderLineNumber", _
                                                                .ColumnName = "ORDER_LINE_NO", _
                                                                .Type = GetType(Integer), _
-                                                               .PropertyType = CType(0, PropertyTypeEnum), _
+                                                               .PropertyType = PropertyTypeEnum.Value, _
                                                                .Caption = "Line", _
                                                                .IsValueType = True, _
                                                                .IsRequired = True, _
@@ -298,7 +298,7 @@ Namespace OrderInfo
             Dim pi8 As New StringValuePropertyInfo With {.Name = "OrderNumber", _
                                                                .ColumnName = "ORDER_NO", _
                                                                .Type = GetType(String), _
-                                                               .PropertyType = CType(0, PropertyTypeEnum), _
+                                                               .PropertyType = PropertyTypeEnum.Value, _
                                                                .Caption = "Order Number", _
                                                                .IsValueType = True, _
                                                                .IsRequired = True, _
@@ -314,7 +314,7 @@ Namespace OrderInfo
             Dim pi9 As New StringValuePropertyInfo With {.Name = "ReceiptTypeCode", _
                                                               .ColumnName = "RECEIPT_TYPE_CODE", _
                                                               .Type = GetType(String), _
-                                                              .PropertyType = CType(0, PropertyTypeEnum), _
+                                                              .PropertyType = PropertyTypeEnum.Value, _
                                                               .Caption = "Receipt Type", _
                                                               .IsValueType = True, _
                                                               .IsRequired = True, _

@@ -198,8 +198,8 @@ Namespace OrderInfo
         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         With _objNomineeLastFirstName
           ' The nominee name is not marked required and may be up to 80 characters.
-          .MinLength = CType(0, Integer)
-          .MaxLength = CType(80, Integer)
+          .MinLength = 0
+          .MaxLength = 80
         End With
       End With
       objSchema.Add(_objNomineeLastFirstName)
@@ -246,8 +246,8 @@ Namespace OrderInfo
         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         With _objOrderNumber
           ' Order numbers are at most 10 characters.
-          .MinLength = CType(0, Integer)
-          .MaxLength = CType(10, Integer)
+          .MinLength = 0
+          .MaxLength = 10
         End With
       End With
       objSchema.Add(_objOrderNumber)

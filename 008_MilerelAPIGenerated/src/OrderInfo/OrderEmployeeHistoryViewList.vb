@@ -345,7 +345,7 @@ Public Class OrderEmployeeHistoryViewList
         ' Bill-to sub IDs range from -999 to 999. The ship-to sub ID uses the same range, and the
         ' employer sub ID sets none.
         .MinValue = CType(-999, Integer)
-        .MaxValue = CType(999, Integer)
+        .MaxValue = 999
     End With
     objSchema.Add(objBillSubCustomerId)
 
@@ -677,7 +677,7 @@ Public Class OrderEmployeeHistoryViewList
         ' The range ±9,999,999,999 has ten digits and exceeds Integer's maximum of 2,147,483,647,
         ' which is why this quantity is a Long. The default is 0.
         .MinValue = CType(-9999999999, Long)
-        .MaxValue = CType(9999999999, Long)
+        .MaxValue = 9999999999
     End With
     objSchema.Add(objOrderQuantity)
 
@@ -921,7 +921,7 @@ Public Class OrderEmployeeHistoryViewList
         .TypeRef = "SUB_SEQUENCE"
         .AccessModifier = AccessModifiers.Public
         .MinValue = CType(-999, Integer)
-        .MaxValue = CType(999, Integer)
+        .MaxValue = 999
     End With
     objSchema.Add(objShipSubCustomerId)
 

@@ -50,8 +50,8 @@ Namespace OrderInfo
             ' limit, so a user id that fits one fits the other.
             AddedByPropertyInfo.TypeRef = "USER_ID"
             AddedByPropertyInfo.AccessModifier = AccessModifiers.Private
-            AddedByPropertyInfo.MinLength = CType(0,Integer)
-            AddedByPropertyInfo.MaxLength = CType(20,Integer)
+            AddedByPropertyInfo.MinLength = 0
+            AddedByPropertyInfo.MaxLength = 20
             itemSchema.Add(AddedByPropertyInfo)
             Dim AddedOnPropertyInfo As DateValuePropertyInfo = New DateValuePropertyInfo()
             AddedOnPropertyInfo.Name = "AddedOn"
@@ -84,8 +84,8 @@ Namespace OrderInfo
             ' caller has to supply it.
             ApplicationPropertyInfo.TypeRef = "varchar"
             ApplicationPropertyInfo.AccessModifier = AccessModifiers.Private
-            ApplicationPropertyInfo.MinLength = CType(0,Integer)
-            ApplicationPropertyInfo.MaxLength = CType(30,Integer)
+            ApplicationPropertyInfo.MinLength = 0
+            ApplicationPropertyInfo.MaxLength = 30
             itemSchema.Add(ApplicationPropertyInfo)
             Dim BatchPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             BatchPropertyInfo.Name = "Batch"
@@ -99,8 +99,8 @@ Namespace OrderInfo
             BatchPropertyInfo.Unicode = false
             BatchPropertyInfo.TypeRef = "BATCH_ID"
             BatchPropertyInfo.AccessModifier = AccessModifiers.Private
-            BatchPropertyInfo.MinLength = CType(0,Integer)
-            BatchPropertyInfo.MaxLength = CType(10,Integer)
+            BatchPropertyInfo.MinLength = 0
+            BatchPropertyInfo.MaxLength = 10
             itemSchema.Add(BatchPropertyInfo)
             Dim BillAddressIdPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             BillAddressIdPropertyInfo.Name = "BillAddressId"
@@ -116,8 +116,8 @@ Namespace OrderInfo
             ' largest id that fits is "999999999".
             BillAddressIdPropertyInfo.TypeRef = "NUMERIC_ID"
             BillAddressIdPropertyInfo.AccessModifier = AccessModifiers.Private
-            BillAddressIdPropertyInfo.MinLength = CType(0,Integer)
-            BillAddressIdPropertyInfo.MaxLength = CType(9,Integer)
+            BillAddressIdPropertyInfo.MinLength = 0
+            BillAddressIdPropertyInfo.MaxLength = 9
             itemSchema.Add(BillAddressIdPropertyInfo)
             Dim BillAddressTypeCodePropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             BillAddressTypeCodePropertyInfo.Name = "BillAddressTypeCode"
@@ -132,8 +132,8 @@ Namespace OrderInfo
             ' Every code column typed CODE_CODE in this schema shares the same 24-character limit.
             BillAddressTypeCodePropertyInfo.TypeRef = "CODE_CODE"
             BillAddressTypeCodePropertyInfo.AccessModifier = AccessModifiers.Private
-            BillAddressTypeCodePropertyInfo.MinLength = CType(0,Integer)
-            BillAddressTypeCodePropertyInfo.MaxLength = CType(24,Integer)
+            BillAddressTypeCodePropertyInfo.MinLength = 0
+            BillAddressTypeCodePropertyInfo.MaxLength = 24
             itemSchema.Add(BillAddressTypeCodePropertyInfo)
             Dim BillCustomerClassCodePropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             BillCustomerClassCodePropertyInfo.Name = "BillCustomerClassCode"
@@ -147,8 +147,8 @@ Namespace OrderInfo
             BillCustomerClassCodePropertyInfo.Unicode = false
             BillCustomerClassCodePropertyInfo.TypeRef = "CODE_CODE"
             BillCustomerClassCodePropertyInfo.AccessModifier = AccessModifiers.Private
-            BillCustomerClassCodePropertyInfo.MinLength = CType(0,Integer)
-            BillCustomerClassCodePropertyInfo.MaxLength = CType(24,Integer)
+            BillCustomerClassCodePropertyInfo.MinLength = 0
+            BillCustomerClassCodePropertyInfo.MaxLength = 24
             itemSchema.Add(BillCustomerClassCodePropertyInfo)
             Dim BillCustomerStatusCodePropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             BillCustomerStatusCodePropertyInfo.Name = "BillCustomerStatusCode"
@@ -162,8 +162,8 @@ Namespace OrderInfo
             BillCustomerStatusCodePropertyInfo.Unicode = false
             BillCustomerStatusCodePropertyInfo.TypeRef = "CODE_CODE"
             BillCustomerStatusCodePropertyInfo.AccessModifier = AccessModifiers.Private
-            BillCustomerStatusCodePropertyInfo.MinLength = CType(0,Integer)
-            BillCustomerStatusCodePropertyInfo.MaxLength = CType(24,Integer)
+            BillCustomerStatusCodePropertyInfo.MinLength = 0
+            BillCustomerStatusCodePropertyInfo.MaxLength = 24
             itemSchema.Add(BillCustomerStatusCodePropertyInfo)
             Dim BillMasterCustomerIdPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             BillMasterCustomerIdPropertyInfo.Name = "BillMasterCustomerId"
@@ -178,7 +178,7 @@ Namespace OrderInfo
             BillMasterCustomerIdPropertyInfo.Unicode = false
             BillMasterCustomerIdPropertyInfo.TypeRef = "CUSTOMER_ID"
             BillMasterCustomerIdPropertyInfo.AccessModifier = AccessModifiers.Private
-            BillMasterCustomerIdPropertyInfo.MinLength = CType(0,Integer)
+            BillMasterCustomerIdPropertyInfo.MinLength = 0
             ' The length limit comes from the cached CUS / CUSTOMER_ID_LENGTH application
             ' parameter and is read every time the schema is built. CInt turns a value such as
             ' "12" into 12 and throws InvalidCastException on a value that is not numeric. The
@@ -197,10 +197,10 @@ Namespace OrderInfo
             BillSubCustomerIdPropertyInfo.Unicode = false
             BillSubCustomerIdPropertyInfo.TypeRef = "SUB_SEQUENCE"
             BillSubCustomerIdPropertyInfo.AccessModifier = AccessModifiers.Private
-            BillSubCustomerIdPropertyInfo.MinLength = CType(0,Integer)
+            BillSubCustomerIdPropertyInfo.MinLength = 0
             ' Sub-customer ids are capped at 5 characters, separately from the configured master
             ' customer id length.
-            BillSubCustomerIdPropertyInfo.MaxLength = CType(5,Integer)
+            BillSubCustomerIdPropertyInfo.MaxLength = 5
             itemSchema.Add(BillSubCustomerIdPropertyInfo)
             Dim CCTransactionIdPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             CCTransactionIdPropertyInfo.Name = "CCTransactionId"
@@ -213,9 +213,9 @@ Namespace OrderInfo
             CCTransactionIdPropertyInfo.Unicode = false
             CCTransactionIdPropertyInfo.TypeRef = "varchar"
             CCTransactionIdPropertyInfo.AccessModifier = AccessModifiers.Private
-            CCTransactionIdPropertyInfo.MinLength = CType(0,Integer)
+            CCTransactionIdPropertyInfo.MinLength = 0
             ' The card transaction id is optional and limited to 12 characters.
-            CCTransactionIdPropertyInfo.MaxLength = CType(12,Integer)
+            CCTransactionIdPropertyInfo.MaxLength = 12
             itemSchema.Add(CCTransactionIdPropertyInfo)
             Dim ChangedByPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             ChangedByPropertyInfo.Name = "ChangedBy"
@@ -228,8 +228,8 @@ Namespace OrderInfo
             ChangedByPropertyInfo.Unicode = false
             ChangedByPropertyInfo.TypeRef = "USER_ID"
             ChangedByPropertyInfo.AccessModifier = AccessModifiers.Private
-            ChangedByPropertyInfo.MinLength = CType(0,Integer)
-            ChangedByPropertyInfo.MaxLength = CType(20,Integer)
+            ChangedByPropertyInfo.MinLength = 0
+            ChangedByPropertyInfo.MaxLength = 20
             itemSchema.Add(ChangedByPropertyInfo)
             Dim ChangedOnPropertyInfo As DateValuePropertyInfo = New DateValuePropertyInfo()
             ChangedOnPropertyInfo.Name = "ChangedOn"
@@ -255,8 +255,8 @@ Namespace OrderInfo
             CheckReferencePropertyInfo.Unicode = false
             CheckReferencePropertyInfo.TypeRef = "varchar"
             CheckReferencePropertyInfo.AccessModifier = AccessModifiers.Private
-            CheckReferencePropertyInfo.MinLength = CType(0,Integer)
-            CheckReferencePropertyInfo.MaxLength = CType(20,Integer)
+            CheckReferencePropertyInfo.MinLength = 0
+            CheckReferencePropertyInfo.MaxLength = 20
             itemSchema.Add(CheckReferencePropertyInfo)
             Dim ConcurrencyIdPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             ConcurrencyIdPropertyInfo.Name = "ConcurrencyId"
@@ -273,8 +273,8 @@ Namespace OrderInfo
             ConcurrencyIdPropertyInfo.TypeRef = "CONCURRENCY_ID"
             ConcurrencyIdPropertyInfo.AccessModifier = AccessModifiers.Private
             ConcurrencyIdPropertyInfo.DefaultValue = "0"
-            ConcurrencyIdPropertyInfo.MinLength = CType(0,Integer)
-            ConcurrencyIdPropertyInfo.MaxLength = CType(9,Integer)
+            ConcurrencyIdPropertyInfo.MinLength = 0
+            ConcurrencyIdPropertyInfo.MaxLength = 9
             itemSchema.Add(ConcurrencyIdPropertyInfo)
             Dim CurrencyCodePropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             CurrencyCodePropertyInfo.Name = "CurrencyCode"
@@ -290,8 +290,8 @@ Namespace OrderInfo
             CurrencyCodePropertyInfo.AccessModifier = AccessModifiers.Private
             ' New records default to "USD", and the column allows up to 6 characters.
             CurrencyCodePropertyInfo.DefaultValue = "USD"
-            CurrencyCodePropertyInfo.MinLength = CType(0,Integer)
-            CurrencyCodePropertyInfo.MaxLength = CType(6,Integer)
+            CurrencyCodePropertyInfo.MinLength = 0
+            CurrencyCodePropertyInfo.MaxLength = 6
             itemSchema.Add(CurrencyCodePropertyInfo)
             Dim ExchangeRatePropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             ExchangeRatePropertyInfo.Name = "ExchangeRate"
@@ -307,8 +307,8 @@ Namespace OrderInfo
             ExchangeRatePropertyInfo.Unicode = false
             ExchangeRatePropertyInfo.TypeRef = "EXCHANGE_RATE"
             ExchangeRatePropertyInfo.AccessModifier = AccessModifiers.Private
-            ExchangeRatePropertyInfo.MinLength = CType(0,Integer)
-            ExchangeRatePropertyInfo.MaxLength = CType(9,Integer)
+            ExchangeRatePropertyInfo.MinLength = 0
+            ExchangeRatePropertyInfo.MaxLength = 9
             itemSchema.Add(ExchangeRatePropertyInfo)
             Dim ExchangeRateDatePropertyInfo As DateValuePropertyInfo = New DateValuePropertyInfo()
             ExchangeRateDatePropertyInfo.Name = "ExchangeRateDate"
@@ -353,10 +353,10 @@ Namespace OrderInfo
             OrderMasterAsyncIdPropertyInfo.Unicode = false
             OrderMasterAsyncIdPropertyInfo.TypeRef = "NUMERIC_ID"
             OrderMasterAsyncIdPropertyInfo.AccessModifier = AccessModifiers.Private
-            OrderMasterAsyncIdPropertyInfo.MinLength = CType(0,Integer)
+            OrderMasterAsyncIdPropertyInfo.MinLength = 0
             ' The key is held as a string of at most 9 characters, matching the other NUMERIC_ID
             ' columns.
-            OrderMasterAsyncIdPropertyInfo.MaxLength = CType(9,Integer)
+            OrderMasterAsyncIdPropertyInfo.MaxLength = 9
             itemSchema.Add(OrderMasterAsyncIdPropertyInfo)
             Dim OrderNumberPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             OrderNumberPropertyInfo.Name = "OrderNumber"
@@ -371,8 +371,8 @@ Namespace OrderInfo
             OrderNumberPropertyInfo.Unicode = false
             OrderNumberPropertyInfo.TypeRef = "ORDER_NO"
             OrderNumberPropertyInfo.AccessModifier = AccessModifiers.Private
-            OrderNumberPropertyInfo.MinLength = CType(0,Integer)
-            OrderNumberPropertyInfo.MaxLength = CType(10,Integer)
+            OrderNumberPropertyInfo.MinLength = 0
+            OrderNumberPropertyInfo.MaxLength = 10
             itemSchema.Add(OrderNumberPropertyInfo)
             Dim OrderRejectReasonPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             OrderRejectReasonPropertyInfo.Name = "OrderRejectReason"
@@ -385,9 +385,9 @@ Namespace OrderInfo
             OrderRejectReasonPropertyInfo.Unicode = false
             OrderRejectReasonPropertyInfo.TypeRef = "varchar"
             OrderRejectReasonPropertyInfo.AccessModifier = AccessModifiers.Private
-            OrderRejectReasonPropertyInfo.MinLength = CType(0,Integer)
+            OrderRejectReasonPropertyInfo.MinLength = 0
             ' The reject reason is optional free text of up to 80 characters.
-            OrderRejectReasonPropertyInfo.MaxLength = CType(80,Integer)
+            OrderRejectReasonPropertyInfo.MaxLength = 80
             itemSchema.Add(OrderRejectReasonPropertyInfo)
             Dim OrderStatusCodePropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             OrderStatusCodePropertyInfo.Name = "OrderStatusCode"
@@ -403,8 +403,8 @@ Namespace OrderInfo
             OrderStatusCodePropertyInfo.Unicode = false
             OrderStatusCodePropertyInfo.TypeRef = "CODE_CODE"
             OrderStatusCodePropertyInfo.AccessModifier = AccessModifiers.Private
-            OrderStatusCodePropertyInfo.MinLength = CType(0,Integer)
-            OrderStatusCodePropertyInfo.MaxLength = CType(24,Integer)
+            OrderStatusCodePropertyInfo.MinLength = 0
+            OrderStatusCodePropertyInfo.MaxLength = 24
             itemSchema.Add(OrderStatusCodePropertyInfo)
             Dim OrganizationIdPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             OrganizationIdPropertyInfo.Name = "OrganizationId"
@@ -418,10 +418,10 @@ Namespace OrderInfo
             OrganizationIdPropertyInfo.Unicode = false
             OrganizationIdPropertyInfo.TypeRef = "ORG"
             OrganizationIdPropertyInfo.AccessModifier = AccessModifiers.Private
-            OrganizationIdPropertyInfo.MinLength = CType(0,Integer)
+            OrganizationIdPropertyInfo.MinLength = 0
             ' The organization and organization unit columns both use the ORG type reference, are
             ' both required and are both limited to 8 characters.
-            OrganizationIdPropertyInfo.MaxLength = CType(8,Integer)
+            OrganizationIdPropertyInfo.MaxLength = 8
             itemSchema.Add(OrganizationIdPropertyInfo)
             Dim OrganizationUnitIdPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             OrganizationUnitIdPropertyInfo.Name = "OrganizationUnitId"
@@ -435,8 +435,8 @@ Namespace OrderInfo
             OrganizationUnitIdPropertyInfo.Unicode = false
             OrganizationUnitIdPropertyInfo.TypeRef = "ORG"
             OrganizationUnitIdPropertyInfo.AccessModifier = AccessModifiers.Private
-            OrganizationUnitIdPropertyInfo.MinLength = CType(0,Integer)
-            OrganizationUnitIdPropertyInfo.MaxLength = CType(8,Integer)
+            OrganizationUnitIdPropertyInfo.MinLength = 0
+            OrganizationUnitIdPropertyInfo.MaxLength = 8
             itemSchema.Add(OrganizationUnitIdPropertyInfo)
             Dim PayorMasterCustomerIdPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             PayorMasterCustomerIdPropertyInfo.Name = "PayorMasterCustomerId"
@@ -452,7 +452,7 @@ Namespace OrderInfo
             PayorMasterCustomerIdPropertyInfo.Unicode = false
             PayorMasterCustomerIdPropertyInfo.TypeRef = "CUSTOMER_ID"
             PayorMasterCustomerIdPropertyInfo.AccessModifier = AccessModifiers.Private
-            PayorMasterCustomerIdPropertyInfo.MinLength = CType(0,Integer)
+            PayorMasterCustomerIdPropertyInfo.MinLength = 0
             PayorMasterCustomerIdPropertyInfo.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(),"CUS","CUSTOMER_ID_LENGTH").ParameterValue)
             itemSchema.Add(PayorMasterCustomerIdPropertyInfo)
             Dim PayorSubCustomerIdPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
@@ -467,8 +467,8 @@ Namespace OrderInfo
             PayorSubCustomerIdPropertyInfo.Unicode = false
             PayorSubCustomerIdPropertyInfo.TypeRef = "SUB_SEQUENCE"
             PayorSubCustomerIdPropertyInfo.AccessModifier = AccessModifiers.Private
-            PayorSubCustomerIdPropertyInfo.MinLength = CType(0,Integer)
-            PayorSubCustomerIdPropertyInfo.MaxLength = CType(5,Integer)
+            PayorSubCustomerIdPropertyInfo.MinLength = 0
+            PayorSubCustomerIdPropertyInfo.MaxLength = 5
             itemSchema.Add(PayorSubCustomerIdPropertyInfo)
             Dim ProcessedToProductionDatePropertyInfo As DateValuePropertyInfo = New DateValuePropertyInfo()
             ProcessedToProductionDatePropertyInfo.Name = "ProcessedToProductionDate"
@@ -498,8 +498,8 @@ Namespace OrderInfo
             ProcessedToProductionFlagPropertyInfo.AccessModifier = AccessModifiers.Private
             ' The YES_NO flag holds one character and starts as "N" on new records.
             ProcessedToProductionFlagPropertyInfo.DefaultValue = "N"
-            ProcessedToProductionFlagPropertyInfo.MinLength = CType(0,Integer)
-            ProcessedToProductionFlagPropertyInfo.MaxLength = CType(1,Integer)
+            ProcessedToProductionFlagPropertyInfo.MinLength = 0
+            ProcessedToProductionFlagPropertyInfo.MaxLength = 1
             itemSchema.Add(ProcessedToProductionFlagPropertyInfo)
             Dim ProcessingStatusCodePropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             ProcessingStatusCodePropertyInfo.Name = "ProcessingStatusCode"
@@ -513,8 +513,8 @@ Namespace OrderInfo
             ProcessingStatusCodePropertyInfo.Unicode = false
             ProcessingStatusCodePropertyInfo.TypeRef = "CODE_CODE"
             ProcessingStatusCodePropertyInfo.AccessModifier = AccessModifiers.Private
-            ProcessingStatusCodePropertyInfo.MinLength = CType(0,Integer)
-            ProcessingStatusCodePropertyInfo.MaxLength = CType(24,Integer)
+            ProcessingStatusCodePropertyInfo.MinLength = 0
+            ProcessingStatusCodePropertyInfo.MaxLength = 24
             itemSchema.Add(ProcessingStatusCodePropertyInfo)
             Dim RateStructurePropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             RateStructurePropertyInfo.Name = "RateStructure"
@@ -529,8 +529,8 @@ Namespace OrderInfo
             RateStructurePropertyInfo.Unicode = false
             RateStructurePropertyInfo.TypeRef = "CODE_CODE"
             RateStructurePropertyInfo.AccessModifier = AccessModifiers.Private
-            RateStructurePropertyInfo.MinLength = CType(0,Integer)
-            RateStructurePropertyInfo.MaxLength = CType(24,Integer)
+            RateStructurePropertyInfo.MinLength = 0
+            RateStructurePropertyInfo.MaxLength = 24
             itemSchema.Add(RateStructurePropertyInfo)
             Dim ReceiptNumberPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             ReceiptNumberPropertyInfo.Name = "ReceiptNumber"
@@ -544,8 +544,8 @@ Namespace OrderInfo
             ReceiptNumberPropertyInfo.Unicode = false
             ReceiptNumberPropertyInfo.TypeRef = "NUMERIC_ID"
             ReceiptNumberPropertyInfo.AccessModifier = AccessModifiers.Private
-            ReceiptNumberPropertyInfo.MinLength = CType(0,Integer)
-            ReceiptNumberPropertyInfo.MaxLength = CType(9,Integer)
+            ReceiptNumberPropertyInfo.MinLength = 0
+            ReceiptNumberPropertyInfo.MaxLength = 9
             itemSchema.Add(ReceiptNumberPropertyInfo)
             Dim ReceiptTypeCodePropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             ReceiptTypeCodePropertyInfo.Name = "ReceiptTypeCode"
@@ -559,8 +559,8 @@ Namespace OrderInfo
             ReceiptTypeCodePropertyInfo.Unicode = false
             ReceiptTypeCodePropertyInfo.TypeRef = "CODE_CODE"
             ReceiptTypeCodePropertyInfo.AccessModifier = AccessModifiers.Private
-            ReceiptTypeCodePropertyInfo.MinLength = CType(0,Integer)
-            ReceiptTypeCodePropertyInfo.MaxLength = CType(24,Integer)
+            ReceiptTypeCodePropertyInfo.MinLength = 0
+            ReceiptTypeCodePropertyInfo.MaxLength = 24
             itemSchema.Add(ReceiptTypeCodePropertyInfo)
             Dim ShipAddressIdPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             ShipAddressIdPropertyInfo.Name = "ShipAddressId"
@@ -574,8 +574,8 @@ Namespace OrderInfo
             ShipAddressIdPropertyInfo.Unicode = false
             ShipAddressIdPropertyInfo.TypeRef = "NUMERIC_ID"
             ShipAddressIdPropertyInfo.AccessModifier = AccessModifiers.Private
-            ShipAddressIdPropertyInfo.MinLength = CType(0,Integer)
-            ShipAddressIdPropertyInfo.MaxLength = CType(9,Integer)
+            ShipAddressIdPropertyInfo.MinLength = 0
+            ShipAddressIdPropertyInfo.MaxLength = 9
             itemSchema.Add(ShipAddressIdPropertyInfo)
             Dim ShipAddressTypeCodePropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             ShipAddressTypeCodePropertyInfo.Name = "ShipAddressTypeCode"
@@ -589,8 +589,8 @@ Namespace OrderInfo
             ShipAddressTypeCodePropertyInfo.Unicode = false
             ShipAddressTypeCodePropertyInfo.TypeRef = "CODE_CODE"
             ShipAddressTypeCodePropertyInfo.AccessModifier = AccessModifiers.Private
-            ShipAddressTypeCodePropertyInfo.MinLength = CType(0,Integer)
-            ShipAddressTypeCodePropertyInfo.MaxLength = CType(24,Integer)
+            ShipAddressTypeCodePropertyInfo.MinLength = 0
+            ShipAddressTypeCodePropertyInfo.MaxLength = 24
             itemSchema.Add(ShipAddressTypeCodePropertyInfo)
             Dim ShipCustomerClassCodePropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             ShipCustomerClassCodePropertyInfo.Name = "ShipCustomerClassCode"
@@ -604,8 +604,8 @@ Namespace OrderInfo
             ShipCustomerClassCodePropertyInfo.Unicode = false
             ShipCustomerClassCodePropertyInfo.TypeRef = "CODE_CODE"
             ShipCustomerClassCodePropertyInfo.AccessModifier = AccessModifiers.Private
-            ShipCustomerClassCodePropertyInfo.MinLength = CType(0,Integer)
-            ShipCustomerClassCodePropertyInfo.MaxLength = CType(24,Integer)
+            ShipCustomerClassCodePropertyInfo.MinLength = 0
+            ShipCustomerClassCodePropertyInfo.MaxLength = 24
             itemSchema.Add(ShipCustomerClassCodePropertyInfo)
             Dim ShipCustomerStatusCodePropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             ShipCustomerStatusCodePropertyInfo.Name = "ShipCustomerStatusCode"
@@ -619,8 +619,8 @@ Namespace OrderInfo
             ShipCustomerStatusCodePropertyInfo.Unicode = false
             ShipCustomerStatusCodePropertyInfo.TypeRef = "CODE_CODE"
             ShipCustomerStatusCodePropertyInfo.AccessModifier = AccessModifiers.Private
-            ShipCustomerStatusCodePropertyInfo.MinLength = CType(0,Integer)
-            ShipCustomerStatusCodePropertyInfo.MaxLength = CType(24,Integer)
+            ShipCustomerStatusCodePropertyInfo.MinLength = 0
+            ShipCustomerStatusCodePropertyInfo.MaxLength = 24
             itemSchema.Add(ShipCustomerStatusCodePropertyInfo)
             Dim ShipMasterCustomerIdPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
             ShipMasterCustomerIdPropertyInfo.Name = "ShipMasterCustomerId"
@@ -635,7 +635,7 @@ Namespace OrderInfo
             ShipMasterCustomerIdPropertyInfo.Unicode = false
             ShipMasterCustomerIdPropertyInfo.TypeRef = "CUSTOMER_ID"
             ShipMasterCustomerIdPropertyInfo.AccessModifier = AccessModifiers.Private
-            ShipMasterCustomerIdPropertyInfo.MinLength = CType(0,Integer)
+            ShipMasterCustomerIdPropertyInfo.MinLength = 0
             ShipMasterCustomerIdPropertyInfo.MaxLength = CInt(GlobalDataCacheInfo.CachedApplicationParameter.GetCachedData(New BusinessContext(),"CUS","CUSTOMER_ID_LENGTH").ParameterValue)
             itemSchema.Add(ShipMasterCustomerIdPropertyInfo)
             Dim ShipSubCustomerIdPropertyInfo As StringValuePropertyInfo = New StringValuePropertyInfo()
@@ -649,8 +649,8 @@ Namespace OrderInfo
             ShipSubCustomerIdPropertyInfo.Unicode = false
             ShipSubCustomerIdPropertyInfo.TypeRef = "SUB_SEQUENCE"
             ShipSubCustomerIdPropertyInfo.AccessModifier = AccessModifiers.Private
-            ShipSubCustomerIdPropertyInfo.MinLength = CType(0,Integer)
-            ShipSubCustomerIdPropertyInfo.MaxLength = CType(5,Integer)
+            ShipSubCustomerIdPropertyInfo.MinLength = 0
+            ShipSubCustomerIdPropertyInfo.MaxLength = 5
             itemSchema.Add(ShipSubCustomerIdPropertyInfo)
             ' The schema is registered once per InitializeSchema call, after all of its columns
             ' have been added.

@@ -358,7 +358,7 @@ Namespace PersonaSecurityInfo
                 .DefaultValue = 0
                 .minValue = 0
                 ' The allowed range is 0 to 999,999,999,999 (twelve nines), which fits in Int64.
-                .maxValue = CType(999999999999, Long)
+                .maxValue = 999999999999
             End With
             objSchema.Add(objPropertyInfoLongValuePropertyInfo)
 

@@ -344,7 +344,7 @@ Public Class PersonaSecurityUserLoginHistories
 			' Starts at 0; the range allows 0 to 999,999,999,999 (12 nines).
 			.DefaultValue = 0
 			.MinValue = CType(0, Long)
-			.MaxValue = CType(999999999999, Long)
+			.MaxValue = 999999999999
     End With
     schema.Add(pi_ConcurrencyId)
     

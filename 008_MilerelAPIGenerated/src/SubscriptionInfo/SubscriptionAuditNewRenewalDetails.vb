@@ -201,7 +201,7 @@ Namespace SubscriptionInfo
                 .Name = "AddedBy"
                 .ColumnName = "ADDOPER" 
                 .Type = GetType(String)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added by"
                 .IsValueType = True
                 ' Required, while ChangedBy and ChangedOn further down are not marked required.
@@ -209,7 +209,7 @@ Namespace SubscriptionInfo
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "USER_ID"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' User IDs are capped at 20 characters, the same as ChangedBy.
                 .MaxLength = 20
@@ -221,14 +221,14 @@ Namespace SubscriptionInfo
                 .Name = "AddedOn"
                 .ColumnName = "ADDDATE" 
                 .Type = GetType(Date)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Added on"
                 .IsValueType = True
                 .IsRequired = True 
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "datetime"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             objSchema.PropertyInfos.Add(objAddedOn)
@@ -238,14 +238,14 @@ Namespace SubscriptionInfo
                 .Name = "ChangedBy"
                 .ColumnName = "MODOPER" 
                 .Type = GetType(String)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified by"
                 .IsValueType = True
                 ' Unlike AddedBy, this property sets no IsRequired.
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "USER_ID"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 20
             End With
@@ -256,13 +256,13 @@ Namespace SubscriptionInfo
                 .Name = "ChangedOn"
                 .ColumnName = "MODDATE" 
                 .Type = GetType(Date)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Modified on"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "datetime"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             objSchema.PropertyInfos.Add(objChangedOn)
@@ -272,14 +272,14 @@ Namespace SubscriptionInfo
                 .Name = "ConcurrencyId"
                 .ColumnName = "CONCURRENCY_ID" 
                 .Type = GetType(Long)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Concurrency ID"
                 .IsValueType = True
                 .IsRequired = True 
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "CONCURRENCY_ID"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 ' New rows start at 0. The allowed range is ±999,999,999,999 (12 digits).
                 .DefaultValue = 0 
                 ' Same 12-digit bound as the two ID columns.
@@ -293,14 +293,14 @@ Namespace SubscriptionInfo
                 .Name = "Detail1"
                 .ColumnName = "DETAIL1" 
                 .Type = GetType(String)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Detail"
                 .IsValueType = True
                 .IsRequired = True 
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "MEDIUM_DESCRIPTION"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' Detail text is capped at 50 characters.
                 .MaxLength = 50
@@ -312,14 +312,14 @@ Namespace SubscriptionInfo
                 .Name = "Paragraph"
                 .ColumnName = "PARAGRAPH" 
                 .Type = GetType(String)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Paragraph"
                 .IsValueType = True
                 .IsRequired = True 
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "PARAGRAPH"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 ' Values longer than 5 characters fail the length rule.
                 .MaxLength = 5
@@ -331,14 +331,14 @@ Namespace SubscriptionInfo
                 .Name = "StatementDate"
                 .ColumnName = "STATEMENT_DATE" 
                 .Type = GetType(Date)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Statement Date"
                 .IsValueType = True
                 .IsRequired = True 
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "datetime"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
             End With
             objSchema.PropertyInfos.Add(objStatementDate)
@@ -348,7 +348,7 @@ Namespace SubscriptionInfo
                 .Name = "SubAuditNewRenewalDetailId"
                 .ColumnName = "SUB_AUDIT_NEW_RENEW_DETAIL_ID" 
                 .Type = GetType(Long)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Audit New Renewal Detail ID"
                 .IsValueType = True
                 .IsRequired = True 
@@ -357,7 +357,7 @@ Namespace SubscriptionInfo
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -999999999999L
                 .MaxValue = 999999999999L
             End With
@@ -369,13 +369,13 @@ Namespace SubscriptionInfo
                 .Name = "SubAuditNewRenewalId"
                 .ColumnName = "SUB_AUDIT_NEW_RENEW_ID" 
                 .Type = GetType(Long)
-                .PropertyType = CType(TIMSS.Enumerations.PropertyTypeEnum.Value,TIMSS.Enumerations.PropertyTypeEnum)
+                .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Audit New Renewal ID"
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False 
                 .Unicode = FALSE
                 .TypeRef = "NUMERIC_ID"
-                .AccessModifier = CType(TIMSS.Enumerations.AccessModifiers.Public,TIMSS.Enumerations.AccessModifiers)
+                .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = -999999999999L
                 .MaxValue = 999999999999L
             End With

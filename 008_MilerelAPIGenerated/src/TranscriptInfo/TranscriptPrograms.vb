@@ -294,8 +294,8 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "ORG"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
-				.MaxLength = CType(8, Integer)
+				.MinLength = 0
+				.MaxLength = 8
 				' Capitalization Upper applies to identifier and code columns. Title, name and
 				' description columns have no rule and keep the case they were entered in.
 				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
@@ -315,8 +315,8 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "ORG"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
-				.MaxLength = CType(8, Integer)
+				.MinLength = 0
+				.MaxLength = 8
 				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(NewProperty_OrganizationUnitId)
@@ -334,10 +334,10 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
+				.MinLength = 0
 				' ProgramId allows up to 24 characters, three times the 8 allowed for the
 				' organization ids.
-				.MaxLength = CType(24, Integer)
+				.MaxLength = 24
 				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(NewProperty_ProgramId)
@@ -356,8 +356,8 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
-				.MaxLength = CType(500, Integer)
+				.MinLength = 0
+				.MaxLength = 500
 			End With
 			newSchema.Add(newProperty_ProgramTitle)
 
@@ -421,7 +421,7 @@ Namespace TranscriptInfo
 				.MinValue = CType(0, Long)
 				' The upper limit has twelve nines, so ProductId holds at most 12 digits. It fits
 				' easily in Int64.
-				.MaxValue = CType(999999999999, Long)
+				.MaxValue = 999999999999
 			End With
 			newSchema.Add(newProperty_ProductId)
 
@@ -437,8 +437,8 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "SUBSYSTEM_CODE"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
-				.MaxLength = CType(4, Integer)
+				.MinLength = 0
+				.MaxLength = 4
 			End With
 			newSchema.Add(newProperty_Subsystem)
 
@@ -454,8 +454,8 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "PRODUCT_CODE"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
-				.MaxLength = CType(24, Integer)
+				.MinLength = 0
+				.MaxLength = 24
 			End With
 			newSchema.Add(newProperty_ParentProduct)
 
@@ -471,8 +471,8 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "PRODUCT_CODE"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
-				.MaxLength = CType(24, Integer)
+				.MinLength = 0
+				.MaxLength = 24
 			End With
 			newSchema.Add(newProperty_ProductCode)
 
@@ -488,8 +488,8 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
-				.MaxLength = CType(24, Integer)
+				.MinLength = 0
+				.MaxLength = 24
 				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(newProperty_ExamCode)
@@ -506,8 +506,8 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
-				.MaxLength = CType(24, Integer)
+				.MinLength = 0
+				.MaxLength = 24
 				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(newProperty_CourseCode)
@@ -541,8 +541,8 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "PRODUCT_MEDIUM_DESCRIPTION"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
-				.MaxLength = CType(500, Integer)
+				.MinLength = 0
+				.MaxLength = 500
 			End With
 			newSchema.Add(newProperty_RelatedProductDescription)
 
@@ -558,7 +558,7 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
+				.MinLength = 0
 				' The maximum length comes from the CUS application parameter CUSTOMER_ID_LENGTH
 				' and is read once, each time this schema is built. A schema that is already built
 				' keeps the old limit after the parameter changes. A value that CType cannot turn
@@ -580,9 +580,9 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinValue = CType(0, Integer)
+				.MinValue = 0
 				' A sub-customer number from 0 to 999, so it has at most three digits.
-				.MaxValue = CType(999, Integer)
+				.MaxValue = 999
 			End With
 			newSchema.Add(newProperty_SponsorSubCustomer)
 
@@ -598,8 +598,8 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "FULL_NAME"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
-				.MaxLength = CType(80, Integer)
+				.MinLength = 0
+				.MaxLength = 80
 			End With
 			newSchema.Add(newProperty_SponsorName)
 
@@ -615,7 +615,7 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
+				.MinLength = 0
 				' Same parameter as SponsorMasterCustomer, so all three customer-id columns share
 				' one length limit.
 				.MaxLength = CType(CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
@@ -635,9 +635,9 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinValue = CType(0, Integer)
+				.MinValue = 0
 				' Same 0 to 999 range as SponsorSubCustomer.
-				.MaxValue = CType(999, Integer)
+				.MaxValue = 999
 			End With
 			newSchema.Add(newProperty_JointSponsorSubCustomer)
 
@@ -653,8 +653,8 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "FULL_NAME"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
-				.MaxLength = CType(80, Integer)
+				.MinLength = 0
+				.MaxLength = 80
 			End With
 			newSchema.Add(newProperty_JointSponsorName)
 
@@ -670,7 +670,7 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "CUSTOMER_ID"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
+				.MinLength = 0
 				' Reads the same CUSTOMER_ID_LENGTH value as the two sponsor customer columns.
 				.MaxLength = CType(CachedApplicationParameter.GetCachedData(New Milerel.API.Core.BusinessContext(), "CUS", "CUSTOMER_ID_LENGTH").ParameterValue, Integer)
 				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
@@ -689,9 +689,9 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "SUB_SEQUENCE"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinValue = CType(0, Integer)
+				.MinValue = 0
 				' Same 0 to 999 range as the sponsor sub-customer numbers.
-				.MaxValue = CType(999, Integer)
+				.MaxValue = 999
 			End With
 			newSchema.Add(newProperty_LocationSubCustomer)
 
@@ -707,8 +707,8 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "FULL_NAME"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
-				.MaxLength = CType(80, Integer)
+				.MinLength = 0
+				.MaxLength = 80
 			End With
 			newSchema.Add(newProperty_LocationName)
 
@@ -741,7 +741,7 @@ Namespace TranscriptInfo
 				.AccessModifier = Enumerations.AccessModifiers.Public
 				.MinValue = CType(0, Long)
 				' Same 12-digit range as ProductId.
-				.MaxValue = CType(999999999999, Long)
+				.MaxValue = 999999999999
 			End With
 			newSchema.Add(newProperty_SubIssueSeq)
 
@@ -774,8 +774,8 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "USER_ID"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
-				.MaxLength = CType(20, Integer)
+				.MinLength = 0
+				.MaxLength = 20
 				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(newProperty_AddedBy)
@@ -810,8 +810,8 @@ Namespace TranscriptInfo
 				.Unicode = False
 				.TypeRef = "USER_ID"
 				.AccessModifier = Enumerations.AccessModifiers.Public
-				.MinLength = CType(0, Integer)
-				.MaxLength = CType(20, Integer)
+				.MinLength = 0
+				.MaxLength = 20
 				.Capitalization = Enumerations.CapitalizationRuleEnum.UpperCase
 			End With
 			newSchema.Add(newProperty_ChangedBy)
@@ -847,7 +847,7 @@ Namespace TranscriptInfo
 				.DefaultValue = 0
 				.MinValue = CType(0, Long)
 				' Same 12-digit range. A new record starts at 0, the lower bound.
-				.MaxValue = CType(999999999999, Long)
+				.MaxValue = 999999999999
 			End With
 			newSchema.Add(newProperty_ConcurrencyId)
 
