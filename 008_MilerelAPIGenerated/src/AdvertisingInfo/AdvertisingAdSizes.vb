@@ -371,7 +371,7 @@ Public Class AdvertisingAdSizes
             .MinValue = CLng(0)
             ' The maximum is twelve nines, which is beyond the Integer range, so it is held as
             ' Long.
-            .MaxValue = CLng(999999999999)
+            .MaxValue = 999999999999
         End With
         newSchema.Add(newProperty13)
 
@@ -393,7 +393,7 @@ Public Class AdvertisingAdSizes
             .MinValue = CLng(0)
             ' The maximum of 9999999999 exceeds Integer.MaxValue (2147483647), so the Long
             ' conversion is needed. The default of 1 lies inside the 0 minimum.
-            .MaxValue = CLng(9999999999)
+            .MaxValue = 9999999999
         End With
         newSchema.Add(newProperty4)
 

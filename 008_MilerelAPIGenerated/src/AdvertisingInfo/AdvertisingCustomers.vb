@@ -433,7 +433,7 @@ Public Class AdvertisingCustomers
 			.AccessModifier = AccessModifiers.Public
 			' The range of eighteen nines either way fits inside Long, whose maximum is about 9.22
 			' × 10^18.
-			.MinValue = CType(-999999999999999999, Long)
+			.MinValue = -999999999999999999
 			.MaxValue = 999999999999999999
 		End With
 		oSchema.Add(piCustomerAddressId)

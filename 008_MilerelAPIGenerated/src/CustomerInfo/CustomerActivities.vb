@@ -428,7 +428,7 @@ Namespace CustomerInfo
                 ' New activities start with ResolvedFlag False unless it is set.
                 ' PrivateContactFlag also defaults to False, while DetailDisplayFlag has no
                 ' DefaultValue.
-                .DefaultValue = CBool(False)
+                .DefaultValue = False
             End With
             Schema.Add(resolvedFlagInfo)
 
@@ -779,7 +779,7 @@ Namespace CustomerInfo
                 .Unicode = False
                 .TypeRef = "YES_NO"
                 .AccessModifier = AccessModifiers.Public
-                .DefaultValue = CBool(False)
+                .DefaultValue = False
             End With
             Schema.Add(privateContactFlagInfo)
 

@@ -545,7 +545,7 @@ Namespace CustomerInfo
             .Caption = "Address Linking Required"
             .IsValueType = True
             .AccessModifier = AccessModifiers.Public
-            .DefaultValue = CType(False, Boolean)
+            .DefaultValue = False
             End With
          
             oSchema.PropertyInfos.Add(oAddressLinkingRequiredPropertyInfo)
@@ -624,7 +624,7 @@ Namespace CustomerInfo
             .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
             .AccessModifier = AccessModifiers.Public
-            .DefaultValue = CType(True, Boolean)
+            .DefaultValue = True
             End With
          
             oSchema.PropertyInfos.Add(oConstantPrimaryFlagPropertyInfo)
@@ -864,7 +864,7 @@ Namespace CustomerInfo
             .PropertyType = PropertyTypeEnum.Value
             .IsValueType = True
             .AccessModifier = AccessModifiers.Public
-            .DefaultValue = CType(False, Boolean)
+            .DefaultValue = False
             End With
          
             oSchema.PropertyInfos.Add(oTransferringMemberPropertyInfo)

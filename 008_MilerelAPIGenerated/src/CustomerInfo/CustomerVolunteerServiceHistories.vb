@@ -245,7 +245,7 @@ Public Class CustomerVolunteerServiceHistories
                 .Unicode = False
                 .TypeRef = "SUB_SEQUENCE"
                 .AccessModifier = AccessModifiers.Public
-                .DefaultValue = CInt(0)
+                .DefaultValue = 0
             ' Sub customer ids default to 0 and must lie between -999 and 999.
             .MinValue = CLng(-999)
             .MaxValue = CLng(999)
@@ -387,9 +387,9 @@ Public Class CustomerVolunteerServiceHistories
                 .Unicode = False
                 .TypeRef = "CONCURRENCY_ID"
                 .AccessModifier = AccessModifiers.Public
-                .DefaultValue = CInt(0)
-            .MinValue = CLng(-999999999999)
-            .MaxValue = CLng(999999999999)
+                .DefaultValue = 0
+            .MinValue = -999999999999
+            .MaxValue = 999999999999
         End With
             objSchema.Add(objConcurrencyIdPropertyInfo)
 

@@ -227,7 +227,7 @@ Namespace DigitalContentDeliveryInfo
                 .MinValue = CLng(0)
                 ' Eighteen nines, 10^18 - 1, stays under Long.MaxValue of about 9.22 x 10^18, so
                 ' the bound itself fits the type.
-                .MaxValue = CLng(999999999999999999)
+                .MaxValue = 999999999999999999
             End With
             schema.Add(pFileId)
 
@@ -248,7 +248,7 @@ Namespace DigitalContentDeliveryInfo
                 .TypeRef = "NUMERIC_ID"
                 .AccessModifier = AccessModifiers.Public
                 .MinValue = CLng(0)
-                .MaxValue = CLng(999999999999999999)
+                .MaxValue = 999999999999999999
             End With
             schema.Add(pProductId)
 
@@ -379,7 +379,7 @@ Namespace DigitalContentDeliveryInfo
                 .MinValue = CLng(0)
                 ' Ten nines exceed Integer's maximum of 2,147,483,647, which is why this count is
                 ' a Long. AllowedTimeToDownload below, capped at 99999, fits in an Integer.
-                .MaxValue = CLng(9999999999)
+                .MaxValue = 9999999999
             End With
             schema.Add(pDownloadsAllowed)
 
@@ -431,8 +431,8 @@ Namespace DigitalContentDeliveryInfo
                 .TypeRef = "COUNT_SMALL"
                 .AccessModifier = AccessModifiers.Public
                 ' The range 0 to 99999 fits an Integer.
-                .MinValue = CInt(0)
-                .MaxValue = CInt(99999)
+                .MinValue = 0
+                .MaxValue = 99999
             End With
             schema.Add(pAllowedTimeToDownload)
 
@@ -522,7 +522,7 @@ Namespace DigitalContentDeliveryInfo
                 .DefaultValue = 0
                 .MinValue = CLng(0)
                 ' Twelve nines, a smaller bound than the ids above. A new entry starts at 0.
-                .MaxValue = CLng(999999999999)
+                .MaxValue = 999999999999
             End With
             schema.Add(pConcurrencyId)
 

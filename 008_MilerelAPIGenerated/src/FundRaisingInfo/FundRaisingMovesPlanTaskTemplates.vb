@@ -218,7 +218,7 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			' User IDs are limited to 20 characters, the same as ChangedBy.
-			.MaxLength = CInt(20)
+			.MaxLength = 20
 		End With
 		_schema.Add(_addedBy)
 		
@@ -251,7 +251,7 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.TypeRef = "USER_ID"
 			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
-			.MaxLength = CInt(20)
+			.MaxLength = 20
 		End With
 		_schema.Add(_changedBy)
 		
@@ -284,8 +284,8 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.TypeRef = "CONCURRENCY_ID"
 			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			' The concurrency value is bounded to plus or minus 999999999999, twelve nines.
-			.MinValue = CLng(-999999999999)
-			.MaxValue = CLng(999999999999)
+			.MinValue = -999999999999
+			.MaxValue = 999999999999
 		End With
 		_schema.Add(_concurrencyId)
 		
@@ -374,7 +374,7 @@ Public Class FundRaisingMovesPlanTaskTemplates
 			.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 			.MinLength = 0
 			' Descriptions are limited to 255 characters.
-			.MaxLength = CInt(255)
+			.MaxLength = 255
 		End With
 		_schema.Add(_taskDescription)
 		

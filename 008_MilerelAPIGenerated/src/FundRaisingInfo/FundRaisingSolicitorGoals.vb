@@ -203,7 +203,7 @@ Namespace FundRaisingInfo
 			sc.Add(objComments)
 
 			Dim objConcurrencyId As New LongValuePropertyInfo With _
-				{.Name = "ConcurrencyId", .ColumnName = "CONCURRENCY_ID", .Type = GetType(Long), .PropertyType = PropertyTypeEnum.Value, .Caption = "Concurrency Id", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CONCURRENCY_ID", .AccessModifier = AccessModifiers.Public, .DefaultValue = 0, .MinValue = CType(-999999999999, Long), .MaxValue = CLng(999999999999)}
+				{.Name = "ConcurrencyId", .ColumnName = "CONCURRENCY_ID", .Type = GetType(Long), .PropertyType = PropertyTypeEnum.Value, .Caption = "Concurrency Id", .IsValueType = True, .IsRequired = True, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "CONCURRENCY_ID", .AccessModifier = AccessModifiers.Public, .DefaultValue = 0, .MinValue = -999999999999, .MaxValue = 999999999999}
 			sc.Add(objConcurrencyId)
 
 			Dim objFiscalYear As New StringValuePropertyInfo With _
@@ -215,7 +215,7 @@ Namespace FundRaisingInfo
 			sc.Add(objFund)
 
 			Dim objFundRaisingSolicitorGoalId As New LongValuePropertyInfo With _
-				{.Name = "FundRaisingSolicitorGoalId", .ColumnName = "FND_SOLICITOR_GOAL_ID", .Type = GetType(Long), .PropertyType = PropertyTypeEnum.Value, .Caption = "Fundraising Solicitor Goal Id", .IsAutoNumbered = True, .IsValueType = True, .IsRequired = True, .KeyPosition = 1, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "NUMERIC_ID", .AccessModifier = AccessModifiers.Public, .MinValue = CType(-999999999999, Long), .MaxValue = CLng(999999999999)}
+				{.Name = "FundRaisingSolicitorGoalId", .ColumnName = "FND_SOLICITOR_GOAL_ID", .Type = GetType(Long), .PropertyType = PropertyTypeEnum.Value, .Caption = "Fundraising Solicitor Goal Id", .IsAutoNumbered = True, .IsValueType = True, .IsRequired = True, .KeyPosition = 1, .IsNumberGeneratedUpfront = False, .Unicode = False, .TypeRef = "NUMERIC_ID", .AccessModifier = AccessModifiers.Public, .MinValue = -999999999999, .MaxValue = 999999999999}
 			objFundRaisingSolicitorGoalId.IsReadOnly.OnUpdate = True
 			sc.Add(objFundRaisingSolicitorGoalId)
 

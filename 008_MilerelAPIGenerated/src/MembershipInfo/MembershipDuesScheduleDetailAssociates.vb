@@ -257,7 +257,7 @@ Namespace MembershipInfo
                             .Unicode = False,
                             .TypeRef = "numeric",
                             .AccessModifier = AccessModifiers.Protected,
-                            .DefaultValue = CInt(0),
+                            .DefaultValue = 0,
                             .MinValue = 0,
                             .MaxValue = 99999
                         }
@@ -385,7 +385,7 @@ Namespace MembershipInfo
                             .Unicode = False,
                             .TypeRef = "CONCURRENCY_ID",
                             .AccessModifier = AccessModifiers.Protected,
-                            .DefaultValue = CInt(0),
+                            .DefaultValue = 0,
                             .MinValue = -999999999999,
                             .MaxValue = 999999999999
                         }

@@ -250,7 +250,7 @@ Namespace MembershipInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = CLng(0)
                 ' This allows 0 to 999,999,999,999, which is twelve digits.
-                .MaxValue = CLng(999999999999)
+                .MaxValue = 999999999999
             End With
 
             objSchema.Add(objConcurrencyIdPropertyInfo)

@@ -255,7 +255,7 @@ Namespace OrderInfo
                                                                .TypeRef = "CONCURRENCY_ID", _
                                                                .AccessModifier = CType(1, AccessModifiers), _
                                                                .MinValue = CLng(0), _
-                                                               .MaxValue = CLng(999999999999)}
+                                                               .MaxValue = 999999999999}
             sch.Add(pi5)
 
             Dim pi6 As New LongValuePropertyInfo With {.Name = "CustomerCreditCardProfileId", _
@@ -289,7 +289,7 @@ Namespace OrderInfo
                                                                .TypeRef = "numeric", _
                                                                .AccessModifier = CType(1, AccessModifiers), _
                                                                .MinValue = CInt(-999), _
-                                                               .MaxValue = CInt(999)}
+                                                               .MaxValue = 999}
             sch.Add(pi7)
 
             ' OrderNumber is key position 1 and OrderLineNumber is key position 2. This is the

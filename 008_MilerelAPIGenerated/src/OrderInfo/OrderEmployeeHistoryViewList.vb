@@ -518,7 +518,7 @@ Public Class OrderEmployeeHistoryViewList
         .TypeRef = "YES_NO"
         .AccessModifier = AccessModifiers.Public
         ' YES_NO flag that defaults to False.
-        .DefaultValue = CType(False, Boolean)
+        .DefaultValue = False
     End With
     objSchema.Add(objIsDonationFlag)
 
@@ -537,7 +537,7 @@ Public Class OrderEmployeeHistoryViewList
         .TypeRef = "YES_NO"
         .AccessModifier = AccessModifiers.Public
         ' YES_NO flag that defaults to False, like IsDonationFlag.
-        .DefaultValue = CType(False, Boolean)
+        .DefaultValue = False
     End With
     objSchema.Add(objIssuesArchived)
 
@@ -676,7 +676,7 @@ Public Class OrderEmployeeHistoryViewList
         .DefaultValue = 0
         ' The range ±9,999,999,999 has ten digits and exceeds Integer's maximum of 2,147,483,647,
         ' which is why this quantity is a Long. The default is 0.
-        .MinValue = CType(-9999999999, Long)
+        .MinValue = -9999999999
         .MaxValue = 9999999999
     End With
     objSchema.Add(objOrderQuantity)

@@ -245,7 +245,7 @@ Namespace ProductInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
                 ' The upper bound is 999999999999, which is twelve nines and fits within Long.
-                .MaxValue = CLng(999999999999)
+                .MaxValue = 999999999999
             End With
             schemaInfo.Add(concurrencyIdInfo)
 
@@ -280,7 +280,7 @@ Namespace ProductInfo
                 .TypeRef = "NUMERIC_ID"
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
-                .MaxValue = CLng(999999999999)
+                .MaxValue = 999999999999
             End With
             schemaInfo.Add(productIdInfo)
 
@@ -305,7 +305,7 @@ Namespace ProductInfo
                 .TypeRef = "NUMERIC_ID"
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinValue = 0
-                .MaxValue = CLng(999999999999)
+                .MaxValue = 999999999999
             End With
             schemaInfo.Add(productKeywordIdInfo)
 
