@@ -114,8 +114,7 @@ Public NotInheritable Class [Global]
                 args(0) = businessContext.UserId
                 args(1) = businessContext.OrgId
                 args(2) = businessContext.OrgUnitId
-                Dim oObject As SearchObject = CType(apiType.Assembly.CreateInstance(apiType.FullName, False, Reflection.BindingFlags.CreateInstance, Nothing, args, Nothing, Nothing), SearchObject)
-                Return oObject
+                Return CType(apiType.Assembly.CreateInstance(apiType.FullName, False, Reflection.BindingFlags.CreateInstance, Nothing, args, Nothing, Nothing), SearchObject)
             End If
         Catch ex As Exception
             Throw New Exception("Can't create an instance of SearchObject", ex)

@@ -22,9 +22,8 @@ Namespace ThirdPartyInterfaces
             End With
 
             Dim aPluginExecutor As New Milerel.PluginManager.PluginExecutor
-            Dim ValidationResult As Object = aPluginExecutor.Execute(PluginContext)
+            Return aPluginExecutor.Execute(PluginContext)
 
-            Return ValidationResult
 
         End Function
 

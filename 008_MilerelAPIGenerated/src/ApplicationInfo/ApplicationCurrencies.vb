@@ -82,8 +82,7 @@ Namespace ApplicationInfo
 
             ' If nothing matches, this returns Nothing; otherwise it returns the first match in
             ' collection order.
-            Dim result As ApplicationCurrency = (From obj In objs Where Match(obj) Select CType(obj, ApplicationCurrency)).FirstOrDefault
-            Return result
+            Return (From obj In objs Where Match(obj) Select CType(obj, ApplicationCurrency)).FirstOrDefault
         End Function
 
         ' ******************************************************************************

@@ -69,8 +69,7 @@ Namespace CustomerInfo
             ' the first match, or Nothing when no item matches.
             Dim objList As Milerel.API.Generated.CustomerInfo.CustomerOrderCreditCardViewList = Me.Expand()
 
-            Dim objItem As Milerel.API.Generated.CustomerInfo.CustomerOrderCreditCardView = (From i As Milerel.API.Generated.CustomerInfo.CustomerOrderCreditCardView In objList Where Match(i)).FirstOrDefault
-            Return objItem
+            Return (From i As Milerel.API.Generated.CustomerInfo.CustomerOrderCreditCardView In objList Where Match(i)).FirstOrDefault
         End Function
 
         Public Overloads Function FindAll(ByVal Match As Predicate(Of Milerel.API.Generated.CustomerInfo.CustomerOrderCreditCardView)) As List(Of Milerel.API.Generated.CustomerInfo.CustomerOrderCreditCardView)

@@ -94,8 +94,7 @@ Namespace DigitalContentDeliveryInfo
             ' The predicate runs over the list returned by Expand(), not over this instance
             ' directly. With no match, FirstOrDefault gives Nothing.
             Dim exp As DigitalContentDeliverySetupList = Me.Expand()
-            Dim query = (From obj In exp Where Match(CType(obj, DigitalContentDeliverySetup)) Select CType(obj, DigitalContentDeliverySetup)).FirstOrDefault()
-            Return query
+            Return (From obj In exp Where Match(CType(obj, DigitalContentDeliverySetup)) Select CType(obj, DigitalContentDeliverySetup)).FirstOrDefault()
         End Function
 
         Public Function FindAll(ByVal Match As System.Predicate(Of DigitalContentDeliverySetup)) As List(Of DigitalContentDeliverySetup)
@@ -105,8 +104,7 @@ Namespace DigitalContentDeliveryInfo
 
             Dim exp As DigitalContentDeliverySetupList = Me.Expand()
             ' ToList always returns a list, empty when nothing matches, never Nothing.
-            Dim query = (From obj In exp Where Match(CType(obj, DigitalContentDeliverySetup)) Select CType(obj, DigitalContentDeliverySetup)).ToList()
-            Return query
+            Return (From obj In exp Where Match(CType(obj, DigitalContentDeliverySetup)) Select CType(obj, DigitalContentDeliverySetup)).ToList()
         End Function
 
 #End Region

@@ -105,8 +105,7 @@ Namespace GlobalDataCacheInfo
 
             ' Returns Nothing when no cached row matches; if several match, the first in load
             ' order is returned.
-            Dim cachedItem = [Global].CacheManager.Provider.GetItem(Of List(Of CachedPersonaSecurityAssignedUserAccesspointView))(GetCacheKey(organizationid, organizationunitid, userid)).FirstOrDefault(Function(obj) String.Equals(obj.UserId, userid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.Accesspoint, accesspoint, StringComparison.InvariantCultureIgnoreCase))
-            Return cachedItem
+            Return [Global].CacheManager.Provider.GetItem(Of List(Of CachedPersonaSecurityAssignedUserAccesspointView))(GetCacheKey(organizationid, organizationunitid, userid)).FirstOrDefault(Function(obj) String.Equals(obj.UserId, userid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.Accesspoint, accesspoint, StringComparison.InvariantCultureIgnoreCase))
         End Function
 
         ''' <summary>

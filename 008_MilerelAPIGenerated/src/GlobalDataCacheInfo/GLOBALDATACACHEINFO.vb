@@ -213,8 +213,7 @@ Namespace GlobalDataCacheInfo
                     End If
                 End SyncLock
             End If
-            Dim foundObject = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationLanguage))(GetCacheKey()).FirstOrDefault(Function(f) String.Equals(f.Language, language, StringComparison.InvariantCultureIgnoreCase))
-            Return foundObject
+            Return [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationLanguage))(GetCacheKey()).FirstOrDefault(Function(f) String.Equals(f.Language, language, StringComparison.InvariantCultureIgnoreCase))
         End Function
         Public Shared Sub ClearCachedData(context As BusinessContext)
             _logger.Debug(context, "Executing CachedApplicationLanguage.ClearCachedData")

@@ -120,9 +120,8 @@ Namespace GlobalDataCacheInfo
             ' The match ignores case, so a request for "ab" finds an entry stored as "AB". If
             ' nothing matches, the result is Nothing, and callers must handle that. If several
             ' entries match, the first in load order wins.
-            Dim returnValue As CachedApplicationSubsystem = cacheData.FirstOrDefault(Function(x) String.Equals(x.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase))
+            Return cacheData.FirstOrDefault(Function(x) String.Equals(x.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase))
 
-            Return returnValue
         End Function
 
         ''' <summary>
@@ -278,9 +277,8 @@ Namespace GlobalDataCacheInfo
             Dim cacheData As List(Of CachedApplicationType) = CacheManager.Provider.GetItem(Of List(Of CachedApplicationType))(GetCacheKey)
             ' A match needs both subsystem and type to be equal, ignoring case for each. A match
             ' on subsystem alone is not enough.
-            Dim returnValue As CachedApplicationType = cacheData.FirstOrDefault(Function(x) String.Equals(x.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Type, type, StringComparison.InvariantCultureIgnoreCase))
+            Return cacheData.FirstOrDefault(Function(x) String.Equals(x.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Type, type, StringComparison.InvariantCultureIgnoreCase))
 
-            Return returnValue
         End Function
 
         ''' <summary>

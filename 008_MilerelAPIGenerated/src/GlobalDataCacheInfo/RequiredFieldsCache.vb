@@ -137,8 +137,7 @@ Public Class CachedCustomerAddressDetailStructure
         End If
         ' The field name is matched without regard to case. The first match wins when several rows
         ' share a field name, and Nothing is returned when none match.
-        Dim result As CachedCustomerAddressDetailStructure = CacheManager.Provider.GetItem(Of List(Of CachedCustomerAddressDetailStructure))(GetCacheKey(recordtype)).FirstOrDefault(Function(c) String.Equals(c.FieldName, fieldname, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(CStr(c.RecordType), CStr(recordtype), StringComparison.InvariantCultureIgnoreCase))
-        Return result
+        Return CacheManager.Provider.GetItem(Of List(Of CachedCustomerAddressDetailStructure))(GetCacheKey(recordtype)).FirstOrDefault(Function(c) String.Equals(c.FieldName, fieldname, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(CStr(c.RecordType), CStr(recordtype), StringComparison.InvariantCultureIgnoreCase))
     End Function
 
 #End Region
@@ -329,8 +328,7 @@ Public Class CachedCustomerAddressStructure
         End If
         ' The field name and country code are matched without regard to case. The first match
         ' wins, and Nothing is returned when no field matches.
-        Dim result As CachedCustomerAddressStructure = CacheManager.Provider.GetItem(Of List(Of CachedCustomerAddressStructure))(GetCacheKey(countrycode)).FirstOrDefault(Function(c) String.Equals(c.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(c.FieldName, fieldname, StringComparison.InvariantCultureIgnoreCase))
-        Return result
+        Return CacheManager.Provider.GetItem(Of List(Of CachedCustomerAddressStructure))(GetCacheKey(countrycode)).FirstOrDefault(Function(c) String.Equals(c.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(c.FieldName, fieldname, StringComparison.InvariantCultureIgnoreCase))
     End Function
 
 #End Region

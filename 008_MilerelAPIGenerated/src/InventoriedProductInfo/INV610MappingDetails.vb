@@ -66,9 +66,8 @@ Namespace InventoriedProductInfo
             End If
             ' The search runs over Expand(), not only the items already loaded. It returns Nothing
             ' when nothing matches. A null predicate throws before any expansion happens.
-            Dim matchedItem = Me.Expand().Select(Of INV610MappingDetail)(Function(obj) CType(obj, INV610MappingDetail)).Where(Function(innerObj) Match(innerObj)).FirstOrDefault()
+            Return Me.Expand().Select(Of INV610MappingDetail)(Function(obj) CType(obj, INV610MappingDetail)).Where(Function(innerObj) Match(innerObj)).FirstOrDefault()
 
-            Return matchedItem
         End Function
 
         Public Overloads Function FindAll(ByVal Match As Predicate(Of INV610MappingDetail)) As List(Of INV610MappingDetail)
@@ -78,9 +77,8 @@ Namespace InventoriedProductInfo
             End If
             ' Returns an empty list, never Nothing, when no item matches. Each call expands the
             ' collection again.
-            Dim matchedItems = Me.Expand().Select(Of INV610MappingDetail)(Function(obj) CType(obj, INV610MappingDetail)).Where(Function(innerObj) Match(innerObj)).ToList()
+            Return Me.Expand().Select(Of INV610MappingDetail)(Function(obj) CType(obj, INV610MappingDetail)).Where(Function(innerObj) Match(innerObj)).ToList()
 
-            Return matchedItems
         End Function
 
         Public Overloads Function Expand() As INV610MappingDetails

@@ -980,8 +980,7 @@ Public Class OrderEmployeeHistoryViewList
     If objMethodInfo IsNot Nothing Then
       ' The method is invoked with no instance and no arguments, so it must be static and take no
       ' parameters. Its result is converted to PropertyDescriptorCollection.
-      Dim objResult As PropertyDescriptorCollection = objMethodInfo.Invoke(Nothing, Nothing)
-      Return objResult
+      Return objMethodInfo.Invoke(Nothing, Nothing)
     Else
       ' When no such method exists, the descriptors come from TypeDescriptor for the API type.
       Return TypeDescriptor.GetProperties(apiType)

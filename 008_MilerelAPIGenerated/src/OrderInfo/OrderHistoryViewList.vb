@@ -841,8 +841,7 @@ Public Class OrderHistoryViewList
             ' the method must take no parameters or Invoke throws TargetParameterCountException.
             ' The Object result is converted implicitly and throws InvalidCastException if it is
             ' not a PropertyDescriptorCollection.
-            Dim retVal As PropertyDescriptorCollection = m.Invoke(Nothing, Nothing)
-            Return retVal
+            Return m.Invoke(Nothing, Nothing)
         End If
     End Function
 

@@ -83,8 +83,7 @@ Namespace ReportingInfo
             End If
             ' The search runs over the result of Expand() rather than only the items already held.
             ' If nothing matches, FirstOrDefault returns Nothing.
-            Dim result = (From obj As ReportingUserOnlineReportMaster In Expand() Where Match(obj)).FirstOrDefault()
-            Return result
+            Return (From obj As ReportingUserOnlineReportMaster In Expand() Where Match(obj)).FirstOrDefault()
         End Function
 
         Public Overloads Function FindAll(ByVal Match As Predicate(Of ReportingUserOnlineReportMaster)) As List(Of ReportingUserOnlineReportMaster)
@@ -94,8 +93,7 @@ Namespace ReportingInfo
                 Throw New ArgumentNullException("Match")
             End If
             ' If nothing matches, this is an empty list, never Nothing.
-            Dim results = (From obj As ReportingUserOnlineReportMaster In Expand() Where Match(obj)).ToList()
-            Return results
+            Return (From obj As ReportingUserOnlineReportMaster In Expand() Where Match(obj)).ToList()
         End Function
 
 

@@ -65,23 +65,17 @@ Namespace API.Core
                 ' Both names must resolve to service entities, because APIObjectName is read from
                 ' each lookup.
                 If GetDataServicesEntity(DependentName, DataModelNameSpace).APIObjectName.ToLower = "customeraddressdetails" AndAlso GetDataServicesEntity(PrincipalName, DataModelNameSpace).APIObjectName.ToLower = "customeraddresses" Then
-                    Dim xx As String = "Address"
-                    Return xx
+                    Return "Address"
                 ElseIf GetDataServicesEntity(DependentName, DataModelNameSpace).APIObjectName.ToLower = "customeraddresses" AndAlso GetDataServicesEntity(PrincipalName, DataModelNameSpace).APIObjectName.ToLower = "customeraddressdetails" Then
-                    Dim xx As String = "Details"
-                    Return xx
+                    Return "Details"
                 ElseIf GetDataServicesEntity(DependentName, DataModelNameSpace).APIObjectName.ToLower = "customeraddresses" AndAlso GetDataServicesEntity(PrincipalName, DataModelNameSpace).APIObjectName.ToLower = "customers" Then
-                    Dim xx As String = "CustomerInformation"
-                    Return xx
+                    Return "CustomerInformation"
                 ElseIf GetDataServicesEntity(DependentName, DataModelNameSpace).APIObjectName.ToLower = "customers" AndAlso GetDataServicesEntity(PrincipalName, DataModelNameSpace).APIObjectName.ToLower = "customeraddresses" Then
-                    Dim xx As String = "Addresses"
-                    Return xx
+                    Return "Addresses"
                 ElseIf GetDataServicesEntity(DependentName, DataModelNameSpace).APIObjectName.ToLower = "customers" AndAlso GetDataServicesEntity(PrincipalName, DataModelNameSpace).APIObjectName.ToLower = "customeraddressdetails" Then
-                    Dim xx As String = "AddressDetails"
-                    Return xx
+                    Return "AddressDetails"
                 ElseIf GetDataServicesEntity(DependentName, DataModelNameSpace).APIObjectName.ToLower = "customeraddressdetails" AndAlso GetDataServicesEntity(PrincipalName, DataModelNameSpace).APIObjectName.ToLower = "customers" Then
-                    Dim xx As String = "CustomerInformation"
-                    Return xx
+                    Return "CustomerInformation"
                 End If
                 Return TheEntity.Name
             End If
@@ -389,8 +383,7 @@ Namespace API.Core
             End If
 
 
-            Dim SaveEntityReturnData = New SaveEntityReturnType(EntityToSave, BOC, HasValidationWarning, HasErrors, EntityGUIDValue, ValidationMessage.ToString(), ErrorMessage, ExceptionsMessage.ToString(), XMessageDocument)
-            Return SaveEntityReturnData
+            Return New SaveEntityReturnType(EntityToSave, BOC, HasValidationWarning, HasErrors, EntityGUIDValue, ValidationMessage.ToString(), ErrorMessage, ExceptionsMessage.ToString(), XMessageDocument)
 
         End Function
 

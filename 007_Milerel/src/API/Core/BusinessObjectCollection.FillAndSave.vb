@@ -510,8 +510,7 @@ Partial Public MustInherit Class BusinessObjectCollection
 
         Next
         Try
-            Dim isValidCollection As Boolean = IsValid()
-            Return isValidCollection
+            Return IsValid()
         Catch ex As Exception
             _logger.Error(String.Format("An error occurred during validation: {0}", ex.Message))
             Return False
