@@ -198,7 +198,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.Public
 
 		End With
-		With DirectCast(piBatch, StringValuePropertyInfo)
+		With piBatch
 			.MinLength = 0
 			.MaxLength = 10
 			' Batch values are held in upper case. OrganizationId, OrganizationUnitId and
@@ -234,7 +234,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.Public
 
 		End With
-		With DirectCast(piReceiptNumber, LongValuePropertyInfo)
+		With piReceiptNumber
 			.MinValue = 0
 			' Up to 12 digits, which fits in a Long.
 			.MaxValue = 999999999999
@@ -292,7 +292,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.Public
 
 		End With
-		With DirectCast(piBaseAmount, DecimalValuePropertyInfo)
+		With piBaseAmount
 			' Allows 13 integer digits and 2 decimal places, either sign. ActualAmount uses the
 			' same range.
 			.MinValue = -9999999999999.99D
@@ -324,7 +324,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.Public
 
 		End With
-		With DirectCast(piMasterCustomerId, StringValuePropertyInfo)
+		With piMasterCustomerId
 			.MinLength = 0
 			' The maximum length comes from the cached CUS / CUSTOMER_ID_LENGTH application
 			' parameter each time the schema is built. CInt throws if ParameterValue is not
@@ -358,7 +358,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.Public
 
 		End With
-		With DirectCast(piSubCustomerId, IntegerValuePropertyInfo)
+		With piSubCustomerId
 			.MinValue = 0
 			' SubCustomerId is limited to 0 through 999.
 			.MaxValue = 999
@@ -390,7 +390,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.Public
 
 		End With
-		With DirectCast(piPayorName, StringValuePropertyInfo)
+		With piPayorName
 			.MinLength = 0
 			.MaxLength = 80
 		End With
@@ -420,7 +420,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.Public
 
 		End With
-		With DirectCast(piCurrencyCode, StringValuePropertyInfo)
+		With piCurrencyCode
 			.MinLength = 0
 			.MaxLength = 6
 		End With
@@ -451,7 +451,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.Public
 
 		End With
-		With DirectCast(piExchangeRate, DecimalValuePropertyInfo)
+		With piExchangeRate
 			' The rate range is symmetric, -1,000,000,000 to 1,000,000,000.
 			.MinValue = -1000000000.0D
 			.MaxValue = 1000000000.0D
@@ -482,7 +482,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.Public
 
 		End With
-		With DirectCast(piActualAmount, DecimalValuePropertyInfo)
+		With piActualAmount
 			.MinValue = -9999999999999.99D
 			.MaxValue = 9999999999999.99D
 		End With
@@ -512,7 +512,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.Public
 
 		End With
-		With DirectCast(piCheckReference, StringValuePropertyInfo)
+		With piCheckReference
 			.MinLength = 0
 			.MaxLength = 20
 		End With
@@ -542,7 +542,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.Public
 
 		End With
-		With DirectCast(piCCReference, StringValuePropertyInfo)
+		With piCCReference
 			.MinLength = 0
 			.MaxLength = 50
 		End With
@@ -572,7 +572,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.Public
 
 		End With
-		With DirectCast(piOrganizationId, StringValuePropertyInfo)
+		With piOrganizationId
 			.MinLength = 0
 			.MaxLength = 8
 			.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -603,7 +603,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.Public
 
 		End With
-		With DirectCast(piOrganizationUnitId, StringValuePropertyInfo)
+		With piOrganizationUnitId
 			.MinLength = 0
 			.MaxLength = 8
 			.Capitalization = CapitalizationRuleEnum.UpperCase
@@ -615,7 +615,7 @@ Public Class ARBatchReceiptViewList
 		  With piReceiptTypeCode
 		' ReceiptTypeCode uses a Code lookup, while ReceiptStatusCode below uses the shared
 		' AppCodeLookup.
-		With DirectCast(piReceiptTypeCode, CodePropertyInfo)
+		With piReceiptTypeCode
 			.LookupType = LookupConfigType.Code
 			.LookupName = "ReceiptTypeBatchDetailLookup"
 		End With
@@ -639,7 +639,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.Public
 
 		End With
-		With DirectCast(piReceiptTypeCode, CodePropertyInfo)
+		With piReceiptTypeCode
 			' The receipt type lookup is parameterized by the Batch, OrganizationId and
 			' OrganizationUnitId properties named here. Renaming any of those properties requires
 			' changing these strings too.
@@ -652,7 +652,7 @@ Public Class ARBatchReceiptViewList
 
 		  Dim piReceiptStatusCode As CodePropertyInfo = New CodePropertyInfo
 		  With piReceiptStatusCode
-		With DirectCast(piReceiptStatusCode, CodePropertyInfo)
+		With piReceiptStatusCode
 			.LookupType = LookupConfigType.AppCode
 			.LookupName = "AppCodeLookup"
 		End With
@@ -676,7 +676,7 @@ Public Class ARBatchReceiptViewList
 			.AccessModifier = AccessModifiers.Public
 
 		End With
-		With DirectCast(piReceiptStatusCode, CodePropertyInfo)
+		With piReceiptStatusCode
 			' The status lookup uses the fixed values FAR and RECEIPT_STATUS rather than other
 			' properties of the row.
 			.Parameters.Add(New CodeParameter("Subsystem", "FAR", False))

@@ -118,7 +118,7 @@ Namespace CommunityInfo
 
 		Public Overridable Overloads Function Add(ByVal Item As CommunityInfo.DRATATIXAchRoutingNumbers) As Integer
 			_logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CommunityInfo.DRATATIXAchRoutingNumbers)")
-			MyBase.Add(CType(Item, CommunityInfo.DRATATIXAchRoutingNumbers))
+			MyBase.Add(Item)
 			' Count - 1 is the new item's position only if the base Add appends to the end.
 			Return (Me.Count - 1)
 		End Function
@@ -130,7 +130,7 @@ Namespace CommunityInfo
 
 		Public Overridable Overloads Sub Remove(ByVal Item As CommunityInfo.DRATATIXAchRoutingNumbers)
 			_logger.Debug(Me.BusinessContext, "Executing Remove(ByVal Item As CommunityInfo.DRATATIXAchRoutingNumbers)")
-			MyBase.Remove(CType(Item, CommunityInfo.DRATATIXAchRoutingNumbers))
+			MyBase.Remove(Item)
 		End Sub
 
 		Protected Overrides Sub InitializeSchema(Optional ByVal strFullName As String = "", Optional ByVal strItemCaption As String = "")

@@ -141,7 +141,7 @@ Namespace CommunityInfo
 
         Public Overridable Shadows Function Add(ByVal Item As CommunityInfo.DRATATIXCccOrderAttendance) As Integer
             _logger.Debug(BusinessContext, "Execuint Add(ByVal Item As CommunityInfo.DRATATIXCccOrderAttendance)")
-            MyBase.Add(DirectCast(Item, CommunityInfo.DRATATIXCccOrderAttendance))
+            MyBase.Add(Item)
             ' Returns Count - 1, which is the new item's index only if the base Add appends at the
             ' end.
             Return MyBase.Count - 1
@@ -158,7 +158,7 @@ Namespace CommunityInfo
 
         Public Overridable Sub Remove(ByVal Item As CommunityInfo.DRATATIXCccOrderAttendance)
             _logger.Debug(BusinessContext, "Executing Remove(ByVal Item As CommunityInfo.DRATATIXCccOrderAttendance)")
-            MyBase.Remove(DirectCast(Item, CommunityInfo.DRATATIXCccOrderAttendance))
+            MyBase.Remove(Item)
         End Sub
 
         Protected Overrides Sub InitializeSchema(Optional ByVal strFullName As String = "", Optional ByVal strItemCaption As String = "")

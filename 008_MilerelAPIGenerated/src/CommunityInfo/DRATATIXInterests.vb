@@ -151,7 +151,7 @@ Public Class DRATATIXInterests
 
     Public Overridable Overloads Sub Remove(Item As DRATATIXInterest)
         _logger.Debug(Me.BusinessContext, "Executing Remove(ByVal Item As CommunityInfo.DRATATIXInterest)")
-        MyBase.Remove(CType(Item, DRATATIXInterest))
+        MyBase.Remove(Item)
     End Sub
 
 #End Region

@@ -580,7 +580,7 @@ End Property
         objSchema.Add(propScheduleStartDateFilter)
 
         Dim propContactInfo As ListPropertyInfo = New ListPropertyInfo()
-        With DirectCast(propContactInfo, ListPropertyInfo)
+        With propContactInfo
             .Name = "ContactInfo"
             .Type = GetType(Milerel.API.Generated.CustomerInfo.Customer)
             .PropertyType = PropertyTypeEnum.List
@@ -600,7 +600,7 @@ End Property
         objSchema.Add(propContactInfo)
 
         Dim propFacilityAddressDetail As ListPropertyInfo = New ListPropertyInfo()
-        With DirectCast(propFacilityAddressDetail, ListPropertyInfo)
+        With propFacilityAddressDetail
             .Name = "FacilityAddressDetail"
             .Type = GetType(Milerel.API.Generated.CustomerInfo.CustomerAddressDetails)
             .PropertyType = PropertyTypeEnum.List

@@ -897,7 +897,7 @@ Namespace ExhibitionInfo
             '			Customer
             '			*************************************************************
             objList = New ListPropertyInfo
-            With CType(objList, ListPropertyInfo)
+            With objList
                 'Identity.
                 .Name = "Customer"
 
@@ -927,7 +927,7 @@ Namespace ExhibitionInfo
             '			ExhibitionCustomerPoints
             '			*************************************************************
             objList = New ListPropertyInfo
-            With CType(objList, ListPropertyInfo)
+            With objList
                 'Identity.
                 .Name = "Points"
 
@@ -958,7 +958,7 @@ Namespace ExhibitionInfo
             '			ExhibitionSpaceCredits
             '			*************************************************************
             objList = New ListPropertyInfo
-            With CType(objList, ListPropertyInfo)
+            With objList
                 'Identity.
                 .Name = "SpaceCredits"
 

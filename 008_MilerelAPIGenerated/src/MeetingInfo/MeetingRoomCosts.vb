@@ -146,12 +146,12 @@ Namespace MeetingInfo
 			' Resetting first keeps criteria from an earlier Fill or filter out of this query. The
 			' five values added below are the key fields in KeyPosition order 1 to 5.
 			Me.Filter.Reset()
-			Me.Filter.Add("FacilityMasterCustomer", CType(FacilityMasterCustomer,String))
+			Me.Filter.Add("FacilityMasterCustomer", FacilityMasterCustomer)
 			' Filter values are strings, so the sub-customer number is sent as its text form, e.g.
 			' 12 becomes "12".
-			Me.Filter.Add("FacilitySubCustomer", CType(CType(FacilitySubCustomer,Integer),String))
-			Me.Filter.Add("FacilityRoomId", CType(FacilityRoomId,String))
-			Me.Filter.Add("ConfigurationCode", CType(ConfigurationCode,String))
+			Me.Filter.Add("FacilitySubCustomer", CType(FacilitySubCustomer,String))
+			Me.Filter.Add("FacilityRoomId", FacilityRoomId)
+			Me.Filter.Add("ConfigurationCode", ConfigurationCode)
 			' The date goes through VB's Date-to-String conversion, so the filter text follows
 			' that format rather than a fixed database format.
 			Me.Filter.Add("EffectiveBeginDate", CType(EffectiveBeginDate,String))

@@ -524,7 +524,7 @@ Partial Public MustInherit Class BusinessObjectCollection
     Protected Friend Sub CopyProperties(ByVal currentObject As BusinessObject, ByVal objectProperties As Dictionary(Of String, String))
         For Each vpi As ValuePropertyInfo In currentObject.Schema.ValueProperties
             If objectProperties.ContainsKey(vpi.Name) AndAlso Not String.IsNullOrEmpty(objectProperties(vpi.Name)) Then
-                currentObject.SetPropertyValue(vpi, CType(objectProperties(vpi.Name), Object), ValuePropogationFlags.Copy)
+                currentObject.SetPropertyValue(vpi, objectProperties(vpi.Name), ValuePropogationFlags.Copy)
             End If
         Next
     End Sub
@@ -822,7 +822,7 @@ Partial Public MustInherit Class BusinessObjectCollection
         For Each pi As PropertyInfo In inputSchema
             If pi.IsValueType Then
                 Dim vpi As ValuePropertyInfo = CType(pi, ValuePropertyInfo)
-                If vpi.PropertySequenceNumber > 0 AndAlso vpi.PropertySequenceNumber < 1024 Then
+                If vpi.PropertySequenceNumber > 0 AndAlso vpi.PropertySequenceNumber < ValuePropertyInfo.C_MAX_PROPERTY_SEQUENCE_NUMBER Then
                     sl.Add(vpi.PropertySequenceNumber, vpi.Name)
                 Else
                     ' Sequence numbers outside 1..1023 are offset by the number of entries so far.

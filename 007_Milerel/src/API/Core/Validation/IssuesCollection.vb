@@ -283,7 +283,7 @@ Namespace API.Core.Validation
             ' is being enumerated.
             For Each issue In List
 
-                objIssue = CType(issue, IssueBase)
+                objIssue = issue
 
                 ' Issues with no ParentGuid are never removed here.
                 If Not objIssue.ParentGuid Is Nothing AndAlso objIssue.ParentGuid = BusinessObject.Guid Then
@@ -319,7 +319,7 @@ Namespace API.Core.Validation
 
             For Each issue In List
 
-                objIssue = CType(issue, IssueBase)
+                objIssue = issue
 
                 removeList.Add(objIssue.Key)
 
@@ -393,7 +393,7 @@ Namespace API.Core.Validation
 
             For Each issue In List
 
-                objIssue = CType(issue, IssueBase)
+                objIssue = issue
 
                 'a no error issue doesn't requires a response can be removed from the collection. no need to ask the user to clear it
                 If objIssue.Severity <> IssueSeverityEnum.Error AndAlso Not objIssue.ResponseRequired Then
