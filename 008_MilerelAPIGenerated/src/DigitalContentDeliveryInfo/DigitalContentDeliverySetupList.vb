@@ -94,8 +94,7 @@ Namespace DigitalContentDeliveryInfo
             ' The predicate runs over the list returned by Expand(), not over this instance
             ' directly. With no match, FirstOrDefault gives Nothing.
             Dim exp As DigitalContentDeliverySetupList = Me.Expand()
-            Dim query = (From obj In exp Where Match(CType(obj, DigitalContentDeliverySetup)) Select CType(obj, DigitalContentDeliverySetup)).FirstOrDefault()
-            Return query
+            Return (From obj In exp Where Match(CType(obj, DigitalContentDeliverySetup)) Select CType(obj, DigitalContentDeliverySetup)).FirstOrDefault()
         End Function
 
         Public Function FindAll(ByVal Match As System.Predicate(Of DigitalContentDeliverySetup)) As List(Of DigitalContentDeliverySetup)
@@ -105,8 +104,7 @@ Namespace DigitalContentDeliveryInfo
 
             Dim exp As DigitalContentDeliverySetupList = Me.Expand()
             ' ToList always returns a list, empty when nothing matches, never Nothing.
-            Dim query = (From obj In exp Where Match(CType(obj, DigitalContentDeliverySetup)) Select CType(obj, DigitalContentDeliverySetup)).ToList()
-            Return query
+            Return (From obj In exp Where Match(CType(obj, DigitalContentDeliverySetup)) Select CType(obj, DigitalContentDeliverySetup)).ToList()
         End Function
 
 #End Region
@@ -227,7 +225,7 @@ Namespace DigitalContentDeliveryInfo
                 .MinValue = CLng(0)
                 ' Eighteen nines, 10^18 - 1, stays under Long.MaxValue of about 9.22 x 10^18, so
                 ' the bound itself fits the type.
-                .MaxValue = CLng(999999999999999999)
+                .MaxValue = 999999999999999999
             End With
             schema.Add(pFileId)
 
@@ -248,7 +246,7 @@ Namespace DigitalContentDeliveryInfo
                 .TypeRef = "NUMERIC_ID"
                 .AccessModifier = AccessModifiers.Public
                 .MinValue = CLng(0)
-                .MaxValue = CLng(999999999999999999)
+                .MaxValue = 999999999999999999
             End With
             schema.Add(pProductId)
 
@@ -379,7 +377,7 @@ Namespace DigitalContentDeliveryInfo
                 .MinValue = CLng(0)
                 ' Ten nines exceed Integer's maximum of 2,147,483,647, which is why this count is
                 ' a Long. AllowedTimeToDownload below, capped at 99999, fits in an Integer.
-                .MaxValue = CLng(9999999999)
+                .MaxValue = 9999999999
             End With
             schema.Add(pDownloadsAllowed)
 
@@ -431,8 +429,8 @@ Namespace DigitalContentDeliveryInfo
                 .TypeRef = "COUNT_SMALL"
                 .AccessModifier = AccessModifiers.Public
                 ' The range 0 to 99999 fits an Integer.
-                .MinValue = CInt(0)
-                .MaxValue = CInt(99999)
+                .MinValue = 0
+                .MaxValue = 99999
             End With
             schema.Add(pAllowedTimeToDownload)
 
@@ -522,7 +520,7 @@ Namespace DigitalContentDeliveryInfo
                 .DefaultValue = 0
                 .MinValue = CLng(0)
                 ' Twelve nines, a smaller bound than the ids above. A new entry starts at 0.
-                .MaxValue = CLng(999999999999)
+                .MaxValue = 999999999999
             End With
             schema.Add(pConcurrencyId)
 

@@ -345,7 +345,7 @@ Public Class OrderEmployeeHistoryViewList
         ' Bill-to sub IDs range from -999 to 999. The ship-to sub ID uses the same range, and the
         ' employer sub ID sets none.
         .MinValue = CType(-999, Integer)
-        .MaxValue = CType(999, Integer)
+        .MaxValue = 999
     End With
     objSchema.Add(objBillSubCustomerId)
 
@@ -518,7 +518,7 @@ Public Class OrderEmployeeHistoryViewList
         .TypeRef = "YES_NO"
         .AccessModifier = AccessModifiers.Public
         ' YES_NO flag that defaults to False.
-        .DefaultValue = CType(False, Boolean)
+        .DefaultValue = False
     End With
     objSchema.Add(objIsDonationFlag)
 
@@ -537,7 +537,7 @@ Public Class OrderEmployeeHistoryViewList
         .TypeRef = "YES_NO"
         .AccessModifier = AccessModifiers.Public
         ' YES_NO flag that defaults to False, like IsDonationFlag.
-        .DefaultValue = CType(False, Boolean)
+        .DefaultValue = False
     End With
     objSchema.Add(objIssuesArchived)
 
@@ -676,8 +676,8 @@ Public Class OrderEmployeeHistoryViewList
         .DefaultValue = 0
         ' The range ±9,999,999,999 has ten digits and exceeds Integer's maximum of 2,147,483,647,
         ' which is why this quantity is a Long. The default is 0.
-        .MinValue = CType(-9999999999, Long)
-        .MaxValue = CType(9999999999, Long)
+        .MinValue = -9999999999
+        .MaxValue = 9999999999
     End With
     objSchema.Add(objOrderQuantity)
 
@@ -921,7 +921,7 @@ Public Class OrderEmployeeHistoryViewList
         .TypeRef = "SUB_SEQUENCE"
         .AccessModifier = AccessModifiers.Public
         .MinValue = CType(-999, Integer)
-        .MaxValue = CType(999, Integer)
+        .MaxValue = 999
     End With
     objSchema.Add(objShipSubCustomerId)
 
@@ -980,8 +980,7 @@ Public Class OrderEmployeeHistoryViewList
     If objMethodInfo IsNot Nothing Then
       ' The method is invoked with no instance and no arguments, so it must be static and take no
       ' parameters. Its result is converted to PropertyDescriptorCollection.
-      Dim objResult As PropertyDescriptorCollection = objMethodInfo.Invoke(Nothing, Nothing)
-      Return objResult
+      Return objMethodInfo.Invoke(Nothing, Nothing)
     Else
       ' When no such method exists, the descriptors come from TypeDescriptor for the API type.
       Return TypeDescriptor.GetProperties(apiType)
