@@ -1,5 +1,5 @@
 #!/bin/sh
-# Builds every project in Milerel.sln, then runs each test project (tests/ and 034) with mono,
+# Builds every project in Milerel.sln, then runs each test project (tests/ and Milerel.Web.UI.Action.Test) with mono,
 # each from its own output folder,
 # against the database that db/pg.sh starts and loads, and ends with one line: "N passed, N failed".
 cd "$(dirname "$0")"
@@ -7,9 +7,9 @@ export MONO_IOMAP=all
 dotnet build Milerel.sln -nologo -v q || exit 1
 sh db/pg.sh >/dev/null || exit 1
 passed=0; failed=0
-# Part 034's two address tests mark the same seeded address bad, so the second one runs on its own
+# The UI action tests' two address tests mark the same seeded address bad, so the second one runs on its own
 # after a fresh load; its contact-tracking document test is left out (see README).
-ui=034_MilerelWebUIActionTest/src/bin/Debug/Milerel.Web.UI.Action.Test.exe
+ui=Milerel.Web.UI.Action.Test/bin/Debug/Milerel.Web.UI.Action.Test.exe
 second="Name=MakeAddressBadAndSaveAfterUserResponse_test"
 for run in tests/*/bin/Debug/*.Tests.exe "$ui|Name!=MakeAddressBadAndSaveAfterUserResponse_test&Name!=ContactTrackingActivity_CreateActivityDocument_Test" "$ui|$second"; do
   exe=${run%%|*}; filter=${run#"$exe"}; filter=${filter#|}

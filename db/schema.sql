@@ -1,5 +1,5 @@
 -- Milerel database for PostgreSQL (loaded by db/pg.sh). Tables follow the Schema definitions of
--- 008_MilerelAPIGenerated (one table per TableName; most "_VW" names are plain tables standing in for
+-- Milerel.API.Generated (one table per TableName; most "_VW" names are plain tables standing in for
 -- views); flags are 'Y'/'N'. Everything lives in schema dbo, which is on the search_path, so both
 -- dbo.X and X resolve; unquoted upper-case names fold to lower case.
 CREATE SCHEMA dbo;

@@ -158,7 +158,7 @@ INSERT INTO APP_NEXT_NUMBER (TABLE_NAME, COLUMN_NAME, NEXT_ID, ADDOPER, ADDDATE,
  ('CUSTOMER', 'MASTER_CUSTOMER_ID', 80, 'SYSTEM', localtimestamp, 0), ('CUS_ADDRESS', 'CUS_ADDRESS_ID', 73, 'SYSTEM', localtimestamp, 0),
  ('PRODUCT', 'PRODUCT_ID', 4, 'SYSTEM', localtimestamp, 0), ('COM_COMMITTEE_MEMBER', 'COM_COMMITTEE_MEMBER_ID', 2, 'SYSTEM', localtimestamp, 0);
 
--- Rows part 034's tests (034_MilerelWebUIActionTest) use: a business address (id 72) of
+-- Rows the tests of Milerel.Web.UI.Action.Test use: a business address (id 72) of
 -- 000000000078 that his membership of committee BOARD uses, company constituent COTTONWOOD, call
 -- topic EXHIBIT, call type PHONE as the default, activity code CONTACTTRACKING and the phone
 -- formats of USA and of every other country ([ALL]).
@@ -624,7 +624,7 @@ INSERT INTO FAR_BATCH (ORG_ID, ORG_UNIT_ID, BATCH, BATCH_DATE, BATCH_TYPE_CODE, 
 INSERT INTO FAR_BATCH_DETAIL (ORG_ID, ORG_UNIT_ID, BATCH, RECEIPT_TYPE_CODE, CURRENCY_CODE, DEBIT_ACCOUNT, XRATE, XRATE_DATE, CONTROL_COUNT, CALCULATED_COUNT,
  ACTUAL_CONTROL_AMOUNT, ACTUAL_CALCULATED_AMOUNT, BASE_CONTROL_AMOUNT, BASE_CALCULATED_AMOUNT, BASE_CURRENCY_ADJUSTMENT_AMOUNT, ADDOPER, ADDDATE, CONCURRENCY_ID)
  VALUES ('MILEREL', 'MILEREL', 'B2401', 'CHECK', 'USD', '1000', 1, '2020-01-01', 0, 0, 0, 0, 0, 0, 0, 'ADMIN', localtimestamp, 0);
--- Addresses in the United States are validated through plug-in 004 (the CDQP universal address service).
+-- Addresses in the United States are validated through plug-in Milerel.AddressValidator.Plugin (the CDQP universal address service).
 UPDATE APP_COUNTRY SET ADDRESS_INTERFACE = 'UNIVERSAL_ADDRESS' WHERE COUNTRY_CODE = 'USA';
 -- A constituent without an e-mail (NOMAIL-0), for the tests of a communication saved with a web user id.
 INSERT INTO CUSTOMER (MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, ORG_ID, ORG_UNIT_ID, RECORD_TYPE, CUSTOMER_CLASS_CODE, CUSTOMER_STATUS_CODE, CUSTOMER_STATUS_DATE,

@@ -8,7 +8,7 @@ using Generated = Milerel.API.Generated;
 namespace Milerel.API.Base.Tests
 {
     /// <summary>
-    /// The business rules of part 005 on the generated objects, started as the web application
+    /// The business rules of Milerel.API.Base on the generated objects, started as the web application
     /// starts them, against the database that db/pg.sh starts.
     /// </summary>
     [TestClass]
@@ -161,7 +161,7 @@ namespace Milerel.API.Base.Tests
             address.Address.State = "IL";
             address.Address.PostalCode = "60201";
             address.Address.CountryCode = "USA";
-            // The address as entered is kept (plug-in 004 asks first).
+            // The address as entered is kept (plug-in Milerel.AddressValidator.Plugin asks first).
             customers.Save();
             var question = customers.ValidationIssues[0];
             question.Responses.SelectedResponse = question.Responses["Yes"];

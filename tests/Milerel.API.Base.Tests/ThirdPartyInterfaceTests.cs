@@ -12,7 +12,7 @@ namespace Milerel.API.Base.Tests
 {
     /// <summary>
     /// Reports and card payments, which 007 hands to the application server: the report server and
-    /// the payment handler plug-in (part 015, named in App.config) behind it.
+    /// the payment handler plug-in (Milerel.PaymentHandler.Plugin, named in App.config) behind it.
     /// </summary>
     [TestClass]
     public class ThirdPartyInterfaceTests

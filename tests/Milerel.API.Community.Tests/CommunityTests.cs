@@ -7,7 +7,7 @@ using Generated = Milerel.API.Generated;
 
 namespace Milerel.API.Community.Tests
 {
-    /// <summary>The community layer (part 006) over the base and generated layers, started as the web application starts them.</summary>
+    /// <summary>The community layer (Milerel.API.Community) over the base and generated layers, started as the web application starts them.</summary>
     [TestClass]
     public class CommunityTests
     {

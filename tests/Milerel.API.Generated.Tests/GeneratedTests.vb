@@ -7,7 +7,7 @@ Imports TIMSS.Enumerations
 Imports TIMSS.Security.Network
 
 ''' <summary>
-''' The generated business objects on the core of part 007. Their table layouts are read from the
+''' The generated business objects on the core of Milerel. Their table layouts are read from the
 ''' database that db/pg.sh starts, through the delivery strategy that the configuration names.
 ''' </summary>
 <TestClass>

@@ -11,7 +11,7 @@ using TIMSS.Client.Implementation.Security.Authentication;
 namespace Milerel.Owin.Security.Tests
 {
     /// <summary>
-    /// Part 014's sign-in against the staff user of db/seed.sql (ADMIN / milerel, organisation
+    /// Milerel.Owin.Security's sign-in against the staff user of db/seed.sql (ADMIN / milerel, organisation
     /// MILEREL unit MILEREL), on the database that db/pg.sh starts.
     /// </summary>
     [TestClass]

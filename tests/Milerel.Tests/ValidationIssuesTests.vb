@@ -25,7 +25,7 @@ Public Class ValidationIssuesTests
         Loop
         Dim keys As New SortedSet(Of String)
         Dim objFolder As String = Path.DirectorySeparatorChar & "obj" & Path.DirectorySeparatorChar
-        For Each part As DirectoryInfo In root.GetDirectories("0*")
+        For Each part As DirectoryInfo In root.GetDirectories("Milerel*")
             For Each source As FileInfo In part.EnumerateFiles("*.*", SearchOption.AllDirectories)
                 If (source.Extension = ".cs" OrElse source.Extension = ".vb") AndAlso Not source.FullName.Contains(objFolder) Then
                     Dim text As String = File.ReadAllText(source.FullName)

@@ -16,7 +16,7 @@ using Milerel.Web.Models.Shared.ValidationIssues;
 namespace Milerel.Web.App.Framework.Tests
 {
     /// <summary>
-    /// Part 017's start-up, controller factory and model binder, with this assembly as a controller
+    /// Milerel.Web.App.Framework's start-up, controller factory and model binder, with this assembly as a controller
     /// and repository layer (Data/Environment.xml) and the API on the database that db/pg.sh starts.
     /// </summary>
     [TestClass]

@@ -20,7 +20,7 @@ using FacilityContext = Milerel.Web.Models.Community.FacilityAccess.Contexts.Mod
 namespace Milerel.Web.Controllers.Community.Tests
 {
     /// <summary>
-    /// Part 019's controllers as the site's controller factory hands them out, with the site's
+    /// Milerel.Web.Controllers.Community's controllers as the site's controller factory hands them out, with the site's
     /// controller and repository layers (Data/Environment.xml, the Community layer first), a
     /// signed-in ADMIN request with a session, the site's validation issues and the API on the
     /// database that db/pg.sh starts.

@@ -21,7 +21,7 @@ using UpcomingEventsViewModel = Milerel.Web.Models.Generated.Meeting.UpcomingEve
 namespace Milerel.Web.Controllers.Generated.Tests
 {
     /// <summary>
-    /// Part 021's controllers as the site's controller factory hands them out, with the site's
+    /// Milerel.Web.Controllers.Generated's controllers as the site's controller factory hands them out, with the site's
     /// controller and repository layers (Data/Environment.xml), a signed-in ADMIN request with a
     /// session, the site's validation issues and the API on the database that db/pg.sh starts.
     /// </summary>

@@ -19,7 +19,7 @@ using Milerel.Web.Models.Shared.WebLogin;
 namespace Milerel.Web.Controllers.Shared.Tests
 {
     /// <summary>
-    /// Part 022's controllers as the site's controller factory hands them out, with the site's
+    /// Milerel.Web.Controllers.Shared's controllers as the site's controller factory hands them out, with the site's
     /// controller and repository layers (Data/Environment.xml), a signed-in ADMIN request with a
     /// session, and the API on the database that db/pg.sh starts.
     /// </summary>

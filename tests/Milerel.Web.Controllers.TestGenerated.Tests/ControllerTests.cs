@@ -16,7 +16,7 @@ using Milerel.Web.Models.TestGenerated.DemoValidations02;
 namespace Milerel.Web.Controllers.TestGenerated.Tests
 {
     /// <summary>
-    /// Parts 023 and 002's demo controllers as the site's controller factory hands them out, with the
+    /// Milerel.Web.Controllers.TestGenerated and Milerel.Web.Controllers.TestCustom's demo controllers as the site's controller factory hands them out, with the
     /// site's demo controller and repository layers (Data/Environment.xml), a signed-in ADMIN request
     /// with a session, and the API on the database that db/pg.sh starts.
     /// </summary>

@@ -23,7 +23,7 @@ using ModuleContext = Milerel.Web.Models.Generated.CRM360.Contexts.ModuleContext
 namespace Milerel.Web.Repositories.Community.Tests
 {
     /// <summary>
-    /// Part 029's repositories as the site's controllers get them: the API on the database that
+    /// Milerel.Web.Repositories.Community's repositories as the site's controllers get them: the API on the database that
     /// db/pg.sh starts (Robert Smith 000000000078-0 holds a family membership that his wife Mary,
     /// 000000000079-0, shares), a signed-in ADMIN request with a session, the site's validation issues.
     /// </summary>

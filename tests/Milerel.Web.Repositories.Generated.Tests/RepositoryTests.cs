@@ -28,7 +28,7 @@ using ModuleContext = Milerel.Web.Models.Generated.CRM360.Contexts.ModuleContext
 namespace Milerel.Web.Repositories.Generated.Tests
 {
     /// <summary>
-    /// Part 030's repositories as the site's controllers get them: the API on the database that
+    /// Milerel.Web.Repositories.Generated's repositories as the site's controllers get them: the API on the database that
     /// db/pg.sh starts, a signed-in ADMIN request with a session, and the site's validation issues.
     /// </summary>
     [TestClass]

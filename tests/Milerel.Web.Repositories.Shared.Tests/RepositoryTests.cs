@@ -26,7 +26,7 @@ using TIMSS.Enumerations;
 namespace Milerel.Web.Repositories.Shared.Tests
 {
     /// <summary>
-    /// Part 031's repositories as the site's controllers get them: the API on the database that
+    /// Milerel.Web.Repositories.Shared's repositories as the site's controllers get them: the API on the database that
     /// db/pg.sh starts, a signed-in ADMIN request with a session, and the site's chooser folder.
     /// </summary>
     [TestClass]

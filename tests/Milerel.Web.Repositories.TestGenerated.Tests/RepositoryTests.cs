@@ -20,7 +20,7 @@ using TIMSS.Enumerations;
 namespace Milerel.Web.Repositories.TestGenerated.Tests
 {
     /// <summary>
-    /// Parts 032 and 001's demo repositories as the site's demo controllers get them: the API on the
+    /// Milerel.Web.Repositories.TestGenerated and Milerel.Web.Repositories.TestGenerated.Custom's demo repositories as the site's demo controllers get them: the API on the
     /// database that db/pg.sh starts and a signed-in ADMIN request with a session.
     /// </summary>
     [TestClass]

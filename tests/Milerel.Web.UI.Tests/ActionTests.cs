@@ -11,7 +11,7 @@ using TIMSS.Enumerations;
 namespace Milerel.Web.UI.Tests
 {
     /// <summary>
-    /// Part 033's actions and view-model mapping on the API started as the site starts it, against
+    /// Milerel.Web.UI's actions and view-model mapping on the API started as the site starts it, against
     /// the database that db/pg.sh starts.
     /// </summary>
     [TestClass]
