@@ -105,7 +105,6 @@ namespace TIMSS.Enumerations
     public enum ValuePropogationFlags
     {
         Copy = 1,
-
         NullConstrained = 2,
         NotNullConstrained = 4,
         Overwrite = 8,
