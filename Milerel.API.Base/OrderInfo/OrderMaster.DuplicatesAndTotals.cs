@@ -33,7 +33,8 @@ namespace Milerel.API.Base.OrderInfo
 					// A line is flagged when neither its own rate structure nor the order-level
 					// structure, used for PCK and zero-price products, grants member pricing or
 					// member purchasing.
-					if (!IsStructureForMembersOnly((OrderDetail)Details[i]) && !IsCurrentStructureMemberOnly(Details[i].RateStructure))
+					if (Details[i].ProductId > 0 && Details[i].Product.MembersOnlyFlag &&
+						!IsStructureForMembersOnly((OrderDetail)Details[i]) && !IsCurrentStructureMemberOnly(Details[i].RateStructure))
 					{
 						if (!MemberOnlyShippingCustomers.ContainsKey(Details[i].ShipCustomer.UniqueKey))
 						{
@@ -656,7 +657,10 @@ namespace Milerel.API.Base.OrderInfo
 				return false;
 			}
 
-			CalculateBoothValuesForXBTOrder();
+			if (!CalculateBoothValuesForXBTOrder())
+			{
+				return false;
+			}
 
 			//Coupon
 			CalculateCouponAmountForOrder();
