@@ -247,7 +247,7 @@ Public Class AppMessages
     For Each Value As Object In Values
       If Value IsNot Nothing Then
         Index += 1
-        Message = System.Text.RegularExpressions.Regex.Replace(Message, "#" & CStr(Index) & "#", CStr(Value))
+        Message = System.Text.RegularExpressions.Regex.Replace(Message, "#" & CStr(Index) & "#", CStr(Value).Replace("$", "$$"))
       End If
     Next
     Return Message
