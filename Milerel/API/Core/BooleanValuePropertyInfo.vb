@@ -81,7 +81,13 @@ Public Class BooleanValuePropertyInfo
             Return "N"
         End If
 
-        Return CType(Value, String).ToUpper().Substring(0, 1)
+        Select Case CType(Value, String).ToUpper()
+            Case "TRUE", "YES", "T", "Y", "1"
+                Return "Y"
+            Case Else
+        End Select
+
+        Return "N"
     End Function
 
     Public Overrides Property DefaultValue() As Object
@@ -93,6 +99,13 @@ Public Class BooleanValuePropertyInfo
                     Return DBNull.Value
                 End If
             End If
+            Select Case CType(_DefaultValue, String).ToUpper()
+                Case "YES", "T", "Y"
+                    Return True
+                Case "NO", "F", "N"
+                    Return False
+                Case Else
+            End Select
             Return CBool(_DefaultValue)
         End Get
         Set(ByVal value As Object)
