@@ -889,7 +889,9 @@ Namespace API.Core
         End Sub
 
         Private Function IsCollectionInParentChain(ByVal ChildCollection As BusinessObjectCollection, ByVal ObjectType As String) As Boolean
-            If ChildCollection.ParentObject Is Nothing Then
+            If ChildCollection.ItemType.FullName = ObjectType Then
+                Return True
+            ElseIf ChildCollection.ParentObject Is Nothing Then
                 Return False
             Else
                 Return IsCollectionInParentChain(ChildCollection.ParentObject.Container, ObjectType)
@@ -1025,7 +1027,7 @@ Namespace API.Core
                         If Not oParentRP.IsJoinKey Then
                             oRelationshipType = oParentRP.ValuePropogationRule
 
-                            If oRelationshipType And Enumerations.ValuePropogationFlags.Copy Or Enumerations.ValuePropogationFlags.NullConstrained Then
+                            If oRelationshipType And (Enumerations.ValuePropogationFlags.Copy Or Enumerations.ValuePropogationFlags.NullConstrained Or Enumerations.ValuePropogationFlags.Overwrite) Then
                                 SetPropertyValue(oParentRP.TargetProperty, _Container.ParentObject.SourceRow(oParentRP.SourceProperty.ColumnName))
                             End If
                         End If
@@ -1176,6 +1178,7 @@ Namespace API.Core
                     End If
                 Else
                     NewNumber = 0
+                    bUnique = True
                 End If
             Loop
 
@@ -1771,9 +1774,9 @@ Namespace API.Core
                 If sortCollection.Count > 0 Then
 
                     If sortCollection.Item(0).SortDirection = Enumerations.SortDirection.Ascending Then
-                        Result = oKey.CompareTo(myKey)
-                    Else
                         Result = myKey.CompareTo(oKey)
+                    Else
+                        Result = oKey.CompareTo(myKey)
                     End If
 
                 End If
@@ -2961,7 +2964,7 @@ SkipSelfGeneration:
                             sortKey.AppendFormat("{0:0############}", value)
                         Else
                             If TIMSS.Common.Functions.IsDate(value.ToString) Then
-                                sortKey.Append(CDate(value).ToString("yyyy/MM/dd/hh/mm")).Replace("/", "")
+                                sortKey.Append(CDate(value).ToString("yyyy/MM/dd/HH/mm")).Replace("/", "")
                             Else
                                 sortKey.Append(value.ToString)
                             End If
