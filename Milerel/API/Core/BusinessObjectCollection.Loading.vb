@@ -122,18 +122,18 @@ Namespace API.Core
 				tbl.Columns.Add(col)
 			End If
 
-			If Not Me.Table.Columns.Contains("_GUID") Then
+			If Not tbl.Columns.Contains("_GUID") Then
 				col = New DataColumn("_GUID", GetType(String))
 				col.AllowDBNull = True
 				col.DefaultValue = String.Empty
 				tbl.Columns.Add(col)
 			End If
 
-			If Not Me.Table.Columns.Contains("_HasTemporaryKey") Then
+			If Not tbl.Columns.Contains("_HasTemporaryKey") Then
 				col = New DataColumn("_HasTemporaryKey", GetType(Boolean))
 				col.AllowDBNull = True
 				col.DefaultValue = False
-				Me.Table.Columns.Add(col)
+				tbl.Columns.Add(col)
 			End If
 
 			' Commits the table before returning, so its rows are Unchanged when they are merged
@@ -181,6 +181,7 @@ Namespace API.Core
 				DiagnosticsLogging.Error(DiagnosticsEventCategory.BusinessObjectCollection, e, "An error occurred reading the prefetch file {0}", C_PREFETCH_FILENAME)
 			Finally
 
+				If oFileStream IsNot Nothing Then oFileStream.Dispose()
 				oFileStream = Nothing
 				oXmlDocument = Nothing
 
