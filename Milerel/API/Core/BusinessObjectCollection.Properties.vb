@@ -94,9 +94,9 @@ Namespace API.Core
                 If Table Is Row.Table Then
                     Dim Index As Integer = Table.Rows.IndexOf(Row)
                     If Index > -1 Then
-                        ' The row is already in Rows, so its pending changes are rejected instead
+                        ' The row is already in Rows, so its pending changes are accepted instead
                         ' of adding it a second time.
-                        Table.Rows(Index).RejectChanges()
+                        Table.Rows(Index).AcceptChanges()
                     Else
                         Table.Rows.Add(Row)
                     End If
