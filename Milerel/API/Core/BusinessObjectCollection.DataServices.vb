@@ -319,7 +319,7 @@ Namespace API.Core
                                             ValidationMessage.AppendLine(issue.Message)
                                         End If
                                     Else
-                                        For Each GlobalIssue As IssueBase In BOC.ValidationIssues
+                                        For Each GlobalIssue As IssueBase In New IssueBase() {issue}
                                             TheBaseIssue = GlobalIssue
                                             IssueName = TheBaseIssue.GetType.Name.Split(".")
                                             IssueType = IssueName(IssueName.Length - 1)
