@@ -521,6 +521,7 @@ Partial Public MustInherit Class BusinessObjectCollection
 
         Dim c_ob As BusinessObject
         Dim UseFilteredRefresh As Boolean
+        Dim savedFilter As Filter = Nothing
         If _DeletedObjectTable IsNot Nothing Then _DeletedObjectTable.Clear()
         If _PendingCommands IsNot Nothing Then _PendingCommands.Clear()
 
@@ -528,15 +529,18 @@ Partial Public MustInherit Class BusinessObjectCollection
         ' record.
         If KeyToReset IsNot Nothing Then
             Dim oSchema As PropertyInfoList = Schema.PrimaryKey
+            savedFilter = New Filter(_Schema, BusinessContext)
+            savedFilter.Add(Filter)
             Filter.Reset()
             For i As Integer = 0 To oSchema.Count - 1
                 If i < KeyToReset.KeyParts.Length Then Filter.Add(oSchema(i).Name, KeyToReset.KeyParts(i))
             Next
             UseFilteredRefresh = True
-            c_ob = Me.Item(IndexOfKey(KeyToReset.ToString))
-            c_ob.CancelEdit()
+            Dim idx As Integer = IndexOfKey(KeyToReset.ToString)
+            If idx >= 0 Then c_ob = Me.Item(idx)
 
             If c_ob IsNot Nothing Then
+                c_ob.CancelEdit()
                 c_ob.ResetItem()
             End If
         Else
@@ -548,7 +552,13 @@ Partial Public MustInherit Class BusinessObjectCollection
             ValidationIssueResponses.Clear()
             ValidationIssues.RemoveAll()
         End If
-        Refresh(_IgnoreContext)
+        If UseFilteredRefresh Then
+            Synchronize(_IgnoreContext)
+            Filter.Reset()
+            Filter.Add(savedFilter)
+        Else
+            Refresh(_IgnoreContext)
+        End If
         RaiseEvent AfterCollectionReset()
         ' Issues are cleared after a key reset or on a top-level collection. A child collection's
         ' full reset has already cleared them before the refresh.
