@@ -553,7 +553,10 @@ Partial Public MustInherit Class BusinessObjectCollection
                 bo.IsNewObjectFlag = True
 
                 MyBase.Add(bo)
-                Me.Dataset.Tables(Me.Schema.TableName).Rows.Add(bo.SourceRow)
+                Dim targetTable As DataTable = Me.Dataset.Tables(Me.Schema.TableName)
+                If bo.SourceRow.RowState = DataRowState.Detached OrElse bo.SourceRow.Table IsNot targetTable Then
+                    targetTable.Rows.Add(bo.SourceRow)
+                End If
                 Return bo
 
             Else
@@ -655,7 +658,6 @@ Partial Public MustInherit Class BusinessObjectCollection
                     Table.ImportRow(oBusinessObject.SourceRow)
                     bo = Add(Me, Table.Rows(Table.Rows.Count - 1))
                     oBusinessObject.ClonedObjectHashCode = bo.GetHashCode
-                    MyBase.Add(bo)
 
                 End If
                 ' For unchanged incoming rows, the incoming values replace the local ones and any
@@ -666,6 +668,10 @@ Partial Public MustInherit Class BusinessObjectCollection
                 End If
                 If oBusinessObject.SourceRow.RowState = DataRowState.Added AndAlso Not foundRow Is Nothing Then
                     Me.Table.LoadDataRow(oBusinessObject.SourceRow.ItemArray, LoadOption.Upsert)
+                End If
+                If oBusinessObject.SourceRow.RowState = DataRowState.Modified AndAlso Not foundRow Is Nothing AndAlso IndexOfKey(oBusinessObject.UniqueKey) < 0 Then
+                    bo = Add(Me, foundRow)
+                    oBusinessObject.ClonedObjectHashCode = bo.GetHashCode
                 End If
                 ' This needs a local object with the same UniqueKey. If IndexOfKey returns -1,
                 ' Item(-1) throws and the merge stops partway through.
@@ -823,16 +829,22 @@ Partial Public MustInherit Class BusinessObjectCollection
             If pi.IsValueType Then
                 Dim vpi As ValuePropertyInfo = CType(pi, ValuePropertyInfo)
                 If vpi.PropertySequenceNumber > 0 AndAlso vpi.PropertySequenceNumber < ValuePropertyInfo.C_MAX_PROPERTY_SEQUENCE_NUMBER Then
-                    sl.Add(vpi.PropertySequenceNumber, vpi.Name)
+                    sl.Add(NextFreeKey(sl, vpi.PropertySequenceNumber), vpi.Name)
                 Else
                     ' Sequence numbers outside 1..1023 are offset by the number of entries so far.
-                    ' SortedList.Add throws on a duplicate key. For example, an explicit sequence
-                    ' 1 followed by a sequence 0 at count 1 both give key 1 and throw.
-                    sl.Add(vpi.PropertySequenceNumber + sl.Count, vpi.Name)
+                    ' A key that is already taken moves on to the next free number.
+                    sl.Add(NextFreeKey(sl, vpi.PropertySequenceNumber + sl.Count), vpi.Name)
                 End If
             End If
         Next
         Return sl
+    End Function
+
+    Private Shared Function NextFreeKey(ByVal sl As SortedList, ByVal key As Integer) As Integer
+        While sl.ContainsKey(key)
+            key += 1
+        End While
+        Return key
     End Function
 
     Public Sub RehydrateValidationIssues(ByVal originalBOC As BusinessObjectCollection)
