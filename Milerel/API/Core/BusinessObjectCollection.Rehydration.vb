@@ -592,7 +592,7 @@ Namespace API.Core
                 Dim sValue As String = String.Empty
                 oValueSB = New StringBuilder
                 For i = 0 To _KeyParts.Length - 1
-                    If sValue.Length > 0 Then oValueSB.Append("\|")
+                    If i > 0 Then oValueSB.Append("|")
                     oValueSB.Append(_KeyParts(i))
                 Next
                 sValue = oValueSB.ToString
