@@ -383,12 +383,12 @@ Namespace API.Core
                     TryCast(Me.BusinessContext,
                             Milerel.Common.Core.IBusinessContext),
                     String.Format("{0} not found: {1}",
-                                  Me._Schema.TableName,
+                                  If(Me._Schema Is Nothing, String.Empty, Me._Schema.TableName),
                                   Environment.NewLine),
                                   ex)
 
                 Throw (New TIMSS.Exceptions.TimssException(
-                  Me._Schema.TableName & " not found", ex, TIMSS.Exceptions.TIMSSExceptionSeverityLevel.SystemError))
+                  If(Me._Schema Is Nothing, String.Empty, Me._Schema.TableName) & " not found", ex, TIMSS.Exceptions.TIMSSExceptionSeverityLevel.SystemError))
 
             End Try
 
@@ -542,13 +542,13 @@ Namespace API.Core
                 'I have this method to rewire objects and re add them in their respective collection.
                 'e.g. 'Second' object is child object of 'First' object and 'First' object has collection
                 'of 'Second' objects, than on serialization these things are lost. Here they are reconnected.
+                Me.Name = CType(info.GetValue("THE_CN", GetType(String)), String)
                 Me.RewireBusinessObjects(Me, Nothing)
 
                 ' _ObjectChildrenUniqueIDs and Name must be set before RewireChildCollection,
                 ' which reads both.
                 Me._ObjectChildrenRelationships = CType(info.GetValue("THE_OCR", GetType(List(Of String))), List(Of String))
                 Me._ObjectChildrenUniqueIDs = JsonHelper.JsonDeserialize(Of Dictionary(Of String, String))(CType(info.GetValue("THE_OCU", GetType(String)), String))
-                Me.Name = CType(info.GetValue("THE_CN", GetType(String)), String)
                 Me.AddModOperatorAlias = CType(info.GetValue("THE_WUID", GetType(String)), String)
 
                 Dim tmpSingleObjectRelationshipsArray As String() = Me._ObjectChildrenRelationships.ToArray()
@@ -580,12 +580,12 @@ Namespace API.Core
                     TryCast(Me.BusinessContext,
                             Milerel.Common.Core.IBusinessContext),
                     String.Format("{0} not found: {1}",
-                                  Me._Schema.TableName,
+                                  If(Me._Schema Is Nothing, String.Empty, Me._Schema.TableName),
                                   Environment.NewLine),
                                   ex)
 
                 Throw (New TIMSS.Exceptions.TimssException(
-                  Me._Schema.TableName & " not found", ex,
+                  If(Me._Schema Is Nothing, String.Empty, Me._Schema.TableName) & " not found", ex,
                   TIMSS.Exceptions.TIMSSExceptionSeverityLevel.SystemError))
             End Try
 
