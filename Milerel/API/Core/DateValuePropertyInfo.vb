@@ -102,7 +102,7 @@ Public Class DateValuePropertyInfo
     End Function
 
     Private Shared Sub ServerTimeDaysOffset(ByVal ServerTime As DateTime)
-        _ServerDaysOffset = (ServerTime - System.DateTime.Now.Date).Days ' NOTE: Using .Date removes the time portion so that we only get the days as the 'diff' value.
+        _ServerDaysOffset = (ServerTime.Date - System.DateTime.Now.Date).Days ' NOTE: Using .Date removes the time portion so that we only get the days as the 'diff' value.
     End Sub
 
     Private Shared Sub ServerTimeHoursOffset(ByVal ServerTime As DateTime)
