@@ -91,7 +91,7 @@ Public Class DecimalValuePropertyInfo
         If Value Is Nothing OrElse TypeOf Value Is DBNull Then
             Return "null"
         Else
-            Return CStr(Value)
+            Return Convert.ToString(Value, System.Globalization.CultureInfo.InvariantCulture)
         End If
     End Function
 
