@@ -57,8 +57,8 @@ Namespace API.Core
         Public Sub Remove(PropertyPath As String)
             Dim Index As Integer = IndexOf(PropertyPath)
             If Index >= 0 Then
-                MyBase.List.RemoveAt(Index)
                 _Index.RemoveAt(Index)
+                MyBase.List.RemoveAt(Index)
             End If
         End Sub
 
@@ -73,5 +73,13 @@ Namespace API.Core
         Public Function IndexOf(PropertyPath As String) As Integer
             Return _Index.BinarySearch(PropertyPath, _Comparer)
         End Function
+
+        Protected Overrides Sub OnClearComplete()
+            _Index.Clear()
+        End Sub
+
+        Protected Overrides Sub OnRemoveComplete(index As Integer, value As Object)
+            If _Index.Count > MyBase.InnerList.Count Then _Index.RemoveAt(index)
+        End Sub
     End Class
 End Namespace
