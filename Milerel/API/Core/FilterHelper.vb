@@ -102,7 +102,7 @@ Public NotInheritable Class FilterHelper
                 filterValue = filter.Value(Of String)("Value")
             End If
 
-            If needQuote Then
+            If needQuote AndAlso Not String.Equals(filter.Value(Of String)("ValueType"), "PROPERTY", StringComparison.InvariantCultureIgnoreCase) Then
                 filterValue = "'" & GetLikeFilter(filterValue.Replace("'", "''"), filter.Value(Of String)("Operator")) & "'"
             End If
 
@@ -198,7 +198,7 @@ Public NotInheritable Class FilterHelper
             Case "BATCHID"
                 Return [Global].FinancialBatches(businessContext).BatchId
             Case "MIN_DATE"
-                Return DateTime.MinValue
+                Return TIMSS.Common.Functions.InvariantDateFormat(DateTime.MinValue)
 
             Case Else
                 Return ""
