@@ -65,7 +65,7 @@ Public Class LongValuePropertyInfo
 
             Row(_ColumnName) = Value
         Else
-            Call Obj.ValidationIssues.Assert(False, New Global.Milerel.API.Core.Validation.InvalidPropertyValue(Obj, Me, _Name))
+            Call Obj.ValidationIssues.Assert(True, New Global.Milerel.API.Core.Validation.InvalidPropertyValue(Obj, Me, _Name))
         End If
     End Sub
 
