@@ -22,13 +22,11 @@ Public Class MockDataHelper
                                                              Dim propInfo As ValuePropertyInfo
                                                              Dim tableName As String = propElement.Parent.Parent.Attribute("SQLName").Value
 
-                                                             If Not properties.ContainsKey(tableName) Then
-                                                                 SyncLock thisLock
-                                                                     If Not properties.ContainsKey(tableName) Then
-                                                                         properties.Add(tableName, New List(Of ValuePropertyInfo)())
-                                                                     End If
-                                                                 End SyncLock
-                                                             End If
+                                                             SyncLock thisLock
+                                                                 If Not properties.ContainsKey(tableName) Then
+                                                                     properties.Add(tableName, New List(Of ValuePropertyInfo)())
+                                                                 End If
+                                                             End SyncLock
 
                                                              Select Case propElement.Attribute("Type").Value.ToLower()
                                                                  Case "date"
