@@ -35,8 +35,17 @@ Namespace API.Core
         Private Function CompareAscending(ByVal xValue As Object, ByVal yValue As Object) As Integer
             Dim result As Integer
 
-            ' If values implement IComparer
-            If TypeOf xValue Is IComparable Then
+            ' If either value is Nothing, Nothing sorts first
+            If xValue Is Nothing OrElse yValue Is Nothing Then
+                If xValue Is yValue Then
+                    result = 0
+                ElseIf xValue Is Nothing Then
+                    result = -1
+                Else
+                    result = 1
+                End If
+                ' If values implement IComparer
+            ElseIf TypeOf xValue Is IComparable Then
                 result = DirectCast(xValue, IComparable).CompareTo(yValue)
                 ' If values don't implement IComparer but are equivalent
             ElseIf xValue.Equals(yValue) Then
