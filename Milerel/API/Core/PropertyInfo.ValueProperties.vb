@@ -290,7 +290,7 @@ Public Class StringValuePropertyInfo
         If _ValidationExpression IsNot Nothing AndAlso _ValidationExpression.Length > 0 Then
             ' Also runs for an empty value. A pattern that rejects "" reports the value as invalid
             ' after DBNull has already been written.
-            If Not System.Text.RegularExpressions.Regex.IsMatch(CType(Value, String), _ValidationExpression) Then
+            If Not System.Text.RegularExpressions.Regex.IsMatch(If(EmptyOrNull, "", CType(Value, String)), _ValidationExpression) Then
                 Valid = False
             End If
         End If
