@@ -44,7 +44,7 @@ Public Class PropertyInfoList
 		' Each added property is pointed at this list's schema, replacing any schema it had
 		' before.
 		Item.Schema = _Schema
-		List.Add(Item)
+		Return List.Add(Item)
 
 	End Function
 	' Summary:
@@ -236,11 +236,14 @@ Public Class PropertyInfoList
 		If Not _ixColumn Is Nothing Then
 			If CType(value, PropertyInfo).IsValueType Then
 				key = CType(value, ValuePropertyInfo).ColumnName
-				If _ixColumn.Contains(key) Then
+				If Not key Is Nothing AndAlso _ixColumn.Contains(key) Then
 					_ixColumn.Remove(key)
 				End If
 			End If
 		End If
+		' Later items have shifted down, so both indexes are rebuilt on their next use.
+		_ixName = Nothing
+		_ixColumn = Nothing
 	End Sub
 	''' <summary>
 	''' A duplicate name keeps the position of its first occurrence.
