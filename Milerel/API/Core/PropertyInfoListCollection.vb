@@ -41,7 +41,7 @@ Public Class PropertyInfoListCollection
 	' Parameters:
 	'   Item:
 	Public Function Add(ByVal Item As PropertyInfoList) As Integer
-    List.Add(Item)
+    Return List.Add(Item)
 
 	End Function
 	' Summary:
