@@ -480,6 +480,13 @@ End Class
         If _ixName.Contains(NormalizedName) Then
             _ixName.Remove(NormalizedName)
         End If
+        Dim Keys As New ArrayList(_ixName.Keys)
+        For Each Key As Object In Keys
+            Dim Position As Integer = CType(_ixName.Item(Key), Integer)
+            If Position > index Then
+                _ixName.Item(Key) = Position - 1
+            End If
+        Next Key
     End Sub
 
     Private _ixName As System.Collections.SortedList
