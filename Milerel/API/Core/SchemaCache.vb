@@ -54,6 +54,9 @@ Namespace API.Core
                     Next
 
                     PrefetchTable = _prefetchData.Tables(TableName)
+                    If PrefetchTable Is Nothing Then
+                        Throw New InvalidOperationException("No schema could be loaded for table " & TableName & ".")
+                    End If
                 Catch ex As Exception
                     Throw
                 End Try
@@ -69,28 +72,27 @@ Namespace API.Core
         ''' Nothing when the name is not cached.
         ''' </summary>
         Public Function GetSchema(ByVal TableName As String) As DataTable
+            SyncLock _SyncRoot
             Dim Table As DataTable = _data.Tables(TableName)
             If (Not Table Is Nothing) Then
                 Return Table.Clone()
             End If
             Return Nothing
+            End SyncLock
         End Function
 
         Public Function GetSchema(ByVal Schema As Schema) As DataTable
             Dim TableName As String = Schema.TableName
-            ' The unlocked check keeps cached lookups off the lock; the second check inside it
-            ' stops two threads from both building the same table.
+            ' The whole lookup runs under the lock so a concurrent build or clear is never seen
+            ' half done.
+            SyncLock _SyncRoot
             If (Not _data.Tables.Contains(TableName)) Then
-                SyncLock _SyncRoot
-                    ' thread double-check
-                    If (Not _data.Tables.Contains(TableName)) Then
-                        CreateSchemaTable(Schema)
-                    End If
-                End SyncLock
+                CreateSchemaTable(Schema)
             End If
 
             Dim Table As DataTable = _data.Tables(TableName)
             Return Table.Clone()
+            End SyncLock
         End Function
 
         Private Function CreateSchemaTable(ByVal Schema As Schema) As DataTable
@@ -158,13 +160,19 @@ Namespace API.Core
         ''' is kept, so rebuilding a cleared table needs no database call.
         ''' </summary>
         Public Function Clear(Optional ByVal TableName As String = "") As Boolean
+            Dim Removed As Boolean = False
+            SyncLock _SyncRoot
             If (TableName = "") Then
+                Removed = _data.Tables.Count > 0
                 _data.Tables.Clear()
             Else
                 If (_data.Tables.Contains(TableName)) Then
                     _data.Tables.Remove(TableName)
+                    Removed = True
                 End If
             End If
+            End SyncLock
+            Return Removed
         End Function
 
         Friend Sub Dispose() Implements IDisposable.Dispose
