@@ -234,9 +234,9 @@ Public Class SearchObject
 		Get
 			Dim sb As New System.Web.Script.Serialization.JavaScriptSerializer()
 			Dim innerObjects As New List(Of Dictionary(Of String, Object))
-			' _Results is created only by Search or the Results getter, so one of them must run
-			' before this property is read.
-			For Each row As DataRow In _Results.Rows
+			' Reading through the Results getter gives an empty table when no search has filled
+			' _Results.
+			For Each row As DataRow In Results.Table.Rows
 				Dim o As New Dictionary(Of String, Object)
 				For Each col As DataColumn In _Results.Columns
 					o.Add(col.ColumnName, row(col))
@@ -281,6 +281,7 @@ Public Class SearchObject
 			Dim ints As TIMSS.Interfaces.IResultSet = [Global].App.GetData(Me.BusinessContext, rs)
 			Dim recCount As Integer = CInt(ints.Unpack.Tables(0).Rows(0)(0))
 			_TotalRecordCount = recCount
+			_Results = Nothing
 			' A zero count skips the data query only when ResultColumns is set; otherwise the data
 			' query still runs.
 			If recCount = 0 Then
