@@ -87,6 +87,9 @@ Public Class SearchPropertyCollection
 					End If
 				Next
 				If targetIndex > 0 Then
+					Do While IndexOf(Item.Key + "__" + targetIndex.ToString()) > -1
+						targetIndex += 1
+					Loop
 					Item.Key = Item.Key + "__" + targetIndex.ToString()
 				End If
 			End If
