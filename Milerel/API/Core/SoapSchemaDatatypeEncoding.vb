@@ -1,3 +1,4 @@
+Imports System.Globalization
 Imports System.Text
 Imports System.Xml
 
@@ -49,8 +50,10 @@ Namespace API.Core
     ''' <exception cref="NotSupportedException">If specified type is not supported.</exception>
     Public Shared Function ConvertTypeValueIntoSoapFormat(ByVal type As Type, ByVal value As Object) As String
       Select Case type.FullName
-        Case "System.Int32", "System.Int64", "System.Int16", "System.Byte", "System.String", "System.Decimal", "System.Single", "System.Double"
+        Case "System.Int32", "System.Int64", "System.Int16", "System.Byte", "System.String"
           Return value.ToString()
+        Case "System.Decimal", "System.Single", "System.Double"
+          Return Convert.ToString(value, CultureInfo.InvariantCulture)
         Case "System.Boolean"
           Return If(Convert.ToBoolean(value), "true", "false")
         Case "System.DateTime"
@@ -121,7 +124,11 @@ Namespace API.Core
       If expectedType.GetInterface("Milerel.API.Core.ICode", True) IsNot Nothing Then
         Dim cxmlreader As XmlReader = xmlReader
         xmlReader = xmlReader.ReadSubtree()
-        If Not xmlReader.ReadToDescendant("Value") Then Return Nothing
+        If Not xmlReader.ReadToDescendant("Value") Then
+          xmlReader.Close()
+          cxmlreader.Read()
+          Return Nothing
+        End If
         value = xmlReader.ReadElementString()
         xmlReader.Close()
         cxmlreader.ReadEndElement()
@@ -139,19 +146,23 @@ Namespace API.Core
             Return Integer.Parse(value)
           Case "int64"
             Return Long.Parse(value)
+          Case "int16"
+            Return Short.Parse(value)
+          Case "byte"
+            Return Byte.Parse(value)
 
           Case "string"
             ' See where the value should be empty (and not null)
             Return value
 
           Case "decimal"
-            Return Decimal.Parse(value)
+            Return Decimal.Parse(value, CultureInfo.InvariantCulture)
           Case "boolean"
             Return Boolean.Parse(value)
-          Case "float"
-            Return Single.Parse(value)
+          Case "single"
+            Return Single.Parse(value, CultureInfo.InvariantCulture)
           Case "double"
-            Return Double.Parse(value)
+            Return Double.Parse(value, CultureInfo.InvariantCulture)
           Case "datetime"
             ' XmlSerializer.Serialize() returns "0001-01-01T00:00:00" for DateTime.NullValue.
             If value.StartsWith("0001") Then
@@ -197,8 +208,8 @@ Namespace API.Core
                                  CInt(m.Groups("hour").Value),
                                  CInt(m.Groups("minute").Value),
                                  CInt(m.Groups("second").Value),
-                                 CInt(1000 * CDbl("0." & milliseconds)),
-                                 DateTimeKind.Utc)
+                                 0,
+                                 DateTimeKind.Utc).AddMilliseconds(CInt(1000 * CDbl("0." & milliseconds)))
 
 
       ' With no offset, or with a "Z" suffix, which the pattern does not capture, the time is kept
