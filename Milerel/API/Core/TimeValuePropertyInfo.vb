@@ -86,6 +86,8 @@ Public Class TimeValuePropertyInfo
 		Dim MinuteVal As Integer
 		If TIMSS.Common.Functions.IsNumeric(Value) Then
 			MinuteVal = CInt(Value)
+		ElseIf Not String.IsNullOrEmpty(Value) Then
+			Return False
 		End If
 		If MinuteVal >= 0 AndAlso MinuteVal <= 59 Then
 			Return True
