@@ -67,7 +67,9 @@ Namespace API.Core
                     End If
                     ' load up a dictionary collection of all of the translations
                     For Each row As DataRow In Result.DataSet.Tables("Captions").Rows
-                        _Words.Add(row("English_Caption"), row("Translated_Caption"))
+                        If (Not _Words.ContainsKey(row("English_Caption"))) Then
+                            _Words.Add(row("English_Caption"), row("Translated_Caption"))
+                        End If
                     Next
                     Return True
                 Else
