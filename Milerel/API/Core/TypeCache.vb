@@ -109,13 +109,15 @@ Namespace API.Core
         End Function
 
         Public Function GetProperties(ByVal oType As Type, ByVal attr() As Attribute) As PropertyDescriptorCollection
-            ' For "A.Person" with a BrowsableAttribute the key is
-            ' "A.Person_System.ComponentModel.BrowsableAttribute"; only the attribute types and
-            ' their order go into the key.
+            ' For "A.Person" with a BrowsableAttribute(True) the key is
+            ' "A.Person_System.ComponentModel.BrowsableAttribute:1"; the attribute types, their
+            ' hash codes and their order go into the key.
             Dim keyString As New StringBuilder(oType.FullName)
             For Each a As Attribute In attr
                 keyString.Append("_")
                 keyString.Append(a.GetType().FullName)
+                keyString.Append(":")
+                keyString.Append(a.GetHashCode())
             Next
             Dim key As String = keyString.ToString()
 
