@@ -149,12 +149,16 @@ Namespace API.Core.Validation
         Private Sub CacheValidationIssuesMetaData(ByVal fileName As String)
             If System.IO.File.Exists(fileName) Then
                 If _validationIssuesMetaData Is Nothing Then
-                    ' The lock makes concurrent loads run one at a time. The Nothing check happens
-                    ' outside the lock, though, so two threads can each load the file.
+                    ' The lock makes concurrent loads run one at a time, and the Nothing check is
+                    ' repeated inside it so the file is loaded only once. The document is shared
+                    ' only after it has loaded completely.
                     SyncLock _syncroot
-                        _validationIssuesMetaData = New XmlDocument
-                        _validationIssuesMetaData.Load(fileName)
-                        _logger.Debug(String.Format("Loaded Validation issues meta data file {0} into cache", fileName))
+                        If _validationIssuesMetaData Is Nothing Then
+                            Dim document As New XmlDocument
+                            document.Load(fileName)
+                            _validationIssuesMetaData = document
+                            _logger.Debug(String.Format("Loaded Validation issues meta data file {0} into cache", fileName))
+                        End If
                     End SyncLock
                 End If
             Else
@@ -622,6 +626,16 @@ Namespace API.Core.Validation
             Dim Index As Integer = IndexOf(Response.Value)
             If Not (Index < 0) Then
                 List.RemoveAt(Index)
+                If _SelectedIndex = Index Then
+                    _SelectedIndex = -1
+                ElseIf _SelectedIndex > Index Then
+                    _SelectedIndex -= 1
+                End If
+                If _DefaultIndex = Index Then
+                    _DefaultIndex = -1
+                ElseIf _DefaultIndex > Index Then
+                    _DefaultIndex -= 1
+                End If
             End If
         End Sub
         Public Function Contains(ByVal Value As String) As Boolean
