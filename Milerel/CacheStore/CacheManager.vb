@@ -85,6 +85,7 @@ Public Class CacheManager
             Return cachePolicyList
         Else
             SyncLock _syncLock
+                cachePolicyList = Provider.GetItem(Of List(Of CachePolicyExpirationInfo))(expirationPolicyKey)
                 If cachePolicyList Is Nothing Then
                     Dim cacheExpirationFilePath As String = GetCachedExpirationPolicyFilePath()
                     ' When the policy file changes, the list entry is evicted. Its callback then
