@@ -41,9 +41,9 @@ Namespace CacheStore
 
             SyncLock (CacheLock)
                 logger.Debug(String.Format("CacheStore:MemoryCacheProvider:AddItem: Adding new item with Key '{0}'", key))
-                ' MemoryCache.Add leaves an existing entry in place, so adding a key again with
-                ' the same type keeps the old value.
-                Cache.Add(key, value, policy)
+                ' MemoryCache.Set replaces an existing entry, so adding a key again with
+                ' the same type stores the new value.
+                Cache.Set(key, value, policy)
             End SyncLock
         End Sub
 #End Region
@@ -69,8 +69,8 @@ Namespace CacheStore
 
             key = key.ToLower()
             logger.Debug(String.Format("CacheStore:MemoryCacheProvider:GetItem: Get item with Key '{0}'", key))
-            ' Returns the CacheItem wrapper, not its Value, or Nothing when the key is absent.
-            Return Cache.GetCacheItem(key)
+            ' Returns the stored value, or Nothing when the key is absent.
+            Return Cache.Get(key)
         End Function
 #End Region
 
