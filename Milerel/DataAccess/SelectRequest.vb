@@ -70,7 +70,7 @@ Namespace DataAccess
         Dim iCounter As Integer
         Dim sKey As String
         For iCounter = 0 To _Columns.Count - 1
-          sKey = _Columns.Item(iCounter)
+          sKey = _Columns.Keys(iCounter)
           If iCounter = 0 Then
             sb.Append("select ")
           Else
@@ -79,10 +79,10 @@ Namespace DataAccess
           If _Columns.Item(sKey) = "" OrElse _Columns.Item(sKey) = sKey Then
             sb.Append(sKey)
           Else
-            sb.Append(_Columns.Item(sKey))
+            sb.Append(sKey)
             sb.Append(" as ")
             sb.Append("'")
-            sb.Append(sKey)
+            sb.Append(_Columns.Item(sKey))
             sb.Append("'")
           End If
         Next
@@ -186,8 +186,8 @@ Namespace DataAccess
         sb.Append(SelectClause)
         sb.Append(FromClause)
         sb.Append(WhereClause)
-        sb.Append(OrderByClause)
         sb.Append(GroupByClause)
+        sb.Append(OrderByClause)
         Return sb.ToString
       End Get
     End Property
