@@ -35,7 +35,7 @@ Public NotInheritable Class [Global]
     End Property
 
     Private Shared _applicationFacade As New ApplicationFacade
-    Private Shared _syncRoot As Object
+    Private Shared _syncRoot As Object = New Object()
     Private Shared ReadOnly Property SyncRoot As Object
         Get
             If _syncRoot Is Nothing Then
@@ -712,8 +712,8 @@ Public NotInheritable Class [Global]
                 Return oBusinessObjectCollection
             End If
         Catch ex As Exception
-            _logger.Error(businessContext, String.Format("Can't create an instance of {0} {1}", oAPIType.Name, Environment.NewLine), ex)
-            Throw New Exception("Can't create an instance of " & oAPIType.Name, ex)
+            _logger.Error(businessContext, String.Format("Can't create an instance of {0} {1}", oType.Name, Environment.NewLine), ex)
+            Throw New Exception("Can't create an instance of " & oType.Name, ex)
         End Try
 
         Return Nothing
@@ -828,7 +828,7 @@ Public NotInheritable Class [Global]
         If oItemType Is Nothing Then
             Return New PropertyDescriptorCollection(New PropertyDescriptor() {})
         Else
-            oItemType = GetTopInheritedAPIType(oType)
+            oItemType = GetTopInheritedAPIType(oItemType)
             Return [Global].App.TypeCache.GetProperties(oItemType)
         End If
 
@@ -866,6 +866,7 @@ Public NotInheritable Class [Global]
 
         Catch ex As Exception
             _logger.Error(String.Format("An error occurred during the execution of a business rule for {0} and event {1}. The error reported was: {2}", sContainerName, RuleEvent.ToString, ex.Message), ex)
+            Throw
         End Try
 
     End Function
@@ -892,6 +893,7 @@ Public NotInheritable Class [Global]
         Catch ex As Exception
 
             _logger.Error(String.Format("An error occurred during the execution of a business rule for {0} and event {1}. The error reported was: {2}", businessObjectCollectionToEval.Name, RuleEvent.ToString, ex.Message), ex)
+            Throw
 
         End Try
 
@@ -899,8 +901,8 @@ Public NotInheritable Class [Global]
 
     ''' <summary>
     ''' Runs the rule set through Workflow Foundation 4 (System.Activities). It is kept apart from
-    ''' ExecuteRule so that a runtime without System.Activities (Mono) fails only here, inside
-    ''' ExecuteRule's error handling, and only when a rule is defined.
+    ''' ExecuteRule so that a runtime without System.Activities (Mono) fails only here, where
+    ''' ExecuteRule logs and rethrows the error, and only when a rule is defined.
     ''' </summary>
     Private Shared Sub RunItemRule(businessObjectToEval As BusinessObject, RuleEvent As ItemBusinessRuleEventEnum, SerializedRules As String, sContainerName As String)
         Dim Sequence As System.Activities.Statements.Sequence
@@ -1050,9 +1052,8 @@ Public NotInheritable Class [Global]
             Return String.Empty
         Catch ex As Exception
             _logger.Error(businessContext, $"GetColumnValue : Error occurred : {Environment.NewLine}", ex)
+            Throw
         End Try
-
-        Return False
     End Function
 
 
