@@ -29,11 +29,11 @@ Public Class SortPropertyInfoCollection
     End Property
 
     Public Overloads Function Add(ByVal PropertyName As String) As Integer
-        Add(New SortPropertyInfo(PropertyName))
+        Return Add(New SortPropertyInfo(PropertyName))
     End Function
 
     Public Overloads Function Add(ByVal PropertyName As String, ByVal Direction As TIMSS.Enumerations.SortDirection) As Integer
-        Add(New SortPropertyInfo(PropertyName, Direction))
+        Return Add(New SortPropertyInfo(PropertyName, Direction))
     End Function
 
     ''' <summary>
