@@ -192,6 +192,7 @@ Public Class BusinessObjectsHelper
             resultSet = [Global].App.GetData(New Milerel.API.Core.BusinessContext(), pSelectRequest)
             ds = resultSet.Unpack()
         Catch ex As Exception
+            _logger.Error(New Milerel.API.Core.BusinessContext(), (String.Format("ReturnDataTableQuery. {0}{1}", Environment.NewLine, ex.ToString())))
         Finally
             If lRequestSet IsNot Nothing Then
                 lRequestSet.Clear()
