@@ -177,7 +177,7 @@ Partial Public Class BusinessObjectsInterface
 
         Catch ex As Exception
             Status = ex.Message
-            Return Status
+            Return ""
         End Try
     End Function
 
@@ -223,7 +223,7 @@ Partial Public Class BusinessObjectsInterface
 
         Catch ex As Exception
             Status = ex.Message
-            Return Status
+            Return ""
         End Try
     End Function
 
@@ -240,7 +240,7 @@ Partial Public Class BusinessObjectsInterface
 
         Catch ex As Exception
             Status = ex.Message
-            Return Status
+            Return ""
         End Try
     End Function
 
@@ -268,7 +268,7 @@ Partial Public Class BusinessObjectsInterface
     End Function
 
     Public Shared Function GenerateTRSODBCReport(ByVal BizContext As Milerel.API.Core.BusinessContext, ByVal ReportName As String, ByVal ReportParams As NameValueCollection, _
-                                    ByVal JobId As Integer, ByVal LogFileHandler As Integer, ByVal LogFileNamewithId As String, ByRef outMissingParameters As String, ByVal outAllParameters As String) As String
+                                    ByVal JobId As Integer, ByVal LogFileHandler As Integer, ByVal LogFileNamewithId As String, ByRef outMissingParameters As String, ByRef outAllParameters As String) As String
 
         Dim oGenerateODBCsReportRequest As New GenerateTRSODBCReportRequest
 
@@ -415,7 +415,7 @@ Partial Public Class BusinessObjectsInterface
             If FileType.ToUpper = RPT_TYPE Then
                 outReportURL = oGeneratePreviewReportURLResponse.ReportURL
                 outToken = oGeneratePreviewReportURLResponse.Token
-                If oGeneratePreviewReportURLResponse.Status = 0 Then
+                If oGeneratePreviewReportURLResponse.Status = "0" OrElse oGeneratePreviewReportURLResponse.Status.ToUpper = STR_SUCCESS Then
                     ReportContent = STR_SUCCESS
                 Else
                     ReportContent = "FAILURE"
@@ -434,7 +434,7 @@ Partial Public Class BusinessObjectsInterface
                         'exit preview.
                         Return STR_SUCCESS
                     Else
-                        If oGeneratePreviewReportURLResponse.Status = 0 Then
+                        If oGeneratePreviewReportURLResponse.Status = "0" OrElse oGeneratePreviewReportURLResponse.Status.ToUpper = STR_SUCCESS Then
                             ReportContent = STR_SUCCESS
                         Else
                             ReportContent = "FAILURE"
@@ -457,7 +457,10 @@ Partial Public Class BusinessObjectsInterface
                     If FileType.ToUpper = RPT_TYPE Then
                         'to Generate Combined PDF for Email and fax
                         Dim pdfPath As String = ""
-                        GeneratePDFStreamForEmailFax(BizContext, outReportURL, pdfPath, outToken)
+                        Dim pdfStatus As String = GeneratePDFStreamForEmailFax(BizContext, outReportURL, pdfPath, outToken)
+                        If pdfStatus <> STR_SUCCESS Then
+                            Return pdfStatus
+                        End If
                         'only continue when a pdf has been generated
                         If pdfPath <> "" Then
 
@@ -495,14 +498,14 @@ Partial Public Class BusinessObjectsInterface
                             ElseIf FileType.ToUpper = CSV_FILE_TYPE Then
                                 .Title = "CSV Output File"
                                 .FilterIndex = 3
-                            ElseIf FileType.ToUpper = LOG_FILE_TYPE Then
+                            ElseIf FileType.ToUpper = LOG_FILE_TYPE OrElse FileType = "lg" Then
                                 .Title = "Log Output File"
                                 .FilterIndex = 4
                             Else
                                 .Title = "Debug Output File"
                                 .FilterIndex = 5
                             End If
-                            .DefaultExt = FileType
+                            .DefaultExt = If(FileType = "lg", "Log", FileType)
                             .Filter = "Acrobat Files|*.pdf|Text File|*.txt|CSV File|*.csv|Log File|*.Log|Debug Log File|*.dbg|All Files|*.*"
 
                             oDialogResult = .ShowDialog()
@@ -706,6 +709,9 @@ Partial Public Class BusinessObjectsInterface
 
             oStrBoName = ""
             oReportURL = OnlineReportGenerateURL(BizContext, CrystalReportFile, oColl, oStrBoName)
+            If oReportURL = "" AndAlso oStrBoName <> "" AndAlso oStrBoName.ToUpper <> STR_SUCCESS Then
+                Throw New Exception(oStrBoName)
+            End If
 
 
             Return oReportURL
