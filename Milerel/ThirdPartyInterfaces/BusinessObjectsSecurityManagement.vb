@@ -629,6 +629,7 @@ Namespace ThirdPartyInterfaces
                 .Add("PSM_USER", "SUPER_USER_FLAG", "pSuperUserFlag", "N")
                 .Add("PSM_APPLICATION_PERMISSION", "APPLICATION", "pApplication", "TRS301")
                 .Add("PSM_APPLICATION_PERMISSION", "PERMISSION_CODE", "pPermissionCode", "VIEW")
+                .Add("PSM_GROUP", "ACTIVE_FLAG", "pGroupActiveFlag", "Y")
 
                 ' An empty organisation or unit in the context adds no filter, so every
                 ' organisation or unit is included. For example, OrgId "A" with an empty OrgUnitId
