@@ -348,6 +348,7 @@ Namespace ThirdPartyInterfaces.HotelReservation
                             ' When a step returns a collection, only its first item is followed.
                             If (TypeOf (BuDetail) Is Milerel.API.Core.BusinessObjectCollection) Then
                                 If (CType(BuDetail, Milerel.API.Core.BusinessObjectCollection).Count = 0) Then
+                                    BuDetail = Nothing
                                     Exit For
                                 End If
                                 BuDetail = CType(BuDetail, Milerel.API.Core.BusinessObjectCollection)(0)
