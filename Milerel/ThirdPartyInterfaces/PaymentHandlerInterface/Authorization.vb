@@ -150,7 +150,7 @@ Public Class Authorization
         End If
 
         If (oRequestMessage.TimssReferenceCode.Trim() = "") Then
-            oStatus = oStatus + "Milerel reference code for the transaction is not set."
+            oStatus = oStatus + "Milerel reference code for the transaction is not set." + Environment.NewLine
         End If
 
         If (oRequestMessage.PaymentHandler.Trim() = "") Then

@@ -109,7 +109,7 @@ Namespace ThirdPartyInterfaces.PaymentHandlerInterface
             End If
 
             If oRequestMessage.VerbalAuthorizationCode.Trim = "" Then
-                oStatus = oStatus & "Verbal / Voice authorization code is missing."
+                oStatus = oStatus & "Verbal / Voice authorization code is missing." & System.Environment.NewLine
             End If
 
             If oRequestMessage.PaymentHandler.Trim() = "" Then

@@ -95,10 +95,9 @@ Public Class Refund
             oStatus = oStatus & "Transaction amount is missing or it has invalid amount." & System.Environment.NewLine
         End If
 
-        ' Either a capture reference or a card number is enough to pass. This message ends without
-        ' a line break, so a following message runs on directly after it.
+        ' Either a capture reference or a card number is enough to pass.
         If String.IsNullOrEmpty(oRequestMessage.CaptureReference) AndAlso String.IsNullOrEmpty(oRequestMessage.CreditCardNumber) Then
-            oStatus = oStatus & "Settlement / Capture reference number from the settled transaction is not set in this refund transaction."
+            oStatus = oStatus & "Settlement / Capture reference number from the settled transaction is not set in this refund transaction." & System.Environment.NewLine
         End If
 
         ' IsNullOrEmpty lets a whitespace-only value through, unlike the trimmed checks in

@@ -114,8 +114,8 @@ Public Class Settlement
         If oRequestMessage.AuthReference.Trim = "" Then
             ' Trim makes a whitespace-only reference count as missing. If AuthReference is
             ' Nothing, Trim throws, and Process returns "Error : " plus the exception message
-            ' instead of this validation text. This message has no trailing line break.
-            oStatus = oStatus & "Authorization reference number from the pre-authorization is not set in this settlement transaction."
+            ' instead of this validation text.
+            oStatus = oStatus & "Authorization reference number from the pre-authorization is not set in this settlement transaction." & System.Environment.NewLine
         End If
         'Check for payment handler. If payment handler is not set
         If oRequestMessage.PaymentHandler.Trim = "" Then

@@ -86,7 +86,7 @@ Public Class VoidAuthorization
         ' Trim makes whitespace-only count as missing. If AuthReference is Nothing, Trim throws
         ' and Process returns "Error : " plus the exception message.
         If oRequestMessage.AuthReference.Trim = "" Then
-            oStatus = oStatus & "Authorization reference number from the pre-authorization is not set in this void transaction."
+            oStatus = oStatus & "Authorization reference number from the pre-authorization is not set in this void transaction." & System.Environment.NewLine
         End If
         If oRequestMessage.PaymentHandler.Trim = "" Then
             oStatus = oStatus & "Payment Handler is missing." & System.Environment.NewLine
