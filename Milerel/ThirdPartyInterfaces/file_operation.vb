@@ -78,11 +78,11 @@ Namespace ThirdPartyInterfaces
 
                 fi = New FileInfo(OpenFileDialog.FileName)
 
-                ' The limit is in megabytes and the product is Integer arithmetic: 100 gives
-                ' 104,857,600 bytes, and values of 2048 or more overflow. If the parameter query
+                ' The limit is in megabytes and the product is Long arithmetic: 100 gives
+                ' 104,857,600 bytes. If the parameter query
                 ' did not return exactly one row, the limit stays 0 and any non-empty file is
                 ' rejected.
-                If fi.Length > MaxFileUploadSize * 1024 * 1024 Then
+                If fi.Length > CLng(MaxFileUploadSize) * 1024 * 1024 Then
                     _logger.Error(businessContext, String.Format("The selected file for upload exceeds the maximum allowable size of {0} MB. Please select a smaller file.", MaxFileUploadSize))
                     Return String.Format("The selected file for upload exceeds the maximum allowable size of {0} MB. Please select a smaller file.", MaxFileUploadSize)
                 End If
@@ -164,12 +164,12 @@ Namespace ThirdPartyInterfaces
             _logger.Debug(businessContext, "Executing UploadFile")
 
             If FileName.Length = 0 Then ' will call for file name
-                ' Only the ByRef FileName is checked afterwards, not the returned message. A file
-                ' over the size limit leaves FileName empty, so it is reported here as cancelled.
-                GetUploadFile(businessContext, FileType, FileName)
+                ' An empty ByRef FileName means no file was taken, and the returned message says
+                ' why: a cancel or a file over the size limit.
+                Dim SelectMessage As String = GetUploadFile(businessContext, FileType, FileName)
                 If FileName = "" Then
-                    _logger.Error(businessContext, "Upload cancelled. File name has not been selected !")
-                    Return "Upload cancelled. File name has not been selected !"
+                    _logger.Error(businessContext, SelectMessage)
+                    Return SelectMessage
                 Else
                     If Not File.Exists(FileName) Then
                         _logger.Error(businessContext, String.Format("File {0} is invalid or does not exist !", FileName))
@@ -305,13 +305,16 @@ Namespace ThirdPartyInterfaces
                 Else
                     ' Add file to the repository
 
-                    UploadFile(BizContext, UploadResourceType.ReportResource, FileName)
+                    Dim UploadResult As String = UploadFile(BizContext, UploadResourceType.ReportResource, FileName)
+                    If UploadResult <> "File " & Path.GetFileName(FileName) & " has successfully been uploaded." Then
+                        Return UploadResult
+                    End If
 
                     'Add report to the BOE system 
                     If oReportOption = ReportOption.OnlineReport Then _repoPath = "CRYSTAL" Else _repoPath = "TRS"
 
-                    ' UploadFile signals failure only through its return text, which is not read
-                    ' here, so registration runs whether or not the upload succeeded. The report
+                    ' UploadFile signals failure only through its return text, so registration
+                    ' runs only when that text reports success. The report
                     ' is registered under the file name without its extension.
                     Return BusinessObjectsInterface.AddReport(BizContext, _repoPath, CustomReport, "", Path.GetFileNameWithoutExtension(FileName))
 
@@ -539,8 +542,9 @@ Namespace ThirdPartyInterfaces
                 ErrorMessage = mrResponse.ErrorMessage
 
             Catch ex As Exception
-                ' On an exception ErrorMessage keeps the empty value set above, so callers must
-                ' check the result for Nothing rather than rely on the message.
+                ' On an exception ErrorMessage carries the exception message and the result is
+                ' Nothing.
+                ErrorMessage = ex.Message
                 ReturnData = Nothing
 
             End Try
