@@ -306,7 +306,7 @@ Namespace UserManagement
                     Return False
                 End If
 
-                Dim LdapConn As New LdapConnection(New LdapDirectoryIdentifier(Server, Port))
+                Using LdapConn As New LdapConnection(New LdapDirectoryIdentifier(Server, Port))
 
                 If UseSecureLDAP Then
                     LdapConn.SessionOptions.SecureSocketLayer = True
@@ -330,15 +330,17 @@ Namespace UserManagement
                     LdapConn.Credential = New NetworkCredential(UserId, Password)
                 End If
 
-                ' Bind throws on rejected credentials. Every LdapException ends as False, whatever
-                ' its error code, and other exceptions propagate.
+                ' Bind throws on rejected credentials. Only an invalid-credentials LdapException
+                ' ends as False, and other exceptions propagate.
                 LdapConn.Bind()
 
                 Return True
+                End Using
             Catch ex As LdapException
                 If ex.ErrorCode.Equals(ldapErrorInvalidCredentials) Then
+                    Return False
                 End If
-                Return False
+                Throw
             Catch ex As Exception
                 Throw ex
             End Try
