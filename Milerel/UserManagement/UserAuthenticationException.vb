@@ -43,6 +43,13 @@ Public Class UserAuthenticationException
     Public Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, _
         ByVal context As System.Runtime.Serialization.StreamingContext)
         MyBase.New(info, context)
+        _AuthenticationExceptionType = CType(info.GetValue("AuthenticationExceptionType", GetType(UserAuthenticationExceptionType)), UserAuthenticationExceptionType)
+    End Sub
+
+    Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, _
+        ByVal context As System.Runtime.Serialization.StreamingContext)
+        MyBase.GetObjectData(info, context)
+        info.AddValue("AuthenticationExceptionType", _AuthenticationExceptionType, GetType(UserAuthenticationExceptionType))
     End Sub
 
 End Class
