@@ -655,6 +655,10 @@ Namespace UserManagement
 
         Friend Shared Function ResetPasswordCore(strUserId As String, newPassword As String) As Boolean
 
+            If (PasswordRepeatLimit > 0) Then
+                ValidatePreviousPasswords(strUserId, newPassword)
+            End If
+
             ' deleting user password
             Dim oRequest As IDeleteRequest = New DeleteRequest("PSM_USER_PASSWORD")
             ' A reset needs no current password and skips the blank and mask checks; only the
