@@ -19,17 +19,31 @@ Public Class UserDictionary
         ' Key is the prefix plus the user id as given, so ids differing only in case get separate
         ' entries.
         Dim key As String = String.Format("{0}.{1}", KeyPrefix, UserId)
+        Dim user As UserContext = Nothing
         If Not [Global].CacheManager.Provider.Exists(Of UserContext)(key) Then
             SyncLock _syncLock
                 ' Checked again inside the lock so concurrent callers load the user only once.
                 If Not [Global].CacheManager.Provider.Exists(Of UserContext)(key) Then
                     _logger.Debug("In UserDictionary.GetUser data not exists in cache.")
-                    [Global].CacheManager.Provider.AddItem(key, GetUserFromDatabase(UserId))
+                    user = GetUserFromDatabase(UserId)
+                    [Global].CacheManager.Provider.AddItem(key, user)
                 End If
             End SyncLock
         End If
 
-        Return [Global].CacheManager.Provider.GetItem(Of UserContext)(key)
+        If user Is Nothing Then user = [Global].CacheManager.Provider.GetItem(Of UserContext)(key)
+        If user Is Nothing Then
+            ' The entry was removed or evicted after the check; load it again.
+            SyncLock _syncLock
+                user = [Global].CacheManager.Provider.GetItem(Of UserContext)(key)
+                If user Is Nothing Then
+                    user = GetUserFromDatabase(UserId)
+                    [Global].CacheManager.Provider.AddItem(key, user)
+                End If
+            End SyncLock
+        End If
+
+        Return user
     End Function
 
     Public Shared Function RemoveUser(ByVal UserId As String) As Boolean
