@@ -46,7 +46,7 @@ Namespace ApplicationInfo
             ' A name supplied through the (Name, ParentObject) constructor is kept. Only an empty
             ' name gets the default.
             If Me.Name.Length = 0 Then Me.Name = "ApplicationExchangeRates"
-            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.MembershipInfo
+            Me.MilerelNamespace = TIMSS.Enumerations.NamespaceEnum.ApplicationInfo
             Me._List = GetType(ApplicationExchangeRates)
             ' _ListType and _ItemType hold whatever App maps the declared collection and item
             ' types to. PropertyDescriptors resolves the item type the same way.

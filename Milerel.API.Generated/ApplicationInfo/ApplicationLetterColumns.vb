@@ -49,7 +49,7 @@ Namespace ApplicationInfo
 			' constructor is kept.
 			If Me.Name.Length = 0 Then Me.Name = "ApplicationLetterColumns"
 			
-			Me.MilerelNamespace = NamespaceEnum.MembershipInfo
+			Me.MilerelNamespace = NamespaceEnum.ApplicationInfo
 			_List = GetType(ApplicationLetterColumns)
 			' _List and _Item hold the interface types. The matching concrete API types are
 			' resolved separately into _ListType and _ItemType.
