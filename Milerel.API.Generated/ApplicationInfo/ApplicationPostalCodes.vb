@@ -353,7 +353,7 @@ Namespace ApplicationInfo
 		With prop_Country
          
 	   .LookupType = LookupEnums.LookupConfigType.Custom 
-		  .LookupName = "CurrencyCodeLookup"
+		  .LookupName = "AppCountryLookup"
 		  .Name = "CountryCode"
 		  .ColumnName = "COUNTRY_CODE"
 		  .Type = GetType(String)
