@@ -443,7 +443,7 @@ Namespace ApplicationInfo
 				' Unlike the census columns, the country uses a value lookup (LookupValue) rather
 				' than a code lookup.
 				.LookupType = LookupConfigType.LookupValue
-				.LookupName = "CurrencyCodeLookup"
+				.LookupName = "AppCountryLookup"
 				.Name = "CountryCode"
 				.ColumnName = "COUNTRY_CODE"
 				.Type = GetType(String)
