@@ -323,6 +323,7 @@ Namespace ApplicationInfo
 			.Unicode = False
 			.TypeRef = "CODE_TYPE"
 			.AccessModifier = Enumerations.AccessModifiers.Private
+			.MaxLength = 24
 		End With
 		objSchema.Add(member_Code)
 
