@@ -819,8 +819,8 @@ Namespace CertificationInfo
 
 				' A dependent lookup. Its parameter names are column names, whereas the
 				' CertificationCode lookup uses property names. The values resolve from this
-				' record's organization, unit and requirement.
-				.Parameters.Add(New CodeParameter("CERTIFICATION_CODE", "", False))
+				' record's certification, organization, unit and requirement.
+				.Parameters.Add(New CodeParameter("CERTIFICATION_CODE", "CertificationCode", True))
 				.Parameters.Add(New CodeParameter("ORG_ID", "OrganizationId", True))
 				.Parameters.Add(New CodeParameter("ORG_UNIT_ID", "OrganizationUnitId", True))
 				.Parameters.Add(New CodeParameter("REQUIREMENT_ID", "RequirementId", True))

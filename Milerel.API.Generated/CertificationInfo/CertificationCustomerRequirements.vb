@@ -467,7 +467,7 @@ Namespace CertificationInfo
 				.Unicode = False
 				.TypeRef = "CODE_CODE"
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
-				.Parameters.Add(New Milerel.API.Core.CodeParameter("CERTIFICATION_CODE", "", False))
+				.Parameters.Add(New Milerel.API.Core.CodeParameter("CERTIFICATION_CODE", "CertificationCode", True))
 				' Requirement lookups are bound to this record's organization, organization unit
 				' and requirement id.
 				.Parameters.Add(New Milerel.API.Core.CodeParameter("ORG_ID", "OrganizationId", True))
