@@ -278,8 +278,8 @@ Namespace CommunityInfo
       ' set the Schema's UsePrimarySearchGroup
       config.UsePrimarySearchGroup = True
 
-      ' The USR_Y_CUS_CONTACT table name is declared as a view.
-      config.DatabaseObjectType = DatabaseObjectTypeEnum.View
+      ' The USR_Y_CUS_CONTACT table name is declared as a table.
+      config.DatabaseObjectType = DatabaseObjectTypeEnum.Table
 
       ''''''''''''''''''''''''''''''''''''''''''''''''
       ' start definition of MasterCustomerId property
