@@ -284,7 +284,7 @@ Public Class DRATATIXInterests
             .ColumnName = "USR_OTHER"
             .Type = GetType(Boolean)
             .PropertyType = PropertyTypeEnum.Value
-            .Caption = "Guest"
+            .Caption = "Other"
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
