@@ -156,10 +156,10 @@ Namespace CommunityInfo
 #Region " Add "
         Public Overridable Shadows Function Add(ByVal Item As DRATATIXProductInfo) As Integer
             Me._logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As CommunityInfo.DRATATIXProductInfo)")
-            ' The cast to BusinessObject makes this call bind to the base overload. Without it,
-            ' overload resolution would pick this same DRATATIXProductInfo overload and the method
-            ' would call itself until the stack overflows.
-            Me.Add(CType(Item, BusinessObject))
+            ' MyBase makes this call bind to the base overload. Shadows hides the base overloads,
+            ' so Me.Add would pick this same DRATATIXProductInfo overload and the method would
+            ' call itself until the stack overflows.
+            MyBase.Add(CType(Item, BusinessObject))
             ' This assumes the base Add appends at the end. If the list held 3 items before the
             ' call, Count is now 4 and the new item's index is 3.
             Return Me.Count - 1 ' index of 0 - count of 1
