@@ -265,19 +265,27 @@ Namespace CustomerInfo
 
 #Region "TransientProperties"
         ''' <summary>
-        ''' Nothing is added beyond the base entries, so ProductName is not carried in
+        ''' ProductName is a plain field, so it is carried across serialization in
         ''' TransientPropertyList.
         ''' </summary>
         Protected Overrides Sub AddTransientPropertiesForSerialization()
             _logger.Debug(BusinessContext, "Executing AddTransientPropertiesForSerialization()")
             MyBase.AddTransientPropertiesForSerialization()
 
+            If TransientPropertyList.ContainsKey("ProductName") Then
+                TransientPropertyList("ProductName") = Me._ProductName
+            Else
+                TransientPropertyList.Add("ProductName", Me._ProductName)
+            End If
         End Sub
 
         Protected Overrides Sub DeserializeTransientProperties()
             _logger.Debug(BusinessContext, "Executing DeserializeTransientProperties()")
             MyBase.DeserializeTransientProperties()
 
+            If TransientPropertyList.ContainsKey("ProductName") Then
+                Me._ProductName = CStr(TransientPropertyList("ProductName"))
+            End If
         End Sub
 
 #End Region
