@@ -68,12 +68,11 @@ Namespace CustomerInfo
 		'add fields to be serialized to both versions of this method
 		Protected Overrides Sub  AddTransientPropertiesForSerialization()
 			_logger.Debug (BusinessContext, "Executing AddTransientPropertiesForSerialization()")
-			' The base class runs first, so its entries are in the list before these three are
+			' The base class runs first, so its entries are in the list before these four are
 			' added.
 			MyBase.AddTransientPropertiesForSerialization()
 			' ContainsKey is checked first so that a repeated call overwrites the entry instead of
-			' adding the same key again. The rooms list is never written here, so it does not
-			' travel through this list.
+			' adding the same key again. The rooms list travels through this list as well, as JSON text.
 			If TransientPropertyList.ContainsKey("ScheduleDataFetchedFromDate") Then
 				TransientPropertyList("ScheduleDataFetchedFromDate") = ScheduleDataFetchedFromDate
 			Else
@@ -90,6 +89,11 @@ Namespace CustomerInfo
 			Else
 				TransientPropertyList.Add("ScheduleStartDateFilter", ScheduleStartDateFilter)
 			End If
+			If TransientPropertyList.ContainsKey("ScheduleRoomsList") Then
+				TransientPropertyList("ScheduleRoomsList") = JsonHelper.JsonSerialize(ScheduleRoomsList)
+			Else
+				TransientPropertyList.Add("ScheduleRoomsList", JsonHelper.JsonSerialize(ScheduleRoomsList))
+			End If
 
 		End Sub
 
@@ -101,6 +105,9 @@ Namespace CustomerInfo
 			ScheduleDataFetchedFromDate = CType(TransientPropertyList("ScheduleDataFetchedFromDate"), Date)
 			ScheduleDataFetchedTillDate = CType(TransientPropertyList("ScheduleDataFetchedTillDate"), Date)
 			ScheduleStartDateFilter = CType(TransientPropertyList("ScheduleStartDateFilter"), Date)
+			If TransientPropertyList.ContainsKey("ScheduleRoomsList") Then
+				ScheduleRoomsList = JsonHelper.JsonDeserialize(Of System.Collections.Generic.List(Of String))(CStr(TransientPropertyList("ScheduleRoomsList")))
+			End If
 
 		End Sub
 		#End Region
