@@ -182,7 +182,7 @@ Namespace CustomerInfo
         Public Overridable Sub Fill()
             _logger.Debug(Me.BusinessContext, "Executing Fill()")
             Filter.Reset()
-            Fill()
+            MyBase.Fill()
         End Sub
 
 #End Region
