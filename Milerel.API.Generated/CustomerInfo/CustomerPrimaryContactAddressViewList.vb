@@ -492,7 +492,7 @@ Namespace CustomerInfo
                 ' Lookup values come from the CUS subsystem. The Type parameter selects the code
                 ' list, and its spelling must match the stored lookup type exactly.
                 .Parameters.Add(New CodeParameter("Subsystem", "CUS", False))
-                .Parameters.Add(New CodeParameter("Type", "CUSTMER_CLASS", False))
+                .Parameters.Add(New CodeParameter("Type", "CUSTOMER_CLASS", False))
             End With
             s.Add(pi_CustomerClassCode)
             Dim pi_CustomerStatusCode As New CodePropertyInfo
