@@ -505,6 +505,11 @@ Public Class CustomerVolunteerQualifActivities
                                                                    .Unicode = False,
                                                                    .TypeRef = "CODE_CODE",
                                                                    .AccessModifier = AccessModifiers.Public}
+    With propQualificationTypeSubcode.Parameters
+      .Add(New CodeParameter("Code", "QualificationTypeCode", True))
+      .Add(New CodeParameter("Subsystem", "VOL", False))
+      .Add(New CodeParameter("Type", "QUALIFICATION_TYPE", False))
+    End With
     s.Add(propQualificationTypeSubcode)
 
     Dim propQualificationLevelCode As New CodePropertyInfo With {.LookupType = LookupConfigType.AppCodeLookup,
