@@ -507,9 +507,9 @@ Namespace FundRaisingInfo
                 .TypeRef = "SUB_SEQUENCE"
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = 0
-                ' The range here includes negative values down to -999.
-                ' TributePrimaryContactSubCustomer, by contrast, starts at 0.
-                .MinValue = -999
+                ' The range here starts at 0, as it does for
+                ' TributePrimaryContactSubCustomer.
+                .MinValue = 0
                 .MaxValue = 999
             End With
             MySchema.Add(InTributeToSubCustomerPO)
