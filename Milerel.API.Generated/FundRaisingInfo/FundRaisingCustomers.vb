@@ -646,7 +646,7 @@ Public Class FundRaisingCustomers
       .Unicode = False
       .TypeRef = "CODE_CODE"
       .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
-      .Parameters.Add(New CodeParameter("Subsystem ", "FND", False))
+      .Parameters.Add(New CodeParameter("Subsystem", "FND", False))
       .Parameters.Add(New CodeParameter("Type", "EXTERNAL_WEALTH", False))
     End With
     oCustomerSchema.Add(ExternalWealthCode)
