@@ -481,9 +481,9 @@ Public Class FundRaisingFunds
             .TypeRef = "SUB_SEQUENCE"
             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
-            ' This sub-customer field accepts -999 to 999. The primary contact's sub-customer
-            ' field below starts at 0. Both default to 0 and are required.
-            .MinValue = -999
+            ' This sub-customer field accepts 0 to 999. The primary contact's sub-customer
+            ' field below also starts at 0. Both default to 0 and are required.
+            .MinValue = 0
             .MaxValue = 999
         End With
         objSchema.Add(objInTributeToSubCustomer)
@@ -606,7 +606,7 @@ Public Class FundRaisingFunds
             .TypeRef = "SUB_SEQUENCE"
             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
             .DefaultValue = 0
-            ' Unlike InTributeToSubCustomer, negative values are rejected here, so the range is 0
+            ' As with InTributeToSubCustomer, negative values are rejected here, so the range is 0
             ' to 999.
             .MinValue = 0
             .MaxValue = 999
