@@ -148,7 +148,7 @@ Namespace FundRaisingInfo
         _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As FundRaisingInfo.FundRaisingProspectMovesPlanTask)")
         ' The cast makes the call bind to the overload taking a BusinessObject instead of this
         ' typed one.
-        Me.Add(DirectCast(Item, BusinessObject))
+        MyBase.Add(DirectCast(Item, BusinessObject))
               ' The returned index assumes the item was appended at the end. With two items before
               ' the call, Count becomes 3 and 2 is returned.
               Return Me.Count - 1
