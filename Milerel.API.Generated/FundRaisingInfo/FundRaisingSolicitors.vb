@@ -323,6 +323,7 @@ Dim objBeginDate As New DateValuePropertyInfo With
     .AccessModifier = AccessModifiers.Public,
     .DefaultValue = App.ServerDateTime.Date
 }
+objBeginDate.IsReadOnly.OnUpdate = True
 ListSchema.Add(objBeginDate)
 
 Dim objChangedBy As New StringValuePropertyInfo With
