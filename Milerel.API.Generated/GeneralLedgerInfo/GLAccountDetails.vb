@@ -387,6 +387,7 @@ Namespace GeneralLedgerInfo
                 .Caption = "Segment Value"
                 .IsValueType = true
                 .IsRequired = true
+                .IsReadOnly.OnUpdate = true
                 .KeyPosition = 3
                 .IsNumberGeneratedUpfront = false
                 .Unicode = false
