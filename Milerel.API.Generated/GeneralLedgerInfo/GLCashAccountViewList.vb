@@ -111,7 +111,7 @@ Public Class GLCashAccountViewList
     Public Overridable Sub Fill()
 		_logger.Debug(BusinessContext, "Executing Fill()")
 		Filter.Reset()
-        Me.Fill()
+        MyBase.Fill()
     End Sub
 
 	Public Overridable Overloads Function Add(ByVal Item As GeneralLedgerInfo.GLCashAccountView) As Integer
