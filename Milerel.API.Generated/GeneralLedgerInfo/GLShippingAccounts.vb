@@ -433,8 +433,8 @@ Public Class GLShippingAccounts
             .Caption = "Ship-Via"
             .IsValueType = True
             .IsRequired = True
-            ' Ship-Via is a key part but, unlike Company and Subsystem, is not marked read-only on
-            ' update.
+            ' Ship-Via is a key part and, like Company and Subsystem, read-only on update.
+            .IsReadOnly.OnUpdate =  True
             .KeyPosition = 5
             .Unicode = False
             .TypeRef = "CODE_CODE"
