@@ -210,6 +210,7 @@ Namespace GlobalDataCacheInfo
                 _logger.Debug(context, String.Format("Collection count after oCollection.Fill is {0}", oCollection.Count))
 
                 'remove existing from cache
+                cacheList = New List(Of CachedARReceiptType)(cacheList)
                 cacheList.RemoveAll(Function(info) String.Equals(info.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso _
                                           String.Equals(info.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso _
                                           String.Equals(info.ReceiptTypeCode, receipttypecode, StringComparison.InvariantCultureIgnoreCase))
