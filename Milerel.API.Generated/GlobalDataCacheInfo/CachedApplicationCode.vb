@@ -237,6 +237,8 @@ Namespace GlobalDataCacheInfo
             ' The existing entry for this code must be removed before UpdateList runs, or an
             ' active code would appear twice. If the code is now inactive or gone, the fill
             ' returns nothing and the code simply drops out of the list.
+            ' Work on a copy so that readers of the cached list never see it change.
+            cacheList = New List(Of CachedApplicationCode)(cacheList)
             cacheList.RemoveAll(Function(x) String.Equals(x.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Type, type, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Code, code, StringComparison.InvariantCultureIgnoreCase))
             ' The whole list is re-sorted here, so the refreshed code moves to its DisplayOrder
             ' position.
