@@ -140,6 +140,7 @@ Namespace GlobalDataCacheInfo
 
             Dim oCollection As ApplicationInfo.ApplicationCountries
 
+            SyncLock DataFillLock
             Dim cacheList As List(Of CachedApplicationCountry) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationCountry))(GetCacheKey())
 
             ' Does nothing if the list has not been loaded yet. The next read fills it in full.
@@ -153,6 +154,7 @@ Namespace GlobalDataCacheInfo
 
                 ' Old entries are removed before the fetched rows are appended. A country that is
                 ' now inactive is not fetched, so it ends up removed.
+                cacheList = New List(Of CachedApplicationCountry)(cacheList)
                 cacheList.RemoveAll(Function(c) String.Equals(c.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase))
                 cacheList = UpdateList(cacheList, oCollection)
 
@@ -160,6 +162,7 @@ Namespace GlobalDataCacheInfo
                 ' above.
                 [Global].CacheManager.Provider.AddItem(GetCacheKey(), cacheList)
             End If
+            End SyncLock
 
             _logger.Debug(context, "Exiting CachedApplicationCountry.RefreshCachedData")
 
