@@ -155,18 +155,20 @@ Namespace GlobalDataCacheInfo
         ''' <remarks></remarks>
         Public Shared Function GetCachedData(context As BusinessContext, organizationid As String, organizationunitid As String, receipttypecode As String) As CachedARReceiptType
             _logger.Debug(context, "Executing CachedARReceiptType.GetCachedData")
-            If Not CacheManager.Provider.Exists(Of List(Of CachedARReceiptType))(GetCacheKey(organizationid, organizationunitid)) Then
+            Dim cacheList As List(Of CachedARReceiptType) = CacheManager.Provider.GetItem(Of List(Of CachedARReceiptType))(GetCacheKey(organizationid, organizationunitid))
+            If cacheList Is Nothing Then
                 SyncLock DataFillLock
                     If Not CacheManager.Provider.Exists(Of List(Of CachedARReceiptType))(GetCacheKey(organizationid, organizationunitid)) Then
                         FillData(context, organizationid, organizationunitid)
                     End If
+                    cacheList = CacheManager.Provider.GetItem(Of List(Of CachedARReceiptType))(GetCacheKey(organizationid, organizationunitid))
                 End SyncLock
             End If
 
             Dim cacheObj As CachedARReceiptType
             ' Matches organization, unit and code ignoring case, and returns Nothing when no
             ' receipt type has that code.
-            cacheObj = CacheManager.Provider.GetItem(Of List(Of CachedARReceiptType))(GetCacheKey(organizationid, organizationunitid)) _
+            cacheObj = cacheList _
            .FirstOrDefault(Function(info) String.Equals(info.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso _
                                           String.Equals(info.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso _
                                           String.Equals(info.ReceiptTypeCode, receipttypecode, StringComparison.InvariantCultureIgnoreCase))

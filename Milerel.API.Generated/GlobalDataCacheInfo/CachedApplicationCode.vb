@@ -171,7 +171,8 @@ Namespace GlobalDataCacheInfo
         Dim cacheList As List(Of CachedApplicationCode)
 
         'Check the cache was previously filled, if not call FillData()
-        If (Not [Global].CacheManager.Provider.Exists(Of List(Of CachedApplicationCode))(CachedApplicationCode.GetCacheKey(subsystem, type))) Then
+        cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationCode))(CachedApplicationCode.GetCacheKey(subsystem, type))
+        If cacheList Is Nothing Then
 
             'Use a lock to keep other threads from entering while we fill the data
             SyncLock DataFillLock
@@ -179,11 +180,11 @@ Namespace GlobalDataCacheInfo
                 If (Not [Global].CacheManager.Provider.Exists(Of List(Of CachedApplicationCode))(CachedApplicationCode.GetCacheKey(subsystem, type))) Then
                     CachedApplicationCode.FillData(context, subsystem, type)
                 End If
+                cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationCode))(CachedApplicationCode.GetCacheKey(subsystem, type))
 
             End SyncLock
         End If
 
-        cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationCode))(CachedApplicationCode.GetCacheKey(subsystem, type))
         ' The match ignores case and returns Nothing when no active code matches, including a code
         ' that exists but is inactive.
         returnValue = cacheList.FirstOrDefault(Function(x) String.Equals(x.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Type, type, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Code, code, StringComparison.InvariantCultureIgnoreCase))

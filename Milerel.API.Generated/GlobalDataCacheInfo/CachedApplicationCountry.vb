@@ -110,17 +110,19 @@ Namespace GlobalDataCacheInfo
 
             _logger.Debug(context, "Executing CachedApplicationCountry.GetCachedData")
 
-            If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedApplicationCountry))(GetCacheKey()) Then
+            Dim cacheList As List(Of CachedApplicationCountry) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationCountry))(GetCacheKey())
+            If cacheList Is Nothing Then
                 SyncLock DataFillLock
                     If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedApplicationCountry))(GetCacheKey()) Then
                         FillData(context)
                     End If
+                    cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationCountry))(GetCacheKey())
                 End SyncLock
             End If
 
             Dim MyObject As CachedApplicationCountry
             ' Returns the first case-insensitive match, or Nothing when the code is not cached.
-            MyObject = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationCountry))(GetCacheKey()).FirstOrDefault(Function(e) String.Equals(e.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase))
+            MyObject = cacheList.FirstOrDefault(Function(e) String.Equals(e.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase))
 
             Return MyObject
 

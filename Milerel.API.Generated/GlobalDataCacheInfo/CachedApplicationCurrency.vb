@@ -98,19 +98,21 @@ Namespace GlobalDataCacheInfo
 
             _logger.Debug(context, "Executing CachedApplicationCurrency.GetCachedData")
 
-            If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedApplicationCurrency))(GetCacheKey()) Then
+            Dim cacheList As List(Of CachedApplicationCurrency) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationCurrency))(GetCacheKey())
+            If cacheList Is Nothing Then
                 SyncLock DataFillLock
                     ' Checked again inside the lock so that threads which waited do not fill the
                     ' list a second time.
                     If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedApplicationCurrency))(GetCacheKey()) Then
                         FillData(context)
                     End If
+                    cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationCurrency))(GetCacheKey())
                 End SyncLock
             End If
 
             Dim MyObject As CachedApplicationCurrency
             ' Returns the first case-insensitive match, or Nothing when the code is not cached.
-            MyObject = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationCurrency))(GetCacheKey()).FirstOrDefault(Function(e) String.Equals(e.CurrencyCode, currencycode, StringComparison.InvariantCultureIgnoreCase))
+            MyObject = cacheList.FirstOrDefault(Function(e) String.Equals(e.CurrencyCode, currencycode, StringComparison.InvariantCultureIgnoreCase))
 
             Return MyObject
 
@@ -142,6 +144,7 @@ Namespace GlobalDataCacheInfo
 
                 ' Old entries are removed before the fetched rows are appended, so a code is not
                 ' listed twice.
+                cacheList = New List(Of CachedApplicationCurrency)(cacheList)
                 cacheList.RemoveAll(Function(c) String.Equals(c.CurrencyCode, currencycode, StringComparison.InvariantCultureIgnoreCase))
                 cacheList = UpdateList(cacheList, oCollection)
 

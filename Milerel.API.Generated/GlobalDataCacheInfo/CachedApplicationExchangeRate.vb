@@ -110,15 +110,17 @@ Public Class CachedApplicationExchangeRate
     ''' </summary>
     Public Shared Function GetCachedData(context As BusinessContext, currencycode As String, basecurrencycode As String, xratedate As Date) As CachedApplicationExchangeRate
         _logger.Debug(context, "Executing CachedApplicationExchangeRate.GetCachedData")
-        If Not CacheManager.Provider.Exists(Of List(Of CachedApplicationExchangeRate))(GetCacheKey(currencycode, basecurrencycode)) Then
+        Dim cacheList As List(Of CachedApplicationExchangeRate) = CacheManager.Provider.GetItem(Of List(Of CachedApplicationExchangeRate))(GetCacheKey(currencycode, basecurrencycode))
+        If cacheList Is Nothing Then
             SyncLock DataFillLock
                 If Not CacheManager.Provider.Exists(Of List(Of CachedApplicationExchangeRate))(GetCacheKey(currencycode, basecurrencycode)) Then
                     FillData(context, currencycode, basecurrencycode)
                 End If
+                cacheList = CacheManager.Provider.GetItem(Of List(Of CachedApplicationExchangeRate))(GetCacheKey(currencycode, basecurrencycode))
             End SyncLock
         End If
 
-        Return (From c As CachedApplicationExchangeRate In CacheManager.Provider.GetItem(Of List(Of CachedApplicationExchangeRate))(GetCacheKey(currencycode, basecurrencycode))
+        Return (From c As CachedApplicationExchangeRate In cacheList
                 Where String.Equals(c.CurrencyCode, currencycode, StringComparison.InvariantCultureIgnoreCase) _
                 AndAlso String.Equals(c.BaseCurrencyCode, basecurrencycode, StringComparison.InvariantCultureIgnoreCase) _
                 AndAlso String.Equals(c.XrateDate, xratedate, StringComparison.InvariantCultureIgnoreCase)).FirstOrDefault()
@@ -151,6 +153,7 @@ Public Class CachedApplicationExchangeRate
             _logger.Debug(context, $"Collection count after oCollection.Fill is {oCollection.Count}")
 
             'Simply removing the items that match the current exchangerate date and adding the new entities.
+            oCacheList = New List(Of CachedApplicationExchangeRate)(oCacheList)
             oCacheList.RemoveAll(Function(c) String.Equals(c.CurrencyCode, currencycode, StringComparison.InvariantCultureIgnoreCase) _
                 AndAlso String.Equals(c.BaseCurrencyCode, basecurrencycode, StringComparison.InvariantCultureIgnoreCase) _
                 AndAlso String.Equals(c.XrateDate, xratedate, StringComparison.InvariantCultureIgnoreCase))

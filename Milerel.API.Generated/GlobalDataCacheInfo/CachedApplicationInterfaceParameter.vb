@@ -100,16 +100,18 @@ Public Class CachedApplicationInterfaceParameter
     ''' </summary>
     Public Shared Function GetCachedData(context As BusinessContext, organizationid As String, organizationunitid As String, interfacename As String, parametername As String) As CachedApplicationInterfaceParameter
         _logger.Debug(context, "Executing CachedApplicationInterfaceParameter.GetCachedData")
-        If Not CacheManager.Provider.Exists(Of List(Of CachedApplicationInterfaceParameter))(GetCacheKey()) Then
+        Dim cacheList As List(Of CachedApplicationInterfaceParameter) = CacheManager.Provider.GetItem(Of List(Of CachedApplicationInterfaceParameter))(GetCacheKey())
+        If cacheList Is Nothing Then
             SyncLock DataFillLock
                 If Not CacheManager.Provider.Exists(Of List(Of CachedApplicationInterfaceParameter))(GetCacheKey()) Then
                     FillData(context)
                 End If
+                cacheList = CacheManager.Provider.GetItem(Of List(Of CachedApplicationInterfaceParameter))(GetCacheKey())
             End SyncLock
         End If
 
         'This look up will over loaded togather for all parameters at ORG and ORGUNIT level.  The one set for the org and org unit should take the precedence
-        Dim exactMatch = (From c As CachedApplicationInterfaceParameter In CacheManager.Provider.GetItem(Of List(Of CachedApplicationInterfaceParameter))(GetCacheKey())
+        Dim exactMatch = (From c As CachedApplicationInterfaceParameter In cacheList
                 Where String.Equals(c.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) _
                 AndAlso String.Equals(c.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) _
                 AndAlso String.Equals(c.InterfaceName, interfacename, StringComparison.InvariantCultureIgnoreCase) _
@@ -118,7 +120,7 @@ Public Class CachedApplicationInterfaceParameter
         ' The fallback keeps the same interface and parameter names and only swaps the org and org
         ' unit for "STARTUP". It is not tried when an exact row exists.
         If exactMatch Is Nothing Then
-            exactMatch = (From c As CachedApplicationInterfaceParameter In CacheManager.Provider.GetItem(Of List(Of CachedApplicationInterfaceParameter))(GetCacheKey())
+            exactMatch = (From c As CachedApplicationInterfaceParameter In cacheList
                 Where String.Equals(c.OrganizationId, "STARTUP", StringComparison.InvariantCultureIgnoreCase) _
                 AndAlso String.Equals(c.OrganizationUnitId, "STARTUP", StringComparison.InvariantCultureIgnoreCase) _
                 AndAlso String.Equals(c.InterfaceName, interfacename, StringComparison.InvariantCultureIgnoreCase) _
@@ -156,6 +158,7 @@ Public Class CachedApplicationInterfaceParameter
             _logger.Debug(context, $"Collection count after oCollection.Fill is {oCollection.Count}")
 
             'Simply removing the items that match the current parameter and adding the new entities.
+            oCacheList = New List(Of CachedApplicationInterfaceParameter)(oCacheList)
             oCacheList.RemoveAll(Function(c) String.Equals(c.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) _
                 AndAlso String.Equals(c.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) _
                 AndAlso String.Equals(c.InterfaceName, interfacename, StringComparison.InvariantCultureIgnoreCase) _

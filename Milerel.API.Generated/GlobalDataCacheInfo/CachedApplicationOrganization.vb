@@ -140,17 +140,17 @@ Public Class CachedApplicationOrganization
     ''' <remarks></remarks>
     Public Shared Function GetCachedData(context As BusinessContext, organizationid As String) As CachedApplicationOrganization
         _logger.Debug(context, "Executing CachedApplicationOrganization.GetCachedData")
+        ' Get the data
+        Dim oCachedData = CacheManager.Provider.GetItem(Of List(Of CachedApplicationOrganization))(GetCacheKey())
         ' If data cache does not exists, fill the data
-        If (Not CacheManager.Provider.Exists(Of List(Of CachedApplicationOrganization))(GetCacheKey())) Then
+        If oCachedData Is Nothing Then
             SyncLock DataFillLock
                 If (Not CacheManager.Provider.Exists(Of List(Of CachedApplicationOrganization))(GetCacheKey())) Then
                     FillData(context)
                 End If
             End SyncLock
+            oCachedData = CacheManager.Provider.GetItem(Of List(Of CachedApplicationOrganization))(GetCacheKey())
         End If
-
-        ' Get the data
-        Dim oCachedData = CacheManager.Provider.GetItem(Of List(Of CachedApplicationOrganization))(GetCacheKey())
         ' Select and return the requested item
         Dim objReturn = oCachedData.FirstOrDefault(Function(f) _
                                                        String.Equals(f.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase))
@@ -204,6 +204,8 @@ Public Class CachedApplicationOrganization
 
             _logger.Debug(context, String.Format("Collection count after oCollection.Fill is {0}", oCollection.Count))
 
+            ' Work on a copy so readers of the cached list never see it change.
+            cacheList = New List(Of CachedApplicationOrganization)(cacheList)
             'Remove the items from the cache data list collection based on the same predicate used to filter the collection 
             cacheList.RemoveAll(Function(f) String.Equals(f.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase))
 

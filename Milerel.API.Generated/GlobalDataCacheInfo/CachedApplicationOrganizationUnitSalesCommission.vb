@@ -117,18 +117,20 @@ Namespace GlobalDataCacheInfo
 			Dim cacheItem As CachedApplicationOrganizationUnitSalesCommission
 			_logger.Debug(context, "Executing CachedApplicationOrganizationUnitSalesCommission.GetCachedData")
 
-			If [Global].CacheManager.Provider.Exists(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey) = False Then
+			Dim cacheList As List (Of CachedApplicationOrganizationUnitSalesCommission) = [Global].CacheManager.Provider.GetItem(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey)
+			If cacheList Is Nothing Then
 				SyncLock DataFillLock
 					If [Global].CacheManager.Provider.Exists(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey) = False Then
 						FillData(context)
 					End If
+					cacheList = [Global].CacheManager.Provider.GetItem(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey)
 				End SyncLock
 			End If
 
 			' All three keys match ignoring case under invariant rules, so "org1" finds "ORG1".
 			' Returns Nothing when no row matches. A Nothing argument matches only entries whose
 			' field is also Nothing.
-			cacheItem = [Global].CacheManager.Provider.GetItem(Of List (Of CachedApplicationOrganizationUnitSalesCommission))(GetCacheKey).FirstOrDefault (Function (f) String.Equals(f.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase))
+			cacheItem = cacheList.FirstOrDefault (Function (f) String.Equals(f.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase))
 
 			Return cacheItem
 		End Function
@@ -166,6 +168,7 @@ Namespace GlobalDataCacheInfo
 				' Removing before appending means an updated row is not doubled. A row that Fill
 				' no longer returns drops out of the cache; if zero rows are fetched, no entry is
 				' left for that key.
+				cacheList = New List (Of CachedApplicationOrganizationUnitSalesCommission)(cacheList)
 				cacheList.RemoveAll(Function (f) String.Equals(f.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase))
 				cacheList = UpdateList(cacheList, oCollection)
 

@@ -84,16 +84,18 @@ Namespace GlobalDataCacheInfo
 			Dim cacheItem As CachedApplicationParameter
 			_logger.Debug(context, "Executing CachedApplicationParameter.GetCachedData")
 
-			If [Global].CacheManager.Provider.Exists(Of List (Of CachedApplicationParameter))(GetCacheKey) = False Then
+			Dim cacheList As List (Of CachedApplicationParameter) = [Global].CacheManager.Provider.GetItem(Of List (Of CachedApplicationParameter))(GetCacheKey)
+			If cacheList Is Nothing Then
 				SyncLock DataFillLock
 					If [Global].CacheManager.Provider.Exists(Of List (Of CachedApplicationParameter))(GetCacheKey) = False Then
 						FillData(context)
 					End If
+					cacheList = [Global].CacheManager.Provider.GetItem(Of List (Of CachedApplicationParameter))(GetCacheKey)
 				End SyncLock
 			End If
 
 			' Both keys compare ignoring case. Returns Nothing when no parameter matches.
-			cacheItem = [Global].CacheManager.Provider.GetItem(Of List (Of CachedApplicationParameter))(GetCacheKey).FirstOrDefault (Function (f) String.Equals(f.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.ParameterName, parametername, StringComparison.InvariantCultureIgnoreCase))
+			cacheItem = cacheList.FirstOrDefault (Function (f) String.Equals(f.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.ParameterName, parametername, StringComparison.InvariantCultureIgnoreCase))
 
 			Return cacheItem
 		End Function
@@ -158,6 +160,7 @@ Namespace GlobalDataCacheInfo
 
 				_logger.Debug(context, String.Format("Collection count after oCollection.Fill is {0}", oCollection.Count))
 
+				cacheList = New List (Of CachedApplicationParameter)(cacheList)
 				cacheList.RemoveAll(Function (f) String.Equals(f.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.ParameterName, parametername, StringComparison.InvariantCultureIgnoreCase))
 				cacheList = UpdateList(cacheList, oCollection)
 

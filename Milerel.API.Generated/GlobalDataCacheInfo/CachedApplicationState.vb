@@ -102,15 +102,17 @@ Public Class CachedApplicationState
     Public Shared Function GetCachedData(context As Core.BusinessContext, countrycode As String, statecode As String) As CachedApplicationState
         Dim cachedItem As CachedApplicationState
         _logger.Debug(context, "Executing CachedApplicationState.GetCachedData")
-        If Not CacheManager.Provider.Exists(Of List(Of CachedApplicationState))(GetCacheKey(countrycode)) Then
+        Dim cacheList As List(Of CachedApplicationState) = CacheManager.Provider.GetItem(Of List(Of CachedApplicationState))(GetCacheKey(countrycode))
+        If cacheList Is Nothing Then
             SyncLock DataFillLock
                 If Not CacheManager.Provider.Exists(Of List(Of CachedApplicationState))(GetCacheKey(countrycode)) Then
                     FillData(context, countrycode)
                 End If
+                cacheList = CacheManager.Provider.GetItem(Of List(Of CachedApplicationState))(GetCacheKey(countrycode))
             End SyncLock
         End If
         ' Codes are compared ignoring case. Nothing is returned when no state matches.
-        cachedItem = CacheManager.Provider.GetItem(Of List(Of CachedApplicationState))(GetCacheKey(countrycode)) _
+        cachedItem = cacheList _
                      .FirstOrDefault(Function(s) String.Equals(s.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                               String.Equals(s.StateCode, statecode, StringComparison.InvariantCultureIgnoreCase))
         Return cachedItem
@@ -145,6 +147,7 @@ Public Class CachedApplicationState
             _logger.Debug(context, String.Format("Collection count after oCollection.Fill is {0}", oCollection.Count))
             ' The old entry must be removed before UpdateList appends the reloaded row, or the
             ' state would appear twice.
+            oList = New List(Of CachedApplicationState)(oList)
             oList.RemoveAll(Function(s) String.Equals(s.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                         String.Equals(s.StateCode, statecode, StringComparison.InvariantCultureIgnoreCase))
             oList = UpdateList(oList, oCollection)

@@ -132,16 +132,18 @@ Public Class CachedApplicationSubCode
     Public Shared Function GetCachedData(context As Core.BusinessContext, code As String, subsystem As String, type As String, subcode As String) As CachedApplicationSubCode
         Dim cachedItem As CachedApplicationSubCode
         _logger.Debug(context, "Executing CachedApplicationSubCode.GetCachedData")
-        If Not CacheManager.Provider.Exists(Of List(Of CachedApplicationSubCode))(GetCacheKey(code, subsystem, type)) Then
+        Dim cacheList As List(Of CachedApplicationSubCode) = CacheManager.Provider.GetItem(Of List(Of CachedApplicationSubCode))(GetCacheKey(code, subsystem, type))
+        If cacheList Is Nothing Then
             SyncLock DataFillLock
                 If Not CacheManager.Provider.Exists(Of List(Of CachedApplicationSubCode))(GetCacheKey(code, subsystem, type)) Then
                     FillData(context, code, subsystem, type)
                 End If
+                cacheList = CacheManager.Provider.GetItem(Of List(Of CachedApplicationSubCode))(GetCacheKey(code, subsystem, type))
             End SyncLock
         End If
         ' The list is already keyed by code, subsystem and type, but all four fields are matched
         ' ignoring case. Nothing is returned when no sub-code matches.
-        cachedItem = CacheManager.Provider.GetItem(Of List(Of CachedApplicationSubCode))(GetCacheKey(code, subsystem, type)) _
+        cachedItem = cacheList _
                      .FirstOrDefault(Function(s) String.Equals(s.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                                  String.Equals(s.Type, type, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                                  String.Equals(s.Code, code, StringComparison.InvariantCultureIgnoreCase) AndAlso
@@ -182,6 +184,7 @@ Public Class CachedApplicationSubCode
             _logger.Debug(context, String.Format("Collection count after oCollection.Fill is {0}", oCollection.Count))
             ' Every cached row for this sub-code is removed before the reloaded row is appended,
             ' so the sub-code is never listed twice.
+            oList = New List(Of CachedApplicationSubCode)(oList)
             oList.RemoveAll(Function(s) String.Equals(s.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                         String.Equals(s.Type, type, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                         String.Equals(s.Code, code, StringComparison.InvariantCultureIgnoreCase) AndAlso

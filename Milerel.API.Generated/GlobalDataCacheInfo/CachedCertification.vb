@@ -150,14 +150,15 @@ Namespace GlobalDataCacheInfo
 
         Public Shared Function GetCachedData(context As API.Core.BusinessContext, certificationcode As String, organizationid As String, organizationunitid As String) As CachedCertification
             _logger.Debug(context, "Executing CachedCertification.GetCachedData")
-            If Not CacheManager.Provider.Exists(Of Collections.Generic.List(Of CachedCertification))(GetCacheKey()) Then
+            Dim list = CacheManager.Provider.GetItem(Of Collections.Generic.List(Of CachedCertification))(GetCacheKey())
+            If list Is Nothing Then
                 SyncLock DataFillLock
                     If Not CacheManager.Provider.Exists(Of Collections.Generic.List(Of CachedCertification))(GetCacheKey()) Then
                         FillData(context)
                     End If
+                    list = CacheManager.Provider.GetItem(Of Collections.Generic.List(Of CachedCertification))(GetCacheKey())
                 End SyncLock
             End If
-            Dim list = CacheManager.Provider.GetItem(Of Collections.Generic.List(Of CachedCertification))(GetCacheKey())
             ' All three keys are compared without regard to case, using the invariant culture.
             ' String.Equals treats two Nothing values as equal, so a Nothing argument matches
             ' items whose field is Nothing. If several items match, the first one in the list is
@@ -195,6 +196,7 @@ Namespace GlobalDataCacheInfo
                 ' The old entries are removed before the fresh rows are appended, so the key never
                 ' appears twice. If the database returned no rows, the certification simply drops
                 ' out of the cache. Refreshed items end up at the end of the list.
+                cachedData = New Collections.Generic.List(Of CachedCertification)(cachedData)
                 cachedData.RemoveAll(Function(objCachedItem)
                                          Return String.Equals(objCachedItem.CertificationCode, certificationcode, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                                 String.Equals(objCachedItem.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso

@@ -104,17 +104,19 @@ Public Class CachedCustomerPhoneStructure
         Public Shared Function GetCachedData(context As BusinessContext, countrycode As String, fieldname As String) As CachedCustomerPhoneStructure
             _logger.Debug(context, "Executing CachedCustomerPhoneStructure.GetCachedData")
             Dim output As CachedCustomerPhoneStructure
-            If Not CacheManager.Provider.Exists(Of List(Of CachedCustomerPhoneStructure))(GetCacheKey(countrycode)) Then
+            Dim cacheList As List(Of CachedCustomerPhoneStructure) = CacheManager.Provider.GetItem(Of List(Of CachedCustomerPhoneStructure))(GetCacheKey(countrycode))
+            If cacheList Is Nothing Then
                 SyncLock DataFillLock
                     If Not CacheManager.Provider.Exists(Of List(Of CachedCustomerPhoneStructure))(GetCacheKey(countrycode)) Then
                         FillData(context, countrycode)
                     End If
+                    cacheList = CacheManager.Provider.GetItem(Of List(Of CachedCustomerPhoneStructure))(GetCacheKey(countrycode))
                 End SyncLock
             End If
 
             ' Returns Nothing when no row matches. Country and field name are both compared
             ' ignoring case.
-            output = CacheManager.Provider.GetItem(Of List(Of CachedCustomerPhoneStructure))(GetCacheKey(countrycode)).FirstOrDefault(Function(c) String.Equals(c.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso
+            output = cacheList.FirstOrDefault(Function(c) String.Equals(c.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                     String.Equals(c.FieldName, fieldname, StringComparison.InvariantCultureIgnoreCase))
             Return output
         End Function
@@ -145,6 +147,7 @@ Public Class CachedCustomerPhoneStructure
                 ' Old rows are removed before the reloaded ones are appended, so refreshed rows
                 ' move to the end of the list. If the database no longer has the field, it drops
                 ' out of the list.
+                cacheList = New List(Of CachedCustomerPhoneStructure)(cacheList)
                 cacheList.RemoveAll(Function(c) String.Equals(c.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                                 String.Equals(c.FieldName, fieldname, StringComparison.InvariantCultureIgnoreCase))
                 cacheList = UpdateList(cacheList, oCollection)

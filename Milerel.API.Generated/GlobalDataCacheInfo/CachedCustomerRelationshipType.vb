@@ -94,18 +94,20 @@ Public Class CachedCustomerRelationshipType
     Public Shared Function GetCachedData(context As BusinessContext, displayorder As Integer) As CachedCustomerRelationshipType
         _logger.Debug(context, "Executing CachedCustomerRelationshipType.GetCachedData")
         Dim output As CachedCustomerRelationshipType
-        If Not CacheManager.Provider.Exists(Of List(Of CachedCustomerRelationshipType))(GetCacheKey()) Then
+        Dim cacheList As List(Of CachedCustomerRelationshipType) = CacheManager.Provider.GetItem(Of List(Of CachedCustomerRelationshipType))(GetCacheKey())
+        If cacheList Is Nothing Then
             SyncLock DataFillLock
                 If Not CacheManager.Provider.Exists(Of List(Of CachedCustomerRelationshipType))(GetCacheKey()) Then
                     FillData(context)
                 End If
+                cacheList = CacheManager.Provider.GetItem(Of List(Of CachedCustomerRelationshipType))(GetCacheKey())
             End SyncLock
         End If
 
         ' Both sides are turned into text before comparing, which works out as integer equality: 3
         ' matches only "3". Returns the first type with that display order, or Nothing when none
         ' has it.
-        output = CacheManager.Provider.GetItem(Of List(Of CachedCustomerRelationshipType))(GetCacheKey()).FirstOrDefault(Function(c) String.Equals(CStr(c.DisplayOrder), CStr(displayorder), StringComparison.InvariantCultureIgnoreCase))
+        output = cacheList.FirstOrDefault(Function(c) String.Equals(CStr(c.DisplayOrder), CStr(displayorder), StringComparison.InvariantCultureIgnoreCase))
         Return output
     End Function
 
@@ -132,6 +134,7 @@ Public Class CachedCustomerRelationshipType
             _logger.Debug(context, String.Format("Collection count after oCollection.Fill is {0}", oCollection.Count))
             ' Removes every type with this display order, then appends the reloaded rows at the
             ' end, so list order changes after a refresh.
+            cacheList = New List(Of CachedCustomerRelationshipType)(cacheList)
             cacheList.RemoveAll(Function(c) String.Equals(CStr(c.DisplayOrder), CStr(displayorder), StringComparison.InvariantCultureIgnoreCase))
             cacheList = UpdateList(cacheList, oCollection)
             CacheManager.Provider.AddItem(Of List(Of CachedCustomerRelationshipType))(GetCacheKey(), cacheList)

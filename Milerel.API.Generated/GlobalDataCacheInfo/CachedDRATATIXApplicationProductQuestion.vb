@@ -120,14 +120,15 @@ Namespace GlobalDataCacheInfo
 			Dim cachedItem As CachedDRATATIXApplicationProductQuestion
 
 			_logger.Debug(context, "Executing CachedDRATATIXApplicationProductQuestion.GetCachedData")
-			If Not CacheManager.Provider.Exists(Of System.Collections.Generic.List(Of CachedDRATATIXApplicationProductQuestion))(GetCacheKey(cmtyproductclassquestionid)) Then
+			cacheList = CacheManager.Provider.GetItem(Of System.Collections.Generic.List(Of CachedDRATATIXApplicationProductQuestion))(GetCacheKey(cmtyproductclassquestionid))
+			If cacheList Is Nothing Then
 				SyncLock DataFillLock
 					If Not CacheManager.Provider.Exists(Of System.Collections.Generic.List(Of CachedDRATATIXApplicationProductQuestion))(GetCacheKey(cmtyproductclassquestionid)) Then
 						FillData(context, cmtyproductclassquestionid)
 					End If
+					cacheList = CacheManager.Provider.GetItem(Of System.Collections.Generic.List(Of CachedDRATATIXApplicationProductQuestion))(GetCacheKey(cmtyproductclassquestionid))
 				End SyncLock
 			End If
-			cacheList = CacheManager.Provider.GetItem(Of System.Collections.Generic.List(Of CachedDRATATIXApplicationProductQuestion))(GetCacheKey(cmtyproductclassquestionid))
 			' Both IDs are Longs converted to strings, so this is plain numeric equality. It
 			' returns Nothing when no cached row matches.
 			cachedItem = cacheList.FirstOrDefault(Function(f) String.Equals(CStr(f.ApplicationProductQuestionId), CStr(applicationproductquestionid), StringComparison.InvariantCultureIgnoreCase))
@@ -157,6 +158,7 @@ Namespace GlobalDataCacheInfo
 				' The old copy is removed before UpdateList appends the reloaded row, so the ID is
 				' never listed twice. If the row no longer exists, the fill returns nothing and
 				' the question drops out of the cached list.
+				cacheList = New System.Collections.Generic.List(Of CachedDRATATIXApplicationProductQuestion)(cacheList)
 				cacheList.RemoveAll(Function(c) String.Equals(CStr(c.ApplicationProductQuestionId), CStr(applicationproductquestionid), StringComparison.InvariantCultureIgnoreCase))
 
 				cacheList = UpdateList(cacheList, oCollection)

@@ -110,16 +110,18 @@ Namespace GlobalDataCacheInfo
         Public Shared Function GetCachedData(ByVal context As BusinessContext, ByVal organizationid As System.String, ByVal organizationunitid As System.String, ByVal cmtdraftdate As System.DateTime) As CachedDRATATIXEftBankDraftSchedule
             _logger.Debug(context, "Executing CachedDRATATIXEftBankDraftSchedule.GetCachedData")
 
-            If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedDRATATIXEftBankDraftSchedule))(GetCacheKey(organizationid, organizationunitid)) Then
+            Dim cacheList As List(Of CachedDRATATIXEftBankDraftSchedule) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedDRATATIXEftBankDraftSchedule))(GetCacheKey(organizationid, organizationunitid))
+            If cacheList Is Nothing Then
                 SyncLock DataFillLock
                     If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedDRATATIXEftBankDraftSchedule))(GetCacheKey(organizationid, organizationunitid)) Then
                         FillData(context, organizationid, organizationunitid)
                     End If
+                    cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedDRATATIXEftBankDraftSchedule))(GetCacheKey(organizationid, organizationunitid))
                 End SyncLock
             End If
 
             'Filter system can be used but currently the getcacheddata with one parameter is performing LINQ queries against the cached list
-            Return [Global].CacheManager.Provider.GetItem(Of List(Of CachedDRATATIXEftBankDraftSchedule))(GetCacheKey(organizationid, organizationunitid)).FirstOrDefault(
+            Return cacheList.FirstOrDefault(
                 Function(cachedData) String.Equals(cachedData.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                      String.Equals(cachedData.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                      String.Equals(CStr(cachedData.CmtDraftDate), CStr(cmtdraftdate), StringComparison.InvariantCultureIgnoreCase))
@@ -162,6 +164,7 @@ Namespace GlobalDataCacheInfo
                 _logger.Debug(context, String.Format("Collection count after oCollection.Fill is {0}", oCollection.Count))
 
                 ' logic for refreshing a single item
+                cachedList = New List(Of CachedDRATATIXEftBankDraftSchedule)(cachedList)
                 cachedList.RemoveAll(Function(c) String.Equals(c.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                          String.Equals(c.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                          String.Equals(CStr(c.CmtDraftDate), CStr(cmtdraftdate), StringComparison.InvariantCultureIgnoreCase))

@@ -122,16 +122,18 @@ Namespace GlobalDataCacheInfo
         Public Shared Function GetCachedData(ByVal context As BusinessContext, ByVal organizationid As System.String, ByVal organizationunitid As System.String, ByVal membergroup As System.String) As CachedDRATATIXMembershipGroup
             _logger.Debug(context, "Executing CachedDRATATIXMembershipGroup.GetCachedData")
 
-            If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedDRATATIXMembershipGroup))(GetCacheKey()) Then
+            Dim cacheList As List(Of CachedDRATATIXMembershipGroup) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedDRATATIXMembershipGroup))(GetCacheKey())
+            If cacheList Is Nothing Then
                 SyncLock DataFillLock
                     If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedDRATATIXMembershipGroup))(GetCacheKey()) Then
                         FillData(context)
                     End If
+                    cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedDRATATIXMembershipGroup))(GetCacheKey())
                 End SyncLock
             End If
 
             'Filter system can be used but currently the getcacheddata with one parameter is performing LINQ queries against the cached list
-            Return [Global].CacheManager.Provider.GetItem(Of List(Of CachedDRATATIXMembershipGroup))(GetCacheKey()).FirstOrDefault(
+            Return cacheList.FirstOrDefault(
                 Function(cachedData) String.Equals(cachedData.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                      String.Equals(cachedData.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                      String.Equals(cachedData.MemberGroup, membergroup, StringComparison.InvariantCultureIgnoreCase))
@@ -171,6 +173,7 @@ Namespace GlobalDataCacheInfo
                 _logger.Debug(context, String.Format("Collection count after oCollection.Fill is {0}", oCollection.Count))
 
                 ' logic for refreshing a single item
+                cachedList = New List(Of CachedDRATATIXMembershipGroup)(cachedList)
                 cachedList.RemoveAll(Function(c) String.Equals(c.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                          String.Equals(c.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                          String.Equals(c.MemberGroup, membergroup, StringComparison.InvariantCultureIgnoreCase))

@@ -124,7 +124,8 @@ Public Class CachedGLCashAccount
     Public Shared Function GetCachedData(context As Milerel.API.Core.BusinessContext, organizationid As String, organizationunitid As String, receipttypecode As String, debitaccount As String) As CachedGLCashAccount
         _logger.Debug(context, "Executing CachedGLCashAccount.GetCachedData")
 		
-        If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode)) Then
+        Dim cacheList As List(Of CachedGLCashAccount) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode))
+        If cacheList Is Nothing Then
 			' The list is not in the cache - lock and load 
             SyncLock DataFillLock
 				' double check - once we've acquired the lock, maybe someone 
@@ -132,13 +133,14 @@ Public Class CachedGLCashAccount
                 If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode)) Then
                     FillData(context, organizationid, organizationunitid, receipttypecode)
                 End If
+                cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode))
             End SyncLock
         End If
 
 		Dim oCachedObject As CachedGLCashAccount
         ' Matching ignores case. Nothing is returned when no entry has this debit account. The
         ' organization, unit and receipt type checks repeat what the cache key already selects.
-        oCachedObject = (From t In [Global].CacheManager.Provider.GetItem(Of List(Of CachedGLCashAccount))(GetCacheKey(organizationid, organizationunitid, receipttypecode))
+        oCachedObject = (From t In cacheList
                          Where _
                             String.Equals(t.DebitAccount, debitaccount, StringComparison.InvariantCultureIgnoreCase) AndAlso _
                             String.Equals(t.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso _
@@ -181,6 +183,7 @@ Public Class CachedGLCashAccount
                                                  oCollection.Count))
             'Remove the object from the cache if it exists in the cache
 
+            oCache = New List(Of CachedGLCashAccount)(oCache)
             oCache.RemoveAll(Function(t) _
                              (String.Equals(t.DebitAccount, debitaccount, StringComparison.InvariantCultureIgnoreCase) AndAlso _
                               String.Equals(t.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso _

@@ -90,16 +90,18 @@ Namespace GlobalDataCacheInfo
 		''' <returns>The first matching cached object</returns>
 		Public Shared Function GetCachedData(ByVal context As Core.BusinessContext, ByVal countrycode As String, ByVal organizationid As String, ByVal organizationunitid As String) As CachedOrderDomesticShipCountry
 			_logger.Debug(context, "Executing CachedOrderDomesticShipCountry.GetCachedData")
-			If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedOrderDomesticShipCountry))(GetCacheKey()) Then
+			Dim cacheList As List(Of CachedOrderDomesticShipCountry) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedOrderDomesticShipCountry))(GetCacheKey())
+			If cacheList Is Nothing Then
 				SyncLock DataFillLock
 					If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedOrderDomesticShipCountry))(GetCacheKey()) Then
 						FillData(context)
 					End If
+					cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedOrderDomesticShipCountry))(GetCacheKey())
 				End SyncLock
 			End If
 			' Matching ignores case on all three fields, and a Nothing argument matches only a
 			' Nothing field. Nothing is returned when no row matches.
-			Return [Global].CacheManager.Provider.GetItem(Of List(Of CachedOrderDomesticShipCountry))(GetCacheKey()).FirstOrDefault(Function(oItem) _
+			Return cacheList.FirstOrDefault(Function(oItem) _
 						String.Equals(oItem.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso _
 						String.Equals(oItem.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso _
 						String.Equals(oItem.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase))
@@ -131,6 +133,7 @@ Namespace GlobalDataCacheInfo
 				' Old entries are removed before the fresh rows are appended; the other order
 				' would also remove the rows just read. A row no longer in the database is only
 				' removed.
+				oCacheList = New List(Of CachedOrderDomesticShipCountry)(oCacheList)
 				oCacheList.RemoveAll(Function(oItem) _
 					String.Equals(oItem.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso _
 					String.Equals(oItem.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso _

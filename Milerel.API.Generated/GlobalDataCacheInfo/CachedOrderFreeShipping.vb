@@ -114,16 +114,18 @@ Namespace GlobalDataCacheInfo
 		''' <returns>The first matching cached object</returns>
 		Public Shared Function GetCachedData(ByVal context As Core.BusinessContext, ByVal organizationid As String, ByVal organizationunitid As String, ByVal freeshippingid As String) As CachedOrderFreeShipping
 			_logger.Debug(context, "Executing CachedOrderFreeShipping.GetCachedData")
-			If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedOrderFreeShipping))(GetCacheKey(organizationid, organizationunitid)) Then
+			Dim cacheList As List(Of CachedOrderFreeShipping) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedOrderFreeShipping))(GetCacheKey(organizationid, organizationunitid))
+			If cacheList Is Nothing Then
 				SyncLock DataFillLock
 					If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedOrderFreeShipping))(GetCacheKey(organizationid, organizationunitid)) Then
 						FillData(context, organizationid, organizationunitid)
 					End If
+					cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedOrderFreeShipping))(GetCacheKey(organizationid, organizationunitid))
 				End SyncLock
 			End If
 			' Matches the offer id, organization and unit, ignoring case. Nothing is returned when
 			' no offer matches.
-			Return [Global].CacheManager.Provider.GetItem(Of List(Of CachedOrderFreeShipping))(GetCacheKey(organizationid, organizationunitid)).FirstOrDefault(Function(oItem) _
+			Return cacheList.FirstOrDefault(Function(oItem) _
 						String.Equals(oItem.FreeShippingId, freeshippingid, StringComparison.InvariantCultureIgnoreCase) AndAlso _
 						String.Equals(oItem.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso _
 						String.Equals(oItem.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase))
@@ -158,6 +160,7 @@ Namespace GlobalDataCacheInfo
 				_logger.Debug(context, String.Format("Collection count after oCollection.Fill is {0}", oCollection.Count))
 				' Old entries are removed before the fresh rows are appended; the other order
 				' would also remove the rows just read.
+				oCacheList = New List(Of CachedOrderFreeShipping)(oCacheList)
 				oCacheList.RemoveAll(Function(oItem) _
 					String.Equals(oItem.FreeShippingId, freeshippingid, StringComparison.InvariantCultureIgnoreCase) AndAlso _
 					String.Equals(oItem.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso _

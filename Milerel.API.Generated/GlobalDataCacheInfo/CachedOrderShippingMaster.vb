@@ -148,7 +148,8 @@ Namespace GlobalDataCacheInfo
             _logger.Debug(context, "Executing CachedOrderShippingMaster.GetCachedData")
 
             'While we are in this area, no other thread can come in as they all have to have this lock
-            If CacheManager.Provider.Exists(Of List(Of CachedOrderShippingMaster))(GetCacheKey()) = False Then
+            Dim cacheList As List(Of CachedOrderShippingMaster) = CacheManager.Provider.GetItem(Of List(Of CachedOrderShippingMaster))(GetCacheKey())
+            If cacheList Is Nothing Then
 
                 SyncLock DataFillLock
 
@@ -160,6 +161,7 @@ Namespace GlobalDataCacheInfo
                         FillData(context)
 
                     End If
+                    cacheList = CacheManager.Provider.GetItem(Of List(Of CachedOrderShippingMaster))(GetCacheKey())
 
                 End SyncLock
 
@@ -169,7 +171,7 @@ Namespace GlobalDataCacheInfo
             ' two Nothing values count as equal, so a Nothing argument matches only entries whose
             ' field is also Nothing. If several entries share the same keys, the first one in list
             ' order is returned.
-            Return CacheManager.Provider.GetItem(Of List(Of CachedOrderShippingMaster))(GetCacheKey()) _
+            Return cacheList _
             .FirstOrDefault(Function(x) (String.Equals(x.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase)) _
             AndAlso (String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase)) _
             AndAlso (String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase)) _
@@ -213,6 +215,7 @@ Namespace GlobalDataCacheInfo
                 _logger.Debug(context, $"Collection count after oCollection.Fill is {oactCol.Count}")
 
                 'Remove cached items matching the given keys
+                CacheList = New List(Of CachedOrderShippingMaster)(CacheList)
                 CacheList.RemoveAll(Function(x) (String.Equals(x.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase)) _
                 AndAlso (String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase)) _
                 AndAlso (String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase)) _

@@ -129,16 +129,18 @@ Namespace GlobalDataCacheInfo
 			_logger.Debug(context, "Executing CachedOrderShippingSchedule.GetCachedData")
 			Dim oCacheItem As CachedOrderShippingSchedule
 
-			If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid)) Then
+			Dim cacheList As List(Of CachedOrderShippingSchedule) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid))
+			If cacheList Is Nothing Then
 				SyncLock DataFillLock
 					If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid)) Then
 						FillData(context, shipviacode, countrycode, organizationid, organizationunitid)
 					End If
+					cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid))
 				End SyncLock
 			End If
 			' Returns the first entry matching all six values, or Nothing when none matches.
 			' String matches ignore case.
-			oCacheItem = [Global].CacheManager.Provider.GetItem(Of List(Of CachedOrderShippingSchedule))(GetCacheKey(shipviacode, countrycode, organizationid, organizationunitid)).FirstOrDefault(Function(x) (String.Equals(x.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.EffectiveBeginDate, effectivebegindate, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.LowLimit, lowlimit, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.ShipViaCode, shipviacode, StringComparison.InvariantCultureIgnoreCase)))
+			oCacheItem = cacheList.FirstOrDefault(Function(x) (String.Equals(x.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.EffectiveBeginDate, effectivebegindate, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.LowLimit, lowlimit, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.ShipViaCode, shipviacode, StringComparison.InvariantCultureIgnoreCase)))
 			Return oCacheItem
 		End Function
 
@@ -170,6 +172,7 @@ Namespace GlobalDataCacheInfo
 				' Stale copies of this schedule are removed before the reloaded rows are added, so
 				' the list never holds both. If the database no longer has the row, the entry is
 				' just dropped.
+				newList = New List(Of CachedOrderShippingSchedule)(newList)
 				newList.RemoveAll(Function(x) (String.Equals(x.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.EffectiveBeginDate, effectivebegindate, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.LowLimit, lowlimit, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.ShipViaCode, shipviacode, StringComparison.InvariantCultureIgnoreCase)))
 				newList = UpdateList(newList, oCollection)
 				' The edited list is stored again under the same key so the cache holds the

@@ -133,14 +133,16 @@ Public Property CountryCode() As String
 		''' </summary>
 		Public Shared Function GetCachedData(context As BusinessContext, organizationid As String, organizationunitid As String, shippingcalculationcode As String, shipviacode As String, countrycode As String, effectivebegindate As Date) As CachedOrderShippingSimpleDetail
 			_logger.Debug(context, "Executing CachedOrderShippingSimpleDetail.GetCachedData")
-			If (Not [Global].CacheManager.Provider.Exists(Of List(Of CachedOrderShippingSimpleDetail))(GetCacheKey(organizationid, organizationunitid, shippingcalculationcode, shipviacode, countrycode))) Then
+			Dim cacheList As List(Of CachedOrderShippingSimpleDetail) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedOrderShippingSimpleDetail))(GetCacheKey(organizationid, organizationunitid, shippingcalculationcode, shipviacode, countrycode))
+			If cacheList Is Nothing Then
 				SyncLock DataFillLock
 					If (Not [Global].CacheManager.Provider.Exists(Of List(Of CachedOrderShippingSimpleDetail))(GetCacheKey(organizationid, organizationunitid, shippingcalculationcode, shipviacode, countrycode))) Then
 						FillData(context, organizationid, organizationunitid, shippingcalculationcode, shipviacode, countrycode)
 					End If
+					cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedOrderShippingSimpleDetail))(GetCacheKey(organizationid, organizationunitid, shippingcalculationcode, shipviacode, countrycode))
 				End SyncLock
 			End If
-			Dim oCachedData As CachedOrderShippingSimpleDetail = [Global].CacheManager.Provider.GetItem(Of List(Of CachedOrderShippingSimpleDetail))(GetCacheKey(organizationid, organizationunitid, shippingcalculationcode, shipviacode, countrycode)).FirstOrDefault(Function(mycachedDataItem) _
+			Dim oCachedData As CachedOrderShippingSimpleDetail = cacheList.FirstOrDefault(Function(mycachedDataItem) _
 			String.Equals(mycachedDataItem.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) _
 			AndAlso String.Equals(mycachedDataItem.EffectiveBeginDate, effectivebegindate, StringComparison.InvariantCultureIgnoreCase) _
 			AndAlso String.Equals(mycachedDataItem.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) _
@@ -194,6 +196,7 @@ Public Property CountryCode() As String
 				' Old rows for this date are dropped before the reloaded ones are appended. A row
 				' deleted at the source therefore disappears and no row is doubled. The reloaded
 				' rows end up at the end of the list.
+				cacheList = New List(Of CachedOrderShippingSimpleDetail)(cacheList)
 				cacheList.RemoveAll(Function(mycachedDataItem) _
 				String.Equals(mycachedDataItem.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) _
 				AndAlso String.Equals(mycachedDataItem.EffectiveBeginDate, effectivebegindate, StringComparison.InvariantCultureIgnoreCase) _

@@ -100,14 +100,16 @@ Public Property StandaloneFlag() As Boolean
 		''' </summary>
 		Public Shared Function GetCachedData(context As BusinessContext, application As String) As CachedPersonaSecurityApplication
 			_logger.Debug(context, "Executing CachedPersonaSecurityApplication.GetCachedData")
-			If (Not [Global].CacheManager.Provider.Exists(Of List(Of CachedPersonaSecurityApplication))(GetCacheKey())) Then
+			Dim cacheList As List(Of CachedPersonaSecurityApplication) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedPersonaSecurityApplication))(GetCacheKey())
+			If cacheList Is Nothing Then
 				SyncLock DataFillLock
 					If (Not [Global].CacheManager.Provider.Exists(Of List(Of CachedPersonaSecurityApplication))(GetCacheKey())) Then
 						FillData(context)
 					End If
+					cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedPersonaSecurityApplication))(GetCacheKey())
 				End SyncLock
 			End If
-			Dim oCachedData As CachedPersonaSecurityApplication = [Global].CacheManager.Provider.GetItem(Of List(Of CachedPersonaSecurityApplication))(GetCacheKey()).FirstOrDefault(Function(mycachedDataItem) _
+			Dim oCachedData As CachedPersonaSecurityApplication = cacheList.FirstOrDefault(Function(mycachedDataItem) _
 			String.Equals(mycachedDataItem.Application, application, StringComparison.InvariantCultureIgnoreCase))
 			Return oCachedData
 		End Function
@@ -139,6 +141,7 @@ Public Property StandaloneFlag() As Boolean
 				' Old rows are removed before the reloaded ones are appended. An application
 				' deleted at the source therefore disappears and no duplicates remain. The
 				' reloaded rows go to the end of the list.
+				cacheList = New List(Of CachedPersonaSecurityApplication)(cacheList)
 				cacheList.RemoveAll(Function(mycachedDataItem) _
 				String.Equals(mycachedDataItem.Application, application, StringComparison.InvariantCultureIgnoreCase))
 				cacheList = UpdateList(cacheList, oCollection)

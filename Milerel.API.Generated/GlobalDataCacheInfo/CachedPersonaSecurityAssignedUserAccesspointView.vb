@@ -95,17 +95,19 @@ Namespace GlobalDataCacheInfo
 
         Public Shared Function GetCachedData(context As API.Core.BusinessContext, organizationid As String, organizationunitid As String, userid As String, accesspoint As String) As CachedPersonaSecurityAssignedUserAccesspointView
             _logger.Debug(context, "Executing CachedPersonaSecurityAssignedUserAccesspointView.GetCachedData")
-            If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedPersonaSecurityAssignedUserAccesspointView))(GetCacheKey(organizationid, organizationunitid, userid)) Then
+            Dim cacheList As List(Of CachedPersonaSecurityAssignedUserAccesspointView) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedPersonaSecurityAssignedUserAccesspointView))(GetCacheKey(organizationid, organizationunitid, userid))
+            If cacheList Is Nothing Then
                 SyncLock DataFillLock
                     If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedPersonaSecurityAssignedUserAccesspointView))(GetCacheKey(organizationid, organizationunitid, userid)) Then
                         FillData(context, organizationid, organizationunitid, userid)
                     End If
+                    cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedPersonaSecurityAssignedUserAccesspointView))(GetCacheKey(organizationid, organizationunitid, userid))
                 End SyncLock
             End If
 
             ' Returns Nothing when no cached row matches; if several match, the first in load
             ' order is returned.
-            Return [Global].CacheManager.Provider.GetItem(Of List(Of CachedPersonaSecurityAssignedUserAccesspointView))(GetCacheKey(organizationid, organizationunitid, userid)).FirstOrDefault(Function(obj) String.Equals(obj.UserId, userid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.Accesspoint, accesspoint, StringComparison.InvariantCultureIgnoreCase))
+            Return cacheList.FirstOrDefault(Function(obj) String.Equals(obj.UserId, userid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.Accesspoint, accesspoint, StringComparison.InvariantCultureIgnoreCase))
         End Function
 
         ''' <summary>
@@ -132,6 +134,7 @@ Namespace GlobalDataCacheInfo
                 ' Matching rows are removed before the reloaded ones are appended, so the access
                 ' point is not listed twice. If the reload finds no rows, the access point drops
                 ' out of the list.
+                cachedList = New List(Of CachedPersonaSecurityAssignedUserAccesspointView)(cachedList)
                 cachedList.RemoveAll(Function(obj) String.Equals(obj.UserId, userid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.Accesspoint, accesspoint, StringComparison.InvariantCultureIgnoreCase))
                 cachedList = UpdateList(cachedList, oCollection)
                 ' Writes the list back under the same key, so the provider holds the patched list

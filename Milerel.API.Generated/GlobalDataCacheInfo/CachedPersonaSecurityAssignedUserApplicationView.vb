@@ -107,18 +107,20 @@ Namespace GlobalDataCacheInfo
 
         Public Shared Function GetCachedData(context As API.Core.BusinessContext, organizationid As String, organizationunitid As String, applicationtypecode As String, userid As String, application As String, permissioncode As String) As CachedPersonaSecurityAssignedUserApplicationView
             _logger.Debug(context, "Executing CachedPersonaSecurityAssignedUserApplicationView.GetCachedData")
-            If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedPersonaSecurityAssignedUserApplicationView))(GetCacheKey(organizationid, organizationunitid, applicationtypecode, userid)) Then
+            Dim cacheList As List(Of CachedPersonaSecurityAssignedUserApplicationView) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedPersonaSecurityAssignedUserApplicationView))(GetCacheKey(organizationid, organizationunitid, applicationtypecode, userid))
+            If cacheList Is Nothing Then
                 SyncLock DataFillLock
                     If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedPersonaSecurityAssignedUserApplicationView))(GetCacheKey(organizationid, organizationunitid, applicationtypecode, userid)) Then
                         FillData(context, organizationid, organizationunitid, applicationtypecode, userid)
                     End If
+                    cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedPersonaSecurityAssignedUserApplicationView))(GetCacheKey(organizationid, organizationunitid, applicationtypecode, userid))
                 End SyncLock
             End If
 
             ' A row is identified by application and permission code together, since one
             ' application can be listed once per permission. Returns Nothing when no cached row
             ' matches; if several match, the first in load order is returned.
-            Return [Global].CacheManager.Provider.GetItem(Of List(Of CachedPersonaSecurityAssignedUserApplicationView))(GetCacheKey(organizationid, organizationunitid, applicationtypecode, userid)).FirstOrDefault(Function(obj) String.Equals(obj.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.ApplicationTypeCode, applicationtypecode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.UserId, userid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.Application, application, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.PermissionCode, permissioncode, StringComparison.InvariantCultureIgnoreCase))
+            Return cacheList.FirstOrDefault(Function(obj) String.Equals(obj.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.ApplicationTypeCode, applicationtypecode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.UserId, userid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.Application, application, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.PermissionCode, permissioncode, StringComparison.InvariantCultureIgnoreCase))
         End Function
 
         ''' <summary>
@@ -149,6 +151,7 @@ Namespace GlobalDataCacheInfo
                 ' before the reloaded ones are appended, so they are not listed twice. Other
                 ' permissions of the same application stay. If the reload finds no rows, the pair
                 ' drops out of the list.
+                cachedList = New List(Of CachedPersonaSecurityAssignedUserApplicationView)(cachedList)
                 cachedList.RemoveAll(Function(obj) String.Equals(obj.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.ApplicationTypeCode, applicationtypecode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.UserId, userid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.Application, application, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(obj.PermissionCode, permissioncode, StringComparison.InvariantCultureIgnoreCase))
                 cachedList = UpdateList(cachedList, oCollection)
                 ' Writes the list back under the same key, so the provider holds the patched list

@@ -76,22 +76,24 @@ Namespace GlobalDataCacheInfo
         End Function
         Public Shared Function GetCachedData(context As BusinessContext, organizationid As String, organizationunitid As String, interfacename As String, recordtype As String, interfaceext As String, parametername As String) As CachedApplicationInterfaceParameterDetail
             _logger.Debug(context, "Executing CachedApplicationInterfaceParameterDetail.GetCachedData")
-            If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedApplicationInterfaceParameterDetail))(GetCacheKey()) Then
+            Dim cacheList As List(Of CachedApplicationInterfaceParameterDetail) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationInterfaceParameterDetail))(GetCacheKey())
+            If cacheList Is Nothing Then
                 SyncLock DataFillLock
                     If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedApplicationInterfaceParameterDetail))(GetCacheKey()) Then
                         FillData(context)
                     End If
+                    cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationInterfaceParameterDetail))(GetCacheKey())
                 End SyncLock
             End If
             ' All six keys are compared case-insensitively. String.Equals treats two Nothing
             ' values as equal, so a Nothing argument matches only rows where that field is
             ' Nothing.
-            Dim foundObject = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationInterfaceParameterDetail))(GetCacheKey()).FirstOrDefault(Function(f) String.Equals(f.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.InterfaceName, interfacename, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.RecordType, recordtype, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.InterfaceExt, interfaceext, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.ParameterName, parametername, StringComparison.InvariantCultureIgnoreCase))
+            Dim foundObject = cacheList.FirstOrDefault(Function(f) String.Equals(f.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.InterfaceName, interfacename, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.RecordType, recordtype, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.InterfaceExt, interfaceext, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.ParameterName, parametername, StringComparison.InvariantCultureIgnoreCase))
             ' If there is no exact match, the lookup is retried with organization and unit both
             ' set to "STARTUP", keeping the other four keys the same. If that also fails, the
             ' result is Nothing.
             If foundObject Is Nothing Then
-                foundObject = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationInterfaceParameterDetail))(GetCacheKey()).FirstOrDefault(Function(f) String.Equals(f.OrganizationId, "STARTUP", StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.OrganizationUnitId, "STARTUP", StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.InterfaceName, interfacename, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.RecordType, recordtype, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.InterfaceExt, interfaceext, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.ParameterName, parametername, StringComparison.InvariantCultureIgnoreCase))
+                foundObject = cacheList.FirstOrDefault(Function(f) String.Equals(f.OrganizationId, "STARTUP", StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.OrganizationUnitId, "STARTUP", StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.InterfaceName, interfacename, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.RecordType, recordtype, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.InterfaceExt, interfaceext, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(f.ParameterName, parametername, StringComparison.InvariantCultureIgnoreCase))
             End If
             Return foundObject
         End Function
@@ -126,6 +128,7 @@ Namespace GlobalDataCacheInfo
                 ' the updated rows would sit beside the old ones, and FirstOrDefault could return
                 ' the stale one. A row deleted at the source stays removed because nothing comes
                 ' back to replace it.
+                cacheList = New List(Of CachedApplicationInterfaceParameterDetail)(cacheList)
                 cacheList.RemoveAll(Function(o) String.Equals(o.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(o.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(o.InterfaceName, interfacename, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(o.RecordType, recordtype, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(o.InterfaceExt, interfaceext, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(o.ParameterName, parametername, StringComparison.InvariantCultureIgnoreCase))
                 cacheList = UpdateList(cacheList, oCollection)
                 ' Stores the list again under the same key after it has been changed in place.
@@ -206,14 +209,16 @@ Namespace GlobalDataCacheInfo
         ''' </summary>
         Public Shared Function GetCachedData(context As BusinessContext, language As String) As CachedApplicationLanguage
             _logger.Debug(context, "Executing CachedApplicationLanguage.GetCachedData")
-            If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedApplicationLanguage))(GetCacheKey()) Then
+            Dim cacheList As List(Of CachedApplicationLanguage) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationLanguage))(GetCacheKey())
+            If cacheList Is Nothing Then
                 SyncLock DataFillLock
                     If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedApplicationLanguage))(GetCacheKey()) Then
                         FillData(context)
                     End If
+                    cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationLanguage))(GetCacheKey())
                 End SyncLock
             End If
-            Return [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationLanguage))(GetCacheKey()).FirstOrDefault(Function(f) String.Equals(f.Language, language, StringComparison.InvariantCultureIgnoreCase))
+            Return cacheList.FirstOrDefault(Function(f) String.Equals(f.Language, language, StringComparison.InvariantCultureIgnoreCase))
         End Function
         Public Shared Sub ClearCachedData(context As BusinessContext)
             _logger.Debug(context, "Executing CachedApplicationLanguage.ClearCachedData")
@@ -236,6 +241,7 @@ Namespace GlobalDataCacheInfo
                 oCollection.Filter.Add("ActiveFlag", TIMSS.Enumerations.QueryOperatorEnum.IsEqualTo, "Y")
                 oCollection.Fill()
                 _logger.Debug(context, $"Collection count after oCollection.Fill is {oCollection.Count}")
+                cacheList = New List(Of CachedApplicationLanguage)(cacheList)
                 cacheList.RemoveAll(Function(o) String.Equals(o.Language, language, StringComparison.InvariantCultureIgnoreCase))
                 cacheList = UpdateList(cacheList, oCollection)
                 ' UpdateList returns a new sorted list. The RemoveAll above changed the old list,

@@ -183,17 +183,19 @@ Namespace GlobalDataCacheInfo
 
         _logger.Debug(context, "Executing DRATATIXCachedApplicationCode.GetCachedData")
 
-        If (Not CacheManager.Provider.Exists(Of List(Of DRATATIXCachedApplicationCode))(GetCacheKey(organizationid, organizationunitid))) Then
+        Dim cacheList As List(Of DRATATIXCachedApplicationCode) = CacheManager.Provider.GetItem(Of List(Of DRATATIXCachedApplicationCode))(GetCacheKey(organizationid, organizationunitid))
+        If cacheList Is Nothing Then
             SyncLock DataFillLock
                 If (Not CacheManager.Provider.Exists(Of List(Of DRATATIXCachedApplicationCode))(GetCacheKey(organizationid, organizationunitid))) Then
                     FillData(context, organizationid, organizationunitid)
                 End If
+                cacheList = CacheManager.Provider.GetItem(Of List(Of DRATATIXCachedApplicationCode))(GetCacheKey(organizationid, organizationunitid))
             End SyncLock
         End If
 
         ' Comparisons use invariant culture and ignore case. With no match this returns Nothing,
         ' and with several matches the first in list order wins.
-        Return (From x In CacheManager.Provider.GetItem(Of List(Of DRATATIXCachedApplicationCode))(GetCacheKey(organizationid, organizationunitid)) Where String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Type, type, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Code, code, StringComparison.InvariantCultureIgnoreCase)).FirstOrDefault()
+        Return (From x In cacheList Where String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Type, type, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Code, code, StringComparison.InvariantCultureIgnoreCase)).FirstOrDefault()
 
     End Function
 
@@ -234,6 +236,7 @@ Namespace GlobalDataCacheInfo
 
             ' Removes every cached entry matching the five values case-insensitively, so a code
             ' that is now inactive or gone is dropped and not re-added.
+            oCache = New List(Of DRATATIXCachedApplicationCode)(oCache)
             oCache.RemoveAll(Function(x) String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Type, type, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Code, code, StringComparison.InvariantCultureIgnoreCase))
 
             ' Refreshed entries are appended at the end of the list, so list order no longer
@@ -355,17 +358,19 @@ End Class
 
         _logger.Debug(context, "Executing DRATATIXCachedApplicationParameter.GetCachedData")
 
-        If (Not CacheManager.Provider.Exists(Of List(Of DRATATIXCachedApplicationParameter))(GetCacheKey(organizationid, organizationunitid))) Then
+        Dim cacheList As List(Of DRATATIXCachedApplicationParameter) = CacheManager.Provider.GetItem(Of List(Of DRATATIXCachedApplicationParameter))(GetCacheKey(organizationid, organizationunitid))
+        If cacheList Is Nothing Then
             SyncLock DataFillLock
                 If (Not CacheManager.Provider.Exists(Of List(Of DRATATIXCachedApplicationParameter))(GetCacheKey(organizationid, organizationunitid))) Then
                     FillData(context, organizationid, organizationunitid)
                 End If
+                cacheList = CacheManager.Provider.GetItem(Of List(Of DRATATIXCachedApplicationParameter))(GetCacheKey(organizationid, organizationunitid))
             End SyncLock
         End If
 
         ' Comparisons use invariant culture and ignore case; returns Nothing when no parameter
         ' matches.
-        Return (From x In CacheManager.Provider.GetItem(Of List(Of DRATATIXCachedApplicationParameter))(GetCacheKey(organizationid, organizationunitid)) Where String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.ParameterName, parametername, StringComparison.InvariantCultureIgnoreCase)).FirstOrDefault()
+        Return (From x In cacheList Where String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.ParameterName, parametername, StringComparison.InvariantCultureIgnoreCase)).FirstOrDefault()
 
     End Function
 
@@ -400,6 +405,7 @@ End Class
 
             ' A parameter deleted from the data layer is removed here and comes back empty from
             ' Fill, so it leaves the cache.
+            oCache = New List(Of DRATATIXCachedApplicationParameter)(oCache)
             oCache.RemoveAll(Function(x) String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.ParameterName, parametername, StringComparison.InvariantCultureIgnoreCase))
 
             ' Reloaded parameters go to the end of the list.

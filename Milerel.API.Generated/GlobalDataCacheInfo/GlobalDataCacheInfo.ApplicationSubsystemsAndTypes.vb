@@ -109,14 +109,15 @@ Namespace GlobalDataCacheInfo
         Public Shared Function GetCachedData(context As BusinessContext, subsystem As String) As CachedApplicationSubsystem
             _logger.Debug(context, "Executing CachedApplicationSubsystem.GetCachedData")
 
-            If CacheManager.Provider.Exists(Of List(Of CachedApplicationSubsystem))(GetCacheKey) = False Then
+            Dim cacheData As List(Of CachedApplicationSubsystem) = CacheManager.Provider.GetItem(Of List(Of CachedApplicationSubsystem))(GetCacheKey)
+            If cacheData Is Nothing Then
                 SyncLock (DataFillLock)
                     If CacheManager.Provider.Exists(Of List(Of CachedApplicationSubsystem))(GetCacheKey()) = False Then
                         FillData(context)
                     End If
+                    cacheData = CacheManager.Provider.GetItem(Of List(Of CachedApplicationSubsystem))(GetCacheKey)
                 End SyncLock
             End If
-            Dim cacheData As List(Of CachedApplicationSubsystem) = CacheManager.Provider.GetItem(Of List(Of CachedApplicationSubsystem))(GetCacheKey)
             ' The match ignores case, so a request for "ab" finds an entry stored as "AB". If
             ' nothing matches, the result is Nothing, and callers must handle that. If several
             ' entries match, the first in load order wins.
@@ -155,6 +156,7 @@ Namespace GlobalDataCacheInfo
                 ' Old matching entries are removed before the reloaded ones are appended.
                 ' Otherwise each refresh would leave a duplicate. Removal ignores case, the same
                 ' way lookups do.
+                cacheData = New List(Of CachedApplicationSubsystem)(cacheData)
                 cacheData.RemoveAll(Function(x As CachedApplicationSubsystem) String.Equals(x.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase))
                 ' The reloaded entries go to the end of the list, so a refreshed entry can change
                 ' position relative to the others.
@@ -267,14 +269,15 @@ Namespace GlobalDataCacheInfo
         Public Shared Function GetCachedData(context As BusinessContext, subsystem As String, type As String) As CachedApplicationType
             _logger.Debug(context, "Executing CachedApplicationType.GetCachedData")
 
-            If CacheManager.Provider.Exists(Of List(Of CachedApplicationType))(GetCacheKey) = False Then
+            Dim cacheData As List(Of CachedApplicationType) = CacheManager.Provider.GetItem(Of List(Of CachedApplicationType))(GetCacheKey)
+            If cacheData Is Nothing Then
                 SyncLock (DataFillLock)
                     If CacheManager.Provider.Exists(Of List(Of CachedApplicationType))(GetCacheKey()) = False Then
                         FillData(context)
                     End If
+                    cacheData = CacheManager.Provider.GetItem(Of List(Of CachedApplicationType))(GetCacheKey)
                 End SyncLock
             End If
-            Dim cacheData As List(Of CachedApplicationType) = CacheManager.Provider.GetItem(Of List(Of CachedApplicationType))(GetCacheKey)
             ' A match needs both subsystem and type to be equal, ignoring case for each. A match
             ' on subsystem alone is not enough.
             Return cacheData.FirstOrDefault(Function(x) String.Equals(x.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Type, type, StringComparison.InvariantCultureIgnoreCase))
@@ -313,6 +316,7 @@ Namespace GlobalDataCacheInfo
                 _logger.Debug(context, $"Collection count after oCollection.Fill is {oCollection.Count}")
                 ' Both subsystem and type must match for an entry to be removed. Other types in
                 ' the same subsystem are left in place.
+                cacheData = New List(Of CachedApplicationType)(cacheData)
                 cacheData.RemoveAll(Function(x As CachedApplicationType) String.Equals(x.Subsystem, subsystem, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.Type, type, StringComparison.InvariantCultureIgnoreCase))
                 cacheData = UpdateList(cacheData, oCollection)
                 CacheManager.Provider.AddItem(Of List(Of CachedApplicationType))(GetCacheKey(), cacheData)

@@ -104,11 +104,13 @@ Namespace GlobalDataCacheInfo
         Public Shared Function GetCachedData(context As Milerel.API.Core.BusinessContext, userid As String) As CachedDRATATIXPersonaSecurityUser
 
             _logger.Debug(context, "Executing CachedDRATATIXPersonaSecurityUser.GetCachedData")
-            If CacheManager.Provider.Exists(Of List(Of CachedDRATATIXPersonaSecurityUser))(CachedDRATATIXPersonaSecurityUser.GetCacheKey) = False Then
+            Dim cacheList As List(Of CachedDRATATIXPersonaSecurityUser) = CacheManager.Provider.GetItem(Of List(Of CachedDRATATIXPersonaSecurityUser))(CachedDRATATIXPersonaSecurityUser.GetCacheKey)
+            If cacheList Is Nothing Then
                 SyncLock (CachedDRATATIXPersonaSecurityUser.DataFillLock)
                     If (CacheManager.Provider.Exists(Of List(Of CachedDRATATIXPersonaSecurityUser))(CachedDRATATIXPersonaSecurityUser.GetCacheKey) = False) Then
                         FillData(context)
                     End If
+                    cacheList = CacheManager.Provider.GetItem(Of List(Of CachedDRATATIXPersonaSecurityUser))(CachedDRATATIXPersonaSecurityUser.GetCacheKey)
 
                 End SyncLock
             End If
@@ -116,7 +118,7 @@ Namespace GlobalDataCacheInfo
 
             ' A user can have one row per branch, and FirstOrDefault returns only the first. It
             ' returns Nothing when the user is not in the list.
-            Dim oEntry As CachedDRATATIXPersonaSecurityUser = (From item In CacheManager.Provider.GetItem(Of List(Of CachedDRATATIXPersonaSecurityUser))(CachedDRATATIXPersonaSecurityUser.GetCacheKey) _
+            Dim oEntry As CachedDRATATIXPersonaSecurityUser = (From item In cacheList _
                                           Where (String.Equals(item.UserId, userid, StringComparison.InvariantCultureIgnoreCase))).FirstOrDefault
 
             Return oEntry
@@ -153,6 +155,7 @@ Namespace GlobalDataCacheInfo
                 ' Old rows for the user are removed before the reloaded ones are added, so a
                 ' refresh replaces rows instead of duplicating them. If the user now has no rows,
                 ' the refresh only removes them.
+                cacheList = New List(Of CachedDRATATIXPersonaSecurityUser)(cacheList)
                 cacheList.RemoveAll(Function(k) String.Equals(k.UserId, userid, StringComparison.InvariantCultureIgnoreCase))
 
                 cacheList = UpdateList(cacheList, oCollection)
@@ -309,17 +312,19 @@ Namespace GlobalDataCacheInfo
         Public Shared Function GetCachedData(context As Milerel.API.Core.BusinessContext, subsystem As String, productclasscode As String, organizationid As String, organizationunitid As String, productclassquestionid As Long) As CachedDRATATIXProductClassQuestion
 
             _logger.Debug(context, "Executing CachedDRATATIXProductClassQuestion.GetCachedData")
-            If CacheManager.Provider.Exists(Of List(Of CachedDRATATIXProductClassQuestion))(CachedDRATATIXProductClassQuestion.GetCacheKey(subsystem, productclasscode, organizationid, organizationunitid)) = False Then
+            Dim cacheList As List(Of CachedDRATATIXProductClassQuestion) = CacheManager.Provider.GetItem(Of List(Of CachedDRATATIXProductClassQuestion))(CachedDRATATIXProductClassQuestion.GetCacheKey(subsystem, productclasscode, organizationid, organizationunitid))
+            If cacheList Is Nothing Then
                 SyncLock (CachedDRATATIXProductClassQuestion.DataFillLock)
                     If (CacheManager.Provider.Exists(Of List(Of CachedDRATATIXProductClassQuestion))(CachedDRATATIXProductClassQuestion.GetCacheKey(subsystem, productclasscode, organizationid, organizationunitid)) = False) Then
                         FillData(context, subsystem, productclasscode, organizationid, organizationunitid)
                     End If
+                    cacheList = CacheManager.Provider.GetItem(Of List(Of CachedDRATATIXProductClassQuestion))(CachedDRATATIXProductClassQuestion.GetCacheKey(subsystem, productclasscode, organizationid, organizationunitid))
 
                 End SyncLock
             End If
 
 
-            Dim oEntry As CachedDRATATIXProductClassQuestion = (From item In CacheManager.Provider.GetItem(Of List(Of CachedDRATATIXProductClassQuestion))(CachedDRATATIXProductClassQuestion.GetCacheKey(subsystem, productclasscode, organizationid, organizationunitid)) _
+            Dim oEntry As CachedDRATATIXProductClassQuestion = (From item In cacheList _
                                           Where (String.Equals(CStr(item.ProductClassQuestionId), CStr(productclassquestionid), StringComparison.InvariantCultureIgnoreCase))).FirstOrDefault
 
             Return oEntry
@@ -356,6 +361,7 @@ Namespace GlobalDataCacheInfo
                 ' Ids are compared as text. Because CStr of a Long gives the same digits on both
                 ' sides, for example 42 and "42", this matches the same entries as numeric
                 ' equality.
+                cacheList = New List(Of CachedDRATATIXProductClassQuestion)(cacheList)
                 cacheList.RemoveAll(Function(k) String.Equals(CStr(k.ProductClassQuestionId), CStr(productclassquestionid), StringComparison.InvariantCultureIgnoreCase))
 
                 cacheList = UpdateList(cacheList, oCollection)

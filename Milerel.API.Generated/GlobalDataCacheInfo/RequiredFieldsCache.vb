@@ -128,16 +128,18 @@ Public Class CachedCustomerAddressDetailStructure
     Public Shared Function GetCachedData(context As Core.BusinessContext, recordtype As Char, fieldname As String) As CachedCustomerAddressDetailStructure
         _logger.Debug(context, "Executing CachedCustomerAddressDetailStructure.GetCachedData")
 
-        If Not CacheManager.Provider.Exists(Of List(Of CachedCustomerAddressDetailStructure))(GetCacheKey(recordtype)) Then
+        Dim cacheList As List(Of CachedCustomerAddressDetailStructure) = CacheManager.Provider.GetItem(Of List(Of CachedCustomerAddressDetailStructure))(GetCacheKey(recordtype))
+        If cacheList Is Nothing Then
             SyncLock DataFillLock
                 If Not CacheManager.Provider.Exists(Of List(Of CachedCustomerAddressDetailStructure))(GetCacheKey(recordtype)) Then
                     FillData(context, recordtype)
                 End If
+                cacheList = CacheManager.Provider.GetItem(Of List(Of CachedCustomerAddressDetailStructure))(GetCacheKey(recordtype))
             End SyncLock
         End If
         ' The field name is matched without regard to case. The first match wins when several rows
         ' share a field name, and Nothing is returned when none match.
-        Return CacheManager.Provider.GetItem(Of List(Of CachedCustomerAddressDetailStructure))(GetCacheKey(recordtype)).FirstOrDefault(Function(c) String.Equals(c.FieldName, fieldname, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(CStr(c.RecordType), CStr(recordtype), StringComparison.InvariantCultureIgnoreCase))
+        Return cacheList.FirstOrDefault(Function(c) String.Equals(c.FieldName, fieldname, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(CStr(c.RecordType), CStr(recordtype), StringComparison.InvariantCultureIgnoreCase))
     End Function
 
 #End Region
@@ -180,6 +182,7 @@ Public Class CachedCustomerAddressDetailStructure
             _logger.Debug(context, $"Collection count after oCollection.Fill is {oCollection.Count}")
 
             'Remove previously stored rows for the key
+            cacheList = New List(Of CachedCustomerAddressDetailStructure)(cacheList)
             cacheList.RemoveAll(Function(c) String.Equals(c.FieldName, fieldname, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(CStr(c.RecordType), CStr(recordtype), StringComparison.InvariantCultureIgnoreCase))
 
             ' The old rows for the field were removed first. If the fill found no row, the field
@@ -319,16 +322,18 @@ Public Class CachedCustomerAddressStructure
     Public Shared Function GetCachedData(context As Core.BusinessContext, countrycode As String, fieldname As String) As CachedCustomerAddressStructure
         _logger.Debug(context, "Executing CachedCustomerAddressStructure.GetCachedData")
 
-        If Not CacheManager.Provider.Exists(Of List(Of CachedCustomerAddressStructure))(GetCacheKey(countrycode)) Then
+        Dim cacheList As List(Of CachedCustomerAddressStructure) = CacheManager.Provider.GetItem(Of List(Of CachedCustomerAddressStructure))(GetCacheKey(countrycode))
+        If cacheList Is Nothing Then
             SyncLock DataFillLock
                 If Not CacheManager.Provider.Exists(Of List(Of CachedCustomerAddressStructure))(GetCacheKey(countrycode)) Then
                     FillData(context, countrycode)
                 End If
+                cacheList = CacheManager.Provider.GetItem(Of List(Of CachedCustomerAddressStructure))(GetCacheKey(countrycode))
             End SyncLock
         End If
         ' The field name and country code are matched without regard to case. The first match
         ' wins, and Nothing is returned when no field matches.
-        Return CacheManager.Provider.GetItem(Of List(Of CachedCustomerAddressStructure))(GetCacheKey(countrycode)).FirstOrDefault(Function(c) String.Equals(c.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(c.FieldName, fieldname, StringComparison.InvariantCultureIgnoreCase))
+        Return cacheList.FirstOrDefault(Function(c) String.Equals(c.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(c.FieldName, fieldname, StringComparison.InvariantCultureIgnoreCase))
     End Function
 
 #End Region
@@ -372,6 +377,7 @@ Public Class CachedCustomerAddressStructure
             _logger.Debug(context, $"Collection count after oCollection.Fill is {oCollection.Count}")
 
             'Remove previously stored rows for the key
+            cacheList = New List(Of CachedCustomerAddressStructure)(cacheList)
             cacheList.RemoveAll(Function(c) String.Equals(c.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(c.FieldName, fieldname, StringComparison.InvariantCultureIgnoreCase))
 
             ' If the field no longer exists or is no longer active, the fill returns nothing and
