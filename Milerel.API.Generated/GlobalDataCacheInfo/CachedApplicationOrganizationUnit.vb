@@ -190,17 +190,23 @@ Public Class CachedApplicationOrganizationUnit
                                          ByVal organizationid As String,
                                          ByVal organizationunitid As String) As CachedApplicationOrganizationUnit
         _logger.Debug(context, "Executing CachedApplicationOrganizationUnit.GetCachedData")
-        If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedApplicationOrganizationUnit))(GetCacheKey()) Then
+        Dim cacheList As List(Of CachedApplicationOrganizationUnit) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationOrganizationUnit))(GetCacheKey())
+        If cacheList Is Nothing Then
             SyncLock DataFillLock
-                If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedApplicationOrganizationUnit))(GetCacheKey()) Then
+                cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationOrganizationUnit))(GetCacheKey())
+                If cacheList Is Nothing Then
                     FillData(context)
+                    cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationOrganizationUnit))(GetCacheKey())
                 End If
             End SyncLock
         End If
         ' The match ignores case under the invariant culture. For example, "org1" finds "ORG1".
         ' String.Equals also treats two Nothing values as equal, so a Nothing argument matches a
         ' unit whose id is Nothing.
-        Dim item = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationOrganizationUnit))(GetCacheKey()).FirstOrDefault(Function(x) String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase))
+        Dim item As CachedApplicationOrganizationUnit = Nothing
+        If cacheList IsNot Nothing Then
+            item = cacheList.FirstOrDefault(Function(x) String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase))
+        End If
         Return item
     End Function
 
@@ -235,6 +241,7 @@ Public Class CachedApplicationOrganizationUnit
             ' Old entries for the unit are removed before the new rows are appended, so a refresh
             ' never leaves duplicates. When the unit is now inactive, it simply drops out of the
             ' list. This uses the same case-insensitive match as the lookup.
+            cacheList = New List(Of CachedApplicationOrganizationUnit)(cacheList)
             cacheList.RemoveAll(Function(item) String.Equals(item.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                                String.Equals(item.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase))
             ' UpdateList returns a newly sorted list, and storing that list under the same key
