@@ -102,15 +102,17 @@ Public Shared Function GetCachedData(context as BusinessContext, ByVal userid as
 End Function
 Public Shared Function GetCachedData(context as BusinessContext, ByVal userid as String, ByVal organizationid as String, ByVal organizationunitid as String, ByVal groupid as String) as CachedDRATATIXUserBranch
 	_logger.Debug(context, "Executing CachedDRATATIXUserBranch.GetCachedData")
-	If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedDRATATIXUserBranch))(GetCacheKey(userid, organizationid, organizationunitid)) Then
+	Dim cacheList As List(Of CachedDRATATIXUserBranch) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedDRATATIXUserBranch))(GetCacheKey(userid, organizationid, organizationunitid))
+	If cacheList Is Nothing Then
 		SyncLock DataFillLock
 			If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedDRATATIXUserBranch))(GetCacheKey(userid, organizationid, organizationunitid)) Then
 				FillData(context, userid, organizationid, organizationunitid)
 			End If
+			cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedDRATATIXUserBranch))(GetCacheKey(userid, organizationid, organizationunitid))
 		End SyncLock
 	End If
 	' Returns Nothing when no cached row has this user and group. Both comparisons ignore case.
-	Return [Global].CacheManager.Provider.GetItem(Of List(Of CachedDRATATIXUserBranch))(GetCacheKey(userid, organizationid, organizationunitid)).FirstOrDefault(Function(cachedata as CachedDRATATIXUserBranch) string.Equals(cachedata.UserId, userid, StringComparison.InvariantCultureIgnoreCase) AndAlso string.Equals(cachedata.GroupId, groupid, StringComparison.InvariantCultureIgnoreCase))
+	Return cacheList.FirstOrDefault(Function(cachedata as CachedDRATATIXUserBranch) string.Equals(cachedata.UserId, userid, StringComparison.InvariantCultureIgnoreCase) AndAlso string.Equals(cachedata.GroupId, groupid, StringComparison.InvariantCultureIgnoreCase))
 End Function
 Public Shared Sub ClearCachedData(context as BusinessContext, ByVal userid as String, ByVal organizationid as String, ByVal organizationunitid as String)
 	_logger.Debug(context, "Executing CachedDRATATIXUserBranch.ClearCachedData")
@@ -128,10 +130,13 @@ _logger.Debug(context, "Entering CachedDRATATIXUserBranch.RefreshCachedData")
 		Dim oCollection as API.Generated.CommunityInfo.DRATATIXUserBranches = [Global].GetCollectionReadOnly(context, Enumerations.NamespaceEnum.CommunityInfo, "DRATATIXUserBranches")
 		oCollection.Filter.Add("UserId", userid)
 		oCollection.Filter.Add("GroupId", groupid)
+		oCollection.Filter.Add("OrganizationId", organizationid)
+		oCollection.Filter.Add("OrganizationUnitId", organizationunitid)
 		oCollection.Fill()
 		_logger.Debug(context, String.Format("Collection count after oCollection.Fill is {0}", oCollection.Count))
 		' Old rows for this user and group are dropped before the fresh rows are appended, so a
 		' refresh never leaves duplicates. Matching ignores case, as the lookup by group does.
+		oCachedData = New List(Of CachedDRATATIXUserBranch)(oCachedData)
 		oCachedData.RemoveAll(Function(m) string.Equals(m.UserId, userid, StringComparison.InvariantCultureIgnoreCase) AndAlso string.Equals(m.GroupId, groupid, StringComparison.InvariantCultureIgnoreCase))
 		oCachedData = UpdateList(oCachedData, oCollection)
 		[Global].CacheManager.Provider.AddItem(Of List(Of CachedDRATATIXUserBranch))(GetCacheKey(userid, organizationid, organizationunitid), oCachedData)
