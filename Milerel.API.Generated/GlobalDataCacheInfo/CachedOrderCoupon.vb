@@ -294,8 +294,8 @@ Namespace GlobalDataCacheInfo
         End Property
 
         ''' <summary>
-        ''' Shared by all threads and both GetCachedData overloads. It guards only the full load;
-        ''' ClearCachedData and RefreshCachedData do not take it.
+        ''' Shared by all threads, both GetCachedData overloads and RefreshCachedData. It guards the
+        ''' full load and the refresh of one coupon; ClearCachedData does not take it.
         ''' </summary>
         Private Shared ReadOnly DataFillLock As New Object()
         Private Shared ReadOnly _logger As Logger = LogManager.GetCurrentClassLogger
@@ -420,7 +420,8 @@ Namespace GlobalDataCacheInfo
         Public Shared Function GetCachedData(context As BusinessContext, couponcode As String, organizationid As String, organizationunitid As String) As CachedOrderCoupon
             _logger.Debug(context, "Executing CachedOrderCoupon.GetCachedData")
             'Check to see if we already have the collection 
-            If Not CacheManager.Provider.Exists(Of List(Of CachedOrderCoupon))(GetCacheKey()) Then
+            Dim cacheList As List(Of CachedOrderCoupon) = CacheManager.Provider.GetItem(Of List(Of CachedOrderCoupon))(GetCacheKey())
+            If cacheList Is Nothing Then
                 'Someone could get in here because two threads passed the first check to see
                 'if the data is already in the cache and were blocked waiting to get in here
                 'because the other was already here filling it. We must add a second check to see
@@ -429,12 +430,13 @@ Namespace GlobalDataCacheInfo
                     If Not CacheManager.Provider.Exists(Of List(Of CachedOrderCoupon))(GetCacheKey()) Then
                         FillData(context)
                     End If
+                    cacheList = CacheManager.Provider.GetItem(Of List(Of CachedOrderCoupon))(GetCacheKey())
                 End SyncLock
             End If
             ' Returns Nothing when no entry matches. If several entries match, only the first in
             ' list order is returned. String.Equals treats two Nothing values as equal, so a
             ' Nothing argument matches entries whose field is Nothing.
-            Dim item = CacheManager.Provider.GetItem(Of List(Of CachedOrderCoupon))(GetCacheKey()).FirstOrDefault(Function(i) String.Equals(i.CouponCode, couponcode, StringComparison.InvariantCultureIgnoreCase) AndAlso
+            Dim item = cacheList.FirstOrDefault(Function(i) String.Equals(i.CouponCode, couponcode, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                          String.Equals(i.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                          String.Equals(i.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase)
                                          )
@@ -459,6 +461,7 @@ Namespace GlobalDataCacheInfo
         Public Shared Sub RefreshCachedData(context As BusinessContext, couponcode As String, organizationid As String, organizationunitid As String)
             _logger.Debug(context, "Entering CachedOrderCoupon.RefreshCachedData")
 
+            SyncLock DataFillLock
             Dim cacheList As List(Of CachedOrderCoupon) = CacheManager.Provider.GetItem(Of List(Of CachedOrderCoupon))(GetCacheKey())
             ' The list is modified only when it is already cached, so a refresh never triggers a
             ' full load.
@@ -478,7 +481,9 @@ Namespace GlobalDataCacheInfo
                 ' Removal runs before the re-read rows are appended, so a coupon that no longer
                 ' has StatusCode "A" simply drops out of the list. Matching ignores case under the
                 ' invariant culture, and every entry with this code, organization and unit is
-                ' removed, not just the first.
+                ' removed, not just the first. Changes go to a copy, so readers of the cached list
+                ' are not disturbed.
+                cacheList = New List(Of CachedOrderCoupon)(cacheList)
                 cacheList.RemoveAll(Function(i) String.Equals(i.CouponCode, couponcode, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                          String.Equals(i.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                          String.Equals(i.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase)
@@ -491,6 +496,7 @@ Namespace GlobalDataCacheInfo
                 ' GetItem returned the stored instance.
                 CacheManager.Provider.AddItem(GetCacheKey(), cacheList)
             End If
+            End SyncLock
 
             _logger.Debug(context, "Exiting CachedOrderCoupon.RefreshCachedData")
         End Sub
