@@ -12,8 +12,8 @@ Namespace GlobalDataCacheInfo
 
 #Region " Members "
         ''' <summary>
-        ''' One lock shared by every thread and caller. It guards only the initial fill, not reads,
-        ''' refresh or clear.
+        ''' One lock shared by every thread and caller. It guards the initial fill and refresh, not
+        ''' reads or clear.
         ''' </summary>
         Private Shared ReadOnly DataFillLock As New Object
         Private Shared ReadOnly _logger As Logger = LogManager.GetCurrentClassLogger()
@@ -320,18 +320,20 @@ Namespace GlobalDataCacheInfo
         ''' </summary>
         Public Shared Function GetCachedData(Context As BusinessContext, organizationid As String, organizationunitid As String, productdiscountid As String) As CachedProductDiscount
             _logger.Debug(Context, "Executing CachedProductDiscount.GetCachedData")
-            If Not CacheManager.Provider.Exists(Of List(Of Milerel.API.Generated.GlobalDataCacheInfo.CachedProductDiscount))(GetCacheKey) Then
+            Dim cachedList = CacheManager.Provider.GetItem(Of List(Of Milerel.API.Generated.GlobalDataCacheInfo.CachedProductDiscount))(GetCacheKey)
+            If cachedList Is Nothing Then
                 SyncLock DataFillLock
                     If Not CacheManager.Provider.Exists(Of List(Of Milerel.API.Generated.GlobalDataCacheInfo.CachedProductDiscount))(GetCacheKey) Then
                         FillData(Context)
                     End If
+                    cachedList = CacheManager.Provider.GetItem(Of List(Of Milerel.API.Generated.GlobalDataCacheInfo.CachedProductDiscount))(GetCacheKey)
                 End SyncLock
             End If
 
             ' Matches all three keys with an invariant, case-insensitive comparison, so "ABC" and
             ' "abc" find the same rule. Only the first match is returned, and Nothing if none
             ' match. A Nothing argument matches only rules whose field is also Nothing.
-            Dim result = CacheManager.Provider.GetItem(Of List(Of Milerel.API.Generated.GlobalDataCacheInfo.CachedProductDiscount))(GetCacheKey).FirstOrDefault(Function(r)
+            Dim result = cachedList.FirstOrDefault(Function(r)
                                                                                        Return String.Equals(r.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(r.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(r.ProductDiscountId, productdiscountid, StringComparison.InvariantCultureIgnoreCase)
                                                                                    End Function)
 
@@ -355,8 +357,10 @@ Namespace GlobalDataCacheInfo
 
             ' Refresh only works on a list that is already cached. If none is returned, nothing is
             ' fetched or stored, and the next GetCachedData call loads the full set instead.
+            SyncLock DataFillLock
             Dim resultList = CacheManager.Provider.GetItem(Of List(Of CachedProductDiscount))(GetCacheKey)
             If (resultList IsNot Nothing) Then
+                resultList = New List(Of CachedProductDiscount)(resultList)
                 Dim oCollection = CType(GetCollectionReadOnly(Context, TIMSS.Enumerations.NamespaceEnum.ProductInfo, "ProductDiscounts"), Milerel.API.Generated.ProductInfo.ProductDiscounts)
                 ' These filters restrict the fetch to rows with the same three keys that RemoveAll
                 ' matches below.
@@ -380,6 +384,7 @@ Namespace GlobalDataCacheInfo
                 ' rows.
                 CacheManager.Provider.AddItem(Of List(Of CachedProductDiscount))(GetCacheKey, resultList)
             End If
+            End SyncLock
 
             _logger.Debug(Context, "Exiting CachedProductDiscount.RefreshCachedData")
         End Sub
