@@ -109,10 +109,16 @@ Public Class CachedRateStructure
         End If
 
         ' Matching ignores case. Returns Nothing when no rate structure matches.
-        oItem = CacheManager.Provider.GetItem(Of List(Of CachedRateStructure))(GetCacheKey(organizationid, organizationunitid)) _
+        Dim cacheList As List(Of CachedRateStructure) = CacheManager.Provider.GetItem(Of List(Of CachedRateStructure))(GetCacheKey(organizationid, organizationunitid))
+        If cacheList Is Nothing Then
+            cacheList = GetCachedData(context, organizationid, organizationunitid)
+        End If
+        If cacheList IsNot Nothing Then
+            oItem = cacheList _
                         .FirstOrDefault(Function(f) String.Equals(f.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                                 String.Equals(f.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                                 String.Equals(f.RateStructure, ratestructure, StringComparison.InvariantCultureIgnoreCase))
+        End If
 
         Return oItem
     End Function
@@ -141,6 +147,7 @@ Public Class CachedRateStructure
 
             ' Removing the old entry first keeps it from being duplicated. If the fill finds no
             ' row, the entry stays removed.
+            cacheList = New List(Of CachedRateStructure)(cacheList)
             cacheList.RemoveAll(Function(f) String.Equals(f.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                                String.Equals(f.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso
                                                String.Equals(f.RateStructure, ratestructure, StringComparison.InvariantCultureIgnoreCase))
