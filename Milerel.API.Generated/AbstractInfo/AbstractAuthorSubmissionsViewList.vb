@@ -359,7 +359,6 @@ Public Class AbstractAuthorSubmissionsViewList
 
             .MinLength = 0
             .MaxLength = 100
-            .ValidationExpression = "^.+@\w+.\w+"
         End With
         objSchema.Add(propPhone)
                 
@@ -378,7 +377,6 @@ Public Class AbstractAuthorSubmissionsViewList
 
             .MinLength = 0
             .MaxLength = 100
-            .ValidationExpression = "^.+@\w+.\w+"
         End With
         objSchema.Add(propFax)
                 

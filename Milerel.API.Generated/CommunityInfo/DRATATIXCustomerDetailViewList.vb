@@ -257,7 +257,6 @@ Namespace CommunityInfo
         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 100
-        .ValidationExpression = "^.+@\w+.\w+"
       End With
       objSchema.Add(SearchPhoneAddress)
 
@@ -435,7 +434,6 @@ Namespace CommunityInfo
         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 100
-        .ValidationExpression = "^.+@\w+.\w+"
       End With
       objSchema.Add(PrimaryFax)
 
@@ -453,7 +451,6 @@ Namespace CommunityInfo
         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         .MinLength = 0
         .MaxLength = 100
-        .ValidationExpression = "^.+@\w+.\w+"
       End With
       objSchema.Add(PrimaryMobilePhone)
 

@@ -285,7 +285,6 @@ Namespace CustomerInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
-                .ValidationExpression = "^.+@\w+.\w+"
             End With
             s.Add(pi_PrimaryPhone)
             Dim pi_PrimaryMobilePhone As New StringValuePropertyInfo
@@ -302,7 +301,6 @@ Namespace CustomerInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
-                .ValidationExpression = "^.+@\w+.\w+"
             End With
             s.Add(pi_PrimaryMobilePhone)
             Dim pi_PrimaryEmailAddress As New StringValuePropertyInfo
@@ -353,7 +351,6 @@ Namespace CustomerInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
-                .ValidationExpression = "^.+@\w+.\w+"
             End With
             s.Add(pi_PrimaryContactPrimaryPhone)
             Dim pi_PrimaryContactPrimaryEmailAddress As New StringValuePropertyInfo
@@ -473,7 +470,6 @@ Namespace CustomerInfo
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .MinLength = 0
                 .MaxLength = 100
-                .ValidationExpression = "^.+@\w+.\w+"
             End With
             s.Add(pi_PrimaryContactPrimaryMobilePhone)
             Dim pi_CustomerClassCode As New CodePropertyInfo

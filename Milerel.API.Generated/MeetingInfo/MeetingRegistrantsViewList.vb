@@ -754,7 +754,6 @@ Namespace MeetingInfo
 				.AccessModifier = TIMSS.Enumerations.AccessModifiers.Public   
 				.MinLength = 0 
 				.MaxLength = 100  
-				.ValidationExpression = "^.+@\w+.\w+"
 			 End With
 			 newSchema.Add(primPhoneProp)	
 			Dim primEmailProp As New StringValuePropertyInfo
