@@ -585,7 +585,7 @@ Public Class MeetingRoomScheduleSearchViewList : Inherits BusinessObjectCollecti
     Public Overridable Sub Fill()
         _logger.Debug(BusinessContext, "Executing Fill()")
         Me.Filter.Reset()
-        Fill()
+        MyBase.Fill()
     End Sub
 
     ''' <summary>
