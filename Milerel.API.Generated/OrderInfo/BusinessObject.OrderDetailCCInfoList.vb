@@ -267,7 +267,7 @@ Namespace OrderInfo
                                                                .IsRequired = True, _
                                                                .IsNumberGeneratedUpfront = False, _
                                                                .Unicode = False, _
-                                                               .TypeRef = "COUNTRY_CODE", _
+                                                               .TypeRef = "NUMERIC_ID", _
                                                                .AccessModifier = CType(1, AccessModifiers)}
             ' The profile id is read-only on update. It is set when the row is created and cannot
             ' be changed afterwards.
