@@ -757,6 +757,8 @@ Namespace OrderInfo
         .Unicode = False
         .TypeRef = "CODE_CODE"
         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
+        .MinLength = 0
+        .MaxLength = 24
         .IsRequired = True
       End With
       objSchema.Properties.Add(LINE_TYPE_CODEProperty)
