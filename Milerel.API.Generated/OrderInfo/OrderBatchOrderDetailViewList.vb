@@ -144,9 +144,9 @@ Namespace OrderInfo
                 Const METHOD_NAME As String = "Add"
                 _logger.Debug(BusinessContext, "Execuint " & METHOD_NAME &"(ByVal Item As OrderInfo.OrderBatchOrderDetailView)")
 
-				' The cast to BusinessObject makes the call bind to the base overload; without it
-				' the call would resolve to this same method and recurse forever.
-				Me.Add(DirectCast(Item, BusinessObject))
+				' The call goes through MyBase to the BusinessObject overload, so it cannot
+				' resolve to this same method and recurse.
+				MyBase.Add(DirectCast(Item, BusinessObject))
                 ' Count - 1 is the new item's index only while the base Add appends to the end of
                 ' the list.
                 Return (Me.Count - 1)
