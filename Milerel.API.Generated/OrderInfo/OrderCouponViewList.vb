@@ -136,7 +136,7 @@ Public Class OrderCouponViewList
     Public Overridable Overloads Sub Fill()
         _logger.Debug(BusinessContext, "Executing Fill()")
         Filter.Reset()
-        Fill()
+        MyBase.Fill()
     End Sub
 
     ''' <summary>
