@@ -632,7 +632,7 @@ Public Class OrderDetailAsyncs
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
-            .TypeRef = "YES_NO"
+            .TypeRef = "datetime"
             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
 
         End With
