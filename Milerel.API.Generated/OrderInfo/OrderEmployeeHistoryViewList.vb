@@ -875,7 +875,7 @@ Public Class OrderEmployeeHistoryViewList
         .IsRequired = True
         ' RecordType is a one-character key column and the only property marked as available for
         ' advanced search.
-        .KeyPosition = 1
+        .KeyPosition = 4
         .IsAvailableforAdvancedSearch = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False

@@ -520,8 +520,8 @@ Public Class OrderHistoryViewList
             .Caption = "Order Number"
             .IsValueType = True
             .IsRequired = True
-            ' OrderNumber, OrderLineNumber and OpenBalance hold key positions 1, 2 and 3.
-            ' RecordType also declares position 1. Fill filters on exactly these four properties.
+            ' OrderNumber, OrderLineNumber, OpenBalance and RecordType hold key positions 1 to 4.
+            ' Fill filters on exactly these four properties.
             .KeyPosition = 1
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
@@ -720,9 +720,8 @@ Public Class OrderHistoryViewList
             .Caption = "RecordType"
             .IsValueType = True
             .IsRequired = True
-            ' Shares key position 1 with OrderNumber. This is also the only property here marked
-            ' for advanced search.
-            .KeyPosition = 1
+            ' The only property here marked for advanced search.
+            .KeyPosition = 4
             .IsAvailableforAdvancedSearch = True
             .IsNumberGeneratedUpfront = False 'True/False
             .Unicode = False
