@@ -119,7 +119,7 @@ Namespace OrderInfo
 		
 		Public Overridable Shadows Function Add(ByVal Item As OrderMasterAsyncBatchView) as Integer			
 			_logger.Debug(BusinessContext, "Execuint Add(ByVal Item As OrderInfo.OrderMasterAsyncBatchView)")			
-            Me.Add(CType(Item, Milerel.API.Core.BusinessObject))
+            MyBase.Add(CType(Item, Milerel.API.Core.BusinessObject))
 			' Count - 1 is reported as the new item's index, which holds only while the base Add
 			' appends at the end. For example, adding to a list of 4 returns 3.
 			Return Me.Count - 1						
