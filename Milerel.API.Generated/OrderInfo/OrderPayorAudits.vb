@@ -317,7 +317,7 @@ Namespace OrderInfo
                     .ColumnName = "ORD_PAYOR_AUDIT_ID"
                     .Type = GetType(Int64)
                     .PropertyType = PropertyTypeEnum.Value
-                    .Caption = "Sales Tax ID"
+                    .Caption = "Order Payor Audit Id"
                     ' The key is assigned by the database when the row is stored, not before,
                     ' because IsNumberGeneratedUpfront is False. It cannot be changed on update
                     ' and is the only key column (KeyPosition 1).
