@@ -142,7 +142,7 @@ Namespace OrderInfo
     Public Overridable Sub Fill()
       _logger.Debug(BusinessContext, "Executing Fill()")
       Me.Filter.Reset()
-      Fill()
+      MyBase.Fill()
     End Sub
     ''' <summary>
     ''' The returned index is Count - 1 taken after the add. It matches the new item's position only
