@@ -1248,7 +1248,7 @@ Namespace ProductInfo
                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 
                 ' The caption is shown to users and does not affect how the value is stored.
-                .Caption = "Current Price"
+                .Caption = "End Date"
                 .IsValueType = True
                 
                 .AccessModifier = AccessModifiers.Public
