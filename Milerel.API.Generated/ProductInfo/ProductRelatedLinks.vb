@@ -179,7 +179,7 @@ Namespace ProductInfo
         .IsValueType = True
         .IsNumberGeneratedUpfront = False
         .Unicode = False
-        .TypeRef = "NUMERIC_ID"
+        .TypeRef = "YES_NO"
         .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
         ' New rows start active unless set otherwise. WebEnabledFlag, by contrast, defaults to
         ' False.
