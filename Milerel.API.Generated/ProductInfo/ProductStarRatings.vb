@@ -309,7 +309,7 @@ Namespace ProductInfo
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
-                .TypeRef = "YES_NO"
+                .TypeRef = "varchar"
                 .AccessModifier = AccessModifiers.Public
             End With
             sm.Add(flaggedByLastFirstNameInfo)
