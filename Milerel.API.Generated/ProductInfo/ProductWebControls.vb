@@ -905,7 +905,7 @@ Namespace ProductInfo
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
-                .TypeRef = "datetime"
+                .TypeRef = "YES_NO"
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
                 .DefaultValue = False
             End With

@@ -281,7 +281,7 @@ Namespace ProductInfo
 				.IsNumberGeneratedUpfront = false
 
 				.Unicode = false
-				.TypeRef = "datetime"
+				.TypeRef = "YES_NO"
 				.AccessModifier = AccessModifiers.Public
 			End With
 			schema.PropertyInfos.Add(DefaultRateStuctureRateFlag_PropertyInfo)
