@@ -934,7 +934,7 @@ Namespace MeetingInfo
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
-                .TypeRef = "YES_NO"
+                .TypeRef = "varchar"
                 .AccessModifier = AccessModifiers.Public
             End With
 

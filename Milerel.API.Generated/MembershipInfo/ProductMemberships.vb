@@ -1076,7 +1076,7 @@ Public Class ProductMemberships
             .IsValueType = True
             .IsNumberGeneratedUpfront = False
             .Unicode = False
-            .TypeRef = "YES_NO"
+            .TypeRef = "varchar"
             .AccessModifier = AccessModifiers.Private
         End With
         sch.Add(piSegmentDescription)

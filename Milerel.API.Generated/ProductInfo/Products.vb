@@ -1117,7 +1117,7 @@ Public Class Products
             .Unicode = False
             ' Appeal, Campaign and Fund codes are filtered by both organisation and unit. A
             ' product moved to another unit may hold codes that are no longer in those lists.
-            .TypeRef = "YES_NO"
+            .TypeRef = "varchar"
             .AccessModifier = AccessModifiers.Public
         End With
         schema.Add(SegmentDescription)

@@ -1178,7 +1178,7 @@ Namespace SubscriptionInfo
                 .IsValueType = True
                 .IsNumberGeneratedUpfront = False
                 .Unicode = False
-                .TypeRef = "YES_NO"
+                .TypeRef = "varchar"
                 .AccessModifier = Enumerations.AccessModifiers.Private
             End With
             obj.Add(segmentDescriptionProperty)
