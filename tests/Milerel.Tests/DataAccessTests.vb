@@ -53,6 +53,24 @@ Public Class DataAccessTests
     End Sub
 
     <TestMethod>
+    Public Sub SelectWithGroupByAndOrderByRuns()
+        Dim request As New SelectRequest("Languages")
+        request.AddColumn("LANGUAGE")
+        request.AddTable("APP_LANGUAGE")
+        request.AddGroupBy("LANGUAGE")
+        request.AddOrderBy("LANGUAGE")
+        Dim result As TIMSS.SqlObjects.IQueryResult = [Global].Execute(Context, request)
+
+        Assert.IsTrue(result.Success, result.Message)
+        Assert.AreEqual("ENG", result.DataSet.Tables("Languages").Rows(0)("LANGUAGE"))
+    End Sub
+
+    <TestMethod>
+    Public Sub ColumnValueOfAMissingColumnFailsInsteadOfReadingFalse()
+        Assert.ThrowsException(Of TIMSS.Exceptions.TimssException)(Function() [Global].GetColumnValue(Context, "CUSTOMER", "NO_SUCH_COLUMN", "MASTER_CUSTOMER_ID = '000000000078' AND SUB_CUSTOMER_ID = 0"))
+    End Sub
+
+    <TestMethod>
     Public Sub SchemaIsReadFromTheTableWithItsKey()
         Dim schema As New Schema With {.TableName = "CUS_ADDRESS", .PrefetchSchemas = "CUS_ADDRESS_DETAIL"}
         schema.AddNewLongValueProperty("CusAddressId", "Address", "CUS_ADDRESS_ID", True).KeyPosition = 1

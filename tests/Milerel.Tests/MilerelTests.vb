@@ -39,4 +39,26 @@ Public Class MilerelTests
     Public Sub GlobalPlaceholderHoldsThePaymentApplicationDefault()
         Assert.AreEqual("FAR002", [Global].GlobalPlaceholder.Fetch("PaymentApplication"))
     End Sub
+
+    <TestMethod>
+    Public Sub SoapDecimalIsWrittenWithAPointWhateverTheCulture()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.AreEqual("1234.5", SoapSchemaDatatypeEncoding.ConvertTypeValueIntoSoapFormat(GetType(Decimal), 1234.5D))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <TestMethod>
+    Public Sub CacheAddingAKeyAgainStoresTheNewValue()
+        Dim cache As New Milerel.CacheStore.MemoryCacheProvider()
+        Dim expiry As New Milerel.CacheStore.CachePolicyExpirationInfo()
+        expiry.Initialize()
+        cache.AddItem("MilerelTests.Currencies", "USD", New Milerel.CacheStore.CachePolicy(expiry))
+        cache.AddItem("MilerelTests.Currencies", "USD,EUR", New Milerel.CacheStore.CachePolicy(expiry))
+
+        Assert.AreEqual("USD,EUR", cache.GetItem(Of String)("MilerelTests.Currencies"))
+    End Sub
 End Class
