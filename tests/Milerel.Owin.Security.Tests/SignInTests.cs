@@ -66,5 +66,26 @@ namespace Milerel.Owin.Security.Tests
             Assert.AreEqual("ADMIN", identity.FindFirst("UserId").Value);
             Assert.AreEqual("MILEREL", identity.FindFirst("OrgUnitId").Value);
         }
+
+        [TestMethod]
+        public void AResetToARecentPasswordIsRefusedAndKeepsTheCurrentPassword()
+        {
+            var context = new Milerel.API.Core.BusinessContext("ADMIN", "MILEREL", "MILEREL");
+            Global.Execute(context, new DataAccess.SimpleRequest("Limit", "INSERT INTO APP_PARAMETER (SUBSYSTEM, PARAMETER_NAME, PARAMETER_VALUE, DESCRIPTION, ADDOPER, ADDDATE) VALUES ('APP', 'PASSWORD_REPEAT_LIMIT', '3', 'Test', 'TEST', localtimestamp)"));
+            Global.Execute(context, new DataAccess.SimpleRequest("History", "INSERT INTO PSM_USER_PASSWORD_HISTORY (USER_ID, PASSWORD, ADDOPER, ADDDATE, CONCURRENCY_ID) SELECT USER_ID, PASSWORD, 'TEST', localtimestamp, 0 FROM PSM_USER_PASSWORD WHERE USER_ID = 'ADMIN'"));
+            API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.ClearCachedData(context);
+            try
+            {
+                var ex = Assert.ThrowsException<UserAuthenticationException>(() => AuthenticationService.ResetPassword("ADMIN", "milerel"));
+                Assert.AreEqual(UserAuthenticationExceptionType.ChangePasswordHistoryRepeatMismatch, ex.AuthenticationExceptionType);
+                Assert.AreEqual("ADMIN", Global.GetColumnValue(context, "PSM_USER_PASSWORD", "USER_ID", "USER_ID = 'ADMIN'"));
+            }
+            finally
+            {
+                Global.Execute(context, new DataAccess.SimpleRequest("Limit", "DELETE FROM APP_PARAMETER WHERE SUBSYSTEM = 'APP' AND PARAMETER_NAME = 'PASSWORD_REPEAT_LIMIT'"));
+                Global.Execute(context, new DataAccess.SimpleRequest("History", "DELETE FROM PSM_USER_PASSWORD_HISTORY WHERE ADDOPER = 'TEST'"));
+                API.Generated.GlobalDataCacheInfo.CachedApplicationParameter.ClearCachedData(context);
+            }
+        }
     }
 }
