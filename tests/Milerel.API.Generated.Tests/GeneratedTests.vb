@@ -65,6 +65,30 @@ Public Class GeneratedTests
     End Sub
 
     <TestMethod>
+    Public Sub AscendingSortPutsTheLowestPriorityFirst()
+        Dim details As InventoryProductDetails = NewDetails()
+        details.Add().PrioritySeq = 2
+        details.Add().PrioritySeq = 1
+        details.SortProperties.Add("PrioritySeq", SortDirection.Ascending)
+        details.Sort()
+
+        Assert.AreEqual(1, details(0).PrioritySeq)
+    End Sub
+
+    <TestMethod>
+    Public Sub ResettingOneCustomerKeepsTheOthersLoaded()
+        Dim customers As BusinessObjectCollection = Milerel.Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers")
+        customers.Fill()
+        Dim count As Integer = customers.Count
+
+        customers.ResetCollection(New ObjectKey(customers(0).UniqueKey))
+
+        Assert.IsTrue(count > 1)
+        Assert.AreEqual(count, customers.Count)
+        Assert.AreEqual(0, customers.Filter.Count)
+    End Sub
+
+    <TestMethod>
     Public Sub TransientPropertyIsCarriedThroughSerialization()
         Dim details As InventoryProductDetails = NewDetails()
         details.Add().CanSkipUpdateCheck = True

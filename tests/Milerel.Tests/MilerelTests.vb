@@ -20,6 +20,14 @@ Public Class MilerelTests
     End Sub
 
     <TestMethod>
+    Public Sub FilterOnAFlagGivenAsTrueMatchesTheStoredY()
+        Dim oFilter As New Filter()
+        oFilter.Add(New FilterItem(New BooleanValuePropertyInfo With {.Name = "ACTIVE_FLAG", .ColumnName = "ACTIVE_FLAG"}, QueryOperatorEnum.Equal, "true"))
+
+        Assert.AreEqual("ACTIVE_FLAG='Y'", oFilter.WhereClause())
+    End Sub
+
+    <TestMethod>
     Public Sub PluginExecutorRunsThePluginConfiguredForTheName()
         Dim executor As New Milerel.PluginManager.PluginExecutor()
 
