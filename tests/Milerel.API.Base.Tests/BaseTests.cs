@@ -286,5 +286,37 @@ namespace Milerel.API.Base.Tests
 
             Assert.AreEqual(new System.DateTime(2026, 11, 30), line.ComputeMembershipEndDate());
         }
+
+        [TestMethod]
+        public void AFacilitysScheduleRoomsComeBackFromSerialization()
+        {
+            var facilities = (Generated.CustomerInfo.CustomerFacilities)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "CustomerFacilities");
+            facilities.Add().ScheduleRoomsList = new System.Collections.Generic.List<string> { "HALL A", "ROOM 2" };
+            var formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
+            var stream = new System.IO.MemoryStream();
+            formatter.Serialize(stream, facilities);
+            stream.Position = 0;
+
+            CollectionAssert.AreEqual(new[] { "HALL A", "ROOM 2" }, ((Generated.CustomerInfo.CustomerFacilities)formatter.Deserialize(stream))[0].ScheduleRoomsList);
+        }
+
+        [TestMethod]
+        public void AContactAddedForAConstituentIsSaved()
+        {
+            var contacts = (Generated.CommunityInfo.DRATATIXCustomerContacts)Global.GetCollection(Context, NamespaceEnum.CommunityInfo, "DRATATIXCustomerContacts");
+            Generated.CommunityInfo.DRATATIXCustomerContact contact = contacts.Add();
+            contact.MasterCustomerId = "000000000079";
+            contact.SubCustomerId = 0;
+            contact.DRATATIXContactDate = new System.DateTime(2024, 5, 2);
+            contact.DRATATIXContactTypeCode = "PHONE";
+            contact.DRATATIXContactBy = "ADMIN";
+
+            Assert.IsTrue(contacts.Save());
+
+            var stored = (Generated.CommunityInfo.DRATATIXCustomerContacts)Global.GetCollection(Context, NamespaceEnum.CommunityInfo, "DRATATIXCustomerContacts");
+            stored.Filter.Add("MasterCustomerId", "000000000079");
+            stored.Fill();
+            Assert.AreEqual("PHONE", stored[0].DRATATIXContactTypeCode);
+        }
     }
 }

@@ -99,4 +99,19 @@ Public Class GeneratedTests
 
         Assert.IsTrue(CType(formatter.Deserialize(stream), InventoryProductDetails)(0).CanSkipUpdateCheck)
     End Sub
+
+    <TestMethod>
+    Public Sub QualifyingDiscountsAreReadUnderACommaDecimalCulture()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim discounts = DatabaseInfo.Functions.TableValued.GetQualifyingDiscountsForOrderLine.GetData(Context, "MILEREL", "MILEREL",
+                1, "DUES", "DUES", "MBR", "", "", "", "000000000078", 0, "", 0, "", "", "", "", 12.5D, 0.25D, 0D, 0D, 1, "", "", Date.Today, Date.Today)
+
+            ' The seed holds no product discount, so the list comes back empty.
+            Assert.AreEqual(0, discounts.Count)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
 End Class
