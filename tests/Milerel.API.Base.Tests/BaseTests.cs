@@ -318,5 +318,22 @@ namespace Milerel.API.Base.Tests
             stored.Fill();
             Assert.AreEqual("PHONE", stored[0].DRATATIXContactTypeCode);
         }
+
+        [TestMethod]
+        public void AProductOfAnotherUnitOffersTheRateStructuresOfItsUnit()
+        {
+            // Unit EAST of organization MILEREL sells product 1 as product 901 under its own rate structure EAST.
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("EastProduct",
+                "INSERT INTO RATE_STRUCTURE SELECT r.* FROM RATE_STRUCTURE s, LATERAL jsonb_populate_record(s, jsonb_build_object('org_unit_id', @unit::varchar, 'rate_structure', @unit::varchar)) r WHERE s.RATE_STRUCTURE = 'LIST';" +
+                " INSERT INTO PRODUCT SELECT r.* FROM PRODUCT p, LATERAL jsonb_populate_record(p, jsonb_build_object('product_id', @product::bigint, 'org_unit_id', @unit::varchar)) r WHERE p.PRODUCT_ID = 1;" +
+                " INSERT INTO PRODUCT_RATE_CODE SELECT r.* FROM PRODUCT_RATE_CODE c, LATERAL jsonb_populate_record(c, jsonb_build_object('product_id', @product::bigint, 'rate_structure', @unit::varchar)) r WHERE c.PRODUCT_ID = 1;" +
+                " INSERT INTO PRODUCT_PRICING SELECT r.* FROM PRODUCT_PRICING c, LATERAL jsonb_populate_record(c, jsonb_build_object('product_id', @product::bigint, 'rate_structure', @unit::varchar)) r WHERE c.PRODUCT_ID = 1"),
+                "unit", "EAST", "product", 901).Success);
+
+            ICodeItemList structures = Lookups.LookupManager.GetCodeList(Context, LookupEnums.LookupType.Filtered, "OrderDetailRateStructureLookup",
+                new System.Collections.Generic.Dictionary<string, object> { { "PRODUCT_ID", 901 }, { "ORDER_DATE", "" } });
+
+            CollectionAssert.AreEqual(new[] { "EAST" }, structures.CodeList.Select(c => c.Code).ToArray());
+        }
     }
 }
