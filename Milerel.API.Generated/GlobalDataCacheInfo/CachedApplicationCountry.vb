@@ -110,17 +110,19 @@ Namespace GlobalDataCacheInfo
 
             _logger.Debug(context, "Executing CachedApplicationCountry.GetCachedData")
 
-            If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedApplicationCountry))(GetCacheKey()) Then
+            Dim cacheList As List(Of CachedApplicationCountry) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationCountry))(GetCacheKey())
+            If cacheList Is Nothing Then
                 SyncLock DataFillLock
                     If Not [Global].CacheManager.Provider.Exists(Of List(Of CachedApplicationCountry))(GetCacheKey()) Then
                         FillData(context)
                     End If
+                    cacheList = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationCountry))(GetCacheKey())
                 End SyncLock
             End If
 
             Dim MyObject As CachedApplicationCountry
             ' Returns the first case-insensitive match, or Nothing when the code is not cached.
-            MyObject = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationCountry))(GetCacheKey()).FirstOrDefault(Function(e) String.Equals(e.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase))
+            MyObject = cacheList.FirstOrDefault(Function(e) String.Equals(e.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase))
 
             Return MyObject
 
@@ -140,6 +142,7 @@ Namespace GlobalDataCacheInfo
 
             Dim oCollection As ApplicationInfo.ApplicationCountries
 
+            SyncLock DataFillLock
             Dim cacheList As List(Of CachedApplicationCountry) = [Global].CacheManager.Provider.GetItem(Of List(Of CachedApplicationCountry))(GetCacheKey())
 
             ' Does nothing if the list has not been loaded yet. The next read fills it in full.
@@ -153,6 +156,7 @@ Namespace GlobalDataCacheInfo
 
                 ' Old entries are removed before the fetched rows are appended. A country that is
                 ' now inactive is not fetched, so it ends up removed.
+                cacheList = New List(Of CachedApplicationCountry)(cacheList)
                 cacheList.RemoveAll(Function(c) String.Equals(c.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase))
                 cacheList = UpdateList(cacheList, oCollection)
 
@@ -160,6 +164,7 @@ Namespace GlobalDataCacheInfo
                 ' above.
                 [Global].CacheManager.Provider.AddItem(GetCacheKey(), cacheList)
             End If
+            End SyncLock
 
             _logger.Debug(context, "Exiting CachedApplicationCountry.RefreshCachedData")
 

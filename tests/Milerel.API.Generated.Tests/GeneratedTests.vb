@@ -65,6 +65,30 @@ Public Class GeneratedTests
     End Sub
 
     <TestMethod>
+    Public Sub AscendingSortPutsTheLowestPriorityFirst()
+        Dim details As InventoryProductDetails = NewDetails()
+        details.Add().PrioritySeq = 2
+        details.Add().PrioritySeq = 1
+        details.SortProperties.Add("PrioritySeq", SortDirection.Ascending)
+        details.Sort()
+
+        Assert.AreEqual(1, details(0).PrioritySeq)
+    End Sub
+
+    <TestMethod>
+    Public Sub ResettingOneCustomerKeepsTheOthersLoaded()
+        Dim customers As BusinessObjectCollection = Milerel.Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers")
+        customers.Fill()
+        Dim count As Integer = customers.Count
+
+        customers.ResetCollection(New ObjectKey(customers(0).UniqueKey))
+
+        Assert.IsTrue(count > 1)
+        Assert.AreEqual(count, customers.Count)
+        Assert.AreEqual(0, customers.Filter.Count)
+    End Sub
+
+    <TestMethod>
     Public Sub TransientPropertyIsCarriedThroughSerialization()
         Dim details As InventoryProductDetails = NewDetails()
         details.Add().CanSkipUpdateCheck = True
@@ -74,5 +98,20 @@ Public Class GeneratedTests
         stream.Position = 0
 
         Assert.IsTrue(CType(formatter.Deserialize(stream), InventoryProductDetails)(0).CanSkipUpdateCheck)
+    End Sub
+
+    <TestMethod>
+    Public Sub QualifyingDiscountsAreReadUnderACommaDecimalCulture()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim discounts = DatabaseInfo.Functions.TableValued.GetQualifyingDiscountsForOrderLine.GetData(Context, "MILEREL", "MILEREL",
+                1, "DUES", "DUES", "MBR", "", "", "", "000000000078", 0, "", 0, "", "", "", "", 12.5D, 0.25D, 0D, 0D, 1, "", "", Date.Today, Date.Today)
+
+            ' The seed holds no product discount, so the list comes back empty.
+            Assert.AreEqual(0, discounts.Count)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 End Class

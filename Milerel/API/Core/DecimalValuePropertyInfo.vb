@@ -65,7 +65,7 @@ Public Class DecimalValuePropertyInfo
 
             Row(_ColumnName) = Value
         Else
-            Call Obj.ValidationIssues.Assert(False, New Global.Milerel.API.Core.Validation.InvalidPropertyValue(Obj, Me, _Name))
+            Call Obj.ValidationIssues.Assert(True, New Global.Milerel.API.Core.Validation.InvalidPropertyValue(Obj, Me, _Name))
         End If
     End Sub
 
@@ -91,7 +91,7 @@ Public Class DecimalValuePropertyInfo
         If Value Is Nothing OrElse TypeOf Value Is DBNull Then
             Return "null"
         Else
-            Return CStr(Value)
+            Return Convert.ToString(Value, System.Globalization.CultureInfo.InvariantCulture)
         End If
     End Function
 
