@@ -319,25 +319,20 @@ Namespace API.Core
                                             ValidationMessage.AppendLine(issue.Message)
                                         End If
                                     Else
-                                        For Each GlobalIssue As IssueBase In New IssueBase() {issue}
-                                            TheBaseIssue = GlobalIssue
-                                            IssueName = TheBaseIssue.GetType.Name.Split(".")
-                                            IssueType = IssueName(IssueName.Length - 1)
-                                            Dim GlobalValidationIssueObject As Milerel.DataServices.Common.ServiceInfoDefinition.ValidationIssue = [Global].ServiceInformation(DataModelNameSpace).ValidationIssues.Where(Function(PI) PI.Name = IssueType).FirstOrDefault
-                                            If GlobalValidationIssueObject IsNot Nothing Then
-                                                For Each validationResponse As IssueResponse In issue.Responses
-                                                    If Not String.IsNullOrEmpty(validationResponse.Value) AndAlso Not String.IsNullOrEmpty(GlobalValidationIssueObject.DefaultResponse) Then
-                                                        If validationResponse.Value.ToLower = GlobalValidationIssueObject.DefaultResponse.ToLower Then
-                                                            issue.Responses.SelectedResponse = validationResponse
-                                                            Exit For
-                                                        End If
+                                        Dim GlobalValidationIssueObject As Milerel.DataServices.Common.ServiceInfoDefinition.ValidationIssue = [Global].ServiceInformation(DataModelNameSpace).ValidationIssues.Where(Function(PI) PI.Name = IssueType).FirstOrDefault
+                                        If GlobalValidationIssueObject IsNot Nothing Then
+                                            For Each validationResponse As IssueResponse In issue.Responses
+                                                If Not String.IsNullOrEmpty(validationResponse.Value) AndAlso Not String.IsNullOrEmpty(GlobalValidationIssueObject.DefaultResponse) Then
+                                                    If validationResponse.Value.ToLower = GlobalValidationIssueObject.DefaultResponse.ToLower Then
+                                                        issue.Responses.SelectedResponse = validationResponse
+                                                        Exit For
                                                     End If
-                                                Next
-                                                If issue.Responses.SelectedResponse Is Nothing Then
-                                                    ValidationMessage.AppendLine(issue.Message)
                                                 End If
+                                            Next
+                                            If issue.Responses.SelectedResponse Is Nothing Then
+                                                ValidationMessage.AppendLine(issue.Message)
                                             End If
-                                        Next
+                                        End If
                                     End If
                                 Next
                             End If
