@@ -1,8 +1,6 @@
 // This is generated code. Don't modify. 
 using System.Web.Mvc;
 using Milerel.Web.Common.Models;
-using papp = Milerel.Web.Common;
-using bs1 = Milerel.Web.Controllers;
 using models = Milerel.Web.Models.TestGenerated.DemoView01;
 
 

@@ -1,7 +1,5 @@
 // This is generated code. Don't modify. 
 using Milerel.Web.Common.Models;
-using papp = Milerel.Web.Common;
-using bs1 = Milerel.Web.Controllers;
 using models = Milerel.Web.Models.TestGenerated.DemoApi01;
 
 
