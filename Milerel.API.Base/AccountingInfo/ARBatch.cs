@@ -1209,7 +1209,7 @@ namespace Milerel.API.Base.AccountingInfo
                     oStringBuilder.Append(oQueryResult.ValidationMessages[i]);
                     oStringBuilder.Append(Environment.NewLine);
                 }
-                lintNextBatchNum = (long)0;
+                lintNextBatchNum = 0L;
             }
             else
             {

@@ -128,7 +128,7 @@ namespace Milerel.API.Base.AccountingInfo
             processResult.PaidLineList[0].ValidationIssues.Assert(lineCountIssue, new IssueBase("NUMBER_OF_LINES_SELECTED_FOR_CREDIT_TRANSFER_ISSUE", processResult.PaidLineList[0]));
 
             //Does the balance on the order go negative?
-            var paidAmountIssue = (processResult.CreditTransfer.NewOrderBalance < (decimal)0);
+            var paidAmountIssue = (processResult.CreditTransfer.NewOrderBalance < 0m);
             // The first failure wins. A balance issue cannot turn an already failed count check
             // back to valid.
             if (validTransfer)

@@ -285,8 +285,8 @@ namespace Milerel.API.Base.OrderInfo
 
             // Receipts are stored as negative amounts. Flipping the sign makes paid and receipt
             // totals positive. Example: a receipt of -100 gives LinePaidAmount 100.
-            cancelDetail.LinePaidAmount = cancelDetail.LinePaidAmount * (decimal)-1;
-            cancelDetail.ReceiptTotalAmount = cancelDetail.ReceiptTotalAmount * (decimal)-1;
+            cancelDetail.LinePaidAmount = cancelDetail.LinePaidAmount * -1m;
+            cancelDetail.ReceiptTotalAmount = cancelDetail.ReceiptTotalAmount * -1m;
         }
 
         /// <summary>
@@ -1433,40 +1433,40 @@ namespace Milerel.API.Base.OrderInfo
             }
             else
             {
-                orderDetail.ActualTotalAmount = (decimal)0;
-                orderDetail.BaseTotalAmount = (decimal)0;
-                orderDetail.BaseCancellationAmount = (decimal)0;
+                orderDetail.ActualTotalAmount = 0m;
+                orderDetail.BaseTotalAmount = 0m;
+                orderDetail.BaseCancellationAmount = 0m;
             }
 
-            orderDetail.ActualTaxAmount = (decimal)0;
-            orderDetail.ActualShipTaxAmount = (decimal)0;
-            orderDetail.ActualShipAmount = (decimal)0;
-            orderDetail.ActualUnitPrice = (decimal)0;
-            orderDetail.ActualUnitPriceTaxable = (decimal)0;
-            orderDetail.ActualUnitDiscount = (decimal)0;
-            orderDetail.ActualExtendedAmount = (decimal)0;
-            orderDetail.ActualAdjustment = (decimal)0;
-            orderDetail.ActualAgencyUnitDiscount = (decimal)0;
-            orderDetail.ActualSpaceCreditAmount = (decimal)0;
-            orderDetail.ActualTradeForServiceAmount = (decimal)0;
-            orderDetail.ActualVatTaxAmount = (decimal)0;
-            orderDetail.ActualCouponAmount = (decimal)0;
-            orderDetail.ActualSalesTaxAmount = (decimal)0;
+            orderDetail.ActualTaxAmount = 0m;
+            orderDetail.ActualShipTaxAmount = 0m;
+            orderDetail.ActualShipAmount = 0m;
+            orderDetail.ActualUnitPrice = 0m;
+            orderDetail.ActualUnitPriceTaxable = 0m;
+            orderDetail.ActualUnitDiscount = 0m;
+            orderDetail.ActualExtendedAmount = 0m;
+            orderDetail.ActualAdjustment = 0m;
+            orderDetail.ActualAgencyUnitDiscount = 0m;
+            orderDetail.ActualSpaceCreditAmount = 0m;
+            orderDetail.ActualTradeForServiceAmount = 0m;
+            orderDetail.ActualVatTaxAmount = 0m;
+            orderDetail.ActualCouponAmount = 0m;
+            orderDetail.ActualSalesTaxAmount = 0m;
 
-            orderDetail.BaseTaxAmount = (decimal)0;
-            orderDetail.BaseShipTaxAmount = (decimal)0;
-            orderDetail.BaseShipAmount = (decimal)0;
-            orderDetail.BaseUnitPrice = (decimal)0;
-            orderDetail.BaseUnitPriceTaxable = (decimal)0;
-            orderDetail.BaseUnitDiscount = (decimal)0;
-            orderDetail.BaseExtendedAmount = (decimal)0;
-            orderDetail.BaseAdjustment = (decimal)0;
-            orderDetail.AgencyUnitDiscount = (decimal)0;
-            orderDetail.BaseSpaceCreditAmount = (decimal)0;
-            orderDetail.BaseTradeForServiceAmount = (decimal)0;
-            orderDetail.BaseVatTaxAmount = (decimal)0;
-            orderDetail.BaseCouponAmount = (decimal)0;
-            orderDetail.BaseSalesTaxAmount = (decimal)0;
+            orderDetail.BaseTaxAmount = 0m;
+            orderDetail.BaseShipTaxAmount = 0m;
+            orderDetail.BaseShipAmount = 0m;
+            orderDetail.BaseUnitPrice = 0m;
+            orderDetail.BaseUnitPriceTaxable = 0m;
+            orderDetail.BaseUnitDiscount = 0m;
+            orderDetail.BaseExtendedAmount = 0m;
+            orderDetail.BaseAdjustment = 0m;
+            orderDetail.AgencyUnitDiscount = 0m;
+            orderDetail.BaseSpaceCreditAmount = 0m;
+            orderDetail.BaseTradeForServiceAmount = 0m;
+            orderDetail.BaseVatTaxAmount = 0m;
+            orderDetail.BaseCouponAmount = 0m;
+            orderDetail.BaseSalesTaxAmount = 0m;
 
             if ((orderDetail.Subsystem.StringsEqual("INV") && !string.IsNullOrEmpty(orderDetail.FreeShippingId)))
             {
@@ -1944,7 +1944,7 @@ namespace Milerel.API.Base.OrderInfo
                 }
 
                 dblPercent = 0;
-                dblHundredAfterDistribution = (decimal)100;
+                dblHundredAfterDistribution = 100m;
                 dblShare = 0;
                 dblShareConv = 0;
                 dblAmountBeenDistributed = dblLineRevenue;
@@ -1967,7 +1967,7 @@ namespace Milerel.API.Base.OrderInfo
                         }
                         else
                         {
-                            dblShare = Currency.Round(((decimal)-1 * (decimal)dblLineRevenue * oRevenueDist.DistributionPct) / (decimal)100, Cancellation.InvoiceCurrency);
+                            dblShare = Currency.Round((-1m * (decimal)dblLineRevenue * oRevenueDist.DistributionPct) / 100m, Cancellation.InvoiceCurrency);
                         }
                     }
                     else
@@ -2095,7 +2095,7 @@ namespace Milerel.API.Base.OrderInfo
                     {
                         // In a foreign currency the actual amount comes from the reversed charges
                         // times the unrecognised share, not from base × rate.
-                        oFarTxn.ActualAmount = Currency.Round(dblTaxableInventory * ((decimal)1 - cancelDetail.FractionOfService), oFarTxn.ActualCurrencyCode);
+                        oFarTxn.ActualAmount = Currency.Round(dblTaxableInventory * (1m - cancelDetail.FractionOfService), oFarTxn.ActualCurrencyCode);
                     }
                     else
                     {

@@ -607,7 +607,7 @@ namespace Milerel.API.Base.OrderInfo
                         Int32 QuantityFrom = 0;
                         Int32 TotalLineQuantity;
 
-                        if ((int)(oDiscount.QuantityTo) == (int)0)
+                        if ((int)(oDiscount.QuantityTo) == 0)
                         {
                             // A QuantityTo of 0 means no upper bound. 9999999 stands in for
                             // unlimited.

@@ -888,7 +888,7 @@ namespace Milerel.API.Base.OrderInfo
                     // .5 that was rounded down.
                     intTotalPeriodUnitCount = System.Convert.ToInt32(Math.Round(deccalculatedFractionOfService));
                                         
-                    if((deccalculatedFractionOfService - intTotalPeriodUnitCount) >= (decimal)0.5)
+                    if((deccalculatedFractionOfService - intTotalPeriodUnitCount) >= 0.5m)
                     { 
                         deccalculatedFractionOfService = intTotalPeriodUnitCount + 1;
                     }

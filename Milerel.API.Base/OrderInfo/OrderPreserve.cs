@@ -59,7 +59,7 @@ namespace Milerel.API.Base.OrderInfo
 						case "String": return null;
 						case "DateTime": return System.DateTime.MinValue;
 						case "Boolean": return false;
-						case "Decimal" : return (decimal)0;
+						case "Decimal" : return 0m;
 					}
                 }
 			
