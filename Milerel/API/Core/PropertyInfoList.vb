@@ -226,21 +226,6 @@ Public Class PropertyInfoList
 
 	End Sub
 	Protected Overrides Sub OnRemoveComplete(ByVal index As Integer, ByVal value As Object)
-		Dim key As String
-		If Not _ixName Is Nothing Then
-			key = CType(value, PropertyInfo).Name
-			If _ixName.Contains(key) Then
-				_ixName.Remove(key)
-			End If
-		End If
-		If Not _ixColumn Is Nothing Then
-			If CType(value, PropertyInfo).IsValueType Then
-				key = CType(value, ValuePropertyInfo).ColumnName
-				If Not key Is Nothing AndAlso _ixColumn.Contains(key) Then
-					_ixColumn.Remove(key)
-				End If
-			End If
-		End If
 		' Later items have shifted down, so both indexes are rebuilt on their next use.
 		_ixName = Nothing
 		_ixColumn = Nothing
