@@ -57,7 +57,6 @@ Namespace API.Core
         Public Sub Remove(PropertyPath As String)
             Dim Index As Integer = IndexOf(PropertyPath)
             If Index >= 0 Then
-                _Index.RemoveAt(Index)
                 MyBase.List.RemoveAt(Index)
             End If
         End Sub
@@ -79,7 +78,7 @@ Namespace API.Core
         End Sub
 
         Protected Overrides Sub OnRemoveComplete(index As Integer, value As Object)
-            If _Index.Count > MyBase.InnerList.Count Then _Index.RemoveAt(index)
+            _Index.RemoveAt(index)
         End Sub
     End Class
 End Namespace
