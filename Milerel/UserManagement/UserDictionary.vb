@@ -19,24 +19,15 @@ Public Class UserDictionary
         ' Key is the prefix plus the user id as given, so ids differing only in case get separate
         ' entries.
         Dim key As String = String.Format("{0}.{1}", KeyPrefix, UserId)
-        Dim user As UserContext = Nothing
-        If Not [Global].CacheManager.Provider.Exists(Of UserContext)(key) Then
+        ' The entry is read once and that value used, so an eviction after the check cannot
+        ' leave Nothing to return.
+        Dim user As UserContext = [Global].CacheManager.Provider.GetItem(Of UserContext)(key)
+        If user Is Nothing Then
             SyncLock _syncLock
                 ' Checked again inside the lock so concurrent callers load the user only once.
-                If Not [Global].CacheManager.Provider.Exists(Of UserContext)(key) Then
-                    _logger.Debug("In UserDictionary.GetUser data not exists in cache.")
-                    user = GetUserFromDatabase(UserId)
-                    [Global].CacheManager.Provider.AddItem(key, user)
-                End If
-            End SyncLock
-        End If
-
-        If user Is Nothing Then user = [Global].CacheManager.Provider.GetItem(Of UserContext)(key)
-        If user Is Nothing Then
-            ' The entry was removed or evicted after the check; load it again.
-            SyncLock _syncLock
                 user = [Global].CacheManager.Provider.GetItem(Of UserContext)(key)
                 If user Is Nothing Then
+                    _logger.Debug("In UserDictionary.GetUser data not exists in cache.")
                     user = GetUserFromDatabase(UserId)
                     [Global].CacheManager.Provider.AddItem(key, user)
                 End If
