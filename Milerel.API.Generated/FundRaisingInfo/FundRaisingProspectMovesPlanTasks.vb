@@ -146,8 +146,8 @@ Namespace FundRaisingInfo
       '''<summary>Adds a new instance to this collection</summary>
     Public Overridable Shadows Function Add(ByVal Item As FundRaisingProspectMovesPlanTask) As Integer
         _logger.Debug(Me.BusinessContext, "Execuint Add(ByVal Item As FundRaisingInfo.FundRaisingProspectMovesPlanTask)")
-        ' The cast makes the call bind to the overload taking a BusinessObject instead of this
-        ' typed one.
+        ' MyBase makes the call bind to the base overload taking a BusinessObject. Shadows hides
+        ' that overload from Me.Add, which would call this typed one again.
         MyBase.Add(DirectCast(Item, BusinessObject))
               ' The returned index assumes the item was appended at the end. With two items before
               ' the call, Count becomes 3 and 2 is returned.
