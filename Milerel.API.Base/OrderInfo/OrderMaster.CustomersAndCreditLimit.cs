@@ -210,8 +210,10 @@ namespace Milerel.API.Base.OrderInfo
                 }
             }
             
-            // The agency is copied from ShipToCustomer before ShipMasterCustomerId is reassigned,
-            // so it reflects the customer in place when this line runs.
+            // The agency is copied from ShipToCustomer after ShipMasterCustomerId is reassigned,
+            // so it reflects the new ship customer.
+            ShipMasterCustomerId = pShipMasterCustomerID;
+            ShipSubCustomerId = pShipSubCustomerID;
             if (ShipToCustomer != null && ShipToCustomer.AdvertisingCustomer != null && ShipToCustomer.AdvertisingCustomer.PrimaryAgencyCustomer != null)
             {
                 AdvertisingAgencyMasterCustomerId = ShipToCustomer.AdvertisingCustomer.PrimaryAgencyMasterCustomerId;
@@ -220,8 +222,6 @@ namespace Milerel.API.Base.OrderInfo
 
             // The cached customer info is reused only if it still belongs to this ship customer;
             // otherwise the next read of CustomerInfoForOrder reloads it.
-            ShipMasterCustomerId = pShipMasterCustomerID;
-            ShipSubCustomerId = pShipSubCustomerID;
             //invalidate the filled customer only if it belongs to the ship customer
             if (isFilledCustomerInfo 
                 && (CustomerInfoForOrder == null

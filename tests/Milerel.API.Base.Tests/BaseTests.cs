@@ -88,6 +88,28 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AnOrderTakesTheAgencyOfTheShipCustomerItIsChangedTo()
+        {
+            // Mary Jones places her advertising through Cottonwood Supply Co.
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("Agency",
+                "INSERT INTO ADV_CUSTOMER (MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, ADVERTISER_STATUS_DATE, DIRECTORY_NAME, PRIMARY_AGENCY_MAST_CUST_ID, PRIMARY_AGENCY_SUB_CUST_ID) VALUES (@customer, 0, now(), '', @agency, 0)"),
+                "customer", "000000000079", "agency", "COTTONWOOD").Success);
+            try
+            {
+                var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+                Generated.OrderInfo.OrderMaster order = orders.CreateNewOrder("000000000078", 0, "", 0, "ORD001");
+
+                order.SetShipCustomer("000000000079", 0);
+
+                Assert.AreEqual("COTTONWOOD", order.AdvertisingAgencyMasterCustomerId);
+            }
+            finally
+            {
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("NoAgency", "DELETE FROM ADV_CUSTOMER WHERE MASTER_CUSTOMER_ID = @customer"), "customer", "000000000079");
+            }
+        }
+
+        [TestMethod]
         public void AnOrderLineTakesTheNegativeAdjustmentOfItsCancellationButNoNegativeQuantity()
         {
             var details = Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderDetails");
