@@ -208,13 +208,13 @@ Namespace ApplicationInfo
         ''' Master Customer ID responsible for the communication sent to the address. 
         ''' </summary>
         <Bindable(True)> _
-        Public Overridable Property MasterCustomerId() As Integer
+        Public Overridable Property MasterCustomerId() As String
             Get
-                ' MasterCustomerId and SubCustomerId are Integer here, while ProspectId and
+                ' SubCustomerId is Integer here, while MasterCustomerId, ProspectId and
                 ' OrderNumber are strings.
                 Return Getter("MasterCustomerId")
             End Get
-            Set(ByVal value As Integer)
+            Set(ByVal value As String)
                 Setter("MasterCustomerId", value)
             End Set
         End Property

@@ -409,11 +409,11 @@ Namespace ApplicationInfo
                 .MaxValue = 999999999999
             End With
             objSchema.Add(propInfoMarketingMailDetailId)
-            Dim propInfoMasterCustomerId As New IntegerValuePropertyInfo
+            Dim propInfoMasterCustomerId As New StringValuePropertyInfo
             With propInfoMasterCustomerId
                 .Name = "MasterCustomerId"
                 .ColumnName = "MASTER_CUSTOMER_ID"
-                .Type = GetType(System.Int32)
+                .Type = GetType(System.String)
                 .PropertyType = TIMSS.Enumerations.PropertyTypeEnum.Value
                 .Caption = "Customer ID"
                 .IsValueType = True
@@ -421,6 +421,8 @@ Namespace ApplicationInfo
                 .Unicode = False
                 .TypeRef = "CUSTOMER_ID"
                 .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
+                .MinLength = 0
+                .MaxLength = CachedApplicationParameter.GetCachedData(New BusinessContext, "CUS", "CUSTOMER_ID_LENGTH").ParameterValue
             End With
             objSchema.Add(propInfoMasterCustomerId)
             Dim propInfoNumberOfAttempts As New DecimalValuePropertyInfo

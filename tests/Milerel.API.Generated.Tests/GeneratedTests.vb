@@ -65,6 +65,14 @@ Public Class GeneratedTests
     End Sub
 
     <TestMethod>
+    Public Sub BroadcastDetailsAreFilteredOnTheCustomerIdAsGiven()
+        Dim details As BusinessObjectCollection = Milerel.Global.GetCollection(Context, NamespaceEnum.ApplicationInfo, "ApplicationBroadcastCommunicationDetails")
+        details.Filter.Add("MasterCustomerId", "000000000078")
+
+        Assert.AreEqual("000000000078", details.Filter(0).Value)
+    End Sub
+
+    <TestMethod>
     Public Sub AscendingSortPutsTheLowestPriorityFirst()
         Dim details As InventoryProductDetails = NewDetails()
         details.Add().PrioritySeq = 2
