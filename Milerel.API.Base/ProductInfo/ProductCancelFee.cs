@@ -123,10 +123,9 @@ namespace Milerel.API.Base.ProductInfo
             {
                 if (!ValidateRateStructureAndCode())
                 {
-                    // This message reads ProductInfo.LongName, so it relies on the product being
-                    // present when the rate code is missing.
+                    // A missing product leaves the product name empty in this message.
                     string strRateStructureMessage = string.Format("Invalid Rate structure {0} and Rate Code {1} for product {2}",
-                        RateStructure, RateCode, ProductInfo.LongName);
+                        RateStructure, RateCode, ProductInfo?.LongName);
                     // The rate failure is raised under the currency issue key, so the removal
                     // below clears it on the next pass that reaches it.
                     ValidationIssues.Assert(true, new IssueBase("PRODUCT_INVALID_CURRENCY_CODE",

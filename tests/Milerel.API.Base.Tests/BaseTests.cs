@@ -169,6 +169,20 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void ACancelFeeForAProductNotFoundIsReportedAndNotThrown()
+        {
+            var fee = (ProductInfo.ProductCancelFee)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "ProductCancelFees").Add();
+            fee.ProductId = 999;
+            fee.RateStructure = "LIST";
+            fee.RateCode = "STD";
+
+            fee.Validate();
+
+            Assert.IsTrue(fee.ValidationIssues.Contains(Milerel.API.Core.Validation.IssueBase.GetIssueKey("PRODUCT_INVALID_ISSUE", fee)));
+            Assert.IsTrue(fee.ValidationIssues.Contains(Milerel.API.Core.Validation.IssueBase.GetIssueKey("PRODUCT_INVALID_CURRENCY_CODE", fee)));
+        }
+
+        [TestMethod]
         public void ANewAddressIsFormattedInTheLinesOfItsCountry()
         {
             var customers = (Generated.CustomerInfo.Customers)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers");
