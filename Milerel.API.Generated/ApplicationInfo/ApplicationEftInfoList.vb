@@ -131,18 +131,17 @@ Public Class ApplicationEftInfoList
     End Function
 
     ''' <summary>
-    ''' Loads the list by its key values. The five filter names match the fields that are given a
+    ''' Loads the list by its key values. The four filter names match the fields that are given a
     ''' KeyPosition in InitializeSchema. Renaming one of those fields means changing the string here
     ''' as well.
     ''' </summary>
-    Public Overridable Overloads Sub Fill(ByVal MaxRejectPaymentCollectionAttempts As Integer, ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal CompanyNumber As String, ByVal ProfileCode As String)
-        _logger.Debug(BusinessContext, "Executing Fill(ByVal MaxRejectPaymentCollectionAttempts As Integer,ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal CompanyNumber As String,ByVal ProfileCode As String)")
+    Public Overridable Overloads Sub Fill(ByVal OrganizationId As String, ByVal OrganizationUnitId As String, ByVal CompanyNumber As String, ByVal ProfileCode As String)
+        _logger.Debug(BusinessContext, "Executing Fill(ByVal OrganizationId As String,ByVal OrganizationUnitId As String,ByVal CompanyNumber As String,ByVal ProfileCode As String)")
 
         ' The filter must be cleared first. Otherwise conditions left over from an earlier Fill or
         ' Expand would be combined with these and narrow the result.
         Filter.Reset()
 
-        Filter.Add("MaxRejectPaymentCollectionAttempts", MaxRejectPaymentCollectionAttempts)
         Filter.Add("OrganizationId", OrganizationId)
         Filter.Add("OrganizationUnitId", OrganizationUnitId)
         Filter.Add("CompanyNumber", CompanyNumber)
@@ -446,8 +445,6 @@ Public Class ApplicationEftInfoList
         EndDate.TypeRef = "datetime"
         EndDate.AccessModifier = TIMSS.Enumerations.AccessModifiers.Protected
         listSchema.Add(EndDate)
-        ' The same property name is used as the first filter key in Fill, so renaming it here
-        ' breaks that filter.
         Dim MaxRejectPaymentCollectionAttempts As New IntegerValuePropertyInfo()
         MaxRejectPaymentCollectionAttempts.Name = "MaxRejectPaymentCollectionAttempts"
         MaxRejectPaymentCollectionAttempts.ColumnName = "MAX_REJECTED_PYMT_COLLECTION_ATTEMPTS"
@@ -455,9 +452,6 @@ Public Class ApplicationEftInfoList
         MaxRejectPaymentCollectionAttempts.PropertyType = PropertyTypeEnum.Value
         MaxRejectPaymentCollectionAttempts.Caption = "Max. Rej. Pymt. Collection Attempts:"
         MaxRejectPaymentCollectionAttempts.IsValueType = True
-        ' This field is part of the key and is the first value Fill filters on. It is not marked
-        ' read-only on update, unlike the other key fields.
-        MaxRejectPaymentCollectionAttempts.KeyPosition = 1
         MaxRejectPaymentCollectionAttempts.IsNumberGeneratedUpfront = False
         MaxRejectPaymentCollectionAttempts.Unicode = False
         MaxRejectPaymentCollectionAttempts.TypeRef = "numeric"

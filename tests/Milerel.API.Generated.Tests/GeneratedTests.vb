@@ -47,6 +47,14 @@ Public Class GeneratedTests
     End Sub
 
     <TestMethod>
+    Public Sub EftInfoIsKeyedByOrganizationUnitCompanyAndProfile()
+        Dim schema As Schema = Milerel.Global.GetCollection(Context, NamespaceEnum.ApplicationInfo, "ApplicationEftInfoList").Schema
+
+        CollectionAssert.AreEqual({"OrganizationId", "OrganizationUnitId", "CompanyNumber", "ProfileCode"},
+            schema.PrimaryKey.Cast(Of ValuePropertyInfo).OrderBy(Function(p) p.KeyPosition).Select(Function(p) p.Name).ToArray())
+    End Sub
+
+    <TestMethod>
     Public Sub CustomersAreFoundUnderAnyNameOfTheirNamespace()
         Dim customers As BusinessObjectCollection = Milerel.Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers")
         customers.Filter.Add("MasterCustomerId", "000000000078")
