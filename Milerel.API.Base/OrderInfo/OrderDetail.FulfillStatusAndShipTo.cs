@@ -123,9 +123,9 @@ namespace Milerel.API.Base.OrderInfo
 												#region Check for condition for setting the Cycle End Date. If True call the method to set the Cycle End Date
 												// Completing a line that was both active and
 												// fulfilled "A" is refused when the cycle begins
-												// after today. For MBR it first closes the cycle at
-												// today's date, rebuilds the description and flags
-												// the line complete.
+												// after today. For MBR it closes the cycle at
+												// today's date, rebuilds the description, flags
+												// the line complete and passes.
 												if (TIMSS.Common.Utilities.StringsEqual(Convert.ToString(this.GetOriginalValue("LineStatusCode")), "A") &&
 													TIMSS.Common.Utilities.StringsEqual(Convert.ToString(this.GetOriginalValue("FulfillStatusCode")), "A"))
 												{
@@ -139,21 +139,18 @@ namespace Milerel.API.Base.OrderInfo
 														this.CycleEndDate = Global.App.ServerDateTime.Date;
 														SetDescription();
 														LineCompleteFlag = true;
+														break;
 													}
 												}
 												#endregion
 
-												// Whatever happened above, moving to "X" always
-												// raises the issue and returns false. When the
-												// original line status was not "A", the fulfil
-												// status is also put back first.
+												// Any other move to "X" raises the issue and
+												// returns false. When the original line status
+												// was not "A", the fulfil status is also put back
+												// first.
 												if (!TIMSS.Common.Utilities.StringsEqual(Convert.ToString(this.GetOriginalValue("LineStatusCode")), "A"))
 													this.FulfillStatusCode = Convert.ToString(this.GetOriginalValue("FulfillStatusCode"));
 
-												// Because the side effects above run before this
-												// failure, a blocked completion can still leave a
-												// new cycle end date and the complete flag set on
-												// the line.
 												ValidationIssues.Assert(true, new IssueBase("ORD_INVALID_STATUS_CHANGE_ISSUE", this, "FULFILL_STATUS_CODE", new string[] { "Fulfill Status", oFulfillStatus, tFulfillStatus, messageText }));
 												return false;
 
