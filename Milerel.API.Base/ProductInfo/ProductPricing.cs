@@ -324,9 +324,8 @@ namespace Milerel.API.Base.ProductInfo
 		{
 			Product oProduct = null;
 			ProductRateCode oProductRate = null;
-			// ProductRate is dereferenced before its null test, so a null rate throws here instead
-			// of skipping the method.
-			if (this.ProductRate.ProductInfo != null && this.ProductRate != null)
+			// Without a rate or its product the method does nothing.
+			if (this.ProductRate != null && this.ProductRate.ProductInfo != null)
 			{
 				oProduct = (Product)this.ProductRate.ProductInfo;
 				oProductRate = (ProductRateCode)this.ProductRate;
