@@ -519,6 +519,7 @@ Namespace ApplicationInfo
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
                 .AccessModifier = AccessModifiers.Public
+                .Parameters.Add(New CodeParameter("Type", "SEARCH_TERM3_TYPE", False))
             End With
             newSchema.Add(SearchTerm3TypeCode)
 

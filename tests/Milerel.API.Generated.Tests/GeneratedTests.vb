@@ -55,6 +55,14 @@ Public Class GeneratedTests
     End Sub
 
     <TestMethod>
+    Public Sub ThirdSearchTermTypeIsLookedUpUnderItsOwnType()
+        Dim schema As Schema = Milerel.Global.GetCollection(Context, NamespaceEnum.ApplicationInfo, "ApplicationSearchDirectories").Schema
+        Dim parameters = CType(schema("SearchTerm3TypeCode"), CodePropertyInfo).Parameters.Cast(Of ICodeParameter)()
+
+        Assert.AreEqual("SEARCH_TERM3_TYPE", parameters.FirstOrDefault(Function(p) p.Name = "Type")?.Value)
+    End Sub
+
+    <TestMethod>
     Public Sub CustomersAreFoundUnderAnyNameOfTheirNamespace()
         Dim customers As BusinessObjectCollection = Milerel.Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers")
         customers.Filter.Add("MasterCustomerId", "000000000078")
