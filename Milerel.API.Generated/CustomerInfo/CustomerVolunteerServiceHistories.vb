@@ -393,8 +393,6 @@ Public Class CustomerVolunteerServiceHistories
         End With
             objSchema.Add(objConcurrencyIdPropertyInfo)
 
-            ' Unlike the other code properties in this schema, no lookup parameters are added to
-            ' this one.
             Dim objVolunteerTypeCodePropertyInfo As New CodePropertyInfo
             With objVolunteerTypeCodePropertyInfo
                 .LookupType = Milerel.API.Core.LookupEnums.LookupConfigType.AppCodeLookup
@@ -409,6 +407,7 @@ Public Class CustomerVolunteerServiceHistories
                 .Unicode = False
                 .TypeRef = "CODE_CODE"
                 .AccessModifier = AccessModifiers.Public
+                .Parameters.Add(New CodeParameter("Type", "VOLUNTEER_TYPE", False))
             End With
             objSchema.Add(objVolunteerTypeCodePropertyInfo)
 

@@ -63,6 +63,14 @@ Public Class GeneratedTests
     End Sub
 
     <TestMethod>
+    Public Sub VolunteerServiceTypeIsLookedUpUnderVolunteerTypes()
+        Dim schema As Schema = Milerel.Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "CustomerVolunteerServiceHistories").Schema
+        Dim parameters = CType(schema("VolunteerTypeCode"), CodePropertyInfo).Parameters.Cast(Of ICodeParameter)()
+
+        Assert.AreEqual("VOLUNTEER_TYPE", parameters.FirstOrDefault(Function(p) p.Name = "Type")?.Value)
+    End Sub
+
+    <TestMethod>
     Public Sub CustomersAreFoundUnderAnyNameOfTheirNamespace()
         Dim customers As BusinessObjectCollection = Milerel.Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers")
         customers.Filter.Add("MasterCustomerId", "000000000078")
