@@ -68,6 +68,7 @@ Namespace CommunityInfo
             ' the same names in DeserializeTransientProperties.
             _logger.Debug(Me.BusinessContext, "Executing AddTransientPropertiesForSerialization()")
             MyBase.AddTransientPropertiesForSerialization()
+            TransientPropertyList("DRATATIXAvailable") = _DRATATIXAvailable
         End Sub
 
         '-- <summary>This method can be overwritten to get data from the serialization dictionary and initialize non-persistent properties</summary>
@@ -75,6 +76,7 @@ Namespace CommunityInfo
         Protected Overrides Sub DeserializeTransientProperties()
             _logger.Debug(Me.BusinessContext, "Executing DeserializeTransientProperties()")
             MyBase.DeserializeTransientProperties()
+            If TransientPropertyList.ContainsKey("DRATATIXAvailable") Then _DRATATIXAvailable = CInt(TransientPropertyList("DRATATIXAvailable"))
         End Sub
 
         ''' <summary>
