@@ -56,11 +56,9 @@ namespace Milerel.API.Base.OrderInfo
                 // Update Due date on Order when the schedules belong to an order line
                 if (ParentObject != null && ParentObject is OrderDetail)
                 {
-                    // Schedules whose parent is not an OrderDetail return false even when valid,
-                    // because true is returned only inside this branch.
                     UpdateDueDateOnOrder();
-                    return true;
                 }
+                return true;
             }
 
             return false;
