@@ -137,20 +137,22 @@ namespace Milerel.Web.Repositories.Shared
             if (model.XMLChooserObj != null)
             {
                 string sqltext = string.Empty;
-                if (contextData != null && contextData.FormCollection != null && contextData.FormCollection.ContainsKey("SQLQuery") && !string.IsNullOrEmpty(contextData.FormCollection["SQLQuery"]))
+                Dictionary<string, string> parameters = new Dictionary<string, string>();
+                if (contextData != null && contextData.SQLQuery != null && !string.IsNullOrEmpty(contextData.SQLQuery.Item1))
                 {
-                    sqltext = contextData.FormCollection["SQLQuery"];
+                    sqltext = contextData.SQLQuery.Item1;
+                    parameters = contextData.SQLQuery.Item2;
                 }
 
                 Milerel.DataAccess.SimpleRequest request = new Milerel.DataAccess.SimpleRequest("Reports", sqltext, null);
                 _loggerObj.Debug($"SQL chooser is about to run query -{sqltext}");
 
-                IResultSet rs;
+                TIMSS.SqlObjects.IQueryResult rs;
                 try
                 {
-                    rs = Global.App.GetData(new BusinessContext(model.UserID, model.ORGID, model.ORGUNITID), request);
+                    rs = Global.App.Execute(new BusinessContext(model.UserID, model.ORGID, model.ORGUNITID), request, parameters);
 
-                    DataSet returnValues = rs.Unpack();
+                    DataSet returnValues = rs.Success ? rs.DataSet : throw new InvalidOperationException(rs.Message);
 
                     model.TotalRecords = returnValues.Tables[0].Rows.Count;
 

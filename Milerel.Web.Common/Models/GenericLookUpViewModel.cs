@@ -199,5 +199,16 @@ namespace Milerel.Web.Common.Models
             get;
             set;
         }
+
+        /// <summary>
+        /// The SQL chooser's query, its values as @ parameters, and the values by name. The server
+        /// sets it; no posted field binds to a property of this type.
+        /// </summary>
+        [ScriptIgnore]
+        public Tuple<string, Dictionary<string, string>> SQLQuery
+        {
+            get;
+            set;
+        }
     }
 }

@@ -630,7 +630,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                                 {
                                     ReportParamDetailVM detail = retVal.ReportParams.Where(p => p.Name.Equals(ctl.Name)).First();
                                     if (detail != null)
-                                        contextData.GenericLookUpViewModel.FormCollection["SQLQuery"] = ReplaceTokensInSQL(detail.ListSql, detail.ORGID, detail.ORGUNITID, retVal.ReportParams.Select(s => s.Name).ToArray(), contextData.FormCollection);
+                                        contextData.GenericLookUpViewModel.SQLQuery = Tuple.Create(ReplaceTokensInSQL(detail.ListSql, detail.ORGID, detail.ORGUNITID, retVal.ReportParams.Select(s => s.Name).ToArray(), contextData.FormCollection), new Dictionary<string, string>());
                                 }
                                 break;
                             case "CheckBoxType":

@@ -105,16 +105,27 @@ namespace Milerel.Web.Repositories.Shared.Tests
         }
 
         [TestMethod]
-        public void TheSqlChooserListsThePostedQuerysRowsThatMatchTheDescription()
+        public void TheSqlChooserListsItsQuerysRowsThatMatchTheDescription()
         {
             var context = new GenericLookUpViewModel { ChooserName = "SQLChooser", LoadResults = true };
-            context.FormCollection["SQLQuery"] = "SELECT CODE, DESCR FROM APP_CODE WHERE SUBSYSTEM = 'CUS' AND TYPE = 'CUSTOMER_STATUS'";
+            context.SQLQuery = Tuple.Create("SELECT CODE, DESCR FROM APP_CODE WHERE SUBSYSTEM = @SUBSYSTEM AND TYPE = 'CUSTOMER_STATUS'", new Dictionary<string, string> { { "SUBSYSTEM", "CUS" } });
             context.FormCollection["Desc"] = "inact";
 
             var chooser = Repository<ChooserRepository>().GetGenericLookUpViewModel("Reporting-ReportDetail", true, false, context);
 
             Assert.AreEqual("INACTIVE", chooser.DataSource.Rows.Cast<System.Data.DataRow>().Single()["CODE"]);
             Assert.AreEqual("CODE", ((Milerel.Web.Models.Shared.Chooser.GenericLookUpTextBoxControlInfoViewModel)chooser.Controls[0][0][0]).LabelText);
+        }
+
+        [TestMethod]
+        public void TheSqlChooserDoesNotRunAQueryPostedWithTheForm()
+        {
+            var context = new GenericLookUpViewModel { ChooserName = "SQLChooser", LoadResults = true };
+            context.FormCollection["SQLQuery"] = "SELECT CODE, DESCR FROM APP_CODE WHERE SUBSYSTEM = 'CUS' AND TYPE = 'CUSTOMER_STATUS'";
+
+            var chooser = Repository<ChooserRepository>().GetGenericLookUpViewModel("Reporting-ReportDetail", true, false, context);
+
+            Assert.AreEqual(0, chooser.TotalRecords);
         }
 
         [TestMethod]
