@@ -412,9 +412,10 @@ namespace Milerel.Web.Repositories.Generated.Base
             return control;
         }
 
-        private string ReplaceTokensInSQL(string sqlString, string orgId, string orgUnitId, string[] colNames, Dictionary<string, string> formColls)
+        private Tuple<string, Dictionary<string, string>> ReplaceTokensInSQL(string sqlString, string orgId, string orgUnitId, string[] colNames, Dictionary<string, string> formColls)
         {
             string retVal = string.Empty;
+            Dictionary<string, string> parameters = new Dictionary<string, string>();
             if (!string.IsNullOrEmpty(sqlString))
             {
                 if (sqlString.Contains("#"))
@@ -441,7 +442,15 @@ namespace Milerel.Web.Repositories.Generated.Base
                                         if (formColls != null && formColls.ContainsKey(tokens[i]))
                                         {
                                             string formValue = formColls[tokens[i]];
-                                            tokens[i] = formValue != null ? formValue.Replace("'", "''") : formValue;
+                                            // Inside a quoted literal (an odd count of quotes before it) the value is text with
+                                            // its quotes doubled; elsewhere it goes as the parameter @NAME.
+                                            if (string.Concat(tokens.Take(i)).Count(c => c == '\'') % 2 == 1)
+                                                tokens[i] = formValue != null ? formValue.Replace("'", "''") : formValue;
+                                            else
+                                            {
+                                                parameters[tokens[i]] = formValue;
+                                                tokens[i] = "@" + tokens[i];
+                                            }
                                         }
                                     }
                                 }
@@ -455,7 +464,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                     retVal = sqlString;
                 }
             }
-            return retVal;
+            return Tuple.Create(retVal, parameters);
         }
 
 
@@ -630,7 +639,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                                 {
                                     ReportParamDetailVM detail = retVal.ReportParams.Where(p => p.Name.Equals(ctl.Name)).First();
                                     if (detail != null)
-                                        contextData.GenericLookUpViewModel.SQLQuery = Tuple.Create(ReplaceTokensInSQL(detail.ListSql, detail.ORGID, detail.ORGUNITID, retVal.ReportParams.Select(s => s.Name).ToArray(), contextData.FormCollection), new Dictionary<string, string>());
+                                        contextData.GenericLookUpViewModel.SQLQuery = ReplaceTokensInSQL(detail.ListSql, detail.ORGID, detail.ORGUNITID, retVal.ReportParams.Select(s => s.Name).ToArray(), contextData.FormCollection);
                                 }
                                 break;
                             case "CheckBoxType":

@@ -728,5 +728,34 @@ namespace Milerel.Web.Repositories.Generated.Tests
             Assert.IsTrue(repository.DeleteBadge(new BadgeInfo { ViewModelGuid = list, OrderLineNumber = 1, BadgeSeq = added[1].BadgeSeq }));
             CollectionAssert.AreEqual(new[] { "Ann Lee-Smith" }, load().BadgeSearchResults.Skip(badges).Select(b => b.FullName).ToArray());
         }
+
+        [TestMethod]
+        public void AReportParametersChooserListsTheRowsOfItsSqlForTheStateGivenInTheForm()
+        {
+            // A second parameter of the constituent list whose values depend on the state chosen.
+            var context = new BusinessContext("ADMIN", "MILEREL", "MILEREL");
+            Milerel.Global.Execute(context, new Milerel.DataAccess.SimpleRequest("CityParameter",
+                "INSERT INTO TRS_APPL_PARAMETER (APPLICATION, PARAMETER_NAME, PARAM_CAPTION, DISPLAY_ORDER, REQUIRED_FLAG, LIST_SQL, ADVANCED_PARAM_FLAG, MULTI_SELECT_FLAG, READ_ONLY_FLAG, DATATYPE_CODE, WEBCLIENT_CONTROLTYPE_CODE, ADDOPER, ADDDATE, CONCURRENCY_ID) " +
+                "VALUES ('CUS_LIST', 'CITY', 'City', 2, 'N', 'SELECT DISTINCT CITY, STATE FROM CUS_PRIMARY_CONTACT_ADDRESS_VW WHERE STATE = #STATE# ORDER BY CITY', 'N', 'N', 'N', 'S', 'COMBOBOX', 'TEST', localtimestamp, 0)"));
+            try
+            {
+                var repository = Repository<Base.ReportingRepository>();
+                var guid = Guid.NewGuid().ToString();
+                repository.GetReportDetail("ReportDetail", true, new Models.Generated.Reporting.ReportDetailVM { ViewModelGuid = guid, ReportName = "CUS_LIST" });
+                var form = new Models.Generated.Reporting.ReportDetailVM { ViewModelGuid = guid };
+                form.GenericLookUpViewModel.ChooserName = "SQLChooser";
+                form.GenericLookUpViewModel.LoadResults = true;
+                form.FormCollection = new System.Collections.Generic.Dictionary<string, string> { { "ParamName", "CITY" }, { "CITY", "" }, { "STATE", "IL" } };
+
+                var chooser = repository.SaveAndLoadChooser("ReportDetail", true, form);
+
+                Assert.AreEqual(0, chooser.Issues.Count, string.Join("|", chooser.Issues.Select(i => i.Message)));
+                CollectionAssert.AreEquivalent(new[] { "SPRINGFIELD", "Springfield" }, chooser.GenericLookUpViewModel.DataSource.Rows.Cast<System.Data.DataRow>().Select(r => r["CITY"]).ToArray());
+            }
+            finally
+            {
+                Milerel.Global.Execute(context, new Milerel.DataAccess.SimpleRequest("CityParameter", "DELETE FROM TRS_APPL_PARAMETER WHERE APPLICATION = 'CUS_LIST' AND PARAMETER_NAME = 'CITY'"));
+            }
+        }
     }
 }
