@@ -423,7 +423,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                     string[] tokens = sqlString.Split(new string[] { "#" }, StringSplitOptions.RemoveEmptyEntries);
                     if (tokens != null && tokens.Length > 0)
                     {
-                        for (int i = 1; i < tokens.Length - 1; i += 2)
+                        for (int i = 1; i < tokens.Length; i += 2)
                         {
                             if (tokens[i].ToUpper().Equals("ORG_ID") || tokens[i].ToUpper().Equals("ORGID"))
                             {

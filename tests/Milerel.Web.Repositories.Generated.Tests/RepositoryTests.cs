@@ -732,11 +732,25 @@ namespace Milerel.Web.Repositories.Generated.Tests
         [TestMethod]
         public void AReportParametersChooserListsTheRowsOfItsSqlForTheStateGivenInTheForm()
         {
-            // A second parameter of the constituent list whose values depend on the state chosen.
+            CollectionAssert.AreEquivalent(new[] { "SPRINGFIELD", "Springfield" }, CityChooserRows("SELECT DISTINCT CITY, STATE FROM CUS_PRIMARY_CONTACT_ADDRESS_VW WHERE STATE = #STATE# ORDER BY CITY", "IL"));
+        }
+
+        [TestMethod]
+        public void AReportParametersChooserTakesTheFormValueOfATokenThatEndsItsSql()
+        {
+            Assert.AreEqual(0, CityChooserRows("SELECT DISTINCT CITY, STATE FROM CUS_PRIMARY_CONTACT_ADDRESS_VW WHERE STATE = #STATE#", "CA").Length);
+        }
+
+        /// <summary>
+        /// The cities the chooser offers for a second parameter of the constituent list, CITY, whose values
+        /// depend on the state chosen in the form: listSql is its list SQL.
+        /// </summary>
+        private static object[] CityChooserRows(string listSql, string state)
+        {
             var context = new BusinessContext("ADMIN", "MILEREL", "MILEREL");
             Milerel.Global.Execute(context, new Milerel.DataAccess.SimpleRequest("CityParameter",
                 "INSERT INTO TRS_APPL_PARAMETER (APPLICATION, PARAMETER_NAME, PARAM_CAPTION, DISPLAY_ORDER, REQUIRED_FLAG, LIST_SQL, ADVANCED_PARAM_FLAG, MULTI_SELECT_FLAG, READ_ONLY_FLAG, DATATYPE_CODE, WEBCLIENT_CONTROLTYPE_CODE, ADDOPER, ADDDATE, CONCURRENCY_ID) " +
-                "VALUES ('CUS_LIST', 'CITY', 'City', 2, 'N', 'SELECT DISTINCT CITY, STATE FROM CUS_PRIMARY_CONTACT_ADDRESS_VW WHERE STATE = #STATE# ORDER BY CITY', 'N', 'N', 'N', 'S', 'COMBOBOX', 'TEST', localtimestamp, 0)"));
+                "VALUES ('CUS_LIST', 'CITY', 'City', 2, 'N', @sql, 'N', 'N', 'N', 'S', 'COMBOBOX', 'TEST', localtimestamp, 0)"), "sql", listSql);
             try
             {
                 var repository = Repository<Base.ReportingRepository>();
@@ -745,12 +759,12 @@ namespace Milerel.Web.Repositories.Generated.Tests
                 var form = new Models.Generated.Reporting.ReportDetailVM { ViewModelGuid = guid };
                 form.GenericLookUpViewModel.ChooserName = "SQLChooser";
                 form.GenericLookUpViewModel.LoadResults = true;
-                form.FormCollection = new System.Collections.Generic.Dictionary<string, string> { { "ParamName", "CITY" }, { "CITY", "" }, { "STATE", "IL" } };
+                form.FormCollection = new System.Collections.Generic.Dictionary<string, string> { { "ParamName", "CITY" }, { "CITY", "" }, { "STATE", state } };
 
                 var chooser = repository.SaveAndLoadChooser("ReportDetail", true, form);
 
                 Assert.AreEqual(0, chooser.Issues.Count, string.Join("|", chooser.Issues.Select(i => i.Message)));
-                CollectionAssert.AreEquivalent(new[] { "SPRINGFIELD", "Springfield" }, chooser.GenericLookUpViewModel.DataSource.Rows.Cast<System.Data.DataRow>().Select(r => r["CITY"]).ToArray());
+                return chooser.GenericLookUpViewModel.DataSource.Rows.Cast<System.Data.DataRow>().Select(r => r["CITY"]).ToArray();
             }
             finally
             {
