@@ -134,6 +134,20 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void DisposingAConstituentsAddressesLeavesTheConstituentInUse()
+        {
+            var customers = (Generated.CustomerInfo.Customers)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers");
+            customers.Filter.Add("MasterCustomerId", "000000000078");
+            customers.Fill();
+            Generated.CustomerInfo.Customer customer = customers[0];
+
+            ((System.IDisposable)customer.Addresses).Dispose();
+
+            Assert.AreSame(customers, customer.Container);
+            Assert.AreEqual("Robert J Smith", customer.LabelName);
+        }
+
+        [TestMethod]
         public void ANewMeetingsOwnRowIsTheProductItsMeetingDetailsBelongTo()
         {
             var meetings = (Generated.MeetingInfo.ProductMeetings)Global.GetCollection(Context, NamespaceEnum.MeetingInfo, "ProductMeetings");

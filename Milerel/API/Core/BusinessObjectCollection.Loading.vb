@@ -844,12 +844,8 @@ Namespace API.Core
 			' Clear the collection
 			Me.Clear()
 
-			If _ParentObject IsNot Nothing Then
-				_ParentObject.Dispose()
-			End If
-
-			' Dispose of the dataset
-			If _Dataset IsNot Nothing Then
+			' Dispose of the dataset, unless it is the parent's that a child collection shares
+			If _Dataset IsNot Nothing AndAlso _ParentObject Is Nothing Then
 				' The dataset's rows are cleared before it is disposed.
 				_Dataset.Clear()
 				_Dataset.Dispose()
