@@ -148,6 +148,16 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void ACopyOfTheConstituentsHoldsEachOfThemOnce()
+        {
+            var customers = (Generated.CustomerInfo.Customers)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers");
+            customers.Filter.Add("MasterCustomerId", "000000000078");
+            customers.Fill();
+
+            Assert.AreEqual(1, customers.DeepCopy().Count);
+        }
+
+        [TestMethod]
         public void ANewMeetingsOwnRowIsTheProductItsMeetingDetailsBelongTo()
         {
             var meetings = (Generated.MeetingInfo.ProductMeetings)Global.GetCollection(Context, NamespaceEnum.MeetingInfo, "ProductMeetings");

@@ -743,14 +743,13 @@ Partial Public MustInherit Class BusinessObjectCollection
                 ' when the copy has a parent.
                 If Not bo.ObjectState = BusinessObjectState.Deleted Then
                     Dim newBO As BusinessObject = CType(bo.DeepCopy(newCollection), BusinessObject)
-                    ' IsNewObjectFlag is cleared for the Add call and then restored, so the copy
-                    ' keeps the source's new or existing state.
+                    ' bo.DeepCopy has already added the copy to newCollection. IsNewObjectFlag is
+                    ' cleared and then restored, so the copy keeps its new or existing state.
                     Dim isNew As Boolean = newBO.IsNewObjectFlag
                     newBO.IsNewObjectFlag = False
                     ' This links the copy back to its source object. Merge uses the link to decide
                     ' which local objects to keep.
                     newBO.ClonedObjectHashCode = bo.GetHashCode
-                    newCollection.Add(newBO)
                     newBO.IsNewObjectFlag = isNew
                 End If
             End If
