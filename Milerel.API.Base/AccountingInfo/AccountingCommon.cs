@@ -554,11 +554,12 @@ namespace Milerel.API.Base.AccountingInfo
         {
             PersonaSecurityGroupMembers securityGroupMembers;
             // Reuses the last non-empty member list if its first entry belongs to the requested
-            // group. This cache lives per instance, and the instance comes from a shared
-            // singleton.
-            if(_PersonaSecurityGroupMembers!=null&&_PersonaSecurityGroupMembers[0].GroupId==EditingUserGroup)
+            // group in the context's organization and unit. This cache lives per instance, and the
+            // instance comes from a shared singleton, so the list is read from it once.
+            PersonaSecurityGroupMembers cachedMembers = _PersonaSecurityGroupMembers;
+            if(cachedMembers!=null&&cachedMembers[0].GroupId==EditingUserGroup&&cachedMembers[0].OrganizationId==Context.OrgId&&cachedMembers[0].OrganizationUnitId==Context.OrgUnitId)
             {
-                securityGroupMembers = _PersonaSecurityGroupMembers;
+                securityGroupMembers = cachedMembers;
             }
             else
             {

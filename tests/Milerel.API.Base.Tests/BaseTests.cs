@@ -304,6 +304,24 @@ namespace Milerel.API.Base.Tests
             Assert.AreEqual(0, batches[0].ValidationIssues.ErrorCount());
         }
 
+        private class BatchGroupCheck : AccountingInfo.AccountingCommon
+        {
+            public bool Belongs(BusinessContext context, string group) => UserBelongToGroups(context, group);
+        }
+
+        [TestMethod]
+        public void AUserInABatchGroupOfOneUnitIsNotTakenAsInTheSameGroupOfAnother()
+        {
+            // ADMIN is a cashier in unit MILEREL; in unit EAST the cashiers are CLERK alone.
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("Cashiers",
+                "INSERT INTO PSM_GROUP_MEMBER (GROUP_ID, USER_ID, ORG_ID, ORG_UNIT_ID) VALUES (@group, 'ADMIN', 'MILEREL', 'MILEREL'), (@group, 'CLERK', 'MILEREL', 'EAST')"),
+                "group", "CASHIERS").Success);
+            var check = new BatchGroupCheck();
+
+            Assert.IsTrue(check.Belongs(Context, "CASHIERS"));
+            Assert.IsFalse(check.Belongs(new BusinessContext("ADMIN", "MILEREL", "EAST"), "CASHIERS"));
+        }
+
         [TestMethod]
         public void ALineIsNotRefundedBeyondWhatTheReceiptPaidOnIt()
         {
