@@ -88,6 +88,28 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AnOrderTakesTheAgencyOfTheShipCustomerItIsChangedTo()
+        {
+            // Mary Jones places her advertising through Cottonwood Supply Co.
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("Agency",
+                "INSERT INTO ADV_CUSTOMER (MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, ADVERTISER_STATUS_DATE, DIRECTORY_NAME, PRIMARY_AGENCY_MAST_CUST_ID, PRIMARY_AGENCY_SUB_CUST_ID) VALUES (@customer, 0, now(), '', @agency, 0)"),
+                "customer", "000000000079", "agency", "COTTONWOOD").Success);
+            try
+            {
+                var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+                Generated.OrderInfo.OrderMaster order = orders.CreateNewOrder("000000000078", 0, "", 0, "ORD001");
+
+                order.SetShipCustomer("000000000079", 0);
+
+                Assert.AreEqual("COTTONWOOD", order.AdvertisingAgencyMasterCustomerId);
+            }
+            finally
+            {
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("NoAgency", "DELETE FROM ADV_CUSTOMER WHERE MASTER_CUSTOMER_ID = @customer"), "customer", "000000000079");
+            }
+        }
+
+        [TestMethod]
         public void AnOrderLineTakesTheNegativeAdjustmentOfItsCancellationButNoNegativeQuantity()
         {
             var details = Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderDetails");
@@ -109,6 +131,30 @@ namespace Milerel.API.Base.Tests
 
             Generated.CustomerInfo.Customer customer = customers[0];
             Assert.AreEqual("Springfield", customer.Addresses.Find(a => a.CustomerAddressId == customer.PrimaryAddress.CustomerAddressId).City);
+        }
+
+        [TestMethod]
+        public void DisposingAConstituentsAddressesLeavesTheConstituentInUse()
+        {
+            var customers = (Generated.CustomerInfo.Customers)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers");
+            customers.Filter.Add("MasterCustomerId", "000000000078");
+            customers.Fill();
+            Generated.CustomerInfo.Customer customer = customers[0];
+
+            ((System.IDisposable)customer.Addresses).Dispose();
+
+            Assert.AreSame(customers, customer.Container);
+            Assert.AreEqual("Robert J Smith", customer.LabelName);
+        }
+
+        [TestMethod]
+        public void ACopyOfTheConstituentsHoldsEachOfThemOnce()
+        {
+            var customers = (Generated.CustomerInfo.Customers)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers");
+            customers.Filter.Add("MasterCustomerId", "000000000078");
+            customers.Fill();
+
+            Assert.AreEqual(1, customers.DeepCopy().Count);
         }
 
         [TestMethod]
@@ -144,6 +190,20 @@ namespace Milerel.API.Base.Tests
 
             Assert.AreEqual(0, rates[0].ValidationIssues.Count);
             Assert.AreEqual("Standard", rates[0].RateCodeDescription);
+        }
+
+        [TestMethod]
+        public void ACancelFeeForAProductNotFoundIsReportedAndNotThrown()
+        {
+            var fee = (ProductInfo.ProductCancelFee)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "ProductCancelFees").Add();
+            fee.ProductId = 999;
+            fee.RateStructure = "LIST";
+            fee.RateCode = "STD";
+
+            fee.Validate();
+
+            Assert.IsTrue(fee.ValidationIssues.Contains(Milerel.API.Core.Validation.IssueBase.GetIssueKey("PRODUCT_INVALID_ISSUE", fee)));
+            Assert.IsTrue(fee.ValidationIssues.Contains(Milerel.API.Core.Validation.IssueBase.GetIssueKey("PRODUCT_INVALID_CURRENCY_CODE", fee)));
         }
 
         [TestMethod]
@@ -242,6 +302,24 @@ namespace Milerel.API.Base.Tests
 
             Assert.IsTrue(batches[0].SetBatchStatusCode("POSTED"));
             Assert.AreEqual(0, batches[0].ValidationIssues.ErrorCount());
+        }
+
+        private class BatchGroupCheck : AccountingInfo.AccountingCommon
+        {
+            public bool Belongs(BusinessContext context, string group) => UserBelongToGroups(context, group);
+        }
+
+        [TestMethod]
+        public void AUserInABatchGroupOfOneUnitIsNotTakenAsInTheSameGroupOfAnother()
+        {
+            // ADMIN is a cashier in unit MILEREL; in unit EAST the cashiers are CLERK alone.
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("Cashiers",
+                "INSERT INTO PSM_GROUP_MEMBER (GROUP_ID, USER_ID, ORG_ID, ORG_UNIT_ID) VALUES (@group, 'ADMIN', 'MILEREL', 'MILEREL'), (@group, 'CLERK', 'MILEREL', 'EAST')"),
+                "group", "CASHIERS").Success);
+            var check = new BatchGroupCheck();
+
+            Assert.IsTrue(check.Belongs(Context, "CASHIERS"));
+            Assert.IsFalse(check.Belongs(new BusinessContext("ADMIN", "MILEREL", "EAST"), "CASHIERS"));
         }
 
         [TestMethod]

@@ -47,6 +47,30 @@ Public Class GeneratedTests
     End Sub
 
     <TestMethod>
+    Public Sub EftInfoIsKeyedByOrganizationUnitCompanyAndProfile()
+        Dim schema As Schema = Milerel.Global.GetCollection(Context, NamespaceEnum.ApplicationInfo, "ApplicationEftInfoList").Schema
+
+        CollectionAssert.AreEqual({"OrganizationId", "OrganizationUnitId", "CompanyNumber", "ProfileCode"},
+            schema.PrimaryKey.Cast(Of ValuePropertyInfo).OrderBy(Function(p) p.KeyPosition).Select(Function(p) p.Name).ToArray())
+    End Sub
+
+    <TestMethod>
+    Public Sub ThirdSearchTermTypeIsLookedUpUnderItsOwnType()
+        Dim schema As Schema = Milerel.Global.GetCollection(Context, NamespaceEnum.ApplicationInfo, "ApplicationSearchDirectories").Schema
+        Dim parameters = CType(schema("SearchTerm3TypeCode"), CodePropertyInfo).Parameters.Cast(Of ICodeParameter)()
+
+        Assert.AreEqual("SEARCH_TERM3_TYPE", parameters.FirstOrDefault(Function(p) p.Name = "Type")?.Value)
+    End Sub
+
+    <TestMethod>
+    Public Sub VolunteerServiceTypeIsLookedUpUnderVolunteerTypes()
+        Dim schema As Schema = Milerel.Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "CustomerVolunteerServiceHistories").Schema
+        Dim parameters = CType(schema("VolunteerTypeCode"), CodePropertyInfo).Parameters.Cast(Of ICodeParameter)()
+
+        Assert.AreEqual("VOLUNTEER_TYPE", parameters.FirstOrDefault(Function(p) p.Name = "Type")?.Value)
+    End Sub
+
+    <TestMethod>
     Public Sub CustomersAreFoundUnderAnyNameOfTheirNamespace()
         Dim customers As BusinessObjectCollection = Milerel.Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers")
         customers.Filter.Add("MasterCustomerId", "000000000078")
@@ -62,6 +86,14 @@ Public Class GeneratedTests
 
         Assert.AreEqual(1, details.ValidationIssues.Count)
         Assert.IsInstanceOfType(details.ValidationIssues(0), GetType(Validation.InvalidPropertyValue))
+    End Sub
+
+    <TestMethod>
+    Public Sub BroadcastDetailsAreFilteredOnTheCustomerIdAsGiven()
+        Dim details As BusinessObjectCollection = Milerel.Global.GetCollection(Context, NamespaceEnum.ApplicationInfo, "ApplicationBroadcastCommunicationDetails")
+        details.Filter.Add("MasterCustomerId", "000000000078")
+
+        Assert.AreEqual("000000000078", details.Filter(0).Value)
     End Sub
 
     <TestMethod>
