@@ -414,10 +414,10 @@ Public Class GLShippingAccounts
             .Unicode = False
             .TypeRef = "CODE_CODE"
             .AccessModifier = TIMSS.Enumerations.AccessModifiers.Public
-            ' Packing Slip Group By uses the same ORD / SHIP_VIA code parameters as Ship-Via
-            ' below.
+            ' Packing Slip Group By takes its codes from the ORD subsystem, as Ship-Via below
+            ' does, under its own type.
             .Parameters.Add(New CodeParameter("Subsystem", "ORD", False))  
-            .Parameters.Add(New CodeParameter("Type", "SHIP_VIA", False))  
+            .Parameters.Add(New CodeParameter("Type", "PACKING_SLIP_GROUP_BY", False))  
         End With
         newSchema.Add(PackingSlipGroupByCodeProperty)
 

@@ -63,6 +63,14 @@ Public Class GeneratedTests
     End Sub
 
     <TestMethod>
+    Public Sub PackingSlipGroupingIsLookedUpUnderItsOwnType()
+        Dim schema As Schema = Milerel.Global.GetCollection(Context, NamespaceEnum.GeneralLedgerInfo, "GLShippingAccounts").Schema
+        Dim parameters = CType(schema("PackingSlipGroupByCode"), CodePropertyInfo).Parameters.Cast(Of ICodeParameter)()
+
+        Assert.AreEqual("PACKING_SLIP_GROUP_BY", parameters.FirstOrDefault(Function(p) p.Name = "Type")?.Value)
+    End Sub
+
+    <TestMethod>
     Public Sub VolunteerServiceTypeIsLookedUpUnderVolunteerTypes()
         Dim schema As Schema = Milerel.Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "CustomerVolunteerServiceHistories").Schema
         Dim parameters = CType(schema("VolunteerTypeCode"), CodePropertyInfo).Parameters.Cast(Of ICodeParameter)()
