@@ -19,7 +19,7 @@ namespace Milerel.Owin.Security
         public const string IsAccountLocked = "IsAccountLocked";
         public const string IsActive = "IsActive";
         public const string IsPasswordChangeRequired = "IsPasswordChangeRequired";
-        public const string OrganizationList = "IsPasswordChangeRequired";
+        public const string OrganizationList = "OrganizationList";
         public const string PasswordExpirationDays = "PasswordExpirationDays";
     }
 }
