@@ -70,7 +70,7 @@ namespace Milerel.Web.Models.Generated.Order
         /// <summary>
         /// This identifies the receipt being edited in ReceiptOrderLineDetailList.
         /// </summary>
-        public int EditReceiptNum { get; set; }
+        public long EditReceiptNum { get; set; }
         public string MasterCustomerId { get; set; }
         public int SubCustomerId { get; set; }
         public bool? IsCommingFromCancellationScreen { get; set; }

@@ -497,7 +497,7 @@ namespace Milerel.Web.Repositories.Generated.Tests
             refund.RefundOrderLineDetailList[0].IsSelected = true;
             refund.RefreshReceipts = true;
             refund = repository.RefreshReceipts("RefundOrderView", true, refund);
-            refund.EditReceiptNum = (int)refund.ReceiptOrderLineDetailList[0].ReceiptNum;
+            refund.EditReceiptNum = refund.ReceiptOrderLineDetailList[0].ReceiptNum;
             var check = repository.SaveRefundOrderDetailsAndLoadReceiptDetails("RefundOrderView", true, refund);
             // The check's row posted back as the screen posts it, with the amount changed.
             var posted = new RefundCheckReceiptOrderLineDetail { ViewModelGuid = check.ViewModelGuid };
