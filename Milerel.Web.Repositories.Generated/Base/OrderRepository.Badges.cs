@@ -81,14 +81,15 @@ namespace Milerel.Web.Repositories.Generated.Base
                 storeObj = State.Session.Get<BadgeInfo>(StoreObjSessionKey);
             }
 
+            badgeOrderMasters = State.Session.Get<OrderMasters>(CallerSessionKey + "_APIObj");
+
+            if (badgeOrderMasters != null && badgeOrderMasters.Count > 0)
+            {
+                badgeOrderMaster = badgeOrderMasters[0] as OrderMaster;
+            }
+
             if (storeObj == null)
             {
-                badgeOrderMasters = State.Session.Get<OrderMasters>(CallerSessionKey + "_APIObj");
-
-                if (badgeOrderMasters != null && badgeOrderMasters.Count > 0)
-                {
-                    badgeOrderMaster = badgeOrderMasters[0] as OrderMaster;
-                }
                 storeObj = new BadgeInfo();
             }
 

@@ -722,6 +722,10 @@ namespace Milerel.Web.Repositories.Generated.Tests
                 Assert.AreEqual(0, save(name, 0, false).Issues.Count);
             var added = load().BadgeSearchResults.Skip(badges).ToList();
             CollectionAssert.AreEqual(new[] { "Ann Lee", "Bob Ray" }, added.Select(b => b.FullName).ToArray());
+            // The edit form posted a second time, its first post held in the session.
+            var edit = new BadgeInfo { ViewModelGuid = Guid.NewGuid().ToString(), CallerViewModelGuid = list, OrderNumber = order.OrderNumber, OrderLineNumber = 1, BadgeSeq = added[0].BadgeSeq };
+            repository.AddUpdateBadgeToOrder("AddBadgeToOrderView", true, edit, true);
+            Assert.AreEqual("Ann Lee", repository.AddUpdateBadgeToOrder("AddBadgeToOrderView", true, edit, true).FullName);
 
             Assert.AreEqual(0, save("Ann Lee-Smith", added[0].BadgeSeq, true).Issues.Count);
             load();
