@@ -171,7 +171,7 @@ namespace Milerel.Web.Repositories.Generated.Base
                         if (warehouses != null && warehouses.CodeList.Count > 0)
                         {
                             if (!string.IsNullOrEmpty(warehouses.DefaultCode) && setDefaults)
-                                invOrderLineItem.AutoPay = warehouses.DefaultCode;
+                                invOrderLineItem.WarehouseId = warehouses.DefaultCode;
 
                             foreach (ICodeItemEntry i in warehouses.CodeList)
                             {
