@@ -336,10 +336,6 @@ namespace Milerel.Web.Repositories.Community
                                 sharedRepository.AddNonRespondedVIsToVM(AssociatesContextData.Issues, orders.ValidationIssues, new List<string>());
                                 this.State.Session.Set(this.SessionKey + "." + AssociatesContextData.SharedViewModelGuid + "_APIObj", orders);
                             }
-                            else
-                            {
-                                sharedRepository.SaveBusinessObjectCollection(AssociatesContextData, orders, new List<string>());
-                            }
                             
                             if (orderDuesLine.MembershipAssociates.Count > orderDuesLine.Product.MembershipProduct.DrataTixMembershipNumber - 1)
                             {
@@ -347,6 +343,11 @@ namespace Milerel.Web.Repositories.Community
                                 {
                                     orderDuesLine.MembershipAssociates.Remove(orderDuesLine.MembershipAssociates[i]);
                                 }
+                            }
+
+                            if (!IsOrderEntry)
+                            {
+                                sharedRepository.SaveBusinessObjectCollection(AssociatesContextData, orders, new List<string>());
                             }
 
                             if (!(AssociatesContextData.CallerType == "MakeMemberAndAddNonLinkedCustomers" && AssociatesContextData.SharedViewModelGuid == AssociatesContextData.ViewModelGuid))

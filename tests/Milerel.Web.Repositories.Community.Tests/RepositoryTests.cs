@@ -428,6 +428,32 @@ namespace Milerel.Web.Repositories.Community.Tests
         }
 
         [TestMethod]
+        public void AssociatesBeyondWhatTheMembershipAllowsAreNotSaved()
+        {
+            var head = NewHead();
+            var context = new ModuleContext { MasterCustomerId = head.MasterCustomerId, ViewModelGuid = Guid.NewGuid().ToString() };
+            foreach (var name in new[] { "Ann", "Ben", "Cy", "Di" })
+                AddMember(Repository<CRM360Repository>(), context, name, head.LastName);
+            var repository = Repository<OrderRepository>();
+            var guid = Guid.NewGuid().ToString();
+            var page = new MakeMeMemberVM { ViewModelGuid = guid, SharedViewModelGuid = guid, MasterCustomerId = head.MasterCustomerId,
+                CustomerSection = new MakeMeMemberCustomerInfoSectionViewModel { ProductId = 3 } };
+            repository.MakeMeMemberInitOrderEntryVM("MakeMeMember", page);
+            var order = repository.State.Session.Get<API.Generated.OrderInfo.OrderMasters>(repository.SessionKey + "." + guid + "_APIObj");
+            Assert.IsTrue(repository.SaveOrder(page, order, new System.Collections.Generic.List<string>(), false));
+            // The family membership takes the head and three associates: all four of his family are chosen.
+            var list = repository.GetLinkedMemberAssociatesList(null, new LinkedNonLinkedMemberAssociatesViewModel { ViewModelGuid = Guid.NewGuid().ToString(),
+                MasterCustomerId = head.MasterCustomerId, OrderNumber = order[0].OrderNumber, OrderLineNumber = 1 });
+            list.MemberAssociateItems.ForEach(a => a.AddToMemberAssociateFlag = true);
+
+            repository.SaveMemberAssociatesInfo(null, list);
+
+            Assert.AreEqual(4, list.MemberAssociateItems.Count);
+            Assert.AreEqual(0, repository.GetCustomerSharedMemberVM(null, new CustomerSharedMemberInfosVM { OrderNumber = order[0].OrderNumber, OrderLineNumber = 1,
+                CallerViewModelGuid = Guid.NewGuid().ToString() }).SharedMemberInfos.Count);
+        }
+
+        [TestMethod]
         public void AMembersFacilityCardIsSavedOnHerAlone()
         {
             Repository<OrderRepository>().SaveOrderRelationshipFacilityCardView(new OrderRelationshipFacilityCardViewModelList
