@@ -1,12 +1,14 @@
 using System;
 using System.Collections.Specialized;
 using System.IO;
+using CyberSource.Clients;
 using Microsoft.VisualStudio.TestTools.UnitTesting;
 using Milerel.API.Base.ReportingInfo;
 using Milerel.API.Core;
 using Milerel.ThirdPartyInterfaces.PaymentHandlerInterface;
 using TIMSS.Client.Implementation.Security.Authentication;
 using TIMSS.Server.UniversalPaymentHandler.Messages;
+using CS = CyberSource.Clients.SoapServiceReference;
 
 namespace Milerel.API.Base.Tests
 {
@@ -86,6 +88,32 @@ namespace Milerel.API.Base.Tests
             Assert.AreEqual("SUCCESS", authorization.Process(Context, ref response));
             Assert.AreNotEqual("SUCCESS", response.TransactionStatus);
             StringAssert.StartsWith((string)response.ResponseMessage, "The card was declined by the issuing bank.");
+        }
+
+        [TestMethod]
+        public void ANewProfileFromAReceiptSendsTheCardTypeGiven()
+        {
+            var receipt = (AccountingInfo.ARReceipt)Global.GetCollection(Context, TIMSS.Enumerations.NamespaceEnum.AccountingInfo, "ARReceipts").Add();
+            receipt.MasterCustomerId = "000000000078";
+            receipt.CCReferenceDecrypted = "4111111111111111";
+            receipt.CCExpirationDate = new DateTime(2029, 12, 31);
+            receipt.CurrencyCode = "USD";
+            receipt.CCAddress1 = "12 Main Street";
+            receipt.CCCity = "Springfield";
+            receipt.CCState = "IL";
+            receipt.CCPostalCode = "62701";
+            receipt.CCCountryCode = "USA";
+            string code = "", reference = "", cardType = "001", sent = null;
+            SoapClient.TestAnswer = request => { sent = request.card.cardType; return new CS.ReplyMessage { decision = "REJECT", reasonCode = "203" }; };
+            try
+            {
+                new CCProcessingInterface().Authorize(TIMSS.Enumerations.CreditCardInfo.RequestType.NewCustomerProfile, receipt, false, "CYBERSOURCE", "TESTMERCHANT", "FAR002", ref code, ref reference, ref cardType);
+            }
+            finally
+            {
+                SoapClient.TestAnswer = null;
+            }
+            Assert.AreEqual("001", sent);
         }
     }
 }

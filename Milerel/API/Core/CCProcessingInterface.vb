@@ -104,7 +104,7 @@ Namespace API.Core
                             AddressVerificationSucceeded = PerformAccountVerificationFromReceipt(RequestType, FARReceipt, CCPReqAnsrs, CreditCardReqAnswer, AuthorizationResponse, PreSettledFlag, PaymentHandler, MerchantId, Application, AuthCode, AuthReference, Message)
                         End If
                         If Not AddressVerificationSucceeded Then
-                            AuthorizationResponse = CreateCustomerProfileFromReceipt(CreditCardReqAnswer, FARReceipt, PaymentHandler, MerchantId, Application, AuthReference, Message)
+                            AuthorizationResponse = CreateCustomerProfileFromReceipt(CreditCardReqAnswer, FARReceipt, PaymentHandler, MerchantId, Application, AuthReference, token)
                         End If
                     ElseIf (RequestType = Enumerations.CreditCardInfo.RequestType.AccountVerification) Then
                         AuthorizationResponse = AccountVerificationFromReceipt(CreditCardReqAnswer, FARReceipt, PaymentHandler, MerchantId, Application, AuthReference, Message)
