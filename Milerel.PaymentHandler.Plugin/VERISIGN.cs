@@ -49,6 +49,7 @@ namespace Milerel.PaymentHandler.Plugin
             }
             SetPaymentHandlerProperties(input.Request.PaymentHandlerParameters);
             SetMerchantProperties(input.Request.MerchantParameters);
+            ProcessAVSCVVResult = false;
             if (input.Request.PaymentType == PaymentTypeEnum.Authorization)
             {
                 //set the amount to zero for authorize

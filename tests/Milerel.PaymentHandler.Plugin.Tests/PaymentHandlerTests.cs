@@ -171,6 +171,23 @@ namespace Milerel.PaymentHandler.Plugin.Tests
         }
 
         [TestMethod]
+        public void VerisignChecksTheZipOnlyForTheCardAuthorizationOfTwoOnOneInstance()
+        {
+            BaseTransaction.TestAnswer = transaction => Approved("N");
+            var plugin = new VERISIGN();
+            Func<PaymentInput, PaymentHandlerResponse> run = input =>
+            {
+                input.Request.PaymentHandlerParameters["REJECTED_ZIP_RESULT_CODES"] = "N";
+                return (PaymentHandlerResponse)plugin.DoProcess(new ProcessContext { PluginName = "VERISIGN", ActivityName = "Pay", Parameter = input });
+            };
+            Assert.IsFalse(run(Input(PaymentTypeEnum.Authorization, "IGNORE_ZIP", "N")).Approved);
+            PaymentInput reference = Input(PaymentTypeEnum.Authorization, "IGNORE_ZIP", "N");
+            reference.Transaction.Token = "P0";
+            reference.CreditCard = null;
+            Assert.IsTrue(run(reference).Approved);
+        }
+
+        [TestMethod]
         public void VantivDeclinesByDefault()
         {
             PaymentHandlerResponse response = Run("VANTIV", Input(PaymentTypeEnum.Authorization));
