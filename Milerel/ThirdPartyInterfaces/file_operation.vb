@@ -51,7 +51,7 @@ Namespace ThirdPartyInterfaces
             ' ByRef FileName stays untouched in that case.
             If OpenFileDialog.FileName <> "" Then
                 'Validation for the File Size
-                Dim MaxFileUploadSize As Integer
+                Dim MaxFileUploadSize As Integer = 100
                 Dim fi As FileInfo
 
                 'obtain max file size from the db
@@ -66,7 +66,7 @@ Namespace ThirdPartyInterfaces
                 Dim parameterResult = [Global].App.Execute(businessContext, Request)
 
                 ' The configured limit applies only when exactly one matching row comes back. A
-                ' value that fails CInt falls back to 100 MB.
+                ' value that fails CInt, no row or a failed query falls back to 100 MB.
                 If parameterResult.Success AndAlso parameterResult.DataSet IsNot Nothing AndAlso parameterResult.DataSet.Tables.Count = 1 AndAlso parameterResult.DataSet.Tables(0).Rows.Count = 1 Then
                     Try
                         MaxFileUploadSize = CInt(parameterResult.DataSet.Tables(0).Rows(0)("PARAMETER_VALUE"))
@@ -79,9 +79,7 @@ Namespace ThirdPartyInterfaces
                 fi = New FileInfo(OpenFileDialog.FileName)
 
                 ' The limit is in megabytes and the product is Long arithmetic: 100 gives
-                ' 104,857,600 bytes. If the parameter query
-                ' did not return exactly one row, the limit stays 0 and any non-empty file is
-                ' rejected.
+                ' 104,857,600 bytes.
                 If fi.Length > CLng(MaxFileUploadSize) * 1024 * 1024 Then
                     _logger.Error(businessContext, String.Format("The selected file for upload exceeds the maximum allowable size of {0} MB. Please select a smaller file.", MaxFileUploadSize))
                     Return String.Format("The selected file for upload exceeds the maximum allowable size of {0} MB. Please select a smaller file.", MaxFileUploadSize)
