@@ -35,6 +35,7 @@ namespace Milerel.API.Base.OrderInfo
                   // discount below is recomputed from the percent as it was at entry.
                   decimal agencydiscountpercent = transferredDetail.AgencyDiscountPercent;
                   bool alreadyProrated = false;
+                  bool scheduleRebuilt = false;
                 OrderMaster orderMaster = TransferInput.IsTransferToNewOrderRequested ? TransferredNewOrderMaster : TransferredExistingOrderMaster;
 
                 // A pay frequency captured on the original order takes precedence over the one
@@ -151,6 +152,7 @@ namespace Milerel.API.Base.OrderInfo
                     if (orderLineDetail != null && orderLineDetail.PaymentSchedules != null && orderLineDetail.PaymentSchedules.Expand().Count > 0)
                     {
                         CreateOrderPayments(transferredDetail, payFrequencyCode, transferToDetail);
+                        scheduleRebuilt = true;
                     }
 
                 }
@@ -159,10 +161,10 @@ namespace Milerel.API.Base.OrderInfo
                 {
                     UpdateMeeting(transferredDetail, transferToDetail);
                 }
-                else
+                else if (!scheduleRebuilt)
                 {
-                    // For lines that are not meetings, the source line's schedule is cleared after
-                    // any rebuild above.
+                    // For lines that are not meetings, the source line's schedule is cleared unless
+                    // it was rebuilt above, so the retained installments stay.
                     transferredDetail.PaymentSchedules.RemoveAll();
                 }
 
