@@ -988,7 +988,7 @@ namespace Milerel.API.Base.OrderInfo
                 }
                 else
                 {
-                    break;
+                    continue;
                 }
             }
 

@@ -110,6 +110,23 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AnOrderNoLongerWarnsOfABadAddressOnceItIsGoodAgainBehindAnotherIssue()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            Generated.OrderInfo.OrderMaster order = orders.CreateNewOrder("000000000078", 0, "", 0, "ORD001");
+            order.AddProduct(1, 1);
+            var billAddress = order.BillToCustomer.AddressDetails.Find(a => a.CustomerAddressId == order.BillAddressId);
+            billAddress.AddressStatusCode = "BAD";
+            order.Validate();
+            order.Details[0].OrderQuantity = -1;
+            billAddress.AddressStatusCode = "GOOD";
+
+            order.Validate();
+
+            Assert.IsFalse(order.ValidationIssues.Contains(Milerel.API.Core.Validation.IssueBase.GetIssueKey("ORD_SHIPTO_BAD_ADDRESS_ISSUE", order, "000000000078|0")));
+        }
+
+        [TestMethod]
         public void AnOrderLineTakesTheNegativeAdjustmentOfItsCancellationButNoNegativeQuantity()
         {
             var details = Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderDetails");
