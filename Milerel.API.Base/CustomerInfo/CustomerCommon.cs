@@ -884,9 +884,8 @@ namespace Milerel.API.Base.CustomerInfo
 		        
 		        pSelectRequest.AddCondition("MASTER_CUSTOMER_ID=" + Functions.QuoteString(masterCustomerID));
                 pSelectRequest.AddCondition("SUB_CUSTOMER_ID=" + SubCustomerID.ToString());
-                // The flag is compared against bool.ToString(), which gives "True" or "False",
-                // quoted.
-                pSelectRequest.AddCondition("PRIMARY_FLAG=" + Functions.QuoteString(primaryFlag.ToString()));
+                // The flag column holds Y or N.
+                pSelectRequest.AddCondition("PRIMARY_FLAG=" + Functions.QuoteString(primaryFlag ? "Y" : "N"));
 
                 pDataSet = Common.ReturnDataTableQuery(pSelectRequest, pObject);
 

@@ -111,8 +111,8 @@ namespace Milerel.API.Base.CustomerInfo
                 BeginDate = this.CurrentOpenBatchInfo.BatchDate;
             }
 
-            // Check to see if Primary Role Exists.
-            this.PrimaryFlag = CustomerCommon.HelperObject.IsPrimaryRoleCountExists(MasterCustomerId, SubCustomerId, PrimaryFlag, this);
+            // Check to see if Primary Role Exists; a new role is primary only when none does.
+            this.PrimaryFlag = !CustomerCommon.HelperObject.IsPrimaryRoleCountExists(MasterCustomerId, SubCustomerId, true, this);
 
             // PrimaryFlag is decided by the helper and then locked against edits.
             this.set_ReadOnly("PrimaryFlag", true);

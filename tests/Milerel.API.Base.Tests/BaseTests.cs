@@ -37,6 +37,27 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AConstituentsFirstRoleIsPrimaryAndALaterOneIsNot()
+        {
+            var customers = (Generated.CustomerInfo.Customers)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers");
+            customers.Filter.Add("MasterCustomerId", "000000000078");
+            customers.Fill();
+            Assert.IsTrue(customers[0].ConstituentRoles.Add().PrimaryFlag);
+
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("PrimaryRole",
+                "INSERT INTO CUS_CONSTITUENT_ROLE (CUS_CONSTITUENT_ROLE_ID, ORG_ID, ORG_UNIT_ID, MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, CONSTITUENT_ROLE_CODE, DISPLAY_ORDER, PRIMARY_FLAG, BEGIN_DATE, ADDOPER, ADDDATE, CONCURRENCY_ID)" +
+                " VALUES (900, 'MILEREL', 'MILEREL', @customer, 0, 'MEMBER', 1, 'Y', now(), 'ADMIN', now(), 0)"), "customer", "000000000078").Success);
+            try
+            {
+                Assert.IsFalse(customers[0].ConstituentRoles.Add().PrimaryFlag);
+            }
+            finally
+            {
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("NoRole", "DELETE FROM CUS_CONSTITUENT_ROLE WHERE CUS_CONSTITUENT_ROLE_ID = 900"));
+            }
+        }
+
+        [TestMethod]
         public void SearchObjectFindsTheSeededConstituent()
         {
             Milerel.API.Core.SearchObject search = Global.GetSearchObject(Context);
