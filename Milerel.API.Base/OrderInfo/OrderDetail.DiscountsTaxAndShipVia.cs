@@ -529,10 +529,10 @@ namespace Milerel.API.Base.OrderInfo
             string strShipViaCode = string.Empty;
             string strStorePickUp = string.Empty;
             
-                // The country is fixed, so the branch below always runs. Whether the code is
-                // domestic or foreign depends only on whether this country is in the domestic
-                // list.
-                string strContactAddrCountry = "USA";
+                // The country is the line's ship-to address country; without one no rate-code ship
+                // via is chosen. Whether the code is domestic or foreign depends only on whether
+                // this country is in the domestic list.
+                string strContactAddrCountry = ShipAddress != null ? ShipAddress.CountryCode : string.Empty;
 
                 if (!string.IsNullOrWhiteSpace(strContactAddrCountry))
                 {

@@ -86,6 +86,28 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void ALineShippedAbroadTakesTheRateCodesForeignShipVia()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            Generated.OrderInfo.OrderMaster order = orders.CreateNewOrder("000000000078", 0, "", 0, "ORD001");
+            order.AddProduct(1, 1);
+            var line = (OrderInfo.OrderDetail)order.Details[0];
+            line.RateCodeItem.DefaultShipViaCode = "GROUND";
+            line.RateCodeItem.DefaultForeignShipViaCode = "AIR";
+            line.ShipAddress.CountryCode = "CAN";
+            Generated.GlobalDataCacheInfo.CachedOrderDomesticShipCountry.GetCachedData(Context).Add(
+                new Generated.GlobalDataCacheInfo.CachedOrderDomesticShipCountry { CountryCode = "USA", OrganizationId = "MILEREL", OrganizationUnitId = "MILEREL" });
+            try
+            {
+                Assert.AreEqual("AIR", line.GetCustomerSpecificShipViaCode().Item1);
+            }
+            finally
+            {
+                Generated.GlobalDataCacheInfo.CachedOrderDomesticShipCountry.ClearCachedData(Context);
+            }
+        }
+
+        [TestMethod]
         public void NoOrderIsKeptForAConstituentNotFound()
         {
             var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
