@@ -590,8 +590,10 @@ namespace Milerel.API.Base.ProductInfo
         private int GetOrdersCountForPrice(bool IncludeEndDate)
 		{
 			// Only Existing or Dirty rows query the database. New rows, and any row whose query
-			// fails or returns no rows, return -1, which callers read as "no orders".
-			if ((ObjectState == BusinessObjectState.NoChange || ObjectState == BusinessObjectState.Modified) && _OrdersAfterEndDate == -1)
+			// fails or returns no rows, return -1, which callers read as "no orders". Only the
+			// count without the end date is kept; the end-date count is read each time.
+			int ordersCount = IncludeEndDate ? -1 : _OrdersAfterEndDate;
+			if ((ObjectState == BusinessObjectState.NoChange || ObjectState == BusinessObjectState.Modified) && ordersCount == -1)
 			{
 				RowCountRequest oOrdersCount = null;
 				IQueryResult oResult = null;
@@ -614,14 +616,13 @@ namespace Milerel.API.Base.ProductInfo
 				{
 					if (oResult.DataSet.Tables[0].Rows.Count > 0)
 					{
-						// Caches the first result in _OrdersAfterEndDate; later calls return it
-						// whatever IncludeEndDate is. A count without the ORDER_DATE bound can
-						// therefore be reused for the end-date check, or the reverse.
-						_OrdersAfterEndDate = (int)oResult.DataSet.Tables[0].Rows[0][0];
+						ordersCount = (int)oResult.DataSet.Tables[0].Rows[0][0];
 					}
 				}
 			}
-			return _OrdersAfterEndDate;
+			if (!IncludeEndDate)
+				_OrdersAfterEndDate = ordersCount;
+			return ordersCount;
 		}
         
         

@@ -253,6 +253,31 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void APriceWithOrdersOnlyBeforeItsEndDatePassesTheEndDateCheck()
+        {
+            // The T-shirt's price runs to 2099; order 9000000311 was placed at it this year.
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("PriceEnd",
+                "UPDATE PRODUCT_PRICING SET PRICE_END_DATE = '2099-12-31' WHERE PRODUCT_ID = 1; UPDATE ORDER_DETAIL SET PRICE_BEGIN_DATE = '2020-01-01' WHERE ORDER_NO = @order"),
+                "order", "9000000311").Success);
+            try
+            {
+                var prices = (Generated.ProductInfo.ProductPricingList)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "ProductPricingList");
+                prices.Filter.Add("ProductId", "1");
+                prices.Fill();
+                var price = (ProductInfo.ProductPricing)prices[0];
+
+                Assert.IsFalse(price.CanDelete);
+                price.Validate();
+                Assert.IsFalse(price.ValidationIssues.Contains(Milerel.API.Core.Validation.IssueBase.GetIssueKey("PRODUCT_INVALID_DATES_ISSUE", price)));
+            }
+            finally
+            {
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("NoPriceEnd",
+                    "UPDATE PRODUCT_PRICING SET PRICE_END_DATE = NULL WHERE PRODUCT_ID = 1; UPDATE ORDER_DETAIL SET PRICE_BEGIN_DATE = NULL WHERE ORDER_NO = @order"), "order", "9000000311");
+            }
+        }
+
+        [TestMethod]
         public void ACancelFeeForAProductNotFoundIsReportedAndNotThrown()
         {
             var fee = (ProductInfo.ProductCancelFee)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "ProductCancelFees").Add();
