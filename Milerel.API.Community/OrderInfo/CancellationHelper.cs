@@ -126,15 +126,15 @@ namespace Milerel.API.Community.OrderInfo
         /// A transaction of type "7" turns off the attendance update for the line before the base
         /// distribution runs. This relies on farTxnNo being found in the expanded transactions.
         /// </summary>
-        protected virtual void DistributeTransaction(OrderDetail orderDetail, long farTxnNo, bool recognitionCompleteFlag, CancellationDetailDTO cancelDetail)
+        protected override void DistributeTransaction(Milerel.API.Base.OrderInfo.OrderDetail orderDetail, long farTxnNo, bool recognitionCompleteFlag, Milerel.API.Base.OrderInfo.CancellationDetailDTO cancelDetail)
         {
             Milerel.API.Generated.AccountingInfo.ARTransaction arTransaction = null;
             arTransaction = CancellationOrderMaster.Transactions.Expand().Find(a => a.ARTransactionNumber == farTxnNo);
 
-            if (orderDetail != null)
+            if (orderDetail is OrderDetail)
             {
                 if (arTransaction.TransactionTypeCode == "7")
-                    orderDetail.UpdateAttendanceOnCancellation = false;
+                    (orderDetail as OrderDetail).UpdateAttendanceOnCancellation = false;
             }
 
             base.DistributeTransaction(orderDetail, farTxnNo, recognitionCompleteFlag, cancelDetail);
