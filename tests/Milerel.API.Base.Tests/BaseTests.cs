@@ -37,6 +37,27 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AConstituentsFirstRoleIsPrimaryAndALaterOneIsNot()
+        {
+            var customers = (Generated.CustomerInfo.Customers)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers");
+            customers.Filter.Add("MasterCustomerId", "000000000078");
+            customers.Fill();
+            Assert.IsTrue(customers[0].ConstituentRoles.Add().PrimaryFlag);
+
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("PrimaryRole",
+                "INSERT INTO CUS_CONSTITUENT_ROLE (CUS_CONSTITUENT_ROLE_ID, ORG_ID, ORG_UNIT_ID, MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, CONSTITUENT_ROLE_CODE, DISPLAY_ORDER, PRIMARY_FLAG, BEGIN_DATE, ADDOPER, ADDDATE, CONCURRENCY_ID)" +
+                " VALUES (900, 'MILEREL', 'MILEREL', @customer, 0, 'MEMBER', 1, 'Y', now(), 'ADMIN', now(), 0)"), "customer", "000000000078").Success);
+            try
+            {
+                Assert.IsFalse(customers[0].ConstituentRoles.Add().PrimaryFlag);
+            }
+            finally
+            {
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("NoRole", "DELETE FROM CUS_CONSTITUENT_ROLE WHERE CUS_CONSTITUENT_ROLE_ID = 900"));
+            }
+        }
+
+        [TestMethod]
         public void SearchObjectFindsTheSeededConstituent()
         {
             Milerel.API.Core.SearchObject search = Global.GetSearchObject(Context);
@@ -62,6 +83,28 @@ namespace Milerel.API.Base.Tests
             Assert.AreEqual("000000000078", order.Details[0].ShipCustomer.MasterCustomerId);
             Assert.AreEqual(25m, order.Details[0].ActualUnitPrice);
             Assert.AreEqual(50m, order.ActualTotalOrderAmount);
+        }
+
+        [TestMethod]
+        public void ALineShippedAbroadTakesTheRateCodesForeignShipVia()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            Generated.OrderInfo.OrderMaster order = orders.CreateNewOrder("000000000078", 0, "", 0, "ORD001");
+            order.AddProduct(1, 1);
+            var line = (OrderInfo.OrderDetail)order.Details[0];
+            line.RateCodeItem.DefaultShipViaCode = "GROUND";
+            line.RateCodeItem.DefaultForeignShipViaCode = "AIR";
+            line.ShipAddress.CountryCode = "CAN";
+            Generated.GlobalDataCacheInfo.CachedOrderDomesticShipCountry.GetCachedData(Context).Add(
+                new Generated.GlobalDataCacheInfo.CachedOrderDomesticShipCountry { CountryCode = "USA", OrganizationId = "MILEREL", OrganizationUnitId = "MILEREL" });
+            try
+            {
+                Assert.AreEqual("AIR", line.GetCustomerSpecificShipViaCode().Item1);
+            }
+            finally
+            {
+                Generated.GlobalDataCacheInfo.CachedOrderDomesticShipCountry.ClearCachedData(Context);
+            }
         }
 
         [TestMethod]
@@ -107,6 +150,23 @@ namespace Milerel.API.Base.Tests
             {
                 Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("NoAgency", "DELETE FROM ADV_CUSTOMER WHERE MASTER_CUSTOMER_ID = @customer"), "customer", "000000000079");
             }
+        }
+
+        [TestMethod]
+        public void AnOrderNoLongerWarnsOfABadAddressOnceItIsGoodAgainBehindAnotherIssue()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            Generated.OrderInfo.OrderMaster order = orders.CreateNewOrder("000000000078", 0, "", 0, "ORD001");
+            order.AddProduct(1, 1);
+            var billAddress = order.BillToCustomer.AddressDetails.Find(a => a.CustomerAddressId == order.BillAddressId);
+            billAddress.AddressStatusCode = "BAD";
+            order.Validate();
+            order.Details[0].OrderQuantity = -1;
+            billAddress.AddressStatusCode = "GOOD";
+
+            order.Validate();
+
+            Assert.IsFalse(order.ValidationIssues.Contains(Milerel.API.Core.Validation.IssueBase.GetIssueKey("ORD_SHIPTO_BAD_ADDRESS_ISSUE", order, "000000000078|0")));
         }
 
         [TestMethod]
@@ -190,6 +250,31 @@ namespace Milerel.API.Base.Tests
 
             Assert.AreEqual(0, rates[0].ValidationIssues.Count);
             Assert.AreEqual("Standard", rates[0].RateCodeDescription);
+        }
+
+        [TestMethod]
+        public void APriceWithOrdersOnlyBeforeItsEndDatePassesTheEndDateCheck()
+        {
+            // The T-shirt's price runs to 2099; order 9000000311 was placed at it this year.
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("PriceEnd",
+                "UPDATE PRODUCT_PRICING SET PRICE_END_DATE = '2099-12-31' WHERE PRODUCT_ID = 1; UPDATE ORDER_DETAIL SET PRICE_BEGIN_DATE = '2020-01-01' WHERE ORDER_NO = @order"),
+                "order", "9000000311").Success);
+            try
+            {
+                var prices = (Generated.ProductInfo.ProductPricingList)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "ProductPricingList");
+                prices.Filter.Add("ProductId", "1");
+                prices.Fill();
+                var price = (ProductInfo.ProductPricing)prices[0];
+
+                Assert.IsFalse(price.CanDelete);
+                price.Validate();
+                Assert.IsFalse(price.ValidationIssues.Contains(Milerel.API.Core.Validation.IssueBase.GetIssueKey("PRODUCT_INVALID_DATES_ISSUE", price)));
+            }
+            finally
+            {
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("NoPriceEnd",
+                    "UPDATE PRODUCT_PRICING SET PRICE_END_DATE = NULL WHERE PRODUCT_ID = 1; UPDATE ORDER_DETAIL SET PRICE_BEGIN_DATE = NULL WHERE ORDER_NO = @order"), "order", "9000000311");
+            }
         }
 
         [TestMethod]
