@@ -165,6 +165,7 @@ namespace Milerel.PaymentHandler.Plugin
                 // void keeps the capture's gateway message and Approved stays false.
                 if (!CaptureEcheck(User, Connection, Input.Transaction.Amount, Output.TransactionReference, Output))
                 {
+                    Output.Approved = false;
                     if (VoidEcheck(User, Connection, Output.TransactionReference, Output))
                     {
                         Output.ResponseMessage = "Delayed Capture Failed";

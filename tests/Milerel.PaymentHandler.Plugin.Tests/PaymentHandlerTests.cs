@@ -188,6 +188,18 @@ namespace Milerel.PaymentHandler.Plugin.Tests
         }
 
         [TestMethod]
+        public void ACheckWhoseCaptureGetsNoAnswerIsNotApproved()
+        {
+            BaseTransaction.TestAnswer = transaction => transaction is CaptureTransaction ? null : Approved("Y");
+            PaymentInput input = Input(PaymentTypeEnum.Authorization);
+            input.CreditCard = null;
+            input.ECheck = new ECheck { RoutingNumber = "111", AccountNumber = "222" };
+            PaymentHandlerResponse response = Run("VERISIGN", input);
+            Assert.IsFalse(response.Approved);
+            Assert.AreEqual("Delayed Capture Failed", response.ResponseMessage);
+        }
+
+        [TestMethod]
         public void VantivDeclinesByDefault()
         {
             PaymentHandlerResponse response = Run("VANTIV", Input(PaymentTypeEnum.Authorization));
