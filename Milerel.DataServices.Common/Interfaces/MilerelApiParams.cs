@@ -85,7 +85,8 @@ namespace Milerel.DataServices.Common.Interfaces
             this.Filters.ForEach(o => {
                 if (!string.IsNullOrEmpty(o.ColumnName)) o.ColumnName = Utils.StripSpecialChars(o.ColumnName);
                 if (!string.IsNullOrEmpty(o.TableName)) o.TableName = Utils.StripSpecialChars(o.TableName);
-                if (!string.IsNullOrEmpty(o.Value)) o.Value = Utils.StripSpecialChars(o.Value);
+                // The Value setter escapes single quotes again, so the escaped quotes are undone first.
+                if (!string.IsNullOrEmpty(o.Value)) o.Value = Utils.StripSpecialChars(o.Value.Replace("''", "'"));
                 //small force if could not be avoided
                 bool bVal;
                 // Runs after stripping, so a value that still parses as a boolean ("true",

@@ -1,6 +1,7 @@
 using System;
 using Microsoft.VisualStudio.TestTools.UnitTesting;
 using Milerel.DataServices.Common.Exceptions;
+using Milerel.DataServices.Common.Interfaces;
 using Milerel.DataServices.Common.MilerelAPIIntegration;
 
 namespace Milerel.DataServices.Common.Tests
@@ -23,6 +24,17 @@ namespace Milerel.DataServices.Common.Tests
             Assert.IsTrue(APIVersionController.IsCompatible("7.4", new Version(7, 5)));
             Assert.IsFalse(APIVersionController.IsCompatible("7.4", new Version(7, 5), true));
             Assert.ThrowsException<ArgumentNullException>(() => APIVersionController.IsCompatible("", new Version(7, 5)));
+        }
+
+        [TestMethod]
+        public void CleanUpKeepsAFilterValueWithAnApostropheEscapedOnce()
+        {
+            var parameters = new MilerelApiParams();
+            parameters.Filters.Add(new MilerelApiFilterParam { ColumnName = "LAST_NAME", FilterOperator = "Equals", Value = "O'Brien" });
+
+            parameters.CleanUp();
+
+            Assert.AreEqual("O''Brien", parameters.Filters[0].Value);
         }
     }
 }
