@@ -72,9 +72,10 @@ namespace Milerel.AddressValidator.Plugin
             //callback to the process method or call your custom functions.
             ValidateAddressResponse _response = new ValidateAddressResponse();
 
-            // Only null counts as missing; an empty or whitespace string passes this check.
-            // AddressLine1, AddressLine2, City, State, PostalCode and Country are all required.
-            if(AddressLine1 != null && AddressLine2 != null && City != null && State != null && PostalCode != null && Country != null)
+            // A null, empty or whitespace part counts as missing, but AddressLine2 only when null,
+            // as an address without a second line passes it empty. AddressLine1, AddressLine2,
+            // City, State, PostalCode and Country are all required.
+            if(!string.IsNullOrWhiteSpace(AddressLine1) && AddressLine2 != null && !string.IsNullOrWhiteSpace(City) && !string.IsNullOrWhiteSpace(State) && !string.IsNullOrWhiteSpace(PostalCode) && !string.IsNullOrWhiteSpace(Country))
             {
                 // The result message is written to StatusCode and Status is left unset; callers
                 // treat an empty or null Status as success, so both branches look like success to

@@ -103,5 +103,13 @@ namespace Milerel.AddressValidator.Plugin.Tests
             input.Address2 = null;
             Assert.AreEqual("The address is missing at least one required component.", ((ValidateAddressResponse)Run(new SampleValidator(), input)).StatusCode);
         }
+
+        [TestMethod]
+        public void SampleValidatorCountsABlankCityAsMissing()
+        {
+            AddressInput input = Springfield();
+            input.City = " ";
+            Assert.AreEqual("The address is missing at least one required component.", ((ValidateAddressResponse)Run(new SampleValidator(), input)).StatusCode);
+        }
     }
 }
