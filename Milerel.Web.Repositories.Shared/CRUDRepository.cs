@@ -776,6 +776,14 @@ namespace Milerel.Web.Repositories.Shared
                 }
                 respondedIssueKeys = State.Session.Get<List<string>>(viewStateKey + "_respondedIssueKeys") ?? new List<string>();
             }
+            else
+            {
+                // without state, the record is read from the API as Get does
+                retVal = Get(vmPath, persistState, contextData, formValues);
+                apiCollection = Global.GetCollection(new BusinessContext(contextData.UserID, contextData.ORGID, contextData.ORGUNITID), (TIMSS.Enumerations.NamespaceEnum)Enum.Parse(typeof(TIMSS.Enumerations.NamespaceEnum), retVal.NamespaceName, true), retVal.TypeName);
+                AddFiltersFromObjectid(apiCollection, retVal.RecordDetail.ObjectID);
+                apiCollection.Fill();
+            }
 
             // sets the main grid back to view mode, from edit mode - so that if an exception occurs, form switches back to grid view
             contextData.IsEditMode = retVal.IsEditMode;

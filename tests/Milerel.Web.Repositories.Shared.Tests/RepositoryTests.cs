@@ -242,6 +242,34 @@ namespace Milerel.Web.Repositories.Shared.Tests
         }
 
         [TestMethod]
+        public void AnUpdateThatKeepsNoStateSavesThePostedValue()
+        {
+            Func<API.Generated.CustomerInfo.CustomerAddressDetail> detail = () =>
+            {
+                var details = (API.Generated.CustomerInfo.CustomerAddressDetails)Milerel.Global.GetCollection(new BusinessContext("ADMIN", "MILEREL", "MILEREL"), NamespaceEnum.CustomerInfo, "CustomerAddressDetails");
+                details.Filter.Add("MasterCustomerId", "000000000079");
+                details.Fill();
+                return details.Cast<API.Generated.CustomerInfo.CustomerAddressDetail>().Single();
+            };
+            var identity = (ClaimsIdentity)Http.User.Identity;
+            identity.AddClaim(new Claim("IsSuperUser", "Y"));
+            try
+            {
+                var updated = Repository<CRUDRepository>().Update("CRM360-Addresses", false, new Dictionary<string, string> { { "JobTitle", "Secretary" } }, new Milerel.Web.Models.Shared.CRUD.CRUDViewModel
+                {
+                    ViewModelGuid = Guid.NewGuid().ToString(), FormId = "AddressDetail", NamespaceName = "CustomerInfo", TypeName = "CustomerAddressDetails", Fields = new[] { "JobTitle" }, RecordDetail = { ObjectID = detail().UniqueKey }
+                });
+
+                Assert.IsTrue(updated.IsUpdatedSucessfully.Value, string.Join("|", updated.Issues.Select(i => i.Message)));
+            }
+            finally
+            {
+                identity.RemoveClaim(identity.FindFirst("IsSuperUser"));
+            }
+            Assert.AreEqual("Secretary", detail().JobTitle);
+        }
+
+        [TestMethod]
         public void ADisabledWebLoginReadsBackDisabled()
         {
             var repository = Repository<WebLoginRepository>();
