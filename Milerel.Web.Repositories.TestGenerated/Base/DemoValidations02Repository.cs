@@ -219,6 +219,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
 
 				//sync VM with api object
 				SyncContactTrackingVMToAPI(viewModel,contactTrackingAPISubObj);
+				contactTrackingAPIObj.Save();
 
 				//if there are no issues then update VM and API
 				if (contactTrackingAPIObj.ValidationIssues.Count == 0)

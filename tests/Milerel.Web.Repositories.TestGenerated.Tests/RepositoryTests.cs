@@ -132,6 +132,23 @@ namespace Milerel.Web.Repositories.TestGenerated.Tests
         }
 
         [TestMethod]
+        public void TheDetailsOfASavedActivityReachTheDatabase()
+        {
+            var activities = (Milerel.API.Base.CustomerInfo.ContactTrackingActivities)Milerel.Global.GetCollection(new BusinessContext("admin", "demoorg", "demoorg"), NamespaceEnum.CustomerInfo, "ContactTrackingActivities");
+            var activity = activities.AddContactTrackingRecord("000000000078", 0);
+            activity.ActivityText = "Asked about the exhibition";
+            Assert.IsTrue(activities.Save());
+            var repository = Repository<DemoValidations02Repository>();
+            var edit = repository.GetEditContactTrackingViewModel("Detail-Edit", true, new EditContactTrackingViewModel { ViewModelGuid = "details", ContactTrackingID = activity.CustomerActivityId });
+
+            edit.Details = "Asked about the dinner";
+            Assert.AreEqual(0, repository.SaveContactTracking("Detail-Save", true, edit).Issues.Count);
+
+            var reread = repository.GetEditContactTrackingViewModel("Detail-Edit", false, new EditContactTrackingViewModel { ContactTrackingID = activity.CustomerActivityId });
+            Assert.AreEqual("Asked about the dinner", reread.Details);
+        }
+
+        [TestMethod]
         public void ASaveWithoutAnEditInTheSessionComesBackWithAnErrorIssue()
         {
             var saved = Repository<DemoValidations02Repository>().SaveContactTracking("Detail-Save", true, new EditContactTrackingViewModel { ViewModelGuid = "none" });
