@@ -233,6 +233,7 @@ namespace Milerel.Web.Repositories.TestGenerated.Base
 				//validation issues, need to update the VM
 				{
 					SyncContactTrackingAPIToVM(contactTrackingAPISubObj,viewModel);
+					viewModel.Issues.AddRange(Enumerable.Range(0, contactTrackingAPIObj.ValidationIssues.Count).Select(i => contactTrackingAPIObj.ValidationIssues[i]).Select(validationIssue => new Milerel.Web.Repositories.Shared.SharedRepository().ConvertValidationIssue(validationIssue)));
 
 					//Start to handle Question type issues, Soft Text
 					var validationIssues = viewModel.Issues;
