@@ -2118,7 +2118,7 @@ namespace Milerel.API.Base.CustomerInfo
 		        }
 
 		        //'Get the master customer's max sub_customer_id by looping the persisted obj(s)
-		        intMaxSubCust = GetMaxSubCustomerId(oPersists, MasterCustomerId);
+		        intMaxSubCust = GetMaxSubCustomerId(oPersists, Customers, MasterCustomerId);
 		        //'CreateChild the sub customer and set up the sub cust id
 		        oNewSubCustomer = Customers.Add();
 		        oNewSubCustomer.MasterCustomerId = MasterCustomerId;
@@ -2187,9 +2187,10 @@ namespace Milerel.API.Base.CustomerInfo
         /// This method is used to get max sub customer id
         /// </summary>
         /// <param name="oPCustomers"></param>
+        /// <param name="oNewCustomers"></param>
         /// <param name="mastCust"></param>
         /// <returns></returns>
-        private int GetMaxSubCustomerId(Customers oPCustomers, string mastCust)
+        private int GetMaxSubCustomerId(Customers oPCustomers, Customers oNewCustomers, string mastCust)
         {
             int intMaxSubCust = -1;
 	        foreach (Customer obj in oPCustomers)
@@ -2201,7 +2202,7 @@ namespace Milerel.API.Base.CustomerInfo
 	        }
 
 	        //'Now we need to find the new ones we have added to the collection call List
-	        List<Customer> col = oPCustomers.FindAll(x => x.MasterCustomerId == mastCust);
+	        List<Customer> col = oNewCustomers.FindAll(x => x.MasterCustomerId == mastCust);
 	        foreach (Customer obj in col)
             {
 		        if (obj.SubCustomerId > intMaxSubCust)

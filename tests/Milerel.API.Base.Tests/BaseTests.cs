@@ -218,6 +218,17 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void TwoSubCustomersMadeBeforeASaveTakeDifferentIds()
+        {
+            var customers = (Generated.CustomerInfo.Customers)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "IndividualCustomers");
+
+            Generated.CustomerInfo.Customer first = customers.CreateNewSubCustomer("000000000078"), second = customers.CreateNewSubCustomer("000000000078");
+
+            Assert.AreEqual(1, first.SubCustomerId);
+            Assert.AreEqual(2, second.SubCustomerId);
+        }
+
+        [TestMethod]
         public void ANewMeetingsOwnRowIsTheProductItsMeetingDetailsBelongTo()
         {
             var meetings = (Generated.MeetingInfo.ProductMeetings)Global.GetCollection(Context, NamespaceEnum.MeetingInfo, "ProductMeetings");
