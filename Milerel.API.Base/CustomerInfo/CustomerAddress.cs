@@ -950,8 +950,8 @@ namespace Milerel.API.Base.CustomerInfo
 				}
 				addressStructureList = null;
 
-				// This runs in finally, so an Updated address whose detail is BAD is reset to GOOD
-				// even when formatting throws.
+				// This runs in finally, so an Updated address whose detail was read BAD is reset to
+				// GOOD even when formatting throws.
 				UpdateAddressStatus();
 
 				_logger.Debug("End method: BuildFormattedAddress");
@@ -1313,7 +1313,9 @@ namespace Milerel.API.Base.CustomerInfo
 			{
 				CustomerAddressDetail addressDetail = GetAddressDetail();
 
-				if (addressDetail != null && addressDetail.AddressStatusCode == "BAD")
+				// Only a BAD the detail was read with is reset; a BAD set in this pass, such as the
+				// user's "no" to the address question, is kept.
+				if (addressDetail != null && addressDetail.AddressStatusCode == "BAD" && !addressDetail.get_IsPropertyValueChanged("AddressStatusCode"))
 				{
 					addressDetail.AddressStatusCode = "GOOD";
 				}

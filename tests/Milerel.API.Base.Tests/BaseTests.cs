@@ -328,6 +328,32 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AChangedAddressTheUserMarksBadStaysBad()
+        {
+            var customers = (Generated.CustomerInfo.Customers)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers");
+            customers.Filter.Add("MasterCustomerId", "000000000078");
+            customers.Filter.Add("SubCustomerId", "0");
+            customers.Fill();
+            Generated.CustomerInfo.CustomerAddressDetail business = customers[0].AddressDetails.Find(a => a.CustomerAddressId == 72);
+            business.Address.Address1 = "401 Lake Shore Drive";
+            try
+            {
+                customers.Save();
+                var question = customers.ValidationIssues[0];
+                question.Responses.SelectedResponse = question.Responses["No"];
+
+                customers.Save();
+
+                Assert.AreEqual("BAD", business.AddressStatusCode);
+            }
+            finally
+            {
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("GoodAgain", "UPDATE CUS_ADDRESS SET ADDRESS_1 = '400 Lake Shore Drive', FORMATTED_ADDRESS = E'400 Lake Shore Drive\\nChicago, IL 60611', ADDRESS_STATUS_CODE = 'GOOD' WHERE CUS_ADDRESS_ID = 72"));
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("GoodAgain", "UPDATE CUS_ADDRESS_DETAIL SET ADDRESS_STATUS_CODE = 'GOOD' WHERE CUS_ADDRESS_ID = 72"));
+            }
+        }
+
+        [TestMethod]
         public void AnIndividualIsTakenAsTheAttentionOfAnAddress()
         {
             var addresses = (Generated.CustomerInfo.CustomerAddressDetails)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "CustomerAddressDetails");
