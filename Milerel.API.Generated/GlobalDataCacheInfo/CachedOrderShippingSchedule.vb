@@ -140,7 +140,7 @@ Namespace GlobalDataCacheInfo
 			End If
 			' Returns the first entry matching all six values, or Nothing when none matches.
 			' String matches ignore case.
-			oCacheItem = cacheList.FirstOrDefault(Function(x) (String.Equals(x.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.EffectiveBeginDate, effectivebegindate, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.LowLimit, lowlimit, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.ShipViaCode, shipviacode, StringComparison.InvariantCultureIgnoreCase)))
+			oCacheItem = cacheList.FirstOrDefault(Function(x) (String.Equals(x.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.EffectiveBeginDate, effectivebegindate, StringComparison.InvariantCultureIgnoreCase) AndAlso x.LowLimit = lowlimit AndAlso String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.ShipViaCode, shipviacode, StringComparison.InvariantCultureIgnoreCase)))
 			Return oCacheItem
 		End Function
 
@@ -173,7 +173,7 @@ Namespace GlobalDataCacheInfo
 				' the list never holds both. If the database no longer has the row, the entry is
 				' just dropped.
 				newList = New List(Of CachedOrderShippingSchedule)(newList)
-				newList.RemoveAll(Function(x) (String.Equals(x.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.EffectiveBeginDate, effectivebegindate, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.LowLimit, lowlimit, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.ShipViaCode, shipviacode, StringComparison.InvariantCultureIgnoreCase)))
+				newList.RemoveAll(Function(x) (String.Equals(x.CountryCode, countrycode, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.EffectiveBeginDate, effectivebegindate, StringComparison.InvariantCultureIgnoreCase) AndAlso x.LowLimit = lowlimit AndAlso String.Equals(x.OrganizationId, organizationid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.OrganizationUnitId, organizationunitid, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(x.ShipViaCode, shipviacode, StringComparison.InvariantCultureIgnoreCase)))
 				newList = UpdateList(newList, oCollection)
 				' The edited list is stored again under the same key so the cache holds the
 				' updated contents.

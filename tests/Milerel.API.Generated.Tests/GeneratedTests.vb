@@ -141,6 +141,22 @@ Public Class GeneratedTests
     End Sub
 
     <TestMethod>
+    Public Sub RefreshingAShippingScheduleReplacesItsCachedRow()
+        Milerel.Global.Execute(Context, New SimpleRequest("Schedule", "INSERT INTO ORD_SHIPPING_SCHEDULE (ACTIVE_FLAG, ADDOPER, ADDDATE, AMOUNT_OR_PERCENT, BASE_ORDER_SHIP_AMOUNT, CONCURRENCY_ID, COUNTRY_CODE, EFFECTIVE_BEGIN_DATE, FIXED_PERCENT_CODE, HIGH_LIMIT, LOW_LIMIT, ORG_ID, ORG_UNIT_ID, SHIP_VIA_CODE)" &
+            " VALUES ('Y', 'ADMIN', now(), 7.50, 0, 0, 'USA', '2030-01-01', 'FIXED', 100.00, 5.00, 'MILEREL', 'MILEREL', 'SCHEDULE')"))
+        Try
+            GlobalDataCacheInfo.CachedOrderShippingSchedule.GetCachedData(Context, "SCHEDULE", "USA", "MILEREL", "MILEREL")
+
+            GlobalDataCacheInfo.CachedOrderShippingSchedule.RefreshCachedData(Context, "SCHEDULE", "USA", "MILEREL", "MILEREL", New Date(2030, 1, 1), 5D)
+
+            Assert.AreEqual(1, GlobalDataCacheInfo.CachedOrderShippingSchedule.GetCachedData(Context, "SCHEDULE", "USA", "MILEREL", "MILEREL").Count)
+        Finally
+            GlobalDataCacheInfo.CachedOrderShippingSchedule.ClearCachedData(Context, "SCHEDULE", "USA", "MILEREL", "MILEREL")
+            Milerel.Global.Execute(Context, New SimpleRequest("NoSchedule", "DELETE FROM ORD_SHIPPING_SCHEDULE WHERE SHIP_VIA_CODE = 'SCHEDULE'"))
+        End Try
+    End Sub
+
+    <TestMethod>
     Public Sub QualifyingDiscountsAreReadUnderACommaDecimalCulture()
         Dim culture = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
