@@ -295,11 +295,11 @@ namespace Milerel.API.Base.ProductInfo
         private void SetReadOnlyFieldsForRateCardSchedule()
         {
             set_ReadOnly("UseAdvertisingRateCardPricingFlag", true);
-            // The flag is locked for every product, then unlocked only for ADV. For ADV products
-            // this reads AdvertisingProduct without a null check.
+            // The flag is locked for every product, then unlocked only for ADV products whose
+            // advertising product turns it on; without an advertising product it stays locked.
             if (ProductRate.ProductInfo != null && Utilities.StringsEqual(ProductRate.ProductInfo.Subsystem, "ADV"))
             {
-                set_ReadOnly("UseAdvertisingRateCardPricingFlag", !ProductRate.ProductInfo.AdvertisingProduct.UseAdvertisingRateCardPricingFlag);
+                set_ReadOnly("UseAdvertisingRateCardPricingFlag", ProductRate.ProductInfo.AdvertisingProduct == null || !ProductRate.ProductInfo.AdvertisingProduct.UseAdvertisingRateCardPricingFlag);
                 set_ReadOnly("AdvertisingRateCardBeginYearCode", true);
                 set_ReadOnly("AdvertisingRateCardEndYearCode", true);
                 set_Required("PercentCalculationMethodCode", ProductRate.PercentFeeFlag);

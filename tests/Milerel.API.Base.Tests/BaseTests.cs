@@ -289,6 +289,24 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void ThePricesOfAnAdvertisingProductWithoutItsAdvertisingRecordAreRead()
+        {
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("Adv", "UPDATE PRODUCT SET SUBSYSTEM = 'ADV' WHERE PRODUCT_ID = 1")).Success);
+            try
+            {
+                var prices = (Generated.ProductInfo.ProductPricingList)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "ProductPricingList");
+                prices.Filter.Add("ProductId", "1");
+                prices.Fill();
+
+                Assert.IsFalse(prices[0].get_CanWrite("UseAdvertisingRateCardPricingFlag"));
+            }
+            finally
+            {
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("NoAdv", "UPDATE PRODUCT SET SUBSYSTEM = 'MISC' WHERE PRODUCT_ID = 1"));
+            }
+        }
+
+        [TestMethod]
         public void ACancelFeeForAProductNotFoundIsReportedAndNotThrown()
         {
             var fee = (ProductInfo.ProductCancelFee)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "ProductCancelFees").Add();
