@@ -403,11 +403,10 @@ namespace Milerel.API.Base.ProductInfo
             bool isProductValid = true;
             bool isAccountRequired = IsAccountRequired(oProduct);
 
-            // This result is overwritten by the next line, so a date failure does not reach the
-            // final result.
+            // A date failure is kept, and the zero price flag is still validated after it.
             isProductValid = ValidateProductDates(compositeProduct, oProduct);
 
-            isProductValid = ValidateZeroPriceFlag(compositeProduct, oProduct);
+            isProductValid = ValidateZeroPriceFlag(compositeProduct, oProduct) && isProductValid;
 
             // Products that need no accounts skip the finance checks, and their validity comes
             // only from the auto-validation parameter.

@@ -307,6 +307,28 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AProductThatExpiresBeforeItIsAvailableIsNoValidSetup()
+        {
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("AutoValidate",
+                "INSERT INTO APP_PARAMETER (SUBSYSTEM, PARAMETER_NAME, PARAMETER_VALUE, DESCRIPTION, ADDOPER, ADDDATE) VALUES ('ORD', 'AUTO_VALIDATE_PRODUCT_SETUP', 'Y', 'Test', 'TEST', localtimestamp)")).Success);
+            Generated.GlobalDataCacheInfo.CachedApplicationParameter.ClearCachedData(Context);
+            try
+            {
+                var product = ((Generated.ProductInfo.Products)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "Products")).Add();
+                product.ZeroPriceFlag = true;
+                product.AvailableDate = new System.DateTime(2030, 5, 10);
+                product.ExpirationDate = new System.DateTime(2030, 5, 9);
+
+                Assert.IsFalse(ProductInfo.ProductCommon.HelperObject.IsProductSetUpValid(product, product));
+            }
+            finally
+            {
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("NoAutoValidate", "DELETE FROM APP_PARAMETER WHERE PARAMETER_NAME = 'AUTO_VALIDATE_PRODUCT_SETUP'"));
+                Generated.GlobalDataCacheInfo.CachedApplicationParameter.ClearCachedData(Context);
+            }
+        }
+
+        [TestMethod]
         public void ACancelFeeForAProductNotFoundIsReportedAndNotThrown()
         {
             var fee = (ProductInfo.ProductCancelFee)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "ProductCancelFees").Add();
