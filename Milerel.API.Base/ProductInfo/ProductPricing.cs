@@ -212,9 +212,9 @@ namespace Milerel.API.Base.ProductInfo
 			ValidatePriceBeginDate();
 			ValidatePriceEndDate();
 			IsCurrencyValid();
-			// Must run before base.Validate and the amount checks. It overwrites MaxPrice, and for
-			// REJECT also MinPrice, with Price, and it overwrites FairMarketValue with Price for
-			// products that are not donations. The comparisons below see those values.
+			// Must run before base.Validate and the amount checks. It overwrites MaxPrice except for
+			// ADJUST, and for REJECT also MinPrice, with Price, and it overwrites FairMarketValue with
+			// Price for products that are not donations. The comparisons below see those values.
 			SetAttributesBasedOnShortPayCode();
 			base.Validate();
 			// The issue is raised when the condition is true. A strike-through comparison price
@@ -468,9 +468,10 @@ namespace Milerel.API.Base.ProductInfo
 			if (this.ProductRate != null)
 			{
 				set_ReadOnly("MaxPrice", false);
-				// Max price always follows Price. For REJECT, min price does too, so the accepted
-				// range is the single price.
-				this.MaxPrice = this.Price;
+				// Max price follows Price except for ADJUST, where it is entered. For REJECT, min
+				// price does too, so the accepted range is the single price.
+				if (!Utilities.StringsEqual(ProductRate.ShortPayProcCode, "ADJUST"))
+					this.MaxPrice = this.Price;
 				if (Utilities.StringsEqual(ProductRate.ShortPayProcCode, "REJECT"))
 				{
 					set_ReadOnly("MinPrice", false);

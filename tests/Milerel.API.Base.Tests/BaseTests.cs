@@ -289,6 +289,28 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AnAdjustPricesMaximumPriceIsKeptAsEntered()
+        {
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("Adjust",
+                "UPDATE PRODUCT_RATE_CODE SET SHORT_PAY_PROC_CODE = 'ADJUST' WHERE PRODUCT_ID = 1")).Success);
+            try
+            {
+                var prices = (Generated.ProductInfo.ProductPricingList)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "ProductPricingList");
+                prices.Filter.Add("ProductId", "1");
+                prices.Fill();
+                prices[0].MaxPrice = 40m;
+
+                prices[0].Validate();
+
+                Assert.AreEqual(40m, prices[0].MaxPrice);
+            }
+            finally
+            {
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("NoAdjust", "UPDATE PRODUCT_RATE_CODE SET SHORT_PAY_PROC_CODE = 'NONE' WHERE PRODUCT_ID = 1"));
+            }
+        }
+
+        [TestMethod]
         public void ThePricesOfAnAdvertisingProductWithoutItsAdvertisingRecordAreRead()
         {
             Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("Adv", "UPDATE PRODUCT SET SUBSYSTEM = 'ADV' WHERE PRODUCT_ID = 1")).Success);
