@@ -115,7 +115,7 @@ namespace Milerel.API.Base.ProductInfo
                 // direct price updates again.
                 compositeProduct.set_ReadOnly("DirectPriceUpdateFlag", oProduct.ZeroPriceFlag);
 
-                if (wasZeroPriceFlag)
+                if (oProduct.ZeroPriceFlag)
                 {
                     //zero priced products cannot be one-price products
                     oProduct.OnePriceOnlyFlag = false;

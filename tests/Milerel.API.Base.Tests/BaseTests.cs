@@ -351,6 +351,17 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void ANewlyZeroPricedProductIsNoOnePriceProduct()
+        {
+            var product = ((Generated.ProductInfo.Products)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "Products")).Add();
+            product.OnePriceOnlyFlag = true;
+            product.ZeroPriceFlag = true;
+
+            Assert.IsTrue(ProductInfo.ProductCommon.HelperObject.ValidateZeroPriceFlag(product, product));
+            Assert.IsFalse(product.OnePriceOnlyFlag);
+        }
+
+        [TestMethod]
         public void ACancelFeeForAProductNotFoundIsReportedAndNotThrown()
         {
             var fee = (ProductInfo.ProductCancelFee)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "ProductCancelFees").Add();
