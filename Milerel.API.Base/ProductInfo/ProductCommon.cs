@@ -105,7 +105,7 @@ namespace Milerel.API.Base.ProductInfo
                         }
                         oProduct.DirectPriceUpdateFlag = false;
                     }
-                    if (wasZeroPriceFlag)
+                    if (oProduct.MembersOnlyFlag)
                     {
                         //zero priced products cannot be members only products
                         oProduct.MembersOnlyFlag = false;

@@ -351,6 +351,17 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void ANewlyZeroPricedProductIsNoMembersOnlyProduct()
+        {
+            var product = ((Generated.ProductInfo.Products)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "Products")).Add();
+            product.MembersOnlyFlag = true;
+            product.ZeroPriceFlag = true;
+
+            Assert.IsTrue(ProductInfo.ProductCommon.HelperObject.ValidateZeroPriceFlag(product, product));
+            Assert.IsFalse(product.MembersOnlyFlag);
+        }
+
+        [TestMethod]
         public void ANewlyZeroPricedProductIsNoOnePriceProduct()
         {
             var product = ((Generated.ProductInfo.Products)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "Products")).Add();
