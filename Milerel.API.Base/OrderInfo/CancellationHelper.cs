@@ -724,6 +724,7 @@ namespace Milerel.API.Base.OrderInfo
             orderDetail.ValidationIssues.Remove(IssueBase.GetIssueKey("INVALID_CANCELLATION_REASON_CODE_ISSUE", orderDetail));
             orderDetail.ValidationIssues.Remove(IssueBase.GetIssueKey("INVALID_WAREHOUSE_BIN_FOR_RETURN", orderDetail));
             orderDetail.ValidationIssues.Remove(IssueBase.GetIssueKey("PRODUCT_NOT_RETURNABLE_ISSUE", orderDetail));
+            this.CancellationOrderMaster.ValidationIssues.Remove(IssueBase.GetIssueKey("PAYMENT_AUTHORIZATION_FAILED_ISSUE", this.CancellationOrderMaster));
 
             if (!cancelDetail.IsSelectedForCancellation)
             {
@@ -1154,9 +1155,10 @@ namespace Milerel.API.Base.OrderInfo
                         oResult.Success = false;
                         return oResult;
                     }
-                    else
+                    else if (!HandleSecondaryTransactions(oCancellation))
                     {
-                        HandleSecondaryTransactions(oCancellation);
+                        oResult.Success = false;
+                        return oResult;
                     }
                 }
 
@@ -1289,7 +1291,7 @@ namespace Milerel.API.Base.OrderInfo
             return false;
         }
 
-        protected virtual void HandleSecondaryTransactions(CancellationDTO oCancellation)
+        protected virtual bool HandleSecondaryTransactions(CancellationDTO oCancellation)
         {
             foreach (var cancelDetail in oCancellation.CancellationDetails)
             {
@@ -1298,23 +1300,24 @@ namespace Milerel.API.Base.OrderInfo
                     var receiptTxns = CancellationOrderMaster.Transactions.Expand().FindAll(a => ((ARTransaction)a).OrderLineNumber == cancelDetail.OrderLineNumber && ((ARTransaction)a).ReceiptNumber > 0);
                     foreach (var txn in receiptTxns)
                     {
-                        if (txn.ReceiptInfo.AuthorizationRecyclingEndDate != DateTime.MinValue)
+                        if (txn.ReceiptInfo.AuthorizationRecyclingEndDate != DateTime.MinValue && !PerformSecondoryTransactions(txn))
                         {
-                            PerformSecondoryTransactions(txn);
+                            return false;
                         }
                     }
                 }
             }
+            return true;
         }
 
         /// <summary>
-        /// Clears the recycling end date and then sends an auth completion for each answer that has
-        /// an auth reference. Errors returned in strErr are not checked.
+        /// Sends an auth completion for each answer that has an auth reference and then clears the
+        /// recycling end date. A completion that does not come back as SUCCESS raises its error as
+        /// an issue, keeps the date and returns false.
         /// </summary>
-        protected virtual void PerformSecondoryTransactions(ARTransaction oReceiptTxn)
+        protected virtual bool PerformSecondoryTransactions(ARTransaction oReceiptTxn)
         {
             string strErr = string.Empty;
-            oReceiptTxn.ReceiptInfo.AuthorizationRecyclingEndDate = DateTime.MinValue;
             foreach (var ccRequest in oReceiptTxn.ReceiptInfo.CreditCardReqAnswers.Expand())
             {
                 var answer = (CreditCardReqAnswer)ccRequest;
@@ -1322,8 +1325,15 @@ namespace Milerel.API.Base.OrderInfo
                 {
                     CCProcessingInterface oCCTransaction = new CCProcessingInterface();
                     oCCTransaction.PerformSecondaryTransaction(CancellationOrderMaster.BusinessContext, answer.CreditCardReqAnswerId, answer.CustomerCreditCardProfileId, TIMSS.Enumerations.CreditCardInfo.RequestType.AuthCompletion, answer.ActualAmount, answer.BaseAmount, string.Empty, answer.ReceiptNumber, answer.OriginalReceiptNumber, 0, "FAR003a", ref strErr, decimal.Zero, "N");
+                    if (!strErr.StringsEqual("SUCCESS"))
+                    {
+                        this.CancellationOrderMaster.ValidationIssues.Assert(true, new IssueBase("PAYMENT_AUTHORIZATION_FAILED_ISSUE", this.CancellationOrderMaster, null, strErr));
+                        return false;
+                    }
                 }
             }
+            oReceiptTxn.ReceiptInfo.AuthorizationRecyclingEndDate = DateTime.MinValue;
+            return true;
         }
 
         /// <summary>

@@ -558,6 +558,37 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void ACancellationWhoseCardCompletionFailsIsNotDone()
+        {
+            // Receipt 1, which pays order 9000000311, as a card payment whose authorization is still recycling.
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("CardReceipt",
+                "UPDATE FAR_RECEIPT SET CREDIT_CARD_FLAG = 'Y', AUTHORIZATION_RECYCLING_END_DATE = now() + interval '5 days' WHERE RECEIPT_NO = @receipt;" +
+                " INSERT INTO CCP_REQ_ANS (CCP_REQ_ANS_ID, ORG_ID, ORG_UNIT_ID, RECEIPT_NO, APPLICATION, REQ_TYPE_CODE, REQ_STATUS_CODE, REQ_TIMESTAMP, REQUESTER, CC_ACCT_NO," +
+                " CC_EXP_DATE, CURRENCY_CODE, MERCHANT_ID, PAYMENT_HANDLER, ACTUAL_AMOUNT, BASE_AMOUNT, APPROVED_FLAG, AUTH_REFERENCE, ADDOPER, ADDDATE, CONCURRENCY_ID)" +
+                " VALUES (900, 'MILEREL', 'MILEREL', @receipt, 'FAR002', 'PREAUTH', 'COMPLETE', now(), 'ADMIN', '4111111111111111', '2029-12-31', 'USD', 'TESTMERCHANT', 'CYBERSOURCE'," +
+                " 25, 25, 'Y', 'AUTH1', 'ADMIN', now(), 0)"), "receipt", 1).Success);
+            try
+            {
+                var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+                orders.Filter.Add("OrderNumber", "9000000311");
+                orders.Fill();
+                var helper = new OrderInfo.CancellationHelper();
+                OrderInfo.CancellationDTO cancellation = helper.CreateCancellation((OrderInfo.OrderMaster)orders[0], null, 1, System.DateTime.Today).CancellationValue;
+                cancellation.CancellationDetails[0].IsSelectedForCancellation = true;
+
+                Assert.IsFalse(helper.GenerateCancellationTransactions(cancellation, (OrderInfo.OrderMaster)orders[0]).Success);
+            }
+            finally
+            {
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("CheckReceipt",
+                    "UPDATE FAR_RECEIPT SET CREDIT_CARD_FLAG = 'N', AUTHORIZATION_RECYCLING_END_DATE = NULL WHERE RECEIPT_NO = @receipt; DELETE FROM CCP_REQ_ANS WHERE RECEIPT_NO = @receipt"), "receipt", 1);
+                // The card settings the completion read are read again by later tests.
+                Generated.GlobalDataCacheInfo.CachedApplicationInterfaceParameter.ClearCachedData(Context);
+                Generated.GlobalDataCacheInfo.CachedApplicationInterfaceParameterDetail.ClearCachedData(Context);
+            }
+        }
+
+        [TestMethod]
         public void AOneYearMinusMembershipBeginningInDecemberEndsAYearLater()
         {
             var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
