@@ -737,7 +737,7 @@ namespace Milerel.API.Base.OrderInfo
         /// <summary>
         /// Validates the requested values and recalculates amounts for every selected line. Prices
         /// come from computableOrder when a selected return exists, because that copy holds the
-        /// recomputed quantities.
+        /// recomputed quantities; without a copy the returns are recomputed on the order itself.
         /// </summary>
         public virtual CancellationProcessResult RecalculateCancellationAmount(CancellationDTO oCancellation, OrderMaster oOrderMaster, OrderMaster computableOrder)
         {
@@ -749,7 +749,7 @@ namespace Milerel.API.Base.OrderInfo
             if (this.CancellationOrderMaster != null && this.Cancellation != null && this.Cancellation.OrderNumber == this.CancellationOrderMaster.OrderNumber)
             {
                 var calculateAmounts = this.Cancellation.CancellationDetails.Exists(a => a.CancellationMode == CancelMode.RETURN && a.IsSelectedForCancellation && a.CanCancel);
-                if (calculateAmounts)
+                if (calculateAmounts && computableOrder != null)
                 {
                     om = computableOrder;
                 }
@@ -814,7 +814,7 @@ namespace Milerel.API.Base.OrderInfo
                             od.ValidationIssues.Assert(!noActionNeeded, new IssueBase("PRODUCT_NOT_RETURNABLE_ISSUE", od, null, od.ProductCode, od.OrderLineNumber.ToString()));
                         }
 
-                        this.RecomputeReturn(computableOrder, cancelDetail);
+                        this.RecomputeReturn(om, cancelDetail);
                     }
                 }
 

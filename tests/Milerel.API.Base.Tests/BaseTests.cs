@@ -558,6 +558,25 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AReturnWhoseTransactionsAreGeneratedIsStillValidated()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            orders.Filter.Add("OrderNumber", "9000000311");
+            orders.Fill();
+            var order = (OrderInfo.OrderMaster)orders[0];
+            // The T-shirt line as a shipped stock line, which is returned, here more than was ordered.
+            order.Details[0].Subsystem = "INV";
+            order.Details[0].FulfillStatusCode = "S";
+            var helper = new OrderInfo.CancellationHelper();
+            OrderInfo.CancellationDTO cancellation = helper.CreateCancellation(order, null, 1, System.DateTime.Today).CancellationValue;
+            cancellation.CancellationDetails[0].IsSelectedForCancellation = true;
+            cancellation.CancellationDetails[0].RequestedReturnQuantity = 2;
+
+            Assert.IsFalse(helper.GenerateCancellationTransactions(cancellation, order).Success);
+            Assert.IsTrue(order.ValidationIssues.Contains(Milerel.API.Core.Validation.IssueBase.GetIssueKey("INVALID_RETURN_QUANTITY_ISSUE", order.Details[0])));
+        }
+
+        [TestMethod]
         public void ACancellationWhoseCardCompletionFailsIsNotDone()
         {
             // Receipt 1, which pays order 9000000311, as a card payment whose authorization is still recycling.
