@@ -389,9 +389,9 @@ namespace Milerel.API.Base.OrderInfo{
 
             if (paymentDataSet != null && paymentDataSet.Tables.Count > 0 && paymentDataSet.Tables[0].Rows.Count > 0)
             {
-                // Payments are stored as negative amounts, so a sum of zero or below counts as
-                // paid. A null sum is read as zero.
-                if (Common.GetNullDecimalAsZero(paymentDataSet.Tables[0].Rows[0]["PAYMENT"]) <= 0)
+                // Payments are stored as negative amounts, so only a sum below zero counts as
+                // paid. A null sum, no payment at all, is read as zero.
+                if (Common.GetNullDecimalAsZero(paymentDataSet.Tables[0].Rows[0]["PAYMENT"]) < 0)
                 {
                     _tempPayments = true;
                 }

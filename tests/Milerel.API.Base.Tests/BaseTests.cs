@@ -607,6 +607,43 @@ namespace Milerel.API.Base.Tests
             }
         }
 
+        /// <summary>
+        /// Saves a new family membership order, with a component line under it when asked, gives its
+        /// lines a pending renewal in order renewal, and transfers the membership line to a new line.
+        /// </summary>
+        private static bool TransferMembershipWithPendingRenewal(string renewal, bool component)
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            Generated.OrderInfo.OrderMaster order = orders.CreateNewOrder("000000000078", 0, "", 0, "ORD001");
+            order.AddProduct(3, 1);
+            // The order asks its questions first, and each is answered yes.
+            if (!orders.Save())
+            {
+                foreach (Milerel.API.Core.Validation.IssueBase question in orders.ValidationIssues)
+                    question.Responses.SelectedResponse = question.Responses["Yes"];
+                Assert.IsTrue(orders.Save());
+            }
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("Renewal",
+                (component ? "INSERT INTO ORDER_DETAIL SELECT r.* FROM ORDER_DETAIL d, LATERAL jsonb_populate_record(d, jsonb_build_object('order_line_no', 2, 'line_level', 2)) r WHERE d.ORDER_NO = @order;" : "") +
+                " INSERT INTO ORDER_MASTER SELECT r.* FROM ORDER_MASTER m, LATERAL jsonb_populate_record(m, jsonb_build_object('order_no', @renewal::varchar)) r WHERE m.ORDER_NO = @order;" +
+                " INSERT INTO ORDER_DETAIL SELECT r.* FROM ORDER_DETAIL d, LATERAL jsonb_populate_record(d, jsonb_build_object('order_no', @renewal::varchar, 'original_order_no', @order::varchar," +
+                " 'original_order_line_no', d.ORDER_LINE_NO, 'line_status_code', 'P', 'invoice_no', null)) r WHERE d.ORDER_NO = @order"), "order", order.OrderNumber, "renewal", renewal).Success);
+            var helper = Global.GetHelperObject<OrderInfo.TransferHelper>(NamespaceEnum.OrderInfo, "TransferHelper");
+
+            return helper.TransferOrder(helper.GetTransferInput(Context, order.OrderNumber, 1)).Save();
+        }
+
+        [TestMethod]
+        public void AnUnpaidPendingRenewalOfATransferredMembershipIsDeleted()
+        {
+            Assert.IsTrue(TransferMembershipWithPendingRenewal("9000000391", false));
+
+            var renewals = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            renewals.Filter.Add("OrderNumber", "9000000391");
+            renewals.Fill();
+            Assert.AreEqual(0, renewals.Count);
+        }
+
         [TestMethod]
         public void AOneYearMinusMembershipBeginningInDecemberEndsAYearLater()
         {
