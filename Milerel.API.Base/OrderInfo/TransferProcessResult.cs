@@ -318,9 +318,10 @@ namespace Milerel.API.Base.OrderInfo{
                     originalOrderNo = Common.GetNullAsEmptyString(oRow["ORDER_NO"]);
                     originalLineNo = Common.GetNullAsZero(oRow["ORDER_LINE_NO"]);
                     orderStatusCode = oRow["LINE_STATUS_CODE"].ToString();
-                    // Only renewals whose original order and line are among the lines being
-                    // transferred are handled. The order number is matched without regard to case.
-                    OrderDetail oRenewalSource = (OrderDetail)TransferRequestedDetails.Find(x => x.OrderNumber.Equals(Common.GetNullAsEmptyString(oRow["ORIGINAL_ORDER_NO"]), StringComparison.InvariantCultureIgnoreCase) && x.OrderLineNumber == Common.GetNullAsZero(oRow["ORIGINAL_ORDER_LINE_NO"]));
+                    // Only the renewal of the requested line is handled; the renewals of its
+                    // related lines go with it, and each request type is queued once. The order
+                    // number is matched without regard to case.
+                    OrderDetail oRenewalSource = (OrderDetail)TransferRequestedDetails.Find(x => x.OrderLineNumber == TransferRequestedDetail.OrderLineNumber && x.OrderNumber.Equals(Common.GetNullAsEmptyString(oRow["ORIGINAL_ORDER_NO"]), StringComparison.InvariantCultureIgnoreCase) && x.OrderLineNumber == Common.GetNullAsZero(oRow["ORIGINAL_ORDER_LINE_NO"]));
 
                     if (oRenewalSource != null)
                     {
@@ -329,8 +330,7 @@ namespace Milerel.API.Base.OrderInfo{
                         // A pending renewal with no payments is queued for deletion.
                         if (orderStatusCode == "P" & !hasPayments)
                         {
-                            // Each request type is a SortedList key and can be added once. A
-                            // second renewal row that qualifies for the same type throws.
+                            // Each request type is a SortedList key and can be added once.
                             postSaveRequests.Add("DELETE", originalOrderNo + ":" + originalLineNo);
                         }
 

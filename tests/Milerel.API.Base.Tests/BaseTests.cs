@@ -645,6 +645,12 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AMembershipWhoseLinesAreEachRenewedIsTransferred()
+        {
+            Assert.IsTrue(TransferMembershipWithPendingRenewal("9000000390", true));
+        }
+
+        [TestMethod]
         public void AOneYearMinusMembershipBeginningInDecemberEndsAYearLater()
         {
             var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
