@@ -944,7 +944,7 @@ namespace Milerel.API.Base.OrderInfo
                             }
                             else
                             {
-                                detail.OrderQuantity = Convert.ToInt64(get_GetOriginalPropertyValue("OrderQuantity")) + AvailableQty;
+                                detail.OrderQuantity = Convert.ToInt64(detail.get_GetOriginalPropertyValue("OrderQuantity")) + AvailableQty;
                             }
 
                         }

@@ -170,6 +170,26 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AnOrderedLineTakingWhatIsAvailableKeepsWhatItHadBefore()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            orders.Filter.Add("OrderNumber", "9000000311");
+            orders.Fill();
+            var line = orders[0].Details[0];
+            line.OrderQuantity = 3;
+            // Of the 2 more asked for, 1 is in stock, and the line takes it.
+            var issue = new Milerel.API.Core.Validation.IssueBase("ORD_PRODUCT_OUT_OF_STOCK_CAN_ORDER_ISSUE", line, null, "Only 1 more is available.");
+            issue.SetAdditionalInfoValue<long>("AvailableQuantity", 1);
+            issue.SetAdditionalInfoValue<bool>("PartQuantityAvailable", true);
+            issue.Responses.SelectedResponse = issue.Responses["PartOk"];
+            line.ValidationIssues.Add(issue);
+
+            orders[0].Validate();
+
+            Assert.AreEqual(2, line.OrderQuantity);
+        }
+
+        [TestMethod]
         public void AnOrderLineTakesTheNegativeAdjustmentOfItsCancellationButNoNegativeQuantity()
         {
             var details = Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderDetails");
