@@ -405,9 +405,8 @@ namespace Milerel.API.Base
                     if (dcd.LimitedDownloadsFlag == true)
                     {
                         orderEcdInfo.DownloadCount = 0;
-                        // Assigning the current status back to itself is kept as it stands.
-                        // Whether it has a side effect depends on the generated property setter.
-                        orderEcdInfo.Status = orderEcdInfo.Status;
+                        // A reset file is available again, whatever its status was before.
+                        orderEcdInfo.Status = "AVAILABLE";
                         // The new window is counted from the server time of the reset, not from
                         // the order date. For example, a 30 DAY file reset today can be downloaded
                         // until 30 days from now. An unknown unit or a non-positive amount leaves

@@ -86,6 +86,24 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AFileWhoseDownloadsAreResetIsAvailableAgain()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            Generated.OrderInfo.OrderMaster order = orders.CreateNewOrder("000000000078", 0, "", 0, "ORD001");
+            order.AddProduct(1, 1);
+            var line = order.Details[0];
+            var file = line.Product.DCDFiles.Add();
+            file.FileId = 7;
+            file.LimitedDownloadsFlag = true;
+            var download = line.DCDInfoList.Add();
+            download.FileId = 7;
+            download.Status = "NOT_AVAILABLE";
+
+            Assert.IsTrue(line.ResetDownloadPermission(7));
+            Assert.AreEqual("AVAILABLE", download.Status);
+        }
+
+        [TestMethod]
         public void ALineShippedAbroadTakesTheRateCodesForeignShipVia()
         {
             var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
