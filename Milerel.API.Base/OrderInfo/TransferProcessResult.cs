@@ -318,9 +318,10 @@ namespace Milerel.API.Base.OrderInfo{
                     originalOrderNo = Common.GetNullAsEmptyString(oRow["ORDER_NO"]);
                     originalLineNo = Common.GetNullAsZero(oRow["ORDER_LINE_NO"]);
                     orderStatusCode = oRow["LINE_STATUS_CODE"].ToString();
-                    // Only renewals whose original order and line are among the lines being
-                    // transferred are handled. The order number is matched without regard to case.
-                    OrderDetail oRenewalSource = (OrderDetail)TransferRequestedDetails.Find(x => x.OrderNumber.Equals(Common.GetNullAsEmptyString(oRow["ORIGINAL_ORDER_NO"]), StringComparison.InvariantCultureIgnoreCase) && x.OrderLineNumber == Common.GetNullAsZero(oRow["ORIGINAL_ORDER_LINE_NO"]));
+                    // Only the renewal of the requested line is handled; the renewals of its
+                    // related lines go with it, and each request type is queued once. The order
+                    // number is matched without regard to case.
+                    OrderDetail oRenewalSource = (OrderDetail)TransferRequestedDetails.Find(x => x.OrderLineNumber == TransferRequestedDetail.OrderLineNumber && x.OrderNumber.Equals(Common.GetNullAsEmptyString(oRow["ORIGINAL_ORDER_NO"]), StringComparison.InvariantCultureIgnoreCase) && x.OrderLineNumber == Common.GetNullAsZero(oRow["ORIGINAL_ORDER_LINE_NO"]));
 
                     if (oRenewalSource != null)
                     {
@@ -329,8 +330,7 @@ namespace Milerel.API.Base.OrderInfo{
                         // A pending renewal with no payments is queued for deletion.
                         if (orderStatusCode == "P" & !hasPayments)
                         {
-                            // Each request type is a SortedList key and can be added once. A
-                            // second renewal row that qualifies for the same type throws.
+                            // Each request type is a SortedList key and can be added once.
                             postSaveRequests.Add("DELETE", originalOrderNo + ":" + originalLineNo);
                         }
 
@@ -389,9 +389,9 @@ namespace Milerel.API.Base.OrderInfo{
 
             if (paymentDataSet != null && paymentDataSet.Tables.Count > 0 && paymentDataSet.Tables[0].Rows.Count > 0)
             {
-                // Payments are stored as negative amounts, so a sum of zero or below counts as
-                // paid. A null sum is read as zero.
-                if (Common.GetNullDecimalAsZero(paymentDataSet.Tables[0].Rows[0]["PAYMENT"]) <= 0)
+                // Payments are stored as negative amounts, so only a sum below zero counts as
+                // paid. A null sum, no payment at all, is read as zero.
+                if (Common.GetNullDecimalAsZero(paymentDataSet.Tables[0].Rows[0]["PAYMENT"]) < 0)
                 {
                     _tempPayments = true;
                 }

@@ -105,7 +105,7 @@ namespace Milerel.API.Base.ProductInfo
                         }
                         oProduct.DirectPriceUpdateFlag = false;
                     }
-                    if (wasZeroPriceFlag)
+                    if (oProduct.MembersOnlyFlag)
                     {
                         //zero priced products cannot be members only products
                         oProduct.MembersOnlyFlag = false;
@@ -115,7 +115,7 @@ namespace Milerel.API.Base.ProductInfo
                 // direct price updates again.
                 compositeProduct.set_ReadOnly("DirectPriceUpdateFlag", oProduct.ZeroPriceFlag);
 
-                if (wasZeroPriceFlag)
+                if (oProduct.ZeroPriceFlag)
                 {
                     //zero priced products cannot be one-price products
                     oProduct.OnePriceOnlyFlag = false;
@@ -403,11 +403,10 @@ namespace Milerel.API.Base.ProductInfo
             bool isProductValid = true;
             bool isAccountRequired = IsAccountRequired(oProduct);
 
-            // This result is overwritten by the next line, so a date failure does not reach the
-            // final result.
+            // A date failure is kept, and the zero price flag is still validated after it.
             isProductValid = ValidateProductDates(compositeProduct, oProduct);
 
-            isProductValid = ValidateZeroPriceFlag(compositeProduct, oProduct);
+            isProductValid = ValidateZeroPriceFlag(compositeProduct, oProduct) && isProductValid;
 
             // Products that need no accounts skip the finance checks, and their validity comes
             // only from the auto-validation parameter.

@@ -86,6 +86,24 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AFileWhoseDownloadsAreResetIsAvailableAgain()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            Generated.OrderInfo.OrderMaster order = orders.CreateNewOrder("000000000078", 0, "", 0, "ORD001");
+            order.AddProduct(1, 1);
+            var line = order.Details[0];
+            var file = line.Product.DCDFiles.Add();
+            file.FileId = 7;
+            file.LimitedDownloadsFlag = true;
+            var download = line.DCDInfoList.Add();
+            download.FileId = 7;
+            download.Status = "NOT_AVAILABLE";
+
+            Assert.IsTrue(line.ResetDownloadPermission(7));
+            Assert.AreEqual("AVAILABLE", download.Status);
+        }
+
+        [TestMethod]
         public void ALineShippedAbroadTakesTheRateCodesForeignShipVia()
         {
             var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
@@ -170,6 +188,26 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AnOrderedLineTakingWhatIsAvailableKeepsWhatItHadBefore()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            orders.Filter.Add("OrderNumber", "9000000311");
+            orders.Fill();
+            var line = orders[0].Details[0];
+            line.OrderQuantity = 3;
+            // Of the 2 more asked for, 1 is in stock, and the line takes it.
+            var issue = new Milerel.API.Core.Validation.IssueBase("ORD_PRODUCT_OUT_OF_STOCK_CAN_ORDER_ISSUE", line, null, "Only 1 more is available.");
+            issue.SetAdditionalInfoValue<long>("AvailableQuantity", 1);
+            issue.SetAdditionalInfoValue<bool>("PartQuantityAvailable", true);
+            issue.Responses.SelectedResponse = issue.Responses["PartOk"];
+            line.ValidationIssues.Add(issue);
+
+            orders[0].Validate();
+
+            Assert.AreEqual(2, line.OrderQuantity);
+        }
+
+        [TestMethod]
         public void AnOrderLineTakesTheNegativeAdjustmentOfItsCancellationButNoNegativeQuantity()
         {
             var details = Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderDetails");
@@ -215,6 +253,17 @@ namespace Milerel.API.Base.Tests
             customers.Fill();
 
             Assert.AreEqual(1, customers.DeepCopy().Count);
+        }
+
+        [TestMethod]
+        public void TwoSubCustomersMadeBeforeASaveTakeDifferentIds()
+        {
+            var customers = (Generated.CustomerInfo.Customers)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "IndividualCustomers");
+
+            Generated.CustomerInfo.Customer first = customers.CreateNewSubCustomer("000000000078"), second = customers.CreateNewSubCustomer("000000000078");
+
+            Assert.AreEqual(1, first.SubCustomerId);
+            Assert.AreEqual(2, second.SubCustomerId);
         }
 
         [TestMethod]
@@ -278,6 +327,90 @@ namespace Milerel.API.Base.Tests
         }
 
         [TestMethod]
+        public void AnAdjustPricesMaximumPriceIsKeptAsEntered()
+        {
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("Adjust",
+                "UPDATE PRODUCT_RATE_CODE SET SHORT_PAY_PROC_CODE = 'ADJUST' WHERE PRODUCT_ID = 1")).Success);
+            try
+            {
+                var prices = (Generated.ProductInfo.ProductPricingList)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "ProductPricingList");
+                prices.Filter.Add("ProductId", "1");
+                prices.Fill();
+                prices[0].MaxPrice = 40m;
+
+                prices[0].Validate();
+
+                Assert.AreEqual(40m, prices[0].MaxPrice);
+            }
+            finally
+            {
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("NoAdjust", "UPDATE PRODUCT_RATE_CODE SET SHORT_PAY_PROC_CODE = 'NONE' WHERE PRODUCT_ID = 1"));
+            }
+        }
+
+        [TestMethod]
+        public void ThePricesOfAnAdvertisingProductWithoutItsAdvertisingRecordAreRead()
+        {
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("Adv", "UPDATE PRODUCT SET SUBSYSTEM = 'ADV' WHERE PRODUCT_ID = 1")).Success);
+            try
+            {
+                var prices = (Generated.ProductInfo.ProductPricingList)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "ProductPricingList");
+                prices.Filter.Add("ProductId", "1");
+                prices.Fill();
+
+                Assert.IsFalse(prices[0].get_CanWrite("UseAdvertisingRateCardPricingFlag"));
+            }
+            finally
+            {
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("NoAdv", "UPDATE PRODUCT SET SUBSYSTEM = 'MISC' WHERE PRODUCT_ID = 1"));
+            }
+        }
+
+        [TestMethod]
+        public void AProductThatExpiresBeforeItIsAvailableIsNoValidSetup()
+        {
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("AutoValidate",
+                "INSERT INTO APP_PARAMETER (SUBSYSTEM, PARAMETER_NAME, PARAMETER_VALUE, DESCRIPTION, ADDOPER, ADDDATE) VALUES ('ORD', 'AUTO_VALIDATE_PRODUCT_SETUP', 'Y', 'Test', 'TEST', localtimestamp)")).Success);
+            Generated.GlobalDataCacheInfo.CachedApplicationParameter.ClearCachedData(Context);
+            try
+            {
+                var product = ((Generated.ProductInfo.Products)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "Products")).Add();
+                product.ZeroPriceFlag = true;
+                product.AvailableDate = new System.DateTime(2030, 5, 10);
+                product.ExpirationDate = new System.DateTime(2030, 5, 9);
+
+                Assert.IsFalse(ProductInfo.ProductCommon.HelperObject.IsProductSetUpValid(product, product));
+            }
+            finally
+            {
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("NoAutoValidate", "DELETE FROM APP_PARAMETER WHERE PARAMETER_NAME = 'AUTO_VALIDATE_PRODUCT_SETUP'"));
+                Generated.GlobalDataCacheInfo.CachedApplicationParameter.ClearCachedData(Context);
+            }
+        }
+
+        [TestMethod]
+        public void ANewlyZeroPricedProductIsNoMembersOnlyProduct()
+        {
+            var product = ((Generated.ProductInfo.Products)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "Products")).Add();
+            product.MembersOnlyFlag = true;
+            product.ZeroPriceFlag = true;
+
+            Assert.IsTrue(ProductInfo.ProductCommon.HelperObject.ValidateZeroPriceFlag(product, product));
+            Assert.IsFalse(product.MembersOnlyFlag);
+        }
+
+        [TestMethod]
+        public void ANewlyZeroPricedProductIsNoOnePriceProduct()
+        {
+            var product = ((Generated.ProductInfo.Products)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "Products")).Add();
+            product.OnePriceOnlyFlag = true;
+            product.ZeroPriceFlag = true;
+
+            Assert.IsTrue(ProductInfo.ProductCommon.HelperObject.ValidateZeroPriceFlag(product, product));
+            Assert.IsFalse(product.OnePriceOnlyFlag);
+        }
+
+        [TestMethod]
         public void ACancelFeeForAProductNotFoundIsReportedAndNotThrown()
         {
             var fee = (ProductInfo.ProductCancelFee)Global.GetCollection(Context, NamespaceEnum.ProductInfo, "ProductCancelFees").Add();
@@ -314,6 +447,32 @@ namespace Milerel.API.Base.Tests
             Assert.IsTrue(customers.Save(), string.Join("|", Enumerable.Range(0, customers.ValidationIssues.Count).Select(i => customers.ValidationIssues[i].Key)));
 
             Assert.AreEqual("77 Oak Avenue" + System.Environment.NewLine + "Evanston, IL 60201", address.Address.FormattedAddress);
+        }
+
+        [TestMethod]
+        public void AChangedAddressTheUserMarksBadStaysBad()
+        {
+            var customers = (Generated.CustomerInfo.Customers)Global.GetCollection(Context, NamespaceEnum.CustomerInfo, "Customers");
+            customers.Filter.Add("MasterCustomerId", "000000000078");
+            customers.Filter.Add("SubCustomerId", "0");
+            customers.Fill();
+            Generated.CustomerInfo.CustomerAddressDetail business = customers[0].AddressDetails.Find(a => a.CustomerAddressId == 72);
+            business.Address.Address1 = "401 Lake Shore Drive";
+            try
+            {
+                customers.Save();
+                var question = customers.ValidationIssues[0];
+                question.Responses.SelectedResponse = question.Responses["No"];
+
+                customers.Save();
+
+                Assert.AreEqual("BAD", business.AddressStatusCode);
+            }
+            finally
+            {
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("GoodAgain", "UPDATE CUS_ADDRESS SET ADDRESS_1 = '400 Lake Shore Drive', FORMATTED_ADDRESS = E'400 Lake Shore Drive\\nChicago, IL 60611', ADDRESS_STATUS_CODE = 'GOOD' WHERE CUS_ADDRESS_ID = 72"));
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("GoodAgain", "UPDATE CUS_ADDRESS_DETAIL SET ADDRESS_STATUS_CODE = 'GOOD' WHERE CUS_ADDRESS_ID = 72"));
+            }
         }
 
         [TestMethod]
@@ -434,6 +593,99 @@ namespace Milerel.API.Base.Tests
             var result = new OrderInfo.CancellationHelper().CreateCancellation((OrderInfo.OrderMaster)orders[0], null, 1, date);
 
             Assert.AreEqual(date, result.CancellationValue.CancellationDate);
+        }
+
+        [TestMethod]
+        public void AReturnWhoseTransactionsAreGeneratedIsStillValidated()
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            orders.Filter.Add("OrderNumber", "9000000311");
+            orders.Fill();
+            var order = (OrderInfo.OrderMaster)orders[0];
+            // The T-shirt line as a shipped stock line, which is returned, here more than was ordered.
+            order.Details[0].Subsystem = "INV";
+            order.Details[0].FulfillStatusCode = "S";
+            var helper = new OrderInfo.CancellationHelper();
+            OrderInfo.CancellationDTO cancellation = helper.CreateCancellation(order, null, 1, System.DateTime.Today).CancellationValue;
+            cancellation.CancellationDetails[0].IsSelectedForCancellation = true;
+            cancellation.CancellationDetails[0].RequestedReturnQuantity = 2;
+
+            Assert.IsFalse(helper.GenerateCancellationTransactions(cancellation, order).Success);
+            Assert.IsTrue(order.ValidationIssues.Contains(Milerel.API.Core.Validation.IssueBase.GetIssueKey("INVALID_RETURN_QUANTITY_ISSUE", order.Details[0])));
+        }
+
+        [TestMethod]
+        public void ACancellationWhoseCardCompletionFailsIsNotDone()
+        {
+            // Receipt 1, which pays order 9000000311, as a card payment whose authorization is still recycling.
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("CardReceipt",
+                "UPDATE FAR_RECEIPT SET CREDIT_CARD_FLAG = 'Y', AUTHORIZATION_RECYCLING_END_DATE = now() + interval '5 days' WHERE RECEIPT_NO = @receipt;" +
+                " INSERT INTO CCP_REQ_ANS (CCP_REQ_ANS_ID, ORG_ID, ORG_UNIT_ID, RECEIPT_NO, APPLICATION, REQ_TYPE_CODE, REQ_STATUS_CODE, REQ_TIMESTAMP, REQUESTER, CC_ACCT_NO," +
+                " CC_EXP_DATE, CURRENCY_CODE, MERCHANT_ID, PAYMENT_HANDLER, ACTUAL_AMOUNT, BASE_AMOUNT, APPROVED_FLAG, AUTH_REFERENCE, ADDOPER, ADDDATE, CONCURRENCY_ID)" +
+                " VALUES (900, 'MILEREL', 'MILEREL', @receipt, 'FAR002', 'PREAUTH', 'COMPLETE', now(), 'ADMIN', '4111111111111111', '2029-12-31', 'USD', 'TESTMERCHANT', 'CYBERSOURCE'," +
+                " 25, 25, 'Y', 'AUTH1', 'ADMIN', now(), 0)"), "receipt", 1).Success);
+            try
+            {
+                var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+                orders.Filter.Add("OrderNumber", "9000000311");
+                orders.Fill();
+                var helper = new OrderInfo.CancellationHelper();
+                OrderInfo.CancellationDTO cancellation = helper.CreateCancellation((OrderInfo.OrderMaster)orders[0], null, 1, System.DateTime.Today).CancellationValue;
+                cancellation.CancellationDetails[0].IsSelectedForCancellation = true;
+
+                Assert.IsFalse(helper.GenerateCancellationTransactions(cancellation, (OrderInfo.OrderMaster)orders[0]).Success);
+            }
+            finally
+            {
+                Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("CheckReceipt",
+                    "UPDATE FAR_RECEIPT SET CREDIT_CARD_FLAG = 'N', AUTHORIZATION_RECYCLING_END_DATE = NULL WHERE RECEIPT_NO = @receipt; DELETE FROM CCP_REQ_ANS WHERE RECEIPT_NO = @receipt"), "receipt", 1);
+                // The card settings the completion read are read again by later tests.
+                Generated.GlobalDataCacheInfo.CachedApplicationInterfaceParameter.ClearCachedData(Context);
+                Generated.GlobalDataCacheInfo.CachedApplicationInterfaceParameterDetail.ClearCachedData(Context);
+            }
+        }
+
+        /// <summary>
+        /// Saves a new family membership order, with a component line under it when asked, gives its
+        /// lines a pending renewal in order renewal, and transfers the membership line to a new line.
+        /// </summary>
+        private static bool TransferMembershipWithPendingRenewal(string renewal, bool component)
+        {
+            var orders = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            Generated.OrderInfo.OrderMaster order = orders.CreateNewOrder("000000000078", 0, "", 0, "ORD001");
+            order.AddProduct(3, 1);
+            // The order asks its questions first, and each is answered yes.
+            if (!orders.Save())
+            {
+                foreach (Milerel.API.Core.Validation.IssueBase question in orders.ValidationIssues)
+                    question.Responses.SelectedResponse = question.Responses["Yes"];
+                Assert.IsTrue(orders.Save());
+            }
+            Assert.IsTrue(Global.Execute(Context, new Milerel.DataAccess.SimpleRequest("Renewal",
+                (component ? "INSERT INTO ORDER_DETAIL SELECT r.* FROM ORDER_DETAIL d, LATERAL jsonb_populate_record(d, jsonb_build_object('order_line_no', 2, 'line_level', 2)) r WHERE d.ORDER_NO = @order;" : "") +
+                " INSERT INTO ORDER_MASTER SELECT r.* FROM ORDER_MASTER m, LATERAL jsonb_populate_record(m, jsonb_build_object('order_no', @renewal::varchar)) r WHERE m.ORDER_NO = @order;" +
+                " INSERT INTO ORDER_DETAIL SELECT r.* FROM ORDER_DETAIL d, LATERAL jsonb_populate_record(d, jsonb_build_object('order_no', @renewal::varchar, 'original_order_no', @order::varchar," +
+                " 'original_order_line_no', d.ORDER_LINE_NO, 'line_status_code', 'P', 'invoice_no', null)) r WHERE d.ORDER_NO = @order"), "order", order.OrderNumber, "renewal", renewal).Success);
+            var helper = Global.GetHelperObject<OrderInfo.TransferHelper>(NamespaceEnum.OrderInfo, "TransferHelper");
+
+            return helper.TransferOrder(helper.GetTransferInput(Context, order.OrderNumber, 1)).Save();
+        }
+
+        [TestMethod]
+        public void AnUnpaidPendingRenewalOfATransferredMembershipIsDeleted()
+        {
+            Assert.IsTrue(TransferMembershipWithPendingRenewal("9000000391", false));
+
+            var renewals = (Generated.OrderInfo.OrderMasters)Global.GetCollection(Context, NamespaceEnum.OrderInfo, "OrderMasters");
+            renewals.Filter.Add("OrderNumber", "9000000391");
+            renewals.Fill();
+            Assert.AreEqual(0, renewals.Count);
+        }
+
+        [TestMethod]
+        public void AMembershipWhoseLinesAreEachRenewedIsTransferred()
+        {
+            Assert.IsTrue(TransferMembershipWithPendingRenewal("9000000390", true));
         }
 
         [TestMethod]
